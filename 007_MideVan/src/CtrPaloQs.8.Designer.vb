@@ -1,0 +1,67 @@
+Partial Class CtrPaloQs
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents c_malfa_mt_3 As System.Windows.Forms.RadioButton
+    Friend WithEvents TableLayoutPanel1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents c_tab_avvit As System.Windows.Forms.TabPage
+    Friend WithEvents c_avvit_sem As System.Windows.Forms.Label
+    Friend WithEvents c_avvit_gb0 As System.Windows.Forms.GroupBox
+    Friend WithEvents c_avvit_cka_1_ck As System.Windows.Forms.NumericUpDown
+    Friend WithEvents c_avvit_gb1 As System.Windows.Forms.GroupBox
+    Friend WithEvents c_avvit_gb2 As System.Windows.Forms.GroupBox
+    Friend WithEvents c_avvit_zc_1_zc As System.Windows.Forms.NumericUpDown
+    Friend WithEvents c_avvit_zc_0 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_zc_1 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_lb0 As System.Windows.Forms.Label
+    Friend WithEvents c_avvit_mqs As System.Windows.Forms.ComboBox
+    Friend WithEvents c_avvit_des As System.Windows.Forms.TextBox
+    Friend WithEvents c_avvit_coe As System.Windows.Forms.NumericUpDown
+    Friend WithEvents c_avvit_tit As System.Windows.Forms.CheckBox
+    Friend WithEvents c_avvit_cka_1 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_cka_0 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_lb2 As System.Windows.Forms.Label
+    Friend WithEvents c_avvit_lb1 As System.Windows.Forms.Label
+    Friend WithEvents c_avvit_cda_1 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_cda_0 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_cda_1_cd As System.Windows.Forms.NumericUpDown
+    Friend WithEvents c_avvit_lb4 As System.Windows.Forms.Label
+    Friend WithEvents c_avvit_lb3 As System.Windows.Forms.Label
+    Friend WithEvents c_avvit_tlp0 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents c_avvit_pan3 As System.Windows.Forms.Panel
+    Friend WithEvents c_avvit_pan1 As System.Windows.Forms.Panel
+    Friend WithEvents c_avvit_pan2 As System.Windows.Forms.Panel
+    Friend WithEvents c_avvit_pan0 As System.Windows.Forms.Panel
+    Friend WithEvents c_avvit_cds_0 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_cds_1 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_cds_1_cd As System.Windows.Forms.NumericUpDown
+    Friend WithEvents c_avvit_cks_0 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_cks_1_ck As System.Windows.Forms.NumericUpDown
+    Friend WithEvents c_avvit_cks_1 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_tlp1 As System.Windows.Forms.TableLayoutPanel
+    Friend WithEvents c_avvit_pan5 As System.Windows.Forms.Panel
+    Friend WithEvents c_avvit_als_0 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_als_1_alfa As System.Windows.Forms.NumericUpDown
+    Friend WithEvents c_avvit_als_1 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_pan4 As System.Windows.Forms.Panel
+    Friend WithEvents c_avvit_ala_0 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_ala_1_alfa As System.Windows.Forms.NumericUpDown
+    Friend WithEvents c_avvit_ala_1 As System.Windows.Forms.RadioButton
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents c_avvit_als_2 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_avvit_ala_2 As System.Windows.Forms.RadioButton
+    Friend WithEvents c_asgit_lqn As System.Windows.Forms.CheckBox
+    Friend WithEvents c_busdo_ti_0 As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents c_busdo_lb2 As System.Windows.Forms.Label
+    Friend WithEvents c_busdo_lb1 As System.Windows.Forms.Label
+    Friend WithEvents c_busdo_bp_cs As MideVan.CtrNumero
+    Friend WithEvents c_busdo_bp_cn As MideVan.CtrNumero
+    Friend WithEvents CtrNumero1 As MideVan.CtrNumero
+    Friend WithEvents CtrNumero2 As MideVan.CtrNumero
+    Friend WithEvents c_tab_busgi As System.Windows.Forms.TabPage
+    Friend WithEvents c_busgi_lb1 As System.Windows.Forms.Label
+    Friend WithEvents c_busgi_tt As System.Windows.Forms.ComboBox
+    Friend WithEvents c_busgi_lb0 As System.Windows.Forms.Label
+
+End Class

@@ -1,0 +1,64 @@
+Partial Class FormCavi
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripContainer1 As System.Windows.Forms.ToolStripContainer
+    Friend WithEvents c_tool As System.Windows.Forms.ToolStrip
+    Friend WithEvents c_splcon0 As System.Windows.Forms.SplitContainer
+    Friend WithEvents c_pancol0 As MideVan.CtrPanColonna
+    Friend WithEvents c_panten3 As MideVan.CtrPanTendina
+    Friend WithEvents c_panten0_pan As System.Windows.Forms.Panel
+    Friend WithEvents c_gua_elitut As System.Windows.Forms.Button
+    Friend WithEvents c_gua_eli As System.Windows.Forms.Button
+    Friend WithEvents c_gua_agg As System.Windows.Forms.Button
+    Friend WithEvents c_gua As MideVan.CtrGriStringhe
+    Friend WithEvents c_panten1 As MideVan.CtrPanTendina
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents c_cav_elitut As System.Windows.Forms.Button
+    Friend WithEvents c_cav_eli As System.Windows.Forms.Button
+    Friend WithEvents c_cav_agg As System.Windows.Forms.Button
+    Friend WithEvents c_cav As MideVan.CtrGriStringhe
+    Friend WithEvents c_panten2 As MideVan.CtrPanTendina
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents c_tca_elitut As System.Windows.Forms.Button
+    Friend WithEvents c_tca_eli As System.Windows.Forms.Button
+    Friend WithEvents c_tca_agg As System.Windows.Forms.Button
+    Friend WithEvents c_tca As MideVan.CtrGriStringhe
+    Friend WithEvents c_cad As MideVan.CtrMiniCad
+    Friend WithEvents c_tb_sez As System.Windows.Forms.TrackBar
+    Friend WithEvents c_cmd_coda As MideVan.AppCodaComandi
+    Friend WithEvents c_cmcad As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents c_cmcad_ott As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents c_cmcad_zoomin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents c_cmcad_zoomout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents c_cmcad_tra As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents c_panten0 As MideVan.CtrPanTendina
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents c_gri_att As System.Windows.Forms.CheckBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents c_gri_pz As MideVan.CtrNumero
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents c_gri_py As MideVan.CtrNumero
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents c_cmcad_gri As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents c_cmcad_grix As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents c_cmcad_griy As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents c_tool_inp As System.Windows.Forms.ToolStrip
+    Friend WithEvents c_tool_inp_lab As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents c_tool_inp_txt As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents c_tool_esci As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Panel4 As System.Windows.Forms.Panel
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents c_x_sez As MideVan.CtrNumero
+    Friend WithEvents c_cmcad_grix0 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents c_cmcad_griy0 As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents c_gri_oy As MideVan.CtrNumero
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents c_gri_oz As MideVan.CtrNumero
+    Friend WithEvents c_cav_eliult As System.Windows.Forms.Button
+    Friend WithEvents c_tca_eliult As System.Windows.Forms.Button
+    Friend WithEvents c_gua_eliult As System.Windows.Forms.Button
+
+End Class

@@ -1,0 +1,57 @@
+Partial Class FormSezioni
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents c_splcon0 As System.Windows.Forms.SplitContainer
+    Friend WithEvents c_lstsez As System.Windows.Forms.ListBox
+    Friend WithEvents c_tab As System.Windows.Forms.TabControl
+    Friend WithEvents c_tab_rett As System.Windows.Forms.TabPage
+    Friend WithEvents c_cad As MideVan.CtrMiniCad
+    Friend WithEvents c_splcon1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents c_cmd_coda As MideVan.AppCodaComandi
+    Friend WithEvents c_rett_b As MideVan.CtrNumero
+    Friend WithEvents c_rett_a As MideVan.CtrNumero
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents c_bt_agg As System.Windows.Forms.Button
+    Friend WithEvents c_cb_tipo As System.Windows.Forms.ComboBox
+    Friend WithEvents c_bt_eli As System.Windows.Forms.Button
+    Friend WithEvents c_tab_tsi As System.Windows.Forms.TabPage
+    Friend WithEvents c_tab_trosi As System.Windows.Forms.TabPage
+    Friend WithEvents c_tab_isi As System.Windows.Forms.TabPage
+    Friend WithEvents c_tab_tdosi As System.Windows.Forms.TabPage
+    Friend WithEvents c_tab_l As System.Windows.Forms.TabPage
+    Friend WithEvents c_tab_lro As System.Windows.Forms.TabPage
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents c_tsi_e As MideVan.CtrNumero
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents c_tsi_d As MideVan.CtrNumero
+    Friend WithEvents c_tsi_c As MideVan.CtrNumero
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents c_tsi_b As MideVan.CtrNumero
+    Friend WithEvents c_tsi_a As MideVan.CtrNumero
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents c_trosi_e As MideVan.CtrNumero
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents c_trosi_d As MideVan.CtrNumero
+    Friend WithEvents c_trosi_c As MideVan.CtrNumero
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents c_trosi_b As MideVan.CtrNumero
+    Friend WithEvents c_trosi_a As MideVan.CtrNumero
+    Friend WithEvents Label27 As System.Windows.Forms.Label
+    Friend WithEvents c_isi_f As MideVan.CtrNumero
+    Friend WithEvents Label28 As System.Windows.Forms.Label
+    Friend WithEvents c_isi_e As MideVan.CtrNumero
+    Friend WithEvents Label29 As System.Windows.Forms.Label
+    Friend WithEvents Label30 As System.Windows.Forms.Label
+    Friend WithEvents c_isi_d As MideVan.CtrNumero
+    Friend WithEvents c_isi_c As MideVan.CtrNumero
+    Friend WithEvents Label31 As System.Windows.Forms.Label
+    Friend WithEvents Label32 As System.Windows.Forms.Label
+    Friend WithEvents c_isi_b As MideVan.CtrNumero
+    Friend WithEvents c_isi_a As MideVan.CtrNumero
+    Friend WithEvents Label34 As System.Windows.Forms.Label
+End Class

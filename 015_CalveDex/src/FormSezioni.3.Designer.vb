@@ -1,0 +1,54 @@
+Partial Class FormSezioni
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents c_isi_h As MideVan.CtrNumero
+    Friend WithEvents Label33 As System.Windows.Forms.Label
+    Friend WithEvents c_isi_g As MideVan.CtrNumero
+    Friend WithEvents Label35 As System.Windows.Forms.Label
+    Friend WithEvents c_tdosi_f As MideVan.CtrNumero
+    Friend WithEvents Label36 As System.Windows.Forms.Label
+    Friend WithEvents c_tdosi_e As MideVan.CtrNumero
+    Friend WithEvents Label37 As System.Windows.Forms.Label
+    Friend WithEvents Label38 As System.Windows.Forms.Label
+    Friend WithEvents c_tdosi_d As MideVan.CtrNumero
+    Friend WithEvents c_tdosi_c As MideVan.CtrNumero
+    Friend WithEvents Label39 As System.Windows.Forms.Label
+    Friend WithEvents Label40 As System.Windows.Forms.Label
+    Friend WithEvents c_tdosi_b As MideVan.CtrNumero
+    Friend WithEvents c_tdosi_a As MideVan.CtrNumero
+    Friend WithEvents Label41 As System.Windows.Forms.Label
+    Friend WithEvents Label42 As System.Windows.Forms.Label
+    Friend WithEvents c_l_d As MideVan.CtrNumero
+    Friend WithEvents c_l_c As MideVan.CtrNumero
+    Friend WithEvents Label43 As System.Windows.Forms.Label
+    Friend WithEvents Label44 As System.Windows.Forms.Label
+    Friend WithEvents c_l_b As MideVan.CtrNumero
+    Friend WithEvents c_l_a As MideVan.CtrNumero
+    Friend WithEvents Label45 As System.Windows.Forms.Label
+    Friend WithEvents Label46 As System.Windows.Forms.Label
+    Friend WithEvents c_lro_d As MideVan.CtrNumero
+    Friend WithEvents c_lro_c As MideVan.CtrNumero
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents Label48 As System.Windows.Forms.Label
+    Friend WithEvents c_lro_b As MideVan.CtrNumero
+    Friend WithEvents c_lro_a As MideVan.CtrNumero
+    Friend WithEvents c_splcon2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents c_tdosi_h As MideVan.CtrNumero
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents c_tdosi_g As MideVan.CtrNumero
+    Friend WithEvents c_tab_poli As System.Windows.Forms.TabPage
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents c_poli_con As System.Windows.Forms.ListBox
+    Friend WithEvents c_poli_ver As MideVan.CtrGriStringhe
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents c_poli_ver_eli As System.Windows.Forms.Button
+    Friend WithEvents c_poli_ver_agg As System.Windows.Forms.Button
+    Friend WithEvents c_poli_con_eli As System.Windows.Forms.Button
+    Friend WithEvents c_poli_con_agg As System.Windows.Forms.Button
+    Friend WithEvents ToolStripContainer1 As System.Windows.Forms.ToolStripContainer
+    Friend WithEvents c_cmcad As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents c_cmcad_ott As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents c_cmcad_tra As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents c_cmcad_zoomin As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,65 @@
+Partial Class Principale
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents c_od_dcq1 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_dcq0 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_dcq As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_dcr2 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_dcr1 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_dcr0 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_dcr As System.Windows.Forms.CheckBox
+    Friend WithEvents c_panten4 As MideVan.CtrPanTendina
+    Friend WithEvents c_panten4_pan As System.Windows.Forms.Panel
+    Friend WithEvents c_panten5 As MideVan.CtrPanTendina
+    Friend WithEvents c_panten5_pan As System.Windows.Forms.Panel
+    Friend WithEvents c_panten6 As MideVan.CtrPanTendina
+    Friend WithEvents c_panten6_pan As System.Windows.Forms.Panel
+    Friend WithEvents c_od_acr_lim As System.Windows.Forms.TextBox
+    Friend WithEvents c_od_acr As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_acq_lim As System.Windows.Forms.TextBox
+    Friend WithEvents c_od_acr0 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_acf_lim As System.Windows.Forms.TextBox
+    Friend WithEvents c_od_acr1 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_acf2 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_acr2 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_acf1 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_acq As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_acf0 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_acq0 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_acf As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_acq1 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_od_acq2 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_vis_std As System.Windows.Forms.Button
+    Friend WithEvents c_vis_atd As System.Windows.Forms.Button
+    Friend WithEvents c_od_tgq_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_tgf_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_tgr_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_tvr_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_tcq_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_tcf_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_tcr_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_dcr_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_dcq_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_dcf_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_acq_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_acf_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_acr_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_mz_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_mz_lim As System.Windows.Forms.TextBox
+    Friend WithEvents c_od_ty_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_ty_lim As System.Windows.Forms.TextBox
+    Friend WithEvents c_od_dy_att As System.Windows.Forms.Button
+    Friend WithEvents c_od_ty5 As System.Windows.Forms.CheckBox
+    Friend WithEvents c_traslaSLU As System.Windows.Forms.CheckBox
+    Friend WithEvents c_ancoraggiocavi As System.Windows.Forms.CheckBox
+    Friend WithEvents c_vis_selpro As System.Windows.Forms.ComboBox
+    Friend WithEvents c_od_ty6 As System.Windows.Forms.CheckBox
+    Friend WithEvents verinter_c As System.Windows.Forms.Label
+    Private WithEvents m_of_sez As FormSezioni
+    Private WithEvents m_of_con As FormConci
+    Private WithEvents m_of_mca As FormModuloCalcolo
+    Private WithEvents m_of_cas As FormCasi
+    Private WithEvents m_of_cav As FormCavi
+    Private WithEvents m_of_fer As FormFerri
+
+End Class
