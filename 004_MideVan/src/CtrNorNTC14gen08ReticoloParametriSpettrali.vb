@@ -20,10 +20,10 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
     ''' recomputing or raising ISDatoCambiato. The constructor clears it only at the end.
     ''' </summary>
     Private m_eventoff As Boolean = True
-    Private m_ret As ParSpeReticolo
+    Private m_ret As NorNTC14gen08.ParSpeReticolo
     Private m_err As Boolean
-    Private m_slu_d As ParSpeDatoTr
-    Private m_sle_d As ParSpeDatoTr
+    Private m_slu_d As NorNTC14gen08.ParSpeDatoTr
+    Private m_sle_d As NorNTC14gen08.ParSpeDatoTr
 
 #End Region
 
@@ -36,7 +36,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         InitializeComponent()
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
-        m_ret = New ParSpeReticolo()
+        m_ret = New NorNTC14gen08.ParSpeReticolo()
 
         ' Stays True until a recompute yields data for both limit states.
         m_err = True
@@ -59,11 +59,11 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
     ''' refreshed because the coordinates do not change.
     ''' </summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden), System.ComponentModel.Browsable(False)> _
-    Public Property SpeReticolo() As ParSpeReticolo
+    Public Property SpeReticolo() As NorNTC14gen08.ParSpeReticolo
         Get
             Return m_ret
         End Get
-        Set(value As ParSpeReticolo)
+        Set(value As NorNTC14gen08.ParSpeReticolo)
             m_eventoff = True
             m_ret = value
             CtrAggiorna()
@@ -122,33 +122,33 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
 
     <System.ComponentModel.Category("MideVan"), _
      System.ComponentModel.Description("Classe d'uso.")> _
-    Public Property SpeClasseDUso As ClasseDUso
+    Public Property SpeClasseDUso As NorNTC14gen08.ClasseDUso
         Get
             ' The indices follow the order in which CtrImposta adds the items to c_cu. Any other
             ' index, including -1 for no selection, reads as Indefinito.
             Select Case c_cu.SelectedIndex
                 Case 0
-                    Return ClasseDUso.I
+                    Return NorNTC14gen08.ClasseDUso.I
                 Case 1
-                    Return ClasseDUso.II
+                    Return NorNTC14gen08.ClasseDUso.II
                 Case 2
-                    Return ClasseDUso.III
+                    Return NorNTC14gen08.ClasseDUso.III
                 Case 3
-                    Return ClasseDUso.IV
+                    Return NorNTC14gen08.ClasseDUso.IV
                 Case Else
-                    Return ClasseDUso.Indefinito
+                    Return NorNTC14gen08.ClasseDUso.Indefinito
             End Select
         End Get
-        Set(value As ClasseDUso)
+        Set(value As NorNTC14gen08.ClasseDUso)
             m_eventoff = True
             Select Case value
-                Case ClasseDUso.I
+                Case NorNTC14gen08.ClasseDUso.I
                     c_cu.SelectedIndex = 0
-                Case ClasseDUso.II
+                Case NorNTC14gen08.ClasseDUso.II
                     c_cu.SelectedIndex = 1
-                Case ClasseDUso.III
+                Case NorNTC14gen08.ClasseDUso.III
                     c_cu.SelectedIndex = 2
-                Case ClasseDUso.IV
+                Case NorNTC14gen08.ClasseDUso.IV
                     c_cu.SelectedIndex = 3
                 Case Else
                     c_cu.SelectedIndex = -1
@@ -159,7 +159,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
     End Property
 
     Friend Sub ResetSpeClasseDUso()
-        SpeClasseDUso = ClasseDUso.II
+        SpeClasseDUso = NorNTC14gen08.ClasseDUso.II
     End Sub
 
     ''' <summary>
@@ -167,7 +167,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
     ''' Otherwise a freshly placed control would be serialized with non-default values.
     ''' </summary>
     Friend Function ShouldSerializeSpeClasseDUso() As Boolean
-        Return SpeClasseDUso <> ClasseDUso.II
+        Return SpeClasseDUso <> NorNTC14gen08.ClasseDUso.II
     End Function
 
     <System.ComponentModel.Category("MideVan"), _
@@ -191,22 +191,22 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
 
     <System.ComponentModel.Category("MideVan"), _
      System.ComponentModel.Description("Tipo di slu da considerare.")> _
-    Public Property SpeSLUTipo As TipoSLUSismico
+    Public Property SpeSLUTipo As NorNTC14gen08.TipoSLUSismico
         Get
             ' Index 0 is SLV and index 1 is SLC, matching the items added in CtrImposta.
             Dim ind As Integer = c_slu_tipo.SelectedIndex
             If ind = 0 Then
-                Return TipoSLUSismico.SLV
+                Return NorNTC14gen08.TipoSLUSismico.SLV
             ElseIf ind = 1 Then
-                Return TipoSLUSismico.SLC
+                Return NorNTC14gen08.TipoSLUSismico.SLC
             End If
-            Return TipoSLUSismico.Indefinito
+            Return NorNTC14gen08.TipoSLUSismico.Indefinito
         End Get
-        Set(value As TipoSLUSismico)
+        Set(value As NorNTC14gen08.TipoSLUSismico)
             m_eventoff = True
-            If value = TipoSLUSismico.SLV Then
+            If value = NorNTC14gen08.TipoSLUSismico.SLV Then
                 c_slu_tipo.SelectedIndex = 0
-            ElseIf value = TipoSLUSismico.SLC Then
+            ElseIf value = NorNTC14gen08.TipoSLUSismico.SLC Then
                 c_slu_tipo.SelectedIndex = 1
             Else
                 c_slu_tipo.SelectedIndex = -1
@@ -217,31 +217,31 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
     End Property
 
     Friend Sub ResetSpeSLUTipo()
-        SpeSLUTipo = TipoSLUSismico.SLV
+        SpeSLUTipo = NorNTC14gen08.TipoSLUSismico.SLV
     End Sub
 
     Friend Function ShouldSerializeSpeSLUTipo() As Boolean
-        Return SpeSLUTipo <> TipoSLUSismico.SLV
+        Return SpeSLUTipo <> NorNTC14gen08.TipoSLUSismico.SLV
     End Function
 
     <System.ComponentModel.Category("MideVan"), _
      System.ComponentModel.Description("Tipo di sle da considerare.")> _
-    Public Property SpeSLETipo As TipoSLESismico
+    Public Property SpeSLETipo As NorNTC14gen08.TipoSLESismico
         Get
             ' Index 0 is SLO and index 1 is SLD, matching the items added in CtrImposta.
             Dim ind As Integer = c_sle_tipo.SelectedIndex
             If ind = 0 Then
-                Return TipoSLESismico.SLO
+                Return NorNTC14gen08.TipoSLESismico.SLO
             ElseIf ind = 1 Then
-                Return TipoSLESismico.SLD
+                Return NorNTC14gen08.TipoSLESismico.SLD
             End If
-            Return TipoSLESismico.Indefinito
+            Return NorNTC14gen08.TipoSLESismico.Indefinito
         End Get
-        Set(value As TipoSLESismico)
+        Set(value As NorNTC14gen08.TipoSLESismico)
             m_eventoff = True
-            If value = TipoSLESismico.SLO Then
+            If value = NorNTC14gen08.TipoSLESismico.SLO Then
                 c_sle_tipo.SelectedIndex = 0
-            ElseIf value = TipoSLESismico.SLD Then
+            ElseIf value = NorNTC14gen08.TipoSLESismico.SLD Then
                 c_sle_tipo.SelectedIndex = 1
             Else
                 c_sle_tipo.SelectedIndex = -1
@@ -252,11 +252,11 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
     End Property
 
     Friend Sub ResetSpeSLETipo()
-        SpeSLETipo = TipoSLESismico.SLD
+        SpeSLETipo = NorNTC14gen08.TipoSLESismico.SLD
     End Sub
 
     Friend Function ShouldSerializeSpeSLETipo() As Boolean
-        Return SpeSLETipo <> TipoSLESismico.SLD
+        Return SpeSLETipo <> NorNTC14gen08.TipoSLESismico.SLD
     End Function
 
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden), System.ComponentModel.Browsable(False)> _
@@ -267,14 +267,14 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
     End Property
 
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden), System.ComponentModel.Browsable(False)> _
-    Public ReadOnly Property SpeSLUDati As ParSpeDatoTr
+    Public ReadOnly Property SpeSLUDati As NorNTC14gen08.ParSpeDatoTr
         Get
             Return m_slu_d
         End Get
     End Property
 
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden), System.ComponentModel.Browsable(False)> _
-    Public ReadOnly Property SpeSLEDati As ParSpeDatoTr
+    Public ReadOnly Property SpeSLEDati As NorNTC14gen08.ParSpeDatoTr
         Get
             Return m_sle_d
         End Get
@@ -432,7 +432,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
 
             ' Coefficiente d'uso e Periodo di riferimento
             Dim cu As Double
-            Dim cu_cu As ClasseDUso = SpeClasseDUso
+            Dim cu_cu As NorNTC14gen08.ClasseDUso = SpeClasseDUso
             cu = NorNTC14gen08.CoefCuCap2p4pII(cu_cu)
             c_cou.Text = String.Format("{0:N2}", cu)
             Dim Vr As Double = NorNTC14gen08.TempoRiferimentoCap2p4p3(Vn, cu)
@@ -440,7 +440,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
 
             ' Calcola probabilità di superamento dello slu
             Dim psuper_slu As Double
-            Dim slu_tipo As TipoSLUSismico = SpeSLUTipo
+            Dim slu_tipo As NorNTC14gen08.TipoSLUSismico = SpeSLUTipo
             psuper_slu = NorNTC14gen08.ProbSupCap3p2pI(slu_tipo)
             ' The return period is rounded to whole years. The rounded value is both shown and
             ' used for interpolation, so the displayed Tr is exactly the one behind Ag, F0 and Tc.
@@ -464,7 +464,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
 
             ' Calcola probabilità di superamento dello sle
             Dim psuper_sle As Double
-            Dim sle_tipo As TipoSLESismico = SpeSLETipo
+            Dim sle_tipo As NorNTC14gen08.TipoSLESismico = SpeSLETipo
             psuper_sle = NorNTC14gen08.ProbSupCap3p2pI(sle_tipo)
             Dim Tr_sle As Double = Math.Round(NorNTC14gen08.TempoRitornoAllA(Vr, psuper_sle), 0)
             c_sle_tr.NumValore = UMis.ConvertiTempo(Tr_sle, UMis.UnitaTempo.Anni, UMis.UnitaTempo.giorni)
@@ -543,10 +543,10 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         c_cad.CadSvuotaLivelliEStili()
 
         ' Ricava coordinate dei punti
-        Dim dp0 As ParSpeDatoPunto = m_ret.Dati(ip0)
-        Dim dp1 As ParSpeDatoPunto = m_ret.Dati(ip1)
-        Dim dp2 As ParSpeDatoPunto = m_ret.Dati(ip2)
-        Dim dp3 As ParSpeDatoPunto = m_ret.Dati(ip3)
+        Dim dp0 As NorNTC14gen08.ParSpeDatoPunto = m_ret.Dati(ip0)
+        Dim dp1 As NorNTC14gen08.ParSpeDatoPunto = m_ret.Dati(ip1)
+        Dim dp2 As NorNTC14gen08.ParSpeDatoPunto = m_ret.Dati(ip2)
+        Dim dp3 As NorNTC14gen08.ParSpeDatoPunto = m_ret.Dati(ip3)
 
         Dim p0 As New G2dPunto(dp0.Longitudine, dp0.Latitudine)
         Dim p1 As New G2dPunto(dp1.Longitudine, dp1.Latitudine)

@@ -12,7 +12,7 @@ Public Class CtrNorNTC14gen08TabCap6p2pII
     ''' fill the boxes. The constructor clears it only at its end.
     ''' </summary>
     Dim m_eventoff As Boolean = True
-    Dim m_tab As TabellaCap6p2pII
+    Dim m_tab As NorNTC14gen08.TabellaCap6p2pII
 
     ''' <summary>
     ''' This is raised only after a user edit has been written into the table, and never while the
@@ -27,7 +27,7 @@ Public Class CtrNorNTC14gen08TabCap6p2pII
         InitializeComponent()
         ' The table must exist before CtrImposta, because CtrAggiorna reads it with no check for
         ' Nothing.
-        m_tab = New TabellaCap6p2pII(False)
+        m_tab = New NorNTC14gen08.TabellaCap6p2pII(False)
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
         CtrImposta()
@@ -41,11 +41,11 @@ Public Class CtrNorNTC14gen08TabCap6p2pII
     ''' </summary>
     <Browsable(False)> _
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
-    Public Property TabDati() As TabellaCap6p2pII
+    Public Property TabDati() As NorNTC14gen08.TabellaCap6p2pII
         Get
             Return m_tab
         End Get
-        Set(ByVal value As TabellaCap6p2pII)
+        Set(ByVal value As NorNTC14gen08.TabellaCap6p2pII)
             ' The value must not be Nothing, because CtrAggiorna dereferences it. The boxes are
             ' reloaded with events suppressed, so loading a table neither writes back nor raises
             ' ISDatoCambiato.

@@ -15,7 +15,7 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
 
     ' variabili private
     Private m_eventoff As Boolean = True
-    Private m_tab As TabellaCap6p5pI
+    Private m_tab As NorNTC14gen08.TabellaCap6p5pI
     ''' <summary>
     ''' Costruttore
     ''' </summary>
@@ -26,7 +26,7 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
         InitializeComponent()
 
         ' inizializza variabili
-        m_tab = New TabellaCap6p5pI(False)
+        m_tab = New NorNTC14gen08.TabellaCap6p5pI(False)
         '
         ' imposta il controllo
         CtrImposta()
@@ -38,11 +38,11 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
     ''' Tabella
     ''' </summary>
     <System.ComponentModel.Browsable(False), System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property TabDati() As TabellaCap6p5pI
+    Public Property TabDati() As NorNTC14gen08.TabellaCap6p5pI
         Get
             Return m_tab
         End Get
-        Set(ByVal value As TabellaCap6p5pI)
+        Set(ByVal value As NorNTC14gen08.TabellaCap6p5pI)
             ' The value must not be Nothing, since CtrAggiorna reads its members at once.
             ' m_eventoff is raised around the refresh so that loading values into the fields does
             ' not write them back into the table or raise ISDatoCambiato.
@@ -99,15 +99,15 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
         c_r2_kp.NumReadOnly = m_tab.SolaLettura
         c_r3_kp.NumReadOnly = m_tab.SolaLettura
 
-        c_r1_cp.NumValore = m_tab.coeff_corr(ColonnaResistenza.R1)
-        c_r2_cp.NumValore = m_tab.coeff_corr(ColonnaResistenza.R2)
-        c_r3_cp.NumValore = m_tab.coeff_corr(ColonnaResistenza.R3)
-        c_r1_sc.NumValore = m_tab.GammaSco(ColonnaResistenza.R1)
-        c_r2_sc.NumValore = m_tab.GammaSco(ColonnaResistenza.R2)
-        c_r3_sc.NumValore = m_tab.GammaSco(ColonnaResistenza.R3)
-        c_r1_kp.NumValore = m_tab.GammaTerVal(ColonnaResistenza.R1)
-        c_r2_kp.NumValore = m_tab.GammaTerVal(ColonnaResistenza.R2)
-        c_r3_kp.NumValore = m_tab.GammaTerVal(ColonnaResistenza.R3)
+        c_r1_cp.NumValore = m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R1)
+        c_r2_cp.NumValore = m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R2)
+        c_r3_cp.NumValore = m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r1_sc.NumValore = m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R1)
+        c_r2_sc.NumValore = m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R2)
+        c_r3_sc.NumValore = m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r1_kp.NumValore = m_tab.GammaTerVal(NorNTC14gen08.ColonnaResistenza.R1)
+        c_r2_kp.NumValore = m_tab.GammaTerVal(NorNTC14gen08.ColonnaResistenza.R2)
+        c_r3_kp.NumValore = m_tab.GammaTerVal(NorNTC14gen08.ColonnaResistenza.R3)
 
     End Sub
     ''' <summary>
@@ -155,8 +155,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
         If m_tab.SolaLettura = True Then Exit Sub
         ' Write and notify only when the number really differs, so an edit that leaves the value
         ' unchanged does not raise ISDatoCambiato.
-        If m_tab.coeff_corr(ColonnaResistenza.R1) <> c_r1_cp.NumValore Then
-            m_tab.coeff_corr(ColonnaResistenza.R1) = c_r1_cp.NumValore
+        If m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R1) <> c_r1_cp.NumValore Then
+            m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R1) = c_r1_cp.NumValore
             SegnalaDatoCambiato()
         End If
 
@@ -175,8 +175,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
     Private Sub c_r2_cp_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_r2_cp.ISNumTextChanged
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura = True Then Exit Sub
-        If m_tab.coeff_corr(ColonnaResistenza.R2) <> c_r2_cp.NumValore Then
-            m_tab.coeff_corr(ColonnaResistenza.R2) = c_r2_cp.NumValore
+        If m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R2) <> c_r2_cp.NumValore Then
+            m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R2) = c_r2_cp.NumValore
             SegnalaDatoCambiato()
         End If
 
@@ -195,8 +195,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
     Private Sub c_r3_cp_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_r3_cp.ISNumTextChanged
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura = True Then Exit Sub
-        If m_tab.coeff_corr(ColonnaResistenza.R3) <> c_r3_cp.NumValore Then
-            m_tab.coeff_corr(ColonnaResistenza.R3) = c_r3_cp.NumValore
+        If m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_cp.NumValore Then
+            m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_cp.NumValore
             SegnalaDatoCambiato()
         End If
 
@@ -219,8 +219,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura = True Then Exit Sub
         ' Same compare-then-write rule as for coeff_corr, here for GammaSco.
-        If m_tab.GammaSco(ColonnaResistenza.R1) <> c_r1_sc.NumValore Then
-            m_tab.GammaSco(ColonnaResistenza.R1) = c_r1_sc.NumValore
+        If m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R1) <> c_r1_sc.NumValore Then
+            m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R1) = c_r1_sc.NumValore
             SegnalaDatoCambiato()
         End If
 
@@ -239,8 +239,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
     Private Sub c_r2_sc_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_r2_sc.ISNumTextChanged
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura = True Then Exit Sub
-        If m_tab.GammaSco(ColonnaResistenza.R2) <> c_r2_sc.NumValore Then
-            m_tab.GammaSco(ColonnaResistenza.R2) = c_r2_sc.NumValore
+        If m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R2) <> c_r2_sc.NumValore Then
+            m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R2) = c_r2_sc.NumValore
             SegnalaDatoCambiato()
         End If
 
@@ -259,8 +259,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
     Private Sub c_r3_sc_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_r3_sc.ISNumTextChanged
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura = True Then Exit Sub
-        If m_tab.GammaSco(ColonnaResistenza.R3) <> c_r3_sc.NumValore Then
-            m_tab.GammaSco(ColonnaResistenza.R3) = c_r3_sc.NumValore
+        If m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_sc.NumValore Then
+            m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_sc.NumValore
             SegnalaDatoCambiato()
         End If
 
@@ -283,8 +283,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura = True Then Exit Sub
         ' Same compare-then-write rule, here for GammaTerVal.
-        If m_tab.GammaTerVal(ColonnaResistenza.R1) <> c_r1_kp.NumValore Then
-            m_tab.GammaTerVal(ColonnaResistenza.R1) = c_r1_kp.NumValore
+        If m_tab.GammaTerVal(NorNTC14gen08.ColonnaResistenza.R1) <> c_r1_kp.NumValore Then
+            m_tab.GammaTerVal(NorNTC14gen08.ColonnaResistenza.R1) = c_r1_kp.NumValore
             SegnalaDatoCambiato()
         End If
 
@@ -303,8 +303,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
     Private Sub c_r2_kp_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_r2_kp.ISNumTextChanged
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura = True Then Exit Sub
-        If m_tab.GammaTerVal(ColonnaResistenza.R2) <> c_r2_kp.NumValore Then
-            m_tab.GammaTerVal(ColonnaResistenza.R2) = c_r2_kp.NumValore
+        If m_tab.GammaTerVal(NorNTC14gen08.ColonnaResistenza.R2) <> c_r2_kp.NumValore Then
+            m_tab.GammaTerVal(NorNTC14gen08.ColonnaResistenza.R2) = c_r2_kp.NumValore
             SegnalaDatoCambiato()
         End If
 
@@ -323,8 +323,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
     Private Sub c_r3_kp_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_r3_kp.ISNumTextChanged
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura = True Then Exit Sub
-        If m_tab.GammaTerVal(ColonnaResistenza.R3) <> c_r3_kp.NumValore Then
-            m_tab.GammaTerVal(ColonnaResistenza.R3) = c_r3_kp.NumValore
+        If m_tab.GammaTerVal(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_kp.NumValore Then
+            m_tab.GammaTerVal(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_kp.NumValore
             SegnalaDatoCambiato()
         End If
 

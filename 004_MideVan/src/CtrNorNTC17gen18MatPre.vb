@@ -11,7 +11,7 @@ Public Class CtrNorNTC17gen18MatPre
     ''' fills the controls are ignored; the constructor clears it only after CtrImposta has run.
     ''' </summary>
     Private m_eventoff As Boolean = True
-    Private m_pre As DatiPre
+    Private m_pre As NorNTC17gen18.DatiPre
 
     'Evento
     Public Event ISDatoCambiato(ByVal sender As Object, ByVal e As EventArgs)
@@ -26,7 +26,7 @@ Public Class CtrNorNTC17gen18MatPre
         InitializeComponent()
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
-        m_pre = New DatiPre
+        m_pre = New NorNTC17gen18.DatiPre
         'Imposto la parte grafica
         CtrImposta()
 
@@ -40,11 +40,11 @@ Public Class CtrNorNTC17gen18MatPre
     ''' </summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden), _
     System.ComponentModel.Browsable(False)> _
-    Public Property PreDati() As DatiPre
+    Public Property PreDati() As NorNTC17gen18.DatiPre
         Get
             Return m_pre
         End Get
-        Set(value As DatiPre)
+        Set(value As NorNTC17gen18.DatiPre)
             ' Replacing the data object does not raise ISDatoCambiato; the host already knows the
             ' object has changed.
             m_pre = value

@@ -24,7 +24,7 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
     '
     Private m_eventoff As Boolean = True
     '
-    Private m_tab As TabellaCap6p2pII
+    Private m_tab As NorNTC17gen18.TabellaCap6p2pII
     '
 #End Region
 
@@ -41,7 +41,7 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
         InitializeComponent()
         '
         ' Crea la tabella
-        m_tab = New TabellaCap6p2pII(False)
+        m_tab = New NorNTC17gen18.TabellaCap6p2pII(False)
         '
         ' Imposta il Controllo
         CtrImposta()
@@ -60,11 +60,11 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
     ''' </summary>
     <System.ComponentModel.Browsable(False)> _
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property TabDati() As TabellaCap6p2pII
+    Public Property TabDati() As NorNTC17gen18.TabellaCap6p2pII
         Get
             Return m_tab
         End Get
-        Set(ByVal value As TabellaCap6p2pII)
+        Set(ByVal value As NorNTC17gen18.TabellaCap6p2pII)
             m_tab = value
             ' Without this guard, each NumValore assignment in CtrAggiorna would fire
             ' ISNumTextChanged, write the value back and raise ISDatoCambiato for data the host
@@ -114,17 +114,17 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
 
         ' The default indexer holds the Fi factor. The other rows use named properties, each
         ' indexed by material column.
-        c_m1_gfi.NumValore = m_tab(ColonnaMateriale.M1)
-        c_m1_gcoe.NumValore = m_tab.GammaCoe(ColonnaMateriale.M1)
-        c_m1_gsu.NumValore = m_tab.GammaSu(ColonnaMateriale.M1)
-        c_m1_gqu.NumValore = m_tab.GammaQu(ColonnaMateriale.M1)
-        c_m1_ggt.NumValore = m_tab.GammaGt(ColonnaMateriale.M1)
+        c_m1_gfi.NumValore = m_tab(NorNTC17gen18.ColonnaMateriale.M1)
+        c_m1_gcoe.NumValore = m_tab.GammaCoe(NorNTC17gen18.ColonnaMateriale.M1)
+        c_m1_gsu.NumValore = m_tab.GammaSu(NorNTC17gen18.ColonnaMateriale.M1)
+        c_m1_gqu.NumValore = m_tab.GammaQu(NorNTC17gen18.ColonnaMateriale.M1)
+        c_m1_ggt.NumValore = m_tab.GammaGt(NorNTC17gen18.ColonnaMateriale.M1)
 
-        c_m2_gfi.NumValore = m_tab(ColonnaMateriale.M2)
-        c_m2_gcoe.NumValore = m_tab.GammaCoe(ColonnaMateriale.M2)
-        c_m2_gsu.NumValore = m_tab.GammaSu(ColonnaMateriale.M2)
-        c_m2_gqu.NumValore = m_tab.GammaQu(ColonnaMateriale.M2)
-        c_m2_ggt.NumValore = m_tab.GammaGt(ColonnaMateriale.M2)
+        c_m2_gfi.NumValore = m_tab(NorNTC17gen18.ColonnaMateriale.M2)
+        c_m2_gcoe.NumValore = m_tab.GammaCoe(NorNTC17gen18.ColonnaMateriale.M2)
+        c_m2_gsu.NumValore = m_tab.GammaSu(NorNTC17gen18.ColonnaMateriale.M2)
+        c_m2_gqu.NumValore = m_tab.GammaQu(NorNTC17gen18.ColonnaMateriale.M2)
+        c_m2_ggt.NumValore = m_tab.GammaGt(NorNTC17gen18.ColonnaMateriale.M2)
 
     End Sub
 
@@ -161,8 +161,8 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
     ' edit.
     If m_tab.SolaLettura Then Exit Sub
     ' Only a real change is stored and reported, so re-entering 1.25 over 1.25 raises no event.
-    If m_tab(ColonnaMateriale.M1) <> c_m1_gfi.NumValore Then
-      m_tab(ColonnaMateriale.M1) = c_m1_gfi.NumValore
+    If m_tab(NorNTC17gen18.ColonnaMateriale.M1) <> c_m1_gfi.NumValore Then
+      m_tab(NorNTC17gen18.ColonnaMateriale.M1) = c_m1_gfi.NumValore
       SegnalaDatoCambiato()
     End If
 
@@ -181,8 +181,8 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
 
     If m_eventoff Then Exit Sub
     If m_tab.SolaLettura Then Exit Sub
-    If m_tab.GammaCoe(ColonnaMateriale.M1) <> c_m1_gcoe.NumValore Then
-      m_tab.GammaCoe(ColonnaMateriale.M1) = c_m1_gcoe.NumValore
+    If m_tab.GammaCoe(NorNTC17gen18.ColonnaMateriale.M1) <> c_m1_gcoe.NumValore Then
+      m_tab.GammaCoe(NorNTC17gen18.ColonnaMateriale.M1) = c_m1_gcoe.NumValore
       SegnalaDatoCambiato()
     End If
 
@@ -201,8 +201,8 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
 
     If m_eventoff Then Exit Sub
     If m_tab.SolaLettura Then Exit Sub
-    If m_tab.GammaSu(ColonnaMateriale.M1) <> c_m1_gsu.NumValore Then
-      m_tab.GammaSu(ColonnaMateriale.M1) = c_m1_gsu.NumValore
+    If m_tab.GammaSu(NorNTC17gen18.ColonnaMateriale.M1) <> c_m1_gsu.NumValore Then
+      m_tab.GammaSu(NorNTC17gen18.ColonnaMateriale.M1) = c_m1_gsu.NumValore
       SegnalaDatoCambiato()
     End If
 
@@ -221,8 +221,8 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
 
     If m_eventoff Then Exit Sub
     If m_tab.SolaLettura Then Exit Sub
-    If m_tab.GammaQu(ColonnaMateriale.M1) <> c_m1_gqu.NumValore Then
-      m_tab.GammaQu(ColonnaMateriale.M1) = c_m1_gqu.NumValore
+    If m_tab.GammaQu(NorNTC17gen18.ColonnaMateriale.M1) <> c_m1_gqu.NumValore Then
+      m_tab.GammaQu(NorNTC17gen18.ColonnaMateriale.M1) = c_m1_gqu.NumValore
       SegnalaDatoCambiato()
     End If
 
@@ -242,8 +242,8 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
 
     If m_eventoff Then Exit Sub
     If m_tab.SolaLettura Then Exit Sub
-    If m_tab.GammaGt(ColonnaMateriale.M1) <> c_m1_ggt.NumValore Then
-      m_tab.GammaGt(ColonnaMateriale.M1) = c_m1_ggt.NumValore
+    If m_tab.GammaGt(NorNTC17gen18.ColonnaMateriale.M1) <> c_m1_ggt.NumValore Then
+      m_tab.GammaGt(NorNTC17gen18.ColonnaMateriale.M1) = c_m1_ggt.NumValore
       SegnalaDatoCambiato()
     End If
 
@@ -266,8 +266,8 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
 
     If m_eventoff Then Exit Sub
     If m_tab.SolaLettura Then Exit Sub
-    If m_tab(ColonnaMateriale.M2) <> c_m2_gfi.NumValore Then
-      m_tab(ColonnaMateriale.M2) = c_m2_gfi.NumValore
+    If m_tab(NorNTC17gen18.ColonnaMateriale.M2) <> c_m2_gfi.NumValore Then
+      m_tab(NorNTC17gen18.ColonnaMateriale.M2) = c_m2_gfi.NumValore
       SegnalaDatoCambiato()
     End If
 
@@ -286,8 +286,8 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
 
     If m_eventoff Then Exit Sub
     If m_tab.SolaLettura Then Exit Sub
-    If m_tab.GammaCoe(ColonnaMateriale.M2) <> c_m2_gcoe.NumValore Then
-      m_tab.GammaCoe(ColonnaMateriale.M2) = c_m2_gcoe.NumValore
+    If m_tab.GammaCoe(NorNTC17gen18.ColonnaMateriale.M2) <> c_m2_gcoe.NumValore Then
+      m_tab.GammaCoe(NorNTC17gen18.ColonnaMateriale.M2) = c_m2_gcoe.NumValore
       SegnalaDatoCambiato()
     End If
 
@@ -306,8 +306,8 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
 
     If m_eventoff Then Exit Sub
     If m_tab.SolaLettura Then Exit Sub
-    If m_tab.GammaSu(ColonnaMateriale.M2) <> c_m2_gsu.NumValore Then
-      m_tab.GammaSu(ColonnaMateriale.M2) = c_m2_gsu.NumValore
+    If m_tab.GammaSu(NorNTC17gen18.ColonnaMateriale.M2) <> c_m2_gsu.NumValore Then
+      m_tab.GammaSu(NorNTC17gen18.ColonnaMateriale.M2) = c_m2_gsu.NumValore
       SegnalaDatoCambiato()
     End If
 
@@ -326,8 +326,8 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
 
     If m_eventoff Then Exit Sub
     If m_tab.SolaLettura Then Exit Sub
-    If m_tab.GammaQu(ColonnaMateriale.M2) <> c_m2_gqu.NumValore Then
-      m_tab.GammaQu(ColonnaMateriale.M2) = c_m2_gqu.NumValore
+    If m_tab.GammaQu(NorNTC17gen18.ColonnaMateriale.M2) <> c_m2_gqu.NumValore Then
+      m_tab.GammaQu(NorNTC17gen18.ColonnaMateriale.M2) = c_m2_gqu.NumValore
       SegnalaDatoCambiato()
     End If
 
@@ -347,8 +347,8 @@ Public Class CtrNorNTC17gen18TabCap6p2pII : Inherits System.Windows.Forms.UserCo
 
     If m_eventoff Then Exit Sub
     If m_tab.SolaLettura Then Exit Sub
-    If m_tab.GammaGt(ColonnaMateriale.M2) <> c_m2_ggt.NumValore Then
-      m_tab.GammaGt(ColonnaMateriale.M2) = c_m2_ggt.NumValore
+    If m_tab.GammaGt(NorNTC17gen18.ColonnaMateriale.M2) <> c_m2_ggt.NumValore Then
+      m_tab.GammaGt(NorNTC17gen18.ColonnaMateriale.M2) = c_m2_ggt.NumValore
       SegnalaDatoCambiato()
     End If
   End Sub

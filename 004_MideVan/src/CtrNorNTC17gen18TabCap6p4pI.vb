@@ -29,25 +29,25 @@ Public Class CtrNorNTC17gen18TabCap6p4pI
         ' Chiamata richiesta da Progettazione Windows Form.
         InitializeComponent()
 
-        m_tab = New NorNTC17gen18.TabellaCap6p4pI(False)
+        m_tab = New NorNTC14gen08.TabellaCap6p4pI(False)
 
         ' aggiornamento dati interfaccia
         CtrImposta()
         m_eventoff = False
     End Sub
 
-    Private m_tab As NorNTC17gen18.TabellaCap6p4pI
+    Private m_tab As NorNTC14gen08.TabellaCap6p4pI
     ''' <summary>
     ''' Tabella Contenente i coefficienti
     ''' </summary>
     <System.ComponentModel.Browsable(False)> _
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property TabDati() As NorNTC17gen18.TabellaCap6p4pI
+    Public Property TabDati() As NorNTC14gen08.TabellaCap6p4pI
         Get
             ' Setting Nothing fails inside CtrAggiorna, which reads m_tab without a check.
             Return m_tab
         End Get
-        Set(ByVal value As NorNTC17gen18.TabellaCap6p4pI)
+        Set(ByVal value As NorNTC14gen08.TabellaCap6p4pI)
             ' oggetto da gestire
             m_tab = value
             ' Events stay off while the new table is shown, otherwise the change handlers would
@@ -84,8 +84,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pI
     Private Sub CtrAggiorna()
         c_r3_cp.NumReadOnly = m_tab.SolaLettura
         c_r3_sc.NumReadOnly = m_tab.SolaLettura
-        c_r3_cp.NumValore = m_tab(NorNTC17gen18.ColonnaResistenza.R3)
-        c_r3_sc.NumValore = m_tab.GammaSco(NorNTC17gen18.ColonnaResistenza.R3)
+        c_r3_cp.NumValore = m_tab(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_sc.NumValore = m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R3)
     End Sub
 
     Private Sub SegnalaDatoCambiato()
@@ -107,8 +107,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pI
         If m_tab.SolaLettura = True Then Return
         ' Writing only on a real difference keeps re-entering the same value from raising
         ' ISDatoCambiato.
-        If m_tab(NorNTC17gen18.ColonnaResistenza.R3) <> c_r3_cp.NumValore Then
-            m_tab(NorNTC17gen18.ColonnaResistenza.R3) = c_r3_cp.NumValore
+        If m_tab(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_cp.NumValore Then
+            m_tab(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_cp.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -120,8 +120,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pI
     Private Sub c_r3_sc_ISNumTextChanged(sender As Object, e As System.EventArgs) Handles c_r3_sc.ISNumTextChanged
         If m_eventoff = True Then Return
         If m_tab.SolaLettura = True Then Return
-        If m_tab.GammaSco(NorNTC17gen18.ColonnaResistenza.R3) <> c_r3_sc.NumValore Then
-            m_tab.GammaSco(NorNTC17gen18.ColonnaResistenza.R3) = c_r3_sc.NumValore
+        If m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_sc.NumValore Then
+            m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_sc.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub

@@ -14,14 +14,14 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     ''' written back, vetoed or reported.
     ''' </summary>
     Dim m_eventoff As Boolean
-    Dim m_tab As TabellaCap6p4pII
+    Dim m_tab As NorNTC14gen08.TabellaCap6p4pII
     Public Sub New()
         ' Set before InitializeComponent so the designer assignments and the first CtrAggiorna do
         ' not reach the change handlers.
         m_eventoff = True
         InitializeComponent()
         ' Must exist before CtrImposta, which reads m_tab.SolaLettura and every R3 value.
-        m_tab = New TabellaCap6p4pII(False)
+        m_tab = New NorNTC14gen08.TabellaCap6p4pII(False)
         CtrImposta()
         ' aggiunge le istruzioni di inizializzazione dopo la chiamata a InitializeComponent()
         m_eventoff = False
@@ -31,11 +31,11 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     ''' only at run time.
     ''' </summary>
     <System.ComponentModel.Browsable(False), System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property TabDati() As NorNTC17gen18.TabellaCap6p4pII
+    Public Property TabDati() As NorNTC14gen08.TabellaCap6p4pII
         Get
             Return m_tab
         End Get
-        Set(ByVal value As NorNTC17gen18.TabellaCap6p4pII)
+        Set(ByVal value As NorNTC14gen08.TabellaCap6p4pII)
             ' The value must not be Nothing, because CtrAggiorna reads m_tab at once.
             m_tab = value
             ' Events stay off while the new table is pushed into the controls.
@@ -76,18 +76,18 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
         c_r3_gtce.NumReadOnly = m_tab.SolaLettura
         ' Only column R3 is shown. In c_tablay, column 1 holds the Inf values, column 2 the Tri
         ' values and column 3 the Eli values.
-        c_r3_gbci.NumValore = m_tab.GammaBInf(ColonnaResistenza.R3)
-        c_r3_gsci.NumValore = m_tab.GammaSInf(ColonnaResistenza.R3)
-        c_r3_gsti.NumValore = m_tab.GammaStInf(ColonnaResistenza.R3)
-        c_r3_gtci.NumValore = m_tab.GammaTInf(ColonnaResistenza.R3)
-        c_r3_gbct.NumValore = m_tab.GammaBTri(ColonnaResistenza.R3)
-        c_r3_gsct.NumValore = m_tab.GammaSTri(ColonnaResistenza.R3)
-        c_r3_gstt.NumValore = m_tab.GammaStTri(ColonnaResistenza.R3)
-        c_r3_gtct.NumValore = m_tab.GammaTTri(ColonnaResistenza.R3)
-        c_r3_gbce.NumValore = m_tab.GammaBEli(ColonnaResistenza.R3)
-        c_r3_gsce.NumValore = m_tab.GammaSEli(ColonnaResistenza.R3)
-        c_r3_gste.NumValore = m_tab.GammaStEli(ColonnaResistenza.R3)
-        c_r3_gtce.NumValore = m_tab.GammaTEli(ColonnaResistenza.R3)
+        c_r3_gbci.NumValore = m_tab.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_gsci.NumValore = m_tab.GammaSInf(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_gsti.NumValore = m_tab.GammaStInf(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_gtci.NumValore = m_tab.GammaTInf(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_gbct.NumValore = m_tab.GammaBTri(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_gsct.NumValore = m_tab.GammaSTri(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_gstt.NumValore = m_tab.GammaStTri(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_gtct.NumValore = m_tab.GammaTTri(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_gbce.NumValore = m_tab.GammaBEli(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_gsce.NumValore = m_tab.GammaSEli(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_gste.NumValore = m_tab.GammaStEli(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r3_gtce.NumValore = m_tab.GammaTEli(NorNTC14gen08.ColonnaResistenza.R3)
     End Sub
     Private Sub SegnalaDatoCambiato()
         ' With no subscribers the event field is Nothing, so the method returns early.
@@ -117,8 +117,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
         If m_tab.SolaLettura Then Return
         ' Writes and raises ISDatoCambiato only when the value differs, so confirming the same
         ' number reports nothing.
-        If m_tab.GammaBInf(ColonnaResistenza.R3) <> c_r3_gbci.NumValore Then
-            m_tab.GammaBInf(ColonnaResistenza.R3) = c_r3_gbci.NumValore 'imposta dato
+        If m_tab.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gbci.NumValore Then
+            m_tab.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gbci.NumValore 'imposta dato
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -130,8 +130,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     Private Sub c_r3_gsci_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gsci.ISNumTextChanged
         If m_eventoff Then Return
         If m_tab.SolaLettura Then Return
-        If m_tab.GammaSInf(ColonnaResistenza.R3) <> c_r3_gsci.NumValore Then
-            m_tab.GammaSInf(ColonnaResistenza.R3) = c_r3_gsci.NumValore
+        If m_tab.GammaSInf(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gsci.NumValore Then
+            m_tab.GammaSInf(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gsci.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -143,8 +143,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     Private Sub c_r3_gsti_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gsti.ISNumTextChanged
         If m_eventoff Then Return
         If m_tab.SolaLettura Then Return
-        If m_tab.GammaStInf(ColonnaResistenza.R3) <> c_r3_gsti.NumValore Then
-            m_tab.GammaStInf(ColonnaResistenza.R3) = c_r3_gsti.NumValore
+        If m_tab.GammaStInf(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gsti.NumValore Then
+            m_tab.GammaStInf(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gsti.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -156,8 +156,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     Private Sub c_r3_gtci_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gtci.ISNumTextChanged
         If m_eventoff Then Return
         If m_tab.SolaLettura Then Return
-        If m_tab.GammaTInf(ColonnaResistenza.R3) <> c_r3_gtci.NumValore Then
-            m_tab.GammaTInf(ColonnaResistenza.R3) = c_r3_gtci.NumValore
+        If m_tab.GammaTInf(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gtci.NumValore Then
+            m_tab.GammaTInf(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gtci.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -169,8 +169,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     Private Sub c_r3_gbct_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gbct.ISNumTextChanged
         If m_eventoff Then Return
         If m_tab.SolaLettura Then Return
-        If m_tab.GammaBTri(ColonnaResistenza.R3) <> c_r3_gbct.NumValore Then
-            m_tab.GammaBTri(ColonnaResistenza.R3) = c_r3_gbct.NumValore 'imposta dato
+        If m_tab.GammaBTri(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gbct.NumValore Then
+            m_tab.GammaBTri(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gbct.NumValore 'imposta dato
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -182,8 +182,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     Private Sub c_r3_gsct_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gsct.ISNumTextChanged
         If m_eventoff Then Return
         If m_tab.SolaLettura Then Return
-        If m_tab.GammaSTri(ColonnaResistenza.R3) <> c_r3_gsct.NumValore Then
-            m_tab.GammaSTri(ColonnaResistenza.R3) = c_r3_gsct.NumValore
+        If m_tab.GammaSTri(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gsct.NumValore Then
+            m_tab.GammaSTri(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gsct.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -195,8 +195,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     Private Sub c_r3_gstt_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gstt.ISNumTextChanged
         If m_eventoff Then Return
         If m_tab.SolaLettura Then Return
-        If m_tab.GammaStTri(ColonnaResistenza.R3) <> c_r3_gstt.NumValore Then
-            m_tab.GammaStTri(ColonnaResistenza.R3) = c_r3_gstt.NumValore
+        If m_tab.GammaStTri(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gstt.NumValore Then
+            m_tab.GammaStTri(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gstt.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -208,8 +208,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     Private Sub c_r3_gtct_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gtct.ISNumTextChanged
         If m_eventoff Then Return
         If m_tab.SolaLettura Then Return
-        If m_tab.GammaTTri(ColonnaResistenza.R3) <> c_r3_gtct.NumValore Then
-            m_tab.GammaTTri(ColonnaResistenza.R3) = c_r3_gtct.NumValore
+        If m_tab.GammaTTri(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gtct.NumValore Then
+            m_tab.GammaTTri(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gtct.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -221,8 +221,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     Private Sub c_r3_gbce_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gbce.ISNumTextChanged
         If m_eventoff Then Return
         If m_tab.SolaLettura Then Return
-        If m_tab.GammaBEli(ColonnaResistenza.R3) <> c_r3_gbce.NumValore Then
-            m_tab.GammaBEli(ColonnaResistenza.R3) = c_r3_gbce.NumValore 'imposta dato
+        If m_tab.GammaBEli(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gbce.NumValore Then
+            m_tab.GammaBEli(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gbce.NumValore 'imposta dato
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -234,8 +234,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     Private Sub c_r3_gsce_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gsce.ISNumTextChanged
         If m_eventoff Then Return
         If m_tab.SolaLettura Then Return
-        If m_tab.GammaSEli(ColonnaResistenza.R3) <> c_r3_gsce.NumValore Then
-            m_tab.GammaSEli(ColonnaResistenza.R3) = c_r3_gsce.NumValore
+        If m_tab.GammaSEli(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gsce.NumValore Then
+            m_tab.GammaSEli(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gsce.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -247,8 +247,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     Private Sub c_r3_gste_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gste.ISNumTextChanged
         If m_eventoff Then Return
         If m_tab.SolaLettura Then Return
-        If m_tab.GammaStEli(ColonnaResistenza.R3) <> c_r3_gste.NumValore Then
-            m_tab.GammaStEli(ColonnaResistenza.R3) = c_r3_gste.NumValore  'imposta dato
+        If m_tab.GammaStEli(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gste.NumValore Then
+            m_tab.GammaStEli(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gste.NumValore  'imposta dato
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -260,8 +260,8 @@ Public Class CtrNorNTC17gen18TabCap6p4pII
     Private Sub c_r3_gtce_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gtce.ISNumTextChanged
         If m_eventoff Then Return
         If m_tab.SolaLettura Then Return
-        If m_tab.GammaTEli(ColonnaResistenza.R3) <> c_r3_gtce.NumValore Then
-            m_tab.GammaTEli(ColonnaResistenza.R3) = c_r3_gtce.NumValore 'imposta dato
+        If m_tab.GammaTEli(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gtce.NumValore Then
+            m_tab.GammaTEli(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gtce.NumValore 'imposta dato
             SegnalaDatoCambiato()
         End If
     End Sub

@@ -8,7 +8,7 @@ Public Class CtrNorNTC17gen18TabCap6p4pIV
     ''' constructor clears it at the end.
     ''' </summary>
     Private m_eventoff As Boolean = True
-    Private m_tab As NorNTC17gen18.TabellaCap6p4pIV
+    Private m_tab As NorNTC14gen08.TabellaCap6p4pIV
 
     ''' <summary>
     ''' Costruttore
@@ -19,7 +19,7 @@ Public Class CtrNorNTC17gen18TabCap6p4pIV
         InitializeComponent()
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
-        m_tab = New NorNTC17gen18.TabellaCap6p4pIV(False)
+        m_tab = New NorNTC14gen08.TabellaCap6p4pIV(False)
         ' Inizializza il controllo.
         CtrImposta()
         m_eventoff = False
@@ -31,11 +31,11 @@ Public Class CtrNorNTC17gen18TabCap6p4pIV
     ''' </summary>
     <System.ComponentModel.Browsable(False)> _
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property TabDati() As NorNTC17gen18.TabellaCap6p4pIV
+    Public Property TabDati() As NorNTC14gen08.TabellaCap6p4pIV
         Get
             Return m_tab
         End Get
-        Set(ByVal value As NorNTC17gen18.TabellaCap6p4pIV)
+        Set(ByVal value As NorNTC14gen08.TabellaCap6p4pIV)
             m_tab = value
 
             ' Loading a new table must neither validate cells nor raise ISDatoCambiato, so events

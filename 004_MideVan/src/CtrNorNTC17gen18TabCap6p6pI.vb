@@ -19,7 +19,7 @@ Imports NorNTC17gen18
     Private m_eventoff As Boolean = True
 
     ' Dati
-    Private m_tab As TabellaCap6p6pI 'Tabella dei dati inseriti
+    Private m_tab As NorNTC17gen18.TabellaCap6p6pI 'Tabella dei dati inseriti
 
 #End Region
 
@@ -31,7 +31,7 @@ Imports NorNTC17gen18
         InitializeComponent()
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent()
-        m_tab = New TabellaCap6p6pI(False) 'Creazione oggetto TAblleCap
+        m_tab = New NorNTC17gen18.TabellaCap6p6pI(False) 'Creazione oggetto TAblleCap
         CtrImposta()
         m_eventoff = False
 
@@ -42,11 +42,11 @@ Imports NorNTC17gen18
 #Region " Dichiarazioni Proprietà "
 
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden), System.ComponentModel.Browsable(False)> _
-    Public Property TabDati() As TabellaCap6p6pI
+    Public Property TabDati() As NorNTC17gen18.TabellaCap6p6pI
         Get
             Return m_tab
         End Get
-        Set(ByVal value As TabellaCap6p6pI)
+        Set(ByVal value As NorNTC17gen18.TabellaCap6p6pI)
             m_tab = value
             ' Writing NumValore fires the change handlers, so they are muted while the table's
             ' values are copied in. Otherwise the copy would be written back and reported as a

@@ -19,7 +19,7 @@ Imports NorNTC17gen18
     Private m_eventoff As Boolean = True
 
     ' Dati
-    Private m_tab As TabellaCap6p6pII 'Tabella dei dati inseriti
+    Private m_tab As NorNTC17gen18.TabellaCap6p6pII 'Tabella dei dati inseriti
 
 #End Region
 
@@ -31,7 +31,7 @@ Imports NorNTC17gen18
         InitializeComponent()
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent()
-        m_tab = New TabellaCap6p6pII(False) 'Creazione oggetto TAblleCap
+        m_tab = New NorNTC17gen18.TabellaCap6p6pII(False) 'Creazione oggetto TAblleCap
         CtrImposta()
         m_eventoff = False
 
@@ -43,11 +43,11 @@ Imports NorNTC17gen18
 #Region " Dichiarazioni Proprietà "
 
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden), System.ComponentModel.Browsable(False)> _
-    Public Property TabDati() As TabellaCap6p6pII
+    Public Property TabDati() As NorNTC17gen18.TabellaCap6p6pII
         Get
             Return m_tab
         End Get
-        Set(ByVal value As TabellaCap6p6pII)
+        Set(ByVal value As NorNTC17gen18.TabellaCap6p6pII)
             m_tab = value
             m_eventoff = True
             CtrAggiorna()

@@ -655,24 +655,6 @@ Partial Public Module NorNTC14gen08
             End Get
         End Property
 
-        Private m_equ_gg1s As Double
-        Private m_equ_gg2f As Double
-        Private m_equ_gg2s As Double
-        Private m_equ_gqif As Double
-        Private m_equ_gqis As Double
-
-        Private m_str_gg1s As Double
-        Private m_str_gg2f As Double
-        Private m_str_gg2s As Double
-        Private m_str_gqif As Double
-        Private m_str_gqis As Double
-
-        Private m_geo_gg1s As Double
-        Private m_geo_gg2f As Double
-        Private m_geo_gg2s As Double
-        Private m_geo_gqif As Double
-        Private m_geo_gqis As Double
-
         ''' <summary>
         ''' This is the default property, so tab(te, tslu) reads the G1 factor. Fields ending in f
         ''' hold the Favorevole factor and fields ending in s hold the Sfavorevole factor, for each

@@ -4,39 +4,6 @@ Option Explicit On
 Partial Public Module NorNTC14gen08
 
     Partial Public Class TabellaCap6p4pII
-        Private m_r1_gsci As Double
-        Private m_r1_gsti As Double
-        Private m_r1_gtci As Double
-        Private m_r1_gbct As Double
-        Private m_r1_gsct As Double
-        Private m_r1_gstt As Double
-        Private m_r1_gtct As Double
-        Private m_r1_gbce As Double
-        Private m_r1_gsce As Double
-        Private m_r1_gste As Double
-        Private m_r1_gtce As Double
-        Private m_r2_gsci As Double
-        Private m_r2_gsti As Double
-        Private m_r2_gtci As Double
-        Private m_r2_gbct As Double
-        Private m_r2_gsct As Double
-        Private m_r2_gstt As Double
-        Private m_r2_gtct As Double
-        Private m_r2_gbce As Double
-        Private m_r2_gsce As Double
-        Private m_r2_gste As Double
-        Private m_r2_gtce As Double
-        Private m_r3_gsci As Double
-        Private m_r3_gsti As Double
-        Private m_r3_gtci As Double
-        Private m_r3_gbct As Double
-        Private m_r3_gsct As Double
-        Private m_r3_gstt As Double
-        Private m_r3_gtct As Double
-        Private m_r3_gbce As Double
-        Private m_r3_gsce As Double
-        Private m_r3_gste As Double
-        Private m_r3_gtce As Double
 
         ''' <summary>
         ''' Copies all 36 values (3 columns by 12 factors) from tab, but the read-only flag comes
@@ -986,16 +953,6 @@ Partial Public Module NorNTC14gen08
                 End If
                 m_lva(i).N = value
             End Set
-        End Property
-
-        ''' <summary>
-        ''' Has no setter, so it never checks the lock. An index out of range throws
-        ''' ArgumentOutOfRangeException.
-        ''' </summary>
-        Public ReadOnly Property Csi5(ByVal i As Int32) As Double
-            Get
-                Return Me.m_lva(i).Csi5
-            End Get
         End Property
 
     End Class

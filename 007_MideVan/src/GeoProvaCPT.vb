@@ -319,7 +319,7 @@ Public NotInheritable Class GeoProvaCPT
 	''' <summary>
 	''' Dati strumento.
 	''' </summary>
-	Public ReadOnly Overloads Property DatiStrumento() As GeoDatiStrumentoCpt
+	Public ReadOnly Overloads Property DatiStrumento() As GeoDatiStrumentoCpt Implements IGeoProvaCPT.DatiStrumento
 		Get
 			Return m_ds
 		End Get
@@ -329,7 +329,7 @@ Public NotInheritable Class GeoProvaCPT
 	''' <summary>
 	''' Trova intervallo di profondita' z.
 	''' </summary>
-	Public Function TrovaIntervallo(z As Double, ByRef i0 As Integer, ByRef i1 As Integer) As Boolean
+	Public Function TrovaIntervallo(z As Double, ByRef i0 As Integer, ByRef i1 As Integer) As Boolean Implements IGeoProvaCPT.TrovaIntervallo
 		Return m_z.OrdTrovaIntervallo(z, i0, i1)
 	End Function
 
@@ -337,7 +337,7 @@ Public NotInheritable Class GeoProvaCPT
 	''' <summary>
 	''' Controllo congruenza dei dati.
 	''' </summary>
-	Public Overloads Function Controlla() As Integer
+	Public Overloads Function Controlla() As Integer Implements IErrAutoDiagnosi.Controlla
 		' The default listener is created here, so callers need only the error count.
 		Dim aee As New ErrAscoltaEccezione(Nothing, False)
 		Return Controlla(aee)
@@ -347,7 +347,7 @@ Public NotInheritable Class GeoProvaCPT
 	''' <summary>
 	''' Controllo congruenza dei dati.
 	''' </summary>
-	Public Overloads Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer
+	Public Overloads Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
 		Dim errinit As Integer= aee.NumeroErrori
 		For i As Integer = 0 To m_z.Numero - 1
 			' Depths must strictly decrease with the index (index 0 is the shallowest point),

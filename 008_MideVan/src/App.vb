@@ -1050,7 +1050,7 @@ Public Module App
     ''' <returns>Un'immagine di tipo <c>System.Drawing.Image</c>.</returns>
     ''' <remarks></remarks>
     Public Function LogoCdm() As Image
-        Return Risorse.CaricaImmagine(Risorse.NomeImmagine.IDP_SFONDO_LogoCDM)
+        Return Risorse.CaricaImmagine(Risorse.NomeImmagine.LogoPriverio01)
     End Function
 
     ''' <summary>
@@ -1059,7 +1059,7 @@ Public Module App
     ''' <returns>Un'immagine di tipo <c>System.Drawing.Image</c>.</returns>
     ''' <remarks></remarks>
     Public Function LogoCdmQuadrato() As Image
-        Return Risorse.CaricaImmagine(Risorse.NomeImmagine.IDP_SFONDO_LogoCDMQuadrato)
+        Return Risorse.CaricaImmagine(Risorse.NomeImmagine.LogoPriverioConScrittaQuadrato)
     End Function
 
     ''' <summary>
@@ -1068,7 +1068,7 @@ Public Module App
     ''' <returns>Un'immagine di tipo <c>System.Drawing.Image</c>.</returns>
     ''' <remarks></remarks>
     Public Function LogoCalrara() As Image
-        Return Risorse.CaricaImmagine(Risorse.NomeImmagine.IDP_SFONDO_LogoCalrara)
+        Return Risorse.CaricaImmagine(Risorse.NomeImmagine.LogoMideVan01)
     End Function
 
     ''' <summary>
@@ -1077,7 +1077,7 @@ Public Module App
     ''' <returns>Un'immagine di tipo <c>System.Drawing.Icon</c>.</returns>
     ''' <remarks></remarks>
     Public Function IcoCalrara() As Icon
-        Return Risorse.CaricaIcona(Risorse.NomeIcona.ICO_APPLICAZIONE_CALRARA)
+        Return Risorse.CaricaIcona(Risorse.NomeIcona.Omnia01)
     End Function
 
     ''' <summary>
@@ -2380,7 +2380,7 @@ Public Module App
         Try
             ' Reading AppSettings throws when the executable's .config file is malformed. A key
             ' that is absent gives Nothing through Get.
-            apps = Configuration.ConfigurationManager.AppSettings
+            apps = System.Configuration.ConfigurationManager.AppSettings
         Catch ex As Exception
             Return Nothing
         End Try
@@ -2404,7 +2404,7 @@ Public Module App
     ''' contenente il gruppo di sezioni oppure <c>Nothing</c> nel caso in cui si verifichi un errore
     ''' oppure il gruppo non esista.</returns>
     ''' <remarks></remarks>
-    Public Function CfgLeggiGruppoSezioni(ByVal config As Configuration.Configuration, ByVal nomegruppo As String) As Configuration.ConfigurationSectionGroup
+    Public Function CfgLeggiGruppoSezioni(ByVal config As System.Configuration.Configuration, ByVal nomegruppo As String) As System.Configuration.ConfigurationSectionGroup
         ' A config of Nothing throws here. The other overloads pass only a configuration they have
         ' just opened.
         Return config.SectionGroups.Item(nomegruppo)
@@ -2423,12 +2423,12 @@ Public Module App
     ''' contenente il gruppo di sezioni oppure <c>Nothing</c> nel caso in cui si verifichi un errore
     ''' oppure il gruppo non esista.</returns>
     ''' <remarks></remarks>
-    Public Function CfgLeggiGruppoSezioni(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomegruppo As String) As Configuration.ConfigurationSectionGroup
-        Dim cfg As Configuration.Configuration = Nothing
+    Public Function CfgLeggiGruppoSezioni(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomegruppo As String) As System.Configuration.ConfigurationSectionGroup
+        Dim cfg As System.Configuration.Configuration = Nothing
         Try
             ' ConfigurationUserLevel.None opens the .config file next to the executable. The
             ' PerUser levels open the user.config file for the current user.
-            cfg = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+            cfg = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
         Catch ex As Exception
             Return Nothing
         End Try
@@ -2446,8 +2446,8 @@ Public Module App
     ''' contenente il gruppo di sezioni oppure <c>Nothing</c> nel caso in cui si verifichi un errore
     ''' oppure il gruppo non esista.</returns>
     ''' <remarks></remarks>
-    Public Function CfgLeggiGruppoSezioni(ByVal nomegruppo As String) As Configuration.ConfigurationSectionGroup
-        Return CfgLeggiGruppoSezioni(Configuration.ConfigurationUserLevel.None, nomegruppo)
+    Public Function CfgLeggiGruppoSezioni(ByVal nomegruppo As String) As System.Configuration.ConfigurationSectionGroup
+        Return CfgLeggiGruppoSezioni(System.Configuration.ConfigurationUserLevel.None, nomegruppo)
     End Function
 
 #End Region
@@ -2463,8 +2463,8 @@ Public Module App
     ''' <returns>Oggetto <c>System.Configuration.ConfigurationSection</c> contenente la sezione oppure <c>Nothing</c> nel caso in cui si verifichi un errore
     ''' oppure la sezione o il gruppo non esista.</returns>
     ''' <remarks></remarks>
-    Public Function CfgLeggiSezione(ByVal config As Configuration.Configuration, ByVal nomegruppo As String, ByVal nomesezione As String) As Configuration.ConfigurationSection
-        Dim cg As Configuration.ConfigurationSectionGroup = CfgLeggiGruppoSezioni(config, nomegruppo)
+    Public Function CfgLeggiSezione(ByVal config As System.Configuration.Configuration, ByVal nomegruppo As String, ByVal nomesezione As String) As System.Configuration.ConfigurationSection
+        Dim cg As System.Configuration.ConfigurationSectionGroup = CfgLeggiGruppoSezioni(config, nomegruppo)
         If cg Is Nothing Then Return Nothing
         Return cg.Sections.Get(nomesezione)
     End Function
@@ -2481,8 +2481,8 @@ Public Module App
     ''' <returns>Oggetto <c>System.Configuration.ConfigurationSection</c> contenente la sezione oppure <c>Nothing</c> nel caso in cui si verifichi un errore
     ''' oppure la sezione o il gruppo non esista.</returns>
     ''' <remarks></remarks>
-    Public Function CfgLeggiSezione(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String) As Configuration.ConfigurationSection
-        Dim cg As Configuration.ConfigurationSectionGroup = CfgLeggiGruppoSezioni(liv, nomegruppo)
+    Public Function CfgLeggiSezione(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String) As System.Configuration.ConfigurationSection
+        Dim cg As System.Configuration.ConfigurationSectionGroup = CfgLeggiGruppoSezioni(liv, nomegruppo)
         If cg Is Nothing Then Return Nothing
         Return cg.Sections.Get(nomesezione)
     End Function
@@ -2498,8 +2498,8 @@ Public Module App
     ''' <returns>Oggetto <c>System.Configuration.ConfigurationSection</c> contenente la sezione oppure <c>Nothing</c> nel caso in cui si verifichi un errore
     ''' oppure la sezione o il gruppo non esista.</returns>
     ''' <remarks></remarks>
-    Public Function CfgLeggiSezione(ByVal nomegruppo As String, ByVal nomesezione As String) As Configuration.ConfigurationSection
-        Return CfgLeggiSezione(Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione)
+    Public Function CfgLeggiSezione(ByVal nomegruppo As String, ByVal nomesezione As String) As System.Configuration.ConfigurationSection
+        Return CfgLeggiSezione(System.Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione)
     End Function
 
 #End Region
@@ -2522,9 +2522,9 @@ Public Module App
     ''' <returns>Valore associato alla chiave oppure <c>Nothing</c> nel caso in cui si verifichi un errore
     ''' oppure la sezione o il gruppo non esista.</returns>
     ''' <remarks></remarks>
-    Public Function CfgLeggiValore(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String, ByVal nomechiave As String) As Object
-        Dim ps As Configuration.PropertyInformation
-        Dim cs As Configuration.ConfigurationSection = CfgLeggiSezione(liv, nomegruppo, nomesezione)
+    Public Function CfgLeggiValore(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String, ByVal nomechiave As String) As Object
+        Dim ps As System.Configuration.PropertyInformation
+        Dim cs As System.Configuration.ConfigurationSection = CfgLeggiSezione(liv, nomegruppo, nomesezione)
 
         If cs Is Nothing Then Return Nothing
         ' nomechiave must name a property declared by the section class, not just an attribute
@@ -2548,7 +2548,7 @@ Public Module App
     ''' oppure la sezione o il gruppo non esista.</returns>
     ''' <remarks></remarks>
     Public Function CfgLeggiValore(ByVal nomegruppo As String, ByVal nomesezione As String, ByVal nomechiave As String) As Object
-        Return CfgLeggiValore(Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione, nomechiave)
+        Return CfgLeggiValore(System.Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione, nomechiave)
     End Function
 
 #End Region
@@ -2574,17 +2574,17 @@ Public Module App
     ''' <returns><c>True</c> nel caso in cui il valore sia stato modificato o aggiunto, <c>False</c> nel caso in cui si verifichi un errore
     ''' oppure la sezione o il gruppo non esista.</returns>
     ''' <remarks></remarks>
-    Public Function CfgScriviValore(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String, ByVal nomechiave As String, ByVal valore As Object) As Boolean
-        Dim cfg As Configuration.Configuration = Nothing
+    Public Function CfgScriviValore(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String, ByVal nomechiave As String, ByVal valore As Object) As Boolean
+        Dim cfg As System.Configuration.Configuration = Nothing
         Try
-            cfg = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+            cfg = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
         Catch ex As Exception
             Return False
         End Try
 
-        Dim ps As Configuration.PropertyInformation
-        Dim cs As Configuration.ConfigurationSection
-        Dim gs As Configuration.ConfigurationSectionGroup
+        Dim ps As System.Configuration.PropertyInformation
+        Dim cs As System.Configuration.ConfigurationSection
+        Dim gs As System.Configuration.ConfigurationSectionGroup
         ' Only the opening is guarded. A Save that throws, for example on a file the process
         ' cannot write, reaches the caller instead of giving False.
         gs = cfg.GetSectionGroup(nomegruppo)
@@ -2597,7 +2597,7 @@ Public Module App
         ps.Value = valore
         ' Full with True writes every section and every property, defaults included, not only the
         ' values that changed.
-        cfg.Save(Configuration.ConfigurationSaveMode.Full, True)
+        cfg.Save(System.Configuration.ConfigurationSaveMode.Full, True)
 
         Return True
     End Function
@@ -2616,7 +2616,7 @@ Public Module App
     ''' oppure la sezione o il gruppo non esista.</returns>
     ''' <remarks></remarks>
     Public Function CfgScriviValore(ByVal nomegruppo As String, ByVal nomesezione As String, ByVal nomechiave As String, ByVal valore As Object) As Boolean
-        Return CfgScriviValore(Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione, nomechiave, valore)
+        Return CfgScriviValore(System.Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione, nomechiave, valore)
     End Function
 
 #End Region
@@ -2643,10 +2643,10 @@ Public Module App
     ''' <returns><c>True</c> se il gruppo di sezioni esiste, <c>False</c> nel caso in cui il gruppo non esista oppure
     ''' si verifichi un errore.</returns>
     ''' <remarks></remarks>
-    Public Function CfgEsisteGruppoSezioni(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomegruppo As String) As Boolean
-        Dim cfg As Configuration.Configuration = Nothing
+    Public Function CfgEsisteGruppoSezioni(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomegruppo As String) As Boolean
+        Dim cfg As System.Configuration.Configuration = Nothing
         Try
-            cfg = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+            cfg = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
         Catch ex As Exception
             Return False
         End Try
@@ -2671,7 +2671,7 @@ Public Module App
     ''' si verifichi un errore.</returns>
     ''' <remarks></remarks>
     Public Function CfgEsisteGruppoSezioni(ByVal nomegruppo As String) As Boolean
-        Return CfgEsisteGruppoSezioni(Configuration.ConfigurationUserLevel.None, nomegruppo)
+        Return CfgEsisteGruppoSezioni(System.Configuration.ConfigurationUserLevel.None, nomegruppo)
     End Function
 
 #End Region
@@ -2690,10 +2690,10 @@ Public Module App
     ''' <param name="nomegruppo">Nome del gruppo di sezioni.</param>
     ''' <returns><c>True</c> se il gruppo di sezioni è stato creato o modificato, <c>False</c> nel caso in cui si verifichi un errore.</returns>
     ''' <remarks></remarks>
-    Public Function CfgCreaGruppoSezioni(Of T As {Configuration.ConfigurationSectionGroup, New})(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomegruppo As String) As Boolean
+    Public Function CfgCreaGruppoSezioni(Of T As {System.Configuration.ConfigurationSectionGroup, New})(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomegruppo As String) As Boolean
         ' This open is outside the Try, so a malformed .config throws instead of giving False. An
         ' existing group gives True without any change.
-        Dim cfg As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+        Dim cfg As System.Configuration.Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
 
         Try
             If cfg.SectionGroups.Item(nomegruppo) Is Nothing Then
@@ -2702,7 +2702,7 @@ Public Module App
                 ' ForceDeclaration keeps the group in configSections even while it holds no
                 ' sections, so an empty group survives the save.
                 sc.ForceDeclaration(True)
-                cfg.Save(Configuration.ConfigurationSaveMode.Full)
+                cfg.Save(System.Configuration.ConfigurationSaveMode.Full)
             End If
         Catch ex As Exception
             Return False
@@ -2721,8 +2721,8 @@ Public Module App
     ''' <param name="nomegruppo">Nome del gruppo di sezioni.</param>
     ''' <returns><c>True</c> se il gruppo di sezioni è stato creato o modificato, <c>False</c> nel caso in cui si verifichi un errore.</returns>
     ''' <remarks></remarks>
-    Public Function CfgCreaGruppoSezioni(Of T As {Configuration.ConfigurationSectionGroup, New})(ByVal nomegruppo As String) As Boolean
-        Return CfgCreaGruppoSezioni(Of T)(Configuration.ConfigurationUserLevel.None, nomegruppo)
+    Public Function CfgCreaGruppoSezioni(Of T As {System.Configuration.ConfigurationSectionGroup, New})(ByVal nomegruppo As String) As Boolean
+        Return CfgCreaGruppoSezioni(Of T)(System.Configuration.ConfigurationUserLevel.None, nomegruppo)
     End Function
 
 #End Region
@@ -2738,16 +2738,16 @@ Public Module App
     ''' <param name="liv">Livello dell'utente a cui associare il file .config.</param>
     ''' <param name="nomegruppo">Nome del gruppo di sezioni.</param>
     ''' <remarks></remarks>
-    Public Sub CfgEliminaGruppoSezioni(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomegruppo As String)
-        Dim cfg As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
-        Dim cs As Configuration.ConfigurationSectionGroup
+    Public Sub CfgEliminaGruppoSezioni(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomegruppo As String)
+        Dim cfg As System.Configuration.Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+        Dim cs As System.Configuration.ConfigurationSectionGroup
         With cfg.SectionGroups
             cs = .Get(nomegruppo)
         End With
         ' A group that does not exist is skipped silently, and nothing is saved.
         If cs IsNot Nothing Then
             cfg.SectionGroups.Remove(nomegruppo)
-            cfg.Save(Configuration.ConfigurationSaveMode.Full)
+            cfg.Save(System.Configuration.ConfigurationSaveMode.Full)
         End If
     End Sub
 
@@ -2760,7 +2760,7 @@ Public Module App
     ''' <param name="nomegruppo">Nome del gruppo di sezioni.</param>
     ''' <remarks></remarks>
     Public Sub CfgEliminaGruppoSezioni(ByVal nomegruppo As String)
-        CfgEliminaGruppoSezioni(Configuration.ConfigurationUserLevel.None, nomegruppo)
+        CfgEliminaGruppoSezioni(System.Configuration.ConfigurationUserLevel.None, nomegruppo)
     End Sub
 
 #End Region
@@ -2784,30 +2784,30 @@ Public Module App
     ''' <returns><c>True</c> se esiste, <c>False</c> nel caso in cui il gruppo di sezioni non esista oppure
     ''' la sezione non esista oppure si verifichi un errore.</returns>
     ''' <remarks></remarks>
-    Public Function CfgEsisteSezioneInGruppo(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String) As Boolean
-        Dim cfg As Configuration.Configuration = Nothing
+    Public Function CfgEsisteSezioneInGruppo(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String) As Boolean
+        Dim cfg As System.Configuration.Configuration = Nothing
         Try
-            cfg = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+            cfg = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
         Catch ex As Exception
             Return False
         End Try
         ' Each step is checked on its own. A missing level, as well as an error, gives False.
         If cfg Is Nothing Then Return False
-        Dim gsc As Configuration.ConfigurationSectionGroupCollection = Nothing
+        Dim gsc As System.Configuration.ConfigurationSectionGroupCollection = Nothing
         Try
             gsc = cfg.SectionGroups
         Catch ex As Exception
             Return False
         End Try
         If gsc Is Nothing Then Return False
-        Dim gs As Configuration.ConfigurationSectionGroup = Nothing
+        Dim gs As System.Configuration.ConfigurationSectionGroup = Nothing
         Try
             gs = gsc.Get(nomegruppo)
         Catch ex As Exception
             Return False
         End Try
         If gs Is Nothing Then Return False
-        Dim s As Configuration.ConfigurationSection = Nothing
+        Dim s As System.Configuration.ConfigurationSection = Nothing
         Try
             s = gs.Sections.Get(nomesezione)
         Catch ex As Exception
@@ -2829,7 +2829,7 @@ Public Module App
     ''' la sezione non esista oppure si verifichi un errore.</returns>
     ''' <remarks></remarks>
     Public Function CfgEsisteSezioneInGruppo(ByVal nomegruppo As String, ByVal nomesezione As String) As Boolean
-        Return CfgEsisteSezioneInGruppo(Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione)
+        Return CfgEsisteSezioneInGruppo(System.Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione)
     End Function
 
 #End Region
@@ -2847,9 +2847,9 @@ Public Module App
     ''' <param name="nomegruppo">Nome del gruppo di sezioni.</param>
     ''' <param name="nomesezione">Nome della sezione.</param>
     ''' <remarks></remarks>
-    Public Sub CfgCreaSezioneInGruppo(Of T As {Configuration.ConfigurationSection, New})(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String)
-        Dim cfg As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
-        Dim cg As Configuration.ConfigurationSectionGroup
+    Public Sub CfgCreaSezioneInGruppo(Of T As {System.Configuration.ConfigurationSection, New})(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String)
+        Dim cfg As System.Configuration.Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+        Dim cg As System.Configuration.ConfigurationSectionGroup
         With cfg.SectionGroups
             cg = .Get(nomegruppo)
         End With
@@ -2861,7 +2861,7 @@ Public Module App
             ' ForceSave writes the section even when all its values are still the defaults.
             ' Without it, a new empty section would not appear in the file.
             cs.SectionInformation.ForceSave = True
-            cfg.Save(Configuration.ConfigurationSaveMode.Full)
+            cfg.Save(System.Configuration.ConfigurationSaveMode.Full)
         End If
     End Sub
 
@@ -2875,8 +2875,8 @@ Public Module App
     ''' <param name="nomegruppo">Nome del gruppo di sezioni.</param>
     ''' <param name="nomesezione">Nome della sezione.</param>
     ''' <remarks></remarks>
-    Public Sub CfgCreaSezioneInGruppo(Of T As {Configuration.ConfigurationSection, New})(ByVal nomegruppo As String, ByVal nomesezione As String)
-        CfgCreaSezioneInGruppo(Of T)(Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione)
+    Public Sub CfgCreaSezioneInGruppo(Of T As {System.Configuration.ConfigurationSection, New})(ByVal nomegruppo As String, ByVal nomesezione As String)
+        CfgCreaSezioneInGruppo(Of T)(System.Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione)
     End Sub
 
 #End Region
@@ -2893,16 +2893,16 @@ Public Module App
     ''' <param name="nomegruppo">Nome del gruppo di sezioni.</param>
     ''' <param name="nomesezione">Nome della sezione.</param>
     ''' <remarks></remarks>
-    Public Sub CfgEliminaSezioneDaGruppo(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String)
-        Dim cfg As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
-        Dim cg As Configuration.ConfigurationSectionGroup
+    Public Sub CfgEliminaSezioneDaGruppo(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String)
+        Dim cfg As System.Configuration.Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+        Dim cg As System.Configuration.ConfigurationSectionGroup
         With cfg.SectionGroups
             cg = .Get(nomegruppo)
         End With
         ' This also needs an existing group. A missing section is a no-op.
         If cg.Sections.Get(nomesezione) IsNot Nothing Then
             cg.Sections.Remove(nomesezione)
-            cfg.Save(Configuration.ConfigurationSaveMode.Full)
+            cfg.Save(System.Configuration.ConfigurationSaveMode.Full)
         End If
     End Sub
 
@@ -2916,7 +2916,7 @@ Public Module App
     ''' <param name="nomesezione">Nome della sezione.</param>
     ''' <remarks></remarks>
     Public Sub CfgEliminaSezioneDaGruppo(ByVal nomegruppo As String, ByVal nomesezione As String)
-        CfgEliminaSezioneDaGruppo(Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione)
+        CfgEliminaSezioneDaGruppo(System.Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione)
     End Sub
 
 #End Region
@@ -2936,9 +2936,9 @@ Public Module App
     ''' <param name="soloesi">Se è settato a <c>True</c> e la sezione non esiste il nuovo valore
     ''' non viene aggiunto nel file.</param>
     ''' <remarks></remarks>
-    Public Sub CfgSostituisciSezioneInGruppo(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String, ByVal sezione As Configuration.ConfigurationSection, ByVal soloesi As Boolean)
-        Dim cfg As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
-        Dim cg As Configuration.ConfigurationSectionGroup
+    Public Sub CfgSostituisciSezioneInGruppo(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomegruppo As String, ByVal nomesezione As String, ByVal sezione As System.Configuration.ConfigurationSection, ByVal soloesi As Boolean)
+        Dim cfg As System.Configuration.Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+        Dim cg As System.Configuration.ConfigurationSectionGroup
         With cfg.SectionGroups
             cg = .Get(nomegruppo)
         End With
@@ -2955,7 +2955,7 @@ Public Module App
         End If
         cg.Sections.Add(nomesezione, sezione)
         sezione.SectionInformation.ForceSave = True
-        cfg.Save(Configuration.ConfigurationSaveMode.Full)
+        cfg.Save(System.Configuration.ConfigurationSaveMode.Full)
     End Sub
 
     ''' <summary>
@@ -2970,8 +2970,8 @@ Public Module App
     ''' <param name="soloesi">Se è settato a <c>True</c> e la sezione non esiste il nuovo valore
     ''' non viene aggiunto nel file.</param>
     ''' <remarks></remarks>
-    Public Sub CfgSostituisciSezioneInGruppo(ByVal nomegruppo As String, ByVal nomesezione As String, ByVal sezione As Configuration.ConfigurationSection, ByVal soloesi As Boolean)
-        CfgSostituisciSezioneInGruppo(Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione, sezione, soloesi)
+    Public Sub CfgSostituisciSezioneInGruppo(ByVal nomegruppo As String, ByVal nomesezione As String, ByVal sezione As System.Configuration.ConfigurationSection, ByVal soloesi As Boolean)
+        CfgSostituisciSezioneInGruppo(System.Configuration.ConfigurationUserLevel.None, nomegruppo, nomesezione, sezione, soloesi)
     End Sub
 
 #End Region
@@ -2996,10 +2996,10 @@ Public Module App
     ''' <returns><c>True</c> se la sezione esiste, <c>False</c> nel caso in cui la sezione non esista oppure
     ''' si verifichi un errore.</returns>
     ''' <remarks></remarks>
-    Public Function CfgEsisteSezioneIsolata(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomesezione As String) As Boolean
-        Dim cfg As Configuration.Configuration = Nothing
+    Public Function CfgEsisteSezioneIsolata(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomesezione As String) As Boolean
+        Dim cfg As System.Configuration.Configuration = Nothing
         Try
-            cfg = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+            cfg = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
         Catch ex As Exception
             Return False
         End Try
@@ -3020,7 +3020,7 @@ Public Module App
     ''' si verifichi un errore.</returns>
     ''' <remarks></remarks>
     Public Function CfgEsisteSezioneIsolata(ByVal nomesezione As String) As Boolean
-        Return CfgEsisteSezioneIsolata(Configuration.ConfigurationUserLevel.None, nomesezione)
+        Return CfgEsisteSezioneIsolata(System.Configuration.ConfigurationUserLevel.None, nomesezione)
     End Function
 
 #End Region
@@ -3037,14 +3037,14 @@ Public Module App
     ''' <param name="liv">Livello dell'utente a cui associare il file .config.</param>
     ''' <param name="nomesezione">Nome della sezione.</param>
     ''' <remarks></remarks>
-    Public Sub CfgCreaSezioneIsolata(Of T As {Configuration.ConfigurationSection, New})(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomesezione As String)
-        Dim cfg As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+    Public Sub CfgCreaSezioneIsolata(Of T As {System.Configuration.ConfigurationSection, New})(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomesezione As String)
+        Dim cfg As System.Configuration.Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
         ' An existing section is left untouched, so this only creates and never modifies.
         If cfg.Sections.Item(nomesezione) Is Nothing Then
             Dim cs As New T
             cfg.Sections.Add(nomesezione, cs)
             cs.SectionInformation.ForceSave = True
-            cfg.Save(Configuration.ConfigurationSaveMode.Full)
+            cfg.Save(System.Configuration.ConfigurationSaveMode.Full)
         End If
     End Sub
 
@@ -3057,8 +3057,8 @@ Public Module App
     ''' <typeparam name="T">Classe della sezione.</typeparam>
     ''' <param name="nomesezione">Nome della sezione.</param>
     ''' <remarks></remarks>
-    Public Sub CfgCreaSezioneIsolata(Of T As {Configuration.ConfigurationSection, New})(ByVal nomesezione As String)
-        CfgCreaSezioneIsolata(Of T)(Configuration.ConfigurationUserLevel.None, nomesezione)
+    Public Sub CfgCreaSezioneIsolata(Of T As {System.Configuration.ConfigurationSection, New})(ByVal nomesezione As String)
+        CfgCreaSezioneIsolata(Of T)(System.Configuration.ConfigurationUserLevel.None, nomesezione)
     End Sub
 
 #End Region
@@ -3074,12 +3074,12 @@ Public Module App
     ''' <param name="liv">Livello dell'utente a cui associare il file .config.</param>
     ''' <param name="nomesezione">Nome della sezione.</param>
     ''' <remarks></remarks>
-    Public Sub CfgEliminaSezioneIsolata(ByVal liv As Configuration.ConfigurationUserLevel, ByVal nomesezione As String)
-        Dim cfg As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(liv)
+    Public Sub CfgEliminaSezioneIsolata(ByVal liv As System.Configuration.ConfigurationUserLevel, ByVal nomesezione As String)
+        Dim cfg As System.Configuration.Configuration = System.Configuration.ConfigurationManager.OpenExeConfiguration(liv)
         ' A section that does not exist is skipped silently.
         If cfg.Sections.Item(nomesezione) IsNot Nothing Then
             cfg.Sections.Remove(nomesezione)
-            cfg.Save(Configuration.ConfigurationSaveMode.Full)
+            cfg.Save(System.Configuration.ConfigurationSaveMode.Full)
         End If
     End Sub
 
@@ -3092,7 +3092,7 @@ Public Module App
     ''' <param name="nomesezione">Nome della sezione.</param>
     ''' <remarks></remarks>
     Public Sub CfgEliminaSezioneIsolata(ByVal nomesezione As String)
-        CfgEliminaSezioneIsolata(Configuration.ConfigurationUserLevel.None, nomesezione)
+        CfgEliminaSezioneIsolata(System.Configuration.ConfigurationUserLevel.None, nomesezione)
     End Sub
 
 #End Region

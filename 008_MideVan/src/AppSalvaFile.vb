@@ -59,13 +59,13 @@ Public Module AppSalvaFile
 
       SalvaInfo(ird, m_wrt)
 
-      m_wrt.WriteStartElement(App.XmlNsPrefixOmnia, "MideVanDati", App.XmlNsURIOmnia)
+      m_wrt.WriteStartElement(App.XmlNsPrefixCalrara, "MideVanDati", App.XmlNsURICalrara)
 
       ' Every attribute is written in the same namespace as the element, so they share the App
       ' prefix.
-      m_wrt.WriteAttributeString("nome_programma", App.XmlNsURIOmnia, nome_prog)
-      m_wrt.WriteAttributeString("versione_programma", App.XmlNsURIOmnia, versione_prog)
-      m_wrt.WriteAttributeString("data", App.XmlNsURIOmnia, XmlConvert.ToString(ds, XmlDateTimeSerializationMode.Utc))
+      m_wrt.WriteAttributeString("nome_programma", App.XmlNsURICalrara, nome_prog)
+      m_wrt.WriteAttributeString("versione_programma", App.XmlNsURICalrara, versione_prog)
+      m_wrt.WriteAttributeString("data", App.XmlNsURICalrara, XmlConvert.ToString(ds, XmlDateTimeSerializationMode.Utc))
    End Sub
 
    Public Sub IniziaSalvataggioBin(nome_file As String, nome_prog As String, versione_prog As String)
@@ -228,10 +228,10 @@ Public Module AppSalvaFile
          ' Every XML value, whatever its type, becomes a Dato element. Attribute n is the name, v
          ' the value as text, and ni the number of indices; i0 to i5 follow when ni is above zero.
          ' The XML keeps no type, so a reader has to know each name's type.
-         m_wrt.WriteStartElement(App.XmlNsPrefixOmnia, "Dato", App.XmlNsURIOmnia)
-         m_wrt.WriteAttributeString("n", App.XmlNsURIOmnia, nome)
-         m_wrt.WriteAttributeString("v", App.XmlNsURIOmnia, valore)
-         m_wrt.WriteAttributeString("ni", App.XmlNsURIOmnia, XmlConvert.ToString(CInt(0)))
+         m_wrt.WriteStartElement(App.XmlNsPrefixCalrara, "Dato", App.XmlNsURICalrara)
+         m_wrt.WriteAttributeString("n", App.XmlNsURICalrara, nome)
+         m_wrt.WriteAttributeString("v", App.XmlNsURICalrara, valore)
+         m_wrt.WriteAttributeString("ni", App.XmlNsURICalrara, XmlConvert.ToString(CInt(0)))
          m_wrt.WriteEndElement()
       End If
    End Sub
@@ -301,11 +301,11 @@ Public Module AppSalvaFile
          m_wrtb.Write(1)
          m_wrtb.Write(indice)
       Else
-         m_wrt.WriteStartElement(App.XmlNsPrefixOmnia, "Dato", App.XmlNsURIOmnia)
-         m_wrt.WriteAttributeString("n", App.XmlNsURIOmnia, nome)
-         m_wrt.WriteAttributeString("v", App.XmlNsURIOmnia, valore)
-         m_wrt.WriteAttributeString("ni", App.XmlNsURIOmnia, XmlConvert.ToString(CInt(1)))
-         m_wrt.WriteAttributeString("i0", App.XmlNsURIOmnia, XmlConvert.ToString(indice))
+         m_wrt.WriteStartElement(App.XmlNsPrefixCalrara, "Dato", App.XmlNsURICalrara)
+         m_wrt.WriteAttributeString("n", App.XmlNsURICalrara, nome)
+         m_wrt.WriteAttributeString("v", App.XmlNsURICalrara, valore)
+         m_wrt.WriteAttributeString("ni", App.XmlNsURICalrara, XmlConvert.ToString(CInt(1)))
+         m_wrt.WriteAttributeString("i0", App.XmlNsURICalrara, XmlConvert.ToString(indice))
          m_wrt.WriteEndElement()
       End If
    End Sub
@@ -371,12 +371,12 @@ Public Module AppSalvaFile
          m_wrtb.Write(ind0)
          m_wrtb.Write(ind1)
       Else
-         m_wrt.WriteStartElement(App.XmlNsPrefixOmnia, "Dato", App.XmlNsURIOmnia)
-         m_wrt.WriteAttributeString("n", App.XmlNsURIOmnia, nome)
-         m_wrt.WriteAttributeString("v", App.XmlNsURIOmnia, valore)
-         m_wrt.WriteAttributeString("ni", App.XmlNsURIOmnia, XmlConvert.ToString(CInt(2)))
-         m_wrt.WriteAttributeString("i0", App.XmlNsURIOmnia, XmlConvert.ToString(ind0))
-         m_wrt.WriteAttributeString("i1", App.XmlNsURIOmnia, XmlConvert.ToString(ind1))
+         m_wrt.WriteStartElement(App.XmlNsPrefixCalrara, "Dato", App.XmlNsURICalrara)
+         m_wrt.WriteAttributeString("n", App.XmlNsURICalrara, nome)
+         m_wrt.WriteAttributeString("v", App.XmlNsURICalrara, valore)
+         m_wrt.WriteAttributeString("ni", App.XmlNsURICalrara, XmlConvert.ToString(CInt(2)))
+         m_wrt.WriteAttributeString("i0", App.XmlNsURICalrara, XmlConvert.ToString(ind0))
+         m_wrt.WriteAttributeString("i1", App.XmlNsURICalrara, XmlConvert.ToString(ind1))
          m_wrt.WriteEndElement()
       End If
    End Sub
@@ -443,13 +443,13 @@ Public Module AppSalvaFile
          m_wrtb.Write(ind1)
          m_wrtb.Write(ind2)
       Else
-         m_wrt.WriteStartElement(App.XmlNsPrefixOmnia, "Dato", App.XmlNsURIOmnia)
-         m_wrt.WriteAttributeString("n", App.XmlNsURIOmnia, nome)
-         m_wrt.WriteAttributeString("v", App.XmlNsURIOmnia, valore)
-         m_wrt.WriteAttributeString("ni", App.XmlNsURIOmnia, XmlConvert.ToString(CInt(3)))
-         m_wrt.WriteAttributeString("i0", App.XmlNsURIOmnia, XmlConvert.ToString(ind0))
-         m_wrt.WriteAttributeString("i1", App.XmlNsURIOmnia, XmlConvert.ToString(ind1))
-         m_wrt.WriteAttributeString("i2", App.XmlNsURIOmnia, XmlConvert.ToString(ind2))
+         m_wrt.WriteStartElement(App.XmlNsPrefixCalrara, "Dato", App.XmlNsURICalrara)
+         m_wrt.WriteAttributeString("n", App.XmlNsURICalrara, nome)
+         m_wrt.WriteAttributeString("v", App.XmlNsURICalrara, valore)
+         m_wrt.WriteAttributeString("ni", App.XmlNsURICalrara, XmlConvert.ToString(CInt(3)))
+         m_wrt.WriteAttributeString("i0", App.XmlNsURICalrara, XmlConvert.ToString(ind0))
+         m_wrt.WriteAttributeString("i1", App.XmlNsURICalrara, XmlConvert.ToString(ind1))
+         m_wrt.WriteAttributeString("i2", App.XmlNsURICalrara, XmlConvert.ToString(ind2))
          m_wrt.WriteEndElement()
       End If
    End Sub
@@ -521,14 +521,14 @@ Public Module AppSalvaFile
          m_wrtb.Write(ind2)
          m_wrtb.Write(ind3)
       Else
-         m_wrt.WriteStartElement(App.XmlNsPrefixOmnia, "Dato", App.XmlNsURIOmnia)
-         m_wrt.WriteAttributeString("n", App.XmlNsURIOmnia, nome)
-         m_wrt.WriteAttributeString("v", App.XmlNsURIOmnia, valore)
-         m_wrt.WriteAttributeString("ni", App.XmlNsURIOmnia, XmlConvert.ToString(CInt(4)))
-         m_wrt.WriteAttributeString("i0", App.XmlNsURIOmnia, XmlConvert.ToString(ind0))
-         m_wrt.WriteAttributeString("i1", App.XmlNsURIOmnia, XmlConvert.ToString(ind1))
-         m_wrt.WriteAttributeString("i2", App.XmlNsURIOmnia, XmlConvert.ToString(ind2))
-         m_wrt.WriteAttributeString("i3", App.XmlNsURIOmnia, XmlConvert.ToString(ind3))
+         m_wrt.WriteStartElement(App.XmlNsPrefixCalrara, "Dato", App.XmlNsURICalrara)
+         m_wrt.WriteAttributeString("n", App.XmlNsURICalrara, nome)
+         m_wrt.WriteAttributeString("v", App.XmlNsURICalrara, valore)
+         m_wrt.WriteAttributeString("ni", App.XmlNsURICalrara, XmlConvert.ToString(CInt(4)))
+         m_wrt.WriteAttributeString("i0", App.XmlNsURICalrara, XmlConvert.ToString(ind0))
+         m_wrt.WriteAttributeString("i1", App.XmlNsURICalrara, XmlConvert.ToString(ind1))
+         m_wrt.WriteAttributeString("i2", App.XmlNsURICalrara, XmlConvert.ToString(ind2))
+         m_wrt.WriteAttributeString("i3", App.XmlNsURICalrara, XmlConvert.ToString(ind3))
          m_wrt.WriteEndElement()
       End If
    End Sub
@@ -605,15 +605,15 @@ Public Module AppSalvaFile
          m_wrtb.Write(ind3)
          m_wrtb.Write(ind4)
       Else
-         m_wrt.WriteStartElement(App.XmlNsPrefixOmnia, "Dato", App.XmlNsURIOmnia)
-         m_wrt.WriteAttributeString("n", App.XmlNsURIOmnia, nome)
-         m_wrt.WriteAttributeString("v", App.XmlNsURIOmnia, valore)
-         m_wrt.WriteAttributeString("ni", App.XmlNsURIOmnia, XmlConvert.ToString(CInt(5)))
-         m_wrt.WriteAttributeString("i0", App.XmlNsURIOmnia, XmlConvert.ToString(ind0))
-         m_wrt.WriteAttributeString("i1", App.XmlNsURIOmnia, XmlConvert.ToString(ind1))
-         m_wrt.WriteAttributeString("i2", App.XmlNsURIOmnia, XmlConvert.ToString(ind2))
-         m_wrt.WriteAttributeString("i3", App.XmlNsURIOmnia, XmlConvert.ToString(ind3))
-         m_wrt.WriteAttributeString("i4", App.XmlNsURIOmnia, XmlConvert.ToString(ind4))
+         m_wrt.WriteStartElement(App.XmlNsPrefixCalrara, "Dato", App.XmlNsURICalrara)
+         m_wrt.WriteAttributeString("n", App.XmlNsURICalrara, nome)
+         m_wrt.WriteAttributeString("v", App.XmlNsURICalrara, valore)
+         m_wrt.WriteAttributeString("ni", App.XmlNsURICalrara, XmlConvert.ToString(CInt(5)))
+         m_wrt.WriteAttributeString("i0", App.XmlNsURICalrara, XmlConvert.ToString(ind0))
+         m_wrt.WriteAttributeString("i1", App.XmlNsURICalrara, XmlConvert.ToString(ind1))
+         m_wrt.WriteAttributeString("i2", App.XmlNsURICalrara, XmlConvert.ToString(ind2))
+         m_wrt.WriteAttributeString("i3", App.XmlNsURICalrara, XmlConvert.ToString(ind3))
+         m_wrt.WriteAttributeString("i4", App.XmlNsURICalrara, XmlConvert.ToString(ind4))
          m_wrt.WriteEndElement()
       End If
    End Sub
@@ -698,16 +698,16 @@ Public Module AppSalvaFile
          m_wrtb.Write(ind4)
          m_wrtb.Write(ind5)
       Else
-         m_wrt.WriteStartElement(App.XmlNsPrefixOmnia, "Dato", App.XmlNsURIOmnia)
-         m_wrt.WriteAttributeString("n", App.XmlNsURIOmnia, nome)
-         m_wrt.WriteAttributeString("v", App.XmlNsURIOmnia, valore)
-         m_wrt.WriteAttributeString("ni", App.XmlNsURIOmnia, XmlConvert.ToString(CInt(6)))
-         m_wrt.WriteAttributeString("i0", App.XmlNsURIOmnia, XmlConvert.ToString(ind0))
-         m_wrt.WriteAttributeString("i1", App.XmlNsURIOmnia, XmlConvert.ToString(ind1))
-         m_wrt.WriteAttributeString("i2", App.XmlNsURIOmnia, XmlConvert.ToString(ind2))
-         m_wrt.WriteAttributeString("i3", App.XmlNsURIOmnia, XmlConvert.ToString(ind3))
-         m_wrt.WriteAttributeString("i4", App.XmlNsURIOmnia, XmlConvert.ToString(ind4))
-         m_wrt.WriteAttributeString("i5", App.XmlNsURIOmnia, XmlConvert.ToString(ind5))
+         m_wrt.WriteStartElement(App.XmlNsPrefixCalrara, "Dato", App.XmlNsURICalrara)
+         m_wrt.WriteAttributeString("n", App.XmlNsURICalrara, nome)
+         m_wrt.WriteAttributeString("v", App.XmlNsURICalrara, valore)
+         m_wrt.WriteAttributeString("ni", App.XmlNsURICalrara, XmlConvert.ToString(CInt(6)))
+         m_wrt.WriteAttributeString("i0", App.XmlNsURICalrara, XmlConvert.ToString(ind0))
+         m_wrt.WriteAttributeString("i1", App.XmlNsURICalrara, XmlConvert.ToString(ind1))
+         m_wrt.WriteAttributeString("i2", App.XmlNsURICalrara, XmlConvert.ToString(ind2))
+         m_wrt.WriteAttributeString("i3", App.XmlNsURICalrara, XmlConvert.ToString(ind3))
+         m_wrt.WriteAttributeString("i4", App.XmlNsURICalrara, XmlConvert.ToString(ind4))
+         m_wrt.WriteAttributeString("i5", App.XmlNsURICalrara, XmlConvert.ToString(ind5))
          m_wrt.WriteEndElement()
       End If
    End Sub

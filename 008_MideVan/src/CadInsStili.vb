@@ -44,10 +44,10 @@ Imports System.Runtime.Serialization
     ''' Raised synchronously by the Segnala methods. StileModificato is forwarded from each style's
     ''' own StileCambiato.
     ''' </summary>
-    Friend Event StileModificato As ICadStili.StileModificatoEventHandler
-    Friend Event StileEliminato As ICadStili.StileEliminatoEventHandler
-    Friend Event StileAggiunto As ICadStili.StileAggiuntoEventHandler
-    Friend Event StiliResettati As ICadStili.StiliResettatiEventHandler
+    Friend Event StileModificato As ICadStili.StileModificatoEventHandler Implements ICadStili.StileModificato
+    Friend Event StileEliminato As ICadStili.StileEliminatoEventHandler Implements ICadStili.StileEliminato
+    Friend Event StileAggiunto As ICadStili.StileAggiuntoEventHandler Implements ICadStili.StileAggiunto
+    Friend Event StiliResettati As ICadStili.StiliResettatiEventHandler Implements ICadStili.StiliResettati
 #End Region
 
 #Region "Costruttori"

@@ -316,7 +316,7 @@ Partial Public Class CtrGriStringhe
   ''' Base class for one cell's value. Subclasses convert the value to and from text through Testo,
   ''' and may override Disegna for custom drawing.
   ''' </summary>
-  Private MustInherit Class TabDatoCella
+  Friend MustInherit Class TabDatoCella
 
     Private m_pc As TabColonna
     ''' <summary>

@@ -243,7 +243,7 @@ Partial Public Class CtrGriStringhe
     ''' <param name="j">indice delle colonne (0..)</param>
     ''' =======================================================================
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
-    Private Default ReadOnly Property GriDatoCella(ByVal i As Integer, ByVal j As Integer) As TabDatoCella
+    Friend Default ReadOnly Property GriDatoCella(ByVal i As Integer, ByVal j As Integer) As TabDatoCella
         Get
             Return Me.m_str(i, j)
         End Get

@@ -18,30 +18,6 @@ Partial Public Class CtrGriStringhe
 #Region "Gestione proprieta"
 
 #Region "Celle"
-    ''' <summary>
-    ''' Only the anchor cell has the checkbox editor, so the checkbox is updated only when (i, j) is
-    ''' the anchor. The change to Checked is made with handlers suppressed.
-    ''' </summary>
-    Public Property GriValoreBooleano(ByVal i As Integer, ByVal j As Integer) As Boolean
-        Set(ByVal Value As Boolean)
-            ' Writing the same value does nothing, not even a repaint or an error reset.
-            If GriDatoCellaBooleano(i, j).Valore <> Value Then
-                m_eventoff = True
-                GriDatoCellaBooleano(i, j).Valore = Value
-                ' A new value clears the cell's error flag.
-                Me(i, j).Errore = False
-                If m_csi = i And m_csj = j Then
-                    c_chk.Checked = Value
-                    CtrImpostaErrore(i, j)
-                End If
-                m_eventoff = False
-                Invalidate()
-            End If
-        End Set
-        Get
-        End Get
-    End Property
-
     Public Property GriErrore(ByVal i As Integer, ByVal j As Integer) As Boolean
         Get
             Return Me(i, j).Errore

@@ -489,7 +489,7 @@ Public NotInheritable Class G2dArco
         End Get
     End Property
 
-    Private Property DefItem(ByVal i As Integer) As G2dPunto Implements IG2dLinea.Item
+    Private Property DefItem(ByVal i As Integer) As G2dPunto Implements IG2dLinea.PcVal
         Get
             ' Index 1 is computed, not stored. Indices outside 0..2 throw.
             Select Case i

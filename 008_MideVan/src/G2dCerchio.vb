@@ -450,7 +450,7 @@ Public NotInheritable Class G2dCerchio
     ''' Estrae il centro del cerchio
     ''' </summary>
     ''' <remarks></remarks>
-    Private Property DefItem(ByVal i As Integer) As G2dPunto Implements IG2dLinea.Item
+    Private Property DefItem(ByVal i As Integer) As G2dPunto Implements IG2dLinea.PcVal
         Get
             Select Case i
                 Case 0

@@ -202,7 +202,7 @@ Public NotInheritable Class G2dPoligono
     ''' <param name="h"> Fattore di scala verticale del diagramma.</param>
     ''' <param name="allv">Indicazione sull'allineamento verticale del diagramma.</param>
     Public Shared Function DiagrammaLineare(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal v0 As Double, ByVal v1 As Double, _
-                                            ByVal h As Double, ByVal allv As G2d.AllinVert) As G2dPoligono
+                                            ByVal h As Double, ByVal allv As G3d.AllinVert) As G2dPoligono
 
         Dim a0 As G2dPunto = Nothing, a1 As G2dPunto = Nothing
         Dim vd As G2dVettore
@@ -238,7 +238,7 @@ Public NotInheritable Class G2dPoligono
     Public Shared Function DiagrammaLineare(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, _
                                             ByVal x As IList(Of Double), ByVal v As IList(Of Double), _
                                             ByVal h As Double, ByVal inv As Boolean, _
-                                            ByVal allv As G2d.AllinVert) As G2dPoligono
+                                            ByVal allv As G3d.AllinVert) As G2dPoligono
 
         Dim n As Integer = Math.Min(x.Count, v.Count)
         Dim a(n - 1) As G2dPunto
@@ -280,7 +280,7 @@ Public NotInheritable Class G2dPoligono
     Public Shared Function DiagrammaLineare(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, _
                                             ByVal x As IList(Of Double), ByVal v As IList(Of Double), _
                                             ByVal cvp As Double, ByVal cvn As Double, _
-                                            ByVal allv As G2d.AllinVert) As G2dPoligono
+                                            ByVal allv As G3d.AllinVert) As G2dPoligono
 
         Dim n As Integer = Math.Min(x.Count, v.Count)
         Dim a(n - 1) As G2dPunto
@@ -785,7 +785,7 @@ Public NotInheritable Class G2dPoligono
     End Function
 
     ''' <summary>Lunghezza del perimetro lineare.</summary>
-    Public Function Perimetro() As Double Implements IG2dArea.Perimetro, IG2dLinea.Lunghezza
+    Public Function Perimetro() As Double Implements IG2dLineaChiusa.Perimetro, IG2dLineaChiusa.Lunghezza
         Dim i As Integer
         Perimetro = 0
         ' The loop runs to Numero - 2, so it includes the closing edge from the last vertex
@@ -883,7 +883,7 @@ Public NotInheritable Class G2dPoligono
     End Property
 
     ''' <summary>Punto di controllo.</summary>
-    Private Property PcPunto(ByVal i As Integer) As G2dPunto Implements IG2dLinea.PcPunto
+    Private Property PcPunto(ByVal i As Integer) As G2dPunto Implements IG2dLinea.PcVal
         Get
             Return Me(i)
         End Get
@@ -1049,7 +1049,7 @@ Public NotInheritable Class G2dPoligono
     ''' <summary>Spessore del poligono in una direzione assegnata.</summary>
     ''' <param name="pr">Punto notto su di una retta</param>
     ''' <param name="vr">Vettore direzionale della retta.</param>
-    Public Function Larghezza(ByVal pr As G2dPunto, ByVal vr As G2dVettore) As Double Implements IG2dArea.Larghezza
+    Public Function Larghezza(ByVal pr As G2dPunto, ByVal vr As G2dVettore) As Double
 
         If vr.Nullo Then
             Return 0.0

@@ -114,11 +114,11 @@ Public NotInheritable Class G2dQuadrilatero
     ''' <summary>
     ''' For this closed figure, the perimeter also serves as IG2dLinea.Lunghezza.
     ''' </summary>
-    Private Function IG2dArea_Perimetro() As Double Implements IG2dArea.Perimetro
+    Private Function IG2dArea_Perimetro() As Double Implements IG2dLineaChiusa.Perimetro
         Return Me.Perimetro()
     End Function
 
-    Private Function Lunghezza() As Double Implements IG2dLinea.Lunghezza
+    Private Function Lunghezza() As Double Implements IG2dLineaChiusa.Lunghezza
         Return Me.Perimetro()
     End Function
 
@@ -130,7 +130,7 @@ Public NotInheritable Class G2dQuadrilatero
         Return 0.5 * Math.Abs((m_v(2).x - m_v(0).x) * (m_v(3).y - m_v(1).y) - (m_v(3).x - m_v(1).x) * (m_v(2).y - m_v(0).y))
     End Function
 
-    Public Function Baricentro() As G2dPunto Implements IG2dLinea.Baricentro, IG2dArea.Baricentro
+    Public Function Baricentro() As G2dPunto Implements IG2dArea.Baricentro
         Dim area As Double = Me.Area()
         Dim Sx As Double
         Dim Sy As Double
@@ -153,7 +153,7 @@ Public NotInheritable Class G2dQuadrilatero
     ''' counterclockwise order and negated for clockwise order. Sx is the integral of y (moment
     ''' about the x axis) and Sy the integral of x.
     ''' </summary>
-    Public Sub MomStatici(ByVal p0 As G2dPunto, ByRef Sx As Double, ByRef Sy As Double) Implements IG2dLinea.MomStatici, IG2dArea.MomStatici
+    Public Sub MomStatici(ByVal p0 As G2dPunto, ByRef Sx As Double, ByRef Sy As Double) Implements IG2dArea.MomStatici
         Dim area As Double = 0.0
         Sx = 0.0
         Sy = 0.0
@@ -187,7 +187,7 @@ Public NotInheritable Class G2dQuadrilatero
     ''' usual polynomial; dividing by 12 for Jx and Jy and by 24 for Jxy gives the moments about the
     ''' origin.
     ''' </summary>
-    Public Sub MomInerziaCen(ByRef Jx As Double, ByRef Jy As Double, ByRef Jxy As Double) Implements IG2dLinea.MomInerziaCen, IG2dArea.MomInerziaCen
+    Public Sub MomInerziaCen(ByRef Jx As Double, ByRef Jy As Double, ByRef Jxy As Double) Implements IG2dArea.MomInerziaCen
         Dim area As Double = 0.0
         Jx = 0.0
         Jy = 0.0
@@ -318,7 +318,7 @@ Public NotInheritable Class G2dQuadrilatero
         End Get
     End Property
 
-    Private Property IG2dLinea_Item(ByVal i As Integer) As G2dPunto Implements IG2dLinea.Item
+    Private Property IG2dLinea_Item(ByVal i As Integer) As G2dPunto Implements IG2dLinea.PcVal
         Get
             Return Me(i)
         End Get

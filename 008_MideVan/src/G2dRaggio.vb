@@ -271,7 +271,7 @@ Imports System.Xml
     ''' <returns>Il punto di appoggio</returns>
     ''' <remarks></remarks>
     ''' -----------------------------------------------------------------------------------
-    Private Property pc(i As Integer) As G2dPunto Implements IG2dLinea.Item
+    Private Property pc(i As Integer) As G2dPunto Implements IG2dLinea.PcVal
         Get
             ' Index 0 is the only valid position for both reading and writing; any other index
             ' throws ErrIndiceInadattoException.

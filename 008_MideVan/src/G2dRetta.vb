@@ -127,7 +127,7 @@ Partial Public NotInheritable Class G2dRetta
             Return 1
         End Get
     End Property
-    Private Property Item(ByVal i As Integer) As G2dPunto Implements IG2dLinea.Item
+    Private Property Item(ByVal i As Integer) As G2dPunto Implements IG2dLinea.PcVal
         Get
             Select Case i
                 Case 0

@@ -59,28 +59,28 @@ Public NotInheritable Class G2dTriangolo
         End Set
     End Property
     '----------------------- TRASLA --------------------------------
-    Public Sub Trasla(ByVal v As G2dVettore)
+    Public Sub Trasla(ByVal v As G2dVettore) Implements IG2dLinea.Trasla
         m_v(0).Somma(v)
         m_v(1).Somma(v)
         m_v(2).Somma(v)
     End Sub
     '--------------------- RUOTA -----------------------------------
     ' ruota attorno ad un punto con un certo angolo
-    Public Sub Ruota(ByVal teta As Double, ByVal x0 As Double, ByVal y0 As Double)
+    Public Sub Ruota(ByVal teta As Double, ByVal x0 As Double, ByVal y0 As Double) Implements IG2dLinea.Ruota
         Dim rot As New G2dTrasf(teta, x0, y0)
         m_v(0) = rot.Trasforma(m_v(0))
         m_v(1) = rot.Trasforma(m_v(1))
         m_v(2) = rot.Trasforma(m_v(2))
     End Sub
     '------------------- TRASFORMA ---------------------------------
-    Public Sub Trasforma(ByVal t As G2dTrasf)
+    Public Sub Trasforma(ByVal t As G2dTrasf) Implements IG2dLinea.Trasforma
         m_v(0) = t.Trasforma(m_v(0))
         m_v(1) = t.Trasforma(m_v(1))
         m_v(2) = t.Trasforma(m_v(2))
     End Sub
     '----------------- LIMITATO --------------------------------
     ' restituisce un valore True se è limitata
-    Public ReadOnly Property Limitato() As Boolean
+    Public ReadOnly Property Limitato() As Boolean Implements IG2dLinea.Limitato
         Get
             Return True
         End Get
@@ -88,7 +88,7 @@ Public NotInheritable Class G2dTriangolo
     ''' <summary>
     ''' Bounding rectangle built from the first two vertices, then extended to take in the third.
     ''' </summary>
-    Public Function Limiti() As G2dRett
+    Public Function Limiti() As G2dRett Implements IG2dLinea.Limiti
         Dim rett As New G2dRett(m_v(0), m_v(1))
         rett.Positivo = True
         rett.Includi(m_v(2))
@@ -102,14 +102,14 @@ Public NotInheritable Class G2dTriangolo
         L += Sqrt(G2d.DistanzaPuntoPunto2(m_v(2), m_v(0)))
         Return L
     End Function
-    Private Function IG2dArea_Perimetro() As Double Implements IG2dArea.Perimetro
+    Private Function IG2dArea_Perimetro() As Double Implements IG2dLineaChiusa.Perimetro
         Return Perimetro()
     End Function
-    Private Function IG2dLinea_Lunghezza() As Double Implements IG2dLinea.Lunghezza
+    Private Function IG2dLinea_Lunghezza() As Double Implements IG2dLineaChiusa.Lunghezza
         Return Perimetro()
     End Function
     '------------------ AREA -----------------------------------
-    Public Function Area() As Double
+    Public Function Area() As Double Implements IG2dArea.Area
         Dim A As Double
         ' Half the absolute cross product of sides 0-1 and 0-2, so the result is never negative
         ' whatever the orientation. Example: (0,0), (4,0), (0,3) gives 0.5 * |4*3 - 0*0| = 6.
@@ -118,12 +118,12 @@ Public NotInheritable Class G2dTriangolo
         Return A
     End Function
     '-------------------- BARICENTRO ----------------------------
-    Public Function Baricentro() As G2dPunto
+    Public Function Baricentro() As G2dPunto Implements IG2dArea.Baricentro
         Dim pb As New G2dPunto((m_v(0).x + m_v(1).x + m_v(2).x) / 3, (m_v(0).y + m_v(1).y + m_v(2).y) / 3)
         Return pb
     End Function
     '---------------- MOMENTI STATICI ---------------------------
-    Public Sub MomStatici(ByVal p0 As G2dPunto, ByRef Sx As Double, ByRef Sy As Double)
+    Public Sub MomStatici(ByVal p0 As G2dPunto, ByRef Sx As Double, ByRef Sy As Double) Implements IG2dArea.MomStatici
         Dim k As Double, Area As Double
         Area = 0
         Sx = 0
@@ -150,7 +150,7 @@ Public NotInheritable Class G2dTriangolo
         Sy = Sy - Area * p0.x
     End Sub
     '-------------- MOMENTI DI INERZIA BARICENTRICI --------------
-    Public Sub MomInerziaCen(ByRef Jx As Double, ByRef Jy As Double, ByRef Jxy As Double)
+    Public Sub MomInerziaCen(ByRef Jx As Double, ByRef Jy As Double, ByRef Jxy As Double) Implements IG2dArea.MomInerziaCen
         Dim k As Double, Area As Double
         Dim pb As G2dPunto
         Area = 0
@@ -191,12 +191,12 @@ Public NotInheritable Class G2dTriangolo
     End Sub
     '------------------ CONTIENE -------------------------------------
     ' verifica se un punto è all'interno del triangolo
-    Public Function Contiene(ByVal p As G2dPunto) As Boolean
+    Public Function Contiene(ByVal p As G2dPunto) As Boolean Implements IG2dArea.Contiene
         Return G2d.PuntoInTriangolo(m_v(0), m_v(1), m_v(2), p)
     End Function
     '------------------- PUNTO ---------------------------------
     ' calcola un punto sul contorno corrispondente ad un certo parametro (0-1)
-    Public Function Punto(ByVal t As Double) As G2dPunto
+    Public Function Punto(ByVal t As Double) As G2dPunto Implements IG2dLinea.Punto
         If t < 0 Or t > 1 Then Return m_v(0)
         Dim Ls, Li, L As Double
         Dim vel As Double
@@ -232,7 +232,7 @@ Public NotInheritable Class G2dTriangolo
         End Get
     End Property
     ' restituisce o imposta il punto di controllo in un certo indice
-    Private Property IG2dLinea_PuntoControllo(i As Integer) As G2dPunto Implements IG2dLinea.PuntoControllo
+    Private Property IG2dLinea_PuntoControllo(i As Integer) As G2dPunto Implements IG2dLinea.PcVal
         Get
             Return Me.Vertice(i)
         End Get
@@ -242,7 +242,7 @@ Public NotInheritable Class G2dTriangolo
     End Property
     '---------------------- DISTANZA ------------------------------
     ' distanza minima di un punto dal contorno del triangolo
-    Public Function Distanza(ByVal p As G2dPunto) As Double
+    Public Function Distanza(ByVal p As G2dPunto) As Double Implements IG2dLinea.Distanza
         Dim d2 As Double
         Dim ind As Integer
         LatoVicino(p, ind, d2)
@@ -251,7 +251,7 @@ Public NotInheritable Class G2dTriangolo
     End Function
     '---------------------- PROIETTA ------------------------------
     ' proietta un punto sul lato più vicino
-    Public Function Proietta(ByVal p As G2dPunto, ByRef ppr As G2dPunto) As Boolean
+    Public Function Proietta(ByVal p As G2dPunto, ByRef ppr As G2dPunto) As Boolean Implements IG2dLinea.Proietta
         Dim d2 As Double
         Dim ind As Integer
         LatoVicino(p, ind, d2)
@@ -272,7 +272,7 @@ Public NotInheritable Class G2dTriangolo
     ' ind = 0 -> segmento 0 - 1
     ' ind = 1 -> segmento 1 - 2
     ' ind = 2 -> segmento 2 - 0
-    Public Sub LatoVicino(ByVal p As G2dPunto, ByRef ind As Integer, ByRef d2 As Double)
+    Public Sub LatoVicino(ByVal p As G2dPunto, ByRef ind As Integer, ByRef d2 As Double) Implements IG2dLineaChiusa.LatoVicino
         d2 = Double.MaxValue
         ind = -1
         Dim k As Double
@@ -355,7 +355,7 @@ Public NotInheritable Class G2dTriangolo
     '********************* INTERSEZIONI ************************************
     '--------------------- INTERSECA (punto,punto) -------------------
     ' verifica se il triangolo interseca un segmento
-    Public Function Interseca(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto) As Boolean
+    Public Function Interseca(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto) As Boolean Implements IG2dLinea.Interseca
         Dim pi0 As G2dPunto, pi1 As G2dPunto
 
         If G2d.IntersecaSegmenti(p0, p1, m_v(0), m_v(1), pi0, pi1) > 0 Then Return True
@@ -366,7 +366,7 @@ Public NotInheritable Class G2dTriangolo
     '-------------------- INTERSECA (punto punto insPunti) --------------
     ' interseca un triangolo con un segmento e aggiunge le intersezioni a un insieme di punti
     ' restituisce il numero di intersezioni trovate
-    Public Function Interseca(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal ip As G2dInsPunti) As Integer
+    Public Function Interseca(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal ip As G2dInsPunti) As Integer Implements IG2dLinea.Interseca
         Dim num As Integer
         Dim ns As Integer
         Dim pi0 As G2dPunto, pi1 As G2dPunto
@@ -406,7 +406,7 @@ Public NotInheritable Class G2dTriangolo
     End Function
     '---------------------- INTERSECA (pr,vr,rag) ------------------------------
     ' intersezione tra una retta o un raggio e un triangolo
-    Public Function Interseca(ByVal pr As G2dPunto, ByVal vr As G2dVettore, Optional ByVal rag As Boolean = False) As Boolean
+    Public Function Interseca(ByVal pr As G2dPunto, ByVal vr As G2dVettore, Optional ByVal rag As Boolean = False) As Boolean Implements IG2dLinea.Interseca
         Dim ns As Integer, pi0 As G2dPunto, pi1 As G2dPunto
         If rag Then
             ns = G2d.IntersecaSegmentoRaggio(m_v(0), m_v(1), pr, vr, pi0, pi1)
@@ -429,7 +429,7 @@ Public NotInheritable Class G2dTriangolo
     '------------------------- INTERSECA (pr,vr,ip,rag) -------------------
     ' Interseca il triangolo con una retta o un raggio e aggiunge i punti di intersezione al gruppo
     ' Se un lato giace sulla retta vengono aggiunti i suoi estremi
-    Public Function Interseca(ByVal pr As G2dPunto, ByVal vr As G2dVettore, ByVal ip As G2dInsPunti, Optional ByVal rag As Boolean = False) As Integer
+    Public Function Interseca(ByVal pr As G2dPunto, ByVal vr As G2dVettore, ByVal ip As G2dInsPunti, Optional ByVal rag As Boolean = False) As Integer Implements IG2dLinea.Interseca
         Dim ns As Integer, pi0 As G2dPunto, pi1 As G2dPunto
         Dim num As Integer
         num = 0
@@ -497,7 +497,7 @@ Public NotInheritable Class G2dTriangolo
     '----------------------------- INTERSECA (c,p0,p1) ---------------------------
     ' verifica se un triangolo interseca un arco
     ' restituisce un valore vero se un punto di intersezione è stato trovato
-    Public Function Interseca(ByVal c As G2dPunto, ByVal p0 As G2dPunto, ByVal p1 As G2dPunto) As Boolean
+    Public Function Interseca(ByVal c As G2dPunto, ByVal p0 As G2dPunto, ByVal p1 As G2dPunto) As Boolean Implements IG2dLinea.Interseca
         Dim ns As Integer, pi0 As G2dPunto, pi1 As G2dPunto
         ns = G2d.IntersecaSegmentoArco(m_v(0), m_v(1), c, p0, p1, pi0, pi1)
         If ns > 0 Then Return True
@@ -510,7 +510,7 @@ Public NotInheritable Class G2dTriangolo
     '-------------------------- INTERSECA (c,p0,p1,ip) -----------------------------
     ' interseca un triangolo con un arco e aggiunge i punti di intersezione trovati a un gruppo
     ' restituisce il numero di intersezioni trovate
-    Public Function Interseca(ByVal c As G2dPunto, ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal ip As G2dInsPunti) As Integer
+    Public Function Interseca(ByVal c As G2dPunto, ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal ip As G2dInsPunti) As Integer Implements IG2dLinea.Interseca
         Dim num As Integer, ns As Integer, pi0 As G2dPunto, pi1 As G2dPunto
         num = 0
         ns = G2d.IntersecaSegmentoArco(m_v(0), m_v(1), c, p0, p1, pi0, pi1)
@@ -544,7 +544,7 @@ Public NotInheritable Class G2dTriangolo
     End Function
     '--------------------------- INTERSECA (lin) --------------------------
     ' verifica se un triangolo interseca una linea qualsiasi
-    Public Function Interseca(ByVal lin As IG2dLinea) As Boolean
+    Public Function Interseca(ByVal lin As IG2dLinea) As Boolean Implements IG2dLinea.Interseca
         If lin.Interseca(m_v(0), m_v(1)) Then Return True
         If lin.Interseca(m_v(1), m_v(2)) Then Return True
         If lin.Interseca(m_v(2), m_v(0)) Then Return True
@@ -554,7 +554,7 @@ Public NotInheritable Class G2dTriangolo
     ' interseca un triangolo con una linea qualsiasi e aggiunge le eventuali intersezioni trovate
     ' al gruppo ip
     ' restituisce il numero di intersezioni trovate
-    Public Function Interseca(ByVal lin As IG2dLinea, ByVal ip As G2dInsPunti) As Integer
+    Public Function Interseca(ByVal lin As IG2dLinea, ByVal ip As G2dInsPunti) As Integer Implements IG2dLinea.Interseca
         Dim num As Integer
         num = lin.Interseca(m_v(0), m_v(1), ip)
         num += lin.Interseca(m_v(1), m_v(2), ip)

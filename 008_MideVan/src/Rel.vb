@@ -96,7 +96,7 @@ Public Module Rel
         ' GetTempFileName creates an empty .tmp file; the format is given explicitly on save and
         ' on assign because the extension does not say JPEG.
         Dim nf As String = System.IO.Path.GetTempFileName()
-        App.LogoPriverioQuadrato().Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        App.LogoCdmQuadrato().Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
         rimg = New RelEImmagine()
         rimg.ImgAssegna(nf, RelImmagine.RelImgFormato.Jpg)
       End If
@@ -242,7 +242,7 @@ Public Module Rel
     If rl.OpzioniRelazione.InsImmagini Then
       If rimg Is Nothing Then
         Dim nf As String = System.IO.Path.GetTempFileName()
-        App.LogoPriverioQuadrato().Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        App.LogoCdmQuadrato().Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
         rimg = New RelEImmagine()
         rimg.ImgAssegna(nf, RelImmagine.RelImgFormato.Jpg)
       End If

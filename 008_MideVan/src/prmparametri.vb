@@ -7,6 +7,11 @@ Imports System.Xml
 Public NotInheritable Class PrmParametri
     Inherits PrmParNodo
 
+    ' Valori di tutti i parametri dell'albero
+    Private m_par As PrmParValori
+    ' Rami e cartelle figli
+    Private m_ram As ArrayList
+
     Public Sub New(ByVal des As String)
         ' A root has no predecessor. Branch update calls that walk up through NodoPrecedente stop
         ' here.

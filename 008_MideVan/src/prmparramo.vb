@@ -7,6 +7,9 @@ Imports System.Xml
 Public NotInheritable Class PrmParRamo
     Inherits PrmParNodo
 
+    ' Rami e cartelle figli
+    Private m_ram As ArrayList
+
     ''' <summary>
     ''' Not public. Branches come from AggiungiRamo, AggiungiCartella or from loading, which finds
     ''' this constructor by reflection with these two parameter types.

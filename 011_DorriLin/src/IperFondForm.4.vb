@@ -79,9 +79,9 @@ Partial Public Class IperFondForm
         Select Case m_db.Modello.Dati.FonRetAsseRotazione
             ' Combo positions: 1 = X axis, 2 = Y axis, 0 = any other value. The item order in
             ' c_fon_ret_ass must match.
-            Case G2d.AsseCartesiano.X
+            Case G3d.AsseCartesiano.X
                 Me.c_fon_ret_ass.SelectedIndex = 1
-            Case G2d.AsseCartesiano.Y
+            Case G3d.AsseCartesiano.Y
                 Me.c_fon_ret_ass.SelectedIndex = 2
             Case Else
                 Me.c_fon_ret_ass.SelectedIndex = 0

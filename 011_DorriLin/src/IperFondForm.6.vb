@@ -114,9 +114,9 @@ Partial Public Class IperFondForm
             ' The combo item order must be X, Y, Z. Any other index, such as -1 with nothing
             ' selected, leaves the axis unchanged. The refresh still runs.
             Select Case c_fon_ret_ass.SelectedIndex
-                Case 0 : m_db.Modello.Dati.FonRetAsseRotazione = G2d.AsseCartesiano.X
-                Case 1 : m_db.Modello.Dati.FonRetAsseRotazione = G2d.AsseCartesiano.Y
-                Case 2 : m_db.Modello.Dati.FonRetAsseRotazione = G2d.AsseCartesiano.Z
+                Case 0 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.X
+                Case 1 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.Y
+                Case 2 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.Z
             End Select
         Catch ex As Exception
         End Try

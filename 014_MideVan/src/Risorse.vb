@@ -19,6 +19,9 @@ Public Module Risorse
         Nuovo01
         Omnia01
         Spunta01
+        ChiudiFile16
+        NuovoFile16
+        SelezionaRiga16
     End Enum
 
     ''' <summary>Nomi delle immagini.</summary>
@@ -124,6 +127,20 @@ Public Module Risorse
         TerraVegetale02
         Torba01
         Torba02
+        Punti5
+        Croci
+        Trattini
+        Frecce
+        Zig
+        QuadratiNeri
+        BB
+        calcestruzzo
+        gettoCLS
+        MatCalcesz
+        MatConcls
+        mat_ter_varie
+        RetinoCartaAssorbente
+        RIEM_GEO_FONDAZIONE
     End Enum
 
     ''' <summary>Nomi dei modelli 3D.</summary>
@@ -663,6 +680,34 @@ Public Module Risorse
                 s = "p_torba_01.gif"
             Case NomeImmagine.Torba02
                 s = "p_torba_02.gif"
+            Case NomeImmagine.Punti5
+                s = "p_punti5.gif"
+            Case NomeImmagine.Croci
+                s = "p_croci.gif"
+            Case NomeImmagine.Trattini
+                s = "p_trattini.gif"
+            Case NomeImmagine.Frecce
+                s = "p_frecce.gif"
+            Case NomeImmagine.Zig
+                s = "p_zig.gif"
+            Case NomeImmagine.QuadratiNeri
+                s = "p_quadratineri.gif"
+            Case NomeImmagine.BB
+                s = "p_bb.gif"
+            Case NomeImmagine.calcestruzzo
+                s = "p_calcestruzzo.gif"
+            Case NomeImmagine.gettoCLS
+                s = "p_gettocls.gif"
+            Case NomeImmagine.MatCalcesz
+                s = "p_matcalcesz.gif"
+            Case NomeImmagine.MatConcls
+                s = "p_matconcls.gif"
+            Case NomeImmagine.mat_ter_varie
+                s = "p_mat_ter_varie.gif"
+            Case NomeImmagine.RetinoCartaAssorbente
+                s = "p_retinocartaassorbente.gif"
+            Case NomeImmagine.RIEM_GEO_FONDAZIONE
+                s = "p_riem_geo_fondazione.gif"
         End Select
         Return s
 
@@ -792,6 +837,12 @@ Public Module Risorse
                 s = "i_omnia_01.ico"
             Case NomeIcona.Spunta01
                 s = "i_spunta_01.ico"
+            Case NomeIcona.ChiudiFile16
+                s = "i_chiudifile_16.ico"
+            Case NomeIcona.NuovoFile16
+                s = "i_nuovofile_16.ico"
+            Case NomeIcona.SelezionaRiga16
+                s = "i_selezionariga_16.ico"
         End Select
         Return s
 

@@ -307,7 +307,7 @@ Module op_vett_piani_cond
         ' back to the midpoint of the first two, or of the first and third when the first two
         ' coincide.
         If Math.Abs(ap) < 1.0E-20 Then
-            If Lunghezza_Segmento_(x1, y1, x2, y2) < NULLOLOC_geometria Then
+            If lunghezza_segmento_piano_(x1, y1, x2, y2) < NULLOLOC_geometria Then
                 punto_medio_segmento(x1, y1, x3, y3, xc, yc)
             Else
                 punto_medio_segmento(x1, y1, x2, y2, xc, yc)
@@ -336,7 +336,7 @@ Module op_vett_piani_cond
         Dim lun_mezzi_segmento, a, b As Double
         Dim v(1) As Double
         Dim w(1) As Double
-        lun_mezzi_segmento = Lunghezza_Segmento_(x1, y1, x2, y2) / 2.0#
+        lun_mezzi_segmento = lunghezza_segmento_piano_(x1, y1, x2, y2) / 2.0#
 
         If Math.Abs(raggio) < lun_mezzi_segmento Then
             ' impossibile fissare il centro cerchio
@@ -569,7 +569,7 @@ Module op_vett_piani_cond
         Dim v(1) As Double
         Dim w(1) As Double
         nroInt = 0
-        dist = Lunghezza_Segmento_(xc1, yc1, xc2, yc2)
+        dist = lunghezza_segmento_piano_(xc1, yc1, xc2, yc2)
 
         If (dist < NULLOLOC_geometria) Then
             ' I due centri coincidono => o non esiste intersezione o esistono infinite
@@ -606,7 +606,7 @@ Module op_vett_piani_cond
             '
             ' Intersezione
             '
-            dist = Lunghezza_Segmento_(xc1, yc1, xc2, yc2)
+            dist = lunghezza_segmento_piano_(xc1, yc1, xc2, yc2)
             ' Law of cosines at the first centre: gamma is the angle between the centre line and
             ' each intersection. Example: centres (0,0) and (6,0) with radii 5 and 5 give cos
             ' gamma = (25 + 36 - 25) / 60 = 0.6. Index 0 gets (3, 4), left of the centre line, and
@@ -968,7 +968,7 @@ Module op_vett_piani_cond
 
         Dim x, y As Double
         proiezione_punto_su_retta(a1, b1, c1, xpun, ypun, x, y)
-        Return Lunghezza_Segmento_(xpun, ypun, x, y)
+        Return lunghezza_segmento_piano_(xpun, ypun, x, y)
 
     End Function
 
@@ -982,7 +982,7 @@ Module op_vett_piani_cond
         Dim x, y, c1, a1, b1 As Double
         retta_per_due_punti(x1, y1, x2, y2, a1, b1, c1)
         proiezione_punto_su_retta(a1, b1, c1, xpun, ypun, x, y)
-        Return Lunghezza_Segmento_(xpun, ypun, x, y)
+        Return lunghezza_segmento_piano_(xpun, ypun, x, y)
 
     End Function
 
@@ -1006,10 +1006,10 @@ Module op_vett_piani_cond
         ' Recupero il punto di intersezione (proiezione di xpun, ypun sul segmento )
         proiezione_punto_su_retta(a1, b1, c1, xpun, ypun, xint, yint)
         ' calcolo le distanze tra il punto iniziale e intersezione e punto finale e intersezione
-        d1 = Lunghezza_Segmento_(xint, yint, x1, y1)
-        d2 = Lunghezza_Segmento_(xint, yint, x2, y2)
+        d1 = lunghezza_segmento_piano_(xint, yint, x1, y1)
+        d2 = lunghezza_segmento_piano_(xint, yint, x2, y2)
         ' calcolo la lunghezza del segmento
-        d0 = Lunghezza_Segmento_(x1, y1, x2, y2)
+        d0 = lunghezza_segmento_piano_(x1, y1, x2, y2)
         ' The projection lies between the ends exactly when its distances to them add up to the
         ' segment length. Example: segment (0,0)-(4,0) and point (5,3) project to (5,0), and 5 + 1
         ' ≠ 4. So the nearer end (4,0) is returned in xint, yint, with distance √10.
@@ -1017,13 +1017,13 @@ Module op_vett_piani_cond
             ' Se le precedenti distanze sommate sono pari alla lunghezza del segmento allora 
             ' l'intersezione ricade tra i due punti
             ' calcolo e ritorno la distanza effettiva
-            d2 = Lunghezza_Segmento_(xpun, ypun, xint, yint)
+            d2 = lunghezza_segmento_piano_(xpun, ypun, xint, yint)
             Return d2
         Else
             '
             ' L'intersezione è esterna => ritorno il punto estremo piu vicino
-            d1 = Lunghezza_Segmento_(xpun, ypun, x1, y1)
-            d2 = Lunghezza_Segmento_(xpun, ypun, x2, y2)
+            d1 = lunghezza_segmento_piano_(xpun, ypun, x1, y1)
+            d2 = lunghezza_segmento_piano_(xpun, ypun, x2, y2)
             If d1 < d2 Then
                 xint = x1 : yint = y1
                 Return d1

@@ -109,7 +109,7 @@ Module VettoriSpazio_cond
 
     Public Function inclinazione_vettore_(ByVal v() As Double) As Double
         '
-        Dim lxy As Double = VarBan.VarieBanali.Lunghezza_Segmento_(0, 0, v(0), v(1))
+        Dim lxy As Double = VarBan.VarieBanali.lunghezza_segmento_piano_(0, 0, v(0), v(1))
         ' With no horizontal extent, including the zero vector, the result is +pi/2 unless v(2) is
         ' negative. Otherwise the angle lies in (-pi/2, pi/2).
         If lxy < NULLOLOC_geometria Then

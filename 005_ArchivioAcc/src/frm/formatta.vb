@@ -4,7 +4,6 @@ Imports p_gest
 Namespace frm
 Partial Module formatta
 
-    Private Const TITOLOMSG As String = "GALNOREL - FORMATTA"
     Private Const FR1_NULLO As Double = 0.000001
 
 
@@ -635,6 +634,22 @@ Partial Module formatta
     '---------------------------------------------
     Public Const frm_W8mK_W8cmK As Double = frm_cm_m
     Public Const frm_W8cmK_W8mK As Double = 1 / frm_W8mK_W8cmK
+
+    ''' <summary>
+    ''' (CU_x_y) in operazioni: multiplies valore by the factor frm_x_y of this module (for example
+    ''' (CU_cm_m) by frm_cm_m) and moves the decimals by its power of ten, as formatta2_ does for
+    ''' its multiplier. An unknown unit leaves valore as it is.
+    ''' </summary>
+    Sub format_convertiunitadastringa(ByRef valore As Double, ByVal operazioni As String, ByRef spessore As Integer)
+        Dim x As Integer = InStr(1, LCase(operazioni), "(cu_", CompareMethod.Text)
+        Dim y As Integer = InStr(x + 4, operazioni, ")")
+        If x < 1 Or y < 1 Then Exit Sub
+        Dim f As Reflection.FieldInfo = GetType(formatta).GetField("frm_" & Mid(operazioni, x + 4, y - x - 4), Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.IgnoreCase)
+        If f Is Nothing Then Exit Sub
+        Dim fattore As Double = CDbl(f.GetValue(Nothing))
+        valore = valore * fattore
+        If Math.Abs(fattore) > FR1_NULLO Then spessore = spessore - CInt(Math.Round((Math.Log(Math.Abs(fattore)) / Math.Log(10)) - 0.19897))
+    End Sub
 
 End Module
 

@@ -1776,8 +1776,8 @@ err2:
         vector(2) = 0
         vector2(2) = 0
 
-        Call copiaVettore(vector, vector1, 1, -1)
-        Call copiaVettore(vector2, vectord, 1, -1)
+        Call matrBan.MatrBanali.copiaVettore(vector, vector1, 1, -1)
+        Call matrBan.MatrBanali.copiaVettore(vector2, vectord, 1, -1)
 
         vector1(2) = vector(1) * 2
         vectord(2) = 0
@@ -1835,8 +1835,8 @@ err2:
         vector(4) = -vector(0)
         vector2(4) = -vector2(0)
 
-        Call copiaVettore(vector, vector1, 1, -1)
-        Call copiaVettore(vector2, vectord, 1, -1)
+        Call matrBan.MatrBanali.copiaVettore(vector, vector1, 1, -1)
+        Call matrBan.MatrBanali.copiaVettore(vector2, vectord, 1, -1)
         Call pfd.utl_ParametriMateriale(punmat, _
                                        5, _
                                        EdopoRott, _

@@ -237,7 +237,7 @@ Public Class PfdEc2
         If annulladef = 1 Then Ec2_annulladeformazioni()
 
         ' Kept so the ramped retry below can restart from the strains the caller supplied.
-        Call copiaVettore(defoeq_ec2, copiaDefoeq, 0, -1)
+        Call MatrBanali.copiaVettore(defoeq_ec2, copiaDefoeq, 0, -1)
         Do
 
             '-----CONTROLLO TOLLERANZE----------------------------------
@@ -293,7 +293,7 @@ Public Class PfdEc2
                 ' first failing step ends the ramp with its error code.
                 If errore_ec2 <> 0 Then
                     '-----In caso di errore uso i vecchi valori della deformazione
-                    Call copiaVettore(copiaDefoeq, defoeq_ec2, 0, -1)
+                    Call MatrBanali.copiaVettore(copiaDefoeq, defoeq_ec2, 0, -1)
                     '-----Rifaccio il calcolo su 10 livelli
                     Dim ituf As Integer
                     Dim coeifin As Double

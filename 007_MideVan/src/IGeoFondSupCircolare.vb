@@ -1,0 +1,9 @@
+''' <summary>
+''' Fondazione superficiale circolare: raggio e parete laterale vista in una direzione.
+''' </summary>
+Public Interface IGeoFondSupCircolare
+
+    ReadOnly Property Raggio() As Double
+    Function Parete(ByVal dir As G3dVettore) As G3dFacciaRett()
+
+End Interface
