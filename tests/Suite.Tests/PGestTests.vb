@@ -10,8 +10,24 @@ Public Class PGestTests
         Dim ritorno As Integer
         p_gest.gest.Gestionale.ge3_DefinisciCartelleDefault("|diroot=" & root & "|dachi=calvedex|", ritorno)
         Assert.Equal(1, ritorno)
-        Assert.Equal(root.ToLower() & "\lavori\lav001", p_gest.gest.Gestionale.ge2_dir.dirlav.Replace("/lavori\", "\lavori\"))
+        Assert.Equal(root & "/lavori\lav001", p_gest.gest.Gestionale.ge2_dir.dirlav)
         Assert.Equal("calvedex", p_gest.gest.Gestionale.ge5_dachi)
+    End Sub
+
+End Class
+
+Public Class PGestRefusals
+
+    <Fact>
+    Public Sub MissingLavoroFileIsRefused()
+        Dim root As String = TestRoot.Make()
+        IO.File.Delete(IO.Path.Combine(root, "impostazioni/lavoro"))
+        Dim ritorno As Integer
+        Using d As New Dialogs()
+            p_gest.gest.Gestionale.ge3_DefinisciCartelleDefault("|diroot=" & root & "|", ritorno)
+            Assert.Equal(0, ritorno)
+            Assert.Contains(d.Seen, Function(s) s.Contains("lavoro errato o mancante"))
+        End Using
     End Sub
 
 End Class
