@@ -2,7 +2,7 @@ Imports [IS].Geotecnica
 Imports [IS].Geotecnica.GeoInterpretazione
 Imports [IS].MideVan
 Imports [IS].MideVan.Costanti
-Imports [IS].MideVan.Model
+Imports MideVan.Model
 Imports [IS].MideVan.GeoRichieste
 Imports [IS].MideVan.GeoElementi
 
@@ -406,7 +406,7 @@ Partial Public NotInheritable Class ModCarTer
                                     ' Each thumbnail starts from a new drawing and new settings
                                     ' built from ind with PuntualeSemplice, so nothing drawn for
                                     ' one method carries over to the next.
-                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.PuntualeSemplice)
+                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.Modello)
                                     ' Draws only layer ns of test nspt, using method met(j).
                                     DisegnaSptSta(RelS, ns, nspt, met(j), IndS)
                                     nomeImmS = System.IO.Path.GetTempFileName
@@ -526,7 +526,7 @@ Partial Public NotInheritable Class ModCarTer
                                     Dim imgS As System.Drawing.Image = Nothing
                                     RelS = New CadDisegno
                                     RelS.SvuotaTutto(False)
-                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.PuntualeSemplice)
+                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.Modello)
                                     DisegnaSptSta(RelS, ns, nspt, met(j), IndS)
                                     nomeImmS = System.IO.Path.GetTempFileName
                                     imgS = Cad.ImmagineBitmap(RelS, ind.PixelImmagini)
@@ -633,7 +633,7 @@ Partial Public NotInheritable Class ModCarTer
                                     Dim imgS As System.Drawing.Image = Nothing
                                     RelS = New CadDisegno
                                     RelS.SvuotaTutto(False)
-                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.PuntualeSemplice)
+                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.Modello)
                                     DisegnaSptSta(RelS, ns, nspt, met(j), IndS)
                                     nomeImmS = System.IO.Path.GetTempFileName
                                     imgS = Cad.ImmagineBitmap(RelS, ind.PixelImmagini)
@@ -740,7 +740,7 @@ Partial Public NotInheritable Class ModCarTer
                                     Dim imgS As System.Drawing.Image = Nothing
                                     RelS = New CadDisegno
                                     RelS.SvuotaTutto(False)
-                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.PuntualeSemplice)
+                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.Modello)
                                     DisegnaSptSta(RelS, ns, nspt, met(j), IndS)
                                     nomeImmS = System.IO.Path.GetTempFileName
                                     imgS = Cad.ImmagineBitmap(RelS, ind.PixelImmagini)
@@ -879,7 +879,7 @@ Partial Public NotInheritable Class ModCarTer
                                     Dim imgS As System.Drawing.Image = Nothing
                                     RelS = New CadDisegno
                                     RelS.SvuotaTutto(False)
-                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.PuntualeSemplice)
+                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.Modello)
                                     ' Uses DisegnaCptSta with the same argument order as the SPT
                                     ' version: layer first, then test, then method.
                                     DisegnaCptSta(RelS, ns, nprv, met(j), IndS)
@@ -992,7 +992,7 @@ Partial Public NotInheritable Class ModCarTer
                                     Dim imgS As System.Drawing.Image = Nothing
                                     RelS = New CadDisegno
                                     RelS.SvuotaTutto(False)
-                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.PuntualeSemplice)
+                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.Modello)
                                     DisegnaCptSta(RelS, ns, nprv, met(j), IndS)
                                     nomeImmS = System.IO.Path.GetTempFileName
                                     imgS = Cad.ImmagineBitmap(RelS, ind.PixelImmagini)
@@ -1103,7 +1103,7 @@ Partial Public NotInheritable Class ModCarTer
                                     Dim imgS As System.Drawing.Image = Nothing
                                     RelS = New CadDisegno
                                     RelS.SvuotaTutto(False)
-                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.PuntualeSemplice)
+                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.Modello)
                                     DisegnaCptSta(RelS, ns, nprv, met(j), IndS)
                                     nomeImmS = System.IO.Path.GetTempFileName
                                     imgS = Cad.ImmagineBitmap(RelS, ind.PixelImmagini)
@@ -1214,7 +1214,7 @@ Partial Public NotInheritable Class ModCarTer
                                     Dim imgS As System.Drawing.Image = Nothing
                                     RelS = New CadDisegno
                                     RelS.SvuotaTutto(False)
-                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.PuntualeSemplice)
+                                    IndS = New Model.IndicazioniDisegno(ind, IndicazioniDisegno.ElementiDisegno.Modello)
                                     DisegnaCptSta(RelS, ns, nprv, met(j), IndS)
                                     nomeImmS = System.IO.Path.GetTempFileName
                                     imgS = Cad.ImmagineBitmap(RelS, ind.PixelImmagini)

@@ -218,7 +218,7 @@ Partial Public NotInheritable Class ModCarTer
           Case Geo.Parametro.ModCar_Fi
             testo = Me.ddi.UMSistema.TestoNumero(ac_v, UMisGrandezza.AngoloPiano, Me.opz_tes.OpzioniNumero)
           Case Geo.Parametro.ModCar_Su
-            testo = Me.ddi.UMConvenzioni.TestoNumero(ac_v, UMisConvenzioni.Tipologia.Pressione, Me.opz_tes.OpzioniNumero)
+            testo = Me.ddi.UMConvenzioni.TestoNumero(ac_v, UMisConvenzioni.Tipologia.Tensioni, Me.opz_tes.OpzioniNumero)
           Case Geo.Parametro.ModCar_Vs
             testo = Me.ddi.UMSistema.TestoNumero(ac_v, UMisGrandezza.Velocita, Me.opz_tes.OpzioniNumero)
         End Select

@@ -2,7 +2,7 @@ Imports Ambiente
 Imports Cad
 Imports Geo
 Imports Ut
-Imports MideVan.ProGeo.Model
+Imports MideVan.Model
 Imports MideVan.ProGeo.UMis
 
 Partial Public NotInheritable Class ModCarTer
@@ -201,7 +201,7 @@ Partial Public NotInheritable Class ModCarTer
         dis.AggiungiPoligono(poly, String.Empty, Drawing.Color.Black, m_str_tic, m_sre_tis)
         ' Two lines of text: the caption, then the length unit symbol from the drawing
         ' conventions.
-        Dim txt As String = "Quota" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Lunghezza, opzT.OpzioniSimbolo)
+        Dim txt As String = "Quota" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Lunghezze, opzT.OpzioniSimbolo)
         Dim mar As G2d.MarginiRett = New G2d.MarginiRett(m_ddi_alti / 20)
         ' The text is rotated by a quarter turn, so width and height are passed swapped. The box
         ' is anchored at the lower-right corner of the title cell.
@@ -286,7 +286,7 @@ Partial Public NotInheritable Class ModCarTer
             dis.AggiungiSegmento(p0s, p1s, String.Empty, Drawing.Color.Gray,
             m_str_dv1)
             Dim q As String = ind.UMConvenzioni.TestoNumero(zi,
-            UMisConvenzioni.Tipologia.Lunghezza, opzT.OpzioniNumero)
+            UMisConvenzioni.Tipologia.Lunghezze, opzT.OpzioniNumero)
             ' The label box is sw wide and one normal text height tall, anchored at the left end
             ' of the grid line.
             dis.AggiungiCasellaTesto(p0s, sw, swo, q, 0.0, G2d.Allineamento.SottoSinistra, Cad.MCAdattamento.ScalaTrasla, G2d.MarginiRett.Uguali(swo / 10), String.Empty, Drawing.Color.Black, m_ste_tno)
@@ -421,9 +421,9 @@ Partial Public NotInheritable Class ModCarTer
             poly.Vertice(3) = p3
             dis.AggiungiPoligono(poly, "", Drawing.Color.Blue, m_str_dgc, m_sre_fal)
             qi = ind.UMConvenzioni.TestoNumero(zi,
-            UMisConvenzioni.Tipologia.Lunghezza, opzT.OpzioniNumero)
+            UMisConvenzioni.Tipologia.Lunghezze, opzT.OpzioniNumero)
             qf = ind.UMConvenzioni.TestoNumero(zf,
-            UMisConvenzioni.Tipologia.Lunghezza, opzT.OpzioniNumero)
+            UMisConvenzioni.Tipologia.Lunghezze, opzT.OpzioniNumero)
             ' The top limit label sits at p3 and the bottom one at p1, each in a box one normal
             ' text height tall.
             dis.AggiungiCasellaTesto(p3, lar, h, qi, 0.0, G2d.Allineamento.SottoCentro, Cad.MCAdattamento.ScalaTrasla, G2d.MarginiRett.Uguali(h / 10), String.Empty, Drawing.Color.Black, m_ste_tno)
@@ -439,7 +439,7 @@ Partial Public NotInheritable Class ModCarTer
         poly.Vertice(2) = p0.Traslato(lar, m_ddi_alti)
         poly.Vertice(3) = p0.Traslato(0.0, m_ddi_alti)
         dis.AggiungiPoligono(poly, String.Empty, Drawing.Color.Black, m_str_tic, m_sre_tis)
-        Dim txt As String = "Potenza" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Lunghezza, opzT.OpzioniSimbolo)
+        Dim txt As String = "Potenza" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Lunghezze, opzT.OpzioniSimbolo)
         Dim mar As G2d.MarginiRett = New G2d.MarginiRett(m_ddi_alti / 20)
         ' Rotated like the elevation title: box anchored at the lower-right corner, with width and
         ' height swapped.
@@ -472,7 +472,7 @@ Partial Public NotInheritable Class ModCarTer
             Dim qp As String
             ' Thickness is zi - zf, always positive here because of the check above.
             qp = ind.UMConvenzioni.TestoNumero(zi - zf,
-            UMisConvenzioni.Tipologia.Lunghezza, opzT.OpzioniNumero)
+            UMisConvenzioni.Tipologia.Lunghezze, opzT.OpzioniNumero)
             ' The label box is anchored at the bottom-left corner (p1) and spans the full visible
             ' layer height. This keeps the number centred in its layer.
             dis.AggiungiCasellaTesto(p1, lar, (zi - zf) * m_ddi_scve, qp, 0.0, G2d.Allineamento.Centrato, Cad.MCAdattamento.ScalaTrasla, G2d.MarginiRett.Uguali(lar / 20), String.Empty, Drawing.Color.Black, m_ste_tno)
@@ -487,7 +487,7 @@ Partial Public NotInheritable Class ModCarTer
         poly.Vertice(2) = p0.Traslato(lar, m_ddi_alti)
         poly.Vertice(3) = p0.Traslato(0.0, m_ddi_alti)
         dis.AggiungiPoligono(poly, String.Empty, Drawing.Color.Black, m_str_tic, m_sre_tis)
-        Dim txt As String = "Quota" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Lunghezza, opzT.OpzioniSimbolo)
+        Dim txt As String = "Quota" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Lunghezze, opzT.OpzioniSimbolo)
         Dim mar As G2d.MarginiRett = New G2d.MarginiRett(m_ddi_alti / 20)
         dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, txt, Math.PI / 2, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ScalaTrasla, mar, String.Empty, Drawing.Color.Black, m_ste_tit)
     End Sub

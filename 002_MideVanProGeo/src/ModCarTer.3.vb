@@ -68,8 +68,8 @@ Partial Public NotInheritable Class ModCarTer
                     P1 = New G2dPunto(p0.x, p0.y - (m_ddi_zmax - zfi) * m_ddi_scve)
                     P4 = New G2dPunto(p0.x, p0.y - (m_ddi_zmax - zin) * m_ddi_scve)
                     'GESTIONE NUMERO
-                    t1 = ind.UMConvenzioni.TestoNumero(zin, UMisConvenzioni.Tipologia.Profondita, umtesq.OpzioniNumero)
-                    t2 = ind.UMConvenzioni.TestoNumero(zfi, UMisConvenzioni.Tipologia.Profondita, umtesq.OpzioniNumero)
+                    t1 = ind.UMConvenzioni.TestoNumero(zin, UMisConvenzioni.Tipologia.Lunghezze, umtesq.OpzioniNumero)
+                    t2 = ind.UMConvenzioni.TestoNumero(zfi, UMisConvenzioni.Tipologia.Lunghezze, umtesq.OpzioniNumero)
                     'TESTO
                     If i = 0 Then
                         dis.AggiungiCasellaTesto(P4.Traslato(0, -alte), lar, alte, t1, 0, G2d.Allineamento.SopraCentro, Cad.MCAdattamento.Auto, G2d.MarginiRett.Uguali(alte / 10), String.Empty, Color.Black, m_ste_tno)
@@ -222,7 +222,7 @@ Partial Public NotInheritable Class ModCarTer
         'TESTO
         Dim ttest As String
         ' The second title line is the stress unit symbol.
-        ttest = "Tensioni" & System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensione, umtesq.OpzioniSimbolo)
+        ttest = "Tensioni" & System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, umtesq.OpzioniSimbolo)
         Dim marTT As New G2d.MarginiRett(m_ddi_alti / 20)
         dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, ttest, PigrecoMezzi, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Auto, marTT, String.Empty, Color.Black, m_ste_tit)
     End Sub
@@ -337,7 +337,7 @@ Partial Public NotInheritable Class ModCarTer
                 ti1 = p0.Traslato(l1 * (tx1 - xmi), 0)
                 ' Each value line spans the full plotted depth.
                 ti2 = p0.Traslato(l1 * (tx1 - xmi), -m_ddi_scve * (m_ddi_zmax - m_ddi_zmin))
-                tts1 = ind.UMConvenzioni.TestoNumero(tx1, UMisConvenzioni.Tipologia.Tensione, umtesq.OpzioniNumero)
+                tts1 = ind.UMConvenzioni.TestoNumero(tx1, UMisConvenzioni.Tipologia.Tensioni, umtesq.OpzioniNumero)
                 dis.AggiungiSegmento(ti1, ti2, String.Empty, Color.Gray, m_str_dv1)
                 dis.AggiungiTesto(ti1, tts1, 0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black, m_ste_tpi)
             Loop

@@ -4,7 +4,7 @@ Imports MideVan.ProGeo.G2d
 Imports MideVan.ProGeo.Cad
 Imports MideVan.ProGeo.Mat
 Imports MideVan.ProGeo.Col
-Imports MideVan.ProGeo.Model.IndicazioniDisegno
+Imports MideVan.Model.IndicazioniDisegno
 Imports MideVan.ProGeo.UMis
 
 Partial Public NotInheritable Class ModCarTer
@@ -148,7 +148,7 @@ Partial Public NotInheritable Class ModCarTer
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.AngoloPiano, ozt.OpzioniNumero)
                     'General 23 = "NumPercentSimbolo", Percent
                     Case Parametro.Cpt_Percent
-                        val = ind.UMConvenzioni.TestoNumero(zpv, UMisConvenzioni.Tipologia.Percentuale, ozt.OpzioniNumero)
+                        val = ind.UMConvenzioni.TestoNumero(zpv, UMisConvenzioni.Tipologia.Nessuna, ozt.OpzioniNumero)
                     Case Parametro.Cpt_VelocitaCm
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.Velocita, ozt.OpzioniNumero)
                 End Select
@@ -226,7 +226,7 @@ Partial Public NotInheritable Class ModCarTer
                 stetxt = stetxt & Environment.NewLine & "Ø" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.AngoloPiano, oz.OpzioniSimbolo)
             'General 23 = "NumPercentSimbolo", Percent
             Case Parametro.Cpt_Percent
-                stetxt = stetxt & Environment.NewLine & "su" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Percentuale, oz.OpzioniSimbolo)
+                stetxt = stetxt & Environment.NewLine & "su" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Nessuna, oz.OpzioniSimbolo)
             Case Parametro.Cpt_VelocitaCm
                 stetxt = stetxt & Environment.NewLine & "vs" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.Velocita, oz.OpzioniSimbolo)
         End Select
@@ -349,7 +349,7 @@ Partial Public NotInheritable Class ModCarTer
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.AngoloPiano, ozt.OpzioniNumero)
                     'General 23 = "NumPercentSimbolo", Percent
                     Case Parametro.Cpt_Percent
-                        val = ind.UMConvenzioni.TestoNumero(zpv, UMisConvenzioni.Tipologia.Percentuale, ozt.OpzioniNumero)
+                        val = ind.UMConvenzioni.TestoNumero(zpv, UMisConvenzioni.Tipologia.Nessuna, ozt.OpzioniNumero)
                     Case Parametro.Cpt_VelocitaCm
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.Velocita, ozt.OpzioniNumero)
                 End Select
@@ -444,7 +444,7 @@ Partial Public NotInheritable Class ModCarTer
                 stetxt = stetxt & Environment.NewLine & "Ø" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.AngoloPiano, oz.OpzioniSimbolo)
             'General 23 = "NumPercentSimbolo", Percent
             Case Parametro.Cpt_Percent
-                stetxt = stetxt & Environment.NewLine & "su" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Percentuale, oz.OpzioniSimbolo)
+                stetxt = stetxt & Environment.NewLine & "su" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Nessuna, oz.OpzioniSimbolo)
             Case Parametro.Cpt_VelocitaCm
                 stetxt = stetxt & Environment.NewLine & "vs" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.Velocita, oz.OpzioniSimbolo)
         End Select

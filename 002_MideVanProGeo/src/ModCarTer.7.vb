@@ -1,5 +1,5 @@
 Imports MideVan.ProGeo.Geo
-Imports MideVan.ProGeo.Model
+Imports MideVan.Model
 Imports MideVan.Stat
 Imports MideVan.IS_Geotecnica
 

@@ -95,7 +95,7 @@ Partial Public NotInheritable Class ModCarTer
         End With
         Dim rsu As GeoIntCptSu.Risultati = m_r.IntCpt(istr, icpt).Su
         cgra.TitoloDiagramma = String.Concat("Prova CPT - Su", Environment.NewLine, GeoInterpretazione.CptSuNome(mc))
-        cgra.TitoloAsseX = String.Concat("Su [", ind.UMConvenzioni.Simbolo(UMisConvenzioni.Tipologia.sforzo), "]")
+        cgra.TitoloAsseX = String.Concat("Su [", ind.UMConvenzioni.Simbolo(UMisConvenzioni.Tipologia.Forze), "]")
         cgra.TitoloAsseY = "Densità di probabilità [%]"
         Dim ds05 As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(rsu.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.ParGeotecnico_Su)
         Dim dspop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(rsu.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.ParGeotecnico_Su)
@@ -361,7 +361,7 @@ Partial Public NotInheritable Class ModCarTer
             If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
                 rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.deponente)
             End If
-            rcel.Inserisci(UMisConvenzioni.Tipologia.sforzo, ind.UMConvenzioni, utt.OpzioniSimbolo)
+            rcel.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniSimbolo)
         End If
         If (AnalisiPrevista(Parametro.ParGeotenico_Vs) = True) Then
             rcel = New RelTabCella(rrig)
@@ -385,16 +385,16 @@ Partial Public NotInheritable Class ModCarTer
             End If
             rcel.ACapo()
             rcel.Inserisci("Quote: da ")
-            rcel.Inserisci(m_d.Stratigrafia.StrZ0(istr), UMisConvenzioni.Tipologia.Spessore, ind.UMConvenzioni, utt.OpzioniNumero)
+            rcel.Inserisci(m_d.Stratigrafia.StrZ0(istr), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, utt.OpzioniNumero)
             rcel.Inserisci(" a ")
-            rcel.Inserisci(m_d.Stratigrafia.StrZ1(istr), UMisConvenzioni.Tipologia.Spessore, ind.UMConvenzioni, utt.OpzioniNumero)
+            rcel.Inserisci(m_d.Stratigrafia.StrZ1(istr), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, utt.OpzioniNumero)
             rcel.Inserisci(" ")
-            rcel.Inserisci(UMisConvenzioni.Tipologia.Spessore, ind.UMConvenzioni, utt.OpzioniSimbolo)
+            rcel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, utt.OpzioniSimbolo)
             rcel.ACapo()
             rcel.Inserisci("Potenza: ")
             ' The thickness is StrZ0 minus StrZ1. It is positive when StrZ0 is the higher
             ' elevation, e.g. 0.0 and -3.5 give 3.5.
-            rcel.Inserisci(m_d.Stratigrafia.StrZ0(istr) - m_d.Stratigrafia.StrZ1(istr), UMisConvenzioni.Tipologia.Spessore, ind.UMConvenzioni, utt)
+            rcel.Inserisci(m_d.Stratigrafia.StrZ0(istr) - m_d.Stratigrafia.StrZ1(istr), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, utt)
             If (AnalisiPrevista(Parametro.ParGeotecnico_Dr)) Then
                 rcel = New RelTabCella(rrig)
                 Dim vk05, vk95, vmed As Double
@@ -430,9 +430,9 @@ Partial Public NotInheritable Class ModCarTer
                 Dim vk05, vk95, vmed As Double
                 If (ValoreFinale(Parametro.ParGeotecnico_Su, istr, vk05, vk95, vmed)) Then
                     If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
-                        rcel.Inserisci(vk05, UMisConvenzioni.Tipologia.sforzo, ind.UMConvenzioni, utt.OpzioniNumero)
+                        rcel.Inserisci(vk05, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniNumero)
                     Else
-                        rcel.Inserisci(vmed, UMisConvenzioni.Tipologia.sforzo, ind.UMConvenzioni, utt.OpzioniNumero)
+                        rcel.Inserisci(vmed, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniNumero)
                     End If
                 Else
                     rcel.Inserisci("-")

@@ -432,7 +432,7 @@ Public NotInheritable Class ModCedoEdo
 
         'Carico
         Dim opztst As UMis.OpzTesto = UMis.OpzTesto.Predefinito
-        stringa = String.Format("N = {0}", ind.UMConvenzioni.TestoMisura(m_d.CarValore(isn), UMisConvenzioni.Tipologia.Carico, opztst))
+        stringa = String.Format("N = {0}", ind.UMConvenzioni.TestoMisura(m_d.CarValore(isn), UMisConvenzioni.Tipologia.Forze, opztst))
         'Stile testi
         dis.Stili.AttivaStileTesto(m_ste_car)
         'Stile tratti
@@ -1346,7 +1346,7 @@ Public NotInheritable Class ModCedoEdo
             ' The drawing is rendered to a temporary JPEG file, which the image element then
             ' references.
             imf = System.IO.Path.GetTempFileName
-            Call ImmagineModello(imf, Drawing.Imaging.ImageFormat.Jpeg, New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.DatiEDisegni), ind.PixelImmagini)
+            Call ImmagineModello(imf, Drawing.Imaging.ImageFormat.Jpeg, New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Tutti), ind.PixelImmagini)
             img = New RelEImmagine(imf, RelImmagine.RelImgFormato.JPEG, RelStileImm.RelDimImmagine.Relativa, Convert.ToSingle(ind.MaxLarghezzaImmagini), Convert.ToSingle(ind.MaxLarghezzaImmagini), rel)
             img.DidInserisci("Diagrammi di tensione e cedimento totale, in funzione della quota. ")
             img.DidInserisci("Tensioni [daN/cm")
@@ -1398,7 +1398,7 @@ Public NotInheritable Class ModCedoEdo
         tbc.Inserisci("Quota iniziale ")
         tbc.StileCrea()
         tbc.Stile.SfoColore = Drawing.Color.LightGray
-        tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniSimbolo)
+        tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniSimbolo)
 
         tbc = New RelTabCella(tbr)
         tbc.StileCrea()
@@ -1406,14 +1406,14 @@ Public NotInheritable Class ModCedoEdo
         tbc.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
         tbc.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
         tbc.Inserisci(" ")
-        tbc.Inserisci(UMisConvenzioni.Tipologia.PesoSpecifico, ind.UMConvenzioni, opz.OpzioniSimbolo)
+        tbc.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, opz.OpzioniSimbolo)
         tbc = New RelTabCella(tbr)
         tbc.StileCrea()
         tbc.Stile.SfoColore = Drawing.Color.LightGray
         tbc.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
         tbc.Inserisci("t", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
         tbc.Inserisci(" ")
-        tbc.Inserisci(UMisConvenzioni.Tipologia.PesoSpecifico, ind.UMConvenzioni, opz.OpzioniSimbolo)
+        tbc.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, opz.OpzioniSimbolo)
 
         tbc = New RelTabCella(tbr)
         tbc.StileCrea()
@@ -1477,13 +1477,13 @@ Public NotInheritable Class ModCedoEdo
             tbc = New RelTabCella(tbr)
             tbc.Inserisci(m_d.StrNome(o_car))
             tbc = New RelTabCella(tbr)
-            tbc.Inserisci(m_d.StrQuota(o_car), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniNumero)
+            tbc.Inserisci(m_d.StrQuota(o_car), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniNumero)
             tbc = New RelTabCella(tbr)
             ' Unit weights use OrdineBase -5 and are set back to -2 before the OCR cell.
             opz.OpzioniNumero.OrdineBase = -5
-            tbc.Inserisci(m_d.StrGd(o_car), UMisConvenzioni.Tipologia.PesoSpecifico, ind.UMConvenzioni, opz.OpzioniNumero)
+            tbc.Inserisci(m_d.StrGd(o_car), UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, opz.OpzioniNumero)
             tbc = New RelTabCella(tbr)
-            tbc.Inserisci(m_d.StrGt(o_car), UMisConvenzioni.Tipologia.PesoSpecifico, ind.UMConvenzioni, opz.OpzioniNumero)
+            tbc.Inserisci(m_d.StrGt(o_car), UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, opz.OpzioniNumero)
             opz.OpzioniNumero.OrdineBase = -2
             tbc = New RelTabCella(tbr)
             tbc.Inserisci(String.Format("{0:N2}", m_d.StrOCR(o_car)))
@@ -1518,7 +1518,7 @@ Public NotInheritable Class ModCedoEdo
         If m_d.FaldaAttiva Then
             par = New RelEParagrafo(rel)
             par.Inserisci("La falda si trova alla quota di ")
-            par.Inserisci(m_d.FaldaZ0, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz)
+            par.Inserisci(m_d.FaldaZ0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz)
             par.Inserisci(".")
         End If
 
@@ -1533,17 +1533,17 @@ Public NotInheritable Class ModCedoEdo
                 tbc.StileCrea()
                 tbc.Stile.SfoColore = Drawing.Color.LightGray
                 tbc.Inserisci("Larghezza ")
-                tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniSimbolo)
+                tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniSimbolo)
                 tbc = New RelTabCella(tbr)
-                tbc.Inserisci(m_d.CarRettLatoX, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniNumero)
+                tbc.Inserisci(m_d.CarRettLatoX, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniNumero)
                 tbr = New RelTabRiga(tab)
                 tbc = New RelTabCella(tbr)
                 tbc.StileCrea()
                 tbc.Stile.SfoColore = Drawing.Color.LightGray
                 tbc.Inserisci("Profondita' ")
-                tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniSimbolo)
+                tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniSimbolo)
                 tbc = New RelTabCella(tbr)
-                tbc.Inserisci(m_d.CarRettLatoY, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniNumero)
+                tbc.Inserisci(m_d.CarRettLatoY, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniNumero)
             Case G2d.Forma.Circolare
                 ' circolare
                 tbr = New RelTabRiga(tab)
@@ -1551,18 +1551,18 @@ Public NotInheritable Class ModCedoEdo
                 tbc.StileCrea()
                 tbc.Stile.SfoColore = Drawing.Color.LightGray
                 tbc.Inserisci("Raggio ")
-                tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniSimbolo)
+                tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniSimbolo)
                 tbc = New RelTabCella(tbr)
-                tbc.Inserisci(m_d.CarCircRaggio, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniNumero)
+                tbc.Inserisci(m_d.CarCircRaggio, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniNumero)
         End Select
         tbr = New RelTabRiga(tab)
         tbc = New RelTabCella(tbr)
         tbc.StileCrea()
         tbc.Stile.SfoColore = Drawing.Color.LightGray
         tbc.Inserisci("Quota ")
-        tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniSimbolo)
+        tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniSimbolo)
         tbc = New RelTabCella(tbr)
-        tbc.Inserisci(m_d.CarQuota, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniNumero)
+        tbc.Inserisci(m_d.CarQuota, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniNumero)
 
         par = New RelEParagrafo(rel)
         par.Inserisci("Segue la tabella delle condizioni di carico:")
@@ -1580,7 +1580,7 @@ Public NotInheritable Class ModCedoEdo
         tbc.StileCrea()
         tbc.Stile.SfoColore = Drawing.Color.LightGray
         tbc.Inserisci("N ")
-        tbc.Inserisci(UMisConvenzioni.Tipologia.Carico, ind.UMConvenzioni, opz.OpzioniSimbolo)
+        tbc.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, opz.OpzioniSimbolo)
         For o_car = 0 To m_d.CarNumero - 1
             tbr = New RelTabRiga(tab)
             tbc = New RelTabCella(tbr)
@@ -1588,7 +1588,7 @@ Public NotInheritable Class ModCedoEdo
             tbc = New RelTabCella(tbr)
             tbc.Inserisci(m_d(o_car))
             tbc = New RelTabCella(tbr)
-            tbc.Inserisci(m_d.CarValore(o_car), UMisConvenzioni.Tipologia.Carico, ind.UMConvenzioni, opz.OpzioniNumero)
+            tbc.Inserisci(m_d.CarValore(o_car), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, opz.OpzioniNumero)
         Next
 
         ' risultati
@@ -1606,14 +1606,14 @@ Public NotInheritable Class ModCedoEdo
         tbc.StileCrea()
         tbc.Stile.SfoColore = Drawing.Color.LightGray
         tbc.Inserisci("Cedimento")
-        tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniSimbolo)
+        tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniSimbolo)
         For o_car = 0 To m_d.CarNumero - 1
             tbr = New RelTabRiga(tab)
             tbc = New RelTabCella(tbr)
             tbc.Inserisci((o_car + 1).ToString)
             tbc = New RelTabCella(tbr)
             ' CedimentoMax with one argument gives the settlement of that load case.
-            tbc.Inserisci(m_r.CedimentoMax(o_car), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniNumero)
+            tbc.Inserisci(m_r.CedimentoMax(o_car), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniNumero)
         Next
 
         ' o_car is reassigned here after the loops above. With several cases the ByRef
@@ -1678,13 +1678,13 @@ Public NotInheritable Class ModCedoEdo
             tbc.Inserisci("z")
             tbc.Inserisci("m,rel", RelStileTes.RelPosTesto.Pedice)
             tbc.Inserisci(" ")
-            tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniSimbolo)
+            tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniSimbolo)
             tbc = New RelTabCella(tbr)
             tbc.StileCrea()
             tbc.Stile.SfoColore = Drawing.Color.LightGray
             tbc.Inserisci("D", RelStileTes.RelCarTipo.Greco)
             tbc.Inserisci("h ")
-            tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniSimbolo)
+            tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniSimbolo)
 
             tbc = New RelTabCella(tbr)
             tbc.StileCrea()
@@ -1692,13 +1692,13 @@ Public NotInheritable Class ModCedoEdo
             tbc.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.Greco))
             tbc.Inserisci("v", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
             tbc.Inserisci(" ")
-            tbc.Inserisci(UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, opz.OpzioniSimbolo)
+            tbc.Inserisci(UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, opz.OpzioniSimbolo)
 
             tbc = New RelTabCella(tbr)
             tbc.StileCrea()
             tbc.Stile.SfoColore = Drawing.Color.LightGray
             tbc.Inserisci("u ")
-            tbc.Inserisci(UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, opz.OpzioniSimbolo)
+            tbc.Inserisci(UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, opz.OpzioniSimbolo)
 
             tbc = New RelTabCella(tbr)
             tbc.StileCrea()
@@ -1707,13 +1707,13 @@ Public NotInheritable Class ModCedoEdo
             tbc.Inserisci("'")
             tbc.Inserisci("v", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
             tbc.Inserisci(" ")
-            tbc.Inserisci(UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, opz.OpzioniSimbolo)
+            tbc.Inserisci(UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, opz.OpzioniSimbolo)
 
             tbc = New RelTabCella(tbr)
             tbc.StileCrea()
             tbc.Stile.SfoColore = Drawing.Color.LightGray
             tbc.Inserisci("q ")
-            tbc.Inserisci(UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, opz.OpzioniSimbolo)
+            tbc.Inserisci(UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, opz.OpzioniSimbolo)
 
             tbc = New RelTabCella(tbr)
             tbc.StileCrea()
@@ -1721,7 +1721,7 @@ Public NotInheritable Class ModCedoEdo
             tbc.Inserisci("q")
             tbc.Inserisci("n", RelStileTes.RelPosTesto.Pedice)
             tbc.Inserisci(" ")
-            tbc.Inserisci(UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, opz.OpzioniSimbolo)
+            tbc.Inserisci(UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, opz.OpzioniSimbolo)
 
             tbc = New RelTabCella(tbr)
             tbc.StileCrea()
@@ -1734,13 +1734,13 @@ Public NotInheritable Class ModCedoEdo
             tbc.Stile.SfoColore = Drawing.Color.LightGray
             tbc.Inserisci("D", RelStileTes.RelCarTipo.Greco)
             tbc.Inserisci("s ")
-            tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniSimbolo)
+            tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniSimbolo)
 
             tbc = New RelTabCella(tbr)
             tbc.StileCrea()
             tbc.Stile.SfoColore = Drawing.Color.LightGray
             tbc.Inserisci("z ")
-            tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniSimbolo)
+            tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniSimbolo)
 
             tbc = New RelTabCella(tbr)
             tbc.StileCrea()
@@ -1748,7 +1748,7 @@ Public NotInheritable Class ModCedoEdo
             tbc.Inserisci("s")
             tbc.Inserisci("tot", RelStileTes.RelPosTesto.Pedice)
             tbc.Inserisci(" ")
-            tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniSimbolo)
+            tbc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniSimbolo)
 
             For i As Integer = 0 To m_r.StriNum - 1
                 ' Only strips at or below the foundation with a positive cumulative settlement
@@ -1759,40 +1759,40 @@ Public NotInheritable Class ModCedoEdo
                         tbc = New RelTabCella(tbr)
                         ' The first column is the depth below the foundation: CarQuota minus
                         ' the mid-elevation.
-                        tbc.Inserisci(m_d.CarQuota - m_r.StriZMed(i), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniNumero)
+                        tbc.Inserisci(m_d.CarQuota - m_r.StriZMed(i), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniNumero)
                         tbc = New RelTabCella(tbr)
-                        tbc.Inserisci(ris.Cedimenti.Elemento(i, 0), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniNumero)
+                        tbc.Inserisci(ris.Cedimenti.Elemento(i, 0), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniNumero)
                         ' Stresses use OrdineBase -3 and are set back to -2 for the settlement
                         ' columns.
                         opz.OpzioniNumero.OrdineBase = -3
                         tbc = New RelTabCella(tbr)
-                        tbc.Inserisci(ris.Tensioni.Elemento(i, 0), UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, opz.OpzioniNumero)
+                        tbc.Inserisci(ris.Tensioni.Elemento(i, 0), UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, opz.OpzioniNumero)
                         tbc = New RelTabCella(tbr)
-                        tbc.Inserisci(ris.Tensioni.Elemento(i, 1), UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, opz.OpzioniNumero)
+                        tbc.Inserisci(ris.Tensioni.Elemento(i, 1), UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, opz.OpzioniNumero)
                         tbc = New RelTabCella(tbr)
-                        tbc.Inserisci(ris.Tensioni.Elemento(i, 2), UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, opz.OpzioniNumero)
+                        tbc.Inserisci(ris.Tensioni.Elemento(i, 2), UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, opz.OpzioniNumero)
                         tbc = New RelTabCella(tbr)
-                        tbc.Inserisci(ris.Tensioni.Elemento(i, 3), UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, opz.OpzioniNumero)
+                        tbc.Inserisci(ris.Tensioni.Elemento(i, 3), UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, opz.OpzioniNumero)
                         tbc = New RelTabCella(tbr)
-                        tbc.Inserisci(ris.Tensioni.Elemento(i, 4), UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, opz.OpzioniNumero)
+                        tbc.Inserisci(ris.Tensioni.Elemento(i, 4), UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, opz.OpzioniNumero)
                         opz.OpzioniNumero.OrdineBase = -2
                         tbc = New RelTabCella(tbr)
                         ' Strain is printed in per mille. Example: 0.003 prints as 3.00.
                         tbc.Inserisci(String.Format("{0:N2}", (ris.Cedimenti.Elemento(i, 1) * 1000.0)))
                         tbc = New RelTabCella(tbr)
-                        tbc.Inserisci(ris.Cedimenti.Elemento(i, 2), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniNumero)
+                        tbc.Inserisci(ris.Cedimenti.Elemento(i, 2), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniNumero)
                         tbc = New RelTabCella(tbr)
                         ' m_r(i) fills the column headed z.
-                        tbc.Inserisci(m_r(i), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniNumero)
+                        tbc.Inserisci(m_r(i), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniNumero)
                         tbc = New RelTabCella(tbr)
-                        tbc.Inserisci(ris.Cedimenti.Elemento(i, 3), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz.OpzioniNumero)
+                        tbc.Inserisci(ris.Cedimenti.Elemento(i, 3), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz.OpzioniNumero)
                     End If
                 End If
             Next
 
             par = New RelEParagrafo(rel)
             par.Inserisci("Il cedimento e' pari a ")
-            par.Inserisci(mxced, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, opz)
+            par.Inserisci(mxced, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, opz)
             par.Inserisci(".")
         Else
             par = New RelEParagrafo(rel)

@@ -262,7 +262,7 @@ Public NotInheritable Class ModCedoEdoOpzioni
     ''' Every drawing coefficient must be strictly positive, so zero is reported as a fatal
     ''' error.
     ''' </summary>
-    Protected Overrides Sub EseguiControllo(ByVal aee As Ascoltatori.IErrAscoltatoreEsteso)
+    Protected Overrides Sub EseguiControllo(ByVal aee As IErrAscoltatoreEsteso)
         If m_dis_spfo <= 0 Then aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino fondazione non valida.", m_dis_spfo, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
         If m_dis_stcd <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto contorno diagrammi non valido.", m_dis_stcd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
         If m_dis_stgd <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto griglia diagrammi non valido.", m_dis_stgd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
@@ -305,7 +305,7 @@ Public NotInheritable Class ModCedoEdoOpzioni
         SegnalaModificaOpzioniCalcolo()
     End Sub
 
-    Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As Ascoltatori.IErrAscoltatoreEsteso)
+    Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
         ' The counts are checked against the highest indices read below: Double 12 and Color
         ' 3.
         If CType(prm, PrmParNodo).IndiceMax(PrmParametro.TipoParametro.PrmPar_Double) < 12 Then aee.Errore("Numero di parametri ""Double"" insufficiente.")
@@ -337,7 +337,7 @@ Public NotInheritable Class ModCedoEdoOpzioni
         SegnalaModificaOpzioniCalcolo()
     End Sub
 
-    Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As Ascoltatori.IErrAscoltatoreEsteso)
+    Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
         ' The same index limits as in EseguiLetturaValori apply, since both methods use the
         ' same slots.
         If CType(prm, PrmParNodo).IndiceMax(PrmParametro.TipoParametro.PrmPar_Double) < 12 Then aee.Errore("Numero di parametri ""Double"" insufficiente.")

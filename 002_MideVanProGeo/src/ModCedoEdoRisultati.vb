@@ -137,34 +137,34 @@ Public NotInheritable Class ModCedoEdoRisultati
         Select Case m_d.CarTipo
             Case G2d.Forma.Rettangolo
                 ris.AppendLine() 'torna a capo
-                ris.Append(ind.UMConvenzioni.TestoMisura(m_d.CarRettLatoX, UMisConvenzioni.Tipologia.Lunghezza, um_f))
+                ris.Append(ind.UMConvenzioni.TestoMisura(m_d.CarRettLatoX, UMisConvenzioni.Tipologia.Lunghezze, um_f))
                 ris.Append(" x ")
-                ris.Append(ind.UMConvenzioni.TestoMisura(m_d.CarRettLatoY, UMisConvenzioni.Tipologia.Lunghezza, um_f))
+                ris.Append(ind.UMConvenzioni.TestoMisura(m_d.CarRettLatoY, UMisConvenzioni.Tipologia.Lunghezze, um_f))
                 ris.Append(" = ")
-                ris.Append(ind.UMConvenzioni.TestoMisura(m_d.CarRettLatoX * m_d.CarRettLatoY, UMisConvenzioni.Tipologia.Area, um_f))
+                ris.Append(ind.UMConvenzioni.TestoMisura(m_d.CarRettLatoX * m_d.CarRettLatoY, UMisConvenzioni.Tipologia.Superfici, um_f))
             Case G2d.Forma.Cerchio
-                ris.Append(ind.UMConvenzioni.TestoMisura(Math.PI * (m_d.CarCircRaggio ^ 2.0), UMisConvenzioni.Tipologia.Area, um_f))
+                ris.Append(ind.UMConvenzioni.TestoMisura(Math.PI * (m_d.CarCircRaggio ^ 2.0), UMisConvenzioni.Tipologia.Superfici, um_f))
         End Select
 
         'Sforzo normale
         ris.AppendLine()
         ris.Append("Sforzo normale applicato: ")
-        ris.Append(ind.UMConvenzioni.TestoMisura(m_d.CarValore(ite), UMisConvenzioni.Tipologia.Forza, um_f))
+        ris.Append(ind.UMConvenzioni.TestoMisura(m_d.CarValore(ite), UMisConvenzioni.Tipologia.Forze, um_f))
         ris.AppendLine()
         ris.Append("Pressione applicata: ")
         Select Case m_d.CarTipo
             Case G2d.Forma.Rettangolo
                 ' Pressure is force over area, e.g. 100 over 2 x 2.5 = 5 gives 20; a zero side
                 ' gives Infinity or NaN, not an exception.
-                ris.Append(ind.UMConvenzioni.TestoMisura((m_d.CarValore(ite) / (m_d.CarRettLatoX * m_d.CarRettLatoY)), UMisConvenzioni.Tipologia.Pressione, um_f))
+                ris.Append(ind.UMConvenzioni.TestoMisura((m_d.CarValore(ite) / (m_d.CarRettLatoX * m_d.CarRettLatoY)), UMisConvenzioni.Tipologia.Tensioni, um_f))
             Case G2d.Forma.Cerchio
-                ris.Append(ind.UMConvenzioni.TestoMisura((m_d.CarValore(ite) / (Math.PI * (m_d.CarCircRaggio ^ 2.0))), UMisConvenzioni.Tipologia.Pressione, um_f))
+                ris.Append(ind.UMConvenzioni.TestoMisura((m_d.CarValore(ite) / (Math.PI * (m_d.CarCircRaggio ^ 2.0))), UMisConvenzioni.Tipologia.Tensioni, um_f))
         End Select
 
         'Tensione geostatica
         ris.AppendLine()
         ris.Append("Tens. vert. efficace geostatica " + vbCrLf + "alla quota di imposta: ")
-        ris.Append(ind.UMConvenzioni.TestoMisura(m_d.Stratigrafia.SondaggioVerticale().TensSigma1v(m_d.CarQuota), UMisConvenzioni.Tipologia.Pressione, um_f))
+        ris.Append(ind.UMConvenzioni.TestoMisura(m_d.Stratigrafia.SondaggioVerticale().TensSigma1v(m_d.CarQuota), UMisConvenzioni.Tipologia.Tensioni, um_f))
 
         'Cedimenti
         ris.AppendLine()
@@ -172,7 +172,7 @@ Public NotInheritable Class ModCedoEdoRisultati
         ' Changed only here, after the other values are written, so just the settlement uses
         ' this scale.
         um_f.OpzioniNumero.OrdineBase = -2 'cm
-        ris.Append(ind.UMConvenzioni.TestoMisura(CedimentoMax(ite), UMisConvenzioni.Tipologia.Lunghezza, um_f))
+        ris.Append(ind.UMConvenzioni.TestoMisura(CedimentoMax(ite), UMisConvenzioni.Tipologia.Lunghezze, um_f))
 
         Return ris.ToString
     End Function

@@ -48,7 +48,7 @@ Partial Public NotInheritable Class ModCedoGran
             ' GetTempFileName creates the file as well as naming it, so the drawing is written
             ' over an existing empty file.
             fileImmagine = IO.Path.GetTempFileName()
-            Me.ImmagineModello(fileImmagine, Drawing.Imaging.ImageFormat.Jpeg, New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.ConIntestazione), ind.PixelImmagini)
+            Me.ImmagineModello(fileImmagine, Drawing.Imaging.ImageFormat.Jpeg, New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Tutti), ind.PixelImmagini)
             ' The same limit is passed for both dimensions, and the image keeps its
             ' proportions within it.
             elim = New RelEImmagine(fileImmagine, RelImmagine.RelImgFormato.Jpeg, RelStileImm.RelDimImmagine.ConRapporto, ind.MaxLarghezzaImmagini, ind.MaxLarghezzaImmagini, rel)
@@ -86,7 +86,7 @@ Partial Public NotInheritable Class ModCedoGran
         If m_d(ModCedoGran.ModMetodo.Schmertmann) Then
             ' The layer thickness is the step used to split the depth of influence, shown in
             ' the report's length unit.
-            tes.Stringa &= " Il metodo di Schmertmann (1970, 1978), utilizza i dati raccolti con una prova CPT. La deformazione verticale del terreno, entro la profondità di influenza al di sotto della base della fondazione, viene calcolata utilizzando il carico netto applicato ed un indice di influenza, funzione delle dimensioni della fondazione e della resistenza alla punta alla quota di interesse. Il cedimento totale è calcolato discretizzando la profondità di influenza in strati di " & ind.UMConvenzioni.TestoMisura(m_d.MetSchPasso, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ot) & " e sommando i cedimenti parziali ottenuti."
+            tes.Stringa &= " Il metodo di Schmertmann (1970, 1978), utilizza i dati raccolti con una prova CPT. La deformazione verticale del terreno, entro la profondità di influenza al di sotto della base della fondazione, viene calcolata utilizzando il carico netto applicato ed un indice di influenza, funzione delle dimensioni della fondazione e della resistenza alla punta alla quota di interesse. Il cedimento totale è calcolato discretizzando la profondità di influenza in strati di " & ind.UMConvenzioni.TestoMisura(m_d.MetSchPasso, UMisConvenzioni.Tipologia.Lunghezze, ot) & " e sommando i cedimenti parziali ottenuti."
         End If
         If m_d(ModCedoGran.ModMetodo.BerardiLancellotta) Then
             tes.Stringa &= " Il metodo di Berardi e Lancellotta (1991), utilizza l'espressione del cedimento fornita dalla teoria dell'elasticità. La densità relativa del deposito sabbioso, la tensione verticale geostatica media e la sua variazione, entro la profondità di influenza al di sotto della base della fondazione, sono utilizzate per calcolare il modulo elastico del terreno, utilizzato per valutare il cedimento totale. La densità relativa può essere correlata ai risultati di prove penetrometrice statiche o dinamiche."
@@ -104,7 +104,7 @@ Partial Public NotInheritable Class ModCedoGran
             ' sentence.
             If (m_d.TipoVerifica And ModCedoGranDati.ModTipoVerifica.CedimentoImmediato) = ModCedoGranDati.ModTipoVerifica.CedimentoImmediato Then
                 par.Inserisci("che il cedimento immediato sia minore di ")
-                par.Inserisci(m_d.CedimentoImmMax, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot)
+                par.Inserisci(m_d.CedimentoImmMax, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot)
                 If (m_d.TipoVerifica And ModCedoGranDati.ModTipoVerifica.CedimentoALungoTermine) = ModCedoGranDati.ModTipoVerifica.CedimentoALungoTermine Then
                     par.Inserisci(", e ")
                 Else
@@ -113,7 +113,7 @@ Partial Public NotInheritable Class ModCedoGran
             End If
             If (m_d.TipoVerifica And ModCedoGranDati.ModTipoVerifica.CedimentoALungoTermine) = ModCedoGranDati.ModTipoVerifica.CedimentoALungoTermine Then
                 par.Inserisci("che il cedimento a lungo termine sia minore di ")
-                par.Inserisci(m_d.CedimentoLunTerMax, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot)
+                par.Inserisci(m_d.CedimentoLunTerMax, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot)
                 par.Inserisci(".")
             End If
         End If
@@ -138,13 +138,13 @@ Partial Public NotInheritable Class ModCedoGran
                     par.Inserisci("rettangolare, ")
                 End If
                 par.Inserisci("con base B = ")
-                par.Inserisci(m_d.FonRetBase, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot)
+                par.Inserisci(m_d.FonRetBase, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot)
                 par.Inserisci(" e lunghezza L = ")
-                par.Inserisci(m_d.FonRetLunghezza, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot)
+                par.Inserisci(m_d.FonRetLunghezza, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot)
 
             Case G2d.Forma.Circolare
                 par.Inserisci("circolare, con diametro D = ")
-                par.Inserisci(m_d.FonCerDiametro, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot)
+                par.Inserisci(m_d.FonCerDiametro, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot)
 
         End Select
         par.Inserisci(".")
@@ -153,18 +153,18 @@ Partial Public NotInheritable Class ModCedoGran
         ' FonZ0, so ZCampagna = 10 and FonZ0 = 8.5 also give 1.5.
         If m_d.Stratigrafia.ZCampagna = 0 Then
             par.Inserisci(" Il piano di posa è approfondito di ")
-            par.Inserisci(-m_d.FonZ0, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot)
+            par.Inserisci(-m_d.FonZ0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot)
         Else
             par.Inserisci(" La fondazione si trova alla quota z = ")
-            par.Inserisci(m_d.FonZ0, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot)
+            par.Inserisci(m_d.FonZ0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot)
             par.Inserisci(", il piano di posa è approfondito di ")
-            par.Inserisci(m_d.Stratigrafia.ZCampagna - m_d.FonZ0, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot)
+            par.Inserisci(m_d.Stratigrafia.ZCampagna - m_d.FonZ0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot)
         End If
         ' The x coordinate is mentioned only when it is not zero. Both branches close the
         ' sentence.
         If m_d.FonX0 <> 0 Then
             par.Inserisci(" (ed è centrato alla coordinata x = ")
-            par.Inserisci(m_d.FonX0, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot)
+            par.Inserisci(m_d.FonX0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot)
             par.Inserisci(").")
         Else
             par.Inserisci(".")
@@ -198,10 +198,10 @@ Partial Public NotInheritable Class ModCedoGran
             rig = New RelTabRiga(ris)
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("n.")
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("nome")
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("i", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot.OpzioniSimbolo)
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("f", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot.OpzioniSimbolo)
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Carattere1) : cel.Inserisci("d", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.Densita, ind.UMConvenzioni, ot.OpzioniSimbolo)
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Carattere1) : cel.Inserisci("t", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.Densita, ind.UMConvenzioni, ot.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("i", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("f", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Carattere1) : cel.Inserisci("d", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, ot.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Carattere1) : cel.Inserisci("t", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, ot.OpzioniSimbolo)
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("OCR")
         End If
         For i = 0 To Stra.NumeroStrati - 1
@@ -210,10 +210,10 @@ Partial Public NotInheritable Class ModCedoGran
             rig = New RelTabRiga(ris)
             cel = New RelTabCella(rig) : cel.Inserisci(String.Format("{0}", i + 1))
             cel = New RelTabCella(rig) : cel.Inserisci(Stra.StratoInd(i).Nome)
-            cel = New RelTabCella(rig) : cel.Inserisci(zi, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot.OpzioniNumero)
-            cel = New RelTabCella(rig) : cel.Inserisci(zf, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot.OpzioniNumero)
-            cel = New RelTabCella(rig) : cel.Inserisci(Stra.StratoInd(i).Gd, UMisConvenzioni.Tipologia.Densita, ind.UMConvenzioni, oie.OpzioniNumero)
-            cel = New RelTabCella(rig) : cel.Inserisci(Stra.StratoInd(i).Gt, UMisConvenzioni.Tipologia.Densita, ind.UMConvenzioni, oie.OpzioniNumero)
+            cel = New RelTabCella(rig) : cel.Inserisci(zi, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniNumero)
+            cel = New RelTabCella(rig) : cel.Inserisci(zf, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniNumero)
+            cel = New RelTabCella(rig) : cel.Inserisci(Stra.StratoInd(i).Gd, UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, oie.OpzioniNumero)
+            cel = New RelTabCella(rig) : cel.Inserisci(Stra.StratoInd(i).Gt, UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, oie.OpzioniNumero)
             ' OCR has no unit and is printed with two decimals.
             cel = New RelTabCella(rig) : cel.Inserisci(String.Format("{0:N2}", Stra.StratoInd(i).OCR))
         Next
@@ -239,18 +239,18 @@ Partial Public NotInheritable Class ModCedoGran
         If Stra.NumeroFalde > 0 Then
             rig = New RelTabRiga(ris)
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("n.")
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("i", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot.OpzioniSimbolo)
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("f", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot.OpzioniSimbolo)
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Carattere1) : cel.Inserisci("w", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.Densita, ind.UMConvenzioni, oie.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("i", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("f", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Carattere1) : cel.Inserisci("w", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, oie.OpzioniSimbolo)
         End If
         For i = 0 To Stra.NumeroFalde - 1
             ' ZFaldaInd fills zw and x, which are printed in the zi and zf columns.
             Stra.ZFaldaInd(i, zw, x)
             rig = New RelTabRiga(ris)
             cel = New RelTabCella(rig) : cel.Inserisci(String.Format("{0}", i + 1))
-            cel = New RelTabCella(rig) : cel.Inserisci(zw, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot.OpzioniNumero)
-            cel = New RelTabCella(rig) : cel.Inserisci(x, UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot.OpzioniNumero)
-            cel = New RelTabCella(rig) : cel.Inserisci(Stra.FaldaInd(i).Gw, UMisConvenzioni.Tipologia.Densita, ind.UMConvenzioni, oie.OpzioniNumero)
+            cel = New RelTabCella(rig) : cel.Inserisci(zw, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniNumero)
+            cel = New RelTabCella(rig) : cel.Inserisci(x, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniNumero)
+            cel = New RelTabCella(rig) : cel.Inserisci(Stra.FaldaInd(i).Gw, UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, oie.OpzioniNumero)
         Next
 
         '------------------------------------------------------------------------------------------
@@ -292,13 +292,13 @@ Partial Public NotInheritable Class ModCedoGran
             ris = New RelETabella(rel)
 
             rig = New RelTabRiga(ris)
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z ") : cel.Inserisci(UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z ") : cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniSimbolo)
             ' The header states that the N value shown is the sum of the second and third
             ' increments.
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("N (N") : cel.Inserisci("2", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci("+N") : cel.Inserisci("3", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(")")
             For i = 0 To m_d.ProvaSPT.NumeroSondaggi - 1
                 rig = New RelTabRiga(ris)
-                cel = New RelTabCella(rig) : cel.Inserisci(m_d.ProvaSPT.Z(i), UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot)
+                cel = New RelTabCella(rig) : cel.Inserisci(m_d.ProvaSPT.Z(i), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot)
                 cel = New RelTabCella(rig) : cel.Inserisci(Geo.NInd(m_d.ProvaSPT, i).ToString())
             Next
 
@@ -338,12 +338,12 @@ Partial Public NotInheritable Class ModCedoGran
             ris = New RelETabella(rel)
 
             rig = New RelTabRiga(ris)
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z ") : cel.Inserisci(UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot.OpzioniSimbolo)
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("qc ") : cel.Inserisci(UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, ot.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z ") : cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("qc ") : cel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, ot.OpzioniSimbolo)
             For i = 0 To m_d.ProvaCPT.NumeroSondaggi - 1
                 rig = New RelTabRiga(ris)
-                cel = New RelTabCella(rig) : cel.Inserisci(m_d.ProvaCPT.Z(i), UMisConvenzioni.Tipologia.MisuraDiLunghezza, ind.UMConvenzioni, ot.OpzioniNumero)
-                cel = New RelTabCella(rig) : cel.Inserisci(Geo.QcInd(m_d.ProvaCPT, i), UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, ot.OpzioniNumero)
+                cel = New RelTabCella(rig) : cel.Inserisci(m_d.ProvaCPT.Z(i), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniNumero)
+                cel = New RelTabCella(rig) : cel.Inserisci(Geo.QcInd(m_d.ProvaCPT, i), UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, ot.OpzioniNumero)
             Next
 
         End If

@@ -57,7 +57,7 @@ Partial Public NotInheritable Class ModCedoGran
         rsc.StileCrea()
         rsc.Stile.SfoColore = Drawing.Color.LightGray
         rsc.Inserisci("N ")
-        rsc.Inserisci(UMisConvenzioni.Tipologia.ForzaVerticale, ind.UMConvenzioni, oT.OpzioniSimbolo)
+        rsc.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, oT.OpzioniSimbolo)
 
         Dim i As Integer
         Dim j As Integer
@@ -70,7 +70,7 @@ Partial Public NotInheritable Class ModCedoGran
             rsc = New RelTabCella(rsa)
             rsc.Inserisci(m_d.SolNome(i))
             rsc = New RelTabCella(rsa)
-            rsc.Inserisci(m_d.SolN(i), UMisConvenzioni.Tipologia.ForzaVerticale, ind.UMConvenzioni, oT.OpzioniNumero)
+            rsc.Inserisci(m_d.SolN(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, oT.OpzioniNumero)
         Next
         ' Cedimenti
         If m_d.SolNumero > 1 Then
@@ -130,7 +130,7 @@ Partial Public NotInheritable Class ModCedoGran
                 rsc.StileCrea()
                 rsc.Stile.SfoColore = Drawing.Color.LightGray
                 rsc.Inserisci("Ced. immediato ")
-                rsc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT.OpzioniSimbolo)
+                rsc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT.OpzioniSimbolo)
                 ' The check column depends on the overall flag, not on a single load case or
                 ' method. Rows read the per-case, per-method flag instead.
                 If m_r.VerCedImmEseguita Then
@@ -143,7 +143,7 @@ Partial Public NotInheritable Class ModCedoGran
                 rsc.StileCrea()
                 rsc.Stile.SfoColore = Drawing.Color.LightGray
                 rsc.Inserisci("Ced. differito ")
-                rsc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT.OpzioniSimbolo)
+                rsc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT.OpzioniSimbolo)
                 If m_r.VerCedLunTerEseguita Then
                     rsc = New RelTabCella(rsa)
                     rsc.StileCrea()
@@ -155,7 +155,7 @@ Partial Public NotInheritable Class ModCedoGran
                 rsc.StileCrea()
                 rsc.Stile.SfoColore = Drawing.Color.LightGray
                 rsc.Inserisci("Cedimento")
-                rsc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT.OpzioniSimbolo)
+                rsc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT.OpzioniSimbolo)
                 If m_r.VerCedImmEseguita Then
                     rsc = New RelTabCella(rsa)
                     rsc.StileCrea()
@@ -182,7 +182,7 @@ Partial Public NotInheritable Class ModCedoGran
                     ' every Burland-Burbidge row shows "Errore nei dati." and its checks show
                     ' " - ".
                     If String.IsNullOrEmpty(m_r.ErroreBur) Then
-                        rsc.Inserisci(m_r.CedimentoImm(ModMetodo.BurlandBurbidge, j), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT.OpzioniNumero)
+                        rsc.Inserisci(m_r.CedimentoImm(ModMetodo.BurlandBurbidge, j), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT.OpzioniNumero)
                     Else
                         rsc.Inserisci("Errore nei dati.")
                     End If
@@ -211,7 +211,7 @@ Partial Public NotInheritable Class ModCedoGran
                             ' C2. This row shows a value only when Burland-Burbidge itself
                             ' applies ft.
                             If m_d.MetBurApplicaFt Then
-                                rsc.Inserisci(m_r.CedimentoLunTer(ModMetodo.BurlandBurbidge, j), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT.OpzioniNumero)
+                                rsc.Inserisci(m_r.CedimentoLunTer(ModMetodo.BurlandBurbidge, j), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT.OpzioniNumero)
                             Else
                                 rsc.Inserisci(" - ")
                             End If
@@ -245,7 +245,7 @@ Partial Public NotInheritable Class ModCedoGran
                     End If
                     rsc = New RelTabCella(rsa)
                     If String.IsNullOrEmpty(m_r.ErroreSch) Then
-                        rsc.Inserisci(m_r.CedimentoImm(ModMetodo.Schmertmann, j), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT.OpzioniNumero)
+                        rsc.Inserisci(m_r.CedimentoImm(ModMetodo.Schmertmann, j), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT.OpzioniNumero)
                     Else
                         rsc.Inserisci("Errore nei dati.")
                     End If
@@ -271,7 +271,7 @@ Partial Public NotInheritable Class ModCedoGran
                             ' Same rule as for Burland-Burbidge: a value appears only when
                             ' Schmertmann applies its own C2 factor. Otherwise " - " is shown.
                             If m_d.MetSchApplicaC2 Then
-                                rsc.Inserisci(m_r.CedimentoLunTer(ModMetodo.Schmertmann, j), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT.OpzioniNumero)
+                                rsc.Inserisci(m_r.CedimentoLunTer(ModMetodo.Schmertmann, j), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT.OpzioniNumero)
                             Else
                                 rsc.Inserisci(" - ")
                             End If
@@ -305,7 +305,7 @@ Partial Public NotInheritable Class ModCedoGran
                     End If
                     rsc = New RelTabCella(rsa)
                     If String.IsNullOrEmpty(m_r.ErroreBer) Then
-                        rsc.Inserisci(m_r.CedimentoImm(ModMetodo.BerardiLancellotta, j), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT.OpzioniNumero)
+                        rsc.Inserisci(m_r.CedimentoImm(ModMetodo.BerardiLancellotta, j), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT.OpzioniNumero)
                     Else
                         rsc.Inserisci("Errore nei dati.")
                     End If
@@ -547,7 +547,7 @@ Partial Public NotInheritable Class ModCedoGran
             cll.Inserisci("fon", RelStileTes.RelPosTesto.ApiceBasso)
 
             cll = New RelTabCella(rsa)
-            cll.Inserisci(m_d.Fondazione.Zmin, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT)
+            cll.Inserisci(m_d.Fondazione.Zmin, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT)
 
             cll = New RelTabCella(rsa)
             cll.Inserisci("Quota di base della fondazione")
@@ -565,12 +565,12 @@ Partial Public NotInheritable Class ModCedoGran
             ' rectangular and square shapes add a value and a description here.
             Select Case m_d.Fondazione.Forma
                 Case G2d.Forma.Rettangolare
-                    cll.Inserisci(m_d.Fondazione.RetBase, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT)
+                    cll.Inserisci(m_d.Fondazione.RetBase, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT)
 
                     cll = New RelTabCella(rsa)
                     cll.Inserisci("Larghezza della base della fondazione")
                 Case G2d.Forma.Quadrata
-                    cll.Inserisci(m_d.Fondazione.BaseEquivalente, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT)
+                    cll.Inserisci(m_d.Fondazione.BaseEquivalente, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT)
 
                     cll = New RelTabCella(rsa)
                     cll.Inserisci("Larghezza della base della fondazione quadrata equivalente")
@@ -586,7 +586,7 @@ Partial Public NotInheritable Class ModCedoGran
             cll.Inserisci("i", RelStileTes.RelPosTesto.ApiceBasso)
 
             cll = New RelTabCella(rsa)
-            cll.Inserisci(ris.RBurZi, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT)
+            cll.Inserisci(ris.RBurZi, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT)
 
             cll = New RelTabCella(rsa)
             cll.Inserisci("Profondità di influenza")
@@ -600,7 +600,7 @@ Partial Public NotInheritable Class ModCedoGran
             cll.Inserisci("q'")
 
             cll = New RelTabCella(rsa)
-            cll.Inserisci(ris.RBurQ1, UMisConvenzioni.Tipologia.Pressione, ind.UMConvenzioni, oT)
+            cll.Inserisci(ris.RBurQ1, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, oT)
 
             cll = New RelTabCella(rsa)
             cll.Inserisci("Carico unitario applicato")
@@ -616,7 +616,7 @@ Partial Public NotInheritable Class ModCedoGran
             cll.Inserisci("v0", RelStileTes.RelPosTesto.ApiceBasso)
 
             cll = New RelTabCella(rsa)
-            cll.Inserisci(ris.RBurS1v0, UMisConvenzioni.Tipologia.Pressione, ind.UMConvenzioni, oT)
+            cll.Inserisci(ris.RBurS1v0, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, oT)
 
             cll = New RelTabCella(rsa)
             cll.Inserisci("Tensione verticale geostatica alla quota della base")
@@ -633,7 +633,7 @@ Partial Public NotInheritable Class ModCedoGran
                 cll.Inserisci("vp", RelStileTes.RelPosTesto.ApiceBasso)
 
                 cll = New RelTabCella(rsa)
-                cll.Inserisci(ris.RBurS1vp, UMisConvenzioni.Tipologia.Pressione, ind.UMConvenzioni, oT)
+                cll.Inserisci(ris.RBurS1vp, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, oT)
 
                 cll = New RelTabCella(rsa)
                 cll.Inserisci("Tensione verticale di preconsolidazione alla quota della base")
@@ -704,7 +704,7 @@ Partial Public NotInheritable Class ModCedoGran
                 cll.Inserisci("Coefficiente per l'altezza dello strato comprimibile (")
                 ' The height of the compressible layer is given in brackets because fh depends
                 ' on it.
-                cll.Inserisci(m_d.MetBurApplicaFhHcomp, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT)
+                cll.Inserisci(m_d.MetBurApplicaFhHcomp, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT)
                 cll.Inserisci(")")
             End If
 
@@ -732,7 +732,7 @@ Partial Public NotInheritable Class ModCedoGran
             par.Inserisci("Il cedimento immediato è pari a ")
             ' "(Verificato)" or "(NON VERIFICATO)" is added only when the check was run for
             ' this load case and method.
-            par.Inserisci(ris.RBurS, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT)
+            par.Inserisci(ris.RBurS, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT)
             If m_r.VerCedImmEseguita(iSolMassimo, ModMetodo.BurlandBurbidge) Then
                 If m_r.VerCedImmSuperata(iSolMassimo, ModMetodo.BurlandBurbidge) Then
                     par.Inserisci(" (Verificato)")
@@ -757,7 +757,7 @@ Partial Public NotInheritable Class ModCedoGran
                     par.Inserisci(", nel caso di carichi statici, ")
                 End If
                 par.Inserisci(" vale ")
-                par.Inserisci(ris.RBurSt, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, oT)
+                par.Inserisci(ris.RBurSt, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT)
                 If m_r.VerCedLunTerEseguita(iSolMassimo, ModMetodo.BurlandBurbidge) Then
                     If m_r.VerCedLunTerSuperata(iSolMassimo, ModMetodo.BurlandBurbidge) Then
                         par.Inserisci(" (Verificato)")

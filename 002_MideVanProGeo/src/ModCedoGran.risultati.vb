@@ -470,22 +470,22 @@ Public NotInheritable Class ModCedoGranRisultati
 
 				' Stringa quota di imposta quota fondazione
 				str.Append("Quota fondazione: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(m_d.Fondazione.Zmin, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(m_d.Fondazione.Zmin, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa quota di influenza 
 				str.Append("Profondità di influenza: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RBurZi, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RBurZi, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa carico unitario applicato
 				str.Append("Carico unitario applicato: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RBurQ1, UMisConvenzioni.Tipologia.TensioneTypeSgm, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RBurQ1, UMisConvenzioni.Tipologia.Tensioni, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa tensione verticale geostatica
 				str.Append("Tensione verticale geostatica: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RBurS1v0, UMisConvenzioni.Tipologia.TensioneTypeSgm, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RBurS1v0, UMisConvenzioni.Tipologia.Tensioni, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa resistenza penetrometrica media
@@ -500,7 +500,7 @@ Public NotInheritable Class ModCedoGranRisultati
 
 				' Stringa cedimento immediato
 				str.Append("Cedimento immediato: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RBurS, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RBurS, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 				' The OK / NON VERIFICATA suffix is added only when the check runs for this case
 				' and method. Otherwise the plain value is shown.
 				If VerCedImmEseguita(ite, ModCedoGran.ModMetodo.BurlandBurbidge) Then
@@ -516,7 +516,7 @@ Public NotInheritable Class ModCedoGranRisultati
 				If m_d.MetBurApplicaFt Then
 					' Stringa che indica gli anni
 					str.AppendFormat("Cedimento a {0:N1} anni: ", m_d.MetBurApplicaFtAnni)
-					str.Append(ind.UMConvenzioni.TestoMisura(r.RBurSt, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+					str.Append(ind.UMConvenzioni.TestoMisura(r.RBurSt, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 					' Verifica se i carichi sono di lunga o breve durata
 					If VerCedLunTerEseguita(ite, ModCedoGran.ModMetodo.BurlandBurbidge) Then
 						If VerCedLunTerSuperata(ite, ModCedoGran.ModMetodo.BurlandBurbidge) Then
@@ -540,27 +540,27 @@ Public NotInheritable Class ModCedoGranRisultati
 
 				' Stringa quota piano di posa della fondazione
 				str.Append("Quota fondazione: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(m_d.Fondazione.Zmin, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(m_d.Fondazione.Zmin, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa profondita' zi
 				str.Append("Profondità di influenza: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RSchZiNul, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RSchZiNul, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa carico unitario applicato
 				str.Append("Carico unitario applicato: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RSchQ1, UMisConvenzioni.Tipologia.TensioneTypeSgm, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RSchQ1, UMisConvenzioni.Tipologia.Tensioni, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa carico unitario netto
 				str.Append("Carico unitario netto: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RSchDq, UMisConvenzioni.Tipologia.TensioneTypeSgm, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RSchDq, UMisConvenzioni.Tipologia.Tensioni, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa tensione verticale geostatica
 				str.Append("Tensione verticale geostatica: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RSchS1v0, UMisConvenzioni.Tipologia.TensioneTypeSgm, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RSchS1v0, UMisConvenzioni.Tipologia.Tensioni, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa coeff. influenza massimo
@@ -572,12 +572,12 @@ Public NotInheritable Class ModCedoGranRisultati
 				str.Append("Quota corrispondente a Iz,max: ")
 				' RSchZiMax is subtracted from the foundation level to give an elevation. With
 				' Zmin = -1.5 and RSchZiMax = 0.75, the line shows -2.25.
-				str.Append(ind.UMConvenzioni.TestoMisura(m_d.Fondazione.Zmin - r.RSchZiMax, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(m_d.Fondazione.Zmin - r.RSchZiMax, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa cedimento immediato
 				str.Append("Cedimento immediato: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RSchS, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RSchS, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 				If VerCedImmEseguita(ite, ModCedoGran.ModMetodo.Schmertmann) Then
 					If VerCedImmSuperata(ite, ModCedoGran.ModMetodo.Schmertmann) Then
 						str.Append(" (OK)")
@@ -591,7 +591,7 @@ Public NotInheritable Class ModCedoGranRisultati
 				If m_d.MetSchApplicaC2 Then
 					' Stringa che indica gli anni
 					str.AppendFormat("Cedimento a {0:N1} anni: ", m_d.MetSchApplicaC2Anni)
-					str.Append(ind.UMConvenzioni.TestoMisura(r.RSchS2, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+					str.Append(ind.UMConvenzioni.TestoMisura(r.RSchS2, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 					' Verifica se i carichi sono di lunga o breve durata
 					If VerCedLunTerEseguita(ite, ModCedoGran.ModMetodo.Schmertmann) Then
 						If VerCedLunTerSuperata(ite, ModCedoGran.ModMetodo.Schmertmann) Then
@@ -615,32 +615,32 @@ Public NotInheritable Class ModCedoGranRisultati
 
 				' Stringa quota di imposta quota fondazione
 				str.Append("Quota fondazione: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(m_d.Fondazione.Zmin, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(m_d.Fondazione.Zmin, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa profondita' di influenza
 				str.Append("Profondità di influenza: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerZi, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerZi, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa carico unitario applicato
 				str.Append("Carico unitario applicato: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerQ1, UMisConvenzioni.Tipologia.TensioneTypeSgm, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerQ1, UMisConvenzioni.Tipologia.Tensioni, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa carico unitario netto
 				str.Append("Carico unitario netto: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerDq, UMisConvenzioni.Tipologia.TensioneTypeSgm, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerDq, UMisConvenzioni.Tipologia.Tensioni, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa tensione verticale geostatica
 				str.Append("Tensione verticale geostatica: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerS1v0, UMisConvenzioni.Tipologia.TensioneTypeSgm, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerS1v0, UMisConvenzioni.Tipologia.Tensioni, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa variazione tensione verticale geostatica
 				str.Append("Variazione di tensione verticale: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerDS1v0, UMisConvenzioni.Tipologia.TensioneTypeSgm, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerDS1v0, UMisConvenzioni.Tipologia.Tensioni, tst_opt))
 				str.Append(Environment.NewLine)
 
 				' Stringa resistenza penetrometrica media
@@ -653,7 +653,7 @@ Public NotInheritable Class ModCedoGranRisultati
 				' Stringa resistenza statica media
 				If ((m_d.DatiBer.MetodoDR = ModCedoGran.CorrelazioneDR.Jamiolkowski) Or (m_d.DatiBer.MetodoDR = ModCedoGran.CorrelazioneDR.Media)) Then
 					str.Append("qc medio: ")
-					str.Append(ind.UMConvenzioni.TestoMisura(r.RBerQcMed, UMisConvenzioni.Tipologia.TensioneTypeSgm, tst_opt))
+					str.Append(ind.UMConvenzioni.TestoMisura(r.RBerQcMed, UMisConvenzioni.Tipologia.Tensioni, tst_opt))
 					str.Append(Environment.NewLine)
 				End If
 
@@ -666,7 +666,7 @@ Public NotInheritable Class ModCedoGranRisultati
 
 				' Stringa cedimento immediato
 				str.Append("Cedimento immediato: ")
-				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerS, UMisConvenzioni.Tipologia.LineaTypeLun, tst_opt))
+				str.Append(ind.UMConvenzioni.TestoMisura(r.RBerS, UMisConvenzioni.Tipologia.Lunghezze, tst_opt))
 				If VerCedImmEseguita(ite, ModCedoGran.ModMetodo.BerardiLancellotta) Then
 					If VerCedImmSuperata(ite, ModCedoGran.ModMetodo.BerardiLancellotta) Then
 						str.Append(" (OK)")

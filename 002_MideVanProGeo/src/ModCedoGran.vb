@@ -413,11 +413,11 @@ Partial Public NotInheritable Class ModCedoGran
         str = String.Format("N={0}", ind.UMConvenzioni.TestoMisura(m_d.SolN(isn), UMisConvenzioni.Tipologia.Forze, cq))
         Select Case met
             Case ModMetodo.BurlandBurbidge
-                str = str + String.Format(" s={0}", ind.UMConvenzioni.TestoMisura(m_r(isn).RBurS, UMisConvenzioni.Tipologia.Spostamenti, cq))
+                str = str + String.Format(" s={0}", ind.UMConvenzioni.TestoMisura(m_r(isn).RBurS, UMisConvenzioni.Tipologia.Lunghezze, cq))
             Case ModMetodo.Schmertmann
-                str = str + String.Format(" s={0}", ind.UMConvenzioni.TestoMisura(m_r(isn).RSchS, UMisConvenzioni.Tipologia.Spostamenti, cq))
+                str = str + String.Format(" s={0}", ind.UMConvenzioni.TestoMisura(m_r(isn).RSchS, UMisConvenzioni.Tipologia.Lunghezze, cq))
             Case ModMetodo.BerardiLancellotta
-                str = str + String.Format(" s={0}", ind.UMConvenzioni.TestoMisura(m_r(isn).RBerS, UMisConvenzioni.Tipologia.Spostamenti, cq))
+                str = str + String.Format(" s={0}", ind.UMConvenzioni.TestoMisura(m_r(isn).RBerS, UMisConvenzioni.Tipologia.Lunghezze, cq))
         End Select
         dis.Stili.AttivaStileTesto(m_ste_car)
         alli = New G2d.Allineamento(AllinOriz.Centro, AllinVert.Centro)

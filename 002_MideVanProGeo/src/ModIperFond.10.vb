@@ -47,9 +47,9 @@ Partial Public NotInheritable Class ModIperFond
         par.Inserisci(";")
         par.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oum.OpzioniSimbolo)
         par.Inserisci(";")
-        par.Inserisci(UMisConvenzioni.Tipologia.Pressioni, orel.UMConvenzioni, oum.OpzioniSimbolo)
+        par.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oum.OpzioniSimbolo)
         par.Inserisci(";")
-        par.Inserisci(UMisConvenzioni.Tipologia.Angoli, orel.UMConvenzioni, oum.OpzioniSimbolo)
+        par.Inserisci(UMisGrandezza.AngoloPiano, orel.UMSistema, oum.OpzioniSimbolo)
         par.Inserisci(".")
 
         ocr = GeneraOpzioniFondSup()

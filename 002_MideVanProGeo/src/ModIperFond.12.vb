@@ -165,7 +165,7 @@ Partial Public NotInheritable Class ModIperFond
             m_sol_val = New List(Of SdcSestettoSol)
             m_sol_app = True
             m_sol_apm = True
-            m_sol_tv = Geo.Comportamento.CaricoLimiteDrenato
+            m_sol_tv = Geo.Comportamento.Drenato
             m_sol_ve = ModTipoVerificaEqu.Nessuna
         End Sub
         Friend Property Nome() As String

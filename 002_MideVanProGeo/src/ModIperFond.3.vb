@@ -260,7 +260,7 @@ Partial Public NotInheritable Class ModIperFond
                         dis.Stili.AttivaStileRetino(m_sre_qse)
                         dis.AggiungiPoligono(p, "", Drawing.Color.Black)
                         dis.Stili.AttivaStileTesto(m_ste_qse)
-                        t = ind.UMConvenzioni.TestoNumero(a3d(0).z, UMisConvenzioni.Tipologia.Quote, oz.OpzioniNumero)
+                        t = ind.UMConvenzioni.TestoNumero(a3d(0).z, UMisConvenzioni.Tipologia.Lunghezze, oz.OpzioniNumero)
                         dis.AggiungiTesto(G2d.PuntoMedio(p.Vertice(1), p.Vertice(2), 0.5), t, 0, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
 
                         p = New G2dPoligono(3)
@@ -271,7 +271,7 @@ Partial Public NotInheritable Class ModIperFond
                         dis.Stili.AttivaStileRetino(m_sre_qse)
                         dis.AggiungiPoligono(p, "", Drawing.Color.Black)
                         dis.Stili.AttivaStileTesto(m_ste_qse)
-                        t = ind.UMConvenzioni.TestoNumero(a3d(1).z, UMisConvenzioni.Tipologia.Quote, oz.OpzioniNumero)
+                        t = ind.UMConvenzioni.TestoNumero(a3d(1).z, UMisConvenzioni.Tipologia.Lunghezze, oz.OpzioniNumero)
                         dis.AggiungiTesto(G2d.PuntoMedio(p.Vertice(1), p.Vertice(2), 0.5), t, 0, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                     End If
 
@@ -321,7 +321,7 @@ Partial Public NotInheritable Class ModIperFond
                         ' The side view mirrors y, so its vertex 0 comes from point 3 and its
                         ' vertex 1 from point 0. The labels follow that order, a3d(3).z then
                         ' a3d(0).z, and swapping them would mislabel the corners.
-                        t2 = ind.UMConvenzioni.TestoNumero(a3d(3).z, UMisConvenzioni.Tipologia.Quote, oz.OpzioniNumero)
+                        t2 = ind.UMConvenzioni.TestoNumero(a3d(3).z, UMisConvenzioni.Tipologia.Lunghezze, oz.OpzioniNumero)
                         dis.AggiungiTesto(G2d.PuntoMedio(p2.Vertice(1), p2.Vertice(2), 0.5), t2, 0, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
 
                         p2 = New G2dPoligono(3)
@@ -332,7 +332,7 @@ Partial Public NotInheritable Class ModIperFond
                         dis.Stili.AttivaStileRetino(m_sre_qse)
                         dis.AggiungiPoligono(p2, "", Drawing.Color.Black)
                         dis.Stili.AttivaStileTesto(m_ste_qse)
-                        t2 = ind.UMConvenzioni.TestoNumero(a3d(0).z, UMisConvenzioni.Tipologia.Quote, oz.OpzioniNumero)
+                        t2 = ind.UMConvenzioni.TestoNumero(a3d(0).z, UMisConvenzioni.Tipologia.Lunghezze, oz.OpzioniNumero)
                         dis.AggiungiTesto(G2d.PuntoMedio(p2.Vertice(1), p2.Vertice(2), 0.5), t2, 0, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                     End If
 
@@ -450,7 +450,7 @@ Partial Public NotInheritable Class ModIperFond
                     dis.Stili.AttivaStileRetino(m_sre_qse)
                     dis.AggiungiPoligono(p, "", Drawing.Color.Black)
                     dis.Stili.AttivaStileTesto(m_ste_qse)
-                    t = ind.UMConvenzioni.TestoNumero(cp.z, UMisConvenzioni.Tipologia.Quote, oz.OpzioniNumero)
+                    t = ind.UMConvenzioni.TestoNumero(cp.z, UMisConvenzioni.Tipologia.Lunghezze, oz.OpzioniNumero)
                     dis.AggiungiTesto(G2d.PuntoMedio(p.Vertice(1), p.Vertice(2), 0.5), t, 0, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
 
                     v2dP = New G2dPoligono(4)
@@ -472,7 +472,7 @@ Partial Public NotInheritable Class ModIperFond
                     dis.Stili.AttivaStileRetino(m_sre_qse)
                     dis.AggiungiPoligono(p, "", Drawing.Color.Black)
                     dis.Stili.AttivaStileTesto(m_ste_qse)
-                    t = ind.UMConvenzioni.TestoNumero(cp.z, UMisConvenzioni.Tipologia.Quote, oz.OpzioniNumero)
+                    t = ind.UMConvenzioni.TestoNumero(cp.z, UMisConvenzioni.Tipologia.Lunghezze, oz.OpzioniNumero)
                     dis.AggiungiTesto(G2d.PuntoMedio(p.Vertice(1), p.Vertice(2), 0.5), t, 0, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
 
             End Select

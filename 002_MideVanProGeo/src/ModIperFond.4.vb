@@ -91,10 +91,10 @@ Partial Public NotInheritable Class ModIperFond
     ' between the vertices, not the plan projection, so the two differ if the area is inclined.
     dis.Stili.AttivaStileQuota(Me.m_squ_qse)
     dis.AggiungiQuota(
-      pol.Vertice(0), pol.Vertice(1), pol.Vertice(1), Cad.TipoQuota.AllineataProiezioneVerticale, ind.UMConvenzioni.TestoNumero(G3d.DistanzaPuntoPunto(vf(0), vf(1)), UMisConvenzioni.Tipologia.Generico, ot.OpzioniNumero), G2d.Allineamento.SottoCentro)
+      pol.Vertice(0), pol.Vertice(1), pol.Vertice(1), Cad.TipoQuota.AllineataProiezioneVerticale, ind.UMConvenzioni.TestoNumero(G3d.DistanzaPuntoPunto(vf(0), vf(1)), UMisConvenzioni.Tipologia.Forze, ot.OpzioniNumero), G2d.Allineamento.SottoCentro)
 
     dis.AggiungiQuota(
-      pol.Vertice(1), pol.Vertice(2), pol.Vertice(2), Cad.TipoQuota.AllineataProiezioneVerticale, ind.UMConvenzioni.TestoNumero(G3d.DistanzaPuntoPunto(vf(1), vf(2)), UMisConvenzioni.Tipologia.Generico, ot.OpzioniNumero), G2d.Allineamento.SottoCentro)
+      pol.Vertice(1), pol.Vertice(2), pol.Vertice(2), Cad.TipoQuota.AllineataProiezioneVerticale, ind.UMConvenzioni.TestoNumero(G3d.DistanzaPuntoPunto(vf(1), vf(2)), UMisConvenzioni.Tipologia.Forze, ot.OpzioniNumero), G2d.Allineamento.SottoCentro)
 
     ' The front view drops y. The offset m_ddi_pv_dy keeps it clear of the plan.
     pol = New G2dPoligono(4)

@@ -64,7 +64,7 @@ Partial Public NotInheritable Class ModIperFond
             Dim vec As New G2dVettore((0.2 * dr), 0)
             If sol.NorX < 0 Then vec *= -1
             ' The label shows the absolute value; the sign is carried by the arrow direction.
-            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorX), UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorX), UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
             .AggiungiVettore(co, vec, True, testo, G2d.Allineamento.SottoCentro)
          End If
          If sol.NorY <> 0 Then  ' y
@@ -72,7 +72,7 @@ Partial Public NotInheritable Class ModIperFond
             Dim co As New G2dPunto(pu.x, pu.y)
             Dim vec As New G2dVettore(0, (0.2 * dr))
             If sol.NorY < 0 Then vec *= -1
-            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorY), UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorY), UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
             .AggiungiVettore(co, vec, True, testo, G2d.Allineamento.SopraCentro)
          End If
       End With
@@ -87,7 +87,7 @@ Partial Public NotInheritable Class ModIperFond
             Dim co As New G2dPunto(pu.x, pu.z + m_ddi_pv_dy)
             Dim vec As New G2dVettore((0.2 * dr), 0)
             If sol.NorX < 0 Then vec *= -1
-            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorX), UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorX), UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
             .AggiungiVettore(co, vec, True, testo, G2d.Allineamento.SottoCentro)
          End If
          If sol.NorZ <> 0 Then  ' z: lato quota della fondazione: punta verso l'interno
@@ -98,7 +98,7 @@ Partial Public NotInheritable Class ModIperFond
             ' the start moves 0.2*dr up and the arrow points back down, so its tip lands on the
             ' point.
             If sol.NorZ < 0 Then co += vec : vec *= -1
-            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorZ), UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorZ), UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
             .AggiungiVettore(co, vec, True, testo, G2d.Allineamento.SopraCentro)
          End If
          If sol.MomY <> 0 Then  ' my: lato quota
@@ -111,7 +111,7 @@ Partial Public NotInheritable Class ModIperFond
             Dim p2 As G2dPunto = co + (New G2dVettore(0.2 * dr, 0)).Ruotato(System.Math.PI / 4.0)
             Dim p3 As G2dPunto = co.Traslato(0, 0.2 * dr)
             Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.MomY), _
-                                                                UMisConvenzioni.Tipologia.TaglioLamina, opz_testo.OpzioniNumero)
+                                                                UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
             .AggiungiArco(p1, p2, p3)
             ' The arc was drawn with the line style, so the vector style must be reactivated
             ' before the arrowhead.
@@ -140,7 +140,7 @@ Partial Public NotInheritable Class ModIperFond
             ' which reports the vertical component w alone.
             vec_pp.Modulo = 0.1 * dr
             Dim testo_pp As String = ind.UMConvenzioni.TestoNumero(Math.Abs(f_pp_fondaz.w), _
-                                                                   UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+                                                                   UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
 
             dis.AggiungiVettore(co_pp, vec_pp, True, testo_pp, G2d.Allineamento.SopraCentro, , System.Drawing.Color.Gray)
 
@@ -152,7 +152,7 @@ Partial Public NotInheritable Class ModIperFond
             Dim vec_pp As New G2dVettore(f_pp_sottof.u, f_pp_sottof.w)
             vec_pp.Modulo = 0.1 * dr
             Dim testo_pp As String = ind.UMConvenzioni.TestoNumero(Math.Abs(f_pp_sottof.w), _
-                                                                   UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+                                                                   UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
 
             dis.AggiungiVettore(co_pp, vec_pp, True, testo_pp, G2d.Allineamento.SopraCentro, , System.Drawing.Color.Gray)
 
@@ -164,7 +164,7 @@ Partial Public NotInheritable Class ModIperFond
             Dim vec_sps_idr As New G2dVettore(f_sps_idraul.u, f_sps_idraul.w)
             vec_sps_idr.Modulo = 0.1 * dr
             Dim testo_sps_idr As String = ind.UMConvenzioni.TestoNumero(Math.Abs(f_sps_idraul.w), _
-                                                                   UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+                                                                   UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
             dis.AggiungiVettore(co_sps_idr, vec_sps_idr, False, testo_sps_idr, G2d.Allineamento.SottoCentro, , System.Drawing.Color.Blue)
          End If
       End If
@@ -180,7 +180,7 @@ Partial Public NotInheritable Class ModIperFond
             Dim co As New G2dPunto(m_ddi_pl_x1 + (m_ddi_pl_y0 - pu.y), pu.z + m_ddi_pl_dy)
             Dim vec As New G2dVettore((0.2 * dr), 0)
             If sol.NorY > 0 Then vec *= -1 ' il verso va in senso concorde con l'asse Y del modello
-            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorY), UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorY), UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
             .AggiungiVettore(co, vec, True, testo, G2d.Allineamento.SottoCentro)
          End If
          If sol.NorZ <> 0 Then  ' z: lato quota della fondazione: punta verso l'interno
@@ -190,7 +190,7 @@ Partial Public NotInheritable Class ModIperFond
             ' As in the front view, a negative NorZ draws the arrow ending on the point instead
             ' of starting from it.
             If sol.NorZ < 0 Then co += vec : vec *= -1
-            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorZ), UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+            Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.NorZ), UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
             .AggiungiVettore(co, vec, True, testo, G2d.Allineamento.SottoCentro)
          End If
          If sol.MomX <> 0 Then  ' mx: lato quota
@@ -200,7 +200,7 @@ Partial Public NotInheritable Class ModIperFond
             Dim p2 As G2dPunto = co + (New G2dVettore(0.2 * dr, 0)).Ruotato(System.Math.PI / 4)
             Dim p3 As G2dPunto = co.Traslato(0, 0.2 * dr)
             Dim testo As String = ind.UMConvenzioni.TestoNumero(Math.Abs(sol.MomX), _
-                                                                UMisConvenzioni.Tipologia.TaglioLamina, opz_testo.OpzioniNumero)
+                                                                UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
             .AggiungiArco(p1, p2, p3)
             dis.Stili.AttivaStileVettore(m_sve_sol)
             If sol.MomX < 0 Then
@@ -224,7 +224,7 @@ Partial Public NotInheritable Class ModIperFond
             Dim vec_pp As New G2dVettore(-1 * f_pp_fondaz.v, f_pp_fondaz.w)
             vec_pp.Modulo = 0.1 * dr
             Dim testo_pp As String = ind.UMConvenzioni.TestoNumero(Math.Abs(f_pp_fondaz.w), _
-                                                                   UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+                                                                   UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
 
             dis.AggiungiVettore(co_pp, vec_pp, True, testo_pp, G2d.Allineamento.SopraCentro, , System.Drawing.Color.Gray)
 
@@ -236,7 +236,7 @@ Partial Public NotInheritable Class ModIperFond
             Dim vec_pp As New G2dVettore(-1 * f_pp_sottof.v, f_pp_sottof.w)
             vec_pp.Modulo = 0.1 * dr
             Dim testo_pp As String = ind.UMConvenzioni.TestoNumero(Math.Abs(f_pp_sottof.w), _
-                                                                   UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+                                                                   UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
 
             dis.AggiungiVettore(co_pp, vec_pp, True, testo_pp, G2d.Allineamento.SopraCentro, , System.Drawing.Color.Gray)
 
@@ -248,7 +248,7 @@ Partial Public NotInheritable Class ModIperFond
             Dim vec_sps_idr As New G2dVettore(-1 * f_sps_idraul.v, f_sps_idraul.w)
             vec_sps_idr.Modulo = 0.1 * dr
             Dim testo_sps_idr As String = ind.UMConvenzioni.TestoNumero(Math.Abs(f_sps_idraul.w), _
-                                                                   UMisConvenzioni.Tipologia.Generica, opz_testo.OpzioniNumero)
+                                                                   UMisConvenzioni.Tipologia.Forze, opz_testo.OpzioniNumero)
 
             dis.AggiungiVettore(co_sps_idr, vec_sps_idr, False, testo_sps_idr, G2d.Allineamento.SottoCentro, , System.Drawing.Color.Blue)
 

@@ -1,4 +1,4 @@
-Imports MideVan.ProGeo.Model
+Imports MideVan.Model
 Imports MideVan.ProGeo.Geo
 Imports MideVan.ProGeo.GeoFondSup
 
@@ -157,16 +157,16 @@ Partial Public NotInheritable Class ModIperFond
                              stb.ToString, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
 
     'Verifica a sollevamento:
-    Dim stsle As String = String.Format("SOLLEVAMENTO {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forza, opzt.OpzioniSimbolo))
+    Dim stsle As String = String.Format("SOLLEVAMENTO {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, opzt.OpzioniSimbolo))
     dis.Stili.AttivaStileTesto(m_ste_rti)
     dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0.5, 0.68 * cay), 0.5 * cax, 0.1 * cay, _
                              stsle, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
     If ((m_d.CasTipoVerificaEqu(m_ddi_icas) And ModTipoVerificaEqu.Sollevamento) = ModTipoVerificaEqu.Sollevamento) Then
       ' One builder serves every box, so Length = 0 clears the previous text before each reuse.
       stb.Length = 0
-      stb.AppendFormat("V sta. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquSolNsta(m_ddi_icas, m_ddi_isol), UMisConvenzioni.Tipologia.Forza, opzt.OpzioniNumero))
+      stb.AppendFormat("V sta. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquSolNsta(m_ddi_icas, m_ddi_isol), UMisConvenzioni.Tipologia.Forze, opzt.OpzioniNumero))
       stb.AppendLine()
-      stb.AppendFormat("V upl. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquSolNupl(m_ddi_icas, m_ddi_isol), UMisConvenzioni.Tipologia.Forza, opzt.OpzioniNumero))
+      stb.AppendFormat("V upl. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquSolNupl(m_ddi_icas, m_ddi_isol), UMisConvenzioni.Tipologia.Forze, opzt.OpzioniNumero))
       stb.AppendLine()
       If (SolMargMslvSup) Then
         ' A factor above 100 prints as ">100" to keep the box short. A NO result always prints the
@@ -195,7 +195,7 @@ Partial Public NotInheritable Class ModIperFond
     End If
 
     'Verifica a ribaltamento:
-    Dim stsrb As String = String.Format("RIBALTAMENTO {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Momento, opzt.OpzioniSimbolo))
+    Dim stsrb As String = String.Format("RIBALTAMENTO {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.CoppieEMomenti, opzt.OpzioniSimbolo))
     dis.Stili.AttivaStileTesto(m_ste_rti)
     dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0.5 * cax, 0.68 * cay), 0.5 * cax, 0.1 * cay, _
                              stsrb, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
@@ -205,9 +205,9 @@ Partial Public NotInheritable Class ModIperFond
       If m_d.Fondazione.SottofondoAttivo Then
         stb.Length = 0
         stb.AppendLine("Fondazione:")
-        stb.AppendFormat("M sta. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMsta(m_ddi_icas, m_ddi_isol, False), UMisConvenzioni.Tipologia.Momento, opzt.OpzioniNumero))
+        stb.AppendFormat("M sta. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMsta(m_ddi_icas, m_ddi_isol, False), UMisConvenzioni.Tipologia.CoppieEMomenti, opzt.OpzioniNumero))
         stb.AppendLine()
-        stb.AppendFormat("M rib. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMrib(m_ddi_icas, m_ddi_isol, False), UMisConvenzioni.Tipologia.Momento, opzt.OpzioniNumero))
+        stb.AppendFormat("M rib. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMrib(m_ddi_icas, m_ddi_isol, False), UMisConvenzioni.Tipologia.CoppieEMomenti, opzt.OpzioniNumero))
         stb.AppendLine()
         If (SolMargMribSup) Then
           If (SolMargMribFs.GetValueOrDefault(0) > 100) Then
@@ -225,9 +225,9 @@ Partial Public NotInheritable Class ModIperFond
 
         stb.Length = 0
         stb.AppendLine("Fond.+sott.:")
-        stb.AppendFormat("M sta. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMsta(m_ddi_icas, m_ddi_isol, True), UMisConvenzioni.Tipologia.Momento, opzt.OpzioniNumero))
+        stb.AppendFormat("M sta. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMsta(m_ddi_icas, m_ddi_isol, True), UMisConvenzioni.Tipologia.CoppieEMomenti, opzt.OpzioniNumero))
         stb.AppendLine()
-        stb.AppendFormat("M rib. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMrib(m_ddi_icas, m_ddi_isol, True), UMisConvenzioni.Tipologia.Momento, opzt.OpzioniNumero))
+        stb.AppendFormat("M rib. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMrib(m_ddi_icas, m_ddi_isol, True), UMisConvenzioni.Tipologia.CoppieEMomenti, opzt.OpzioniNumero))
         stb.AppendLine()
         If (SolMargMTribSup) Then
           If (SolMargMTribFs.GetValueOrDefault(0) > 100) Then
@@ -244,9 +244,9 @@ Partial Public NotInheritable Class ModIperFond
                                  stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Riempi, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
       Else
         stb.Length = 0
-        stb.AppendFormat("M sta. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMsta(m_ddi_icas, m_ddi_isol, False), UMisConvenzioni.Tipologia.Momento, opzt.OpzioniNumero))
+        stb.AppendFormat("M sta. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMsta(m_ddi_icas, m_ddi_isol, False), UMisConvenzioni.Tipologia.CoppieEMomenti, opzt.OpzioniNumero))
         stb.AppendLine()
-        stb.AppendFormat("M rib. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMrib(m_ddi_icas, m_ddi_isol, False), UMisConvenzioni.Tipologia.Momento, opzt.OpzioniNumero))
+        stb.AppendFormat("M rib. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMrib(m_ddi_icas, m_ddi_isol, False), UMisConvenzioni.Tipologia.CoppieEMomenti, opzt.OpzioniNumero))
         stb.AppendLine()
         ' This single box prints the factor as it is, with no ">100" cap.
         If (SolMargMribSup) Then
@@ -270,7 +270,7 @@ Partial Public NotInheritable Class ModIperFond
 
 
     'Verifica capacità portante:
-    Dim stpor As String = String.Format("CAP.POR. {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensione, opzt.OpzioniSimbolo))
+    Dim stpor As String = String.Format("CAP.POR. {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, opzt.OpzioniSimbolo))
     dis.Stili.AttivaStileTesto(m_ste_rti)
     dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0, 0.33 * cay), 0.5 * cax, 0.1 * cay, _
                              stpor, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
@@ -284,9 +284,9 @@ Partial Public NotInheritable Class ModIperFond
       ' When m_ddi_cecv is False, the pressures are replaced by the reason taken from SolMargqVer.
       ' Any value not listed reads as "Calcolo non eseguito".
       If (m_ddi_cecv) Then
-        stb.AppendFormat("q app. = {0}", ind.UMConvenzioni.TestoNumero(SolqApp, UMisConvenzioni.Tipologia.Tensione, opzt.OpzioniNumero))
+        stb.AppendFormat("q app. = {0}", ind.UMConvenzioni.TestoNumero(SolqApp, UMisConvenzioni.Tipologia.Tensioni, opzt.OpzioniNumero))
         stb.AppendLine()
-        stb.AppendFormat("q lim. = {0}", ind.UMConvenzioni.TestoNumero(SolqLim, UMisConvenzioni.Tipologia.Tensione, opzt.OpzioniNumero))
+        stb.AppendFormat("q lim. = {0}", ind.UMConvenzioni.TestoNumero(SolqLim, UMisConvenzioni.Tipologia.Tensioni, opzt.OpzioniNumero))
       Else
         Select Case SolMargqVer
           Case InstabilitaFondazione.Trazione
@@ -332,16 +332,16 @@ Partial Public NotInheritable Class ModIperFond
 
 
     'Scorrimento:
-    Dim stscr As String = String.Format("SCORRIMENTO {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forza, opzt.OpzioniSimbolo))
+    Dim stscr As String = String.Format("SCORRIMENTO {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, opzt.OpzioniSimbolo))
     dis.Stili.AttivaStileTesto(m_ste_rti)
     dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0.5 * cax, 0.33 * cay), 0.5 * cax, 0.1 * cay, _
                              stscr, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
     If (m_d.CasTipoVerificaGeo(m_ddi_icas) <> Comportamento.AStato) Then
       stb.Length = 0
       If (m_ddi_cech) Then
-        stb.AppendFormat("H app. = {0}", ind.UMConvenzioni.TestoNumero(SolHApp, UMisConvenzioni.Tipologia.Forza, opzt.OpzioniNumero))
+        stb.AppendFormat("H app. = {0}", ind.UMConvenzioni.TestoNumero(SolHApp, UMisConvenzioni.Tipologia.Forze, opzt.OpzioniNumero))
         stb.AppendLine()
-        stb.AppendFormat("H lim. = {0}", ind.UMConvenzioni.TestoNumero(SolHLim, UMisConvenzioni.Tipologia.Forza, opzt.OpzioniNumero))
+        stb.AppendFormat("H lim. = {0}", ind.UMConvenzioni.TestoNumero(SolHLim, UMisConvenzioni.Tipologia.Forze, opzt.OpzioniNumero))
       Else
         ' When m_ddi_cech is False no H values are shown, but the verdict below is still printed.
         stb.AppendLine("Resistenza a scorrimento indefinita.")

@@ -62,7 +62,7 @@ Partial Public NotInheritable Class ModIperFond
         ' In the summary the headers carry no unit symbol.
         If Not riass Then
             cel.Inserisci(" ")
-            cel.Inserisci(UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, otes.OpzioniSimbolo)
+            cel.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, otes.OpzioniSimbolo)
         End If
         cel = New RelTabCella(rig)
         cel.StileCrea()
@@ -71,7 +71,7 @@ Partial Public NotInheritable Class ModIperFond
         cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
         If Not riass Then
             cel.Inserisci(" ")
-            cel.Inserisci(UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, otes.OpzioniSimbolo)
+            cel.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, otes.OpzioniSimbolo)
         End If
         cel = New RelTabCella(rig)
         cel.StileCrea()
@@ -87,7 +87,7 @@ Partial Public NotInheritable Class ModIperFond
             cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
             If Not riass Then
                 cel.Inserisci(" ")
-                cel.Inserisci(UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, otes.OpzioniSimbolo)
+                cel.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, otes.OpzioniSimbolo)
             End If
             cel = New RelTabCella(rig)
             cel.StileCrea()
@@ -96,7 +96,7 @@ Partial Public NotInheritable Class ModIperFond
             cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
             If Not riass Then
                 cel.Inserisci(" ")
-                cel.Inserisci(UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, otes.OpzioniSimbolo)
+                cel.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, otes.OpzioniSimbolo)
             End If
             cel = New RelTabCella(rig)
             cel.StileCrea()
@@ -128,15 +128,15 @@ Partial Public NotInheritable Class ModIperFond
                             otes.OpzioniNumero.OrdinePredefinito = 1
                             ' The Boolean argument selects the analysis: False for the foundation
                             ' alone, True for foundation plus sub-base.
-                            msta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerRibMsta(isol, False), UMisConvenzioni.Tipologia.Momento, otes.OpzioniNumero)
-                            mrib = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerRibMrib(isol, False), UMisConvenzioni.Tipologia.Momento, otes.OpzioniNumero)
+                            msta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerRibMsta(isol, False), UMisConvenzioni.Tipologia.CoppieEMomenti, otes.OpzioniNumero)
+                            mrib = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerRibMrib(isol, False), UMisConvenzioni.Tipologia.CoppieEMomenti, otes.OpzioniNumero)
                             otes.OpzioniNumero.OrdinePredefinito = 0
                             ok = m_r(ic).DatiFondSupVerEquRett.VerRibOk(isol, False)
                             fs = m_r(ic).DatiFondSupVerEquRett.VerRibFs(isol, False)
                         Case G2d.Forma.Circolare
                             otes.OpzioniNumero.OrdinePredefinito = 1
-                            msta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerRibMsta(isol, False), UMisConvenzioni.Tipologia.Momento, otes.OpzioniNumero)
-                            mrib = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerRibMrib(isol, False), UMisConvenzioni.Tipologia.Momento, otes.OpzioniNumero)
+                            msta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerRibMsta(isol, False), UMisConvenzioni.Tipologia.CoppieEMomenti, otes.OpzioniNumero)
+                            mrib = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerRibMrib(isol, False), UMisConvenzioni.Tipologia.CoppieEMomenti, otes.OpzioniNumero)
                             otes.OpzioniNumero.OrdinePredefinito = 0
                             ok = m_r(ic).DatiFondSupVerEquCirc.VerRibOk(isol, False)
                             fs = m_r(ic).DatiFondSupVerEquCirc.VerRibFs(isol, False)
@@ -175,15 +175,15 @@ Partial Public NotInheritable Class ModIperFond
                         Select Case m_d.FonForma
                             Case G2d.Forma.Rettangolare
                                 otes.OpzioniNumero.OrdinePredefinito = 1
-                                msta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerRibMsta(isol, True), UMisConvenzioni.Tipologia.Momento, otes.OpzioniNumero)
-                                mrib = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerRibMrib(isol, True), UMisConvenzioni.Tipologia.Momento, otes.OpzioniNumero)
+                                msta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerRibMsta(isol, True), UMisConvenzioni.Tipologia.CoppieEMomenti, otes.OpzioniNumero)
+                                mrib = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerRibMrib(isol, True), UMisConvenzioni.Tipologia.CoppieEMomenti, otes.OpzioniNumero)
                                 otes.OpzioniNumero.OrdinePredefinito = 0
                                 ok = m_r(ic).DatiFondSupVerEquRett.VerRibOk(isol, True)
                                 fs = m_r(ic).DatiFondSupVerEquRett.VerRibFs(isol, True)
                             Case G2d.Forma.Circolare
                                 otes.OpzioniNumero.OrdinePredefinito = 1
-                                msta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerRibMsta(isol, True), UMisConvenzioni.Tipologia.Momento, otes.OpzioniNumero)
-                                mrib = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerRibMrib(isol, True), UMisConvenzioni.Tipologia.Momento, otes.OpzioniNumero)
+                                msta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerRibMsta(isol, True), UMisConvenzioni.Tipologia.CoppieEMomenti, otes.OpzioniNumero)
+                                mrib = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerRibMrib(isol, True), UMisConvenzioni.Tipologia.CoppieEMomenti, otes.OpzioniNumero)
                                 otes.OpzioniNumero.OrdinePredefinito = 0
                                 ok = m_r(ic).DatiFondSupVerEquCirc.VerRibOk(isol, True)
                                 fs = m_r(ic).DatiFondSupVerEquCirc.VerRibFs(isol, True)
@@ -249,7 +249,7 @@ Partial Public NotInheritable Class ModIperFond
         cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
         If Not riass Then
             cel.Inserisci(" ")
-            cel.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, otes.OpzioniSimbolo)
+            cel.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, otes.OpzioniSimbolo)
         End If
         cel = New RelTabCella(rig)
         cel.StileCrea()
@@ -258,7 +258,7 @@ Partial Public NotInheritable Class ModIperFond
         cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
         If Not riass Then
             cel.Inserisci(" ")
-            cel.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, otes.OpzioniSimbolo)
+            cel.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, otes.OpzioniSimbolo)
         End If
         cel = New RelTabCella(rig)
         cel.StileCrea()
@@ -280,15 +280,15 @@ Partial Public NotInheritable Class ModIperFond
                     Select Case m_d.FonForma
                         Case G2d.Forma.Rettangolare
                             otes.OpzioniNumero.OrdinePredefinito = 1
-                            nsta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerSolNsta(isol), UMisConvenzioni.Tipologia.Forza, otes.OpzioniNumero)
-                            nupl = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerSolNupl(isol), UMisConvenzioni.Tipologia.Forza, otes.OpzioniNumero)
+                            nsta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerSolNsta(isol), UMisConvenzioni.Tipologia.Forze, otes.OpzioniNumero)
+                            nupl = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquRett.VerSolNupl(isol), UMisConvenzioni.Tipologia.Forze, otes.OpzioniNumero)
                             otes.OpzioniNumero.OrdinePredefinito = 0
                             ok = m_r(ic).DatiFondSupVerEquRett.VerSolOk(isol)
                             fs = m_r(ic).DatiFondSupVerEquRett.VerSolFs(isol)
                         Case G2d.Forma.Circolare
                             otes.OpzioniNumero.OrdinePredefinito = 1
-                            nsta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerSolNsta(isol), UMisConvenzioni.Tipologia.Forza, otes.OpzioniNumero)
-                            nupl = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerSolNupl(isol), UMisConvenzioni.Tipologia.Forza, otes.OpzioniNumero)
+                            nsta = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerSolNsta(isol), UMisConvenzioni.Tipologia.Forze, otes.OpzioniNumero)
+                            nupl = orel.UMConvenzioni.TestoNumero(m_r(ic).DatiFondSupVerEquCirc.VerSolNupl(isol), UMisConvenzioni.Tipologia.Forze, otes.OpzioniNumero)
                             otes.OpzioniNumero.OrdinePredefinito = 0
                             ok = m_r(ic).DatiFondSupVerEquCirc.VerSolOk(isol)
                             fs = m_r(ic).DatiFondSupVerEquCirc.VerSolFs(isol)
@@ -482,7 +482,7 @@ Partial Public NotInheritable Class ModIperFond
             ddc(ic).SismaKhY = m_d(ic).SismaKhY
             ddc(ic).SolPunto = m_d.Fondazione.PuntoSollecitazioni
             'Aggiunge le sollecitazioni
-            If (m_d(ic).TipoVerificaGeo <> Geo.Comportamento.Indefinito) AndAlso ((m_d(ic).TipoVerificaGeo And tc) = tc) Then
+            If (m_d(ic).TipoVerificaGeo <> Geo.Comportamento.Nessuno) AndAlso ((m_d(ic).TipoVerificaGeo And tc) = tc) Then
                 ' Solution names use the same 1-based "case-solution" label as the report tables,
                 ' e.g. ic 0 and isol 2 give "1-3".
                 ddc(ic).SolNumero = m_d(ic).SolNumero
@@ -490,9 +490,9 @@ Partial Public NotInheritable Class ModIperFond
                     'Nome
                     ddc(ic).SolNome(isol) = String.Format("{0}-{1}", ic + 1, isol + 1)
                     'Valore
-                    If tc = Geo.Comportamento.Permanente Then
+                    If tc = Geo.Comportamento.Drenato Then
                         ddc(ic).SolValore(isol) = SollecitazioniTotaliCapPort(ic, isol, True)
-                    ElseIf tc = Geo.Comportamento.Sismico Then
+                    ElseIf tc = Geo.Comportamento.NonDrenato Then
                         ddc(ic).SolValore(isol) = SollecitazioniTotaliCapPort(ic, isol, False)
                     Else
                         ddc(ic).SolValore(isol) = New SdcSestettoSol

@@ -63,7 +63,7 @@ Partial Public NotInheritable Class ModIperFond
       'Genera l'immagine e la inserisce in relazione
       Dim fileImg As String = System.IO.Path.GetTempFileName()
       ImmagineModello(fileImg, System.Drawing.Imaging.ImageFormat.Jpeg,
-                      New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.ModelloCompleto),
+                      New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Tutti),
                       ind.PixelImmagini)
       ' The same maximum is passed as both width and height, so the image fits a square of that
       ' many centimetres.
@@ -79,8 +79,8 @@ Partial Public NotInheritable Class ModIperFond
     'Sondaggio
     Sondaggio = m_d.Stratigrafia.SondaggioVerticale
     'Casi di carico con verificheGEO
-    numerocarichiNonDren = m_d.CasNumeroTipoVerificaGeo(Geo.Comportamento.TerrenoNonDren)
-    numeroCarichiDren = m_d.CasNumeroTipoVerificaGeo(Geo.Comportamento.TerrenoDren)
+    numerocarichiNonDren = m_d.CasNumeroTipoVerificaGeo(Geo.Comportamento.NonDrenato)
+    numeroCarichiDren = m_d.CasNumeroTipoVerificaGeo(Geo.Comportamento.Drenato)
     'Casi di carico con verifiche ribaltamento e sollevamento
     RibIndCase = m_d.CasNumeroTipoVerificaEqu(ModTipoVerificaEqu.Ribaltamento)
     SliIndCase = m_d.CasNumeroTipoVerificaEqu(ModTipoVerificaEqu.Sollevamento)
@@ -102,10 +102,10 @@ Partial Public NotInheritable Class ModIperFond
     ' behaviours that have at least one case, and the method, coefficient and detail sections
     ' read this mask.
     If numerocarichiNonDren > 0 Then
-      TipoComportamento = TipoComportamento Or Geo.Comportamento.TerrenoNonDren
+      TipoComportamento = TipoComportamento Or Geo.Comportamento.NonDrenato
     End If
     If numeroCarichiDren > 0 Then
-      TipoComportamento = TipoComportamento Or Geo.Comportamento.TerrenoDren
+      TipoComportamento = TipoComportamento Or Geo.Comportamento.Drenato
     End If
     '
     Dim TipoEqu As ModTipoVerificaEqu = ModTipoVerificaEqu.Nessuna
@@ -550,13 +550,13 @@ Partial Public NotInheritable Class ModIperFond
     ' checks were requested. In that case both behaviours are described.
     If numerocarichiNonDren > 0 AndAlso numeroCarichiDren <= 0 Then
       'Solo terreno coesivo
-      GeoFondSup.DescrizioneTerreno(Sondaggio, optRel, Geo.Comportamento.TerrenoNonDren)
+      GeoFondSup.DescrizioneTerreno(Sondaggio, optRel, Geo.Comportamento.NonDrenato)
     ElseIf numeroCarichiDren > 0 AndAlso numerocarichiNonDren <= 0 Then
       'Solo terreno non coesivo:
-      GeoFondSup.DescrizioneTerreno(Sondaggio, optRel, Geo.Comportamento.TerrenoDren)
+      GeoFondSup.DescrizioneTerreno(Sondaggio, optRel, Geo.Comportamento.Drenato)
     Else
       'Entrambi.
-      GeoFondSup.DescrizioneTerreno(Sondaggio, optRel, Geo.Comportamento.TerrenoDren Or Geo.Comportamento.TerrenoNonDren)
+      GeoFondSup.DescrizioneTerreno(Sondaggio, optRel, Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato)
     End If
     'Inclinazione del p.c., solo se non nulla
     If m_d.McCapPorInclinazionePianoCampagnaX <> 0 AndAlso
@@ -592,7 +592,7 @@ Partial Public NotInheritable Class ModIperFond
       ' This block runs only when there are undrained cases. The case list is filtered with
       ' TerrenoNonDren and passed with the drained result arrays to RelazioneVerificheDrenate.
       Dim casONoDren As GeoDatiFondSupCasoCarico() =
-          GeneraCasiFondSup(Geo.Comportamento.TerrenoNonDren)
+          GeneraCasiFondSup(Geo.Comportamento.NonDrenato)
       Select Case m_d.FonForma
         Case Forma.Rettangolare
           Dim fond As IGeoFondSupRettangolare = m_d.Fondazione
@@ -636,7 +636,7 @@ Partial Public NotInheritable Class ModIperFond
     'Non drenato
     If numeroCarichiDren > 0 Then
       Dim casODren As GeoDatiFondSupCasoCarico()
-      casODren = GeneraCasiFondSup(Geo.Comportamento.TerrenoDren)
+      casODren = GeneraCasiFondSup(Geo.Comportamento.Drenato)
       Select Case m_d.FonForma
         Case Forma.Rettangolare
           Dim fond As IGeoFondSupRettangolare = m_d.Fondazione

@@ -12,7 +12,7 @@ Imports Dat = MideVan.Base.Data
 Imports Wnd = MideVan.Base.APPWnd
 Imports Dlg = MideVan.Base.APPDialog
 Imports Msg = MideVan.Base.APPMsg
-Imports Md = MideVan.Base.Model
+Imports Md = MideVan.Model
 Imports Geo = MideVan.Base.GEOLib
 Imports G2d = MideVan.Base.G2dLib
 Imports G3d = MideVan.Base.G3dLib
@@ -180,7 +180,7 @@ Partial Public NotInheritable Class ModIperFond
     ElseIf (Not m_d.CasSismaAttivo(icas) AndAlso _
             m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno.Categoria = Geot.GeoClasseTerreno.SUCategoria.Coesivo) Then
       '
-      m_d.CasTipoVerificaGeo(icas) = Geo.Comportamento.UtNonDrenato
+      m_d.CasTipoVerificaGeo(icas) = Geo.Comportamento.NonDrenato
       ' Ribaltamento always applies. Sollevamento is added only when a water table is found at the
       ' centroid depth (FalIndice >= 0).
       If (ifal < 0) Then
@@ -192,7 +192,7 @@ Partial Public NotInheritable Class ModIperFond
       '
     Else
       '
-      m_d.CasTipoVerificaGeo(icas) = Geo.Comportamento.UtDrenato
+      m_d.CasTipoVerificaGeo(icas) = Geo.Comportamento.Drenato
       If (ifal < 0) Then
         m_d.CasTipoVerificaEqu(icas) = ModTipoVerificaEqu.Ribaltamento
       Else

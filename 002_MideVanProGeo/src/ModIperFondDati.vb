@@ -1873,7 +1873,7 @@ Public NotInheritable Class ModIperFondDati
         ' every bit of tv. With tv = Dre, a case set to Dre Or Nondre counts. With tv = Dre Or
         ' Nondre, only cases having both bits count. If Nes had the value zero, the bitwise test
         ' would match every case.
-        If tv = Geo.Comportamento.Nes Then
+        If tv = Geo.Comportamento.Nessuno Then
             For i = 0 To m_cas.Count - 1
                 If m_cas(i).TipoVerificaGeo = tv Then cnt += 1
             Next
@@ -1971,7 +1971,7 @@ Public NotInheritable Class ModIperFondDati
         m_cas(icas).EffettoPesoProprio = ModIperFond.ModTipoEffetto.Sfavorevole
         m_cas(icas).AggiungiPesoProprioFondazione = True
         m_cas(icas).AggiungiPesoProprioSottofondo = True
-        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Dre Or Geo.Comportamento.Nondre
+        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato
         m_cas(icas).TipoVerificaEqu = ModIperFond.ModTipoVerificaEqu.Ribaltamento Or ModIperFond.ModTipoVerificaEqu.Sollevamento
         m_cas(icas).UsaFsAzioni = False
         m_cas(icas).FsAzioni.GammaG1Fav = 1
@@ -2025,9 +2025,9 @@ Public NotInheritable Class ModIperFondDati
         ' In all the NTC 08 SLU presets, sism keeps only the drained bearing check and sets every
         ' action factor to 1.
         If sism Then
-            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Dre
+            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Drenato
         Else
-            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Dre Or Geo.Comportamento.Nondre
+            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato
         End If
         m_cas(icas).TipoVerificaEqu = ModIperFond.ModTipoVerificaEqu.Nessuna
         m_cas(icas).UsaFsAzioni = True
@@ -2083,9 +2083,9 @@ Public NotInheritable Class ModIperFondDati
         m_cas(icas).AggiungiPesoProprioFondazione = True
         m_cas(icas).AggiungiPesoProprioSottofondo = True
         If sism Then
-            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Dre
+            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Drenato
         Else
-            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Dre Or Geo.Comportamento.Nondre
+            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato
         End If
         m_cas(icas).TipoVerificaEqu = ModIperFond.ModTipoVerificaEqu.Nessuna
         m_cas(icas).UsaFsAzioni = True
@@ -2138,9 +2138,9 @@ Public NotInheritable Class ModIperFondDati
         m_cas(icas).AggiungiPesoProprioFondazione = True
         m_cas(icas).AggiungiPesoProprioSottofondo = True
         If sism Then
-            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Dre
+            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Drenato
         Else
-            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Dre Or Geo.Comportamento.Nondre
+            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato
         End If
         m_cas(icas).TipoVerificaEqu = ModIperFond.ModTipoVerificaEqu.Nessuna
         m_cas(icas).UsaFsAzioni = True
@@ -2192,7 +2192,7 @@ Public NotInheritable Class ModIperFondDati
         m_cas(icas).EffettoPesoProprio = ModIperFond.ModTipoEffetto.Favorevole
         m_cas(icas).AggiungiPesoProprioFondazione = True
         m_cas(icas).AggiungiPesoProprioSottofondo = True
-        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nes
+        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nessuno
         m_cas(icas).TipoVerificaEqu = ModIperFond.ModTipoVerificaEqu.Ribaltamento
         m_cas(icas).UsaFsAzioni = True
         If sism Then
@@ -2235,7 +2235,7 @@ Public NotInheritable Class ModIperFondDati
         m_cas(icas).EffettoPesoProprio = ModIperFond.ModTipoEffetto.Favorevole
         m_cas(icas).AggiungiPesoProprioFondazione = True
         m_cas(icas).AggiungiPesoProprioSottofondo = True
-        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nes
+        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nessuno
         m_cas(icas).TipoVerificaEqu = ModIperFond.ModTipoVerificaEqu.Sollevamento
         m_cas(icas).UsaFsAzioni = True
         If sism Then
@@ -2281,7 +2281,7 @@ Public NotInheritable Class ModIperFondDati
         m_cas(icas).EffettoPesoProprio = ModIperFond.ModTipoEffetto.Sfavorevole
         m_cas(icas).AggiungiPesoProprioFondazione = True
         m_cas(icas).AggiungiPesoProprioSottofondo = True
-        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nes
+        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nessuno
         m_cas(icas).TipoVerificaEqu = ModIperFond.ModTipoVerificaEqu.Nessuna
         m_cas(icas).UsaFsAzioni = False
         m_cas(icas).FsAzioni.GammaG1Fav = 1
@@ -2334,9 +2334,9 @@ Public NotInheritable Class ModIperFondDati
         m_cas(icas).AggiungiPesoProprioFondazione = True
         m_cas(icas).AggiungiPesoProprioSottofondo = True
         If sism Then
-            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Dre
+            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Drenato
         Else
-            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Dre Or Geo.Comportamento.Nondre
+            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato
         End If
         ' Unlike the NTC 08 Approach 2 preset, this one enables overturning.
         m_cas(icas).TipoVerificaEqu = ModIperFond.ModTipoVerificaEqu.Ribaltamento
@@ -2427,7 +2427,7 @@ Public NotInheritable Class ModIperFondDati
         m_cas(icas).EffettoPesoProprio = ModIperFond.ModTipoEffetto.Favorevole
         m_cas(icas).AggiungiPesoProprioFondazione = True
         m_cas(icas).AggiungiPesoProprioSottofondo = True
-        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nes
+        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nessuno
         m_cas(icas).TipoVerificaEqu = ModIperFond.ModTipoVerificaEqu.Ribaltamento
         m_cas(icas).UsaFsAzioni = True
         If sism Then
@@ -2487,7 +2487,7 @@ Public NotInheritable Class ModIperFondDati
         m_cas(icas).EffettoPesoProprio = ModIperFond.ModTipoEffetto.Favorevole
         m_cas(icas).AggiungiPesoProprioFondazione = True
         m_cas(icas).AggiungiPesoProprioSottofondo = True
-        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nes
+        m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nessuno
         m_cas(icas).TipoVerificaEqu = ModIperFond.ModTipoVerificaEqu.Sollevamento
         m_cas(icas).UsaFsAzioni = True
         If sism Then
@@ -2549,9 +2549,9 @@ Public NotInheritable Class ModIperFondDati
         m_cas(icas).AggiungiPesoProprioFondazione = True
         m_cas(icas).AggiungiPesoProprioSottofondo = True
         If sism Then
-            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Dre
+            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Drenato
         Else
-            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nes
+            m_cas(icas).TipoVerificaGeo = Geo.Comportamento.Nessuno
         End If
         m_cas(icas).TipoVerificaEqu = ModIperFond.ModTipoVerificaEqu.Nessuna
         m_cas(icas).UsaFsAzioni = False

@@ -352,11 +352,11 @@ Public NotInheritable Class ModIperFondRisultati
     ''' </summary>
     Public Function VerCapPorTutteSuperate(ByVal i As Integer) As Boolean
         For isol As Integer = 0 To m_d.CasSolNumero(i) - 1
-            If (m_d.CasTipoVerificaGeo(i) And ModIperFond.ModTipoVerificaGeo.CapPortDrenata) = ModIperFond.ModTipoVerificaGeo.CapPortDrenata Then
+            If (m_d.CasTipoVerificaGeo(i) And Geo.Comportamento.Drenato) = Geo.Comportamento.Drenato Then
                 If VerCapPorInstabile(i, isol, False) Then Return False
                 If Not VerCapPorSuperata(i, isol, False) Then Return False
             End If
-            If (m_d.CasTipoVerificaGeo(i) And ModIperFond.ModTipoVerificaGeo.CapPortNonDrenata) = ModIperFond.ModTipoVerificaGeo.CapPortNonDrenata Then
+            If (m_d.CasTipoVerificaGeo(i) And Geo.Comportamento.NonDrenato) = Geo.Comportamento.NonDrenato Then
                 If VerCapPorInstabile(i, isol, True) Then Return False
                 If Not VerCapPorSuperata(i, isol, True) Then Return False
             End If
@@ -529,10 +529,10 @@ Public NotInheritable Class ModIperFondRisultati
     ''' </summary>
     Public Function VerResScoTutteSuperate(ByVal i As Integer) As Boolean
         For isol As Integer = 0 To m_d.CasSolNumero(i) - 1
-            If (m_d.CasTipoVerificaGeo(i) And ModIperFond.ModTipoVerificaGeo.CapPortDrenata) = ModIperFond.ModTipoVerificaGeo.CapPortDrenata Then
+            If (m_d.CasTipoVerificaGeo(i) And Geo.Comportamento.Drenato) = Geo.Comportamento.Drenato Then
                 If Not VerResScoSuperata(i, isol, False) Then Return False
             End If
-            If (m_d.CasTipoVerificaGeo(i) And ModIperFond.ModTipoVerificaGeo.CapPortNonDrenata) = ModIperFond.ModTipoVerificaGeo.CapPortNonDrenata Then
+            If (m_d.CasTipoVerificaGeo(i) And Geo.Comportamento.NonDrenato) = Geo.Comportamento.NonDrenato Then
                 If Not VerResScoSuperata(i, isol, True) Then Return False
             End If
         Next

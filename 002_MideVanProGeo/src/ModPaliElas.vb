@@ -579,7 +579,7 @@ Public NotInheritable Class ModPaliElas
       ' into it and then passed to the report by that path.
       Dim fileimm As String = IO.Path.GetTempFileName()
       Me.ImmagineModello(fileimm, Drawing.Imaging.ImageFormat.Jpeg, _
-                         New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Principali), _
+                         New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Modello Or Model.IndicazioniDisegno.ElementiDisegno.Risultati), _
                          ind.PixelImmagini)
       Dim imm As New RelEImmagine(fileimm, RelImmagine.RelImgFormato.Jpeg, _
                                   RelStileImm.RelDimImmagine.GrMax3, _
@@ -611,9 +611,9 @@ Public NotInheritable Class ModPaliElas
     par = New RelEParagrafo(rel)
     par.Inserisci("La fondazione collegante le teste dei pali, considerata infinitamente rigida, ha una " & _
                   "larghezza di ")
-    par.Inserisci(Me.m_d.FonLar, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef)
+    par.Inserisci(Me.m_d.FonLar, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef)
     par.Inserisci(", ed ha il punto medio alla coordinata x = ")
-    par.Inserisci(Me.m_d.FonX0, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef)
+    par.Inserisci(Me.m_d.FonX0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef)
     par.Inserisci(".")
 
     ' Pali
@@ -633,17 +633,17 @@ Public NotInheritable Class ModPaliElas
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("Coordinata x ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("Diametro ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("Lunghezza ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
@@ -653,7 +653,7 @@ Public NotInheritable Class ModPaliElas
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("E ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
@@ -663,15 +663,15 @@ Public NotInheritable Class ModPaliElas
       cel = New RelTabCella(rig)
       cel.Inserisci("Palo " & (i + 1).ToString())
       cel = New RelTabCella(rig)
-      cel.Inserisci(Me.m_d(i).X0, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniNumero)
+      cel.Inserisci(Me.m_d(i).X0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
-      cel.Inserisci(Me.m_d(i).Diametro, UMisConvenzioni.Tipologia.Spessore, ind.UMConvenzioni, ef.OpzioniNumero)
+      cel.Inserisci(Me.m_d(i).Diametro, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
-      cel.Inserisci(Me.m_d(i).Lunghezza, UMisConvenzioni.Tipologia.Spessore, ind.UMConvenzioni, ef.OpzioniNumero)
+      cel.Inserisci(Me.m_d(i).Lunghezza, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
       cel.Inserisci(Me.m_d(i).Inclinazione, UMis.UMisGrandezza.AngoloPiano, ind.UMSistema, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
-      cel.Inserisci(Me.m_d(i).ModEl, UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, ef.OpzioniNumero)
+      cel.Inserisci(Me.m_d(i).ModEl, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
       If Not (Me.m_d(i).Incernierato) Then
         cel.Inserisci("incastro")
@@ -688,12 +688,12 @@ Public NotInheritable Class ModPaliElas
     ' that varies linearly with depth.
     If Me.m_d.TerDeltaModG = 0 Then
       par.Inserisci(" costante G = ")
-      par.Inserisci(Me.m_d.TerModG, UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, ef)
+      par.Inserisci(Me.m_d.TerModG, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, ef)
     Else
       par.Inserisci(" variabile con l'approfondimento secondo la relazione G = ")
-      par.Inserisci(Me.m_d.TerModG, UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, ef)
+      par.Inserisci(Me.m_d.TerModG, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, ef)
       par.Inserisci(" + ")
-      par.Inserisci(Me.m_d.TerDeltaModG, UMisConvenzioni.Tipologia.TensionePeso, ind.UMConvenzioni, ef)
+      par.Inserisci(Me.m_d.TerDeltaModG, UMisConvenzioni.Tipologia.CoefficientiDiWinkler, ind.UMConvenzioni, ef)
       par.Inserisci(" z")
     End If
     par.Inserisci(", e da un coefficiente di Poisson ")
@@ -708,7 +708,7 @@ Public NotInheritable Class ModPaliElas
     par = New RelEParagrafo(rel)
     par.Inserisci("Il calcolo è stato eseguito considerando le seguenti condizioni di carico applicate " & _
                   "alla fondazione, nel punto di coordinata x = ")
-    par.Inserisci(Me.m_d.SolX0, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef)
+    par.Inserisci(Me.m_d.SolX0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef)
     par.Inserisci(": ")
 
     tab = New RelETabella(rel)
@@ -725,17 +725,17 @@ Public NotInheritable Class ModPaliElas
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("N ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("T ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("M ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, ef.OpzioniSimbolo)
     For i As Integer = 0 To Me.m_d.SolNumero - 1
       rig = New RelTabRiga(tab)
       cel = New RelTabCella(rig)
@@ -743,11 +743,11 @@ Public NotInheritable Class ModPaliElas
       cel = New RelTabCella(rig)
       cel.Inserisci(Me.m_d.SolNome(i))
       cel = New RelTabCella(rig)
-      cel.Inserisci(Me.m_d.SolN(i), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+      cel.Inserisci(Me.m_d.SolN(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
-      cel.Inserisci(Me.m_d.SolT(i), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+      cel.Inserisci(Me.m_d.SolT(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
-      cel.Inserisci(Me.m_d.SolM(i), UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, ef.OpzioniNumero)
+      cel.Inserisci(Me.m_d.SolM(i), UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, ef.OpzioniNumero)
     Next
     par = New RelEParagrafo(rel)
     par.Inserisci(" Lo sforzo normale N è considerato positivo se agente verso l'alto, " & _
@@ -765,12 +765,12 @@ Public NotInheritable Class ModPaliElas
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("Lunghezza critica ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("Lunghezza attiva ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     For i As Integer = 0 To Me.m_d.PalNumero - 1
       rig = New RelTabRiga(tab)
       cel = New RelTabCella(rig)
@@ -779,10 +779,10 @@ Public NotInheritable Class ModPaliElas
       ' modulus and from the soil data; they are not kept in the results.
       Dim lc As Double = Geo.PaloRandolphLc(Me.m_d(i).Diametro, Me.m_d(i).ModEl, Me.m_d.TerModG, Me.m_d.TerDeltaModG, Me.m_d.TerCoeffPoisson)
       cel = New RelTabCella(rig)
-      cel.Inserisci(lc, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniNumero)
+      cel.Inserisci(lc, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniNumero)
       Dim la As Double = Geo.PaloFlemingLa(Me.m_d(i).Diametro, Me.m_d(i).ModEl, Me.m_d.TerModG, Me.m_d.TerDeltaModG)
       cel = New RelTabCella(rig)
-      cel.Inserisci(la, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniNumero)
+      cel.Inserisci(la, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniNumero)
     Next
     par = New RelEParagrafo(rel)
     par.Inserisci("La seguente tabella rappresenta la matrice di rigidezza globale della palificata.")
@@ -846,7 +846,7 @@ Public NotInheritable Class ModPaliElas
     tit = New RelETitolo("Spostamenti.", 3, rel)
     par = New RelEParagrafo(rel)
     par.Inserisci("Lo spostamento rigido della fondazione, con riferimento al punto di coordinata x = ")
-    par.Inserisci(Me.m_d.FonX0, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef)
+    par.Inserisci(Me.m_d.FonX0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef)
     par.Inserisci(", è definito dalle seguenti componenti: ")
     tab = New RelETabella(rel)
     rig = New RelTabRiga(tab)
@@ -858,12 +858,12 @@ Public NotInheritable Class ModPaliElas
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("u ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("v ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
@@ -880,9 +880,9 @@ Public NotInheritable Class ModPaliElas
       ' Translations use OrdineBase -2 and the rotation uses -5. The value is set back to -2
       ' after each row because ef is also used by the tables that follow.
       ef.OpzioniNumero.OrdineBase = -2
-      cel.Inserisci(ris.U, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniNumero)
+      cel.Inserisci(ris.U, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
-      cel.Inserisci(ris.V, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, ef.OpzioniNumero)
+      cel.Inserisci(ris.V, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
       ef.OpzioniNumero.OrdineBase = -5
       ' Rot is in radians and is converted to degrees for the angle column.
@@ -910,17 +910,17 @@ Public NotInheritable Class ModPaliElas
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("N ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("T ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("M ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, ef.OpzioniSimbolo)
     Dim nor As Double
     Dim tag As Double
     Dim mom As Double
@@ -935,11 +935,11 @@ Public NotInheritable Class ModPaliElas
         ' SollPalo takes V before U, the same order in which the displacements were solved.
         Me.m_r.SollPalo(i, ris.V, ris.U, ris.Rot, nor, tag, mom)
         cel = New RelTabCella(rig)
-        cel.Inserisci(nor, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+        cel.Inserisci(nor, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
         cel = New RelTabCella(rig)
-        cel.Inserisci(tag, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+        cel.Inserisci(tag, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
         cel = New RelTabCella(rig)
-        cel.Inserisci(mom, UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, ef.OpzioniNumero)
+        cel.Inserisci(mom, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, ef.OpzioniNumero)
       Next
     Next
     tit = New RelETitolo("Sollecitazioni massime in testa ai pali.", 3, rel)
@@ -957,17 +957,17 @@ Public NotInheritable Class ModPaliElas
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("Nx ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("Ty ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("Mz ")
-    cel.Inserisci(UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
@@ -987,11 +987,11 @@ Public NotInheritable Class ModPaliElas
     cel = New RelTabCella(rig)
     cel.Inserisci("Nx +")
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
     cel.Inserisci((ipal + 1).ToString())
     cel = New RelTabCella(rig)
@@ -1001,11 +1001,11 @@ Public NotInheritable Class ModPaliElas
     cel = New RelTabCella(rig)
     cel.Inserisci("Nx -")
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
     cel.Inserisci((ipal + 1).ToString())
     cel = New RelTabCella(rig)
@@ -1016,11 +1016,11 @@ Public NotInheritable Class ModPaliElas
     cel = New RelTabCella(rig)
     cel.Inserisci("Ty +")
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
     cel.Inserisci((ipal + 1).ToString())
     cel = New RelTabCella(rig)
@@ -1030,11 +1030,11 @@ Public NotInheritable Class ModPaliElas
     cel = New RelTabCella(rig)
     cel.Inserisci("Ty -")
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
     cel.Inserisci((ipal + 1).ToString())
     cel = New RelTabCella(rig)
@@ -1045,11 +1045,11 @@ Public NotInheritable Class ModPaliElas
     cel = New RelTabCella(rig)
     cel.Inserisci("Mz +")
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
     cel.Inserisci((ipal + 1).ToString())
     cel = New RelTabCella(rig)
@@ -1059,11 +1059,11 @@ Public NotInheritable Class ModPaliElas
     cel = New RelTabCella(rig)
     cel.Inserisci("Mz -")
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Nor, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Tag, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
-    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, ef.OpzioniNumero)
+    cel.Inserisci(ter.Mom, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, ef.OpzioniNumero)
     cel = New RelTabCella(rig)
     cel.Inserisci((ipal + 1).ToString())
     cel = New RelTabCella(rig)

@@ -382,19 +382,19 @@ Public NotInheritable Class ModPaliElasRisultati
 		' A min ÷ max range is printed only with more than one combination; with one
 		' combination min equals max, so a single value is shown.
 		If m_ris.Count > 1 Then
-			sFormat.Append(ind.UMConvenzioni.TestoMisura(umin, UMisConvenzioni.Tipologia.Spostamento, opt))
+			sFormat.Append(ind.UMConvenzioni.TestoMisura(umin, UMisConvenzioni.Tipologia.Lunghezze, opt))
 			sFormat.Append(" ÷ ")
 		End If
-		sFormat.Append(ind.UMConvenzioni.TestoMisura(umax, UMisConvenzioni.Tipologia.Spostamento, opt))
+		sFormat.Append(ind.UMConvenzioni.TestoMisura(umax, UMisConvenzioni.Tipologia.Lunghezze, opt))
 		tit(0) = sFormat.ToString
 
 		sFormat.Length = 0
 		sFormat.Append("Spostamento z: ")
 		If m_ris.Count > 1 Then
-			sFormat.Append(ind.UMConvenzioni.TestoMisura(vmin, UMisConvenzioni.Tipologia.Spostamento, opt))
+			sFormat.Append(ind.UMConvenzioni.TestoMisura(vmin, UMisConvenzioni.Tipologia.Lunghezze, opt))
 			sFormat.Append(" ÷ ")
 		End If
-		sFormat.Append(ind.UMConvenzioni.TestoMisura(vmax, UMisConvenzioni.Tipologia.Spostamento, opt))
+		sFormat.Append(ind.UMConvenzioni.TestoMisura(vmax, UMisConvenzioni.Tipologia.Lunghezze, opt))
 		tit(1) = sFormat.ToString
 
 		sFormat.Length = 0
@@ -433,28 +433,28 @@ Public NotInheritable Class ModPaliElasRisultati
 			If m_ris.Count > 1 Then
 				' The min side uses TestoNumero (number only) and the max side TestoMisura, so
 				' the unit is printed once, after the range.
-				sFormat.Append(ind.UMConvenzioni.TestoNumero(nmin, UMisConvenzioni.Tipologia.Sforzo, opt.OpzioniNumero))
+				sFormat.Append(ind.UMConvenzioni.TestoNumero(nmin, UMisConvenzioni.Tipologia.Forze, opt.OpzioniNumero))
 				sFormat.Append(" ÷ ")
 			End If
-			sFormat.Append(ind.UMConvenzioni.TestoMisura(nmax, UMisConvenzioni.Tipologia.Sforzo, opt))
+			sFormat.Append(ind.UMConvenzioni.TestoMisura(nmax, UMisConvenzioni.Tipologia.Forze, opt))
 			tit(4 + 4 * i + 1) = sFormat.ToString
 
 			sFormat.Length = 0
 			sFormat.Append("  T = ")
 			If m_ris.Count > 1 Then
-				sFormat.Append(ind.UMConvenzioni.TestoNumero(tmin, UMisConvenzioni.Tipologia.Sforzo, opt.OpzioniNumero))
+				sFormat.Append(ind.UMConvenzioni.TestoNumero(tmin, UMisConvenzioni.Tipologia.Forze, opt.OpzioniNumero))
 				sFormat.Append(" ÷ ")
 			End If
-			sFormat.Append(ind.UMConvenzioni.TestoMisura(tmax, UMisConvenzioni.Tipologia.Sforzo, opt))
+			sFormat.Append(ind.UMConvenzioni.TestoMisura(tmax, UMisConvenzioni.Tipologia.Forze, opt))
 			tit(4 + 4 * i + 2) = sFormat.ToString
 
 			sFormat.Length = 0
 			sFormat.Append("  M = ")
 			If m_ris.Count > 1 Then
-				sFormat.Append(ind.UMConvenzioni.TestoNumero(omin, UMisConvenzioni.Tipologia.Momento, opt.OpzioniNumero))
+				sFormat.Append(ind.UMConvenzioni.TestoNumero(omin, UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniNumero))
 				sFormat.Append(" ÷ ")
 			End If
-			sFormat.Append(ind.UMConvenzioni.TestoMisura(omax, UMisConvenzioni.Tipologia.Momento, opt))
+			sFormat.Append(ind.UMConvenzioni.TestoMisura(omax, UMisConvenzioni.Tipologia.CoppieEMomenti, opt))
 			tit(4 + 4 * i + 3) = sFormat.ToString
 		Next
 
@@ -477,22 +477,22 @@ Public NotInheritable Class ModPaliElasRisultati
 		sFormat.Append(i + 1)
 		sFormat.Append(": N = ")
 		If m_ris.Count > 1 Then
-			sFormat.Append(ind.UMConvenzioni.TestoNumero(nmin, UMisConvenzioni.Tipologia.Sforzo, opt.OpzioniNumero))
+			sFormat.Append(ind.UMConvenzioni.TestoNumero(nmin, UMisConvenzioni.Tipologia.Forze, opt.OpzioniNumero))
 			sFormat.Append(" ÷ ")
 		End If
-		sFormat.Append(ind.UMConvenzioni.TestoMisura(nmax, UMisConvenzioni.Tipologia.Sforzo, opt))
+		sFormat.Append(ind.UMConvenzioni.TestoMisura(nmax, UMisConvenzioni.Tipologia.Forze, opt))
 		sFormat.Append(", T = ")
 		If m_ris.Count > 1 Then
-			sFormat.Append(ind.UMConvenzioni.TestoNumero(tmin, UMisConvenzioni.Tipologia.Sforzo, opt.OpzioniNumero))
+			sFormat.Append(ind.UMConvenzioni.TestoNumero(tmin, UMisConvenzioni.Tipologia.Forze, opt.OpzioniNumero))
 			sFormat.Append(" ÷ ")
 		End If
-		sFormat.Append(ind.UMConvenzioni.TestoMisura(tmax, UMisConvenzioni.Tipologia.Sforzo, opt))
+		sFormat.Append(ind.UMConvenzioni.TestoMisura(tmax, UMisConvenzioni.Tipologia.Forze, opt))
 		sFormat.Append(", M = ")
 		If m_ris.Count > 1 Then
-			sFormat.Append(ind.UMConvenzioni.TestoNumero(omin, UMisConvenzioni.Tipologia.Momento, opt.OpzioniNumero))
+			sFormat.Append(ind.UMConvenzioni.TestoNumero(omin, UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniNumero))
 			sFormat.Append(" ÷ ")
 		End If
-		sFormat.Append(ind.UMConvenzioni.TestoMisura(omax, UMisConvenzioni.Tipologia.Momento, opt))
+		sFormat.Append(ind.UMConvenzioni.TestoMisura(omax, UMisConvenzioni.Tipologia.CoppieEMomenti, opt))
 
 		Return sFormat.ToString
 

@@ -2062,31 +2062,31 @@ Imports System.Xml
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("x ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("y ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("z ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("D ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("L ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
@@ -2108,7 +2108,7 @@ Imports System.Xml
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("E ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
@@ -2130,19 +2130,19 @@ Imports System.Xml
             d.Inserisci("Palo " & (i + 1).ToString)
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d(i).x0, UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d(i).x0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d(i).y0, UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d(i).y0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d(i).z0, UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d(i).z0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d(i).Diametro, UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d(i).Diametro, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d(i).Lunghezza, UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d(i).Lunghezza, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
             d.Inserisci(m_d(i).Beta, UMisGrandezza.AngoloPiano, ind.UMSistema, tab_sol.OpzioniNumero)
@@ -2151,7 +2151,7 @@ Imports System.Xml
             d.Inserisci(m_d(i).Teta, UMisGrandezza.AngoloPiano, ind.UMSistema, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d(i).ModEl, UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d(i).ModEl, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
             d.Inserisci(String.Format("{0:N2}", m_d(i).CoeffPoisson))
@@ -2174,14 +2174,14 @@ Imports System.Xml
         ' small, prints the linear law G = G0 + ΔG · z.
         If m_d.TerDeltaModG = 0 Then
             p.Inserisci(" costante G = ")
-            p.Inserisci(m_d.TerModG, UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, tab_sol)
+            p.Inserisci(m_d.TerModG, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, tab_sol)
         Else
             p.Inserisci(" variabile con l'approfondimento secondo la relazione G = ")
-            p.Inserisci(m_d.TerModG, UMisConvenzioni.Tipologia.Tensione, ind.UMConvenzioni, tab_sol)
+            p.Inserisci(m_d.TerModG, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, tab_sol)
             p.Inserisci(" + ")
             ' The gradient is shown as a stress per unit length (IncliLineare), matching the z
             ' it multiplies.
-            p.Inserisci(m_d.TerDeltaModG, UMisConvenzioni.Tipologia.IncliLineare, ind.UMConvenzioni, tab_sol)
+            p.Inserisci(m_d.TerDeltaModG, UMisConvenzioni.Tipologia.CoefficientiDiWinkler, ind.UMConvenzioni, tab_sol)
             p.Inserisci(" z")
         End If
         p.Inserisci(", e da un coefficiente di Poisson ")
@@ -2196,11 +2196,11 @@ Imports System.Xml
         tit = New RelETitolo("Parametri del calcolo.", 3, rel)
         p = New RelEParagrafo(rel)
         p.Inserisci("Il calcolo è stato eseguito considerando le seguenti condizioni di carico applicate alla fondazione, nel punto di coordinate x,y,z = ")
-        p.Inserisci(m_d.SolX0, UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol)
+        p.Inserisci(m_d.SolX0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol)
         p.Inserisci(",")
-        p.Inserisci(m_d.SolY0, UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol)
+        p.Inserisci(m_d.SolY0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol)
         p.Inserisci(",")
-        p.Inserisci(m_d.SolZ0, UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol)
+        p.Inserisci(m_d.SolZ0, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol)
         p.Inserisci(":")
 
         s = New RelETabella(rel)
@@ -2220,37 +2220,37 @@ Imports System.Xml
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Nz ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Tx ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Ty ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Mx ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("My ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Mz ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         For i = 0 To m_d.SolNumero - 1
             r = New RelTabRiga(s)
@@ -2262,22 +2262,22 @@ Imports System.Xml
             d.Inserisci(m_d.SolNome(i))
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d.SolNz(i), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d.SolNz(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d.SolTx(i), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d.SolTx(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d.SolTy(i), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d.SolTy(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d.SolMx(i), UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d.SolMx(i), UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d.SolMy(i), UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d.SolMy(i), UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             d = New RelTabCella(r)
-            d.Inserisci(m_d.SolMz(i), UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_d.SolMz(i), UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
         Next
 
         p = New RelEParagrafo(rel)
@@ -2298,13 +2298,13 @@ Imports System.Xml
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Lunghezza critica ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Lunghezza attiva ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         Dim lcr, laz As Double
         For i = 0 To m_d.PalNumero - 1
@@ -2317,13 +2317,13 @@ Imports System.Xml
             ' ΔG and ν.
             lcr = Geo.PaloRandolphLc(m_d(i).Diametro, m_d(i).ModEl, m_d.TerModG, m_d.TerDeltaModG, m_d.TerCoeffPoisson)
             d = New RelTabCella(r)
-            d.Inserisci(lcr, UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(lcr, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
             ' Active length of the pile. Unlike the critical length, it does not use the
             ' soil's Poisson's ratio.
             laz = Geo.PaloFlemingLa(m_d(i).Diametro, m_d(i).ModEl, m_d.TerModG, m_d.TerDeltaModG)
             d = New RelTabCella(r)
-            d.Inserisci(laz, UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(laz, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
         Next
 
         ' descrive la rigidezza della struttura
@@ -2542,19 +2542,19 @@ Imports System.Xml
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("u ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("v ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("w ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
@@ -2590,11 +2590,11 @@ Imports System.Xml
             d = New RelTabCella(r)
             d.Inserisci((i + 1).ToString)
             d = New RelTabCella(r)
-            d.Inserisci(m_r.SpostU(i), UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_r.SpostU(i), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
             d = New RelTabCella(r)
-            d.Inserisci(m_r.SpostV(i), UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_r.SpostV(i), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
             d = New RelTabCella(r)
-            d.Inserisci(m_r.SpostW(i), UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+            d.Inserisci(m_r.SpostW(i), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
             tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.AlNumeroDiCifreSignificative
             tab_sol.OpzioniNumero.OrdineBase = -3
 
@@ -2630,55 +2630,55 @@ Imports System.Xml
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Tx ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Ty ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Nz ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Mx ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("My ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Mz ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("u ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("v ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("w ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
@@ -2728,32 +2728,32 @@ Imports System.Xml
                 d = New RelTabCella(r)
                 ' Pile-head results are in the pile's local solver order. Tx is ss(2), Ty is
                 ' ss(1), and Nz is -ss(0), so local index 0 runs along the negative pile axis.
-                d.Inserisci(ss(2), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+                d.Inserisci(ss(2), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
                 d = New RelTabCella(r)
-                d.Inserisci(ss(1), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+                d.Inserisci(ss(1), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
                 d = New RelTabCella(r)
                 ' Axial force and axial displacement are both negated from index 0, so they
                 ' follow the local z sign used in the headers.
-                d.Inserisci(-ss(0), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+                d.Inserisci(-ss(0), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
                 d = New RelTabCella(r)
-                d.Inserisci(ss(5), UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+                d.Inserisci(ss(5), UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
                 d = New RelTabCella(r)
-                d.Inserisci(ss(4), UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+                d.Inserisci(ss(4), UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
                 d = New RelTabCella(r)
                 ' Moments follow the same remapping: Mx = ss(5), My = ss(4), Mz = -ss(3).
-                d.Inserisci(-ss(3), UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+                d.Inserisci(-ss(3), UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
                 tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.AlNumeroDiCifreSignificative
                 tab_sol.OpzioniNumero.OrdineBase = -3
 
                 d = New RelTabCella(r)
-                d.Inserisci(sp(2), UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+                d.Inserisci(sp(2), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
                 d = New RelTabCella(r)
-                d.Inserisci(sp(1), UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+                d.Inserisci(sp(1), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
                 d = New RelTabCella(r)
                 ' Displacements take the same index map and signs as the forces, so each
                 ' column pairs with its force.
-                d.Inserisci(-sp(0), UMisConvenzioni.Tipologia.Posizione, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+                d.Inserisci(-sp(0), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
                 d = New RelTabCella(r)
                 ' Local rotations are converted from radians to degrees the same way as the
                 ' foundation rotations.
@@ -2782,37 +2782,37 @@ Imports System.Xml
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Tx ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Ty ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Nz ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Mx ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("My ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
         d.Inserisci("Mz ")
-        d.Inserisci(UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
+        d.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
@@ -2835,22 +2835,22 @@ Imports System.Xml
         d.Inserisci("Tx +")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         ' i and j are given to SestettoMax and then shown under Palo and Cond. They are
         ' expected to come back as the 0-based indices of the sestetto found, and are printed
@@ -2870,22 +2870,22 @@ Imports System.Xml
         d.Inserisci("Tx -")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
         d.Inserisci((i + 1).ToString)
@@ -2901,22 +2901,22 @@ Imports System.Xml
         d.Inserisci("Ty +")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
         d.Inserisci((i + 1).ToString)
@@ -2932,22 +2932,22 @@ Imports System.Xml
         d.Inserisci("Ty -")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
         d.Inserisci((i + 1).ToString)
@@ -2963,22 +2963,22 @@ Imports System.Xml
         d.Inserisci("Nz +")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
         d.Inserisci((i + 1).ToString)
@@ -2994,22 +2994,22 @@ Imports System.Xml
         d.Inserisci("Nz -")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
         d.Inserisci((i + 1).ToString)
@@ -3025,22 +3025,22 @@ Imports System.Xml
         d.Inserisci("Mx +")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
         d.Inserisci((i + 1).ToString)
@@ -3056,22 +3056,22 @@ Imports System.Xml
         d.Inserisci("Mx -")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
         d.Inserisci((i + 1).ToString)
@@ -3087,22 +3087,22 @@ Imports System.Xml
         d.Inserisci("My +")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
         d.Inserisci((i + 1).ToString)
@@ -3118,22 +3118,22 @@ Imports System.Xml
         d.Inserisci("My -")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
         d.Inserisci((i + 1).ToString)
@@ -3149,22 +3149,22 @@ Imports System.Xml
         d.Inserisci("Mz +")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
         d.Inserisci((i + 1).ToString)
@@ -3180,22 +3180,22 @@ Imports System.Xml
         d.Inserisci("Mz -")
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorX, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorY, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.NorZ, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
-        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.Coppia, ind.UMConvenzioni, tab_sol.OpzioniNumero)
+        d.Inserisci(sesr.MomZ, UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
         d = New RelTabCella(r)
         d.Inserisci((i + 1).ToString)

@@ -198,7 +198,7 @@ Public NotInheritable Class ModPaliSolOpzioni
 
 #Region "Implementazione di ModPoz"
 
-    Protected Overrides Sub EseguiControllo(ByVal aee As Err.IErrAscoltatoreEsteso)
+    Protected Overrides Sub EseguiControllo(ByVal aee As IErrAscoltatoreEsteso)
         ' Zero is rejected as well as negative values, since a coefficient of zero would give
         ' strokes, texts or arrows of no size.
         If m_dis_pltr <= 0.0# Then
@@ -241,7 +241,7 @@ Public NotInheritable Class ModPaliSolOpzioni
         m_dis_rct = Color.Black
     End Sub
 
-    Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As Err.IErrAscoltatoreEsteso)
+    Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
         ' The checks compare the highest index present, so at least Double indices up to 6 and
         ' Color indices up to 5 are expected.
         If prm.IndiceMax(PrmParametro.TipoParametro.Double) < 6 Then
@@ -271,7 +271,7 @@ Public NotInheritable Class ModPaliSolOpzioni
         m_dis_rct = prm.ParColor(5)
     End Sub
 
-    Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As Err.IErrAscoltatoreEsteso)
+    Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
         If prm.IndiceMax(PrmParametro.TipoParametro.Double) < 6 Then
             aee.Errore("Numero di parametri ""Double"" insufficiente.")
         End If

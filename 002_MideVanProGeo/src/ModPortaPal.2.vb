@@ -132,28 +132,28 @@ Partial Public NotInheritable Class ModPortaPal
                sb.AppendLine()
 
                sb.Append("Qsc ")
-               sb.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniSimbolo))
+               sb.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniSimbolo))
                sb.Append(" = ")
                ' When the two ends are equal, one number is printed; otherwise the text reads "a ÷
                ' b".
                If qs <> hmax Then
-                  sb.Append(ind.UMConvenzioni.TestoNumero(qs, UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniNumero))
+                  sb.Append(ind.UMConvenzioni.TestoNumero(qs, UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniNumero))
                   sb.Append(" ÷ ")
-                  sb.Append(ind.UMConvenzioni.TestoNumero(hmax, UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniNumero))
+                  sb.Append(ind.UMConvenzioni.TestoNumero(hmax, UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniNumero))
                Else
-                  sb.Append(ind.UMConvenzioni.TestoNumero(qs, UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniNumero))
+                  sb.Append(ind.UMConvenzioni.TestoNumero(qs, UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniNumero))
                End If
                sb.AppendLine()
 
                sb.Append("Qst ")
-               sb.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniSimbolo))
+               sb.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniSimbolo))
                sb.Append(" = ")
                If zz <> qb Then
-                  sb.Append(ind.UMConvenzioni.TestoNumero(zz, UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniNumero))
+                  sb.Append(ind.UMConvenzioni.TestoNumero(zz, UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniNumero))
                   sb.Append(" ÷ ")
-                  sb.Append(ind.UMConvenzioni.TestoNumero(qb, UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniNumero))
+                  sb.Append(ind.UMConvenzioni.TestoNumero(qb, UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniNumero))
                Else
-                  sb.Append(ind.UMConvenzioni.TestoNumero(zz, UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniNumero))
+                  sb.Append(ind.UMConvenzioni.TestoNumero(zz, UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniNumero))
                End If
             End If
             s1 = sb.ToString()
@@ -169,14 +169,14 @@ Partial Public NotInheritable Class ModPortaPal
                sb.Append(.MetodiQb(i).NomiMetodiAttivi)
                sb.AppendLine()
                sb.Append("Qbc ")
-               sb.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniSimbolo))
+               sb.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniSimbolo))
                sb.Append(" = ")
                If qs <> qb Then
-                  sb.Append(ind.UMConvenzioni.TestoNumero(qs, UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniNumero))
+                  sb.Append(ind.UMConvenzioni.TestoNumero(qs, UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniNumero))
                   sb.Append(" ÷ ")
-                  sb.Append(ind.UMConvenzioni.TestoNumero(qb, UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniNumero))
+                  sb.Append(ind.UMConvenzioni.TestoNumero(qb, UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniNumero))
                Else
-                  sb.Append(ind.UMConvenzioni.TestoNumero(qs, UMisConvenzioni.Tipologia.ForzaPerUnitadiSuperficie, opzTesto.OpzioniNumero))
+                  sb.Append(ind.UMConvenzioni.TestoNumero(qs, UMisConvenzioni.Tipologia.Tensioni, opzTesto.OpzioniNumero))
                End If
             End If
             s2 = sb.ToString()
@@ -308,7 +308,7 @@ Partial Public NotInheritable Class ModPortaPal
                dis.Stili.AttivaStileTesto(m_ste_qda)
                dis.Stili.AttivaStileTratto("Nascosto")
                dis.Stili.AttivaStileRetino("Nascosto")
-               s0 = ind.UMConvenzioni.TestoNumero(.Stratigrafia.StrZ0(i), UMisConvenzioni.Tipologia.DistanzaSpostamento, opzTesto.OpzioniNumero)
+               s0 = ind.UMConvenzioni.TestoNumero(.Stratigrafia.StrZ0(i), UMisConvenzioni.Tipologia.Lunghezze, opzTesto.OpzioniNumero)
                dis.AggiungiTesto(PP0.Traslato(-0.5 * m_o.CalDzMax, 0), s0, 0, G2d.Allineamento.SopraSinistra, "", Drawing.Color.Black)
                ' The last layer also gets its bottom elevation, so n layers produce n + 1 lines.
                If i = .Stratigrafia.StrNumero - 1 Then
@@ -320,7 +320,7 @@ Partial Public NotInheritable Class ModPortaPal
                   dis.Stili.AttivaStileTesto(m_ste_qda)
                   dis.Stili.AttivaStileTratto("Nascosto")
                   dis.Stili.AttivaStileRetino("Nascosto")
-                  s0 = ind.UMConvenzioni.TestoNumero(.Stratigrafia.StrZ1(i), UMisConvenzioni.Tipologia.DistanzaSpostamento, opzTesto.OpzioniNumero)
+                  s0 = ind.UMConvenzioni.TestoNumero(.Stratigrafia.StrZ1(i), UMisConvenzioni.Tipologia.Lunghezze, opzTesto.OpzioniNumero)
                   dis.AggiungiTesto(PP0.Traslato(-0.5 * m_o.CalDzMax, 0), s0, 0, G2d.Allineamento.SopraSinistra, "", Drawing.Color.Black)
                End If
             Next i
@@ -333,7 +333,7 @@ Partial Public NotInheritable Class ModPortaPal
                dis.Stili.AttivaStileTesto(m_ste_qda)
                dis.Stili.AttivaStileTratto("Nascosto")
                dis.Stili.AttivaStileRetino("Nascosto")
-               s0 = ind.UMConvenzioni.TestoNumero(.Stratigrafia.FalZ0(j), UMisConvenzioni.Tipologia.DistanzaSpostamento, opzTesto.OpzioniNumero)
+               s0 = ind.UMConvenzioni.TestoNumero(.Stratigrafia.FalZ0(j), UMisConvenzioni.Tipologia.Lunghezze, opzTesto.OpzioniNumero)
                dis.AggiungiTesto(PP0.Traslato(-0.5 * m_o.CalDzMax, 0), s0, 0, G2d.Allineamento.SopraSinistra, "", Drawing.Color.Black)
                P0 = New G2dPunto(PS0.x - dx, .Stratigrafia.FalZ1(j))
                PP0 = New G2dPunto(PS0.x, .Stratigrafia.FalZ1(j))
@@ -343,7 +343,7 @@ Partial Public NotInheritable Class ModPortaPal
                dis.Stili.AttivaStileTesto(m_ste_qda)
                dis.Stili.AttivaStileTratto("Nascosto")
                dis.Stili.AttivaStileRetino("Nascosto")
-               s0 = ind.UMConvenzioni.TestoNumero(.Stratigrafia.FalZ1(j), UMisConvenzioni.Tipologia.DistanzaSpostamento, opzTesto.OpzioniNumero)
+               s0 = ind.UMConvenzioni.TestoNumero(.Stratigrafia.FalZ1(j), UMisConvenzioni.Tipologia.Lunghezze, opzTesto.OpzioniNumero)
                dis.AggiungiTesto(PP0.Traslato(-0.5 * m_o.CalDzMax, 0), s0, 0, G2d.Allineamento.SopraSinistra, "", Drawing.Color.Black)
             Next j
 
@@ -357,7 +357,7 @@ Partial Public NotInheritable Class ModPortaPal
             dis.Stili.AttivaStileTesto(m_ste_qda)
             dis.Stili.AttivaStileTratto("Nascosto")
             dis.Stili.AttivaStileRetino("Nascosto")
-            s0 = ind.UMConvenzioni.TestoNumero(.Palo.P0.Y, UMisConvenzioni.Tipologia.DistanzaSpostamento, opzTesto.OpzioniNumero)
+            s0 = ind.UMConvenzioni.TestoNumero(.Palo.P0.Y, UMisConvenzioni.Tipologia.Lunghezze, opzTesto.OpzioniNumero)
             PP0 = New G2dPunto(PS0.x, .Palo.P0.Y)
             dis.AggiungiTesto(PP0.Traslato(-0.5 * m_o.CalDzMax, 0), s0, 0, G2d.Allineamento.SopraSinistra, "", Drawing.Color.Black)
 
@@ -369,7 +369,7 @@ Partial Public NotInheritable Class ModPortaPal
             dis.Stili.AttivaStileTesto(m_ste_qda)
             dis.Stili.AttivaStileTratto("Nascosto")
             dis.Stili.AttivaStileRetino("Nascosto")
-            s0 = ind.UMConvenzioni.TestoNumero(.Palo.P1.Y, UMisConvenzioni.Tipologia.DistanzaSpostamento, opzTesto.OpzioniNumero)
+            s0 = ind.UMConvenzioni.TestoNumero(.Palo.P1.Y, UMisConvenzioni.Tipologia.Lunghezze, opzTesto.OpzioniNumero)
             PP0 = New G2dPunto(PS0.x, .Palo.P1.Y)
             dis.AggiungiTesto(PP0.Traslato(-0.5 * m_o.CalDzMax, 0), s0, 0, G2d.Allineamento.SopraSinistra, "", Drawing.Color.Black)
          End If

@@ -118,7 +118,7 @@ Partial Public NotInheritable Class ModPortaPal
         dis.Stili.AttivaStileTesto(m_ste_qno)
         dis.Stili.AttivaStileTratto("Nascosto")
         dis.Stili.AttivaStileRetino("Nascosto")
-        flag_testo = ind.UMConvenzioni.TestoNumero(stm.Valori.QcZ(ix).Coordinata, UMisConvenzioni.Tipologia.Alt, ut.OpzioniNumero)
+        flag_testo = ind.UMConvenzioni.TestoNumero(stm.Valori.QcZ(ix).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, ut.OpzioniNumero)
         dis.AggiungiTesto(Ql.Traslato(-0.5 * m_o.CalDzMax, 0), flag_testo, 0, G2d.Allineamento.CentroSinistra, String.Empty, Color.LightGray)
       Next
     End If
@@ -129,10 +129,10 @@ Partial Public NotInheritable Class ModPortaPal
     ' The minimum sits under the right edge (vertex 3) and the maximum under the left edge (vertex
     ' 2), matching the curve mapping. Both labels are rotated 90 degrees and placed half CalDzMax
     ' below the box.
-    flag_testo = ind.UMConvenzioni.TestoNumero(min_tot, UMisConvenzioni.Tipologia.ForzeSuperficie, ut.OpzioniNumero)
+    flag_testo = ind.UMConvenzioni.TestoNumero(min_tot, UMisConvenzioni.Tipologia.Tensioni, ut.OpzioniNumero)
     dis.AggiungiTesto(poT.Vertice(3).Traslato(0, -0.5 * m_o.CalDzMax), flag_testo, Math.PI / 2, G2d.Allineamento.CentroSinistra, String.Empty, Color.Black)
 
-    flag_testo = ind.UMConvenzioni.TestoNumero(max_tot, UMisConvenzioni.Tipologia.ForzeSuperficie, ut.OpzioniNumero)
+    flag_testo = ind.UMConvenzioni.TestoNumero(max_tot, UMisConvenzioni.Tipologia.Tensioni, ut.OpzioniNumero)
     dis.AggiungiTesto(poT.Vertice(2).Traslato(0, -0.5 * m_o.CalDzMax), flag_testo, Math.PI / 2, G2d.Allineamento.CentroSinistra, String.Empty, Color.Black)
 
     ' A zero range would divide by zero in Fsu. In that case the curves are skipped, but the box,
@@ -186,7 +186,7 @@ Partial Public NotInheritable Class ModPortaPal
     flag_testo = m_d.Item(ic).Nome
     dis.AggiungiCasellaTesto(poT.Vertice(1).Traslato(0, 0.35 * m_ddi_lardg), m_ddi_lardg, 0.14 * m_ddi_lardg, flag_testo, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Fisso, G2d.MarginiRett.Uguali(0.025 * m_ddi_lardg), String.Empty, Color.Black)
 
-    flag_testo = "Tensioni" & Environment.NewLine & "verticali " & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.ForzeSuperficie, ut.OpzioniSimbolo)
+    flag_testo = "Tensioni" & Environment.NewLine & "verticali " & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, ut.OpzioniSimbolo)
     dis.AggiungiCasellaTesto(poT.Vertice(1).Traslato(0, 0.01 * m_ddi_lardg), m_ddi_lardg, 0.33 * m_ddi_lardg, flag_testo, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Fisso, G2d.MarginiRett.Uguali(0.05 * m_ddi_lardg), String.Empty, Color.Black)
 
   End Sub
@@ -233,7 +233,7 @@ Partial Public NotInheritable Class ModPortaPal
             dis.Stili.AttivaStileTesto(m_ste_qda)
             dis.Stili.AttivaStileTratto("Nascosto")
             dis.Stili.AttivaStileRetino("Nascosto")
-            flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Stratigrafia.StrZ0(ix), UMisConvenzioni.Tipologia.Alt, ut.OpzioniNumero)
+            flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Stratigrafia.StrZ0(ix), UMisConvenzioni.Tipologia.Lunghezze, ut.OpzioniNumero)
             dis.AggiungiTesto(Ql.Traslato(0.5 * m_o.CalDzMax, 0), flag_testo, 0, G2d.Allineamento.SopraDestra, String.Empty, Color.Black)
           End If
         End If
@@ -249,7 +249,7 @@ Partial Public NotInheritable Class ModPortaPal
               dis.Stili.AttivaStileTesto(m_ste_qda)
               dis.Stili.AttivaStileTratto("Nascosto")
               dis.Stili.AttivaStileRetino("Nascosto")
-              flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Stratigrafia.StrZ1(ix), UMisConvenzioni.Tipologia.Alt, ut.OpzioniNumero)
+              flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Stratigrafia.StrZ1(ix), UMisConvenzioni.Tipologia.Lunghezze, ut.OpzioniNumero)
               dis.AggiungiTesto(Ql.Traslato(0.5 * m_o.CalDzMax, 0), flag_testo, 0, G2d.Allineamento.SopraDestra, String.Empty, Color.Black)
             End If
           End If
@@ -267,7 +267,7 @@ Partial Public NotInheritable Class ModPortaPal
             dis.Stili.AttivaStileTesto(m_ste_qda)
             dis.Stili.AttivaStileTratto("Nascosto")
             dis.Stili.AttivaStileRetino("Nascosto")
-            flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Stratigrafia.FalZ0(ix), UMisConvenzioni.Tipologia.Alt, ut.OpzioniNumero)
+            flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Stratigrafia.FalZ0(ix), UMisConvenzioni.Tipologia.Lunghezze, ut.OpzioniNumero)
             dis.AggiungiTesto(Ql.Traslato(0.5 * m_o.CalDzMax, 0), flag_testo, 0, G2d.Allineamento.SopraDestra, String.Empty, Color.Black)
           End If
         End If
@@ -281,7 +281,7 @@ Partial Public NotInheritable Class ModPortaPal
             dis.Stili.AttivaStileTesto(m_ste_qda)
             dis.Stili.AttivaStileTratto("Nascosto")
             dis.Stili.AttivaStileRetino("Nascosto")
-            flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Stratigrafia.FalZ1(ix), UMisConvenzioni.Tipologia.Alt, ut.OpzioniNumero)
+            flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Stratigrafia.FalZ1(ix), UMisConvenzioni.Tipologia.Lunghezze, ut.OpzioniNumero)
             dis.AggiungiTesto(Ql.Traslato(0.5 * m_o.CalDzMax, 0), flag_testo, 0, G2d.Allineamento.SopraDestra, String.Empty, Color.Black)
           End If
         End If
@@ -297,7 +297,7 @@ Partial Public NotInheritable Class ModPortaPal
           dis.Stili.AttivaStileTesto(m_ste_qda)
           dis.Stili.AttivaStileTratto("Nascosto")
           dis.Stili.AttivaStileRetino("Nascosto")
-          flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Palo.P0.y, UMisConvenzioni.Tipologia.Alt, ut.OpzioniNumero)
+          flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Palo.P0.y, UMisConvenzioni.Tipologia.Lunghezze, ut.OpzioniNumero)
           Ql = New G2dPunto(Pin.x, m_d.Palo.P0.y)
           dis.AggiungiTesto(Ql.Traslato(0.5 * m_o.CalDzMax, 0), flag_testo, 0, G2d.Allineamento.SopraDestra, String.Empty, Color.Black)
         End If
@@ -312,7 +312,7 @@ Partial Public NotInheritable Class ModPortaPal
           dis.Stili.AttivaStileTesto(m_ste_qda)
           dis.Stili.AttivaStileTratto("Nascosto")
           dis.Stili.AttivaStileRetino("Nascosto")
-          flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Palo.P1.y, UMisConvenzioni.Tipologia.Alt, ut.OpzioniNumero)
+          flag_testo = ind.UMConvenzioni.TestoNumero(m_d.Palo.P1.y, UMisConvenzioni.Tipologia.Lunghezze, ut.OpzioniNumero)
           Ql = New G2dPunto(Pin.x, m_d.Palo.P1.y)
           dis.AggiungiTesto(Ql.Traslato(0.5 * m_o.CalDzMax, 0), flag_testo, 0, G2d.Allineamento.SopraDestra, String.Empty, Color.Black)
         End If

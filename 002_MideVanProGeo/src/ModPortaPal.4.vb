@@ -160,7 +160,7 @@ Partial Public NotInheritable Class ModPortaPal
                     dis.Stili.AttivaStileTratto("Nascosto")
                     dis.Stili.AttivaStileRetino("Nascosto")
                     odt.OpzioniNumero.OrdinePredefinito = 0
-                    ris = ind.UMConvenzioni.TestoNumero(rp.Valori.QcZ(j).Coordinata, UMisConvenzioni.Tipologia.LunghezzaBase, odt.OpzioniNumero)
+                    ris = ind.UMConvenzioni.TestoNumero(rp.Valori.QcZ(j).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, odt.OpzioniNumero)
                     dis.AggiungiTesto(pmi.Traslato(0.5 * m_o.CalDzMax, 0), ris, 0, G2d.Allineamento.CentroDestra, String.Empty, Color.LightGray)
                 Next
             End If
@@ -171,12 +171,12 @@ Partial Public NotInheritable Class ModPortaPal
             ' OrdinePredefinito is set before every formatted number because odt is shared by all
             ' labels: 0 for depths and friction values, 2 for capacities.
             odt.OpzioniNumero.OrdinePredefinito = 0
-            ris = ind.UMConvenzioni.TestoNumero(qsmx, UMisConvenzioni.Tipologia.PressioneVerticale, odt.OpzioniNumero)
+            ris = ind.UMConvenzioni.TestoNumero(qsmx, UMisConvenzioni.Tipologia.Tensioni, odt.OpzioniNumero)
             ' Axis end labels below the column, rotated 90 degrees: qsmx under the bottom-left
             ' corner and qmx under the bottom-right.
             dis.AggiungiTesto(pol.Vertice(3).Traslato(0, -0.5 * m_o.CalDzMax), ris, Math.PI / 2, G2d.Allineamento.CentroSinistra, String.Empty, Color.Black)
             odt.OpzioniNumero.OrdinePredefinito = 0
-            ris = ind.UMConvenzioni.TestoNumero(qmx, UMisConvenzioni.Tipologia.PressioneVerticale, odt.OpzioniNumero)
+            ris = ind.UMConvenzioni.TestoNumero(qmx, UMisConvenzioni.Tipologia.Tensioni, odt.OpzioniNumero)
             dis.AggiungiTesto(pol.Vertice(2).Traslato(0, -0.5 * m_o.CalDzMax), ris, Math.PI / 2, G2d.Allineamento.CentroSinistra, String.Empty, Color.Black)
 
             vls = Nothing
@@ -272,12 +272,12 @@ Partial Public NotInheritable Class ModPortaPal
                         dis.Stili.AttivaStileTratto("Nascosto")
                         dis.Stili.AttivaStileRetino("Nascosto")
                         odt.OpzioniNumero.OrdinePredefinito = 2
-                        tst = "Qsc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.QscParz(ist), UMisConvenzioni.Tipologia.Portata, odt.OpzioniNumero)
+                        tst = "Qsc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.QscParz(ist), UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
                         ' s/D is held as a fraction and shown as a percentage with one decimal.
                         ' The tip ratio below is shown with none.
                         tst = tst & String.Format(" (s/D={0:N1}%)", 100 * rp.Portate.QsSDcParz(ist))
                         odt.OpzioniNumero.OrdinePredefinito = 2
-                        tst = tst & Environment.NewLine & "Qst=" & ind.UMConvenzioni.TestoNumero(rp.Portate.QstParz(ist), UMisConvenzioni.Tipologia.Portata, odt.OpzioniNumero)
+                        tst = tst & Environment.NewLine & "Qst=" & ind.UMConvenzioni.TestoNumero(rp.Portate.QstParz(ist), UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
                         tst = tst & String.Format(" (s/D={0:N1}%)", 100 * rp.Portate.QsSDtParz(ist))
                         dis.AggiungiCasellaTesto(pst, aly, alx, tst, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * aly, 0.04 * alx), String.Empty, Color.Black)
                     End If
@@ -292,7 +292,7 @@ Partial Public NotInheritable Class ModPortaPal
             dis.Stili.AttivaStileRetino("Nascosto")
 
             odt.OpzioniNumero.OrdinePredefinito = 2
-            tst = "Qbc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qbc, UMisConvenzioni.Tipologia.Portata, odt.OpzioniNumero)
+            tst = "Qbc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qbc, UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
             tst = tst & String.Format(" (s/D={0:N0}%)", 100 * rp.Portate.QbSDc)
             dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0.05 * m_ddi_lardg, -0.2 * m_ddi_lardg), 0.9 * m_ddi_lardg, 0.15 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
             dis.Stili.AttivaStileTesto(m_ste_tit)
@@ -304,28 +304,28 @@ Partial Public NotInheritable Class ModPortaPal
             dis.Stili.AttivaStileTratto("Nascosto")
             dis.Stili.AttivaStileRetino("Nascosto")
             odt.OpzioniNumero.OrdinePredefinito = 2
-            tst = "Qsc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qsc, UMisConvenzioni.Tipologia.Portata, odt.OpzioniNumero)
+            tst = "Qsc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qsc, UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
             tst = tst & Environment.NewLine
             odt.OpzioniNumero.OrdinePredefinito = 2
-            tst = tst & "Qst=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qst, UMisConvenzioni.Tipologia.Portata, odt.OpzioniNumero)
+            tst = tst & "Qst=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qst, UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
             dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -0.85 * m_ddi_lardg), m_ddi_lardg, 0.4 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.Uguali(0.04 * m_ddi_lardg), String.Empty, Color.Black)
 
             dis.Stili.AttivaStileTesto(m_ste_pqb)
             dis.Stili.AttivaStileTratto("Nascosto")
             dis.Stili.AttivaStileRetino("Nascosto")
             odt.OpzioniNumero.OrdinePredefinito = 2
-            tst = "Qbc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qbc, UMisConvenzioni.Tipologia.Portata, odt.OpzioniNumero)
+            tst = "Qbc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qbc, UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
             dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -1.05 * m_ddi_lardg), m_ddi_lardg, 0.2 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
 
             dis.Stili.AttivaStileTesto(m_ste_pqt)
             dis.Stili.AttivaStileTratto("Nascosto")
             dis.Stili.AttivaStileRetino("Nascosto")
             odt.OpzioniNumero.OrdinePredefinito = 2
-            tst = "Qtc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qtc, UMisConvenzioni.Tipologia.Portata, odt.OpzioniNumero)
+            tst = "Qtc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qtc, UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
             tst = tst & Environment.NewLine
             tst = tst & String.Format("(s/D={0:N1}%)", 100 * rp.Portate.QtSDc)
             tst = tst & Environment.NewLine
-            tst = tst & "Qtt=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qtt, UMisConvenzioni.Tipologia.Portata, odt.OpzioniNumero)
+            tst = tst & "Qtt=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qtt, UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
             tst = tst & Environment.NewLine
             tst = tst & String.Format("(s/D={0:N1}%)", 100 * rp.Portate.QtSDt)
             dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -1.85 * m_ddi_lardg), m_ddi_lardg, 0.8 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
@@ -402,7 +402,7 @@ Partial Public NotInheritable Class ModPortaPal
             dis.Stili.AttivaStileTesto(m_ste_sti)
             tst = m_d.Item(ic).Nome
             dis.AggiungiCasellaTesto(pol.Vertice(0).Traslato(0, 0.35 * m_ddi_lardg), m_ddi_lardg, 0.14 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.Uguali(0.025 * m_ddi_lardg), String.Empty, Color.Black)
-            tst = String.Format("Attrito {1}{0}Portate {2}", Environment.NewLine, ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.PressioneVerticale, odt.OpzioniSimbolo), ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Portata, odt.OpzioniSimbolo))
+            tst = String.Format("Attrito {1}{0}Portate {2}", Environment.NewLine, ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, odt.OpzioniSimbolo), ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, odt.OpzioniSimbolo))
             dis.AggiungiCasellaTesto(pol.Vertice(0).Traslato(0, 0.01 * m_ddi_lardg), m_ddi_lardg, 0.33 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.Uguali(0.05 * m_ddi_lardg), String.Empty, Color.Black)
         End If
     End Sub

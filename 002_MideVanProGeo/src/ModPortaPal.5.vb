@@ -428,14 +428,14 @@ Partial Public NotInheritable Class ModPortaPal
                     ' Columns depend on the checks: Ed always; Rd and its result only for
                     ' capacity; s, samm and their result only for settlement. The data rows below
                     ' follow the same conditions.
-                    c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("E", New RelStileTes(False, True)) : c.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(" ") : c.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                    c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("E", New RelStileTes(False, True)) : c.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(" ") : c.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
                     If m_r.Verifiche(i).VerCapPorEseguita Then
-                        c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("R", New RelStileTes(False, True)) : c.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(" ") : c.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                        c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("R", New RelStileTes(False, True)) : c.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(" ") : c.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
                         c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("ver.")
                     End If
                     If m_r.Verifiche(i).VerCedAmmEseguita Then
-                        c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("s ", New RelStileTes(False, True)) : c.Inserisci(UMisConvenzioni.Tipologia.Spostamento, ind.UMConvenzioni, ouT.OpzioniSimbolo)
-                        c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("s ", New RelStileTes(False, True)) : c.Inserisci("amm", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(UMisConvenzioni.Tipologia.Spostamento, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                        c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("s ", New RelStileTes(False, True)) : c.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                        c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("s ", New RelStileTes(False, True)) : c.Inserisci("amm", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
                         c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("ver.")
                     End If
                     For j As Integer = 0 To m_r.Verifiche(i).DatiNumero - 1
@@ -446,7 +446,7 @@ Partial Public NotInheritable Class ModPortaPal
 
                         'Sollecitazione
                         c = New RelTabCella(r)
-                        Dim tmpsol As String = opzR.UMConvenzioni.TestoNumero(m_r.Verifiche(i)(j).SolNor, UMisConvenzioni.Tipologia.Forza, ouT.OpzioniNumero)
+                        Dim tmpsol As String = opzR.UMConvenzioni.TestoNumero(m_r.Verifiche(i)(j).SolNor, UMisConvenzioni.Tipologia.Forze, ouT.OpzioniNumero)
                         c.Inserisci(tmpsol)
 
                         If m_r.Verifiche(i).VerCapPorEseguita Then
@@ -457,9 +457,9 @@ Partial Public NotInheritable Class ModPortaPal
                             ' The resistance shown follows the branch used in the check: Qtt for a
                             ' positive load, otherwise -Qtc.
                             If m_r.Verifiche(i)(j).SolNor > 0 Then
-                                tmpres = opzR.UMConvenzioni.TestoNumero(m_r(i).Portate.Qtt(), UMisConvenzioni.Tipologia.Forza, ouT.OpzioniNumero)
+                                tmpres = opzR.UMConvenzioni.TestoNumero(m_r(i).Portate.Qtt(), UMisConvenzioni.Tipologia.Forze, ouT.OpzioniNumero)
                             Else
-                                tmpres = opzR.UMConvenzioni.TestoNumero(-m_r(i).Portate.Qtc(), UMisConvenzioni.Tipologia.Forza, ouT.OpzioniNumero)
+                                tmpres = opzR.UMConvenzioni.TestoNumero(-m_r(i).Portate.Qtc(), UMisConvenzioni.Tipologia.Forze, ouT.OpzioniNumero)
                             End If
                             c.Inserisci(tmpres)
 
@@ -482,7 +482,7 @@ Partial Public NotInheritable Class ModPortaPal
                             If Double.IsInfinity(m_r.Verifiche(i)(j).Cedimento) Then
                                 tmpces = "infinito"
                             Else
-                                tmpces = opzR.UMConvenzioni.TestoNumero(m_r.Verifiche(i)(j).Cedimento, UMisConvenzioni.Tipologia.Spostamento, ouT.OpzioniNumero)
+                                tmpces = opzR.UMConvenzioni.TestoNumero(m_r.Verifiche(i)(j).Cedimento, UMisConvenzioni.Tipologia.Lunghezze, ouT.OpzioniNumero)
                             End If
                             c.Inserisci(tmpces)
 
@@ -493,9 +493,9 @@ Partial Public NotInheritable Class ModPortaPal
                             ' settlement. An infinite settlement shows the positive limit.
                             If Double.IsInfinity(m_r.Verifiche(i)(j).Cedimento) OrElse _
                                 m_r.Verifiche(i)(j).Cedimento > 0.0# Then
-                                tmpcammesso = opzR.UMConvenzioni.TestoNumero(m_d.CasSolCedimentoMax(i), UMisConvenzioni.Tipologia.Spostamento, ouT.OpzioniNumero)
+                                tmpcammesso = opzR.UMConvenzioni.TestoNumero(m_d.CasSolCedimentoMax(i), UMisConvenzioni.Tipologia.Lunghezze, ouT.OpzioniNumero)
                             Else
-                                tmpcammesso = opzR.UMConvenzioni.TestoNumero(-m_d.CasSolCedimentoMax(i), UMisConvenzioni.Tipologia.Spostamento, ouT.OpzioniNumero)
+                                tmpcammesso = opzR.UMConvenzioni.TestoNumero(-m_d.CasSolCedimentoMax(i), UMisConvenzioni.Tipologia.Lunghezze, ouT.OpzioniNumero)
                             End If
                             c.Inserisci(tmpcammesso)
 
@@ -535,11 +535,11 @@ Partial Public NotInheritable Class ModPortaPal
 
                 Dim rh2 As New RelTabRiga(tVerT) : Dim c2 As RelTabCella
                 c2 = New RelTabCella(rh2) : c2.Inserisci("Caso")
-                c2 = New RelTabCella(rh2) : c2.Inserisci("E", New RelStileTes(False, True)) : c2.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(" ") : c2.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, ouT.OpzioniSimbolo)
-                c2 = New RelTabCella(rh2) : c2.Inserisci("R", New RelStileTes(False, True)) : c2.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(" ") : c2.Inserisci(UMisConvenzioni.Tipologia.Forza, opzR.UMConvenzioni, ouT.OpzioniSimbolo)
+                c2 = New RelTabCella(rh2) : c2.Inserisci("E", New RelStileTes(False, True)) : c2.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(" ") : c2.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                c2 = New RelTabCella(rh2) : c2.Inserisci("R", New RelStileTes(False, True)) : c2.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(" ") : c2.Inserisci(UMisConvenzioni.Tipologia.Forze, opzR.UMConvenzioni, ouT.OpzioniSimbolo)
                 c2 = New RelTabCella(rh2) : c2.Inserisci("Verifica")
-                c2 = New RelTabCella(rh2) : c2.Inserisci("s ", New RelStileTes(False, True)) : c2.Inserisci(UMisConvenzioni.Tipologia.Spostamento, ind.UMConvenzioni, ouT.OpzioniSimbolo)
-                c2 = New RelTabCella(rh2) : c2.Inserisci("s ", New RelStileTes(False, True)) : c2.Inserisci("amm", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(UMisConvenzioni.Tipologia.Spostamento, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                c2 = New RelTabCella(rh2) : c2.Inserisci("s ", New RelStileTes(False, True)) : c2.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                c2 = New RelTabCella(rh2) : c2.Inserisci("s ", New RelStileTes(False, True)) : c2.Inserisci("amm", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
                 c2 = New RelTabCella(rh2) : c2.Inserisci("Verifica")
 
                 ' Cases whose stored data were emptied and never refilled have DatiNumero zero and
@@ -559,16 +559,16 @@ Partial Public NotInheritable Class ModPortaPal
 
                             'Sollecitazione
                             c = New RelTabCella(r)
-                            Dim tmpsol As String = opzR.UMConvenzioni.TestoNumero(m_r.Verifiche(i)(j).SolNor, UMisConvenzioni.Tipologia.Forza, ouT.OpzioniNumero)
+                            Dim tmpsol As String = opzR.UMConvenzioni.TestoNumero(m_r.Verifiche(i)(j).SolNor, UMisConvenzioni.Tipologia.Forze, ouT.OpzioniNumero)
                             c.Inserisci(tmpsol)
 
                             'Portata calcolata
                             c = New RelTabCella(r)
                             Dim tmpres As String = String.Empty
                             If m_r.Verifiche(i)(j).SolNor > 0 Then
-                                tmpres = opzR.UMConvenzioni.TestoNumero(m_r(i).Portate.Qtt(), UMisConvenzioni.Tipologia.Forza, ouT.OpzioniNumero)
+                                tmpres = opzR.UMConvenzioni.TestoNumero(m_r(i).Portate.Qtt(), UMisConvenzioni.Tipologia.Forze, ouT.OpzioniNumero)
                             Else
-                                tmpres = opzR.UMConvenzioni.TestoNumero(-m_r(i).Portate.Qtc(), UMisConvenzioni.Tipologia.Forza, ouT.OpzioniNumero)
+                                tmpres = opzR.UMConvenzioni.TestoNumero(-m_r(i).Portate.Qtc(), UMisConvenzioni.Tipologia.Forze, ouT.OpzioniNumero)
                             End If
                             c.Inserisci(tmpres)
 
@@ -591,7 +591,7 @@ Partial Public NotInheritable Class ModPortaPal
                             If Double.IsInfinity(m_r.Verifiche(i)(j).Cedimento) Then
                                 tmpces = "infinito"
                             Else
-                                tmpces = opzR.UMConvenzioni.TestoNumero(m_r.Verifiche(i)(j).Cedimento, UMisConvenzioni.Tipologia.Spostamento, ouT.OpzioniNumero)
+                                tmpces = opzR.UMConvenzioni.TestoNumero(m_r.Verifiche(i)(j).Cedimento, UMisConvenzioni.Tipologia.Lunghezze, ouT.OpzioniNumero)
                             End If
                             c.Inserisci(tmpces)
 
@@ -600,9 +600,9 @@ Partial Public NotInheritable Class ModPortaPal
                             Dim tmpcammesso As String = String.Empty
                             If Double.IsInfinity(m_r.Verifiche(i)(j).Cedimento) OrElse _
                                 m_r.Verifiche(i)(j).Cedimento > 0.0# Then
-                                tmpcammesso = opzR.UMConvenzioni.TestoNumero(m_d.CasSolCedimentoMax(i), UMisConvenzioni.Tipologia.Spostamento, ouT.OpzioniNumero)
+                                tmpcammesso = opzR.UMConvenzioni.TestoNumero(m_d.CasSolCedimentoMax(i), UMisConvenzioni.Tipologia.Lunghezze, ouT.OpzioniNumero)
                             Else
-                                tmpcammesso = opzR.UMConvenzioni.TestoNumero(-m_d.CasSolCedimentoMax(i), UMisConvenzioni.Tipologia.Spostamento, ouT.OpzioniNumero)
+                                tmpcammesso = opzR.UMConvenzioni.TestoNumero(-m_d.CasSolCedimentoMax(i), UMisConvenzioni.Tipologia.Lunghezze, ouT.OpzioniNumero)
                             End If
                             c.Inserisci(tmpcammesso)
 

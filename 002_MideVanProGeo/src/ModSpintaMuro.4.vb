@@ -1,6 +1,6 @@
 Imports MideVan.Norme
 Imports MideVan.Base
-Imports MideVan.ProGeo.Model
+Imports MideVan.Model
 
 Partial Public NotInheritable Class ModSpintaMuro
     Inherits ModModello
@@ -276,23 +276,23 @@ Partial Public NotInheritable Class ModSpintaMuro
                 cmp = m_r.VerTsa.x - m_d.Muro.PuntoInferioreValle.x
                 ' bx and by are offsets of the application point from Muro.PuntoInferioreValle,
                 ' not absolute coordinates, so every entry is measured from that same point.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerTsa.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerTsa.v
                 ' V is taken from v and H from u, so the text lists the vertical component before
                 ' the horizontal one.
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerTsa.u
                 ' Fields are separated by a comma with no space, and the last field has no
                 ' trailing comma.
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerTsa.AngoloSuX * 180 / System.Math.PI)
@@ -341,19 +341,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 cmp = m_r.VerTda.x - m_d.Muro.PuntoInferioreValle.x
                 ' The offset is taken from Muro.PuntoInferioreValle, the same reference point used
                 ' by every other entry, so the values can be compared line by line.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerTda.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerTda.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerTda.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerTda.AngoloSuX * 180 / System.Math.PI)
@@ -404,19 +404,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 'bx
                 cmp = m_r.VerAsa.x - m_d.Muro.PuntoInferioreValle.x
                 ' bx and by are relative to Muro.PuntoInferioreValle.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerAsa.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerAsa.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerAsa.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerAsa.AngoloSuX * 180 / System.Math.PI)
@@ -463,19 +463,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 cmp = m_r.VerAda.x - m_d.Muro.PuntoInferioreValle.x
                 ' The application point is given relative to Muro.PuntoInferioreValle, like all
                 ' the other forces.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerAda.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerAda.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerAda.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerAda.AngoloSuX * 180 / System.Math.PI)
@@ -522,19 +522,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 cmp = m_r.VerCsm.x - m_d.Muro.PuntoInferioreValle.x
                 ' The offset is measured from Muro.PuntoInferioreValle, so bx and by can be
                 ' negative.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerCsm.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerCsm.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerCsm.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerCsm.AngoloSuX * 180 / System.Math.PI)
@@ -579,19 +579,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 cmp = m_r.VerTsp.x - m_d.Muro.PuntoInferioreValle.x
                 ' Downstream forces use the same reference point, Muro.PuntoInferioreValle, as the
                 ' upstream ones.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerTsp.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerTsp.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerTsp.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerTsp.AngoloSuX * 180 / System.Math.PI)
@@ -634,19 +634,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 'bx
                 cmp = m_r.VerAsp.x - m_d.Muro.PuntoInferioreValle.x
                 ' bx and by are offsets from Muro.PuntoInferioreValle.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerAsp.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerAsp.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerAsp.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerAsp.AngoloSuX * 180 / System.Math.PI)
@@ -690,19 +690,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 'bx
                 cmp = m_r.VerPpm.x - m_d.Muro.PuntoInferioreValle.x
                 ' The application point is relative to Muro.PuntoInferioreValle.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerPpm.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerPpm.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerPpm.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerPpm.AngoloSuX * 180 / System.Math.PI)
@@ -748,19 +748,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 'bx
                 cmp = m_r.VerPpv.x - m_d.Muro.PuntoInferioreValle.x
                 ' The offset is taken from Muro.PuntoInferioreValle.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerPpv.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerPpv.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerPpv.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerPpv.AngoloSuX * 180 / System.Math.PI)
@@ -805,19 +805,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 cmp = m_r.VerSsi.x - m_d.Muro.PuntoInferioreValle.x
                 ' The application point under the foundation is given relative to
                 ' Muro.PuntoInferioreValle.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerSsi.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerSsi.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerSsi.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(suis, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(suis, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerSsi.AngoloSuX * 180 / System.Math.PI)
@@ -862,19 +862,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 'bx
                 cmp = m_r.VerMs.x - m_d.Muro.PuntoInferioreValle.x
                 ' bx and by measure the centre of application from Muro.PuntoInferioreValle.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerMs.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerMs.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerMs.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerMs.AngoloSuX * 180 / System.Math.PI)
@@ -919,19 +919,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 cmp = m_r.VerMd.x - m_d.Muro.PuntoInferioreValle.x
                 ' The offset is measured from Muro.PuntoInferioreValle, like the static weight
                 ' above it.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerMd.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerMd.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerMd.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(tda, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerMd.AngoloSuX * 180 / System.Math.PI)
@@ -977,19 +977,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 'bx
                 cmp = m_r.VerRt.x - m_d.Muro.PuntoInferioreValle.x
                 ' bx and by locate the reaction relative to Muro.PuntoInferioreValle.
-                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("bx={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'by
                 cmp = m_r.VerRt.y - m_d.Muro.PuntoInferioreValle.y
-                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezza, umo))
+                sb.AppendFormat("by={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Lunghezze, umo))
                 'V=
                 cmp = m_r.VerRt.v
-                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("V={0},", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
                 'H=
                 cmp = m_r.VerRt.u
-                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.AppendFormat("H={0}", ind.UMConvenzioni.TestoMisura(cmp, UMisConvenzioni.Tipologia.Forze, umo))
             Else
                 'mod
-                sb.Append(ind.UMConvenzioni.TestoMisura(fa, UMisConvenzioni.Tipologia.Forza, umo))
+                sb.Append(ind.UMConvenzioni.TestoMisura(fa, UMisConvenzioni.Tipologia.Forze, umo))
                 sb.Append(", ")
                 'ang
                 ang = System.Math.Abs(m_r.VerRt.AngoloSuX * 180 / System.Math.PI)
@@ -1020,7 +1020,7 @@ Partial Public NotInheritable Class ModSpintaMuro
             tmom0 = "Momento ribaltante/stabilizzante:"
             ' The value reads as overturning then stabilising, separated by "/", in the same order
             ' as the header.
-            tmom1 = ind.UMConvenzioni.TestoMisura(m_r.VerMdes, UMisConvenzioni.Tipologia.MomentoFlettente, umo) + "/" + ind.UMConvenzioni.TestoMisura(m_r.VerMsta, UMisConvenzioni.Tipologia.MomentoFlettente, umo)
+            tmom1 = ind.UMConvenzioni.TestoMisura(m_r.VerMdes, UMisConvenzioni.Tipologia.CoppieEMomenti, umo) + "/" + ind.UMConvenzioni.TestoMisura(m_r.VerMsta, UMisConvenzioni.Tipologia.CoppieEMomenti, umo)
         Else
             tmom0 = String.Empty
             tmom1 = String.Empty

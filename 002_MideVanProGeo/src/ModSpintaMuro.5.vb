@@ -76,8 +76,8 @@ Partial Public NotInheritable Class ModSpintaMuro
                     qlim1 = String.Format("{0:N2}", m_r.VerQapp) & "/" &
                             String.Format("{0:N2}", m_r.VerQamm)
                 Case Else
-                    qlim1 = ind.UMConvenzioni.TestoMisura(m_r.VerQapp, UMisConvenzioni.Tipologia.PressioneSpinta, do_tes) & "/" &
-                            ind.UMConvenzioni.TestoMisura(m_r.VerQamm, UMisConvenzioni.Tipologia.PressioneSpinta, do_tes)
+                    qlim1 = ind.UMConvenzioni.TestoMisura(m_r.VerQapp, UMisConvenzioni.Tipologia.Tensioni, do_tes) & "/" &
+                            ind.UMConvenzioni.TestoMisura(m_r.VerQamm, UMisConvenzioni.Tipologia.Tensioni, do_tes)
             End Select
         Else
             Select Case m_d.Metodo
@@ -138,8 +138,8 @@ Partial Public NotInheritable Class ModSpintaMuro
                 Case Else
                     hlim0 = "Sforzo orizzontale applicato/limite:"
             End Select
-            hlim1 = ind.UMConvenzioni.TestoMisura(m_r.VerHapp, UMisConvenzioni.Tipologia.SforzoNormaleSpinta, do_tes) & "/" &
-                    ind.UMConvenzioni.TestoMisura(m_r.VerHamm, UMisConvenzioni.Tipologia.SforzoNormaleSpinta, do_tes)
+            hlim1 = ind.UMConvenzioni.TestoMisura(m_r.VerHapp, UMisConvenzioni.Tipologia.Forze, do_tes) & "/" &
+                    ind.UMConvenzioni.TestoMisura(m_r.VerHamm, UMisConvenzioni.Tipologia.Forze, do_tes)
 
         Else
             ' With no horizontal force, the sliding lines are returned empty and left out.
@@ -557,7 +557,7 @@ Partial Public NotInheritable Class ModSpintaMuro
             If Not m_r.VerPt(i).Nullo() Then
                 ' Each point pressure is labelled with its own modulus, formatted as a
                 ' pressure.
-                dis.AggiungiVettore(m_r.VerPt(i).Punto, m_r.VerPt(i).Vettore, False, als, ind.UMConvenzioni.TestoMisura(m_r.VerPt(i).Modulo, UMisConvenzioni.Tipologia.PressioneSpinta, UMis.OpzTesto.Predefinito), m_o.DisColRt)
+                dis.AggiungiVettore(m_r.VerPt(i).Punto, m_r.VerPt(i).Vettore, False, als, ind.UMConvenzioni.TestoMisura(m_r.VerPt(i).Modulo, UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTesto.Predefinito), m_o.DisColRt)
             End If
         Next
 
@@ -593,7 +593,7 @@ Partial Public NotInheritable Class ModSpintaMuro
                 ' have equal lengths and no zero-length segment.
                 rnu = 1.0# / m_r.GmAspa.Vettore(i).Modulo
                 ver = New G2dVettore(m_r.VsTdina(i).Vettore, rnu)
-                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.PressioneSpinta, UMis.OpzTesto.Predefinito)
+                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTesto.Predefinito)
                 dis.AggiungiVettore(pdm, ver, False, als, ssp, m_o.DisColTsa)
             End If
             ' VsAdina is read with the same index as VsTdina, so it must be at least as long.
@@ -611,7 +611,7 @@ Partial Public NotInheritable Class ModSpintaMuro
                 End If
                 rnu = 1.0# / m_r.GmAspa.Vettore(i).Modulo
                 ver = New G2dVettore(m_r.VsAdina(i).Vettore, rnu)
-                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.PressioneSpinta, UMis.OpzTesto.Predefinito)
+                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTesto.Predefinito)
                 dis.AggiungiVettore(pdm, ver, False, als, ssp, m_o.DisColAsa)
             End If
         Next
@@ -623,7 +623,7 @@ Partial Public NotInheritable Class ModSpintaMuro
                 ' of their own.
                 rnu = 1.0# / m_r.GmAspa.Vettore(i).Modulo
                 ver = New G2dVettore(m_r.VsCarm(i).Vettore, rnu)
-                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.PressioneSpinta, UMis.OpzTesto.Predefinito)
+                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTesto.Predefinito)
                 dis.AggiungiVettore(pdm, ver, False, als, ssp, m_o.DisColCsm)
             End If
         Next
@@ -633,7 +633,7 @@ Partial Public NotInheritable Class ModSpintaMuro
                 pdm = m_r.VsTstatp(i).Punto
                 rnu = 1.0# / m_r.GmAspp.Vettore(i).Modulo
                 ver = New G2dVettore(m_r.VsTstatp(i).Vettore, rnu)
-                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.PressioneSpinta, UMis.OpzTesto.Predefinito)
+                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTesto.Predefinito)
                 dis.AggiungiVettore(pdm, ver, False, als, ssp, m_o.DisColTsp)
             End If
         Next
@@ -651,7 +651,7 @@ Partial Public NotInheritable Class ModSpintaMuro
                 End If
                 rnu = 1.0# / m_r.GmAspp.Vettore(i).Modulo
                 ver = New G2dVettore(m_r.VsAstatp(i).Vettore, rnu)
-                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.PressioneSpinta, UMis.OpzTesto.Predefinito)
+                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTesto.Predefinito)
                 dis.AggiungiVettore(pdm, ver, False, als, ssp, m_o.DisColAsp)
             End If
         Next
@@ -661,7 +661,7 @@ Partial Public NotInheritable Class ModSpintaMuro
                 pdm = m_r.VsPprom(i).Punto
                 rnu = 1.0# / m_r.GmAppm.Vettore(i).Modulo
                 ver = New G2dVettore(m_r.VsPprom(i).Vettore, rnu)
-                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.PressioneSpinta, UMis.OpzTesto.Predefinito)
+                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTesto.Predefinito)
                 dis.AggiungiVettore(pdm, ver, False, als, ssp, m_o.DisColPpm)
             End If
         Next
@@ -672,7 +672,7 @@ Partial Public NotInheritable Class ModSpintaMuro
                 pdm = m_r.VsPprov(i).Punto
                 rnu = 1.0# / m_r.GmAppv.Vettore(i).Modulo
                 ver = New G2dVettore(m_r.VsPprov(i).Vettore, rnu)
-                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.PressioneSpinta, UMis.OpzTesto.Predefinito)
+                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTesto.Predefinito)
                 dis.AggiungiVettore(pdm, ver, False, als, ssp, m_o.DisColPpv)
             End If
         Next
@@ -682,7 +682,7 @@ Partial Public NotInheritable Class ModSpintaMuro
                 pdm = m_r.VsSsidr(i).Punto
                 rnu = 1.0# / m_r.GmApbm.Vettore(i).Modulo
                 ver = New G2dVettore(m_r.VsSsidr(i).Vettore, rnu)
-                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.PressioneSpinta, UMis.OpzTesto.Predefinito)
+                ssp = ind.UMConvenzioni.TestoMisura(ver.Modulo, UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTesto.Predefinito)
                 dis.AggiungiVettore(pdm, ver, False, als, ssp, m_o.DisColSsi)
             End If
         Next

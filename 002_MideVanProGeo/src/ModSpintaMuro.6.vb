@@ -35,14 +35,14 @@ Partial Public NotInheritable Class ModSpintaMuro
     dis.Stili.AttivaStileVettore(m_sve_spi)
     ' Pressures are drawn as downward vectors whose length is the pressure value.
     Dim vet_ini As New G2dVettore(0, -m_d.Carico.PresInizio)
-    dis.AggiungiVettore(pt_ini, vet_ini, False, ind.UMConvenzioni.TestoNumero(m_d.Carico.PresInizio, UMisConvenzioni.Tipologia.PressioneSuperficiale, UMis.OpzTesto.Predefinito.OpzioniNumero), all, String.Empty, m_o.DisColCsm)
+    dis.AggiungiVettore(pt_ini, vet_ini, False, ind.UMConvenzioni.TestoNumero(m_d.Carico.PresInizio, UMisConvenzioni.Tipologia.CarichiDiSuperficie, UMis.OpzTesto.Predefinito.OpzioniNumero), all, String.Empty, m_o.DisColCsm)
     Dim vet_fin As New G2dVettore(0, -m_d.Carico.PresFine)
-    dis.AggiungiVettore(pt_fin, vet_fin, False, ind.UMConvenzioni.TestoNumero(m_d.Carico.PresFine, UMisConvenzioni.Tipologia.PressioneSuperficiale, UMis.OpzTesto.Predefinito.OpzioniNumero), all, String.Empty, m_o.DisColCsm)
+    dis.AggiungiVettore(pt_fin, vet_fin, False, ind.UMConvenzioni.TestoNumero(m_d.Carico.PresFine, UMisConvenzioni.Tipologia.CarichiDiSuperficie, UMis.OpzTesto.Predefinito.OpzioniNumero), all, String.Empty, m_o.DisColCsm)
     ' Nine more vectors at 10% steps fill the span between the two end vectors.
     For i_vet As Integer = 1 To 9
       pt_med = PuntoMedio(pt_ini, pt_fin, 0.1 * i_vet)
       vet_med = VettoreMedio(vet_ini, vet_fin, 0.1 * i_vet)
-      dis.AggiungiVettore(pt_med, vet_med, False, ind.UMConvenzioni.TestoNumero(vet_ini.Modulo, UMisConvenzioni.Tipologia.PressioneSuperficiale, UMis.OpzTesto.Predefinito.OpzioniNumero), all, String.Empty, m_o.DisColCsm)
+      dis.AggiungiVettore(pt_med, vet_med, False, ind.UMConvenzioni.TestoNumero(vet_ini.Modulo, UMisConvenzioni.Tipologia.CarichiDiSuperficie, UMis.OpzTesto.Predefinito.OpzioniNumero), all, String.Empty, m_o.DisColCsm)
     Next
 
 

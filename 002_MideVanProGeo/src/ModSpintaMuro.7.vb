@@ -40,7 +40,7 @@ Partial Public NotInheritable Class ModSpintaMuro
             ' The same maximum width is passed for both size arguments.
             imme1 = New RelEImmagine(fileback, RelImmagine.RelImgFormato.Jpeg, RelStileImm.RelDimImmagine.Adattabile, Convert.ToSingle(ind.MaxLarghezzaImmagini), Convert.ToSingle(ind.MaxLarghezzaImmagini), rel)
             imme1.DidInserisci("Rappresentazione delle spinte sul muro ")
-            imme1.DidInserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            imme1.DidInserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             imme1.DidInserisci(": ")
             ' Each caption entry is added only when its vector has a positive modulus. It is
             ' printed in the colour m_o holds for that component, and every entry except the last
@@ -134,9 +134,9 @@ Partial Public NotInheritable Class ModSpintaMuro
         parM.Inserisci(testM)
         ' The point spacing and the reference width both use the length unit of the current
         ' conventions.
-        parM.Inserisci(m_d.InterasseCalcolo, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_d.InterasseCalcolo, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
         parM.Inserisci(") per un'estensione trasversale di ")
-        parM.Inserisci(m_d.LarghezzaRif, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_d.LarghezzaRif, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
         parM.Inserisci(".")
         ' A new paragraph holds the method-specific text. It stays open for the surcharge and
         ' friction sentences after the Select.
@@ -348,7 +348,7 @@ Partial Public NotInheritable Class ModSpintaMuro
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
         cella.Inserisci("Quota iniziale ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
@@ -356,14 +356,14 @@ Partial Public NotInheritable Class ModSpintaMuro
         testM = New RelTesto
         cella.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.GammaV, ind.UMConvenzioni, conv.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
         cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
         cella.Inserisci("t", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.GammaV, ind.UMConvenzioni, conv.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
@@ -396,15 +396,15 @@ Partial Public NotInheritable Class ModSpintaMuro
             cella = New RelTabCella(riga)
             ' StrZ0(i) is the starting elevation of layer i, shown in the length unit of the
             ' current conventions.
-            cella.Inserisci(m_d.Stratigrafia.StrZ0(i), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniNumero)
+            cella.Inserisci(m_d.Stratigrafia.StrZ0(i), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniNumero)
             cella = New RelTabCella(riga)
             ' conv is one shared, mutable options object. The rounding order is raised here for
             ' the two unit weights and must be put back to -2 before the angle cell. Otherwise
             ' every later number inherits it.
             conv.OpzioniNumero.OrdineBase = -5
-            cella.Inserisci(m_d.Stratigrafia.Strato(i).Terra.Gd, UMisConvenzioni.Tipologia.GammaV, ind.UMConvenzioni, conv.OpzioniNumero)
+            cella.Inserisci(m_d.Stratigrafia.Strato(i).Terra.Gd, UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, conv.OpzioniNumero)
             cella = New RelTabCella(riga)
-            cella.Inserisci(m_d.Stratigrafia.Strato(i).Terra.Gt, UMisConvenzioni.Tipologia.GammaV, ind.UMConvenzioni, conv.OpzioniNumero)
+            cella.Inserisci(m_d.Stratigrafia.Strato(i).Terra.Gt, UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, conv.OpzioniNumero)
             conv.OpzioniNumero.OrdineBase = -2
             cella = New RelTabCella(riga)
             Select Case m_d.Metodo
@@ -440,12 +440,12 @@ Partial Public NotInheritable Class ModSpintaMuro
         parM.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
         parM.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
         parM.Inserisci(" = ")
-        parM.Inserisci(m_d.TerrenoFondazione.Gd, UMisConvenzioni.Tipologia.GammaV, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_d.TerrenoFondazione.Gd, UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, conv)
         parM.Inserisci(", ")
         parM.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
         parM.Inserisci("t", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
         parM.Inserisci(" = ")
-        parM.Inserisci(m_d.TerrenoFondazione.Gt, UMisConvenzioni.Tipologia.GammaV, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_d.TerrenoFondazione.Gt, UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, conv)
         conv.OpzioniNumero.OrdineBase = -2
         parM.Inserisci(", ")
         Select Case m_d.Metodo
@@ -482,7 +482,7 @@ Partial Public NotInheritable Class ModSpintaMuro
         ' bearing-capacity note nor the passive-thrust note is printed.
         If m_d.TerrenoFondazione.AltezzaValle > 0.0 Then
             parM.Inserisci(" L'altezza di questo stesso terreno a valle della fondazione è pari a ")
-            parM.Inserisci(m_d.TerrenoFondazione.AltezzaValle, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+            parM.Inserisci(m_d.TerrenoFondazione.AltezzaValle, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
             parM.Inserisci(".")
             If m_d.TerrenoFondazione.AttivaQlim = False Then
                 parM.Inserisci(" Nel calcolo della capacità portante si trascura la presenza di terreno a valle.")
@@ -494,7 +494,7 @@ Partial Public NotInheritable Class ModSpintaMuro
                 ' downstream height. The comparison is an exact Double inequality.
                 If m_d.TerrenoFondazione.AttivaKpHmax <> m_d.TerrenoFondazione.AltezzaValle Then
                     parM.Inserisci(" L'altezza di terreno a valle considerata per il calcolo della spinta passiva è pari a ")
-                    parM.Inserisci(m_d.TerrenoFondazione.AttivaKpHmax, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+                    parM.Inserisci(m_d.TerrenoFondazione.AttivaKpHmax, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
                     parM.Inserisci(".")
                 End If
             End If
@@ -506,11 +506,11 @@ Partial Public NotInheritable Class ModSpintaMuro
         If m_d.Stratigrafia.Falda(0).Attiva Then
             parM = New RelEParagrafo(rel)
             parM.Inserisci("La falda a monte del muro si trova alla quota di ")
-            parM.Inserisci(m_d.Stratigrafia.FalZ0(0), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+            parM.Inserisci(m_d.Stratigrafia.FalZ0(0), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
             parM.Inserisci(", a valle del muro alla quota di ")
             ' The downstream water level is stored as a height above the wall base. It becomes an
             ' elevation by adding ZMin. For example, ZMin = -3.0 and a height of 1.0 give -2.0.
-            parM.Inserisci(m_d.TerrenoFondazione.AltezzaFaldaValle + m_d.Muro.ZMin(), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+            parM.Inserisci(m_d.TerrenoFondazione.AltezzaFaldaValle + m_d.Muro.ZMin(), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
             parM.Inserisci(".")
             ' Uplift follows whichever water level is lower, upstream or downstream. When the two
             ' are equal, the downstream wording is printed, which describes the same level.
@@ -528,38 +528,38 @@ Partial Public NotInheritable Class ModSpintaMuro
         Dim titoloM1 As New RelETitolo("Descrizione del muro di sostegno.", 2, rel)
         parM = New RelEParagrafo(rel)
         parM.Inserisci("L'altezza totale del muro è di ")
-        parM.Inserisci(m_d.Muro.Altezza, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_d.Muro.Altezza, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
         parM.Inserisci(", la larghezza complessiva della suola vale ")
-        parM.Inserisci(m_d.Muro.BaseInf, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_d.Muro.BaseInf, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
         parM.Inserisci(" e la larghezza in sommità ")
-        parM.Inserisci(m_d.Muro.BaseSup, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_d.Muro.BaseSup, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
         ' A slab sentence needs both a positive length and a positive AltezzaSuola. The same
         ' height is reported for both slabs.
         If m_d.Muro.AltezzaSuola > 0.0 And m_d.Muro.SuolaValle > 0.0 Then
             parM.Inserisci(". La suola di valle è lunga ")
-            parM.Inserisci(m_d.Muro.SuolaValle, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+            parM.Inserisci(m_d.Muro.SuolaValle, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
             parM.Inserisci(" ed alta ")
-            parM.Inserisci(m_d.Muro.AltezzaSuola, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+            parM.Inserisci(m_d.Muro.AltezzaSuola, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
         End If
         If m_d.Muro.AltezzaSuola > 0.0 And m_d.Muro.SuolaMonte > 0.0 Then
             parM.Inserisci(". La suola di monte è lunga ")
-            parM.Inserisci(m_d.Muro.SuolaMonte, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+            parM.Inserisci(m_d.Muro.SuolaMonte, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
             parM.Inserisci(" ed alta ")
-            parM.Inserisci(m_d.Muro.AltezzaSuola, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+            parM.Inserisci(m_d.Muro.AltezzaSuola, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
         End If
         parM.Inserisci(". Il paramento di valle ha un'inclinazione di ")
         parM.Inserisci(m_d.Muro.IncliValle, UMisGrandezza.AngoloPiano, ind.UMSistema, conv)
         parM.Inserisci(", quello di monte di ")
         parM.Inserisci(m_d.Muro.IncliMonte, UMisGrandezza.AngoloPiano, ind.UMSistema, conv)
         parM.Inserisci(". Il muro è lungo ")
-        parM.Inserisci(m_d.Muro.Lunghezza, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_d.Muro.Lunghezza, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
         parM.Inserisci(". La sezione trasversale del muro ha un'area di ")
-        parM.Inserisci(m_d.Muro.Area(), UMisConvenzioni.Tipologia.Area, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_d.Muro.Area(), UMisConvenzioni.Tipologia.Superfici, ind.UMConvenzioni, conv)
         parM.Inserisci(". Il peso di volume del muro è pari a ")
         ' The wall unit weight uses the unit-weight rounding order as well. The reset keeps the
         ' sentences after it at the default.
         conv.OpzioniNumero.OrdineBase = -5
-        parM.Inserisci(m_d.Muro.Gamma, UMisConvenzioni.Tipologia.GammaV, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_d.Muro.Gamma, UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, conv)
         conv.OpzioniNumero.OrdineBase = -2
         parM.Inserisci(".")
         If m_d.Muro.RuotaPiede Then
@@ -574,19 +574,19 @@ Partial Public NotInheritable Class ModSpintaMuro
             Dim titoloC As New RelETitolo("Carico sul terreno.", 2, rel)
             parM = New RelEParagrafo(rel)
             parM.Inserisci("A monte del muro è applicato, alla distanza di ")
-            parM.Inserisci(m_d.Carico.Distanza, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+            parM.Inserisci(m_d.Carico.Distanza, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
             parM.Inserisci(" e per una larghezza di ")
-            parM.Inserisci(m_d.Carico.Larghezza, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+            parM.Inserisci(m_d.Carico.Larghezza, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
             ' An exact equality between start and end pressure selects the uniform-load wording.
             ' Any difference, however small, prints the linearly varying form.
             If m_d.Carico.PresInizio = m_d.Carico.PresFine Then
                 parM.Inserisci(", un carico nastriforme di intensità pari a ")
-                parM.Inserisci(m_d.Carico.PresInizio, UMisConvenzioni.Tipologia.Pressione, ind.UMConvenzioni, conv)
+                parM.Inserisci(m_d.Carico.PresInizio, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, conv)
             Else
                 parM.Inserisci(", un carico nastriforme di intensità linearmente variabile da ")
-                parM.Inserisci(m_d.Carico.PresInizio, UMisConvenzioni.Tipologia.Pressione, ind.UMConvenzioni, conv)
+                parM.Inserisci(m_d.Carico.PresInizio, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, conv)
                 parM.Inserisci(" a ")
-                parM.Inserisci(m_d.Carico.PresFine, UMisConvenzioni.Tipologia.Pressione, ind.UMConvenzioni, conv)
+                parM.Inserisci(m_d.Carico.PresFine, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, conv)
             End If
             parM.Inserisci(".")
         End If
@@ -598,7 +598,7 @@ Partial Public NotInheritable Class ModSpintaMuro
         ' The internal forces refer to the same reference width LarghezzaRif quoted in the method
         ' description.
         parM.Inserisci("Le sollecitazioni sono calcolate considerando una sezione di muro con profondità pari a ")
-        parM.Inserisci(m_d.LarghezzaRif, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_d.LarghezzaRif, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
         parM.Inserisci(".")
         parM = New RelEParagrafo(rel)
         testM = New RelTesto("Segue il calcolo delle caratteristiche di sollecitazione lungo la mensola verticale, valutate al centro dell'area trasversale.")
@@ -609,62 +609,62 @@ Partial Public NotInheritable Class ModSpintaMuro
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
         cella.Inserisci("z ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
         cella.Inserisci("h")
         cella.Inserisci("area", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
         cella.Inserisci("Area ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Area, ind.UMConvenzioni, conv.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Superfici, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
         cella.Inserisci("N ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
         cella.Inserisci("M ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, conv.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
         cella.Inserisci("T ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
         cella.Inserisci("br ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniSimbolo)
         ' Each row i reads the same index from GmMep0, GmMep1, GmMeat, VerNmen, VerMmen and
         ' VerTmen, so all of them must hold at least GmMeat.Numero entries. z is the y of the
         ' point on GmMep0. h_area is the horizontal distance from GmMep0 to GmMep1 at that point.
         For i As Integer = 0 To m_r.GmMeat.Numero - 1
             riga = New RelTabRiga(tabM1)
             cella = New RelTabCella(riga)
-            cella.Inserisci(m_r.GmMep0.Punto(i).y, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniNumero)
+            cella.Inserisci(m_r.GmMep0.Punto(i).y, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniNumero)
             cella = New RelTabCella(riga)
-            cella.Inserisci(m_r.GmMep1.Punto(i).x - m_r.GmMep0.Punto(i).x, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniNumero)
+            cella.Inserisci(m_r.GmMep1.Punto(i).x - m_r.GmMep0.Punto(i).x, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniNumero)
             cella = New RelTabCella(riga)
-            cella.Inserisci(m_r.GmMeat.Elemento(i), UMisConvenzioni.Tipologia.Area, ind.UMConvenzioni, conv.OpzioniNumero)
+            cella.Inserisci(m_r.GmMeat.Elemento(i), UMisConvenzioni.Tipologia.Superfici, ind.UMConvenzioni, conv.OpzioniNumero)
             cella = New RelTabCella(riga)
-            cella.Inserisci(m_r.VerNmen(i), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniNumero)
+            cella.Inserisci(m_r.VerNmen(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniNumero)
             cella = New RelTabCella(riga)
-            cella.Inserisci(m_r.VerMmen(i), UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, conv.OpzioniNumero)
+            cella.Inserisci(m_r.VerMmen(i), UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, conv.OpzioniNumero)
             cella = New RelTabCella(riga)
-            cella.Inserisci(m_r.VerTmen(i), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniNumero)
+            cella.Inserisci(m_r.VerTmen(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniNumero)
             cella = New RelTabCella(riga)
             ' br is the eccentricity M / N. For example, M = 12 and N = 40 give br = 0.30 in the
             ' length unit. The exact zero test keeps a Double division from printing Infinity or
             ' NaN, and prints "-" in its place.
             If m_r.VerNmen(i) <> 0.0 Then
-                cella.Inserisci(m_r.VerMmen(i) / m_r.VerNmen(i), UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.VerMmen(i) / m_r.VerNmen(i), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniNumero)
             Else
                 cella.Inserisci("-")
             End If
@@ -681,34 +681,34 @@ Partial Public NotInheritable Class ModSpintaMuro
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("x ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("h")
             cella.Inserisci("area", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("Area ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Area, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.Superfici, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("N ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("M ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("T ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             For i As Integer = 0 To m_r.GmMmat.Numero - 1
                 riga = New RelTabRiga(tabM2)
                 cella = New RelTabCella(riga)
@@ -716,19 +716,19 @@ Partial Public NotInheritable Class ModSpintaMuro
                 ' downstream table uses the opposite difference. Both columns read positive only
                 ' when the upstream points run toward decreasing x and the downstream points
                 ' toward increasing x.
-                cella.Inserisci(m_r.GmMmp0.Punto(0).x - m_r.GmMmp0.Punto(i).x, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.GmMmp0.Punto(0).x - m_r.GmMmp0.Punto(i).x, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniNumero)
                 cella = New RelTabCella(riga)
                 ' The slab height is p0.y - p1.y, so GmMmp0 must lie above GmMmp1 for a positive
                 ' value. The downstream table uses the same rule.
-                cella.Inserisci(m_r.GmMmp0.Punto(i).y - m_r.GmMmp1.Punto(i).y, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.GmMmp0.Punto(i).y - m_r.GmMmp1.Punto(i).y, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniNumero)
                 cella = New RelTabCella(riga)
-                cella.Inserisci(m_r.GmMmat.Elemento(i), UMisConvenzioni.Tipologia.Area, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.GmMmat.Elemento(i), UMisConvenzioni.Tipologia.Superfici, ind.UMConvenzioni, conv.OpzioniNumero)
                 cella = New RelTabCella(riga)
-                cella.Inserisci(m_r.VerNmem(i), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.VerNmem(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniNumero)
                 cella = New RelTabCella(riga)
-                cella.Inserisci(m_r.VerMmem(i), UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.VerMmem(i), UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, conv.OpzioniNumero)
                 cella = New RelTabCella(riga)
-                cella.Inserisci(m_r.VerTmem(i), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.VerTmem(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniNumero)
             Next
         End If
         ' The downstream slab table is skipped the same way when it has no sections.
@@ -742,48 +742,48 @@ Partial Public NotInheritable Class ModSpintaMuro
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("x ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("h")
             cella.Inserisci("area", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("Area ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Area, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.Superfici, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("N ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("M ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("T ")
-            cella.Inserisci(UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniSimbolo)
+            cella.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             For i As Integer = 0 To m_r.GmMvat.Numero - 1
                 riga = New RelTabRiga(tabM3)
                 cella = New RelTabCella(riga)
-                cella.Inserisci(m_r.GmMvp0.Punto(i).x - m_r.GmMvp0.Punto(0).x, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.GmMvp0.Punto(i).x - m_r.GmMvp0.Punto(0).x, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniNumero)
                 cella = New RelTabCella(riga)
-                cella.Inserisci(m_r.GmMvp0.Punto(i).y - m_r.GmMvp1.Punto(i).y, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.GmMvp0.Punto(i).y - m_r.GmMvp1.Punto(i).y, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniNumero)
                 cella = New RelTabCella(riga)
-                cella.Inserisci(m_r.GmMvat.Elemento(i), UMisConvenzioni.Tipologia.Area, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.GmMvat.Elemento(i), UMisConvenzioni.Tipologia.Superfici, ind.UMConvenzioni, conv.OpzioniNumero)
                 cella = New RelTabCella(riga)
-                cella.Inserisci(m_r.VerNmev(i), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.VerNmev(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniNumero)
                 cella = New RelTabCella(riga)
-                cella.Inserisci(m_r.VerMmev(i), UMisConvenzioni.Tipologia.Momento, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.VerMmev(i), UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, conv.OpzioniNumero)
                 cella = New RelTabCella(riga)
-                cella.Inserisci(m_r.VerTmev(i), UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv.OpzioniNumero)
+                cella.Inserisci(m_r.VerTmev(i), UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniNumero)
             Next
         End If
         ' The checks reuse the wall geometry for the base midpoint and the soil reaction resultant
@@ -793,13 +793,13 @@ Partial Public NotInheritable Class ModSpintaMuro
         parM.Inserisci("La risultante delle spinte applicata alla suola ha componenti N = ")
         ' VerRt is the soil reaction, and the sentence reports the resultant acting on the base.
         ' Both components are therefore negated: N is taken from -v and T from -u.
-        parM.Inserisci(-m_r.VerRt.v, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv)
+        parM.Inserisci(-m_r.VerRt.v, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv)
         parM.Inserisci(" e T = ")
-        parM.Inserisci(-m_r.VerRt.u, UMisConvenzioni.Tipologia.Forza, ind.UMConvenzioni, conv)
+        parM.Inserisci(-m_r.VerRt.u, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv)
         parM.Inserisci(", ed è applicata a ")
         ' The offset is measured from the midpoint of the lower base and is positive toward
         ' increasing x. For example, VerRt.x = 2.10 with a midpoint at 1.75 prints 0.35.
-        parM.Inserisci(m_r.VerRt.x - m_d.Muro.PuntoMedioBaseInf().x, UMisConvenzioni.Tipologia.Lunghezza, ind.UMConvenzioni, conv)
+        parM.Inserisci(m_r.VerRt.x - m_d.Muro.PuntoMedioBaseInf().x, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv)
         parM.Inserisci(" dal centro della base inferiore del muro.")
         parM = New RelEParagrafo(rel)
         testM = New RelTesto("Seguono le verifiche effettuate come precedentemente descritto, con le componenti delle spinte riferite all'estremo inferiore a valle del muro:")

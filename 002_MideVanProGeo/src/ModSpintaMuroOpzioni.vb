@@ -172,7 +172,7 @@ Imports System.Xml
   ''' CreaParametriDefault: Double 1 to 9, Color 0 to 12, Boolean 0. The three checks report a set
   ''' whose highest index of a type falls short of these.
   ''' </summary>
-  Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As Errori.IErrAscoltatoreEsteso)
+  Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
     ' Controlla i tipi minimi.
     If prm.IndiceMax(PrmParametro.TipoParametro.Double) < 9 Then aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Errore)
     If prm.IndiceMax(PrmParametro.TipoParametro.Color) < 12 Then aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Errore)
@@ -209,7 +209,7 @@ Imports System.Xml
   ''' Mirror of EseguiLetturaValori with the same index mapping. A field added here must also be
   ''' added there, and in CreaParametriDefault, ReimpostaValori, both XML methods and Equals.
   ''' </summary>
-  Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As Errori.IErrAscoltatoreEsteso)
+  Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
     ' Controlla i tipi minimi.
     If prm.IndiceMax(PrmParametro.TipoParametro.Double) < 9 Then aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Errore)
     If prm.IndiceMax(PrmParametro.TipoParametro.Color) < 12 Then aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Errore)

@@ -341,9 +341,9 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(2) = New G2dPunto(rv.RdqS1p, vuno, rv.RdqS1 / Math.Min(rv.RdqS0, rv.RdqS1))
                 qR.Vertice(3) = rv.RdqS1p
 
-                testo = ind.UMConvenzioni.TestoMisura(rv.RdqS0, UMisConvenzioni.Tipologia.Forza, uniMis)
+                testo = ind.UMConvenzioni.TestoMisura(rv.RdqS0, UMisConvenzioni.Tipologia.Forze, uniMis)
                 dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
-                testo = ind.UMConvenzioni.TestoMisura(rv.RdqS1, UMisConvenzioni.Tipologia.Forza, uniMis)
+                testo = ind.UMConvenzioni.TestoMisura(rv.RdqS1, UMisConvenzioni.Tipologia.Forze, uniMis)
                 dis.AggiungiQuota(qR.Vertice(3), qR.Vertice(2), qR.Vertice(2), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
 
             ElseIf rv.RdqS0 < 0 Then
@@ -355,7 +355,7 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(1) = New G2dPunto(rv.RdqS0p, vuno)
                 qR.Vertice(2) = rv.RdqS1p
 
-                testo = ind.UMConvenzioni.TestoMisura(rv.RdqS0, UMisConvenzioni.Tipologia.Forza, uniMis)
+                testo = ind.UMConvenzioni.TestoMisura(rv.RdqS0, UMisConvenzioni.Tipologia.Forze, uniMis)
                 dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
 
             ElseIf rv.RdqS1 < 0 Then
@@ -365,7 +365,7 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(1) = New G2dPunto(rv.RdqS1p, vuno)
                 qR.Vertice(2) = rv.RdqS1p
 
-                testo = ind.UMConvenzioni.TestoMisura(rv.RdqS1, UMisConvenzioni.Tipologia.Forza, uniMis)
+                testo = ind.UMConvenzioni.TestoMisura(rv.RdqS1, UMisConvenzioni.Tipologia.Forze, uniMis)
                 dis.AggiungiQuota(qR.Vertice(1), qR.Vertice(2), qR.Vertice(2), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
 
             Else
@@ -394,9 +394,9 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(2) = New G2dPunto(rv.RndqS1p, vuno, rv.RndqS1 / Math.Min(rv.RndqS0, rv.RndqS1))
                 qR.Vertice(3) = rv.RndqS1p
 
-                testo = ind.UMConvenzioni.TestoMisura(rv.RndqS0, UMisConvenzioni.Tipologia.Forza, uniMis)
+                testo = ind.UMConvenzioni.TestoMisura(rv.RndqS0, UMisConvenzioni.Tipologia.Forze, uniMis)
                 dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
-                testo = ind.UMConvenzioni.TestoMisura(rv.RndqS1, UMisConvenzioni.Tipologia.Forza, uniMis)
+                testo = ind.UMConvenzioni.TestoMisura(rv.RndqS1, UMisConvenzioni.Tipologia.Forze, uniMis)
                 dis.AggiungiQuota(qR.Vertice(3), qR.Vertice(2), qR.Vertice(2), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
 
             ElseIf rv.RndqS0 < 0 Then
@@ -406,7 +406,7 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(1) = New G2dPunto(rv.RndqS0p, vuno)
                 qR.Vertice(2) = rv.RndqS1p
 
-                testo = ind.UMConvenzioni.TestoMisura(rv.RndqS0, UMisConvenzioni.Tipologia.Forza, uniMis)
+                testo = ind.UMConvenzioni.TestoMisura(rv.RndqS0, UMisConvenzioni.Tipologia.Forze, uniMis)
                 dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
 
             ElseIf rv.RndqS1 < 0 Then
@@ -416,7 +416,7 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(1) = New G2dPunto(rv.RndqS1p, vuno)
                 qR.Vertice(2) = rv.RndqS1p
 
-                testo = ind.UMConvenzioni.TestoMisura(rv.RndqS1, UMisConvenzioni.Tipologia.Forza, uniMis)
+                testo = ind.UMConvenzioni.TestoMisura(rv.RndqS1, UMisConvenzioni.Tipologia.Forze, uniMis)
                 dis.AggiungiQuota(qR.Vertice(1), qR.Vertice(2), qR.Vertice(2), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
 
             Else

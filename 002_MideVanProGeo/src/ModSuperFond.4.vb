@@ -50,7 +50,7 @@ Partial Public NotInheritable Class ModSuperFond
             ' The two drawing elements are combined with "+". This gives the same flags as Or
             ' only while the two enum values are distinct bits.
             Me.ImmagineModello(f, Imaging.ImageFormat.Jpeg,
-                               New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.CotaAngolo + Model.IndicazioniDisegno.ElementiDisegno.NomeSezione), ind.PixelImmagini)
+                               New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Tutti), ind.PixelImmagini)
 
             ' The same maximum is passed for both size arguments.
             Dim imgRel As New RelEImmagine(f, RelImmagine.RelImgFormato.jpg, RelStileImm.RelDimImmagine.Intera,
@@ -117,7 +117,7 @@ Partial Public NotInheritable Class ModSuperFond
             "a lato della stessa, per un'altezza pari a ")
             ' Lengths are converted and formatted with the convention units in ind. Angles
             ' instead use the unit system, through UMisGrand.AngoloPiano and ind.UMSistema.
-            par.Inserisci(m_d.Terreno.AttivaResLatHmax, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero)
+            par.Inserisci(m_d.Terreno.AttivaResLatHmax, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero)
             par.Inserisci(" (per la verifica si considera la componente parallela al piano di posa).")
         Else
             par.Inserisci(" e trascurando il contributo del terreno a lato.")
@@ -128,11 +128,11 @@ Partial Public NotInheritable Class ModSuperFond
 
         par = New RelEParagrafo(rel)
         par.Inserisci("La fondazione rigida, ha una larghezza di ")
-        par.Inserisci(m_d.Fondazione.Base, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero)
+        par.Inserisci(m_d.Fondazione.Base, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero)
         par.Inserisci(", un'altezza di ")
-        par.Inserisci(m_d.Fondazione.Altezza, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero)
+        par.Inserisci(m_d.Fondazione.Altezza, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero)
         par.Inserisci(" ed una lunghezza di ")
-        par.Inserisci(m_d.Fondazione.Lunghezza, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero)
+        par.Inserisci(m_d.Fondazione.Lunghezza, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero)
         par.Inserisci(".")
         ' Only a positive angle is described. Zero and negative values both print the
         ' horizontal sentence.
@@ -145,9 +145,9 @@ Partial Public NotInheritable Class ModSuperFond
         End If
 
         par.Inserisci(" La fondazione si trova ad una quota z = ")
-        par.Inserisci(m_d.Fondazione.Z0, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero)
+        par.Inserisci(m_d.Fondazione.Z0, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero)
         par.Inserisci(" ed è centrata alla coordinata x = ")
-        par.Inserisci(m_d.Fondazione.X0, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero)
+        par.Inserisci(m_d.Fondazione.X0, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero)
         par.Inserisci(".")
 
         ' The unit weight is written only when self weight is used. Its base order is switched
@@ -155,7 +155,7 @@ Partial Public NotInheritable Class ModSuperFond
         If m_d.Fondazione.UsaPesoProprio Then
             par.Inserisci(" Il peso di volume della fondazione è pari a ")
             OpzNumero.OpzioniNumero.OrdineBase = -5
-            par.Inserisci(m_d.Fondazione.Gamma, UMisConv.Tipologia.UnitaPesoSpecifico, ind.UMConvenzioni, OpzNumero)
+            par.Inserisci(m_d.Fondazione.Gamma, UMisConv.Tipologia.PesiDiVolume, ind.UMConvenzioni, OpzNumero)
             OpzNumero.OpzioniNumero.OrdineBase = -2
             par.Inserisci(".")
         End If
@@ -169,14 +169,14 @@ Partial Public NotInheritable Class ModSuperFond
             par.Inserisci("L'angolo di attrito vale ")
             par.Inserisci(m_d.Terreno.Fi, UMisGrand.AngoloPiano, ind.UMSistema, OpzNumero)
             par.Inserisci(", la coesione efficace ")
-            par.Inserisci(m_d.Terreno.Coe, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero)
+            par.Inserisci(m_d.Terreno.Coe, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero)
             par.Inserisci(". ")
         End If
 
         ' The undrained strength sentence is written only for su above zero.
         If m_d.Terreno.Su > 0 Then
             par.Inserisci("La resistenza al taglio non drenata vale ")
-            par.Inserisci(m_d.Terreno.Su, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero)
+            par.Inserisci(m_d.Terreno.Su, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero)
             par.Inserisci(". ")
         End If
 
@@ -184,7 +184,7 @@ Partial Public NotInheritable Class ModSuperFond
         ' drained tables appear.
         If m_d.Terreno.ModG > 0 Then
             par.Inserisci(" Il modulo di taglio G vale ")
-            par.Inserisci(m_d.Terreno.ModG, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero)
+            par.Inserisci(m_d.Terreno.ModG, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero)
             par.Inserisci(". ")
         End If
 
@@ -192,9 +192,9 @@ Partial Public NotInheritable Class ModSuperFond
         ' with a reset afterwards.
         par.Inserisci("Il peso di volume secco vale ")
         OpzNumero.OpzioniNumero.OrdineBase = -5
-        par.Inserisci(m_d.Terreno.Gd, UMisConv.Tipologia.UnitaPesoSpecifico, ind.UMConvenzioni, OpzNumero)
+        par.Inserisci(m_d.Terreno.Gd, UMisConv.Tipologia.PesiDiVolume, ind.UMConvenzioni, OpzNumero)
         par.Inserisci(", il peso saturo ")
-        par.Inserisci(m_d.Terreno.Gt, UMisConv.Tipologia.UnitaPesoSpecifico, ind.UMConvenzioni, OpzNumero)
+        par.Inserisci(m_d.Terreno.Gt, UMisConv.Tipologia.PesiDiVolume, ind.UMConvenzioni, OpzNumero)
         OpzNumero.OpzioniNumero.OrdineBase = -2
         par.Inserisci(".")
 
@@ -208,7 +208,7 @@ Partial Public NotInheritable Class ModSuperFond
         End If
 
         par.Inserisci(" la quota in corrispondenza della fondazione è z = ")
-        par.Inserisci(m_d.Terreno.z0, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero)
+        par.Inserisci(m_d.Terreno.z0, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero)
         par.Inserisci(".")
 
         ' The water table gets its own paragraph. Its unit weight uses the same -5 and -2
@@ -216,10 +216,10 @@ Partial Public NotInheritable Class ModSuperFond
         If m_d.Terreno.FaldaAttiva Then
             par = New RelEParagrafo(rel)
             par.Inserisci("Nel terreno è presente la falda, alla quota z = ")
-            par.Inserisci(m_d.Terreno.FaldaQuota, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero)
+            par.Inserisci(m_d.Terreno.FaldaQuota, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero)
             par.Inserisci(", con un peso di volume pari a ")
             OpzNumero.OpzioniNumero.OrdineBase = -5
-            par.Inserisci(m_d.Terreno.FaldaGw, UMisConv.Tipologia.UnitaPesoSpecifico, ind.UMConvenzioni, OpzNumero)
+            par.Inserisci(m_d.Terreno.FaldaGw, UMisConv.Tipologia.PesiDiVolume, ind.UMConvenzioni, OpzNumero)
             OpzNumero.OpzioniNumero.OrdineBase = -2
             par.Inserisci(".")
         End If
@@ -504,7 +504,7 @@ Partial Public NotInheritable Class ModSuperFond
         par.Inserisci("nel punto di coordinata x = ")
         ' SolX0 is where the loads act. SolApplicaAllaBase only changes whether the text says
         ' base or top of the foundation.
-        par.Inserisci(m_d.SolX0, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero)
+        par.Inserisci(m_d.SolX0, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero)
         If m_d.SolApplicaAllaBase Then
             par.Inserisci(", in corrispondenza alla base della fondazione:")
         Else
@@ -529,17 +529,17 @@ Partial Public NotInheritable Class ModSuperFond
         ' Header cells pass OpzioniSimbolo and print only the unit symbol. Value cells pass
         ' OpzioniNumero from the same shared object, so any pending -5 order would affect
         ' them.
-        cellaSol.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaSol.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaSol = New RelTabCella(rigaSol)
         cellaSol.StileCrea()
         cellaSol.Stile.SfoColore = Color.LightGray
         cellaSol.Inserisci("T ")
-        cellaSol.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaSol.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaSol = New RelTabCella(rigaSol)
         cellaSol.StileCrea()
         cellaSol.Stile.SfoColore = Color.LightGray
         cellaSol.Inserisci("M ")
-        cellaSol.Inserisci(UMisConv.Tipologia.UnitaMomento, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaSol.Inserisci(UMisConv.Tipologia.CoppieEMomenti, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
         ' With SolNumero zero the loop adds nothing and the table keeps only its header row.
         For i As Integer = 0 To m_d.SolNumero - 1
@@ -549,11 +549,11 @@ Partial Public NotInheritable Class ModSuperFond
             cellaSol = New RelTabCella(rigaSol)
             cellaSol.Inserisci(m_d(i))
             cellaSol = New RelTabCella(rigaSol)
-            cellaSol.Inserisci(m_d.SolN(i), UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+            cellaSol.Inserisci(m_d.SolN(i), UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
             cellaSol = New RelTabCella(rigaSol)
-            cellaSol.Inserisci(m_d.SolT(i), UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+            cellaSol.Inserisci(m_d.SolT(i), UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
             cellaSol = New RelTabCella(rigaSol)
-            cellaSol.Inserisci(m_d.SolM(i), UMisConv.Tipologia.UnitaMomento, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+            cellaSol.Inserisci(m_d.SolM(i), UMisConv.Tipologia.CoppieEMomenti, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
         Next
 
         par = New RelEParagrafo(rel)
@@ -569,23 +569,23 @@ Partial Public NotInheritable Class ModSuperFond
                 Case ModMetodo.NTC18
                     par.Inserisci(String.Format("{0:N2}", m_d.DatiNTC18.FsAzG1s))
                     par.Inserisci(" x ")
-                    par.Inserisci(m_d.Fondazione.PesoProprio(1), UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero)
+                    par.Inserisci(m_d.Fondazione.PesoProprio(1), UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero)
                     par.Inserisci(" = ")
-                    par.Inserisci(m_d.Fondazione.PesoProprio(m_d.DatiNTC18.FsAzG1s), UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero)
+                    par.Inserisci(m_d.Fondazione.PesoProprio(m_d.DatiNTC18.FsAzG1s), UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero)
                 Case ModMetodo.NTC08
                     par.Inserisci(String.Format("{0:N2}", m_d.DatiNTC08.FsAzG1s))
                     par.Inserisci(" x ")
-                    par.Inserisci(m_d.Fondazione.PesoProprio(1), UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero)
+                    par.Inserisci(m_d.Fondazione.PesoProprio(1), UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero)
                     par.Inserisci(" = ")
-                    par.Inserisci(m_d.Fondazione.PesoProprio(m_d.DatiNTC08.FsAzG1s), UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero)
+                    par.Inserisci(m_d.Fondazione.PesoProprio(m_d.DatiNTC08.FsAzG1s), UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero)
                 Case ModMetodo.En1997p1
                     par.Inserisci(String.Format("{0:N2}", m_d.DatiEC7.GammaAzG))
                     par.Inserisci(" x ")
-                    par.Inserisci(m_d.Fondazione.PesoProprio(1), UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero)
+                    par.Inserisci(m_d.Fondazione.PesoProprio(1), UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero)
                     par.Inserisci(" = ")
-                    par.Inserisci(m_d.Fondazione.PesoProprio(m_d.DatiEC7.GammaAzG), UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero)
+                    par.Inserisci(m_d.Fondazione.PesoProprio(m_d.DatiEC7.GammaAzG), UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero)
                 Case Else
-                    par.Inserisci(m_d.Fondazione.PesoProprio(1), UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero)
+                    par.Inserisci(m_d.Fondazione.PesoProprio(1), UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero)
             End Select
             par.Inserisci("),")
         End If
@@ -598,13 +598,13 @@ Partial Public NotInheritable Class ModSuperFond
             Select Case m_d.Metodo
                 Case ModMetodo.NTC18
                     par.Inserisci(m_d.Fondazione.SottoSpintaIdraulica(m_d.Terreno, m_d.DatiNTC18.CoefGtGf).Modulo,
-                              UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero)
+                              UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero)
                 Case ModMetodo.NTC08
                     par.Inserisci(m_d.Fondazione.SottoSpintaIdraulica(m_d.Terreno, m_d.DatiNTC08.CoefGtGf).Modulo,
-                              UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero)
+                              UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero)
                 Case Else
                     par.Inserisci(m_d.Fondazione.SottoSpintaIdraulica(m_d.Terreno, 1).Modulo,
-                              UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero)
+                              UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero)
             End Select
             par.Inserisci("),")
         End If
@@ -647,56 +647,56 @@ Partial Public NotInheritable Class ModSuperFond
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("N ")
-        cellaRes.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaRes.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaRes = New RelTabCella(rigaRes)
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("T ")
-        cellaRes.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaRes.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaRes = New RelTabCella(rigaRes)
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("M ")
-        cellaRes.Inserisci(UMisConv.Tipologia.UnitaMomento, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaRes.Inserisci(UMisConv.Tipologia.CoppieEMomenti, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaRes = New RelTabCella(rigaRes)
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("e ")
-        cellaRes.Inserisci(UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaRes.Inserisci(UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaRes = New RelTabCella(rigaRes)
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("B ")
         cellaRes.Inserisci("rid", RelStileTes.RelPosTesto.Indice)
         cellaRes.Inserisci(" ")
-        cellaRes.Inserisci(UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaRes.Inserisci(UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaRes = New RelTabCella(rigaRes)
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("N ")
-        cellaRes.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaRes.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaRes = New RelTabCella(rigaRes)
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("T ")
-        cellaRes.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaRes.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaRes = New RelTabCella(rigaRes)
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("M ")
-        cellaRes.Inserisci(UMisConv.Tipologia.UnitaMomento, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaRes.Inserisci(UMisConv.Tipologia.CoppieEMomenti, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaRes = New RelTabCella(rigaRes)
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("e ")
-        cellaRes.Inserisci(UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaRes.Inserisci(UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaRes = New RelTabCella(rigaRes)
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("B ")
         cellaRes.Inserisci("rid", RelStileTes.RelPosTesto.Indice)
         cellaRes.Inserisci(" ")
-        cellaRes.Inserisci(UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+        cellaRes.Inserisci(UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
         ' The second loop fills one row per condition. The drained and undrained groups of
         ' that row are written independently from RdEse and RndEse.
@@ -706,23 +706,23 @@ Partial Public NotInheritable Class ModSuperFond
             cellaRes.Inserisci((i + 1).ToString())
             If m_r(i).RdEse Then
                 cellaRes = New RelTabCella(rigaRes)
-                cellaRes.Inserisci(m_r(i).RdN, UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                cellaRes.Inserisci(m_r(i).RdN, UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                 cellaRes = New RelTabCella(rigaRes)
-                cellaRes.Inserisci(m_r(i).RdH, UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                cellaRes.Inserisci(m_r(i).RdH, UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                 cellaRes = New RelTabCella(rigaRes)
-                cellaRes.Inserisci(m_r(i).RdM, UMisConv.Tipologia.UnitaMomento, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                cellaRes.Inserisci(m_r(i).RdM, UMisConv.Tipologia.CoppieEMomenti, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                 cellaRes = New RelTabCella(rigaRes)
                 ' Eccentricity and reduced base are both replaced by "-" when RdqE is exactly
                 ' zero. Brid is shown only through the RdqE test, so a nonzero Brid with zero
                 ' eccentricity still prints "-".
                 If m_r(i).RdqE <> 0.0 Then
-                    cellaRes.Inserisci(m_r(i).RdqE, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cellaRes.Inserisci(m_r(i).RdqE, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                 Else
                     cellaRes.Inserisci("-")
                 End If
                 cellaRes = New RelTabCella(rigaRes)
                 If m_r(i).RdqE <> 0.0 Then
-                    cellaRes.Inserisci(m_r(i).RdqBrid, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cellaRes.Inserisci(m_r(i).RdqBrid, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                 Else
                     cellaRes.Inserisci("-")
                 End If
@@ -736,21 +736,21 @@ Partial Public NotInheritable Class ModSuperFond
             End If
             If m_r(i).RndEse Then
                 cellaRes = New RelTabCella(rigaRes)
-                cellaRes.Inserisci(m_r(i).RndN, UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                cellaRes.Inserisci(m_r(i).RndN, UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                 cellaRes = New RelTabCella(rigaRes)
-                cellaRes.Inserisci(m_r(i).RndH, UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                cellaRes.Inserisci(m_r(i).RndH, UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                 cellaRes = New RelTabCella(rigaRes)
-                cellaRes.Inserisci(m_r(i).RndM, UMisConv.Tipologia.UnitaMomento, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                cellaRes.Inserisci(m_r(i).RndM, UMisConv.Tipologia.CoppieEMomenti, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                 cellaRes = New RelTabCella(rigaRes)
                 ' Same rule for undrained values: both cells depend on RndqE alone.
                 If m_r(i).RndqE <> 0.0 Then
-                    cellaRes.Inserisci(m_r(i).RndqE, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cellaRes.Inserisci(m_r(i).RndqE, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                 Else
                     cellaRes.Inserisci("-")
                 End If
                 cellaRes = New RelTabCella(rigaRes)
                 If m_r(i).RndqE <> 0.0 Then
-                    cellaRes.Inserisci(m_r(i).RndqBrid, UMisConv.Tipologia.UnitaQuotaEpSpostamento, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cellaRes.Inserisci(m_r(i).RndqBrid, UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                 Else
                     cellaRes.Inserisci("-")
                 End If
@@ -858,7 +858,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo)
             cella.Inserisci("' ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaPesoSpecifico, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.PesiDiVolume, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -928,7 +928,7 @@ Partial Public NotInheritable Class ModSuperFond
                     ' Unit weight switched to base order -5 and restored before the next
                     ' numeric cell.
                     OpzNumero.OpzioniNumero.OrdineBase = -5
-                    cella.Inserisci(m_r(i).RdqG1, UMisConv.Tipologia.UnitaPesoSpecifico, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RdqG1, UMisConv.Tipologia.PesiDiVolume, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                     OpzNumero.OpzioniNumero.OrdineBase = -2
 
                     cella = New RelTabCella(riga)
@@ -977,7 +977,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("c' ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1045,7 +1045,7 @@ Partial Public NotInheritable Class ModSuperFond
                     cella = New RelTabCella(riga)
                     cella.Inserisci((i + 1).ToString())
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RdqCoe, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RdqCoe, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
                     cella.Inserisci(String.Format("{0:N2}", m_r(i).RdqNc))
@@ -1095,7 +1095,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("q' ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1165,7 +1165,7 @@ Partial Public NotInheritable Class ModSuperFond
                     cella = New RelTabCella(riga)
                     cella.Inserisci((i + 1).ToString())
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RdqQ1, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RdqQ1, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
                     cella.Inserisci(String.Format("{0:N2}", m_r(i).RdqNq))
@@ -1256,7 +1256,7 @@ Partial Public NotInheritable Class ModSuperFond
                     cella.Inserisci("lim", RelStileTes.RelPosTesto.Indice)
             End Select
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1264,7 +1264,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.Inserisci("q'")
             cella.Inserisci("app", RelStileTes.RelPosTesto.Indice)
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1278,19 +1278,19 @@ Partial Public NotInheritable Class ModSuperFond
                     cella = New RelTabCella(riga)
                     cella.Inserisci((i + 1).ToString())
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RdqQLimg, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RdqQLimg, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RdqQLimc, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RdqQLimc, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RdqQLimq, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RdqQLimq, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RdqQamm, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RdqQamm, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RdqQapp, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RdqQapp, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
                     ' Pass or fail comes from RdqOk. The table does not compare the printed
@@ -1343,7 +1343,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("a ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1358,7 +1358,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.Inserisci("V")
             cella.Inserisci("R", RelStileTes.RelPosTesto.Indice)
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             ' Header columns for the lateral part are added only under the same test used for
             ' the row cells below. A change to one must be made to the other.
@@ -1381,7 +1381,7 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.Inserisci("V")
                 cella.Inserisci("R,lat", RelStileTes.RelPosTesto.Indice)
                 cella.Inserisci(" ")
-                cella.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+                cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
                 cella = New RelTabCella(riga)
                 cella.StileCrea()
@@ -1389,14 +1389,14 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.Inserisci("V")
                 cella.Inserisci("R,tot", RelStileTes.RelPosTesto.Indice)
                 cella.Inserisci(" ")
-                cella.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+                cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
             End If
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("V")
-            cella.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1411,33 +1411,33 @@ Partial Public NotInheritable Class ModSuperFond
                     cella.Inserisci((i + 1).ToString())
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RdvA, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RdvA, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
                     cella.Inserisci(m_r(i).RdvD, UMisGrand.AngoloPiano, ind.UMSistema, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RdvVbamm, UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RdvVbamm, UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     ' The total is computed here as base plus lateral resistance, not read
                     ' from a stored value. The Verifica cell comes from RdvOk, not from
                     ' comparing these columns.
                     If m_d.Terreno.AttivaResLat And m_d.Terreno.AttivaResLatHmax > 0 Then
                         cella = New RelTabCella(riga)
-                        cella.Inserisci(m_r(i).RdvCph, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                        cella.Inserisci(m_r(i).RdvCph, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                         cella = New RelTabCella(riga)
                         ' kp is a plain number printed with three decimals and no unit.
                         cella.Inserisci(String.Format("{0:N3}", m_r(i).RdvKph))
                         cella = New RelTabCella(riga)
-                        cella.Inserisci(m_r(i).RdvVlamm, UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                        cella.Inserisci(m_r(i).RdvVlamm, UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                         cella = New RelTabCella(riga)
-                        cella.Inserisci(m_r(i).RdvVbamm + m_r(i).RdvVlamm, UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                        cella.Inserisci(m_r(i).RdvVbamm + m_r(i).RdvVlamm, UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                     End If
 
                     cella = New RelTabCella(riga)
                     ' The horizontal load is printed as an absolute value, so -25 shows as 25.
                     ' The sign is lost in this column.
-                    cella.Inserisci(Math.Abs(m_r(i).RdH), UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(Math.Abs(m_r(i).RdH), UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
                     ' Pass or fail comes from RdvOk. A failure prints in red.
@@ -1478,14 +1478,14 @@ Partial Public NotInheritable Class ModSuperFond
             cella.Inserisci("s")
             cella.Inserisci("u", RelStileTes.RelPosTesto.Indice)
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo)
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaPesoSpecifico, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.PesiDiVolume, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1493,7 +1493,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.Inserisci("q")
             cella.Inserisci("t", RelStileTes.RelPosTesto.Indice)
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1537,7 +1537,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.Inserisci("t")
             cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice)
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             ' Rows only for conditions whose undrained check ran, numbered i + 1 as in the
             ' drained tables.
@@ -1548,17 +1548,17 @@ Partial Public NotInheritable Class ModSuperFond
                     cella = New RelTabCella(riga)
                     cella.Inserisci((i + 1).ToString())
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RndqSu, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RndqSu, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
                     ' Total unit weight switched to base order -5 and restored before the next
                     ' cell.
                     OpzNumero.OpzioniNumero.OrdineBase = -5
-                    cella.Inserisci(m_r(i).RndqGt, UMisConv.Tipologia.UnitaPesoSpecifico, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RndqGt, UMisConv.Tipologia.PesiDiVolume, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                     OpzNumero.OpzioniNumero.OrdineBase = -2
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RndqQt, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RndqQt, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
                     cella.Inserisci(String.Format("{0:N2}", m_r(i).RndqNc))
@@ -1579,7 +1579,7 @@ Partial Public NotInheritable Class ModSuperFond
                     cella.Inserisci(String.Format("{0:N2}", m_r(i).RndqGc))
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RndqQg, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RndqQg, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                 End If
             Next
 
@@ -1624,7 +1624,7 @@ Partial Public NotInheritable Class ModSuperFond
                     cella.Inserisci("lim", RelStileTes.RelPosTesto.Indice)
             End Select
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1632,7 +1632,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.Inserisci("q")
             cella.Inserisci("app", RelStileTes.RelPosTesto.Indice)
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1647,16 +1647,16 @@ Partial Public NotInheritable Class ModSuperFond
                     cella.Inserisci((i + 1).ToString())
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RndqQlimc, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RndqQlimc, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RndqQlimq, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RndqQlimq, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RndqQamm, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RndqQamm, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RndqQapp, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RndqQapp, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
                     ' Pass or fail comes from RndqOk. The allowable and applied values are
@@ -1706,7 +1706,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("a ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1714,7 +1714,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.Inserisci("V")
             cella.Inserisci("R", RelStileTes.RelPosTesto.Indice)
             cella.Inserisci(" ")
-            cella.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             ' In undrained sliding the lateral part adds only the lateral and total resistance
             ' columns. There are no cp or kp columns, unlike the drained table.
@@ -1725,7 +1725,7 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.Inserisci("V")
                 cella.Inserisci("R,lat", RelStileTes.RelPosTesto.Indice)
                 cella.Inserisci(" ")
-                cella.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+                cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
                 cella = New RelTabCella(riga)
                 cella.StileCrea()
@@ -1733,14 +1733,14 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.Inserisci("V")
                 cella.Inserisci("R,tot", RelStileTes.RelPosTesto.Indice)
                 cella.Inserisci(" ")
-                cella.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+                cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
             End If
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("V")
-            cella.Inserisci(UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
+            cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1755,23 +1755,23 @@ Partial Public NotInheritable Class ModSuperFond
                     cella.Inserisci((i + 1).ToString())
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RndvA, UMisConv.Tipologia.UnitaCoesione, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RndvA, UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(m_r(i).RndvVbamm, UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(m_r(i).RndvVbamm, UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     ' Must match the header test above. The total again is the sum of the two
                     ' printed values.
                     If m_d.Terreno.AttivaResLat And m_d.Terreno.AttivaResLatHmax > 0 Then
                         cella = New RelTabCella(riga)
-                        cella.Inserisci(m_r(i).RndvVlamm, UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                        cella.Inserisci(m_r(i).RndvVlamm, UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                         cella = New RelTabCella(riga)
-                        cella.Inserisci(m_r(i).RndvVbamm + m_r(i).RndvVlamm, UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                        cella.Inserisci(m_r(i).RndvVbamm + m_r(i).RndvVlamm, UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
                     End If
 
                     cella = New RelTabCella(riga)
                     ' Absolute value as in the drained table: a negative RndH prints positive.
-                    cella.Inserisci(Math.Abs(m_r(i).RndH), UMisConv.Tipologia.UnitaForzaEpPeso, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
+                    cella.Inserisci(Math.Abs(m_r(i).RndH), UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
                     ' Pass or fail comes from RndvOk, not from comparing the resistance and

@@ -308,7 +308,7 @@ Partial Public NotInheritable Class ModSuperFond
                 End If
                 vh.Ruota(-m_d.Fondazione.Inclinazione * Math.PI / 180.0)
                 dis.AggiungiVettore(m_r(ite).RdqPa, vh, True,
-                                    "H=" & ind.UMConvenzioni.TestoMisura(m_r(ite).RdH, UMisConvenzioni.Tipologia.Generico, opt), aln, String.Empty, Color.Yellow)
+                                    "H=" & ind.UMConvenzioni.TestoMisura(m_r(ite).RdH, UMisConvenzioni.Tipologia.Forze, opt), aln, String.Empty, Color.Yellow)
             End If
             ' Same construction as H: unit y, flipped for negative N, then turned with the base so
             ' N stays normal to it.
@@ -319,7 +319,7 @@ Partial Public NotInheritable Class ModSuperFond
                 End If
                 vn.Ruota(-m_d.Fondazione.Inclinazione * Math.PI / 180.0)
                 dis.AggiungiVettore(m_r(ite).RdqPa, vn, True,
-                                    "N=" & ind.UMConvenzioni.TestoMisura(m_r(ite).RdN, UMisConvenzioni.Tipologia.Generico, opt), aln, String.Empty, Color.Yellow)
+                                    "N=" & ind.UMConvenzioni.TestoMisura(m_r(ite).RdN, UMisConvenzioni.Tipologia.Forze, opt), aln, String.Empty, Color.Yellow)
             End If
             If m_r(ite).RdM <> 0.0 Then
                 dis.Stili.AttivaStileTratto("Nascosto")
@@ -331,9 +331,9 @@ Partial Public NotInheritable Class ModSuperFond
                 ' unrotated unit vectors.
                 If vn.v < 0.0 Then all.AllinVe = G3d.AllinVert.Superiore Else all.AllinVe = G3d.AllinVert.Inferiore
                 If vh.u < 0.0 Then all.AllinOr = G3d.AllinOriz.Destra Else all.AllinOr = G3d.AllinOriz.Sinistra
-                tt = "M=" & ind.UMConvenzioni.TestoNumero(m_r(ite).RdM, UMisConvenzioni.Tipologia.Momento, opt.OpzioniNumero)
+                tt = "M=" & ind.UMConvenzioni.TestoNumero(m_r(ite).RdM, UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniNumero)
                 tt &= Environment.NewLine
-                tt &= ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Momento, opt.OpzioniSimbolo)
+                tt &= ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniSimbolo)
                 ' The text is rotated by the same angle as the arrows so it follows the inclined
                 ' base.
                 dis.AggiungiTesto(pt, tt, -m_d.Fondazione.Inclinazione * Math.PI / 180.0, all, String.Empty, Color.Black)
@@ -350,7 +350,7 @@ Partial Public NotInheritable Class ModSuperFond
                 End If
                 vh.Ruota(-m_d.Fondazione.Inclinazione * Math.PI / 180.0)
                 dis.AggiungiVettore(m_r(ite).RndqPa, vh, True,
-                                    "H=" & ind.UMConvenzioni.TestoMisura(m_r(ite).RndH, UMisConvenzioni.Tipologia.Generico, opt), aln, String.Empty, Color.Yellow)
+                                    "H=" & ind.UMConvenzioni.TestoMisura(m_r(ite).RndH, UMisConvenzioni.Tipologia.Forze, opt), aln, String.Empty, Color.Yellow)
             End If
             vn = G2dVettore.VersoreJy
             If m_r(ite).RndN <> 0.0 Then
@@ -359,7 +359,7 @@ Partial Public NotInheritable Class ModSuperFond
                 End If
                 vn.Ruota(-m_d.Fondazione.Inclinazione * Math.PI / 180.0)
                 dis.AggiungiVettore(m_r(ite).RndqPa, vn, True,
-                                    "N=" & ind.UMConvenzioni.TestoMisura(m_r(ite).RndN, UMisConvenzioni.Tipologia.Generico, opt), aln, String.Empty, Color.Yellow)
+                                    "N=" & ind.UMConvenzioni.TestoMisura(m_r(ite).RndN, UMisConvenzioni.Tipologia.Forze, opt), aln, String.Empty, Color.Yellow)
             End If
             If m_r(ite).RndM <> 0.0 Then
                 dis.Stili.AttivaStileTratto("Nascosto")
@@ -368,9 +368,9 @@ Partial Public NotInheritable Class ModSuperFond
                 pt = m_r(ite).RndqPa()
                 If vn.v < 0.0 Then all.AllinVe = G3d.AllinVert.Superiore Else all.AllinVe = G3d.AllinVert.Inferiore
                 If vh.u < 0.0 Then all.AllinOr = G3d.AllinOriz.Destra Else all.AllinOr = G3d.AllinOriz.Sinistra
-                tt = "M=" & ind.UMConvenzioni.TestoNumero(m_r(ite).RndM, UMisConvenzioni.Tipologia.Momento, opt.OpzioniNumero)
+                tt = "M=" & ind.UMConvenzioni.TestoNumero(m_r(ite).RndM, UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniNumero)
                 tt &= Environment.NewLine
-                tt &= ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Momento, opt.OpzioniSimbolo)
+                tt &= ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniSimbolo)
                 dis.AggiungiTesto(pt, tt, -m_d.Fondazione.Inclinazione * Math.PI / 180.0, all, String.Empty, Color.Black)
             End If
         End If
@@ -378,11 +378,11 @@ Partial Public NotInheritable Class ModSuperFond
         pt = m_d.Sollecitazioni.PuntoApplicazione(m_d.Fondazione)
         If m_d.SolN(ite) <> 0.0 Then
             vv = New G2dVettore(0.0, Math.Sign(m_d.SolN(ite)))
-            dis.AggiungiVettore(pt, vv, False, "N=" & ind.UMConvenzioni.TestoMisura(m_d.SolN(ite), UMisConvenzioni.Tipologia.Generico, opt), aln, String.Empty, Color.Magenta)
+            dis.AggiungiVettore(pt, vv, False, "N=" & ind.UMConvenzioni.TestoMisura(m_d.SolN(ite), UMisConvenzioni.Tipologia.Forze, opt), aln, String.Empty, Color.Magenta)
         End If
         If m_d.SolT(ite) <> 0.0 Then
             vv = New G2dVettore(Math.Sign(m_d.SolT(ite)), 0.0)
-            dis.AggiungiVettore(pt, vv, False, "T=" & ind.UMConvenzioni.TestoMisura(m_d.SolT(ite), UMisConvenzioni.Tipologia.Generico, opt), aln, String.Empty, Color.Magenta)
+            dis.AggiungiVettore(pt, vv, False, "T=" & ind.UMConvenzioni.TestoMisura(m_d.SolT(ite), UMisConvenzioni.Tipologia.Forze, opt), aln, String.Empty, Color.Magenta)
         End If
         If m_d.SolM(ite) <> 0.0 Then
             dis.Stili.AttivaStileTratto("Nascosto")
@@ -410,9 +410,9 @@ Partial Public NotInheritable Class ModSuperFond
             ElseIf vv.v > 0.0 Then
                 all.AllinOr = G3d.AllinOriz.Destra
             End If
-            tt = "M=" & ind.UMConvenzioni.TestoNumero(m_d.SolM(ite), UMisConvenzioni.Tipologia.Momento, opt.OpzioniNumero)
+            tt = "M=" & ind.UMConvenzioni.TestoNumero(m_d.SolM(ite), UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniNumero)
             tt &= Environment.NewLine
-            tt &= ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Momento, opt.OpzioniSimbolo)
+            tt &= ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniSimbolo)
             dis.AggiungiTesto(pt, tt, 0.0, all, String.Empty, Color.Black)
         End If
     End Sub
@@ -437,17 +437,17 @@ Partial Public NotInheritable Class ModSuperFond
             dis.AggiungiCerchio(pt, 0.75 * dis.Stili.StileTesto(m_ste_sol).Testo.Altezza, String.Empty, Color.Red)
             Select Case m_d.Metodo
                 Case ModMetodo.NTC18
-                    dis.AggiungiTesto(pt, "p.p.=" & ind.UMConvenzioni.TestoMisura(m_d.Fondazione.PesoProprio(m_d.DatiNTC18.FsAzG1s), UMisConvenzioni.Tipologia.Generico, opt),
+                    dis.AggiungiTesto(pt, "p.p.=" & ind.UMConvenzioni.TestoMisura(m_d.Fondazione.PesoProprio(m_d.DatiNTC18.FsAzG1s), UMisConvenzioni.Tipologia.Forze, opt),
                                       0.0, aln, String.Empty, Color.Red)
 
                 Case ModMetodo.NTC08
-                    dis.AggiungiTesto(pt, "p.p.=" & ind.UMConvenzioni.TestoMisura(m_d.Fondazione.PesoProprio(m_d.DatiNTC08.FsAzG1s), UMisConvenzioni.Tipologia.Generico, opt),
+                    dis.AggiungiTesto(pt, "p.p.=" & ind.UMConvenzioni.TestoMisura(m_d.Fondazione.PesoProprio(m_d.DatiNTC08.FsAzG1s), UMisConvenzioni.Tipologia.Forze, opt),
                                       0.0, aln, String.Empty, Color.Red)
                 Case ModMetodo.En1997p1
-                    dis.AggiungiTesto(pt, "p.p.=" & ind.UMConvenzioni.TestoMisura(m_d.Fondazione.PesoProprio(m_d.DatiEC7.GammaAzG), UMisConvenzioni.Tipologia.Generico, opt),
+                    dis.AggiungiTesto(pt, "p.p.=" & ind.UMConvenzioni.TestoMisura(m_d.Fondazione.PesoProprio(m_d.DatiEC7.GammaAzG), UMisConvenzioni.Tipologia.Forze, opt),
                                       0.0, aln, String.Empty, Color.Red)
                 Case Else
-                    dis.AggiungiTesto(pt, "p.p.=" & ind.UMConvenzioni.TestoMisura(m_d.Fondazione.PesoProprio(1.0), UMisConvenzioni.Tipologia.Generico, opt),
+                    dis.AggiungiTesto(pt, "p.p.=" & ind.UMConvenzioni.TestoMisura(m_d.Fondazione.PesoProprio(1.0), UMisConvenzioni.Tipologia.Forze, opt),
                                       0.0, aln, String.Empty, Color.Red)
             End Select
         End If
@@ -468,7 +468,7 @@ Partial Public NotInheritable Class ModSuperFond
             pt = fs.Punto
             vv = fs.Vettore
             vv.Versore()
-            dis.AggiungiVettore(pt, vv, False, "s.idr.=" & ind.UMConvenzioni.TestoMisura(fs.Modulo, UMisConvenzioni.Tipologia.Generico, opt), aln, String.Empty, Color.Blue)
+            dis.AggiungiVettore(pt, vv, False, "s.idr.=" & ind.UMConvenzioni.TestoMisura(fs.Modulo, UMisConvenzioni.Tipologia.Forze, opt), aln, String.Empty, Color.Blue)
         End If
     End Sub
 

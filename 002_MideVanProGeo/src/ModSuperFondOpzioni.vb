@@ -200,7 +200,7 @@ Public NotInheritable Class ModSuperFondOpzioni
 #Region "Public"
 
     ' ***************************
-    Protected Overrides Sub EseguiControllo(ByVal aee As Errori.IErrAscoltatoreEsteso)
+    Protected Overrides Sub EseguiControllo(ByVal aee As IErrAscoltatoreEsteso)
         ' Only the hatch scale and the five text factors are checked; colours accept any
         ' value. Each failure is reported through aee as fatal.
         If (m_dis_spfo <= 0) Then
@@ -249,7 +249,7 @@ Public NotInheritable Class ModSuperFondOpzioni
     End Sub
 
     ' ***************************
-    Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As Errori.IErrAscoltatoreEsteso)
+    Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
         ' The set must reach Double index 6 and Color index 5, the highest indices read below.
         ' A smaller set is reported as fatal.
         If (prm.IndiceMax(PrmParametro.TipoParametro.Double) < 6) Then
@@ -279,7 +279,7 @@ Public NotInheritable Class ModSuperFondOpzioni
     End Sub
 
     ' ***************************
-    Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As Errori.IErrAscoltatoreEsteso)
+    Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
         If (prm.IndiceMax(PrmParametro.TipoParametro.Double) < 6) Then
             aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Fatale)
         End If
@@ -347,16 +347,16 @@ Public NotInheritable Class ModSuperFondOpzioni
         ' Only the local name is checked, so the element is accepted under any namespace
         ' prefix.
         If (rdr.NodeType <> XmlNodeType.Element OrElse rdr.LocalName <> "ModSuperFondOpzioni") Then
-            Throw New Errori.ErrXmlConvNomeElementoException("ModSuperFondOpzioni", rdr.LocalName)
+            Throw New ErrXmlConvNomeElementoException("ModSuperFondOpzioni", rdr.LocalName)
         End If
         ' ****
         If (Not rdr.MoveToFirstAttribute() OrElse rdr.LocalName <> "versione") Then
-            Throw New Errori.ErrXmlConvAttributoMancanteException("ModSuperFondOpzioni", "versione")
+            Throw New ErrXmlConvAttributoMancanteException("ModSuperFondOpzioni", "versione")
         Else
             Select Case rdr.Value
                 Case "1.0"
                 Case Else
-                    Throw New Errori.ErrXmlConvVersioneException("ModSuperFondOpzioni", rdr.Value)
+                    Throw New ErrXmlConvVersioneException("ModSuperFondOpzioni", rdr.Value)
             End Select
         End If
         ' ****

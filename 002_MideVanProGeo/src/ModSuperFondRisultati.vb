@@ -233,29 +233,29 @@ Public NotInheritable Class ModSuperFondRisultati
 
         tbl.Length = 0
         tbl.Append("Risultante al centro della base (N ÷ H) ")
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forza, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, oto.OpzioniSimbolo))
         tbl.Append(": ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdN, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdN, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
         tbl.Append(" ÷ ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdH, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdH, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
         aris(0) = tbl.ToString
 
         tbl.Length = 0
         tbl.Append("Momento risultante al centro della base ")
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Momento, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.CoppieEMomenti, oto.OpzioniSimbolo))
         tbl.Append(": ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdM, UMisConvenzioni.Tipologia.Momento, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdM, UMisConvenzioni.Tipologia.CoppieEMomenti, oto.OpzioniNumero))
         aris(1) = tbl.ToString
 
         tbl.Length = 0
         tbl.Append("Pressione di esercizio (min ÷ max) ")
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Pressione, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniSimbolo))
         tbl.Append(": ")
         ' Absolute values are used, so the order and sign of the two edge pressures do not matter:
         ' S0 -80 and S1 120 print as 80 ÷ 120.
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Math.Min(Math.Abs(Me.Verifiche(ite).RdqS0), Math.Abs(Me.Verifiche(ite).RdqS1)), UMisConvenzioni.Tipologia.Pressione, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Math.Min(Math.Abs(Me.Verifiche(ite).RdqS0), Math.Abs(Me.Verifiche(ite).RdqS1)), UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniNumero))
         tbl.Append(" ÷ ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Math.Max(Math.Abs(Me.Verifiche(ite).RdqS0), Math.Abs(Me.Verifiche(ite).RdqS1)), UMisConvenzioni.Tipologia.Pressione, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Math.Max(Math.Abs(Me.Verifiche(ite).RdqS0), Math.Abs(Me.Verifiche(ite).RdqS1)), UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniNumero))
         aris(2) = tbl.ToString
 
         Return aris
@@ -268,27 +268,27 @@ Public NotInheritable Class ModSuperFondRisultati
 
         tbl.Length = 0
         tbl.Append("Risultante al centro della base (N ÷ H) ")
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forza, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, oto.OpzioniSimbolo))
         tbl.Append(": ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndN, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndN, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
         tbl.Append(" ÷ ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndH, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndH, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
         aris(0) = tbl.ToString
 
         tbl.Length = 0
         tbl.Append("Momento risultante al centro della base ")
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Momento, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.CoppieEMomenti, oto.OpzioniSimbolo))
         tbl.Append(": ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndM, UMisConvenzioni.Tipologia.Momento, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndM, UMisConvenzioni.Tipologia.CoppieEMomenti, oto.OpzioniNumero))
         aris(1) = tbl.ToString
 
         tbl.Length = 0
         tbl.Append("Pressione di esercizio (min ÷ max) ")
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Pressione, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniSimbolo))
         tbl.Append(": ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Math.Min(Math.Abs(Me.Verifiche(ite).RndqS0), Math.Abs(Me.Verifiche(ite).RndqS1)), UMisConvenzioni.Tipologia.Pressione, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Math.Min(Math.Abs(Me.Verifiche(ite).RndqS0), Math.Abs(Me.Verifiche(ite).RndqS1)), UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniNumero))
         tbl.Append(" ÷ ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Math.Max(Math.Abs(Me.Verifiche(ite).RndqS0), Math.Abs(Me.Verifiche(ite).RndqS1)), UMisConvenzioni.Tipologia.Pressione, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Math.Max(Math.Abs(Me.Verifiche(ite).RndqS0), Math.Abs(Me.Verifiche(ite).RndqS1)), UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniNumero))
         aris(2) = tbl.ToString
 
         Return aris
@@ -310,11 +310,11 @@ Public NotInheritable Class ModSuperFondRisultati
 
         tbl.Length = 0
         tbl.Append("Pressione applicata (su B = ")
-        tbl.Append(ind.UMConvenzioni.TestoMisura(Me.Verifiche(ite).RdqBrid, UMisConvenzioni.Tipologia.Lunghezza, oto))
+        tbl.Append(ind.UMConvenzioni.TestoMisura(Me.Verifiche(ite).RdqBrid, UMisConvenzioni.Tipologia.Lunghezze, oto))
         tbl.Append(") ")
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Pressione, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniSimbolo))
         tbl.Append(": ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdqQapp, UMisConvenzioni.Tipologia.Pressione, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdqQapp, UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniNumero))
         aris(0) = tbl.ToString
 
         tbl.Length = 0
@@ -327,9 +327,9 @@ Public NotInheritable Class ModSuperFondRisultati
             Case Else
                 tbl.Append("Pressione limite ")
         End Select
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Pressione, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniSimbolo))
         tbl.Append(": ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdqQamm, UMisConvenzioni.Tipologia.Pressione, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdqQamm, UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniNumero))
         aris(1) = tbl.ToString
 
         tbl.Length = 0
@@ -357,18 +357,18 @@ Public NotInheritable Class ModSuperFondRisultati
             Case Else
                 tbl.Append("H limite ")
         End Select
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forza, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, oto.OpzioniSimbolo))
         tbl.Append(": ")
         ' The split Vb + Vl = total is shown only when the lateral part is positive; otherwise
         ' only the total is printed.
         If Me.Verifiche(ite).RdvVlamm > 0 Then
-            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdvVbamm, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdvVbamm, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
             tbl.Append(" + ")
-            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdvVlamm, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdvVlamm, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
             tbl.Append(" = ")
-            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdvVbamm + Me.Verifiche(ite).RdvVlamm, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdvVbamm + Me.Verifiche(ite).RdvVlamm, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
         Else
-            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdvVbamm + Me.Verifiche(ite).RdvVlamm, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RdvVbamm + Me.Verifiche(ite).RdvVlamm, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
         End If
         aris(3) = tbl.ToString
 
@@ -406,11 +406,11 @@ Public NotInheritable Class ModSuperFondRisultati
 
         tbl.Length = 0
         tbl.Append("Pressione applicata (su B = ")
-        tbl.Append(ind.UMConvenzioni.TestoMisura(Me.Verifiche(ite).RndqBrid, UMisConvenzioni.Tipologia.Lunghezza, oto))
+        tbl.Append(ind.UMConvenzioni.TestoMisura(Me.Verifiche(ite).RndqBrid, UMisConvenzioni.Tipologia.Lunghezze, oto))
         tbl.Append(") ")
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Pressione, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniSimbolo))
         tbl.Append(": ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndqQapp, UMisConvenzioni.Tipologia.Pressione, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndqQapp, UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniNumero))
         aris(0) = tbl.ToString
 
         tbl.Length = 0
@@ -421,9 +421,9 @@ Public NotInheritable Class ModSuperFondRisultati
             Case Else
                 tbl.Append("Pressione limite ")
         End Select
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Pressione, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniSimbolo))
         tbl.Append(": ")
-        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndqQamm, UMisConvenzioni.Tipologia.Pressione, oto.OpzioniNumero))
+        tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndqQamm, UMisConvenzioni.Tipologia.Tensioni, oto.OpzioniNumero))
         aris(1) = tbl.ToString
 
         tbl.Length = 0
@@ -450,16 +450,16 @@ Public NotInheritable Class ModSuperFondRisultati
             Case Else
                 tbl.Append("H limite ")
         End Select
-        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forza, oto.OpzioniSimbolo))
+        tbl.Append(ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, oto.OpzioniSimbolo))
         tbl.Append(": ")
         If Me.Verifiche(ite).RndvVlamm > 0 Then
-            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndvVbamm, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndvVbamm, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
             tbl.Append(" + ")
-            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndvVlamm, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndvVlamm, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
             tbl.Append(" = ")
-            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndvVbamm + Me.Verifiche(ite).RndvVlamm, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndvVbamm + Me.Verifiche(ite).RndvVlamm, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
         Else
-            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndvVbamm + Me.Verifiche(ite).RndvVlamm, UMisConvenzioni.Tipologia.Forza, oto.OpzioniNumero))
+            tbl.Append(ind.UMConvenzioni.TestoNumero(Me.Verifiche(ite).RndvVbamm + Me.Verifiche(ite).RndvVlamm, UMisConvenzioni.Tipologia.Forze, oto.OpzioniNumero))
         End If
         aris(3) = tbl.ToString
 

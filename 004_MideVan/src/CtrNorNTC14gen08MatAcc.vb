@@ -114,18 +114,18 @@ Public Class CtrNorNTC14gen08MatAcc
         c_tp.EndUpdate()
 
         '' resistenze caratteristiche
-        c_fyk0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Specifica)
-        c_fyk0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonLimitare
+        c_fyk0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_fyk0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fyk0.NumOpzioni.OrdinePredefinito = -1
-        c_fyk1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Specifica)
-        c_fyk1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonLimitare
+        c_fyk1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_fyk1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fyk1.NumOpzioni.OrdinePredefinito = -1
 
-        c_ftk0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Specifica)
-        c_ftk0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonLimitare
+        c_ftk0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_ftk0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_ftk0.NumOpzioni.OrdinePredefinito = -1
-        c_ftk1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Specifica)
-        c_ftk1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonLimitare
+        c_ftk1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_ftk1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_ftk1.NumOpzioni.OrdinePredefinito = -1
 
         ' Starts with GammaM0 selected, so the design strengths are shown from the first refresh.
@@ -133,41 +133,41 @@ Public Class CtrNorNTC14gen08MatAcc
         c_ugm1.Checked = False
         c_ugm2.Checked = False
         c_ugm3.Checked = False
-        c_gm0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna)
-        c_gm0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonArrotondare
-        c_gm1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna)
-        c_gm1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonArrotondare
-        c_gm2.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna)
-        c_gm2.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonArrotondare
-        c_gm3.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna)
-        c_gm3.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonArrotondare
+        c_gm0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_gm0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
+        c_gm1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_gm1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
+        c_gm2.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_gm2.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
+        c_gm3.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_gm3.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
         '' resistenze di progetto
-        c_fyd0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Specifica)
-        c_fyd0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonLimitare
+        c_fyd0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_fyd0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fyd0.NumOpzioni.OrdinePredefinito = -1
-        c_fyd1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Specifica)
-        c_fyd1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonLimitare
+        c_fyd1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_fyd1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fyd1.NumOpzioni.OrdinePredefinito = -1
 
-        c_ftd0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Specifica)
-        c_ftd0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonLimitare
+        c_ftd0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_ftd0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_ftd0.NumOpzioni.OrdinePredefinito = -1
-        c_ftd1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Specifica)
-        c_ftd1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonLimitare
+        c_ftd1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_ftd1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_ftd1.NumOpzioni.OrdinePredefinito = -1
 
-        c_es.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Specifica)
-        c_es.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonLimitare
+        c_es.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_es.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_es.NumOpzioni.OrdinePredefinito = -1
-        c_nu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna)
-        c_nu.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonArrotondare
-        c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Specifica)
-        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonLimitare
+        c_nu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_nu.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
+        c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_gs.NumOpzioni.OrdinePredefinito = -1
 
-        c_pv.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Dens)
-        c_pv.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NonLimitare
+        c_pv.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.PesoDiVolume, UMis.TipoDimensione.Diretta, 1)
+        c_pv.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_pv.NumOpzioni.OrdinePredefinito = -2
 
         ' aggiorna la situazione attuale
@@ -192,9 +192,9 @@ Public Class CtrNorNTC14gen08MatAcc
         c_nom.Text = m_acc.Nome
         c_nno.Text = m_acc.NomeNorma
         Select Case m_acc.TipoProfilo
-            Case TipoProfiloAcc.SezioneAperta
+            Case NorNTC14gen08.TipoProfiloAcc.SezioneAperta
                 c_tp.SelectedIndex = 0
-            Case TipoProfiloAcc.SezioneCava
+            Case NorNTC14gen08.TipoProfiloAcc.SezioneCava
                 c_tp.SelectedIndex = 1
             Case Else
                 c_tp.SelectedIndex = -1
@@ -202,10 +202,10 @@ Public Class CtrNorNTC14gen08MatAcc
 
         ' The default indexer of DatiAcc holds the value edited in c_fyk0 and c_fyk1, one per
         ' thickness band.
-        c_fyk0.NumValore = m_acc(SpessoreProfiloAcc.Da0a40mm)
-        c_fyk1.NumValore = m_acc(SpessoreProfiloAcc.Da40a80mm)
-        c_ftk0.NumValore = m_acc.Ftk(SpessoreProfiloAcc.Da0a40mm)
-        c_ftk1.NumValore = m_acc.Ftk(SpessoreProfiloAcc.Da40a80mm)
+        c_fyk0.NumValore = m_acc(NorNTC14gen08.SpessoreProfiloAcc.Da0a40mm)
+        c_fyk1.NumValore = m_acc(NorNTC14gen08.SpessoreProfiloAcc.Da40a80mm)
+        c_ftk0.NumValore = m_acc.Ftk(NorNTC14gen08.SpessoreProfiloAcc.Da0a40mm)
+        c_ftk1.NumValore = m_acc.Ftk(NorNTC14gen08.SpessoreProfiloAcc.Da40a80mm)
 
         c_gm0.NumValore = m_acc.GammaM0
         c_gm1.NumValore = m_acc.GammaM1
@@ -236,7 +236,7 @@ Public Class CtrNorNTC14gen08MatAcc
             c_ftd1.NumValore = 0
             c_ftd1.Enabled = False
         Else
-            fydp = m_acc.Fyd(SpessoreProfiloAcc.Da0a40mm, gmsel)
+            fydp = m_acc.Fyd(NorNTC14gen08.SpessoreProfiloAcc.Da0a40mm, gmsel)
             ' A non-positive design value is shown as 0 and its field is disabled instead of
             ' showing the value.
             If fydp <= 0 Then
@@ -247,7 +247,7 @@ Public Class CtrNorNTC14gen08MatAcc
                 c_fyd0.Enabled = True
             End If
 
-            fydp = m_acc.Fyd(SpessoreProfiloAcc.Da40a80mm, gmsel)
+            fydp = m_acc.Fyd(NorNTC14gen08.SpessoreProfiloAcc.Da40a80mm, gmsel)
             If fydp <= 0 Then
                 c_fyd1.NumValore = 0
                 c_fyd1.Enabled = False
@@ -256,7 +256,7 @@ Public Class CtrNorNTC14gen08MatAcc
                 c_fyd1.Enabled = True
             End If
 
-            ftdp = m_acc.Ftd(SpessoreProfiloAcc.Da0a40mm, gmsel)
+            ftdp = m_acc.Ftd(NorNTC14gen08.SpessoreProfiloAcc.Da0a40mm, gmsel)
             If ftdp <= 0 Then
                 c_ftd0.NumValore = 0
                 c_ftd0.Enabled = False
@@ -265,7 +265,7 @@ Public Class CtrNorNTC14gen08MatAcc
                 c_ftd0.Enabled = True
             End If
 
-            ftdp = m_acc.Ftd(SpessoreProfiloAcc.Da40a80mm, gmsel)
+            ftdp = m_acc.Ftd(NorNTC14gen08.SpessoreProfiloAcc.Da40a80mm, gmsel)
             If ftdp <= 0 Then
                 c_ftd1.NumValore = 0
                 c_ftd1.Enabled = False
@@ -364,8 +364,8 @@ Public Class CtrNorNTC14gen08MatAcc
         ' se c'e' un cambiamento ... aggiorna il valore dei dati
         If m_acc.Classe = NorNTC14gen08.ClasseAcc.Personalizzato Then
             Select Case c_tp.SelectedIndex
-                Case 0 : m_acc.TipoProfilo = TipoProfiloAcc.SezioneAperta
-                Case 1 : m_acc.TipoProfilo = TipoProfiloAcc.SezioneCava
+                Case 0 : m_acc.TipoProfilo = NorNTC14gen08.TipoProfiloAcc.SezioneAperta
+                Case 1 : m_acc.TipoProfilo = NorNTC14gen08.TipoProfiloAcc.SezioneCava
             End Select
             SegnalaDatoCambiato()
         End If
@@ -386,8 +386,8 @@ Public Class CtrNorNTC14gen08MatAcc
         If m_eventoff Then Exit Sub
         ' Comparing first keeps the event from firing when the text changes but the value does
         ' not. The refresh still runs so the design strengths follow the new characteristic value.
-        If Not (m_acc(SpessoreProfiloAcc.Da0a40mm) = c_fyk0.NumValore) Then
-            m_acc(SpessoreProfiloAcc.Da0a40mm) = c_fyk0.NumValore
+        If Not (m_acc(NorNTC14gen08.SpessoreProfiloAcc.Da0a40mm) = c_fyk0.NumValore) Then
+            m_acc(NorNTC14gen08.SpessoreProfiloAcc.Da0a40mm) = c_fyk0.NumValore
             SegnalaDatoCambiato()
         End If
         m_eventoff = True
@@ -403,8 +403,8 @@ Public Class CtrNorNTC14gen08MatAcc
 
     Private Sub c_fyk1_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_fyk1.ISNumTextChanged
         If m_eventoff Then Exit Sub
-        If Not (m_acc(SpessoreProfiloAcc.Da40a80mm) = c_fyk1.NumValore) Then
-            m_acc(SpessoreProfiloAcc.Da40a80mm) = c_fyk1.NumValore
+        If Not (m_acc(NorNTC14gen08.SpessoreProfiloAcc.Da40a80mm) = c_fyk1.NumValore) Then
+            m_acc(NorNTC14gen08.SpessoreProfiloAcc.Da40a80mm) = c_fyk1.NumValore
             SegnalaDatoCambiato()
         End If
         m_eventoff = True
@@ -420,8 +420,8 @@ Public Class CtrNorNTC14gen08MatAcc
 
     Private Sub c_ftk0_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_ftk0.ISNumTextChanged
         If m_eventoff Then Exit Sub
-        If Not (m_acc.Ftk(SpessoreProfiloAcc.Da0a40mm) = c_ftk0.NumValore) Then
-            m_acc.Ftk(SpessoreProfiloAcc.Da0a40mm) = c_ftk0.NumValore
+        If Not (m_acc.Ftk(NorNTC14gen08.SpessoreProfiloAcc.Da0a40mm) = c_ftk0.NumValore) Then
+            m_acc.Ftk(NorNTC14gen08.SpessoreProfiloAcc.Da0a40mm) = c_ftk0.NumValore
             SegnalaDatoCambiato()
         End If
         m_eventoff = True
@@ -437,8 +437,8 @@ Public Class CtrNorNTC14gen08MatAcc
 
     Private Sub c_ftk1_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_ftk1.ISNumTextChanged
         If m_eventoff Then Exit Sub
-        If Not (m_acc.Ftk(SpessoreProfiloAcc.Da40a80mm) = c_ftk1.NumValore) Then
-            m_acc.Ftk(SpessoreProfiloAcc.Da40a80mm) = c_ftk1.NumValore
+        If Not (m_acc.Ftk(NorNTC14gen08.SpessoreProfiloAcc.Da40a80mm) = c_ftk1.NumValore) Then
+            m_acc.Ftk(NorNTC14gen08.SpessoreProfiloAcc.Da40a80mm) = c_ftk1.NumValore
             SegnalaDatoCambiato()
         End If
         m_eventoff = True

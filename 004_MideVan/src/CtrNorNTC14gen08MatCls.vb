@@ -81,41 +81,41 @@ Public Class CtrNorNTC14gen08MatCls
 
         ' This replaces the dimensionless quantity set in the designer with a stress, so the value
         ' is shown in the user's stress unit.
-        Me.c_rck.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Standard, 1)
-        Me.c_rck.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.PerSpecifica
+        Me.c_rck.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        Me.c_rck.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         Me.c_rck.NumOpzioni.OrdinePredefinito = -1
-        Me.c_fck.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Standard, 1)
-        Me.c_fck.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.PerSpecifica
+        Me.c_fck.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        Me.c_fck.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         Me.c_fck.NumOpzioni.OrdinePredefinito = -1
 
-        Me.c_ec2.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Standard, 1)
-        Me.c_ec2.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.PerCifreSignificative
+        Me.c_ec2.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        Me.c_ec2.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         Me.c_ec2.NumOpzioni.Decimali = 4
-        Me.c_ecu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Standard, 1)
-        Me.c_ecu.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.PerCifreSignificative
+        Me.c_ecu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        Me.c_ecu.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         Me.c_ecu.NumOpzioni.Decimali = 4
-        Me.c_gc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Standard, 1)
+        Me.c_gc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
         Me.c_gc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
-        Me.c_acc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Standard, 1)
+        Me.c_acc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
         Me.c_acc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
-        Me.c_fcd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Standard, 1)
-        Me.c_fcd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.PerSpecifica
+        Me.c_fcd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        Me.c_fcd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         Me.c_fcd.NumOpzioni.OrdinePredefinito = -1
 
-        Me.c_ecm.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Standard, 1)
-        Me.c_ecm.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.PerSpecifica
+        Me.c_ecm.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        Me.c_ecm.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         Me.c_ecm.NumOpzioni.OrdinePredefinito = -1
-        Me.c_nu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Standard, 1)
+        Me.c_nu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
         Me.c_nu.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
-        Me.c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, UMis.TipoDimensione.Standard, 1)
-        Me.c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.PerSpecifica
+        Me.c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        Me.c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         Me.c_gs.NumOpzioni.OrdinePredefinito = -1
 
         ' The unit weight uses the PesoVol dimension, not Tensione.
-        Me.c_pv.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.PesoVol, UMis.TipoDimensione.Standard, 1)
-        Me.c_pv.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.PerSpecifica
+        Me.c_pv.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.PesoDiVolume, UMis.TipoDimensione.Diretta, 1)
+        Me.c_pv.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         Me.c_pv.NumOpzioni.OrdinePredefinito = -2
         CtrAggiorna()
 

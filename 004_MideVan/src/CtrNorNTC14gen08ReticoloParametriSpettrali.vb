@@ -178,11 +178,11 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
             ' Every time field in this control (c_vn, c_vr, c_slu_tr, c_sle_tr) holds its value in
             ' days and displays years through NumIndiceUnita. Reads and writes must convert
             ' between the two.
-            Return UMis.ConvertiTempo(c_vn.NumValore, UMis.UnitaTempo.giorni, UMis.UnitaTempo.Anni)
+            Return UMis.ConvertiTempo(c_vn.NumValore, UMis.UnitaTempo.Giorno, UMis.UnitaTempo.Anno)
         End Get
         Set(value As Double)
             m_eventoff = True
-            c_vn.NumValore = UMis.ConvertiTempo(value, UMis.UnitaTempo.Anni, UMis.UnitaTempo.giorni)
+            c_vn.NumValore = UMis.ConvertiTempo(value, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Giorno)
             CtrAggiorna()
             CtrAggiornaWeb()
             m_eventoff = False
@@ -303,23 +303,23 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
     Private Sub CtrImposta()
 
         ' Imposta coordinate
-        c_lon.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.LunghezzaOAngolo, UMis.TipoDimensione.Normale, 1.0)
-        c_lon.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
+        c_lon.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1.0)
+        c_lon.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_lon.NumValore = 12.4818
 
-        c_lat.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.LunghezzaOAngolo, UMis.TipoDimensione.Normale, 1.0)
-        c_lat.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
+        c_lat.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1.0)
+        c_lat.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_lat.NumValore = 41.9109
 
         ' Imposta parametri comuni
-        c_vn.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Normale, 1.0)
-        c_vn.NumIndiceUnita = UMis.UnitaTempo.Anni
-        c_vn.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
-        c_vn.NumValore = UMis.ConvertiTempo(50, UMis.UnitaTempo.Anni, UMis.UnitaTempo.giorni)
+        c_vn.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_vn.NumIndiceUnita = UMis.UnitaTempo.Anno
+        c_vn.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_vn.NumValore = UMis.ConvertiTempo(50, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Giorno)
 
-        c_vr.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Normale, 1.0)
-        c_vr.NumIndiceUnita = UMis.UnitaTempo.Anni
-        c_vr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
+        c_vr.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_vr.NumIndiceUnita = UMis.UnitaTempo.Anno
+        c_vr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
 
         ' Imposta combobox della classe d'uso
         c_cu.BeginUpdate()
@@ -341,19 +341,19 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         c_slu_tipo.SelectedIndex = 0
         c_slu_tipo.EndUpdate()
 
-        c_slu_tr.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Normale, 1.0)
-        c_slu_tr.NumIndiceUnita = UMis.UnitaTempo.Anni
-        c_slu_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
+        c_slu_tr.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_tr.NumIndiceUnita = UMis.UnitaTempo.Anno
+        c_slu_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_tr.NumReadOnly = True
-        c_slu_ag.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Normale, 1.0)
-        c_slu_ag.NumIndiceUnita = UMis.UnitaAccelerazione.g
-        c_slu_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
+        c_slu_ag.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_ag.NumIndiceUnita = UMis.UnitaAccelerazione.Gn
+        c_slu_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_ag.NumReadOnly = True
-        c_slu_f0.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.NumeroOAdimensionale, UMis.TipoDimensione.Normale, 1.0)
-        c_slu_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
+        c_slu_f0.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_f0.NumReadOnly = True
-        c_slu_tc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Normale, 1.0)
-        c_slu_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
+        c_slu_tc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_tc.NumReadOnly = True
 
         ' Imposta combobox degli sle
@@ -364,19 +364,19 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         c_sle_tipo.SelectedIndex = 1
         c_sle_tipo.EndUpdate()
 
-        c_sle_tr.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Normale, 1.0)
-        c_sle_tr.NumIndiceUnita = UMis.UnitaTempo.Anni
-        c_sle_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
+        c_sle_tr.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_tr.NumIndiceUnita = UMis.UnitaTempo.Anno
+        c_sle_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_tr.NumReadOnly = True
-        c_sle_ag.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Normale, 1.0)
-        c_sle_ag.NumIndiceUnita = UMis.UnitaAccelerazione.g
-        c_sle_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
+        c_sle_ag.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_ag.NumIndiceUnita = UMis.UnitaAccelerazione.Gn
+        c_sle_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_ag.NumReadOnly = True
-        c_sle_f0.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.NumeroOAdimensionale, UMis.TipoDimensione.Normale, 1.0)
-        c_sle_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
+        c_sle_f0.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_f0.NumReadOnly = True
-        c_sle_tc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Normale, 1.0)
-        c_sle_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
+        c_sle_tc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_tc.NumReadOnly = True
 
         ' Aggiorna controllo
@@ -436,7 +436,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
             cu = NorNTC14gen08.CoefCuCap2p4pII(cu_cu)
             c_cou.Text = String.Format("{0:N2}", cu)
             Dim Vr As Double = NorNTC14gen08.TempoRiferimentoCap2p4p3(Vn, cu)
-            c_vr.NumValore = UMis.ConvertiTempo(Vr, UMis.UnitaTempo.Anni, UMis.UnitaTempo.giorni)
+            c_vr.NumValore = UMis.ConvertiTempo(Vr, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Giorno)
 
             ' Calcola probabilità di superamento dello slu
             Dim psuper_slu As Double
@@ -445,7 +445,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
             ' The return period is rounded to whole years. The rounded value is both shown and
             ' used for interpolation, so the displayed Tr is exactly the one behind Ag, F0 and Tc.
             Dim Tr_slu As Double = Math.Round(NorNTC14gen08.TempoRitornoAllA(Vr, psuper_slu), 0)
-            c_slu_tr.NumValore = UMis.ConvertiTempo(Tr_slu, UMis.UnitaTempo.Anni, UMis.UnitaTempo.giorni)
+            c_slu_tr.NumValore = UMis.ConvertiTempo(Tr_slu, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Giorno)
 
             ' Calcola i parametri spettrali per lo SLU
             m_slu_d = m_ret.InterpolaDati(c_lon.NumValore, c_lat.NumValore, Tr_slu, idx0, idx1, idx2, idx3)
@@ -453,7 +453,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
                 ' Ag comes from the grid in g and is rounded to 4 decimals in g. It is then stored
                 ' in m/s², and the field shows it again in g. For example, 0.15234 g is stored as
                 ' 0.1523 g converted to m/s².
-                c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_d.Ag, 4), UMis.UnitaAccelerazione.g, UMis.UnitaAccelerazione.ms2)
+                c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_d.Ag, 4), UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.MetroAlSecondo2)
                 c_slu_f0.NumValore = Math.Round(m_slu_d.F0, 4)
                 c_slu_tc.NumValore = Math.Round(m_slu_d.Tc, 4)
             Else
@@ -467,12 +467,12 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
             Dim sle_tipo As NorNTC14gen08.TipoSLESismico = SpeSLETipo
             psuper_sle = NorNTC14gen08.ProbSupCap3p2pI(sle_tipo)
             Dim Tr_sle As Double = Math.Round(NorNTC14gen08.TempoRitornoAllA(Vr, psuper_sle), 0)
-            c_sle_tr.NumValore = UMis.ConvertiTempo(Tr_sle, UMis.UnitaTempo.Anni, UMis.UnitaTempo.giorni)
+            c_sle_tr.NumValore = UMis.ConvertiTempo(Tr_sle, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Giorno)
 
             ' Calcola i parametri spettrali per lo SLE
             m_sle_d = m_ret.InterpolaDati(c_lon.NumValore, c_lat.NumValore, Tr_sle, idx0, idx1, idx2, idx3)
             If m_sle_d IsNot Nothing Then
-                c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_d.Ag, 4), UMis.UnitaAccelerazione.g, UMis.UnitaAccelerazione.ms2)
+                c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_d.Ag, 4), UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.MetroAlSecondo2)
                 c_sle_f0.NumValore = Math.Round(m_sle_d.F0, 4)
                 c_sle_tc.NumValore = Math.Round(m_sle_d.Tc, 4)
             Else
@@ -540,7 +540,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         c_cad.CadSospendiDisegno = True
 
         ' Svuota i livelli
-        c_cad.CadSvuotaLivelliEStili()
+        c_cad.SvuotaLivelliEStili()
 
         ' Ricava coordinate dei punti
         Dim dp0 As NorNTC14gen08.ParSpeDatoPunto = m_ret.Dati(ip0)
@@ -574,29 +574,29 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         Dim dim_cer As Single = Convert.ToSingle(dis_max / 20)
 
         ' Aggiunge lo stile del tratto
-        Dim st As CadStileTratto = c_cad.CadStili.AggiungiStileTratto(dim_cer / 10, True)
-        st.DimensioniStile = Cad.DimensioniStile.Grafiche
+        Dim st As CadStileTratto = c_cad.Stili.AggiungiStileTratto(dim_cer / 10, True)
+        st.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
 
         ' Attiva lo stile del retino
-        c_cad.CadStili.AttivaStileRetino(0)
+        c_cad.Stili.AttivaStileRetino(0)
 
         ' Aggiunge stile di testo
-        Dim sr As CadStileTesto = c_cad.CadStili.AggiungiStileTesto(2 * dim_cer, "Arial", True)
-        sr.DimensioniStile = Cad.DimensioniStile.Grafiche
+        Dim sr As CadStileTesto = c_cad.Stili.AggiungiStileTesto(2 * dim_cer, "Arial", True)
+        sr.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
 
         ' Disegna i punti del reticolo
-        c_cad.CadAggiungiCerchio(p0, dim_cer, String.Empty, Color.Red)
-        c_cad.CadAggiungiTesto(p0.Traslato(0, -0.5 * dim_cer), nome_p0, 0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
-        c_cad.CadAggiungiCerchio(p1, dim_cer, String.Empty, Color.Red)
-        c_cad.CadAggiungiTesto(p1.Traslato(0, -0.5 * dim_cer), nome_p1, 0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
-        c_cad.CadAggiungiCerchio(p2, dim_cer, String.Empty, Color.Red)
-        c_cad.CadAggiungiTesto(p2.Traslato(0, 0.5 * dim_cer), nome_p2, 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
-        c_cad.CadAggiungiCerchio(p3, dim_cer, String.Empty, Color.Red)
-        c_cad.CadAggiungiTesto(p3.Traslato(0, 0.5 * dim_cer), nome_p3, 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+        c_cad.AggiungiCerchio(p0, dim_cer, String.Empty, Color.Red)
+        c_cad.AggiungiTesto(p0.Traslato(0, -0.5 * dim_cer), nome_p0, 0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
+        c_cad.AggiungiCerchio(p1, dim_cer, String.Empty, Color.Red)
+        c_cad.AggiungiTesto(p1.Traslato(0, -0.5 * dim_cer), nome_p1, 0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
+        c_cad.AggiungiCerchio(p2, dim_cer, String.Empty, Color.Red)
+        c_cad.AggiungiTesto(p2.Traslato(0, 0.5 * dim_cer), nome_p2, 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+        c_cad.AggiungiCerchio(p3, dim_cer, String.Empty, Color.Red)
+        c_cad.AggiungiTesto(p3.Traslato(0, 0.5 * dim_cer), nome_p3, 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
 
         ' Disegna il punto considerato
-        c_cad.CadAggiungiCerchio(p, dim_cer, String.Empty, Color.Blue)
-        c_cad.CadAggiungiTesto(p, nome_p, 0, G2d.Allineamento.Centrato, String.Empty, Color.Black)
+        c_cad.AggiungiCerchio(p, dim_cer, String.Empty, Color.Blue)
+        c_cad.AggiungiTesto(p, nome_p, 0, G2d.Allineamento.Centrato, String.Empty, Color.Black)
 
         ' Sblocca aggiornamento
         c_cad.CadSospendiDisegno = False
@@ -612,14 +612,14 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         c_cad.CadSospendiDisegno = True
 
         ' Svuota i livelli
-        c_cad.CadSvuotaLivelliEStili()
+        c_cad.SvuotaLivelliEStili()
 
         ' Attiva lo stile standard
-        c_cad.CadStili.AttivaStileTesto(0)
+        c_cad.Stili.AttivaStileTesto(0)
 
         ' The message is drawn at the origin with the default text style, and the view is then
         ' fitted around it.
-        c_cad.CadAggiungiTesto(G2dPunto.Zero, c_txt.Text, 0, G2d.Allineamento.Centrato, String.Empty, Color.Red)
+        c_cad.AggiungiTesto(G2dPunto.Zero, c_txt.Text, 0, G2d.Allineamento.Centrato, String.Empty, Color.Red)
 
         ' Sblocca aggiornamento
         c_cad.CadSospendiDisegno = False
@@ -764,7 +764,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         If m_eventoff = True Then Exit Sub
         ' The control stores time in days and shows it in years, so the limit is checked after
         ' converting back. Nominal life must stay within 0 to 1000 years.
-        Dim anni As Double = UMis.ConvertiTempo(e.ValoreNuovo, UMis.UnitaTempo.giorni, UMis.UnitaTempo.Anni)
+        Dim anni As Double = UMis.ConvertiTempo(e.ValoreNuovo, UMis.UnitaTempo.Giorno, UMis.UnitaTempo.Anno)
         If anni < 0 OrElse anni > 1000 Then
             e.ConsentiModifica = False
         End If

@@ -61,8 +61,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_equ_gg1f.Location = New System.Drawing.Point(63, 31)
         Me.c_equ_gg1f.Name = "c_equ_gg1f"
-        Me.c_equ_gg1f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_equ_gg1f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_equ_gg1f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_equ_gg1f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_equ_gg1f.Size = New System.Drawing.Size(51, 20)
         Me.c_equ_gg1f.TabIndex = 0
         '
@@ -72,8 +72,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_str_gg1f.Location = New System.Drawing.Point(121, 31)
         Me.c_str_gg1f.Name = "c_str_gg1f"
-        Me.c_str_gg1f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_str_gg1f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_str_gg1f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_str_gg1f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_str_gg1f.Size = New System.Drawing.Size(51, 20)
         Me.c_str_gg1f.TabIndex = 1
         '
@@ -83,8 +83,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_geo_gg1f.Location = New System.Drawing.Point(179, 31)
         Me.c_geo_gg1f.Name = "c_geo_gg1f"
-        Me.c_geo_gg1f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_geo_gg1f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_geo_gg1f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_geo_gg1f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_geo_gg1f.Size = New System.Drawing.Size(52, 20)
         Me.c_geo_gg1f.TabIndex = 2
         '
@@ -94,8 +94,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_geo_gg1s.Location = New System.Drawing.Point(179, 57)
         Me.c_geo_gg1s.Name = "c_geo_gg1s"
-        Me.c_geo_gg1s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_geo_gg1s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_geo_gg1s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_geo_gg1s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_geo_gg1s.Size = New System.Drawing.Size(52, 20)
         Me.c_geo_gg1s.TabIndex = 5
         '
@@ -105,8 +105,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_str_gg1s.Location = New System.Drawing.Point(121, 57)
         Me.c_str_gg1s.Name = "c_str_gg1s"
-        Me.c_str_gg1s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_str_gg1s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_str_gg1s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_str_gg1s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_str_gg1s.Size = New System.Drawing.Size(51, 20)
         Me.c_str_gg1s.TabIndex = 4
         '
@@ -116,8 +116,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_equ_gg1s.Location = New System.Drawing.Point(63, 57)
         Me.c_equ_gg1s.Name = "c_equ_gg1s"
-        Me.c_equ_gg1s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_equ_gg1s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_equ_gg1s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_equ_gg1s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_equ_gg1s.Size = New System.Drawing.Size(51, 20)
         Me.c_equ_gg1s.TabIndex = 3
         '
@@ -127,8 +127,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_geo_gg2s.Location = New System.Drawing.Point(179, 109)
         Me.c_geo_gg2s.Name = "c_geo_gg2s"
-        Me.c_geo_gg2s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_geo_gg2s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_geo_gg2s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_geo_gg2s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_geo_gg2s.Size = New System.Drawing.Size(52, 20)
         Me.c_geo_gg2s.TabIndex = 11
         '
@@ -138,8 +138,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_str_gg2s.Location = New System.Drawing.Point(121, 109)
         Me.c_str_gg2s.Name = "c_str_gg2s"
-        Me.c_str_gg2s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_str_gg2s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_str_gg2s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_str_gg2s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_str_gg2s.Size = New System.Drawing.Size(51, 20)
         Me.c_str_gg2s.TabIndex = 10
         '
@@ -149,8 +149,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_equ_gg2s.Location = New System.Drawing.Point(63, 109)
         Me.c_equ_gg2s.Name = "c_equ_gg2s"
-        Me.c_equ_gg2s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_equ_gg2s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_equ_gg2s.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_equ_gg2s.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_equ_gg2s.Size = New System.Drawing.Size(51, 20)
         Me.c_equ_gg2s.TabIndex = 9
         '
@@ -160,8 +160,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_geo_gg2f.Location = New System.Drawing.Point(179, 83)
         Me.c_geo_gg2f.Name = "c_geo_gg2f"
-        Me.c_geo_gg2f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_geo_gg2f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_geo_gg2f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_geo_gg2f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_geo_gg2f.Size = New System.Drawing.Size(52, 20)
         Me.c_geo_gg2f.TabIndex = 8
         '
@@ -171,8 +171,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_str_gg2f.Location = New System.Drawing.Point(121, 83)
         Me.c_str_gg2f.Name = "c_str_gg2f"
-        Me.c_str_gg2f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_str_gg2f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_str_gg2f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_str_gg2f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_str_gg2f.Size = New System.Drawing.Size(51, 20)
         Me.c_str_gg2f.TabIndex = 7
         '
@@ -182,8 +182,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_equ_gg2f.Location = New System.Drawing.Point(63, 83)
         Me.c_equ_gg2f.Name = "c_equ_gg2f"
-        Me.c_equ_gg2f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_equ_gg2f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_equ_gg2f.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_equ_gg2f.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_equ_gg2f.Size = New System.Drawing.Size(51, 20)
         Me.c_equ_gg2f.TabIndex = 6
         '
@@ -193,8 +193,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_geo_gqis.Location = New System.Drawing.Point(179, 161)
         Me.c_geo_gqis.Name = "c_geo_gqis"
-        Me.c_geo_gqis.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_geo_gqis.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_geo_gqis.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_geo_gqis.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_geo_gqis.Size = New System.Drawing.Size(52, 20)
         Me.c_geo_gqis.TabIndex = 17
         '
@@ -204,8 +204,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_str_gqis.Location = New System.Drawing.Point(121, 161)
         Me.c_str_gqis.Name = "c_str_gqis"
-        Me.c_str_gqis.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_str_gqis.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_str_gqis.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_str_gqis.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_str_gqis.Size = New System.Drawing.Size(51, 20)
         Me.c_str_gqis.TabIndex = 16
         '
@@ -215,8 +215,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_equ_gqis.Location = New System.Drawing.Point(63, 161)
         Me.c_equ_gqis.Name = "c_equ_gqis"
-        Me.c_equ_gqis.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_equ_gqis.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_equ_gqis.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_equ_gqis.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_equ_gqis.Size = New System.Drawing.Size(51, 20)
         Me.c_equ_gqis.TabIndex = 15
         '
@@ -226,8 +226,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_geo_gqif.Location = New System.Drawing.Point(179, 135)
         Me.c_geo_gqif.Name = "c_geo_gqif"
-        Me.c_geo_gqif.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_geo_gqif.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_geo_gqif.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_geo_gqif.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_geo_gqif.Size = New System.Drawing.Size(52, 20)
         Me.c_geo_gqif.TabIndex = 14
         '
@@ -237,8 +237,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_str_gqif.Location = New System.Drawing.Point(121, 135)
         Me.c_str_gqif.Name = "c_str_gqif"
-        Me.c_str_gqif.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_str_gqif.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_str_gqif.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_str_gqif.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_str_gqif.Size = New System.Drawing.Size(51, 20)
         Me.c_str_gqif.TabIndex = 13
         '
@@ -248,8 +248,8 @@ Partial Class CtrNorNTC14gen08TabCap6p2pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_equ_gqif.Location = New System.Drawing.Point(63, 135)
         Me.c_equ_gqif.Name = "c_equ_gqif"
-        Me.c_equ_gqif.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonSpecificato, 1.0R)
-        Me.c_equ_gqif.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato, 2, 6, -1, 0)
+        Me.c_equ_gqif.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_equ_gqif.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_equ_gqif.Size = New System.Drawing.Size(51, 20)
         Me.c_equ_gqif.TabIndex = 12
         '

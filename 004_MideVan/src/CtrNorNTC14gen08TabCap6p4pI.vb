@@ -82,9 +82,9 @@ Public Class CtrNorNTC14gen08TabCap6p4pI
         c_r2_sc.NumReadOnly = m_tab.SolaLettura
         c_r3_sc.NumReadOnly = m_tab.SolaLettura
 
-        c_r1_cp.NumValore = m_tab.r(NorNTC14gen08.ColonnaResistenza.R1)
-        c_r2_cp.NumValore = m_tab.r(NorNTC14gen08.ColonnaResistenza.R2)
-        c_r3_cp.NumValore = m_tab.r(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r1_cp.NumValore = m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R1)
+        c_r2_cp.NumValore = m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R2)
+        c_r3_cp.NumValore = m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R3)
         c_r1_sc.NumValore = m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R1)
         c_r2_sc.NumValore = m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R2)
         c_r3_sc.NumValore = m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R3)
@@ -132,8 +132,8 @@ Public Class CtrNorNTC14gen08TabCap6p4pI
             Exit Sub
         End If
         ' Writes and notifies only on a real change, so retyping the same value raises no event.
-        If m_tab.r(NorNTC14gen08.ColonnaResistenza.R1) <> c_r1_cp.NumValore Then
-            m_tab.r(NorNTC14gen08.ColonnaResistenza.R1) = c_r1_cp.NumValore
+        If m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R1) <> c_r1_cp.NumValore Then
+            m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R1) = c_r1_cp.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -156,8 +156,8 @@ Public Class CtrNorNTC14gen08TabCap6p4pI
         If m_tab.SolaLettura = True Then
             Exit Sub
         End If
-        If m_tab.r(NorNTC14gen08.ColonnaResistenza.R2) <> c_r2_cp.NumValore Then
-            m_tab.r(NorNTC14gen08.ColonnaResistenza.R2) = c_r2_cp.NumValore
+        If m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R2) <> c_r2_cp.NumValore Then
+            m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R2) = c_r2_cp.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub
@@ -180,8 +180,8 @@ Public Class CtrNorNTC14gen08TabCap6p4pI
         If m_tab.SolaLettura = True Then
             Exit Sub
         End If
-        If m_tab.r(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_cp.NumValore Then
-            m_tab.r(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_cp.NumValore
+        If m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_cp.NumValore Then
+            m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_cp.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub

@@ -209,8 +209,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gste.Location = New System.Drawing.Point(527, 135)
         Me.c_r3_gste.Name = "c_r3_gste"
-        Me.c_r3_gste.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gste.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gste.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gste.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gste.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gste.TabIndex = 35
         'Label13
@@ -241,8 +241,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gstt.Location = New System.Drawing.Point(353, 135)
         Me.c_r3_gstt.Name = "c_r3_gstt"
-        Me.c_r3_gstt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gstt.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gstt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gstt.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gstt.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gstt.TabIndex = 23
         'Label14
@@ -261,8 +261,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gtce.Location = New System.Drawing.Point(527, 109)
         Me.c_r3_gtce.Name = "c_r3_gtce"
-        Me.c_r3_gtce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gtce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gtce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gtce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gtce.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gtce.TabIndex = 32
         'Label11
@@ -281,8 +281,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gste.Location = New System.Drawing.Point(469, 135)
         Me.c_r2_gste.Name = "c_r2_gste"
-        Me.c_r2_gste.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gste.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gste.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gste.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gste.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gste.TabIndex = 34
         'Label10
@@ -301,8 +301,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gsce.Location = New System.Drawing.Point(527, 83)
         Me.c_r3_gsce.Name = "c_r3_gsce"
-        Me.c_r3_gsce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gsce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gsce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gsce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gsce.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gsce.TabIndex = 29
         'Label9
@@ -321,8 +321,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gsti.Location = New System.Drawing.Point(179, 135)
         Me.c_r3_gsti.Name = "c_r3_gsti"
-        Me.c_r3_gsti.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gsti.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gsti.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gsti.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gsti.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gsti.TabIndex = 11
         'Label4
@@ -341,8 +341,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gbce.Location = New System.Drawing.Point(527, 57)
         Me.c_r3_gbce.Name = "c_r3_gbce"
-        Me.c_r3_gbce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gbce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gbce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gbce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gbce.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gbce.TabIndex = 26
         'c_r3_gtct
@@ -350,8 +350,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gtct.Location = New System.Drawing.Point(353, 109)
         Me.c_r3_gtct.Name = "c_r3_gtct"
-        Me.c_r3_gtct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gtct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gtct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gtct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gtct.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gtct.TabIndex = 20
         'c_r2_gstt
@@ -359,8 +359,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gstt.Location = New System.Drawing.Point(295, 135)
         Me.c_r2_gstt.Name = "c_r2_gstt"
-        Me.c_r2_gstt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gstt.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gstt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gstt.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gstt.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gstt.TabIndex = 22
         'c_r1_gste
@@ -368,8 +368,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gste.Location = New System.Drawing.Point(411, 135)
         Me.c_r1_gste.Name = "c_r1_gste"
-        Me.c_r1_gste.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gste.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gste.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gste.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gste.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gste.TabIndex = 33
         'c_r2_gtce
@@ -377,8 +377,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gtce.Location = New System.Drawing.Point(469, 109)
         Me.c_r2_gtce.Name = "c_r2_gtce"
-        Me.c_r2_gtce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gtce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gtce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gtce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gtce.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gtce.TabIndex = 31
         'c_r3_gsct
@@ -386,8 +386,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gsct.Location = New System.Drawing.Point(353, 83)
         Me.c_r3_gsct.Name = "c_r3_gsct"
-        Me.c_r3_gsct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gsct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gsct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gsct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gsct.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gsct.TabIndex = 17
         'c_r2_gsce
@@ -395,8 +395,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gsce.Location = New System.Drawing.Point(469, 83)
         Me.c_r2_gsce.Name = "c_r2_gsce"
-        Me.c_r2_gsce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gsce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gsce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gsce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gsce.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gsce.TabIndex = 28
         'c_r2_gsti
@@ -404,8 +404,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gsti.Location = New System.Drawing.Point(121, 135)
         Me.c_r2_gsti.Name = "c_r2_gsti"
-        Me.c_r2_gsti.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gsti.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gsti.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gsti.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gsti.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gsti.TabIndex = 10
         'c_r2_gbce
@@ -413,8 +413,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gbce.Location = New System.Drawing.Point(469, 57)
         Me.c_r2_gbce.Name = "c_r2_gbce"
-        Me.c_r2_gbce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gbce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gbce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gbce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gbce.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gbce.TabIndex = 25
         'c_r1_gtce
@@ -422,8 +422,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gtce.Location = New System.Drawing.Point(411, 109)
         Me.c_r1_gtce.Name = "c_r1_gtce"
-        Me.c_r1_gtce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gtce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gtce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gtce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gtce.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gtce.TabIndex = 30
         'c_r3_gbct
@@ -431,8 +431,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gbct.Location = New System.Drawing.Point(353, 57)
         Me.c_r3_gbct.Name = "c_r3_gbct"
-        Me.c_r3_gbct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gbct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gbct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gbct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gbct.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gbct.TabIndex = 14
         'c_r1_gsce
@@ -440,8 +440,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gsce.Location = New System.Drawing.Point(411, 83)
         Me.c_r1_gsce.Name = "c_r1_gsce"
-        Me.c_r1_gsce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gsce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gsce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gsce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gsce.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gsce.TabIndex = 27
         'c_r3_gtci
@@ -449,8 +449,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gtci.Location = New System.Drawing.Point(179, 109)
         Me.c_r3_gtci.Name = "c_r3_gtci"
-        Me.c_r3_gtci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gtci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gtci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gtci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gtci.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gtci.TabIndex = 8
         'c_r1_gbce
@@ -458,8 +458,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gbce.Location = New System.Drawing.Point(411, 57)
         Me.c_r1_gbce.Name = "c_r1_gbce"
-        Me.c_r1_gbce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gbce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gbce.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gbce.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gbce.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gbce.TabIndex = 24
         'Label1
@@ -477,8 +477,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gstt.Location = New System.Drawing.Point(237, 135)
         Me.c_r1_gstt.Name = "c_r1_gstt"
-        Me.c_r1_gstt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gstt.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gstt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gstt.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gstt.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gstt.TabIndex = 21
         'c_r2_gtct
@@ -486,8 +486,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gtct.Location = New System.Drawing.Point(295, 109)
         Me.c_r2_gtct.Name = "c_r2_gtct"
-        Me.c_r2_gtct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gtct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gtct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gtct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gtct.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gtct.TabIndex = 19
         'c_r3_gsci
@@ -495,8 +495,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gsci.Location = New System.Drawing.Point(179, 83)
         Me.c_r3_gsci.Name = "c_r3_gsci"
-        Me.c_r3_gsci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gsci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gsci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gsci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gsci.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gsci.TabIndex = 5
         'c_r2_gsct
@@ -504,8 +504,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gsct.Location = New System.Drawing.Point(295, 83)
         Me.c_r2_gsct.Name = "c_r2_gsct"
-        Me.c_r2_gsct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gsct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gsct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gsct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gsct.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gsct.TabIndex = 16
         'c_r1_gsti
@@ -513,8 +513,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gsti.Location = New System.Drawing.Point(63, 135)
         Me.c_r1_gsti.Name = "c_r1_gsti"
-        Me.c_r1_gsti.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gsti.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gsti.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gsti.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gsti.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gsti.TabIndex = 9
         'c_r2_gbct
@@ -522,8 +522,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gbct.Location = New System.Drawing.Point(295, 57)
         Me.c_r2_gbct.Name = "c_r2_gbct"
-        Me.c_r2_gbct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gbct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gbct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gbct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gbct.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gbct.TabIndex = 13
         'c_r1_gtct
@@ -531,8 +531,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gtct.Location = New System.Drawing.Point(237, 109)
         Me.c_r1_gtct.Name = "c_r1_gtct"
-        Me.c_r1_gtct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gtct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gtct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gtct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gtct.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gtct.TabIndex = 18
         'c_r3_gbci
@@ -540,8 +540,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gbci.Location = New System.Drawing.Point(179, 57)
         Me.c_r3_gbci.Name = "c_r3_gbci"
-        Me.c_r3_gbci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r3_gbci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r3_gbci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_gbci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_gbci.Size = New System.Drawing.Size(51, 20)
         Me.c_r3_gbci.TabIndex = 2
         'c_r1_gsct
@@ -549,8 +549,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gsct.Location = New System.Drawing.Point(237, 83)
         Me.c_r1_gsct.Name = "c_r1_gsct"
-        Me.c_r1_gsct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gsct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gsct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gsct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gsct.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gsct.TabIndex = 15
         'Label7
@@ -568,8 +568,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gbct.Location = New System.Drawing.Point(237, 57)
         Me.c_r1_gbct.Name = "c_r1_gbct"
-        Me.c_r1_gbct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gbct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gbct.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gbct.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gbct.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gbct.TabIndex = 12
         'Label5
@@ -587,8 +587,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gtci.Location = New System.Drawing.Point(63, 109)
         Me.c_r1_gtci.Name = "c_r1_gtci"
-        Me.c_r1_gtci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gtci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gtci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gtci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gtci.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gtci.TabIndex = 6
         'c_r1_gsci
@@ -596,8 +596,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gsci.Location = New System.Drawing.Point(63, 83)
         Me.c_r1_gsci.Name = "c_r1_gsci"
-        Me.c_r1_gsci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gsci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gsci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gsci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gsci.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gsci.TabIndex = 3
         'c_r1_gbci
@@ -605,8 +605,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gbci.Location = New System.Drawing.Point(63, 57)
         Me.c_r1_gbci.Name = "c_r1_gbci"
-        Me.c_r1_gbci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r1_gbci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r1_gbci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_gbci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r1_gbci.Size = New System.Drawing.Size(51, 20)
         Me.c_r1_gbci.TabIndex = 0
         'c_r2_gtci
@@ -614,8 +614,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gtci.Location = New System.Drawing.Point(121, 109)
         Me.c_r2_gtci.Name = "c_r2_gtci"
-        Me.c_r2_gtci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gtci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gtci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gtci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gtci.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gtci.TabIndex = 7
         'c_r2_gsci
@@ -623,8 +623,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gsci.Location = New System.Drawing.Point(121, 83)
         Me.c_r2_gsci.Name = "c_r2_gsci"
-        Me.c_r2_gsci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gsci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gsci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gsci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gsci.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gsci.TabIndex = 4
         'c_r2_gbci
@@ -632,8 +632,8 @@ Partial Class CtrNorNTC14gen08TabCap6p4pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gbci.Location = New System.Drawing.Point(121, 57)
         Me.c_r2_gbci.Name = "c_r2_gbci"
-        Me.c_r2_gbci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttNessuno, MideVan.UMis.TipoDimensione.ttLunghezza, 1.0R)
-        Me.c_r2_gbci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimaliInEccesso, 2, 6, -1, 0)
+        Me.c_r2_gbci.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_gbci.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r2_gbci.Size = New System.Drawing.Size(51, 20)
         Me.c_r2_gbci.TabIndex = 1
         'Label3

@@ -229,7 +229,7 @@ Public Class CtrNorNTC14gen08TabCap6p4pII
         ' keep addressing the same entry. The write and the event happen only when the stored
         ' value differs from the control, so re-entering the same number changes nothing and
         ' reports nothing.
-        If m_tab.Item(NorNTC14gen08.ColonnaResistenza.R1) <> c_r1_gbci.NumValore Then m_tab.Item(NorNTC14gen08.ColonnaResistenza.R1) = c_r1_gbci.NumValore : SegnalaDatoCambiato()
+        If m_tab.GammaBInf(NorNTC14gen08.ColonnaResistenza.R1) <> c_r1_gbci.NumValore Then m_tab.GammaBInf(NorNTC14gen08.ColonnaResistenza.R1) = c_r1_gbci.NumValore : SegnalaDatoCambiato()
     End Sub
     Private Sub c_r1_gsci_ISNumTextChanging(ByVal sender As Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_r1_gsci.ISNumTextChanging
         If m_eventoff Then Exit Sub
@@ -272,7 +272,7 @@ Public Class CtrNorNTC14gen08TabCap6p4pII
     Private Sub c_r2_gbci_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r2_gbci.ISNumTextChanged
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura Then Exit Sub
-        If m_tab.Item(NorNTC14gen08.ColonnaResistenza.R2) <> c_r2_gbci.NumValore Then m_tab.Item(NorNTC14gen08.ColonnaResistenza.R2) = c_r2_gbci.NumValore : SegnalaDatoCambiato()
+        If m_tab.GammaBInf(NorNTC14gen08.ColonnaResistenza.R2) <> c_r2_gbci.NumValore Then m_tab.GammaBInf(NorNTC14gen08.ColonnaResistenza.R2) = c_r2_gbci.NumValore : SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_r2_gsci_ISNumTextChanging(ByVal sender As Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_r2_gsci.ISNumTextChanging
@@ -316,7 +316,7 @@ Public Class CtrNorNTC14gen08TabCap6p4pII
     Private Sub c_r3_gbci_ISNumTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_r3_gbci.ISNumTextChanged
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura Then Exit Sub
-        If m_tab.Item(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gbci.NumValore Then m_tab.Item(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gbci.NumValore : SegnalaDatoCambiato()
+        If m_tab.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_gbci.NumValore Then m_tab.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_gbci.NumValore : SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_r3_gsci_ISNumTextChanging(ByVal sender As Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_r3_gsci.ISNumTextChanging

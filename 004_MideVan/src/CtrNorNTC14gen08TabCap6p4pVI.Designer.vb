@@ -83,7 +83,7 @@ Partial Class CtrNorNTC14gen08TabCap6p4pVI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_gt.Location = New System.Drawing.Point(62, 30)
         Me.c_r1_gt.Name = "c_r1_gt"
-        Me.c_r1_gt.NumGrandezza = New UMis.UMisGrandezza("", CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
+        Me.c_r1_gt.NumGrandezza = New UMisGrandezza("", CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
         Me.c_r1_gt.Size = New System.Drawing.Size(50, 20)
         Me.c_r1_gt.TabIndex = 0
         '
@@ -93,7 +93,7 @@ Partial Class CtrNorNTC14gen08TabCap6p4pVI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_gt.Location = New System.Drawing.Point(119, 30)
         Me.c_r2_gt.Name = "c_r2_gt"
-        Me.c_r2_gt.NumGrandezza = New UMis.UMisGrandezza("", CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
+        Me.c_r2_gt.NumGrandezza = New UMisGrandezza("", CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
         Me.c_r2_gt.Size = New System.Drawing.Size(50, 20)
         Me.c_r2_gt.TabIndex = 1
         '
@@ -140,7 +140,7 @@ Partial Class CtrNorNTC14gen08TabCap6p4pVI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_gt.Location = New System.Drawing.Point(176, 30)
         Me.c_r3_gt.Name = "c_r3_gt"
-        Me.c_r3_gt.NumGrandezza = New UMis.UMisGrandezza("", CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
+        Me.c_r3_gt.NumGrandezza = New UMisGrandezza("", CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
         Me.c_r3_gt.Size = New System.Drawing.Size(50, 20)
         Me.c_r3_gt.TabIndex = 2
         '

@@ -99,9 +99,9 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
         c_r2_kp.NumReadOnly = m_tab.SolaLettura
         c_r3_kp.NumReadOnly = m_tab.SolaLettura
 
-        c_r1_cp.NumValore = m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R1)
-        c_r2_cp.NumValore = m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R2)
-        c_r3_cp.NumValore = m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R3)
+        c_r1_cp.NumValore = m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R1)
+        c_r2_cp.NumValore = m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R2)
+        c_r3_cp.NumValore = m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R3)
         c_r1_sc.NumValore = m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R1)
         c_r2_sc.NumValore = m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R2)
         c_r3_sc.NumValore = m_tab.GammaSco(NorNTC14gen08.ColonnaResistenza.R3)
@@ -155,8 +155,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
         If m_tab.SolaLettura = True Then Exit Sub
         ' Write and notify only when the number really differs, so an edit that leaves the value
         ' unchanged does not raise ISDatoCambiato.
-        If m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R1) <> c_r1_cp.NumValore Then
-            m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R1) = c_r1_cp.NumValore
+        If m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R1) <> c_r1_cp.NumValore Then
+            m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R1) = c_r1_cp.NumValore
             SegnalaDatoCambiato()
         End If
 
@@ -175,8 +175,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
     Private Sub c_r2_cp_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_r2_cp.ISNumTextChanged
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura = True Then Exit Sub
-        If m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R2) <> c_r2_cp.NumValore Then
-            m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R2) = c_r2_cp.NumValore
+        If m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R2) <> c_r2_cp.NumValore Then
+            m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R2) = c_r2_cp.NumValore
             SegnalaDatoCambiato()
         End If
 
@@ -195,8 +195,8 @@ Public Class CtrNorNTC14gen08TabCap6p5pI
     Private Sub c_r3_cp_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_r3_cp.ISNumTextChanged
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura = True Then Exit Sub
-        If m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_cp.NumValore Then
-            m_tab.coeff_corr(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_cp.NumValore
+        If m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R3) <> c_r3_cp.NumValore Then
+            m_tab.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R3) = c_r3_cp.NumValore
             SegnalaDatoCambiato()
         End If
 

@@ -88,8 +88,8 @@ Partial Class CtrNorNTC14gen08TabCap6p6pI
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_rt.Location = New System.Drawing.Point(61, 30)
         Me.c_r3_rt.Name = "c_r3_rt"
-        Me.c_r3_rt.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Generica, 1.0R)
-        Me.c_r3_rt.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.ConPrecisione, 2, 6, -1, UMis.OpzTestoNumero.ModoVisualizzazioneUnita.Nessuna)
+        Me.c_r3_rt.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_rt.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_rt.Size = New System.Drawing.Size(49, 20)
         Me.c_r3_rt.TabIndex = 0
         '
@@ -123,8 +123,8 @@ Partial Class CtrNorNTC14gen08TabCap6p6pI
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_rp.Location = New System.Drawing.Point(61, 55)
         Me.c_r3_rp.Name = "c_r3_rp"
-        Me.c_r3_rp.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Generica, 1.0R)
-        Me.c_r3_rp.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.ConPrecisione, 2, 6, -1, UMis.OpzTestoNumero.ModoVisualizzazioneUnita.Nessuna)
+        Me.c_r3_rp.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_rp.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_r3_rp.Size = New System.Drawing.Size(49, 20)
         Me.c_r3_rp.TabIndex = 27
         '

@@ -144,7 +144,7 @@ Partial Class CtrNorNTC17gen18MatAcc
         Me.c_ftk0.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_ftk0.Location = New System.Drawing.Point(3, 29)
         Me.c_ftk0.Name = "c_ftk0"
-        Me.c_ftk0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_ftk0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_ftk0.Size = New System.Drawing.Size(91, 20)
         Me.c_ftk0.TabIndex = 18
         Me.c_tool.SetToolTip(Me.c_ftk0, "Tensione caratteristica di rottura (11.3.4.1)" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Per spessori da 0 a 40 mm")
@@ -164,7 +164,7 @@ Partial Class CtrNorNTC17gen18MatAcc
         Me.c_fyk0.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_fyk0.Location = New System.Drawing.Point(3, 3)
         Me.c_fyk0.Name = "c_fyk0"
-        Me.c_fyk0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_fyk0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fyk0.Size = New System.Drawing.Size(91, 20)
         Me.c_fyk0.TabIndex = 16
         Me.c_tool.SetToolTip(Me.c_fyk0, "Tensione caratteristica di snervamento (11.3.4.1)" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Per spessori da 0 a 40 mm")
@@ -185,7 +185,7 @@ Partial Class CtrNorNTC17gen18MatAcc
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_es.Location = New System.Drawing.Point(61, 3)
         Me.c_es.Name = "c_es"
-        Me.c_es.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_es.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_es.Size = New System.Drawing.Size(108, 20)
         Me.c_es.TabIndex = 28
         Me.c_tool.SetToolTip(Me.c_es, "Modulo elastico")
@@ -205,7 +205,7 @@ Partial Class CtrNorNTC17gen18MatAcc
         Me.c_fyd0.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_fyd0.Location = New System.Drawing.Point(3, 3)
         Me.c_fyd0.Name = "c_fyd0"
-        Me.c_fyd0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_fyd0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fyd0.Size = New System.Drawing.Size(91, 20)
         Me.c_fyd0.TabIndex = 26
         Me.c_tool.SetToolTip(Me.c_fyd0, "Resistenza di calcolo a snervamento (11.3.4.1)" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Per spessori da 0 a 40 mm")
@@ -216,7 +216,7 @@ Partial Class CtrNorNTC17gen18MatAcc
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_gm0.Location = New System.Drawing.Point(61, 3)
         Me.c_gm0.Name = "c_gm0"
-        Me.c_gm0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_gm0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_gm0.Size = New System.Drawing.Size(70, 20)
         Me.c_gm0.TabIndex = 31
         Me.c_tool.SetToolTip(Me.c_gm0, "Coefficiente di sicurezza per la resistenza delle Sezioni di Classe 1-2-3-4 (4.2.4" & _
@@ -228,7 +228,7 @@ Partial Class CtrNorNTC17gen18MatAcc
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_gm1.Location = New System.Drawing.Point(58, 3)
         Me.c_gm1.Name = "c_gm1"
-        Me.c_gm1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_gm1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_gm1.Size = New System.Drawing.Size(70, 20)
         Me.c_gm1.TabIndex = 33
         Me.c_tool.SetToolTip(Me.c_gm1, "Coefficiente di sicurezza per la resistenza all'instabilità delle membrature (4.2." & _
@@ -240,7 +240,7 @@ Partial Class CtrNorNTC17gen18MatAcc
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_gm2.Location = New System.Drawing.Point(61, 3)
         Me.c_gm2.Name = "c_gm2"
-        Me.c_gm2.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_gm2.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_gm2.Size = New System.Drawing.Size(70, 20)
         Me.c_gm2.TabIndex = 35
         Me.c_tool.SetToolTip(Me.c_gm2, "Coefficiente di sicurezza per la resistenza all'instabilità delle membrature di po" & _
@@ -252,7 +252,7 @@ Partial Class CtrNorNTC17gen18MatAcc
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_gm3.Location = New System.Drawing.Point(58, 3)
         Me.c_gm3.Name = "c_gm3"
-        Me.c_gm3.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_gm3.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_gm3.Size = New System.Drawing.Size(70, 20)
         Me.c_gm3.TabIndex = 37
         Me.c_tool.SetToolTip(Me.c_gm3, "Coefficiente di sicurezza per la resistenza, nei riguardi della frattura, delle se" & _
@@ -273,7 +273,7 @@ Partial Class CtrNorNTC17gen18MatAcc
         Me.c_ftd0.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_ftd0.Location = New System.Drawing.Point(3, 29)
         Me.c_ftd0.Name = "c_ftd0"
-        Me.c_ftd0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_ftd0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_ftd0.Size = New System.Drawing.Size(91, 20)
         Me.c_ftd0.TabIndex = 38
         Me.c_tool.SetToolTip(Me.c_ftd0, "Resistenza di calcolo a rottura (11.3.4.1)" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Per spessori da 0 a 40 mm")
@@ -294,7 +294,7 @@ Partial Class CtrNorNTC17gen18MatAcc
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_pv.Location = New System.Drawing.Point(82, 345)
         Me.c_pv.Name = "c_pv"
-        Me.c_pv.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_pv.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_pv.Size = New System.Drawing.Size(195, 20)
         Me.c_pv.TabIndex = 40
         Me.c_tool.SetToolTip(Me.c_pv, "Peso dell’unità di volume (Tabella 3.1.I)")
@@ -407,7 +407,7 @@ Partial Class CtrNorNTC17gen18MatAcc
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_nu.Location = New System.Drawing.Point(44, 4)
         Me.c_nu.Name = "c_nu"
-        Me.c_nu.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_nu.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_nu.Size = New System.Drawing.Size(46, 20)
         Me.c_nu.TabIndex = 46
         Me.c_tool.SetToolTip(Me.c_nu, "Modulo elastico")
@@ -428,7 +428,7 @@ Partial Class CtrNorNTC17gen18MatAcc
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_gs.Location = New System.Drawing.Point(82, 319)
         Me.c_gs.Name = "c_gs"
-        Me.c_gs.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_gs.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_gs.Size = New System.Drawing.Size(195, 20)
         Me.c_gs.TabIndex = 48
         Me.c_tool.SetToolTip(Me.c_gs, "Modulo di elasticità tangenziale")
@@ -438,7 +438,7 @@ Partial Class CtrNorNTC17gen18MatAcc
         Me.c_fyk1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_fyk1.Location = New System.Drawing.Point(100, 3)
         Me.c_fyk1.Name = "c_fyk1"
-        Me.c_fyk1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_fyk1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fyk1.Size = New System.Drawing.Size(92, 20)
         Me.c_fyk1.TabIndex = 51
         Me.c_tool.SetToolTip(Me.c_fyk1, "Tensione caratteristica di snervamento (11.3.4.1)" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Per spessori da 40 a 80 mm")
@@ -448,7 +448,7 @@ Partial Class CtrNorNTC17gen18MatAcc
         Me.c_ftk1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_ftk1.Location = New System.Drawing.Point(100, 29)
         Me.c_ftk1.Name = "c_ftk1"
-        Me.c_ftk1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_ftk1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_ftk1.Size = New System.Drawing.Size(92, 20)
         Me.c_ftk1.TabIndex = 52
         Me.c_tool.SetToolTip(Me.c_ftk1, "Tensione caratteristica di snervamento (11.3.4.1)" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Per spessori da 40 a 80 mm")
@@ -458,7 +458,7 @@ Partial Class CtrNorNTC17gen18MatAcc
         Me.c_fyd1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_fyd1.Location = New System.Drawing.Point(100, 3)
         Me.c_fyd1.Name = "c_fyd1"
-        Me.c_fyd1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_fyd1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fyd1.Size = New System.Drawing.Size(92, 20)
         Me.c_fyd1.TabIndex = 53
         Me.c_tool.SetToolTip(Me.c_fyd1, "Tensione caratteristica di snervamento (11.3.4.1)" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Per spessori da 40 a 80 mm")
@@ -468,7 +468,7 @@ Partial Class CtrNorNTC17gen18MatAcc
         Me.c_ftd1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_ftd1.Location = New System.Drawing.Point(100, 29)
         Me.c_ftd1.Name = "c_ftd1"
-        Me.c_ftd1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Normale, 1.0R)
+        Me.c_ftd1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_ftd1.Size = New System.Drawing.Size(92, 20)
         Me.c_ftd1.TabIndex = 54
         Me.c_tool.SetToolTip(Me.c_ftd1, "Tensione caratteristica di snervamento (11.3.4.1)" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Per spessori da 40 a 80 mm")

@@ -74,20 +74,20 @@ Partial Public Class CtrNorNTC17gen18MatAcc
         c_tp.Items.Add("Profili a sezione cava")
         c_tp.EndUpdate()
 
-        c_fyk0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Normale, 1.0R)
-        c_fyk0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significant
+        c_fyk0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        c_fyk0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fyk0.NumOpzioni.OrdinePredefinito = -1
 
-        c_fyk1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Normale, 1.0R)
-        c_fyk1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significant
+        c_fyk1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        c_fyk1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fyk1.NumOpzioni.OrdinePredefinito = -1
 
-        c_ftk0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Normale, 1.0R)
-        c_ftk0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significant
+        c_ftk0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        c_ftk0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_ftk0.NumOpzioni.OrdinePredefinito = -1
 
-        c_ftk1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Normale, 1.0R)
-        c_ftk1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significant
+        c_ftk1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        c_ftk1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_ftk1.NumOpzioni.OrdinePredefinito = -1
 
         ' GammaM0 is the factor selected at start, so design strengths are shown from the first
@@ -96,42 +96,42 @@ Partial Public Class CtrNorNTC17gen18MatAcc
         c_ugm1.Checked = False
         c_ugm2.Checked = False
         c_ugm3.Checked = False
-        c_gm0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Normale, 1.0R)
-        c_gm0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Esponente
-        c_gm1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Normale, 1.0R)
-        c_gm1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Esponente
-        c_gm2.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Normale, 1.0R)
-        c_gm2.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Esponente
-        c_gm3.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Normale, 1.0R)
-        c_gm3.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Esponente
+        c_gm0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        c_gm0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
+        c_gm1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        c_gm1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
+        c_gm2.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        c_gm2.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
+        c_gm3.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        c_gm3.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
-        c_fyd0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Normale, 1.0R)
-        c_fyd0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significant
+        c_fyd0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        c_fyd0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fyd0.NumOpzioni.OrdinePredefinito = -1
 
-        c_fyd1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Normale, 1.0R)
-        c_fyd1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significant
+        c_fyd1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        c_fyd1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fyd1.NumOpzioni.OrdinePredefinito = -1
 
-        c_ftd0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Normale, 1.0R)
-        c_ftd0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significant
+        c_ftd0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        c_ftd0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_ftd0.NumOpzioni.OrdinePredefinito = -1
 
-        c_ftd1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Normale, 1.0R)
-        c_ftd1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significant
+        c_ftd1.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        c_ftd1.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_ftd1.NumOpzioni.OrdinePredefinito = -1
 
-        c_es.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Normale, 1.0R)
-        c_es.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significant
+        c_es.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        c_es.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_es.NumOpzioni.OrdinePredefinito = -1
-        c_nu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Normale, 1.0R)
-        c_nu.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Esponente
-        c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Normale, 1.0R)
-        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significant
+        c_nu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        c_nu.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
+        c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_gs.NumOpzioni.OrdinePredefinito = -1
 
-        c_pv.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.PesoSpecifico, UMis.TipoDimensione.Normale, 1.0R)
-        c_pv.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significant
+        c_pv.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.PesoDiVolume, UMis.TipoDimensione.Diretta, 1.0R)
+        c_pv.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_pv.NumOpzioni.OrdinePredefinito = -2
 
         ' Shows the default DatiAcc while m_eventoff is still True from construction.

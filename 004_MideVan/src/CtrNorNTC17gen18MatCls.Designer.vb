@@ -104,7 +104,7 @@ Partial Class CtrNorNTC17gen18MatCls
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_rck.Location = New System.Drawing.Point(82, 56)
         Me.c_rck.Name = "c_rck"
-        Me.c_rck.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.c_rck.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_rck.Size = New System.Drawing.Size(117, 20)
         Me.c_rck.TabIndex = 4
         Me.c_tool.SetToolTip(Me.c_rck, "Valore caratteristico della resistenza cubica (11.2.1).")
@@ -125,7 +125,7 @@ Partial Class CtrNorNTC17gen18MatCls
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fck.Location = New System.Drawing.Point(82, 82)
         Me.c_fck.Name = "c_fck"
-        Me.c_fck.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.c_fck.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fck.Size = New System.Drawing.Size(117, 20)
         Me.c_fck.TabIndex = 6
         Me.c_tool.SetToolTip(Me.c_fck, "Valore caratteristico della resistenza cilindrica (11.2.1).")
@@ -134,7 +134,7 @@ Partial Class CtrNorNTC17gen18MatCls
         '
         Me.CtrNumero1.Location = New System.Drawing.Point(82, 56)
         Me.CtrNumero1.Name = "CtrNumero1"
-        Me.CtrNumero1.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.CtrNumero1.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.CtrNumero1.Size = New System.Drawing.Size(117, 20)
         Me.CtrNumero1.TabIndex = 4
         '
@@ -204,7 +204,7 @@ Partial Class CtrNorNTC17gen18MatCls
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ecm.Location = New System.Drawing.Point(82, 238)
         Me.c_ecm.Name = "c_ecm"
-        Me.c_ecm.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.c_ecm.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_ecm.Size = New System.Drawing.Size(117, 20)
         Me.c_ecm.TabIndex = 22
         Me.c_tool.SetToolTip(Me.c_ecm, "Modulo elastico (11.2.10.3)")
@@ -225,7 +225,7 @@ Partial Class CtrNorNTC17gen18MatCls
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fcd.Location = New System.Drawing.Point(82, 212)
         Me.c_fcd.Name = "c_fcd"
-        Me.c_fcd.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.c_fcd.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fcd.Size = New System.Drawing.Size(117, 20)
         Me.c_fcd.TabIndex = 24
         Me.c_tool.SetToolTip(Me.c_fcd, "Resistenza di calcolo a compressione del calcestruzzo (4.1.2.1.1.1)")
@@ -266,7 +266,7 @@ Partial Class CtrNorNTC17gen18MatCls
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_pv.Location = New System.Drawing.Point(82, 316)
         Me.c_pv.Name = "c_pv"
-        Me.c_pv.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.c_pv.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_pv.Size = New System.Drawing.Size(117, 20)
         Me.c_pv.TabIndex = 28
         Me.c_tool.SetToolTip(Me.c_pv, "Peso dell’unità di volume (Tabella 3.1.I)")
@@ -277,7 +277,7 @@ Partial Class CtrNorNTC17gen18MatCls
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_acc.Location = New System.Drawing.Point(82, 186)
         Me.c_acc.Name = "c_acc"
-        Me.c_acc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.c_acc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_acc.Size = New System.Drawing.Size(117, 20)
         Me.c_acc.TabIndex = 30
         Me.c_tool.SetToolTip(Me.c_acc, "Coefficiente riduttivo per le resistenze di lunga durata (4.1.2.1.1)")
@@ -288,7 +288,7 @@ Partial Class CtrNorNTC17gen18MatCls
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_gc.Location = New System.Drawing.Point(82, 160)
         Me.c_gc.Name = "c_gc"
-        Me.c_gc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.c_gc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_gc.Size = New System.Drawing.Size(117, 20)
         Me.c_gc.TabIndex = 31
         Me.c_tool.SetToolTip(Me.c_gc, "Coefficiente parziale di sicurezza relativo al calcestruzzo (4.1.2.1.1)")
@@ -299,7 +299,7 @@ Partial Class CtrNorNTC17gen18MatCls
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ecu.Location = New System.Drawing.Point(82, 134)
         Me.c_ecu.Name = "c_ecu"
-        Me.c_ecu.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.c_ecu.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_ecu.Size = New System.Drawing.Size(91, 20)
         Me.c_ecu.TabIndex = 32
         Me.c_tool.SetToolTip(Me.c_ecu, "Deformazione ultima (4.1.2.1.2.2)")
@@ -310,7 +310,7 @@ Partial Class CtrNorNTC17gen18MatCls
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ec2.Location = New System.Drawing.Point(82, 108)
         Me.c_ec2.Name = "c_ec2"
-        Me.c_ec2.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.c_ec2.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_ec2.Size = New System.Drawing.Size(91, 20)
         Me.c_ec2.TabIndex = 33
         Me.c_tool.SetToolTip(Me.c_ec2, "Deformazione di fine tratto parabolico (4.1.2.1.2.2)")
@@ -331,7 +331,7 @@ Partial Class CtrNorNTC17gen18MatCls
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_gs.Location = New System.Drawing.Point(82, 290)
         Me.c_gs.Name = "c_gs"
-        Me.c_gs.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.c_gs.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_gs.Size = New System.Drawing.Size(117, 20)
         Me.c_gs.TabIndex = 52
         Me.c_tool.SetToolTip(Me.c_gs, "Modulo di elasticità tangenziale")
@@ -352,7 +352,7 @@ Partial Class CtrNorNTC17gen18MatCls
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_nu.Location = New System.Drawing.Point(82, 264)
         Me.c_nu.Name = "c_nu"
-        Me.c_nu.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0R)
+        Me.c_nu.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_nu.Size = New System.Drawing.Size(117, 20)
         Me.c_nu.TabIndex = 50
         Me.c_tool.SetToolTip(Me.c_nu, "Modulo elastico")

@@ -120,46 +120,46 @@ Public Class CtrNorNTC17gen18MatCls
 
         ' Pressure fields are set up alike. c_fcd, c_ecm and c_gs show values derived from m_cls,
         ' not stored ones.
-        c_rck.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.NS, 1.0#)
-        c_rck.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.SempreConvMultiplo
+        c_rck.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0#)
+        c_rck.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_rck.NumOpzioni.OrdinePredefinito = -1
 
-        c_fck.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.NS, 1.0#)
-        c_fck.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.SempreConvMultiplo
+        c_fck.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0#)
+        c_fck.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fck.NumOpzioni.OrdinePredefinito = -1
 
         ' Both strain limits are shown with 4 decimals.
-        c_ec2.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0#)
-        c_ec2.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Inferiore
+        c_ec2.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0#)
+        c_ec2.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_ec2.NumOpzioni.Decimali = 4
 
-        c_ecu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0#)
-        c_ecu.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Inferiore
+        c_ecu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0#)
+        c_ecu.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_ecu.NumOpzioni.Decimali = 4
 
-        c_gc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0#)
-        c_gc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuna
+        c_gc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0#)
+        c_gc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
-        c_acc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0#)
-        c_acc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuna
+        c_acc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0#)
+        c_acc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
-        c_fcd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.NS, 1.0#)
-        c_fcd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.SempreConvMultiplo
+        c_fcd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0#)
+        c_fcd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fcd.NumOpzioni.OrdinePredefinito = -1
 
-        c_ecm.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.NS, 1.0#)
-        c_ecm.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.SempreConvMultiplo
+        c_ecm.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0#)
+        c_ecm.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_ecm.NumOpzioni.OrdinePredefinito = -1
 
-        c_nu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NS, 1.0#)
-        c_nu.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuna
+        c_nu.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0#)
+        c_nu.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
-        c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.NS, 1.0#)
-        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.SempreConvMultiplo
+        c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0#)
+        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_gs.NumOpzioni.OrdinePredefinito = -1
 
-        c_pv.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.PesoSpecifico, UMis.TipoDimensione.NS, 1.0#)
-        c_pv.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.SempreConvMultiplo
+        c_pv.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.PesoDiVolume, UMis.TipoDimensione.Diretta, 1.0#)
+        c_pv.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_pv.NumOpzioni.OrdinePredefinito = -2
 
         CtrAggiorna()

@@ -65,16 +65,16 @@ Public Class CtrNorNTC17gen18MatPre
     End Sub
 
     Private Sub CtrImposta()
-        Dim arrVal() As ClassePre
+        Dim arrVal() As NorNTC17gen18.ClassePre
 
         'Imposta la lista classi
-        arrVal = CType(System.Enum.GetValues(GetType(ClassePre)), ClassePre())
+        arrVal = CType(System.Enum.GetValues(GetType(NorNTC17gen18.ClassePre)), NorNTC17gen18.ClassePre())
         c_cla.BeginUpdate()
         c_cla.Items.Clear()
         ' The items are added in enum order, so a combo index maps straight to the enum value at
         ' the same position in GetValues.
         For i As Int32 = 0 To arrVal.Length - 1
-            c_cla.Items.Add(PreNome(arrVal(i)))
+            c_cla.Items.Add(NorNTC17gen18.PreNome(arrVal(i)))
         Next
         c_cla.SelectedIndex = 0
         c_cla.EndUpdate()
@@ -88,35 +88,35 @@ Public Class CtrNorNTC17gen18MatPre
         c_tlc.Items.Add("Diagramma elastico-perfettamente plastico indefinito")
         c_tlc.EndUpdate()
 
-        c_fyk.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, 0, 1)
-        c_fyk.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+        c_fyk.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, 0, 1)
+        c_fyk.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fyk.NumOpzioni.OrdinePredefinito = -1
 
-        c_ftk.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, 0, 1)
-        c_ftk.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+        c_ftk.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, 0, 1)
+        c_ftk.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_ftk.NumOpzioni.OrdinePredefinito = -1
 
-        c_euk.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, 0, 1)
-        c_euk.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimali
+        c_euk.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, 0, 1)
+        c_euk.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_euk.NumOpzioni.Decimali = 4
 
-        c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, 0, 1)
-        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ordine
+        c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, 0, 1)
+        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
 
-        c_fyd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, 0, 1)
-        c_fyd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+        c_fyd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, 0, 1)
+        c_fyd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fyd.NumOpzioni.OrdinePredefinito = -1
 
-        c_es.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tensione, 0, 1)
-        c_es.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+        c_es.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, 0, 1)
+        c_es.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_es.NumOpzioni.OrdinePredefinito = -1
 
-        c_eyd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, 0, 1)
-        c_eyd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimali
+        c_eyd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, 0, 1)
+        c_eyd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_eyd.NumOpzioni.Decimali = 4
 
-        c_eud.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, 0, 1)
-        c_eud.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimali
+        c_eud.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, 0, 1)
+        c_eud.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_eud.NumOpzioni.Decimali = 4
 
         'Aggiorno il contenuto
@@ -129,9 +129,9 @@ Public Class CtrNorNTC17gen18MatPre
     ''' call this method again.
     ''' </summary>
     Private Sub CtrAggiorna()
-        Dim arrVal() As ClassePre, i As Int32
+        Dim arrVal() As NorNTC17gen18.ClassePre, i As Int32
 
-        arrVal = CType(System.Enum.GetValues(GetType(ClassePre)), ClassePre())
+        arrVal = CType(System.Enum.GetValues(GetType(NorNTC17gen18.ClassePre)), NorNTC17gen18.ClassePre())
         ' Gives -1 when Classe is not one of the enum values, which leaves c_cla with no
         ' selection.
         i = Array.IndexOf(arrVal, m_pre.Classe)
@@ -158,23 +158,23 @@ Public Class CtrNorNTC17gen18MatPre
 
         ' Only the Personalizzato class lets the user edit the description and the characteristic
         ' values; for any other class they stay read-only.
-        c_nom.ReadOnly = (m_pre.Classe <> ClassePre.Personalizzato)
-        c_fyk.NumReadOnly = (m_pre.Classe <> ClassePre.Personalizzato)
+        c_nom.ReadOnly = (m_pre.Classe <> NorNTC17gen18.ClassePre.Personalizzato)
+        c_fyk.NumReadOnly = (m_pre.Classe <> NorNTC17gen18.ClassePre.Personalizzato)
 
         ' The four fyk labels share the same position, so exactly one of them is made visible for
         ' each class.
         Select Case m_pre.Classe
-            Case ClassePre.Fili
+            Case NorNTC17gen18.ClassePre.Fili
                 c_fyk_lab0.Visible = False
                 c_fyk_lab1.Visible = True
                 c_fyk_lab2.Visible = False
                 c_fyk_lab3.Visible = False
-            Case ClassePre.Barre
+            Case NorNTC17gen18.ClassePre.Barre
                 c_fyk_lab0.Visible = False
                 c_fyk_lab1.Visible = False
                 c_fyk_lab2.Visible = True
                 c_fyk_lab3.Visible = False
-            Case ClassePre.Trecce, ClassePre.Trefoli
+            Case NorNTC17gen18.ClassePre.Trecce, NorNTC17gen18.ClassePre.Trefoli
                 c_fyk_lab0.Visible = False
                 c_fyk_lab1.Visible = False
                 c_fyk_lab2.Visible = False
@@ -186,8 +186,8 @@ Public Class CtrNorNTC17gen18MatPre
                 c_fyk_lab3.Visible = False
         End Select
 
-        c_ftk.NumReadOnly = (m_pre.Classe <> ClassePre.Personalizzato)
-        c_euk.NumReadOnly = (m_pre.Classe <> ClassePre.Personalizzato)
+        c_ftk.NumReadOnly = (m_pre.Classe <> NorNTC17gen18.ClassePre.Personalizzato)
+        c_euk.NumReadOnly = (m_pre.Classe <> NorNTC17gen18.ClassePre.Personalizzato)
 
         ' Design values are derived from the other data and are never entered.
         c_fyd.NumReadOnly = True
@@ -210,13 +210,13 @@ Public Class CtrNorNTC17gen18MatPre
     End Sub
 
     Private Sub c_cla_SelectedIndexChanged(sender As Object, e As EventArgs) Handles c_cla.SelectedIndexChanged
-        Dim arrVal() As ClassePre
-        Dim nuovoVal As ClassePre
+        Dim arrVal() As NorNTC17gen18.ClassePre
+        Dim nuovoVal As NorNTC17gen18.ClassePre
 
 
         If m_eventoff Then Exit Sub
 
-        arrVal = CType(System.Enum.GetValues(GetType(ClassePre)), ClassePre())
+        arrVal = CType(System.Enum.GetValues(GetType(NorNTC17gen18.ClassePre)), NorNTC17gen18.ClassePre())
         ' Relies on the items having been added in the same order as GetValues.
         nuovoVal = arrVal(c_cla.SelectedIndex)
         If m_pre.Classe <> nuovoVal Then
@@ -238,7 +238,7 @@ Public Class CtrNorNTC17gen18MatPre
 
         ' For any other class the edit is not stored, and the refresh below puts the stored name
         ' back.
-        If m_pre.Classe = ClassePre.Personalizzato Then
+        If m_pre.Classe = NorNTC17gen18.ClassePre.Personalizzato Then
             If m_pre.Nome <> c_nom.Text Then
                 m_pre.Nome = c_nom.Text
                 SegnalaDatoCambiato()
@@ -332,7 +332,7 @@ Public Class CtrNorNTC17gen18MatPre
 
         ' Only the Personalizzato class stores the strain; otherwise the refresh puts the stored
         ' value back.
-        If m_pre.Classe = ClassePre.Personalizzato Then
+        If m_pre.Classe = NorNTC17gen18.ClassePre.Personalizzato Then
             If m_pre.Epsuk <> c_euk.NumValore Then
                 m_pre.Epsuk = c_euk.NumValore
                 SegnalaDatoCambiato()

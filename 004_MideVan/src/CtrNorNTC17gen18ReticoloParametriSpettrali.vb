@@ -203,14 +203,14 @@ Imports System.ComponentModel
     ''' </summary>
     <Category("MideVan")> <Description("Vita nominale, in [anni].")> <DefaultValue(50)> Public Property SpeVitaNominale As Double
         Get
-            Return UMis.ConvertiTempo(c_vn.NumValore, UMis.UnitaTempo.sec, UMis.UnitaTempo.Anni)
+            Return UMis.ConvertiTempo(c_vn.NumValore, UMis.UnitaTempo.Secondo, UMis.UnitaTempo.Anno)
         End Get
         Set(value As Double)
 
             ' Eventi off.
             m_eventoff = True
 
-            c_vn.NumValore = UMis.ConvertiTempo(value, UMis.UnitaTempo.Anni, UMis.UnitaTempo.sec)
+            c_vn.NumValore = UMis.ConvertiTempo(value, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
             CtrAggiorna()
             CtrAggiornaWeb()
 
@@ -437,23 +437,23 @@ Imports System.ComponentModel
     ''' </summary>
     Private Sub CtrImposta()
 
-        c_lon.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Nessuno, 1.0)
-        c_lon.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_lon.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0)
+        c_lon.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_lon.NumValore = 12.4818
 
-        c_lat.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Nessuno, 1.0)
-        c_lat.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_lat.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0)
+        c_lat.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_lat.NumValore = 41.9109
 
-        c_vn.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
-        c_vn.NumIndiceUnita = UMis.UnitaTempo.Anni
-        c_vn.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_vn.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_vn.NumIndiceUnita = UMis.UnitaTempo.Anno
+        c_vn.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         ' Design life defaults to 50 years, stored in seconds.
-        c_vn.NumValore = UMis.ConvertiTempo(50, UMis.UnitaTempo.Anni, UMis.UnitaTempo.sec)
+        c_vn.NumValore = UMis.ConvertiTempo(50, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
 
-        c_vr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
-        c_vr.NumIndiceUnita = UMis.UnitaTempo.Anni
-        c_vr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_vr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_vr.NumIndiceUnita = UMis.UnitaTempo.Anno
+        c_vr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
 
 
         c_cu.BeginUpdate()
@@ -473,22 +473,22 @@ Imports System.ComponentModel
         c_slu_tipo.SelectedIndex = 0
         c_slu_tipo.EndUpdate()
 
-        c_slu_tr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
-        c_slu_tr.NumIndiceUnita = UMis.UnitaTempo.Anni
-        c_slu_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_slu_tr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_tr.NumIndiceUnita = UMis.UnitaTempo.Anno
+        c_slu_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_tr.NumReadOnly = True
 
-        c_slu_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Nessuno, 1.0)
-        c_slu_ag.NumIndiceUnita = UMis.UnitaAccelerazione.mPerSec_2
-        c_slu_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_slu_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_ag.NumIndiceUnita = UMis.UnitaAccelerazione.MetroAlSecondo2
+        c_slu_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_ag.NumReadOnly = True
 
-        c_slu_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0)
-        c_slu_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_slu_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_f0.NumReadOnly = True
 
-        c_slu_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
-        c_slu_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_slu_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_tc.NumReadOnly = True
 
 
@@ -499,22 +499,22 @@ Imports System.ComponentModel
         c_sle_tipo.SelectedIndex = 1
         c_sle_tipo.EndUpdate()
 
-        c_sle_tr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
-        c_sle_tr.NumIndiceUnita = UMis.UnitaTempo.Anni
-        c_sle_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_sle_tr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_tr.NumIndiceUnita = UMis.UnitaTempo.Anno
+        c_sle_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_tr.NumReadOnly = True
 
-        c_sle_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Nessuno, 1.0)
-        c_sle_ag.NumIndiceUnita = UMis.UnitaAccelerazione.mPerSec_2
-        c_sle_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_sle_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_ag.NumIndiceUnita = UMis.UnitaAccelerazione.MetroAlSecondo2
+        c_sle_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_ag.NumReadOnly = True
 
-        c_sle_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0)
-        c_sle_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_sle_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_f0.NumReadOnly = True
 
-        c_sle_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
-        c_sle_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        c_sle_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_tc.NumReadOnly = True
 
         CtrAggiorna()
@@ -571,7 +571,7 @@ Imports System.ComponentModel
 
             Dim Vr_R As Double = NorNTC17gen18.TempoRiferimentoCap2p4p3(Vn, Cu_R)
             ' Reference period is computed in years and stored in seconds in c_vr.
-            c_vr.NumValore = UMis.ConvertiTempo(Vr_R, UMis.UnitaTempo.Anni, UMis.UnitaTempo.sec)
+            c_vr.NumValore = UMis.ConvertiTempo(Vr_R, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
 
             ' Exceedance probabilities come from overloads taking the SLU or SLE type.
             Dim Trc As Double, Trd As Double, Pvrc As Double, Pvrd As Double
@@ -586,9 +586,9 @@ Imports System.ComponentModel
 
             Select Case SpeSLUTipo
                 Case NorNTC17gen18.TipoSLUSismico.SLC
-                    c_slu_tr.NumValore = UMis.ConvertiTempo(Trc, UMis.UnitaTempo.Anni, UMis.UnitaTempo.sec)
+                    c_slu_tr.NumValore = UMis.ConvertiTempo(Trc, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
                 Case NorNTC17gen18.TipoSLUSismico.SLV
-                    c_slu_tr.NumValore = UMis.ConvertiTempo(Trd, UMis.UnitaTempo.Anni, UMis.UnitaTempo.sec)
+                    c_slu_tr.NumValore = UMis.ConvertiTempo(Trd, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
                 Case Else
                     c_slu_tr.NumValore = 0.0
             End Select
@@ -603,7 +603,7 @@ Imports System.ComponentModel
 
                     If m_slu_c IsNot Nothing Then
                         ' Ag is rounded to four decimals in m/s² and then shown in g.
-                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_c.Ag, 4), UMis.UnitaAccelerazione.mPerSec_2, UMis.UnitaAccelerazione.g)
+                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_c.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
                         c_slu_f0.NumValore = Math.Round(m_slu_c.F0, 4)
                         c_slu_tc.NumValore = Math.Round(m_slu_c.Tc, 4)
                     Else
@@ -614,7 +614,7 @@ Imports System.ComponentModel
                 Case NorNTC17gen18.TipoSLUSismico.SLV
 
                     If m_slu_v IsNot Nothing Then
-                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_v.Ag, 4), UMis.UnitaAccelerazione.mPerSec_2, UMis.UnitaAccelerazione.g)
+                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_v.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
                         c_slu_f0.NumValore = Math.Round(m_slu_v.F0, 4)
                         c_slu_tc.NumValore = Math.Round(m_slu_v.Tc, 4)
                     Else
@@ -637,9 +637,9 @@ Imports System.ComponentModel
             Trd_e = Math.Round(NorNTC17gen18.TempoRitornoCap3p2p1(Vr_R, Pvrd_e), 0)
             Select Case SpeSLETipo
                 Case NorNTC17gen18.TipoSLESismico.SLD
-                    c_sle_tr.NumValore = UMis.ConvertiTempo(Trc_e, UMis.UnitaTempo.Anni, UMis.UnitaTempo.sec)
+                    c_sle_tr.NumValore = UMis.ConvertiTempo(Trc_e, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
                 Case NorNTC17gen18.TipoSLESismico.SLO
-                    c_sle_tr.NumValore = UMis.ConvertiTempo(Trd_e, UMis.UnitaTempo.Anni, UMis.UnitaTempo.sec)
+                    c_sle_tr.NumValore = UMis.ConvertiTempo(Trd_e, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
                 Case Else
                     c_sle_tr.NumValore = 0.0
             End Select
@@ -650,7 +650,7 @@ Imports System.ComponentModel
             Select Case SpeSLETipo
                 Case NorNTC17gen18.TipoSLESismico.SLD
                     If m_sle_d IsNot Nothing Then
-                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_d.Ag, 4), UMis.UnitaAccelerazione.mPerSec_2, UMis.UnitaAccelerazione.g)
+                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_d.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
                         c_sle_f0.NumValore = Math.Round(m_sle_d.F0, 4)
                         c_sle_tc.NumValore = Math.Round(m_sle_d.Tc, 4)
                     Else
@@ -660,7 +660,7 @@ Imports System.ComponentModel
                     End If
                 Case NorNTC17gen18.TipoSLESismico.SLO
                     If m_sle_o IsNot Nothing Then
-                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_o.Ag, 4), UMis.UnitaAccelerazione.mPerSec_2, UMis.UnitaAccelerazione.g)
+                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_o.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
                         c_sle_f0.NumValore = Math.Round(m_sle_o.F0, 4)
                         c_sle_tc.NumValore = Math.Round(m_sle_o.Tc, 4)
                     Else
@@ -733,7 +733,7 @@ Imports System.ComponentModel
         ' the view fitted.
         c_cad.CadSospendiDisegno = True
 
-        c_cad.CadSvuotaLivelliEStili()
+        c_cad.SvuotaLivelliEStili()
 
         Dim pc, p0, p1, p2, p3 As G2dPunto
         Dim dim_sim As Single
@@ -776,27 +776,27 @@ Imports System.ComponentModel
 
         ' Real-world dimensions make line width and text size scale with the drawing, not the
         ' screen.
-        stile_tratto = c_cad.CadStili.AggiungiStileTratto(dim_sim / 10.0F, True)
-        stile_tratto.DimensioniStile = Cad.DimensioniStile.Reali
-        c_cad.CadStili.AttivaStileRetino(0)
-        stile_testo = c_cad.CadStili.AggiungiStileTesto(2.0F * dim_sim, "Arial", True)
-        stile_testo.DimensioniStile = Cad.DimensioniStile.Reali
+        stile_tratto = c_cad.Stili.AggiungiStileTratto(dim_sim / 10.0F, True)
+        stile_tratto.DimensioniStile = Cad.DimensioniStile.DimensioniReali
+        c_cad.Stili.AttivaStileRetino(0)
+        stile_testo = c_cad.Stili.AggiungiStileTesto(2.0F * dim_sim, "Arial", True)
+        stile_testo.DimensioniStile = Cad.DimensioniStile.DimensioniReali
 
         ' Rappresenta i punti del reticolo.
-        c_cad.CadAggiungiCerchio(p0, dim_sim, String.Empty, Color.Red)
+        c_cad.AggiungiCerchio(p0, dim_sim, String.Empty, Color.Red)
         ' Labels of p0 and p1 sit half a symbol below the point, those of p2 and p3 half a symbol
         ' above.
-        c_cad.CadAggiungiTesto(p0.Traslato(0.0, -0.5 * dim_sim), stxt0, 0.0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
-        c_cad.CadAggiungiCerchio(p1, dim_sim, String.Empty, Color.Red)
-        c_cad.CadAggiungiTesto(p1.Traslato(0.0, -0.5 * dim_sim), stxt1, 0.0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
-        c_cad.CadAggiungiCerchio(p2, dim_sim, String.Empty, Color.Red)
-        c_cad.CadAggiungiTesto(p2.Traslato(0.0, 0.5 * dim_sim), stxt2, 0.0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
-        c_cad.CadAggiungiCerchio(p3, dim_sim, String.Empty, Color.Red)
-        c_cad.CadAggiungiTesto(p3.Traslato(0.0, 0.5 * dim_sim), stxt3, 0.0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+        c_cad.AggiungiTesto(p0.Traslato(0.0, -0.5 * dim_sim), stxt0, 0.0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
+        c_cad.AggiungiCerchio(p1, dim_sim, String.Empty, Color.Red)
+        c_cad.AggiungiTesto(p1.Traslato(0.0, -0.5 * dim_sim), stxt1, 0.0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
+        c_cad.AggiungiCerchio(p2, dim_sim, String.Empty, Color.Red)
+        c_cad.AggiungiTesto(p2.Traslato(0.0, 0.5 * dim_sim), stxt2, 0.0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+        c_cad.AggiungiCerchio(p3, dim_sim, String.Empty, Color.Red)
+        c_cad.AggiungiTesto(p3.Traslato(0.0, 0.5 * dim_sim), stxt3, 0.0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
 
         ' Rappresenta il punto richiesto.
-        c_cad.CadAggiungiCerchio(pc, dim_sim, String.Empty, Color.Blue)
-        c_cad.CadAggiungiTesto(pc, stxt, 0.0, G2d.Allineamento.Centrato, String.Empty, Color.Black)
+        c_cad.AggiungiCerchio(pc, dim_sim, String.Empty, Color.Blue)
+        c_cad.AggiungiTesto(pc, stxt, 0.0, G2d.Allineamento.Centrato, String.Empty, Color.Black)
 
         c_cad.CadSospendiDisegno = False
         c_cad.CadVistaOttimizza()
@@ -809,11 +809,11 @@ Imports System.ComponentModel
 
         c_cad.CadSospendiDisegno = True
 
-        c_cad.CadSvuotaLivelliEStili()
+        c_cad.SvuotaLivelliEStili()
 
         ' Rappresenta il testo.
-        c_cad.CadStili.AttivaStileTesto(0)
-        c_cad.CadAggiungiTesto(G2dPunto.Zero, c_txt.Text, 0.0, G2d.Allineamento.Centrato, String.Empty, Color.Red)
+        c_cad.Stili.AttivaStileTesto(0)
+        c_cad.AggiungiTesto(G2dPunto.Zero, c_txt.Text, 0.0, G2d.Allineamento.Centrato, String.Empty, Color.Red)
 
         c_cad.CadSospendiDisegno = False
         c_cad.CadVistaOttimizza()
@@ -962,7 +962,7 @@ Imports System.ComponentModel
     Private Sub c_vn_ISNumTextChanging(sender As Object, e As CtrNumero.ISNumTextChangingEventArgs) Handles c_vn.ISNumTextChanging
         If m_eventoff Then Exit Sub
         ' The box holds seconds, so the limit of 0 to 1000 is checked in years.
-        Dim nvalue As Double = UMis.ConvertiTempo(e.ValoreNuovo, UMis.UnitaTempo.sec, UMis.UnitaTempo.Anni)
+        Dim nvalue As Double = UMis.ConvertiTempo(e.ValoreNuovo, UMis.UnitaTempo.Secondo, UMis.UnitaTempo.Anno)
         If (nvalue < 0.0) OrElse (nvalue > 1000.0) Then
             e.ConsentiModifica = False
         End If

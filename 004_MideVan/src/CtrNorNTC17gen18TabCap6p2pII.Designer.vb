@@ -90,8 +90,8 @@ Partial Class CtrNorNTC17gen18TabCap6p2pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_m2_ggt.Location = New System.Drawing.Point(119, 135)
         Me.c_m2_ggt.Name = "c_m2_ggt"
-        Me.c_m2_ggt.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.adimensionale, UMis.TipoDimensione.dimensionale, 1.0R)
-        Me.c_m2_ggt.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Matematico, 2, 6, -1, 0)
+        Me.c_m2_ggt.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_m2_ggt.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_m2_ggt.Size = New System.Drawing.Size(50, 20)
         Me.c_m2_ggt.TabIndex = 9
         '
@@ -113,8 +113,8 @@ Partial Class CtrNorNTC17gen18TabCap6p2pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_m1_ggt.Location = New System.Drawing.Point(62, 135)
         Me.c_m1_ggt.Name = "c_m1_ggt"
-        Me.c_m1_ggt.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.adimensionale, UMis.TipoDimensione.dimensionale, 1.0R)
-        Me.c_m1_ggt.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Matematico, 2, 6, -1, 0)
+        Me.c_m1_ggt.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_m1_ggt.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_m1_ggt.Size = New System.Drawing.Size(50, 20)
         Me.c_m1_ggt.TabIndex = 8
         '
@@ -160,8 +160,8 @@ Partial Class CtrNorNTC17gen18TabCap6p2pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_m1_gqu.Location = New System.Drawing.Point(62, 109)
         Me.c_m1_gqu.Name = "c_m1_gqu"
-        Me.c_m1_gqu.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.adimensionale, UMis.TipoDimensione.dimensionale, 1.0R)
-        Me.c_m1_gqu.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Matematico, 2, 6, -1, 0)
+        Me.c_m1_gqu.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_m1_gqu.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_m1_gqu.Size = New System.Drawing.Size(50, 20)
         Me.c_m1_gqu.TabIndex = 6
         '
@@ -171,8 +171,8 @@ Partial Class CtrNorNTC17gen18TabCap6p2pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_m1_gsu.Location = New System.Drawing.Point(62, 83)
         Me.c_m1_gsu.Name = "c_m1_gsu"
-        Me.c_m1_gsu.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.adimensionale, UMis.TipoDimensione.dimensionale, 1.0R)
-        Me.c_m1_gsu.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Matematico, 2, 6, -1, 0)
+        Me.c_m1_gsu.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_m1_gsu.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_m1_gsu.Size = New System.Drawing.Size(50, 20)
         Me.c_m1_gsu.TabIndex = 4
         '
@@ -182,8 +182,8 @@ Partial Class CtrNorNTC17gen18TabCap6p2pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_m1_gcoe.Location = New System.Drawing.Point(62, 57)
         Me.c_m1_gcoe.Name = "c_m1_gcoe"
-        Me.c_m1_gcoe.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.adimensionale, UMis.TipoDimensione.dimensionale, 1.0R)
-        Me.c_m1_gcoe.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Matematico, 2, 6, -1, 0)
+        Me.c_m1_gcoe.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_m1_gcoe.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_m1_gcoe.Size = New System.Drawing.Size(50, 20)
         Me.c_m1_gcoe.TabIndex = 2
         '
@@ -193,8 +193,8 @@ Partial Class CtrNorNTC17gen18TabCap6p2pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_m1_gfi.Location = New System.Drawing.Point(62, 31)
         Me.c_m1_gfi.Name = "c_m1_gfi"
-        Me.c_m1_gfi.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.adimensionale, UMis.TipoDimensione.dimensionale, 1.0R)
-        Me.c_m1_gfi.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Matematico, 2, 6, -1, 0)
+        Me.c_m1_gfi.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_m1_gfi.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_m1_gfi.Size = New System.Drawing.Size(50, 20)
         Me.c_m1_gfi.TabIndex = 0
         '
@@ -204,8 +204,8 @@ Partial Class CtrNorNTC17gen18TabCap6p2pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_m2_gqu.Location = New System.Drawing.Point(119, 109)
         Me.c_m2_gqu.Name = "c_m2_gqu"
-        Me.c_m2_gqu.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.adimensionale, UMis.TipoDimensione.dimensionale, 1.0R)
-        Me.c_m2_gqu.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Matematico, 2, 6, -1, 0)
+        Me.c_m2_gqu.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_m2_gqu.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_m2_gqu.Size = New System.Drawing.Size(50, 20)
         Me.c_m2_gqu.TabIndex = 7
         '
@@ -215,8 +215,8 @@ Partial Class CtrNorNTC17gen18TabCap6p2pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_m2_gsu.Location = New System.Drawing.Point(119, 83)
         Me.c_m2_gsu.Name = "c_m2_gsu"
-        Me.c_m2_gsu.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.adimensionale, UMis.TipoDimensione.dimensionale, 1.0R)
-        Me.c_m2_gsu.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Matematico, 2, 6, -1, 0)
+        Me.c_m2_gsu.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_m2_gsu.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_m2_gsu.Size = New System.Drawing.Size(50, 20)
         Me.c_m2_gsu.TabIndex = 5
         '
@@ -226,8 +226,8 @@ Partial Class CtrNorNTC17gen18TabCap6p2pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_m2_gcoe.Location = New System.Drawing.Point(119, 57)
         Me.c_m2_gcoe.Name = "c_m2_gcoe"
-        Me.c_m2_gcoe.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.adimensionale, UMis.TipoDimensione.dimensionale, 1.0R)
-        Me.c_m2_gcoe.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Matematico, 2, 6, -1, 0)
+        Me.c_m2_gcoe.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_m2_gcoe.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_m2_gcoe.Size = New System.Drawing.Size(50, 20)
         Me.c_m2_gcoe.TabIndex = 3
         '
@@ -237,8 +237,8 @@ Partial Class CtrNorNTC17gen18TabCap6p2pII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_m2_gfi.Location = New System.Drawing.Point(119, 31)
         Me.c_m2_gfi.Name = "c_m2_gfi"
-        Me.c_m2_gfi.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.adimensionale, UMis.TipoDimensione.dimensionale, 1.0R)
-        Me.c_m2_gfi.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Matematico, 2, 6, -1, 0)
+        Me.c_m2_gfi.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_m2_gfi.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_m2_gfi.Size = New System.Drawing.Size(50, 20)
         Me.c_m2_gfi.TabIndex = 1
         '

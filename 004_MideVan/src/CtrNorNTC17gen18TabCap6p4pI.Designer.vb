@@ -99,7 +99,7 @@ Partial Class CtrNorNTC17gen18TabCap6p4pI
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_cp.Location = New System.Drawing.Point(119, 31)
         Me.c_r3_cp.Name = "c_r3_cp"
-        Me.c_r3_cp.NumGrandezza = New UMis.UMisGrandezza("", CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
+        Me.c_r3_cp.NumGrandezza = New UMisGrandezza("", CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
         Me.c_r3_cp.Size = New System.Drawing.Size(107, 20)
         Me.c_r3_cp.TabIndex = 2
         '
@@ -122,7 +122,7 @@ Partial Class CtrNorNTC17gen18TabCap6p4pI
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_sc.Location = New System.Drawing.Point(119, 57)
         Me.c_r3_sc.Name = "c_r3_sc"
-        Me.c_r3_sc.NumGrandezza = New UMis.UMisGrandezza("", CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
+        Me.c_r3_sc.NumGrandezza = New UMisGrandezza("", CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
         Me.c_r3_sc.Size = New System.Drawing.Size(107, 20)
         Me.c_r3_sc.TabIndex = 29
         '

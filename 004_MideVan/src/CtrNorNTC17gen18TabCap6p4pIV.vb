@@ -132,13 +132,13 @@ Public Class CtrNorNTC17gen18TabCap6p4pIV
                 ' middle row accepts 5 to 9; the first row has no lower bound and the last no
                 ' upper bound.
                 If e.RowIndex > 0 Then
-                    If tmpInt32 <= m_tab.Item(e.RowIndex - 1) Then
+                    If tmpInt32 <= m_tab.N(e.RowIndex - 1) Then
                         e.Cancel = True
                         row.ErrorText = "Il valore inserito è minore o uguale al precedente."
                     End If
                 End If
                 If e.RowIndex < (m_tab.NumeroCoppie - 1) Then
-                    If tmpInt32 >= m_tab.Item(e.RowIndex + 1) Then
+                    If tmpInt32 >= m_tab.N(e.RowIndex + 1) Then
                         e.Cancel = True
                         row.ErrorText = "Il valore inserito è maggiore o uguale al successivo."
                     End If

@@ -11,18 +11,18 @@ Public Class CtrNorNTC17gen18TabCap6p4pV
         ' Chiamata richiesta dalla finestra di progettazione.
         InitializeComponent()
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
-        m_tab = New NorNTC17gen18.TabellaCap6p4pV(False)
+        m_tab = New NorNTC14gen08.TabellaCap6p4pV(False)
         CtrImposta()
         m_eventoff = False
     End Sub
-    Private m_tab As NorNTC17gen18.TabellaCap6p4pV
+    Private m_tab As NorNTC14gen08.TabellaCap6p4pV
     <System.ComponentModel.Browsable(False)> _
     <System.ComponentModel.DesignerSerializationVisibility(Global.System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property TabDati() As NorNTC17gen18.TabellaCap6p4pV
+    Public Property TabDati() As NorNTC14gen08.TabellaCap6p4pV
         Get
             Return m_tab
         End Get
-        Set(ByVal value As NorNTC17gen18.TabellaCap6p4pV)
+        Set(ByVal value As NorNTC14gen08.TabellaCap6p4pV)
             m_tab = value
             ' Rebinding to the new table fires grid events. The flag keeps these from reaching the
             ' host as user edits.

@@ -57,7 +57,7 @@ Public Class CtrNorNTC17gen18TabCap6p5pI
         c_r3_kp.NumReadOnly = m_tab.SolaLettura
 
         ' Only column R3 is shown and edited by this panel.
-        c_r3_cp.NumValore = m_tab.CapacitaPortante(NorNTC17gen18.ColonnaResistenza.R3)
+        c_r3_cp.NumValore = m_tab.GammaCapPor(NorNTC17gen18.ColonnaResistenza.R3)
         c_r3_sc.NumValore = m_tab.GammaSco(NorNTC17gen18.ColonnaResistenza.R3)
         c_r3_ri.NumValore = m_tab.GammaRib(NorNTC17gen18.ColonnaResistenza.R3)
         c_r3_kp.NumValore = m_tab.GammaTerVal(NorNTC17gen18.ColonnaResistenza.R3)
@@ -86,8 +86,8 @@ Public Class CtrNorNTC17gen18TabCap6p5pI
         If m_eventoff Then Exit Sub
         If m_tab.SolaLettura Then Exit Sub
         ' Writes and notifies only on a real change, so re-entering the same value raises nothing.
-        If m_tab.CapacitaPortante(NorNTC17gen18.ColonnaResistenza.R3) <> c_r3_cp.NumValore Then
-            m_tab.CapacitaPortante(NorNTC17gen18.ColonnaResistenza.R3) = c_r3_cp.NumValore
+        If m_tab.GammaCapPor(NorNTC17gen18.ColonnaResistenza.R3) <> c_r3_cp.NumValore Then
+            m_tab.GammaCapPor(NorNTC17gen18.ColonnaResistenza.R3) = c_r3_cp.NumValore
             SegnalaDatoCambiato()
         End If
     End Sub

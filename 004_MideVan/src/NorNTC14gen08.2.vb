@@ -739,7 +739,7 @@ Partial Public Module NorNTC14gen08
     Public Function CoefSsCap3p2pV(ByVal cs As CategoriaSottosuolo, ByVal fo As Double, ByVal ag As Double) As Double
         ' ag is converted from g before it enters any formula below, so all coefficients and
         ' bounds act on the converted value, not on ag as passed.
-        Dim agc As Double = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.g, UMis.UnitaAccelerazione.m_sq)
+        Dim agc As Double = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.MetroAlSecondo2)
         Select Case cs
             Case CategoriaSottosuolo.A : Return 1
             Case CategoriaSottosuolo.B
@@ -843,7 +843,7 @@ Partial Public Module NorNTC14gen08
     Public Function CoefBetaEsseCap7p11pI(ByVal ag As Double, ByVal cs As CategoriaSottosuolo) As Double
         ' The thresholds below are compared against this converted value, not against ag as
         ' passed.
-        Dim tmpag As Double = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.g, UMis.UnitaAccelerazione.m_sq)
+        Dim tmpag As Double = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.MetroAlSecondo2)
 
         Select Case cs
             Case CategoriaSottosuolo.A

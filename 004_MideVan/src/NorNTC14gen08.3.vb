@@ -16,7 +16,7 @@ Partial Public Module NorNTC14gen08
         ' upper bound, so agc = 0.2 gives 0.29 for category A and 0.24 for B to E.
         Dim agc As Double
 
-        agc = ConvertiAccelerazione(ag, UnitaAccelerazione.g, UnitaAccelerazione.m_s2)
+        agc = ConvertiAccelerazione(ag, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
 
         Select Case cs
             Case CategoriaSottosuolo.A
@@ -183,7 +183,7 @@ Partial Public Module NorNTC14gen08
         ' CoefBetaEmmeCap7p11pII with the same arguments; keep the two apart when editing either.
         b = CoefBetaEsseCap7p11pI(ag, cs)
         am = AccelerazioneAmaxCap7p11(ct, cs, fo, ag)
-        agM_g = ConvertiAccelerazione(am, UnitaAccelerazione.g, UnitaAccelerazione.m_s2)
+        agM_g = ConvertiAccelerazione(am, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
 
         ' Factor times converted acceleration, with no further limit; a factor of 1.0 passes the
         ' acceleration through unchanged.
@@ -212,7 +212,7 @@ Partial Public Module NorNTC14gen08
         ' for walls never exceeds the converted acceleration.
         esse = CoefBetaEmmeCap7p11pII(ag, cs)
         kh = AccelerazioneAmaxCap7p11(ct, cs, fo, ag)
-        khm_g = ConvertiAccelerazione(kh, UnitaAccelerazione.g, UnitaAccelerazione.m_s2)
+        khm_g = ConvertiAccelerazione(kh, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
 
         Return esse * khm_g   'm/s²
     End Function
@@ -237,7 +237,7 @@ Partial Public Module NorNTC14gen08
         alfa = CoefAlfaCap7p11p2(htp, cs)
         beta = CoefBetaCap7p11p3(htp, us)
         kh = AccelerazioneAmaxCap7p11(ct, cs, fo, ag)
-        khm_g = ConvertiAccelerazione(kh, UnitaAccelerazione.g, UnitaAccelerazione.m_s2)
+        khm_g = ConvertiAccelerazione(kh, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
 
         Dim ris As Double
         ' The product is raised to at least 0.2 even though alfa alone can be 0.3 and beta 0.2:

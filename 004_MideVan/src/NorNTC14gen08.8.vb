@@ -889,10 +889,10 @@ Partial Public Module NorNTC14gen08
     ''' </summary>
     Public Property AgInG() As Double
       Get
-        Return ConvertiAccelerazione(m_ag, ACCMS2, ACCg)
+        Return ConvertiAccelerazione(m_ag, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.Gn)
       End Get
       Set(ByVal value As Double)
-        m_ag = ConvertiAccelerazione(value, ACCg, ACCMS2)
+        m_ag = ConvertiAccelerazione(value, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
       End Set
     End Property
 
@@ -901,10 +901,10 @@ Partial Public Module NorNTC14gen08
     ''' </summary>
     Public Property AgInGDecimi() As Double
       Get
-        Return ConvertiAccelerazione(m_ag, ACCMS2, ACCGDC)
+        Return ConvertiAccelerazione(m_ag, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.GnDecimi)
       End Get
       Set(ByVal value As Double)
-        m_ag = ConvertiAccelerazione(value, ACCGDC, ACCMS2)
+        m_ag = ConvertiAccelerazione(value, UnitaAccelerazione.GnDecimi, UnitaAccelerazione.MetroAlSecondo2)
       End Set
     End Property
 

@@ -289,6 +289,23 @@ Partial Public Module NorNTC14gen08
 
 #Region "TrovaPunti"
 
+        ''' <summary>Trova i 4 punti del reticolo che racchiudono il punto (lon, lat), nell'ordine sud-ovest, sud-est,
+        ''' nord-est, nord-ovest. Parte dal punto piu' vicino e sceglie il quadrilatero dal lato in cui giace il punto.
+        ''' Restituisce False se il punto non e' compreso nel reticolo.</summary>
+        Public Function TrovaPunti(ByVal lon As Double, ByVal lat As Double, ByRef ip0 As Integer, ByRef ip1 As Integer, ByRef ip2 As Integer, ByRef ip3 As Integer) As Boolean
+            ip0 = -1 : ip1 = -1 : ip2 = -1 : ip3 = -1
+            Dim ip As Integer = TrovaPuntoVicino(lon, lat)
+            If ip < 0 Then Return False
+            ' A point on a grid line may belong to the quadrilateral on either side of it.
+            Dim dx As Double = lon - m_ldp(ip).Longitudine
+            Dim dy As Double = lat - m_ldp(ip).Latitudine
+            If dx >= 0 AndAlso dy >= 0 AndAlso QuadrilateroInfSin(ip, ip0, ip1, ip2, ip3) Then Return True
+            If dx >= 0 AndAlso dy <= 0 AndAlso QuadrilateroSupSin(ip, ip0, ip1, ip2, ip3) Then Return True
+            If dx <= 0 AndAlso dy >= 0 AndAlso QuadrilateroInfDes(ip, ip0, ip1, ip2, ip3) Then Return True
+            If dx <= 0 AndAlso dy <= 0 AndAlso QuadrilateroSupDes(ip, ip0, ip1, ip2, ip3) Then Return True
+            Return False
+        End Function
+
         ''' <summary>Restituisce l'indice, nella lista dei punti, del punto piu' vicino a quello specificato.
         ''' Restituisce -1 se non riesce a trovare un punto</summary>
         ''' <param name="lon">Longitudine del punto in gradi decimali sessagesimali</param>

@@ -39,7 +39,7 @@ Partial Public Module NorNTC17gen18
         Dim st As Double = CoefStCap3p2pV(ct)
         Dim kc As Double = CoefCcCap3p2pIV(cs, tcast)
         Dim tc As Double = kc * tcast
-        Dim ag_g As Double = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.m_sec2, UMis.UnitaAccelerazione.g)
+        Dim ag_g As Double = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
         ' tmp is built from ag in g, while the product below still uses ag in m/s². For example,
         ' ag = 2.5 m/s² ≈ 0.255 g gives tmp ≈ 2.62. The ×100 returns cm.
         Dim tmp As Double = 4 * ag_g + 1.6
@@ -148,7 +148,7 @@ Partial Public Module NorNTC17gen18
     Public Function CoefBetaEsseCap7p11pI(ag As Double, cs As NorNTC17gen18.CategoriaSottosuolo) As Double
         ' ag is converted from m/s² to g before banding, so the limits 0.1, 0.2 and 0.4 are
         ' fractions of g.
-        Dim age As Double = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.m_sec2, UMis.UnitaAccelerazione.g)
+        Dim age As Double = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
         Select Case cs
             Case CategoriaSottosuolo.A
                 If age <= 0.1 Then
@@ -353,7 +353,7 @@ Partial Public Module NorNTC17gen18
         ' Example: beta* = 0.28 and amax = 3.0 m/s² (≈ 0.306 g) give kh ≈ 0.086.
         Dim beta_ As Double = CoefBetaEsseCap7p11pI(ag, cs)
         Dim amax As Double = AccelerazioneAmaxCap7p11(ct, cs, fo, ag)
-        Dim amax_g As Double = UMis.ConvertiAccelerazione(amax, UMis.UnitaAccelerazione.m_sec2, UMis.UnitaAccelerazione.g)
+        Dim amax_g As Double = UMis.ConvertiAccelerazione(amax, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
         Return beta_ * amax_g
     End Function
 
@@ -373,7 +373,7 @@ Partial Public Module NorNTC17gen18
         ' Beta depends only on the limit state; ct, cs and fo reach the result only through amax.
         Dim beta_ As Double = CoefBetaEmmeCap7p11p4(sl)
         Dim amax As Double = AccelerazioneAmaxCap7p11(ct, cs, fo, ag)
-        Dim amax_g As Double = UMis.ConvertiAccelerazione(amax, UMis.UnitaAccelerazione.m_sec2, UMis.UnitaAccelerazione.g)
+        Dim amax_g As Double = UMis.ConvertiAccelerazione(amax, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
         Return beta_ * amax_g
     End Function
 
@@ -397,7 +397,7 @@ Partial Public Module NorNTC17gen18
         Dim alfa As Double = CoefAlfaCap7p11p2(htp, cs)
         Dim beta As Double = CoefBetaCap7p11p3(htp, us)
         Dim amax As Double = AccelerazioneAmaxCap7p11(ct, cs, fo, ag)
-        Dim amax_g As Double = UMis.ConvertiAccelerazione(amax, UMis.UnitaAccelerazione.m_sec2, UMis.UnitaAccelerazione.g)
+        Dim amax_g As Double = UMis.ConvertiAccelerazione(amax, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
         ' The alpha·beta product is floored at 0.2. Example: alpha = 0.65 and beta = 0.61 give
         ' 0.3965, while alpha = 0.3 and beta = 0.38 give 0.114, which is raised to 0.2.
         Dim f As Double = Max(alfa * beta, 0.2)

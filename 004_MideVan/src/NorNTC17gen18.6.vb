@@ -1192,6 +1192,15 @@ Partial Module NorNTC17gen18
 
 #End Region
 
+        ''' <summary>
+        ''' Valori della tabella 6.2.III (UPL), gli stessi di NorNTC14gen08.TabellaCap6p2pIII.
+        ''' </summary>
+        Private Sub Predefinita()
+            m_upl_gg1f = 0.9 : m_upl_gg1s = 1.1
+            m_upl_gg2f = 0.0 : m_upl_gg2s = 1.5
+            m_upl_gqif = 0.0 : m_upl_gqis = 1.5
+        End Sub
+
     End Class
 
 End Module

@@ -1710,12 +1710,12 @@ Partial Public Module NorNTC17gen18
         Public Property AgInG() As Double
             Get
                 ' Converted on each read. No value in g is kept.
-                Return UMis.ConvertiAccelerazione(Me.m_ag, UMis.UnitaAccelerazione.m_s2, UMis.UnitaAccelerazione.g)
+                Return UMis.ConvertiAccelerazione(Me.m_ag, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
             End Get
             Set(ByVal value As Double)
                 ' The value is converted to m/s2 before storing. Reading it back may differ
                 ' from the value written by floating-point rounding.
-                Me.m_ag = UMis.ConvertiAccelerazione(value, UMis.UnitaAccelerazione.g, UMis.UnitaAccelerazione.m_s2)
+                Me.m_ag = UMis.ConvertiAccelerazione(value, UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.MetroAlSecondo2)
             End Set
         End Property
         ''' <summary>
@@ -1726,12 +1726,12 @@ Partial Public Module NorNTC17gen18
         ''' <remarks></remarks>
         Public Property AgInGDecimi() As Double
             Get
-                Return UMis.ConvertiAccelerazione(Me.m_ag, UMis.UnitaAccelerazione.m_s2, UMis.UnitaAccelerazione.g_Decimi)
+                Return UMis.ConvertiAccelerazione(Me.m_ag, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.GnDecimi)
             End Get
             Set(ByVal value As Double)
                 ' Stored in m/s2 after conversion, so the next read of Ag or AgInG reflects
                 ' it.
-                Me.m_ag = UMis.ConvertiAccelerazione(value, UMis.UnitaAccelerazione.g_Decimi, UMis.UnitaAccelerazione.m_s2)
+                Me.m_ag = UMis.ConvertiAccelerazione(value, UMis.UnitaAccelerazione.GnDecimi, UMis.UnitaAccelerazione.MetroAlSecondo2)
             End Set
         End Property
         ''' <summary>

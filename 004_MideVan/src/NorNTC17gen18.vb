@@ -76,8 +76,8 @@ Partial Public Module NorNTC17gen18
         End Get
     End Property
 
-    Private ReadOnly m_tab_cap6p4pv As New TabellaCap6p4pV
-    Public ReadOnly Property TabCap6p4pV As TabellaCap6p4pV
+    Private ReadOnly m_tab_cap6p4pv As New NorNTC14gen08.TabellaCap6p4pV
+    Public ReadOnly Property TabCap6p4pV As NorNTC14gen08.TabellaCap6p4pV
         Get
             Return m_tab_cap6p4pv
         End Get

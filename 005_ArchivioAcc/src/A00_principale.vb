@@ -146,7 +146,7 @@ Partial Public Class A00_principale
         Else  'Secondariamente controllo se esiste il file .PDF
             nomefileImm = ArA54_dirCA & "\" & nomebase_(a52_fil_nome(a52_punfil), 0) & ".pdf"
             If Dir(nomefileImm) <> "" Then
-                Dim risultato As Integer = Shell("EXPLORER.EXE """ & nomefileImm & """", AppWinStyle.Hide, False, -1)
+                Dim risultato As Integer = Shell(If(Environment.OSVersion.Platform = PlatformID.Unix, "xdg-open", "EXPLORER.EXE") & " """ & nomefileImm.Replace("\", IO.Path.DirectorySeparatorChar) & """", AppWinStyle.Hide, False, -1)
             End If
         End If
     End Sub

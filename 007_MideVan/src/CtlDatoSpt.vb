@@ -67,7 +67,7 @@ Public Class CtlDatoSpt
 	''' Per altri dettagli consultare l'implementazione del metodo Controlla(IErrAscoltatoreEsteso)
 	''' redatta dalla classe che implementa l'interfaccia <see cref="IErrAutoDiagnosi"/>.
 	''' </summary>
-	Public Function Controlla() As Integer
+	Public Function Controlla() As Integer Implements IErrAutoDiagnosi.Controlla
 		Dim aee As New ErrAscoltaEccezione(Nothing, False)
 		Return Me.Controlla(aee)
 	End Function

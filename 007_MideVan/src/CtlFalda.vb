@@ -179,7 +179,7 @@ Public Class CtlFalda
 	''' Esegue il controllo di alcune caratteristiche minime qua definite
 	''' </summary>
 	''' <returns>Sempre 0; gli errori vengono segnalati al gestore</returns>
-	Public Function Controlla() As Integer
+	Public Function Controlla() As Integer Implements IErrAutoDiagnosi.Controlla
 		' Errors are reported to a listener created here, which the caller cannot see.
 		Dim aee As New ErrAscoltaEccezione(Nothing, False)
 		Return Controlla(aee)
@@ -190,7 +190,7 @@ Public Class CtlFalda
 	''' </summary>
 	''' <param name="aee">Gestore dell'accumulo degli errori</param>
 	''' <returns>Sempre 0; gli errori vengono segnalati ad aee</returns>
-	Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer
+	Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
 
 		' Equal levels also count as invalid. The reported value is z0 - z1, checked against a
 		' lower limit of 0: for z0 = -100 and z1 = 50 it is -150.

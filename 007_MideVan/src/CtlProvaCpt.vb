@@ -422,7 +422,7 @@ Public Class CtlDatoCpt
     End Set
   End Property
 
-  Public Function Controlla() As Int32
+  Public Function Controlla() As Int32 Implements IErrAutoDiagnosi.Controlla
     Dim aee As New ErrAscoltaEccezione(Nothing, False)
     Return Me.Controlla(aee)
   End Function

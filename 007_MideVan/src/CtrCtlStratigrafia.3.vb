@@ -251,7 +251,7 @@ Partial Public Class CtrCtlStratigrafia
         c_pan_ter2.BackColor       = AppColoriStandard.ColoreRoccia
         c_pan_ter3.BackColor       = AppColoriStandard.ColoreTerrenoNonCoesivo
         c_pan_ter4.BackColor       = AppColoriStandard.ColoreTerrenoCoesivo
-        c_pan_ter5.BackColor       = App.ColoreSfondoOmniaChiaro
+        c_pan_ter5.BackColor       = App.ColoreSfondoCalraraChiaro
         c_pan_ter6.BackColor       = AppColoriStandard.ColoreTerrenoNonCoesivo
         c_pan_ter7.BackColor       = AppColoriStandard.ColoreTerrenoCoesivo
 

@@ -25,17 +25,17 @@ Partial Class CtrDatiStrumentoSpt
         Me.c_tp_txt = New System.Windows.Forms.Label
         Me.c_tp = New System.Windows.Forms.ComboBox
         Me.c_dp_txt = New System.Windows.Forms.Label
-        Me.c_dp = New IS_MideVanBase.CtrNumero
+        Me.c_dp = New CtrNumero
         Me.c_mm_txt = New System.Windows.Forms.Label
-        Me.c_mm = New IS_MideVanBase.CtrNumero
+        Me.c_mm = New CtrNumero
         Me.c_hc_txt = New System.Windows.Forms.Label
-        Me.c_hc = New IS_MideVanBase.CtrNumero
+        Me.c_hc = New CtrNumero
         Me.c_pp_txt = New System.Windows.Forms.Label
-        Me.c_pp = New IS_MideVanBase.CtrNumero
+        Me.c_pp = New CtrNumero
         Me.c_er_txt = New System.Windows.Forms.Label
-        Me.c_er = New IS_MideVanBase.CtrNumero
+        Me.c_er = New CtrNumero
         Me.Label2 = New System.Windows.Forms.Label
-        Me.c_df = New IS_MideVanBase.CtrNumero
+        Me.c_df = New CtrNumero
         Me.SuspendLayout()
         '
         'c_tp_txt
@@ -205,15 +205,15 @@ Partial Class CtrDatiStrumentoSpt
     Friend WithEvents c_tp_txt As System.Windows.Forms.Label
     Friend WithEvents c_tp As System.Windows.Forms.ComboBox
     Friend WithEvents c_dp_txt As System.Windows.Forms.Label
-    Friend WithEvents c_dp As IS_MideVanBase.CtrNumero
+    Friend WithEvents c_dp As CtrNumero
     Friend WithEvents c_mm_txt As System.Windows.Forms.Label
-    Friend WithEvents c_mm As IS_MideVanBase.CtrNumero
+    Friend WithEvents c_mm As CtrNumero
     Friend WithEvents c_hc_txt As System.Windows.Forms.Label
-    Friend WithEvents c_hc As IS_MideVanBase.CtrNumero
+    Friend WithEvents c_hc As CtrNumero
     Friend WithEvents c_pp_txt As System.Windows.Forms.Label
-    Friend WithEvents c_pp As IS_MideVanBase.CtrNumero
+    Friend WithEvents c_pp As CtrNumero
     Friend WithEvents c_er_txt As System.Windows.Forms.Label
-    Friend WithEvents c_er As IS_MideVanBase.CtrNumero
+    Friend WithEvents c_er As CtrNumero
     Friend WithEvents Label2 As System.Windows.Forms.Label
-    Friend WithEvents c_df As IS_MideVanBase.CtrNumero
+    Friend WithEvents c_df As CtrNumero
 End Class

@@ -182,7 +182,7 @@ Public Class CtrDatiStrumentoSpt
     ''' metodo di gestione dell'evento ISNumTextChanging (evento generato con modifica della stringa contenuta nella casella di testo con le informazioni dell'oggetto c_dp e prima che questa modifica venga accettata) sull'oggetto c_dp.
     ''' </summary>
     ''' <param name="sender">c_dp</param>
-    Private Sub c_dp_ISNumTextChanging(ByVal sender As System.Object, ByVal e As IS_MideVanBase.CtrNumero.ISNumTextChangingEventArgs) Handles c_dp.ISNumTextChanging
+    Private Sub c_dp_ISNumTextChanging(ByVal sender As System.Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_dp.ISNumTextChanging
         ' While m_eventoff is set, values loaded from m_ds are accepted unchecked, so a stored
         ' zero or negative value is still displayed.
         If m_eventoff Then Exit Sub
@@ -210,7 +210,7 @@ Public Class CtrDatiStrumentoSpt
     ''' metodo di gestione dell'evento ISNumTextChanging (evento generato con modifica della stringa contenuta nella casella di testo con le informazioni dell'oggetto c_mm e prima che questa modifica venga accettata) sull'oggetto c_mm.
     ''' </summary>
     ''' <param name="sender">c_mm</param>
-    Private Sub c_mm_ISNumTextChanging(ByVal sender As System.Object, ByVal e As IS_MideVanBase.CtrNumero.ISNumTextChangingEventArgs) Handles c_mm.ISNumTextChanging
+    Private Sub c_mm_ISNumTextChanging(ByVal sender As System.Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_mm.ISNumTextChanging
         If m_eventoff Then Exit Sub
         If m_ds Is Nothing Then Exit Sub
         ' Hammer mass must be strictly positive. A value of 0 or less is refused.
@@ -234,7 +234,7 @@ Public Class CtrDatiStrumentoSpt
     ''' metodo di gestione dell'evento ISNumTextChanging (evento generato con modifica della stringa contenuta nella casella di testo con le informazioni dell'oggetto c_hc e prima che questa modifica venga accettata) sull'oggetto c_hc.
     ''' </summary>
     ''' <param name="sender">c_hc</param>
-    Private Sub c_hc_ISNumTextChanging(ByVal sender As System.Object, ByVal e As IS_MideVanBase.CtrNumero.ISNumTextChangingEventArgs) Handles c_hc.ISNumTextChanging
+    Private Sub c_hc_ISNumTextChanging(ByVal sender As System.Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_hc.ISNumTextChanging
         If m_eventoff Then Exit Sub
         If m_ds Is Nothing Then Exit Sub
         ' Drop height must be strictly positive. A value of 0 or less is refused.
@@ -258,7 +258,7 @@ Public Class CtrDatiStrumentoSpt
     ''' metodo di gestione dell'evento ISNumTextChanging (evento generato con modifica della stringa contenuta nella casella di testo con le informazioni dell'oggetto c_pp e prima che questa modifica venga accettata) sull'oggetto c_pp.
     ''' </summary>
     ''' <param name="sender">c_pp</param>
-    Private Sub c_pp_ISNumTextChanging(ByVal sender As System.Object, ByVal e As IS_MideVanBase.CtrNumero.ISNumTextChangingEventArgs) Handles c_pp.ISNumTextChanging
+    Private Sub c_pp_ISNumTextChanging(ByVal sender As System.Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_pp.ISNumTextChanging
         If m_eventoff Then Exit Sub
         If m_ds Is Nothing Then Exit Sub
         ' The penetration step must be strictly positive. A value of 0 or less is refused.
@@ -282,7 +282,7 @@ Public Class CtrDatiStrumentoSpt
     ''' metodo di gestione dell'evento ISNumTextChanging (evento generato con modifica della stringa contenuta nella casella di testo con le informazioni dell'oggetto c_er e prima che questa modifica venga accettata) sull'oggetto c_er.
     ''' </summary>
     ''' <param name="sender">c_er</param>
-    Private Sub c_er_ISNumTextChanging(ByVal sender As System.Object, ByVal e As IS_MideVanBase.CtrNumero.ISNumTextChangingEventArgs) Handles c_er.ISNumTextChanging
+    Private Sub c_er_ISNumTextChanging(ByVal sender As System.Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_er.ISNumTextChanging
         If m_eventoff Then Exit Sub
         If m_ds Is Nothing Then Exit Sub
         ' Efficiency is a percentage in the range (0, 100]. For example 60 and 100 are accepted,
@@ -307,7 +307,7 @@ Public Class CtrDatiStrumentoSpt
     ''' metodo di gestione dell'evento ISNumTextChanging (evento generato con modifica della stringa contenuta nella casella di testo con le informazioni dell'oggetto c_df e prima che questa modifica venga accettata) sull'oggetto c_df.
     ''' </summary>
     ''' <param name="sender">c_df</param>
-    Private Sub c_df_ISNumTextChanging(ByVal sender As System.Object, ByVal e As IS_MideVanBase.CtrNumero.ISNumTextChangingEventArgs) Handles c_df.ISNumTextChanging
+    Private Sub c_df_ISNumTextChanging(ByVal sender As System.Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_df.ISNumTextChanging
         If m_eventoff Then Exit Sub
         If m_ds Is Nothing Then Exit Sub
         ' Borehole diameter must be strictly positive. A value of 0 or less is refused.

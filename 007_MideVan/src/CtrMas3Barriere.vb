@@ -49,7 +49,7 @@ Partial Public Class CtrMas3Barriere
     ''' <summary>
     ''' Dati dell'analisi corrente.
     ''' </summary>
-    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden), System.ComponentModel.Browsable(False)> Public ReadOnly Property MasDati() As DatiAnalisi
+    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden), System.ComponentModel.Browsable(False)> Public ReadOnly Property MasDati() As GeoCadutaMassi3D.DatiAnalisi
         Get
             Return m_da
         End Get
@@ -79,11 +79,11 @@ Partial Public Class CtrMas3Barriere
     ''' <summary>
     ''' Reuses the current drawing options.
     ''' </summary>
-    Public Sub MasImpostaDati(ByVal da As DatiAnalisi)
+    Public Sub MasImpostaDati(ByVal da As GeoCadutaMassi3D.DatiAnalisi)
         MasImpostaDati(da, m_opzde)
     End Sub
 
-    Public Sub MasImpostaDati(ByVal da As DatiAnalisi, ByVal opzde As GeoCadutaMassi3DDisegnoCad.OpzioniBarriera)
+    Public Sub MasImpostaDati(ByVal da As GeoCadutaMassi3D.DatiAnalisi, ByVal opzde As GeoCadutaMassi3DDisegnoCad.OpzioniBarriera)
         ' Elimino i dati precedenti
         m_da = da
         m_opzde = opzde
@@ -130,7 +130,7 @@ Partial Public Class CtrMas3Barriere
     Private m_eventoff As Boolean
 
     'Dati dell'analisi
-    Private m_da As DatiAnalisi
+    Private m_da As GeoCadutaMassi3D.DatiAnalisi
     'Opzioni disegno delle barriere
     Private m_opzde As GeoCadutaMassi3DDisegnoCad.OpzioniBarriera
     ''' <summary>

@@ -81,7 +81,7 @@ Imports System.ComponentModel
     '*********************************************************************
     <Browsable(False)> _
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
-    Public ReadOnly Property MasDatiTerreni() As List(Of GeoCadutaMassi3D.DatiTerreno)
+    Public ReadOnly Property MasDatiTerreni() As List(Of GeoCadutaMassi2D.DatiTerreno)
         Get
             ' Nothing until MasImpostaDati has been called.
             Return m_ter
@@ -174,7 +174,7 @@ Imports System.ComponentModel
     '
     '** imposta dei dati 
     '*********************************************************************
-    Public Sub MasImpostaDati(ByVal ter As List(Of GeoCadutaMassi3D.DatiTerreno), _
+    Public Sub MasImpostaDati(ByVal ter As List(Of GeoCadutaMassi2D.DatiTerreno), _
         ByVal lt As List(Of Integer), _
         ByVal da As GeoCadutaMassi3D.DatiAnalisi, _
         ByVal dkt As GeoImpattiMassi.DatiKarTerreno, _
@@ -223,7 +223,7 @@ Imports System.ComponentModel
     '
     '** Dati utilizzati dal controllo
     '*********************************************************************
-    Private m_ter As List(Of GeoCadutaMassi3D.DatiTerreno)
+    Private m_ter As List(Of GeoCadutaMassi2D.DatiTerreno)
     Private m_da As GeoCadutaMassi3D.DatiAnalisi
     Private m_dkt As GeoImpattiMassi.DatiKarTerreno  ' Dati Kar su terreno
     Private m_dkc As GeoImpattiMassi.DatiKarCls ' Dati Kar su cls

@@ -20,7 +20,7 @@ Public Class CtrMas3Mappe
     Dim m_eventoff As Boolean
 
     Dim m_dp As GeoCadutaMassi3D.DatiProfilo
-    Dim m_ter As List(Of GeoCadutaMassi3D.DatiTerreno)
+    Dim m_ter As List(Of GeoCadutaMassi2D.DatiTerreno)
     Dim m_pud As List(Of GeoCadutaMassi3D.DatiPuntoDisgaggio)
     Dim m_da As GeoCadutaMassi3D.DatiAnalisi
     Dim m_opzdp As GeoCadutaMassi3DDisegnoCad.OpzioniProfilo
@@ -92,7 +92,7 @@ Public Class CtrMas3Mappe
     End Property
     <System.ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden), _
     ComponentModel.Browsable(False)> _
-    Public ReadOnly Property MasDatiTerreni() As List(Of GeoCadutaMassi3D.DatiTerreno)
+    Public ReadOnly Property MasDatiTerreni() As List(Of GeoCadutaMassi2D.DatiTerreno)
         Get
             Return m_ter
         End Get
@@ -150,14 +150,14 @@ Public Class CtrMas3Mappe
     ''' Imposta i dati di un terreno.
     ''' </summary>
     Public Sub MasImpostaDati(ByVal dp As GeoCadutaMassi3D.DatiProfilo, _
-        ByVal ter As List(Of GeoCadutaMassi3D.DatiTerreno), _
+        ByVal ter As List(Of GeoCadutaMassi2D.DatiTerreno), _
         ByVal pud As List(Of GeoCadutaMassi3D.DatiPuntoDisgaggio), _
         ByVal da As GeoCadutaMassi3D.DatiAnalisi)
         ' Keeps the current drawing options, including the units set in the constructor.
         MasImpostaDati(dp, ter, pud, da, m_opzdp, m_opzdi)
     End Sub
     Public Sub MasImpostaDati(ByVal dp As GeoCadutaMassi3D.DatiProfilo, _
-        ByVal ter As List(Of GeoCadutaMassi3D.DatiTerreno), _
+        ByVal ter As List(Of GeoCadutaMassi2D.DatiTerreno), _
         ByVal pud As List(Of GeoCadutaMassi3D.DatiPuntoDisgaggio), _
         ByVal da As GeoCadutaMassi3D.DatiAnalisi, _
         ByVal opzdp As GeoCadutaMassi3DDisegnoCad.OpzioniProfilo, _

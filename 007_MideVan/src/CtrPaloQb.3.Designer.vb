@@ -1,7 +1,7 @@
 Partial Class CtrPaloQb
     Inherits System.Windows.Forms.UserControl
 
-    Friend WithEvents c_asseg_pll As MideVanExtra.CtrNumero
+    Friend WithEvents c_asseg_pll As CtrNumero
     Friend WithEvents c_asseg_lb0 As System.Windows.Forms.Label
     Friend WithEvents c_asseg_sdi As System.Windows.Forms.NumericUpDown
     Friend WithEvents c_asseg_lb1 As System.Windows.Forms.Label

@@ -9,11 +9,11 @@ Partial Public Class CtrPaloRa
     ''' <summary>Se <see langword="True"/> non genera gli eventi.</summary>
     Private m_eventoff As Boolean
     ''' <summary>I metodi di calcolo della resistenza dell'ancoraggio.</summary>
-    Private m_mra As MideVan.Geo.Pali.GeoPaloInsMetRa
+    Private m_mra As GeoPaloInsMetRa
     ''' <summary>Dati sul palo.</summary>
-    Private m_dp As MideVan.Geo.Pali.GeoDatiPalo
+    Private m_dp As GeoDatiPalo
     ''' <summary>Opzioni di calcolo.</summary>
-    Private m_oc As MideVan.Geo.Pali.GeoPalo.OpzCalcolo
+    Private m_oc As GeoPalo.OpzCalcolo
     ''' <summary>Indice dello strato di interesse.</summary>
     Private m_ist As Integer
 
@@ -26,7 +26,7 @@ Partial Public Class CtrPaloRa
         InitializeComponent()
 
         ' Aggiunge le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
-        m_mra = New Geo.Pali.GeoPaloInsMetRa
+        m_mra = New GeoPaloInsMetRa
         ' Until RaDatiPalo is set, the flags show the error image and the reports say data are
         ' missing.
         m_dp = Nothing
@@ -46,11 +46,11 @@ Partial Public Class CtrPaloRa
     ''' <summary>La serie dei metodi di calcolo della resistenza dell'ancoraggio.</summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
     <System.ComponentModel.Browsable(False)> _
-    Public Property RaMetodi() As MideVan.Geo.Pali.GeoPaloInsMetRa
+    Public Property RaMetodi() As GeoPaloInsMetRa
         Get
             Return m_mra
         End Get
-        Set(ByVal value As MideVan.Geo.Pali.GeoPaloInsMetRa)
+        Set(ByVal value As GeoPaloInsMetRa)
             ' CtrAggiorna reads this value's members immediately, so it must not be Nothing.
             ' Setters rebuild the report after the refresh but never raise ISDatoCambiato.
             m_mra = value
@@ -65,11 +65,11 @@ Partial Public Class CtrPaloRa
     ''' <summary>Dati sul palo.</summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
     <System.ComponentModel.Browsable(False)> _
-    Public Property RaDatiPalo() As MideVan.Geo.Pali.GeoDatiPalo
+    Public Property RaDatiPalo() As GeoDatiPalo
         Get
             Return m_dp
         End Get
-        Set(ByVal value As MideVan.Geo.Pali.GeoDatiPalo)
+        Set(ByVal value As GeoDatiPalo)
             ' Setting the pile data recomputes the flags, which runs m_dp.Calcola.
             m_dp = value
             m_eventoff = True
@@ -83,11 +83,11 @@ Partial Public Class CtrPaloRa
     ''' <summary>Opzioni di calcolo.</summary>
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
     <System.ComponentModel.Browsable(False)> _
-    Public Property RaOpzioniCalcolo() As MideVan.Geo.Pali.GeoPalo.OpzCalcolo
+    Public Property RaOpzioniCalcolo() As GeoPalo.OpzCalcolo
         Get
             Return m_oc
         End Get
-        Set(ByVal value As MideVan.Geo.Pali.GeoPalo.OpzCalcolo)
+        Set(ByVal value As GeoPalo.OpzCalcolo)
             ' The options feed every Calcola call and enable or disable c_cutr.
             m_oc = value
             m_eventoff = True
@@ -317,23 +317,23 @@ Partial Public Class CtrPaloRa
         ' For a value other than Assegnato or DaTerreno, neither radio is touched and the previous
         ' one stays checked. The same holds for MetFi and MetGd below.
         Select Case m_mra.MetGhalyDati.MetDr
-            Case Geo.Pali.GeoPaloMetRaGhaly.MetodoDr.Assegnato
+            Case GeoPaloMetRaGhaly.MetodoDr.Assegnato
                 Me.c_ghaly_mdr_0.Checked = True
-            Case Geo.Pali.GeoPaloMetRaGhaly.MetodoDr.DaTerreno
+            Case GeoPaloMetRaGhaly.MetodoDr.DaTerreno
                 Me.c_ghaly_mdr_1.Checked = True
         End Select
         Me.c_ghaly_fi0.NumValore = m_mra.MetGhalyDati.MetFi0Fi
         Select Case m_mra.MetGhalyDati.MetFi
-            Case Geo.Pali.GeoPaloMetRaGhaly.MetodoFi.Assegnato
+            Case GeoPaloMetRaGhaly.MetodoFi.Assegnato
                 Me.c_ghaly_mfi_0.Checked = True
-            Case Geo.Pali.GeoPaloMetRaGhaly.MetodoFi.DaTerreno
+            Case GeoPaloMetRaGhaly.MetodoFi.DaTerreno
                 Me.c_ghaly_mfi_1.Checked = True
         End Select
         Me.c_ghaly_gd0.NumValore = m_mra.MetGhalyDati.MetGd0Gd
         Select Case m_mra.MetGhalyDati.MetGd
-            Case Geo.Pali.GeoPaloMetRaGhaly.MetodoGd.Assegnato
+            Case GeoPaloMetRaGhaly.MetodoGd.Assegnato
                 Me.c_ghaly_mgd_0.Checked = True
-            Case Geo.Pali.GeoPaloMetRaGhaly.MetodoGd.DaTerreno
+            Case GeoPaloMetRaGhaly.MetodoGd.DaTerreno
                 Me.c_ghaly_mgd_1.Checked = True
         End Select
         ' The transfer-curve button follows the calculation options, not the active method.
@@ -498,7 +498,7 @@ Partial Public Class CtrPaloRa
     End Sub
     ''' <summary>Crea la relazione per il web control.</summary>
     Private Sub CreaRelazioneWebCtr()
-        Dim rl As Relazione.RelRelazione = Nothing
+        Dim rl As RelRelazione = Nothing
         ' Only the report of the selected bottom tab is built. When the builder returns Nothing
         ' (CreaRelazioneIdoneita with Disattiva selected), the browser keeps its previous page.
         If Me.c_webtab.SelectedTab Is Me.c_webtab_des Then
@@ -516,8 +516,8 @@ Partial Public Class CtrPaloRa
         App.RelApriWebCtr(rl, Me.c_web)
     End Sub
     ''' <summary>Crea la relazione della resistenza dell'ancoraggio.</summary>
-    Private Function CreaRelazioneAncoraggio() As Relazione.RelRelazione
-        Dim rl As Relazione.RelRelazione = Nothing
+    Private Function CreaRelazioneAncoraggio() As RelRelazione
+        Dim rl As RelRelazione = Nothing
         Dim ial As Integer = Me.IndiceAlAnt
         ' Without data, a layer, or an altimetry index for the layer, the page only lists method
         ' names and short descriptions, for all methods or for the selected one.
@@ -527,44 +527,44 @@ Partial Public Class CtrPaloRa
                     New MCalPaloRa() {MCalPaloRa.Assegnato, _
                                       MCalPaloRa.MeyerhofAdams, _
                                       MCalPaloRa.GhalyClemence}
-                rl = New Relazione.RelRelazione()
+                rl = New RelRelazione()
                 Dim imra As Integer
                 For imra = 0 To mras.Length - 1
-                    Dim ep As Relazione.RelEParagrafo = _
-                        New Relazione.RelEParagrafo(rl)
-                    Geo.Pali.GeoPalo.AggiungiTestoMetodo(Geo.Pali.GeoPalo.RaNome(mras(imra)), ep, False)
+                    Dim ep As RelEParagrafo = _
+                        New RelEParagrafo(rl)
+                    GeoPalo.AggiungiTestoMetodo(GeoPalo.RaNome(mras(imra)), ep, False)
                     ep.Inserisci(". ")
-                    ep.Inserisci(Geo.Pali.GeoPalo.RaDescrizione(mras(imra)))
+                    ep.Inserisci(GeoPalo.RaDescrizione(mras(imra)))
                 Next
             Else
-                rl = New Relazione.RelRelazione()
-                Dim ep As Relazione.RelEParagrafo = _
-                    New Relazione.RelEParagrafo(rl)
+                rl = New RelRelazione()
+                Dim ep As RelEParagrafo = _
+                    New RelEParagrafo(rl)
                 Dim mra As MCalPaloRa = Me.RaMetodoSelezionato
-                Geo.Pali.GeoPalo.AggiungiTestoMetodo(Geo.Pali.GeoPalo.RaNome(mra), ep, False)
+                GeoPalo.AggiungiTestoMetodo(GeoPalo.RaNome(mra), ep, False)
                 ep.Inserisci(". ")
-                ep.Inserisci(Geo.Pali.GeoPalo.RaDescrizione(mra))
+                ep.Inserisci(GeoPalo.RaDescrizione(mra))
             End If
         Else
-            rl = New Relazione.RelRelazione()
+            rl = New RelRelazione()
             Dim ert As ErrAscoltaElenco = New ErrAscoltaElenco()
             ' A fresh ErrAscoltaElenco is used so its messages can be listed when the calculation
             ' fails.
             If m_dp.Calcola(m_oc, ert) = False Then
-                Dim ep As Relazione.RelEParagrafo = _
-                    New Relazione.RelEParagrafo(rl)
+                Dim ep As RelEParagrafo = _
+                    New RelEParagrafo(rl)
                 ep.Inserisci("Impossibile eseguire il calcolo.")
                 Dim ierr As Integer
                 For ierr = 0 To ert.Numero - 1
-                    ep = New Relazione.RelEParagrafo(rl)
+                    ep = New RelEParagrafo(rl)
                     ep.Inserisci(ert.Errore(ierr).Testo)
                 Next
             Else
-                Dim opz As New MideVan.Geo.Pali.GeoPalo.OpzRelazione(rl)
+                Dim opz As New GeoPalo.OpzRelazione(rl)
                 Dim ot As MideVan.UMis.OpzTesto = MideVan.UMis.OpzTesto.Predefinito
                 If Me.c_relpor_int.Checked = True Then
-                    Dim ep As Relazione.RelEParagrafo = _
-                        New Relazione.RelEParagrafo(rl)
+                    Dim ep As RelEParagrafo = _
+                        New RelEParagrafo(rl)
                     If Me.c_relpor_gen.Checked = True Then
                         Dim mras() As MCalPaloRa = _
                             New MCalPaloRa() {MCalPaloRa.Assegnato, _
@@ -576,48 +576,48 @@ Partial Public Class CtrPaloRa
                             If imra > 0 Then
                                 ep.Inserisci(", ")
                             End If
-                            Geo.Pali.GeoPalo.AggiungiTestoMetodo( _
+                            GeoPalo.AggiungiTestoMetodo( _
                                             Me.m_mra.DatiMetodoRa(mras(imra)).Nome(True), _
                                             ep, True)
                             ep.Inserisci(" (")
                             Dim idneo As Geo.MCalIndicazione = _
                                 Me.m_mra.DatiMetodoRa(mras(imra)).Indicato(m_dp, m_ist, False)
-                            Geo.Pali.GeoPalo.AggiungiTestoIdoneita(idneo, ep, True)
+                            GeoPalo.AggiungiTestoIdoneita(idneo, ep, True)
                             ep.Inserisci(")")
                         Next
                     Else
                         Dim mra As MCalPaloRa = Me.RaMetodoSelezionato
-                        Geo.Pali.GeoPalo.AggiungiTestoMetodo(m_mra.DatiMetodoRa(mra).Nome(True), ep, False)
+                        GeoPalo.AggiungiTestoMetodo(m_mra.DatiMetodoRa(mra).Nome(True), ep, False)
                         Dim idneo As Geo.MCalIndicazione = Me.m_mra.DatiMetodoRa(mra).Indicato(m_dp, m_ist, False)
                         ep.Inserisci(" ")
-                        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(idneo, ep, False)
+                        GeoPalo.AggiungiTestoIdoneita(idneo, ep, False)
                     End If
                 End If
                 If Me.c_relpor_ria.Checked = True Then
-                    Dim ep As Relazione.RelEParagrafo = _
-                        New Relazione.RelEParagrafo(rl)
-                    Geo.Pali.GeoPalo.AggiungiTestoPalo(Me.m_dp.Palo.Tipo, ep, False)
+                    Dim ep As RelEParagrafo = _
+                        New RelEParagrafo(rl)
+                    GeoPalo.AggiungiTestoPalo(Me.m_dp.Palo.Tipo, ep, False)
                     ep.Inserisci(" ")
                     ' A layer without soil still produces the summary line, with a red "errore" in
                     ' place of the soil text.
                     If Me.m_dp.StTerreno(Me.m_ist) Is Nothing = False Then
-                        Geo.Pali.GeoPalo.AggiungiTestoTerreno(Me.m_dp.StTerreno(Me.m_ist), ep, False)
+                        GeoPalo.AggiungiTestoTerreno(Me.m_dp.StTerreno(Me.m_ist), ep, False)
                     Else
-                        ep.Inserisci("errore", New Relazione.RelStileTes(Color.Red))
+                        ep.Inserisci("errore", New RelStileTes(Color.Red))
                     End If
-                    ep = New Relazione.RelEParagrafo(rl)
+                    ep = New RelEParagrafo(rl)
                     If Me.c_relpor_gen.Checked = True Then
                         ' This run passes no report options. The run with opz below is the one
                         ' bound to rl.
                         Me.m_mra.CalcolaRaat(Me.m_dp, ial, Me.m_oc, Nothing)
                     Else
                         Dim mra As MCalPaloRa = RaMetodoSelezionato
-                        Geo.Pali.GeoPalo.CalcolaAncoraggio(Me.m_mra.DatiMetodoRa(mra), Me.m_dp, ial, Me.m_oc, Nothing, Err.PattumieraErroriEsteso)
+                        GeoPalo.CalcolaAncoraggio(Me.m_mra.DatiMetodoRa(mra), Me.m_dp, ial, Me.m_oc, Nothing, Err.PattumieraErroriEsteso)
                     End If
                     ' AggiungiTestoRa reads m_dp.Portate at index ial. The calculation just above,
                     ' for the same scope (all methods or the selected one), has to run before it.
-                    ep = New Relazione.RelEParagrafo(rl)
-                    Geo.Pali.GeoPalo.AggiungiTestoRa(Me.m_dp.Portate.RaatParz( _
+                    ep = New RelEParagrafo(rl)
+                    GeoPalo.AggiungiTestoRa(Me.m_dp.Portate.RaatParz( _
                                 ial), Me.m_dp.Portate.RaatSDtParz(ial), opz.UMConvenzioni, ep, True, True)
                 End If
                 ' The detailed calculation always runs once more with opz, whether or not the
@@ -626,31 +626,31 @@ Partial Public Class CtrPaloRa
                     Me.m_mra.CalcolaRaat(Me.m_dp, ial, Me.m_oc, opz)
                 Else
                     Dim mra As MCalPaloRa = RaMetodoSelezionato
-                    Geo.Pali.GeoPalo.CalcolaAncoraggio(Me.m_mra.DatiMetodoRa(mra), Me.m_dp, ial, Me.m_oc, opz, Err.PattumieraErroriEsteso)
+                    GeoPalo.CalcolaAncoraggio(Me.m_mra.DatiMetodoRa(mra), Me.m_dp, ial, Me.m_oc, opz, Err.PattumieraErroriEsteso)
                 End If
             End If
         End If
         Return rl
     End Function
     ''' <summary>Crea la relazione di idoneità.</summary>
-    Private Function CreaRelazioneIdoneita() As Relazione.RelRelazione
-        Dim rl As Relazione.RelRelazione = Nothing
+    Private Function CreaRelazioneIdoneita() As RelRelazione
+        Dim rl As RelRelazione = Nothing
         Dim ert As ErrAscoltaElenco = New ErrAscoltaElenco()
         ' OrElse keeps Calcola from running without data or a layer. In that case ert is empty and
         ' only the red heading appears.
         If m_dp Is Nothing OrElse m_ist < 0 OrElse m_dp.Calcola(m_oc, ert) = False Then
-            rl = New Relazione.RelRelazione()
-            Dim ep As Relazione.RelEParagrafo = _
-                New Relazione.RelEParagrafo(rl)
-            ep.Inserisci("Impossibile eseguire il calcolo.", New Relazione.RelStileTes(Color.Red))
+            rl = New RelRelazione()
+            Dim ep As RelEParagrafo = _
+                New RelEParagrafo(rl)
+            ep.Inserisci("Impossibile eseguire il calcolo.", New RelStileTes(Color.Red))
             Dim ierr As Integer
             For ierr = 0 To ert.Numero - 1
-                ep = New Relazione.RelEParagrafo(rl)
-                ep.Inserisci(ert.Errore(ierr).Testo, New Relazione.RelStileTes(Color.Red))
+                ep = New RelEParagrafo(rl)
+                ep.Inserisci(ert.Errore(ierr).Testo, New RelStileTes(Color.Red))
             Next
         Else
             If Me.c_relido_gen.Checked = True Then
-                rl = New Relazione.RelRelazione()
+                rl = New RelRelazione()
                 Dim mras() As MCalPaloRa = _
                     New MCalPaloRa() {MCalPaloRa.Assegnato, _
                                       MCalPaloRa.MeyerhofAdams, _
@@ -663,7 +663,7 @@ Partial Public Class CtrPaloRa
                 Dim mra As MCalPaloRa = Me.RaMetodoSelezionato
                 ' With Disattiva selected no report is made and Nothing is returned.
                 If mra <> MCalPaloRa.Disattiva Then
-                    rl = New Relazione.RelRelazione()
+                    rl = New RelRelazione()
                     CreaRelazioneIdoneitaTabella(mra, rl)
                 End If
             End If
@@ -671,136 +671,136 @@ Partial Public Class CtrPaloRa
         Return rl
     End Function
     ''' <summary>Crea la tabella di idoneità.</summary>
-    Private Sub CreaRelazioneIdoneitaTabella(ByVal mra As MCalPaloRa, ByVal rl As Relazione.RelRelazione)
+    Private Sub CreaRelazioneIdoneitaTabella(ByVal mra As MCalPaloRa, ByVal rl As RelRelazione)
         ' Layout: a heading row with an empty corner and the method name spanning five columns, a
         ' row of five pile types, then one row each for non-cohesive soil, cohesive soil and rock.
         ' The table does not depend on m_dp.
-        Dim tab As Relazione.RelETabella = New Relazione.RelETabella(rl)
-        Dim tri As Relazione.RelTabRiga = New Relazione.RelTabRiga(tab)
-        Dim tce As Relazione.RelTabCella = New Relazione.RelTabCella(tri)
+        Dim tab As RelETabella = New RelETabella(rl)
+        Dim tri As RelTabRiga = New RelTabRiga(tab)
+        Dim tce As RelTabCella = New RelTabCella(tri)
         tce.StileCrea()
         ' The corner cells drop their top and left borders so the corner reads as empty.
         tce.Stile.RigaSup = False
         tce.Stile.RigaSin = False
         tce.Stile.SfoColore = Color.LightGray
-        tce = New Relazione.RelTabCella(tri)
+        tce = New RelTabCella(tri)
         tce.StileCrea()
         tce.Stile.SfoColore = Color.LightGray
         tce.IntervalloColonne = 5
-        Geo.Pali.GeoPalo.AggiungiTestoMetodo(Geo.Pali.GeoPalo.RaNome(mra), tce, False)
-        tri = New Relazione.RelTabRiga(tab)
-        tce = New Relazione.RelTabCella(tri)
+        GeoPalo.AggiungiTestoMetodo(GeoPalo.RaNome(mra), tce, False)
+        tri = New RelTabRiga(tab)
+        tce = New RelTabCella(tri)
         tce.StileCrea()
         tce.Stile.RigaSup = False
         tce.Stile.RigaSin = False
         tce.Stile.SfoColore = Color.LightGray
-        tce = New Relazione.RelTabCella(tri)
+        tce = New RelTabCella(tri)
         tce.StileCrea()
         tce.Stile.SfoColore = Color.LightGray
         ' Column order Infisso, Trivellato, A elica continua, Micropalo, Avvitato must match the
         ' ModEsecPalo order used in each row below.
         tce.Inserisci("Infisso")
-        tce = New Relazione.RelTabCella(tri)
+        tce = New RelTabCella(tri)
         tce.StileCrea()
         tce.Stile.SfoColore = Color.LightGray
         tce.Inserisci("Trivellato")
-        tce = New Relazione.RelTabCella(tri)
+        tce = New RelTabCella(tri)
         tce.StileCrea()
         tce.Stile.SfoColore = Color.LightGray
         tce.Inserisci("A elica continua")
-        tce = New Relazione.RelTabCella(tri)
+        tce = New RelTabCella(tri)
         tce.StileCrea()
         tce.Stile.SfoColore = Color.LightGray
         tce.Inserisci("Micropalo")
-        tce = New Relazione.RelTabCella(tri)
+        tce = New RelTabCella(tri)
         tce.StileCrea()
         tce.Stile.SfoColore = Color.LightGray
         tce.Inserisci("Avvitato")
-        tri = New Relazione.RelTabRiga(tab)
-        tce = New Relazione.RelTabCella(tri)
+        tri = New RelTabRiga(tab)
+        tce = New RelTabCella(tri)
         tce.Inserisci("Non coesivo")
-        tce = New Relazione.RelTabCella(tri)
+        tce = New RelTabCella(tri)
         ' Each soil group is judged on one representative class: medium sand, medium clay,
         ' medium-strength rock.
         Dim mic As MCalIndicazione = _
-            Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Infisso, GeoClasseTerreno.ClasseSabbiaMedia)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Trivellato, GeoClasseTerreno.ClasseSabbiaMedia)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.ElicaContinua, GeoClasseTerreno.ClasseSabbiaMedia)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Micropalo, GeoClasseTerreno.ClasseSabbiaMedia)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Avvitato, GeoClasseTerreno.ClasseSabbiaMedia)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tri = New Relazione.RelTabRiga(tab)
-        tce = New Relazione.RelTabCella(tri)
+            GeoPalo.RaIndicato(mra, ModEsecPalo.Infisso, GeoClasseTerreno.ClasseSabbiaMedia)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.Trivellato, GeoClasseTerreno.ClasseSabbiaMedia)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.ElicaContinua, GeoClasseTerreno.ClasseSabbiaMedia)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.Micropalo, GeoClasseTerreno.ClasseSabbiaMedia)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.Avvitato, GeoClasseTerreno.ClasseSabbiaMedia)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tri = New RelTabRiga(tab)
+        tce = New RelTabCella(tri)
         tce.Inserisci("Coesivo")
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Infisso, GeoClasseTerreno.ClasseArgillaMedia)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Trivellato, GeoClasseTerreno.ClasseArgillaMedia)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.ElicaContinua, GeoClasseTerreno.ClasseArgillaMedia)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Micropalo, GeoClasseTerreno.ClasseArgillaMedia)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Avvitato, GeoClasseTerreno.ClasseArgillaMedia)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tri = New Relazione.RelTabRiga(tab)
-        tce = New Relazione.RelTabCella(tri)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.Infisso, GeoClasseTerreno.ClasseArgillaMedia)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.Trivellato, GeoClasseTerreno.ClasseArgillaMedia)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.ElicaContinua, GeoClasseTerreno.ClasseArgillaMedia)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.Micropalo, GeoClasseTerreno.ClasseArgillaMedia)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.Avvitato, GeoClasseTerreno.ClasseArgillaMedia)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tri = New RelTabRiga(tab)
+        tce = New RelTabCella(tri)
         tce.Inserisci("Roccia")
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Infisso, GeoClasseRoccia.ClasseRocciaMediaResistenza)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Trivellato, GeoClasseRoccia.ClasseRocciaMediaResistenza)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.ElicaContinua, GeoClasseRoccia.ClasseRocciaMediaResistenza)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Micropalo, GeoClasseRoccia.ClasseRocciaMediaResistenza)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
-        tce = New Relazione.RelTabCella(tri)
-        mic = Geo.Pali.GeoPalo.RaIndicato(mra, ModEsecPalo.Avvitato, GeoClasseRoccia.ClasseRocciaMediaResistenza)
-        Geo.Pali.GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.Infisso, GeoClasseRoccia.ClasseRocciaMediaResistenza)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.Trivellato, GeoClasseRoccia.ClasseRocciaMediaResistenza)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.ElicaContinua, GeoClasseRoccia.ClasseRocciaMediaResistenza)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.Micropalo, GeoClasseRoccia.ClasseRocciaMediaResistenza)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
+        tce = New RelTabCella(tri)
+        mic = GeoPalo.RaIndicato(mra, ModEsecPalo.Avvitato, GeoClasseRoccia.ClasseRocciaMediaResistenza)
+        GeoPalo.AggiungiTestoIdoneita(mic, tce, True)
     End Sub
     ''' <summary>Crea la relazione di controllo dei dati.</summary>
-    Private Function CreaRelazioneControllo() As Relazione.RelRelazione
-        Dim rl As Relazione.RelRelazione = New Relazione.RelRelazione()
+    Private Function CreaRelazioneControllo() As RelRelazione
+        Dim rl As RelRelazione = New RelRelazione()
         Dim ert As ErrAscoltaElenco = New ErrAscoltaElenco()
         Dim iel As Integer
-        Dim ep As Relazione.RelEParagrafo = _
-            New Relazione.RelEParagrafo(rl)
+        Dim ep As RelEParagrafo = _
+            New RelEParagrafo(rl)
         ep.Inserisci("Controllo dati del palo e del terreno.", _
-                     New Relazione.RelStileTes(Color.Blue, True, True))
+                     New RelStileTes(Color.Blue, True, True))
         If m_dp Is Nothing OrElse m_ist < 0 Then
-            ep = New Relazione.RelEParagrafo(rl)
+            ep = New RelEParagrafo(rl)
             ep.Inserisci("Dati mancanti.", _
-                         New Relazione.RelStileTes(Color.Red))
+                         New RelStileTes(Color.Red))
         Else
             ' The return value is ignored; the error count in ert decides what is shown.
             m_dp.Calcola(m_oc, ert)
             If ert.NumeroErrori <= 0 Then
-                ep = New Relazione.RelEParagrafo(rl)
+                ep = New RelEParagrafo(rl)
                 ep.Inserisci("Nessun errore")
             Else
                 ' The count is appended to the heading paragraph, and each message below gets its
                 ' own paragraph.
                 ep.Inserisci(String.Format("{0} errori", ert.NumeroErrori))
                 For iel = 0 To ert.Numero - 1
-                    ep = New Relazione.RelEParagrafo(rl)
+                    ep = New RelEParagrafo(rl)
                     ep.Inserisci(ert.Errore(iel).Testo, _
-                                 New Relazione.RelStileTes(Color.Red))
+                                 New RelStileTes(Color.Red))
                 Next
             End If
         End If
@@ -808,19 +808,19 @@ Partial Public Class CtrPaloRa
         ' errors.
         ert.Svuota()
         m_mra.Controlla(ert)
-        ep = New Relazione.RelEParagrafo(rl)
+        ep = New RelEParagrafo(rl)
         ep.Inserisci("Controllo generale:", _
-                         New Relazione.RelStileTes(Color.Blue, True, True))
+                         New RelStileTes(Color.Blue, True, True))
         If ert.NumeroErrori <= 0 Then
-            ep = New Relazione.RelEParagrafo(rl)
+            ep = New RelEParagrafo(rl)
             ep.Inserisci("Nessun errore")
         Else
-            ep = New Relazione.RelEParagrafo(rl)
+            ep = New RelEParagrafo(rl)
             ep.Inserisci(String.Format("{0} errori", ert.NumeroErrori))
             For iel = 0 To ert.NumeroErrori - 1
-                ep = New Relazione.RelEParagrafo(rl)
+                ep = New RelEParagrafo(rl)
                 ep.Inserisci(ert.Errore(iel).Testo, _
-                             New Relazione.RelStileTes(Color.Red))
+                             New RelStileTes(Color.Red))
             Next
         End If
         ' A per-method section appears only for active methods, and each one empties the list
@@ -831,41 +831,41 @@ Partial Public Class CtrPaloRa
         Return rl
     End Function
     ''' <summary>Crea la relazione di controllo dei dati.</summary>
-    Private Sub CreaRelazioneControlloSingolo(ByVal mra As Geo.MCalPaloRa, ByVal rl As Relazione.RelRelazione, _
+    Private Sub CreaRelazioneControlloSingolo(ByVal mra As Geo.MCalPaloRa, ByVal rl As RelRelazione, _
                                               ByVal e As ErrAscoltaElenco)
         If m_mra.Attivo(mra) Then
             e.Svuota()
             m_mra.DatiMetodoRa(mra).Controlla(e)
-            Dim ep As Relazione.RelEParagrafo = New Relazione.RelEParagrafo(rl)
+            Dim ep As RelEParagrafo = New RelEParagrafo(rl)
             GeoPalo.AggiungiTestoMetodo(m_mra.DatiMetodoRa(mra).Nome(True), ep, False)
             If e.NumeroErrori <= 0 Then
-                ep = New Relazione.RelEParagrafo(rl)
+                ep = New RelEParagrafo(rl)
                 ep.Inserisci("Nessun errore.")
             Else
                 Dim ie As Integer
                 For ie = 0 To e.NumeroErrori - 1
-                    ep = New Relazione.RelEParagrafo(rl)
-                    ep.Inserisci(e.Errore(ie).Testo, New Relazione.RelStileTes(Color.Red))
+                    ep = New RelEParagrafo(rl)
+                    ep.Inserisci(e.Errore(ie).Testo, New RelStileTes(Color.Red))
                 Next
             End If
         End If
     End Sub
     ''' <summary>Crea la relazione Wizard.</summary>
-    Private Function CreaRelazioneWizard() As Relazione.RelRelazione
-        Dim rl As Relazione.RelRelazione = New Relazione.RelRelazione()
-        Dim ep As Relazione.RelEParagrafo
+    Private Function CreaRelazioneWizard() As RelRelazione
+        Dim rl As RelRelazione = New RelRelazione()
+        Dim ep As RelEParagrafo
         If m_dp Is Nothing Then
             ep = _
-                New Relazione.RelEParagrafo(rl)
+                New RelEParagrafo(rl)
             ep.Inserisci("Errore: dati del palo e del terreno mancanti.", _
-                         New Relazione.RelStileTes(Color.Red))
+                         New RelStileTes(Color.Red))
             Return rl
         End If
         If m_ist < 0 Then
             ep = _
-                New Relazione.RelEParagrafo(rl)
+                New RelEParagrafo(rl)
             ep.Inserisci("Errore: non è stato indicato lo strato di interesse.", _
-                         New Relazione.RelStileTes(Color.Red))
+                         New RelStileTes(Color.Red))
             Return rl
         End If
         Dim ert As ErrAscoltaElenco = New ErrAscoltaElenco()
@@ -873,11 +873,11 @@ Partial Public Class CtrPaloRa
         ' present. The early returns only report why.
         If m_dp.Calcola(m_oc, ert) = False Then
             ep = _
-                New Relazione.RelEParagrafo(rl)
+                New RelEParagrafo(rl)
             ep.Inserisci("Impossibile eseguire il calcolo.")
             Dim ierr As Integer
             For ierr = 0 To ert.Numero - 1
-                ep = New Relazione.RelEParagrafo(rl)
+                ep = New RelEParagrafo(rl)
                 ep.Inserisci(ert.Errore(ierr).Testo)
             Next
             Return rl
@@ -900,7 +900,7 @@ Partial Public Class CtrPaloRa
         End Select
 
         ep = _
-            New Relazione.RelEParagrafo(rl)
+            New RelEParagrafo(rl)
         ep.Inserisci("Si è scelto di impostare automaticamente i metodi di calcolo, secondo il tipo di palo e di terreno.")
         ep.Inserisci(" I parametri che vanno definiti dal progettista, all'interno di un intervallo suggerito")
         ep.Inserisci(" dalla letteratura tecnica, sono stati impostati")
@@ -917,17 +917,17 @@ Partial Public Class CtrPaloRa
                 ep.Inserisci(" al valore massimo (massima confidenza).")
         End Select
 
-        Dim ei As New Relazione.RelEInsElementi
+        Dim ei As New RelEInsElementi
         ' This call changes m_mra. c_wiz_ese_Click refreshes the controls afterwards.
         m_mra.Imposta(m_dp, m_ist, scl, ei)
 
-        ep = New Relazione.RelEParagrafo(rl)
+        ep = New RelEParagrafo(rl)
         ep.Inserisci("E' stato attivato un solo metodo di calcolo.")
         Dim mra As MCalPaloRa = m_mra.MetAttivo
-        ep = New Relazione.RelEParagrafo(rl)
+        ep = New RelEParagrafo(rl)
         ep.Inserisci("Metodo attivo: ")
-        Geo.Pali.GeoPalo.AggiungiTestoMetodo(m_mra.DatiMetodoRa(mra).Nome(True), ep, True)
-        ep = New Relazione.RelEParagrafo(rl)
+        GeoPalo.AggiungiTestoMetodo(m_mra.DatiMetodoRa(mra).Nome(True), ep, True)
+        ep = New RelEParagrafo(rl)
         ' The messages collected by Imposta are appended only when there are any.
         If ei.Numero <= 0 Then
             ep.Inserisci("Impostazione automatica eseguita: nessun errore o indicazione.")
@@ -938,15 +938,15 @@ Partial Public Class CtrPaloRa
         Return rl
     End Function
     ''' <summary>Crea la relazione dei metodi.</summary>
-    Private Function CreaRelazioneDescrizione() As Relazione.RelRelazione
-        Dim rl As Relazione.RelRelazione = New Relazione.RelRelazione()
+    Private Function CreaRelazioneDescrizione() As RelRelazione
+        Dim rl As RelRelazione = New RelRelazione()
         ' Both the heading and its suitability need m_dp and m_ist. Without them only "Dati
         ' mancanti." is shown, even with the heading unchecked.
         If m_dp Is Nothing OrElse m_ist < 0 Then
-            Dim ep As Relazione.RelEParagrafo = _
-                New Relazione.RelEParagrafo(rl)
+            Dim ep As RelEParagrafo = _
+                New RelEParagrafo(rl)
             ep.Inserisci("Dati mancanti.", _
-                         New Relazione.RelStileTes(Color.Red))
+                         New RelStileTes(Color.Red))
             Return rl
         End If
         If Me.c_reldes_gen.Checked = True Then
@@ -957,26 +957,26 @@ Partial Public Class CtrPaloRa
             Dim imra As Integer
             For imra = 0 To mras.Length - 1
                 If Me.c_reldes_int.Checked = True Then
-                    Dim ep As Relazione.RelEParagrafo = _
-                        New Relazione.RelEParagrafo(rl)
-                    Geo.Pali.GeoPalo.AggiungiTestoMetodo(m_mra.DatiMetodoRa(mras(imra)).Nome(True), ep, False)
+                    Dim ep As RelEParagrafo = _
+                        New RelEParagrafo(rl)
+                    GeoPalo.AggiungiTestoMetodo(m_mra.DatiMetodoRa(mras(imra)).Nome(True), ep, False)
                     Dim idn As Geo.MCalIndicazione = m_mra.DatiMetodoRa(mras(imra)).Indicato(m_dp, m_ist, False)
                     ep.Inserisci(" ")
-                    Geo.Pali.GeoPalo.AggiungiTestoIdoneita(idn, ep, False)
+                    GeoPalo.AggiungiTestoIdoneita(idn, ep, False)
                 End If
-                Geo.Pali.GeoPalo.RaDescrizione(mras(imra), rl)
+                GeoPalo.RaDescrizione(mras(imra), rl)
             Next
         Else
             Dim mra As MCalPaloRa = Me.RaMetodoSelezionato
             If Me.c_reldes_int.Checked = True Then
-                Dim ep As Relazione.RelEParagrafo = _
-                    New Relazione.RelEParagrafo(rl)
-                Geo.Pali.GeoPalo.AggiungiTestoMetodo(m_mra.DatiMetodoRa(mra).Nome(True), ep, False)
+                Dim ep As RelEParagrafo = _
+                    New RelEParagrafo(rl)
+                GeoPalo.AggiungiTestoMetodo(m_mra.DatiMetodoRa(mra).Nome(True), ep, False)
                 Dim idn As Geo.MCalIndicazione = m_mra.DatiMetodoRa(mra).Indicato(m_dp, m_ist, False)
                 ep.Inserisci(" ")
-                Geo.Pali.GeoPalo.AggiungiTestoIdoneita(idn, ep, False)
+                GeoPalo.AggiungiTestoIdoneita(idn, ep, False)
             End If
-            Geo.Pali.GeoPalo.RaDescrizione(mra, rl)
+            GeoPalo.RaDescrizione(mra, rl)
         End If
         Return rl
     End Function
@@ -1129,7 +1129,7 @@ Partial Public Class CtrPaloRa
         ' Both radios of a pair raise CheckedChanged on a switch. Only the one that became checked
         ' writes the method and rebuilds, so each switch gives one rebuild.
         If Me.c_ghaly_mdr_0.Checked = True Then
-            m_mra.MetGhalyDati.MetDr = Geo.Pali.GeoPaloMetRaGhaly.MetodoDr.Assegnato
+            m_mra.MetGhalyDati.MetDr = GeoPaloMetRaGhaly.MetodoDr.Assegnato
             CreaRelazioneWebCtr()
             SegnalaDatoCambiato()
         End If
@@ -1138,7 +1138,7 @@ Partial Public Class CtrPaloRa
     Private Sub c_ghaly_mdr_1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_ghaly_mdr_1.CheckedChanged
         If m_eventoff = True Then Exit Sub
         If Me.c_ghaly_mdr_1.Checked = True Then
-            m_mra.MetGhalyDati.MetDr = Geo.Pali.GeoPaloMetRaGhaly.MetodoDr.DaTerreno
+            m_mra.MetGhalyDati.MetDr = GeoPaloMetRaGhaly.MetodoDr.DaTerreno
             CreaRelazioneWebCtr()
             SegnalaDatoCambiato()
         End If
@@ -1169,7 +1169,7 @@ Partial Public Class CtrPaloRa
     Private Sub c_ghaly_mfi_0_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_ghaly_mfi_0.CheckedChanged
         If m_eventoff = True Then Exit Sub
         If Me.c_ghaly_mfi_0.Checked = True Then
-            m_mra.MetGhalyDati.MetFi = Geo.Pali.GeoPaloMetRaGhaly.MetodoFi.Assegnato
+            m_mra.MetGhalyDati.MetFi = GeoPaloMetRaGhaly.MetodoFi.Assegnato
             CreaRelazioneWebCtr()
             SegnalaDatoCambiato()
         End If
@@ -1178,7 +1178,7 @@ Partial Public Class CtrPaloRa
     Private Sub c_ghaly_mfi_1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_ghaly_mfi_1.CheckedChanged
         If m_eventoff = True Then Exit Sub
         If Me.c_ghaly_mfi_1.Checked = True Then
-            m_mra.MetGhalyDati.MetFi = Geo.Pali.GeoPaloMetRaGhaly.MetodoFi.DaTerreno
+            m_mra.MetGhalyDati.MetFi = GeoPaloMetRaGhaly.MetodoFi.DaTerreno
             CreaRelazioneWebCtr()
             SegnalaDatoCambiato()
         End If
@@ -1204,7 +1204,7 @@ Partial Public Class CtrPaloRa
     Private Sub c_ghaly_mgd_0_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_ghaly_mgd_0.CheckedChanged
         If m_eventoff = True Then Exit Sub
         If Me.c_ghaly_mgd_0.Checked = True Then
-            m_mra.MetGhalyDati.MetGd = Geo.Pali.GeoPaloMetRaGhaly.MetodoGd.Assegnato
+            m_mra.MetGhalyDati.MetGd = GeoPaloMetRaGhaly.MetodoGd.Assegnato
             CreaRelazioneWebCtr()
             SegnalaDatoCambiato()
         End If
@@ -1213,7 +1213,7 @@ Partial Public Class CtrPaloRa
     Private Sub c_ghaly_mgd_1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_ghaly_mgd_1.CheckedChanged
         If m_eventoff = True Then Exit Sub
         If Me.c_ghaly_mgd_1.Checked = True Then
-            m_mra.MetGhalyDati.MetGd = Geo.Pali.GeoPaloMetRaGhaly.MetodoGd.DaTerreno
+            m_mra.MetGhalyDati.MetGd = GeoPaloMetRaGhaly.MetodoGd.DaTerreno
             CreaRelazioneWebCtr()
             SegnalaDatoCambiato()
         End If
@@ -1355,7 +1355,7 @@ Partial Public Class CtrPaloRa
         If m_eventoff = True Then Exit Sub
         ' The check report goes straight to the browser, outside the bottom-tab selection. The
         ' next report rebuild replaces it.
-        Dim rl As Relazione.RelRelazione = Me.CreaRelazioneControllo
+        Dim rl As RelRelazione = Me.CreaRelazioneControllo
         Me.c_web.AllowNavigation = True
         Me.c_web.AllowWebBrowserDrop = True
         App.RelApriWebCtr(rl, Me.c_web)
@@ -1371,7 +1371,7 @@ Partial Public Class CtrPaloRa
         If m_eventoff = True Then Exit Sub
         ' The wizard may change m_mra, so the controls are refreshed from it and ISDatoCambiato is
         ' raised, even when the wizard stopped early with an error.
-        Dim rl As Relazione.RelRelazione = Me.CreaRelazioneWizard
+        Dim rl As RelRelazione = Me.CreaRelazioneWizard
         Me.c_web.AllowNavigation = True
         Me.c_web.AllowWebBrowserDrop = True
         App.RelApriWebCtr(rl, Me.c_web)

@@ -16,11 +16,11 @@ Public Class FrmIntStrato
     End Sub
 
 
-    Property IntStrato() As Geo.Geostrutture.GeoIntStrato
+    Property IntStrato() As GeoIntStrato
         Get
             Return c_is.IntStrato
         End Get
-        Set(ByVal value As Geo.Geostrutture.GeoIntStrato)
+        Set(ByVal value As GeoIntStrato)
             ' Hold the flag while the editor loads the layer, so OK/Cancel do nothing until
             ' loading ends.
             m_eventoff = True

@@ -1,7 +1,7 @@
 Partial Public NotInheritable Class GeoCadutaMassi3D
 
 
-    Private m_ter As List(Of DatiTerreno) = New List(Of DatiTerreno)
+    Private m_ter As List(Of GeoCadutaMassi2D.DatiTerreno) = New List(Of GeoCadutaMassi2D.DatiTerreno)
     Private m_bar As List(Of DatiBarriera) = New List(Of DatiBarriera)
     Private m_pud As List(Of DatiPuntoDisgaggio) = New List(Of DatiPuntoDisgaggio)
     Private m_dpr As DatiProfilo = New DatiProfilo
@@ -87,7 +87,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
     ''' Fills in the exit data of the last event in place. de must not be empty, and e0 is Nothing
     ''' when it holds a single event.
     ''' </summary>
-    Private Shared Sub CalcolaDatiDiUscita(ByVal dm As DatiMasso, ByVal de As IList(Of DatiEvento), ByVal ter As IList(Of DatiTerreno), ByVal dpr As DatiProfilo, ByVal bar As IList(Of DatiBarriera), ByVal dg As DatiAnalisiGeometria, ByVal opz As OpzioniCalcolo)
+    Private Shared Sub CalcolaDatiDiUscita(ByVal dm As DatiMasso, ByVal de As IList(Of DatiEvento), ByVal ter As IList(Of GeoCadutaMassi2D.DatiTerreno), ByVal dpr As DatiProfilo, ByVal bar As IList(Of DatiBarriera), ByVal dg As DatiAnalisiGeometria, ByVal opz As OpzioniCalcolo)
 
         Dim e0 As DatiEvento = Nothing
         If (de.Count > 1) Then e0 = de(de.Count - 2)
@@ -184,7 +184,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
     ''' sample × Dev for Aleatorio. A NaN offset is ignored and the result is clamped to [0, 1]. Rt
     ''' = 0.85, DevRt = 0.1 and Deviazione = 2 give 1.05, clamped to 1.
     ''' </summary>
-    Private Shared Sub CalcolaRtRnTerreno(ByVal dm As DatiMasso, ByVal tte As DatiTerreno, ByRef kt As Double, ByRef kn As Double, ByRef sr As Double, ByVal opz As OpzioniCalcolo)
+    Private Shared Sub CalcolaRtRnTerreno(ByVal dm As DatiMasso, ByVal tte As GeoCadutaMassi2D.DatiTerreno, ByRef kt As Double, ByRef kn As Double, ByRef sr As Double, ByVal opz As OpzioniCalcolo)
         kt = tte.Rt
         Dim tmp As Double = 0, dv As Double = 0
         If (opz.ScartoRtTerreno = TipoScarto.Fisso) Then
@@ -225,7 +225,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
             If (Double.IsNaN(ssr) = False AndAlso ssr >= 0 AndAlso ssr <= sr) Then sr = ssr
         End If
     End Sub
-    Private Shared Sub CalcolaDeltaTerreno(ByVal dm As DatiMasso, ByVal tte As DatiTerreno, ByRef delta As Double, ByVal opz As OpzioniCalcolo)
+    Private Shared Sub CalcolaDeltaTerreno(ByVal dm As DatiMasso, ByVal tte As GeoCadutaMassi2D.DatiTerreno, ByRef delta As Double, ByVal opz As OpzioniCalcolo)
         delta = tte.Delta
         Dim tmp As Double = 0, dv As Double = 0
         If (opz.ScartoDeltaTerreno = TipoScarto.Fisso) Then
@@ -246,19 +246,19 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
     ''' use the shared presets. Any other type gives kt = kn = 1. The roughness drawn here is
     ''' discarded, so barriers never tilt the contact plane.
     ''' </summary>
-    Private Shared Sub CalcolaRtRnBarriera(ByVal dm As DatiMasso, ByVal bar As DatiBarriera, ByVal ter As IList(Of DatiTerreno), ByRef kt As Double, ByRef kn As Double, ByVal opz As OpzioniCalcolo)
+    Private Shared Sub CalcolaRtRnBarriera(ByVal dm As DatiMasso, ByVal bar As DatiBarriera, ByVal ter As IList(Of GeoCadutaMassi2D.DatiTerreno), ByRef kt As Double, ByRef kn As Double, ByVal opz As OpzioniCalcolo)
         Dim sr As Double = 0
         If (bar.Tipologia.Tipo = TipoBarriera.Terreno) Then
             CalcolaRtRnTerreno(dm, ter(bar.Tipologia.TipoTerreno), kt, kn, sr, opz)
         ElseIf (bar.Tipologia.Tipo = TipoBarriera.Elastica) Then
-            CalcolaRtRnTerreno(dm, DatiTerreno.Elastico, kt, kn, sr, opz)
+            CalcolaRtRnTerreno(dm, GeoCadutaMassi2D.DatiTerreno.Elastico, kt, kn, sr, opz)
         ElseIf (bar.Tipologia.Tipo = TipoBarriera.Anelastica) Then
-            CalcolaRtRnTerreno(dm, DatiTerreno.Anelastico, kt, kn, sr, opz)
+            CalcolaRtRnTerreno(dm, GeoCadutaMassi2D.DatiTerreno.Anelastico, kt, kn, sr, opz)
         Else
             kt = 1 : kn = 1
         End If
     End Sub
-    Private Shared Sub CalcolaDeltaBarriera(ByVal dm As DatiMasso, ByVal bar As DatiBarriera, ByVal ter As IList(Of DatiTerreno), ByRef delta As Double, ByVal opz As OpzioniCalcolo)
+    Private Shared Sub CalcolaDeltaBarriera(ByVal dm As DatiMasso, ByVal bar As DatiBarriera, ByVal ter As IList(Of GeoCadutaMassi2D.DatiTerreno), ByRef delta As Double, ByVal opz As OpzioniCalcolo)
         If (bar.Tipologia.Tipo = TipoBarriera.Terreno) Then
             CalcolaDeltaTerreno(dm, ter(bar.Tipologia.TipoTerreno), delta, opz)
         ElseIf (bar.Tipologia.Tipo = TipoBarriera.Anelastica) Then
@@ -503,11 +503,11 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
         Return False
     End Function
 
-    Default Public Property TipoTerreno(ByVal ind As Integer) As DatiTerreno
+    Default Public Property TipoTerreno(ByVal ind As Integer) As GeoCadutaMassi2D.DatiTerreno
         Get
             Return m_ter(ind)
         End Get
-        Set(ByVal value As DatiTerreno)
+        Set(ByVal value As GeoCadutaMassi2D.DatiTerreno)
             m_ter(ind) = value
         End Set
     End Property
@@ -557,9 +557,9 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
     End Property
 
     Public Sub AggiungiTerreno()
-        AggiungiTerreno(New DatiTerreno)
+        AggiungiTerreno(New GeoCadutaMassi2D.DatiTerreno)
     End Sub
-    Public Sub AggiungiTerreno(ByVal dt As DatiTerreno)
+    Public Sub AggiungiTerreno(ByVal dt As GeoCadutaMassi2D.DatiTerreno)
         m_ter.Add(dt)
     End Sub
     ''' <summary>
@@ -567,7 +567,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
     ''' barriers. Inserting or removing an entry shifts what later positions refer to.
     ''' </summary>
     Public Sub InserisciTerreno(ByVal ind As Integer)
-        m_ter.Insert(ind, New DatiTerreno)
+        m_ter.Insert(ind, New GeoCadutaMassi2D.DatiTerreno)
     End Sub
     Public Sub RimuoviTerreno()
         ' On an empty list RemoveAt(-1) throws ArgumentOutOfRangeException. The same holds for the

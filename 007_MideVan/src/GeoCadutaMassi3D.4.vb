@@ -214,7 +214,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
         ''' tests for a stop, then appends exactly one new event or ends the loop.
         ''' </summary>
         Friend Sub Calcola(ByVal p0 As G3dPunto, ByVal v0 As G3dVettore, _
-                           ByVal ter As IList(Of DatiTerreno), _
+                           ByVal ter As IList(Of GeoCadutaMassi2D.DatiTerreno), _
                            ByVal dpr As DatiProfilo, _
                            ByVal bar As IList(Of DatiBarriera), _
                            ByVal dg As DatiAnalisiGeometria, _
@@ -749,7 +749,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
             m_vntv = {}
             m_btpi = {}
         End Sub
-        Friend Sub New(ByVal ter As IList(Of DatiTerreno), _
+        Friend Sub New(ByVal ter As IList(Of GeoCadutaMassi2D.DatiTerreno), _
                        ByVal bar As IList(Of DatiBarriera), _
                        ByVal pud As IList(Of DatiPuntoDisgaggio), _
                        ByVal dpr As DatiProfilo, _
@@ -775,7 +775,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
                 Return m_btpi(ibar)(itri)
             End Get
         End Property
-        Friend Function Calcola(ByVal ter As IList(Of DatiTerreno), _
+        Friend Function Calcola(ByVal ter As IList(Of GeoCadutaMassi2D.DatiTerreno), _
                               ByVal bar As IList(Of DatiBarriera), _
                               ByVal pud As IList(Of DatiPuntoDisgaggio), _
                               ByVal dpr As DatiProfilo, _

@@ -37,7 +37,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
          m_polc = New G2dPoligono
       End Sub
 
-      Friend Sub New(ByVal ter As IList(Of DatiTerreno), _
+      Friend Sub New(ByVal ter As IList(Of GeoCadutaMassi2D.DatiTerreno), _
                      ByVal bar As IList(Of DatiBarriera), _
                      ByVal pud As IList(Of DatiPuntoDisgaggio), _
                      ByVal dpr As DatiProfilo, _
@@ -84,7 +84,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
 #End Region
 
 #Region "Calcola"
-      Friend Function Calcola(ByVal ter As IList(Of DatiTerreno), _
+      Friend Function Calcola(ByVal ter As IList(Of GeoCadutaMassi2D.DatiTerreno), _
                               ByVal bar As IList(Of DatiBarriera), _
                               ByVal pud As IList(Of DatiPuntoDisgaggio), _
                               ByVal dpr As DatiProfilo, _

@@ -288,7 +288,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
         ''' <param name="opz">Opzioni utente.</param>
         Friend Sub New(ByVal dg As DatiAnalisiGeometria, _
                        ByVal dtr As DatiAnalisiTraiettorie, _
-                       ByVal ter As IList(Of DatiTerreno), _
+                       ByVal ter As IList(Of GeoCadutaMassi2D.DatiTerreno), _
                        ByVal dpr As DatiProfilo, _
                        ByVal bar As IList(Of DatiBarriera), _
                        ByVal opz As OpzioniCalcolo)
@@ -509,7 +509,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
         ''' <returns>True se l'operazione è terminata con successo.</returns>
         Friend Function Calcola(ByVal dg As DatiAnalisiGeometria, _
                                 ByVal dtr As DatiAnalisiTraiettorie, _
-                                ByVal ter As IList(Of DatiTerreno), _
+                                ByVal ter As IList(Of GeoCadutaMassi2D.DatiTerreno), _
                                 ByVal dpr As DatiProfilo, _
                                 ByVal bar As IList(Of DatiBarriera), _
                                 ByVal opz As OpzioniCalcolo, _
@@ -531,7 +531,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
         ''' <param name="dpr">Profilo dal quale prendere il numero di triangoli.</param>
         ''' <param name="bar">Elenco delle barriere statiche.</param>
         ''' <returns>True se l'operazione è terminata con successo.</returns>
-        Private Function CreaDati(ByVal ter As IList(Of DatiTerreno), _
+        Private Function CreaDati(ByVal ter As IList(Of GeoCadutaMassi2D.DatiTerreno), _
                                   ByVal dpr As DatiProfilo, _
                                   ByVal bar As IList(Of DatiBarriera)) As Boolean
             ' One DatiTriangolo per profile triangle, at the same index. With zero triangles

@@ -9,7 +9,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
     '''Dati analisi
     '''</summary>
     Partial Public NotInheritable Class DatiAnalisi
-        Private m_ter As List(Of DatiTerreno) = Nothing '<'Dati terreno
+        Private m_ter As List(Of GeoCadutaMassi2D.DatiTerreno) = Nothing '<'Dati terreno
         Private m_bar As List(Of DatiBarriera) = Nothing '<'Dati barriere
         Private m_pud As List(Of DatiPuntoDisgaggio) = Nothing '<'Dati punti di distacco
         Private m_dpr As DatiProfilo = Nothing '<'Dati profilo
@@ -49,7 +49,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
         '''<summary>
         '''Costruttore con parametri
         '''</summary>
-        Friend Sub New(ByVal ter As List(Of DatiTerreno), ByVal bar As List(Of DatiBarriera), ByVal pud As List(Of DatiPuntoDisgaggio), ByVal dpr As DatiProfilo, ByVal opz As OpzioniCalcolo, ByVal dg As DatiAnalisiGeometria, ByVal dt As DatiAnalisiTraiettorie)
+        Friend Sub New(ByVal ter As List(Of GeoCadutaMassi2D.DatiTerreno), ByVal bar As List(Of DatiBarriera), ByVal pud As List(Of DatiPuntoDisgaggio), ByVal dpr As DatiProfilo, ByVal opz As OpzioniCalcolo, ByVal dg As DatiAnalisiGeometria, ByVal dt As DatiAnalisiTraiettorie)
             m_ter = ter
             m_bar = bar
             m_pud = pud
@@ -67,7 +67,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
         '''<summary>
         '''Dato analisi: dati originali terreno
         '''</summary>
-        Default Friend ReadOnly Property OriTerreno(ByVal i As Integer) As DatiTerreno
+        Default Friend ReadOnly Property OriTerreno(ByVal i As Integer) As GeoCadutaMassi2D.DatiTerreno
             Get
                 ' There is no range check here: List(Of T) throws ArgumentOutOfRangeException for
                 ' i outside 0 to Count - 1.

@@ -1469,7 +1469,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
   ''' Draws the legend of terrain types. When da is Nothing every terrain is listed; otherwise only
   ''' those whose DatiGeometria entry is positive are listed.
   ''' </summary>
-  Private Sub DisegnaLegendaTerreno(ter As IList(Of DatiTerreno), da As DatiAnalisi,
+  Private Sub DisegnaLegendaTerreno(ter As IList(Of GeoCadutaMassi2D.DatiTerreno), da As DatiAnalisi,
                                     ByVal dis As ICadDisegno, ByVal lim As G2dRett, ByVal opz As OpzioniProfilo)
     Dim leg As CadDisegniStandard.DatiLegenda
     Dim ncur As Integer = 0

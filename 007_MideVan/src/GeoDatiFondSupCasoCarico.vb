@@ -252,7 +252,7 @@ Imports System.Xml
 #End Region
 
     ' controlla validita
-    Public Function Controlla() As Integer
+    Public Function Controlla() As Integer Implements IErrAutoDiagnosi.Controlla
         Dim aee As New ErrAscoltaEccezione(Nothing, False)
         Return Me.Controlla(DirectCast(aee, IErrAscoltatoreEsteso))
     End Function

@@ -967,7 +967,7 @@ Public NotInheritable Class GeoDatiPalo
   ''' entry. Errors already in the listener do not count. A result above zero means the data cannot
   ''' be computed.
   ''' </summary>
-  Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer
+  Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
     Dim ner0 As Integer = aee.NumeroErrori
     If m_pa Is Nothing Then aee.Errore("DatiPalo: il palo non è definito.", Err.LivelloErrore.Errore)
     If m_st Is Nothing Then aee.Errore("DatiPalo: la stratigrafia non è definita.", Err.LivelloErrore.Errore)

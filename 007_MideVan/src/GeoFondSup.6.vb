@@ -25,10 +25,10 @@ Partial Public Module GeoFondSup
 
         'Imposto gli Opzioni di testo
         Dim ot As UMis.OpzTesto = OpzTesto.Predefinito
-        Dim par As Relazione.RelEParagrafo = Nothing
-        Dim tab As Relazione.RelTabella = Nothing
-        Dim riga As Relazione.RelTabRiga = Nothing
-        Dim cella As Relazione.RelTabCella = Nothing
+        Dim par As RelEParagrafo = Nothing
+        Dim tab As RelTabella = Nothing
+        Dim riga As RelTabRiga = Nothing
+        Dim cella As RelTabCella = Nothing
 
         Dim i, j As Integer
         ' Only the first Min(dpp.Count, dc.Count) cases are written and extra entries in the
@@ -50,120 +50,120 @@ Partial Public Module GeoFondSup
         'Creazione dei paragrafi per i risultati
 
         'Capacita' portante
-        par = New Relazione.RelEParagrafo(orel.Relazione)
+        par = New RelEParagrafo(orel.Relazione)
         par.Inserisci("La seguente tabella elenca il valore della resistenza al taglio non drenata, ")
         par.Inserisci("del peso di volume totale, del sovraccarico totale, ")
         par.Inserisci("ed i fattori e coefficienti introdotti per il calcolo della capacità portante.")
 
-        tab = New Relazione.RelETabella(orel.Relazione)
+        tab = New RelETabella(orel.Relazione)
 
         ' Header row. Its cells must stay in the same order as the data cells written per row
         ' below, so adding a column means changing both.
-        riga = New Relazione.RelTabRiga(tab)
-        cella = New Relazione.RelTabCella(riga)
+        riga = New RelTabRiga(tab)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("Caso")
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         ' In the Symbol character set "g" renders as gamma.
-        cella.Inserisci("g", Relazione.RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("su", Relazione.RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("su", RelStileTes.RelPosTesto.Indice)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", Relazione.RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("g", Relazione.RelStileTes.RelCarTipo.Simbolo, Relazione.RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo, RelStileTes.RelPosTesto.Indice)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("s")
-        cella.Inserisci("u", Relazione.RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("u", RelStileTes.RelPosTesto.Indice)
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", Relazione.RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.PesoVolume, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("q")
-        cella.Inserisci("t", Relazione.RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("t", RelStileTes.RelPosTesto.Indice)
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("N")
-        cella.Inserisci("c", New Relazione.RelStileTes(Relazione.RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("s")
-        cella.Inserisci("c", New Relazione.RelStileTes(Relazione.RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("d")
-        cella.Inserisci("c", New Relazione.RelStileTes(Relazione.RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("i")
-        cella.Inserisci("bc", New Relazione.RelStileTes(Relazione.RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("bc", New RelStileTes(RelStileTes.RelPosTesto.Indice))
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("i")
-        cella.Inserisci("lc", New Relazione.RelStileTes(Relazione.RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("lc", New RelStileTes(RelStileTes.RelPosTesto.Indice))
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("b")
-        cella.Inserisci("c", New Relazione.RelStileTes(Relazione.RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("g")
-        cella.Inserisci("c", New Relazione.RelStileTes(Relazione.RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("t")
-        cella.Inserisci("g", Relazione.RelStileTes.RelCarTipo.Simbolo, Relazione.RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo, RelStileTes.RelPosTesto.Indice)
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("q", New Relazione.RelStileTes(False, True))
-        cella.Inserisci("lim,c", New Relazione.RelStileTes(Relazione.RelStileTes.RelCarTipo.Normale, Relazione.RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("q", New RelStileTes(False, True))
+        cella.Inserisci("lim,c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("q", New Relazione.RelStileTes(False, True))
-        cella.Inserisci("lim,q", New Relazione.RelStileTes(Relazione.RelStileTes.RelCarTipo.Normale, Relazione.RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("q", New RelStileTes(False, True))
+        cella.Inserisci("lim,q", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
@@ -172,8 +172,8 @@ Partial Public Module GeoFondSup
 
             For j = 0 To dpp(i).Length - 1
 
-                riga = New Relazione.RelTabRiga(tab)
-                cella = New Relazione.RelTabCella(riga)
+                riga = New RelTabRiga(tab)
+                cella = New RelTabCella(riga)
                 ' Labels are 1-based "case-subcase". For example, i = 0 and j = 2 gives "1-3".
                 cella.Inserisci(String.Format("{0}-{1}", i + 1, j + 1))
 
@@ -181,7 +181,7 @@ Partial Public Module GeoFondSup
                 ' message cell replaces them.
                 If dpp(i)(j).CalcoloEseguitoCorrettamente = True Then
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' Partial factors are printed only when the case applies soil factors.
                     ' Otherwise a dash keeps the column in place.
                     If dc(i).UsaFsTerreno = True Then
@@ -190,53 +190,53 @@ Partial Public Module GeoFondSup
                         cella.Inserisci(" - ")
                     End If
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     If dc(i).UsaFsTerreno = True Then
                         cella.Inserisci(String.Format("{0:N2}", dc(i).FsTerreno.GammaGt))
                     Else
                         cella.Inserisci(" - ")
                     End If
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dpp(i)(j).TerSuMedio, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dpp(i)(j).TerGtMedio, UMisConvenzioni.Tipologia.PesoVolume, orel.UMConvenzioni, ot.OpzioniNumero)
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dpp(i)(j).PresQt, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
                     ' The note is added only when the value is exactly zero and the option to
                     ' ignore lateral load is set.
                     If dpp(i)(j).PresQt = 0 AndAlso ocal.TrascuraCaricoLaterale = True Then cella.Inserisci(" (trascurato)")
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(String.Format("{0:N2}", dpp(i)(j).CoefNc))
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(String.Format("{0:N2}", dpp(i)(j).CoefSc))
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(String.Format("{0:N2}", dpp(i)(j).CoefDc))
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(String.Format("{0:N2}", dpp(i)(j).CoefIbc))
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(String.Format("{0:N2}", dpp(i)(j).CoefIlc))
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(String.Format("{0:N2}", dpp(i)(j).CoefBc))
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(String.Format("{0:N2}", dpp(i)(j).CoefGc))
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dpp(i)(j).CoefQg, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dpp(i)(j).PresQlimc, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dpp(i)(j).PresQlimq, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
 
                 Else
 
                     ' One cell spanning the value columns replaces the whole data part of the
                     ' row.
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.IntervalloColonne = 16
                     cella.Inserisci("Calcolo non eseguibile.")
 
@@ -247,55 +247,55 @@ Partial Public Module GeoFondSup
         Next
 
         'Verifica
-        par = New Relazione.RelEParagrafo(orel.Relazione)
+        par = New RelEParagrafo(orel.Relazione)
         par.Inserisci("Segue il confronto fra la pressione limite ed applicata.")
 
-        tab = New Relazione.RelETabella(orel.Relazione)
+        tab = New RelETabella(orel.Relazione)
 
-        riga = New Relazione.RelTabRiga(tab)
-        cella = New Relazione.RelTabCella(riga)
+        riga = New RelTabRiga(tab)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("Caso")
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", Relazione.RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("R;v", Relazione.RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("R;v", RelStileTes.RelPosTesto.Indice)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("q")
-        cella.Inserisci("lim", Relazione.RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("lim", RelStileTes.RelPosTesto.Indice)
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("A")
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.AreaNumeroNoDimensione, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("R", New Relazione.RelStileTes(False, True))
-        cella.Inserisci("d", New Relazione.RelStileTes(Relazione.RelStileTes.RelCarTipo.Normale, Relazione.RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("R", New RelStileTes(False, True))
+        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("E", New Relazione.RelStileTes(False, True))
-        cella.Inserisci("d", New Relazione.RelStileTes(Relazione.RelStileTes.RelCarTipo.Normale, Relazione.RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("E", New RelStileTes(False, True))
+        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("Verifica")
@@ -304,13 +304,13 @@ Partial Public Module GeoFondSup
 
             For j = 0 To dpp(i).Length - 1
 
-                riga = New Relazione.RelTabRiga(tab)
-                cella = New Relazione.RelTabCella(riga)
+                riga = New RelTabRiga(tab)
+                cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0}-{1}", i + 1, j + 1))
 
                 If dpp(i)(j).CalcoloEseguitoCorrettamente = True Then
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' The resistance factor depends on UsaFsFondSup, independently of the soil
                     ' factors shown in the first table.
                     If dc(i).UsaFsFondSup = True Then
@@ -323,10 +323,10 @@ Partial Public Module GeoFondSup
                     ' Only the last assignment reaches the verdict text, so this order must be
                     ' kept.
                     dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresQlim, UMisConvenzioni.Tipologia.Pressione, ot.OpzioniNumero)
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dg)
                     dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresArea, UMisConvenzioni.Tipologia.AreaNumeroNoDimensione, ot.OpzioniNumero)
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dg)
 
                     ' The order setting is changed only while formatting the force and is
@@ -336,37 +336,37 @@ Partial Public Module GeoFondSup
                     ot.OpzioniNumero.OrdinePredefinito = 1
                     dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresNorLim, UMisConvenzioni.Tipologia.Forza, ot.OpzioniNumero)
                     ot.OpzioniNumero.OrdinePredefinito = 0
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dg)
 
                     ot.OpzioniNumero.OrdinePredefinito = 1
                     dm = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresNorApp, UMisConvenzioni.Tipologia.Forza, ot.OpzioniNumero)
                     ot.OpzioniNumero.OrdinePredefinito = 0
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dm)
 
                     'Verifica 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' Pass or fail comes from the VerOk flag, and VerFs is only printed,
                     ' rounded to two decimals. For example, with "500" and "400" and VerFs
                     ' 1.25 the cell reads "SI (500/400 = 1.25 >= 1.0)".
                     If dpp(i)(j).VerOk = True Then
-                        cella.Inserisci(String.Format("SI ({0}/{1} = {2:N2} >= 1.0)", dg, dm, dpp(i)(j).VerFs), New Relazione.RelStileTes(Color.Green))
+                        cella.Inserisci(String.Format("SI ({0}/{1} = {2:N2} >= 1.0)", dg, dm, dpp(i)(j).VerFs), New RelStileTes(Color.Green))
                     Else
-                        cella.Inserisci(String.Format("NON SODDISFATTA ({0:N2} < 1.0)", dpp(i)(j).VerFs), New Relazione.RelStileTes(Color.Red))
+                        cella.Inserisci(String.Format("NON SODDISFATTA ({0:N2} < 1.0)", dpp(i)(j).VerFs), New RelStileTes(Color.Red))
                     End If
 
                 Else
 
                     ' The span of 5 covers gamma R;v, qlim, A, Rd and Ed, so the verdict below
                     ' lands under the Verifica column.
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.IntervalloColonne = 5
                     cella.Inserisci("Calcolo non eseguibile.")
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' A calculation that could not be run is reported as an unmet check.
-                    cella.Inserisci("NON SODDISFATTA", New Relazione.RelStileTes(Color.Red))
+                    cella.Inserisci("NON SODDISFATTA", New RelStileTes(Color.Red))
 
                 End If
 
@@ -389,10 +389,10 @@ Partial Public Module GeoFondSup
         ' This rounding method applies to every number formatted with ot in this routine. The
         ' bearing-capacity routine keeps the default.
         ot.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConvenzionaleElettronica
-        Dim par As Relazione.RelEParagrafo = Nothing
-        Dim tab As Relazione.RelTabella = Nothing
-        Dim riga As Relazione.RelTabRiga = Nothing
-        Dim cella As Relazione.RelTabCella = Nothing
+        Dim par As RelEParagrafo = Nothing
+        Dim tab As RelTabella = Nothing
+        Dim riga As RelTabRiga = Nothing
+        Dim cella As RelTabCella = Nothing
 
         Dim i, j As Integer
         ' As above, only the first Min(dsc.Count, dc.Count) cases are written. An empty list
@@ -411,88 +411,88 @@ Partial Public Module GeoFondSup
         'Creazione dei paragrafi per i risultati
 
         'Capacita' portante
-        par = New Relazione.RelEParagrafo(orel.Relazione)
+        par = New RelEParagrafo(orel.Relazione)
         par.Inserisci("Le seguenti tabelle elencano il valore dell'angolo di resistenza al taglio, ")
         par.Inserisci("della coesione efficace, dell'attrito e dell'aderenza fondazione-terreno, ")
         par.Inserisci("e della resistenza disponibile sul piano di posa e sulle pareti laterali.")
 
-        tab = New Relazione.RelETabella(orel.Relazione)
+        tab = New RelETabella(orel.Relazione)
 
         ' Header cells must match the order of the data cells in the loop below.
-        riga = New Relazione.RelTabRiga(tab)
-        cella = New Relazione.RelTabCella(riga)
+        riga = New RelTabRiga(tab)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("Caso")
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", Relazione.RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
         ' "g" and "j" in the Symbol character set render as gamma and phi.
-        cella.Inserisci("j", Relazione.RelStileTes.RelCarTipo.Simbolo, Relazione.RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("j", RelStileTes.RelCarTipo.Simbolo, RelStileTes.RelPosTesto.Indice)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", Relazione.RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("c'", Relazione.RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("c'", RelStileTes.RelPosTesto.Indice)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("j", Relazione.RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("j", RelStileTes.RelCarTipo.Simbolo)
         cella.Inserisci(" ")
         ' Angles take their unit from the unit system through UMisGrandezza, while pressures
         ' and forces go through the conventions. Data cells in the same column must use the
         ' same source.
         cella.Inserisci(UMisGrandezza.AngoloPiano, orel.UMSistema, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("c' ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         ' "d" in the Symbol character set renders as delta.
-        cella.Inserisci("d", Relazione.RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("d", RelStileTes.RelCarTipo.Simbolo)
         cella.Inserisci(" ")
         cella.Inserisci(UMisGrandezza.AngoloPiano, orel.UMSistema, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("a ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", Relazione.RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("R;h", Relazione.RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("R;h", RelStileTes.RelPosTesto.Indice)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", Relazione.RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("R;e", Relazione.RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("R;e", RelStileTes.RelPosTesto.Indice)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("R", New Relazione.RelStileTes(False, True))
-        cella.Inserisci("h", New Relazione.RelStileTes(Relazione.RelStileTes.RelCarTipo.Normale, Relazione.RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("R", New RelStileTes(False, True))
+        cella.Inserisci("h", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("R", New Relazione.RelStileTes(False, True))
-        cella.Inserisci("e", New Relazione.RelStileTes(Relazione.RelStileTes.RelCarTipo.Normale, Relazione.RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("R", New RelStileTes(False, True))
+        cella.Inserisci("e", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
@@ -500,15 +500,15 @@ Partial Public Module GeoFondSup
 
             For j = 0 To dsc(i).Length - 1
 
-                riga = New Relazione.RelTabRiga(tab)
-                cella = New Relazione.RelTabCella(riga)
+                riga = New RelTabRiga(tab)
+                cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0}-{1}", i + 1, j + 1))
 
                 ' A failed calculation reads no result values and shows one message cell
                 ' instead.
                 If dsc(i)(j).CalcoloEseguitoCorrettamente = True Then
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' Factors on phi and c' are shown only when the case applies soil factors,
                     ' and a dash fills the column otherwise.
                     If dc(i).UsaFsTerreno = True Then
@@ -517,24 +517,24 @@ Partial Public Module GeoFondSup
                         cella.Inserisci(" - ")
                     End If
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     If dc(i).UsaFsTerreno = True Then
                         cella.Inserisci(String.Format("{0:N2}", dc(i).FsTerreno.GammaCoe))
                     Else
                         cella.Inserisci(" - ")
                     End If
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' The angle is formatted with orel.UMSistema to match its header unit.
                     cella.Inserisci(dsc(i)(j).TerFiMedio, UMisGrandezza.AngoloPiano, orel.UMSistema, ot.OpzioniNumero)
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dsc(i)(j).TerCoeMedio, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dsc(i)(j).PpDeltaMedio, UMisGrandezza.AngoloPiano, orel.UMSistema, ot.OpzioniNumero)
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dsc(i)(j).PpAdeMedio, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' Resistance factors on base and sides depend on UsaFsFondSup, separately
                     ' from the soil factors.
                     If dc(i).UsaFsFondSup = True Then
@@ -543,23 +543,23 @@ Partial Public Module GeoFondSup
                         cella.Inserisci(" - ")
                     End If
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     If dc(i).UsaFsFondSup = True Then
                         cella.Inserisci(String.Format("{0:N2}", dc(i).FsFondSup.GammaRe))
                     Else
                         cella.Inserisci(" - ")
                     End If
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' Base and side resistances are listed separately here. The verification
                     ' table shows only their combined limit ScorHlim.
                     cella.Inserisci(dsc(i)(j).ScorHlimb, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniNumero)
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dsc(i)(j).ScorHlimp, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniNumero)
 
                 Else
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' The span of 10 covers every value column after Caso.
                     cella.IntervalloColonne = 10
                     cella.Inserisci("Calcolo non eseguibile.")
@@ -571,34 +571,34 @@ Partial Public Module GeoFondSup
         Next
 
         'Verifica
-        par = New Relazione.RelEParagrafo(orel.Relazione)
+        par = New RelEParagrafo(orel.Relazione)
         par.Inserisci("Segue il confronto fra la resistenza a scorrimento e l'azione applicata.")
 
-        tab = New Relazione.RelETabella(orel.Relazione)
+        tab = New RelETabella(orel.Relazione)
 
-        riga = New Relazione.RelTabRiga(tab)
-        cella = New Relazione.RelTabCella(riga)
+        riga = New RelTabRiga(tab)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("Caso")
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("R", New Relazione.RelStileTes(False, True))
-        cella.Inserisci("d", New Relazione.RelStileTes(Relazione.RelStileTes.RelCarTipo.Normale, Relazione.RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("R", New RelStileTes(False, True))
+        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("E", New Relazione.RelStileTes(False, True))
-        cella.Inserisci("d", New Relazione.RelStileTes(Relazione.RelStileTes.RelCarTipo.Normale, Relazione.RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("E", New RelStileTes(False, True))
+        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
-        cella = New Relazione.RelTabCella(riga)
+        cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("Verifica")
@@ -607,8 +607,8 @@ Partial Public Module GeoFondSup
 
             For j = 0 To dsc(i).Length - 1
 
-                riga = New Relazione.RelTabRiga(tab)
-                cella = New Relazione.RelTabCella(riga)
+                riga = New RelTabRiga(tab)
+                cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0}-{1}", i + 1, j + 1))
 
                 If dsc(i)(j).CalcoloEseguitoCorrettamente = True Then
@@ -619,35 +619,35 @@ Partial Public Module GeoFondSup
                     ' dg now holds the text of the limit force that the verdict quotes next.
                     dg = orel.UMConvenzioni.TestoNumero(dsc(i)(j).ScorHlim, UMisConvenzioni.Tipologia.Forza, ot.OpzioniNumero)
                     ot.OpzioniNumero.OrdinePredefinito = 0
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dg)
 
                     ot.OpzioniNumero.OrdinePredefinito = 1
                     dm = orel.UMConvenzioni.TestoNumero(dsc(i)(j).ScorHapp, UMisConvenzioni.Tipologia.Forza, ot.OpzioniNumero)
                     ot.OpzioniNumero.OrdinePredefinito = 0
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     cella.Inserisci(dm)
 
                     'Verifica 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' The verdict follows VerOk, and VerFs is printed with two decimals only.
                     ' A flag that disagrees with VerFs would still be printed as given.
                     If dsc(i)(j).VerOk = True Then
-                        cella.Inserisci(String.Format("SI ({0}/{1} = {2:N2} >= 1.0)", dg, dm, dsc(i)(j).VerFs), New Relazione.RelStileTes(Color.Green))
+                        cella.Inserisci(String.Format("SI ({0}/{1} = {2:N2} >= 1.0)", dg, dm, dsc(i)(j).VerFs), New RelStileTes(Color.Green))
                     Else
-                        cella.Inserisci(String.Format("NON SODDISFATTA ({0:N2} < 1.0)", dsc(i)(j).VerFs), New Relazione.RelStileTes(Color.Red))
+                        cella.Inserisci(String.Format("NON SODDISFATTA ({0:N2} < 1.0)", dsc(i)(j).VerFs), New RelStileTes(Color.Red))
                     End If
 
                 Else
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' The span of 2 covers Rd and Ed, so the verdict lands under Verifica.
                     cella.IntervalloColonne = 2
                     cella.Inserisci("Calcolo non eseguibile.")
 
-                    cella = New Relazione.RelTabCella(riga)
+                    cella = New RelTabCella(riga)
                     ' A calculation that could not be run counts as an unmet check.
-                    cella.Inserisci("NON SODDISFATTA", New Relazione.RelStileTes(Color.Red))
+                    cella.Inserisci("NON SODDISFATTA", New RelStileTes(Color.Red))
 
                 End If
 

@@ -1346,7 +1346,7 @@ Public Module GeoPalo
 #Region "Metodi"
 #Region "Controllo"
     ''' <summary>Controllo dei valori e del progetto, notifica del numero di errori.</summary>
-    Public Function Controlla() As Integer
+    Public Function Controlla() As Integer Implements IErrAutoDiagnosi.Controlla
       ' This returns only the number of errors found by this check.
       Dim aee As New ErrAscoltaEccezione(Nothing, False)
       Return Controlla(aee)
@@ -1613,7 +1613,7 @@ Public Module GeoPalo
 #Region "Metodi"
 #Region "Controllo"
     ''' <summary>Controllo dei valori e del progetto, notifica del numero di errori.</summary>
-    Public Function Controlla() As Integer
+    Public Function Controlla() As Integer Implements IErrAutoDiagnosi.Controlla
       Dim aee As New ErrAscoltaEccezione(Nothing, False)
       Return Controlla(aee)
     End Function

@@ -743,7 +743,7 @@ Public MustInherit Class GeoPaloMetRa
 
     Public MustOverride Overloads Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
 
-    Public Overloads Function Controlla() As Integer
+    Public Overloads Function Controlla() As Integer Implements IErrAutoDiagnosi.Controlla
 
         ' Runs the check with an ErrAscoltaEccezione built here, for callers that have no
         ' listener of their own.

@@ -244,7 +244,7 @@ Public NotInheritable Class GeoPaloInsMetTr
 
   Public Function CalcolaTr(ByVal dp As GeoDatiPalo, ByVal ist As Integer, _
                             ByVal osic As GeoPalo.OpzCalcolo, ByVal orel As GeoPalo.OpzRelazione, _
-                            ByVal eer As Utili.IErrAscoltatoreEsteso) As Boolean
+                            ByVal eer As IErrAscoltatoreEsteso) As Boolean
     Dim mt() As MCalPaloTr
 
     'Elenco metodi attivi e validi.
@@ -950,7 +950,7 @@ Public NotInheritable Class GeoPaloInsMetTr
   ''' Returns only the errors added during this call, by taking the difference from the count at the
   ''' start. Only active methods are checked.
   ''' </summary>
-  Public Function Controlla(ByVal aee As Utili.IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
+  Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
     Dim nerr As Integer
     Dim mc() As MCalPaloTr
     Dim md As GeoPaloMetTr

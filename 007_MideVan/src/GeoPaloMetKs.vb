@@ -49,8 +49,8 @@ Public MustInherit Class GeoPaloMetKs
         ByVal ist As Integer, _
         ByVal liv As Util.Scala5Valori)
 
-    Public MustOverride Function Nome(ByVal ns As Boolean) As String Implements IG.IErrAutoDiagnosi.Nome
-    Public MustOverride Function Descrizione(ByVal ino As Boolean) As String Implements IG.IErrAutoDiagnosi.Descrizione
+    Public MustOverride Function Nome(ByVal ns As Boolean) As String
+    Public MustOverride Function Descrizione(ByVal ino As Boolean) As String
 
 #End Region
 

@@ -905,7 +905,7 @@ Public MustInherit Class GeoPaloMetQb
     Return True
   End Function
 
-  Public Function Controlla() As Integer
+  Public Function Controlla() As Integer Implements IErrAutoDiagnosi.Controlla
     Dim aa As New ErrAscoltaEccezione(Nothing, False)
     Return Controlla(aa)
   End Function

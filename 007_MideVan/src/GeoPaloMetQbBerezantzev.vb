@@ -42,9 +42,9 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
         par.Inserisci("Berezantzev (1965,1970) propone un metodo di calcolo semiempirico per pali trivellati, " & _
                       "basato su un fattore adimensionale di capacità portante M, funzione " & _
                       "dell'angolo di resistenza al taglio ")
-        par.Inserisci("j", Utile.RelStileTes.RelCarTipo.Corsivo)
+        par.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
         par.Inserisci("', e sulla tensione verticale efficace ")
-        par.Inserisci("s", Utile.RelStileTes.RelCarTipo.Corsivo)
+        par.Inserisci("s", RelStileTes.RelCarTipo.Corsivo)
         par.Inserisci("'")
         par.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
         par.Inserisci(" agente alla profondità critica z")
@@ -57,7 +57,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
 
         par.Inserisci("Il valore di M e della profondità critica viene ricavato dalla " & _
                       "seguente tabella, con interpolazione lineare, utilizzando il valore di ")
-        par.Inserisci("j", Utile.RelStileTes.RelCarTipo.Corsivo)
+        par.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
         par.Inserisci("' del terreno.")
 
         Dim tab As RelETabella = RelTabella()
@@ -71,7 +71,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
     ''' subscripts and italics need a separate RelTesto each.
     ''' </summary>
     Private Shared Sub RelFormula(ByVal rl As IRelInsElementi)
-        Dim par As New Utile.RelEParagrafo
+        Dim par As New RelEParagrafo
         Dim tes As RelTesto
 
 
@@ -634,7 +634,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
             par.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
             par.Inserisci(", vengono ricavati dalla tabella di " & _
                     "Berezantzev, con interpolazione lineare, utilizzando il valore di ")
-            par.Inserisci("j", Utile.RelStileTes.RelCarTipo.Corsivo)
+            par.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
             par.Inserisci("'")
             ' d when the corrected angle was used, k otherwise. This must match the choice
             ' made in the calculation loop.
@@ -666,7 +666,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 par.Inserisci("z")
                 par.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
                 par.Inserisci(", quindi ")
-                par.Inserisci("s", Utile.RelStileTes.RelCarTipo.Corsivo)
+                par.Inserisci("s", RelStileTes.RelCarTipo.Corsivo)
                 par.Inserisci("'")
                 par.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
                 par.Inserisci(" = ")
@@ -692,7 +692,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("j", Utile.RelStileTes.RelCarTipo.Corsivo)
+                cel.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
                 cel.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
                     cel.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
@@ -716,7 +716,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("s", Utile.RelStileTes.RelCarTipo.Corsivo)
+                cel.Inserisci("s", RelStileTes.RelCarTipo.Corsivo)
                 cel.Inserisci("'")
                 cel.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
                 cel.Inserisci(UMisConvenzioni.Tipologia.Carico, orel.UMConvenzioni, tau.OpzioniSimbolo)
@@ -954,7 +954,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
             par.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
             par.Inserisci(", vengono ricavati dalla tabella di " & _
                     "Berezantzev, con interpolazione lineare, utilizzando il valore di ")
-            par.Inserisci("j", Utile.RelStileTes.RelCarTipo.Corsivo)
+            par.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
 
             par.Inserisci("'")
             ' d or k follows UsaFsTerreno, as in the calculation loop.
@@ -986,7 +986,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 par.Inserisci("z")
                 par.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
                 par.Inserisci(", quindi ")
-                par.Inserisci("s", Utile.RelStileTes.RelCarTipo.Corsivo)
+                par.Inserisci("s", RelStileTes.RelCarTipo.Corsivo)
                 par.Inserisci("'")
                 par.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
                 par.Inserisci(" = ")
@@ -1010,7 +1010,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("j", Utile.RelStileTes.RelCarTipo.Corsivo)
+                cel.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
                 cel.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
                     cel.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
@@ -1034,7 +1034,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("s", Utile.RelStileTes.RelCarTipo.Corsivo)
+                cel.Inserisci("s", RelStileTes.RelCarTipo.Corsivo)
                 cel.Inserisci("'")
                 cel.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
                 cel.Inserisci(UMisConvenzioni.Tipologia.Carico, orel.UMConvenzioni, tau.OpzioniSimbolo)

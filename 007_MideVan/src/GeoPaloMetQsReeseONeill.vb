@@ -164,7 +164,7 @@ Public NotInheritable Class GeoPaloMetQsReeseONeill
     MyBase.New(m)
   End Sub
 
-  Protected Overrides Function CalcolaFs(ByVal dp As GeoDatiPalo, ByVal ida As Integer, ByVal iqc As Integer, ByVal fsic As GeoPalo.OpzCalcolo, ByVal rel As GeoPalo.OpzRelazione, ByVal eer As Errori.IErrAscoltatoreEsteso) As Boolean
+  Protected Overrides Function CalcolaFs(ByVal dp As GeoDatiPalo, ByVal ida As Integer, ByVal iqc As Integer, ByVal fsic As GeoPalo.OpzCalcolo, ByVal rel As GeoPalo.OpzRelazione, ByVal eer As IErrAscoltatoreEsteso) As Boolean
 
     ' Azzera eventuali Qs precedenti calcolati
     If dp.QcStratoInd(iqc) >= 0 Then
@@ -233,7 +233,7 @@ Public NotInheritable Class GeoPaloMetQsReeseONeill
 
   End Function
 
-  Public Overrides Function CalcolaQs(ByVal dp As GeoDatiPalo, ByVal ist As Integer, ByVal fsic As GeoPalo.OpzCalcolo, ByVal orel As GeoPalo.OpzRelazione, ByVal eer As Errori.IErrAscoltatoreEsteso) As Boolean
+  Public Overrides Function CalcolaQs(ByVal dp As GeoDatiPalo, ByVal ist As Integer, ByVal fsic As GeoPalo.OpzCalcolo, ByVal orel As GeoPalo.OpzRelazione, ByVal eer As IErrAscoltatoreEsteso) As Boolean
     ' primo calcolo e verifica singoli fs
     Dim iray As Integer = CalcolaQsConSommaFs1(dp, ist, Geo.MCalPaloQs.ReeseONeill, 0, fsic, orel, eer)
     ' A negative index means the first step failed. The three steps must run in this order
@@ -300,7 +300,7 @@ Public NotInheritable Class GeoPaloMetQsReeseONeill
     End If
   End Function
 
-  Public Overrides Function Controlla(ByVal aee As Errori.IErrAscoltatoreEsteso) As Integer
+  Public Overrides Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer
     Return 0
   End Function
 

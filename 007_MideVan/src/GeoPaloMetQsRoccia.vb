@@ -526,8 +526,8 @@ Public NotInheritable Class GeoPaloMetQsRoccia
     ''' <remarks></remarks>
     Private Function CalcolaFsNor(dp As GeoDatiPalo, _
                              ida As Integer, iqc As Integer, _
-                             fsic As OpzCalcolo, _
-                             rel As OpzRelazione, eer As IErrAscoltatoreEsteso) As Boolean
+                             fsic As GeoPalo.OpzCalcolo, _
+                             rel As GeoPalo.OpzRelazione, eer As IErrAscoltatoreEsteso) As Boolean
         ' The array holds CuNumero values, since the upper bound is CuNumero - 1. With CuNumero =
         ' 0 it is empty, nothing is stored, and the report takes the multi-value branch with an
         ' empty list. dp.QcStrato(iqc).Qu must hold at least CuNumero entries.
@@ -635,8 +635,8 @@ Public NotInheritable Class GeoPaloMetQsRoccia
     ''' <remarks></remarks>
     Private Function CalcolaFsFra(dp As GeoDatiPalo, _
                              ida As Integer, iqc As Integer, _
-                             fsic As OpzCalcolo, _
-                             rel As OpzRelazione, eer As IErrAscoltatoreEsteso) As Boolean
+                             fsic As GeoPalo.OpzCalcolo, _
+                             rel As GeoPalo.OpzRelazione, eer As IErrAscoltatoreEsteso) As Boolean
         Dim max As Double
         Dim fs As Double, fst As Double
         Dim cfs As Double = 0
@@ -681,8 +681,8 @@ Public NotInheritable Class GeoPaloMetQsRoccia
     ''' <remarks></remarks>
     Protected Overrides Function CalcolaFs(dp As GeoDatiPalo, _
                              ida As Integer, iqc As Integer, _
-                             fsic As OpzCalcolo, _
-                             rel As OpzRelazione, eer As IErrAscoltatoreEsteso) As Boolean
+                             fsic As GeoPalo.OpzCalcolo, _
+                             rel As GeoPalo.OpzRelazione, eer As IErrAscoltatoreEsteso) As Boolean
         'Inizializza a zero
         If dp.QcStratoInd(iqc) >= 0 Then
             ' Every entry is cleared before any check. The early returns below (missing data,
@@ -738,7 +738,7 @@ Public NotInheritable Class GeoPaloMetQsRoccia
     ''' <param name="eer">Interfaccia per la segnalazione degli errori</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overrides Function CalcolaQs(ByVal dp As GeoPalo.GeoDatiPalo, _
+    Public Overrides Function CalcolaQs(ByVal dp As GeoDatiPalo, _
                                         ByVal ist As Integer, _
                                         fsic As GeoPalo.OpzCalcolo, _
                                         ByVal orel As GeoPalo.OpzRelazione, _
@@ -774,7 +774,7 @@ Public NotInheritable Class GeoPaloMetQsRoccia
     ''' <param name="rl">Aggancio alla relazione da compilare, null se non richiesta.</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overrides Function Indicato(ByVal dp As GeoPalo.GeoDatiPalo, _
+    Public Overrides Function Indicato(ByVal dp As GeoDatiPalo, _
                                        ByVal ist As Integer, _
                                        ByVal cdd As Boolean, _
                                        ByVal rl As IRelInsElementi) As Geo.MCalIndicazione
@@ -806,7 +806,7 @@ Public NotInheritable Class GeoPaloMetQsRoccia
     ''' Imposta valori razionali per il metodo di call back
     ''' </summary>
     ''' <remarks></remarks>
-    Public Overrides Sub Imposta(ByVal dp As GeoPalo.GeoDatiPalo, _
+    Public Overrides Sub Imposta(ByVal dp As GeoDatiPalo, _
                                  ByVal ist As Integer, _
                                  ByVal liv As Util.Scala5Valori)
         m_rfq = 0.05

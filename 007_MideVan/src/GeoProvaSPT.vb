@@ -215,13 +215,13 @@ Public NotInheritable Class GeoProvaSPT
     ''' <summary>
     ''' Controlla i dati (del DB)
     ''' </summary>
-    Public Function Controlla() As Integer
+    Public Function Controlla() As Integer Implements IErrAutoDiagnosi.Controlla
         Return Controlla(New ErrAscoltaEccezione)
     End Function
     ''' <summary>
     ''' Le vere funzioni di polling...
     ''' </summary>
-    Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer
+    Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
         Dim ierr As Integer = aee.NumeroErrori
         For i As Integer = 0 To m_z.Numero - 1
             ' Quotas must strictly decrease, so equal neighbours are reported as well. The last

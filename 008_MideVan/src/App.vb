@@ -1156,6 +1156,13 @@ Public Module App
 #Region "Funzioni di ausilio per salvare e leggere i parametri"
 
     ''' <summary>
+    ''' Genera i parametri predefiniti della categoria indicata; i programmi ne passano una
+    ''' funzione a EstDatiProgramma, che la usa per rigenerare o completare i parametri salvati.
+    ''' </summary>
+    ''' <param name="nomcat">Nome della categoria dei parametri.</param>
+    Public Delegate Function GeneraParametriDefault(ByVal nomcat As String) As PrmParametri
+
+    ''' <summary>
     ''' Salva un insieme di parametri su disco.
     ''' </summary>
     ''' <param name="fn">Nome del file.</param>

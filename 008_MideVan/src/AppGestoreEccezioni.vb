@@ -197,7 +197,7 @@ Public Class AppGestoreEccezioni
     Dim ef As New FrmSegnalazioneErrori
     ef.ErrGestoreEccezioni = Me
     ' On Cancel nothing is sent, and m_info_ecc keeps the report.
-    If ef.ShowDialog = DialogResult.Cancel Then
+    If ef.ShowDialog = System.Windows.Forms.DialogResult.Cancel Then
       Return
     End If
     ' Each destination catches its own failure and returns False, so one failure does not stop the

@@ -901,6 +901,8 @@ Public Interface ICadDisegno
 
     Function LunghezzaFoglioDaStile(ByVal ls As Double, ByVal ds As Cad.DimensioniStile) As Double
 
+    ReadOnly Property Stili() As ICadStili
+
 End Interface
 
 Public Interface ICadDxf

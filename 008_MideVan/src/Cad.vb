@@ -228,6 +228,19 @@ Partial Public Module Cad
             ' ListRecords.
             m_g.EnumerateMetafile(m_mf, p, New Drawing.Graphics.EnumerateMetafileProc(AddressOf ListRecords))
         End Sub
+        ''' <summary>
+        ''' Riproduce ciascun record del metafile sulla Graphics di destinazione.
+        ''' </summary>
+        Private Function ListRecords(ByVal recordType As Drawing.Imaging.EmfPlusRecordType, ByVal flags As Integer, ByVal dataSize As Integer,
+                                     ByVal data As IntPtr, ByVal callbackData As Drawing.Imaging.PlayRecordCallback) As Boolean
+            Dim dati() As Byte = Nothing
+            If data <> IntPtr.Zero AndAlso dataSize > 0 Then
+                dati = New Byte(dataSize - 1) {}
+                Runtime.InteropServices.Marshal.Copy(data, dati, 0, dataSize)
+            End If
+            m_mf.PlayRecord(recordType, flags, dataSize, dati)
+            Return True
+        End Function
     End Class
 
 #Region "Enums"
@@ -242,6 +255,7 @@ Partial Public Module Cad
         DisattivaPuntiControllo = 1
         DisattivaPuntoTraslazione = 2
         DisattivaPuntoRotazione = 4
+        Visualizza = 8
     End Enum
 
     ''' <summary>
@@ -887,7 +901,7 @@ Partial Public Module Cad
     Public Sub EsportaDxf(ByVal fn As String, ByVal dis As CadDisegno, ByVal opz As OpzEsportaDxf)
         Dim sw As IO.StreamWriter = Nothing
         Try
-            sw = New IO.StreamWriter(fn, False, Text.Encoding.Default)
+            sw = New IO.StreamWriter(fn, False, System.Text.Encoding.Default)
             Dim dxs As New DXFScrittoreCad(sw, False)
             dis.EleEsporta(dxs, opz)
             sw.Close()
@@ -2087,6 +2101,79 @@ Partial Public Module Cad
         dis.Linea(pen, p0.x, p0.y, p1.x, p1.y)
         pen.Dispose()
 
+    End Sub
+    Public Sub DisegnaPolilinea(ByVal dis As WGdiDisegnatore, ByVal pol As G2dPolilinea, ByVal tr_rf As G2dTrasf,
+                                ByVal tr_fd As G2dTrasf, ByVal col As Color, ByVal csttr As CadStileTratto, ByVal opzd As OpzDisegno)
+        If Not csttr.Visibile OrElse pol Is Nothing OrElse pol.NumVertici < 2 Then Exit Sub
+        Dim pts(pol.NumVertici - 1) As Drawing.PointF
+        For i As Integer = 0 To pol.NumVertici - 1
+            Dim p As G2dPunto = tr_fd.Trasforma(tr_rf.Trasforma(pol(i)))
+            pts(i) = New Drawing.PointF(CSng(p.x), CSng(p.y))
+        Next
+        Dim lim As G2dRett = pol.Limiti
+        lim.Trasforma(tr_rf, tr_fd)
+        Dim pen As Drawing.Pen = CreaPenDati(csttr.Tratto, csttr.UsaRiempimento, csttr.Riempimento, col, dis, csttr.DimensioniStile, tr_rf, tr_fd, lim, opzd)
+        dis.Polilinea(pen, pts)
+        pen.Dispose()
+    End Sub
+    Public Sub DisegnaPoligono(ByVal dis As WGdiDisegnatore, ByVal pol As G2dPoligono, ByVal tr_rf As G2dTrasf,
+                               ByVal tr_fd As G2dTrasf, ByVal col As Color, ByVal csttr As CadStileTratto, ByVal cstre As CadStileRetino, ByVal opzd As OpzDisegno)
+        If pol Is Nothing OrElse pol.NumVertici < 2 Then Exit Sub
+        Dim pts(pol.NumVertici - 1) As Drawing.PointF
+        For i As Integer = 0 To pol.NumVertici - 1
+            Dim p As G2dPunto = tr_fd.Trasforma(tr_rf.Trasforma(pol(i)))
+            pts(i) = New Drawing.PointF(CSng(p.x), CSng(p.y))
+        Next
+        Dim lim As G2dRett = pol.Limiti
+        lim.Trasforma(tr_rf, tr_fd)
+        ' The fill is drawn before the outline so the outline stays on top.
+        If cstre.Visibile Then
+            Dim brs As Drawing.Brush = CreaBrushDati(cstre.Riempimento, cstre.UsaRiempimento, False, col, dis, tr_fd, lim, opzd)
+            dis.PoligonoPieno(brs, pts)
+            brs.Dispose()
+        End If
+        If csttr.Visibile Then
+            Dim pen As Drawing.Pen = CreaPenDati(csttr.Tratto, csttr.UsaRiempimento, csttr.Riempimento, col, dis, csttr.DimensioniStile, tr_rf, tr_fd, lim, opzd)
+            dis.PoligonoBordo(pen, pts)
+            pen.Dispose()
+        End If
+    End Sub
+    ''' <summary>
+    ''' Disegna nel pixel p di g il simbolo di lato d del tipo di punto trappola tt: quadrato per
+    ''' i nodi, triangolo per i punti medi, croce per le intersezioni, angolo retto per le
+    ''' perpendicolari, clessidra per i punti vicini, piu' per la griglia, cerchio per gli altri.
+    ''' </summary>
+    Public Sub DisegnaPuntoPix(ByVal g As Drawing.Graphics, ByVal p As Drawing.Point, ByVal d As Integer, ByVal tt As CadTipoTrappola, ByVal col As Color)
+        Dim h As Integer = Math.Max(1, d \ 2)
+        Dim opu As Drawing.GraphicsUnit = g.PageUnit
+        Dim ops As Single = g.PageScale
+        g.PageUnit = Drawing.GraphicsUnit.Pixel
+        g.PageScale = 1
+        Using pn As New Drawing.Pen(col, 1.0F)
+            Select Case tt
+                Case CadTipoTrappola.EleNodi, CadTipoTrappola.CosNodi
+                    g.DrawRectangle(pn, p.X - h, p.Y - h, 2 * h, 2 * h)
+                Case CadTipoTrappola.ElePuntiMedi
+                    g.DrawPolygon(pn, New Drawing.Point() {New Drawing.Point(p.X - h, p.Y + h), New Drawing.Point(p.X + h, p.Y + h), New Drawing.Point(p.X, p.Y - h)})
+                Case CadTipoTrappola.EleIntersezione, CadTipoTrappola.CosIntersezione, CadTipoTrappola.ProIntersezione,
+                     CadTipoTrappola.GrigliaIntEle, CadTipoTrappola.GrigliaIntCos, CadTipoTrappola.GrigliaIntPro,
+                     CadTipoTrappola.OrtogonaleIntEle, CadTipoTrappola.OrtogonaleIntGri
+                    g.DrawLine(pn, p.X - h, p.Y - h, p.X + h, p.Y + h)
+                    g.DrawLine(pn, p.X - h, p.Y + h, p.X + h, p.Y - h)
+                Case CadTipoTrappola.ElePerpendicolare, CadTipoTrappola.CosPerpendicolare, CadTipoTrappola.ProPerpendicolare
+                    g.DrawLines(pn, New Drawing.Point() {New Drawing.Point(p.X - h, p.Y - h), New Drawing.Point(p.X - h, p.Y + h), New Drawing.Point(p.X + h, p.Y + h)})
+                    g.DrawLines(pn, New Drawing.Point() {New Drawing.Point(p.X - h, p.Y), New Drawing.Point(p.X, p.Y), New Drawing.Point(p.X, p.Y + h)})
+                Case CadTipoTrappola.EleVicino, CadTipoTrappola.CosVicino
+                    g.DrawPolygon(pn, New Drawing.Point() {New Drawing.Point(p.X - h, p.Y - h), New Drawing.Point(p.X + h, p.Y - h), New Drawing.Point(p.X - h, p.Y + h), New Drawing.Point(p.X + h, p.Y + h)})
+                Case CadTipoTrappola.Griglia
+                    g.DrawLine(pn, p.X - h, p.Y, p.X + h, p.Y)
+                    g.DrawLine(pn, p.X, p.Y - h, p.X, p.Y + h)
+                Case Else
+                    g.DrawEllipse(pn, p.X - h, p.Y - h, 2 * h, 2 * h)
+            End Select
+        End Using
+        g.PageUnit = opu
+        g.PageScale = ops
     End Sub
     Public Sub DisegnaRetta(ByVal dis As WGdiDisegnatore, ByVal ret As G2dRetta, ByVal tr_rf As G2dTrasf, _
                             ByVal tr_fd As G2dTrasf, ByVal col As Color, ByVal csttr As CadStileTratto, ByVal opzd As OpzDisegno)

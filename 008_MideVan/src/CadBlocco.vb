@@ -11,7 +11,7 @@ Public NotInheritable Class CadBlocco
     Sub New()
         ' A default block is black, centred and has no options. Its style indices start at 0
         ' from the field initialisers, not at -1.
-        Me.New(Color.Black, G2d.Allineamento.Centrato, Cad.BlcOpzioni.Nessuna)
+        Me.New(Color.Black, G2d.Allineamento.Centrato, Cad.BlcOpzioni.Nessuno)
     End Sub
 
 
@@ -168,7 +168,7 @@ Public NotInheritable Class CadBlocco
         Get
             ' The display name is read from the resources, with "Blocco" as the fallback when
             ' the key is missing.
-            Return Win.Risorse.GetString("CadBlocco_Nome", "Blocco")
+            Return "Blocco"
         End Get
     End Property
 
@@ -978,7 +978,7 @@ Public NotInheritable Class CadBlocco
     ''' The element is added as given, so its style indices and colour are not replaced by the
     ''' block defaults.
     ''' </summary>
-    Public Sub AggiungiElemento(ByVal ele As MideVan.CadElemento)
+    Public Sub AggiungiElemento(ByVal ele As MideVan.CadElemento) Implements ICadBlocco.AggiungiElemento
         m_el.Aggiungi(ele)
     End Sub
 

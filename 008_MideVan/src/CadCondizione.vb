@@ -51,6 +51,13 @@ Friend NotInheritable Class CadCondInRettangoloFoglio : Implements ICadCondizion
         Return rel
     End Function
     ''' <summary>Costruttore</summary>
+    ''' <summary>
+    ''' Rettangolo di vertici opposti p0 e p1 (in qualunque ordine).
+    ''' </summary>
+    Public Sub New(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal sel_int As Boolean, ByVal dis As WGdiDisegnatore, ByVal tr_rf As G2dTrasf, ByVal ist As CadInsStili)
+        Me.New(New G2dRett(New G2dPunto() {p0, p1}), sel_int, dis, tr_rf, ist)
+    End Sub
+
     Public Sub New(ByVal r As G2dRett, _
                    ByVal sel_int As Boolean, _
                    ByVal dis As WGdiDisegnatore, _

@@ -84,6 +84,30 @@ Public NotInheritable Class CadCosTrappola
     End Property
 
     ''' <summary>
+    ''' Segmento, retta, raggio e polilinea di indice i delle rispettive liste
+    ''' </summary>
+    Default Public ReadOnly Property CosSegmento(ByVal i As Integer) As G2dSegmento
+        Get
+            Return m_se(i)
+        End Get
+    End Property
+    Public ReadOnly Property CosRetta(ByVal i As Integer) As G2dRetta
+        Get
+            Return m_re(i)
+        End Get
+    End Property
+    Public ReadOnly Property CosRaggio(ByVal i As Integer) As G2dRaggio
+        Get
+            Return m_ra(i)
+        End Get
+    End Property
+    Public ReadOnly Property CosPolilinea(ByVal i As Integer) As G2dPolilinea
+        Get
+            Return m_pl(i)
+        End Get
+    End Property
+
+    ''' <summary>
     ''' Svuota
     ''' </summary>
     Public Sub Svuota()

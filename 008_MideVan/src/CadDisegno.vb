@@ -234,7 +234,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
     ''' <summary>
     ''' Restituisce la tabella degli stili.
     ''' </summary>
-    Public ReadOnly Property Stili As ICadStili
+    Public ReadOnly Property Stili As ICadStili Implements ICadDisegno.Stili
         Get
             Return m_ts
         End Get
@@ -764,8 +764,8 @@ Imports System.Runtime.Serialization.Formatters.Soap
         si = String.Empty
         ' Only the first element found is reported, even when several lie within df.
         If riv.Numero > 0 Then
-            sn = riv.Item(0).Nome
-            si = riv.Item(0).InfoStringa
+            sn = riv.Elemento(0).Nome
+            si = riv.Elemento(0).InfoStringa
         End If
 
     End Sub 'RicercaInfoDaPunto 1
@@ -794,11 +794,11 @@ Imports System.Runtime.Serialization.Formatters.Soap
         sn = String.Empty
         si = String.Empty
         If riv.Numero > 0 Then
-            sn = riv.Item(0).Nome
-            si = riv.Item(0).InfoStringa
+            sn = riv.Elemento(0).Nome
+            si = riv.Elemento(0).InfoStringa
             ' sp is written only when an element is found. Otherwise it keeps whatever the caller
             ' passed, while sn and si are always cleared first.
-            sp = riv.Item(0).InfoStringaPunto(p0f, dis, m_tr_rf, m_ts)
+            sp = riv.Elemento(0).InfoStringaPunto(p0f, dis, m_tr_rf, m_ts)
         End If
         ' pif always receives p0f as passed, whether or not an element was found.
         pif = p0f
@@ -826,8 +826,8 @@ Imports System.Runtime.Serialization.Formatters.Soap
         oc = Nothing
         ' Only the first element found is reported. oc stays Nothing when nothing lies within df.
         If riv.Numero > 0 Then
-            sn = riv.Item(0).Nome
-            oc = riv.Item(0).InfoDato
+            sn = riv.Elemento(0).Nome
+            oc = riv.Elemento(0).InfoDato
         End If
 
     End Sub 'RicercaInfoDaPunto 3
@@ -854,11 +854,11 @@ Imports System.Runtime.Serialization.Formatters.Soap
         sn = String.Empty
         oc = Nothing
         If riv.Numero > 0 Then
-            sn = riv.Item(0).Nome
-            oc = riv.Item(0).InfoDato
+            sn = riv.Elemento(0).Nome
+            oc = riv.Elemento(0).InfoDato
             ' op is written only when an element is found. Otherwise it keeps the caller's value,
             ' while sn and oc are always cleared first.
-            op = riv.Item(0).InfoDatoPunto(p0f, dis, m_tr_rf, m_ts)
+            op = riv.Elemento(0).InfoDatoPunto(p0f, dis, m_tr_rf, m_ts)
         End If
         ' pif always receives p0f as passed, whether or not an element was found.
         pif = p0f
@@ -899,17 +899,17 @@ Imports System.Runtime.Serialization.Formatters.Soap
                 'Posizione geometrica.
                 pif = p0f
                 ' pif is reset to p0f before each call so both calls start from the search point.
-                odat = riv.Item(iel).InfoDatoPunto(pif, dis, m_tr_rf, m_ts)
+                odat = riv.Elemento(iel).InfoDatoPunto(pif, dis, m_tr_rf, m_ts)
 
                 'Informazione di posizione.
                 pif = p0f
                 ' The value pif holds after this call is the one stored in the result.
-                info = riv.Item(iel).InfoStringaPunto(pif, dis, m_tr_rf, m_ts)
+                info = riv.Elemento(iel).InfoStringaPunto(pif, dis, m_tr_rf, m_ts)
 
                 'Riempie l'Output
                 ris(iel) = New _
-                    Cad.InfoElemento(riv.Item(iel).Nome, riv.Item(iel).InfoStringa, _
-                                     riv.Item(iel).InfoDato, info, odat, pif)
+                    Cad.InfoElemento(riv.Elemento(iel).Nome, riv.Elemento(iel).InfoStringa, _
+                                     riv.Elemento(iel).InfoDato, info, odat, pif)
 
             Next 'next 
         Else 'no info sulla posizione rispetto a un punto
@@ -917,7 +917,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
 
                 'Riempie l'Output
                 ris(iel) = New _
-                    Cad.InfoElemento(riv.Item(iel).Nome, riv.Item(iel).InfoStringa, riv.Item(iel).InfoDato)
+                    Cad.InfoElemento(riv.Elemento(iel).Nome, riv.Elemento(iel).InfoStringa, riv.Elemento(iel).InfoDato)
                 'Assegna il punto nella posizione di ricerca
                 ris(iel).InfoPunto = p0f
 

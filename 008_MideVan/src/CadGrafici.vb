@@ -613,6 +613,13 @@ End Class
         Me.New(Nothing, col, liv)
     End Sub
 
+    ''' <summary>
+    ''' Scala vuota (nessun colore e nessun livello) dello stile srif.
+    ''' </summary>
+    Friend Sub New(ByVal srif As CadStile)
+        Me.New(srif, New Color() {}, New Single() {})
+    End Sub
+
     Private Sub New(ByVal info As SerializationInfo, ByVal context As StreamingContext)
         m_srif = Nothing
         m_col = CType(info.GetValue("Colori", GetType(Color())), Color())

@@ -29,10 +29,10 @@ Friend NotInheritable Class CadInsElementi : Inherits SDaInsVettore(Of CadElemen
    ''' <returns>Elemento richiesto</returns>
    Default Friend Shadows Property Elemento(ByVal i As Integer) As CadElemento
       Get
-         Return MyBase.Item(i)
+         Return MyBase.Valore(i)
       End Get
       Set(ByVal value As CadElemento)
-         MyBase.Item(i) = value
+         MyBase.Valore(i) = value
       End Set
    End Property
 

@@ -68,7 +68,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   End Sub
 
   'Numero dei livelli della lista
-  Friend ReadOnly Property Numero() As Integer
+  Friend ReadOnly Property Numero() As Integer Implements ICadLivelli.Numero
     Get
       Return m_il.Count
     End Get
@@ -108,14 +108,14 @@ Partial Friend NotInheritable Class CadInsLivelli
   End Property
 
   'Nome del livello attivo
-  Friend ReadOnly Property LivAttNome() As String
+  Friend ReadOnly Property LivAttNome() As String Implements ICadLivelli.LivAttNome
     Get
       Return m_livatt.Nome
     End Get
   End Property
 
   'Indice del livello attivo
-  Friend ReadOnly Property LivAttIndice() As Integer
+  Friend ReadOnly Property LivAttIndice() As Integer Implements ICadLivelli.LivAttIndice
     Get
       ' Returns -1 if the active layer is no longer in the list.
       Return LivIndiceDi(m_livatt.Nome)
@@ -1672,6 +1672,28 @@ Partial Friend NotInheritable Class CadInsLivelli
 #End Region
 
 #Region "ELIMINA LIVELLO"
+
+  'Elimina il livello di indice specificato
+  Friend Sub Elimina(ByVal i As Integer) Implements ICadLivelli.Elimina
+    ' The list never stays empty: removing the only layer resets it to the default layer.
+    If m_il.Count <= 1 Then
+      Me.Svuota()
+      Exit Sub
+    End If
+    Dim liv As CadLivello = m_il(i)
+    m_il.RemoveAt(i)
+    'Se il livello eliminato era attivo, attiva il precedente (o il primo)
+    If liv Is m_livatt Then m_livatt = m_il(Math.Max(0, i - 1))
+    'Segnala modifica della collezione e avvisa
+    m_mod = True
+    SegnalaLivelloEliminato(i)
+  End Sub
+
+  'Elimina il livello di nome specificato (nessun effetto se non esiste)
+  Friend Sub Elimina(ByVal nome As String) Implements ICadLivelli.Elimina
+    Dim i As Integer = LivIndiceDi(nome)
+    If i >= 0 Then Me.Elimina(i)
+  End Sub
 
   'Svuota il livello attivo se il suo stato permette la cancellazione
   Friend Sub LivAttSvuota()

@@ -1077,7 +1077,7 @@ Imports System.Runtime.Serialization
     ''' <summary>
     ''' Restituisce lo stile tratto all'indice specificato.
     ''' </summary>
-    Friend ReadOnly Property StileTratto(ByVal i As Integer) As CadStileTratto
+    Friend ReadOnly Property StileTratto(ByVal i As Integer) As CadStileTratto Implements ICadStili.StileTratto
         Get
             ' An i outside 0 to Count-1 throws ArgumentOutOfRangeException from the list.
             Return m_str(i)
@@ -1087,7 +1087,7 @@ Imports System.Runtime.Serialization
     ''' Restituisce lo stile tratteggio con il nome specificato.
     ''' </summary>
     ''' <param name="nome">Nome dello stile da ricercare.</param>
-    Friend ReadOnly Property StileTratto(ByVal nome As String) As CadStileTratto
+    Friend ReadOnly Property StileTratto(ByVal nome As String) As CadStileTratto Implements ICadStili.StileTratto
         Get
             ' Returns the first style whose Nome matches, or Nothing when none does. The by-name
             ' Attiva and Elimina methods dereference the result directly.
@@ -1100,7 +1100,7 @@ Imports System.Runtime.Serialization
     ''' <summary>
     ''' Restituisce lo stile retino all'indice specificato.
     ''' </summary>
-    Friend ReadOnly Property StileRetino(ByVal i As Integer) As CadStileRetino
+    Friend ReadOnly Property StileRetino(ByVal i As Integer) As CadStileRetino Implements ICadStili.StileRetino
         Get
             Return m_sre(i)
         End Get
@@ -1109,7 +1109,7 @@ Imports System.Runtime.Serialization
     ''' Restituisce lo stile retino con il nome specificato.
     ''' </summary>
     ''' <param name="nome">Nome dello stile da ricercare.</param>
-    Friend ReadOnly Property StileRetino(ByVal nome As String) As CadStileRetino
+    Friend ReadOnly Property StileRetino(ByVal nome As String) As CadStileRetino Implements ICadStili.StileRetino
         Get
             For Each s As CadStileRetino In m_sre
                 If s.Nome = nome Then Return s
@@ -1120,7 +1120,7 @@ Imports System.Runtime.Serialization
     ''' <summary>
     ''' Restituisce lo stile testo all'indice specificato.
     ''' </summary>
-    Friend ReadOnly Property StileTesto(ByVal i As Integer) As CadStileTesto
+    Friend ReadOnly Property StileTesto(ByVal i As Integer) As CadStileTesto Implements ICadStili.StileTesto
         Get
             Return m_ste(i)
         End Get
@@ -1129,7 +1129,7 @@ Imports System.Runtime.Serialization
     ''' Restituisce lo stile testo con il nome specificato.
     ''' </summary>
     ''' <param name="nome">Nome dello stile da ricercare.</param>
-    Friend ReadOnly Property StileTesto(ByVal nome As String) As CadStileTesto
+    Friend ReadOnly Property StileTesto(ByVal nome As String) As CadStileTesto Implements ICadStili.StileTesto
         Get
             For Each s As CadStileTesto In m_ste
                 If s.Nome = nome Then Return s
@@ -1180,7 +1180,7 @@ Imports System.Runtime.Serialization
     ''' <summary>
     ''' Restituisce lo stile vettore all'indice specificato.
     ''' </summary>
-    Friend ReadOnly Property StileVettore(ByVal i As Integer) As CadStileVettore
+    Friend ReadOnly Property StileVettore(ByVal i As Integer) As CadStileVettore Implements ICadStili.StileVettore
         Get
             Return m_sve(i)
         End Get
@@ -1189,7 +1189,7 @@ Imports System.Runtime.Serialization
     ''' Restituisce lo stile vettore con il nome specificato.
     ''' </summary>
     ''' <param name="nome">Nome dello stile da ricercare.</param>
-    Friend ReadOnly Property StileVettore(ByVal nome As String) As CadStileVettore
+    Friend ReadOnly Property StileVettore(ByVal nome As String) As CadStileVettore Implements ICadStili.StileVettore
         Get
             For Each s As CadStileVettore In m_sve
                 If s.Nome = nome Then Return s

@@ -320,7 +320,7 @@ Friend NotInheritable Class CadRicVicinoPuntoFoglio
   ''' <summary>
   ''' The index argument is ignored because at most one element is held.
   ''' </summary>
-  Public ReadOnly Property Elemento(ByVal i As Integer) As CadElemento
+  Default Public ReadOnly Property Elemento(ByVal i As Integer) As CadElemento
     Get
       Return m_ele
     End Get
@@ -387,7 +387,7 @@ Friend NotInheritable Class CadRicViciniPuntoFoglio
       Return m_ele.Numero
     End Get
   End Property
-  Public ReadOnly Property Elemento(ByVal i As Integer) As CadElemento
+  Default Public ReadOnly Property Elemento(ByVal i As Integer) As CadElemento
     Get
       Return m_ele(i)
     End Get
@@ -439,7 +439,7 @@ Friend NotInheritable Class CadRicCondizione
       Return m_ele.Numero
     End Get
   End Property
-  Public ReadOnly Property Elemento(ByVal i As Integer) As CadElemento
+  Default Public ReadOnly Property Elemento(ByVal i As Integer) As CadElemento
     Get
       Return m_ele(i)
     End Get

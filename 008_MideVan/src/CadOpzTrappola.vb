@@ -7,6 +7,17 @@
 Public NotInheritable Class CadOpzTrappola : Implements ICloneable
 
 ''' <summary>
+''' Opzioni con le distanze di selezione: dele per elementi, costruzioni e proiezioni, dpnt per
+''' gli oggetti puntuali; trappole disattivate.
+''' </summary>
+Public Sub New(ByVal dele As Double, ByVal dpnt As Double)
+  m_dele = dele
+  m_dcos = dele
+  m_dpro = dele
+  m_dpnt = dpnt
+End Sub
+
+''' <summary>
 ''' Stabilisce se attivare le trappole.
 ''' </summary>
 Public Property Attiva() As Boolean

@@ -441,6 +441,20 @@ Partial Public NotInheritable Class CadTrappola
 
 
   ' *****************************************************************************
+  ' Svuota
+  ' *****************************************************************************
+  ''' <summary>
+  ''' Elimina i risultati dell'ultimo calcolo: elementi e costruzioni selezionati e punti trappola.
+  ''' </summary>
+  ''' <remarks>Opzioni, costruzioni e proiezioni restano invariate.</remarks>
+  Public Sub Svuota()
+    m_iele.Clear()
+    m_icos.Clear()
+    m_iptn.Clear()
+  End Sub
+
+
+  ' *****************************************************************************
   ' Calcola
   ' *****************************************************************************
   ''' <param name="il">Livelli inserimento dai quali sono interrogati gli elementi selezionati.</param>
@@ -475,8 +489,8 @@ Partial Public NotInheritable Class CadTrappola
     ' seleziono gli elementi attorno al punto di trappolatura
     For iliv As Integer = 0 To il.Numero - 1
       ' Only levels with StatoIntrappolabileAttivo contribute elements.
-      If il.Item(iliv).StatoIntrappolabileAttivo Then
-        For iele As Integer = 0 To il.Item(iliv).Numero - 1
+      If il.Livello(iliv).StatoIntrappolabileAttivo Then
+        For iele As Integer = 0 To il.Livello(iliv).Numero - 1
           SelezionaEle(il, iliv, iele)
         Next
       End If
@@ -590,7 +604,7 @@ Partial Public NotInheritable Class CadTrappola
   ''' <param name="iele">Indice dell'elemento da selezionare.</param>
   ''' <remarks></remarks>
   Private Sub SelezionaEle(ByVal il As CadInsLivelli, ByVal iliv As Integer, ByVal iele As Integer)
-    Dim ele As CadElemento = il.Item(iliv).Item(iele)
+    Dim ele As CadElemento = il.Livello(iliv).Elemento(iele)
 
     If Not ele.ImmagineRasterizzata Then
       Dim pp As G2dPunto, d2 As Double
@@ -657,7 +671,7 @@ Partial Public NotInheritable Class CadTrappola
 
     For ieli As Integer = 0 To m_iele.Count - 1
       Dim cos As GenCoppiaStr(Of Integer, Integer) = m_iele.Item(ieli)
-      Dim ele As CadElemento = il.Item(cos.Ele1).Item(cos.Ele2)
+      Dim ele As CadElemento = il.Livello(cos.Ele1).Elemento(cos.Ele2)
       Dim nn As Integer = ele.PcNum
       For inn As Integer = 0 To nn - 1
         Dim pt As G2dPunto = ele.PcVal(inn)
@@ -679,7 +693,7 @@ Partial Public NotInheritable Class CadTrappola
 
     For ieli As Integer = 0 To m_iele.Count - 1
       Dim cos As GenCoppiaStr(Of Integer, Integer) = m_iele.Item(ieli)
-      Dim ele As CadElemento = il.Item(cos.Ele1).Item(cos.Ele2)
+      Dim ele As CadElemento = il.Livello(cos.Ele1).Elemento(cos.Ele2)
       Dim nm As Integer = ele.PmNum
       For inm As Integer = 0 To nm - 1
         Dim pt As G2dPunto = ele.PmVal(inm)
@@ -701,7 +715,7 @@ Partial Public NotInheritable Class CadTrappola
 
     For ieli As Integer = 0 To m_iele.Count - 1
       Dim cos As GenCoppiaStr(Of Integer, Integer) = m_iele.Item(ieli)
-      Dim ele As CadElemento = il.Item(cos.Ele1).Item(cos.Ele2)
+      Dim ele As CadElemento = il.Livello(cos.Ele1).Elemento(cos.Ele2)
 
       Dim pt As G2dPunto
       ' A point is added only when Proietta succeeds.
@@ -727,11 +741,11 @@ Partial Public NotInheritable Class CadTrappola
     ' point carries the level and element of both elements.
     For iei As Integer = 0 To m_iele.Count - 2
       Dim cosf As GenCoppiaStr(Of Integer, Integer) = m_iele.Item(iei)
-      Dim elef As CadElemento = il.Item(cosf.Ele1).Item(cosf.Ele2)
+      Dim elef As CadElemento = il.Livello(cosf.Ele1).Elemento(cosf.Ele2)
 
       For iec As Integer = iei + 1 To m_iele.Count - 1
         Dim cosc As GenCoppiaStr(Of Integer, Integer) = m_iele.Item(iec)
-        Dim elec As CadElemento = il.Item(cosc.Ele1).Item(cosc.Ele2)
+        Dim elec As CadElemento = il.Livello(cosc.Ele1).Elemento(cosc.Ele2)
 
         ini.Svuota()
 
@@ -757,7 +771,7 @@ Partial Public NotInheritable Class CadTrappola
 
     For ieli As Integer = 0 To m_iele.Count - 1
       Dim cos As GenCoppiaStr(Of Integer, Integer) = m_iele.Item(ieli)
-      Dim ele As CadElemento = il.Item(cos.Ele1).Item(cos.Ele2)
+      Dim ele As CadElemento = il.Livello(cos.Ele1).Elemento(cos.Ele2)
 
       Dim pt As G2dPunto
       ' This projects the key point, not the cursor, giving the foot of the perpendicular from the
@@ -977,7 +991,7 @@ Partial Public NotInheritable Class CadTrappola
     ' Cerco le intersezioni degli elementi selezionati con le rette della cella
     For ieli As Integer = 0 To m_iele.Count - 1
       Dim cos As GenCoppiaStr(Of Integer, Integer) = m_iele.Item(ieli)
-      Dim ele As CadElemento = il.Item(cos.Ele1).Item(cos.Ele2)
+      Dim ele As CadElemento = il.Livello(cos.Ele1).Elemento(cos.Ele2)
 
       ' cerco le intersezioni con le 4 rette
       interseca.Svuota()
@@ -1110,7 +1124,7 @@ Partial Public NotInheritable Class CadTrappola
     ' Cerco le intersezioni degli elementi selezionati con le rette ortogonali
     For ieli As Integer = 0 To m_iele.Count - 1
       Dim cos As GenCoppiaStr(Of Integer, Integer) = m_iele.Item(ieli)
-      Dim ele As CadElemento = il.Item(cos.Ele1).Item(cos.Ele2)
+      Dim ele As CadElemento = il.Livello(cos.Ele1).Elemento(cos.Ele2)
 
       ' cerco le intersezioni con g1 e v1
       interseca.Svuota()

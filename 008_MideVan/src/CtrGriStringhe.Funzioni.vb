@@ -398,6 +398,25 @@ Partial Public Class CtrGriStringhe
         br.Dispose()
     End Sub
 
+    Private Sub DisegnaCellaTitoloColonna(ByVal g As Graphics, ByVal r0 As Rectangle, ByVal i As Integer)
+        'Disegno del contenuto della cella di un titolo colonna nell'area r0, come per le righe
+        Dim br As Brush = Nothing
+        Dim c As Color
+        '1) sfondo
+        c = m_ccol(i).ColSfondo
+        ' The column of the selection anchor gets a highlighted header.
+        If i = m_csj Then c = Col.ColoreEvidenziato(c)
+        br = New SolidBrush(c)
+        g.FillRectangle(br, r0)
+        br.Dispose()
+        g.DrawRectangle(SystemPens.ControlDarkDark, r0.Left, r0.Top, r0.Width, r0.Height)
+        '2) contenuto (testo)
+        br = New SolidBrush(m_ccol(i).ColTesto)
+        g.DrawString(m_ccol(i).Titolo, Me.Font, br, _
+                 New RectangleF(r0.X, r0.Y, r0.Width, r0.Height), m_sf)
+        br.Dispose()
+    End Sub
+
     Private Sub DisegnaCella(ByVal g As System.Drawing.Graphics, ByVal r0 As Rectangle, ByVal i As Integer, ByVal j As Integer)
         'Disegno del contenuto della cella (i,j) nell'area r0
 
@@ -816,6 +835,13 @@ Partial Public Class CtrGriStringhe
         PoligonoSimboloCella(r0, p)
         Return p
     End Function
+
+    Private Sub PoligonoSimboloCella(ByVal r0 As Rectangle, ByVal p() As Point)
+        'Triangolo nell'angolo in alto a sinistra, dentro il rettangolo di RettangoloSimboloCella
+        p(0) = New Point(r0.Left, r0.Top)
+        p(1) = New Point(r0.Left + 6, r0.Top)
+        p(2) = New Point(r0.Left, r0.Top + 6)
+    End Sub
 
     ''' <summary>
     ''' Keeps the top-left corner. A cell not larger than 6x6 gets an empty rectangle, whose

@@ -487,7 +487,7 @@ Partial Public Class CtrMiniCad
     End Property
     <System.ComponentModel.Browsable(False)> _
      <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public ReadOnly Property Stili() As ICadStili
+    Public ReadOnly Property Stili() As ICadStili Implements ICadDisegno.Stili
         Get
             Return m_cad.Stili
         End Get
@@ -1318,7 +1318,7 @@ Partial Public Class CtrMiniCad
         m_cad.NodiBlocca(m_ndel, pr)
         ' Returns the first locked node, or pr unchanged when nothing was within reach.
         If m_ndel.NumeroNodi > 0 Then
-            Return m_ndel.Punto(0)
+            Return m_ndel.Nodo(0)
         Else
             Return pr
         End If
@@ -2627,6 +2627,28 @@ Partial Public Class CtrMiniCad
         Private m_tr_d As G2dPunto
         Private m_tr_f As G2dPunto
         Private m_tr_r As G2dPunto
+        ''' <summary>
+        ''' Punto del foglio (xf, yf) espresso anche in pixel, coordinate del disegnatore e reali
+        ''' (senza trappola).
+        ''' </summary>
+        Public Sub New(ByVal xf As Double, ByVal yf As Double, ByVal f As CtrMiniCad)
+            m_f = New G2dPunto(xf, yf)
+            m_p = f.CadPuntoFormDaFoglio(xf, yf)
+            m_d = f.CadPuntoDisegnatoreDaForm(m_p.X, m_p.Y)
+            m_r = f.CadPuntoRealeDaForm(m_p.X, m_p.Y)
+            m_tr_att = False
+        End Sub
+        ''' <summary>
+        ''' Come sopra, con il punto reale (xr, yr) catturato dalla trappola.
+        ''' </summary>
+        Public Sub New(ByVal xf As Double, ByVal yf As Double, ByVal xr As Double, ByVal yr As Double, ByVal f As CtrMiniCad)
+            Me.New(xf, yf, f)
+            m_tr_att = True
+            m_tr_r = New G2dPunto(xr, yr)
+            m_tr_p = f.CadPuntoFormDaReale(xr, yr)
+            m_tr_d = f.CadPuntoDisegnatoreDaForm(m_tr_p.X, m_tr_p.Y)
+            m_tr_f = f.CadPuntoFoglioDaForm(m_tr_p.X, m_tr_p.Y)
+        End Sub
         Public ReadOnly Property PuntoMouse() As Point
             Get
                 Return m_p
@@ -2688,6 +2710,20 @@ Partial Public Class CtrMiniCad
         Private m_d1 As G2dPunto
         Private m_f1 As G2dPunto
         Private m_r1 As G2dPunto
+        ''' <summary>
+        ''' Due punti del foglio (xf0, yf0) e (xf1, yf1), espressi anche in pixel, coordinate del
+        ''' disegnatore e reali.
+        ''' </summary>
+        Public Sub New(ByVal xf0 As Double, ByVal yf0 As Double, ByVal xf1 As Double, ByVal yf1 As Double, ByVal f As CtrMiniCad)
+            m_f0 = New G2dPunto(xf0, yf0)
+            m_p0 = f.CadPuntoFormDaFoglio(xf0, yf0)
+            m_d0 = f.CadPuntoDisegnatoreDaForm(m_p0.X, m_p0.Y)
+            m_r0 = f.CadPuntoRealeDaForm(m_p0.X, m_p0.Y)
+            m_f1 = New G2dPunto(xf1, yf1)
+            m_p1 = f.CadPuntoFormDaFoglio(xf1, yf1)
+            m_d1 = f.CadPuntoDisegnatoreDaForm(m_p1.X, m_p1.Y)
+            m_r1 = f.CadPuntoRealeDaForm(m_p1.X, m_p1.Y)
+        End Sub
         Public ReadOnly Property PuntoMouse0() As Point
             Get
                 Return m_p0

@@ -252,7 +252,7 @@ Imports System.Windows.Forms
         Try
             For i = 0 To nu - 1
                 testo = GeneraTesto(m_mis.ValoreBase, m_mis.Grandezza, i, True)
-                pnl.StrTes(i) = testo
+                pnl.StrStringa(i) = testo
                 ltesto = testo.Length
                 If ltesto > ltmax Then ltmax = ltesto
             Next
@@ -510,6 +510,19 @@ Imports System.Windows.Forms
         If m_eventoff Then Exit Sub
 
         c_btn.Invalidate()
+    End Sub
+
+    ''' <summary>
+    ''' Disegna sul pulsante il simbolo dell'unita' di misura corrente.
+    ''' </summary>
+    Private Sub c_btn_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+
+        Dim s As String = m_mis.Simbolo
+        If String.IsNullOrEmpty(s) Then Exit Sub
+        Using br As New SolidBrush(c_btn.ForeColor), sf As New StringFormat()
+            sf.LineAlignment = StringAlignment.Center
+            e.Graphics.DrawString(s, c_btn.Font, br, New RectangleF(0, 0, c_btn.Width, c_btn.Height), sf)
+        End Using
     End Sub
 
     ''' <summary>

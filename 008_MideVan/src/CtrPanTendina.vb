@@ -890,7 +890,7 @@ Partial Public Class CtrPanTendina
         ' gradient path draws, even when StiliVisivi is selected.
         If (Me.m_td = TipoDisegno.StiliVisivi) AndAlso Application.RenderWithVisualStyles Then
             ' Disegna gli elementi secondo gli stili visivi.
-            Dim vsr As New Windows.VisualStyles.VisualStyleRenderer(Windows.VisualStyles.VisualStyleElement.ExplorerBar.NormalGroupHead.Normal)
+            Dim vsr As New VisualStyles.VisualStyleRenderer(VisualStyles.VisualStyleElement.ExplorerBar.NormalGroupHead.Normal)
 
             ' Disegna lo sfondo del titolo.
             vsr.DrawBackground(gr, dr)
@@ -980,10 +980,10 @@ Partial Public Class CtrPanTendina
             ' Il pannello è aperto: disegna la freccia rivolta verso l'alto.
             If (Me.m_td = TipoDisegno.StiliVisivi) AndAlso Application.RenderWithVisualStyles Then
                 ' Disegna i tasti seondo gli stili visivi
-                Dim vsr As Windows.VisualStyles.VisualStyleRenderer
-                vsr = New Windows.VisualStyles.VisualStyleRenderer(Windows.VisualStyles.VisualStyleElement.ExplorerBar.NormalGroupCollapse.Normal)
+                Dim vsr As VisualStyles.VisualStyleRenderer
+                vsr = New VisualStyles.VisualStyleRenderer(VisualStyles.VisualStyleElement.ExplorerBar.NormalGroupCollapse.Normal)
                 ' Adatta il rettangolo alla dimensione naturale del pulsante.
-                r.Size = vsr.GetPartSize(gr, r, Windows.VisualStyles.ThemeSizeType.True)
+                r.Size = vsr.GetPartSize(gr, r, VisualStyles.ThemeSizeType.True)
                 ' The button is drawn at the theme's natural size from the rectangle's top-left
                 ' corner, so it may not match the slot width.
                 vsr.DrawBackground(gr, r)
@@ -995,10 +995,10 @@ Partial Public Class CtrPanTendina
             ' Il pannello è chiuso: disegna la freccia rivolta verso il basso.
             If (Me.m_td = TipoDisegno.StiliVisivi) AndAlso Application.RenderWithVisualStyles Then
                 ' Disegna i tasti seondo gli stili visivi
-                Dim vsr As Windows.VisualStyles.VisualStyleRenderer
-                vsr = New Windows.VisualStyles.VisualStyleRenderer(Windows.VisualStyles.VisualStyleElement.ExplorerBar.NormalGroupExpand.Normal)
+                Dim vsr As VisualStyles.VisualStyleRenderer
+                vsr = New VisualStyles.VisualStyleRenderer(VisualStyles.VisualStyleElement.ExplorerBar.NormalGroupExpand.Normal)
                 ' Adatta il rettangolo alla dimensione naturale del pulsante.
-                r.Size = vsr.GetPartSize(gr, r, Windows.VisualStyles.ThemeSizeType.True)
+                r.Size = vsr.GetPartSize(gr, r, VisualStyles.ThemeSizeType.True)
                 vsr.DrawBackground(gr, r)
             Else
                 ' Disegna i tasti sec gradiente.
@@ -1048,14 +1048,14 @@ Partial Public Class CtrPanTendina
     ''' </param>
     Private Sub DisegnaAreaControlli(ByVal gr As Graphics, ByVal dr As Rectangle)
         If (Me.m_td = TipoDisegno.StiliVisivi) AndAlso Application.RenderWithVisualStyles Then
-            Dim vsr As New Windows.VisualStyles.VisualStyleRenderer(Windows.VisualStyles.VisualStyleElement.ExplorerBar.NormalGroupBackground.Normal)
+            Dim vsr As New VisualStyles.VisualStyleRenderer(VisualStyles.VisualStyleElement.ExplorerBar.NormalGroupBackground.Normal)
             vsr.DrawBackground(gr, dr)
 
             Dim es As VisualStyles.Edges
-            es = Windows.VisualStyles.Edges.Bottom
-            es = es Or Windows.VisualStyles.Edges.Left
-            es = es Or Windows.VisualStyles.Edges.Right
-            es = es Or Windows.VisualStyles.Edges.Top
+            es = VisualStyles.Edges.Bottom
+            es = es Or VisualStyles.Edges.Left
+            es = es Or VisualStyles.Edges.Right
+            es = es Or VisualStyles.Edges.Top
 
         Else
 

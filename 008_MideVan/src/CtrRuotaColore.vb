@@ -143,6 +143,32 @@ Partial Public Class CtrRuotaColore
   End Function
 
   ''' <summary>
+  ''' Divide l'area del controllo: la ruota occupa il quadrato piu' grande all'inizio del lato
+  ''' lungo (lasciando almeno un quarto del lato), barra della luminosita' e colore si dividono il
+  ''' resto. Con il controllo piu' largo che alto la barra e' verticale, altrimenti orizzontale.
+  ''' </summary>
+  ''' <param name="rct">Area libera del controllo</param>
+  Private Sub CalcolaRettangoli(rct As Rectangle)
+    Const spz As Integer = 4              'spazio tra le parti
+    Dim d As Integer, r As Integer
+
+    m_oo = rct.Width >= rct.Height
+    If m_oo Then
+      d = Math.Max(0, Math.Min(rct.Height, rct.Width - rct.Width \ 4))
+      r = Math.Max(0, rct.Width - d - 2 * spz)
+      m_rruo = New Rectangle(rct.X, rct.Y, d, d)
+      m_rbar = New Rectangle(rct.X + d + spz, rct.Y, r \ 2, rct.Height)
+      m_rcol = New Rectangle(m_rbar.Right + spz, rct.Y, r - r \ 2, rct.Height)
+    Else
+      d = Math.Max(0, Math.Min(rct.Width, rct.Height - rct.Height \ 4))
+      r = Math.Max(0, rct.Height - d - 2 * spz)
+      m_rruo = New Rectangle(rct.X, rct.Y, d, d)
+      m_rbar = New Rectangle(rct.X, rct.Y + d + spz, rct.Width, r \ 2)
+      m_rcol = New Rectangle(rct.X, m_rbar.Bottom + spz, rct.Width, r - r \ 2)
+    End If
+  End Sub
+
+  ''' <summary>
   ''' Imposta il punto sulla ruota e il colore corrispondente
   ''' </summary>
   ''' <param name="pt">Punto</param>

@@ -22,6 +22,10 @@ Public NotInheritable Class G2dCerchio
     ''' <summary>Costruttore</summary>
     ''' <param name="c">Centro</param>
     ''' <param name="d">Diametro</param>
+    ''' <summary>Costruttore dalle coordinate del centro (xc, yc) e dal diametro d</summary>
+    Public Sub New(ByVal xc As Double, ByVal yc As Double, ByVal d As Double)
+        Me.New(New G2dPunto(xc, yc), d)
+    End Sub
     Public Sub New(ByVal c As G2dPunto, ByVal d As Double)
 
         ' The diameter is stored as given, with no sign check. Radius and circumference are always
@@ -395,7 +399,7 @@ Public NotInheritable Class G2dCerchio
     ''' </summary>
     ''' <returns>lunghezza della circonferenza.</returns>
     ''' <remarks></remarks>
-    Private Function Lunghezza() As Double
+    Private Function Lunghezza() As Double Implements IG2dLineaChiusa.Lunghezza, IG2dLineaChiusa.Perimetro
 
         ' The length is the full circumference, πd.
         Return Circonferenza()
@@ -479,7 +483,7 @@ Public NotInheritable Class G2dCerchio
     ''' </summary>
     ''' <returns>L'area del cerchio.</returns>
     ''' <remarks></remarks>
-    Public Function Area() As Double
+    Public Function Area() As Double Implements IG2dArea.Area
         'Area del cerchio
         Return G2d.AreaCerchio(m_d)
     End Function
@@ -488,7 +492,7 @@ Public NotInheritable Class G2dCerchio
     ''' Baricentro del cerchio.
     ''' </summary>
     ''' <returns>Il centro del cerchio.</returns>
-    Public Function Baricentro() As G2dPunto
+    Public Function Baricentro() As G2dPunto Implements IG2dArea.Baricentro
         Return m_c
     End Function
 
@@ -498,11 +502,21 @@ Public NotInheritable Class G2dCerchio
     ''' <param name="p">il punto da controllare.</param>
     ''' <returns>il risultato del controllo.</returns>
     ''' <remarks></remarks>
-    Public Function Contiene(ByVal p As G2dPunto) As Boolean
+    Public Function Contiene(ByVal p As G2dPunto) As Boolean Implements IG2dArea.Contiene
 
         Return G2d.PuntoInCerchio(m_c, m_d, p)
 
     End Function
+
+    ''' <summary>
+    ''' Lato piu' vicino al punto: il cerchio ha un solo lato (indice 0), d2 e' il quadrato della
+    ''' distanza del punto dalla circonferenza.
+    ''' </summary>
+    Public Sub LatoVicino(ByVal p As G2dPunto, ByRef ind As Integer, ByRef d2 As Double) Implements IG2dLineaChiusa.LatoVicino
+        Dim d As Double = Math.Sqrt(G2d.DistanzaPuntoPunto2(m_c, p)) - 0.5 * m_d
+        ind = 0
+        d2 = d * d
+    End Sub
 
     ''' <summary>
     ''' Momenti d'inerzia del cerchio
@@ -513,7 +527,7 @@ Public NotInheritable Class G2dCerchio
     ''' <remarks></remarks>
     Public Sub MomInerziaCen(ByRef Jx As Double, _
                              ByRef Jy As Double, _
-                             ByRef Jxy As Double)
+                             ByRef Jxy As Double) Implements IG2dArea.MomInerziaCen
 
         'Momenti del cerchio rispetto un asse passante per il baricentro
         Jx = G2d.MomJCerchio(m_d)
@@ -542,7 +556,7 @@ Public NotInheritable Class G2dCerchio
     ''' <remarks></remarks>
     Public Sub MomStatici(ByVal p0 As G2dPunto, _
                           ByRef Sx As Double, _
-                          ByRef Sy As Double)
+                          ByRef Sy As Double) Implements IG2dArea.MomStatici
 
         'Momenti statici del cerchio
         Sx = 0.0#

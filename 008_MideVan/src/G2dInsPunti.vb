@@ -559,6 +559,18 @@ Partial Public NotInheritable Class G2dInsPunti
         m_lim = G2dRett.Nullo
         m_lva = False
     End Sub
+    ' Ricalcola i limiti da tutti i punti se non sono validi
+    Private Sub LimCalcola()
+        If m_lva Then Return
+        m_lim = G2dRett.Nullo
+        If Numero > 0 Then
+            m_lim = New G2dRett(Me(0), Me(0))
+            For i As Integer = 1 To Numero - 1
+                m_lim.Includi(Me(i))
+            Next
+        End If
+        m_lva = True
+    End Sub
     Private Sub LimIncludi(ByVal p As G2dPunto)
         If m_lva Then m_lim.Includi(p)
     End Sub

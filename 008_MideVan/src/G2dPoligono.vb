@@ -744,7 +744,7 @@ Public NotInheritable Class G2dPoligono
     ''' Esegue la traslazione del poligono nella direzione del vettore v 
     ''' e di norma uguale al modulo di v.
     ''' </summary>
-    Public Sub Trasla(ByVal v As G2dVettore)
+    Public Sub Trasla(ByVal v As G2dVettore) Implements IG2dLinea.Trasla
         ' Translation and rotation keep the traversal direction, so the cached orientation
         ' stays valid. Trasforma marks it stale because an affine map can reflect.
         m_v.Trasla(v)
@@ -754,7 +754,7 @@ Public NotInheritable Class G2dPoligono
     ''' Esegue la rotazione di teta (in radianti, positiva in senso antiorario) del 
     ''' poligono attorno al punto (x0, y0).
     ''' </summary>
-    Public Sub Ruota(ByVal teta As Double, ByVal x0 As Double, ByVal y0 As Double)
+    Public Sub Ruota(ByVal teta As Double, ByVal x0 As Double, ByVal y0 As Double) Implements IG2dLinea.Ruota
         m_v.Ruota(teta, x0, y0)
     End Sub
 
@@ -762,7 +762,7 @@ Public NotInheritable Class G2dPoligono
     ''' Trasforma il poligono secondo una trasformazione affine del piano.
     ''' </summary>
     ''' <param name="t">Trasformazione affine del piano.</param>
-    Public Sub Trasforma(ByVal t As G2dTrasf)
+    Public Sub Trasforma(ByVal t As G2dTrasf) Implements IG2dLinea.Trasforma
         m_v.Trasforma(t)
         m_orm = True
     End Sub
@@ -956,7 +956,7 @@ Public NotInheritable Class G2dPoligono
     ''' Indica se il_poligono corrente interseca una retta di punto noto pr e direzione vr.
     ''' Se rag=True, l'intersezione viene calcolata su una semiretta con origine in pr e direzione vr.
     ''' </summary>
-    Public Function Interseca(ByVal pr As G2dPunto, ByVal vr As G2dVettore, Optional ByVal rag As Boolean = False) As Boolean
+    Public Function Interseca(ByVal pr As G2dPunto, ByVal vr As G2dVettore, Optional ByVal rag As Boolean = False) As Boolean Implements IG2dLinea.Interseca
         Return G2d.IntersecaPoligonoRetta(m_v, NumVertici, pr, vr, rag)
     End Function
 
@@ -966,7 +966,7 @@ Public NotInheritable Class G2dPoligono
     ''' aggiornato.
     ''' </summary>
     Public Function Interseca(ByVal pr As G2dPunto, ByVal vr As G2dVettore, _
-                              ByVal ip As G2dInsPunti, Optional ByVal rag As Boolean = False) As Integer
+                              ByVal ip As G2dInsPunti, Optional ByVal rag As Boolean = False) As Integer Implements IG2dLinea.Interseca
         Return G2d.IntersecaPoligonoRetta(m_v, NumVertici, pr, vr, ip, rag)
     End Function
 
@@ -974,7 +974,7 @@ Public NotInheritable Class G2dPoligono
     ''' Indica se il poligono corrente interseca l'arco di circonferenza di centro c
     ''' ed estremi p0 e p1.
     ''' </summary>
-    Public Function Interseca(ByVal c As G2dPunto, ByVal p0 As G2dPunto, ByVal p1 As G2dPunto) As Boolean
+    Public Function Interseca(ByVal c As G2dPunto, ByVal p0 As G2dPunto, ByVal p1 As G2dPunto) As Boolean Implements IG2dLinea.Interseca
         Return G2d.IntersecaPoligonoArco(m_v, NumVertici, c, p0, p1)
     End Function
 
@@ -984,7 +984,7 @@ Public NotInheritable Class G2dPoligono
     ''' contenuto viene aggiornato.
     ''' </summary>
     Public Function Interseca(ByVal c As G2dPunto, ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, _
-                              ByVal ip As G2dInsPunti) As Integer
+                              ByVal ip As G2dInsPunti) As Integer Implements IG2dLinea.Interseca
         Return G2d.IntersecaPoligonoArco(m_v, NumVertici, c, p0, p1, ip)
     End Function
 
@@ -993,7 +993,7 @@ Public NotInheritable Class G2dPoligono
     ''' </summary>
     ''' <param name="lin">Linea da intersecare.</param>
     ''' <returns>True se esiste almeno un punto di intersezione o tangenza.</returns>
-    Public Function Interseca(ByVal lin As IG2dLinea) As Boolean
+    Public Function Interseca(ByVal lin As IG2dLinea) As Boolean Implements IG2dLinea.Interseca
         Dim i As Integer
         For i = 1 To m_v.Numero - 1
             If lin.Interseca(m_v(i - 1), m_v(i)) Then
@@ -1009,7 +1009,7 @@ Public NotInheritable Class G2dPoligono
     ''' <param name="lin">Linea da intersecare.</param>
     ''' <param name="ip">Insieme in cui vengono memorizzati i punti di intersezione trovati.</param>
     ''' <returns>Il numero complessivo di punti di intersezione o tangenza.</returns>
-    Public Function Interseca(ByVal lin As IG2dLinea, ByVal ip As G2dInsPunti) As Integer
+    Public Function Interseca(ByVal lin As IG2dLinea, ByVal ip As G2dInsPunti) As Integer Implements IG2dLinea.Interseca
         Dim i As Integer, n As Integer, j0 As Integer, k0 As Integer
         n = 0
         For i = 1 To m_v.Numero - 1
@@ -1224,7 +1224,7 @@ Public NotInheritable Class G2dPoligono
     ''' <param name="ind">Restituisce l'indice iniziale del lato più vicino.</param>
     ''' <param name="d2">Restituisce il quadrato della distanza del lato 
     ''' più vicino dal punto p.</param>
-    Public Sub LatoVicino(ByVal p As G2dPunto, ByRef ind As Integer, ByRef d2 As Double)
+    Public Sub LatoVicino(ByVal p As G2dPunto, ByRef ind As Integer, ByRef d2 As Double) Implements IG2dLineaChiusa.LatoVicino
         Dim d20 As Double, i As Integer
         d2 = Double.MaxValue
         ind = -1

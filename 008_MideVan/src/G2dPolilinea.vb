@@ -35,9 +35,10 @@ Public NotInheritable Class G2dPolilinea
       Dim p00 As G2dPunto, p10 As G2dPunto, vx As G2dVettore
       ' Returns Nothing when PuntiSuDiagramma fails.
       If Not G2d.PuntiSuDiagramma(p0, p1, v0, v1, h, allv, vx, p00, p10) Then Return Nothing
-      DiagrammaLineare = New G2dPolilinea(2)
-      DiagrammaLineare(0) = p10
-      DiagrammaLineare(1) = p00
+      Dim pl As New G2dPolilinea(2)
+      pl(0) = p10
+      pl(1) = p00
+      DiagrammaLineare = pl
    End Function
 
 
@@ -54,7 +55,7 @@ Public NotInheritable Class G2dPolilinea
                                            ByVal h As Double, ByVal inv As Boolean, ByVal allv As G3d.AllinVert) As G2dPolilinea
       ' Only the first min(x.Count, v.Count) pairs are used; extra entries in the longer list
       ' are ignored.
-      Dim n As Integer = Min(x.Count, v.Count)
+      Dim n As Integer = Math.Min(x.Count, v.Count)
       DiagrammaLineare = New G2dPolilinea(n)
       Dim vx As G2dVettore
       ' PuntiSuDiagramma fills the preallocated polyline in place. On failure Nothing is
@@ -76,7 +77,7 @@ Public NotInheritable Class G2dPolilinea
                                            ByVal cvp As Double, ByVal cvn As Double, _
                                            ByVal allv As G3d.AllinVert) As G2dPolilinea
       ' Same pairing rule as above: the shorter of x and v sets the vertex count.
-      Dim n As Integer = Min(x.Count, v.Count)
+      Dim n As Integer = Math.Min(x.Count, v.Count)
       DiagrammaLineare = New G2dPolilinea(n)
       Dim vx As G2dVettore
       If Not G2d.PuntiSuDiagramma(p0, p1, x, v, cvp, cvn, allv, vx, DiagrammaLineare) Then Return Nothing
@@ -257,10 +258,11 @@ Public NotInheritable Class G2dPolilinea
          pl = CreaPolilineaDaTaglio(sini, pini, m_v.Numero - 2, m_v(m_v.Numero - 1))
          If pl IsNot Nothing Then ar.Add(pl)
       End If
-      Taglia = New G2dPolilinea(ar.Count - 1) {}
+      Dim tg(ar.Count - 1) As G2dPolilinea
       For i As Integer = 0 To ar.Count - 1
-         Taglia(i) = CType(ar(i), G2dPolilinea)
+         tg(i) = CType(ar(i), G2dPolilinea)
       Next
+      Taglia = tg
    End Function
 
    ''' <summary>Taglia la polilinea con la linea e restituisce le polilinee alla sinistra delle intersezioni della linea con la polilinea</summary>
@@ -297,10 +299,11 @@ Public NotInheritable Class G2dPolilinea
          pl = CreaPolilineaDaTaglio(sini, pini, m_v.Numero - 2, m_v(m_v.Numero - 1))
          If pl IsNot Nothing Then ar.Add(pl)
       End If
-      Taglia = New G2dPolilinea(ar.Count - 1) {}
+      Dim tg(ar.Count - 1) As G2dPolilinea
       For i As Integer = 0 To ar.Count - 1
-         Taglia(i) = CType(ar(i), G2dPolilinea)
+         tg(i) = CType(ar(i), G2dPolilinea)
       Next
+      Taglia = tg
    End Function
 
 
@@ -733,7 +736,7 @@ Public NotInheritable Class G2dPolilinea
          num = lin.Interseca(m_v(i - 1), m_v(i), ip)
          If i <> m_v.Numero - 1 Then
             ' Cancella eventuale vertice ripetuto
-            i0 = Max(ip.Numero - num, 0)
+            i0 = Math.Max(ip.Numero - num, 0)
             Do While i0 < ip.Numero
                If m_v(i).Equals(ip(i0)) Then
                   ip.Elimina(i0)
@@ -788,20 +791,22 @@ Public NotInheritable Class G2dPolilinea
    Private Function CreaPolilineaDaTaglio(ByVal sini As Integer, ByVal pini As G2dPunto, ByVal sint As Integer, ByVal pint As G2dPunto) As G2dPolilinea
       ' Returns Nothing for a reversed range or a zero-length piece; callers skip Nothing.
       If sini > sint OrElse pini.Equals(pint) Then Return Nothing
+      Dim pl As G2dPolilinea
       If sini = sint Then
-         CreaPolilineaDaTaglio = New G2dPolilinea(2)
-         CreaPolilineaDaTaglio(0) = pini
-         CreaPolilineaDaTaglio(1) = pint
+         pl = New G2dPolilinea(2)
+         pl(0) = pini
+         pl(1) = pint
       Else
          ' The vertices are pini, then the original vertices sini+1..sint, then pint. Example:
          ' sini = 1, sint = 3 gives 4 vertices: pini, v2, v3, pint.
-         CreaPolilineaDaTaglio = New G2dPolilinea(2 + sint - sini)
-         CreaPolilineaDaTaglio(0) = pini
-         CreaPolilineaDaTaglio(CreaPolilineaDaTaglio.NumVertici - 1) = pint
-         For i As Integer = 0 To CreaPolilineaDaTaglio.NumVertici - 3
-            CreaPolilineaDaTaglio(1 + i) = m_v(sini + 1 + i)
+         pl = New G2dPolilinea(2 + sint - sini)
+         pl(0) = pini
+         pl(pl.NumVertici - 1) = pint
+         For i As Integer = 0 To pl.NumVertici - 3
+            pl(1 + i) = m_v(sini + 1 + i)
          Next
       End If
+      Return pl
    End Function
 
 #End Region

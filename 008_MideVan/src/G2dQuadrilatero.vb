@@ -24,6 +24,23 @@ Public NotInheritable Class G2dQuadrilatero
     End Sub
 
     ''' <summary>
+    ''' Rettangolo di base bas e altezza alt disposto rispetto al punto p0 secondo l'allineamento
+    ''' all (Destra/Sopra: il rettangolo sta a destra/sopra di p0) e ruotato attorno a p0
+    ''' dell'angolo ang (radianti, antiorario). Vertici in senso antiorario a partire da quello in
+    ''' basso a sinistra del rettangolo non ruotato.
+    ''' </summary>
+    Sub New(ByVal p0 As G2dPunto, ByVal bas As Double, ByVal alt As Double, ByVal all As G2d.Allineamento, ByVal ang As Double)
+        Dim x0 As Double = If(all.AllinOr = AllinOriz.Destra, 0.0, If(all.AllinOr = AllinOriz.Sinistra, -bas, -0.5 * bas))
+        Dim y0 As Double = If(all.AllinVe = AllinVert.Sopra, 0.0, If(all.AllinVe = AllinVert.Sotto, -alt, -0.5 * alt))
+        Dim ub As New G2dVettore(Math.Cos(ang), Math.Sin(ang))
+        Dim ua As G2dVettore = ub.Ruotato90a
+        m_v(0) = New G2dPunto(New G2dPunto(p0, ub, x0), ua, y0)
+        m_v(1) = New G2dPunto(m_v(0), ub, bas)
+        m_v(2) = New G2dPunto(m_v(1), ua, alt)
+        m_v(3) = New G2dPunto(m_v(0), ua, alt)
+    End Sub
+
+    ''' <summary>
     ''' There is no range check; an index outside 0 to 3 throws IndexOutOfRangeException.
     ''' </summary>
     Default Public Property Vertice(ByVal i As Integer) As G2dPunto

@@ -153,6 +153,9 @@ Imports System.Xml
         Me.m_p = p
         Me.m_v = v
     End Sub
+    Public Sub Imposta(x0 As Double, y0 As Double, u As Double, v As Double)
+        Me.Imposta(New G2dPunto(x0, y0), New G2dVettore(u, v))
+    End Sub
     ''' -----------------------------------------------------------------------------------
     ''' <summary>
     ''' Trasla un raggio

@@ -50,6 +50,17 @@ Imports System.Xml
         m_p0 = p0
         m_p1 = p1
     End Sub
+    ' costruttore dalle coordinate dei due vertici opposti
+    Public Sub New(x0 As Double, y0 As Double, x1 As Double, y1 As Double)
+        Me.New(New G2dPunto(x0, y0), New G2dPunto(x1, y1))
+    End Sub
+    ' costruttore: rettangolo minimo (positivo) che contiene i punti p
+    Public Sub New(p() As G2dPunto)
+        Me.New(p(0), p(0))
+        For i As Integer = 1 To p.Length - 1
+            Includi(p(i))
+        Next
+    End Sub
 #End Region
 
 #Region "Proprieta'"
@@ -498,6 +509,13 @@ Imports System.Xml
             Case Else : Throw New ErrIndiceInadattoException(ind)
         End Select
     End Function
+    ''' <summary>
+    ''' Lato ind (da 0 a 3) del rettangolo: dal vertice ind al successivo (vedi Vertice)
+    ''' </summary>
+    Public Sub Lato(ByRef p0 As G2dPunto, ByRef p1 As G2dPunto, ind As Integer)
+        p0 = Vertice(ind)
+        p1 = Vertice((ind + 1) Mod 4)
+    End Sub
     ''' -----------------------------------------------------------------------------------
     ''' <summary>
     ''' Restituisce il vertice che che è collocato in direzione 'Dir' rispetto al centro

@@ -73,6 +73,9 @@ Partial Public NotInheritable Class G2dRetta
         m_p = p
         m_v = v
     End Sub
+    Public Sub Imposta(ByVal x0 As Double, ByVal y0 As Double, ByVal u As Double, ByVal v As Double)
+        Imposta(New G2dPunto(x0, y0), New G2dVettore(u, v))
+    End Sub
     ''' <summary>
     ''' Only the base point moves, because a translation leaves a direction unchanged.
     ''' </summary>

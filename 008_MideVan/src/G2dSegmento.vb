@@ -84,6 +84,9 @@ Partial Public NotInheritable Class G2dSegmento
         m_p0 = e0
         m_p1 = e1
     End Sub
+    Public Sub Imposta(ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double)
+        Imposta(New G2dPunto(x0, y0), New G2dPunto(x1, y1))
+    End Sub
     ' trasla il segmento per il vettore v
     Public Sub Trasla(ByVal v As G2dVettore) Implements IG2dFigura.Trasla
         ' Both ends move by the same vector, so length and direction are kept.

@@ -573,6 +573,21 @@ Partial Public NotInheritable Class G3dInsPunti
     End Sub
 
     ''' <summary>
+    ''' Ricalcola i limiti da tutti i punti se non sono validi.
+    ''' </summary>
+    Private Sub LimCalcola()
+        If m_lva Then Return
+        m_lim = G3dRett.Nullo
+        If Numero > 0 Then
+            m_lim = New G3dRett(Me(0), Me(0))
+            For i As Integer = 1 To Numero - 1
+                m_lim.Includi(Me(i))
+            Next
+        End If
+        m_lva = True
+    End Sub
+
+    ''' <summary>
     ''' Includi il punto indicato nei limiti della figura geometrica
     ''' </summary>
     ''' <param name="p">punto da includere</param>

@@ -111,6 +111,12 @@
         m_p1 = e1
     End Sub
     ''' <summary>
+    ''' Impostazione punti dalle coordinate
+    ''' </summary>
+    Public Sub Imposta(ByVal x0 As Double, ByVal y0 As Double, ByVal z0 As Double, ByVal x1 As Double, ByVal y1 As Double, ByVal z1 As Double)
+        Imposta(New G3dPunto(x0, y0, z0), New G3dPunto(x1, y1, z1))
+    End Sub
+    ''' <summary>
     ''' Trasla 
     ''' </summary>
     Public Sub Trasla(ByVal v As G3dVettore) Implements IG3dFigura.Trasla

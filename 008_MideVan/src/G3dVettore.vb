@@ -160,7 +160,10 @@ Public Structure G3dVettore
     ''' attorno all'asse di direzione <paramref name="asse" /> (formula di Rodrigues)
     ''' </summary>
     Public Sub Ruota(ByVal teta As Double, ByVal asse As G3dVettore)
-        Me = Ruotato(teta, asse)
+        Dim r As G3dVettore = Ruotato(teta, asse)
+        m_u = r.m_u
+        m_v = r.m_v
+        m_w = r.m_w
     End Sub
     Public Function Ruotato(ByVal teta As Double, ByVal asse As G3dVettore) As G3dVettore
         Dim k As G3dVettore = asse

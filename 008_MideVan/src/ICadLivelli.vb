@@ -96,6 +96,11 @@ Public Interface ICadLivelli
     End Class
 #End Region
 
+    ReadOnly Property Numero() As Integer
+    ReadOnly Property LivAttNome() As String
+    ReadOnly Property LivAttIndice() As Integer
+    Sub Elimina(ByVal i As Integer)
+    Sub Elimina(ByVal nome As String)
     Sub Attiva(ByVal i As Integer)
     Sub Attiva(ByVal nome As String)
     Default Property Item(ByVal i As Integer) As String

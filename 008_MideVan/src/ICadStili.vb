@@ -58,6 +58,14 @@ Public Interface ICadStili
     End Class
 #End Region
 
+    Default ReadOnly Property StileTratto(ByVal i As Integer) As CadStileTratto
+    Default ReadOnly Property StileTratto(ByVal nome As String) As CadStileTratto
+    ReadOnly Property StileRetino(ByVal i As Integer) As CadStileRetino
+    ReadOnly Property StileRetino(ByVal nome As String) As CadStileRetino
+    ReadOnly Property StileTesto(ByVal i As Integer) As CadStileTesto
+    ReadOnly Property StileTesto(ByVal nome As String) As CadStileTesto
+    ReadOnly Property StileVettore(ByVal i As Integer) As CadStileVettore
+    ReadOnly Property StileVettore(ByVal nome As String) As CadStileVettore
     Sub AttivaStileTratto(ByVal ind As Integer)
     Sub AttivaStileTratto(ByVal nome As String)
     Sub AttivaStileRetino(ByVal ind As Integer)

@@ -165,13 +165,13 @@ Public NotInheritable Class PrmParIndiceStringa
     Protected Overrides Property Valore() As Object
         Get
             Return _
-                m_Valori.ParIndiceStringa(Indice)
+                Valori.ParIndiceStringa(Indice)
         End Get
         Set(ByVal value As Object)
             ' Convert.ToInt32 accepts numbers, numeric strings and Nothing, which becomes 0.
             ' Doubles are rounded to the nearest even integer, so 2.5 is stored as 2 and 3.5
             ' as 4. The result is not checked against the length of InsiemeStringhe here.
-            m_Valori.ParIndiceStringa(Indice) = _
+            Valori.ParIndiceStringa(Indice) = _
                 Convert.ToInt32(value)
         End Set
     End Property
@@ -188,7 +188,7 @@ Public NotInheritable Class PrmParIndiceStringa
         Get
             ' Only the stored index is compared; the strings play no part in deciding whether
             ' the value is the default.
-            If m_Valori.ParIndiceStringa(Indice) = m_vde Then _
+            If Valori.ParIndiceStringa(Indice) = m_vde Then _
                 Return True
             Return False
         End Get
@@ -202,7 +202,7 @@ Public NotInheritable Class PrmParIndiceStringa
     ''' <remarks></remarks>
     Public Overrides Sub ReimpostaValore()
         ' Only the stored index is reset; the list of strings is left as it is.
-        m_Valori.ParIndiceStringa(Indice) = m_vde
+        Valori.ParIndiceStringa(Indice) = m_vde
     End Sub
 
     ''' <summary>

@@ -667,7 +667,7 @@ Public NotInheritable Class RelScrRTF1p8
       Dim ind As Int32
       ' paragrafo
       For ind = 0 To st.StiParNumero - 1
-         m_st_par.Add(st.Item(ind).Nome, TestoStiTes(st.Item(ind).StileTesto))
+         m_st_par.Add(st.StiPar(ind).Nome, TestoStiTes(st.StiPar(ind).StileTesto))
       Next
       'tabella
       For ind = 0 To st.StiTabNumero - 1

@@ -188,21 +188,21 @@ Public Class RelScrWordML2003
 		' style used in the body but missing from st leaves a reference to an id that is never
 		' defined.
 		For i = 0 To st.StiParNumero - 1
-			si = CType(st, IRelInsStili).StiPar(i)
+			si = st.StiPar(i)
 			StiParInserisci(si)
 		Next
 
 		Dim u As Integer
 		Dim su As RelStileTab
 		For u = 0 To st.StiTabNumero - 1
-			su = CType(st, IRelInsStili).StiTab(u)
+			su = st.StiTab(u)
 			StiTabInserisci(su)
 		Next
 
 		Dim p As Integer
 		Dim sp As RelStileImg
 		For p = 0 To st.StiImgNumero - 1
-			sp = CType(st, IRelInsStili).StiImg(p)
+			sp = st.StiImg(p)
 			StiImgInserisci(sp)
 		Next
 

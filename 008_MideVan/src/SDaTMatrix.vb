@@ -490,7 +490,7 @@ Public Class SDaTMatrix(Of T)
     ' 0 or less, nothing is copied.
     For k As Integer = 0 To nele - 1
       ' The source index runs from ivet in step with the column offset k.
-      m_mat(irig, icol + k) = v.Elemento(ivet + k)
+      m_mat(irig, icol + k) = v.Item(ivet + k)
     Next
   End Sub
 
@@ -503,7 +503,7 @@ Public Class SDaTMatrix(Of T)
   Public Sub CopiaColonnaDa(ByVal v As SDaTBuffer(Of T), ByVal icol As Integer, ByVal irig As Integer, ByVal ivet As Integer, ByVal nele As Integer)
     ' The column stays fixed at icol while the row runs from irig to irig + nele - 1.
     For k As Integer = 0 To nele - 1
-      m_mat(irig + k, icol) = v.Elemento(ivet + k)
+      m_mat(irig + k, icol) = v.Item(ivet + k)
     Next
   End Sub
 

@@ -111,10 +111,10 @@ Public Class SDaTVector(Of T)
   ''' <param name="i">Indice</param>
   Public Default Property Elemento(ByVal i As Integer) As T
     Get
-      Return m_vet.Elemento(i)
+      Return m_vet.Item(i)
     End Get
     Set(ByVal Value As T)
-      m_vet.Elemento(i) = Value
+      m_vet.Item(i) = Value
     End Set
   End Property
 
@@ -578,7 +578,7 @@ Public Class SDaTVector(Of T)
     Inserisci(it, ind)
   End Sub
 
-  Private Property Item(ByVal ind As Integer) As T Implements IList(Of T).Item
+  Public Property Item(ByVal ind As Integer) As T Implements IList(Of T).Item
     Get
       Return Me(ind)
     End Get

@@ -805,6 +805,60 @@ Partial Public Class CtrMiniDirX
         Me.Invalidate() 'Ridisegna tutto lo schermo.
     End Sub
 
+    ''' <summary>
+    ''' Records the button for OnDoubleClick and, with the configured button (left when m_mats is
+    ''' set, middle otherwise) and a mouse mode, starts the mouse operation that OnMouseMove runs.
+    ''' </summary>
+    Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
+        MyBase.OnMouseDown(e)
+
+        If Not DeviceAttiva(True) Then Return
+
+        m_mb0 = m_mb1
+        m_mb1 = e.Button
+        Dim tasto As MouseButtons = If(m_mats, MouseButtons.Left, MouseButtons.Middle)
+        If e.Button <> tasto OrElse m_mm = ModoMouse.Nessuno Then Return
+        m_mp0 = e.Location
+        m_mp1 = e.Location
+        m_mta = True
+        Me.Capture = True
+    End Sub
+
+    ''' <summary>
+    ''' While the mouse operation is active, each move drags the view by the pointer's step: a
+    ''' traslation sized on the scene, or a rotation of PI for the height of the drawing area.
+    ''' </summary>
+    Protected Overrides Sub OnMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs)
+        MyBase.OnMouseMove(e)
+
+        If Not m_mta OrElse Not DeviceAttiva(True) Then Return
+
+        m_mp0 = m_mp1
+        m_mp1 = e.Location
+        Dim dx As Integer = m_mp1.X - m_mp0.X
+        Dim dy As Integer = m_mp1.Y - m_mp0.Y
+        If dx = 0 AndAlso dy = 0 Then Return
+        Dim ad As Rectangle = AreaDisegno()
+        Dim ang As Single = CSng(Math.PI / Math.Max(ad.Height, 1))
+
+        Select Case m_mm
+            Case ModoMouse.Trasla
+                ' The scene follows the pointer: the camera moves the other way.
+                CalcolaDimensioniScena()
+                Dim lin As Single = 2.0F * Math.Max(m_mr0, 1.0F) / Math.Max(ad.Height, 1)
+                m_cam.DXTraslaDestra(-dx * lin)
+                m_cam.DXTraslaAlto(dy * lin)
+            Case ModoMouse.RuotaVista
+                m_cam.DXRuotaDestra(-dx * ang)
+                m_cam.DXRuotaAlto(dy * ang)
+            Case ModoMouse.RuotaModello
+                CalcolaDimensioniScena()
+                m_cam.DXRuotaDestra(m_mv0, dx * ang)
+                m_cam.DXRuotaAlto(m_mv0, dy * ang)
+        End Select
+        Me.Invalidate()
+    End Sub
+
     Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
         MyBase.OnMouseUp(e)
 

@@ -52,7 +52,7 @@ Public NotInheritable Class DirXVertexBuffer(Of T As Structure)
         End Get
     End Property
     '
-    Public ReadOnly Property Buffer() As VertexBuffer
+    Public ReadOnly Property Buffer() As VertexBuffer Implements IDirXVertexBuffer(Of T).Buffer
         Get
             Return m_vb
         End Get
@@ -287,7 +287,7 @@ Public NotInheritable Class DirXIndexBuffer(Of T As Structure)
         End Get
     End Property
     '
-    Public ReadOnly Property Buffer() As IndexBuffer
+    Public ReadOnly Property Buffer() As IndexBuffer Implements IDirXIndexBuffer(Of T).Buffer
         Get
             Return m_ib
         End Get

@@ -278,6 +278,36 @@ Public Module DirX
         Return v
     End Function
 
+    ''' <summary>
+    ''' Raggio di vista (in coordinate vista) che passa per il punto del monitor [xs,ys]
+    ''' </summary>
+    ''' <param name="mp">Matrice di proiezione</param>
+    ''' <param name="rc">Area del monitor occupata dall'immagine vista</param>
+    ''' <param name="xs">Coordinata x sul monitor</param>
+    ''' <param name="ys">Coordinata y sul monitor</param>
+    ''' <param name="o">Origine del raggio</param>
+    ''' <param name="v">Direzione normalizzata del raggio</param>
+    ''' <remarks>A perspective projection (M44 = 0) starts the ray at the eye; an orthogonal one
+    ''' starts it on the eye plane at the pixel and sends it along the sight.</remarks>
+    Public Sub CalcolaRaggio(ByRef mp As Microsoft.DirectX.Matrix, _
+                             ByVal rc As Rectangle, _
+                             ByVal xs As Integer, _
+                             ByVal ys As Integer, _
+                             ByRef o As Microsoft.DirectX.Vector3, _
+                             ByRef v As Microsoft.DirectX.Vector3)
+        Dim xp As Single
+        Dim yp As Single
+        PuntoProiezioneDaSchermo(mp, rc, xs, ys, xp, yp)
+        If mp.M44 = 0.0! Then
+            o = Microsoft.DirectX.Vector3.Empty
+            v = New Microsoft.DirectX.Vector3(xp, yp, 1)
+        Else
+            o = New Microsoft.DirectX.Vector3(xp, yp, 0)
+            v = New Microsoft.DirectX.Vector3(0, 0, 1)
+        End If
+        v.Normalize()
+    End Sub
+
 #End Region
 
 #Region "Routine per la creazione di triangoli elementari"

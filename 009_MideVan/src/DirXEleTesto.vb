@@ -172,10 +172,10 @@ Imports Microsoft.DirectX.Direct3D
 
     ' Traslazione relativa all'allineamento orizzontale
     Select Case m_all.AllinOr
-    Case G3d.AllineamentoTipo.Iniziale
+    Case G3d.AllinOriz.Sinistra
       v.u = -m_mrf.X
 
-    Case G3d.AllineamentoTipo.Finale
+    Case G3d.AllinOriz.Destra
       v.u = skq - (m_mrf.Width + m_mrf.X)
 
     Case Else
@@ -185,9 +185,9 @@ Imports Microsoft.DirectX.Direct3D
 
     ' Traslazione relativa all'allineamento verticale
     Select Case m_all.AllinVe
-    Case G3d.AllineamentoTipo.Iniziale
+    Case G3d.AllinVert.Sopra
       v.w = -m_mrf.Height
-    Case G3d.AllineamentoTipo.Finale
+    Case G3d.AllinVert.Sotto
       v.w = 0.0
     Case Else
       v.w = -0.5 * m_mrf.Height
@@ -195,9 +195,9 @@ Imports Microsoft.DirectX.Direct3D
 
     ' Traslazione relativa all'allineamento di profondita
     Select Case m_all.AllinPr
-    Case G3d.AllineamentoTipo.Iniziale
+    Case G3d.AllinProf.Davanti
       v.v = m_pe
-    Case G3d.AllineamentoTipo.Finale
+    Case G3d.AllinProf.Dietro
       v.v = 0.0
     Case Else
       v.v = 0.5 * m_pe

@@ -192,7 +192,7 @@ Imports MideVan.DirX
         Return m_nt > 0 OrElse ArrayCrea()
     End Function
 
-    Protected Sub ArrayDisegna(ByVal dis As DirXDisegnatore, ByVal opzd As OpzDisegno)
+    Protected Sub ArrayDisegna(ByVal dis As DirXDisegnatore, ByVal opzd As DirX.OpzDisegno)
         ' True declares 16-bit indices, matching the Int16 array. Only the first 3 * m_nt
         ' indices are read.
         dis.Device.DrawIndexedUserPrimitives(PrimitiveType.TriangleList, 0, m_vb.Length, m_nt, m_ib, True, m_vb)
@@ -268,7 +268,7 @@ End Class
         End Set
     End Property
 
-    Public Sub Disegna(ByVal dis As DirXDisegnatore, ByVal opzd As OpzDisegno, ByVal tex As DirXTexture)
+    Public Sub Disegna(ByVal dis As DirXDisegnatore, ByVal opzd As DirX.OpzDisegno, ByVal tex As DirXTexture)
         If ArrayPredisponi() = False Then Return
         ' The device transform is shared state. Identity is set explicitly so a transform left
         ' by an earlier draw does not carry over.
@@ -434,7 +434,7 @@ End Class
         End Set
     End Property
 
-    Public Sub Disegna(ByVal dis As DirXDisegnatore, ByVal opzd As OpzDisegno)
+    Public Sub Disegna(ByVal dis As DirXDisegnatore, ByVal opzd As DirX.OpzDisegno)
         If ArrayPredisponi() = False Then Return
         If opzd.TrasfApplica Then
             dis.Device.Transform.World = opzd.TrasfD3D

@@ -40,6 +40,9 @@ Public Interface IDirXVertexBuffer(Of T As Structure)
     Function DinBlocca(ByVal n As Integer, ByVal scarta As Boolean) As GraphicsStream
 
     Sub DinSblocca()
+
+    ' buffer del device da impostare come sorgente dei vertici
+    ReadOnly Property Buffer() As VertexBuffer
 End Interface
 #End Region
 
@@ -80,6 +83,9 @@ Public Interface IDirXIndexBuffer(Of T As Structure)
     Function DinBlocca(ByVal n As Integer, ByVal scarta As Boolean) As GraphicsStream
 
     Sub DinSblocca()
+
+    ' buffer del device da impostare come sorgente degli indici
+    ReadOnly Property Buffer() As IndexBuffer
 End Interface
 #End Region
 

@@ -24,6 +24,27 @@ Public NotInheritable Class DirXSfondoAmbiente
     Private m_tex(5) As DirXTexture
     Private m_at As Boolean
 
+    ' facce del cubo unitario viste dall'interno, nell'ordine delle texture: fronte (+Z), destra
+    ' (+X), retro (-Z), sinistra (-X), sopra (+Y), sotto (-Y)
+    Shared Sub New()
+        m_vf0 = Faccia(New Vector3(-1, 1, 1), New Vector3(1, 1, 1), New Vector3(-1, -1, 1), New Vector3(1, -1, 1))
+        m_vf1 = Faccia(New Vector3(1, 1, 1), New Vector3(1, 1, -1), New Vector3(1, -1, 1), New Vector3(1, -1, -1))
+        m_vf2 = Faccia(New Vector3(1, 1, -1), New Vector3(-1, 1, -1), New Vector3(1, -1, -1), New Vector3(-1, -1, -1))
+        m_vf3 = Faccia(New Vector3(-1, 1, -1), New Vector3(-1, 1, 1), New Vector3(-1, -1, -1), New Vector3(-1, -1, 1))
+        m_vf4 = Faccia(New Vector3(-1, 1, -1), New Vector3(1, 1, -1), New Vector3(-1, 1, 1), New Vector3(1, 1, 1))
+        m_vf5 = Faccia(New Vector3(-1, -1, 1), New Vector3(1, -1, 1), New Vector3(-1, -1, -1), New Vector3(1, -1, -1))
+    End Sub
+
+    ' striscia di due triangoli: alto-sinistra, alto-destra, basso-sinistra, basso-destra
+    Private Shared Function Faccia(ByVal as0 As Vector3, ByVal ad As Vector3, ByVal bs As Vector3, ByVal bd As Vector3) As Direct3D.CustomVertex.PositionTextured()
+        Dim v(3) As Direct3D.CustomVertex.PositionTextured
+        v(0).Position = as0 : v(0).Tu = 0 : v(0).Tv = 0
+        v(1).Position = ad : v(1).Tu = 1 : v(1).Tv = 0
+        v(2).Position = bs : v(2).Tu = 0 : v(2).Tv = 1
+        v(3).Position = bd : v(3).Tu = 1 : v(3).Tv = 1
+        Return v
+    End Function
+
     ' costruttore
     Public Sub New()
         Me.New(False)
@@ -31,12 +52,12 @@ Public NotInheritable Class DirXSfondoAmbiente
 
     ' costruttore
     Public Sub New(ByVal at As Boolean)
-        m_tex(0) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.cubo0)
-        m_tex(1) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.cubo1)
-        m_tex(2) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.cubo2)
-        m_tex(3) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.cubo3)
-        m_tex(4) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.cubo4)
-        m_tex(5) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.cubo5)
+        m_tex(0) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.Ambiente01Img01Fronte)
+        m_tex(1) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.Ambiente01Img02Destra)
+        m_tex(2) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.Ambiente01Img03Retro)
+        m_tex(3) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.Ambiente01Img04Sinistra)
+        m_tex(4) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.Ambiente01Img05Sopra)
+        m_tex(5) = New DirXTexImgBELNEREN(Risorse.NomeImmagine.Ambiente01Img06Sotto)
         m_at = at
     End Sub
     ' costruttore di clone

@@ -50,7 +50,7 @@ Public Class EstFrmAvvio
         m_msg_testo = String.Empty
         m_msg_titolo = String.Empty
         m_msg_tipo = MideVan.Msg.TipoMessaggio.Nessuno
-        m_sf_ilo = MideVan.App.LogoPriverio()
+        m_sf_ilo = MideVan.App.LogoCdm()
         m_sf_zt = CreaZona()
         m_eventoff = False
 

@@ -104,12 +104,12 @@ Module Relazione
                 Disegni.DisegnaImmagineCentrata(g, img, r1)
                 img.Dispose()
             Catch ex As Exception
-                img = omnia.App.LogoOmnia()
+                img = omnia.App.LogoCalrara()
                 Disegni.DisegnaImmagineCentrata(g, img, r1)
                 img.Dispose()
             End Try
         Else
-            img = omnia.App.LogoOmnia()
+            img = omnia.App.LogoCalrara()
             Disegni.DisegnaImmagineCentrata(g, img, r1)
             img.Dispose()
         End If

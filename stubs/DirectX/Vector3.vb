@@ -6,7 +6,7 @@ Namespace Microsoft.DirectX
 
     ''' <summary>Three-component vector of Singles (12 bytes, the position of every vertex).</summary>
     <Serializable()> _
-    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential)> _
+    <System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential)> _
     Public Structure Vector3
         Public X As Single
         Public Y As Single
@@ -34,7 +34,8 @@ Namespace Microsoft.DirectX
 
         ''' <summary>Scales this vector to unit length; a zero vector stays zero.</summary>
         Public Sub Normalize()
-            Me = Normalize(Me)
+            Dim r As Vector3 = Normalize(Me)
+            X = r.X : Y = r.Y : Z = r.Z
         End Sub
 
         Public Shared Function Normalize(ByVal source As Vector3) As Vector3
@@ -55,7 +56,8 @@ Namespace Microsoft.DirectX
 
         ''' <summary>Row vector (x, y, z, 1) times the matrix, divided by the resulting w.</summary>
         Public Sub TransformCoordinate(ByVal sourceMatrix As Matrix)
-            Me = TransformCoordinate(Me, sourceMatrix)
+            Dim r As Vector3 = TransformCoordinate(Me, sourceMatrix)
+            X = r.X : Y = r.Y : Z = r.Z
         End Sub
 
         Public Shared Function TransformCoordinate(ByVal source As Vector3, ByVal sourceMatrix As Matrix) As Vector3
@@ -74,7 +76,8 @@ Namespace Microsoft.DirectX
 
         ''' <summary>Row vector (x, y, z, 0) times the matrix: rotation and scale, no translation.</summary>
         Public Sub TransformNormal(ByVal sourceMatrix As Matrix)
-            Me = TransformNormal(Me, sourceMatrix)
+            Dim r As Vector3 = TransformNormal(Me, sourceMatrix)
+            X = r.X : Y = r.Y : Z = r.Z
         End Sub
 
         Public Shared Function TransformNormal(ByVal source As Vector3, ByVal sourceMatrix As Matrix) As Vector3
@@ -122,7 +125,7 @@ Namespace Microsoft.DirectX
         End Function
 
         Public Overrides Function ToString() As String
-            Return String.Format(Globalization.CultureInfo.InvariantCulture, "X: {0} Y: {1} Z: {2}", X, Y, Z)
+            Return String.Format(System.Globalization.CultureInfo.InvariantCulture, "X: {0} Y: {1} Z: {2}", X, Y, Z)
         End Function
     End Structure
 

@@ -6,7 +6,7 @@ Namespace Microsoft.DirectX
 
     ''' <summary>Four-component vector (screen-space vertices carry x, y, z and rhw).</summary>
     <Serializable()> _
-    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential)> _
+    <System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential)> _
     Public Structure Vector4
         Public X As Single
         Public Y As Single

@@ -376,7 +376,7 @@ Public Module Utili
             ' ends, is split, and then the routine exits. The new bar goes at the end of the list
             ' and runs from the old start node to punnod. The old bar is shortened to start at
             ' punnod.
-            If punto_su_segmento_(f2d.fem_nod(punnod, 0), f2d.fem_nod(punnod, 1), f2d.fem_nod(f2d.fem_ast(Punast, 0), 0), f2d.fem_nod(f2d.fem_ast(Punast, 0), 1), f2d.fem_nod(f2d.fem_ast(Punast, 1), 0), f2d.fem_nod(f2d.fem_ast(Punast, 1), 1)) = 1 Then
+            If punto_su_segmento_(f2d.fem_nod(f2d.fem_ast(Punast, 0), 0), f2d.fem_nod(f2d.fem_ast(Punast, 0), 1), f2d.fem_nod(f2d.fem_ast(Punast, 1), 0), f2d.fem_nod(f2d.fem_ast(Punast, 1), 1), f2d.fem_nod(punnod, 0), f2d.fem_nod(punnod, 1)) = 1 Then
                 If lunghezza_segmento_piano_(f2d.fem_nod(punnod, 0), f2d.fem_nod(punnod, 1), f2d.fem_nod(f2d.fem_ast(Punast, 0), 0), f2d.fem_nod(f2d.fem_ast(Punast, 0), 1)) > NULLOLOC_geom And lunghezza_segmento_piano_(f2d.fem_nod(punnod, 0), f2d.fem_nod(punnod, 1), f2d.fem_nod(f2d.fem_ast(Punast, 1), 0), f2d.fem_nod(f2d.fem_ast(Punast, 1), 1)) > NULLOLOC_geom Then
                     f2d.fem_nast = f2d.fem_nast + 1
                     f2d.fem_ast(f2d.fem_nast, 0) = f2d.fem_ast(Punast, 0)

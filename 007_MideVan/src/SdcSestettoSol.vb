@@ -1,0 +1,79 @@
+Imports System.Xml
+
+''' <summary>
+''' Sestetto di sollecitazioni: forze (NorX, NorY, NorZ) e momenti (MomX, MomY, MomZ) riferiti a un punto.
+''' </summary>
+<Serializable()> Public NotInheritable Class SdcSestettoSol
+    Implements ICloneable, IXmlConvertibile
+
+    Public Property NorX As Double
+    Public Property NorY As Double
+    Public Property NorZ As Double
+    Public Property MomX As Double
+    Public Property MomY As Double
+    Public Property MomZ As Double
+
+    Public Sub New()
+    End Sub
+
+    Public Function Clone() As SdcSestettoSol
+        Return DirectCast(MemberwiseClone(), SdcSestettoSol)
+    End Function
+
+    Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
+        Return Clone()
+    End Function
+
+    ''' <summary>
+    ''' Aggiunge la forza f applicata nel punto pa; i momenti sono riferiti al punto pr.
+    ''' </summary>
+    Public Sub Somma(ByVal pr As G3dPunto, ByVal f As G3dVettore, ByVal pa As G3dPunto)
+        Dim dx As Double = pa.x - pr.x, dy As Double = pa.y - pr.y, dz As Double = pa.z - pr.z
+        NorX += f.u : NorY += f.v : NorZ += f.w
+        MomX += dy * f.w - dz * f.v
+        MomY += dz * f.u - dx * f.w
+        MomZ += dx * f.v - dy * f.u
+    End Sub
+
+    Public Overrides Function Equals(ByVal obj As Object) As Boolean
+        Dim o As SdcSestettoSol = TryCast(obj, SdcSestettoSol)
+        If o Is Nothing Then Return False
+        Return NorX = o.NorX AndAlso NorY = o.NorY AndAlso NorZ = o.NorZ AndAlso MomX = o.MomX AndAlso MomY = o.MomY AndAlso MomZ = o.MomZ
+    End Function
+
+    Public Overrides Function GetHashCode() As Integer
+        Return NorX.GetHashCode()
+    End Function
+
+    Public Sub ConvertiInXml(ByVal wrt As XmlWriter, ByVal ns_uri As String) Implements IXmlConvertibile.ConvertiInXml
+        wrt.WriteStartElement("SdcSestettoSol", ns_uri)
+        wrt.WriteAttributeString("versione", ns_uri, "1.0")
+        wrt.WriteAttributeString("NorX", ns_uri, XmlConvert.ToString(NorX))
+        wrt.WriteAttributeString("NorY", ns_uri, XmlConvert.ToString(NorY))
+        wrt.WriteAttributeString("NorZ", ns_uri, XmlConvert.ToString(NorZ))
+        wrt.WriteAttributeString("MomX", ns_uri, XmlConvert.ToString(MomX))
+        wrt.WriteAttributeString("MomY", ns_uri, XmlConvert.ToString(MomY))
+        wrt.WriteAttributeString("MomZ", ns_uri, XmlConvert.ToString(MomZ))
+        wrt.WriteEndElement()
+    End Sub
+
+    Public Sub ConvertiDaXml(ByVal rdr As XmlReader, ByVal ns_uri As String) Implements IXmlConvertibile.ConvertiDaXml
+        If (rdr.NodeType <> XmlNodeType.Element) OrElse (rdr.LocalName <> "SdcSestettoSol") Then Throw New ErrXmlConvNomeElementoException("SdcSestettoSol", rdr.LocalName)
+        If Not rdr.MoveToFirstAttribute OrElse (rdr.LocalName <> "versione") Then Throw New ErrXmlConvAttributoMancanteException("SdcSestettoSol", "versione")
+        If rdr.Value <> "1.0" Then Throw New ErrXmlConvVersioneException("SdcSestettoSol", rdr.Value)
+        While rdr.MoveToNextAttribute
+            Select Case rdr.LocalName
+                Case "NorX" : NorX = XmlConvert.ToDouble(rdr.Value)
+                Case "NorY" : NorY = XmlConvert.ToDouble(rdr.Value)
+                Case "NorZ" : NorZ = XmlConvert.ToDouble(rdr.Value)
+                Case "MomX" : MomX = XmlConvert.ToDouble(rdr.Value)
+                Case "MomY" : MomY = XmlConvert.ToDouble(rdr.Value)
+                Case "MomZ" : MomZ = XmlConvert.ToDouble(rdr.Value)
+            End Select
+        End While
+        rdr.MoveToElement()
+        ' Lascia il lettore sul nodo che segue l'elemento.
+        rdr.Skip()
+    End Sub
+
+End Class
