@@ -78,7 +78,7 @@ Namespace Global.MideVan
         Public Sub ModelDisegna(ByVal m As ProGeo.ModModello, ByVal cad As CtrMiniCad, ByVal ind As Model.IndicazioniDisegno, ByVal rv As Boolean)
             cad.CadSospendiDisegno = True
             Try
-                cad.SvuotaLivelliEStili()
+                cad.CadSvuotaLivelliEStili()
                 m.Disegna(cad, ind)
                 If rv Then cad.CadVistaOttimizza()
             Finally

@@ -33,11 +33,11 @@ Partial Public NotInheritable Class ModCarTer
             ' With the media choice, values are summed here and divided after the loop. For
             ' example, two CPTs with 0.30 and 0.40 give 0.35. With any other choice than media or
             ' minmax, all three outputs stay 0 while the function still returns True.
-            If m_d.IntOpzCalcolo.SceltaProva = GeoInterpretazione.MetodoSceltaValore.media Then
+            If m_d.IntOpzCalcolo.SceltaProva = GeoInterpretazione.MetodoSceltaValore.Medio Then
                 vk05 = vk05 + v05
                 vk95 = vk95 + v95
                 vmed = vmed + vm
-            ElseIf m_d.IntOpzCalcolo.SceltaProva = GeoInterpretazione.MetodoSceltaValore.minmax Then
+            ElseIf m_d.IntOpzCalcolo.SceltaProva = GeoInterpretazione.MetodoSceltaValore.PiuSevero Then
                 ' The first test seeds the values, so the starting zero never wins the Min or Max.
                 If (i = 0) Then
                     vk05 = v05
@@ -52,7 +52,7 @@ Partial Public NotInheritable Class ModCarTer
                 End If
             End If
         Next
-        If m_d.IntOpzCalcolo.SceltaProva = GeoInterpretazione.MetodoSceltaValore.media Then
+        If m_d.IntOpzCalcolo.SceltaProva = GeoInterpretazione.MetodoSceltaValore.Medio Then
             vk05 = vk05 / m_d.CptNumero
             vk95 = vk95 / m_d.CptNumero
             vmed = vmed / m_d.CptNumero
@@ -156,7 +156,7 @@ Partial Public NotInheritable Class ModCarTer
         ' has data inside this depth range.
         m_d.Stratigrafia.StrZInd(istr, z0, z1)
         For i As Integer = 0 To m_d.SptNumero - 1
-            n = Geo.NumeroDatiQuote(m_d.Spt(i), z0, z1)
+            n = Geo.NumeroDatiQuote(m_d.ProvaSpt(i), z0, z1)
             If (n > 0) Then Return True
         Next
         Return False
@@ -180,7 +180,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim n As Integer
         m_d.Stratigrafia.StrZInd(istr, z0, z1)
         For i As Integer = 0 To m_d.SptNumero - 1
-            n = Geo.NumeroDatiQuote(m_d.Spt(i), z0, z1)
+            n = Geo.NumeroDatiQuote(m_d.ProvaSpt(i), z0, z1)
             If (n > 0) Then Return True
         Next
         Return False
@@ -200,7 +200,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim n As Integer
         m_d.Stratigrafia.StrZInd(istr, z0, z1)
         For i As Integer = 0 To m_d.SptNumero - 1
-            n = Geo.NumeroDatiQuote(m_d.Spt(i), z0, z1)
+            n = Geo.NumeroDatiQuote(m_d.ProvaSpt(i), z0, z1)
             If (n > 0) Then Return True
         Next
         Return False
@@ -220,7 +220,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim n As Integer
         m_d.Stratigrafia.StrZInd(istr, z0, z1)
         For i As Integer = 0 To m_d.SptNumero - 1
-            n = Geo.NumeroDatiQuote(m_d.Spt(i), z0, z1)
+            n = Geo.NumeroDatiQuote(m_d.ProvaSpt(i), z0, z1)
             If (n > 0) Then Return True
         Next
         Return False
@@ -406,7 +406,7 @@ Partial Public NotInheritable Class ModCarTer
                 ' With the cnc approach, the mean value is used. Any other approach uses the final
                 ' statistical value. Dr is kept to one decimal, and Math.Round sends midpoints to
                 ' the even digit.
-                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.cnc Then
+                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
                     m_d.Stratigrafia.Strato(i0).Terra.Dr = System.Math.Round(vdfin, 1)
                 Else
                     m_d.Stratigrafia.Strato(i0).Terra.Dr = System.Math.Round(vmed, 1)
@@ -421,7 +421,7 @@ Partial Public NotInheritable Class ModCarTer
             '-- Fi
             If (AnalisiPrevista(Geo.Parametro.Fi) AndAlso _
                 ValoreFinale(Geo.Parametro.Fi, i0, vdfin, vk05, vmed)) Then
-                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.cnc Then
+                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
                     m_d.Stratigrafia.Strato(i0).Terra.Fi(0) = System.Math.Round(vdfin, 1)
                 Else
                     m_d.Stratigrafia.Strato(i0).Terra.Fi(0) = System.Math.Round(vmed, 1)
@@ -436,7 +436,7 @@ Partial Public NotInheritable Class ModCarTer
             '-- Su
             If (AnalisiPrevista(Geo.Parametro.Su) AndAlso _
                 ValoreFinale(Geo.Parametro.Su, i0, vdfin, vk05, vmed)) Then
-                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.cnc Then
+                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
                     ' Su keeps two decimals, unlike the other parameters, which keep one.
                     m_d.Stratigrafia.Strato(i0).Terra.Su(0) = Math.Round(vdfin, 2)
                 Else
@@ -452,7 +452,7 @@ Partial Public NotInheritable Class ModCarTer
             '-- Vs
             If (AnalisiPrevista(Geo.Parametro.Vs) AndAlso _
                 ValoreFinale(Geo.Parametro.Vs, i0, vdfin, vk05, vmed)) Then
-                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.cnc Then
+                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
                     ' Vs is stored divided by 100, for example 237 becomes 2.37, which rounds to
                     ' 2.4.
                     m_d.Stratigrafia.Strato(i0).Terra.Vs = Math.Round(vdfin / 100, 1)
@@ -469,5 +469,26 @@ Partial Public NotInheritable Class ModCarTer
         Next
         Return exito
     End Function
+    ''' <summary>
+    ''' Interpretation of SPT test ispt in stratum istr with the methods of that stratum; the
+    ''' result fills the cell of the stratum and test.
+    ''' </summary>
+    Private Sub MetSptDr(ByVal vr As GeoSondaggioVerticale, ByVal istr As Integer, ByVal ispt As Integer)
+        Dim c As New CalcoloInterpretazione.CalcoloSpt(Nothing)
+        c.calc = New CalcoloInterpretazione With {.sondaggio = vr, .md_ct = Me}
+        c.i_met = istr
+        c.i_spt = ispt
+        c.Calcola()
+    End Sub
+    ''' <summary>
+    ''' As MetSptDr, for CPT test icpt.
+    ''' </summary>
+    Private Sub MetCptDr(ByVal vr As GeoSondaggioVerticale, ByVal istr As Integer, ByVal icpt As Integer)
+        Dim c As New CalcoloInterpretazione.CalcoloCpt(Nothing)
+        c.calc = New CalcoloInterpretazione With {.sondaggio = vr, .md_ct = Me}
+        c.i_met = istr
+        c.i_cpt = icpt
+        c.Calcola()
+    End Sub
     '
 End Class

@@ -128,57 +128,57 @@ Partial Public NotInheritable Class ModCarTer
         If m_ddi_l14_00 > 0 Then
           ' The four friction-angle parameters each get an optional value column and an optional
           ' state column, each with its own width. Either column can be hidden on its own.
-          DisegnaSptParTitolo(dis, I, Parametro.ang_attr_picco, pos, m_ddi_l14_00, ind)
-          DisegnaSptPar(dis, I, Parametro.ang_attr_picco, pos, m_ddi_l14_00, ind)
+          DisegnaSptParTitolo(dis, I, Parametro.Dr, pos, m_ddi_l14_00, ind)
+          DisegnaSptPar(dis, I, Parametro.Dr, pos, m_ddi_l14_00, ind)
           pos.x = pos.x + m_ddi_l14_00
         End If
 
         '*** stato
         If m_ddi_l14_01 > 0 Then
-          DisegnaSptStaTitolo(dis, I, Parametro.ang_attr_picco, pos, m_ddi_l14_01, ind)
-          DisegnaSptSta(dis, I, Parametro.ang_attr_picco, pos, m_ddi_l14_01, ind)
+          DisegnaSptStaTitolo(dis, I, Parametro.Dr, pos, m_ddi_l14_01, ind)
+          DisegnaSptSta(dis, I, Parametro.Dr, pos, m_ddi_l14_01, ind)
           pos.x = pos.x + m_ddi_l14_01
         End If
 
         '*** parametri
         If m_ddi_l14_10 > 0 Then
-          DisegnaSptParTitolo(dis, I, Parametro.ang_attr_resi, pos, m_ddi_l14_10, ind)
-          DisegnaSptPar(dis, I, Parametro.ang_attr_resi, pos, m_ddi_l14_10, ind)
+          DisegnaSptParTitolo(dis, I, Parametro.Fi, pos, m_ddi_l14_10, ind)
+          DisegnaSptPar(dis, I, Parametro.Fi, pos, m_ddi_l14_10, ind)
           pos.x = pos.x + m_ddi_l14_10
         End If
 
         '*** stato
         If m_ddi_l14_11 > 0 Then
-          DisegnaSptStaTitolo(dis, I, Parametro.ang_attr_resi, pos, m_ddi_l14_11, ind)
-          DisegnaSptSta(dis, I, Parametro.ang_attr_resi, pos, m_ddi_l14_11, ind)
+          DisegnaSptStaTitolo(dis, I, Parametro.Fi, pos, m_ddi_l14_11, ind)
+          DisegnaSptSta(dis, I, Parametro.Fi, pos, m_ddi_l14_11, ind)
           pos.x = pos.x + m_ddi_l14_11
         End If
 
         '*** parametri
         If m_ddi_l14_20 > 0 Then
-          DisegnaSptParTitolo(dis, I, Parametro.ang_attr_CV, pos, m_ddi_l14_20, ind)
-          DisegnaSptPar(dis, I, Parametro.ang_attr_CV, pos, m_ddi_l14_20, ind)
+          DisegnaSptParTitolo(dis, I, Parametro.Su, pos, m_ddi_l14_20, ind)
+          DisegnaSptPar(dis, I, Parametro.Su, pos, m_ddi_l14_20, ind)
           pos.x = pos.x + m_ddi_l14_20
         End If
 
         '*** stato
         If m_ddi_l14_21 > 0 Then
-          DisegnaSptStaTitolo(dis, I, Parametro.ang_attr_CV, pos, m_ddi_l14_21, ind)
-          DisegnaSptSta(dis, I, Parametro.ang_attr_CV, pos, m_ddi_l14_21, ind)
+          DisegnaSptStaTitolo(dis, I, Parametro.Su, pos, m_ddi_l14_21, ind)
+          DisegnaSptSta(dis, I, Parametro.Su, pos, m_ddi_l14_21, ind)
           pos.x = pos.x + m_ddi_l14_21
         End If
 
         '*** parametri
         If m_ddi_l14_30 > 0 Then
-          DisegnaSptParTitolo(dis, I, Parametro.ang_resi_min, pos, m_ddi_l14_30, ind)
-          DisegnaSptPar(dis, I, Parametro.ang_resi_min, pos, m_ddi_l14_30, ind)
+          DisegnaSptParTitolo(dis, I, Parametro.Vs, pos, m_ddi_l14_30, ind)
+          DisegnaSptPar(dis, I, Parametro.Vs, pos, m_ddi_l14_30, ind)
           pos.x = pos.x + m_ddi_l14_30
         End If
 
         '*** stato
         If m_ddi_l14_31 > 0 Then
-          DisegnaSptStaTitolo(dis, I, Parametro.ang_resi_min, pos, m_ddi_l14_31, ind)
-          DisegnaSptSta(dis, I, Parametro.ang_resi_min, pos, m_ddi_l14_31, ind)
+          DisegnaSptStaTitolo(dis, I, Parametro.Vs, pos, m_ddi_l14_31, ind)
+          DisegnaSptSta(dis, I, Parametro.Vs, pos, m_ddi_l14_31, ind)
           pos.x = pos.x + m_ddi_l14_31
         End If
       Next
@@ -232,57 +232,57 @@ Partial Public NotInheritable Class ModCarTer
 
         '*** parametri
         If m_ddi_l15_00 > 0 Then
-          DisegnaCptParTitolo(dis, I, Parametro.ang_attr_picco, pos, m_ddi_l15_00, ind)
-          DisegnaCptPar(dis, I, Parametro.ang_attr_picco, pos, m_ddi_l15_00, ind)
+          DisegnaCptParTitolo(dis, I, Parametro.Dr, pos, m_ddi_l15_00, ind)
+          DisegnaCptPar(dis, I, Parametro.Dr, pos, m_ddi_l15_00, ind)
           pos.x = pos.x + m_ddi_l15_00
         End If
 
         '*** stato
         If m_ddi_l15_01 > 0 Then
-          DisegnaCptStaTitolo(dis, I, Parametro.ang_attr_picco, pos, m_ddi_l15_01, ind)
-          DisegnaCptSta(dis, I, Parametro.ang_attr_picco, pos, m_ddi_l15_01, ind)
+          DisegnaCptStaTitolo(dis, I, Parametro.Dr, pos, m_ddi_l15_01, ind)
+          DisegnaCptSta(dis, I, Parametro.Dr, pos, m_ddi_l15_01, ind)
           pos.x = pos.x + m_ddi_l15_01
         End If
 
         '*** parametri
         If m_ddi_l15_10 > 0 Then
-          DisegnaCptParTitolo(dis, I, Parametro.ang_attr_resi, pos, m_ddi_l15_10, ind)
-          DisegnaCptPar(dis, I, Parametro.ang_attr_resi, pos, m_ddi_l15_10, ind)
+          DisegnaCptParTitolo(dis, I, Parametro.Fi, pos, m_ddi_l15_10, ind)
+          DisegnaCptPar(dis, I, Parametro.Fi, pos, m_ddi_l15_10, ind)
           pos.x = pos.x + m_ddi_l15_10
         End If
 
         '*** stato
         If m_ddi_l15_11 > 0 Then
-          DisegnaCptStaTitolo(dis, I, Parametro.ang_attr_resi, pos, m_ddi_l15_11, ind)
-          DisegnaCptSta(dis, I, Parametro.ang_attr_resi, pos, m_ddi_l15_11, ind)
+          DisegnaCptStaTitolo(dis, I, Parametro.Fi, pos, m_ddi_l15_11, ind)
+          DisegnaCptSta(dis, I, Parametro.Fi, pos, m_ddi_l15_11, ind)
           pos.x = pos.x + m_ddi_l15_11
         End If
 
         '*** parametri
         If m_ddi_l15_20 > 0 Then
-          DisegnaCptParTitolo(dis, I, Parametro.ang_attr_CV, pos, m_ddi_l15_20, ind)
-          DisegnaCptPar(dis, I, Parametro.ang_attr_CV, pos, m_ddi_l15_20, ind)
+          DisegnaCptParTitolo(dis, I, Parametro.Su, pos, m_ddi_l15_20, ind)
+          DisegnaCptPar(dis, I, Parametro.Su, pos, m_ddi_l15_20, ind)
           pos.x = pos.x + m_ddi_l15_20
         End If
 
         '*** stato
         If m_ddi_l15_21 > 0 Then
-          DisegnaCptStaTitolo(dis, I, Parametro.ang_attr_CV, pos, m_ddi_l15_21, ind)
-          DisegnaCptSta(dis, I, Parametro.ang_attr_CV, pos, m_ddi_l15_21, ind)
+          DisegnaCptStaTitolo(dis, I, Parametro.Su, pos, m_ddi_l15_21, ind)
+          DisegnaCptSta(dis, I, Parametro.Su, pos, m_ddi_l15_21, ind)
           pos.x = pos.x + m_ddi_l15_21
         End If
 
         '*** parametri
         If m_ddi_l15_30 > 0 Then
-          DisegnaCptParTitolo(dis, I, Parametro.ang_resi_min, pos, m_ddi_l15_30, ind)
-          DisegnaCptPar(dis, I, Parametro.ang_resi_min, pos, m_ddi_l15_30, ind)
+          DisegnaCptParTitolo(dis, I, Parametro.Vs, pos, m_ddi_l15_30, ind)
+          DisegnaCptPar(dis, I, Parametro.Vs, pos, m_ddi_l15_30, ind)
           pos.x = pos.x + m_ddi_l15_30
         End If
 
         '*** stato
         If m_ddi_l15_31 > 0 Then
-          DisegnaCptStaTitolo(dis, I, Parametro.ang_resi_min, pos, m_ddi_l15_31, ind)
-          DisegnaCptSta(dis, I, Parametro.ang_resi_min, pos, m_ddi_l15_31, ind)
+          DisegnaCptStaTitolo(dis, I, Parametro.Vs, pos, m_ddi_l15_31, ind)
+          DisegnaCptSta(dis, I, Parametro.Vs, pos, m_ddi_l15_31, ind)
           pos.x = pos.x + m_ddi_l15_31
         End If
       Next

@@ -104,7 +104,7 @@ Partial Public NotInheritable Class ModCarTer
             ' The search stops at the first test with a piezoconic tip. If no test has that tip,
             ' no CPT correction text is written, whatever correction method is chosen.
             For i As Integer = 0 To CInt(m_d.CptNumero - 1)
-                If (m_d.ProvaCpt(i).DatiStrumento.TipoPunta = CptTipoPunta.PuntaPiezoconica) Then
+                If (m_d.ProvaCpt(i).DatiStrumento.TipoPunta = CptTipoPunta.Piezocono) Then
                     trovato = True
                     Exit For
                 End If
@@ -124,7 +124,7 @@ Partial Public NotInheritable Class ModCarTer
             par = New RelEParagrafo(rel)
             par.Inserisci("Correlazioni adottate per Prova SPT (Standard Penetration Test, tratte da letteratura specifica).", New RelStileTes(False, True))
             ' Correlazioni N - Dr relativa
-            If AnalisiPrevistaSpt(Parametro.D) Then
+            If AnalisiPrevistaSpt(Parametro.Dr) Then
                 ' This is reached only when AnalisiPrevistaSpt allows the parameter; MetodoAttivo
                 ' then chooses each method to describe. The heading is still written when no
                 ' method passes the inner filter.
@@ -132,7 +132,7 @@ Partial Public NotInheritable Class ModCarTer
                 par.Inserisci("Correlazioni N - D", New RelStileTes(False, True))
                 ' The subscript run turns "D" and "R" into D_R. The trailing style flag matches
                 ' that of the heading text before it.
-                par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                 ' Enum.GetValues returns the members sorted by numeric value, so the methods are
                 ' described in that order rather than in declaration order. Nessuno is skipped and
                 ' never described.
@@ -151,7 +151,7 @@ Partial Public NotInheritable Class ModCarTer
                 par.Inserisci("Correlazioni N - ", New RelStileTes(False, True))
                 ' As the comment above says, this run stands for fi. It uses the Carattere type
                 ' rather than Normale, so the letter and its type must be changed together.
-                par.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Carattere, RelStileTes.RelPosTesto.Normale, False, True))
+                par.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Normale, False, True))
                 For Each m As SptCorrelazioneFi In [Enum].GetValues(GetType(SptCorrelazioneFi))
                     If (m <> SptCorrelazioneFi.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
@@ -165,7 +165,7 @@ Partial Public NotInheritable Class ModCarTer
             If AnalisiPrevistaSpt(Parametro.su) Then
                 par = New RelEParagrafo(rel)
                 par.Inserisci("Correlazioni N - s", New RelStileTes(False, True))
-                par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                 For Each m As SptCorrelazioneSu In [Enum].GetValues(GetType(SptCorrelazioneSu))
                     If (m <> SptCorrelazioneSu.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
@@ -179,7 +179,7 @@ Partial Public NotInheritable Class ModCarTer
             If AnalisiPrevistaSpt(Parametro.vs) Then
                 par = New RelEParagrafo(rel)
                 par.Inserisci("Correlazioni N - v", New RelStileTes(False, True))
-                par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                 For Each m As SptCorrelazioneVs In [Enum].GetValues(GetType(SptCorrelazioneVs))
                     If (m <> SptCorrelazioneVs.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
@@ -196,12 +196,12 @@ Partial Public NotInheritable Class ModCarTer
             par = New RelEParagrafo(rel)
             par.Inserisci("Correlazioni adottate per Prova Cpt (Cone Penetration Test, tratte da letteratura specifica).", New RelStileTes(False, True))
             ' Correlazioni qc - Dr
-            If AnalisiPrevistaCpt(Parametro.D) Then
+            If AnalisiPrevistaCpt(Parametro.Dr) Then
                 par = New RelEParagrafo(rel)
                 par.Inserisci("Correlazioni q", New RelStileTes(False, True))
-                par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                 par.Inserisci(" - D", New RelStileTes(False, True))
-                par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                 For Each m As CptCorrelazioneDr In [Enum].GetValues(GetType(CptCorrelazioneDr))
                     If (m <> CptCorrelazioneDr.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
@@ -215,9 +215,9 @@ Partial Public NotInheritable Class ModCarTer
             If AnalisiPrevistaCpt(Parametro.fi) Then
                 par = New RelEParagrafo(rel)
                 par.Inserisci("Correlazioni q", New RelStileTes(False, True))
-                par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                 par.Inserisci(" - ", New RelStileTes(False, True))
-                par.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Carattere, RelStileTes.RelPosTesto.Normale, False, True))
+                par.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Normale, False, True))
                 For Each m As CptCorrelazioneFi In [Enum].GetValues(GetType(CptCorrelazioneFi))
                     If (m <> CptCorrelazioneFi.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
@@ -231,9 +231,9 @@ Partial Public NotInheritable Class ModCarTer
             If AnalisiPrevistaCpt(Parametro.su) Then
                 par = New RelEParagrafo(rel)
                 par.Inserisci("Correlazioni q", New RelStileTes(False, True))
-                par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                 par.Inserisci(" - s", New RelStileTes(False, True))
-                par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                 For Each m As CptCorrelazioneSu In [Enum].GetValues(GetType(CptCorrelazioneSu))
                     If (m <> CptCorrelazioneSu.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
@@ -247,9 +247,9 @@ Partial Public NotInheritable Class ModCarTer
             If AnalisiPrevistaCpt(Parametro.vs) Then
                 par = New RelEParagrafo(rel)
                 par.Inserisci("Correlazioni q", New RelStileTes(False, True))
-                par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                 par.Inserisci(" - v", New RelStileTes(False, True))
-                par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                 For Each m As CptCorrelazioneVs In [Enum].GetValues(GetType(CptCorrelazioneVs))
                     If (m <> CptCorrelazioneVs.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
@@ -287,11 +287,11 @@ Partial Public NotInheritable Class ModCarTer
                 End If
 
                 '' N - D
-                If AnalisiPrevistaSpt(Parametro.D) Then
+                If AnalisiPrevistaSpt(Parametro.Dr) Then
 
                     par = New RelEParagrafo(rel)
                     par.Inserisci("Correlazioni N - D", New RelStileTes(False, True))
-                    par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                    par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
 
                     ' These objects are created only when images are requested. With
                     ' InserisciImmagini off they stay Nothing, and only the text and tables are
@@ -355,7 +355,7 @@ Partial Public NotInheritable Class ModCarTer
                         ' the per-layer loop, so the overall chart of the test comes ahead of the
                         ' layer tables. The variable is not read again; the element's place
                         ' follows only from being constructed here with rel.
-                        relImgD = New RelEImmagine(nomeImmD, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgD = New RelEImmagine(nomeImmD, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     ' Every layer gets its heading even when it has no active method for this
@@ -424,7 +424,7 @@ Partial Public NotInheritable Class ModCarTer
                                     ' it. For example, a MaxLarghezzaImmagini of 160 gives 40 per
                                     ' cell. The "/" operator yields a Double, so an odd width is
                                     ' not truncated before CSng.
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 ' Only a table that wrapped onto more than one row is padded. With
@@ -450,7 +450,7 @@ Partial Public NotInheritable Class ModCarTer
                     ' normally have to be repeated in all eight.
                     par = New RelEParagrafo(rel)
                     par.Inserisci("Correlazioni N - ", New RelStileTes(False, True))
-                    par.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Carattere, RelStileTes.RelPosTesto.Normale, False, True))
+                    par.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Normale, False, True))
 
                     Dim RelFi As CadDisegno = Nothing
                     Dim IndFi As ModCarTerIndicazioniDisegno = Nothing
@@ -493,7 +493,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgFi = Nothing
                             End If
                         End Try
-                        relImgFi = New RelEImmagine(nomeImmFi, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgFi = New RelEImmagine(nomeImmFi, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -538,7 +538,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -558,7 +558,7 @@ Partial Public NotInheritable Class ModCarTer
                     ' TabellaSu.
                     par = New RelEParagrafo(rel)
                     par.Inserisci("Correlazioni N - s", New RelStileTes(False, True))
-                    par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                    par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
 
                     Dim RelSu As CadDisegno = Nothing
                     Dim IndSu As ModCarTerIndicazioniDisegno = Nothing
@@ -600,7 +600,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgSu = Nothing
                             End If
                         End Try
-                        relImgSu = New RelEImmagine(nomeImmSu, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgSu = New RelEImmagine(nomeImmSu, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -645,7 +645,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -665,7 +665,7 @@ Partial Public NotInheritable Class ModCarTer
                     ' TabellaVs.
                     par = New RelEParagrafo(rel)
                     par.Inserisci("Correlazioni N - v", New RelStileTes(False, True))
-                    par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                    par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
 
                     Dim RelVs As CadDisegno = Nothing
                     Dim IndVs As ModCarTerIndicazioniDisegno = Nothing
@@ -707,7 +707,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgVs = Nothing
                             End If
                         End Try
-                        relImgVs = New RelEImmagine(nomeImmVs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgVs = New RelEImmagine(nomeImmVs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -752,7 +752,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -791,13 +791,13 @@ Partial Public NotInheritable Class ModCarTer
                 End If
 
                 '' qc - D
-                If AnalisiPrevistaCpt(Parametro.D) Then
+                If AnalisiPrevistaCpt(Parametro.Dr) Then
 
                     par = New RelEParagrafo(rel)
                     par.Inserisci("Correlazioni q", New RelStileTes(False, True))
-                    par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                    par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                     par.Inserisci(" - D", New RelStileTes(False, True))
-                    par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                    par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
 
                     Dim RelD As CadDisegno = Nothing
                     Dim IndD As ModCarTerIndicazioniDisegno = Nothing
@@ -829,7 +829,7 @@ Partial Public NotInheritable Class ModCarTer
                         IndD.CptQc = True
                         ' The qt curve is added only for a test with a piezoconic tip; any other
                         ' test shows qc alone.
-                        If (m_d.ProvaCpt(nprv).DatiStrumento.TipoPunta = CptTipoPunta.PuntaPiezoconica) Then
+                        If (m_d.ProvaCpt(nprv).DatiStrumento.TipoPunta = CptTipoPunta.Piezocono) Then
                             IndD.CptQt = True
                         End If
                         IndD.CptIntDrQuote = True
@@ -844,7 +844,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgD = Nothing
                             End If
                         End Try
-                        relImgD = New RelEImmagine(nomeImmD, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgD = New RelEImmagine(nomeImmD, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -893,7 +893,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -913,9 +913,9 @@ Partial Public NotInheritable Class ModCarTer
                     ' TabellaFi.
                     par = New RelEParagrafo(rel)
                     par.Inserisci("Correlazioni q", New RelStileTes(False, True))
-                    par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                    par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                     par.Inserisci(" - ", New RelStileTes(False, True))
-                    par.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Carattere, RelStileTes.RelPosTesto.Normale, False, True))
+                    par.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Normale, False, True))
 
                     Dim RelFi As CadDisegno = Nothing
                     Dim IndFi As ModCarTerIndicazioniDisegno = Nothing
@@ -943,7 +943,7 @@ Partial Public NotInheritable Class ModCarTer
                             IndFi.Falda = True
                         End If
                         IndFi.CptQc = True
-                        If (m_d.ProvaCpt(nprv).DatiStrumento.TipoPunta = CptTipoPunta.PuntaPiezoconica) Then
+                        If (m_d.ProvaCpt(nprv).DatiStrumento.TipoPunta = CptTipoPunta.Piezocono) Then
                             IndFi.CptQt = True
                         End If
                         ' This selects the fi interpretation for the CPT chart.
@@ -959,7 +959,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgFi = Nothing
                             End If
                         End Try
-                        relImgFi = New RelEImmagine(nomeImmFi, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgFi = New RelEImmagine(nomeImmFi, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -1004,7 +1004,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -1024,9 +1024,9 @@ Partial Public NotInheritable Class ModCarTer
                     ' TabellaSu.
                     par = New RelEParagrafo(rel)
                     par.Inserisci("Correlazioni q", New RelStileTes(False, True))
-                    par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                    par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                     par.Inserisci(" - s", New RelStileTes(False, True))
-                    par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                    par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
 
                     Dim RelSu As CadDisegno = Nothing
                     Dim IndSu As ModCarTerIndicazioniDisegno = Nothing
@@ -1054,7 +1054,7 @@ Partial Public NotInheritable Class ModCarTer
                             IndSu.Falda = True
                         End If
                         IndSu.CptQc = True
-                        If (m_d.ProvaCpt(nprv).DatiStrumento.TipoPunta = CptTipoPunta.PuntaPiezoconica) Then
+                        If (m_d.ProvaCpt(nprv).DatiStrumento.TipoPunta = CptTipoPunta.Piezocono) Then
                             IndSu.CptQt = True
                         End If
                         ' This selects the su interpretation for the CPT chart.
@@ -1070,7 +1070,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgSu = Nothing
                             End If
                         End Try
-                        relImgSu = New RelEImmagine(nomeImmSu, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgSu = New RelEImmagine(nomeImmSu, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -1115,7 +1115,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -1135,9 +1135,9 @@ Partial Public NotInheritable Class ModCarTer
                     ' TabellaVs.
                     par = New RelEParagrafo(rel)
                     par.Inserisci("Correlazioni q", New RelStileTes(False, True))
-                    par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                    par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
                     par.Inserisci(" - v", New RelStileTes(False, True))
-                    par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+                    par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
 
                     Dim RelVs As CadDisegno = Nothing
                     Dim IndVs As ModCarTerIndicazioniDisegno = Nothing
@@ -1165,7 +1165,7 @@ Partial Public NotInheritable Class ModCarTer
                             IndVs.Falda = True
                         End If
                         IndVs.CptQc = True
-                        If (m_d.ProvaCpt(nprv).DatiStrumento.TipoPunta = CptTipoPunta.PuntaPiezoconica) Then
+                        If (m_d.ProvaCpt(nprv).DatiStrumento.TipoPunta = CptTipoPunta.Piezocono) Then
                             IndVs.CptQt = True
                         End If
                         ' This selects the vs interpretation for the CPT chart.
@@ -1181,7 +1181,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgVs = Nothing
                             End If
                         End Try
-                        relImgVs = New RelEImmagine(nomeImmVs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgVs = New RelEImmagine(nomeImmVs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -1226,7 +1226,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.ZoomLarghezza, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then

@@ -212,14 +212,14 @@ Partial Public NotInheritable Class ModCarTer
         ' Valore
         testo = String.Empty
         Select Case Me.par
-          Case Geo.Parametro.ModCar_Dr
+          Case Geo.Parametro.Dr
             ' Dr is shown rounded to a whole number, with no unit conversion.
             testo = String.Format("{0}", Math.Round(ac_v, 0))
-          Case Geo.Parametro.ModCar_Fi
+          Case Geo.Parametro.Fi
             testo = Me.ddi.UMSistema.TestoNumero(ac_v, UMisGrandezza.AngoloPiano, Me.opz_tes.OpzioniNumero)
-          Case Geo.Parametro.ModCar_Su
+          Case Geo.Parametro.Su
             testo = Me.ddi.UMConvenzioni.TestoNumero(ac_v, UMisConvenzioni.Tipologia.Tensioni, Me.opz_tes.OpzioniNumero)
-          Case Geo.Parametro.ModCar_Vs
+          Case Geo.Parametro.Vs
             testo = Me.ddi.UMSistema.TestoNumero(ac_v, UMisGrandezza.Velocita, Me.opz_tes.OpzioniNumero)
         End Select
 
@@ -234,13 +234,13 @@ Partial Public NotInheritable Class ModCarTer
         ' Simbolo della correlazione
         testo = String.Empty
         Select Case Me.par
-          Case Geo.Parametro.ModCar_Dr
+          Case Geo.Parametro.Dr
             testo = GeoInterpretazione.SptDrSimbolo(CType(ac_mc.GetValue(ac_mci), Geo.SptCorrelazioneDr))
-          Case Geo.Parametro.ModCar_Fi
+          Case Geo.Parametro.Fi
             testo = GeoInterpretazione.SptFiSimbolo(CType(ac_mc.GetValue(ac_mci), Geo.SptCorrelazioneFi))
-          Case Geo.Parametro.ModCar_Su
+          Case Geo.Parametro.Su
             testo = GeoInterpretazione.SptSuSimbolo(CType(ac_mc.GetValue(ac_mci), Geo.SptCorrelazioneSu))
-          Case Geo.Parametro.ModCar_Vs
+          Case Geo.Parametro.Vs
             testo = GeoInterpretazione.SptVsSimbolo(CType(ac_mc.GetValue(ac_mci), Geo.SptCorrelazioneVs))
         End Select
 
@@ -288,13 +288,13 @@ Partial Public NotInheritable Class ModCarTer
 
           sim = String.Empty
           Select Case Me.par
-            Case Geo.Parametro.ModCar_Dr
+            Case Geo.Parametro.Dr
               sim = GeoInterpretazione.CptDrSimbolo(CType(ac_mc.GetValue(i_mc), Geo.CptCorrelazioneDr))
-            Case Geo.Parametro.ModCar_Fi
+            Case Geo.Parametro.Fi
               sim = GeoInterpretazione.CptFiSimbolo(CType(ac_mc.GetValue(i_mc), Geo.CptCorrelazioneFi))
-            Case Geo.Parametro.ModCar_Su
+            Case Geo.Parametro.Su
               sim = GeoInterpretazione.CptSuSimbolo(CType(ac_mc.GetValue(i_mc), Geo.CptCorrelazioneSu))
-            Case Geo.Parametro.ModCar_Vs
+            Case Geo.Parametro.Vs
               sim = GeoInterpretazione.CptVsSimbolo(CType(ac_mc.GetValue(i_mc), Geo.CptCorrelazioneVs))
           End Select
 

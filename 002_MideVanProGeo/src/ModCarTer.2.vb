@@ -37,37 +37,37 @@ Partial Public NotInheritable Class ModCarTer
         Dim te As CadStileTesto
         ' diagramma
         t = dis.Stili.AggiungiStileTratto(m_ddi_lrif0 * m_o.DisDiaSpeCon, False)
-        t.DimensioniStile = Cad.DimensioniStile.Assoluto
+        t.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         t.UsaRiempimento = True
         t.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         t.Riempimento.Colore = m_o.DisDiaColBor
         m_str_dgc = t.Indice
         r = dis.Stili.AggiungiStileRetino(False)
-        r.DimensioniStile = Cad.DimensioniStile.Assoluto
+        r.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         r.UsaRiempimento = True
         r.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         r.Riempimento.Colore = m_o.DisDiaColSfo
         m_sre_dgs = r.Indice
         ' titoli
         t = dis.Stili.AggiungiStileTratto(m_ddi_lrif0 * m_o.DisDiaSpeCon, False)
-        t.DimensioniStile = Cad.DimensioniStile.Assoluto
+        t.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         t.UsaRiempimento = True
         t.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         t.Riempimento.Colore = m_o.DisTitColBor
         m_str_tic = t.Indice
         r = dis.Stili.AggiungiStileRetino(False)
-        r.DimensioniStile = Cad.DimensioniStile.Assoluto
+        r.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         r.UsaRiempimento = True
         r.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         r.Riempimento.Colore = m_o.DisTitColSfo
         m_sre_tis = r.Indice
         ' verticali
         t = dis.Stili.AggiungiStileTratto(m_ddi_lrif1 * fER1 * m_o.DisDiaSpeVal1, False)
-        t.DimensioniStile = Cad.DimensioniStile.Assoluto
+        t.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         t.UsaRiempimento = False
         m_str_dv0 = t.Indice
         t = dis.Stili.AggiungiStileTratto(m_ddi_lrif1 * fER2 * m_o.DisDiaSpeVal2, False)
-        t.DimensioniStile = Cad.DimensioniStile.Assoluto
+        t.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         ' Dash and gap in a 4:2 ratio, scaled by m_ddi_lrif0 while the line width uses
         ' m_ddi_lrif1. With m_ddi_lrif0 = 0.5 and DisDiaSpeVal2 = 1, the dash is 2 and the gap is
         ' 1.
@@ -76,9 +76,9 @@ Partial Public NotInheritable Class ModCarTer
         m_str_dv1 = t.Indice
         ' strati
         r = dis.Stili.AggiungiStileRetino(False)
-        r.DimensioniStile = Cad.DimensioniStile.Assoluto
+        r.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         r.UsaRiempimento = True
-        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.DisegnoFisso
+        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         r.Riempimento.Colore = m_o.DisTerCol0
         r.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivo
         ' The hatch tile scale follows the total stratigraphy span. A 20-unit span gives 0.002
@@ -87,65 +87,65 @@ Partial Public NotInheritable Class ModCarTer
         r.Riempimento.PiastrellaScala = Convert.ToSingle(0.0001 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te0 = r.Indice
         r = dis.Stili.AggiungiStileRetino(False)
-        r.DimensioniStile = Cad.DimensioniStile.Assoluto
+        r.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         r.UsaRiempimento = True
-        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.DisegnoFisso
+        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         r.Riempimento.Colore = m_o.DisTerCol0
         r.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoGhiaia
         r.Riempimento.PiastrellaScala = Convert.ToSingle(0.0001 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te00 = r.Indice
         r = dis.Stili.AggiungiStileRetino(False)
-        r.DimensioniStile = Cad.DimensioniStile.Assoluto
+        r.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         r.UsaRiempimento = True
-        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.DisegnoFisso
+        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         r.Riempimento.Colore = m_o.DisTerCol0
         r.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoSabbia
         r.Riempimento.PiastrellaScala = Convert.ToSingle(0.0001 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te01 = r.Indice
         r = dis.Stili.AggiungiStileRetino(False)
-        r.DimensioniStile = Cad.DimensioniStile.Assoluto
+        r.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         r.UsaRiempimento = True
-        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.DisegnoFisso
+        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         r.Riempimento.Colore = m_o.DisTerCol1
         r.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivo
         r.Riempimento.PiastrellaScala = Convert.ToSingle(0.0002 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te1 = r.Indice
         r = dis.Stili.AggiungiStileRetino(False)
-        r.DimensioniStile = Cad.DimensioniStile.Assoluto
+        r.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         r.UsaRiempimento = True
-        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.DisegnoFisso
+        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         r.Riempimento.Colore = m_o.DisTerCol1
         r.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoLimo
         r.Riempimento.PiastrellaScala = Convert.ToSingle(0.0002 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te10 = r.Indice
         r = dis.Stili.AggiungiStileRetino(False)
-        r.DimensioniStile = Cad.DimensioniStile.Assoluto
+        r.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         r.UsaRiempimento = True
-        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.DisegnoFisso
+        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         r.Riempimento.Colore = m_o.DisTerCol1
         r.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoArgilla
         r.Riempimento.PiastrellaScala = Convert.ToSingle(0.0002 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te11 = r.Indice
         r = dis.Stili.AggiungiStileRetino(False)
-        r.DimensioniStile = Cad.DimensioniStile.Assoluto
+        r.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         r.UsaRiempimento = True
-        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.DisegnoFisso
+        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         r.Riempimento.Colore = m_o.DisTerCol2
         r.Riempimento.Piastrella = AppImmaginiStandard.RetinoRoccia
         r.Riempimento.PiastrellaScala = Convert.ToSingle(0.0001 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te2 = r.Indice
         r = dis.Stili.AggiungiStileRetino(False)
-        r.DimensioniStile = Cad.DimensioniStile.Assoluto
+        r.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         r.UsaRiempimento = True
-        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.DisegnoFisso
+        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         r.Riempimento.Colore = m_o.DisTerCol3
         r.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoOrganico
         r.Riempimento.PiastrellaScala = Convert.ToSingle(0.0001 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te3 = r.Indice
         r = dis.Stili.AggiungiStileRetino(False)
-        r.DimensioniStile = Cad.DimensioniStile.Assoluto
+        r.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         r.UsaRiempimento = True
-        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.Gradazione2Colori
+        r.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
         ' Vertical two-colour gradient for groundwater, with alpha 120 at one end and 80 at the
         ' other, so the layers beneath stay visible.
         r.Riempimento.GradLinColore0 = Col.AssegnaAlpha(m_o.DisFalGrad0, 120)
@@ -154,18 +154,18 @@ Partial Public NotInheritable Class ModCarTer
         m_sre_fal = r.Indice
         ' stili testo
         te = dis.Stili.AggiungiStileTesto(m_ddi_lrif1 * m_o.DisAltTesTit, "Arial", False)
-        te.DimensioniStile = Cad.DimensioniStile.Assoluto
+        te.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         te.UsaSfondo = False
         te.UsaBordo = False
         m_ste_tit = te.Indice
         te = dis.Stili.AggiungiStileTesto(m_ddi_lrif1 * fNT *
         m_o.DisAltTesNor, "Arial", False)
-        te.DimensioniStile = Cad.DimensioniStile.Assoluto
+        te.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         te.UsaSfondo = False
         m_ste_tno = te.Indice
         te = dis.Stili.AggiungiStileTesto(m_ddi_lrif1 * fPI *
         m_o.DisAltTesPic, "Arial", False)
-        te.DimensioniStile = Cad.DimensioniStile.Assoluto
+        te.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         te.UsaSfondo = True
         te.RiempimentoSfondo.Tipo =
         CadDatiTinta.TipoRetino.Colore
@@ -178,7 +178,7 @@ Partial Public NotInheritable Class ModCarTer
         m_ste_tpi = te.Indice
         te = dis.Stili.AggiungiStileTesto(m_ddi_lrif1 * fMP *
         m_o.DisAltTesMpi, "Arial", False)
-        te.DimensioniStile = Cad.DimensioniStile.Assoluto
+        te.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         te.UsaSfondo = True
         te.RiempimentoSfondo.Tipo =
         CadDatiTinta.TipoRetino.Colore
@@ -205,7 +205,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim mar As G2d.MarginiRett = New G2d.MarginiRett(m_ddi_alti / 20)
         ' The text is rotated by a quarter turn, so width and height are passed swapped. The box
         ' is anchored at the lower-right corner of the title cell.
-        dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, txt, Math.PI / 2, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ScalaTrasla, mar, String.Empty, Drawing.Color.Black, m_ste_tit)
+        dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, txt, Math.PI / 2, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, mar, String.Empty, Drawing.Color.Black, m_ste_tit)
     End Sub
 
     Private Sub DisegnaQuote(ByVal dis As ICadDisegno, ByVal p0 As G2dPunto, ByVal lar As Double, ByVal ind As IndicazioniDisegno)
@@ -289,7 +289,7 @@ Partial Public NotInheritable Class ModCarTer
             UMisConvenzioni.Tipologia.Lunghezze, opzT.OpzioniNumero)
             ' The label box is sw wide and one normal text height tall, anchored at the left end
             ' of the grid line.
-            dis.AggiungiCasellaTesto(p0s, sw, swo, q, 0.0, G2d.Allineamento.SottoSinistra, Cad.MCAdattamento.ScalaTrasla, G2d.MarginiRett.Uguali(swo / 10), String.Empty, Drawing.Color.Black, m_ste_tno)
+            dis.AggiungiCasellaTesto(p0s, sw, swo, q, 0.0, G2d.Allineamento.SottoSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(swo / 10), String.Empty, Drawing.Color.Black, m_ste_tno)
         Loop
     End Sub
 
@@ -302,7 +302,7 @@ Partial Public NotInheritable Class ModCarTer
         dis.AggiungiPoligono(poly, String.Empty, Drawing.Color.Black, m_str_tic, m_sre_tis)
         Dim mar As G2d.MarginiRett = New G2d.MarginiRett(m_ddi_alti / 20)
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, "Stratigrafia",
-        0.0, G2d.Allineamento.Centrato, Cad.MCAdattamento.ScalaTrasla, mar, String.Empty, Drawing.Color.Black, m_ste_tit)
+        0.0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, mar, String.Empty, Drawing.Color.Black, m_ste_tit)
     End Sub
 
     Private Sub DisegnaStrati(ByVal dis As ICadDisegno, ByVal p0 As G2dPunto, ByVal lar As Double, ByVal ind As IndicazioniDisegno)
@@ -335,7 +335,7 @@ Partial Public NotInheritable Class ModCarTer
                 Case TipoTerreno.Roccia
                     ' roccia
                     idStile = m_sre_te2
-                Case TipoTerreno.Sedimentabile
+                Case TipoTerreno.Terreno
                     ' terreno sciolto
                     Select Case m_d.Stratigrafia.Strato(i).Terra.ClasseTerreno.Sottogruppo
                         Case GeoClasseTerreno.SUSottoGruppo.PtA,
@@ -376,7 +376,7 @@ Partial Public NotInheritable Class ModCarTer
         dis.AggiungiPoligono(poly, String.Empty, Drawing.Color.Black, m_str_tic, m_sre_tis)
         Dim mar As G2d.MarginiRett = New G2d.MarginiRett(m_ddi_alti / 20)
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, "Falda",
-        0.0, G2d.Allineamento.Centrato, Cad.MCAdattamento.ScalaTrasla, mar, String.Empty, Drawing.Color.Black, m_ste_tit)
+        0.0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, mar, String.Empty, Drawing.Color.Black, m_ste_tit)
     End Sub
 
     Private Sub DisegnaFalde(ByVal dis As ICadDisegno, ByVal p0 As G2dPunto, ByVal lar As Double, ByVal ind As IndicazioniDisegno)
@@ -426,8 +426,8 @@ Partial Public NotInheritable Class ModCarTer
             UMisConvenzioni.Tipologia.Lunghezze, opzT.OpzioniNumero)
             ' The top limit label sits at p3 and the bottom one at p1, each in a box one normal
             ' text height tall.
-            dis.AggiungiCasellaTesto(p3, lar, h, qi, 0.0, G2d.Allineamento.SottoCentro, Cad.MCAdattamento.ScalaTrasla, G2d.MarginiRett.Uguali(h / 10), String.Empty, Drawing.Color.Black, m_ste_tno)
-            dis.AggiungiCasellaTesto(p1, lar, h, qf, 0.0, G2d.Allineamento.SottoCentro, Cad.MCAdattamento.ScalaTrasla, G2d.MarginiRett.Uguali(h / 10), String.Empty, Drawing.Color.Black, m_ste_tno)
+            dis.AggiungiCasellaTesto(p3, lar, h, qi, 0.0, G2d.Allineamento.SottoCentro, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(h / 10), String.Empty, Drawing.Color.Black, m_ste_tno)
+            dis.AggiungiCasellaTesto(p1, lar, h, qf, 0.0, G2d.Allineamento.SottoCentro, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(h / 10), String.Empty, Drawing.Color.Black, m_ste_tno)
         Next
     End Sub
 
@@ -443,7 +443,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim mar As G2d.MarginiRett = New G2d.MarginiRett(m_ddi_alti / 20)
         ' Rotated like the elevation title: box anchored at the lower-right corner, with width and
         ' height swapped.
-        dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, txt, Math.PI / 2, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ScalaTrasla, mar, String.Empty, Drawing.Color.Black, m_ste_tit)
+        dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, txt, Math.PI / 2, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, mar, String.Empty, Drawing.Color.Black, m_ste_tit)
     End Sub
 
     Private Sub DisegnaPotenzaStrati(ByVal dis As ICadDisegno, ByVal p0 As G2dPunto, ByVal lar As Double, ByVal ind As IndicazioniDisegno)
@@ -475,7 +475,7 @@ Partial Public NotInheritable Class ModCarTer
             UMisConvenzioni.Tipologia.Lunghezze, opzT.OpzioniNumero)
             ' The label box is anchored at the bottom-left corner (p1) and spans the full visible
             ' layer height. This keeps the number centred in its layer.
-            dis.AggiungiCasellaTesto(p1, lar, (zi - zf) * m_ddi_scve, qp, 0.0, G2d.Allineamento.Centrato, Cad.MCAdattamento.ScalaTrasla, G2d.MarginiRett.Uguali(lar / 20), String.Empty, Drawing.Color.Black, m_ste_tno)
+            dis.AggiungiCasellaTesto(p1, lar, (zi - zf) * m_ddi_scve, qp, 0.0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(lar / 20), String.Empty, Drawing.Color.Black, m_ste_tno)
         Next
     End Sub
 
@@ -489,7 +489,7 @@ Partial Public NotInheritable Class ModCarTer
         dis.AggiungiPoligono(poly, String.Empty, Drawing.Color.Black, m_str_tic, m_sre_tis)
         Dim txt As String = "Quota" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Lunghezze, opzT.OpzioniSimbolo)
         Dim mar As G2d.MarginiRett = New G2d.MarginiRett(m_ddi_alti / 20)
-        dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, txt, Math.PI / 2, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ScalaTrasla, mar, String.Empty, Drawing.Color.Black, m_ste_tit)
+        dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, txt, Math.PI / 2, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, mar, String.Empty, Drawing.Color.Black, m_ste_tit)
     End Sub
 
 End Class

@@ -72,14 +72,14 @@ Partial Public NotInheritable Class ModCarTer
                     t2 = ind.UMConvenzioni.TestoNumero(zfi, UMisConvenzioni.Tipologia.Lunghezze, umtesq.OpzioniNumero)
                     'TESTO
                     If i = 0 Then
-                        dis.AggiungiCasellaTesto(P4.Traslato(0, -alte), lar, alte, t1, 0, G2d.Allineamento.SopraCentro, Cad.MCAdattamento.Auto, G2d.MarginiRett.Uguali(alte / 10), String.Empty, Color.Black, m_ste_tno)
+                        dis.AggiungiCasellaTesto(P4.Traslato(0, -alte), lar, alte, t1, 0, G2d.Allineamento.SopraCentro, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(alte / 10), String.Empty, Color.Black, m_ste_tno)
                     Else
-                        dis.AggiungiCasellaTesto(P4.Traslato(0, -0.5 * alte), lar, alte, t1, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Auto, G2d.MarginiRett.Uguali(alte / 10), String.Empty, Color.Black, m_ste_tno)
+                        dis.AggiungiCasellaTesto(P4.Traslato(0, -0.5 * alte), lar, alte, t1, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(alte / 10), String.Empty, Color.Black, m_ste_tno)
                     End If
                     ' Only the last layer labels its bottom. Other bottoms are labelled as the
                     ' next layer's top.
                     If i = m_d.Stratigrafia.StrNumero - 1 Then
-                        dis.AggiungiCasellaTesto(P1, lar, alte, t2, 0, G2d.Allineamento.SottoCentro, Cad.MCAdattamento.Auto, G2d.MarginiRett.Uguali(alte / 10), String.Empty, Color.Black, m_ste_tno)
+                        dis.AggiungiCasellaTesto(P1, lar, alte, t2, 0, G2d.Allineamento.SottoCentro, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(alte / 10), String.Empty, Color.Black, m_ste_tno)
                     End If
 
                 End If
@@ -99,7 +99,7 @@ Partial Public NotInheritable Class ModCarTer
         dis.AggiungiPoligono(poli, String.Empty, Color.Black, m_str_tic, m_sre_tis)
         'TESTO
         Dim marTT As New G2d.MarginiRett(m_ddi_alti / 20)
-        dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, "Descrizione", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Auto, marTT, String.Empty, Color.Black, m_ste_tit)
+        dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, "Descrizione", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, marTT, String.Empty, Color.Black, m_ste_tit)
     End Sub
     ''' <summary>
     ''' Disegna colonna descrizione strati terreno diagramma caratteristiche del terreno
@@ -144,7 +144,7 @@ Partial Public NotInheritable Class ModCarTer
                     Else
                         desT = Util.SuddividiStringaRighePerParole(m_d.Stratigrafia.Strato(i).Terra.Descrizione, CInt(40))
                     End If
-                    dis.AggiungiCasellaTesto(P1, lar, altT, desT, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Auto, G2d.MarginiRett.Uguali(Math.Min(lar, altT) / 20), String.Empty, Color.Black, m_ste_tno)
+                    dis.AggiungiCasellaTesto(P1, lar, altT, desT, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(Math.Min(lar, altT) / 20), String.Empty, Color.Black, m_ste_tno)
                 End If
             End If
         Next
@@ -162,9 +162,9 @@ Partial Public NotInheritable Class ModCarTer
         dis.AggiungiPoligono(poli, String.Empty, Color.Black, m_str_tic, m_sre_tis)
         'TESTO
         Dim marTT As New G2d.MarginiRett(m_ddi_alti / 20)
-        ' Text rotated by PigrecoMezzi is anchored at the right-hand corner, with width and height
+        ' Text rotated by Math.PI / 2 is anchored at the right-hand corner, with width and height
         ' swapped, so it runs up the narrow column.
-        dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, "Litotipo", PigrecoMezzi, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Auto, marTT, String.Empty, Color.Black, m_ste_tit)
+        dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, "Litotipo", Math.PI / 2, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, marTT, String.Empty, Color.Black, m_ste_tit)
     End Sub
     ''' <summary>
     ''' Disegna colonna litologia strati diagramma caratteristiche del terreno
@@ -202,7 +202,7 @@ Partial Public NotInheritable Class ModCarTer
                     polC.Vertice(3) = P4
                     dis.AggiungiPoligono(polC, String.Empty, Color.Black, m_str_dgc, m_sre_dgs)
                     strTi = GeoClasseTerreno.NomeSottoGruppo(m_d.Stratigrafia.Strato(i).Terra.ClasseTerreno.Sottogruppo)
-                    dis.AggiungiCasellaTesto(P1, lar, (zin - zfi) * m_ddi_scve, strTi, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Auto, G2d.MarginiRett.Uguali(lar / 20), String.Empty, Color.Black, m_ste_tno)
+                    dis.AggiungiCasellaTesto(P1, lar, (zin - zfi) * m_ddi_scve, strTi, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(lar / 20), String.Empty, Color.Black, m_ste_tno)
                 End If
             End If
         Next
@@ -224,7 +224,7 @@ Partial Public NotInheritable Class ModCarTer
         ' The second title line is the stress unit symbol.
         ttest = "Tensioni" & System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, umtesq.OpzioniSimbolo)
         Dim marTT As New G2d.MarginiRett(m_ddi_alti / 20)
-        dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, ttest, PigrecoMezzi, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Auto, marTT, String.Empty, Color.Black, m_ste_tit)
+        dis.AggiungiCasellaTesto(p0.Traslato(lar, 0), m_ddi_alti, lar, ttest, Math.PI / 2, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, marTT, String.Empty, Color.Black, m_ste_tit)
     End Sub
     ''' <summary>
     ''' Disegna colonna tensioni del diagramma caratteristiche del terreno
@@ -423,7 +423,7 @@ Partial Public NotInheritable Class ModCarTer
         ' ispt is zero-based and shown one-based: ispt 0 gives "S.P.T. 1".
         ttest = String.Format("S.P.T. {0}", ispt + 1) & System.Environment.NewLine & "Nspt"
         Dim marTT As New G2d.MarginiRett(m_ddi_alti / 20)
-        dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, ttest, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Auto, marTT, String.Empty, Color.Black, m_ste_tit)
+        dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, ttest, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, marTT, String.Empty, Color.Black, m_ste_tit)
     End Sub
 
 End Class

@@ -174,7 +174,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim OpzCas As New MarginiRett(m_ddi_alti / 20)
 
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, lista, _
-            0, Allineamento.Centrato, Cad.MCAdattamento.SenzaVincoli, OpzCas, "", Color.Black, m_ste_tit)
+            0, Allineamento.Centrato, Cad.MCAdattamento.Nessuno, OpzCas, "", Color.Black, m_ste_tit)
     End Sub
 
     ''' <summary>
@@ -307,7 +307,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim OpzCas As New MarginiRett(m_ddi_alti / 20)
 
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, lista, _
-            0, Allineamento.Centrato, Cad.MCAdattamento.SenzaVincoli, OpzCas, "", Color.Black, m_ste_tit)
+            0, Allineamento.Centrato, Cad.MCAdattamento.Nessuno, OpzCas, "", Color.Black, m_ste_tit)
     End Sub
 
     ''' <summary>
@@ -444,7 +444,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim OpzCas As New MarginiRett(m_ddi_alti / 20)
 
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, lista, _
-            0, Allineamento.Centrato, Cad.MCAdattamento.SenzaVincoli, OpzCas, "", Color.Black, m_ste_tit)
+            0, Allineamento.Centrato, Cad.MCAdattamento.Nessuno, OpzCas, "", Color.Black, m_ste_tit)
     End Sub
 
     ''' <summary>
@@ -575,21 +575,21 @@ Partial Public NotInheritable Class ModCarTer
 
         Dim lista As String = String.Format("S.P.T. {0}", ispt + 1)
         Select Case par
-            Case Geo.Parametro.DensitaRelativa
+            Case Geo.Parametro.Dr
                 lista &= System.Environment.NewLine & "Dr"
                 lista &= System.Environment.NewLine & "[%]"
 
             ' The angle unit comes from the unit system, while cohesion uses the force convention,
             ' as the CPT headers do.
-            Case Geo.Parametro.AngoloAttritoInterno
+            Case Geo.Parametro.Fi
                 lista &= System.Environment.NewLine & "Ø"
                 lista &= System.Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.AngoloPiano, OpzTxt.OpzioniSimbolo)
 
-            Case Geo.Parametro.Coesione
+            Case Geo.Parametro.Su
                 lista &= System.Environment.NewLine & "su"
                 lista &= System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, OpzTxt.OpzioniSimbolo)
 
-            Case Geo.Parametro.VelocitaOnde
+            Case Geo.Parametro.Vs
                 lista &= System.Environment.NewLine & "vs"
                 lista &= System.Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.Velocita, OpzTxt.OpzioniSimbolo)
         End Select
@@ -597,7 +597,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim OpzCas As New MarginiRett(m_ddi_alti / 20)
 
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, lista, _
-            0, Allineamento.Centrato, Cad.MCAdattamento.SenzaVincoli, OpzCas, "", Color.Black, m_ste_tit)
+            0, Allineamento.Centrato, Cad.MCAdattamento.Nessuno, OpzCas, "", Color.Black, m_ste_tit)
     End Sub
 
 #End Region

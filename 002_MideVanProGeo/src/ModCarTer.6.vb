@@ -49,7 +49,7 @@ Partial Public NotInheritable Class ModCarTer
             ' The box is anchored at the bottom-right vertex and rotated by PI/2, so its width
             ' is the column height. The note then runs along the column.
             dis.AggiungiCasellaTesto(poll.Vertice(1), poll.Vertice(3).y - poll.Vertice(0).y, poll.Vertice(1).x - poll.Vertice(0).x, _
-                                     stetxt, Math.PI / 2, G2d.Allineamento.Centrato, MCAdattamento.AdattaDentro, _
+                                     stetxt, Math.PI / 2, G2d.Allineamento.Centrato, MCAdattamento.Adatta, _
                                      mars, String.Empty, Color.Black, Me.m_ste_tno)
             Return
         End If
@@ -139,17 +139,17 @@ Partial Public NotInheritable Class ModCarTer
                 ' line, with an empty text.
                 Select Case par
                     'General 10 = "NumPercentuale", Dr
-                    Case Parametro.Cpt_Dr
+                    Case Parametro.Dr
                         ' Dr is rounded to a whole number with no unit, because the column
                         ' title already shows [%].
                         val = String.Format("{0}", Math.Round(zpv, 0))
                     'General 22 = "NumDegreeSimbolo", Degree
-                    Case Parametro.Cpt_ADegrees
+                    Case Parametro.Fi
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.AngoloPiano, ozt.OpzioniNumero)
                     'General 23 = "NumPercentSimbolo", Percent
-                    Case Parametro.Cpt_Percent
+                    Case Parametro.Su
                         val = ind.UMConvenzioni.TestoNumero(zpv, UMisConvenzioni.Tipologia.Nessuna, ozt.OpzioniNumero)
-                    Case Parametro.Cpt_VelocitaCm
+                    Case Parametro.Vs
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.Velocita, ozt.OpzioniNumero)
                 End Select
                 dis.AggiungiSegmento(p1, p2, String.Empty, Color.Gray, m_str_dv1)
@@ -219,20 +219,20 @@ Partial Public NotInheritable Class ModCarTer
         ' the test name.
         Select Case par
             'General 10 = "NumPercentuale", Dr
-            Case Parametro.Cpt_Dr
+            Case Parametro.Dr
                 stetxt = stetxt & Environment.NewLine & "Dr" & Environment.NewLine & "[%]"
             'General 22 = "NumDegreeSimbolo", Degree
-            Case Parametro.Cpt_ADegrees
+            Case Parametro.Fi
                 stetxt = stetxt & Environment.NewLine & "Ø" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.AngoloPiano, oz.OpzioniSimbolo)
             'General 23 = "NumPercentSimbolo", Percent
-            Case Parametro.Cpt_Percent
+            Case Parametro.Su
                 stetxt = stetxt & Environment.NewLine & "su" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Nessuna, oz.OpzioniSimbolo)
-            Case Parametro.Cpt_VelocitaCm
+            Case Parametro.Vs
                 stetxt = stetxt & Environment.NewLine & "vs" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.Velocita, oz.OpzioniSimbolo)
         End Select
         ' The margin is one twentieth of the title height.
         Dim mars As New G2d.MarginiRett(m_ddi_alti / 20)
-        dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, stetxt, 0, G2d.Allineamento.Centrato, MCAdattamento.AdattaDentro, _
+        dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, stetxt, 0, G2d.Allineamento.Centrato, MCAdattamento.Adatta, _
                                  mars, String.Empty, Color.Black, Me.m_ste_tit)
     End Sub
     ''' <summary>
@@ -270,7 +270,7 @@ Partial Public NotInheritable Class ModCarTer
             stetxt = "Nessuna" & Environment.NewLine & "registrazione"
             Dim mars As New G2d.MarginiRett(((poll.Vertice(3)).y - poll.Vertice(0).y) / 20)
             dis.AggiungiCasellaTesto(poll.Vertice(1), poll.Vertice(3).y - poll.Vertice(0).y, poll.Vertice(1).x - poll.Vertice(0).x, _
-                                     stetxt, Math.PI / 2, G2d.Allineamento.Centrato, MCAdattamento.AdattaDentro, _
+                                     stetxt, Math.PI / 2, G2d.Allineamento.Centrato, MCAdattamento.Adatta, _
                                      mars, String.Empty, Color.Black, Me.m_ste_tno)
             Return
         End If
@@ -342,15 +342,15 @@ Partial Public NotInheritable Class ModCarTer
                 val = String.Empty
                 Select Case par
                     'General 10 = "NumPercentuale", Dr
-                    Case Parametro.Cpt_Dr
+                    Case Parametro.Dr
                         val = String.Format("{0}", Math.Round(zpv, 0))
                     'General 22 = "NumDegreeSimbolo", Degree
-                    Case Parametro.Cpt_ADegrees
+                    Case Parametro.Fi
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.AngoloPiano, ozt.OpzioniNumero)
                     'General 23 = "NumPercentSimbolo", Percent
-                    Case Parametro.Cpt_Percent
+                    Case Parametro.Su
                         val = ind.UMConvenzioni.TestoNumero(zpv, UMisConvenzioni.Tipologia.Nessuna, ozt.OpzioniNumero)
-                    Case Parametro.Cpt_VelocitaCm
+                    Case Parametro.Vs
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.Velocita, ozt.OpzioniNumero)
                 End Select
                 dis.AggiungiSegmento(p1, p2, String.Empty, Color.Gray, m_str_dv1)
@@ -437,19 +437,19 @@ Partial Public NotInheritable Class ModCarTer
         stetxt = String.Format("S.P.T. {0}", ispt + 1)
         Select Case par
             'General 10 = "NumPercentuale", Dr
-            Case Parametro.Cpt_Dr
+            Case Parametro.Dr
                 stetxt = stetxt & Environment.NewLine & "Dr" & Environment.NewLine & "[%]"
             'General 22 = "NumDegreeSimbolo", Degree
-            Case Parametro.Cpt_ADegrees
+            Case Parametro.Fi
                 stetxt = stetxt & Environment.NewLine & "Ø" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.AngoloPiano, oz.OpzioniSimbolo)
             'General 23 = "NumPercentSimbolo", Percent
-            Case Parametro.Cpt_Percent
+            Case Parametro.Su
                 stetxt = stetxt & Environment.NewLine & "su" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Nessuna, oz.OpzioniSimbolo)
-            Case Parametro.Cpt_VelocitaCm
+            Case Parametro.Vs
                 stetxt = stetxt & Environment.NewLine & "vs" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.Velocita, oz.OpzioniSimbolo)
         End Select
         Dim mars As New G2d.MarginiRett(m_ddi_alti / 20)
-        dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, stetxt, 0, G2d.Allineamento.Centrato, MCAdattamento.AdattaDentro, _
+        dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, stetxt, 0, G2d.Allineamento.Centrato, MCAdattamento.Adatta, _
                                  mars, String.Empty, Color.Black, Me.m_ste_tit)
     End Sub
 

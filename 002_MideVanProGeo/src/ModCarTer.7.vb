@@ -103,7 +103,7 @@ Partial Public NotInheritable Class ModCarTer
             ' The note is turned a quarter turn so it reads along the layer height. It is scaled
             ' with its proportions kept, with margins of a twentieth of the layer height.
             dis.AggiungiCasellaTesto(pol.Vertice(1), pol.Vertice(3).y - pol.Vertice(0).y, pol.Vertice(1).x - pol.Vertice(0).x, _
-                                     str, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.ScalaMantenendoProporzioni, mar, _
+                                     str, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, mar, _
                                      String.Empty, Drawing.Color.Black, m_ste_tno)
 
           Else
@@ -113,7 +113,7 @@ Partial Public NotInheritable Class ModCarTer
             Select Case par
               ' If IntSptDrAttivo is false, the box stays empty. The "Nessuna elaborazione" note
               ' appears only when the method is enabled but lists no active correlation.
-              Case Parametro.SPTDr
+              Case Parametro.Dr
                 'se il metodo di interpretazione è attivo
                 If m_d.MetodiInterpretazione(istr).IntSptDrAttivo Then
 
@@ -160,14 +160,14 @@ Partial Public NotInheritable Class ModCarTer
                       opz_g.TitoloAsseY = "Densità di probabilità [%]"
 
                       'distribuzioni
-                      Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(dr.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTDr)
-                      Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(dr.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTDr)
+                      Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(dr.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Dr)
+                      Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(dr.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Dr)
 
                       ' With the mean-value approach, only the population distribution and the
                       ' arithmetic mean are passed, and the other slots are Nothing. Otherwise the
                       ' distribution of the mean and the 5% and 95% characteristic values are
                       ' passed, and the mean slot is Nothing.
-                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.ValoreMedio Then
+                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 
                         'calcolo la media
                         Dim vca As Double = dr.IndiciStatistici(meti(imet)).IndiciPosizione.MediaAritmetica
@@ -201,7 +201,7 @@ Partial Public NotInheritable Class ModCarTer
                     Dim mar As New G2d.MarginiRett((pol.Vertice(3).y - pol.Vertice(0).y) / 20)
 
                     dis.AggiungiCasellaTesto(pol.Vertice(1), pol.Vertice(3).y - pol.Vertice(0).y, pol.Vertice(1).x - pol.Vertice(0).x, _
-                                             str, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.ScalaMantenendoProporzioni, mar, _
+                                             str, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, mar, _
                                              String.Empty, Drawing.Color.Black, m_ste_tno)
 
                   End If
@@ -209,7 +209,7 @@ Partial Public NotInheritable Class ModCarTer
                 End If
 
               ' Same layout as the Dr case, for the friction angle.
-              Case Parametro.SPTFi
+              Case Parametro.Fi
                 'se il metodo di interpretazione è attivo
                 If m_d.MetodiInterpretazione(istr).IntSptFiAttivo Then
 
@@ -237,7 +237,7 @@ Partial Public NotInheritable Class ModCarTer
                                                     pol.Vertice(0).y + c1 * (pol.Vertice(3).y - pol.Vertice(0).y))
                       ' The factor converts from the radian-sexagesimal unit to the angle unit of
                       ' ind.UMSistema, whose symbol appears in the axis title.
-                      opz_g.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.RadianteSessag, ind.UMSistema.UMAngoloPiano)
+                      opz_g.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Radiante, ind.UMSistema.UMAngoloPiano)
                       opz_g.CoefValoriY = 100
 
                       Dim fi As GeoIntSptFi.Risultati = m_r(istr, ispt).Fi
@@ -249,10 +249,10 @@ Partial Public NotInheritable Class ModCarTer
                       opz_g.TitoloAsseY = "Densità di probabilità [%]"
 
                       'distribuzioni
-                      Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(fi.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTFi)
-                      Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(fi.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTFi)
+                      Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(fi.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Fi)
+                      Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(fi.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Fi)
 
-                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.ValoreMedio Then
+                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 
                         'calcolo la media
                         Dim vca As Double = fi.IndiciStatistici(meti(imet)).IndiciPosizione.MediaAritmetica
@@ -286,7 +286,7 @@ Partial Public NotInheritable Class ModCarTer
                     Dim mar As New G2d.MarginiRett((pol.Vertice(3).y - pol.Vertice(0).y) / 20)
 
                     dis.AggiungiCasellaTesto(pol.Vertice(1), pol.Vertice(3).y - pol.Vertice(0).y, pol.Vertice(1).x - pol.Vertice(0).x, _
-                                             str, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.ScalaMantenendoProporzioni, mar, _
+                                             str, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, mar, _
                                              String.Empty, Drawing.Color.Black, m_ste_tno)
 
                   End If
@@ -294,7 +294,7 @@ Partial Public NotInheritable Class ModCarTer
                 End If
 
               ' Same layout as the Dr case, for undrained shear strength.
-              Case Parametro.SPTSu
+              Case Parametro.Su
                 'se il metodo di interpretazione è attivo
                 If m_d.MetodiInterpretazione(istr).IntSptSuAttivo Then
 
@@ -332,10 +332,10 @@ Partial Public NotInheritable Class ModCarTer
                       opz_g.TitoloAsseY = "Densità di probabilità [%]"
 
                       'distribuzioni
-                      Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(su.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTSu)
-                      Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(su.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTSu)
+                      Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(su.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
+                      Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(su.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
 
-                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.ValoreMedio Then
+                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 
                         'calcolo la media
                         Dim vca As Double = su.IndiciStatistici(meti(imet)).IndiciPosizione.MediaAritmetica
@@ -369,7 +369,7 @@ Partial Public NotInheritable Class ModCarTer
                     Dim mar As New G2d.MarginiRett((pol.Vertice(3).y - pol.Vertice(0).y) / 20)
 
                     dis.AggiungiCasellaTesto(pol.Vertice(1), pol.Vertice(3).y - pol.Vertice(0).y, pol.Vertice(1).x - pol.Vertice(0).x, _
-                                             str, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.ScalaMantenendoProporzioni, mar, _
+                                             str, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, mar, _
                                              String.Empty, Drawing.Color.Black, m_ste_tno)
 
                   End If
@@ -377,7 +377,7 @@ Partial Public NotInheritable Class ModCarTer
                 End If
 
               ' Same layout as the Dr case, for shear-wave velocity.
-              Case Parametro.SPTVs
+              Case Parametro.Vs
                 'se il metodo di interpretazione è attivo
                 If m_d.MetodiInterpretazione(istr).IntSptVsAttivo Then
 
@@ -403,7 +403,7 @@ Partial Public NotInheritable Class ModCarTer
                                                     pol.Vertice(0).y + c1 * (pol.Vertice(3).y - pol.Vertice(0).y))
                       ' The factor converts from metres per second to the velocity unit of
                       ' ind.UMSistema, whose symbol appears in the axis title.
-                      opz_g.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.MetroSecondo, ind.UMSistema.UMVelocita)
+                      opz_g.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.MetroAlSecondo, ind.UMSistema.UMVelocita)
                       opz_g.CoefValoriY = 100
 
                       Dim vs As GeoIntSptVs.Risultati = m_r(istr, ispt).Vs
@@ -415,10 +415,10 @@ Partial Public NotInheritable Class ModCarTer
                       opz_g.TitoloAsseY = "Densità di probabilità [%]"
 
                       'distribuzioni
-                      Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(vs.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTVs)
-                      Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(vs.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTVs)
+                      Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(vs.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Vs)
+                      Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(vs.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Vs)
 
-                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.ValoreMedio Then
+                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 
                         'calcolo la media
                         Dim vca As Double = vs.IndiciStatistici(meti(imet)).IndiciPosizione.MediaAritmetica
@@ -452,7 +452,7 @@ Partial Public NotInheritable Class ModCarTer
                     Dim mar As New G2d.MarginiRett((pol.Vertice(3).y - pol.Vertice(0).y) / 20)
 
                     dis.AggiungiCasellaTesto(pol.Vertice(1), pol.Vertice(3).y - pol.Vertice(0).y, pol.Vertice(1).x - pol.Vertice(0).x, _
-                                             str, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.ScalaMantenendoProporzioni, mar, _
+                                             str, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, mar, _
                                              String.Empty, Drawing.Color.Black, m_ste_tno)
 
                   End If
@@ -508,11 +508,11 @@ Partial Public NotInheritable Class ModCarTer
     opz_g.TitoloAsseY = "Densità di probabilità [%]"
 
     'distribuzioni
-    Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(dr.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTDr)
-    Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(dr.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTDr)
+    Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(dr.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Dr)
+    Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(dr.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Dr)
 
     ' The same choice between mean value and characteristic values as in the column drawing.
-    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.ValoreMedio Then
+    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 
       'calcolo la media
       Dim vca As Double = dr.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
@@ -572,10 +572,10 @@ Partial Public NotInheritable Class ModCarTer
     opz_g.TitoloAsseY = "Densità di probabilità [%]"
 
     'distribuzioni
-    Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(fi.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTFi)
-    Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(fi.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTFi)
+    Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(fi.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Fi)
+    Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(fi.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Fi)
 
-    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.ValoreMedio Then
+    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 
       'calcolo la media
       Dim vca As Double = fi.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
@@ -634,10 +634,10 @@ Partial Public NotInheritable Class ModCarTer
     opz_g.TitoloAsseY = "Densità di probabilità [%]"
 
     'distribuzioni
-    Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(su.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTSu)
-    Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(su.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.SPTSu)
+    Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(su.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
+    Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(su.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
 
-    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.ValoreMedio Then
+    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 
       'calcolo la media
       Dim vca As Double = su.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica

@@ -78,7 +78,7 @@ Partial Public NotInheritable Class ModCarTer
 		Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Geo.Parametro.Vs)
 		Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Geo.Parametro.Vs)
 		'Disegno
-		If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.SoloMedia Then
+		If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 			'Approccio statistico
 			Dim _mv As Double = _rs.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
 			' In mean-only mode, the mean replaces the characteristic values and the mean
@@ -150,7 +150,7 @@ Partial Public NotInheritable Class ModCarTer
 		' The margin is 1/20 of the header height, matching the "no data" notes in the layer
 		' boxes.
 		Dim _mgn As New G2d.MarginiRett(m_ddi_alti / 20)
-		dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, _tes, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Ortogonale, _mgn, String.Empty, Color.Black, m_ste_tit)
+		dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, _tes, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, _mgn, String.Empty, Color.Black, m_ste_tit)
 	End Sub
 
 	''' <summary>
@@ -228,7 +228,7 @@ Partial Public NotInheritable Class ModCarTer
 							' The text box is anchored at the lower right corner with width and
 							' height swapped and rotated by PI/2, so the note runs vertically and
 							' fills the box. The margin is 1/20 of the box height.
-							dis.AggiungiCasellaTesto(_pol_h.Vertice(1), _pol_h.Vertice(3).y - _pol_h.Vertice(0).y, _pol_h.Vertice(1).x - _pol_h.Vertice(0).x, _tes, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Ortogonale, _mgn, String.Empty, Color.Black, m_ste_tno)
+							dis.AggiungiCasellaTesto(_pol_h.Vertice(1), _pol_h.Vertice(3).y - _pol_h.Vertice(0).y, _pol_h.Vertice(1).x - _pol_h.Vertice(0).x, _tes, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, _mgn, String.Empty, Color.Black, m_ste_tno)
 						Else
 							Select Case par
 								Case Geo.Parametro.Dr
@@ -274,7 +274,7 @@ Partial Public NotInheritable Class ModCarTer
 												Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Dr)
 												Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Dr)
 												'Disegno
-												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.SoloMedia Then
+												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 													'Approccio statistico
 													Dim _mv As Double = _rs.IndiciStatistici(_mc(imc)).IndiciPosizione.MediaAritmetica
 													' With the mean-only approach, the arithmetic mean
@@ -298,7 +298,7 @@ Partial Public NotInheritable Class ModCarTer
 											' exist in the layer, but no correlation method is
 											' active.
 											Dim _mgn As G2d.MarginiRett = New G2d.MarginiRett((_pol_h.Vertice(3).y - _pol_h.Vertice(0).y) / 20)
-											dis.AggiungiCasellaTesto(_pol_h.Vertice(1), _pol_h.Vertice(3).y - _pol_h.Vertice(0).y, _pol_h.Vertice(1).x - _pol_h.Vertice(0).x, _tes, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Ortogonale, _mgn, String.Empty, Color.Black, m_ste_tno)
+											dis.AggiungiCasellaTesto(_pol_h.Vertice(1), _pol_h.Vertice(3).y - _pol_h.Vertice(0).y, _pol_h.Vertice(1).x - _pol_h.Vertice(0).x, _tes, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, _mgn, String.Empty, Color.Black, m_ste_tno)
 										End If
 									End If
 								Case Geo.Parametro.Fi
@@ -318,7 +318,7 @@ Partial Public NotInheritable Class ModCarTer
 												_grafico.Origine = New G2dPunto(_pol_h.Vertice(0).x + 0.1 * lar, _pol_h.Vertice(0).y + _h2 * (_pol_h.Vertice(3).y - _pol_h.Vertice(0).y))
 												' Converts from radians into the angle unit of the
 												' unit system.
-												_grafico.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Radianti, ind.UMSistema.UMAngoloPiano)
+												_grafico.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Radiante, ind.UMSistema.UMAngoloPiano)
 												_grafico.CoefValoriY = 100
 												_ris = m_r
 												'Dati
@@ -332,7 +332,7 @@ Partial Public NotInheritable Class ModCarTer
 												Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Fi)
 												Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Fi)
 												'Disegno
-												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.SoloMedia Then
+												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 													'Approccio statistico
 													Dim _mv As Double = _rs.IndiciStatistici(_mc(imc)).IndiciPosizione.MediaAritmetica
 													StatDisegnoCad.DisegnaValoriCaratteristici(_rs.IndiciStatistici(_mc(imc)), Nothing, _pop, Nothing, _mv, Nothing, dis, _grafico)
@@ -347,7 +347,7 @@ Partial Public NotInheritable Class ModCarTer
 											'Scrivo che non ci sono risultati
 											Dim _tes As String = String.Concat("Nessuna", Environment.NewLine, "elaborazione")
 											Dim _mgn As G2d.MarginiRett = New G2d.MarginiRett((_pol_h.Vertice(3).y - _pol_h.Vertice(0).y) / 20)
-											dis.AggiungiCasellaTesto(_pol_h.Vertice(1), _pol_h.Vertice(3).y - _pol_h.Vertice(0).y, _pol_h.Vertice(1).x - _pol_h.Vertice(0).x, _tes, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Ortogonale, _mgn, String.Empty, Color.Black, m_ste_tno)
+											dis.AggiungiCasellaTesto(_pol_h.Vertice(1), _pol_h.Vertice(3).y - _pol_h.Vertice(0).y, _pol_h.Vertice(1).x - _pol_h.Vertice(0).x, _tes, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, _mgn, String.Empty, Color.Black, m_ste_tno)
 										End If
 									End If
 								Case Geo.Parametro.Su
@@ -381,7 +381,7 @@ Partial Public NotInheritable Class ModCarTer
 												Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Su)
 												Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Su)
 												'Disegno
-												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.SoloMedia Then
+												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 													'Approccio statistico
 													Dim _mv As Double = _rs.IndiciStatistici(_mc(imc)).IndiciPosizione.MediaAritmetica
 													StatDisegnoCad.DisegnaValoriCaratteristici(_rs.IndiciStatistici(_mc(imc)), Nothing, _pop, Nothing, _mv, Nothing, dis, _grafico)
@@ -396,7 +396,7 @@ Partial Public NotInheritable Class ModCarTer
 											'Scrivo che non ci sono risultati
 											Dim _tes As String = String.Concat("Nessuna", Environment.NewLine, "elaborazione")
 											Dim _mgn As G2d.MarginiRett = New G2d.MarginiRett((_pol_h.Vertice(3).y - _pol_h.Vertice(0).y) / 20)
-											dis.AggiungiCasellaTesto(_pol_h.Vertice(1), _pol_h.Vertice(3).y - _pol_h.Vertice(0).y, _pol_h.Vertice(1).x - _pol_h.Vertice(0).x, _tes, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Ortogonale, _mgn, String.Empty, Color.Black, m_ste_tno)
+											dis.AggiungiCasellaTesto(_pol_h.Vertice(1), _pol_h.Vertice(3).y - _pol_h.Vertice(0).y, _pol_h.Vertice(1).x - _pol_h.Vertice(0).x, _tes, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, _mgn, String.Empty, Color.Black, m_ste_tno)
 										End If
 									End If
 								Case Geo.Parametro.Vs
@@ -415,7 +415,7 @@ Partial Public NotInheritable Class ModCarTer
 												_grafico.Origine = New G2dPunto(_pol_h.Vertice(0).x + 0.1 * lar, _pol_h.Vertice(0).y + _h2 * (_pol_h.Vertice(3).y - _pol_h.Vertice(0).y))
 												' Converts from metres per second into the velocity
 												' unit of the unit system.
-												_grafico.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.Metro_Al_Secondo, ind.UMSistema.UMVelocita)
+												_grafico.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.MetroAlSecondo, ind.UMSistema.UMVelocita)
 												_grafico.CoefValoriY = 100
 												_ris = m_r
 												'Dati
@@ -429,7 +429,7 @@ Partial Public NotInheritable Class ModCarTer
 												Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Vs)
 												Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Vs)
 												'Disegno
-												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.SoloMedia Then
+												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 													'Approccio statistico
 													Dim _mv As Double = _rs.IndiciStatistici(_mc(imc)).IndiciPosizione.MediaAritmetica
 													StatDisegnoCad.DisegnaValoriCaratteristici(_rs.IndiciStatistici(_mc(imc)), Nothing, _pop, Nothing, _mv, Nothing, dis, _grafico)
@@ -444,7 +444,7 @@ Partial Public NotInheritable Class ModCarTer
 											'Scrivo che non ci sono risultati
 											Dim _tes As String = String.Concat("Nessuna", Environment.NewLine, "elaborazione")
 											Dim _mgn As G2d.MarginiRett = New G2d.MarginiRett((_pol_h.Vertice(3).y - _pol_h.Vertice(0).y) / 20)
-											dis.AggiungiCasellaTesto(_pol_h.Vertice(1), _pol_h.Vertice(3).y - _pol_h.Vertice(0).y, _pol_h.Vertice(1).x - _pol_h.Vertice(0).x, _tes, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Ortogonale, _mgn, String.Empty, Color.Black, m_ste_tno)
+											dis.AggiungiCasellaTesto(_pol_h.Vertice(1), _pol_h.Vertice(3).y - _pol_h.Vertice(0).y, _pol_h.Vertice(1).x - _pol_h.Vertice(0).x, _tes, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, _mgn, String.Empty, Color.Black, m_ste_tno)
 										End If
 									End If
 							End Select
@@ -500,7 +500,7 @@ Partial Public NotInheritable Class ModCarTer
 		Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Geo.Parametro.Dr)
 		Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Geo.Parametro.Dr)
 		'Disegno
-		If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.SoloMedia Then
+		If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
 			'Approccio statistico
 			Dim _mv As Double = _rs.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
 			' In mean-only mode, only the population distribution and the arithmetic mean are

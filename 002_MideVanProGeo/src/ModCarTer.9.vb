@@ -57,11 +57,11 @@ Partial Public NotInheritable Class ModCarTer
         ' The distribution of the mean goes with the 5% characteristic value; the population
         ' distribution is drawn in both approaches. Both take the stratum soil class and the
         ' parameter tag.
-        Dim ds05 As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(rfi.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.ParGeotenico_Fi)
-        Dim dspop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(rfi.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.ParGeotenico_Fi)
+        Dim ds05 As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(rfi.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Fi)
+        Dim dspop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(rfi.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Fi)
         ' Cautious approach: the arithmetic mean is passed in the middle value slot as the only
         ' reference line. The 5% and 95% slots and the mean distribution are Nothing.
-        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.Cautelativo) Then
+        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.NonCompensato) Then
             Dim vkmin As Double = rfi.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
             StatDisegnoCad.DisegnaValoriCaratteristici(rfi.IndiciStatistici(mc), Nothing, dspop, Nothing, vkmin, Nothing, dis, cgra)
         Else
@@ -97,9 +97,9 @@ Partial Public NotInheritable Class ModCarTer
         cgra.TitoloDiagramma = String.Concat("Prova CPT - Su", Environment.NewLine, GeoInterpretazione.CptSuNome(mc))
         cgra.TitoloAsseX = String.Concat("Su [", ind.UMConvenzioni.Simbolo(UMisConvenzioni.Tipologia.Forze), "]")
         cgra.TitoloAsseY = "Densità di probabilità [%]"
-        Dim ds05 As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(rsu.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.ParGeotecnico_Su)
-        Dim dspop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(rsu.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.ParGeotecnico_Su)
-        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.Cautelativo) Then
+        Dim ds05 As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(rsu.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
+        Dim dspop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(rsu.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
+        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.NonCompensato) Then
             Dim vkmin As Double = rsu.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
             StatDisegnoCad.DisegnaValoriCaratteristici(rsu.IndiciStatistici(mc), Nothing, dspop, Nothing, vkmin, Nothing, dis, cgra)
         Else
@@ -133,9 +133,9 @@ Partial Public NotInheritable Class ModCarTer
         cgra.TitoloDiagramma = String.Concat("Prova CPT - Vs", Environment.NewLine, GeoInterpretazione.CptVsNome(mc))
         cgra.TitoloAsseX = String.Concat("Vs [", ind.UMSistema.Simbolo(UMisGrandezza.Velocita), "]")
         cgra.TitoloAsseY = "Densità di probabilità [%]"
-        Dim ds05 As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(rvs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.ParGeotenico_Vs)
-        Dim dspop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(rvs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.ParGeotenico_Vs)
-        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.Cautelativo) Then
+        Dim ds05 As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(rvs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Vs)
+        Dim dspop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(rvs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Vs)
+        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.NonCompensato) Then
             Dim vkmin As Double = rvs.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
             StatDisegnoCad.DisegnaValoriCaratteristici(rvs.IndiciStatistici(mc), Nothing, dspop, Nothing, vkmin, Nothing, dis, cgra)
         Else
@@ -173,7 +173,7 @@ Partial Public NotInheritable Class ModCarTer
             Dim istr As Integer = m_d.Stratigrafia.StrIndice(m_d(ispt).Z(iprow))
             If (istr >= 0) Then
                 Select Case par
-                    Case Parametro.ParGeotecnico_Dr
+                    Case Parametro.Dr
                         If (m_d.MetodiInterpretazione(istr).IntSptDrAttivo = True) Then
                             ' mc is handed to op as System.Array, so op must cast it back to the
                             ' correlation enum type that matches par. An empty list of active
@@ -188,7 +188,7 @@ Partial Public NotInheritable Class ModCarTer
                                 contaok = True
                             Next
                         End If
-                    Case Parametro.ParGeotenico_Fi
+                    Case Parametro.Fi
                         If (m_d.MetodiInterpretazione(istr).IntSptFiAttivo = True) Then
                             Dim mc() As Geo.SptCorrelazioneFi = m_d.MetodiInterpretazione(istr).IntSptFi.ElencoMetodiAttivi
                             For imc As Integer = 0 To mc.Length - 1
@@ -197,7 +197,7 @@ Partial Public NotInheritable Class ModCarTer
                                 contaok = True
                             Next
                         End If
-                    Case Parametro.ParGeotecnico_Su
+                    Case Parametro.Su
                         If (m_d.MetodiInterpretazione(istr).IntSptSuAttivo = True) Then
                             Dim mc() As Geo.SptCorrelazioneSu = m_d.MetodiInterpretazione(istr).IntSptSu.ElencoMetodiAttivi
                             For imc As Integer = 0 To mc.Length - 1
@@ -206,7 +206,7 @@ Partial Public NotInheritable Class ModCarTer
                                 contaok = True
                             Next
                         End If
-                    Case Parametro.ParGeotenico_Vs
+                    Case Parametro.Vs
                         If (m_d.MetodiInterpretazione(istr).IntSptVsAttivo = True) Then
                             Dim mc() As Geo.SptCorrelazioneVs = m_d.MetodiInterpretazione(istr).IntSptVs.ElencoMetodiAttivi
                             For imc As Integer = 0 To mc.Length - 1
@@ -240,7 +240,7 @@ Partial Public NotInheritable Class ModCarTer
             Dim istr As Integer = m_d.Stratigrafia.StrIndice(m_d.ProvaCpt(icpt).Z(iprow))
             If (istr >= 0) Then
                 Select Case par
-                    Case Parametro.ParGeotecnico_Dr
+                    Case Parametro.Dr
                         If (m_d.MetodiInterpretazione(istr).IntCptDrAttivo = True) Then
                             Dim mc() As Geo.CptCorrelazioneDr = m_d.MetodiInterpretazione(istr).IntCptDr.ElencoMetodiAttivi
                             For imc As Integer = 0 To mc.Length - 1
@@ -251,7 +251,7 @@ Partial Public NotInheritable Class ModCarTer
                                 contaok = True
                             Next
                         End If
-                    Case Parametro.ParGeotenico_Fi
+                    Case Parametro.Fi
                         If (m_d.MetodiInterpretazione(istr).IntCptFiAttivo = True) Then
                             Dim mc() As Geo.CptCorrelazioneFi = m_d.MetodiInterpretazione(istr).IntCptFi.ElencoMetodiAttivi
                             For imc As Integer = 0 To mc.Length - 1
@@ -260,7 +260,7 @@ Partial Public NotInheritable Class ModCarTer
                                 contaok = True
                             Next
                         End If
-                    Case Parametro.ParGeotecnico_Su
+                    Case Parametro.Su
                         If (m_d.MetodiInterpretazione(istr).IntCptSuAttivo = True) Then
                             Dim mc() As Geo.CptCorrelazioneSu = m_d.MetodiInterpretazione(istr).IntCptSu.ElencoMetodiAttivi
                             For imc As Integer = 0 To mc.Length - 1
@@ -269,7 +269,7 @@ Partial Public NotInheritable Class ModCarTer
                                 contaok = True
                             Next
                         End If
-                    Case Parametro.ParGeotenico_Vs
+                    Case Parametro.Vs
                         If (m_d.MetodiInterpretazione(istr).IntCptVsAttivo = True) Then
                             Dim mc() As Geo.CptCorrelazioneVs = m_d.MetodiInterpretazione(istr).IntCptVs.ElencoMetodiAttivi
                             For imc As Integer = 0 To mc.Length - 1
@@ -305,10 +305,10 @@ Partial Public NotInheritable Class ModCarTer
         Dim npar As Integer = 0
         ' npar must equal the number of parameter columns added below. Title rows and note rows
         ' span 1 + npar columns.
-        If (AnalisiPrevista(Parametro.ParGeotecnico_Dr)) Then npar += 1
-        If (AnalisiPrevista(Parametro.ParGeotenico_Fi)) Then npar += 1
-        If (AnalisiPrevista(Parametro.ParGeotecnico_Su)) Then npar += 1
-        If (AnalisiPrevista(Parametro.ParGeotenico_Vs)) Then npar += 1
+        If (AnalisiPrevista(Parametro.Dr)) Then npar += 1
+        If (AnalisiPrevista(Parametro.Fi)) Then npar += 1
+        If (AnalisiPrevista(Parametro.Su)) Then npar += 1
+        If (AnalisiPrevista(Parametro.Vs)) Then npar += 1
 
         'creazione tabella
         rlet = New RelETabella()
@@ -326,51 +326,51 @@ Partial Public NotInheritable Class ModCarTer
         rcel.StileCrea()
         rcel.Stile.SfoColore = Color.LightGray
         rcel.Inserisci("Strato")
-        If (AnalisiPrevista(Parametro.ParGeotecnico_Dr) = True) Then
+        If (AnalisiPrevista(Parametro.Dr) = True) Then
             rcel = New RelTabCella(rrig)
             rcel.StileCrea()
             rcel.Stile.SfoColore = Color.LightGray
             rcel.Inserisci("D")
-            rcel.Inserisci("R", RelStileTes.RelPosTesto.deponente)
+            rcel.Inserisci("R", RelStileTes.RelPosTesto.Pedice)
             ' The ",k,05" subscript appears only outside the cautious approach. In that case the
             ' data rows show the 5% characteristic value; otherwise they show the mean.
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
-                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.deponente)
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(" [%]")
         End If
-        If (AnalisiPrevista(Parametro.ParGeotenico_Fi) = True) Then
+        If (AnalisiPrevista(Parametro.Fi) = True) Then
             rcel = New RelTabCella(rrig)
             rcel.StileCrea()
             rcel.Stile.SfoColore = Color.LightGray
             ' "j" is inserted with the Simbolo character type to print the friction angle symbol.
             ' The note row uses the same form.
-            rcel.Inserisci("j", RelStileTes.RelCarTipo.Simbolo)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
-                rcel.Inserisci("k,05", RelStileTes.RelPosTesto.deponente)
+            rcel.Inserisci("j", RelStileTes.RelCarTipo.Greco)
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                rcel.Inserisci("k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(" ")
             rcel.Inserisci(UMisGrandezza.AngoloPiano, ind.UMSistema, utt.OpzioniSimbolo)
         End If
-        If (AnalisiPrevista(Parametro.ParGeotecnico_Su) = True) Then
+        If (AnalisiPrevista(Parametro.Su) = True) Then
             rcel = New RelTabCella(rrig)
             rcel.StileCrea()
             rcel.Stile.SfoColore = Color.LightGray
             rcel.Inserisci("s")
-            rcel.Inserisci("u", RelStileTes.RelPosTesto.deponente)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
-                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.deponente)
+            rcel.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniSimbolo)
         End If
-        If (AnalisiPrevista(Parametro.ParGeotenico_Vs) = True) Then
+        If (AnalisiPrevista(Parametro.Vs) = True) Then
             rcel = New RelTabCella(rrig)
             rcel.StileCrea()
             rcel.Stile.SfoColore = Color.LightGray
             rcel.Inserisci("V")
-            rcel.Inserisci("s", RelStileTes.RelPosTesto.deponente)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
-                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.deponente)
+            rcel.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(UMisGrandezza.Velocita, ind.UMSistema, utt.OpzioniSimbolo)
         End If
@@ -395,13 +395,13 @@ Partial Public NotInheritable Class ModCarTer
             ' The thickness is StrZ0 minus StrZ1. It is positive when StrZ0 is the higher
             ' elevation, e.g. 0.0 and -3.5 give 3.5.
             rcel.Inserisci(m_d.Stratigrafia.StrZ0(istr) - m_d.Stratigrafia.StrZ1(istr), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, utt)
-            If (AnalisiPrevista(Parametro.ParGeotecnico_Dr)) Then
+            If (AnalisiPrevista(Parametro.Dr)) Then
                 rcel = New RelTabCella(rrig)
                 Dim vk05, vk95, vmed As Double
                 ' Only vk05 or vmed is shown; vk95 is not used in this table. "-" marks a stratum
                 ' with no value from any test.
-                If (ValoreFinale(Parametro.ParGeotecnico_Dr, istr, vk05, vk95, vmed)) Then
-                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
+                If (ValoreFinale(Parametro.Dr, istr, vk05, vk95, vmed)) Then
+                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
                         ' Dr is written as a plain number with one decimal, with no unit
                         ' conversion. The header already states [%].
                         rcel.Inserisci(String.Format("{0:N1}", vk05))
@@ -412,11 +412,11 @@ Partial Public NotInheritable Class ModCarTer
                     rcel.Inserisci("-")
                 End If
             End If
-            If (AnalisiPrevista(Parametro.ParGeotenico_Fi)) Then
+            If (AnalisiPrevista(Parametro.Fi)) Then
                 rcel = New RelTabCella(rrig)
                 Dim vk05, vk95, vmed As Double
-                If (ValoreFinale(Parametro.ParGeotenico_Fi, istr, vk05, vk95, vmed)) Then
-                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
+                If (ValoreFinale(Parametro.Fi, istr, vk05, vk95, vmed)) Then
+                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
                         rcel.Inserisci(vk05, UMisGrandezza.AngoloPiano, ind.UMSistema, utt.OpzioniNumero)
                     Else
                         rcel.Inserisci(vmed, UMisGrandezza.AngoloPiano, ind.UMSistema, utt.OpzioniNumero)
@@ -425,11 +425,11 @@ Partial Public NotInheritable Class ModCarTer
                     rcel.Inserisci("-")
                 End If
             End If
-            If (AnalisiPrevista(Parametro.ParGeotecnico_Su)) Then
+            If (AnalisiPrevista(Parametro.Su)) Then
                 rcel = New RelTabCella(rrig)
                 Dim vk05, vk95, vmed As Double
-                If (ValoreFinale(Parametro.ParGeotecnico_Su, istr, vk05, vk95, vmed)) Then
-                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
+                If (ValoreFinale(Parametro.Su, istr, vk05, vk95, vmed)) Then
+                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
                         rcel.Inserisci(vk05, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniNumero)
                     Else
                         rcel.Inserisci(vmed, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniNumero)
@@ -438,11 +438,11 @@ Partial Public NotInheritable Class ModCarTer
                     rcel.Inserisci("-")
                 End If
             End If
-            If (AnalisiPrevista(Parametro.ParGeotenico_Vs)) Then
+            If (AnalisiPrevista(Parametro.Vs)) Then
                 rcel = New RelTabCella(rrig)
                 Dim vk05, vk95, vmed As Double
-                If (ValoreFinale(Parametro.ParGeotenico_Vs, istr, vk05, vk95, vmed)) Then
-                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
+                If (ValoreFinale(Parametro.Vs, istr, vk05, vk95, vmed)) Then
+                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
                         rcel.Inserisci(vk05, UMisGrandezza.Velocita, ind.UMSistema, utt.OpzioniNumero)
                     Else
                         rcel.Inserisci(vmed, UMisGrandezza.Velocita, ind.UMSistema, utt.OpzioniNumero)
@@ -459,35 +459,35 @@ Partial Public NotInheritable Class ModCarTer
         rcel.Stile.SfoColore = Color.LightGray
         rcel.IntervalloColonne = 1 + npar
         rcel.Inserisci("Strato: nome, quote e potenza dello strato appartenente la colonna stratigrafica")
-        If (AnalisiPrevista(Parametro.ParGeotecnico_Dr) = True) Then
+        If (AnalisiPrevista(Parametro.Dr) = True) Then
             rcel.Inserisci("; D")
-            rcel.Inserisci("R", RelStileTes.RelPosTesto.deponente)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
-                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.deponente)
+            rcel.Inserisci("R", RelStileTes.RelPosTesto.Pedice)
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(": densità relativa del terreno")
         End If
-        If (AnalisiPrevista(Parametro.ParGeotenico_Fi) = True) Then
+        If (AnalisiPrevista(Parametro.Fi) = True) Then
             rcel.Inserisci("; ")
-            rcel.Inserisci("j", RelStileTes.RelCarTipo.Simbolo)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
-                rcel.Inserisci("k,05", RelStileTes.RelPosTesto.deponente)
+            rcel.Inserisci("j", RelStileTes.RelCarTipo.Greco)
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                rcel.Inserisci("k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(": angolo di resistenza al taglio del terreno")
         End If
-        If (AnalisiPrevista(Parametro.ParGeotecnico_Su) = True) Then
+        If (AnalisiPrevista(Parametro.Su) = True) Then
             rcel.Inserisci("; s")
-            rcel.Inserisci("u", RelStileTes.RelPosTesto.deponente)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
-                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.deponente)
+            rcel.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(": resistenza al taglio non drenata del terreno")
         End If
-        If (AnalisiPrevista(Parametro.ParGeotenico_Vs) = True) Then
+        If (AnalisiPrevista(Parametro.Vs) = True) Then
             rcel.Inserisci("; V")
-            rcel.Inserisci("s", RelStileTes.RelPosTesto.deponente)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Cautelativo) Then
-                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.deponente)
+            rcel.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(": velocità delle onde di taglio")
         End If
@@ -514,7 +514,7 @@ Partial Public NotInheritable Class ModCarTer
                 vk05 = (vspt05 + vcpt05) / 2
                 vk95 = (vspt95 + vcpt95) / 2
                 vmed = (vspt + vcpt) / 2
-            ElseIf (m_d.IntOpzCalcolo.SceltaProva = GeoInterpretazione.MetodoSceltaValore.Minimo) Then
+            ElseIf (m_d.IntOpzCalcolo.SceltaProva = GeoInterpretazione.MetodoSceltaValore.PiuSevero) Then
                 vk05 = Math.Min(vspt05, vcpt05)
                 vk95 = Math.Max(vspt95, vcpt95)
                 vmed = Math.Min(vspt, vcpt)
@@ -556,7 +556,7 @@ Partial Public NotInheritable Class ModCarTer
                 vk05 += vktmp05
                 vk95 += vktmp95
                 vmed += vtmpmed
-            ElseIf (m_d.IntOpzCalcolo.SceltaProva = GeoInterpretazione.MetodoSceltaValore.Minimo) Then
+            ElseIf (m_d.IntOpzCalcolo.SceltaProva = GeoInterpretazione.MetodoSceltaValore.PiuSevero) Then
                 ' In Minimo mode the first test seeds the running values, so the zeros set above
                 ' never take part in Min or Max.
                 If (ispt = 0) Then

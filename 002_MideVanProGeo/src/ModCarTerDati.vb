@@ -32,7 +32,7 @@ Imports [IS].Geotecnica
         ' negative going down, from 0 at the top of layer 0 to -500 at the top of layer 1.
         m_str.StrImposta(2)
         m_str.StrZ0(0) = 0.0
-        m_str.Strato(0).Terra.Tipo = Geo.TipoTerreno.Incoerente
+        m_str.Strato(0).Terra.Tipo = Geo.TipoTerreno.Terreno
         m_str.Strato(0).Terra.ClasseTerreno = GeoClasseTerreno.ClasseArgillaMedia
         m_str.Strato(0).Terra.Nome = "Argilla"
         m_str.Strato(0).Terra.Descrizione = "Prevalente argilla inorganica compatta con terreni misti."
@@ -48,7 +48,7 @@ Imports [IS].Geotecnica
         m_str.Strato(0).Terra.ModG1 = 0.0
         m_str.Strato(0).Terra.RQD = 0.0
         m_str.StrZ0(1) = -500.0
-        m_str.Strato(1).Terra.Tipo = Geo.TipoTerreno.Incoerente
+        m_str.Strato(1).Terra.Tipo = Geo.TipoTerreno.Terreno
         m_str.Strato(1).Terra.ClasseTerreno = GeoClasseTerreno.ClasseSabbiaMedia
         m_str.Strato(1).Terra.Nome = "Sabbia"
         m_str.Strato(1).Terra.Descrizione = "Sabbie gialle da discretamente a ben addensate."
@@ -604,9 +604,9 @@ Imports [IS].Geotecnica
             Select Case par
                 Case Geo.Parametro.Dr
                     Return m_min(ist).IntSptDrAttivo
-                Case Geo.Parametro.phi
+                Case Geo.Parametro.Fi
                     Return m_min(ist).IntSptFiAttivo
-                Case Geo.Parametro.cu
+                Case Geo.Parametro.Su
                     Return m_min(ist).IntSptSuAttivo
                 Case Geo.Parametro.Vs
                     Return m_min(ist).IntSptVsAttivo
@@ -622,12 +622,12 @@ Imports [IS].Geotecnica
                     m_min(ist).IntSptDrAttivo = value
                     SegnalaModifica()
                     ControllaDatoInserito()
-                Case Geo.Parametro.phi
+                Case Geo.Parametro.Fi
                     If m_min(ist).IntSptFiAttivo = value Then Exit Property
                     m_min(ist).IntSptFiAttivo = value
                     SegnalaModifica()
                     ControllaDatoInserito()
-                Case Geo.Parametro.cu
+                Case Geo.Parametro.Su
                     If m_min(ist).IntSptSuAttivo = value Then Exit Property
                     m_min(ist).IntSptSuAttivo = value
                     SegnalaModifica()
@@ -646,9 +646,9 @@ Imports [IS].Geotecnica
             Select Case par
                 Case Geo.Parametro.Dr
                     Return m_min(ist).IntCptDrAttivo
-                Case Geo.Parametro.phi
+                Case Geo.Parametro.Fi
                     Return m_min(ist).IntCptFiAttivo
-                Case Geo.Parametro.cu
+                Case Geo.Parametro.Su
                     Return m_min(ist).IntCptSuAttivo
                 Case Geo.Parametro.Vs
                     Return m_min(ist).IntCptVsAttivo
@@ -662,12 +662,12 @@ Imports [IS].Geotecnica
                     m_min(ist).IntCptDrAttivo = value
                     SegnalaModifica()
                     ControllaDatoInserito()
-                Case Geo.Parametro.phi
+                Case Geo.Parametro.Fi
                     If m_min(ist).IntCptFiAttivo = value Then Exit Property
                     m_min(ist).IntCptFiAttivo = value
                     SegnalaModifica()
                     ControllaDatoInserito()
-                Case Geo.Parametro.cu
+                Case Geo.Parametro.Su
                     If m_min(ist).IntCptSuAttivo = value Then Exit Property
                     m_min(ist).IntCptSuAttivo = value
                     SegnalaModifica()
@@ -717,7 +717,7 @@ Imports [IS].Geotecnica
             ' Layers of any type other than Incoerente get every SPT correlation switched off,
             ' both the group flags and each single method. This loop requires m_min to hold at
             ' least StrNumero groups.
-            If m_str.Strato(i).Terra.Tipo <> Geo.TipoTerreno.Incoerente Then
+            If m_str.Strato(i).Terra.Tipo <> Geo.TipoTerreno.Terreno Then
 
                 ' Lo strato non è incoerente.
                 ' Disattiva le correlazioni.
@@ -766,7 +766,7 @@ Imports [IS].Geotecnica
         For i As Integer = 0 To m_str.StrNumero - 1 Step 1
             ' This follows the same rule as the SPT proposal, applied to the CPT groups of
             ' each layer.
-            If m_str.Strato(i).Terra.Tipo <> Geo.TipoTerreno.Incoerente Then
+            If m_str.Strato(i).Terra.Tipo <> Geo.TipoTerreno.Terreno Then
 
                 ' Lo strato non è incoerente.
                 ' Disattiva le correlazioni.

@@ -977,16 +977,16 @@ Imports MideVan.UMis
 
         ' Each threshold is the highest index read below for that type. For example, Double must
         ' reach index 18 and Color index 20.
-        If prm.IndiceMax(PrmParametro.TipoParametro.tpInteger) < 0 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValInteger) < 0 Then
             aee.Errore("Numero di parametri ""Integer"" insufficiente.")
         End If
-        If prm.IndiceMax(PrmParametro.TipoParametro.tpDouble) < 18 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 18 Then
             aee.Errore("Numero di parametri ""Double"" insufficiente.")
         End If
-        If prm.IndiceMax(PrmParametro.TipoParametro.tpColor) < 20 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 20 Then
             aee.Errore("Numero di parametri ""Color"" insufficiente.")
         End If
-        If prm.IndiceMax(PrmParametro.TipoParametro.tpBoolean) < 5 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValBoolean) < 5 Then
             aee.Errore("Numero di parametri ""Boolean"" insufficiente.")
         End If
 
@@ -1054,16 +1054,16 @@ Imports MideVan.UMis
 
         ' The same thresholds as EseguiLetturaValori, so both directions address the identical set
         ' of indices.
-        If prm.IndiceMax(PrmParametro.TipoParametro.tpInteger) < 0 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValInteger) < 0 Then
             aee.Errore("Numero di parametri ""Integer"" insufficiente.")
         End If
-        If prm.IndiceMax(PrmParametro.TipoParametro.tpDouble) < 18 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 18 Then
             aee.Errore("Numero di parametri ""Double"" insufficiente.")
         End If
-        If prm.IndiceMax(PrmParametro.TipoParametro.tpColor) < 20 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 20 Then
             aee.Errore("Numero di parametri ""Color"" insufficiente.")
         End If
-        If prm.IndiceMax(PrmParametro.TipoParametro.tpBoolean) < 5 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValBoolean) < 5 Then
             aee.Errore("Numero di parametri ""Boolean"" insufficiente.")
         End If
 

@@ -248,9 +248,9 @@ Public NotInheritable Class ModCedoEdo
         'Stile retini
         sretino = dis.Stili.AggiungiStileRetino(False)
         With sretino
-            .DimensioniStile = Cad.DimensioniStile.Assolute
+            .DimensioniStile = Cad.DimensioniStile.DimensioniReali
             .UsaRiempimento = True
-            .Riempimento.Tipo = CadDatiTinta.TipoRetino.Sfumato
+            .Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
             .Riempimento.GradLinColore0 = m_o.DisTerGrad0
             .Riempimento.GradLinColore1 = m_o.DisTerGrad1
             .Riempimento.GradLinAngolo = 90
@@ -260,9 +260,9 @@ Public NotInheritable Class ModCedoEdo
         'Stile retini
         sretino = dis.Stili.AggiungiStileRetino(False)
         With sretino
-            .DimensioniStile = Cad.DimensioniStile.Assolute
+            .DimensioniStile = Cad.DimensioniStile.DimensioniReali
             .UsaRiempimento = True
-            .Riempimento.Tipo = CadDatiTinta.TipoRetino.Sfumato
+            .Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
             .Riempimento.GradLinColore0 = m_o.DisFalGrad0
             .Riempimento.GradLinColore1 = m_o.DisFalGrad1
             .Riempimento.GradLinAngolo = 90
@@ -272,9 +272,9 @@ Public NotInheritable Class ModCedoEdo
         'Stile retini
         sretino = dis.Stili.AggiungiStileRetino(False)
         With sretino
-            .DimensioniStile = Cad.DimensioniStile.Assolute
+            .DimensioniStile = Cad.DimensioniStile.DimensioniReali
             .UsaRiempimento = True
-            .Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+            .Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
             .Riempimento.Piastrella = Risorse.NomeImmagine.RIEM_GEO_FONDAZIONE
             .Riempimento.PiastrellaScala = m_o.DisScaPiaFond
             m_sre_fon = .Indice
@@ -283,7 +283,7 @@ Public NotInheritable Class ModCedoEdo
         'Stile quote
         squota = dis.Stili.AggiungiStileQuota(dscala * m_o.DisAltTesQuo, "Arial", False)
         With squota
-            .DimensioniStile = Cad.DimensioniStile.Assolute
+            .DimensioniStile = Cad.DimensioniStile.DimensioniReali
             .AdattaTesto = True
             .DimensioniPuntaFreccia = dscala * 0.25F * m_o.DisAltTesQuo
             .LunghezzaMaxEstensione = dscala * 5.0F * m_o.DisAltTesQuo
@@ -293,7 +293,7 @@ Public NotInheritable Class ModCedoEdo
         'Stile testi
         stesto = dis.Stili.AggiungiStileTesto(dscala * m_o.DisAltTesRif, "Arial", False)
         With stesto
-            .DimensioniStile = Cad.DimensioniStile.Assolute
+            .DimensioniStile = Cad.DimensioniStile.DimensioniReali
             .UsaSfondo = True
             .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             .RiempimentoSfondo.Colore = Drawing.Color.LemonChiffon
@@ -304,7 +304,7 @@ Public NotInheritable Class ModCedoEdo
         'Stile tratti 
         stratto = dis.Stili.AggiungiStileTratto(dscala * m_o.DisStrSpeTra, False)
         With stratto
-            .DimensioniStile = Cad.DimensioniStile.Assolute
+            .DimensioniStile = Cad.DimensioniStile.DimensioniReali
             ' Dash pattern: each dash is 1.5 times the gap, and both are scaled by dscala.
             .Tratto.Tratteggio = New Single() {dscala * 1.5F * m_o.DisStrDimTra, dscala * m_o.DisStrDimTra}
             m_stt_str = .Indice
@@ -313,14 +313,14 @@ Public NotInheritable Class ModCedoEdo
         'Stile tratti 
         stratto = dis.Stili.AggiungiStileTratto(dscala * m_o.DisDiaSpeCon, False)
         With stratto
-            .DimensioniStile = Cad.DimensioniStile.Assolute
+            .DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_stt_dgc = .Indice
         End With
 
         'Stile tratti 
         stratto = dis.Stili.AggiungiStileTratto(dscala * m_o.DisDiaSpeGri, False)
         With stratto
-            .DimensioniStile = Cad.DimensioniStile.Assolute
+            .DimensioniStile = Cad.DimensioniStile.DimensioniReali
             .Tratto.Tratteggio = New Single() {dscala * 1.5F * m_o.DisDiaDimTra, dscala * m_o.DisDiaDimTra}
             m_stt_dgg = .Indice
         End With
@@ -328,14 +328,14 @@ Public NotInheritable Class ModCedoEdo
         'Stile tratti 
         stratto = dis.Stili.AggiungiStileTratto(dscala * m_o.DisDiaSpeSt1, False)
         With stratto
-            .DimensioniStile = Cad.DimensioniStile.Assolute
+            .DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_stt_dg1 = .Indice
         End With
 
         'Stile tratti 
         stratto = dis.Stili.AggiungiStileTratto(dscala * m_o.DisDiaSpeSt2, False)
         With stratto
-            .DimensioniStile = Cad.DimensioniStile.Assolute
+            .DimensioniStile = Cad.DimensioniStile.DimensioniReali
             .Tratto.Tratteggio = New Single() {dscala * 1.5F * m_o.DisDiaDimTra, dscala * m_o.DisDiaDimTra}
             m_stt_dg2 = .Indice
         End With
@@ -343,7 +343,7 @@ Public NotInheritable Class ModCedoEdo
         'Stile testi
         stesto = dis.Stili.AggiungiStileTesto(dscala * m_o.DisAltTesRis, "Arial", False)
         With stesto
-            .DimensioniStile = Cad.DimensioniStile.Assolute
+            .DimensioniStile = Cad.DimensioniStile.DimensioniReali
             .UsaSfondo = True
             .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             .RiempimentoSfondo.Colore = Drawing.Color.LightYellow
@@ -440,15 +440,15 @@ Public NotInheritable Class ModCedoEdo
         'Stile retini
         dis.Stili.AttivaStileRetino("Nascosto")
         'Disegno carico
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Inferiore)
+        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
         ' The load label box sits in the middle half of the foundation. It is offset by a
         ' quarter of the base and height from the lower-left corner, and is half as wide and
         ' half as tall.
-        dis.AggiungiCasellaTesto(m_d.FonPuntoInferioreSinistro().Traslato(m_d.FonBase / 4, m_d.FonAltezza / 4), m_d.FonBase / 2, m_d.FonAltezza / 2, stringa, 0, alli, Cad.MCAdattamento.Altezza_E_Larghezza, G2d.MarginiRett.Zero, String.Empty, System.Drawing.Color.Black)
+        dis.AggiungiCasellaTesto(m_d.FonPuntoInferioreSinistro().Traslato(m_d.FonBase / 4, m_d.FonAltezza / 4), m_d.FonBase / 2, m_d.FonAltezza / 2, stringa, 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, System.Drawing.Color.Black)
 
         'Stile quote
         dis.Stili.AttivaStileQuota(m_squ_fon)
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centrale)
+        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centro)
         ' Horizontal dimension of the top edge, with its text placed half the foundation
         ' height above it.
         dis.AggiungiQuota(m_d.FonPuntoSuperioreSinistro(), m_d.FonPuntoSuperioreDestro(), m_d.FonPuntoSuperioreSinistro().Traslato(0, 0.5 * m_d.FonAltezza), Cad.TipoQuota.Orizzontale, alli, String.Empty, Drawing.Color.Black)
@@ -531,7 +531,7 @@ Public NotInheritable Class ModCedoEdo
         mxs0 = Math.Min(cif.Tensioni.MinCol(4), mxs0)
         mgs1 = Math.Max(cif.Tensioni.MaxCol(4), mgs1)
 
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Inferiore)
+        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
         'Stile tratti
         dis.Stili.AttivaStileTratto("Predefinito")
         'Stile retini
@@ -540,7 +540,7 @@ Public NotInheritable Class ModCedoEdo
         dis.Stili.AttivaStileTesto("Predefinito")
         'Aggiunge il testo
         p0 = New G2dPunto(x0 + lar / 2 - lar / 6, zmax + lar / 24)
-        dis.AggiungiCasellaTesto(p0, lar / 3, lar / 12, "Tensioni [daN/cm2]", 0, alli, Cad.MCAdattamento.Altezza_E_Larghezza, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Red)
+        dis.AggiungiCasellaTesto(p0, lar / 3, lar / 12, "Tensioni [daN/cm2]", 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Red)
 
         ' The grid step starts at 0.25. If that gives more than 10 divisions, it becomes
         ' range/10 rounded up to a multiple of 0.5. Example: a range of 0 to 4 gives 16
@@ -551,7 +551,7 @@ Public NotInheritable Class ModCedoEdo
         End If
 
         'Calcolo del paasaggio in orizzontale delle tensioni e al massimo ci vogliono 10 divisioni
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centrale)
+        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centro)
         ' The scale uses the unrounded range so the curves fill the frame width exactly. It
         ' must be computed before mgs1 is rounded down below. Example: a width of 300 over a
         ' range of 4 gives 75 per unit.
@@ -578,12 +578,12 @@ Public NotInheritable Class ModCedoEdo
             'Stile retini
             dis.Stili.AttivaStileRetino("Nascosto")
             ' Label boxes are lar / (b + 1) wide and are centred under each vertical line.
-            dis.AggiungiCasellaTesto(p1.Traslato(-0.5 * (lar / (b + 1)), -0.5 * (lar / (b + 1))), lar / (b + 1), 0.5 * (lar / (b + 1)), String.Format("{0:N2}", mgs0 + (mgs1 - mgs0) / b * a), 0, alli, Cad.MCAdattamento.Larghezza, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Black)
+            dis.AggiungiCasellaTesto(p1.Traslato(-0.5 * (lar / (b + 1)), -0.5 * (lar / (b + 1))), lar / (b + 1), 0.5 * (lar / (b + 1)), String.Format("{0:N2}", mgs0 + (mgs1 - mgs0) / b * a), 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Black)
         Next
 
         'Stile testi
         dis.Stili.AttivaStileTesto("Predefinito")
-        alli = New G2d.Allineamento(G3d.AllinOriz.Centrale, G3d.AllinVert.Inferiore)
+        alli = New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sotto)
 
         'Considero ogni 100 cm la verticale
         mgs0 = Mat.ArrotondaPerDifetto(zmax, 100)
@@ -609,7 +609,7 @@ Public NotInheritable Class ModCedoEdo
             dis.Stili.AttivaStileRetino("Nascosto")
             ' Elevation labels sit in a fixed 60 x 30 box to the left of the frame, so they do
             ' not scale with dscala.
-            dis.AggiungiCasellaTesto(p0.Traslato(-60, -15), 60, 30, String.Format("{0:N0}", p0.y), 0, alli, Cad.MCAdattamento.Larghezza, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Black)
+            dis.AggiungiCasellaTesto(p0.Traslato(-60, -15), 60, 30, String.Format("{0:N0}", p0.y), 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Black)
         Next
 
         'Stile tratti
@@ -663,7 +663,7 @@ Public NotInheritable Class ModCedoEdo
         defmin = cif.Cedimenti.MinCol(3)
         defmax = cif.Cedimenti.MaxCol(3)
 
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Inferiore)
+        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
         'Stile tratti
         dis.Stili.AttivaStileTratto("Predefinito")
         'Stile retini
@@ -672,7 +672,7 @@ Public NotInheritable Class ModCedoEdo
         dis.Stili.AttivaStileTesto("Predefinito")
         'Aggiunge il testo
         p0 = New G2dPunto(x0 + lar / 2 - lar / 6, zmax + lar / 24)
-        dis.AggiungiCasellaTesto(p0, lar / 3, lar / 12, "Cedimento [cm]", 0, alli, Cad.MCAdattamento.Altezza_E_Larghezza, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Red)
+        dis.AggiungiCasellaTesto(p0, lar / 3, lar / 12, "Cedimento [cm]", 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Red)
 
         ' The step starts at 0.2. Above 10 divisions it becomes range/10 rounded up to a whole
         ' unit. Example: a range of 0 to 5 gives 25 divisions, so 0.5 rounds up to 1, leaving
@@ -683,7 +683,7 @@ Public NotInheritable Class ModCedoEdo
         End If
 
         'Calcolo del paasaggio in orizzontale dei cedimenti e al massimo ci vogliono 10 divisioni
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centrale)
+        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centro)
         ' As for the stresses, the scale uses the unrounded range and is fixed before def0 and
         ' def1 are rounded.
         sclt = lar / (defmax - defmin)
@@ -706,12 +706,12 @@ Public NotInheritable Class ModCedoEdo
             dis.Stili.AttivaStileTratto("Nascosto")
             'Stile retini
             dis.Stili.AttivaStileRetino("Nascosto")
-            dis.AggiungiCasellaTesto(p1.Traslato(-0.5 * (lar / (b + 1)), -0.5 * (lar / (b + 1))), lar / (b + 1), 0.5 * (lar / (b + 1)), String.Format("{0:N1}", def0 + (def1 - def0) / b * a), 0, alli, Cad.MCAdattamento.Larghezza, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Black)
+            dis.AggiungiCasellaTesto(p1.Traslato(-0.5 * (lar / (b + 1)), -0.5 * (lar / (b + 1))), lar / (b + 1), 0.5 * (lar / (b + 1)), String.Format("{0:N1}", def0 + (def1 - def0) / b * a), 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Black)
         Next
 
         'Stile testi
         dis.Stili.AttivaStileTesto("Predefinito")
-        alli = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Inferiore)
+        alli = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Sotto)
 
         'Considero ogni 100 cm la verticale
         def0 = Mat.ArrotondaPerDifetto(zmax, 100)
@@ -734,7 +734,7 @@ Public NotInheritable Class ModCedoEdo
             dis.Stili.AttivaStileRetino("Nascosto")
             ' Labels are right-aligned at the frame's right edge, mirroring the stress
             ' diagram.
-            dis.AggiungiCasellaTesto(p1.Traslato(0, -15), 60, 30, String.Format("{0:N0}", p0.y), 0, alli, Cad.MCAdattamento.Larghezza, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Black)
+            dis.AggiungiCasellaTesto(p1.Traslato(0, -15), 60, 30, String.Format("{0:N0}", p0.y), 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Black)
         Next
 
         'Stile tratti
@@ -788,13 +788,13 @@ Public NotInheritable Class ModCedoEdo
         Dim dat As String = m_r.TestiRisultati(ind, isn)
         'Stile testi
         dis.Stili.AttivaStileTesto(m_ste_car)
-        Dim alli As G2d.Allineamento = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Inferiore)
-        dis.AggiungiCasellaTesto(ptg, dlar, dapp, stl, 0, alli, Cad.MCAdattamento.Altezza_E_Larghezza, G2d.MarginiRett.Zero, String.Empty, System.Drawing.Color.Black)
+        Dim alli As G2d.Allineamento = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
+        dis.AggiungiCasellaTesto(ptg, dlar, dapp, stl, 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, System.Drawing.Color.Black)
         'Risultati
         'Stile testi
         dis.Stili.AttivaStileTesto(m_ste_ris)
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Inferiore)
-        dis.AggiungiCasellaTesto(pst, dlar, dalt, dat, 0, alli, Cad.MCAdattamento.Altezza_E_Larghezza, G2d.MarginiRett.Zero, String.Empty, System.Drawing.Color.Black)
+        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
+        dis.AggiungiCasellaTesto(pst, dlar, dalt, dat, 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, System.Drawing.Color.Black)
 
     End Sub
 
@@ -1331,7 +1331,7 @@ Public NotInheritable Class ModCedoEdo
         Dim mxced As Double
         ' OrdineBase -2 is the default for the whole report. Cells that change it set it back
         ' to -2 right afterwards, so later cells keep the default.
-        opz.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.SESgisID3
+        opz.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
         opz.OpzioniNumero.OrdineBase = -2
 
         ' titolo di sezione
@@ -1347,7 +1347,7 @@ Public NotInheritable Class ModCedoEdo
             ' references.
             imf = System.IO.Path.GetTempFileName
             Call ImmagineModello(imf, Drawing.Imaging.ImageFormat.Jpeg, New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Tutti), ind.PixelImmagini)
-            img = New RelEImmagine(imf, RelImmagine.RelImgFormato.JPEG, RelStileImm.RelDimImmagine.Relativa, Convert.ToSingle(ind.MaxLarghezzaImmagini), Convert.ToSingle(ind.MaxLarghezzaImmagini), rel)
+            img = New RelEImmagine(imf, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, Convert.ToSingle(ind.MaxLarghezzaImmagini), Convert.ToSingle(ind.MaxLarghezzaImmagini), rel)
             img.DidInserisci("Diagrammi di tensione e cedimento totale, in funzione della quota. ")
             img.DidInserisci("Tensioni [daN/cm")
             img.DidInserisci("2", RelStileTes.RelPosTesto.Apice)

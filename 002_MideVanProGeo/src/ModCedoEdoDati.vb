@@ -652,44 +652,44 @@
         Me.m_str.Controlla(aee)
         ' With no layers the loop below does nothing, so this is the only error about the
         ' stratigraphy from this method.
-        If Me.m_str.StrNumero <= 0 Then aee.Errore("Non è definita una stratigrafia.", Err.LivelloErrore.Grave)
+        If Me.m_str.StrNumero <= 0 Then aee.Errore("Non è definita una stratigrafia.", Err.LivelloErrore.Critico)
         ' caratteristiche dei materiali
         For i As Integer = 0 To Me.m_str.StrNumero - 1
             ' Problems are reported to aee and not thrown, so one pass collects every invalid
             ' layer.
-            If Me.m_str.Strato(i).Terra.Nome.Length <= 0 Then aee.Errore(String.Format("Lo strato {0} non ha nome.", i + 1), Err.LivelloErrore.Grave)
-            If Me.m_str.Strato(i).Terra.Fi(0) <= 0.0 Or Me.m_str.Strato(i).Terra.Fi(0) >= 90.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Angolo di attrito dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Fi(0), 0.0, 90.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Grave)
-            If Me.m_str.Strato(i).Terra.Su(0) < 0.0 Or Me.m_str.Strato(i).Terra.Su(0) > 1.0E+06 Then aee.ErroreNumeroOltreLimiti(String.Format("Resistenza al taglio non drenata dello strato {0} non valida.", i + 1), Me.m_str.Strato(i).Terra.Su(0), 0.0, 1.0E+06, UMisGrandezza.Pressione, Err.LivelloErrore.Grave)
+            If Me.m_str.Strato(i).Terra.Nome.Length <= 0 Then aee.Errore(String.Format("Lo strato {0} non ha nome.", i + 1), Err.LivelloErrore.Critico)
+            If Me.m_str.Strato(i).Terra.Fi(0) <= 0.0 Or Me.m_str.Strato(i).Terra.Fi(0) >= 90.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Angolo di attrito dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Fi(0), 0.0, 90.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Critico)
+            If Me.m_str.Strato(i).Terra.Su(0) < 0.0 Or Me.m_str.Strato(i).Terra.Su(0) > 1.0E+06 Then aee.ErroreNumeroOltreLimiti(String.Format("Resistenza al taglio non drenata dello strato {0} non valida.", i + 1), Me.m_str.Strato(i).Terra.Su(0), 0.0, 1.0E+06, UMisGrandezza.Pressione, Err.LivelloErrore.Critico)
             ' The upper limit of the dry unit weight is the saturated one of the same layer, so Gd
             ' must not exceed Gt.
-            If Me.m_str.Strato(i).Terra.Gd <= 0.0 Or Me.m_str.Strato(i).Terra.Gd > Me.m_str.Strato(i).Terra.Gt Then aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume secco dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Gd, 0.0, Me.m_str.Strato(i).Terra.Gt, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Grave)
-            If Me.m_str.Strato(i).Terra.Gt <= 0.0 Or Me.m_str.Strato(i).Terra.Gt > 100.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume saturo dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Gt, 0.0, 100.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Grave)
+            If Me.m_str.Strato(i).Terra.Gd <= 0.0 Or Me.m_str.Strato(i).Terra.Gd > Me.m_str.Strato(i).Terra.Gt Then aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume secco dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Gd, 0.0, Me.m_str.Strato(i).Terra.Gt, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
+            If Me.m_str.Strato(i).Terra.Gt <= 0.0 Or Me.m_str.Strato(i).Terra.Gt > 100.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume saturo dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Gt, 0.0, 100.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
             ' OCR below 1 is rejected.
-            If Me.m_str.Strato(i).Terra.OCR < 1.0 Or Me.m_str.Strato(i).Terra.OCR > 100.0 Then aee.ErroreNumeroOltreLimiti(String.Format("OCR dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.OCR, 1.0, 100.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
-            If Me.m_str.Strato(i).Terra.e < 0.0 Or Me.m_str.Strato(i).Terra.e > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Indice dei vuoti dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.e, 0.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
-            If Me.m_str.Strato(i).Terra.Mv0Mv < 0.0 Or Me.m_str.Strato(i).Terra.Mv0Mv > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Coefficiente di compressibilità dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Mv0Mv, 0.0, 10.0, UMisGrandezza.InversoPressione, Err.LivelloErrore.Grave)
-            If Me.m_str.Strato(i).Terra.Mv1Rr < 0.0 Or Me.m_str.Strato(i).Terra.Mv1Rr > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Rapporto di ricompressione dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Mv1Rr, 0.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
-            If Me.m_str.Strato(i).Terra.Mv1Cr < 0.0 Or Me.m_str.Strato(i).Terra.Mv1Cr > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Rapporto di compressione dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Mv1Cr, 0.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
-            If Me.m_str.Strato(i).Terra.Mv2Cr < 0.0 Or Me.m_str.Strato(i).Terra.Mv2Cr > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Indice di ricompressione dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Mv2Cr, 0.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
-            If Me.m_str.Strato(i).Terra.Mv2Cc < 0.0 Or Me.m_str.Strato(i).Terra.Mv2Cc > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Indice di compressione dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Mv2Cc, 0.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+            If Me.m_str.Strato(i).Terra.OCR < 1.0 Or Me.m_str.Strato(i).Terra.OCR > 100.0 Then aee.ErroreNumeroOltreLimiti(String.Format("OCR dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.OCR, 1.0, 100.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+            If Me.m_str.Strato(i).Terra.e < 0.0 Or Me.m_str.Strato(i).Terra.e > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Indice dei vuoti dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.e, 0.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+            If Me.m_str.Strato(i).Terra.Mv0Mv < 0.0 Or Me.m_str.Strato(i).Terra.Mv0Mv > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Coefficiente di compressibilità dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Mv0Mv, 0.0, 10.0, UMisGrandezza.InversoPressione, Err.LivelloErrore.Critico)
+            If Me.m_str.Strato(i).Terra.Mv1Rr < 0.0 Or Me.m_str.Strato(i).Terra.Mv1Rr > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Rapporto di ricompressione dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Mv1Rr, 0.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+            If Me.m_str.Strato(i).Terra.Mv1Cr < 0.0 Or Me.m_str.Strato(i).Terra.Mv1Cr > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Rapporto di compressione dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Mv1Cr, 0.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+            If Me.m_str.Strato(i).Terra.Mv2Cr < 0.0 Or Me.m_str.Strato(i).Terra.Mv2Cr > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Indice di ricompressione dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Mv2Cr, 0.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+            If Me.m_str.Strato(i).Terra.Mv2Cc < 0.0 Or Me.m_str.Strato(i).Terra.Mv2Cc > 10.0 Then aee.ErroreNumeroOltreLimiti(String.Format("Indice di compressione dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Mv2Cc, 0.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         Next i
         ' The groundwater unit weight is checked only when the water table is active.
-        If Me.FaldaAttiva AndAlso (Me.m_str.Falda(0).Fluido.Gw < 0.0 Or Me.m_str.Falda(0).Fluido.Gw > 100.0) Then aee.ErroreNumeroOltreLimiti("Peso di volume della falda non valido.", Me.m_str.Falda(0).Fluido.Gw, 0.0, 100.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Grave)
+        If Me.FaldaAttiva AndAlso (Me.m_str.Falda(0).Fluido.Gw < 0.0 Or Me.m_str.Falda(0).Fluido.Gw > 100.0) Then aee.ErroreNumeroOltreLimiti("Peso di volume della falda non valido.", Me.m_str.Falda(0).Fluido.Gw, 0.0, 100.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
         For i As Integer = 0 To Me.m_fver.Numero - 1
             ' 10 ^ 9 is a Double in Visual Basic, so the limit is compared in floating point.
-            If Me.m_fver(i) < 0.0 Or Me.m_fver(i) > 1.0 * 10 ^ 9 Then aee.ErroreNumeroOltreLimiti(String.Format("Forza applicata {0} non valida.", i + 1), Me.m_fver(i), 0.0, 1.0 * 10 ^ 9, UMisGrandezza.Forza, Err.LivelloErrore.Grave)
+            If Me.m_fver(i) < 0.0 Or Me.m_fver(i) > 1.0 * 10 ^ 9 Then aee.ErroreNumeroOltreLimiti(String.Format("Forza applicata {0} non valida.", i + 1), Me.m_fver(i), 0.0, 1.0 * 10 ^ 9, UMisGrandezza.Forza, Err.LivelloErrore.Critico)
         Next i
         ' The loaded area may not lie above ZMax of the stratigraphy. The bound -1.0E+05 itself is
         ' also rejected.
-        If Me.m_tc_z <= -1.0E+05 Or Me.m_tc_z > Me.m_str.ZMax() Then aee.ErroreNumeroOltreLimiti("Quota area caricata non valida.", Me.m_tc_z, -1.0E+05, Me.m_str.ZMax(), UMisGrandezza.Lunghezza, Err.LivelloErrore.Grave)
+        If Me.m_tc_z <= -1.0E+05 Or Me.m_tc_z > Me.m_str.ZMax() Then aee.ErroreNumeroOltreLimiti("Quota area caricata non valida.", Me.m_tc_z, -1.0E+05, Me.m_str.ZMax(), UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
         ' Only the sizes of the current shape are checked. The other shape's sizes can hold any
         ' value.
         Select Case Me.m_tc
             Case Is = G2d.Forma.Rettangolare
-                If Me.m_tc0_lx <= 0.0 Or Me.m_tc0_lx > 1.0E+05 Then aee.ErroreNumeroOltreLimiti("Lato X dell'area caricata non valido.", Me.m_tc0_lx, 0.0, 1.0E+05, UMisGrandezza.Lunghezza, Err.LivelloErrore.Grave)
-                If Me.m_tc0_ly <= 0.0 Or Me.m_tc0_ly > 1.0E+05 Then aee.ErroreNumeroOltreLimiti("Lato Y dell'area caricata non valido.", Me.m_tc0_ly, 0.0, 1.0E+05, UMisGrandezza.Lunghezza, Err.LivelloErrore.Grave)
+                If Me.m_tc0_lx <= 0.0 Or Me.m_tc0_lx > 1.0E+05 Then aee.ErroreNumeroOltreLimiti("Lato X dell'area caricata non valido.", Me.m_tc0_lx, 0.0, 1.0E+05, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
+                If Me.m_tc0_ly <= 0.0 Or Me.m_tc0_ly > 1.0E+05 Then aee.ErroreNumeroOltreLimiti("Lato Y dell'area caricata non valido.", Me.m_tc0_ly, 0.0, 1.0E+05, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
             Case Is = G2d.Forma.Circolare
-                If Me.m_tc1_r <= 0.0 Or Me.m_tc1_r > 1.0E+05 Then aee.ErroreNumeroOltreLimiti("Raggio dell'area caricata non valido.", Me.m_tc1_r, 0.0, 1.0E+05, UMisGrandezza.Lunghezza, Err.LivelloErrore.Grave)
+                If Me.m_tc1_r <= 0.0 Or Me.m_tc1_r > 1.0E+05 Then aee.ErroreNumeroOltreLimiti("Raggio dell'area caricata non valido.", Me.m_tc1_r, 0.0, 1.0E+05, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
             Case Else
         End Select
     End Sub

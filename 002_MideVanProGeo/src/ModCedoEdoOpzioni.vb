@@ -263,20 +263,20 @@ Public NotInheritable Class ModCedoEdoOpzioni
     ''' error.
     ''' </summary>
     Protected Overrides Sub EseguiControllo(ByVal aee As IErrAscoltatoreEsteso)
-        If m_dis_spfo <= 0 Then aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino fondazione non valida.", m_dis_spfo, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
-        If m_dis_stcd <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto contorno diagrammi non valido.", m_dis_stcd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
-        If m_dis_stgd <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto griglia diagrammi non valido.", m_dis_stgd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
-        If m_dis_st1d <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto stile 1 diagrammi non valido.", m_dis_st1d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
-        If m_dis_st2d <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto stile 2 diagrammi non valido.", m_dis_st2d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
-        If m_dis_dtrd <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione tratteggi diagrammi non valida.", m_dis_dtrd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
-        If m_dis_atqu <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi quote non valida.", m_dis_atqu, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
-        If m_dis_atrf <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi riferimenti non valida.", m_dis_atrf, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
-        If m_dis_atri <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi risultati non valida.", m_dis_atri, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
-        If m_dis_stst <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto strati non valido.", m_dis_stst, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
-        If m_dis_dtst <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione tratteggi strati non valida.", m_dis_dtst, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
+        If m_dis_spfo <= 0 Then aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino fondazione non valida.", m_dis_spfo, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+        If m_dis_stcd <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto contorno diagrammi non valido.", m_dis_stcd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+        If m_dis_stgd <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto griglia diagrammi non valido.", m_dis_stgd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+        If m_dis_st1d <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto stile 1 diagrammi non valido.", m_dis_st1d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+        If m_dis_st2d <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto stile 2 diagrammi non valido.", m_dis_st2d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+        If m_dis_dtrd <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione tratteggi diagrammi non valida.", m_dis_dtrd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+        If m_dis_atqu <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi quote non valida.", m_dis_atqu, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+        If m_dis_atrf <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi riferimenti non valida.", m_dis_atrf, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+        If m_dis_atri <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi risultati non valida.", m_dis_atri, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+        If m_dis_stst <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto strati non valido.", m_dis_stst, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
+        If m_dis_dtst <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione tratteggi strati non valida.", m_dis_dtst, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         ' Both limits are exclusive here. A value of exactly 0.1 or exactly 1000 is reported,
         ' while the default of 10 passes.
-        If m_cal_dzmin <= 0.1 Or m_cal_dzmin >= 1000 Then aee.ErroreNumeroOltreLimiti("Interasse minimo di calcolo non valido.", m_cal_dzmin, 1 / 10, 1000, UMisGrandezza.Lunghezza, Err.LivelloErrore.Fatale) 'Differenza minima tra le quote.
+        If m_cal_dzmin <= 0.1 Or m_cal_dzmin >= 1000 Then aee.ErroreNumeroOltreLimiti("Interasse minimo di calcolo non valido.", m_cal_dzmin, 1 / 10, 1000, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico) 'Differenza minima tra le quote.
     End Sub
 
     ''' <summary>
@@ -308,8 +308,8 @@ Public NotInheritable Class ModCedoEdoOpzioni
     Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
         ' The counts are checked against the highest indices read below: Double 12 and Color
         ' 3.
-        If CType(prm, PrmParNodo).IndiceMax(PrmParametro.TipoParametro.PrmPar_Double) < 12 Then aee.Errore("Numero di parametri ""Double"" insufficiente.")
-        If CType(prm, PrmParNodo).IndiceMax(PrmParametro.TipoParametro.PrmPar_Color) < 3 Then aee.Errore("Numero di parametri ""Color"" insufficiente.")
+        If CType(prm, PrmParNodo).IndiceMax(PrmParametro.TipoParametro.ValDouble) < 12 Then aee.Errore("Numero di parametri ""Double"" insufficiente.")
+        If CType(prm, PrmParNodo).IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 3 Then aee.Errore("Numero di parametri ""Color"" insufficiente.")
 
         m_dis_cgt0 = prm.ParColor(0) 'Colore 1 gradiente terreno.
         m_dis_cgt1 = prm.ParColor(1) 'Colore 2 gradiente terreno.
@@ -340,8 +340,8 @@ Public NotInheritable Class ModCedoEdoOpzioni
     Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
         ' The same index limits as in EseguiLetturaValori apply, since both methods use the
         ' same slots.
-        If CType(prm, PrmParNodo).IndiceMax(PrmParametro.TipoParametro.PrmPar_Double) < 12 Then aee.Errore("Numero di parametri ""Double"" insufficiente.")
-        If CType(prm, PrmParNodo).IndiceMax(PrmParametro.TipoParametro.PrmPar_Color) < 3 Then aee.Errore("Numero di parametri ""Color"" insufficiente.")
+        If CType(prm, PrmParNodo).IndiceMax(PrmParametro.TipoParametro.ValDouble) < 12 Then aee.Errore("Numero di parametri ""Double"" insufficiente.")
+        If CType(prm, PrmParNodo).IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 3 Then aee.Errore("Numero di parametri ""Color"" insufficiente.")
 
         prm.ParColor(0) = m_dis_cgt0 'Colore 1 gradiente terreno.
         prm.ParColor(1) = m_dis_cgt1 'Colore 2 gradiente terreno.

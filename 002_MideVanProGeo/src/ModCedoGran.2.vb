@@ -63,7 +63,7 @@ Partial NotInheritable Class ModCedoGran
         p(0) = New G2dPunto(x0 + lar / 2.0 - lar / 12.0,
                             zmax + lar / 24.0 + dzdis)
         dis.AggiungiCasellaTesto(p(0), lar / 6.0, lar / 12.0,
-                                 "qc", 0.0, al, Cad.MCAdattamento.Libero, G2d.MarginiRett.Zero,
+                                 "qc", 0.0, al, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Zero,
                                  String.Empty, Color.Red)
         al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
         ' The horizontal scale uses qmax before it is rounded, so the largest qc just fits the
@@ -205,12 +205,12 @@ Partial NotInheritable Class ModCedoGran
         dis.Stili.AttivaStileTesto(m_ste_car)
         al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sopra)
         dis.AggiungiCasellaTesto(c, w, ht, tit,
-                                 0.0, al, Cad.MCAdattamento.Libero, G2d.MarginiRett.Zero,
+                                 0.0, al, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Zero,
                                  String.Empty, Color.Black)
         dis.Stili.AttivaStileTesto(m_ste_ris)
         al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sopra)
         dis.AggiungiCasellaTesto(p0, w, h, s,
-                                 0.0, al, Cad.MCAdattamento.Libero, G2d.MarginiRett.Zero,
+                                 0.0, al, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Zero,
                                  String.Empty, Color.Black)
     End Sub
 #End Region
@@ -253,13 +253,13 @@ Partial NotInheritable Class ModCedoGran
                     Else
                         m_r.ErroreBur = String.Format("Impossibile interpolare i valori di Nspt alle quote ({0:N1} ÷ {1:N1})!",
                                                       m_d.Fondazione.Zmin, m_d.Fondazione.Zmin - r.RBurZi)
-                        eer.Errore(m_r.ErroreBur, Err.LivelloErrore.Errore)
+                        eer.Errore(m_r.ErroreBur, Err.LivelloErrore.Normale)
                         Exit Sub
                     End If
                 Else
                     m_r.ErroreBur = String.Format("Non ci sono valori di Nspt nella profondità di influenza ({0:N1} ÷ {1:N1})!",
                                                   m_d.Fondazione.Zmin, m_d.Fondazione.Zmin - r.RBurZi)
-                    eer.Errore(m_r.ErroreBur, Err.LivelloErrore.Errore)
+                    eer.Errore(m_r.ErroreBur, Err.LivelloErrore.Normale)
                     Exit Sub
                 End If
             Else
@@ -296,13 +296,13 @@ Partial NotInheritable Class ModCedoGran
                 Else
                     m_r.ErroreBur = String.Format("Impossibile interpolare i valori di Nspt alle quote ({0:N1} ÷ {1:N1})!",
                                                   m_d.Fondazione.Zmin, m_d.Fondazione.Zmin - r.RBurZi)
-                    eer.Errore(m_r.ErroreBur, Err.LivelloErrore.Errore)
+                    eer.Errore(m_r.ErroreBur, Err.LivelloErrore.Normale)
                     Exit Sub
                 End If
             Else
                 m_r.ErroreBur = String.Format("Non ci sono valori di Nspt nella profondità di influenza ({0:N1} ÷ {1:N1})!",
                                               m_d.Fondazione.Zmin, m_d.Fondazione.Zmin - r.RBurZi)
-                eer.Errore(m_r.ErroreBur, Err.LivelloErrore.Errore)
+                eer.Errore(m_r.ErroreBur, Err.LivelloErrore.Normale)
                 Exit Sub
             End If
         Else
@@ -323,7 +323,7 @@ Partial NotInheritable Class ModCedoGran
         ' A non-positive mean is rejected before it reaches the compressibility index.
         If r.RBurNSptMed <= 0.0 Then
             m_r.ErroreBur = String.Format("Valore medio di Nspt nullo o negativo.")
-            eer.ErroreNumeroOltreLimiteInf(0.0, 0.0, UMisGrandezza.Nessuna, "Valore medio di Nspt non adatto.", Err.LivelloErrore.Errore)
+            eer.ErroreNumeroOltreLimiteInf(0.0, 0.0, UMisGrandezza.Nessuna, "Valore medio di Nspt non adatto.", Err.LivelloErrore.Normale)
             Exit Sub
         End If
         'Indice di Compressibilità
@@ -439,7 +439,7 @@ Partial NotInheritable Class ModCedoGran
             ' RSchS and the message kept in ErroreSch.
             If csp <= 0.0 Then
                 m_r.ErroreSch = "Valore CPT non trovato nella profondita' di influenza!"
-                eer.Errore(m_r.ErroreSch, Err.LivelloErrore.Errore)
+                eer.Errore(m_r.ErroreSch, Err.LivelloErrore.Normale)
                 Exit Sub
             End If
             ' Δq is the same for every slice, so it is left out here and applied once to the whole

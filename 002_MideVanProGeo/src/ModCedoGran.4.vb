@@ -34,11 +34,11 @@ Partial Public NotInheritable Class ModCedoGran
         ' Lengths and symbols use ot, densities use oie. The two sets differ only in
         ' OrdineBase, so changing one does not affect the other.
         Dim ot As UMis.OpzTesto = UMis.OpzTesto.Predefinito
-        ot.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        ot.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
         ot.OpzioniNumero.OrdineBase = -2
 
         Dim oie As UMis.OpzTesto = UMis.OpzTesto.Predefinito
-        oie.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intero
+        oie.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
         oie.OpzioniNumero.OrdineBase = -5
 
         '------------------------------------------------------------------------------------------
@@ -51,7 +51,7 @@ Partial Public NotInheritable Class ModCedoGran
             Me.ImmagineModello(fileImmagine, Drawing.Imaging.ImageFormat.Jpeg, New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Tutti), ind.PixelImmagini)
             ' The same limit is passed for both dimensions, and the image keeps its
             ' proportions within it.
-            elim = New RelEImmagine(fileImmagine, RelImmagine.RelImgFormato.Jpeg, RelStileImm.RelDimImmagine.ConRapporto, ind.MaxLarghezzaImmagini, ind.MaxLarghezzaImmagini, rel)
+            elim = New RelEImmagine(fileImmagine, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, ind.MaxLarghezzaImmagini, ind.MaxLarghezzaImmagini, rel)
             elim.DidInserisci("Rappresentazione della fondazione.")
         End If
 
@@ -200,8 +200,8 @@ Partial Public NotInheritable Class ModCedoGran
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("nome")
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("i", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniSimbolo)
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("f", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniSimbolo)
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Carattere1) : cel.Inserisci("d", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, ot.OpzioniSimbolo)
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Carattere1) : cel.Inserisci("t", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, ot.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Greco) : cel.Inserisci("d", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, ot.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Greco) : cel.Inserisci("t", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, ot.OpzioniSimbolo)
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("OCR")
         End If
         For i = 0 To Stra.NumeroStrati - 1
@@ -241,7 +241,7 @@ Partial Public NotInheritable Class ModCedoGran
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("n.")
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("i", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniSimbolo)
             cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("z") : cel.Inserisci("f", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ot.OpzioniSimbolo)
-            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Carattere1) : cel.Inserisci("w", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, oie.OpzioniSimbolo)
+            cel = New RelTabCella(rig) : cel.StileCrea() : cel.Stile.SfoColore = Drawing.Color.LightGray : cel.Inserisci("g", RelStileTes.RelCarTipo.Greco) : cel.Inserisci("w", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ") : cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, oie.OpzioniSimbolo)
         End If
         For i = 0 To Stra.NumeroFalde - 1
             ' ZFaldaInd fills zw and x, which are printed in the zi and zf columns.
@@ -326,7 +326,7 @@ Partial Public NotInheritable Class ModCedoGran
                     par.Inserisci("(q")
                     par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                     par.Inserisci("/(")
-                    par.Inserisci("s", RelStileTes.RelCarTipo.Carattere1)
+                    par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                     par.Inserisci("'")
                     par.Inserisci("v0", RelStileTes.RelPosTesto.Pedice)
                     par.Inserisci(")")

@@ -24,7 +24,7 @@ Partial Public NotInheritable Class ModCedoGran
         Dim oT As OpzTesto = OpzTesto.Predefinito
         ' RelazioneRisultatiBur sets the same number options again, so both sections format
         ' numbers alike.
-        oT.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Standard
+        oT.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.UnitaBase
         oT.OpzioniNumero.OrdineBase = -2
         ' Titolo
         Dim tit As RelETitolo
@@ -84,7 +84,7 @@ Partial Public NotInheritable Class ModCedoGran
             ' The deferred-time sentence is added only when the method is active and its time
             ' factor is applied. When it is the only active method, the method name is dropped
             ' from the sentence.
-            If m_d.Item(ModMetodo.BurlandBurbidge) AndAlso m_d.MetBurApplicaFt Then
+            If m_d.UsaMetodo(ModMetodo.BurlandBurbidge) AndAlso m_d.MetBurApplicaFt Then
                 If m_d.NumeroMetodiAttivi > 1 Then
                     par.Inserisci(" Per il metodo di Burland e Burbidge, i cedimenti differiti sono calcolati per un tempo di ")
                 Else
@@ -94,7 +94,7 @@ Partial Public NotInheritable Class ModCedoGran
                 par.Inserisci(" anni.")
             End If
 
-            If m_d.Item(ModMetodo.Schmertmann) AndAlso m_d.MetSchApplicaC2 Then
+            If m_d.UsaMetodo(ModMetodo.Schmertmann) AndAlso m_d.MetSchApplicaC2 Then
                 If m_d.NumeroMetodiAttivi > 1 Then
                     par.Inserisci(" Per il metodo di Schmertmann, i cedimenti differiti sono calcolati per un tempo di ")
                 Else
@@ -106,7 +106,7 @@ Partial Public NotInheritable Class ModCedoGran
 
             ' This note appears only alongside other methods. When Berardi and Lancellotta is
             ' the only method, no deferred column can exist, so the note would say nothing.
-            If m_d.Item(ModMetodo.BerardiLancellotta) Then
+            If m_d.UsaMetodo(ModMetodo.BerardiLancellotta) Then
                 If m_d.NumeroMetodiAttivi > 1 Then
                     par.Inserisci(" Il metodo di Berardi e Lancellotta calcola solo i cedimenti immediati.")
                 End If
@@ -124,8 +124,8 @@ Partial Public NotInheritable Class ModCedoGran
             ' deferred settlement, the header has immediate and deferred columns, each with
             ' its own check column. Otherwise it has a single settlement column. The row loop
             ' repeats this exact condition to decide whether each row gets deferred cells.
-            If (m_d.Item(ModMetodo.BurlandBurbidge) AndAlso m_d.MetBurApplicaFt) OrElse
-                (m_d.Item(ModMetodo.Schmertmann) AndAlso m_d.MetSchApplicaC2) Then
+            If (m_d.UsaMetodo(ModMetodo.BurlandBurbidge) AndAlso m_d.MetBurApplicaFt) OrElse
+                (m_d.UsaMetodo(ModMetodo.Schmertmann) AndAlso m_d.MetSchApplicaC2) Then
                 rsc = New RelTabCella(rsa)
                 rsc.StileCrea()
                 rsc.Stile.SfoColore = Drawing.Color.LightGray
@@ -167,7 +167,7 @@ Partial Public NotInheritable Class ModCedoGran
             ' Rows are grouped by load case, then ordered Burland-Burbidge, Schmertmann,
             ' Berardi-Lancellotta. All methods for one case therefore sit next to each other.
             For j = 0 To m_d.SolNumero - 1
-                If m_d.Item(ModMetodo.BurlandBurbidge) Then
+                If m_d.UsaMetodo(ModMetodo.BurlandBurbidge) Then
                     rsa = New RelTabRiga(tab)
                     rsc = New RelTabCella(rsa)
                     ' An unnamed load case shows only its number and the method abbreviation.
@@ -203,8 +203,8 @@ Partial Public NotInheritable Class ModCedoGran
                         rsc = New RelTabCella(rsa)
                         rsc.Inserisci(" - ")
                     End If
-                    If (m_d.Item(ModMetodo.BurlandBurbidge) AndAlso m_d.MetBurApplicaFt) OrElse
-                        (m_d.Item(ModMetodo.Schmertmann) AndAlso m_d.MetSchApplicaC2) Then
+                    If (m_d.UsaMetodo(ModMetodo.BurlandBurbidge) AndAlso m_d.MetBurApplicaFt) OrElse
+                        (m_d.UsaMetodo(ModMetodo.Schmertmann) AndAlso m_d.MetSchApplicaC2) Then
                         rsc = New RelTabCella(rsa)
                         If String.IsNullOrEmpty(m_r.ErroreBur) Then
                             ' The deferred column may exist only because Schmertmann applies
@@ -235,7 +235,7 @@ Partial Public NotInheritable Class ModCedoGran
                         End If
                     End If
                 End If
-                If m_d.Item(ModMetodo.Schmertmann) Then
+                If m_d.UsaMetodo(ModMetodo.Schmertmann) Then
                     rsa = New RelTabRiga(tab)
                     rsc = New RelTabCella(rsa)
                     If String.IsNullOrEmpty(m_d.Sollecitazioni(j)) Then
@@ -264,8 +264,8 @@ Partial Public NotInheritable Class ModCedoGran
                         rsc = New RelTabCella(rsa)
                         rsc.Inserisci(" - ")
                     End If
-                    If (m_d.Item(ModMetodo.BurlandBurbidge) AndAlso m_d.MetBurApplicaFt) OrElse
-                        (m_d.Item(ModMetodo.Schmertmann) AndAlso m_d.MetSchApplicaC2) Then
+                    If (m_d.UsaMetodo(ModMetodo.BurlandBurbidge) AndAlso m_d.MetBurApplicaFt) OrElse
+                        (m_d.UsaMetodo(ModMetodo.Schmertmann) AndAlso m_d.MetSchApplicaC2) Then
                         rsc = New RelTabCella(rsa)
                         If String.IsNullOrEmpty(m_r.ErroreSch) Then
                             ' Same rule as for Burland-Burbidge: a value appears only when
@@ -295,7 +295,7 @@ Partial Public NotInheritable Class ModCedoGran
                         End If
                     End If
                 End If
-                If m_d.Item(ModMetodo.BerardiLancellotta) Then
+                If m_d.UsaMetodo(ModMetodo.BerardiLancellotta) Then
                     rsa = New RelTabRiga(tab)
                     rsc = New RelTabCella(rsa)
                     If String.IsNullOrEmpty(m_d.Sollecitazioni(j)) Then
@@ -326,8 +326,8 @@ Partial Public NotInheritable Class ModCedoGran
                     End If
                     ' Berardi-Lancellotta has no deferred settlement. Its deferred cells are
                     ' filled with " - " only so the row keeps the shape of the header.
-                    If (m_d.Item(ModMetodo.BurlandBurbidge) AndAlso m_d.MetBurApplicaFt) OrElse
-                        (m_d.Item(ModMetodo.Schmertmann) AndAlso m_d.MetSchApplicaC2) Then
+                    If (m_d.UsaMetodo(ModMetodo.BurlandBurbidge) AndAlso m_d.MetBurApplicaFt) OrElse
+                        (m_d.UsaMetodo(ModMetodo.Schmertmann) AndAlso m_d.MetSchApplicaC2) Then
                         rsc = New RelTabCella(rsa)
                         If String.IsNullOrEmpty(m_r.ErroreBer) Then
                             rsc.Inserisci(" - ")
@@ -350,9 +350,9 @@ Partial Public NotInheritable Class ModCedoGran
         End If
 
         ' The detail sections follow the same method order as the table rows.
-        If m_d.Item(ModMetodo.BurlandBurbidge) Then RelazioneRisultatiBur(rel, ind)
-        If m_d.Item(ModMetodo.Schmertmann) Then RelazioneRisultatiSch(rel, ind)
-        If m_d.Item(ModMetodo.BerardiLancellotta) Then RelazioneRisultatiBer(rel, ind)
+        If m_d.UsaMetodo(ModMetodo.BurlandBurbidge) Then RelazioneRisultatiBur(rel, ind)
+        If m_d.UsaMetodo(ModMetodo.Schmertmann) Then RelazioneRisultatiSch(rel, ind)
+        If m_d.UsaMetodo(ModMetodo.BerardiLancellotta) Then RelazioneRisultatiBer(rel, ind)
 
     End Sub
 
@@ -364,7 +364,7 @@ Partial Public NotInheritable Class ModCedoGran
     Private Sub RelazioneRisultatiBur(ByVal rel As RelRelazione, ByVal ind As Model.IndicazioniRelazione)
         ' Opzioni per la scrittura
         Dim oT As OpzTesto = OpzTesto.Predefinito
-        oT.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Standard
+        oT.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.UnitaBase
         oT.OpzioniNumero.OrdineBase = -2
         ' Risultati della verifica
         Dim ris As RisCedimenti
@@ -441,57 +441,57 @@ Partial Public NotInheritable Class ModCedoGran
             ' 2.71.
             If m_r(iSolMassimo).RBurQ1 >= m_r(iSolMassimo).RBurS1vp Then
                 ' With the Greek symbol font the letter "s" renders as σ.
-                par.Inserisci("s", RelStileTes.RelCarTipo.SimboloAlfabetoGreco)
+                par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 par.Inserisci("'")
-                par.Inserisci("vp", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("vp", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci("B")
-                par.Inserisci("0.7", RelStileTes.RelPosTesto.ApiceAlto)
+                par.Inserisci("0.7", RelStileTes.RelPosTesto.Apice)
                 par.Inserisci("I")
-                par.Inserisci("c", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci("/3+")
                 par.Inserisci("(q'-")
-                par.Inserisci("s", RelStileTes.RelCarTipo.SimboloAlfabetoGreco)
+                par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 par.Inserisci("'")
-                par.Inserisci("vp", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("vp", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(")B")
-                par.Inserisci("0.7", RelStileTes.RelPosTesto.ApiceAlto)
+                par.Inserisci("0.7", RelStileTes.RelPosTesto.Apice)
                 par.Inserisci("I")
-                par.Inserisci("c", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             Else
                 ' Load below σ'vp: the whole q' uses Ic/3. With q' = 80, B = 2 and Ic = 0.02,
                 ' w ≈ 80·1.625·0.02/3 ≈ 0.87.
                 par.Inserisci("q'B")
-                par.Inserisci("0.7", RelStileTes.RelPosTesto.ApiceAlto)
+                par.Inserisci("0.7", RelStileTes.RelPosTesto.Apice)
                 par.Inserisci("I")
-                par.Inserisci("c", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci("/3")
             End If
         Else
             ' The branch test compares the load with σ'v0 instead of σ'vp. Above it, the part
             ' up to σ'v0 uses Ic/3 and the excess uses the full Ic.
             If m_r(iSolMassimo).RBurQ1 >= m_r(iSolMassimo).RBurS1v0 Then
-                par.Inserisci("s", RelStileTes.RelCarTipo.SimboloAlfabetoGreco)
+                par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 par.Inserisci("'")
-                par.Inserisci("v0", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("v0", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci("B")
-                par.Inserisci("0.7", RelStileTes.RelPosTesto.ApiceAlto)
+                par.Inserisci("0.7", RelStileTes.RelPosTesto.Apice)
                 par.Inserisci("I")
-                par.Inserisci("c", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci("/3+")
                 par.Inserisci("(q'-")
-                par.Inserisci("s", RelStileTes.RelCarTipo.SimboloAlfabetoGreco)
+                par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 par.Inserisci("'")
-                par.Inserisci("v0", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("v0", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(")B")
-                par.Inserisci("0.7", RelStileTes.RelPosTesto.ApiceAlto)
+                par.Inserisci("0.7", RelStileTes.RelPosTesto.Apice)
                 par.Inserisci("I")
-                par.Inserisci("c", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             Else
                 ' Load not above σ'v0: the whole q' uses the full Ic, with no division by 3.
                 par.Inserisci("q'B")
-                par.Inserisci("0.7", RelStileTes.RelPosTesto.ApiceAlto)
+                par.Inserisci("0.7", RelStileTes.RelPosTesto.Apice)
                 par.Inserisci("I")
-                par.Inserisci("c", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             End If
         End If
         ' This sentence lists only the factors actually applied. When none is applied, no
@@ -501,15 +501,15 @@ Partial Public NotInheritable Class ModCedoGran
             par.Inserisci("Il cedimento w viene moltiplicato per")
             If m_d.MetBurApplicaFs Then
                 par.Inserisci(" f")
-                par.Inserisci("s", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
             End If
             If m_d.MetBurApplicaFh Then
                 par.Inserisci(" f")
-                par.Inserisci("h", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("h", RelStileTes.RelPosTesto.Pedice)
             End If
             If m_d.MetBurApplicaFt Then
                 par.Inserisci(" f")
-                par.Inserisci("t", RelStileTes.RelPosTesto.ApiceBasso)
+                par.Inserisci("t", RelStileTes.RelPosTesto.Pedice)
             End If
             par.Inserisci(".")
         End If
@@ -518,7 +518,7 @@ Partial Public NotInheritable Class ModCedoGran
         If CedMassimo > 0 Then
 
             ' ris is the same load case used for the formula, so the table values match it.
-            ris = m_r.Item(iSolMassimo)
+            ris = m_r.Cedimenti(iSolMassimo)
 
             tab = New RelETabella(rel)
 
@@ -544,7 +544,7 @@ Partial Public NotInheritable Class ModCedoGran
             cll.StileCrea()
             cll.Stile.SfoColore = Drawing.Color.LightGray
             cll.Inserisci("z")
-            cll.Inserisci("fon", RelStileTes.RelPosTesto.ApiceBasso)
+            cll.Inserisci("fon", RelStileTes.RelPosTesto.Pedice)
 
             cll = New RelTabCella(rsa)
             cll.Inserisci(m_d.Fondazione.Zmin, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT)
@@ -583,7 +583,7 @@ Partial Public NotInheritable Class ModCedoGran
             cll.StileCrea()
             cll.Stile.SfoColore = Drawing.Color.LightGray
             cll.Inserisci("z")
-            cll.Inserisci("i", RelStileTes.RelPosTesto.ApiceBasso)
+            cll.Inserisci("i", RelStileTes.RelPosTesto.Pedice)
 
             cll = New RelTabCella(rsa)
             cll.Inserisci(ris.RBurZi, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT)
@@ -611,9 +611,9 @@ Partial Public NotInheritable Class ModCedoGran
             cll = New RelTabCella(rsa)
             cll.StileCrea()
             cll.Stile.SfoColore = Drawing.Color.LightGray
-            cll.Inserisci("s", RelStileTes.RelCarTipo.SimboloAlfabetoGreco)
+            cll.Inserisci("s", RelStileTes.RelCarTipo.Greco)
             cll.Inserisci("'")
-            cll.Inserisci("v0", RelStileTes.RelPosTesto.ApiceBasso)
+            cll.Inserisci("v0", RelStileTes.RelPosTesto.Pedice)
 
             cll = New RelTabCella(rsa)
             cll.Inserisci(ris.RBurS1v0, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, oT)
@@ -628,9 +628,9 @@ Partial Public NotInheritable Class ModCedoGran
                 cll = New RelTabCella(rsa)
                 cll.StileCrea()
                 cll.Stile.SfoColore = Drawing.Color.LightGray
-                cll.Inserisci("s", RelStileTes.RelCarTipo.SimboloAlfabetoGreco)
+                cll.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 cll.Inserisci("'")
-                cll.Inserisci("vp", RelStileTes.RelPosTesto.ApiceBasso)
+                cll.Inserisci("vp", RelStileTes.RelPosTesto.Pedice)
 
                 cll = New RelTabCella(rsa)
                 cll.Inserisci(ris.RBurS1vp, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, oT)
@@ -662,7 +662,7 @@ Partial Public NotInheritable Class ModCedoGran
             cll.StileCrea()
             cll.Stile.SfoColore = Drawing.Color.LightGray
             cll.Inserisci("I")
-            cll.Inserisci("c", RelStileTes.RelPosTesto.ApiceBasso)
+            cll.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
 
             cll = New RelTabCella(rsa)
             cll.Inserisci(String.Format("{0:N3}", ris.RBurIc))
@@ -678,7 +678,7 @@ Partial Public NotInheritable Class ModCedoGran
                 cll.StileCrea()
                 cll.Stile.SfoColore = Drawing.Color.LightGray
                 cll.Inserisci("f")
-                cll.Inserisci("s", RelStileTes.RelPosTesto.ApiceBasso)
+                cll.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
 
                 cll = New RelTabCella(rsa)
                 cll.Inserisci(String.Format("{0:N2}", ris.RBurFs))
@@ -695,7 +695,7 @@ Partial Public NotInheritable Class ModCedoGran
                 cll.StileCrea()
                 cll.Stile.SfoColore = Drawing.Color.LightGray
                 cll.Inserisci("f")
-                cll.Inserisci("h", RelStileTes.RelPosTesto.ApiceBasso)
+                cll.Inserisci("h", RelStileTes.RelPosTesto.Pedice)
 
                 cll = New RelTabCella(rsa)
                 cll.Inserisci(String.Format("{0:N2}", ris.RBurFh))
@@ -716,7 +716,7 @@ Partial Public NotInheritable Class ModCedoGran
                 cll.StileCrea()
                 cll.Stile.SfoColore = Drawing.Color.LightGray
                 cll.Inserisci("f")
-                cll.Inserisci("t", RelStileTes.RelPosTesto.ApiceBasso)
+                cll.Inserisci("t", RelStileTes.RelPosTesto.Pedice)
 
                 cll = New RelTabCella(rsa)
                 cll.Inserisci(String.Format("{0:N2}", ris.RBurFt))

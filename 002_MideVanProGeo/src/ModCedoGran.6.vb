@@ -21,7 +21,7 @@ Partial Public NotInheritable Class ModCedoGran
     opz = UMis.OpzTesto.Predefinito
     ' Report values are truncated rather than rounded, so a displayed value is never larger than
     ' the computed one.
-    opz.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.TroncaDecimali
+    opz.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.UnitaBase
     opz.OpzioniNumero.OrdineBase = -2
     Dim p As RelEParagrafo
     ' The method title is needed only to tell sections apart when more than one method is active.
@@ -64,11 +64,11 @@ Partial Public NotInheritable Class ModCedoGran
       p.Inserisci("C")
       p.Inserisci("2", RelStileTes.RelPosTesto.Pedice)
     End If
-    p.Inserisci("D", RelStileTes.RelCarTipo.Simbolo)
+    p.Inserisci("D", RelStileTes.RelCarTipo.Greco)
     p.Inserisci("q")
-    p.Inserisci("S", RelStileTes.RelCarTipo.Simbolo)
+    p.Inserisci("S", RelStileTes.RelCarTipo.Greco)
     p.Inserisci("(")
-    p.Inserisci("D", RelStileTes.RelCarTipo.Simbolo)
+    p.Inserisci("D", RelStileTes.RelCarTipo.Greco)
     p.Inserisci("z")
     p.Inserisci("I")
     p.Inserisci("z", RelStileTes.RelPosTesto.Pedice)
@@ -136,7 +136,7 @@ Partial Public NotInheritable Class ModCedoGran
       c = New RelTabCella(r)
       c.StileCrea()
       c.Stile.SfoColore = Color.LightGray
-      c.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+      c.Inserisci("s", RelStileTes.RelCarTipo.Greco)
       c.Inserisci("'")
       c.Inserisci("v0", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
@@ -147,7 +147,7 @@ Partial Public NotInheritable Class ModCedoGran
       c = New RelTabCella(r)
       c.StileCrea()
       c.Stile.SfoColore = Color.LightGray
-      c.Inserisci("D", RelStileTes.RelCarTipo.Simbolo)
+      c.Inserisci("D", RelStileTes.RelCarTipo.Greco)
       c.Inserisci("q")
       c = New RelTabCella(r)
       c.Inserisci(ris.RSchDq, (UMisConvenzioni.Tipologia.Tensioni), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
@@ -190,7 +190,7 @@ Partial Public NotInheritable Class ModCedoGran
       c = New RelTabCella(r)
       c.StileCrea()
       c.Stile.SfoColore = Color.LightGray
-      c.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+      c.Inserisci("s", RelStileTes.RelCarTipo.Greco)
       c.Inserisci("'")
       c.Inserisci("v0,imax", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
@@ -261,7 +261,7 @@ Partial Public NotInheritable Class ModCedoGran
   Private Sub RelazioneRisultatiBer(ByVal rel As RelRelazione, ByVal ind As Model.IndicazioniRelazione)
     Dim opz As UMis.OpzTesto
     opz = UMis.OpzTesto.Predefinito
-    opz.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.TroncaDecimali
+    opz.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.UnitaBase
     opz.OpzioniNumero.OrdineBase = -2
     Dim p As RelEParagrafo
     If m_d.NumeroMetodiAttivi > 1 Then
@@ -295,7 +295,7 @@ Partial Public NotInheritable Class ModCedoGran
     p.Inserisci("w = ")
     If m_r(icm).RBurQ1 >= m_r(icm).RBurS1vp Then
       p.Inserisci("B(125 q' I (1-")
-      p.Inserisci("n", RelStileTes.RelCarTipo.Simbolo)
+      p.Inserisci("n", RelStileTes.RelCarTipo.Greco)
       p.Inserisci(")/(E'")
       p.Inserisci("0.1", RelStileTes.RelPosTesto.Pedice)
       p.Inserisci("))")
@@ -381,7 +381,7 @@ Partial Public NotInheritable Class ModCedoGran
       c = New RelTabCella(r)
       c.StileCrea()
       c.Stile.SfoColore = Color.LightGray
-      c.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+      c.Inserisci("s", RelStileTes.RelCarTipo.Greco)
       c.Inserisci("'")
       c.Inserisci("v0", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
@@ -392,7 +392,7 @@ Partial Public NotInheritable Class ModCedoGran
       c = New RelTabCella(r)
       c.StileCrea()
       c.Stile.SfoColore = Color.LightGray
-      c.Inserisci("Ds", RelStileTes.RelCarTipo.Simbolo)
+      c.Inserisci("Ds", RelStileTes.RelCarTipo.Greco)
       c.Inserisci("'")
       c.Inserisci("v0", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
@@ -493,9 +493,9 @@ Partial Public NotInheritable Class ModCedoGran
       'versione
       .WriteAttributeString("versione", ns_uri, "1.0")
       'metodi di calcolo
-      If m_d.Item(ModMetodo.BurlandBurbidge) Then
+      If m_d.UsaMetodo(ModMetodo.BurlandBurbidge) Then
         .WriteAttributeString("met", ns_uri, XmlConvert.ToString(CInt(ModMetodo.BurlandBurbidge)))
-      ElseIf m_d.Item(ModMetodo.Schmertmann) Then
+      ElseIf m_d.UsaMetodo(ModMetodo.Schmertmann) Then
         .WriteAttributeString("met", ns_uri, XmlConvert.ToString(CInt(ModMetodo.Schmertmann)))
       End If
       'fondazione
@@ -611,9 +611,9 @@ Partial Public NotInheritable Class ModCedoGran
         Dim cpt As New GeoProvaCPT
         Call cpt.ConvertiDaXml(rdr, ns_uri)
         ' Deve convertire i dati convertiti per renderli compatibili con la 2.0
-        m_d.Item(ModMetodo.BurlandBurbidge) = False
-        m_d.Item(ModMetodo.Schmertmann) = False
-        m_d.Item(metodo) = True
+        m_d.UsaMetodo(ModMetodo.BurlandBurbidge) = False
+        m_d.UsaMetodo(ModMetodo.Schmertmann) = False
+        m_d.UsaMetodo(metodo) = True
         Ter.CopiaDatiInStr(m_d.Stratigrafia)
         m_d.Fondazione = fond
         m_d.Sollecitazioni = sol
@@ -729,13 +729,13 @@ Partial Public NotInheritable Class ModCedoGran
     ' Each load case runs every active method in turn. Errors do not reach the return value, which
     ' is always True.
     For i = 0 To m_d.SolNumero - 1
-      If m_d.Item(ModMetodo.BurlandBurbidge) Then
+      If m_d.UsaMetodo(ModMetodo.BurlandBurbidge) Then
         CalcolaBurBur(i, eer)
       End If
-      If m_d.Item(ModMetodo.Schmertmann) Then
+      If m_d.UsaMetodo(ModMetodo.Schmertmann) Then
         CalcolaSchmer(i, eer)
       End If
-      If m_d.Item(ModMetodo.BerardiLancellotta) Then
+      If m_d.UsaMetodo(ModMetodo.BerardiLancellotta) Then
         CalcolaBerLan(i, eer)
       End If
     Next i

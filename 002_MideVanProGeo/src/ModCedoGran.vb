@@ -89,15 +89,15 @@ Partial Public NotInheritable Class ModCedoGran
         If dime <= 0 Then dime = 1.0F
         ' stile stratigrafia
         stt = dis.Stili.AggiungiStileTratto(dime * m_o.DisStrSpeTra, False)
-        stt.DimensioniStile = DimensioniStile.FisseSheetFinder
+        stt.DimensioniStile = DimensioniStile.DimensioniReali
         stt.UsaRiempimento = False
         m_stt_str = stt.Indice
         '
         ' stile retino terreno non coesivo
         sre = dis.Stili.AggiungiStileRetino(False)
-        sre.DimensioniStile = DimensioniStile.FisseSheetFinder
+        sre.DimensioniStile = DimensioniStile.DimensioniReali
         sre.UsaRiempimento = True
-        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         sre.Riempimento.Colore = m_o.DisTerCol0
         sre.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivo
         ' The tile scale follows the height span of the stratigraphy, so the pattern density stays
@@ -107,72 +107,72 @@ Partial Public NotInheritable Class ModCedoGran
         m_sre_te0 = sre.Indice
         ' stile retino terreno non coesivo ghiaia
         sre = dis.Stili.AggiungiStileRetino(False)
-        sre.DimensioniStile = DimensioniStile.FisseSheetFinder
+        sre.DimensioniStile = DimensioniStile.DimensioniReali
         sre.UsaRiempimento = True
-        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         sre.Riempimento.Colore = m_o.DisTerCol0
         sre.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoGhiaia
         sre.Riempimento.PiastrellaScala = System.Convert.ToSingle(0.00005 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te00 = sre.Indice
         ' stile retino terreno non coesivo sabbia
         sre = dis.Stili.AggiungiStileRetino(False)
-        sre.DimensioniStile = DimensioniStile.FisseSheetFinder
+        sre.DimensioniStile = DimensioniStile.DimensioniReali
         sre.UsaRiempimento = True
-        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         sre.Riempimento.Colore = m_o.DisTerCol0
         sre.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoSabbia
         sre.Riempimento.PiastrellaScala = System.Convert.ToSingle(0.0001 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te01 = sre.Indice
         ' stile retino terreno coesivo
         sre = dis.Stili.AggiungiStileRetino(False)
-        sre.DimensioniStile = DimensioniStile.FisseSheetFinder
+        sre.DimensioniStile = DimensioniStile.DimensioniReali
         sre.UsaRiempimento = True
-        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         sre.Riempimento.Colore = m_o.DisTerCol1
         sre.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivo
         sre.Riempimento.PiastrellaScala = System.Convert.ToSingle(0.0002 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te1 = sre.Indice
         ' stile retino terreno coesivo limo
         sre = dis.Stili.AggiungiStileRetino(False)
-        sre.DimensioniStile = DimensioniStile.FisseSheetFinder
+        sre.DimensioniStile = DimensioniStile.DimensioniReali
         sre.UsaRiempimento = True
-        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         sre.Riempimento.Colore = m_o.DisTerCol1
         sre.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoLimo
         sre.Riempimento.PiastrellaScala = System.Convert.ToSingle(0.0002 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te10 = sre.Indice
         ' stile retino terreno coesivo argilla
         sre = dis.Stili.AggiungiStileRetino(False)
-        sre.DimensioniStile = DimensioniStile.FisseSheetFinder
+        sre.DimensioniStile = DimensioniStile.DimensioniReali
         sre.UsaRiempimento = True
-        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         sre.Riempimento.Colore = m_o.DisTerCol1
         sre.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoArgilla
         sre.Riempimento.PiastrellaScala = System.Convert.ToSingle(0.000075 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te11 = sre.Indice
         ' stile retino roccia
         sre = dis.Stili.AggiungiStileRetino(False)
-        sre.DimensioniStile = DimensioniStile.FisseSheetFinder
+        sre.DimensioniStile = DimensioniStile.DimensioniReali
         sre.UsaRiempimento = True
-        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         sre.Riempimento.Colore = m_o.DisTerCol2
         sre.Riempimento.Piastrella = AppImmaginiStandard.RetinoRoccia
         sre.Riempimento.PiastrellaScala = System.Convert.ToSingle(0.0001 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te2 = sre.Indice
         ' stile retino terreno organico
         sre = dis.Stili.AggiungiStileRetino(False)
-        sre.DimensioniStile = DimensioniStile.FisseSheetFinder
+        sre.DimensioniStile = DimensioniStile.DimensioniReali
         sre.UsaRiempimento = True
-        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         sre.Riempimento.Colore = m_o.DisTerCol3
         sre.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoOrganico
         sre.Riempimento.PiastrellaScala = System.Convert.ToSingle(0.0001 * (m_d.Stratigrafia.StrZMax - m_d.Stratigrafia.StrZMin))
         m_sre_te3 = sre.Indice
         ' stile retino falda
         sre = dis.Stili.AggiungiStileRetino(False)
-        sre.DimensioniStile = DimensioniStile.FisseSheetFinder
+        sre.DimensioniStile = DimensioniStile.DimensioniReali
         sre.UsaRiempimento = True
-        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradLin
+        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
         ' The water table gradient is translucent (alpha 120 at one end, 80 at the other). Water
         ' tables are drawn after all layers, so the soil hatch below stays visible through the
         ' tint.
@@ -182,16 +182,16 @@ Partial Public NotInheritable Class ModCedoGran
         m_sre_fal = sre.Indice
         ' stile retino fondazione
         sre = dis.Stili.AggiungiStileRetino(False)
-        sre.DimensioniStile = DimensioniStile.FisseSheetFinder
+        sre.DimensioniStile = DimensioniStile.DimensioniReali
         sre.UsaRiempimento = True
-        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+        sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         sre.Riempimento.Piastrella = Risorse.NomeImmagine.RetinoCartaAssorbente
         sre.Riempimento.PiastrellaScala = m_o.DisScaPiaFond
         m_sre_fon = sre.Indice
         '
         ' stile quota fondazione
         squ = dis.Stili.AggiungiStileQuota(dime * m_o.DisAltTesQuo, "Arial", False)
-        squ.DimensioniStile = DimensioniStile.FisseSheetFinder
+        squ.DimensioniStile = DimensioniStile.DimensioniReali
         squ.AdattaTesto = True
         ' The arrowhead is a quarter of the dimension text height. Extension lines are capped at
         ' five text heights.
@@ -201,49 +201,49 @@ Partial Public NotInheritable Class ModCedoGran
         '
         ' stile testo carichi
         ste = dis.Stili.AggiungiStileTesto(dime * m_o.DisAltTesRif, "Arial", False)
-        ste.DimensioniStile = DimensioniStile.FisseSheetFinder
+        ste.DimensioniStile = DimensioniStile.DimensioniReali
         ste.UsaSfondo = True
-        ste.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.TinPredefinita
+        ste.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         ste.RiempimentoSfondo.Colore = Color.LemonChiffon
         ste.UsaBordo = True
         m_ste_car = ste.Indice
         ' stile testo risultati
         ste = dis.Stili.AggiungiStileTesto(dime * m_o.DisAltTesRis, "Arial", False)
-        ste.DimensioniStile = DimensioniStile.FisseSheetFinder
+        ste.DimensioniStile = DimensioniStile.DimensioniReali
         ste.UsaSfondo = True
-        ste.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.TinPredefinita
+        ste.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         ste.RiempimentoSfondo.Colore = Color.LightYellow
         ste.UsaBordo = True
         m_ste_ris = ste.Indice
         '
         ' stile tratto dime gen contenitore
         stt = dis.Stili.AggiungiStileTratto(dime * m_o.DisDiaSpeCon, False)
-        stt.DimensioniStile = DimensioniStile.FisseSheetFinder
+        stt.DimensioniStile = DimensioniStile.DimensioniReali
         m_stt_dgc = stt.Indice
         ' stile tratto dime gen griglia
         stt = dis.Stili.AggiungiStileTratto(dime * m_o.DisDiaSpeGri, False)
-        stt.DimensioniStile = DimensioniStile.FisseSheetFinder
+        stt.DimensioniStile = DimensioniStile.DimensioniReali
         ' Dashed pattern: the dash length is dime times DisDiaDimTra, and each gap is half a dash.
         stt.Tratto.Tratteggio = {dime * m_o.DisDiaDimTra, 0.5F * dime * m_o.DisDiaDimTra}
         m_stt_dgg = stt.Indice
         ' stile tratto dimensione cono e valori incassatura stringa 1
         stt = dis.Stili.AggiungiStileTratto(dime * m_o.DisDiaSpeSt1, False)
-        stt.DimensioniStile = DimensioniStile.FisseSheetFinder
+        stt.DimensioniStile = DimensioniStile.DimensioniReali
         m_stt_dg1 = stt.Indice
         ' stile tratto dimensione cono e valori incassatura stringa 2
         stt = dis.Stili.AggiungiStileTratto(dime * m_o.DisDiaSpeSt2, False)
-        stt.DimensioniStile = DimensioniStile.FisseSheetFinder
+        stt.DimensioniStile = DimensioniStile.DimensioniReali
         stt.Tratto.Tratteggio = {dime * m_o.DisDiaDimTra, 0.5F * dime * m_o.DisDiaDimTra}
         m_stt_dg2 = stt.Indice
         ' stile testo dimensione cono e valori incassatura stringa 1
         ste = dis.Stili.AggiungiStileTesto(dime * m_o.DisDiaAltTs1, "Arial", False)
-        ste.DimensioniStile = DimensioniStile.FisseSheetFinder
+        ste.DimensioniStile = DimensioniStile.DimensioniReali
         ste.UsaSfondo = False
         ste.UsaBordo = False
         m_ste_dg1 = ste.Indice
         ' stile testo dimensione cono e valori incassatura stringa 2
         ste = dis.Stili.AggiungiStileTesto(dime * m_o.DisDiaAltTs2, "Arial", False)
-        ste.DimensioniStile = DimensioniStile.FisseSheetFinder
+        ste.DimensioniStile = DimensioniStile.DimensioniReali
         ste.UsaSfondo = False
         ste.UsaBordo = False
         m_ste_dg2 = ste.Indice
@@ -281,7 +281,7 @@ Partial Public NotInheritable Class ModCedoGran
         dis.AggiungiSegmento(p0, p0.Traslato(0.0, alt), "", Color.Black)
         dis.AggiungiSegmento(p0.Traslato(0.0, alt), p0.Traslato(bas, alt), "", Color.Black)
         dis.Stili.AttivaStileTesto("Predefinito")
-        dis.AggiungiCasellaTesto(p0, bas, alt, str, 0.0, G2d.Allineamento.Centrato, MCAdattamento.Scala, G2d.MarginiRett.Zero, "", Color.Red)
+        dis.AggiungiCasellaTesto(p0, bas, alt, str, 0.0, G2d.Allineamento.Centrato, MCAdattamento.Adatta, G2d.MarginiRett.Zero, "", Color.Red)
 
     End Sub
     '
@@ -323,7 +323,7 @@ Partial Public NotInheritable Class ModCedoGran
                 Select Case m_d.Stratigrafia.Strato(i).Terra.Tipo
                     Case TipoTerreno.Roccia
                         dis.Stili.AttivaStileRetino(m_sre_te2)
-                    Case TipoTerreno.Coesivo
+                    Case TipoTerreno.Terreno
                         Select Case m_d.Stratigrafia.Strato(i).Terra.ClasseTerreno.Sottogruppo
                             Case GeoClasseTerreno.SUSottoGruppo.GW, GeoClasseTerreno.SUSottoGruppo.GP, GeoClasseTerreno.SUSottoGruppo.GM, GeoClasseTerreno.SUSottoGruppo.GC
                                 dis.Stili.AttivaStileRetino(m_sre_te00)
@@ -386,14 +386,14 @@ Partial Public NotInheritable Class ModCedoGran
             q1 = New G2dPunto(m_d.Fondazione.XMin - 0.25 * m_d.Fondazione.Base, m_d.Fondazione.Zmin + dzdis)
             q2 = New G2dPunto(m_d.Fondazione.XMin - 0.25 * m_d.Fondazione.Base, m_d.Stratigrafia.ZCampagna + dzdis)
             p0 = q1.Traslato(-0.7 * m_d.Fondazione.Altezza, 0.0)
-            dis.AggiungiQuota(q1, q2, p0, TipoQuota.Lineare, G2d.Allineamento.SopraCentro, "", Color.Black)
+            dis.AggiungiQuota(q1, q2, p0, TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Color.Black)
         End If
         ' This dimension measures the depth considered by the method, from wrr up to the
         ' foundation base.
         q1 = New G2dPunto(m_d.Fondazione.XMin - 0.25 * m_d.Fondazione.Base, wrr + dzdis)
         q2 = New G2dPunto(m_d.Fondazione.XMin - 0.25 * m_d.Fondazione.Base, m_d.Fondazione.Zmin + dzdis)
         p0 = q1.Traslato(-0.7 * m_d.Fondazione.Altezza, 0.0)
-        dis.AggiungiQuota(q1, q2, p0, TipoQuota.Lineare, G2d.Allineamento.SopraCentro, "", Color.Black)
+        dis.AggiungiQuota(q1, q2, p0, TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Color.Black)
     End Sub
     '
     ' disegna fondazione
@@ -423,13 +423,13 @@ Partial Public NotInheritable Class ModCedoGran
         alli = New G2d.Allineamento(AllinOriz.Centro, AllinVert.Centro)
         ' The load and settlement text box is centred on the foundation. It starts B/12 from the
         ' left edge and H/4 above the bottom, and spans 5B/6 by H/2.
-        dis.AggiungiCasellaTesto(m_d.Fondazione.PuntoInferioreSinistro.Traslato(m_d.Fondazione.Base / 12.0, m_d.FonAltezza / 4.0 + dzdis), 5.0 * m_d.Fondazione.Base / 6.0, m_d.FonAltezza / 2.0, str, 0.0, alli, MCAdattamento.AltezzaTesto, G2d.MarginiRett.Zero, "", Color.Black)
+        dis.AggiungiCasellaTesto(m_d.Fondazione.PuntoInferioreSinistro.Traslato(m_d.Fondazione.Base / 12.0, m_d.FonAltezza / 4.0 + dzdis), 5.0 * m_d.Fondazione.Base / 6.0, m_d.FonAltezza / 2.0, str, 0.0, alli, MCAdattamento.Nessuno, G2d.MarginiRett.Zero, "", Color.Black)
         '
         ' quota fondazione
         dis.Stili.AttivaStileQuota(m_squ_fon)
         alli = New G2d.Allineamento(AllinOriz.Centro, AllinVert.Sopra)
         ' The base width dimension is placed 0.7 times the foundation height above the top edge.
-        dis.AggiungiQuota(m_d.Fondazione.PuntoSuperioreSinistro.Traslato(0.0, dzdis), m_d.Fondazione.PuntoSuperioreDestro.Traslato(0.0, dzdis), m_d.Fondazione.PuntoSuperioreSinistro.Traslato(0.0, 0.7 * m_d.Fondazione.Altezza + dzdis), TipoQuota.Lineare, alli, "", Color.Black)
+        dis.AggiungiQuota(m_d.Fondazione.PuntoSuperioreSinistro.Traslato(0.0, dzdis), m_d.Fondazione.PuntoSuperioreDestro.Traslato(0.0, dzdis), m_d.Fondazione.PuntoSuperioreSinistro.Traslato(0.0, 0.7 * m_d.Fondazione.Altezza + dzdis), TipoQuota.Allineata, alli, "", Color.Black)
     End Sub
     '
     ' disegna prova
@@ -500,7 +500,7 @@ Partial Public NotInheritable Class ModCedoGran
             Dim alli As New G2d.Allineamento(AllinOriz.Centro, AllinVert.Centro)
             dis.Stili.AttivaStileTesto("Predefinito")
             ' The "Nspt" title box is centred above the top border, lar/6 wide and lar/12 high.
-            dis.AggiungiCasellaTesto(New G2dPunto(x0 + lar / 2.0 - lar / 12.0, zmax + lar / 24.0 + dzdis), lar / 6.0, lar / 12.0, "Nspt", 0.0, alli, MCAdattamento.Scala, G2d.MarginiRett.Zero, "", Color.Red)
+            dis.AggiungiCasellaTesto(New G2dPunto(x0 + lar / 2.0 - lar / 12.0, zmax + lar / 24.0 + dzdis), lar / 6.0, lar / 12.0, "Nspt", 0.0, alli, MCAdattamento.Adatta, G2d.MarginiRett.Zero, "", Color.Red)
             ' indicazioni asse Nspt
             alli = New G2d.Allineamento(AllinOriz.Centro, AllinVert.Sotto)
             ' Horizontal scale in drawing units per blow. The axis starts at nmp = 0, so the
@@ -524,7 +524,7 @@ Partial Public NotInheritable Class ModCedoGran
                 dis.AggiungiTesto(q2.Traslato(0.0, -0.5F * dis.Stili.StileTesto(m_ste_dg2).Testo.Altezza), String.Format("{0:N0}", nmi + (nma - nmi) / ny * i), 0.0, alli, "", Color.Black)
             Next i
             ' indicazioni asse z
-            alli = New G2d.Allineamento(AllinOriz.Destr, AllinVert.Centro)
+            alli = New G2d.Allineamento(AllinOriz.Destra, AllinVert.Centro)
             ' Depth grid lines every 100 units. zmax is rounded down and zmin up so every line
             ' stays inside the panel. For example, zmax 1050 and zmin -420 give zma 1000, zmi -400
             ' and ny 14.
@@ -542,7 +542,7 @@ Partial Public NotInheritable Class ModCedoGran
                 dis.AggiungiTesto(q2.Traslato(0.5F * dis.Stili.StileTesto(m_ste_dg2).Testo.Altezza, 0.0), String.Format("{0:N0}", q1.y - dzdis), 0.0, alli, "", Color.Black)
             Next i
             ' qn
-            alli = New G2d.Allineamento(AllinOriz.Destr, AllinVert.Sopra)
+            alli = New G2d.Allineamento(AllinOriz.Destra, AllinVert.Sopra)
             For i As Int32 = iz1 To iz2
                 q1 = New G2dPunto(x0 + alf * NInd(m_d.ProvaSPT, i), m_d.ProvaSPT.Z(i) + dzdis)
                 dis.Stili.AttivaStileTratto("Nascosto")

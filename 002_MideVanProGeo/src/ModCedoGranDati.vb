@@ -61,7 +61,7 @@ Imports System.Xml
     'Definisce una stratigrafia piana semplificata con due strati.
     m_str.StrImposta(2)
     m_str.StrZ0(0) = 0
-    m_str.Strato(0).Terra.Tipo = TipoTerreno.Terra
+    m_str.Strato(0).Terra.Tipo = TipoTerreno.Terreno
     m_str.Strato(0).Terra.ClasseTerreno = GeoClasseTerreno.ClasseSabbiaMedia
     m_str.Strato(0).Terra.Nome = "Sabbia"
     m_str.Strato(0).Terra.Gd = 0.00185
@@ -69,7 +69,7 @@ Imports System.Xml
     m_str.Strato(0).Terra.OCR = 1
     'Secondo strato.
     m_str.StrZ0(1) = -150
-    m_str.Strato(1).Terra.Tipo = TipoTerreno.Terra
+    m_str.Strato(1).Terra.Tipo = TipoTerreno.Terreno
     m_str.Strato(1).Terra.ClasseTerreno = GeoClasseTerreno.ClasseGhiaiaMedia
     m_str.Strato(1).Terra.Nome = "Ghiaia"
     m_str.Strato(1).Terra.Gd = 0.0021
@@ -1203,19 +1203,19 @@ Imports System.Xml
   ''' </summary>
   Protected Overrides Sub EseguiControllo(ByVal aee As IErrAscoltatoreEsteso)
     'Controllo dei dati di Burland Burbidge.
-    If Me.m_dbur.ApplicaFhHcomp < 0 Then aee.ErroreNumeroOltreLimiteInf("Burland e Burbidge : spessore dello strato comprimibile per il coefficiente Fh non valido.", Me.m_dbur.ApplicaFhHcomp, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+    If Me.m_dbur.ApplicaFhHcomp < 0 Then aee.ErroreNumeroOltreLimiteInf("Burland e Burbidge : spessore dello strato comprimibile per il coefficiente Fh non valido.", Me.m_dbur.ApplicaFhHcomp, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     ' Burland-Burbidge requires at least 3 years for Ft. Schmertmann requires at least 0.1
     ' years.
-    If Me.m_dbur.ApplicaFtAnni < 3 Then aee.ErroreNumeroOltreLimiteInf("Burland e Burbidge : numero di anni per il coefficiente Ft non valido.", Me.m_dbur.ApplicaFtAnni, UMis.ConvertiTempo(3.0, UMis.UnitaTempo.Anni, UMis.BaseTempo()), UMisGrandezza.Tempo, Err.LivelloErrore.Errore)
+    If Me.m_dbur.ApplicaFtAnni < 3 Then aee.ErroreNumeroOltreLimiteInf("Burland e Burbidge : numero di anni per il coefficiente Ft non valido.", Me.m_dbur.ApplicaFtAnni, UMis.ConvertiTempo(3.0, UMis.UnitaTempo.Anno, UMis.BaseTempo()), UMisGrandezza.Tempo, Err.LivelloErrore.Normale)
     If Me.m_dbur.MetodoProfonditaInfluenza = ModCedoGran.ProfonditaInfluenza.Specificata Then
-      If Me.m_dbur.ProfonditaInfluenzaUtente <= 0 Then aee.ErroreNumeroOltreLimiteInf("Burland e Burbidge : profondità di influenza specificata dall'utente non valida.", Me.m_dbur.ProfonditaInfluenzaUtente, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
+      If Me.m_dbur.ProfonditaInfluenzaUtente <= 0 Then aee.ErroreNumeroOltreLimiteInf("Burland e Burbidge : profondità di influenza specificata dall'utente non valida.", Me.m_dbur.ProfonditaInfluenzaUtente, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
     End If
     'Controllo dei dati di Schmertmann.
-    If Me.m_dsch.ApplicaC2Anni < 0.1 Then aee.ErroreNumeroOltreLimiteInf("Schmertmann : numero di anni per il coefficiente Ft non valido.", Me.m_dsch.ApplicaC2Anni, UMis.ConvertiTempo(0.1, UMis.UnitaTempo.Anni, UMis.BaseTempo()), UMisGrandezza.Tempo, Err.LivelloErrore.Errore)
+    If Me.m_dsch.ApplicaC2Anni < 0.1 Then aee.ErroreNumeroOltreLimiteInf("Schmertmann : numero di anni per il coefficiente Ft non valido.", Me.m_dsch.ApplicaC2Anni, UMis.ConvertiTempo(0.1, UMis.UnitaTempo.Anno, UMis.BaseTempo()), UMisGrandezza.Tempo, Err.LivelloErrore.Normale)
     ' The Schmertmann calculation step must be within 1..50 in length units. The
     ' overconsolidated-sand divisor must be within 2..10.
-    If Me.m_dsch.Passo < 1.0 Or Me.m_dsch.Passo > 50.0 Then aee.ErroreNumeroOltreLimiti("Schmertmann : passo di calcolo non valido.", Me.m_dsch.Passo, 1.0, 50.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
-    If Me.m_dsch.RiduzioneOC < 2.0 Or Me.m_dsch.RiduzioneOC > 10.0 Then aee.ErroreNumeroOltreLimiti("Schmertmann : divisore del cedimento per sabbie sovraconsolidate non valido.", Me.m_dsch.RiduzioneOC, 2.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+    If Me.m_dsch.Passo < 1.0 Or Me.m_dsch.Passo > 50.0 Then aee.ErroreNumeroOltreLimiti("Schmertmann : passo di calcolo non valido.", Me.m_dsch.Passo, 1.0, 50.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
+    If Me.m_dsch.RiduzioneOC < 2.0 Or Me.m_dsch.RiduzioneOC > 10.0 Then aee.ErroreNumeroOltreLimiti("Schmertmann : divisore del cedimento per sabbie sovraconsolidate non valido.", Me.m_dsch.RiduzioneOC, 2.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     'Controlla le campagne di indagine.
     Me.m_spt.Controlla(aee)
     Me.m_cpt.Controlla(aee)
@@ -1223,37 +1223,37 @@ Imports System.Xml
     Me.m_str.Controlla(aee)
     ' An empty stratigraphy is reported as an error here. StrElimina on the last layer produces
     ' exactly that state.
-    If Me.m_str.StrNumero <= 0 Then aee.Errore("Non è definita una stratigrafia.", Err.LivelloErrore.Errore)
+    If Me.m_str.StrNumero <= 0 Then aee.Errore("Non è definita una stratigrafia.", Err.LivelloErrore.Normale)
     'Controlli sulla quota del piano campagna.
-    If Me.m_str.ZCampagna() < Me.m_fon.Z0 Then aee.ErroreNumeroOltreLimiteInf("Quota del piano campagna non valida.", Me.m_str.ZCampagna(), Me.m_fon.Z0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
+    If Me.m_str.ZCampagna() < Me.m_fon.Z0 Then aee.ErroreNumeroOltreLimiteInf("Quota del piano campagna non valida.", Me.m_str.ZCampagna(), Me.m_fon.Z0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
     'Controllo degli strati e della falda.
     Dim i As Integer
     ' Per layer, the dry unit weight must be in (0, 100], the saturated unit weight in [Gd,
     ' 100], and OCR in [1, 100]. The defaults 0.00185 and 0.00195 satisfy Gt >= Gd.
     For i = 0 To Me.m_str.StrNumero - 1
-      If Me.m_str.Strato(i).Terra.Gd <= 0 Or Me.m_str.Strato(i).Terra.Gd > 100 Then aee.ErroreNumeroOltreLimiti("Peso di volume secco non valido.", Me.m_str.Strato(i).Terra.Gd, 0, 100, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore)
-      If Me.m_str.Strato(i).Terra.Gt < Me.m_str.Strato(i).Terra.Gd Or Me.m_str.Strato(i).Terra.Gt > 100 Then aee.ErroreNumeroOltreLimiti("Peso di volume saturo non valido.", Me.m_str.Strato(i).Terra.Gt, Me.m_str.Strato(i).Terra.Gd, 100, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore)
-      If Me.m_str.Strato(i).Terra.OCR < 1 Or Me.m_str.Strato(i).Terra.OCR > 100 Then aee.ErroreNumeroOltreLimiti("Grado di preconsolisazione non valido.", Me.m_str.Strato(i).Terra.OCR, 1, 100, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+      If Me.m_str.Strato(i).Terra.Gd <= 0 Or Me.m_str.Strato(i).Terra.Gd > 100 Then aee.ErroreNumeroOltreLimiti("Peso di volume secco non valido.", Me.m_str.Strato(i).Terra.Gd, 0, 100, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Normale)
+      If Me.m_str.Strato(i).Terra.Gt < Me.m_str.Strato(i).Terra.Gd Or Me.m_str.Strato(i).Terra.Gt > 100 Then aee.ErroreNumeroOltreLimiti("Peso di volume saturo non valido.", Me.m_str.Strato(i).Terra.Gt, Me.m_str.Strato(i).Terra.Gd, 100, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Normale)
+      If Me.m_str.Strato(i).Terra.OCR < 1 Or Me.m_str.Strato(i).Terra.OCR > 100 Then aee.ErroreNumeroOltreLimiti("Grado di preconsolisazione non valido.", Me.m_str.Strato(i).Terra.OCR, 1, 100, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     Next i
     ' Each water table, active or not, needs a unit weight in (0, 0.001].
     For i = 0 To Me.m_str.FalNumero - 1
-      If Me.m_str.Falda(i).Fluido.Gw <= 0 Or Me.m_str.Falda(i).Fluido.Gw > 0.001 Then aee.ErroreNumeroOltreLimiti("Peso di volume della falda non valido.", Me.m_str.Falda(i).Fluido.Gw, 0, 0.001, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore)
+      If Me.m_str.Falda(i).Fluido.Gw <= 0 Or Me.m_str.Falda(i).Fluido.Gw > 0.001 Then aee.ErroreNumeroOltreLimiti("Peso di volume della falda non valido.", Me.m_str.Falda(i).Fluido.Gw, 0, 0.001, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Normale)
     Next i
     'Controlla la fondazione.
-    If Me.m_fon.Z0 > Me.m_str.ZCampagna() Then aee.ErroreNumeroOltreLimiteSup("Quota del piano di posa non valida.", Me.m_fon.Z0, Me.m_str.ZCampagna(), UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
+    If Me.m_fon.Z0 > Me.m_str.ZCampagna() Then aee.ErroreNumeroOltreLimiteSup("Quota del piano di posa non valida.", Me.m_fon.Z0, Me.m_str.ZCampagna(), UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
     ' Both the rectangular and the circular dimensions are checked whatever the shape. A
     ' circular foundation still needs a positive base and length, with base <= length, and a
     ' rectangular one a positive diameter.
-    If Me.m_fon.RetBase <= 0 Then aee.ErroreNumeroOltreLimiteInf("Base fondazione non valida.", Me.m_fon.RetBase, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
-    If Me.m_fon.Forma <> Forma.Rettangolare AndAlso Me.m_fon.Forma <> Forma.Circolare Then aee.Errore("La sezione può avere forma rettangolare o circolare.", Err.LivelloErrore.Errore)
-    If Me.m_fon.RetLunghezza <= 0 Then aee.ErroreNumeroOltreLimiteInf("Lunghezza fondazione non valida.", Me.m_fon.RetLunghezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
-    If Me.m_fon.RetBase > Me.m_fon.RetLunghezza Then aee.Errore("Base della fondazione maggiore della lunghezza", Err.LivelloErrore.Errore)
-    If Me.m_fon.CerDiametro <= 0 Then aee.ErroreNumeroOltreLimiteInf("Diametro fondazione non valido.", Me.m_fon.CerDiametro, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
-    If Me.m_fon.Altezza <= 0 Then aee.ErroreNumeroOltreLimiteInf("Altezza fondazione non valida.", Me.m_fon.Altezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
+    If Me.m_fon.RetBase <= 0 Then aee.ErroreNumeroOltreLimiteInf("Base fondazione non valida.", Me.m_fon.RetBase, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
+    If Me.m_fon.Forma <> Forma.Rettangolare AndAlso Me.m_fon.Forma <> Forma.Circolare Then aee.Errore("La sezione può avere forma rettangolare o circolare.", Err.LivelloErrore.Normale)
+    If Me.m_fon.RetLunghezza <= 0 Then aee.ErroreNumeroOltreLimiteInf("Lunghezza fondazione non valida.", Me.m_fon.RetLunghezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
+    If Me.m_fon.RetBase > Me.m_fon.RetLunghezza Then aee.Errore("Base della fondazione maggiore della lunghezza", Err.LivelloErrore.Normale)
+    If Me.m_fon.CerDiametro <= 0 Then aee.ErroreNumeroOltreLimiteInf("Diametro fondazione non valido.", Me.m_fon.CerDiametro, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
+    If Me.m_fon.Altezza <= 0 Then aee.ErroreNumeroOltreLimiteInf("Altezza fondazione non valida.", Me.m_fon.Altezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
     'Controlla le sollecitazioni.
     For i = 0 To Me.m_sol.Numero - 1
       ' Normal forces may be zero but not negative. The message numbers entries from 1.
-      If Me.m_sol.N(i) < 0 Then aee.ErroreNumeroOltreLimiteInf(String.Format("Sforzo normale {0} non valido.", i + 1), Me.m_sol.N(i), 0.0, UMisGrandezza.Forza, Err.LivelloErrore.Errore)
+      If Me.m_sol.N(i) < 0 Then aee.ErroreNumeroOltreLimiteInf(String.Format("Sforzo normale {0} non valido.", i + 1), Me.m_sol.N(i), 0.0, UMisGrandezza.Forza, Err.LivelloErrore.Normale)
     Next i
   End Sub
 

@@ -60,26 +60,26 @@ Public NotInheritable Class ModCedoGranOpzioni
         ' The groundwater gradient colours are semi-transparent, with alpha 120 and 80 out of 255.
         prm_car.AggiungiParColor(2, "Colore 1 gradiente falda.", Color.FromArgb(120, 0, 0, 200))
         prm_car.AggiungiParColor(3, "Colore 2 gradiente falda.", Color.FromArgb(80, 0, 255, 255))
-        prm_car.AggiungiParDoubleConvalidaMin(12, "Coefficiente per spessore tratto strati.", UMis.Dimensione.Adimensionale, 0.01, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(12, "Coefficiente per spessore tratto strati.", UMis.Dimensione.Nessuna, 0.01, 0)
         'Fondazione
         prm_car = prm_ram_disegno_cedo.AggiungiCartella("Fondazione")
-        prm_car.AggiungiParDoubleConvalidaMin(1, "Scala retinatura.", UMis.Dimensione.Adimensionale, 0.1, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(1, "Scala retinatura.", UMis.Dimensione.Nessuna, 0.1, 0)
         'Diagrammi
         prm_car = prm_ram_disegno_cedo.AggiungiCartella("Diagrammi")
-        prm_car.AggiungiParDoubleConvalidaMin(2, "Coefficiente per spessore tratto contorno.", UMis.Dimensione.Adimensionale, 0.15, 0)
-        prm_car.AggiungiParDoubleConvalidaMin(3, "Coefficiente per spessore tratto griglia.", UMis.Dimensione.Adimensionale, 0.08, 0)
-        prm_car.AggiungiParDoubleConvalidaMin(4, "Coefficiente per spessore tratto stile 1.", UMis.Dimensione.Adimensionale, 0.2, 0)
-        prm_car.AggiungiParDoubleConvalidaMin(5, "Coefficiente per spessore tratto stile 2.", UMis.Dimensione.Adimensionale, 0.25, 0)
-        prm_car.AggiungiParDoubleConvalidaMin(6, "Coefficiente per dimensione tratteggi.", UMis.Dimensione.Adimensionale, 0.4, 0)
-        prm_car.AggiungiParDoubleConvalidaMin(10, "Coefficiente per altezza testi 1.", UMis.Dimensione.Adimensionale, 1, 0)
-        prm_car.AggiungiParDoubleConvalidaMin(11, "Coefficiente per altezza testi 2.", UMis.Dimensione.Adimensionale, 0.5, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(2, "Coefficiente per spessore tratto contorno.", UMis.Dimensione.Nessuna, 0.15, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(3, "Coefficiente per spessore tratto griglia.", UMis.Dimensione.Nessuna, 0.08, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(4, "Coefficiente per spessore tratto stile 1.", UMis.Dimensione.Nessuna, 0.2, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(5, "Coefficiente per spessore tratto stile 2.", UMis.Dimensione.Nessuna, 0.25, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(6, "Coefficiente per dimensione tratteggi.", UMis.Dimensione.Nessuna, 0.4, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(10, "Coefficiente per altezza testi 1.", UMis.Dimensione.Nessuna, 1, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(11, "Coefficiente per altezza testi 2.", UMis.Dimensione.Nessuna, 0.5, 0)
         ' Riferimenti
         prm_car = prm_ram_disegno_cedo.AggiungiCartella("Riferimenti")
-        prm_car.AggiungiParDoubleConvalidaMin(7, "Coefficiente per altezza testi riferimenti.", UMis.Dimensione.Adimensionale, 2, 0)
-        prm_car.AggiungiParDoubleConvalidaMin(8, "Coefficiente per altezza testi quote.", UMis.Dimensione.Adimensionale, 2, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(7, "Coefficiente per altezza testi riferimenti.", UMis.Dimensione.Nessuna, 2, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(8, "Coefficiente per altezza testi quote.", UMis.Dimensione.Nessuna, 2, 0)
         ' Risultati
         prm_car = prm_ram_disegno_cedo.AggiungiCartella("Risultati")
-        prm_car.AggiungiParDoubleConvalidaMin(9, "Coefficiente per altezza testi risultati.", UMis.Dimensione.Adimensionale, 6, 0)
+        prm_car.AggiungiParDoubleConvalidaMin(9, "Coefficiente per altezza testi risultati.", UMis.Dimensione.Nessuna, 6, 0)
 
         Return prm_par
     End Function
@@ -284,53 +284,53 @@ Public NotInheritable Class ModCedoGranOpzioni
         ' Colours are not checked.
         If (m_dis_stst <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto strati non valido.", _
-                                           m_dis_stst, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_stst, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         ' Fondazione
         If (m_dis_spfo <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino fondazione non valida.", _
-                                           m_dis_spfo, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_spfo, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         ' Diagrammi
         If (m_dis_stcd <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto contorno diagrammi non valido.", _
-                                           m_dis_stcd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_stcd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If (m_dis_stgd <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto griglia diagrammi non valido.", _
-                                           m_dis_stgd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_stgd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If (m_dis_st1d <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto stile 1 diagrammi non valido.", _
-                                           m_dis_st1d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_st1d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If (m_dis_st2d <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto stile 2 diagrammi non valido.", _
-                                           m_dis_st2d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_st2d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If (m_dis_dtrd <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione tratteggi diagrammi non valida.", _
-                                           m_dis_dtrd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_dtrd, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If (m_dis_at1d <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza 1 testi diagrammi non valida.", _
-                                           m_dis_at1d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_at1d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If (m_dis_at2d <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza 2 testi diagrammi non valida.", _
-                                           m_dis_at2d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_at2d, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If (m_dis_atqu <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi quote non valida.", _
-                                           m_dis_atqu, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_atqu, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If (m_dis_atrf <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi riferimenti non valida.", _
-                                           m_dis_atrf, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_atrf, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If (m_dis_atri <= 0) Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi risultati non valida.", _
-                                           m_dis_atri, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                                           m_dis_atri, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
     End Sub
 
@@ -371,11 +371,11 @@ Public NotInheritable Class ModCedoGranOpzioni
     Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
         ' Double and Color parameters are numbered separately, so index 2 of each type refers to a
         ' different value.
-        If (prm.IndiceMax(PrmParametro.TipoParametro.Double) < 11) Then
-            aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Errore)
+        If (prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 11) Then
+            aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Normale)
         End If
-        If (prm.IndiceMax(PrmParametro.TipoParametro.Color) < 3) Then
-            aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Errore)
+        If (prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 3) Then
+            aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Normale)
         End If
         ' Disegno della stratigrafia
         ' terreno
@@ -410,11 +410,11 @@ Public NotInheritable Class ModCedoGranOpzioni
     End Sub
 
     Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
-        If (prm.IndiceMax(PrmParametro.TipoParametro.Double) < 11) Then
-            aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Errore)
+        If (prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 11) Then
+            aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Normale)
         End If
-        If (prm.IndiceMax(PrmParametro.TipoParametro.Color) < 3) Then
-            aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Errore)
+        If (prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 3) Then
+            aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Normale)
         End If
         ' Disegno della stratigrafia
         ' terreno

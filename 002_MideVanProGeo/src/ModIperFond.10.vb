@@ -7,7 +7,7 @@ Imports MideVan.Geo
 Partial Public NotInheritable Class ModIperFond
     Inherits ModModello
 
-    Protected Overrides Sub EseguiRelazioneRiassunta(ByVal rel As Relazione.RelRelazione, ByVal ind As IndicazioniRelazione)
+    Protected Overrides Sub EseguiRelazioneRiassunta(ByVal rel As RelRelazione, ByVal ind As IndicazioniRelazione)
         'Dati vari
         Dim par As RelEParagrafo = Nothing
         Dim tab As RelETabella = Nothing

@@ -61,7 +61,7 @@ Partial Public NotInheritable Class ModIperFond
           If m_frar <> G3d.AsseCartesiano.Nessuno AndAlso m_frtr <> 0 Then
             Select Case m_frar
 
-              Case G3d.AsseCartesiano.Ix
+              Case G3d.AsseCartesiano.AsseX
                 If m_frtr < 0 Then
                   pv(0) = m_c.Traslato(-0.5 * m_frlx, -0.5 * m_frly, 0)              ' primo punto
                   pv(1) = m_c.Traslato(0.5 * m_frlx, -0.5 * m_frly, 0)             ' secondo punto
@@ -74,7 +74,7 @@ Partial Public NotInheritable Class ModIperFond
                   pv(3) = m_c.Traslato(-0.5 * m_frlx, 0.5 * m_frly, 0)        ' quarto punto
                 End If
 
-              Case G3d.AsseCartesiano.Iy
+              Case G3d.AsseCartesiano.AsseY
                 If m_frtr < 0 Then
                   pv(0) = m_c.Traslato(-0.5 * m_frlx, -0.5 * m_frly, m_frlx * Math.Tan(m_frtr * Math.PI / 180))          ' primo punto
                   pv(1) = m_c.Traslato(0.5 * m_frlx, -0.5 * m_frly, 0)          ' secondo punto
@@ -154,7 +154,7 @@ Partial Public NotInheritable Class ModIperFond
 
         Select Case m_frar
 
-          Case G3d.AsseCartesiano.Ix
+          Case G3d.AsseCartesiano.AsseX
             If m_frtr < 0 Then
               pvs(0) = m_c.Traslato(-0.5 * m_frlx - m_sf, -0.5 * m_frly - m_sf, -m_sa - m_sf * Math.Tan(m_frtr * Math.PI / 180))              ' primo punto
               pvs(1) = m_c.Traslato(0.5 * m_frlx + m_sf, -0.5 * m_frly - m_sf, -m_sa - m_sf * Math.Tan(m_frtr * Math.PI / 180))
@@ -167,7 +167,7 @@ Partial Public NotInheritable Class ModIperFond
               pvs(3) = m_c.Traslato(-0.5 * m_frlx - m_sf, 0.5 * m_frly + m_sf, -m_sa + m_sf * Math.Tan(m_frtr * Math.PI / 180))        ' quarto punto
             End If
 
-          Case G3d.AsseCartesiano.Iy
+          Case G3d.AsseCartesiano.AsseY
             If m_frtr < 0 Then
               pvs(0) = m_c.Traslato(-0.5 * m_frlx - m_sf, -0.5 * m_frly - m_sf, -m_sa + (m_frlx + m_sf) * Math.Tan(m_frtr * Math.PI / 180))          ' primo punto
               pvs(1) = m_c.Traslato(0.5 * m_frlx + m_sf, -0.5 * m_frly - m_sf, -m_sa - m_sf * Math.Tan(m_frtr * Math.PI / 180))          ' secondo punto
@@ -229,7 +229,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.Ix
+        Case G3d.AsseCartesiano.AsseX
 
           ' About Ix this wall is a trapezoid whose height runs from m_hz to m_hz + dlz. It is
           ' replaced by the rectangle of equal area, height m_hz + dlz/2, centred half that
@@ -240,7 +240,7 @@ Partial Public NotInheritable Class ModIperFond
           fcr.Base = m_frly
           fcr.Altezza = m_hz + 0.5 * dlz
 
-        Case G3d.AsseCartesiano.Iy
+        Case G3d.AsseCartesiano.AsseY
 
           ' About Iy only a negative angle lowers the -X edge, so the wall becomes a full
           ' rectangle of height m_hz + dlz hanging from the top. A positive angle leaves this
@@ -299,14 +299,14 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.Ix
+        Case G3d.AsseCartesiano.AsseX
 
           dlz = m_frly * Math.Abs(Math.Tan(m_frtr * Math.PI / 180))
           fcr.Centro = m_c.Traslato(0.5 * m_frlx, 0, m_hz - 0.25 * (m_hz + m_hz + dlz))
           fcr.Base = m_frly
           fcr.Altezza = m_hz + 0.5 * dlz
 
-        Case G3d.AsseCartesiano.Iy
+        Case G3d.AsseCartesiano.AsseY
 
           ' About Iy a negative angle lowers the -X edge, so this wall stays plain. A positive
           ' angle lowers the +X edge by m_frlx * tan.
@@ -362,7 +362,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.Ix
+        Case G3d.AsseCartesiano.AsseX
 
           ' About Ix only a positive angle lowers the -Y edge, so a negative one leaves this
           ' wall plain.
@@ -382,7 +382,7 @@ Partial Public NotInheritable Class ModIperFond
 
           End If
 
-        Case G3d.AsseCartesiano.Iy
+        Case G3d.AsseCartesiano.AsseY
 
           ' About Iy this wall is a trapezoid, reduced to the equal-area rectangle in the same
           ' way as the X walls about Ix.
@@ -428,7 +428,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.Ix
+        Case G3d.AsseCartesiano.AsseX
 
           ' About Ix only a negative angle lowers the +Y edge. The minus sign keeps dlz
           ' positive.
@@ -448,7 +448,7 @@ Partial Public NotInheritable Class ModIperFond
 
           End If
 
-        Case G3d.AsseCartesiano.Iy
+        Case G3d.AsseCartesiano.AsseY
 
 
           ' Equal-area rectangle for the trapezoid, as in RetPareteYNeg.
@@ -521,7 +521,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.Ix
+        Case G3d.AsseCartesiano.AsseX
 
           ' The centre sits half m_sa above the blinding bottom at the midpoint of this side,
           ' where the bottom lies 0.5 * m_frly * |tan| lower than when untilted. The height
@@ -532,7 +532,7 @@ Partial Public NotInheritable Class ModIperFond
           fcr.Base = m_frly + 2 * m_sf
           fcr.Altezza = m_sa
 
-        Case G3d.AsseCartesiano.Iy
+        Case G3d.AsseCartesiano.AsseY
 
           dlz = 0
 
@@ -588,7 +588,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.Ix
+        Case G3d.AsseCartesiano.AsseX
 
           dlz = 0.5 * m_sa + 0.5 * m_frly * Math.Abs(Math.Tan(m_frtr * Math.PI / 180))
 
@@ -596,7 +596,7 @@ Partial Public NotInheritable Class ModIperFond
           fcr.Base = m_frly + 2 * m_sf
           fcr.Altezza = m_sa
 
-        Case G3d.AsseCartesiano.Iy
+        Case G3d.AsseCartesiano.AsseY
 
 
           dlz = 0
@@ -654,7 +654,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.Ix
+        Case G3d.AsseCartesiano.AsseX
 
           dlz = 0
 
@@ -675,7 +675,7 @@ Partial Public NotInheritable Class ModIperFond
           fcr.Base = m_frlx + 2 * m_sf
           fcr.Altezza = m_sa
 
-        Case G3d.AsseCartesiano.Iy
+        Case G3d.AsseCartesiano.AsseY
 
           dlz = 0.5 * m_sa + 0.5 * m_frlx * Math.Abs(Math.Tan(m_frtr * Math.PI / 180))
 
@@ -719,7 +719,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.Ix
+        Case G3d.AsseCartesiano.AsseX
 
           dlz = 0
 
@@ -740,7 +740,7 @@ Partial Public NotInheritable Class ModIperFond
           fcr.Base = m_frlx + 2 * m_sf
           fcr.Altezza = m_sa
 
-        Case G3d.AsseCartesiano.Iy
+        Case G3d.AsseCartesiano.AsseY
 
           dlz = 0.5 * m_sa + 0.5 * m_frlx * Math.Abs(Math.Tan(m_frtr * Math.PI / 180))
 

@@ -48,9 +48,9 @@ Partial Public NotInheritable Class ModIperFond
           ' This hatch choice repeats the one in DisegnaPoligonoStrato, and the two must stay
           ' alike.
           Select Case m_d.Stratigrafia.Strato(istr).Terra.Tipo
-            Case Geo.TipoTerreno.Rocce
+            Case Geo.TipoTerreno.Roccia
               dis.Stili.AttivaStileRetino(m_sre_te2)
-            Case Geo.TipoTerreno.Terreni
+            Case Geo.TipoTerreno.Terreno
               Select Case m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno.Sottogruppo
                 Case GeoClasseTerreno.SUSottoGruppo.A1, GeoClasseTerreno.SUSottoGruppo.A2, GeoClasseTerreno.SUSottoGruppo.A3, GeoClasseTerreno.SUSottoGruppo.A4
                   dis.Stili.AttivaStileRetino(m_sre_te00)
@@ -409,9 +409,9 @@ Partial Public NotInheritable Class ModIperFond
   Private Sub DisegnaPoligonoStrato(ByVal dis As ICadDisegno, ByVal pol As G2dPoligono, ByVal istr As Integer)
     dis.Stili.AttivaStileTratto(m_stt_str)
     Select Case m_d.Stratigrafia.Strato(istr).Terra.Tipo
-      Case Geo.TipoTerreno.Rocce
+      Case Geo.TipoTerreno.Roccia
         dis.Stili.AttivaStileRetino(m_sre_te2)
-      Case Geo.TipoTerreno.Terreni
+      Case Geo.TipoTerreno.Terreno
         Select Case m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno.Sottogruppo
           Case GeoClasseTerreno.SUSottoGruppo.A1, GeoClasseTerreno.SUSottoGruppo.A2, GeoClasseTerreno.SUSottoGruppo.A3, GeoClasseTerreno.SUSottoGruppo.A4
             dis.Stili.AttivaStileRetino(m_sre_te00)

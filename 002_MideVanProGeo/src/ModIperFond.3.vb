@@ -49,11 +49,11 @@ Partial Public NotInheritable Class ModIperFond
                         ' vertices 0 and 3 along y, vertices 0 and 1 along x. Each sits 40 outside
                         ' the underlay edge. The footing dimensions below are pushed out by the
                         ' overhang so they share these rows.
-                        dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(0).Traslato(0, m_d.Fondazione.SottofondoFuoriuscita), v2dS.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                        dis.AggiungiQuota(v2dS.Vertice(3).Traslato(0, -m_d.Fondazione.SottofondoFuoriuscita), v2dS.Vertice(3), v2dS.Vertice(3).Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(0).Traslato(0, m_d.Fondazione.SottofondoFuoriuscita), v2dS.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(v2dS.Vertice(3).Traslato(0, -m_d.Fondazione.SottofondoFuoriuscita), v2dS.Vertice(3), v2dS.Vertice(3).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
 
-                        dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(0).Traslato(m_d.Fondazione.SottofondoFuoriuscita, 0), v2dS.Vertice(0).Traslato(0, -40), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                        dis.AggiungiQuota(v2dS.Vertice(1).Traslato(-m_d.Fondazione.SottofondoFuoriuscita, 0), v2dS.Vertice(1), v2dS.Vertice(1).Traslato(0, -40), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(0).Traslato(m_d.Fondazione.SottofondoFuoriuscita, 0), v2dS.Vertice(0).Traslato(0, -40), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(v2dS.Vertice(1).Traslato(-m_d.Fondazione.SottofondoFuoriuscita, 0), v2dS.Vertice(1), v2dS.Vertice(1).Traslato(0, -40), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
 
                         'Disegno sottofondo in pianta
                         v2dS = New G2dPoligono(4)
@@ -68,16 +68,16 @@ Partial Public NotInheritable Class ModIperFond
                         dis.AggiungiPoligono(v2dS, "", Drawing.Color.Black)
 
                         'Quotatura disegno sottofondo in pianta
-                        If m_d.Fondazione.RetAsseRotazione = G3d.AsseCartesiano.NessunoAsse OrElse m_d.Fondazione.RetAngoloRotazione = 0 Then
+                        If m_d.Fondazione.RetAsseRotazione = G3d.AsseCartesiano.Nessuno OrElse m_d.Fondazione.RetAngoloRotazione = 0 Then
                             dis.Stili.AttivaStileQuota(m_squ_qpr)
-                            dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(3), v2dS.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                            dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(3), v2dS.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                         ElseIf m_d.Fondazione.RetAsseRotazione = G3d.AsseCartesiano.AsseY Then
                             If m_d.Fondazione.RetAngoloRotazione > 0 Then
                                 dis.Stili.AttivaStileQuota(m_squ_qpr)
-                                dis.AggiungiQuota(v2dS.Vertice(2), v2dS.Vertice(1), v2dS.Vertice(1).Traslato(40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(v2dS.Vertice(2), v2dS.Vertice(1), v2dS.Vertice(1).Traslato(40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                             Else
                                 dis.Stili.AttivaStileQuota(m_squ_qpr)
-                                dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(3), v2dS.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(3), v2dS.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                             End If
                         End If
 
@@ -119,7 +119,7 @@ Partial Public NotInheritable Class ModIperFond
                         ' one case the front view leaves out.
                         If m_d.Fondazione.RetAsseRotazione = G3d.AsseCartesiano.AsseX AndAlso m_d.Fondazione.RetAngoloRotazione <> 0 Then
                             dis.Stili.AttivaStileQuota(m_squ_qpr)
-                            dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(3), v2dS.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                            dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(3), v2dS.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                         End If
 
                         ' This follows the same rules as the front view, but here a level
@@ -164,11 +164,11 @@ Partial Public NotInheritable Class ModIperFond
                         ' example, an overhang of 15 puts it 55 from the footing edge, which is 40
                         ' from the underlay edge when the underlay extends by the overhang there.
                         ' That is the same row as the overhang dimensions.
-                        dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                        dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(1), v2d.Vertice(1).Traslato(0, -40 - m_d.Fondazione.SottofondoFuoriuscita), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(1), v2d.Vertice(1).Traslato(0, -40 - m_d.Fondazione.SottofondoFuoriuscita), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                     Else
-                        dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                        dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(1), v2d.Vertice(1).Traslato(0, -40), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(1), v2d.Vertice(1).Traslato(0, -40), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                     End If
 
                     ' The bottom follows the levels of points 0 and 1, while the top is flat at
@@ -191,25 +191,25 @@ Partial Public NotInheritable Class ModIperFond
                         ' single height dimension is drawn.
                         If v2d.Vertice(0).y > v2d.Vertice(1).y Then
                             If (m_d.Fondazione.SottofondoAttivo = True) Then
-                                dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                                dis.AggiungiQuota(New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(0), v2d.Vertice(0).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(0), v2d.Vertice(0).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                             Else
-                                dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                                dis.AggiungiQuota(New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(0), v2d.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(0), v2d.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                             End If
                         ElseIf v2d.Vertice(0).y < v2d.Vertice(1).y Then
                             If (m_d.Fondazione.SottofondoAttivo = True) Then
-                                dis.AggiungiQuota(New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                                dis.AggiungiQuota(v2d.Vertice(0), New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(0).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(v2d.Vertice(0), New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(0).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                             Else
-                                dis.AggiungiQuota(New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                                dis.AggiungiQuota(v2d.Vertice(0), New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(v2d.Vertice(0), New G2dPunto(v2d.Vertice(0).x, v2d.Vertice(1).y), v2d.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                             End If
                         Else
                             If (m_d.Fondazione.SottofondoAttivo = True) Then
-                                dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                             Else
-                                dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                                dis.AggiungiQuota(v2d.Vertice(0), v2d.Vertice(3), v2d.Vertice(3).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                             End If
                         End If
                     Else
@@ -231,11 +231,11 @@ Partial Public NotInheritable Class ModIperFond
                         ' which was activated before the plan dimensions; only line and hatch
                         ' styles have changed since.
                         If (m_d.Fondazione.SottofondoAttivo = True) Then
-                            dis.AggiungiQuota(v2v, v2f, v2f.Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                            dis.AggiungiQuota(v2f, v2s, v2s.Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                            dis.AggiungiQuota(v2v, v2f, v2f.Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                            dis.AggiungiQuota(v2f, v2s, v2s.Traslato(-40 - m_d.Fondazione.SottofondoFuoriuscita, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                         Else
-                            dis.AggiungiQuota(v2v, v2f, v2f.Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                            dis.AggiungiQuota(v2f, v2s, v2s.Traslato(-40, 0), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                            dis.AggiungiQuota(v2v, v2f, v2f.Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                            dis.AggiungiQuota(v2f, v2s, v2s.Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                         End If
                     End If
 
@@ -372,8 +372,8 @@ Partial Public NotInheritable Class ModIperFond
                         ' These are the overhang dimensions at the top and bottom of the circle.
                         ' They are measured along y on the underlay's left tangent, x = cps.x -
                         ' 0.5*csd, and placed 40 further left.
-                        dis.AggiungiQuota(New G2dPunto(cps.x - 0.5 * csd, cps.y + 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cps.x - 0.5 * csd, cps.y + 0.5 * csd), New G2dPunto(cps.x - 0.5 * csd - 40, cps.y), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                        dis.AggiungiQuota(New G2dPunto(cps.x - 0.5 * csd, cps.y - 0.5 * csd), New G2dPunto(cps.x - 0.5 * csd, cps.y - 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cps.x - 0.5 * csd - 40, cps.y), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(New G2dPunto(cps.x - 0.5 * csd, cps.y + 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cps.x - 0.5 * csd, cps.y + 0.5 * csd), New G2dPunto(cps.x - 0.5 * csd - 40, cps.y), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(New G2dPunto(cps.x - 0.5 * csd, cps.y - 0.5 * csd), New G2dPunto(cps.x - 0.5 * csd, cps.y - 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cps.x - 0.5 * csd - 40, cps.y), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                         Dim v2dS As New G2dPoligono(4)
                         ' The circular underlay is always drawn flat, with its bottom at cps.z
                         ' across the full underlay width.
@@ -385,7 +385,7 @@ Partial Public NotInheritable Class ModIperFond
                         dis.Stili.AttivaStileRetino(m_sre_sot)
                         dis.AggiungiPoligono(v2dS, "", Drawing.Color.Black)
                         dis.Stili.AttivaStileQuota(m_squ_qpr)
-                        dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(3), New G2dPunto(v2dS.Vertice(0).x - 40, v2dS.Vertice(0).y), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(3), New G2dPunto(v2dS.Vertice(0).x - 40, v2dS.Vertice(0).y), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
 
                         v2dS = New G2dPoligono(4)
                         ' The side view mirrors y as for the rectangle. No height dimension is
@@ -414,9 +414,9 @@ Partial Public NotInheritable Class ModIperFond
                         ' With an underlay, the diameter dimension shifts left by the overhang.
                         ' When both circles share a centre, this places it on the same line as the
                         ' overhang dimensions.
-                        dis.AggiungiQuota(New G2dPunto(cp.x - 0.5 * cd - m_d.Fondazione.SottofondoFuoriuscita, cp.y - 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cp.x - 0.5 * cd - m_d.Fondazione.SottofondoFuoriuscita, cp.y + 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cp.x - 0.5 * cd - m_d.Fondazione.SottofondoFuoriuscita - 40, cp.y), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(New G2dPunto(cp.x - 0.5 * cd - m_d.Fondazione.SottofondoFuoriuscita, cp.y - 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cp.x - 0.5 * cd - m_d.Fondazione.SottofondoFuoriuscita, cp.y + 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cp.x - 0.5 * cd - m_d.Fondazione.SottofondoFuoriuscita - 40, cp.y), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                     Else
-                        dis.AggiungiQuota(New G2dPunto(cp.x - 0.5 * cd, cp.y - 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cp.x - 0.5 * cd, cp.y + 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cp.x - 0.5 * cd - 40, cp.y), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(New G2dPunto(cp.x - 0.5 * cd, cp.y - 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cp.x - 0.5 * cd, cp.y + 0.5 * m_d.Fondazione.CerDiametro), New G2dPunto(cp.x - 0.5 * cd - 40, cp.y), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                     End If
                     Dim v2dP As New G2dPoligono(4)
                     v2dP.Vertice(0) = New G2dPunto(cp.x - 0.5 * cd, cp.z + m_ddi_pv_dy)
@@ -430,9 +430,9 @@ Partial Public NotInheritable Class ModIperFond
                     If (m_d.Fondazione.SottofondoAttivo = True) Then
                         ' This moves left by the overhang, like the plan diameter, so it clears
                         ' the underlay outline in the front view.
-                        dis.AggiungiQuota(New G2dPunto(v2dP.Vertice(0).x - m_d.Fondazione.SottofondoFuoriuscita, v2dP.Vertice(0).y), New G2dPunto(v2dP.Vertice(3).x - m_d.Fondazione.SottofondoFuoriuscita, v2dP.Vertice(3).y), New G2dPunto(v2dP.Vertice(0).x - m_d.Fondazione.SottofondoFuoriuscita - 40, v2dP.Vertice(0).y), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(New G2dPunto(v2dP.Vertice(0).x - m_d.Fondazione.SottofondoFuoriuscita, v2dP.Vertice(0).y), New G2dPunto(v2dP.Vertice(3).x - m_d.Fondazione.SottofondoFuoriuscita, v2dP.Vertice(3).y), New G2dPunto(v2dP.Vertice(0).x - m_d.Fondazione.SottofondoFuoriuscita - 40, v2dP.Vertice(0).y), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                     Else
-                        dis.AggiungiQuota(New G2dPunto(v2dP.Vertice(0).x, v2dP.Vertice(0).y), New G2dPunto(v2dP.Vertice(3).x, v2dP.Vertice(3).y), New G2dPunto(v2dP.Vertice(0).x - 40, v2dP.Vertice(0).y), Cad.TipoQuota.Nessuna, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
+                        dis.AggiungiQuota(New G2dPunto(v2dP.Vertice(0).x, v2dP.Vertice(0).y), New G2dPunto(v2dP.Vertice(3).x, v2dP.Vertice(3).y), New G2dPunto(v2dP.Vertice(0).x - 40, v2dP.Vertice(0).y), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                     End If
 
                     Dim a As Double

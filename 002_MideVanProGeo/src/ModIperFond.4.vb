@@ -1,8 +1,8 @@
 Imports G2d = Geometria.Geometria2d
 Imports G3d = Geometria.Geometria3d
-Imports UMis = Geometria.Unita.Misura
-Imports UMisConvenzioni = Geometria.Unita.Convenzioni
-Imports Cad = IS_MideVanBase.Disegno.Cad
+Imports UMis = MideVan.UMis
+Imports UMisConvenzioni = MideVan.UMisConvenzioni
+Imports Cad = MideVan.Cad
 Imports CadProGeo = IS_MideVanBase.Disegno.ProGeo
 Imports System.Drawing
 
@@ -74,7 +74,7 @@ Partial Public NotInheritable Class ModIperFond
     vf() As G3dPunto)
 
     Dim ot As UMis.OpzTesto = UMis.OpzTesto.Predefinito
-    ot.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumCifreSign
+    ot.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
     ot.OpzioniNumero.OrdinePredefinito = 1
 
     Dim pol As New G2dPoligono(4)
@@ -91,10 +91,10 @@ Partial Public NotInheritable Class ModIperFond
     ' between the vertices, not the plan projection, so the two differ if the area is inclined.
     dis.Stili.AttivaStileQuota(Me.m_squ_qse)
     dis.AggiungiQuota(
-      pol.Vertice(0), pol.Vertice(1), pol.Vertice(1), Cad.TipoQuota.AllineataProiezioneVerticale, ind.UMConvenzioni.TestoNumero(G3d.DistanzaPuntoPunto(vf(0), vf(1)), UMisConvenzioni.Tipologia.Forze, ot.OpzioniNumero), G2d.Allineamento.SottoCentro)
+      pol.Vertice(0), pol.Vertice(1), pol.Vertice(1), Cad.TipoQuota.Allineata, ind.UMConvenzioni.TestoNumero(G3d.DistanzaPuntoPunto(vf(0), vf(1)), UMisConvenzioni.Tipologia.Lunghezze, ot.OpzioniNumero), G2d.Allineamento.SottoCentro)
 
     dis.AggiungiQuota(
-      pol.Vertice(1), pol.Vertice(2), pol.Vertice(2), Cad.TipoQuota.AllineataProiezioneVerticale, ind.UMConvenzioni.TestoNumero(G3d.DistanzaPuntoPunto(vf(1), vf(2)), UMisConvenzioni.Tipologia.Forze, ot.OpzioniNumero), G2d.Allineamento.SottoCentro)
+      pol.Vertice(1), pol.Vertice(2), pol.Vertice(2), Cad.TipoQuota.Allineata, ind.UMConvenzioni.TestoNumero(G3d.DistanzaPuntoPunto(vf(1), vf(2)), UMisConvenzioni.Tipologia.Lunghezze, ot.OpzioniNumero), G2d.Allineamento.SottoCentro)
 
     ' The front view drops y. The offset m_ddi_pv_dy keeps it clear of the plan.
     pol = New G2dPoligono(4)

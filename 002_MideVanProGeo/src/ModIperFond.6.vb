@@ -52,7 +52,7 @@ Partial Public NotInheritable Class ModIperFond
     ' Width and height are vertex 1 minus vertex 0 and vertex 2 minus vertex 1. The vertices must
     ' stay bottom-left, bottom-right, top-right, top-left, or the size turns negative.
     dis.AggiungiCasellaTesto(ptv.Vertice(0), ptv.Vertice(1).X - ptv.Vertice(0).X, ptv.Vertice(2).Y - ptv.Vertice(1).Y, _
-                             "PO", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Riempi, G2d.MarginiRett.Uguali(0.8000000000000002), String.Empty, Drawing.Color.Black)
+                             "PO", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.8000000000000002), String.Empty, Drawing.Color.Black)
 
     'Perimetro piano di posa superiore
     Dim ptp As New G2dPoligono(4)
@@ -64,7 +64,7 @@ Partial Public NotInheritable Class ModIperFond
     ptp.Vertice(3) = ptp.Vertice(0).Traslato(0, 16)
     dis.Stili.AttivaStileTesto(m_ste_qse)
     dis.AggiungiCasellaTesto(ptp.Vertice(0), ptp.Vertice(1).X - ptp.Vertice(0).X, ptp.Vertice(2).Y - ptp.Vertice(1).Y, _
-                             "PV", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Riempi, G2d.MarginiRett.Uguali(0.8000000000000002), String.Empty, Drawing.Color.Black)
+                             "PV", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.8000000000000002), String.Empty, Drawing.Color.Black)
 
     'Perimetro piano limite
     Dim ptpl As New G2dPoligono(4)
@@ -77,7 +77,7 @@ Partial Public NotInheritable Class ModIperFond
     ptpl.Vertice(3) = ptpl.Vertice(0).Traslato(0, 16)
     dis.Stili.AttivaStileTesto(m_ste_qse)
     dis.AggiungiCasellaTesto(ptpl.Vertice(0), ptpl.Vertice(1).X - ptpl.Vertice(0).X, ptpl.Vertice(2).Y - ptpl.Vertice(1).Y, _
-                             "PL", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Riempi, G2d.MarginiRett.Uguali(0.8000000000000002), String.Empty, Drawing.Color.Black)
+                             "PL", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.8000000000000002), String.Empty, Drawing.Color.Black)
 
     'Perimetro combinato
     Dim pt As New G2dPoligono(4)
@@ -99,7 +99,7 @@ Partial Public NotInheritable Class ModIperFond
     End If
 
 
-    ' These defaults are read only under the same AStato test at 274 and 328, so they never reach
+    ' These defaults are read only under the same Nessuno test at 274 and 328, so they never reach
     ' the drawing. A Boolean set to Nothing is False.
     Dim SolqApp As Double = 0
     Dim SolqLim As Double = 0
@@ -110,9 +110,9 @@ Partial Public NotInheritable Class ModIperFond
     Dim SolHLim As Double = 0
     Dim SolMargHFs As Double? = Nothing
     Dim SolMargHsup As Boolean = Nothing
-    ' With AStato the bearing and sliding results are not fetched, and their boxes read "non
+    ' With Nessuno the bearing and sliding results are not fetched, and their boxes read "non
     ' prevista".
-    If (m_d.CasTipoVerificaGeo(m_ddi_icas) <> Comportamento.AStato) Then
+    If (m_d.CasTipoVerificaGeo(m_ddi_icas) <> Comportamento.Nessuno) Then
       SolqApp = m_r.PresQapp(m_ddi_icas, m_ddi_isol, m_ddi_nondr)
       SolqLim = m_r.PresQlim(m_ddi_icas, m_ddi_isol, m_ddi_nondr)
       SolMargqFs = m_r.VerCapPorFs(m_ddi_icas, m_ddi_isol, m_ddi_nondr)
@@ -154,13 +154,13 @@ Partial Public NotInheritable Class ModIperFond
     stb.Append(stAcq)
     dis.Stili.AttivaStileTesto(m_ste_rti)
     dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0, 0.8 * cay), cax, 0.2 * cay, _
-                             stb.ToString, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                             stb.ToString, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
 
     'Verifica a sollevamento:
     Dim stsle As String = String.Format("SOLLEVAMENTO {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, opzt.OpzioniSimbolo))
     dis.Stili.AttivaStileTesto(m_ste_rti)
     dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0.5, 0.68 * cay), 0.5 * cax, 0.1 * cay, _
-                             stsle, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                             stsle, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
     If ((m_d.CasTipoVerificaEqu(m_ddi_icas) And ModTipoVerificaEqu.Sollevamento) = ModTipoVerificaEqu.Sollevamento) Then
       ' One builder serves every box, so Length = 0 clears the previous text before each reuse.
       stb.Length = 0
@@ -184,21 +184,21 @@ Partial Public NotInheritable Class ModIperFond
         dis.Stili.AttivaStileTesto(m_ste_ven)
       End If
       dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0, 0.45 * cay), 0.5 * cax, 0.23 * cay, _
-                               stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Riempi, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                               stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
     Else
       dis.Stili.AttivaStileTesto(m_ste_rte)
       dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0, 0.45 * cay), 0.5 * cax, 0.23 * cay, _
                                "Verifica" & Environment.NewLine & _
                                "a sollevamento" & Environment.NewLine & _
                                "non prevista", _
-                               0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Riempi, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                               0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
     End If
 
     'Verifica a ribaltamento:
     Dim stsrb As String = String.Format("RIBALTAMENTO {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.CoppieEMomenti, opzt.OpzioniSimbolo))
     dis.Stili.AttivaStileTesto(m_ste_rti)
     dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0.5 * cax, 0.68 * cay), 0.5 * cax, 0.1 * cay, _
-                             stsrb, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                             stsrb, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
     If ((m_d.CasTipoVerificaEqu(m_ddi_icas) And ModTipoVerificaEqu.Ribaltamento) = ModTipoVerificaEqu.Ribaltamento) Then
       ' With a subbase the right half splits into two quarter-width boxes, the footing alone at
       ' 0.5 and footing plus subbase at 0.75. Without it, one half-width box is drawn.
@@ -221,7 +221,7 @@ Partial Public NotInheritable Class ModIperFond
           stb.AppendFormat("Verifica: NO ({0:N2})", SolMargMribFs.GetValueOrDefault(0))
         End If
         dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0.5 * cax, 0.45 * cay), 0.25 * cax, 0.23 * cay, _
-                                 stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Riempi, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                                 stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
 
         stb.Length = 0
         stb.AppendLine("Fond.+sott.:")
@@ -241,7 +241,7 @@ Partial Public NotInheritable Class ModIperFond
           dis.Stili.AttivaStileTesto(m_ste_ven)
         End If
         dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0.75 * cax, 0.45 * cay), 0.25 * cax, 0.23 * cay, _
-                                 stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Riempi, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                                 stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
       Else
         stb.Length = 0
         stb.AppendFormat("M sta. = {0}", ind.UMConvenzioni.TestoNumero(m_r.VerEquRibMsta(m_ddi_icas, m_ddi_isol, False), UMisConvenzioni.Tipologia.CoppieEMomenti, opzt.OpzioniNumero))
@@ -257,7 +257,7 @@ Partial Public NotInheritable Class ModIperFond
           dis.Stili.AttivaStileTesto(m_ste_ven)
         End If
         dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0.5 * cax, 0.45 * cay), 0.5 * cax, 0.23 * cay, _
-                                 stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Riempi, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                                 stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
       End If
     Else
       dis.Stili.AttivaStileTesto(m_ste_rte)
@@ -265,7 +265,7 @@ Partial Public NotInheritable Class ModIperFond
                                "Verifica" & Environment.NewLine & _
                                "a ribaltamento" & Environment.NewLine & _
                                "non prevista", _
-                               0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Riempi, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                               0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
     End If
 
 
@@ -273,12 +273,12 @@ Partial Public NotInheritable Class ModIperFond
     Dim stpor As String = String.Format("CAP.POR. {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, opzt.OpzioniSimbolo))
     dis.Stili.AttivaStileTesto(m_ste_rti)
     dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0, 0.33 * cay), 0.5 * cax, 0.1 * cay, _
-                             stpor, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
-    If (m_d.CasTipoVerificaGeo(m_ddi_icas) <> Comportamento.AStato) Then
+                             stpor, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+    If (m_d.CasTipoVerificaGeo(m_ddi_icas) <> Comportamento.Nessuno) Then
       stb.Length = 0
       ' These settings stay in opzt for the rest of the method, so the sliding values at 331 also
       ' use them.
-      opzt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreDecimali
+      opzt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
       opzt.OpzioniNumero.OrdinePredefinito = 0
 
       ' When m_ddi_cecv is False, the pressures are replaced by the reason taken from SolMargqVer.
@@ -320,14 +320,14 @@ Partial Public NotInheritable Class ModIperFond
         dis.Stili.AttivaStileTesto(m_ste_ven)
       End If
       dis.AggiungiCasellaTesto(pt.Vertice(0), 0.5 * cax, 0.33 * cay, _
-                               stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                               stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
     Else
       dis.Stili.AttivaStileTesto(m_ste_rte)
       dis.AggiungiCasellaTesto(pt.Vertice(0), 0.5 * cax, 0.33 * cay, _
                                "Verifica" & Environment.NewLine & _
                                "di cap. portante" & Environment.NewLine & _
                                "non prevista", _
-                               0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                               0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
     End If
 
 
@@ -335,8 +335,8 @@ Partial Public NotInheritable Class ModIperFond
     Dim stscr As String = String.Format("SCORRIMENTO {0}", ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, opzt.OpzioniSimbolo))
     dis.Stili.AttivaStileTesto(m_ste_rti)
     dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0.5 * cax, 0.33 * cay), 0.5 * cax, 0.1 * cay, _
-                             stscr, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
-    If (m_d.CasTipoVerificaGeo(m_ddi_icas) <> Comportamento.AStato) Then
+                             stscr, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+    If (m_d.CasTipoVerificaGeo(m_ddi_icas) <> Comportamento.Nessuno) Then
       stb.Length = 0
       If (m_ddi_cech) Then
         stb.AppendFormat("H app. = {0}", ind.UMConvenzioni.TestoNumero(SolHApp, UMisConvenzioni.Tipologia.Forze, opzt.OpzioniNumero))
@@ -355,7 +355,7 @@ Partial Public NotInheritable Class ModIperFond
         dis.Stili.AttivaStileTesto(m_ste_ven)
       End If
       dis.AggiungiCasellaTesto(pt.Vertice(0).Traslato(0.5 * cax, 0), 0.5 * cax, 0.33 * cay, _
-                               stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                               stb.ToString, 0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
 
     Else
       dis.Stili.AttivaStileTesto(m_ste_rte)
@@ -363,7 +363,7 @@ Partial Public NotInheritable Class ModIperFond
                                "Verifica" & Environment.NewLine & _
                                "a scorrimento" & Environment.NewLine & _
                                "non prevista", _
-                               0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.ColonnaMax, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
+                               0, G2d.Allineamento.CentroSinistra, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.02 * bope), String.Empty, Drawing.Color.Black)
     End If
   End Sub
 

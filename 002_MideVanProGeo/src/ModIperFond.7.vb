@@ -58,7 +58,7 @@ Partial Public NotInheritable Class ModIperFond
         cel.StileCrea()
         cel.Stile.SfoColore = Color.LightGray
         cel.Inserisci("R", New RelStileTes(False, True))
-        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         ' In the summary the headers carry no unit symbol.
         If Not riass Then
             cel.Inserisci(" ")
@@ -68,7 +68,7 @@ Partial Public NotInheritable Class ModIperFond
         cel.StileCrea()
         cel.Stile.SfoColore = Color.LightGray
         cel.Inserisci("E", New RelStileTes(False, True))
-        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         If Not riass Then
             cel.Inserisci(" ")
             cel.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, otes.OpzioniSimbolo)
@@ -84,7 +84,7 @@ Partial Public NotInheritable Class ModIperFond
             cel.StileCrea()
             cel.Stile.SfoColore = Color.LightGray
             cel.Inserisci("R", New RelStileTes(False, True))
-            cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+            cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             If Not riass Then
                 cel.Inserisci(" ")
                 cel.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, otes.OpzioniSimbolo)
@@ -93,7 +93,7 @@ Partial Public NotInheritable Class ModIperFond
             cel.StileCrea()
             cel.Stile.SfoColore = Color.LightGray
             cel.Inserisci("E", New RelStileTes(False, True))
-            cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+            cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             If Not riass Then
                 cel.Inserisci(" ")
                 cel.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, otes.OpzioniSimbolo)
@@ -246,7 +246,7 @@ Partial Public NotInheritable Class ModIperFond
         cel.StileCrea()
         cel.Stile.SfoColore = Color.LightGray
         cel.Inserisci("R", New RelStileTes(False, True))
-        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         If Not riass Then
             cel.Inserisci(" ")
             cel.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, otes.OpzioniSimbolo)
@@ -255,7 +255,7 @@ Partial Public NotInheritable Class ModIperFond
         cel.StileCrea()
         cel.Stile.SfoColore = Color.LightGray
         cel.Inserisci("E", New RelStileTes(False, True))
-        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         If Not riass Then
             cel.Inserisci(" ")
             cel.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, otes.OpzioniSimbolo)

@@ -5,7 +5,7 @@ Imports MideVan.Norme
 Imports MideVan.Geotecnica
 Imports MideVan.Base
 Imports Gt = MideVan.Geotecnica
-Imports IS2D = MideVan.Base.G2d
+Imports IS2D = MideVan.G2d
 Imports IS3D = MideVan.Base.G3d
 
 Partial Public NotInheritable Class ModIperFond
@@ -21,20 +21,20 @@ Partial Public NotInheritable Class ModIperFond
             Case IS2D.Forma.Rettangolare
                 ' Side faces of the footing: x1/y1 and x2/y2 pair the two faces used for each
                 ' overturning axis below.
-                Dim x1 As IS3D.G3dFacciaRett = m_d.Fondazione.RetPareteYNeg()
-                Dim y1 As IS3D.G3dFacciaRett = m_d.Fondazione.RetPareteYPos()
-                Dim x2 As IS3D.G3dFacciaRett = m_d.Fondazione.RetPareteXNeg()
-                Dim y2 As IS3D.G3dFacciaRett = m_d.Fondazione.RetPareteXPos()
+                Dim x1 As G3dFacciaRett = m_d.Fondazione.RetPareteYNeg()
+                Dim y1 As G3dFacciaRett = m_d.Fondazione.RetPareteYPos()
+                Dim x2 As G3dFacciaRett = m_d.Fondazione.RetPareteXNeg()
+                Dim y2 As G3dFacciaRett = m_d.Fondazione.RetPareteXPos()
                 ' Midpoint of the YNeg edge of each side face; these points are passed as the
                 ' edge pair to EquilibrioRibaltamento for each axis.
                 Dim x1fon As G3dPunto = x1.PuntoMedioLatoYNeg()
                 Dim y1fon As G3dPunto = y1.PuntoMedioLatoYNeg()
                 Dim x2fon As G3dPunto = x2.PuntoMedioLatoYNeg()
                 Dim y2fon As G3dPunto = y2.PuntoMedioLatoYNeg()
-                Dim x1sot As IS3D.G3dFacciaRett = Nothing
-                Dim y1sot As IS3D.G3dFacciaRett = Nothing
-                Dim x2sot As IS3D.G3dFacciaRett = Nothing
-                Dim y2sot As IS3D.G3dFacciaRett = Nothing
+                Dim x1sot As G3dFacciaRett = Nothing
+                Dim y1sot As G3dFacciaRett = Nothing
+                Dim x2sot As G3dFacciaRett = Nothing
+                Dim y2sot As G3dFacciaRett = Nothing
                 ' Zero placeholders; these points are read only when SottofondoAttivo is true,
                 ' where they are replaced first.
                 Dim x1sot1 As G3dPunto = G3dPunto.Zero
@@ -57,7 +57,7 @@ Partial Public NotInheritable Class ModIperFond
                 Dim cas As Integer
                 For cas = 0 To m_d.CasNumero - 1
                     ' ********************* EQUILIBRIO *****************************
-                    Dim sest As GeoVerifiche.SdcSestettoSol = Nothing
+                    Dim sest As SdcSestettoSol = Nothing
                     Dim feq As Geo.FsEquIdr = Nothing
                     ' feq stays Nothing when the case does not use its own factors, and is
                     ' passed to EquilibrioRibaltamento as such.
@@ -139,7 +139,7 @@ Partial Public NotInheritable Class ModIperFond
                 Dim cas As Integer
                 For cas = 0 To m_d.CasNumero - 1
                     ' ********************* EQUILIBRIO *****************************
-                    Dim sest As GeoVerifiche.SdcSestettoSol = Nothing
+                    Dim sest As SdcSestettoSol = Nothing
                     Dim feq As Geo.FsEquIdr = Nothing
                     If m_d(cas).UsaFsEquIdr Then feq = m_d(cas).FsEquIdr
                     ' *** RIBALTAMENTO ***

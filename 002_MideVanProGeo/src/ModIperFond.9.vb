@@ -67,7 +67,7 @@ Partial Public NotInheritable Class ModIperFond
                       ind.PixelImmagini)
       ' The same maximum is passed as both width and height, so the image fits a square of that
       ' many centimetres.
-      Dim imgRel As New RelEImmagine(fileImg, RelImmagine.RelImgFormato.Jpeg, RelStileImm.RelDimImmagine.CmLarghezzaAltezza, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+      Dim imgRel As New RelEImmagine(fileImg, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
       imgRel.DidInserisci("Rappresentazione della fondazione.")
     End If
     '
@@ -209,17 +209,17 @@ Partial Public NotInheritable Class ModIperFond
         RelTabCellaIndex.Inserisci(String.Format("a {0}-{1}", isol + 1, m_d.CasSolNumero(isol)))
       End If
       RelTabCellaIndex = New RelTabCella(RelTabRigaIndex)
-      ' The "Ver. dren." column reads the TerrenoNonCoesivo flag and "Ver. non dren." reads
-      ' TerrenoCoesivo. The order of these two cells must follow the header order.
-      If (m_d.CasTipoVerificaGeo(isol) And RelModVerifGeo.TerrenoNonCoesivo) =
-         RelModVerifGeo.TerrenoNonCoesivo Then
+      ' The "Ver. dren." column reads the Drenato flag and "Ver. non dren." reads
+      ' NonDrenato. The order of these two cells must follow the header order.
+      If (m_d.CasTipoVerificaGeo(isol) And Geo.Comportamento.Drenato) =
+         Geo.Comportamento.Drenato Then
         RelTabCellaIndex.Inserisci("Si")
       Else
         RelTabCellaIndex.Inserisci("No")
       End If
       RelTabCellaIndex = New RelTabCella(RelTabRigaIndex)
-      If (m_d.CasTipoVerificaGeo(isol) And RelModVerifGeo.TerrenoCoesivo) =
-         RelModVerifGeo.TerrenoCoesivo Then
+      If (m_d.CasTipoVerificaGeo(isol) And Geo.Comportamento.NonDrenato) =
+         Geo.Comportamento.NonDrenato Then
         RelTabCellaIndex.Inserisci("Si")
       Else
         RelTabCellaIndex.Inserisci("No")
@@ -603,7 +603,7 @@ Partial Public NotInheritable Class ModIperFond
           Next
           'Crea la descrizione delle verifiche
           'Imposta la relazione in modo che i titoli siano inseriti ad un livello superiore
-          Dim rel2 As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.LivelloSuperiore, 1)
+          Dim rel2 As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.Modifica, 1)
           'Imposta come relazione quella corrente di GeoFondRett
           optRel.Relazione = rel2
           GeoFondSup.RelazioneVerificheDrenate(fond, Sondaggio, casONoDren, optCalc,
@@ -622,7 +622,7 @@ Partial Public NotInheritable Class ModIperFond
           Next
           'Crea la descrizione delle verifiche
           'Imposta la relazione in modo che i titoli siano inseriti ad un livello superiore
-          Dim rel2 As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.LivelloSuperiore, 1)
+          Dim rel2 As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.Modifica, 1)
           'Imposta come relazione quella corrente di GeoFondCirc
           optRel.Relazione = rel2
           GeoFondSup.RelazioneVerificheDrenate(fond, Sondaggio, casONoDren, optCalc,
@@ -647,7 +647,7 @@ Partial Public NotInheritable Class ModIperFond
           Next
           'Crea la descrizione delle verifiche
           'Imposta la relazione in modo che i titoli siano inseriti ad un livello superiore
-          Dim rel2 As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.LivelloSuperiore, 1)
+          Dim rel2 As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.Modifica, 1)
           'Imposta come relazione quella corrente di GeoFondRett
           optRel.Relazione = rel2
           GeoFondSup.RelazioneVerificheNonDrenate(fond, Sondaggio, casODren,
@@ -664,7 +664,7 @@ Partial Public NotInheritable Class ModIperFond
           Next
           'Crea la descrizione delle verifiche
           'Imposta la relazione in modo che i titoli siano inseriti ad un livello superiore
-          Dim rel2 As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.LivelloSuperiore, 1)
+          Dim rel2 As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.Modifica, 1)
           'Imposta come relazione quella corrente di GeoFondCirc
           optRel.Relazione = rel2
           GeoFondSup.RelazioneVerificheNonDrenate(fond, Sondaggio, casODren,

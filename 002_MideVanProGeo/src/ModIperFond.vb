@@ -1,7 +1,7 @@
 Imports MideVan.Omnia.AppoggioRstr
 
 Imports Ax = MideVan.Base.APPLib
-Imports Col = MideVan.Base.APPColor
+Imports Col = MideVan.Col
 Imports Txt = MideVan.Base.Testi
 Imports Mat = MideVan.Base.APPMath
 Imports Ut = MideVan.Base.Utility
@@ -13,12 +13,12 @@ Imports Wnd = MideVan.Base.APPWnd
 Imports Dlg = MideVan.Base.APPDialog
 Imports Msg = MideVan.Base.APPMsg
 Imports Md = MideVan.Model
-Imports Geo = MideVan.Base.GEOLib
-Imports G2d = MideVan.Base.G2dLib
+Imports Geo = MideVan.Geo
+Imports G2d = MideVan.G2d
 Imports G3d = MideVan.Base.G3dLib
-Imports Cad = MideVan.Base.CadLib
+Imports Cad = MideVan.Cad
 Imports Norme = MideVan.Norme.Norme
-Imports Geot = MideVan.Geotecnica.Geot
+Imports Geot = MideVan
 Imports Prg = MideVan.Base.AppPgr
 Imports Prn = MideVan.Base.AppPrn
 Imports Str = MideVan.Base.Structure
@@ -178,7 +178,7 @@ Partial Public NotInheritable Class ModIperFond
       ProponiVerificheGeo = False
       '
     ElseIf (Not m_d.CasSismaAttivo(icas) AndAlso _
-            m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno.Categoria = Geot.GeoClasseTerreno.SUCategoria.Coesivo) Then
+            m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno.Categoria = Geot.GeoClasseTerreno.SUCategoria.TerraAGranaFine) Then
       '
       m_d.CasTipoVerificaGeo(icas) = Geo.Comportamento.NonDrenato
       ' Ribaltamento always applies. Sollevamento is added only when a water table is found at the
@@ -436,21 +436,21 @@ Partial Public NotInheritable Class ModIperFond
     '
     stt_str = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisStrSpeTra, False)
     With stt_str
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = False
     End With
     m_stt_str = stt_str.Indice
     '
     stt_fon = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisFonSpeTra, False)
     With stt_fon
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = False
     End With
     m_stt_foc = stt_fon.Indice
     '
     stt_fot = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisFonSpeTra, False)
     With stt_fot
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = False
       With .Tratto
         ' The dash pattern is 5 line widths on and 3 off. With lrif = 1.25 and width 0.02 this
@@ -462,7 +462,7 @@ Partial Public NotInheritable Class ModIperFond
     '
     stt_aca = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisAcaSpeTra, False)
     With stt_aca
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = False
       With .Tratto
         .Tratteggio = New Single() {m_ddi_lrif * 5 * m_o.DisAcaSpeTra, 3 * m_ddi_lrif * m_o.DisAcaSpeTra}
@@ -472,7 +472,7 @@ Partial Public NotInheritable Class ModIperFond
     '
     stt_quo = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisSpeTraQuo, False)
     With stt_quo
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = False
     End With
     m_stt_quo = stt_quo.Indice
@@ -481,9 +481,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_fon = dis.Stili.AggiungiStileRetino(False)
     With sre_fon
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgGradLin
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
       ' The foundation gradient runs at 45 degrees from alpha 200 down to 120, so the soil hatch
       ' shows through the lighter end.
       .Riempimento.GradLinColore0 = Col.AssegnaAlpha(m_o.DisFonGrad0, 200)
@@ -496,9 +496,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_sot = dis.Stili.AggiungiStileRetino(False)
     With sre_sot
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
       .Riempimento.Colore = m_o.DisSotCol
     End With
     m_sre_sot = sre_sot.Indice
@@ -507,22 +507,22 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_aca = dis.Stili.AggiungiStileRetino(False)
     With sre_aca
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgMotivo
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
       ' Alpha 180 keeps the steel pattern partly transparent over the foundation fill.
       .Riempimento.MotivoColore = Col.AssegnaAlpha(m_o.DisAcaCol, 180)
-      .Riempimento.MotivoStile = CadDatiTinta.StileMotivo.smMotivo02
+      .Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleAvanti
     End With
     m_sre_aca = sre_aca.Indice
     '
     sre_cro = dis.Stili.AggiungiStileRetino(False)
     With sre_cro
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgMotivo
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
       .Riempimento.MotivoColore = Col.AssegnaAlpha(m_o.DisCroCol, 180)
-      .Riempimento.MotivoStile = CadDatiTinta.StileMotivo.smMotivo05
+      .Riempimento.MotivoStile = CadDatiTinta.StileMotivo.CroceDiagonale
     End With
     m_sre_cro = sre_cro.Indice
     '
@@ -530,9 +530,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_te0 = dis.Stili.AggiungiStileRetino(False)
     With sre_te0
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgPiastrella
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
       .Riempimento.Colore = m_o.DisTerCol0
       .Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivo
       ' The tile scale follows the total stratigraphy height, so the texture keeps the same
@@ -545,9 +545,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_te00 = dis.Stili.AggiungiStileRetino(False)
     With sre_te00
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgPiastrella
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
       .Riempimento.Colore = m_o.DisTerCol0
       .Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoGhiaia
       ' Gravel uses half the granular scale. Cohesive soils use 0.0002, and clay uses 0.000075.
@@ -558,9 +558,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_te01 = dis.Stili.AggiungiStileRetino(False)
     With sre_te01
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgPiastrella
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
       .Riempimento.Colore = m_o.DisTerCol0
       .Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoSabbia
       .Riempimento.PiastrellaScala = 0.0001 * (m_d.Stratigrafia.StrZMax() - _
@@ -572,9 +572,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_te1 = dis.Stili.AggiungiStileRetino(False)
     With sre_te1
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgPiastrella
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
       .Riempimento.Colore = m_o.DisTerCol1
       .Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivo
       .Riempimento.PiastrellaScala = 0.0002 * (m_d.Stratigrafia.StrZMax() - _
@@ -584,9 +584,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_te10 = dis.Stili.AggiungiStileRetino(False)
     With sre_te10
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgPiastrella
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
       .Riempimento.Colore = m_o.DisTerCol1
       .Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoLimo
       .Riempimento.PiastrellaScala = 0.0002 * (m_d.Stratigrafia.StrZMax() - _
@@ -596,9 +596,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_te11 = dis.Stili.AggiungiStileRetino(False)
     With sre_te11
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgPiastrella
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
       .Riempimento.Colore = m_o.DisTerCol1
       .Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoArgilla
       .Riempimento.PiastrellaScala = 0.000075 * (m_d.Stratigrafia.StrZMax() - _
@@ -610,9 +610,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_te2 = dis.Stili.AggiungiStileRetino(False)
     With sre_te2
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgPiastrella
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
       .Riempimento.Colore = m_o.DisTerCol2
       .Riempimento.Piastrella = AppImmaginiStandard.RetinoRoccia
       .Riempimento.PiastrellaScala = 0.0001 * (m_d.Stratigrafia.StrZMax() - _
@@ -624,9 +624,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_te3 = dis.Stili.AggiungiStileRetino(False)
     With sre_te3
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgPiastrella
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
       .Riempimento.Colore = m_o.DisTerCol3
       .Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoOrganico
       .Riempimento.PiastrellaScala = 0.0001 * (m_d.Stratigrafia.StrZMax() - _
@@ -638,9 +638,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_fal = dis.Stili.AggiungiStileRetino(False)
     With sre_fal
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgGradLin
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
       .Riempimento.GradLinColore0 = Col.AssegnaAlpha(m_o.DisFalGrad0, 120)
       .Riempimento.GradLinColore1 = Col.AssegnaAlpha(m_o.DisFalGrad1, 80)
       ' The water table gradient is vertical (90 degrees) and more transparent (alpha 120 to 80)
@@ -653,9 +653,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     sre_qse = dis.Stili.AggiungiStileRetino(False)
     With sre_qse
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = True
-      .Riempimento.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
       ' Secondary dimension fill uses a fixed colour, not an option.
       .Riempimento.Colore = Color.LemonChiffon
     End With
@@ -665,7 +665,7 @@ Partial Public NotInheritable Class ModIperFond
     '
     squ_qpr = dis.Stili.AggiungiStileQuota(m_ddi_lrif * m_o.DisAltTesQuoPri, "Arial", False)
     With squ_qpr
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .AdattaTesto = True
       .DisegnaSoloTesto = False
       ' Arrow heads are a quarter of the text height and extension lines at most 2.5 text heights.
@@ -681,7 +681,7 @@ Partial Public NotInheritable Class ModIperFond
     '
     squ_qse = dis.Stili.AggiungiStileQuota(m_ddi_lrif * m_o.DisAltTesQuoSec, "Arial", False)
     With squ_qse
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .AdattaTesto = True
       ' Secondary dimensions draw only their text, with no lines or arrows, unlike the primary
       ' ones.
@@ -698,15 +698,15 @@ Partial Public NotInheritable Class ModIperFond
     '
     sve_sol = dis.Stili.AggiungiStileVettore(m_ddi_lrif * m_o.DisAltTesSol, "Arial", False)
     With sve_sol
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimentoTesto = True
-      .RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoTesto.Colore = Color.Black
       .UsaSfondoTesto = True
-      .RiempimentoSfondoTesto.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoSfondoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoSfondoTesto.Colore = Color.LemonChiffon
       .UsaBordoTesto = True
-      .RiempimentoBordoTesto.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoBordoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoBordoTesto.Colore = Color.Black
       ' The arrow head is half the text height, and the text sits one tenth of the text height
       ' from the shaft.
@@ -726,7 +726,7 @@ Partial Public NotInheritable Class ModIperFond
     '
     stt_sol = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisSpeTraSol, False)
     With stt_sol
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaRiempimento = False
     End With
     m_stt_sol = stt_sol.Indice
@@ -735,12 +735,12 @@ Partial Public NotInheritable Class ModIperFond
     '
     ste_qse = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesQuoSec, "Arial", False)
     With ste_qse
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaSfondo = True
-      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoSfondo.Colore = m_o.DisTesQuoCol
       .UsaBordo = True
-      .RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoBordo.Colore = Color.Black
     End With
     m_ste_qse = ste_qse.Indice
@@ -749,12 +749,12 @@ Partial Public NotInheritable Class ModIperFond
     '
     ste_sol = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesSol, "Arial", False)
     With ste_sol
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaSfondo = True
-      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoSfondo.Colore = m_o.DisTesSolCol
       .UsaBordo = True
-      .RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoBordo.Colore = Color.Black
     End With
     m_ste_sol = ste_sol.Indice
@@ -763,15 +763,15 @@ Partial Public NotInheritable Class ModIperFond
     '
     ste_rti = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
     With ste_rti
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaSfondo = True
       ' The results title uses a vertical gradient from the option colour to white.
-      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.rgGradLin
+      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
       .RiempimentoSfondo.GradLinColore0 = m_o.DisTitRisCol
       .RiempimentoSfondo.GradLinColore1 = Color.White
       .RiempimentoSfondo.GradLinAngolo = 90
       .UsaBordo = True
-      .RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoBordo.Colore = Color.Black
     End With
     m_ste_rti = ste_rti.Indice
@@ -780,12 +780,12 @@ Partial Public NotInheritable Class ModIperFond
     '
     ste_rte = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
     With ste_rte
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaSfondo = True
-      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoSfondo.Colore = m_o.DisTesRisCol
       .UsaBordo = True
-      .RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoBordo.Colore = Color.Black
     End With
     m_ste_rte = ste_rte.Indice
@@ -794,9 +794,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     ste_ves = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
     With ste_ves
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaSfondo = False
-      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoSfondo.Colore = Col.AssegnaAlpha(Color.LightGreen, 175)
       .UsaBordo = True
       .UsaSfondo = True
@@ -807,9 +807,9 @@ Partial Public NotInheritable Class ModIperFond
     '
     ste_ven = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
     With ste_ven
-      .DimensioniStile = Cad.DimensioniStile.N1_Dimensioni
+      .DimensioniStile = Cad.DimensioniStile.DimensioniReali
       .UsaSfondo = False
-      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.rgSemplice
+      .RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
       .RiempimentoSfondo.Colore = Col.AssegnaAlpha(Color.Red, 175)
       .UsaBordo = True
       .UsaSfondo = True

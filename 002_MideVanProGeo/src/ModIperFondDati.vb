@@ -101,11 +101,11 @@ Public NotInheritable Class ModIperFondDati
         m_fon.Forma = Geo.G2d.Forma.Ret
         ' The constructor sets a default model: an 80-high 250 x 250 rectangle centred at the
         ' origin, sand over gravel, one active water table and one case with one load row.
-        m_fon.Centro = New Geo.G3dPunto(0, 0, 0)
+        m_fon.Centro = New G3dPunto(0, 0, 0)
         m_fon.Altezza = 80
         m_fon.RetLatoX = 250
         m_fon.RetLatoY = 250
-        m_fon.RetAsseRotazione = Geo.G2d.AsseCartesiano.X
+        m_fon.RetAsseRotazione = G3d.AsseCartesiano.AsseX
         m_fon.RetAngoloRotazione = 0
         m_fon.SottofondoAltezza = 10
         m_fon.SottofondoFuoriuscita = 10
@@ -121,7 +121,7 @@ Public NotInheritable Class ModIperFondDati
         ' sabbia
         With m_str.Strato(0).Terra
 
-            .Tipo = TipoTerreno.Incoerente
+            .Tipo = TipoTerreno.Terreno
             .ClasseTerreno = GeoClasseTerreno.ClasseSabbiaMedia
             .Nome = "Sabbia"
             ' Gd 0.0019 is not above Gt 0.002, as EseguiControllo requires.
@@ -146,7 +146,7 @@ Public NotInheritable Class ModIperFondDati
         ' ghiaia
         With m_str.Strato(1).Terra
 
-            .Tipo = TipoTerreno.Incoerente
+            .Tipo = TipoTerreno.Terreno
             .ClasseTerreno = GeoClasseTerreno.ClasseGhiaiaMedia
             .Nome = "Ghiaia"
             .Gd = 0.0021
@@ -328,11 +328,11 @@ Public NotInheritable Class ModIperFondDati
         End Set
     End Property
 
-    Public Property FonRetAsseRotazione() As Geo.G2d.AsseCartesiano
+    Public Property FonRetAsseRotazione() As G3d.AsseCartesiano
         Get
             Return m_fon.RetAsseRotazione
         End Get
-        Set(ByVal value As Geo.G2d.AsseCartesiano)
+        Set(ByVal value As G3d.AsseCartesiano)
             If value <> m_fon.RetAsseRotazione Then
                 m_fon.RetAsseRotazione = value
                 SegnalaModifica()
@@ -2612,34 +2612,34 @@ Public NotInheritable Class ModIperFondDati
 
         If m_fon.Forma <> G2d.Forma.Ret AndAlso m_fon.Forma <> G2d.Forma.Cer Then
             ' The checks below handle only Ret and Cer, so any other shape is a blocking error.
-            aee.Errore("La fondazione ha forma non prevista.", Err.LivelloErrore.Bloccante)
+            aee.Errore("La fondazione ha forma non prevista.", Err.LivelloErrore.Critico)
         End If
         If m_fon.Forma = G2d.Forma.Cer Then
             ' Zero is rejected as well as negative values. The same applies to the sides, height
             ' and unit weights below.
             If m_fon.CerDiametro <= 0 Then
-                aee.Errore("La fondazione ha diametro nullo.", Err.LivelloErrore.Bloccante)
+                aee.Errore("La fondazione ha diametro nullo.", Err.LivelloErrore.Critico)
             End If
         ElseIf m_fon.Forma = G2d.Forma.Ret Then
             If m_fon.RetLatoX <= 0 Then
-                aee.Errore("La fondazione ha lato lungo X nullo.", Err.LivelloErrore.Bloccante)
+                aee.Errore("La fondazione ha lato lungo X nullo.", Err.LivelloErrore.Critico)
             End If
             If m_fon.RetLatoY <= 0 Then
-                aee.Errore("La fondazione ha lato lungo Y nullo.", Err.LivelloErrore.Bloccante)
+                aee.Errore("La fondazione ha lato lungo Y nullo.", Err.LivelloErrore.Critico)
             End If
             ' This is an open interval: exactly -80 or 80 is rejected, while 79.9 passes.
             If m_fon.RetAngoloRotazione <= -80 OrElse m_fon.RetAngoloRotazione >= 80 Then
-                aee.Errore("La fondazione ha rotazione eccessiva.", Err.LivelloErrore.Bloccante)
+                aee.Errore("La fondazione ha rotazione eccessiva.", Err.LivelloErrore.Critico)
             End If
         End If
         If m_fon.Altezza <= 0 Then
-            aee.Errore("La fondazione ha altezza nulla.", Err.LivelloErrore.Bloccante)
+            aee.Errore("La fondazione ha altezza nulla.", Err.LivelloErrore.Critico)
         End If
         If m_fon.PesoDiVolumeFondazione <= 0 Then
-            aee.Errore("La fondazione ha peso di volume nullo.", Err.LivelloErrore.Bloccante)
+            aee.Errore("La fondazione ha peso di volume nullo.", Err.LivelloErrore.Critico)
         End If
         If m_fon.PesoDiVolumeSottofondo <= 0 Then
-            aee.Errore("Il sottofondo ha peso di volume nullo.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Il sottofondo ha peso di volume nullo.", Err.LivelloErrore.Critico)
         End If
 
         ' stratigrafia
@@ -2648,43 +2648,43 @@ Public NotInheritable Class ModIperFondDati
 
         ' This runs after m_str.Controlla. With zero layers the loop below does nothing.
         If m_str.StrNumero <= 0 Then
-            aee.Errore("Non è definita una stratigrafia.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Non è definita una stratigrafia.", Err.LivelloErrore.Critico)
         End If
 
         For k = 0 To m_str.StrNumero - 1
             ' The name must be non-empty. A name made only of spaces passes.
             If m_str.Strato(k).Terra.Nome.Length <= 0 Then
-                aee.Errore(String.Format("Lo strato {0} non ha nome.", k + 1), Err.LivelloErrore.Bloccante)
+                aee.Errore(String.Format("Lo strato {0} non ha nome.", k + 1), Err.LivelloErrore.Critico)
             End If
             ' Bounds are inclusive: 0 and 1 000 000 both pass, and the same holds for Su below.
             If m_str.Strato(k).Terra.Coe(0) < 0# Or m_str.Strato(k).Terra.Coe(0) > 1000000.0# Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Coesione efficace dello strato {0} non valida.", k + 1), m_str.Strato(k).Terra.Coe(0), 0.0#, 1000000.0#, UMisGrandezza.Pressione, Err.LivelloErrore.Bloccante)
+                aee.ErroreNumeroOltreLimiti(String.Format("Coesione efficace dello strato {0} non valida.", k + 1), m_str.Strato(k).Terra.Coe(0), 0.0#, 1000000.0#, UMisGrandezza.Pressione, Err.LivelloErrore.Critico)
             End If
             ' 90 itself is rejected, even though 90 is the upper limit reported in the message.
             If m_str.Strato(k).Terra.Fi(0) < 0# Or m_str.Strato(k).Terra.Fi(0) >= 90.0# Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Angolo di attrito dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.Fi(0), 0.0#, 90.0#, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Bloccante)
+                aee.ErroreNumeroOltreLimiti(String.Format("Angolo di attrito dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.Fi(0), 0.0#, 90.0#, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Critico)
             End If
             If m_str.Strato(k).Terra.Su(0) < 0# Or m_str.Strato(k).Terra.Su(0) > 1000000.0# Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Resistenza al taglio non drenata dello strato {0} non valida.", k + 1), m_str.Strato(k).Terra.Su(0), 0.0#, 1000000.0#, UMisGrandezza.Pressione, Err.LivelloErrore.Bloccante)
+                aee.ErroreNumeroOltreLimiti(String.Format("Resistenza al taglio non drenata dello strato {0} non valida.", k + 1), m_str.Strato(k).Terra.Su(0), 0.0#, 1000000.0#, UMisGrandezza.Pressione, Err.LivelloErrore.Critico)
             End If
             ' The dry unit weight must be positive and not above the saturated one. The reported
             ' upper limit is the layer's own Gt. The defaults, 0.0019 and 0.002, pass.
             If m_str.Strato(k).Terra.Gd <= 0 Or m_str.Strato(k).Terra.Gd > m_str.Strato(k).Terra.Gt Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume secco dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.Gd, 0.0#, m_str.Strato(k).Terra.Gt, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Bloccante)
+                aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume secco dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.Gd, 0.0#, m_str.Strato(k).Terra.Gt, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
             End If
             If m_str.Strato(k).Terra.Gt <= 0 Or m_str.Strato(k).Terra.Gt > 100.0# Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume saturo dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.Gt, 0.0#, 100.0#, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Bloccante)
+                aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume saturo dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.Gt, 0.0#, 100.0#, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
             End If
             ' OCR must lie between 1 and 100. The default of 1 is the lower limit.
             If m_str.Strato(k).Terra.OCR < 1.0# Or m_str.Strato(k).Terra.OCR > 100.0# Then
-                aee.ErroreNumeroOltreLimiti(String.Format("OCR dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.OCR, 1.0#, 100.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Bloccante)
+                aee.ErroreNumeroOltreLimiti(String.Format("OCR dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.OCR, 1.0#, 100.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
             End If
             If m_str.Strato(k).Terra.ModG1 < 0# Or m_str.Strato(k).Terra.ModG1 > 10000000.0# Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Modulo di taglio in condizioni drenate dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.ModG1, 0.0#, 10000000.0#, UMisGrandezza.Pressione, Err.LivelloErrore.Bloccante)
+                aee.ErroreNumeroOltreLimiti(String.Format("Modulo di taglio in condizioni drenate dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.ModG1, 0.0#, 10000000.0#, UMisGrandezza.Pressione, Err.LivelloErrore.Critico)
             End If
             ' RQD is a fraction from 0 to 1, so 75% must be entered as 0.75.
             If m_str.Strato(k).Terra.RQD < 0.0# Or m_str.Strato(k).Terra.RQD > 1.0# Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Indice RQD (Rock Quality Designation) dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.RQD, 0.0#, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Bloccante)
+                aee.ErroreNumeroOltreLimiti(String.Format("Indice RQD (Rock Quality Designation) dello strato {0} non valido.", k + 1), m_str.Strato(k).Terra.RQD, 0.0#, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
             End If
         Next
 
@@ -2694,7 +2694,7 @@ Public NotInheritable Class ModIperFondDati
             ' Inactive water tables are skipped, so their Gw may hold any value.
             If Not m_str.Falda(f).Attiva Then Continue For
             If m_str.Falda(f).Fluido.Gw < 0 Or m_str.Falda(f).Fluido.Gw > 100.0# Then
-                aee.ErroreNumeroOltreLimiti("Peso di volume della falda non valido.", m_str.Falda(f).Fluido.Gw, 0.0#, 100.0#, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Bloccante)
+                aee.ErroreNumeroOltreLimiti("Peso di volume della falda non valido.", m_str.Falda(f).Fluido.Gw, 0.0#, 100.0#, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
             End If
         Next
 
@@ -2704,10 +2704,10 @@ Public NotInheritable Class ModIperFondDati
             ' A negative Kh is blocking. It can arise from a negative cx or cy in the SismaKh
             ' methods.
             If m_cas(i).SismaKhX < 0 Then
-                aee.ErroreNumeroOltreLimiteInf("Coefficiente sismico orizzontale lungo X negativo.", m_cas(i).SismaKhX, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Bloccante)
+                aee.ErroreNumeroOltreLimiteInf("Coefficiente sismico orizzontale lungo X negativo.", m_cas(i).SismaKhX, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
             End If
             If m_cas(i).SismaKhY < 0 Then
-                aee.ErroreNumeroOltreLimiteInf("Coefficiente sismico orizzontale lungo Y negativo.", m_cas(i).SismaKhY, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Bloccante)
+                aee.ErroreNumeroOltreLimiteInf("Coefficiente sismico orizzontale lungo Y negativo.", m_cas(i).SismaKhY, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
             End If
             ' Checks of the resistance and soil factors are delegated. FsAzioni and FsEquIdr are
             ' not checked here.
@@ -2720,42 +2720,42 @@ Public NotInheritable Class ModIperFondDati
         If m_ipc_angx <= -90 OrElse m_ipc_angx >= 90 Then
             ' The X and Y angles use the same message, so the message does not say which angle is
             ' out of range.
-            aee.Errore("Capacità portante: inclinazione del piano campagna maggiore o uguale a 90 [°].", Err.LivelloErrore.Bloccante)
+            aee.Errore("Capacità portante: inclinazione del piano campagna maggiore o uguale a 90 [°].", Err.LivelloErrore.Critico)
         End If
 
         If m_ipc_angy <= -90 OrElse m_ipc_angy >= 90 Then
-            aee.Errore("Capacità portante: inclinazione del piano campagna maggiore o uguale a 90 [°].", Err.LivelloErrore.Bloccante)
+            aee.Errore("Capacità portante: inclinazione del piano campagna maggiore o uguale a 90 [°].", Err.LivelloErrore.Critico)
         End If
 
         ' opzioni scorrimento
 
         If m_scbadf < 0 Then
-            aee.Errore("Scorrimento: rapporto tra angolo attrito fondazione terreno e angolo attrito terreno negativo.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Scorrimento: rapporto tra angolo attrito fondazione terreno e angolo attrito terreno negativo.", Err.LivelloErrore.Critico)
         End If
 
         If m_scbaac < 0 Then
-            aee.Errore("Scorrimento: rapporto tra aderenza fondazione terreno e coesione efficace terreno negativo.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Scorrimento: rapporto tra aderenza fondazione terreno e coesione efficace terreno negativo.", Err.LivelloErrore.Critico)
         End If
 
         If m_scbaas < 0 Then
-            aee.Errore("Scorrimento: rapporto tra aderenza fondazione terreno e resistenza al taglio non drenata terreno negativo.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Scorrimento: rapporto tra aderenza fondazione terreno e resistenza al taglio non drenata terreno negativo.", Err.LivelloErrore.Critico)
         End If
 
         ' The bounds 0 and 1 correspond to the 0% and 100% in the message.
         If m_sckap < 0 OrElse m_sckap > 1.0 Then
-            aee.Errore("Scorrimento: percentuale di spinta attiva attivata non compresa tra 0% e 100%.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Scorrimento: percentuale di spinta attiva attivata non compresa tra 0% e 100%.", Err.LivelloErrore.Critico)
         End If
 
         If m_sckadf < 0 OrElse m_sckadf > 1.0 Then
-            aee.Errore("Scorrimento: rapporto tra angolo di attrito fondazione terreno e angolo di resistenza al taglio del terreno non adatto.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Scorrimento: rapporto tra angolo di attrito fondazione terreno e angolo di resistenza al taglio del terreno non adatto.", Err.LivelloErrore.Critico)
         End If
 
         If m_sckpp < 0 OrElse m_sckpp > 1.0 Then
-            aee.Errore("Scorrimento: percentuale di spinta passiva attivata non compresa tra 0% e 100%.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Scorrimento: percentuale di spinta passiva attivata non compresa tra 0% e 100%.", Err.LivelloErrore.Critico)
         End If
 
         If m_sckpdf < 0 OrElse m_sckpdf > 1.0 Then
-            aee.Errore("Scorrimento: rapporto tra angolo di attrito fondazione terreno e angolo di resistenza al taglio del terreno non adatto.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Scorrimento: rapporto tra angolo di attrito fondazione terreno e angolo di resistenza al taglio del terreno non adatto.", Err.LivelloErrore.Critico)
         End If
 
     End Sub

@@ -440,9 +440,9 @@ Public NotInheritable Class ModIperFondOpzioni
     ' Each check requires the highest index of that type to reach the one this class uses:
     ' Double 9, Color 14 and Boolean 0. A Boolean IndiceMax below 0 means the tree has no
     ' Boolean at all.
-    If prm.IndiceMax(PrmParametro.TipoParametro.Double) < 9 Then aee.Errore("Numero di parametri ""Double"" insufficiente.")
-    If prm.IndiceMax(PrmParametro.TipoParametro.Color) < 14 Then aee.Errore("Numero di parametri ""Color"" insufficiente.")
-    If prm.IndiceMax(PrmParametro.TipoParametro.Boolean) < 0 Then aee.Errore("Numero di parametri ""Boolean"" insufficiente.")
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 9 Then aee.Errore("Numero di parametri ""Double"" insufficiente.")
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 14 Then aee.Errore("Numero di parametri ""Color"" insufficiente.")
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValBoolean) < 0 Then aee.Errore("Numero di parametri ""Boolean"" insufficiente.")
 
     m_dis_cgf0 = prm.ParColor(0)
     m_dis_cgf1 = prm.ParColor(1)
@@ -482,9 +482,9 @@ Public NotInheritable Class ModIperFondOpzioni
   ''' </summary>
   Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
 
-    If prm.IndiceMax(PrmParametro.TipoParametro.Double) < 9 Then aee.Errore("Numero di parametri ""Double"" insufficiente.")
-    If prm.IndiceMax(PrmParametro.TipoParametro.Color) < 14 Then aee.Errore("Numero di parametri ""Color"" insufficiente.")
-    If prm.IndiceMax(PrmParametro.TipoParametro.Boolean) < 0 Then aee.Errore("Numero di parametri ""Boolean"" insufficiente.")
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 9 Then aee.Errore("Numero di parametri ""Double"" insufficiente.")
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 14 Then aee.Errore("Numero di parametri ""Color"" insufficiente.")
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValBoolean) < 0 Then aee.Errore("Numero di parametri ""Boolean"" insufficiente.")
 
     prm.ParColor(0) = m_dis_cgf0
     prm.ParColor(1) = m_dis_cgf1

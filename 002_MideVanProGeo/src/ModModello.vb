@@ -136,8 +136,8 @@ Public MustInherit Class ModModello
         Else
             EseguiRelazioneCompleta(rl, ind)
         End If
-        Rel.AssegnaStileParagrafoStandard(rl, ind.StiParAltezzaTesto, ind.StiParNomeFont)
-        Rel.AssegnaStileTabellaStandard(rl, ind.StiTabAltezzaTesto, ind.StiTabNomeFont)
+        Rel.AssegnaStileParagrafoStandard(rl, ind.StiParAltezzaTesto, ind.StiParNomeFont, ind.StiParAllineamento)
+        Rel.AssegnaStileTabellaStandard(rl, ind.StiTabAltezzaTesto, ind.StiTabNomeFont, ind.StiTabAllineamento)
         Rel.AssegnaStileImmagineStandard(rl, ind.StiImgAltezzaTesto, ind.StiImgNomeFont, ind.StiImgAllineamento)
         Return rl
     End Function

@@ -114,9 +114,9 @@ Public NotInheritable Class ModPaliElas
     ' stili retino
 
     rtt = dis.Stili.AggiungiStileRetino(False)
-    rtt.DimensioniStile = Cad.DimensioniStile.Modello
+    rtt.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     rtt.UsaRiempimento = True
-    rtt.Riempimento.Tipo = CadDatiTinta.TipoRetino.Grad2Col
+    rtt.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
     rtt.Riempimento.GradLinColore0 = m_o.DisTerGrad0
     rtt.Riempimento.GradLinColore1 = m_o.DisTerGrad1
     rtt.Riempimento.GradLinAngolo = 90
@@ -125,17 +125,17 @@ Public NotInheritable Class ModPaliElas
     m_sre_ter = rtt.Indice
 
     rtt = dis.Stili.AggiungiStileRetino(False)
-    rtt.DimensioniStile = Cad.DimensioniStile.Modello
+    rtt.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     rtt.UsaRiempimento = True
-    rtt.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+    rtt.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
     rtt.Riempimento.Piastrella = Risorse.NomeImmagine.MatConcls
     rtt.Riempimento.PiastrellaScala = m_o.DisScaPiaFond
     m_sre_fon = rtt.Indice
 
     rtt = dis.Stili.AggiungiStileRetino(False)
-    rtt.DimensioniStile = Cad.DimensioniStile.Modello
+    rtt.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     rtt.UsaRiempimento = True
-    rtt.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+    rtt.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
     rtt.Riempimento.Piastrella = Risorse.NomeImmagine.MatCalcesz
     rtt.Riempimento.PiastrellaScala = m_o.DisScaPiaPali
     m_sre_pal = rtt.Indice
@@ -143,7 +143,7 @@ Public NotInheritable Class ModPaliElas
     ' stili vettore e quota
 
     quo = dis.Stili.AggiungiStileQuota(df * m_o.DisAltTesQuo, "Arial", False)
-    quo.DimensioniStile = Cad.DimensioniStile.Modello
+    quo.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     quo.AdattaTesto = True
     ' Arrow heads are a quarter of the text height and extension lines at most five text
     ' heights. With df = 8 and a text option of 1, that gives text 8, head 2 and extension 40.
@@ -152,7 +152,7 @@ Public NotInheritable Class ModPaliElas
     m_squ_tot = quo.Indice
 
     vet = dis.Stili.AggiungiStileVettore(df * m_o.DisAltTesVet, "Arial", True)
-    vet.DimensioniStile = Cad.DimensioniStile.Modello
+    vet.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     vet.UsaRiempimentoTesto = True
     vet.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
     vet.RiempimentoTesto.Colore = m_o.DisColTesVet
@@ -174,12 +174,12 @@ Public NotInheritable Class ModPaliElas
 
     ' stili testo principale
     tes = dis.Stili.AggiungiStileTesto(df * m_o.DisAltTesRis, "Arial", True)
-    tes.DimensioniStile = Cad.DimensioniStile.Modello
+    tes.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_ste_pri = tes.Indice
 
     ' stili testo pali
     tes = dis.Stili.AggiungiStileTesto(df * m_o.DisAltTesPal, "Arial", True)
-    tes.DimensioniStile = Cad.DimensioniStile.Modello
+    tes.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     tes.Testo.Corsivo = True
     tes.UsaSfondo = True
     tes.UsaBordo = True
@@ -233,14 +233,14 @@ Public NotInheritable Class ModPaliElas
     Next
     ' Quote
     dis.Stili.AttivaStileQuota(m_squ_tot)
-    Dim all As New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Alto)
+    Dim all As New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sopra)
     Dim x1, x2 As Double
     m_d.EstremiFondazione(x1, x2)
     ' The dimension spans the full foundation width at height h and is offset to 2.1 h.
     dis.AggiungiQuota(New G2dPunto(x1, m_d.AltezzaFondazione()), _
                       New G2dPunto(x2, m_d.AltezzaFondazione()), _
                       New G2dPunto(x1, 2.1 * m_d.AltezzaFondazione()), _
-                      Cad.TipoQuota.Lineare, all, String.Empty, Drawing.Color.Black)
+                      Cad.TipoQuota.Allineata, all, String.Empty, Drawing.Color.Black)
 
   End Sub
 
@@ -261,7 +261,7 @@ Public NotInheritable Class ModPaliElas
     ' of 400.
     dis.AggiungiCerchio(pun, 0.1 * m_d.AltezzaFondazione(), String.Empty, m_o.DisColVet0)
     ' vettori sistema globale
-    all = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Alto)
+    all = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Sopra)
     vet = G2dVettore.VersoreIx
     dis.AggiungiVettore(pun, vet, True, "X", all, String.Empty, m_o.DisColVet0)
     vet = G2dVettore.VersoreJy
@@ -295,7 +295,7 @@ Public NotInheritable Class ModPaliElas
 
   Private Sub DisegnaTesti(ByVal dis As ICadDisegno, ByVal ind As Model.IndicazioniDisegno)
 
-    Dim all1 As New G2d.Allineamento(G3d.AllinOriz.NonAllineato, G3d.AllinVert.Alto)
+    Dim all1 As New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sopra)
     Dim all2 As New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Sotto)
 
     ' Stile testi principali
@@ -318,7 +318,7 @@ Public NotInheritable Class ModPaliElas
     ' diameter and a tenth of the foundation height. It sits at the depth of the longest pile.
     pun = New G2dPunto(Math.Max(xmax, ymax) + 0.5 * dmax + 0.1 * h, -lmax)
     dis.AggiungiCasellaTesto(pun, xmax - xmin, lmax + h, Util.StringaDaRighe(str), 0, _
-                             all1, Cad.MCAdattamento.AdattaPunto, _
+                             all1, Cad.MCAdattamento.Adatta, _
                              G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Black)
 
     ' Pali
@@ -581,8 +581,8 @@ Public NotInheritable Class ModPaliElas
       Me.ImmagineModello(fileimm, Drawing.Imaging.ImageFormat.Jpeg, _
                          New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Modello Or Model.IndicazioniDisegno.ElementiDisegno.Risultati), _
                          ind.PixelImmagini)
-      Dim imm As New RelEImmagine(fileimm, RelImmagine.RelImgFormato.Jpeg, _
-                                  RelStileImm.RelDimImmagine.GrMax3, _
+      Dim imm As New RelEImmagine(fileimm, RelImmagine.RelImgFormato.Jpg, _
+                                  RelStileImm.RelDimImmagine.Massime, _
                                   Convert.ToSingle(ind.MaxLarghezzaImmagini), Convert.ToSingle(ind.MaxLarghezzaImmagini), rel)
       imm.DidInserisci("Rappresentazione della palificata con il calcolo delle azioni sui pali.")
     End If
@@ -648,7 +648,7 @@ Public NotInheritable Class ModPaliElas
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("Inclinazione ")
-    cel.Inserisci(UMis.UMisGrandezza.AngoloPiano, ind.UMSistema, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisGrandezza.AngoloPiano, ind.UMSistema, ef.OpzioniSimbolo)
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
@@ -669,7 +669,7 @@ Public NotInheritable Class ModPaliElas
       cel = New RelTabCella(rig)
       cel.Inserisci(Me.m_d(i).Lunghezza, UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
-      cel.Inserisci(Me.m_d(i).Inclinazione, UMis.UMisGrandezza.AngoloPiano, ind.UMSistema, ef.OpzioniNumero)
+      cel.Inserisci(Me.m_d(i).Inclinazione, UMisGrandezza.AngoloPiano, ind.UMSistema, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
       cel.Inserisci(Me.m_d(i).ModEl, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, ef.OpzioniNumero)
       cel = New RelTabCella(rig)
@@ -800,19 +800,19 @@ Public NotInheritable Class ModPaliElas
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("v")
-    cel.Inserisci("y", RelStileTes.RelPosTesto.Sotto)
+    cel.Inserisci("y", RelStileTes.RelPosTesto.Pedice)
     cel.Inserisci(" [cm]")
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("u")
-    cel.Inserisci("x", RelStileTes.RelPosTesto.Sotto)
+    cel.Inserisci("x", RelStileTes.RelPosTesto.Pedice)
     cel.Inserisci(" [cm]")
     cel = New RelTabCella(rig)
     cel.StileCrea()
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("q", RelStileTes.RelCarTipo.Greco)
-    cel.Inserisci("z", RelStileTes.RelPosTesto.Sotto)
+    cel.Inserisci("z", RelStileTes.RelPosTesto.Pedice)
     cel.Inserisci(" [rad]")
     rig = New RelTabRiga(tab)
     cel = New RelTabCella(rig)
@@ -869,7 +869,7 @@ Public NotInheritable Class ModPaliElas
     cel.Stile.SfoColore = Drawing.Color.LightGray
     cel.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Greco))
     cel.Inserisci(" ")
-    cel.Inserisci(UMis.UMisGrandezza.AngoloPiano, ind.UMSistema, ef.OpzioniSimbolo)
+    cel.Inserisci(UMisGrandezza.AngoloPiano, ind.UMSistema, ef.OpzioniSimbolo)
     Dim ris As RisSpostamenti
     For i As Integer = 0 To Me.m_d.SolNumero - 1
       ris = Me.m_r(i)
@@ -886,7 +886,7 @@ Public NotInheritable Class ModPaliElas
       cel = New RelTabCella(rig)
       ef.OpzioniNumero.OrdineBase = -5
       ' Rot is in radians and is converted to degrees for the angle column.
-      cel.Inserisci(ris.Rot * 180 / Math.PI, UMis.UMisGrandezza.AngoloPiano, ind.UMSistema, ef.OpzioniNumero)
+      cel.Inserisci(ris.Rot * 180 / Math.PI, UMisGrandezza.AngoloPiano, ind.UMSistema, ef.OpzioniNumero)
       ef.OpzioniNumero.OrdineBase = -2
     Next
 

@@ -669,7 +669,7 @@ Imports System.Xml
     Dim ascdef As IErrAscoltatore = aee
 
     If m_pal.Count <= 0 Then
-      ascdef.Errore("Non sono definiti dei pali.", Err.LivelloErrore.Errore)
+      ascdef.Errore("Non sono definiti dei pali.", Err.LivelloErrore.Normale)
     End If
 
     Dim i As Integer
@@ -680,42 +680,42 @@ Imports System.Xml
     For i = 0 To m_pal.Count - 1
       If Me(i).X0 < xmin Or Me(i).X0 > xmax Then
         aee.ErroreNumeroOltreLimiti(String.Format("Coordinata del palo {0} non valida.", i + 1), Me(i).X0, xmin, xmax, _
-                                    UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
+                                    UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
       End If
       If Me(i).ModEl <= 0.0 Then
         aee.ErroreNumeroOltreLimiteInf(String.Format("Modulo elastico del palo {0} non valido.", i + 1), Me(i).ModEl, 0.0, _
-                                       UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+                                       UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
       End If
       If Me(i).Diametro <= 0.0 Then
         aee.ErroreNumeroOltreLimiteInf(String.Format("Diametro del palo {0} non valido.", i + 1), Me(i).Diametro, 0.0, _
-                                       UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
+                                       UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
       End If
       If Me(i).Lunghezza <= 0.0 Then
         aee.ErroreNumeroOltreLimiteInf(String.Format("Lunghezza del palo {0} non valida.", i + 1), Me(i).Lunghezza, 0.0, _
-                                       UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
+                                       UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
       End If
       ' The inclination limits of ±45° are inclusive.
       If Me(i).Inclinazione < -45.0 Or Me(i).Inclinazione > 45.0 Then
         aee.ErroreNumeroOltreLimiti(String.Format("Inclinazione del palo {0} non valida.", i + 1), Me(i).Inclinazione, _
-                                    -45.0, 45.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Errore)
+                                    -45.0, 45.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Normale)
       End If
     Next
 
     If m_ter.ModG <= 0 Then
-      aee.ErroreNumeroOltreLimiteInf("Modulo di taglio non valido.", m_ter.ModG, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Modulo di taglio non valido.", m_ter.ModG, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
     End If
     If m_ter.DeltaModG < 0.0 Then
       ' The gradient is a pressure per unit depth, i.e. force/length³, which is the same dimension
       ' as a unit weight. A zero gradient is allowed.
-      aee.ErroreNumeroOltreLimiteInf("Variazione del modulo di taglio non valida.", m_ter.DeltaModG, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Variazione del modulo di taglio non valida.", m_ter.DeltaModG, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Normale)
     End If
     ' The accepted Poisson ratio range is (0, 0.5]: zero is excluded and 0.5 is included.
     If m_ter.CoeffPoisson <= 0.0 Or m_ter.CoeffPoisson > 0.5 Then
-      aee.ErroreNumeroOltreLimiti("Coeff. di Poisson non valido.", m_ter.CoeffPoisson, 0.0, 0.5, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiti("Coeff. di Poisson non valido.", m_ter.CoeffPoisson, 0.0, 0.5, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     End If
 
     If m_fon.Larghezza <= 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("Larghezza della fondazione non valida.", m_fon.Larghezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Larghezza della fondazione non valida.", m_fon.Larghezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
     End If
     ' This checks the outermost pile heads against x0 ± Larghezza/2, in addition to the per-pile
     ' check against Estremi above.
@@ -723,14 +723,14 @@ Imports System.Xml
     xmax = m_fon.x0 + 0.5 * m_fon.Larghezza
     EstremiPaliSup(xpmin, xpmax)
     If xpmin < xmin Or xpmax > xmax Then
-      aee.ErroreNumeroInadatto(m_fon.x0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroInadatto(m_fon.x0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
     End If
 
     For i = 0 To m_sol.Numero - 1
       ' Only a zero or negative Nor passes this check.
       If m_sol.Terna(i).Nor > 0.0 Then
         aee.ErroreNumeroOltreLimiteSup(String.Format("Sforzo normale della terna {0} non valido.", i + 1), m_sol.Terna(i).Nor, 0.0, _
-                                       UMisGrandezza.Forza, Err.LivelloErrore.Errore)
+                                       UMisGrandezza.Forza, Err.LivelloErrore.Normale)
       End If
     Next i
 

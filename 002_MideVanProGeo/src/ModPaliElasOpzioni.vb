@@ -256,31 +256,31 @@ Public NotInheritable Class ModPaliElasOpzioni
         ' well as negative values. Colours are not checked and any ARGB value is accepted.
         ' Problems go to aee and no field is changed here.
         If m_dis_spfo <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino fondazione non valida.", m_dis_spfo, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+            aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino fondazione non valida.", m_dis_spfo, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
 
         If m_dis_sppa <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino pali non valida.", m_dis_sppa, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+            aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino pali non valida.", m_dis_sppa, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
 
         If m_dis_atqu <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi quote non valida.", m_dis_atqu, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi quote non valida.", m_dis_atqu, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
 
         If m_dis_atve <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi vettori non valida.", m_dis_atve, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi vettori non valida.", m_dis_atve, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
 
         If m_dis_dfve <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione frecce vettori non valida.", m_dis_dfve, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione frecce vettori non valida.", m_dis_dfve, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
 
         If m_dis_atri <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi risultati non valida.", m_dis_atri, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi risultati non valida.", m_dis_atri, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
 
         If m_dis_atpa <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi palo non valida.", m_dis_atpa, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi palo non valida.", m_dis_atpa, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
 
     End Sub
@@ -318,12 +318,12 @@ Public NotInheritable Class ModPaliElasOpzioni
 
             ' The highest Double slot read below is 7 and the highest Color slot is 9. A
             ' smaller set is reported to aee as a grave error.
-            If .IndiceMax(PrmParametro.TipoParametro.Double) < 7 Then
-                aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Grave)
+            If .IndiceMax(PrmParametro.TipoParametro.ValDouble) < 7 Then
+                aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Critico)
             End If
 
-            If .IndiceMax(PrmParametro.TipoParametro.Color) < 9 Then
-                aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Grave)
+            If .IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 9 Then
+                aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Critico)
             End If
 
             ' This slot-to-field mapping must mirror EseguiScritturaValori exactly, or values
@@ -358,12 +358,12 @@ Public NotInheritable Class ModPaliElasOpzioni
         With prm
 
             ' Same slot limits as in EseguiLetturaValori.
-            If .IndiceMax(PrmParametro.TipoParametro.Double) < 7 Then
-                aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Grave)
+            If .IndiceMax(PrmParametro.TipoParametro.ValDouble) < 7 Then
+                aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Critico)
             End If
 
-            If .IndiceMax(PrmParametro.TipoParametro.Color) < 9 Then
-                aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Grave)
+            If .IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 9 Then
+                aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Critico)
             End If
 
             ' Writes the same slots that EseguiLetturaValori reads. Vector colours go to 8 and

@@ -368,7 +368,7 @@ Public NotInheritable Class ModPaliElasRisultati
 		Dim omin, omax, tmin, tmax, nmin, nmax As Double
 
 		' Dimensionamento
-		opt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Tronca
+		opt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
 		opt.OpzioniNumero.OrdineBase = -4
 		' There are 4 header lines (x, z, rotation, blank) plus 4 lines per pile. For example,
 		' 3 piles give 16 entries, indices 0 to 15.
@@ -415,7 +415,7 @@ Public NotInheritable Class ModPaliElasRisultati
 		tit(3) = String.Empty
 
 		' Sollecitazioni max e min
-		opt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Tronca
+		opt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
 		opt.OpzioniNumero.OrdineBase = -2
 		For i = 0 To Dati.PalNumero - 1
 			sFormat.Length = 0

@@ -1462,20 +1462,20 @@ Imports System.Xml
 
         ' stile dei tratti dei pali
         s_l = dis.Stili.AggiungiStileTratto(l * m_o.DisPalSpeTra, True)
-        s_l.DimensioniStile = Cad.DimensioniStile.Figura
+        s_l.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         s_l.Tratto.Tratteggio = New Single() {l * m_o.DisPalLunTra, l * 0.5F * m_o.DisPalLunTra}
         m_str_pa0 = s_l.Indice
 
         ' Thinner dash-dot style used only for the axis of an inclined pile. It has four
         ' entries: a long dash, a gap, a short dash and another gap.
         s_l = dis.Stili.AggiungiStileTratto(l * 0.2F, True)
-        s_l.DimensioniStile = Cad.DimensioniStile.Figura
+        s_l.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         s_l.Tratto.Tratteggio = New Single() {l * 0.5F * m_o.DisPalLunTra, l * 0.25F * m_o.DisPalLunTra, l * 0.1F, l * 0.1F}
         m_str_pa1 = s_l.Indice
 
         ' stile dei vettori dei pali
         s_v = dis.Stili.AggiungiStileVettore(l * m_o.DisPalAltTesVet, "Arial", True)
-        s_v.DimensioniStile = Cad.DimensioniStile.Figura
+        s_v.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         s_v.DimensioniPuntaFreccia = l * m_o.DisPalDimFreVet
         s_v.LunghezzaMinAsta = l * 2.5F * m_o.DisPalDimFreVet
         s_v.LunghezzaMaxAsta = l * 10.0F * m_o.DisPalDimFreVet
@@ -1486,11 +1486,11 @@ Imports System.Xml
 
         ' stili di testo
         s_t = dis.Stili.AggiungiStileTesto(l * m_o.DisPalAltTesNum, "Arial", True)
-        s_t.DimensioniStile = Cad.DimensioniStile.Figura
+        s_t.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         m_ste_pal = s_t.Indice
 
         s_t = dis.Stili.AggiungiStileTesto(l * m_o.DisRisAltTes, "Arial", True)
-        s_t.DimensioniStile = Cad.DimensioniStile.Figura
+        s_t.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         m_ste_ris = s_t.Indice
     End Sub
 
@@ -1599,7 +1599,7 @@ Imports System.Xml
             ' The pile number sits 0.55 · D to the right of the head centre, just past half
             ' the diameter, so it stays clear of the head circle.
             Dim c As New G2dPunto(m_d(i).x0 + 0.55 * m_d(i).Diametro, m_d(i).y0)
-            Dim al As New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Alto)
+            Dim al As New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sopra)
             dis.AggiungiTesto(c, (i + 1).ToString, 0, al, String.Empty, m_o.DisPalCol3)
         Next
 
@@ -1627,19 +1627,19 @@ Imports System.Xml
                 ' Title box: indented 0.15 · lx, 0.7 · lx wide and ly/4 tall, at the top of
                 ' the cell.
                 d1 = d0.Traslato(0.15 * lx, -ly / 4)
-                al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Alto)
+                al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sopra)
                 dis.AggiungiCasellaTesto(d1, 0.7 * lx, ly / 4, "Palo " & (i + 1).ToString, _
-                                         0, al, Cad.MCAdattamento.AdattaFontAlRetto, G2d.MarginiRett.Zero, _
+                                         0, al, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, _
                                          String.Empty, m_o.DisRisColTes)
 
                 ' Body box with the pile's result lines: indented 0.05 · lx, 0.9 · lx wide and
                 ' 3/4 · ly tall. It fills the cell down to its bottom edge.
                 d1 = d0.Traslato(0.05 * lx, -ly)
-                al = New G2d.Allineamento(G3d.AllinOriz.Giustificato, G3d.AllinVert.Alto)
+                al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sopra)
                 tsa = m_r.TestiPalo(i, ind)
                 dis.AggiungiCasellaTesto(d1, 0.9 * lx, ly * 3 / 4, _
                                          Util.StringaDaRighe(tsa), 0, _
-                                         al, Cad.MCAdattamento.AdattaFontAlRetto, G2d.MarginiRett.Zero, _
+                                         al, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, _
                                          String.Empty, m_o.DisRisColTes)
                 ' The next cell moves right by lx. After every second pile (1-based count 2,
                 ' 4, ...) the next cell drops one row by ly and returns to x0. So pile 3
@@ -1988,7 +1988,7 @@ Imports System.Xml
         ' Values are rounded to significant figures against a base order. The base order is
         ' changed further down between forces, displacements and rotations, so each table
         ' section sets it again before use.
-        tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.AlNumeroDiCifreSignificative
+        tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
         tab_sol.OpzioniNumero.OrdineBase = -2
 
         Dim i, j As Integer
@@ -2015,7 +2015,7 @@ Imports System.Xml
             ' the results, so the result boxes appear in the report picture.
             img = IO.Path.GetTempFileName()
             Me.ImmagineModello(img, Imaging.ImageFormat.Jpeg, New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Modello Or Model.IndicazioniDisegno.ElementiDisegno.Risultati), ind.PixelImmagini)
-            c = New RelEImmagine(img, RelImmagine.RelImgFormato.Jpeg, RelStileImm.RelDimImmagine.ZoomPercentuale, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+            c = New RelEImmagine(img, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
             c.DidInserisci("Pianta della palificata con il calcolo delle azioni sui pali.")
         End If
 
@@ -2030,9 +2030,9 @@ Imports System.Xml
         p.Inserisci("Il sistema di riferimento globale della fondazione è costituito da una terna di assi ortonormali (x,y,z). Le sollecitazioni applicate alla fondazione e le coordinate di tutti gli elementi sono espresse rispetto a questo riferimento. Per ciascun palo è definito un sistema di riferimento locale, la cui origine si trova al centro della sezione di testa del palo. Il sistema locale è solidale col palo, la cui rotazione rispetto al sistema globale è definita due angoli di seguito definiti. ")
         ' Characters inserted with the Symbol type show as Greek letters: "b" as β, "q" as θ,
         ' "n" as ν.
-        p.Inserisci("b", RelStileTes.RelCarTipo.Simbolo)
+        p.Inserisci("b", RelStileTes.RelCarTipo.Greco)
         p.Inserisci(" è misurato dalla proiezione del palo sul piano all'asse x, in senso antiorario.")
-        p.Inserisci("q", RelStileTes.RelCarTipo.Simbolo)
+        p.Inserisci("q", RelStileTes.RelCarTipo.Greco)
         p.Inserisci(" è l'angolo che definisce l'inclinazione del palo rispetto alla verticale.")
 
         ' crea il titolo
@@ -2093,14 +2093,14 @@ Imports System.Xml
         d.Stile.SfoColore = Color.LightGray
         ' Angle columns take their unit from the unit system in ind, while lengths and
         ' stresses follow the unit conventions.
-        d.Inserisci("b", RelStileTes.RelCarTipo.Simbolo)
+        d.Inserisci("b", RelStileTes.RelCarTipo.Greco)
         d.Inserisci(" ")
         d.Inserisci(UMisGrandezza.AngoloPiano, ind.UMSistema, tab_sol.OpzioniSimbolo)
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
-        d.Inserisci("q", RelStileTes.RelCarTipo.Simbolo)
+        d.Inserisci("q", RelStileTes.RelCarTipo.Greco)
         d.Inserisci(" ")
         d.Inserisci(UMisGrandezza.AngoloPiano, ind.UMSistema, tab_sol.OpzioniSimbolo)
 
@@ -2115,7 +2115,7 @@ Imports System.Xml
         d.Stile.SfoColore = Color.LightGray
         ' Poisson's ratio has no unit, so there is no unit cell. It is printed with two
         ' decimals.
-        d.Inserisci("n", RelStileTes.RelCarTipo.Simbolo)
+        d.Inserisci("n", RelStileTes.RelCarTipo.Greco)
 
         d = New RelTabCella(r)
         d.StileCrea()
@@ -2185,7 +2185,7 @@ Imports System.Xml
             p.Inserisci(" z")
         End If
         p.Inserisci(", e da un coefficiente di Poisson ")
-        p.Inserisci("n", New RelStileTes(RelStileTes.RelCarTipo.Simbolo))
+        p.Inserisci("n", New RelStileTes(RelStileTes.RelCarTipo.Greco))
         p.Inserisci(" = ")
         p.Inserisci(String.Format("{0:N2}", m_d.TerCoeffPoisson))
         p.Inserisci(".")
@@ -2368,21 +2368,21 @@ Imports System.Xml
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
-        d.Inserisci("q", RelStileTes.RelCarTipo.Simbolo)
+        d.Inserisci("q", RelStileTes.RelCarTipo.Greco)
         d.Inserisci("x", RelStileTes.RelPosTesto.Pedice)
         d.Inserisci(" [rad]")
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
-        d.Inserisci("q", RelStileTes.RelCarTipo.Simbolo)
+        d.Inserisci("q", RelStileTes.RelCarTipo.Greco)
         d.Inserisci("y", RelStileTes.RelPosTesto.Pedice)
         d.Inserisci(" [rad]")
 
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
-        d.Inserisci("q", RelStileTes.RelCarTipo.Simbolo)
+        d.Inserisci("q", RelStileTes.RelCarTipo.Greco)
         d.Inserisci("z", RelStileTes.RelPosTesto.Pedice)
         d.Inserisci(" [rad]")
 
@@ -2559,7 +2559,7 @@ Imports System.Xml
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
-        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Simbolo))
+        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Greco))
         d.Inserisci("x", RelStileTes.RelPosTesto.Pedice)
         d.Inserisci(" ")
         d.Inserisci(UMisGrandezza.AngoloPiano, ind.UMSistema, tab_sol.OpzioniSimbolo)
@@ -2567,7 +2567,7 @@ Imports System.Xml
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
-        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Simbolo))
+        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Greco))
         d.Inserisci("y", RelStileTes.RelPosTesto.Pedice)
         d.Inserisci(" ")
         d.Inserisci(UMisGrandezza.AngoloPiano, ind.UMSistema, tab_sol.OpzioniSimbolo)
@@ -2575,7 +2575,7 @@ Imports System.Xml
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
-        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Simbolo))
+        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Greco))
         d.Inserisci("z", RelStileTes.RelPosTesto.Pedice)
         d.Inserisci(" ")
         d.Inserisci(UMisGrandezza.AngoloPiano, ind.UMSistema, tab_sol.OpzioniSimbolo)
@@ -2584,7 +2584,7 @@ Imports System.Xml
             r = New RelTabRiga(s)
             ' Translations are printed with base order -2. Rotations use -3 in the same row,
             ' so both settings are restored at the start of each row.
-            tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.AlNumeroDiCifreSignificative
+            tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
             tab_sol.OpzioniNumero.OrdineBase = -2
 
             d = New RelTabCella(r)
@@ -2595,7 +2595,7 @@ Imports System.Xml
             d.Inserisci(m_r.SpostV(i), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
             d = New RelTabCella(r)
             d.Inserisci(m_r.SpostW(i), UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, tab_sol.OpzioniNumero)
-            tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.AlNumeroDiCifreSignificative
+            tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
             tab_sol.OpzioniNumero.OrdineBase = -3
 
             d = New RelTabCella(r)
@@ -2683,7 +2683,7 @@ Imports System.Xml
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
-        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Simbolo))
+        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Greco))
         d.Inserisci("x", RelStileTes.RelPosTesto.Pedice)
         d.Inserisci(" ")
         d.Inserisci(UMisGrandezza.AngoloPiano, ind.UMSistema, tab_sol.OpzioniSimbolo)
@@ -2691,7 +2691,7 @@ Imports System.Xml
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
-        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Simbolo))
+        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Greco))
         d.Inserisci("y", RelStileTes.RelPosTesto.Pedice)
         d.Inserisci(" ")
         d.Inserisci(UMisGrandezza.AngoloPiano, ind.UMSistema, tab_sol.OpzioniSimbolo)
@@ -2699,7 +2699,7 @@ Imports System.Xml
         d = New RelTabCella(r)
         d.StileCrea()
         d.Stile.SfoColore = Color.LightGray
-        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Simbolo))
+        d.Inserisci("q", New RelStileTes(RelStileTes.RelCarTipo.Greco))
         d.Inserisci("z", RelStileTes.RelPosTesto.Pedice)
         d.Inserisci(" ")
         d.Inserisci(UMisGrandezza.AngoloPiano, ind.UMSistema, tab_sol.OpzioniSimbolo)
@@ -2722,7 +2722,7 @@ Imports System.Xml
 
                 ' Pile forces use base order -1, and the displacements in the same row switch
                 ' to -3. Both are set again on every row.
-                tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.AlNumeroDiCifreSignificative
+                tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
                 tab_sol.OpzioniNumero.OrdineBase = -1
 
                 d = New RelTabCella(r)
@@ -2743,7 +2743,7 @@ Imports System.Xml
                 ' Moments follow the same remapping: Mx = ss(5), My = ss(4), Mz = -ss(3).
                 d.Inserisci(-ss(3), UMisConvenzioni.Tipologia.CoppieEMomenti, ind.UMConvenzioni, tab_sol.OpzioniNumero)
 
-                tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.AlNumeroDiCifreSignificative
+                tab_sol.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
                 tab_sol.OpzioniNumero.OrdineBase = -3
 
                 d = New RelTabCella(r)

@@ -1089,28 +1089,28 @@ Imports MideVan.Geo
         'Inizio controllo-------------------------------------------------
 
         'Controlla pali
-        If m_pal.Count <= 0 Then Call aee.Errore("Non sono definiti dei pali.", Err.LivelloErrore.Errore)
+        If m_pal.Count <= 0 Then Call aee.Errore("Non sono definiti dei pali.", Err.LivelloErrore.Normale)
         ' The loop never stops after a failed check, so one call passes every bad pile to aee.
         ' Messages number piles from 1.
         For i = 0 To m_pal.Count - 1
 
             'Controlla palo i-mo
-            If Me(i).ModEl <= 0.0 Then Call aee.ErroreNumeroOltreLimiteInf(String.Format("Modulo elastico del palo {0} non valido.", i + 1), Me(i).ModEl, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+            If Me(i).ModEl <= 0.0 Then Call aee.ErroreNumeroOltreLimiteInf(String.Format("Modulo elastico del palo {0} non valido.", i + 1), Me(i).ModEl, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
             ' Accepted ranges: Poisson in (0, 0.5], Beta in [0, 360], Teta in [0, 90]. Coordinates
             ' and the hinge flag are not checked.
-            If Me(i).CoeffPoisson <= 0.0 Or Me(i).CoeffPoisson > 0.5 Then Call aee.ErroreNumeroOltreLimiti(String.Format("Coefficiente di Poisson del palo {0} non valido.", i + 1), Me(i).CoeffPoisson, 0.0, 0.5, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
-            If Me(i).Diametro <= 0.0 Then Call aee.ErroreNumeroOltreLimiteInf(String.Format("Diametro del palo {0} non valido.", i + 1), Me(i).Diametro, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
-            If Me(i).Lunghezza <= 0.0 Then Call aee.ErroreNumeroOltreLimiteInf(String.Format("Lunghezza del palo {0} non valida.", i + 1), Me(i).Lunghezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
-            If Me(i).Beta < 0.0 Or Me(i).Beta > 360.0 Then Call aee.ErroreNumeroOltreLimiti(String.Format("Rotazione antioraria rispetto all'asse x del palo {0} non valida.", i + 1), Me(i).Beta, 0.0, 360.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Errore)
-            If Me(i).Teta < 0.0 Or Me(i).Teta > 90.0 Then Call aee.ErroreNumeroOltreLimiti(String.Format("Inclinazione rispetto alla verticale del palo {0} non valida.", i + 1), Me(i).Teta, 0.0, 90.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Errore)
+            If Me(i).CoeffPoisson <= 0.0 Or Me(i).CoeffPoisson > 0.5 Then Call aee.ErroreNumeroOltreLimiti(String.Format("Coefficiente di Poisson del palo {0} non valido.", i + 1), Me(i).CoeffPoisson, 0.0, 0.5, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
+            If Me(i).Diametro <= 0.0 Then Call aee.ErroreNumeroOltreLimiteInf(String.Format("Diametro del palo {0} non valido.", i + 1), Me(i).Diametro, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
+            If Me(i).Lunghezza <= 0.0 Then Call aee.ErroreNumeroOltreLimiteInf(String.Format("Lunghezza del palo {0} non valida.", i + 1), Me(i).Lunghezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
+            If Me(i).Beta < 0.0 Or Me(i).Beta > 360.0 Then Call aee.ErroreNumeroOltreLimiti(String.Format("Rotazione antioraria rispetto all'asse x del palo {0} non valida.", i + 1), Me(i).Beta, 0.0, 360.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Normale)
+            If Me(i).Teta < 0.0 Or Me(i).Teta > 90.0 Then Call aee.ErroreNumeroOltreLimiti(String.Format("Inclinazione rispetto alla verticale del palo {0} non valida.", i + 1), Me(i).Teta, 0.0, 90.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Normale)
 
         Next i
 
         'Controlla terreno
-        If m_ter.ModG <= 0.0 Then Call aee.ErroreNumeroOltreLimiteInf("Modulo di taglio non valido.", m_ter.ModG, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+        If m_ter.ModG <= 0.0 Then Call aee.ErroreNumeroOltreLimiteInf("Modulo di taglio non valido.", m_ter.ModG, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
         ' DeltaModG may be zero but not negative, while ModG must be strictly positive.
-        If m_ter.DeltaModG < 0.0 Then Call aee.ErroreNumeroOltreLimiteInf("Variazione del modulo di taglio non valida.", m_ter.DeltaModG, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore)
-        If m_ter.CoeffPoisson <= 0.0 Or m_ter.CoeffPoisson > 0.5 Then Call aee.ErroreNumeroOltreLimiti("Coeff. di Poisson non valido.", m_ter.CoeffPoisson, 0.0, 0.5, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+        If m_ter.DeltaModG < 0.0 Then Call aee.ErroreNumeroOltreLimiteInf("Variazione del modulo di taglio non valida.", m_ter.DeltaModG, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Normale)
+        If m_ter.CoeffPoisson <= 0.0 Or m_ter.CoeffPoisson > 0.5 Then Call aee.ErroreNumeroOltreLimiti("Coeff. di Poisson non valido.", m_ter.CoeffPoisson, 0.0, 0.5, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
 
     End Sub
 

@@ -202,22 +202,22 @@ Public NotInheritable Class ModPaliSolOpzioni
         ' Zero is rejected as well as negative values, since a coefficient of zero would give
         ' strokes, texts or arrows of no size.
         If m_dis_pltr <= 0.0# Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per lunghezza tratteggi per i pali non valida.", m_dis_pltr, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.ErrUtente)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per lunghezza tratteggi per i pali non valida.", m_dis_pltr, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If m_dis_pstr <= 0.0# Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratteggi per i pali non valido.", m_dis_pstr, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.ErrUtente)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratteggi per i pali non valido.", m_dis_pstr, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If m_dis_patv <= 0.0# Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi vettori pali non valida.", m_dis_patv, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.ErrUtente)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi vettori pali non valida.", m_dis_patv, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If m_dis_pdmf <= 0.0# Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione frecce vettori pali non valida.", m_dis_pdmf, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.ErrUtente)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione frecce vettori pali non valida.", m_dis_pdmf, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If m_dis_patn <= 0.0# Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi numeri pali non valida.", m_dis_patn, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.ErrUtente)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi numeri pali non valida.", m_dis_patn, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
         If m_dis_rate <= 0.0# Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi risultati non valida.", m_dis_rate, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.ErrUtente)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi risultati non valida.", m_dis_rate, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         End If
     End Sub
 
@@ -244,10 +244,10 @@ Public NotInheritable Class ModPaliSolOpzioni
     Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
         ' The checks compare the highest index present, so at least Double indices up to 6 and
         ' Color indices up to 5 are expected.
-        If prm.IndiceMax(PrmParametro.TipoParametro.Double) < 6 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 6 Then
             aee.Errore("Numero di parametri ""Double"" insufficiente.")
         End If
-        If prm.IndiceMax(PrmParametro.TipoParametro.Color) < 5 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 5 Then
             aee.Errore("Numero di parametri ""Color"" insufficiente.")
         End If
         '
@@ -272,10 +272,10 @@ Public NotInheritable Class ModPaliSolOpzioni
     End Sub
 
     Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
-        If prm.IndiceMax(PrmParametro.TipoParametro.Double) < 6 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 6 Then
             aee.Errore("Numero di parametri ""Double"" insufficiente.")
         End If
-        If prm.IndiceMax(PrmParametro.TipoParametro.Color) < 5 Then
+        If prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 5 Then
             aee.Errore("Numero di parametri ""Color"" insufficiente.")
         End If
         '

@@ -46,9 +46,9 @@ Partial Public NotInheritable Class ModPortaPal
             ' Undefined soil gets its own hatch, and granular soils get one of four hatches by
             ' subgroup. Every other subgroup and type falls back to m_sre_te3.
             Select Case .Stratigrafia.Strato(i).Terra.Tipo
-               Case TipoTerreno.NonDefinito
+               Case TipoTerreno.Indefinito
                   dis.Stili.AttivaStileRetino(m_sre_te2)
-               Case TipoTerreno.SUGranulare
+               Case TipoTerreno.Terreno
                   Select Case .Stratigrafia.Strato(i).Terra.ClasseTerreno.Sottogruppo
                      Case GeoClasseTerreno.SUSottoGruppo.G, GeoClasseTerreno.SUSottoGruppo.G_Sp, GeoClasseTerreno.SUSottoGruppo.Gp, GeoClasseTerreno.SUSottoGruppo.Gp_Sp
                         dis.Stili.AttivaStileRetino(m_sre_te00)
@@ -205,13 +205,13 @@ Partial Public NotInheritable Class ModPortaPal
             dis.Stili.AttivaStileRetino("Nascosto")
             ' s0 always holds " - " and a line break, so its box is always added.
             If s0.Length > 0 Then dis.AggiungiCasellaTesto(PT.Traslato(0, 0.6 * h), larg, 0.4 * h, s0, 0,
-                                                           G2d.Allineamento.Centrato, Cad.MCAdattamento.IngrandisciCarattere, G2d.MarginiRett.Zero, "",
+                                                           G2d.Allineamento.Centrato, Cad.MCAdattamento.Allarga, G2d.MarginiRett.Zero, "",
                                                            Drawing.Color.Black)
             If s1.Length > 0 Then dis.AggiungiCasellaTesto(PT.Traslato(0, 0.24 * h), larg, 0.36 * h, s1, 0,
-                                                           G2d.Allineamento.Centrato, Cad.MCAdattamento.IngrandisciCarattere, G2d.MarginiRett.Zero, "",
+                                                           G2d.Allineamento.Centrato, Cad.MCAdattamento.Allarga, G2d.MarginiRett.Zero, "",
                                                            Drawing.Color.Black)
             If s2.Length > 0 Then dis.AggiungiCasellaTesto(PT, larg, 0.24 * h, s2, 0,
-                                                           G2d.Allineamento.Centrato, Cad.MCAdattamento.IngrandisciCarattere, G2d.MarginiRett.Zero, "",
+                                                           G2d.Allineamento.Centrato, Cad.MCAdattamento.Allarga, G2d.MarginiRett.Zero, "",
                                                            Drawing.Color.Black)
          Next i
          For j = 0 To .Stratigrafia.FalNumero - 1

@@ -279,7 +279,7 @@ Partial Public NotInheritable Class ModPortaPal
                         odt.OpzioniNumero.OrdinePredefinito = 2
                         tst = tst & Environment.NewLine & "Qst=" & ind.UMConvenzioni.TestoNumero(rp.Portate.QstParz(ist), UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
                         tst = tst & String.Format(" (s/D={0:N1}%)", 100 * rp.Portate.QsSDtParz(ist))
-                        dis.AggiungiCasellaTesto(pst, aly, alx, tst, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * aly, 0.04 * alx), String.Empty, Color.Black)
+                        dis.AggiungiCasellaTesto(pst, aly, alx, tst, Math.PI / 2, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.ACoppie(0.04 * aly, 0.04 * alx), String.Empty, Color.Black)
                     End If
                 Next ist
             End If
@@ -294,11 +294,11 @@ Partial Public NotInheritable Class ModPortaPal
             odt.OpzioniNumero.OrdinePredefinito = 2
             tst = "Qbc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qbc, UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
             tst = tst & String.Format(" (s/D={0:N0}%)", 100 * rp.Portate.QbSDc)
-            dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0.05 * m_ddi_lardg, -0.2 * m_ddi_lardg), 0.9 * m_ddi_lardg, 0.15 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
+            dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0.05 * m_ddi_lardg, -0.2 * m_ddi_lardg), 0.9 * m_ddi_lardg, 0.15 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
             dis.Stili.AttivaStileTesto(m_ste_tit)
             dis.Stili.AttivaStileTratto("Nascosto")
             dis.Stili.AttivaStileRetino("Nascosto")
-            dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -0.45 * m_ddi_lardg), m_ddi_lardg, 0.2 * m_ddi_lardg, "Portata", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.Uguali(0.04 * m_ddi_lardg), String.Empty, Color.Black)
+            dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -0.45 * m_ddi_lardg), m_ddi_lardg, 0.2 * m_ddi_lardg, "Portata", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.04 * m_ddi_lardg), String.Empty, Color.Black)
 
             dis.Stili.AttivaStileTesto(m_ste_pqs)
             dis.Stili.AttivaStileTratto("Nascosto")
@@ -308,14 +308,14 @@ Partial Public NotInheritable Class ModPortaPal
             tst = tst & Environment.NewLine
             odt.OpzioniNumero.OrdinePredefinito = 2
             tst = tst & "Qst=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qst, UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
-            dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -0.85 * m_ddi_lardg), m_ddi_lardg, 0.4 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.Uguali(0.04 * m_ddi_lardg), String.Empty, Color.Black)
+            dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -0.85 * m_ddi_lardg), m_ddi_lardg, 0.4 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.04 * m_ddi_lardg), String.Empty, Color.Black)
 
             dis.Stili.AttivaStileTesto(m_ste_pqb)
             dis.Stili.AttivaStileTratto("Nascosto")
             dis.Stili.AttivaStileRetino("Nascosto")
             odt.OpzioniNumero.OrdinePredefinito = 2
             tst = "Qbc=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qbc, UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
-            dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -1.05 * m_ddi_lardg), m_ddi_lardg, 0.2 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
+            dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -1.05 * m_ddi_lardg), m_ddi_lardg, 0.2 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
 
             dis.Stili.AttivaStileTesto(m_ste_pqt)
             dis.Stili.AttivaStileTratto("Nascosto")
@@ -328,7 +328,7 @@ Partial Public NotInheritable Class ModPortaPal
             tst = tst & "Qtt=" & ind.UMConvenzioni.TestoNumero(rp.Portate.Qtt, UMisConvenzioni.Tipologia.Forze, odt.OpzioniNumero)
             tst = tst & Environment.NewLine
             tst = tst & String.Format("(s/D={0:N1}%)", 100 * rp.Portate.QtSDt)
-            dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -1.85 * m_ddi_lardg), m_ddi_lardg, 0.8 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
+            dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -1.85 * m_ddi_lardg), m_ddi_lardg, 0.8 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
             If (ver.DatiNumero > 0) Then
                 ' The heading appears if at least one of the two checks ran. Each check then gets
                 ' its own 0.6-high box below it.
@@ -337,7 +337,7 @@ Partial Public NotInheritable Class ModPortaPal
                     dis.Stili.AttivaStileTesto(m_ste_tit)
                     dis.Stili.AttivaStileTratto("Nascosto")
                     dis.Stili.AttivaStileRetino("Nascosto")
-                    dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -2.1 * m_ddi_lardg), m_ddi_lardg, 0.2 * m_ddi_lardg, "Verifiche", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
+                    dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -2.1 * m_ddi_lardg), m_ddi_lardg, 0.2 * m_ddi_lardg, "Verifiche", 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
                 End If
                 If (ver.VerCapPorEseguita = True) Then
                     tst = "Capacità Portante"
@@ -358,7 +358,7 @@ Partial Public NotInheritable Class ModPortaPal
                     End If
                     dis.Stili.AttivaStileTratto("Nascosto")
                     dis.Stili.AttivaStileRetino("Nascosto")
-                    dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -2.7 * m_ddi_lardg), m_ddi_lardg, 0.6 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
+                    dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -2.7 * m_ddi_lardg), m_ddi_lardg, 0.6 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
                 End If
                 If (ver.VerCedAmmEseguita = True) Then
                     tst = "Cedimento"
@@ -380,9 +380,9 @@ Partial Public NotInheritable Class ModPortaPal
                     ' The settlement box moves down to -3.3 only when the capacity box already
                     ' occupies -2.7.
                     If (ver.VerCapPorEseguita = True) Then
-                        dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -3.3 * m_ddi_lardg), m_ddi_lardg, 0.6 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
+                        dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -3.3 * m_ddi_lardg), m_ddi_lardg, 0.6 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
                     Else
-                        dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -2.7 * m_ddi_lardg), m_ddi_lardg, 0.6 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
+                        dis.AggiungiCasellaTesto(pol.Vertice(3).Traslato(0, -2.7 * m_ddi_lardg), m_ddi_lardg, 0.6 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.ACoppie(0.04 * m_ddi_lardg, 0.02 * m_ddi_lardg), String.Empty, Color.Black)
                     End If
                 End If
             End If
@@ -398,12 +398,12 @@ Partial Public NotInheritable Class ModPortaPal
             ' The case title is 1-based. The case name and the unit symbols for friction and
             ' capacity follow below it, all above the column top.
             tst = String.Format("Caso {0}", ic + 1)
-            dis.AggiungiCasellaTesto(pol.Vertice(0).Traslato(0, 0.5 * m_ddi_lardg), m_ddi_lardg, 0.2 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.Uguali(0.025 * m_ddi_lardg), String.Empty, Color.Black)
+            dis.AggiungiCasellaTesto(pol.Vertice(0).Traslato(0, 0.5 * m_ddi_lardg), m_ddi_lardg, 0.2 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.025 * m_ddi_lardg), String.Empty, Color.Black)
             dis.Stili.AttivaStileTesto(m_ste_sti)
-            tst = m_d.Item(ic).Nome
-            dis.AggiungiCasellaTesto(pol.Vertice(0).Traslato(0, 0.35 * m_ddi_lardg), m_ddi_lardg, 0.14 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.Uguali(0.025 * m_ddi_lardg), String.Empty, Color.Black)
+            tst = m_d.Caso(ic).Nome
+            dis.AggiungiCasellaTesto(pol.Vertice(0).Traslato(0, 0.35 * m_ddi_lardg), m_ddi_lardg, 0.14 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.025 * m_ddi_lardg), String.Empty, Color.Black)
             tst = String.Format("Attrito {1}{0}Portate {2}", Environment.NewLine, ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, odt.OpzioniSimbolo), ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, odt.OpzioniSimbolo))
-            dis.AggiungiCasellaTesto(pol.Vertice(0).Traslato(0, 0.01 * m_ddi_lardg), m_ddi_lardg, 0.33 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.SoloRidimensiona, G2d.MarginiRett.Uguali(0.05 * m_ddi_lardg), String.Empty, Color.Black)
+            dis.AggiungiCasellaTesto(pol.Vertice(0).Traslato(0, 0.01 * m_ddi_lardg), m_ddi_lardg, 0.33 * m_ddi_lardg, tst, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.05 * m_ddi_lardg), String.Empty, Color.Black)
         End If
     End Sub
 

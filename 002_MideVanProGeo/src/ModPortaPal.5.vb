@@ -66,8 +66,8 @@ Partial Public NotInheritable Class ModPortaPal
         ' is filled only at the end, once all cases have been computed.
         If opzR IsNot Nothing AndAlso Not riass AndAlso ind.InserisciImmagini Then
             fImg = IO.Path.GetTempFileName()
-            rImg = New RelEImmagine(fImg, RelImmagine.RelImgFormato.png, _
-                 RelStileImm.RelDimImmagine.FissaAltezza, ind.MaxLarghezzaImmagini, ind.MaxLarghezzaImmagini, rel)
+            rImg = New RelEImmagine(fImg, RelImmagine.RelImgFormato.Jpg, _
+                 RelStileImm.RelDimImmagine.AltezzaEsatta, ind.MaxLarghezzaImmagini, ind.MaxLarghezzaImmagini, rel)
             rImg.DidInserisci("Rappresentazione del palo.")
         End If
 
@@ -171,13 +171,13 @@ Partial Public NotInheritable Class ModPortaPal
             ' Method descriptions are written into a separate container, then inserted into rel.
             ' While opzR.Relazione points at the container, anything written through opzR goes
             ' there, so the reset to rel further down is required.
-            Dim tmpi As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.ComeBase, 2)
+            Dim tmpi As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.Modifica, 2)
             opzR.Relazione = tmpi
             GeoPalo.DescrizioneMetodiQb(mdQb, opzR)
             rel.EleInserisci(tmpi)
             'Qs
             Dim mdQs() As Geo.MCalPaloQs = GeoPalo.ElencoMetodiAttivi(dp, m_d.MetodiQs)
-            tmpi = New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.ComeBase, 2)
+            tmpi = New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.Modifica, 2)
             opzR.Relazione = tmpi
             GeoPalo.DescrizioneMetodiQs(mdQs, opzR)
             rel.EleInserisci(tmpi)
@@ -233,7 +233,7 @@ Partial Public NotInheritable Class ModPortaPal
             If opzR IsNot Nothing Then
                 ' In summary mode ti is filled but never added to rel, so the safety-coefficient
                 ' description is produced and then dropped.
-                Dim ti As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.ComeBase, 3)
+                Dim ti As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.Modifica, 3)
                 opzR.Relazione = ti
                 GeoPalo.DescrizioneCoeffSicurezza(opzC, opzR, False)
                 If Not riass Then rel.EleInserisci(ti)
@@ -249,11 +249,11 @@ Partial Public NotInheritable Class ModPortaPal
                     p.Inserisci("Alle sollecitazioni applicate viene aggiunto il peso proprio del palo")
                     If m_d.CasUsaFsAzi(i) Then
                         p.Inserisci(", amplificato col coefficiente parziale ")
-                        p.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+                        p.Inserisci("g", RelStileTes.RelCarTipo.Greco)
                         p.Inserisci("G1,fav", RelStileTes.RelPosTesto.Pedice)
                         p.Inserisci(String.Format("={0:N2}", m_d.CasFsAziGammaG1Fav(i)))
                         p.Inserisci(" o ")
-                        p.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+                        p.Inserisci("g", RelStileTes.RelCarTipo.Greco)
                         p.Inserisci("G1,sfa", RelStileTes.RelPosTesto.Pedice)
                         p.Inserisci(String.Format("={0:N2}", m_d.CasFsAziGammaG1Sfa(i)))
                         p.Inserisci(" ,secondo il caso.")
@@ -268,7 +268,7 @@ Partial Public NotInheritable Class ModPortaPal
                 ' Capacities and the mobilisation curve are always computed, because the checks
                 ' below need them. The curve is described in the report only when a settlement
                 ' check is requested; otherwise Nothing is passed in place of opzR.
-                Dim ti As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.ComeBase, 3)
+                Dim ti As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.Modifica, 3)
                 opzR.Relazione = ti
                 GeoPalo.CalcolaPortate(dp, m_d.MetodiQb, m_d.MetodiQs, Nothing, Nothing, _
                                        m_d.MetodiTr, opzC, opzR, eer)
@@ -428,14 +428,14 @@ Partial Public NotInheritable Class ModPortaPal
                     ' Columns depend on the checks: Ed always; Rd and its result only for
                     ' capacity; s, samm and their result only for settlement. The data rows below
                     ' follow the same conditions.
-                    c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("E", New RelStileTes(False, True)) : c.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(" ") : c.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                    c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("E", New RelStileTes(False, True)) : c.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(" ") : c.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
                     If m_r.Verifiche(i).VerCapPorEseguita Then
-                        c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("R", New RelStileTes(False, True)) : c.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(" ") : c.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                        c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("R", New RelStileTes(False, True)) : c.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(" ") : c.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
                         c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("ver.")
                     End If
                     If m_r.Verifiche(i).VerCedAmmEseguita Then
                         c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("s ", New RelStileTes(False, True)) : c.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
-                        c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("s ", New RelStileTes(False, True)) : c.Inserisci("amm", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                        c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("s ", New RelStileTes(False, True)) : c.Inserisci("amm", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True)) : c.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
                         c = New RelTabCella(r) : c.StileCrea() : c.Stile.SfoColore = Color.LightGray : c.Inserisci("ver.")
                     End If
                     For j As Integer = 0 To m_r.Verifiche(i).DatiNumero - 1
@@ -535,11 +535,11 @@ Partial Public NotInheritable Class ModPortaPal
 
                 Dim rh2 As New RelTabRiga(tVerT) : Dim c2 As RelTabCella
                 c2 = New RelTabCella(rh2) : c2.Inserisci("Caso")
-                c2 = New RelTabCella(rh2) : c2.Inserisci("E", New RelStileTes(False, True)) : c2.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(" ") : c2.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
-                c2 = New RelTabCella(rh2) : c2.Inserisci("R", New RelStileTes(False, True)) : c2.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(" ") : c2.Inserisci(UMisConvenzioni.Tipologia.Forze, opzR.UMConvenzioni, ouT.OpzioniSimbolo)
+                c2 = New RelTabCella(rh2) : c2.Inserisci("E", New RelStileTes(False, True)) : c2.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(" ") : c2.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                c2 = New RelTabCella(rh2) : c2.Inserisci("R", New RelStileTes(False, True)) : c2.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(" ") : c2.Inserisci(UMisConvenzioni.Tipologia.Forze, opzR.UMConvenzioni, ouT.OpzioniSimbolo)
                 c2 = New RelTabCella(rh2) : c2.Inserisci("Verifica")
                 c2 = New RelTabCella(rh2) : c2.Inserisci("s ", New RelStileTes(False, True)) : c2.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
-                c2 = New RelTabCella(rh2) : c2.Inserisci("s ", New RelStileTes(False, True)) : c2.Inserisci("amm", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
+                c2 = New RelTabCella(rh2) : c2.Inserisci("s ", New RelStileTes(False, True)) : c2.Inserisci("amm", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True)) : c2.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, ouT.OpzioniSimbolo)
                 c2 = New RelTabCella(rh2) : c2.Inserisci("Verifica")
 
                 ' Cases whose stored data were emptied and never refilled have DatiNumero zero and

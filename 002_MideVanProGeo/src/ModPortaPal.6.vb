@@ -217,7 +217,7 @@ Partial NotInheritable Class ModPortaPal
         ''' origin, unit weight 0.0024.
         ''' </summary>
         Friend Sub New()
-            m_t = Geo.ModEsecPalo.BattutoInfisso
+            m_t = Geo.ModEsecPalo.Infisso
             m_d = 60
             m_l = 800
             m_i = 0 : m_p0 = G2dPunto.Zero
@@ -316,15 +316,15 @@ Partial NotInheritable Class ModPortaPal
         ''' The 2D point maps to 3D as (x, 0, y): the 2D vertical axis becomes the 3D z axis and
         ''' the pile lies in the plane with 3D y = 0.
         ''' </summary>
-        Private ReadOnly Property P0_3d As Geo.G3dPunto Implements Geo.IGeoPalo.P0
+        Private ReadOnly Property P0_3d As G3dPunto Implements Geo.IGeoPalo.P0
             Get
-                Return New Geo.G3dPunto(m_p0.x, 0, m_p0.y)
+                Return New G3dPunto(m_p0.x, 0, m_p0.y)
             End Get
         End Property
-        Private ReadOnly Property P1_3d As Geo.G3dPunto Implements Geo.IGeoPalo.P1
+        Private ReadOnly Property P1_3d As G3dPunto Implements Geo.IGeoPalo.P1
             Get
                 Dim P1 As G2dPunto = Me.P1()
-                Return New Geo.G3dPunto(P1.x, 0, P1.y)
+                Return New G3dPunto(P1.x, 0, P1.y)
             End Get
         End Property
         ''' <summary>
@@ -364,14 +364,14 @@ Partial NotInheritable Class ModPortaPal
 
         ''' <summary>
         ''' The friction material depends only on the execution type; the section argument is
-        ''' not used. Any type not listed falls back to matcoerente.
+        ''' not used. Any type not listed falls back to ClsInOpera.
         ''' </summary>
         Private Function QsMatAttrito(ByVal s As MatCoordLim) As Geo.TipoMatAttrito Implements Geo.IGeoPalo.QsMatAttrito
             Select Case m_t
-                Case Geo.ModEsecPalo.BattutoInfisso : Return Geo.TipoMatAttrito.matincoerente
-                Case Geo.ModEsecPalo.PaliAcciaio : Return Geo.TipoMatAttrito.matperfoliata
-                Case Geo.ModEsecPalo.PaliCalcestruzzo : Return Geo.TipoMatAttrito.matcalcestruzzo
-                Case Else : Return Geo.TipoMatAttrito.matcoerente
+                Case Geo.ModEsecPalo.Infisso : Return Geo.TipoMatAttrito.ClsPrefabbricato
+                Case Geo.ModEsecPalo.Avvitato : Return Geo.TipoMatAttrito.SpiraViteAcciaio
+                Case Geo.ModEsecPalo.Trivellato : Return Geo.TipoMatAttrito.ClsInOpera
+                Case Else : Return Geo.TipoMatAttrito.ClsInOpera
             End Select
         End Function
         Private Function DiametroQsc(ByVal s As MatCoordLim) As Double Implements Geo.IGeoPalo.QscDiametro

@@ -158,32 +158,32 @@ Partial Public NotInheritable Class ModPortaPal
   Public Function ProponiLunghezza(ByVal icas As Integer, ByVal lmin As Double, ByVal lmax As Double, ByVal dl As Double, ByVal eer As IErrAscoltatoreEsteso) As Boolean
 
     If (lmin < 0.0) Then
-      eer.Errore("Lunghezza minima negativa.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Lunghezza minima negativa.", Err.LivelloErrore.Critico)
       Return False
     End If
     If (lmax < 0.0) Then
-      eer.Errore("Lunghezza massima negativa.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Lunghezza massima negativa.", Err.LivelloErrore.Critico)
       Return False
     End If
     If (lmin > lmax) Then
-      eer.Errore("Lunghezza minima superiore alla massima.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Lunghezza minima superiore alla massima.", Err.LivelloErrore.Critico)
       Return False
     End If
     ' dl must be positive. With dl = 0 the grow loop would never advance and would repeat
     ' Calcola forever while the checks fail.
     If (dl <= 0.0) Then
-      eer.Errore("Incremento di lunghezza negativo o nullo.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Incremento di lunghezza negativo o nullo.", Err.LivelloErrore.Critico)
       Return False
     End If
 
     ' icas is passed on unchecked. A case without checks or without loads cannot be sized, so it
     ' is rejected before any calculation.
     If (m_d.CasTipoVerifica(icas) = ModPortaPal.ModTipoVerifica.Nessuna) Then
-      eer.Errore("Per il caso indicato non sono previste verifiche.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Per il caso indicato non sono previste verifiche.", Err.LivelloErrore.Critico)
       Return False
     End If
     If (m_d.CasSolNumero(icas) <= 0) Then
-      eer.Errore("Il caso indicato è privo di sollecitazioni agenti.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Il caso indicato è privo di sollecitazioni agenti.", Err.LivelloErrore.Critico)
       Return False
     End If
 
@@ -246,7 +246,7 @@ Partial Public NotInheritable Class ModPortaPal
     ' lneff stays 0 when no case has checks and loads. It is also 0 when every search ends at
     ' length 0, which can happen if lmin is 0.
     If (lneff <= 0.0) Then
-      eer.Errore("Lunghezza necessaria nulla.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Lunghezza necessaria nulla.", Err.LivelloErrore.Critico)
       Return False
     End If
     ' The governing length is the largest one found over all cases.
@@ -266,29 +266,29 @@ Partial Public NotInheritable Class ModPortaPal
   Public Function ProponiDiametro(ByVal icas As Integer, ByVal dmin As Double, ByVal dmax As Double, ByVal dd As Double, ByVal eer As IErrAscoltatoreEsteso) As Boolean
 
     If (dmin < 0.0) Then
-      eer.Errore("Diametro minimo negativo.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Diametro minimo negativo.", Err.LivelloErrore.Critico)
       Return False
     End If
     If (dmax < 0.0) Then
-      eer.Errore("Diametro massimo negativo.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Diametro massimo negativo.", Err.LivelloErrore.Critico)
       Return False
     End If
     If (dmin > dmax) Then
-      eer.Errore("Diametro minimo superiore al massimo.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Diametro minimo superiore al massimo.", Err.LivelloErrore.Critico)
       Return False
     End If
     ' dd must be positive, or the grow loop would never advance.
     If (dd <= 0.0) Then
-      eer.Errore("Incremento di diametro negativo o nullo.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Incremento di diametro negativo o nullo.", Err.LivelloErrore.Critico)
       Return False
     End If
 
     If (m_d.CasTipoVerifica(icas) = ModPortaPal.ModTipoVerifica.Nessuna) Then
-      eer.Errore("Per il caso indicato non sono previste verifiche.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Per il caso indicato non sono previste verifiche.", Err.LivelloErrore.Critico)
       Return False
     End If
     If (m_d.CasSolNumero(icas) <= 0) Then
-      eer.Errore("Il caso indicato è privo di sollecitazioni agenti.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Il caso indicato è privo di sollecitazioni agenti.", Err.LivelloErrore.Critico)
       Return False
     End If
 
@@ -343,7 +343,7 @@ Partial Public NotInheritable Class ModPortaPal
     Next icas
     ' deff stays 0 when no case has checks and loads.
     If (deff <= 0.0) Then
-      eer.Errore("Diametro necessario nullo.", Err.LivelloErrore.ErrNoCalcolo)
+      eer.Errore("Diametro necessario nullo.", Err.LivelloErrore.Critico)
       Return False
     End If
     m_d.PalDiametro = deff
@@ -424,58 +424,58 @@ Partial Public NotInheritable Class ModPortaPal
     Dim sln As CadStileTratto
 
     sln = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisStrSpeTra, False)
-    sln.DimensioniStile = Cad.DimensioniStile.Scalabile
+    sln.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     sln.UsaRiempimento = False
     m_stt_str = sln.Indice
 
     sln = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisDiaSpeCon, False)
-    sln.DimensioniStile = Cad.DimensioniStile.Scalabile
+    sln.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_stt_dgc = sln.Indice
 
     sln = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisDiaSpeGri, False)
-    sln.DimensioniStile = Cad.DimensioniStile.Scalabile
+    sln.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     ' The dash pattern is 3 units on and 2 off, scaled by the line width. Example: lrif 0.4 and
     ' DisDiaSpeGri 0.5 give width 0.2, dashes 0.6 and gaps 0.4.
     sln.Tratto.Tratteggio = New Single() {m_ddi_lrif * 3 * m_o.DisDiaSpeGri, m_ddi_lrif * 2 * m_o.DisDiaSpeGri}
     m_stt_dgg = sln.Indice
 
     sln = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisDiaValSpeSt1, False)
-    sln.DimensioniStile = Cad.DimensioniStile.Scalabile
+    sln.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     sln.UsaRiempimento = False
     m_str_dv0 = sln.Indice
 
     sln = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisDiaValSpeSt2, False)
-    sln.DimensioniStile = Cad.DimensioniStile.Scalabile
+    sln.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     sln.Tratto.Tratteggio = New Single() {m_ddi_lrif * 3 * m_o.DisDiaValSpeSt2, m_ddi_lrif * 2 * m_o.DisDiaValSpeSt2}
     sln.UsaRiempimento = False
     m_str_dv1 = sln.Indice
 
     sln = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisDiaPorSpeSt1, False)
-    sln.DimensioniStile = Cad.DimensioniStile.Scalabile
+    sln.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     sln.UsaRiempimento = False
     m_str_dp0 = sln.Indice
 
     sln = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisDiaPorSpeSt2, False)
-    sln.DimensioniStile = Cad.DimensioniStile.Scalabile
+    sln.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     sln.Tratto.Tratteggio = New Single() {m_ddi_lrif * 3 * m_o.DisDiaPorSpeSt2, m_ddi_lrif * 2 * m_o.DisDiaPorSpeSt2}
     sln.UsaRiempimento = False
     m_str_dp1 = sln.Indice
 
     sln = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisDiaPorSpeSt3, False)
-    sln.DimensioniStile = Cad.DimensioniStile.Scalabile
+    sln.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     sln.UsaRiempimento = False
     m_str_dp2 = sln.Indice
 
     sln = dis.Stili.AggiungiStileTratto(m_ddi_lrif * m_o.DisDiaPorSpeSt4, False)
-    sln.DimensioniStile = Cad.DimensioniStile.Scalabile
+    sln.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     sln.Tratto.Tratteggio = New Single() {m_ddi_lrif * 3 * m_o.DisDiaPorSpeSt4, m_ddi_lrif * 2 * m_o.DisDiaPorSpeSt4}
     sln.UsaRiempimento = False
     m_str_dp3 = sln.Indice
 
     szx = dis.Stili.AggiungiStileRetino(False)
-    szx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    szx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     szx.UsaRiempimento = True
-    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
     szx.Riempimento.Colore = m_o.DisTerCol0
     szx.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivo
     ' The hatch tile scale follows the height of the soil profile. Example: a 30-unit profile
@@ -484,70 +484,70 @@ Partial Public NotInheritable Class ModPortaPal
     m_sre_te0 = szx.Indice
 
     szx = dis.Stili.AggiungiStileRetino(False)
-    szx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    szx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     szx.UsaRiempimento = True
-    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
     szx.Riempimento.Colore = m_o.DisTerCol0
     szx.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoGhiaia
     szx.Riempimento.PiastrellaScala = 0.0001 * (m_d.Stratigrafia.StrZMax() - m_d.Stratigrafia.StrZMin())
     m_sre_te00 = szx.Indice
 
     szx = dis.Stili.AggiungiStileRetino(False)
-    szx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    szx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     szx.UsaRiempimento = True
-    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
     szx.Riempimento.Colore = m_o.DisTerCol0
     szx.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoSabbia
     szx.Riempimento.PiastrellaScala = 0.0001 * (m_d.Stratigrafia.StrZMax() - m_d.Stratigrafia.StrZMin())
     m_sre_te01 = szx.Indice
 
     szx = dis.Stili.AggiungiStileRetino(False)
-    szx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    szx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     szx.UsaRiempimento = True
-    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
     szx.Riempimento.Colore = m_o.DisTerCol1
     szx.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivo
     szx.Riempimento.PiastrellaScala = 0.0002 * (m_d.Stratigrafia.StrZMax() - m_d.Stratigrafia.StrZMin())
     m_sre_te1 = szx.Indice
 
     szx = dis.Stili.AggiungiStileRetino(False)
-    szx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    szx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     szx.UsaRiempimento = True
-    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
     szx.Riempimento.Colore = m_o.DisTerCol1
     szx.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoLimo
     szx.Riempimento.PiastrellaScala = 0.0002 * (m_d.Stratigrafia.StrZMax() - m_d.Stratigrafia.StrZMin())
     m_sre_te10 = szx.Indice
 
     szx = dis.Stili.AggiungiStileRetino(False)
-    szx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    szx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     szx.UsaRiempimento = True
-    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
     szx.Riempimento.Colore = m_o.DisTerCol1
     szx.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoArgilla
     szx.Riempimento.PiastrellaScala = 0.0002 * (m_d.Stratigrafia.StrZMax() - m_d.Stratigrafia.StrZMin())
     m_sre_te11 = szx.Indice
 
     szx = dis.Stili.AggiungiStileRetino(False)
-    szx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    szx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     szx.UsaRiempimento = True
-    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
     szx.Riempimento.Colore = m_o.DisTerCol2
     szx.Riempimento.Piastrella = AppImmaginiStandard.RetinoRoccia
     szx.Riempimento.PiastrellaScala = 0.0001 * (m_d.Stratigrafia.StrZMax() - m_d.Stratigrafia.StrZMin())
     m_sre_te2 = szx.Indice
 
     szx = dis.Stili.AggiungiStileRetino(False)
-    szx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    szx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     szx.UsaRiempimento = True
-    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+    szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
     szx.Riempimento.Colore = m_o.DisTerCol3
     szx.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoOrganico
     szx.Riempimento.PiastrellaScala = 0.0001 * (m_d.Stratigrafia.StrZMax() - m_d.Stratigrafia.StrZMin())
     m_sre_te3 = szx.Indice
 
     szx = dis.Stili.AggiungiStileRetino(False)
-    szx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    szx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     szx.UsaRiempimento = True
     szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
     ' Alpha runs from 0 to 255. The two gradient ends get different opacity.
@@ -557,7 +557,7 @@ Partial Public NotInheritable Class ModPortaPal
     m_sre_fal = szx.Indice
 
     szx = dis.Stili.AggiungiStileRetino(False)
-    szx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    szx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     szx.UsaRiempimento = True
     szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
     szx.Riempimento.GradLinColore0 = Col.AssegnaAlpha(m_o.DisPalGrad0, 200)
@@ -568,23 +568,23 @@ Partial Public NotInheritable Class ModPortaPal
     m_sre_pal = szx.Indice
 
     szx = dis.Stili.AggiungiStileRetino(False)
-    szx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    szx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     szx.UsaRiempimento = True
     szx.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
-    szx.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleDx
+    szx.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleAvanti
     szx.Riempimento.MotivoColore = m_o.DisPalColInfQb
     m_sre_zib = szx.Indice
 
     stx = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
-    stx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    stx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     stx.UsaSfondo = True
-    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Nessuno
+    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
     stx.RiempimentoSfondo.Colore = Col.MoltiplicaAlpha(System.Drawing.Color.LemonChiffon, 0.25)
     stx.UsaBordo = True
     m_ste_str = stx.Indice
 
     stx = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
-    stx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    stx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     stx.UsaSfondo = True
     stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
     stx.RiempimentoSfondo.GradLinColore0 = m_o.DisColTit
@@ -594,49 +594,49 @@ Partial Public NotInheritable Class ModPortaPal
     m_ste_tit = stx.Indice
 
     stx = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
-    stx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    stx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     stx.UsaSfondo = True
-    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Nessuno
+    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
     stx.RiempimentoSfondo.Colore = Col.AssegnaAlpha(m_o.DisColSotTit, 175)
     stx.UsaBordo = True
     m_ste_sti = stx.Indice
 
     stx = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
-    stx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    stx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     stx.UsaSfondo = True
-    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Nessuno
+    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
     stx.RiempimentoSfondo.Colore = Col.AssegnaAlpha(m_o.DisColQb, 175)
     stx.UsaBordo = True
     m_ste_pqb = stx.Indice
 
     stx = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
-    stx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    stx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     stx.UsaSfondo = True
-    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Nessuno
+    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
     stx.RiempimentoSfondo.Colore = Col.AssegnaAlpha(m_o.DisColQs, 175)
     stx.UsaBordo = True
     m_ste_pqs = stx.Indice
 
     stx = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
-    stx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    stx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     stx.UsaSfondo = True
-    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Nessuno
+    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
     stx.RiempimentoSfondo.Colore = Col.AssegnaAlpha(m_o.DisColQt, 175)
     stx.UsaBordo = True
     m_ste_pqt = stx.Indice
 
     stx = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
-    stx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    stx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     stx.UsaSfondo = True
-    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Nessuno
+    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
     stx.RiempimentoSfondo.Colore = Col.AssegnaAlpha(System.Drawing.Color.LightGreen, 175)
     stx.UsaBordo = True
     m_ste_ves = stx.Indice
 
     stx = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesRis, "Arial", False)
-    stx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    stx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     stx.UsaSfondo = True
-    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Nessuno
+    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
     stx.RiempimentoSfondo.Colore = Col.AssegnaAlpha(System.Drawing.Color.Red, 175)
     stx.UsaBordo = True
     m_ste_ven = stx.Indice
@@ -644,21 +644,21 @@ Partial Public NotInheritable Class ModPortaPal
     ' This height is CalDzMax, not scaled by m_ddi_lrif, matching the width reserved with
     ' DisDiaQuoNot.
     stx = dis.Stili.AggiungiStileTesto(m_o.CalDzMax, "Arial", False)
-    stx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    stx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     stx.UsaSfondo = False
     stx.UsaBordo = False
     m_ste_qno = stx.Indice
 
     stx = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesDat, "Arial", False)
-    stx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    stx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     stx.UsaSfondo = False
     stx.UsaBordo = False
     m_ste_qda = stx.Indice
 
     stx = dis.Stili.AggiungiStileTesto(m_ddi_lrif * m_o.DisAltTesNdg, "Arial", False)
-    stx.DimensioniStile = Cad.DimensioniStile.Scalabile
+    stx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     stx.UsaSfondo = True
-    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Nessuno
+    stx.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
     stx.RiempimentoSfondo.Colore = Col.AssegnaAlpha(System.Drawing.Color.WhiteSmoke, 200)
     stx.UsaBordo = False
     m_ste_ndg = stx.Indice

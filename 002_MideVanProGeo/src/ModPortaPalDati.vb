@@ -46,7 +46,7 @@ Public NotInheritable Class ModPortaPalDati
         Me.m_str                    = New GeoStrPiana2d
         Me.m_str.StrImposta(2)
         Me.m_str.StrZ0(0)                   = 0
-        Me.m_str.Strato(0).Terra.Tipo       = Geo.TipoTerreno.Coesivo
+        Me.m_str.Strato(0).Terra.Tipo       = Geo.TipoTerreno.Terreno
         Me.m_str.Strato(0).Terra.ClasseTerreno = GeoClasseTerreno.ClasseArgillaMedia
         Me.m_str.Strato(0).Terra.Nome       = "argilla"
         ' The unit weights are given divided by 1000. The check requires Gd > 0 and Gd ≤ Gt, which
@@ -62,7 +62,7 @@ Public NotInheritable Class ModPortaPalDati
         Me.m_str.Strato(0).Terra.Su(0)      = 0.8
         ' Elevations decrease downwards: the first layer starts at 0 and the second at -500.
         Me.m_str.StrZ0(1)                   = - 500
-        Me.m_str.Strato(1).Terra.Tipo       = Geo.TipoTerreno.Coesivo
+        Me.m_str.Strato(1).Terra.Tipo       = Geo.TipoTerreno.Terreno
         ' Tipo is Coesivo while the class is a sand class. The per-layer method defaults are
         ' chosen from the class category, not from Tipo.
         Me.m_str.Strato(1).Terra.ClasseTerreno = GeoClasseTerreno.ClasseSabbiaMedia
@@ -1604,31 +1604,31 @@ Public NotInheritable Class ModPortaPalDati
         Me.m_cas(icas).UsaFsPalo = True
         ' Under DM 1988 every execution type gets the same factor. C_5_3_FSQamm is used for base,
         ' shaft, total and tension, and only GammaT uses C_5_3_FSProve.
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Var) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Ads) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoBattuto_Var) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoVibrato_Var) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Var) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Ads) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoBattuto_Var) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoVibrato_Var) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Var) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Ads) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoBattuto_Var) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoVibrato_Var) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Var) = NorDM11mar88.C_5_3_FSProve
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt) = NorDM11mar88.C_5_3_FSProve
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Ads) = NorDM11mar88.C_5_3_FSProve
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoBattuto_Var) = NorDM11mar88.C_5_3_FSProve
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoVibrato_Var) = NorDM11mar88.C_5_3_FSProve
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Var) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Ads) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoBattuto_Var) = NorDM11mar88.C_5_3_FSQamm
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoVibrato_Var) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Infisso) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.ElicaContinua) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Micropalo) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Avvitato) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Infisso) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.ElicaContinua) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Micropalo) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Avvitato) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Infisso) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.ElicaContinua) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Micropalo) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Avvitato) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Infisso) = NorDM11mar88.C_5_3_FSProve
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato) = NorDM11mar88.C_5_3_FSProve
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.ElicaContinua) = NorDM11mar88.C_5_3_FSProve
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Micropalo) = NorDM11mar88.C_5_3_FSProve
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Avvitato) = NorDM11mar88.C_5_3_FSProve
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Infisso) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.ElicaContinua) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Micropalo) = NorDM11mar88.C_5_3_FSQamm
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Avvitato) = NorDM11mar88.C_5_3_FSQamm
         Me.m_cas(icas).UsaFsProve = False
         ' A single pair with N = 1 and both factors 1 leaves the test factors neutral while
         ' UsaFsProve is off.
@@ -1668,35 +1668,35 @@ Public NotInheritable Class ModPortaPalDati
         Me.m_cas(icas).FsTerreno.GammaQu = NorNTC14gen08.TabCap6p2pII.GammaQu(NorNTC14gen08.ColonnaMateriale.M1)
         Me.m_cas(icas).FsTerreno.GammaGt = NorNTC14gen08.TabCap6p2pII.GammaGt(NorNTC14gen08.ColonnaMateriale.M1)
         Me.m_cas(icas).UsaFsPalo = True
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaBTri(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaBEli(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaBTri(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaBEli(NorNTC14gen08.ColonnaResistenza.R1)
         ' This copies the Trivellato_Adt value written two lines above, so that line must stay
         ' before this one. Moving it after would copy the previous case's factor.
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaSTri(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaSEli(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaStTri(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaStEli(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaTTri(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaTEli(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaSTri(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaSEli(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaStTri(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaStEli(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaTTri(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaTEli(NorNTC14gen08.ColonnaResistenza.R1)
         ' Both InfissoBattuto_Var and InfissoVibrato_Var take GammaT from Trivellato_Adt here, so
         ' they depend on the preceding line having run first.
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoVibrato_Var) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R1)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Avvitato) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R1)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R1)
         Me.m_cas(icas).UsaFsProve = True
         ' The pair count is written before the loop, which fills entries 0 to NumeroCoppie - 1
         ' with N, Csi3 as the mean factor and Csi4 as the minimum factor.
@@ -1738,59 +1738,59 @@ Public NotInheritable Class ModPortaPalDati
         ' The seismic variant of Combination 2 takes pile factors from column R3. The static one
         ' takes them from column R2.
         If sism Then
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaBTri(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaBEli(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaSTri(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaSEli(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaStTri(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaStEli(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaTTri(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaTEli(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaBTri(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaBEli(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaSTri(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaSEli(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaStTri(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaStEli(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaTTri(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaTEli(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
         Else
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaBTri(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaBEli(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaBTri(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaBEli(NorNTC14gen08.ColonnaResistenza.R2)
             ' Same order dependency as in the other blocks: InfissoBattuto_Var copies the
             ' Trivellato_Adt value set just above.
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaSTri(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaSEli(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaStTri(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaStEli(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaTTri(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaTEli(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R2)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaSTri(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaSEli(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaStTri(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaStEli(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaTTri(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaTEli(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R2)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R2)
         End If
         Me.m_cas(icas).UsaFsProve = True
         Me.m_cas(icas).FsProve.NumeroCoppie = NorNTC14gen08.TabCap6p4pIV.NumeroCoppie
@@ -1827,31 +1827,31 @@ Public NotInheritable Class ModPortaPalDati
         Me.m_cas(icas).FsTerreno.GammaQu = NorNTC14gen08.TabCap6p2pII.GammaQu(NorNTC14gen08.ColonnaMateriale.M1)
         Me.m_cas(icas).FsTerreno.GammaGt = NorNTC14gen08.TabCap6p2pII.GammaGt(NorNTC14gen08.ColonnaMateriale.M1)
         Me.m_cas(icas).UsaFsPalo = True
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaBTri(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaBEli(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaSTri(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaSEli(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaStTri(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaStEli(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pII.GammaTTri(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pII.GammaTEli(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Var) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaBTri(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaBEli(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaBInf(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaSTri(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaSEli(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaSInf(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaStTri(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaStEli(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaStInf(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pII.GammaTTri(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pII.GammaTEli(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pII.GammaTInf(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Infisso) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.ElicaContinua) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Avvitato) = NorNTC14gen08.TabCap6p4pVI.GammaT(NorNTC14gen08.ColonnaResistenza.R3)
         Me.m_cas(icas).UsaFsProve = True
         Me.m_cas(icas).FsProve.NumeroCoppie = NorNTC14gen08.TabCap6p4pIV.NumeroCoppie
         For i As Integer = 0 To NorNTC14gen08.TabCap6p4pIV.NumeroCoppie - 1
@@ -1880,31 +1880,31 @@ Public NotInheritable Class ModPortaPalDati
         Me.m_cas(icas).FsTerreno.GammaQu = 1
         Me.m_cas(icas).FsTerreno.GammaGt = 1
         Me.m_cas(icas).UsaFsPalo = False
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt) = 1
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Ads) = 1
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoBattuto_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoVibrato_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt) = 1
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Ads) = 1
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoBattuto_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoVibrato_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt) = 1
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Ads) = 1
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoBattuto_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoVibrato_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt) = 1
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Ads) = 1
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoBattuto_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoVibrato_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt) = 1
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Ads) = 1
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoBattuto_Var) = 1
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoVibrato_Var) = 1
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Infisso) = 1
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato) = 1
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.ElicaContinua) = 1
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Micropalo) = 1
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Avvitato) = 1
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Infisso) = 1
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato) = 1
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.ElicaContinua) = 1
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Micropalo) = 1
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Avvitato) = 1
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Infisso) = 1
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato) = 1
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.ElicaContinua) = 1
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Micropalo) = 1
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Avvitato) = 1
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Infisso) = 1
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato) = 1
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.ElicaContinua) = 1
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Micropalo) = 1
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Avvitato) = 1
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Infisso) = 1
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato) = 1
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.ElicaContinua) = 1
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Micropalo) = 1
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Avvitato) = 1
         Me.m_cas(icas).UsaFsProve = False
         Me.m_cas(icas).FsProve.NumeroCoppie = 1
         Me.m_cas(icas).FsProve.N(0) = 1
@@ -1956,33 +1956,33 @@ Public NotInheritable Class ModPortaPalDati
         End If
 
         Me.m_cas(icas).UsaFsPalo = True
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Var) = NorNTC17gen18.TabCap6p4pII.GammaBInf(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC17gen18.TabCap6p4pII.GammaBTri(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC17gen18.TabCap6p4pII.GammaBEli(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Infisso) = NorNTC17gen18.TabCap6p4pII.GammaBInf(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato) = NorNTC17gen18.TabCap6p4pII.GammaBTri(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.ElicaContinua) = NorNTC17gen18.TabCap6p4pII.GammaBEli(NorNTC17gen18.ColonnaResistenza.R3)
         ' This copies the Trivellato_Adt value written just above, so the two lines must keep this
         ' order.
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC17gen18.TabCap6p4pII.GammaBInf(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Var) = NorNTC17gen18.TabCap6p4pII.GammaSInf(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC17gen18.TabCap6p4pII.GammaSTri(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC17gen18.TabCap6p4pII.GammaSEli(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC17gen18.TabCap6p4pII.GammaSInf(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Var) = NorNTC17gen18.TabCap6p4pII.GammaStInf(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC17gen18.TabCap6p4pII.GammaStTri(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC17gen18.TabCap6p4pII.GammaStEli(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC17gen18.TabCap6p4pII.GammaStInf(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Var) = NorNTC17gen18.TabCap6p4pII.GammaTInf(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC17gen18.TabCap6p4pII.GammaTTri(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC17gen18.TabCap6p4pII.GammaTEli(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC17gen18.TabCap6p4pII.GammaTInf(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Var) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt)
-        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Avvitato) = NorNTC17gen18.TabCap6p4pII.GammaBInf(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Infisso) = NorNTC17gen18.TabCap6p4pII.GammaSInf(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato) = NorNTC17gen18.TabCap6p4pII.GammaSTri(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.ElicaContinua) = NorNTC17gen18.TabCap6p4pII.GammaSEli(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Avvitato) = NorNTC17gen18.TabCap6p4pII.GammaSInf(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Infisso) = NorNTC17gen18.TabCap6p4pII.GammaStInf(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato) = NorNTC17gen18.TabCap6p4pII.GammaStTri(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.ElicaContinua) = NorNTC17gen18.TabCap6p4pII.GammaStEli(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Avvitato) = NorNTC17gen18.TabCap6p4pII.GammaStInf(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Infisso) = NorNTC17gen18.TabCap6p4pII.GammaTInf(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato) = NorNTC17gen18.TabCap6p4pII.GammaTTri(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.ElicaContinua) = NorNTC17gen18.TabCap6p4pII.GammaTEli(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Avvitato) = NorNTC17gen18.TabCap6p4pII.GammaTInf(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Infisso) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.ElicaContinua) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato)
+        Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Avvitato) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
         Me.m_cas(icas).UsaFsProve = True
         Me.m_cas(icas).FsProve.NumeroCoppie = NorNTC17gen18.TabCap6p4pIV.NumeroCoppie
         For i As Integer = 0 To NorNTC17gen18.TabCap6p4pIV.NumeroCoppie - 1
@@ -2021,62 +2021,62 @@ Public NotInheritable Class ModPortaPalDati
         Me.m_cas(icas).FsTerreno.GammaGt = 1
         If sism Then
             Me.m_cas(icas).UsaFsPalo = True
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Var) = NorNTC17gen18.TabCap6p4pII.GammaBInf(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC17gen18.TabCap6p4pII.GammaBTri(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC17gen18.TabCap6p4pII.GammaBEli(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Infisso) = NorNTC17gen18.TabCap6p4pII.GammaBInf(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato) = NorNTC17gen18.TabCap6p4pII.GammaBTri(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.ElicaContinua) = NorNTC17gen18.TabCap6p4pII.GammaBEli(NorNTC17gen18.ColonnaResistenza.R3)
             ' Same order dependency: this line reads the Trivellato_Adt value set just above.
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC17gen18.TabCap6p4pII.GammaBInf(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Var) = NorNTC17gen18.TabCap6p4pII.GammaSInf(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC17gen18.TabCap6p4pII.GammaSTri(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC17gen18.TabCap6p4pII.GammaSEli(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC17gen18.TabCap6p4pII.GammaSInf(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Var) = NorNTC17gen18.TabCap6p4pII.GammaStInf(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC17gen18.TabCap6p4pII.GammaStTri(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC17gen18.TabCap6p4pII.GammaStEli(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC17gen18.TabCap6p4pII.GammaStInf(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Var) = NorNTC17gen18.TabCap6p4pII.GammaTInf(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC17gen18.TabCap6p4pII.GammaTTri(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC17gen18.TabCap6p4pII.GammaTEli(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC17gen18.TabCap6p4pII.GammaTInf(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Var) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Ads) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoBattuto_Var) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt)
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoVibrato_Var) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Avvitato) = NorNTC17gen18.TabCap6p4pII.GammaBInf(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Infisso) = NorNTC17gen18.TabCap6p4pII.GammaSInf(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato) = NorNTC17gen18.TabCap6p4pII.GammaSTri(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.ElicaContinua) = NorNTC17gen18.TabCap6p4pII.GammaSEli(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Avvitato) = NorNTC17gen18.TabCap6p4pII.GammaSInf(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Infisso) = NorNTC17gen18.TabCap6p4pII.GammaStInf(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato) = NorNTC17gen18.TabCap6p4pII.GammaStTri(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.ElicaContinua) = NorNTC17gen18.TabCap6p4pII.GammaStEli(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Avvitato) = NorNTC17gen18.TabCap6p4pII.GammaStInf(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Infisso) = NorNTC17gen18.TabCap6p4pII.GammaTInf(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato) = NorNTC17gen18.TabCap6p4pII.GammaTTri(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.ElicaContinua) = NorNTC17gen18.TabCap6p4pII.GammaTEli(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Avvitato) = NorNTC17gen18.TabCap6p4pII.GammaTInf(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Infisso) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.ElicaContinua) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Micropalo) = Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato)
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Avvitato) = NorNTC17gen18.TabCap6p4pVI.GammaT(NorNTC17gen18.ColonnaResistenza.R3)
         Else
             ' With UsaFsPalo off the factors are still reset to 1. A value of 1 leaves a
             ' resistance unchanged whether it multiplies or divides, so turning the flag on later
             ' starts from neutral values.
             Me.m_cas(icas).UsaFsPalo = False
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Adt) = 1
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato_Ads) = 1
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoBattuto_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.InfissoVibrato_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Adt) = 1
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato_Ads) = 1
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoBattuto_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.InfissoVibrato_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Adt) = 1
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato_Ads) = 1
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoBattuto_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.InfissoVibrato_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Adt) = 1
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato_Ads) = 1
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoBattuto_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.InfissoVibrato_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Adt) = 1
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato_Ads) = 1
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoBattuto_Var) = 1
-            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.InfissoVibrato_Var) = 1
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Infisso) = 1
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Trivellato) = 1
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.ElicaContinua) = 1
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Micropalo) = 1
+            Me.m_cas(icas).FsPalo.GammaB(Geo.ModEsecPalo.Avvitato) = 1
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Infisso) = 1
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Trivellato) = 1
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.ElicaContinua) = 1
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Micropalo) = 1
+            Me.m_cas(icas).FsPalo.GammaS(Geo.ModEsecPalo.Avvitato) = 1
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Infisso) = 1
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Trivellato) = 1
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.ElicaContinua) = 1
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Micropalo) = 1
+            Me.m_cas(icas).FsPalo.GammaSt(Geo.ModEsecPalo.Avvitato) = 1
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Infisso) = 1
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Trivellato) = 1
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.ElicaContinua) = 1
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Micropalo) = 1
+            Me.m_cas(icas).FsPalo.GammaT(Geo.ModEsecPalo.Avvitato) = 1
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Infisso) = 1
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Trivellato) = 1
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.ElicaContinua) = 1
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Micropalo) = 1
+            Me.m_cas(icas).FsPalo.GammaTr(Geo.ModEsecPalo.Avvitato) = 1
         End If
         Me.m_cas(icas).UsaFsProve = False
         Me.m_cas(icas).FsProve.NumeroCoppie = 1
@@ -2101,11 +2101,11 @@ Public NotInheritable Class ModPortaPalDati
                 ' not Terra.Tipo. A category other than Coesivo or Incoerente leaves the entry
                 ' with no active method.
                 Select Case Me.m_str.Strato(Me.m_mqb.Count - 1).Terra.ClasseTerreno.Categoria
-                    Case GeoClasseTerreno.SUCategoria.Coesivo
+                    Case GeoClasseTerreno.SUCategoria.TerraAGranaFine
                         Me.m_mqb(Me.m_mqb.Count - 1).Attiva(Geo.MCalPaloQb.Nordlund) = True
                         Me.m_mqb(Me.m_mqb.Count - 1).MetVesicDati.MetFi = GeoPaloMetQbVesic.MetodoFi.Audibert
                         Me.m_mqb(Me.m_mqb.Count - 1).MetVesicDati.MetZcSuD = GeoPaloMetQbVesic.MetodoZcSuD.Cband
-                    Case GeoClasseTerreno.SUCategoria.Incoerente
+                    Case GeoClasseTerreno.SUCategoria.TerraAGranaGrossa
                         Me.m_mqb(Me.m_mqb.Count - 1).Attiva(Geo.MCalPaloQb.MenardLCPC) = True
                 End Select
             Loop
@@ -2120,12 +2120,12 @@ Public NotInheritable Class ModPortaPalDati
             Do While Me.m_str.StrNumero > Me.m_mqs.Count
                 Me.m_mqs.Add(New GeoPaloInsMetQs)
                 Select Case Me.m_str.Strato(Me.m_mqs.Count - 1).Terra.ClasseTerreno.Categoria
-                    Case GeoClasseTerreno.SUCategoria.Coesivo
+                    Case GeoClasseTerreno.SUCategoria.TerraAGranaFine
                         Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.Kulhavy) = True
                         Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.BassetteBalon) = True
                         Me.m_mqs(Me.m_mqs.Count - 1).MetKulhavyDati.KSuK0 = 0.5
                         Me.m_mqs(Me.m_mqs.Count - 1).MetKulhavyDati.DeltaSuFi = 0.5
-                    Case GeoClasseTerreno.SUCategoria.Incoerente
+                    Case GeoClasseTerreno.SUCategoria.TerraAGranaGrossa
                         Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.BurlandCestari) = True
                         Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.Flaate) = True
                         Me.m_mqs(Me.m_mqs.Count - 1).MetBetaDati.MetBeta = GeoPaloMetQsBeta.MetodoBeta.Ave2_Viggiani
@@ -2159,42 +2159,42 @@ Public NotInheritable Class ModPortaPalDati
         If Me.m_pal.Lunghezza <= 0 Then
             ' The pile must have positive length. The stratigraphy runs its own checks, and at
             ' least one layer is required.
-            aee.Errore("Il palo ha lunghezza nulla.", Err.LivelloErrore.Errore)
+            aee.Errore("Il palo ha lunghezza nulla.", Err.LivelloErrore.Normale)
         End If
         Me.m_str.Controlla(aee)
         If Me.m_str.StrNumero <= 0 Then
-            aee.Errore("Non è definita una stratigrafia.", Err.LivelloErrore.Errore)
+            aee.Errore("Non è definita una stratigrafia.", Err.LivelloErrore.Normale)
         End If
         For i As Integer = 0 To Me.m_str.StrNumero - 1
             ' Each layer must have a name. A Nothing name would throw NullReferenceException here
             ' rather than be reported.
             If Me.m_str.Strato(i).Terra.Nome.Length <= 0 Then
-                aee.Errore(String.Format("Lo strato {0} non ha nome.", i + 1), Err.LivelloErrore.Errore)
+                aee.Errore(String.Format("Lo strato {0} non ha nome.", i + 1), Err.LivelloErrore.Normale)
             End If
             ' Only the first entry of Coe, Fi and Su is checked, which is the same entry the
             ' StrCoe, StrFi and StrSu properties edit.
             If Me.m_str.Strato(i).Terra.Coe(0) < 0 Or Me.m_str.Strato(i).Terra.Coe(0) > 1000000 Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Coesione efficace dello strato {0} non valida.", i + 1), Me.m_str.Strato(i).Terra.Coe(0), 0, 1000000, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiti(String.Format("Coesione efficace dello strato {0} non valida.", i + 1), Me.m_str.Strato(i).Terra.Coe(0), 0, 1000000, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
             End If
             ' 90 itself is rejected. The accepted range is 0 ≤ Fi < 90.
             If Me.m_str.Strato(i).Terra.Fi(0) < 0 Or Me.m_str.Strato(i).Terra.Fi(0) >= 90 Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Angolo di attrito dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Fi(0), 0, 90, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiti(String.Format("Angolo di attrito dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Fi(0), 0, 90, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Normale)
             End If
             If Me.m_str.Strato(i).Terra.Su(0) < 0 Or Me.m_str.Strato(i).Terra.Su(0) > 1000000 Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Resistenza al taglio non drenata dello strato {0} non valida.", i + 1), Me.m_str.Strato(i).Terra.Su(0), 0, 1000000, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiti(String.Format("Resistenza al taglio non drenata dello strato {0} non valida.", i + 1), Me.m_str.Strato(i).Terra.Su(0), 0, 1000000, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
             End If
             ' The upper bound for the dry unit weight is the same layer's saturated unit weight.
             ' The defaults of 1.8/1000 and 1.9/1000 pass, and lowering Gt below Gd makes Gd fail,
             ' not Gt.
             If Me.m_str.Strato(i).Terra.Gd <= 0 Or Me.m_str.Strato(i).Terra.Gd > Me.m_str.Strato(i).Terra.Gt Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume secco dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Gd, 0, Me.m_str.Strato(i).Terra.Gt, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume secco dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Gd, 0, Me.m_str.Strato(i).Terra.Gt, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Normale)
             End If
             If Me.m_str.Strato(i).Terra.Gt <= 0 Or Me.m_str.Strato(i).Terra.Gt > 100 Then
-                aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume saturo dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Gt, 0, 100, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiti(String.Format("Peso di volume saturo dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.Gt, 0, 100, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Normale)
             End If
             ' OCR must lie between 1 and 100, both included. A value below 1 is reported.
             If Me.m_str.Strato(i).Terra.OCR < 1 Or Me.m_str.Strato(i).Terra.OCR > 100 Then
-                aee.ErroreNumeroOltreLimiti(String.Format("OCR dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.OCR, 1, 100, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiti(String.Format("OCR dello strato {0} non valido.", i + 1), Me.m_str.Strato(i).Terra.OCR, 1, 100, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             End If
         Next i
         For i As Integer = 0 To Me.m_str.FalNumero - 1
@@ -2202,7 +2202,7 @@ Public NotInheritable Class ModPortaPalDati
             ' any report.
             If Not Me.m_str.Falda(i).Attiva Then Continue For
             If Me.m_str.Falda(i).Fluido.Gw < 0 Or Me.m_str.Falda(i).Fluido.Gw > 100 Then
-                aee.ErroreNumeroOltreLimiti("Peso di volume della falda non valido.", Me.m_str.Falda(i).Fluido.Gw, 0, 100, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiti("Peso di volume della falda non valido.", Me.m_str.Falda(i).Fluido.Gw, 0, 100, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Normale)
             End If
         Next i
         ' The method lists check themselves per layer. Their counts are not compared with the

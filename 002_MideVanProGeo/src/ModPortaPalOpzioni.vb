@@ -558,37 +558,37 @@ Public NotInheritable Class ModPortaPalOpzioni
       ' Sd mobilizzazione
       .SDbMobilNon(ModEsecPalo.Infisso) = m_cal_sdibpi
       .SDbMobilNon(ModEsecPalo.Trivellato) = m_cal_sdibpt
-      .SDbMobilNon(ModEsecPalo.Trivellato_PressoFusoEsteso) = m_cal_sdibpt
-      .SDbMobilNon(ModEsecPalo.Trivellato_PressoFusoElicoidale) = m_cal_sdibpt
-      .SDbMobilNon(ModEsecPalo.Trivellato_Iniettato) = m_cal_sdibpi
+      .SDbMobilNon(ModEsecPalo.ElicaContinua) = m_cal_sdibpt
+      .SDbMobilNon(ModEsecPalo.Micropalo) = m_cal_sdibpt
+      .SDbMobilNon(ModEsecPalo.Avvitato) = m_cal_sdibpi
       '
       .SDbMobilCoe(ModEsecPalo.Infisso) = m_cal_sdibpi
       .SDbMobilCoe(ModEsecPalo.Trivellato) = m_cal_sdibpt
-      .SDbMobilCoe(ModEsecPalo.Trivellato_PressoFusoEsteso) = m_cal_sdibpt
-      .SDbMobilCoe(ModEsecPalo.Trivellato_PressoFusoElicoidale) = m_cal_sdibpt
-      .SDbMobilCoe(ModEsecPalo.Trivellato_Iniettato) = m_cal_sdibpi
+      .SDbMobilCoe(ModEsecPalo.ElicaContinua) = m_cal_sdibpt
+      .SDbMobilCoe(ModEsecPalo.Micropalo) = m_cal_sdibpt
+      .SDbMobilCoe(ModEsecPalo.Avvitato) = m_cal_sdibpi
       '
       .SDbMobilRoc(ModEsecPalo.Infisso) = m_cal_sdibro
       .SDbMobilRoc(ModEsecPalo.Trivellato) = m_cal_sdibro
-      .SDbMobilRoc(ModEsecPalo.Trivellato_PressoFusoEsteso) = m_cal_sdibro
-      .SDbMobilRoc(ModEsecPalo.Trivellato_PressoFusoElicoidale) = m_cal_sdibro
-      .SDbMobilRoc(ModEsecPalo.Trivellato_Iniettato) = m_cal_sdibro
+      .SDbMobilRoc(ModEsecPalo.ElicaContinua) = m_cal_sdibro
+      .SDbMobilRoc(ModEsecPalo.Micropalo) = m_cal_sdibro
+      .SDbMobilRoc(ModEsecPalo.Avvitato) = m_cal_sdibro
       '
       .SDsMobilNon(ModEsecPalo.Infisso) = m_cal_sdilat
       .SDsMobilNon(ModEsecPalo.Trivellato) = m_cal_sdilat
-      .SDsMobilNon(ModEsecPalo.Trivellato_PressoFusoEsteso) = m_cal_sdilat
-      .SDsMobilNon(ModEsecPalo.Trivellato_PressoFusoElicoidale) = m_cal_sdilat
-      .SDsMobilNon(ModEsecPalo.Trivellato_Iniettato) = m_cal_sdilat
+      .SDsMobilNon(ModEsecPalo.ElicaContinua) = m_cal_sdilat
+      .SDsMobilNon(ModEsecPalo.Micropalo) = m_cal_sdilat
+      .SDsMobilNon(ModEsecPalo.Avvitato) = m_cal_sdilat
       .SDsMobilCoe(ModEsecPalo.Infisso) = m_cal_sdilat
       .SDsMobilCoe(ModEsecPalo.Trivellato) = m_cal_sdilat
-      .SDsMobilCoe(ModEsecPalo.Trivellato_PressoFusoEsteso) = m_cal_sdilat
-      .SDsMobilCoe(ModEsecPalo.Trivellato_PressoFusoElicoidale) = m_cal_sdilat
-      .SDsMobilCoe(ModEsecPalo.Trivellato_Iniettato) = m_cal_sdilat
+      .SDsMobilCoe(ModEsecPalo.ElicaContinua) = m_cal_sdilat
+      .SDsMobilCoe(ModEsecPalo.Micropalo) = m_cal_sdilat
+      .SDsMobilCoe(ModEsecPalo.Avvitato) = m_cal_sdilat
       .SDsMobilRoc(ModEsecPalo.Infisso) = m_cal_sdilat
       .SDsMobilRoc(ModEsecPalo.Trivellato) = m_cal_sdilat
-      .SDsMobilRoc(ModEsecPalo.Trivellato_PressoFusoEsteso) = m_cal_sdilat
-      .SDsMobilRoc(ModEsecPalo.Trivellato_PressoFusoElicoidale) = m_cal_sdilat
-      .SDsMobilRoc(ModEsecPalo.Trivellato_Iniettato) = m_cal_sdilat
+      .SDsMobilRoc(ModEsecPalo.ElicaContinua) = m_cal_sdilat
+      .SDsMobilRoc(ModEsecPalo.Micropalo) = m_cal_sdilat
+      .SDsMobilRoc(ModEsecPalo.Avvitato) = m_cal_sdilat
       ' Curve transferimento
       .CurMobUsaCTr = m_cal_uct
     End With
@@ -602,73 +602,73 @@ Public NotInheritable Class ModPortaPalOpzioni
     ' Disegno
     If m_dis_stst <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per spessore tratto strati non valido.", _
-    m_dis_stst, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_stst, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_dis_stcd <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per spessore tratto contorno diagrammi non valido.", _
-    m_dis_stcd, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_stcd, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_dis_stgd <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per spessore tratto griglia diagrammi non valido.", _
-    m_dis_stgd, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_stgd, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_dis_st1dv <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per spessore tratto stile 1 diagrammi valori non valido.", _
-    m_dis_st1dv, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_st1dv, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_dis_st2dv <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per spessore tratto stile 2 diagrammi valori non valido.", _
-    m_dis_st2dv, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_st2dv, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_dis_st1dp <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per spessore tratto stile 1 diagrammi portate non valido.", _
-    m_dis_st1dp, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_st1dp, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_dis_st2dp <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per spessore tratto stile 2 diagrammi portate non valido.", _
-    m_dis_st2dp, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_st2dp, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_dis_st3dp <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per spessore tratto stile 3 diagrammi portate non valido.", _
-    m_dis_st3dp, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_st3dp, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_dis_st4dp <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per spessore tratto stile 4 diagrammi portate non valido.", _
-    m_dis_st4dp, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_st4dp, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_dis_atda <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per altezza testi dati non valida.", _
-    m_dis_atda, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_atda, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_dis_atri <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per altezza testi risultati non valida.", _
-    m_dis_atri, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_atri, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_dis_atnd <= 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Coefficiente per altezza testi nomi diagrammi non valida.", _
-    m_dis_atnd, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_dis_atnd, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     ' Calcolo
     If m_cal_dzmax < 0.1 Or m_cal_dzmax >= 1000 Then aee.ErroreNumeroOltreLimiti( _
     "Interasse massimo di calcolo non valido.", _
-    m_cal_dzmax, 0.1, 1000, UMisGrandezza.Lunghezza, LivelloErrore.Errore)
+    m_cal_dzmax, 0.1, 1000, UMisGrandezza.Lunghezza, LivelloErrore.Normale)
     ' Allowed range is 0 < value <= 1. For example, 0 and 1.2 are reported, while 1.0 is accepted.
     If m_cal_qscit <= 0 Or m_cal_qscit > 1 Then aee.ErroreNumeroOltreLimiti( _
     "Coefficiente per portata laterale in trazione da valore in compressione non valido.", _
-    m_cal_qscit, 0.1, 1.0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_cal_qscit, 0.1, 1.0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     ' 0.0 <= x <= 10.0
     If m_cal_qdnds < 0 Or m_cal_qdnds > 10 Then aee.ErroreNumeroOltreLimiti( _
     "Coefficiente per zona influenza portata di base (verso l'alto) non valido.", _
-    m_cal_qdnds, 0, 10, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_cal_qdnds, 0, 10, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     ' 0.0 <= x <= 5.0
     If m_cal_qdndi < 0 Or m_cal_qdndi > 5 Then aee.ErroreNumeroOltreLimiti( _
     "Coefficiente per zona influenza portata di base (verso il basso) non valido.", _
-    m_cal_qdndi, 0, 5, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_cal_qdndi, 0, 5, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     ' Mobilizzazione
     If m_cal_sdibpi < 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Rapporto s/D INDICATIVO per la completa mobilitazione " & _
     "della portata di base, per pali infissi, non valido.", _
-    m_cal_sdibpi, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_cal_sdibpi, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_cal_sdibpt < 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Rapporto s/D INDICATIVO per la completa mobilitazione " & _
     "della portata di base, per pali trivellati, non valido.", _
-    m_cal_sdibpt, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_cal_sdibpt, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_cal_sdibro < 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Rapporto s/D INDICATIVO per la completa mobilitazione " & _
     "della portata di base, per pali in roccia, non valido.", _
-    m_cal_sdibro, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_cal_sdibro, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     If m_cal_sdilat < 0 Then aee.ErroreNumeroOltreLimiteInf( _
     "Rapporto s/D INDICATIVO per la completa mobilitazione " & _
     "della portata laterale, non valido.", _
-    m_cal_sdilat, 0, UMisGrandezza.Nessuna, LivelloErrore.Errore)
+    m_cal_sdilat, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
   End Sub
   ' Reimposta i valori ai default
   Public Overrides Sub ReimpostaValori()
@@ -725,14 +725,14 @@ Public NotInheritable Class ModPortaPalOpzioni
   Protected Overrides Sub EseguiLetturaValori(prm As PrmParametri, aee As IErrAscoltatoreEsteso)
     ' Controlli rischiesti:
     ' - presenza dei valori.
-    If prm.IndiceMax(PrmParametro.TipoParametro.tpNumeroDouble) < 20 Then
-      aee.Errore("Numero di parametri ""Double"" insufficiente.", LivelloErrore.Errore)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 20 Then
+      aee.Errore("Numero di parametri ""Double"" insufficiente.", LivelloErrore.Normale)
     End If
-    If prm.IndiceMax(PrmParametro.TipoParametro.tpColore) < 14 Then
-      aee.Errore("Numero di parametri ""Color"" insufficiente.", LivelloErrore.Errore)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 14 Then
+      aee.Errore("Numero di parametri ""Color"" insufficiente.", LivelloErrore.Normale)
     End If
-    If prm.IndiceMax(PrmParametro.TipoParametro.tpBoolean) < 4 Then
-      aee.Errore("Numero di parametri ""Boolean"" insufficiente.", LivelloErrore.Errore)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValBoolean) < 4 Then
+      aee.Errore("Numero di parametri ""Boolean"" insufficiente.", LivelloErrore.Normale)
     End If
     ' - lettura dei valori.
     m_dis_cgf0 = prm.ParColor(0)
@@ -785,14 +785,14 @@ Public NotInheritable Class ModPortaPalOpzioni
   Protected Overrides Sub EseguiScritturaValori(prm As PrmParametri, aee As IErrAscoltatoreEsteso)
     ' Controlli rischiesti:
     ' - presenza dei valori.
-    If prm.IndiceMax(PrmParametro.TipoParametro.tpNumeroDouble) < 20 Then
-      aee.Errore("Numero di parametri ""Double"" insufficiente.", LivelloErrore.Errore)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 20 Then
+      aee.Errore("Numero di parametri ""Double"" insufficiente.", LivelloErrore.Normale)
     End If
-    If prm.IndiceMax(PrmParametro.TipoParametro.tpColore) < 14 Then
-      aee.Errore("Numero di parametri ""Color"" insufficiente.", LivelloErrore.Errore)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 14 Then
+      aee.Errore("Numero di parametri ""Color"" insufficiente.", LivelloErrore.Normale)
     End If
-    If prm.IndiceMax(PrmParametro.TipoParametro.tpBoolean) < 4 Then
-      aee.Errore("Numero di parametri ""Boolean"" insufficiente.", LivelloErrore.Errore)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValBoolean) < 4 Then
+      aee.Errore("Numero di parametri ""Boolean"" insufficiente.", LivelloErrore.Normale)
     End If
     ' - scrittura dei valori.
     prm.ParColor(0) = m_dis_cgf0

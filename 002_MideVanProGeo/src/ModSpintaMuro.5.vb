@@ -272,20 +272,20 @@ Partial Public NotInheritable Class ModSpintaMuro
         Dim svv As CadStileVettore
 
         stt = dis.Stili.AggiungiStileTesto(altr * m_o.DisAltTesRis, "Arial", True)
-        stt.DimensioniStile = Cad.DimensioniStile.Assolute
+        stt.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         m_ste_ris = stt.Indice
 
         svv = dis.Stili.AggiungiStileVettore(altr * m_o.DisAltTesVetRis, "Arial", True)
-        svv.DimensioniStile = Cad.DimensioniStile.Assolute
+        svv.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         svv.NumeroDecimali = 1S
         svv.UsaRiempimentoTesto = True
-        svv.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Continuo
+        svv.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         svv.RiempimentoTesto.Colore = Color.Black
         svv.UsaSfondoTesto = True
-        svv.RiempimentoSfondoTesto.Tipo = CadDatiTinta.TipoRetino.Continuo
+        svv.RiempimentoSfondoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         svv.RiempimentoSfondoTesto.Colore = Color.LemonChiffon
         svv.UsaBordoTesto = True
-        svv.RiempimentoBordoTesto.Tipo = CadDatiTinta.TipoRetino.Continuo
+        svv.RiempimentoBordoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         svv.RiempimentoBordoTesto.Colore = Color.Black
         svv.DimensioniPuntaFreccia = altr * m_o.DisDimFreVetRis
         ' The length limits are also read back in DisegnaRisultanti to rebuild the drawn
@@ -301,16 +301,16 @@ Partial Public NotInheritable Class ModSpintaMuro
         m_sve_ris = svv.Indice
 
         svv = dis.Stili.AggiungiStileVettore(altr * m_o.DisAltTesVetPre, "Arial", True)
-        svv.DimensioniStile = Cad.DimensioniStile.Assolute
+        svv.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         svv.NumeroDecimali = 2S
         svv.UsaRiempimentoTesto = True
-        svv.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Continuo
+        svv.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         svv.RiempimentoTesto.Colore = Color.Black
         svv.UsaSfondoTesto = True
-        svv.RiempimentoSfondoTesto.Tipo = CadDatiTinta.TipoRetino.Continuo
+        svv.RiempimentoSfondoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         svv.RiempimentoSfondoTesto.Colore = Color.LemonChiffon
         svv.UsaBordoTesto = True
-        svv.RiempimentoBordoTesto.Tipo = CadDatiTinta.TipoRetino.Continuo
+        svv.RiempimentoBordoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         svv.RiempimentoBordoTesto.Colore = Color.Black
         svv.DimensioniPuntaFreccia = altr * m_o.DisDimFreVetPre
         ' The limits are set here, but only the resultant style turns on UsaLunghezzaMinAsta
@@ -323,16 +323,16 @@ Partial Public NotInheritable Class ModSpintaMuro
 
         ' Same settings as the thrust style, but scaled by rlunp for the point pressures.
         svv = dis.Stili.AggiungiStileVettore(altr * m_o.DisAltTesVetPre, "Arial", True)
-        svv.DimensioniStile = Cad.DimensioniStile.Assolute
+        svv.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         svv.NumeroDecimali = 2S
         svv.UsaRiempimentoTesto = True
-        svv.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Continuo
+        svv.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         svv.RiempimentoTesto.Colore = Color.Black
         svv.UsaSfondoTesto = True
-        svv.RiempimentoSfondoTesto.Tipo = CadDatiTinta.TipoRetino.Continuo
+        svv.RiempimentoSfondoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         svv.RiempimentoSfondoTesto.Colore = Color.LemonChiffon
         svv.UsaBordoTesto = True
-        svv.RiempimentoBordoTesto.Tipo = CadDatiTinta.TipoRetino.Continuo
+        svv.RiempimentoBordoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         svv.RiempimentoBordoTesto.Colore = Color.Black
         svv.DimensioniPuntaFreccia = altr * m_o.DisDimFreVetPre
         svv.LunghezzaMinAsta = altr * 2.5F * m_o.DisDimFreVetPre
@@ -342,24 +342,24 @@ Partial Public NotInheritable Class ModSpintaMuro
         m_sve_pre = svv.Indice
 
         srr = dis.Stili.AggiungiStileRetino(True)
-        srr.DimensioniStile = Cad.DimensioniStile.Assolute
+        srr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         srr.UsaRiempimento = True
-        srr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+        srr.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         srr.Riempimento.Piastrella = Risorse.NomeImmagine.mat_ter_varie
         srr.Riempimento.PiastrellaScala = m_o.DisScaPiaMur
         m_sre_mur = srr.Indice
 
         sqm = dis.Stili.AggiungiStileQuota(altr * m_o.DisAltTesQuo, "Arial", False)
-        sqm.DimensioniStile = Cad.DimensioniStile.Assolute
+        sqm.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sqm.AdattaTesto = True
         sqm.DimensioniPuntaFreccia = altr * 0.25F * m_o.DisAltTesQuo
         sqm.LunghezzaMaxEstensione = altr * 5.0F * m_o.DisAltTesQuo
         m_squ_mur = sqm.Indice
 
         srr = dis.Stili.AggiungiStileRetino(True)
-        srr.DimensioniStile = Cad.DimensioniStile.Assolute
+        srr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         srr.UsaRiempimento = True
-        srr.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradLin
+        srr.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
         ' Both gradient colours have alpha below 255 (120 and 80), so whatever lies under this
         ' fill stays visible.
         srr.Riempimento.GradLinColore0 = Color.FromArgb(120, 0, 0, 200)
@@ -368,10 +368,10 @@ Partial Public NotInheritable Class ModSpintaMuro
         m_sre_fal = srr.Indice
 
         srr = dis.Stili.AggiungiStileRetino(True)
-        srr.DimensioniStile = Cad.DimensioniStile.Assolute
+        srr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         srr.UsaRiempimento = True
-        srr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Pattern
-        srr.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Cerchi
+        srr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
+        srr.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.GrigliaFine
         m_sre_str = srr.Indice
 
     End Sub
@@ -399,7 +399,7 @@ Partial Public NotInheritable Class ModSpintaMuro
         p0.x = p0.x + 0.55 * ctx
 
         Dim testi() As String = TestiSpinte(ind, False)
-        dis.AggiungiCasellaTesto(p0, ctx, btx, Util.StringaDaRighe(testi), 0.0#, all, Cad.MCAdattamento.Riduci, G2d.MarginiRett.Zero, String.Empty, Color.Black)
+        dis.AggiungiCasellaTesto(p0, ctx, btx, Util.StringaDaRighe(testi), 0.0#, all, Cad.MCAdattamento.Restringi, G2d.MarginiRett.Zero, String.Empty, Color.Black)
 
     End Sub
     ''' <summary>

@@ -1,5 +1,5 @@
 Imports MideVan.UMis
-Imports MideVan.UMis.UMisGrandezza
+Imports MideVan.UMisGrandezza
 Imports MideVan.UMisConvenzioni
 Partial Public NotInheritable Class ModSpintaMuro
     Inherits ModModello
@@ -16,7 +16,7 @@ Partial Public NotInheritable Class ModSpintaMuro
         ' conv is the default text option for the whole report, and -2 is the base rounding order.
         ' Blocks that need another order change it in place and restore -2 afterward. Any cell
         ' added between a change and its reset inherits the changed order.
-        conv.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Standard
+        conv.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
         conv.OpzioniNumero.OrdineBase = -2
 
         ' Titolo
@@ -38,7 +38,7 @@ Partial Public NotInheritable Class ModSpintaMuro
             Dim fileback As String = System.IO.Path.GetTempFileName
             Me.ImmagineModello(fileback, Drawing.Imaging.ImageFormat.Jpeg, New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Modello), ind.PixelImmagini)
             ' The same maximum width is passed for both size arguments.
-            imme1 = New RelEImmagine(fileback, RelImmagine.RelImgFormato.Jpeg, RelStileImm.RelDimImmagine.Adattabile, Convert.ToSingle(ind.MaxLarghezzaImmagini), Convert.ToSingle(ind.MaxLarghezzaImmagini), rel)
+            imme1 = New RelEImmagine(fileback, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, Convert.ToSingle(ind.MaxLarghezzaImmagini), Convert.ToSingle(ind.MaxLarghezzaImmagini), rel)
             imme1.DidInserisci("Rappresentazione delle spinte sul muro ")
             imme1.DidInserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             imme1.DidInserisci(": ")
@@ -190,8 +190,8 @@ Partial Public NotInheritable Class ModSpintaMuro
                 cella1.Stile.SfoColore = Drawing.Color.LightGray
                 ' The Latin letter with the GreekLetter style, followed by Inferiore text, forms
                 ' the factor symbol and its subscript.
-                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                cella1.Inserisci("G, sfav.", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella1.Inserisci("G, sfav.", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella1 = New RelTabCella(riga1)
                 cella1.StileCrea()
                 cella1.Stile.SfoColore = Drawing.Color.LightGray
@@ -204,8 +204,8 @@ Partial Public NotInheritable Class ModSpintaMuro
                 cella1 = New RelTabCella(riga1)
                 cella1.StileCrea()
                 cella1.Stile.SfoColore = Drawing.Color.LightGray
-                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                cella1.Inserisci("Q, sfav.", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella1.Inserisci("Q, sfav.", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella1 = New RelTabCella(riga1)
                 cella1.StileCrea()
                 cella1.Stile.SfoColore = Drawing.Color.LightGray
@@ -216,33 +216,33 @@ Partial Public NotInheritable Class ModSpintaMuro
                 cella1.Inserisci("Risultante spinte carichi su terreno a monte")
                 riga1 = New RelTabRiga(tabNS1)
                 cella1 = New RelTabCella(riga1)
-                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                cella1.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter, RelStileTes.RelPosTesto.Normale))
+                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella1.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Normale))
                 cella1 = New RelTabCella(riga1)
                 cella1.Inserisci(String.Format("{0:N2}", m_d.DatiEC7.GammaFi))
                 cella1 = New RelTabCella(riga1)
                 cella1.Inserisci("Tangente all'angolo di resistenza al taglio")
                 riga1 = New RelTabRiga(tabNS1)
                 cella1 = New RelTabCella(riga1)
-                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
+                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
                 ' "R;v" is printed literally as the subscript, semicolon included.
-                cella1.Inserisci("R;v", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                cella1.Inserisci("R;v", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella1 = New RelTabCella(riga1)
                 cella1.Inserisci(String.Format("{0:N2}", m_d.DatiEC7.GammaRv))
                 cella1 = New RelTabCella(riga1)
                 cella1.Inserisci("Capacità portante")
                 riga1 = New RelTabRiga(tabNS1)
                 cella1 = New RelTabCella(riga1)
-                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                cella1.Inserisci("R;h", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella1.Inserisci("R;h", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella1 = New RelTabCella(riga1)
                 cella1.Inserisci(String.Format("{0:N2}", m_d.DatiEC7.GammaRh))
                 cella1 = New RelTabCella(riga1)
                 cella1.Inserisci("Resistenza a slittamento sulla suola")
                 riga1 = New RelTabRiga(tabNS1)
                 cella1 = New RelTabCella(riga1)
-                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                cella1.Inserisci("R;e", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                cella1.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella1.Inserisci("R;e", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella1 = New RelTabCella(riga1)
                 cella1.Inserisci(String.Format("{0:N2}", m_d.DatiEC7.GammaRe))
                 cella1 = New RelTabCella(riga1)
@@ -255,18 +255,18 @@ Partial Public NotInheritable Class ModSpintaMuro
                 parM.Inserisci(" L'opera si trova in " & m_d.DatiOPCM3274.NomeZona & ", il suolo")
                 parM.Inserisci(" appartiene alla " & m_d.DatiOPCM3274.NomeSuolo)
                 parM.Inserisci(". I coefficienti sismici orizzontale e verticale sono calcolati come k")
-                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = Sa")
-                parM.Inserisci("g", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("g", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci("/r e k")
-                parM.Inserisci("v", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("v", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = 0.5k")
-                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(". Al fattore r è assegnato il valore " & String.Format("{0:N1}", m_d.DatiOPCM3274.CoeffR))
                 parM.Inserisci(", mentre S vale " & String.Format("{0:N1}", m_d.DatiOPCM3274.S()) & ". Se ne ricava k")
-                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = " & String.Format("{0:N3}", m_d.DatiOPCM3274.Kh()) & " e k")
-                parM.Inserisci("v", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("v", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = " & String.Format("{0:N3}", m_d.DatiOPCM3274.Kv()) & ".")
                 ' A negative SegnoKv prints the downward wording. Zero or positive prints upward.
                 If m_d.DatiOPCM3274.SegnoKv < 0 Then
@@ -282,11 +282,11 @@ Partial Public NotInheritable Class ModSpintaMuro
                 parM.Inserisci(" Si utilizza uno " & m_d.DatiEC8.NomeSpettro & ", il suolo")
                 parM.Inserisci(" appartiene alla " & m_d.DatiEC8.NomeSuolo)
                 parM.Inserisci(". I coefficienti sismici orizzontale e verticale sono calcolati come k")
-                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = ")
-                parM.Inserisci("a", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
+                parM.Inserisci("a", New RelStileTes(RelStileTes.RelCarTipo.Greco))
                 parM.Inserisci("S/r e k")
-                parM.Inserisci("v", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("v", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 ' This string only prints the kv/kh ratio. The kv value printed below comes from
                 ' Kv(), so the text chosen here must stay consistent with what Kv() computes for
                 ' each spectrum type.
@@ -296,16 +296,16 @@ Partial Public NotInheritable Class ModSpintaMuro
                     testM = New RelTesto(" = 0.33k")
                 End If
                 parM.Inserisci(testM)
-                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(". Al fattore r è assegnato il valore " & String.Format("{0:N1}", m_d.DatiEC8.CoeffR))
                 parM.Inserisci(", l'accelerazione orizzontale di picco di calcolo vale ")
                 ' The design peak acceleration uses the unit system rather than the conventions,
                 ' like the other UMisGrandezza quantities.
                 parM.Inserisci(m_d.DatiEC8.Agd, UMisGrandezza.Accelerazione, ind.UMSistema, conv)
                 parM.Inserisci(", mentre S vale " & String.Format("{0:N1}", m_d.DatiEC8.S()) & ". Se ne ricava k")
-                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("h", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = " & String.Format("{0:N3}", m_d.DatiEC8.Kh()) & " e k")
-                parM.Inserisci("v", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("v", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = " & String.Format("{0:N3}", m_d.DatiEC8.Kv()) & ".")
                 If m_d.DatiEC8.SegnoKv < 0 Then
                     testM = New RelTesto(" La componente dinamica verticale è orientata verso il basso.")
@@ -316,8 +316,8 @@ Partial Public NotInheritable Class ModSpintaMuro
                 parM.Inserisci(" Le caratteristiche del terreno sono considerate valori caratteristici.")
                 parM.Inserisci(" L'angolo di resistenza al taglio di calcolo, ")
                 parM.Inserisci(" è ottenuto utilizzando un valore ")
-                parM.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter, RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = " & String.Format("{0:N2}", m_d.DatiEC8.GammaFi) & ".")
         End Select
         ' parM still refers to the paragraph opened before the Select. With EN 1997-1, the table
@@ -352,30 +352,30 @@ Partial Public NotInheritable Class ModSpintaMuro
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
-        cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
+        cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
         testM = New RelTesto
-        cella.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+        cella.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
-        cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-        cella.Inserisci("t", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+        cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+        cella.Inserisci("t", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
-        cella.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-        cella.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+        cella.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+        cella.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
         ' The header adds the characteristic-angle symbol only for the two Eurocode methods. This
         ' keeps header and rows in step with the Select in the loop below.
         Select Case m_d.Metodo
             Case ModMetodo.En1997p1, ModMetodo.En1998p5
                 cella.Inserisci(" (")
-                cella.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                cella.Inserisci("k", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                cella.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("k", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella.Inserisci(" )")
         End Select
         cella.Inserisci(" ")
@@ -437,43 +437,43 @@ Partial Public NotInheritable Class ModSpintaMuro
         ' This is the same temporary rounding order used for the layer unit weights. It stays in
         ' force for both γ values and is reset before the angle.
         conv.OpzioniNumero.OrdineBase = -5
-        parM.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-        parM.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+        parM.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+        parM.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
         parM.Inserisci(" = ")
         parM.Inserisci(m_d.TerrenoFondazione.Gd, UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, conv)
         parM.Inserisci(", ")
-        parM.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-        parM.Inserisci("t", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+        parM.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+        parM.Inserisci("t", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
         parM.Inserisci(" = ")
         parM.Inserisci(m_d.TerrenoFondazione.Gt, UMisConvenzioni.Tipologia.PesiDiVolume, ind.UMConvenzioni, conv)
         conv.OpzioniNumero.OrdineBase = -2
         parM.Inserisci(", ")
         Select Case m_d.Metodo
             Case ModMetodo.En1997p1
-                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                parM.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                parM.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = ")
                 parM.Inserisci(m_d.DatiEC7.Fid(m_d.TerrenoFondazione.Fi), UMisGrandezza.AngoloPiano, ind.UMSistema, conv)
                 parM.Inserisci(" (")
-                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                parM.Inserisci("k", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                parM.Inserisci("k", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = ")
                 parM.Inserisci(m_d.TerrenoFondazione.Fi, UMisGrandezza.AngoloPiano, ind.UMSistema, conv)
                 parM.Inserisci(")")
             Case ModMetodo.En1998p5
-                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                parM.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                parM.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = ")
                 parM.Inserisci(m_d.DatiEC8.Fid(m_d.TerrenoFondazione.Fi), UMisGrandezza.AngoloPiano, ind.UMSistema, conv)
                 parM.Inserisci(" (")
-                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                parM.Inserisci("k", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                parM.Inserisci("k", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = ")
                 parM.Inserisci(m_d.TerrenoFondazione.Fi, UMisGrandezza.AngoloPiano, ind.UMSistema, conv)
                 parM.Inserisci(")")
             Case Else
-                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.GreekLetter))
-                parM.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+                parM.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                parM.Inserisci("d", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 parM.Inserisci(" = ")
                 parM.Inserisci(m_d.TerrenoFondazione.Fi, UMisGrandezza.AngoloPiano, ind.UMSistema, conv)
         End Select
@@ -614,7 +614,7 @@ Partial Public NotInheritable Class ModSpintaMuro
         cella.StileCrea()
         cella.Stile.SfoColore = Drawing.Color.LightGray
         cella.Inserisci("h")
-        cella.Inserisci("area", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+        cella.Inserisci("area", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
         cella.Inserisci(" ")
         cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniSimbolo)
         cella = New RelTabCella(riga)
@@ -686,7 +686,7 @@ Partial Public NotInheritable Class ModSpintaMuro
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("h")
-            cella.Inserisci("area", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+            cella.Inserisci("area", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
             cella.Inserisci(" ")
             cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)
@@ -747,7 +747,7 @@ Partial Public NotInheritable Class ModSpintaMuro
             cella.StileCrea()
             cella.Stile.SfoColore = Drawing.Color.LightGray
             cella.Inserisci("h")
-            cella.Inserisci("area", New RelStileTes(RelStileTes.RelPosTesto.Inferiore))
+            cella.Inserisci("area", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
             cella.Inserisci(" ")
             cella.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, conv.OpzioniSimbolo)
             cella = New RelTabCella(riga)

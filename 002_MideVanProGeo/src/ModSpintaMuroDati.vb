@@ -58,7 +58,7 @@ Imports System.Xml
     m_str.Strato(0).Terra.SuNumero = 1
     m_str.Strato(0).Terra.Su(0) = 0.8
     m_str.Strato(0).Terra.Mv0Mv = 0.033
-    m_str.Strato(0).Terra.K0Mc = Geo.MCalK0.JakyDec99
+    m_str.Strato(0).Terra.K0Mc = Geo.MCalK0.Jaky
     m_str.StrZ0(1) = -250
     m_str.Strato(1).Terra.Nome = "sabbia limosa"
     m_str.Strato(1).Terra.Gd = 0.00185
@@ -70,7 +70,7 @@ Imports System.Xml
     m_str.Strato(1).Terra.SuNumero = 1
     m_str.Strato(1).Terra.Su(0) = 0.8
     m_str.Strato(1).Terra.Mv0Mv = 0.033
-    m_str.Strato(1).Terra.K0Mc = Geo.MCalK0.JakyDec99
+    m_str.Strato(1).Terra.K0Mc = Geo.MCalK0.Jaky
     m_str.StrInclinazione = 10.0
 
     ' The default 0.65 lies inside the range EseguiControllo accepts, above 0 and at most 0.667.
@@ -302,7 +302,7 @@ Imports System.Xml
     m_str.HUltimo = +3.0E+2
     m_str.StrAggiungi(+3.0E+2)
     m_str.HUltimo = +3.4028234663852886E+38
-    m_str.Strato(m_str.StrNumero - 1).Terra.K0Mc = Geo.MCalK0.JakyDec99
+    m_str.Strato(m_str.StrNumero - 1).Terra.K0Mc = Geo.MCalK0.Jaky
     SegnalaModifica()
     ControllaDatoInserito()
   End Sub
@@ -1020,113 +1020,113 @@ Imports System.Xml
   Protected Overrides Sub EseguiControllo(ByVal aee As IErrAscoltatoreEsteso)
     If m_nor_DM88.CoefMRib < 1.0 Or m_nor_DM88.CoefMRib > 2.0 Then
       aee.ErroreNumeroOltreLimiti("DM 88: coefficiente per momento ribaltante non valido.", m_nor_DM88.CoefMRib, _
-                                 1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                 1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_DM88.CoefHTra < 1.0 Or m_nor_DM88.CoefHTra > 2.0 Then
       aee.ErroreNumeroOltreLimiti("DM 88: coefficiente per slittamento non valido.", m_nor_DM88.CoefHTra, _
-                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_DM88.CoefQlim < 1.0 Or m_nor_DM88.CoefQlim > 3.0 Then
       aee.ErroreNumeroOltreLimiti("DM 88: coefficiente per capacità portante non valido.", m_nor_DM88.CoefQlim, _
-                                  1.0, 3.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  1.0, 3.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_DM88.PercMaxKp < 0.0 Or m_nor_DM88.PercMaxKp > 0.5 Then
       aee.ErroreNumeroOltreLimiti("DM 88: percentuale di spinta passiva non valida.", m_nor_DM88.PercMaxKp, _
-                                  0.0, 0.5, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  0.0, 0.5, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_DM88.CoeIntSism < 0.0 Then
       aee.ErroreNumeroOltreLimiteInf("DM 88: coefficiente di intensità sismica non valido.", m_nor_DM88.CoeIntSism, _
-                                     0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                     0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_nor_EC7p1.GammaGs < 1.0 Or m_nor_EC7p1.GammaGs > 2.0 Then
       aee.ErroreNumeroOltreLimiti("EC 7: coefficiente gamma gs non valido.", m_nor_EC7p1.GammaGs, _
-                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_EC7p1.GammaQs < 1.0 Or m_nor_EC7p1.GammaQs > 2.0 Then
       aee.ErroreNumeroOltreLimiti("EC 7: coefficiente gamma qs non valido.", m_nor_EC7p1.GammaQs, _
-                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_EC7p1.GammaFi < 1.0 Or m_nor_EC7p1.GammaFi > 2.0 Then
       aee.ErroreNumeroOltreLimiti("EC 7: coefficiente gamma fi non valido.", m_nor_EC7p1.GammaFi, _
-                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_EC7p1.GammaRv < 1.0 Or m_nor_EC7p1.GammaRv > 2.0 Then
       aee.ErroreNumeroOltreLimiti("EC 7: coefficiente gamma Rv non valido.", m_nor_EC7p1.GammaRv, _
-                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_EC7p1.GammaRh < 1.0 Or m_nor_EC7p1.GammaRh > 2.0 Then
       aee.ErroreNumeroOltreLimiti("EC 7: coefficiente gamma Rh non valido.", m_nor_EC7p1.GammaRh, _
-                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_EC7p1.GammaRe < 1.0 Or m_nor_EC7p1.GammaRe > 2.0 Then
       aee.ErroreNumeroOltreLimiti("EC 7: coefficiente gamma Re non valido.", m_nor_EC7p1.GammaRe, _
-                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_nor_3274.CoeffR < 1.0 Or m_nor_3274.CoeffR > 2.0 Then
       aee.ErroreNumeroOltreLimiti("OPCM 3274: coefficiente r non valido.", m_nor_3274.CoeffR, _
-                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     ' Agd must be greater than 0 and at most 1962.
     If m_nor_EC8p5.Agd <= 0 Or m_nor_EC8p5.Agd > 1962 Then
       aee.ErroreNumeroOltreLimiti("EC 8: ccelerazione orizzontale di picco non valida.", m_nor_EC8p5.Agd, _
-                                  0, 1962, UMisGrandezza.Accelerazione, Err.LivelloErrore.Grave)
+                                  0, 1962, UMisGrandezza.Accelerazione, Err.LivelloErrore.Critico)
     End If
     If m_nor_EC8p5.CoeffR < 1.0 Or m_nor_EC8p5.CoeffR > 2.0 Then
       aee.ErroreNumeroOltreLimiti("EC 8: coefficiente r non valido.", m_nor_EC8p5.CoeffR, _
-                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_EC8p5.GammaFi < 1.0 Or m_nor_EC8p5.GammaFi > 2.0 Then
       aee.ErroreNumeroOltreLimiti("EC 8: coefficiente gamma fi non valido.", m_nor_EC8p5.GammaFi, _
-                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  1.0, 2.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_mur.Gamma <= 0.0 Then
       aee.ErroreNumeroOltreLimiteInf("Muro: peso di volume non valido.", m_mur.Gamma, +0.0, UMisGrandezza.PesoDiVolume, _
-                                     Err.LivelloErrore.Grave)
+                                     Err.LivelloErrore.Critico)
     End If
     If m_mur.IncliMonte < 0.0 Or m_mur.IncliMonte > 80.0 Then
       aee.ErroreNumeroOltreLimiti("Muro: inclinazione della pareta di monte rispetto alla verticale non adatta.", m_mur.IncliMonte, _
-                                  0.0, 80.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Grave)
+                                  0.0, 80.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Critico)
     End If
     If m_mur.IncliValle < 0.0 Or m_mur.IncliValle > 80.0 Then
       aee.ErroreNumeroOltreLimiti("Muro: inclinazione della pareta di valle rispetto alla verticale non adatta.", m_mur.IncliValle, _
-                                  0.0, 80.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Grave)
+                                  0.0, 80.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Critico)
     End If
     ' The height must exceed the sole height, and in any case zero, so a negative sole height
     ' cannot let a non-positive height through. For example, a sole height of 50 needs a height
     ' above 50.
     If m_mur.Altezza <= Math.Max(0.0, m_mur.AltezzaSuola) Then
       aee.ErroreNumeroOltreLimiteInf("Muro: altezza totale non adatta.", m_mur.Altezza, Math.Max(0.0, m_mur.AltezzaSuola), UMisGrandezza.Lunghezza, _
-                                     Err.LivelloErrore.Grave)
+                                     Err.LivelloErrore.Critico)
     End If
     If m_mur.BaseInf <= 0.0 Then
       aee.ErroreNumeroOltreLimiteInf("Muro: base inferiore non adatta.", m_mur.BaseInf, 0.0, UMisGrandezza.Lunghezza, _
-                                     Err.LivelloErrore.Grave)
+                                     Err.LivelloErrore.Critico)
     End If
     If m_mur.BaseSup <= 0.0 Then
       aee.ErroreNumeroOltreLimiteInf("Muro: base superiore non valida.", m_mur.BaseSup, 0.0, UMisGrandezza.Lunghezza, _
-                                     Err.LivelloErrore.Grave)
+                                     Err.LivelloErrore.Critico)
     End If
     If m_mur.Lunghezza < 100 Then
       aee.ErroreNumeroOltreLimiteInf("Muro: lunghezza non valida.", m_mur.Lunghezza, 100, UMisGrandezza.Lunghezza, _
-                                     Err.LivelloErrore.Grave)
+                                     Err.LivelloErrore.Critico)
     End If
     ' Together with the height check, this keeps the sole height in the range 0 up to, but not
     ' including, Altezza.
     If m_mur.AltezzaSuola < 0.0 Or m_mur.AltezzaSuola >= m_mur.Altezza Then
       aee.ErroreNumeroOltreLimiti("Muro: altezza suola non adatta.", m_mur.AltezzaSuola, _
-                                  0.0, m_mur.Altezza, UMisGrandezza.Lunghezza, Err.LivelloErrore.Grave)
+                                  0.0, m_mur.Altezza, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
     If m_mur.SuolaMonte < 0.0 Then
       aee.ErroreNumeroOltreLimiteInf("Muro: suola a monte non valida.", m_mur.SuolaMonte, 0.0, UMisGrandezza.Lunghezza, _
-                                     Err.LivelloErrore.Grave)
+                                     Err.LivelloErrore.Critico)
     End If
     If m_mur.SuolaValle < 0.0 Then
       aee.ErroreNumeroOltreLimiteInf("Muro: suola a valle non valida.", m_mur.SuolaValle, 0.0, UMisGrandezza.Lunghezza, _
-                                     Err.LivelloErrore.Grave)
+                                     Err.LivelloErrore.Critico)
     End If
 
     ' The stratigraphy runs its own checks first. The per-layer ranges below are checked in
@@ -1135,24 +1135,24 @@ Imports System.Xml
 
     For i As Integer = 0 To m_str.StrNumero - 1
       If m_str.Strato(i).Terra.Nome.Length <= 0 Then
-        aee.ErroreTestoInadatto(m_str.Strato(i).Terra.Nome, Err.LivelloErrore.Grave)
+        aee.ErroreTestoInadatto(m_str.Strato(i).Terra.Nome, Err.LivelloErrore.Critico)
       End If
       If m_str.Strato(i).Terra.Fi(0) < 0.0 Or m_str.Strato(i).Terra.Fi(0) > 80.0 Then
         ' Messages number layers from 1, so index 0 is reported as Strato 1.
         aee.ErroreNumeroOltreLimiti("Strato " & CStr(i + 1) & ": angolo di resistenza al taglio non adatto.", m_str.Strato(i).Terra.Fi(0), _
-                                    0.0, 80.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Grave)
+                                    0.0, 80.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Critico)
       End If
       If m_str.Strato(i).Terra.Kid < 0.0 Or m_str.Strato(i).Terra.Kid > 100.0 Then
         aee.ErroreNumeroOltreLimiti("Strato " & CStr(i + 1) & ": permeabilità non adatta.", m_str.Strato(i).Terra.Kid, _
-                                    0.0, 100.0, UMisGrandezza.Velocita, Err.LivelloErrore.Grave)
+                                    0.0, 100.0, UMisGrandezza.Velocita, Err.LivelloErrore.Critico)
       End If
       If m_str.Strato(i).Terra.Gd <= 0.0 Then
         aee.ErroreNumeroOltreLimiteInf("Strato " & CStr(i + 1) & ": peso di volume secco non valido.", m_str.Strato(i).Terra.Gd, _
-                                       0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Grave)
+                                       0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
       End If
       If m_str.Strato(i).Terra.Gt <= 0.0 Then
         aee.ErroreNumeroOltreLimiteInf("Strato " & CStr(i + 1) & ": peso di volume saturo non valido.", m_str.Strato(i).Terra.Gt, _
-                                       0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Grave)
+                                       0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
       End If
     Next i
 
@@ -1160,66 +1160,66 @@ Imports System.Xml
     ' reach 1.0.
     If m_d <= 0.0 Or m_d > 0.667 Then
       aee.ErroreNumeroOltreLimiti("Terreno a monte: rapporto (attrito muro-terreno / angolo di resistenza al taglio) non valido.", _
-                                  m_d, 0.0, 0.667, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  m_d, 0.0, 0.667, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     ' The water unit weight must be greater than 0 and at most 0.001.
     If m_str.Falda(0).Fluido.Gw <= 0.0 Or m_str.Falda(0).Fluido.Gw > 0.001 Then
       aee.ErroreNumeroOltreLimiti("Falda: peso di volume non valido.", _
-                                  m_str.Falda(0).Fluido.Gw, 0.0, 0.001, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Grave)
+                                  m_str.Falda(0).Fluido.Gw, 0.0, 0.001, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
     End If
     ' The water table top may not lie above the top of the stratigraphy at the x of the wall's
     ' upper upstream point.
     If m_str.FalZ0(0) > m_str.ZMax(m_mur.PuntoSuperioreMonte.x) Then
       aee.ErroreNumeroOltreLimiteSup("Falda: quota non valida.", _
-                                     m_str.FalZ0(0), m_str.ZMax(m_mur.PuntoSuperioreMonte.x), UMisGrandezza.Lunghezza, Err.LivelloErrore.Grave)
+                                     m_str.FalZ0(0), m_str.ZMax(m_mur.PuntoSuperioreMonte.x), UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
 
     If m_tef.Fi < 0.0 Or m_tef.Fi > 80.0 Then
       aee.ErroreNumeroOltreLimiti("Terreno di fondazione: angolo di resistenza al taglio non adatto.", _
-                                  m_tef.Fi, 0.0, 80.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Grave)
+                                  m_tef.Fi, 0.0, 80.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Critico)
     End If
     If m_tef.Gd <= 0.0 Then
       aee.ErroreNumeroOltreLimiteInf("Terreno di fondazione: peso di volume secco non valido.", _
-                                     m_tef.Gd, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Grave)
+                                     m_tef.Gd, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
     End If
     If m_tef.Gt <= 0.0 Then
       aee.ErroreNumeroOltreLimiteInf("Terreno di fondazione: peso di volume saturo non valido.", _
-                                     m_tef.Gt, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Grave)
+                                     m_tef.Gt, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
     End If
     If m_tef.RappAttrito <= 0.0 Or m_tef.RappAttrito > 1.0 Then
       aee.ErroreNumeroOltreLimiti("Terreno di fondazione: rapporto (attrito muro-terreno / angolo di resistenza al taglio) non valido.", _
-                                  m_tef.RappAttrito, 0.0, 1.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Grave)
+                                  m_tef.RappAttrito, 0.0, 1.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     ' The downstream soil height must lie between 0 and the wall height, both included.
     If m_tef.AltezzaValle < 0.0 Or m_tef.AltezzaValle > m_mur.Altezza Then
       aee.ErroreNumeroOltreLimiti("Terreno di fondazione: altezza a valle del muro non valida.", _
-                                  m_tef.AltezzaValle, 0.0, m_mur.Altezza, UMisGrandezza.Lunghezza, Err.LivelloErrore.Grave)
+                                  m_tef.AltezzaValle, 0.0, m_mur.Altezza, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
     If m_tef.AltezzaFaldaValle < 0.0 Then
       aee.ErroreNumeroOltreLimiteInf("Terreno di fondazione: altezza falda a valle del muro non valida.", _
-                                     m_tef.AltezzaFaldaValle, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Grave)
+                                     m_tef.AltezzaFaldaValle, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
     If m_tef.AttivaKpHmax < 0.0 Then
       aee.ErroreNumeroOltreLimiteInf("Terreno di fondazione: altezza massima per spinta passiva non valida.", _
-                                     m_tef.AttivaKpHmax, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Grave)
+                                     m_tef.AttivaKpHmax, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
 
     If m_cna.Distanza < 0.0 Or m_cna.Distanza > 10000.0 Then
       aee.ErroreNumeroOltreLimiti("Carico a monte: distanza dal muro non valida.", m_cna.Distanza, _
-                                  0.0, 10000.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Grave)
+                                  0.0, 10000.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
     If m_cna.Larghezza < 0.0 Or m_cna.Larghezza > 10000.0 Then
       aee.ErroreNumeroOltreLimiti("Carico a monte: lunghezza area di carico non valida.", m_cna.Larghezza, _
-                                  0.0, 10000.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Grave)
+                                  0.0, 10000.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
     If m_cna.PresInizio < 0.0 Or m_cna.PresInizio > 1000.0 Then
       aee.ErroreNumeroOltreLimiti("Carico a monte: carico distribuito iniziale non valido.", m_cna.PresInizio, _
-                                  0.0, 1000.0, UMisGrandezza.Pressione, Err.LivelloErrore.Grave)
+                                  0.0, 1000.0, UMisGrandezza.Pressione, Err.LivelloErrore.Critico)
     End If
     If m_cna.PresFine < 0.0 Or m_cna.PresFine > 1000.0 Then
       aee.ErroreNumeroOltreLimiti("Carico a monte: carico distribuito finale non valido.", m_cna.PresFine, _
-                                  0.0, 1000.0, UMisGrandezza.Pressione, Err.LivelloErrore.Grave)
+                                  0.0, 1000.0, UMisGrandezza.Pressione, Err.LivelloErrore.Critico)
     End If
   End Sub
 
@@ -1386,7 +1386,7 @@ Imports System.Xml
           m_str.Falda(0).z1 = -3.4028234663852886E+38
           m_str.HUltimo = +3.4028234663852886E+38
           For i As Integer = 0 To m_str.StrNumero - 1
-            m_str.Strato(i).Terra.K0Mc = Geo.MCalK0.JakyDec99
+            m_str.Strato(i).Terra.K0Mc = Geo.MCalK0.Jaky
           Next
           ' Format 1.0 has no DM 88 block. For such files the DM 88 data is reset to a new
           ' DatiDM88 instead of keeping what this object held before the read.

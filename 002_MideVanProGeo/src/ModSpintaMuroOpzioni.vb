@@ -41,17 +41,17 @@ Imports System.Xml
     ' Disegno
     mc = mr.AggiungiCartella("Muro")
     ' 0.1 is the same default that ReimpostaValori assigns to DisScaPiaMur.
-    mc.AggiungiParDoubleConvalidaMin(1, "Scala retinatura.", UMis.Adimensionale, 0.1, 0)                   ' ModSpintaMuroOpzioni.DisScaPiaMur
-    mc.AggiungiParDoubleConvalidaMin(9, "Coefficiente per altezza testi quote.", UMis.Adimensionale, 2, 0) ' ModSpintaMuroOpzioni.DisAltTesQuo
+    mc.AggiungiParDoubleConvalidaMin(1, "Scala retinatura.", UMis.Dimensione.Nessuna, 0.1, 0)                   ' ModSpintaMuroOpzioni.DisScaPiaMur
+    mc.AggiungiParDoubleConvalidaMin(9, "Coefficiente per altezza testi quote.", UMis.Dimensione.Nessuna, 2, 0) ' ModSpintaMuroOpzioni.DisAltTesQuo
     mc = mr.AggiungiCartella("Pressioni")
     mc.AggiungiParBoolean(0, "Disegna i vettori.", False)                                                      ' ModSpintaMuroOpzioni.DisDisVetPre
-    mc.AggiungiParDoubleConvalidaMin(2, "Coefficiente per altezza testi.", UMis.Adimensionale, 0.5, 0)            ' ModSpintaMuroOpzioni.DisAltTesVetPre
-    mc.AggiungiParDoubleConvalidaMin(3, "Coefficiente per dimensione freccia.", UMis.Adimensionale, 0.5, 0)       ' ModSpintaMuroOpzioni.DisDimFreVetPre
-    mc.AggiungiParDoubleConvalidaMin(4, "Coefficiente per spessore linea.", UMis.Adimensionale, 0.25, 0)          ' ModSpintaMuroOpzioni.DisSpeLinVetPre
+    mc.AggiungiParDoubleConvalidaMin(2, "Coefficiente per altezza testi.", UMis.Dimensione.Nessuna, 0.5, 0)            ' ModSpintaMuroOpzioni.DisAltTesVetPre
+    mc.AggiungiParDoubleConvalidaMin(3, "Coefficiente per dimensione freccia.", UMis.Dimensione.Nessuna, 0.5, 0)       ' ModSpintaMuroOpzioni.DisDimFreVetPre
+    mc.AggiungiParDoubleConvalidaMin(4, "Coefficiente per spessore linea.", UMis.Dimensione.Nessuna, 0.25, 0)          ' ModSpintaMuroOpzioni.DisSpeLinVetPre
     mc = mr.AggiungiCartella("Risultanti")
-    mc.AggiungiParDoubleConvalidaMin(5, "Coefficiente per altezza testi.", UMis.Adimensionale, 6, 0)              ' ModSpintaMuroOpzioni.DisAltTesVetRis
-    mc.AggiungiParDoubleConvalidaMin(6, "Coefficiente per dimensione freccia.", UMis.Adimensionale, 3, 0)         ' ModSpintaMuroOpzioni.DisDimFreVetRis
-    mc.AggiungiParDoubleConvalidaMin(7, "Coefficiente per spessore linea.", UMis.Adimensionale, 0.8, 0)           ' ModSpintaMuroOpzioni.DisSpeLinVetRis
+    mc.AggiungiParDoubleConvalidaMin(5, "Coefficiente per altezza testi.", UMis.Dimensione.Nessuna, 6, 0)              ' ModSpintaMuroOpzioni.DisAltTesVetRis
+    mc.AggiungiParDoubleConvalidaMin(6, "Coefficiente per dimensione freccia.", UMis.Dimensione.Nessuna, 3, 0)         ' ModSpintaMuroOpzioni.DisDimFreVetRis
+    mc.AggiungiParDoubleConvalidaMin(7, "Coefficiente per spessore linea.", UMis.Dimensione.Nessuna, 0.8, 0)           ' ModSpintaMuroOpzioni.DisSpeLinVetRis
     ' Colours may repeat: Green is the default for four resultants and Blue for three, and
     ' nothing requires them to differ.
     mc.AggiungiParColor(0, "Colore risultante statica terreno per la verifica (attiva).", Color.Green)         ' ModSpintaMuroOpzioni.DisColTsa
@@ -68,7 +68,7 @@ Imports System.Xml
     mc.AggiungiParColor(11, "Colore componente dinamica netta muro per la verifica.", Color.Violet)             ' ModSpintaMuroOpzioni.DisColMd
     mc.AggiungiParColor(12, "Colore reazione risultante del terreno.", Color.Black)             ' ModSpintaMuroOpzioni.DisColRt
     mc = mr.AggiungiCartella("Verifiche")
-    mc.AggiungiParDoubleConvalidaMin(8, "Coefficiente per altezza testi.", UMis.Adimensionale, 6, 0) ' ModSpintaMuroOpzioni.DisAltTesRis
+    mc.AggiungiParDoubleConvalidaMin(8, "Coefficiente per altezza testi.", UMis.Dimensione.Nessuna, 6, 0) ' ModSpintaMuroOpzioni.DisAltTesRis
     Return r
   End Function
 
@@ -101,39 +101,39 @@ Imports System.Xml
   Protected Overrides Sub EseguiControllo(ByVal aee As IErrAscoltatoreEsteso)
     ' Controlli DisScaPiaMur
     If Me.m_dis_srm <= 0 Then
-      aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino muro non valida.", Me.m_dis_srm, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino muro non valida.", Me.m_dis_srm, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     End If
     ' Controlli DisAltTesQuo
     If Me.m_dis_atqu <= 0 Then
-      aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi quote non valida.", Me.m_dis_atqu, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi quote non valida.", Me.m_dis_atqu, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     End If
     ' Controlli DisAltTesVetPre
     If Me.m_dis_atvp <= 0 Then
-      aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi vettori pressioni non valida.", Me.m_dis_atvp, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi vettori pressioni non valida.", Me.m_dis_atvp, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     End If
     ' Controlli DisDimFreVetPre
     If Me.m_dis_dmvp <= 0 Then
-      aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione freccia vettori pressioni non valida.", Me.m_dis_dmvp, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione freccia vettori pressioni non valida.", Me.m_dis_dmvp, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     End If
     ' Controlli DisSpeLinVetPre
     If Me.m_dis_slvp <= 0 Then
-      aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore linea vettori pressioni non valido.", Me.m_dis_slvp, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore linea vettori pressioni non valido.", Me.m_dis_slvp, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     End If
     ' Controlli DisAltTesVetRis
     If Me.m_dis_atvr <= 0 Then
-      aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi vettori risultanti non valida.", Me.m_dis_atvr, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi vettori risultanti non valida.", Me.m_dis_atvr, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     End If
     ' Controlli DisDimFreVetRis
     If Me.m_dis_dmvr <= 0 Then
-      aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione freccia vettori risultanti non valida.", Me.m_dis_dmvr, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione freccia vettori risultanti non valida.", Me.m_dis_dmvr, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     End If
     ' Controlli DisSpeLinVetRis
     If Me.m_dis_slvr <= 0 Then
-      aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore linea vettori risultanti non valido.", Me.m_dis_slvr, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore linea vettori risultanti non valido.", Me.m_dis_slvr, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     End If
     ' Controlli DisAltTesRis
     If Me.m_dis_atpr <= 0 Then
-      aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi verifiche non valida.", Me.m_dis_atpr, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+      aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi verifiche non valida.", Me.m_dis_atpr, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
     End If
   End Sub
 
@@ -174,9 +174,9 @@ Imports System.Xml
   ''' </summary>
   Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
     ' Controlla i tipi minimi.
-    If prm.IndiceMax(PrmParametro.TipoParametro.Double) < 9 Then aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Errore)
-    If prm.IndiceMax(PrmParametro.TipoParametro.Color) < 12 Then aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Errore)
-    If prm.IndiceMax(PrmParametro.TipoParametro.Boolean) < 0 Then aee.Errore("Numero di parametri ""Boolean"" insufficiente.", Err.LivelloErrore.Errore)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 9 Then aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Normale)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 12 Then aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Normale)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValBoolean) < 0 Then aee.Errore("Numero di parametri ""Boolean"" insufficiente.", Err.LivelloErrore.Normale)
     ' Disegno
     Me.m_dis_srm = prm.ParDouble(1)
     ' DisAltTesQuo is Double index 9, not 2, because indices follow CreaParametriDefault rather
@@ -211,9 +211,9 @@ Imports System.Xml
   ''' </summary>
   Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
     ' Controlla i tipi minimi.
-    If prm.IndiceMax(PrmParametro.TipoParametro.Double) < 9 Then aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Errore)
-    If prm.IndiceMax(PrmParametro.TipoParametro.Color) < 12 Then aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Errore)
-    If prm.IndiceMax(PrmParametro.TipoParametro.Boolean) < 0 Then aee.Errore("Numero di parametri ""Boolean"" insufficiente.", Err.LivelloErrore.Errore)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 9 Then aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Normale)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 12 Then aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Normale)
+    If prm.IndiceMax(PrmParametro.TipoParametro.ValBoolean) < 0 Then aee.Errore("Numero di parametri ""Boolean"" insufficiente.", Err.LivelloErrore.Normale)
     ' Disegno
     prm.ParDouble(1) = Me.m_dis_srm
     prm.ParDouble(9) = Me.m_dis_atqu

@@ -22,7 +22,7 @@ Partial Public NotInheritable Class ModSuperFond
 
         Dim ris As RisVerifiche
 
-        ris = m_r.Item(ite)
+        ris = m_r.Verifiche(ite)
 
         With ris
 
@@ -206,27 +206,27 @@ Partial Public NotInheritable Class ModSuperFond
             Select Case m_d.Metodo
                 Case ModMetodo.DMLLPP13mar88
                     Select Case m_d.MetodoSisma
-                        Case Geo.MCalFondSupFattoriSisma.ZPaolucciPecker
+                        Case Geo.MCalFondSupFattoriSisma.PaolucciPecker
                             Geo.ZPaolucciPecker(.RdqFi, m_d.DatiDM88.SismaKh, a0, a1, a2)
-                        Case Geo.MCalFondSupFattoriSisma.HfMaugeriNovita
+                        Case Geo.MCalFondSupFattoriSisma.MaugeriNovita
                             Geo.HfMaugeriNovita(.RdqFi, m_d.DatiDM88.SismaKh, a0, a1, a2)
                         Case Else
                             a0 = 1 : a1 = 1 : a2 = 1
                     End Select
                 Case ModMetodo.NTC18
                     Select Case m_d.MetodoSisma
-                        Case Geo.MCalFondSupFattoriSisma.ZPaolucciPecker
+                        Case Geo.MCalFondSupFattoriSisma.PaolucciPecker
                             Geo.ZPaolucciPecker(.RdqFi, m_d.DatiNTC18.SismaKh, a0, a1, a2)
-                        Case Geo.MCalFondSupFattoriSisma.HfMaugeriNovita
+                        Case Geo.MCalFondSupFattoriSisma.MaugeriNovita
                             Geo.HfMaugeriNovita(.RdqFi, m_d.DatiNTC18.SismaKh, a0, a1, a2)
                         Case Else
                             a0 = 1 : a1 = 1 : a2 = 1
                     End Select
                 Case ModMetodo.NTC08
                     Select Case m_d.MetodoSisma
-                        Case Geo.MCalFondSupFattoriSisma.ZPaolucciPecker
+                        Case Geo.MCalFondSupFattoriSisma.PaolucciPecker
                             Geo.ZPaolucciPecker(.RdqFi, m_d.DatiNTC08.SismaKh, a0, a1, a2)
-                        Case Geo.MCalFondSupFattoriSisma.HfMaugeriNovita
+                        Case Geo.MCalFondSupFattoriSisma.MaugeriNovita
                             Geo.HfMaugeriNovita(.RdqFi, m_d.DatiNTC08.SismaKh, a0, a1, a2)
                         Case Else
                             a0 = 1 : a1 = 1 : a2 = 1
@@ -294,7 +294,7 @@ Partial Public NotInheritable Class ModSuperFond
 
         '  vettore dc
         vuno = New G2dVettore(1, 0)
-        rv = m_r.Item(ite)
+        rv = m_r.Verifiche(ite)
 
         ' calcolo le reazioni
         If m_d.Metodo = ModMetodo.NTC18 Then
@@ -342,9 +342,9 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(3) = rv.RdqS1p
 
                 testo = ind.UMConvenzioni.TestoMisura(rv.RdqS0, UMisConvenzioni.Tipologia.Forze, uniMis)
-                dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
+                dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Allineata, testo, all, String.Empty, System.Drawing.Color.Black)
                 testo = ind.UMConvenzioni.TestoMisura(rv.RdqS1, UMisConvenzioni.Tipologia.Forze, uniMis)
-                dis.AggiungiQuota(qR.Vertice(3), qR.Vertice(2), qR.Vertice(2), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
+                dis.AggiungiQuota(qR.Vertice(3), qR.Vertice(2), qR.Vertice(2), TipoQuota.Allineata, testo, all, String.Empty, System.Drawing.Color.Black)
 
             ElseIf rv.RdqS0 < 0 Then
 
@@ -356,7 +356,7 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(2) = rv.RdqS1p
 
                 testo = ind.UMConvenzioni.TestoMisura(rv.RdqS0, UMisConvenzioni.Tipologia.Forze, uniMis)
-                dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
+                dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Allineata, testo, all, String.Empty, System.Drawing.Color.Black)
 
             ElseIf rv.RdqS1 < 0 Then
 
@@ -366,7 +366,7 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(2) = rv.RdqS1p
 
                 testo = ind.UMConvenzioni.TestoMisura(rv.RdqS1, UMisConvenzioni.Tipologia.Forze, uniMis)
-                dis.AggiungiQuota(qR.Vertice(1), qR.Vertice(2), qR.Vertice(2), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
+                dis.AggiungiQuota(qR.Vertice(1), qR.Vertice(2), qR.Vertice(2), TipoQuota.Allineata, testo, all, String.Empty, System.Drawing.Color.Black)
 
             Else
 
@@ -395,9 +395,9 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(3) = rv.RndqS1p
 
                 testo = ind.UMConvenzioni.TestoMisura(rv.RndqS0, UMisConvenzioni.Tipologia.Forze, uniMis)
-                dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
+                dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Allineata, testo, all, String.Empty, System.Drawing.Color.Black)
                 testo = ind.UMConvenzioni.TestoMisura(rv.RndqS1, UMisConvenzioni.Tipologia.Forze, uniMis)
-                dis.AggiungiQuota(qR.Vertice(3), qR.Vertice(2), qR.Vertice(2), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
+                dis.AggiungiQuota(qR.Vertice(3), qR.Vertice(2), qR.Vertice(2), TipoQuota.Allineata, testo, all, String.Empty, System.Drawing.Color.Black)
 
             ElseIf rv.RndqS0 < 0 Then
 
@@ -407,7 +407,7 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(2) = rv.RndqS1p
 
                 testo = ind.UMConvenzioni.TestoMisura(rv.RndqS0, UMisConvenzioni.Tipologia.Forze, uniMis)
-                dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
+                dis.AggiungiQuota(qR.Vertice(0), qR.Vertice(1), qR.Vertice(0), TipoQuota.Allineata, testo, all, String.Empty, System.Drawing.Color.Black)
 
             ElseIf rv.RndqS1 < 0 Then
 
@@ -417,7 +417,7 @@ Partial Public NotInheritable Class ModSuperFond
                 qR.Vertice(2) = rv.RndqS1p
 
                 testo = ind.UMConvenzioni.TestoMisura(rv.RndqS1, UMisConvenzioni.Tipologia.Forze, uniMis)
-                dis.AggiungiQuota(qR.Vertice(1), qR.Vertice(2), qR.Vertice(2), TipoQuota.Lineare, testo, all, String.Empty, System.Drawing.Color.Black)
+                dis.AggiungiQuota(qR.Vertice(1), qR.Vertice(2), qR.Vertice(2), TipoQuota.Allineata, testo, all, String.Empty, System.Drawing.Color.Black)
 
             Else
 
@@ -517,45 +517,45 @@ Partial Public NotInheritable Class ModSuperFond
         ' block placed after it. Adding, removing or resizing one block means updating the
         ' sums of all the earlier ones.
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + htT + aT + htT + hT + htT + htT + haC + htT + haR), ctR, htT, tC, Continuo:=0,
-                      aln:=all, conAdat:=MCAdattamento.MantenerePuntoInserimento)
+                      aln:=all, conAdat:=MCAdattamento.Nessuno)
 
         dis.Stili.AttivaStileTesto(m_ste_ri1)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + aT + htT + hT + htT + htT + haC + htT + haR), ctR, htT, tdC, Continuo:=0,
-                      aln:=all, conAdat:=MCAdattamento.MantenerePuntoInserimento)
+                      aln:=all, conAdat:=MCAdattamento.Nessuno)
 
         dis.Stili.AttivaStileTesto(m_ste_ri0)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + aT + htT + hT + htT + htT + haC + htT + haR), ctR, htT, tdT, Continuo:=0,
-                      aln:=all, conAdat:=MCAdattamento.MantenerePuntoInserimento)
+                      aln:=all, conAdat:=MCAdattamento.Nessuno)
 
         dis.Stili.AttivaStileTesto(m_ste_ri2)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + hT + htT + htT + haC + htT + haR), ctR, aT, Util.StringaDaRighe(tR1), 0,
-                      aln:=all, conAdat:=MCAdattamento.MantenerePuntoInserimento)
+                      aln:=all, conAdat:=MCAdattamento.Nessuno)
 
         dis.Stili.AttivaStileTesto(m_ste_ri0)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + hT + htT + htT + haC + htT + haR), ctR, htT, tdR, Continuo:=0,
-                      aln:=all, conAdat:=MCAdattamento.MantenerePuntoInserimento)
+                      aln:=all, conAdat:=MCAdattamento.Nessuno)
         dis.Stili.AttivaStileTesto(m_ste_ri2)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + htT + haC + htT + haR), ctR, hT, Util.StringaDaRighe(tS), 0,
-                      aln:=all, conAdat:=MCAdattamento.MantenerePuntoInserimento)
+                      aln:=all, conAdat:=MCAdattamento.Nessuno)
 
         dis.Stili.AttivaStileTesto(m_ste_ri1)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + haC + htT + haR), ctR, htT, tP, Continuo:=0,
-                      aln:=all, conAdat:=MCAdattamento.MantenerePuntoInserimento)
+                      aln:=all, conAdat:=MCAdattamento.Nessuno)
 
         dis.Stili.AttivaStileTesto(m_ste_ri0)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + haC + htT + haR), ctR, htT, tT, Continuo:=0,
-                      aln:=all, conAdat:=MCAdattamento.MantenerePuntoInserimento)
+                      aln:=all, conAdat:=MCAdattamento.Nessuno)
 
         dis.Stili.AttivaStileTesto(m_ste_ri2)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + haR), ctR, haC, Util.StringaDaRighe(tX), 0,
-                      aln:=all, conAdat:=MCAdattamento.MantenerePuntoInserimento)
+                      aln:=all, conAdat:=MCAdattamento.Nessuno)
 
         dis.Stili.AttivaStileTesto(m_ste_ri0)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + haR), ctR, htT, tR, Continuo:=0,
-                      aln:=all, conAdat:=MCAdattamento.MantenerePuntoInserimento)
+                      aln:=all, conAdat:=MCAdattamento.Nessuno)
         dis.Stili.AttivaStileTesto(m_ste_ri2)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR), ctR, haR, Util.StringaDaRighe(tSP), 0,
-                      aln:=all, conAdat:=MCAdattamento.MantenerePuntoInserimento)
+                      aln:=all, conAdat:=MCAdattamento.Nessuno)
 
     End Sub
 

@@ -31,7 +31,7 @@ Partial Public NotInheritable Class ModSuperFond
         Dim Q As Double
         Dim M As Double, N As Double, H As Double, z1 As Double
 
-        With Me.m_r.Cond(ite)
+        With Me.m_r.Verifiche(ite)
 
             ' B is the base inclination and i is the ground inclination, both in degrees.
             B = m_d.Fondazione.Inclinazione
@@ -197,7 +197,7 @@ Partial Public NotInheritable Class ModSuperFond
         Dim Tp1 As Double, Tp2 As Double
 
 
-        With m_r.Cond(ite)
+        With m_r.Verifiche(ite)
 
             Brid = .RdqBrid
             L = .RqL
@@ -223,40 +223,40 @@ Partial Public NotInheritable Class ModSuperFond
                     Phi = Me.m_d.Terreno.Fi
             End Select
 
-            m_r.Cond(ite).RdvA = C0 * Me.m_d.Terreno.RappAttrito
-            m_r.Cond(ite).RdvD = Phi * Me.m_d.Terreno.RappAttrito
+            m_r.Verifiche(ite).RdvA = C0 * Me.m_d.Terreno.RappAttrito
+            m_r.Verifiche(ite).RdvD = Phi * Me.m_d.Terreno.RappAttrito
             ' Base resistance is adhesion over the reduced area plus the normal force times the
             ' tangent of the reduced angle. RappAttrito scales the angle itself, not its tangent.
             ' Example: Brid 1.5, L 10, a 5, N 200 and delta 20° give 75 + 72.8 = 147.8.
-            Vbamm = (Brid * L * m_r.Cond(ite).RdvA + B * System.Math.Tan(m_r.Cond(ite).RdvD * System.Math.PI / 180))
+            Vbamm = (Brid * L * m_r.Verifiche(ite).RdvA + B * System.Math.Tan(m_r.Verifiche(ite).RdvD * System.Math.PI / 180))
             '   Resistenza laterale
             If T > 0 Then
                 ' The sign of the horizontal force decides which side is pushed into the soil, so
                 ' the ground inclination enters Kp with a matching sign.
-                m_r.Cond(ite).RdvKph = Geo.KpCoulomb(Phi, Me.m_d.Terreno.Inclinazione, 0, 0)
-                m_r.Cond(ite).RdvCph = Geo.CpRankine(C0, m_r.Cond(ite).RdvKph)
+                m_r.Verifiche(ite).RdvKph = Geo.KpCoulomb(Phi, Me.m_d.Terreno.Inclinazione, 0, 0)
+                m_r.Verifiche(ite).RdvCph = Geo.CpRankine(C0, m_r.Verifiche(ite).RdvKph)
             ElseIf T < 0 Then
-                m_r.Cond(ite).RdvKph = Geo.KpCoulomb(Phi, -Me.m_d.Terreno.Inclinazione, 0, 0)
-                m_r.Cond(ite).RdvCph = Geo.CpRankine(C0, m_r.Cond(ite).RdvKph)
+                m_r.Verifiche(ite).RdvKph = Geo.KpCoulomb(Phi, -Me.m_d.Terreno.Inclinazione, 0, 0)
+                m_r.Verifiche(ite).RdvCph = Geo.CpRankine(C0, m_r.Verifiche(ite).RdvKph)
             Else
                 ' With no horizontal force there is no passive resistance.
-                m_r.Cond(ite).RdvKph = 0
-                m_r.Cond(ite).RdvCph = 0
+                m_r.Verifiche(ite).RdvKph = 0
+                m_r.Verifiche(ite).RdvCph = 0
             End If
             ' Z0 > Z1 holds only when EseguiCalcolo gave the front face a height; otherwise the
             ' passive term is zero.
             If Z0 > Z1 Then
-                If m_r.Cond(ite).RdvKph > 0 OrElse m_r.Cond(ite).RdvCph > 0 Then
+                If m_r.Verifiche(ite).RdvKph > 0 OrElse m_r.Verifiche(ite).RdvCph > 0 Then
                     Select Case m_d.Metodo
                         Case ModMetodo.NTC18
-                            Tp1 = m_r.Cond(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z0, Me.m_d.DatiNTC18.CoefGtGf, Me.m_d.DatiNTC18.CoefGtGf) * m_r.Cond(ite).RdvKph
-                            Tp2 = m_r.Cond(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z1, Me.m_d.DatiNTC18.CoefGtGf, Me.m_d.DatiNTC18.CoefGtGf) * m_r.Cond(ite).RdvKph
+                            Tp1 = m_r.Verifiche(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z0, Me.m_d.DatiNTC18.CoefGtGf, Me.m_d.DatiNTC18.CoefGtGf) * m_r.Verifiche(ite).RdvKph
+                            Tp2 = m_r.Verifiche(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z1, Me.m_d.DatiNTC18.CoefGtGf, Me.m_d.DatiNTC18.CoefGtGf) * m_r.Verifiche(ite).RdvKph
                         Case ModMetodo.NTC08
-                            Tp1 = m_r.Cond(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z0, Me.m_d.DatiNTC08.CoefGtGf, Me.m_d.DatiNTC08.CoefGtGf) * m_r.Cond(ite).RdvKph
-                            Tp2 = m_r.Cond(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z1, Me.m_d.DatiNTC08.CoefGtGf, Me.m_d.DatiNTC08.CoefGtGf) * m_r.Cond(ite).RdvKph
+                            Tp1 = m_r.Verifiche(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z0, Me.m_d.DatiNTC08.CoefGtGf, Me.m_d.DatiNTC08.CoefGtGf) * m_r.Verifiche(ite).RdvKph
+                            Tp2 = m_r.Verifiche(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z1, Me.m_d.DatiNTC08.CoefGtGf, Me.m_d.DatiNTC08.CoefGtGf) * m_r.Verifiche(ite).RdvKph
                         Case Else
-                            Tp1 = m_r.Cond(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z0, 1, 1) * m_r.Cond(ite).RdvKph
-                            Tp2 = m_r.Cond(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z1, 1, 1) * m_r.Cond(ite).RdvKph
+                            Tp1 = m_r.Verifiche(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z0, 1, 1) * m_r.Verifiche(ite).RdvKph
+                            Tp2 = m_r.Verifiche(ite).RdvCph + Me.m_d.Terreno.TensSigma1v0(Z1, 1, 1) * m_r.Verifiche(ite).RdvKph
                     End Select
                     ' This is the trapezoid of passive pressures between Z0 and Z1 over length L,
                     ' then scaled by the cosine of the base inclination.
@@ -271,30 +271,30 @@ Partial Public NotInheritable Class ModSuperFond
 
             Select Case m_d.Metodo 'Calcola componenti ammissibili
                 Case ModMetodo.DMLLPP13mar88        'D.M. LL.PP. 11-Mar-1988
-                    m_r.Cond(ite).RdvVbamm = Vbamm / m_d.DatiDM88.FsSlit 'Attrito 
-                    m_r.Cond(ite).RdvVlamm = Vd / m_d.DatiDM88.FsSlit 'Spinta passiva
+                    m_r.Verifiche(ite).RdvVbamm = Vbamm / m_d.DatiDM88.FsSlit 'Attrito 
+                    m_r.Verifiche(ite).RdvVlamm = Vd / m_d.DatiDM88.FsSlit 'Spinta passiva
                 Case ModMetodo.En1997p1
                     ' EC7 splits the factor, with GammaRh on the base term and GammaRe on the
                     ' passive term. The other methods use one factor for both.
-                    m_r.Cond(ite).RdvVbamm = Vbamm / m_d.DatiEC7.GammaRh
-                    m_r.Cond(ite).RdvVlamm = Vd / m_d.DatiEC7.GammaRe
+                    m_r.Verifiche(ite).RdvVbamm = Vbamm / m_d.DatiEC7.GammaRh
+                    m_r.Verifiche(ite).RdvVlamm = Vd / m_d.DatiEC7.GammaRe
                 Case ModMetodo.NTC08
-                    m_r.Cond(ite).RdvVbamm = Vbamm / m_d.DatiNTC08.FsResSco
-                    m_r.Cond(ite).RdvVlamm = Vd / m_d.DatiNTC08.FsResSco
+                    m_r.Verifiche(ite).RdvVbamm = Vbamm / m_d.DatiNTC08.FsResSco
+                    m_r.Verifiche(ite).RdvVlamm = Vd / m_d.DatiNTC08.FsResSco
                 Case ModMetodo.NTC18
-                    m_r.Cond(ite).RdvVbamm = Vbamm / m_d.DatiNTC18.FsResSco
-                    m_r.Cond(ite).RdvVlamm = Vd / m_d.DatiNTC18.FsResSco
+                    m_r.Verifiche(ite).RdvVbamm = Vbamm / m_d.DatiNTC18.FsResSco
+                    m_r.Verifiche(ite).RdvVlamm = Vd / m_d.DatiNTC18.FsResSco
                 Case Else
-                    m_r.Cond(ite).RdvVbamm = Vbamm
-                    m_r.Cond(ite).RdvVlamm = Vd
+                    m_r.Verifiche(ite).RdvVbamm = Vbamm
+                    m_r.Verifiche(ite).RdvVlamm = Vd
             End Select
 
             ' Equality passes, and since magnitudes are compared, the sign of H does not matter
             ' here.
-            If System.Math.Abs(m_r.Cond(ite).RdH) > System.Math.Abs(m_r.Cond(ite).RdvVbamm + m_r.Cond(ite).RdvVlamm) Then
-                m_r.Cond(ite).RdvOk = False
+            If System.Math.Abs(m_r.Verifiche(ite).RdH) > System.Math.Abs(m_r.Verifiche(ite).RdvVbamm + m_r.Verifiche(ite).RdvVlamm) Then
+                m_r.Verifiche(ite).RdvOk = False
             Else
-                m_r.Cond(ite).RdvOk = True
+                m_r.Verifiche(ite).RdvOk = True
             End If
 
         End With
@@ -307,7 +307,7 @@ Partial Public NotInheritable Class ModSuperFond
         Dim L As Double, T As Double, Z0 As Double, Z1 As Double, Vd As Double
         Dim Tp1 As Double, Tp2 As Double, Vv As Double
 
-        With m_r.Cond(ite)
+        With m_r.Verifiche(ite)
 
             Brid = .RndqBrid
             L = .RqL
@@ -328,10 +328,10 @@ Partial Public NotInheritable Class ModSuperFond
                     Su = (Me.m_d.Terreno.Su)
             End Select
 
-            m_r.Cond(ite).RndvA = Su * Me.m_d.Terreno.RappAttrito
+            m_r.Verifiche(ite).RndvA = Su * Me.m_d.Terreno.RappAttrito
 
             ' Undrained base resistance is adhesion only, and the normal force plays no part.
-            Vv = Brid * L * m_r.Cond(ite).RndvA
+            Vv = Brid * L * m_r.Verifiche(ite).RndvA
 
             If Z0 > Z1 Then
 
@@ -357,26 +357,26 @@ Partial Public NotInheritable Class ModSuperFond
 
             Select Case m_d.Metodo 'Calcola componenti ammissibili
                 Case ModMetodo.DMLLPP13mar88        'D.M. LL.PP. 11-Mar-1988
-                    m_r.Cond(ite).RndvVbamm = Vv / m_d.DatiDM88.FsSlit 'Attrito
-                    m_r.Cond(ite).RndvVlamm = Vd / m_d.DatiDM88.FsSlit 'Spinta passiva
+                    m_r.Verifiche(ite).RndvVbamm = Vv / m_d.DatiDM88.FsSlit 'Attrito
+                    m_r.Verifiche(ite).RndvVlamm = Vd / m_d.DatiDM88.FsSlit 'Spinta passiva
                 Case ModMetodo.En1997p1
-                    m_r.Cond(ite).RndvVbamm = Vv / m_d.DatiEC7.GammaRh
-                    m_r.Cond(ite).RndvVlamm = Vd / m_d.DatiEC7.GammaRe
+                    m_r.Verifiche(ite).RndvVbamm = Vv / m_d.DatiEC7.GammaRh
+                    m_r.Verifiche(ite).RndvVlamm = Vd / m_d.DatiEC7.GammaRe
                 Case ModMetodo.NTC08
-                    m_r.Cond(ite).RndvVbamm = Vv / m_d.DatiNTC08.FsResSco
-                    m_r.Cond(ite).RndvVlamm = Vd / m_d.DatiNTC08.FsResSco
+                    m_r.Verifiche(ite).RndvVbamm = Vv / m_d.DatiNTC08.FsResSco
+                    m_r.Verifiche(ite).RndvVlamm = Vd / m_d.DatiNTC08.FsResSco
                 Case ModMetodo.NTC18
-                    m_r.Cond(ite).RndvVbamm = Vv / m_d.DatiNTC18.FsResSco
-                    m_r.Cond(ite).RndvVlamm = Vd / m_d.DatiNTC18.FsResSco
+                    m_r.Verifiche(ite).RndvVbamm = Vv / m_d.DatiNTC18.FsResSco
+                    m_r.Verifiche(ite).RndvVlamm = Vd / m_d.DatiNTC18.FsResSco
                 Case Else
-                    m_r.Cond(ite).RndvVbamm = Vv
-                    m_r.Cond(ite).RndvVlamm = Vd
+                    m_r.Verifiche(ite).RndvVbamm = Vv
+                    m_r.Verifiche(ite).RndvVlamm = Vd
             End Select
 
-            If System.Math.Abs(m_r.Cond(ite).RndH) > System.Math.Abs(m_r.Cond(ite).RndvVbamm + m_r.Cond(ite).RndvVlamm) Then
-                m_r.Cond(ite).RndvOk = False
+            If System.Math.Abs(m_r.Verifiche(ite).RndH) > System.Math.Abs(m_r.Verifiche(ite).RndvVbamm + m_r.Verifiche(ite).RndvVlamm) Then
+                m_r.Verifiche(ite).RndvOk = False
             Else
-                m_r.Cond(ite).RndvOk = True
+                m_r.Verifiche(ite).RndvOk = True
             End If
 
         End With
@@ -404,9 +404,9 @@ Partial Public NotInheritable Class ModSuperFond
 
         For ite = 0 To m_d.Sollecitazioni.Numero - 1
 
-            m_r.Cond(ite).RqB = B
-            m_r.Cond(ite).RqL = L
-            m_r.Cond(ite).RqD = D0
+            m_r.Verifiche(ite).RqB = B
+            m_r.Verifiche(ite).RqL = L
+            m_r.Verifiche(ite).RqD = D0
 
             Select Case m_d.Metodo
                 Case ModMetodo.NTC18
@@ -425,63 +425,63 @@ Partial Public NotInheritable Class ModSuperFond
                     m_d.Sollecitazioni.SolPianoPosa(m_d.Fondazione, m_d.Terreno, 1, ite, 1, True, Nnd, Hnd, Mnd, Pnd)
             End Select
 
-            m_r.Cond(ite).RdN = Nd
-            m_r.Cond(ite).RdH = Hd
-            m_r.Cond(ite).RdM = Md
-            m_r.Cond(ite).RdqPa = Pd
-            m_r.Cond(ite).RndN = Nnd
-            m_r.Cond(ite).RndH = Hnd
-            m_r.Cond(ite).RndM = Mnd
-            m_r.Cond(ite).RndqPa = Pnd
+            m_r.Verifiche(ite).RdN = Nd
+            m_r.Verifiche(ite).RdH = Hd
+            m_r.Verifiche(ite).RdM = Md
+            m_r.Verifiche(ite).RdqPa = Pd
+            m_r.Verifiche(ite).RndN = Nnd
+            m_r.Verifiche(ite).RndH = Hnd
+            m_r.Verifiche(ite).RndM = Mnd
+            m_r.Verifiche(ite).RndqPa = Pnd
 
             If Nd <> 0 Then
                 ' A zero normal force is treated as centred, which avoids dividing by zero.
-                m_r.Cond(ite).RdqE = System.Math.Abs(Md / Nd)
+                m_r.Verifiche(ite).RdqE = System.Math.Abs(Md / Nd)
             Else
-                m_r.Cond(ite).RdqE = 0
+                m_r.Verifiche(ite).RdqE = 0
             End If
             ' The reduced width B - 2e is not clamped, so e at or above B/2 gives a zero or
             ' negative width. Example: B 2, M 30 and N 100 give e 0.3 and Brid 1.4.
-            m_r.Cond(ite).RdqBrid = B - 2 * m_r.Cond(ite).RdqE
+            m_r.Verifiche(ite).RdqBrid = B - 2 * m_r.Verifiche(ite).RdqE
 
             If Nnd <> 0 Then
-                m_r.Cond(ite).RndqE = System.Math.Abs(Mnd / Nnd)
+                m_r.Verifiche(ite).RndqE = System.Math.Abs(Mnd / Nnd)
             Else
-                m_r.Cond(ite).RndqE = 0
+                m_r.Verifiche(ite).RndqE = 0
             End If
-            m_r.Cond(ite).RndqBrid = B - 2 * m_r.Cond(ite).RndqE
+            m_r.Verifiche(ite).RndqBrid = B - 2 * m_r.Verifiche(ite).RndqE
 
             ' The reduced base keeps one end on a bottom corner. A negative moment anchors it at
             ' the right corner and extends it leftwards, a positive moment anchors it at the left
             ' corner, and a zero moment uses the whole base.
             If Md < 0 Then
                 vet = New G2dVettore(m_d.Fondazione.PuntoInferioreDestroSot, m_d.Fondazione.PuntoInferioreSinistroSot)
-                vet.Modulo = m_r.Cond(ite).RdqBrid
-                m_r.Cond(ite).RdqBrP1 = m_d.Fondazione.PuntoInferioreDestroSot
-                m_r.Cond(ite).RdqBrP0 = m_r.Cond(ite).RdqBrP1.Traslato(vet)
+                vet.Modulo = m_r.Verifiche(ite).RdqBrid
+                m_r.Verifiche(ite).RdqBrP1 = m_d.Fondazione.PuntoInferioreDestroSot
+                m_r.Verifiche(ite).RdqBrP0 = m_r.Verifiche(ite).RdqBrP1.Traslato(vet)
             ElseIf Md > 0 Then
                 vet = New G2dVettore(m_d.Fondazione.PuntoInferioreSinistroSot, m_d.Fondazione.PuntoInferioreDestroSot)
-                vet.Modulo = m_r.Cond(ite).RdqBrid
-                m_r.Cond(ite).RdqBrP0 = m_d.Fondazione.PuntoInferioreSinistroSot
-                m_r.Cond(ite).RdqBrP1 = m_r.Cond(ite).RdqBrP0.Traslato(vet)
+                vet.Modulo = m_r.Verifiche(ite).RdqBrid
+                m_r.Verifiche(ite).RdqBrP0 = m_d.Fondazione.PuntoInferioreSinistroSot
+                m_r.Verifiche(ite).RdqBrP1 = m_r.Verifiche(ite).RdqBrP0.Traslato(vet)
             Else
-                m_r.Cond(ite).RdqBrP0 = m_d.Fondazione.PuntoInferioreSinistroSot
-                m_r.Cond(ite).RdqBrP1 = m_d.Fondazione.PuntoInferioreDestroSot
+                m_r.Verifiche(ite).RdqBrP0 = m_d.Fondazione.PuntoInferioreSinistroSot
+                m_r.Verifiche(ite).RdqBrP1 = m_d.Fondazione.PuntoInferioreDestroSot
             End If
 
             If Mnd < 0 Then
                 vet = New G2dVettore(m_d.Fondazione.PuntoInferioreDestroSot, m_d.Fondazione.PuntoInferioreSinistroSot)
-                vet.Modulo = m_r.Cond(ite).RndqBrid
-                m_r.Cond(ite).RndqBrP1 = m_d.Fondazione.PuntoInferioreDestroSot
-                m_r.Cond(ite).RndqBrP0 = m_r.Cond(ite).RndqBrP1.Traslato(vet)
+                vet.Modulo = m_r.Verifiche(ite).RndqBrid
+                m_r.Verifiche(ite).RndqBrP1 = m_d.Fondazione.PuntoInferioreDestroSot
+                m_r.Verifiche(ite).RndqBrP0 = m_r.Verifiche(ite).RndqBrP1.Traslato(vet)
             ElseIf Mnd > 0 Then
                 vet = New G2dVettore(m_d.Fondazione.PuntoInferioreSinistroSot, m_d.Fondazione.PuntoInferioreDestroSot)
-                vet.Modulo = m_r.Cond(ite).RndqBrid
-                m_r.Cond(ite).RndqBrP0 = m_d.Fondazione.PuntoInferioreSinistroSot
-                m_r.Cond(ite).RndqBrP1 = m_r.Cond(ite).RndqBrP0.Traslato(vet)
+                vet.Modulo = m_r.Verifiche(ite).RndqBrid
+                m_r.Verifiche(ite).RndqBrP0 = m_d.Fondazione.PuntoInferioreSinistroSot
+                m_r.Verifiche(ite).RndqBrP1 = m_r.Verifiche(ite).RndqBrP0.Traslato(vet)
             Else
-                m_r.Cond(ite).RndqBrP0 = m_d.Fondazione.PuntoInferioreSinistroSot
-                m_r.Cond(ite).RndqBrP1 = m_d.Fondazione.PuntoInferioreDestroSot
+                m_r.Verifiche(ite).RndqBrP0 = m_d.Fondazione.PuntoInferioreSinistroSot
+                m_r.Verifiche(ite).RndqBrP1 = m_d.Fondazione.PuntoInferioreDestroSot
             End If
 
             If m_d.Terreno.AttivaResLat Then
@@ -489,48 +489,48 @@ Partial Public NotInheritable Class ModSuperFond
                 ' push the same way. Positive forces use the face at XMaxFon and negative ones the
                 ' face at XMinFon; a mixed or zero sign gives the face zero height.
                 If Hd > 0 AndAlso Hnd > 0 Then
-                    m_r.Cond(ite).RvXl = m_d.Fondazione.XMaxFon
-                    m_r.Cond(ite).RvZl0 = System.Math.Min(m_d.Fondazione.Zmax, m_d.Terreno.z0)
-                    m_r.Cond(ite).RvZl1 = m_d.Fondazione.ZminSot
+                    m_r.Verifiche(ite).RvXl = m_d.Fondazione.XMaxFon
+                    m_r.Verifiche(ite).RvZl0 = System.Math.Min(m_d.Fondazione.Zmax, m_d.Terreno.z0)
+                    m_r.Verifiche(ite).RvZl1 = m_d.Fondazione.ZminSot
                 ElseIf Hd < 0 AndAlso Hnd < 0 Then
-                    m_r.Cond(ite).RvXl = m_d.Fondazione.XMinFon
-                    m_r.Cond(ite).RvZl0 = System.Math.Min(m_d.Fondazione.Zmax, m_d.Terreno.z0)
-                    m_r.Cond(ite).RvZl1 = m_d.Fondazione.Z0Sot
+                    m_r.Verifiche(ite).RvXl = m_d.Fondazione.XMinFon
+                    m_r.Verifiche(ite).RvZl0 = System.Math.Min(m_d.Fondazione.Zmax, m_d.Terreno.z0)
+                    m_r.Verifiche(ite).RvZl1 = m_d.Fondazione.Z0Sot
                 Else
-                    m_r.Cond(ite).RvXl = m_d.Fondazione.X0
-                    m_r.Cond(ite).RvZl0 = m_d.Terreno.z0
-                    m_r.Cond(ite).RvZl1 = m_d.Terreno.z0
+                    m_r.Verifiche(ite).RvXl = m_d.Fondazione.X0
+                    m_r.Verifiche(ite).RvZl0 = m_d.Terreno.z0
+                    m_r.Verifiche(ite).RvZl1 = m_d.Terreno.z0
                 End If
-                If m_r.Cond(ite).RvZl0 - m_r.Cond(ite).RvZl1 > m_d.Terreno.AttivaResLatHmax Then
+                If m_r.Verifiche(ite).RvZl0 - m_r.Verifiche(ite).RvZl1 > m_d.Terreno.AttivaResLatHmax Then
                     ' The height is capped from the bottom up. Example: Zl0 0, Zl1 -1.5 and Hmax 1
                     ' give Zl0 -0.5.
-                    m_r.Cond(ite).RvZl0 = m_r.Cond(ite).RvZl1 + m_d.Terreno.AttivaResLatHmax
+                    m_r.Verifiche(ite).RvZl0 = m_r.Verifiche(ite).RvZl1 + m_d.Terreno.AttivaResLatHmax
                 End If
             Else
-                m_r.Cond(ite).RvXl = m_d.Fondazione.X0
-                m_r.Cond(ite).RvZl0 = m_d.Terreno.z0
-                m_r.Cond(ite).RvZl1 = m_d.Terreno.z0
+                m_r.Verifiche(ite).RvXl = m_d.Fondazione.X0
+                m_r.Verifiche(ite).RvZl0 = m_d.Terreno.z0
+                m_r.Verifiche(ite).RvZl1 = m_d.Terreno.z0
             End If
 
             ' Drained checks are skipped only when both the friction angle and the cohesion are
             ' not positive.
             If m_d.Terreno.Fi <= 0 AndAlso m_d.Terreno.Coe <= 0 Then
-                m_r.Cond(ite).RdEse = False
+                m_r.Verifiche(ite).RdEse = False
             Else
-                m_r.Cond(ite).RdEse = True
+                m_r.Verifiche(ite).RdEse = True
             End If
             If m_d.Terreno.Su <= 0 Then
-                m_r.Cond(ite).RndEse = False
+                m_r.Verifiche(ite).RndEse = False
             Else
-                m_r.Cond(ite).RndEse = True
+                m_r.Verifiche(ite).RndEse = True
             End If
 
             ' The reduced base ends and the lateral face must be set before these calls, because
             ' the calls read them.
-            If m_r.Cond(ite).RdEse Then
+            If m_r.Verifiche(ite).RdEse Then
                 CalcolaQlimDren(ite)
             End If
-            If m_r.Cond(ite).RndEse Then
+            If m_r.Verifiche(ite).RndEse Then
                 CalcolaQlimNonDren(ite)
             End If
 
@@ -543,27 +543,27 @@ Partial Public NotInheritable Class ModSuperFond
             ' skipped, so an undetermined pressure stops the whole run and leaves later load cases
             ' uncomputed.
             If Sdc.CalcolaSigmaSezRettaParz(L, B, Nd, Md, X0s, S0, X1s, S1) Then
-                m_r.Cond(ite).RdqS0 = S0
-                m_r.Cond(ite).RdqS0p = New G2dPunto(m_d.Fondazione.PuntoMedioSottofondo, vet, X0s / vet.Modulo)
-                m_r.Cond(ite).RdqS1 = S1
-                m_r.Cond(ite).RdqS1p = New G2dPunto(m_d.Fondazione.PuntoMedioSottofondo, vet, X1s / vet.Modulo)
+                m_r.Verifiche(ite).RdqS0 = S0
+                m_r.Verifiche(ite).RdqS0p = New G2dPunto(m_d.Fondazione.PuntoMedioSottofondo, vet, X0s / vet.Modulo)
+                m_r.Verifiche(ite).RdqS1 = S1
+                m_r.Verifiche(ite).RdqS1p = New G2dPunto(m_d.Fondazione.PuntoMedioSottofondo, vet, X1s / vet.Modulo)
             Else
                 Throw New ErrRisultatoIndeterminatoException("Pressione indeterminata in condizioni drenate!")
             End If
 
             If Sdc.CalcolaSigmaSezRettaParz(L, B, Nnd, Mnd, X0s, S0, X1s, S1) Then
-                m_r.Cond(ite).RndqS0 = S0
-                m_r.Cond(ite).RndqS0p = New G2dPunto(m_d.Fondazione.PuntoMedioSottofondo, vet, X0s / vet.Modulo)
-                m_r.Cond(ite).RndqS1 = S1
-                m_r.Cond(ite).RndqS1p = New G2dPunto(m_d.Fondazione.PuntoMedioSottofondo, vet, X1s / vet.Modulo)
+                m_r.Verifiche(ite).RndqS0 = S0
+                m_r.Verifiche(ite).RndqS0p = New G2dPunto(m_d.Fondazione.PuntoMedioSottofondo, vet, X0s / vet.Modulo)
+                m_r.Verifiche(ite).RndqS1 = S1
+                m_r.Verifiche(ite).RndqS1p = New G2dPunto(m_d.Fondazione.PuntoMedioSottofondo, vet, X1s / vet.Modulo)
             Else
                 Throw New ErrRisultatoIndeterminatoException("Pressione indeterminata in condizioni non drenate!")
             End If
 
-            If m_r.Cond(ite).RdEse Then
+            If m_r.Verifiche(ite).RdEse Then
                 CalcolaVlimDren(ite)
             End If
-            If m_r.Cond(ite).RndEse Then
+            If m_r.Verifiche(ite).RndEse Then
                 CalcolaVlimNonDren(ite)
             End If
 

@@ -1,12 +1,12 @@
 Imports System.Drawing
 Imports Ct = MideVan.IsTools.Calcoli.Terreno
-Imports Geo = MideVan.IsTools.Geotecnica
+Imports Geo = MideVan.Geo
 Imports MCalSr = MideVan.ProGeo.ModCalcoliSoilReinforcment
 Imports Nt = MideVan.IsTools.Norme
 Imports R = MideVan.IsTools.Norme.D1997p1
-Imports UMis = MideVan.IsTools.UnitaMisura
-Imports UMisConv = MideVan.IsTools.UnitaMisura.UMisConvenzioni
-Imports UMisGrand = MideVan.IsTools.UnitaMisura.UMisGrandezza
+Imports UMis = MideVan.UMis
+Imports UMisConv = MideVan.UMisConvenzioni
+Imports UMisGrand = MideVan.UMisGrandezza
 
 Partial Public NotInheritable Class ModSuperFond
     Inherits ModModello
@@ -30,7 +30,7 @@ Partial Public NotInheritable Class ModSuperFond
         ' the value and back to -2 just after. Any insertion placed between a switch and its
         ' reset inherits -5.
         Dim OpzNumero As UMis.OpzTesto = UMis.OpzTesto.Predefinito
-        OpzNumero.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ArrotondaDizionarioBase2
+        OpzNumero.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
         OpzNumero.OpzioniNumero.OrdineBase = -2
 
         Dim titstruttura As RelETitolo
@@ -53,7 +53,7 @@ Partial Public NotInheritable Class ModSuperFond
                                New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Tutti), ind.PixelImmagini)
 
             ' The same maximum is passed for both size arguments.
-            Dim imgRel As New RelEImmagine(f, RelImmagine.RelImgFormato.jpg, RelStileImm.RelDimImmagine.Intera,
+            Dim imgRel As New RelEImmagine(f, RelImmagine.RelImgFormato.jpg, RelStileImm.RelDimImmagine.Massime,
                                            Convert.ToSingle(ind.MaxLarghezzaImmagini), Convert.ToSingle(ind.MaxLarghezzaImmagini), rel)
             imgRel.DidInserisci("Rappresentazione della fondazione.")
         End If
@@ -80,17 +80,17 @@ Partial Public NotInheritable Class ModSuperFond
         ' MetodoSisma is set. The same test appears again for the h column of each of the
         ' three drained factor tables, once for the header and once for the rows. Every copy
         ' must stay identical, or some rows get one cell more or less than their header.
-        If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.NonCalcolato _
+        If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.Nessuno _
             AndAlso ((m_d.Metodo = ModMetodo.DMLLPP13mar88 AndAlso m_d.DatiDM88.SismaKh > 0) _
                   OrElse (m_d.Metodo = ModMetodo.NTC08 AndAlso m_d.DatiNTC08.SismaKh > 0) _
                   OrElse (m_d.Metodo = ModMetodo.NTC18 AndAlso m_d.DatiNTC18.SismaKh > 0) _
                   ) Then
             Select Case m_d.MetodoSisma
-                Case Geo.MCalFondSupFattoriSisma.PaoleuccieePecker1997
+                Case Geo.MCalFondSupFattoriSisma.PaolucciPecker
                     ' Every branch, Case Else included, opens a parenthesis that is only
                     ' closed by the ")." appended after the Select.
                     tes = New RelTesto(", e all'azione sismica (h - Paolucci e Pecker, 1997")
-                Case Geo.MCalFondSupFattoriSisma.MaugeriNovita2004
+                Case Geo.MCalFondSupFattoriSisma.MaugeriNovita
                     tes = New RelTesto(", e all'azione sismica (h - Maugeri e Novità, 2004")
                 Case Else
                     tes = New RelTesto(", e all'azione sismica (h")
@@ -257,11 +257,11 @@ Partial Public NotInheritable Class ModSuperFond
                 ' In the symbol character style the Latin letter prints as its Greek
                 ' counterpart: g as gamma, j as phi, d as delta and y as psi. This is how the
                 ' factor names are built.
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
                 ' A subscript with no Greek letter uses the position-only overload. A Greek
                 ' subscript, as in the next row, needs symbol style and subscript position
                 ' together in one RelStileTes.
-                cella.Inserisci("G1, fav", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("G1, fav", RelStileTes.RelPosTesto.Pedice)
                 cella = New RelTabCella(riga)
                 ' {0:N2} formats with two decimals in the current culture, so 1.3 prints as
                 ' 1.30 with that culture's decimal separator. Factors are plain numbers and
@@ -270,59 +270,59 @@ Partial Public NotInheritable Class ModSuperFond
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("G1, sfa", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("G1, sfa", RelStileTes.RelPosTesto.Pedice)
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC18.FsAzG1s))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC18.FsMatFi))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("c'", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("c'", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC18.FsMatCoe))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("su", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("su", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC18.FsMatSu))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC18.FsMatGt))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("R,cap", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("R,cap", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC18.FsResCPo))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("R, sco", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("R, sco", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC18.FsResSco))
 
                 ' Only the NTC18 coefficient is checked here. kh is printed with four
                 ' decimals, so 0.05 gives "=0.0500.".
-                If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.NonCalcolato AndAlso m_d.DatiNTC18.SismaKh > 0.0 Then
+                If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.Nessuno AndAlso m_d.DatiNTC18.SismaKh > 0.0 Then
                     par = New RelEParagrafo(rel)
                     par.Inserisci("Si considerano le condizioni sismiche, con un coefficiente sismico orizzontale k")
-                    par.Inserisci("h", RelStileTes.RelPosTesto.Indice)
+                    par.Inserisci("h", RelStileTes.RelPosTesto.Pedice)
                     par.Inserisci(String.Format("={0:N4}.", m_d.DatiNTC18.SismaKh))
                 End If
             Case ModMetodo.NTC08
@@ -346,66 +346,66 @@ Partial Public NotInheritable Class ModSuperFond
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("G1, fav", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("G1, fav", RelStileTes.RelPosTesto.Pedice)
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC08.FsAzG1f))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("G1, sfa", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("G1, sfa", RelStileTes.RelPosTesto.Pedice)
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC08.FsAzG1s))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC08.FsMatFi))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("c'", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("c'", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC08.FsMatCoe))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("su", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("su", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC08.FsMatSu))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC08.FsMatGt))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("R,cap", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("R,cap", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC08.FsResCPo))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("R, sco", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("R, sco", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiNTC08.FsResSco))
 
                 ' Same seismic paragraph using the NTC08 coefficient. This is the only place
                 ' the NTC08 kh value is printed.
-                If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.NonCalcolato AndAlso m_d.DatiNTC08.SismaKh > 0.0 Then
+                If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.Nessuno AndAlso m_d.DatiNTC08.SismaKh > 0.0 Then
                     par = New RelEParagrafo(rel)
                     par.Inserisci("Si considerano le condizioni sismiche, con un coefficiente sismico orizzontale k")
-                    par.Inserisci("h", RelStileTes.RelPosTesto.Indice)
+                    par.Inserisci("h", RelStileTes.RelPosTesto.Pedice)
                     par.Inserisci(String.Format("={0:N4}.", m_d.DatiNTC08.SismaKh))
                 End If
             ' EN 1997-1 has a single action factor, GammaAzG, and its branch writes no seismic
@@ -431,43 +431,43 @@ Partial Public NotInheritable Class ModSuperFond
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("G", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("G", RelStileTes.RelPosTesto.Pedice)
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiEC7.GammaAzG))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiEC7.GammaFi))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("c'", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("c'", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiEC7.GammaCoe))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("su", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("su", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiEC7.GammaSu))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("R;v", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("R;v", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiEC7.GammaRv))
 
                 riga = New RelTabRiga(tab)
                 cella = New RelTabCella(riga)
-                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.simbolo))
-                cella.Inserisci("R;h", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+                cella.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco))
+                cella.Inserisci("R;h", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
                 cella = New RelTabCella(riga)
                 cella.Inserisci(String.Format("{0:N2}", m_d.DatiEC7.GammaRh))
             ' The allowable-stress method has no factor table. Its two global factors go into
@@ -482,10 +482,10 @@ Partial Public NotInheritable Class ModSuperFond
 
                 ' Seismic paragraph for the allowable-stress method, using DatiDM88.SismaKh
                 ' with four decimals.
-                If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.NonCalcolato AndAlso m_d.DatiDM88.SismaKh > 0.0 Then
+                If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.Nessuno AndAlso m_d.DatiDM88.SismaKh > 0.0 Then
                     par = New RelEParagrafo(rel)
                     par.Inserisci("Si considerano le condizioni sismiche, con un coefficiente sismico orizzontale k")
-                    par.Inserisci("h", RelStileTes.RelPosTesto.Indice)
+                    par.Inserisci("h", RelStileTes.RelPosTesto.Pedice)
                     par.Inserisci(String.Format("={0:N4}.", m_d.DatiDM88.SismaKh))
                 End If
             ' Any method not listed gets no safety factors. Later sections then say "limite"
@@ -667,7 +667,7 @@ Partial Public NotInheritable Class ModSuperFond
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("B ")
-        cellaRes.Inserisci("rid", RelStileTes.RelPosTesto.Indice)
+        cellaRes.Inserisci("rid", RelStileTes.RelPosTesto.Pedice)
         cellaRes.Inserisci(" ")
         cellaRes.Inserisci(UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
         cellaRes = New RelTabCella(rigaRes)
@@ -694,7 +694,7 @@ Partial Public NotInheritable Class ModSuperFond
         cellaRes.StileCrea()
         cellaRes.Stile.SfoColore = Color.LightGray
         cellaRes.Inserisci("B ")
-        cellaRes.Inserisci("rid", RelStileTes.RelPosTesto.Indice)
+        cellaRes.Inserisci("rid", RelStileTes.RelPosTesto.Pedice)
         cellaRes.Inserisci(" ")
         cellaRes.Inserisci(UMisConv.Tipologia.Lunghezze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
@@ -794,13 +794,13 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
                 cella.Inserisci("I")
-                cella.Inserisci("r", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("r", RelStileTes.RelPosTesto.Pedice)
 
                 cella = New RelTabCella(riga)
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
                 cella.Inserisci("I")
-                cella.Inserisci("r,crit", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("r,crit", RelStileTes.RelPosTesto.Pedice)
 
                 cella = New RelTabCella(riga)
                 cella.StileCrea()
@@ -849,14 +849,14 @@ Partial Public NotInheritable Class ModSuperFond
             cella.Stile.SfoColore = Color.LightGray
             ' This overload takes the character type directly, not a RelStileTes. The unit
             ' symbol is appended after a plain space.
-            cella.Inserisci("j", RelStileTes.RelCarTipo.simbolo)
+            cella.Inserisci("j", RelStileTes.RelCarTipo.Greco)
             cella.Inserisci(" ")
             cella.Inserisci(UMisGrand.AngoloPiano, ind.UMSistema, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
-            cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo)
+            cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
             cella.Inserisci("' ")
             cella.Inserisci(UMisConv.Tipologia.PesiDiVolume, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
@@ -864,31 +864,31 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("N")
-            cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("s")
-            cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("i")
-            cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("b")
-            cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("g")
-            cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
 
             ' The psi column header depends on ModG > 0. The row cells below use the same
             ' test, and the two must match.
@@ -896,14 +896,14 @@ Partial Public NotInheritable Class ModSuperFond
                 cella = New RelTabCella(riga)
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
-                cella.Inserisci("y", RelStileTes.RelCarTipo.simbolo)
-                cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("y", RelStileTes.RelCarTipo.Greco)
+                cella.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
             End If
 
             ' There are no inner parentheses around each method and kh pair. This relies on
             ' AndAlso binding tighter than OrElse in Visual Basic, so the test groups the same
             ' way as the fully parenthesised one in the method description.
-            If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.NonCalcolato AndAlso
+            If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.Nessuno AndAlso
                 (m_d.Metodo = ModMetodo.DMLLPP13mar88 AndAlso m_d.DatiDM88.SismaKh > 0 OrElse
                  m_d.Metodo = ModMetodo.NTC08 AndAlso m_d.DatiNTC08.SismaKh > 0 OrElse
                  m_d.Metodo = ModMetodo.NTC18 AndAlso m_d.DatiNTC18.SismaKh > 0) Then
@@ -912,7 +912,7 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
                 cella.Inserisci("h")
-                cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
             End If
 
             For i As Integer = 0 To m_d.SolNumero - 1
@@ -954,7 +954,7 @@ Partial Public NotInheritable Class ModSuperFond
 
                     ' This must match the header test for this table exactly. An extra or
                     ' missing h cell shifts every later cell in the row.
-                    If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.NonCalcolato AndAlso
+                    If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.Nessuno AndAlso
                         (m_d.Metodo = ModMetodo.DMLLPP13mar88 AndAlso m_d.DatiDM88.SismaKh > 0 OrElse
                          m_d.Metodo = ModMetodo.NTC08 AndAlso m_d.DatiNTC08.SismaKh > 0 OrElse
                          m_d.Metodo = ModMetodo.NTC18 AndAlso m_d.DatiNTC18.SismaKh > 0) Then
@@ -983,50 +983,50 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("N")
-            cella.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("s")
-            cella.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("d")
-            cella.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("i")
-            cella.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("b")
-            cella.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("g")
-            cella.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
 
             ' Psi column for the cohesion table, same ModG test as its row cells.
             If m_d.Terreno.ModG > 0 Then
                 cella = New RelTabCella(riga)
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
-                cella.Inserisci("y", RelStileTes.RelCarTipo.simbolo)
-                cella.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("y", RelStileTes.RelCarTipo.Greco)
+                cella.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             End If
 
             ' Same seismic test as the gamma table. The header and the row test below must
             ' stay equal.
-            If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.NonCalcolato AndAlso
+            If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.Nessuno AndAlso
                 (m_d.Metodo = ModMetodo.DMLLPP13mar88 AndAlso m_d.DatiDM88.SismaKh > 0 OrElse
                  m_d.Metodo = ModMetodo.NTC08 AndAlso m_d.DatiNTC08.SismaKh > 0 OrElse
                  m_d.Metodo = ModMetodo.NTC18 AndAlso m_d.DatiNTC18.SismaKh > 0) Then
@@ -1035,7 +1035,7 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
                 cella.Inserisci("h")
-                cella.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             End If
 
             For i As Integer = 0 To m_d.SolNumero - 1
@@ -1072,7 +1072,7 @@ Partial Public NotInheritable Class ModSuperFond
 
                     ' Must match the header test of this table, or the h factor lands under
                     ' the wrong column.
-                    If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.NonCalcolato AndAlso
+                    If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.Nessuno AndAlso
                         (m_d.Metodo = ModMetodo.DMLLPP13mar88 AndAlso m_d.DatiDM88.SismaKh > 0 OrElse
                          m_d.Metodo = ModMetodo.NTC08 AndAlso m_d.DatiNTC08.SismaKh > 0 OrElse
                          m_d.Metodo = ModMetodo.NTC18 AndAlso m_d.DatiNTC18.SismaKh > 0) Then
@@ -1101,13 +1101,13 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("N")
-            cella.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("s")
-            cella.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
 
@@ -1115,38 +1115,38 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("d")
-            cella.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("i")
-            cella.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("b")
-            cella.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("g")
-            cella.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
 
             ' Psi column for the surcharge table, same ModG test as its row cells.
             If m_d.Terreno.ModG > 0 Then
                 cella = New RelTabCella(riga)
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
-                cella.Inserisci("y", RelStileTes.RelCarTipo.simbolo)
-                cella.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("y", RelStileTes.RelCarTipo.Greco)
+                cella.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
             End If
 
             ' Same seismic test again, for the surcharge factor table. The header and the row
             ' test must change together.
-            If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.NonCalcolato AndAlso
+            If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.Nessuno AndAlso
                 (m_d.Metodo = ModMetodo.DMLLPP13mar88 AndAlso m_d.DatiDM88.SismaKh > 0 OrElse
                  m_d.Metodo = ModMetodo.NTC08 AndAlso m_d.DatiNTC08.SismaKh > 0 OrElse
                  m_d.Metodo = ModMetodo.NTC18 AndAlso m_d.DatiNTC18.SismaKh > 0) Then
@@ -1155,7 +1155,7 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
                 cella.Inserisci("h")
-                cella.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
             End If
 
             For i As Integer = 0 To m_d.SolNumero - 1
@@ -1191,7 +1191,7 @@ Partial Public NotInheritable Class ModSuperFond
                     End If
 
                     ' Must match the header test of this table cell for cell.
-                    If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.NonCalcolato AndAlso
+                    If m_d.MetodoSisma <> Geo.MCalFondSupFattoriSisma.Nessuno AndAlso
                         (m_d.Metodo = ModMetodo.DMLLPP13mar88 AndAlso m_d.DatiDM88.SismaKh > 0 OrElse
                          m_d.Metodo = ModMetodo.NTC08 AndAlso m_d.DatiNTC08.SismaKh > 0 OrElse
                          m_d.Metodo = ModMetodo.NTC18 AndAlso m_d.DatiNTC18.SismaKh > 0) Then
@@ -1228,20 +1228,20 @@ Partial Public NotInheritable Class ModSuperFond
             ' Builds q'lim,gamma from three runs: plain "q'", a Latin subscript "lim," and a
             ' gamma subscript in symbol style.
             cella.Inserisci("q'")
-            cella.Inserisci("lim,", RelStileTes.RelPosTesto.Indice)
-            cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("lim,", RelStileTes.RelPosTesto.Pedice)
+            cella.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("q'")
-            cella.Inserisci("lim,c", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("lim,c", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("q'")
-            cella.Inserisci("lim,q", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("lim,q", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1251,9 +1251,9 @@ Partial Public NotInheritable Class ModSuperFond
                 ' Must list the same methods as the paragraph above, so the "amm" subscript
                 ' matches the sentence.
                 Case ModMetodo.DMLLPP13mar88, ModMetodo.En1997p1, ModMetodo.NTC08, ModMetodo.NTC18
-                    cella.Inserisci("amm", RelStileTes.RelPosTesto.Indice)
+                    cella.Inserisci("amm", RelStileTes.RelPosTesto.Pedice)
                 Case Else
-                    cella.Inserisci("lim", RelStileTes.RelPosTesto.Indice)
+                    cella.Inserisci("lim", RelStileTes.RelPosTesto.Pedice)
             End Select
             cella.Inserisci(" ")
             cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
@@ -1262,7 +1262,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("q'")
-            cella.Inserisci("app", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("app", RelStileTes.RelPosTesto.Pedice)
             cella.Inserisci(" ")
             cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
@@ -1327,7 +1327,7 @@ Partial Public NotInheritable Class ModSuperFond
             If m_d.Terreno.AttivaResLat And m_d.Terreno.AttivaResLatHmax > 0 Then
                 par.Inserisci(" Il contributo dovuto alla spinta passiva del terreno a lato della fondazione")
                 par.Inserisci(" è calcolato moltiplicando le tensioni verticali efficaci per un coefficiente k")
-                par.Inserisci("p", RelStileTes.RelPosTesto.Indice)
+                par.Inserisci("p", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(", valutato con la formula di Coulomb (in cui si trascura l'attrito parete-terreno).")
             End If
 
@@ -1348,7 +1348,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
-            cella.Inserisci("d", RelStileTes.RelCarTipo.simbolo)
+            cella.Inserisci("d", RelStileTes.RelCarTipo.Greco)
             cella.Inserisci(" ")
             cella.Inserisci(UMisGrand.AngoloPiano, ind.UMSistema, OpzNumero.OpzioniSimbolo)
 
@@ -1356,7 +1356,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("V")
-            cella.Inserisci("R", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("R", RelStileTes.RelPosTesto.Pedice)
             cella.Inserisci(" ")
             cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
@@ -1367,19 +1367,19 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
                 cella.Inserisci("c")
-                cella.Inserisci("p", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("p", RelStileTes.RelPosTesto.Pedice)
 
                 cella = New RelTabCella(riga)
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
                 cella.Inserisci("k")
-                cella.Inserisci("p", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("p", RelStileTes.RelPosTesto.Pedice)
 
                 cella = New RelTabCella(riga)
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
                 cella.Inserisci("V")
-                cella.Inserisci("R,lat", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("R,lat", RelStileTes.RelPosTesto.Pedice)
                 cella.Inserisci(" ")
                 cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
@@ -1387,7 +1387,7 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
                 cella.Inserisci("V")
-                cella.Inserisci("R,tot", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("R,tot", RelStileTes.RelPosTesto.Pedice)
                 cella.Inserisci(" ")
                 cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
             End If
@@ -1476,14 +1476,14 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("s")
-            cella.Inserisci("u", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
             cella.Inserisci(" ")
             cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
-            cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo)
+            cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
             cella.Inserisci(" ")
             cella.Inserisci(UMisConv.Tipologia.PesiDiVolume, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
@@ -1491,7 +1491,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("q")
-            cella.Inserisci("t", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("t", RelStileTes.RelPosTesto.Pedice)
             cella.Inserisci(" ")
             cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
@@ -1499,43 +1499,43 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("N")
-            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("s")
-            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("d")
-            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("i")
-            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("b")
-            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("g")
-            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+            cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("t")
-            cella.Inserisci("g", RelStileTes.RelCarTipo.simbolo, RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
             cella.Inserisci(" ")
             cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
@@ -1605,13 +1605,13 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("q")
-            cella.Inserisci("lim,c", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("lim,c", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("q")
-            cella.Inserisci("lim,q", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("lim,q", RelStileTes.RelPosTesto.Pedice)
 
             cella = New RelTabCella(riga)
             cella.StileCrea()
@@ -1619,9 +1619,9 @@ Partial Public NotInheritable Class ModSuperFond
             cella.Inserisci("q")
             Select Case m_d.Metodo
                 Case ModMetodo.DMLLPP13mar88, ModMetodo.En1997p1, ModMetodo.NTC08, ModMetodo.NTC18
-                    cella.Inserisci("amm", RelStileTes.RelPosTesto.Indice)
+                    cella.Inserisci("amm", RelStileTes.RelPosTesto.Pedice)
                 Case Else
-                    cella.Inserisci("lim", RelStileTes.RelPosTesto.Indice)
+                    cella.Inserisci("lim", RelStileTes.RelPosTesto.Pedice)
             End Select
             cella.Inserisci(" ")
             cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
@@ -1630,7 +1630,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("q")
-            cella.Inserisci("app", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("app", RelStileTes.RelPosTesto.Pedice)
             cella.Inserisci(" ")
             cella.Inserisci(UMisConv.Tipologia.Tensioni, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
@@ -1712,7 +1712,7 @@ Partial Public NotInheritable Class ModSuperFond
             cella.StileCrea()
             cella.Stile.SfoColore = Color.LightGray
             cella.Inserisci("V")
-            cella.Inserisci("R", RelStileTes.RelPosTesto.Indice)
+            cella.Inserisci("R", RelStileTes.RelPosTesto.Pedice)
             cella.Inserisci(" ")
             cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
@@ -1723,7 +1723,7 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
                 cella.Inserisci("V")
-                cella.Inserisci("R,lat", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("R,lat", RelStileTes.RelPosTesto.Pedice)
                 cella.Inserisci(" ")
                 cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
 
@@ -1731,7 +1731,7 @@ Partial Public NotInheritable Class ModSuperFond
                 cella.StileCrea()
                 cella.Stile.SfoColore = Color.LightGray
                 cella.Inserisci("V")
-                cella.Inserisci("R,tot", RelStileTes.RelPosTesto.Indice)
+                cella.Inserisci("R,tot", RelStileTes.RelPosTesto.Pedice)
                 cella.Inserisci(" ")
                 cella.Inserisci(UMisConv.Tipologia.Forze, ind.UMConvenzioni, OpzNumero.OpzioniSimbolo)
             End If

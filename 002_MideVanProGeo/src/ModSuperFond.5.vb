@@ -520,8 +520,8 @@ Partial Public NotInheritable Class ModSuperFond
     ''' </summary>
     Friend Sub New()
       m_dap = "NTC 08, SLU Appr. 1, Comb. 1"
-      m_fsa_g1f = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Favorevole, NorNTC14gen08.TipoSLU.A1_M1_R3)
-      m_fsa_g1s = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Sfavorevole, NorNTC14gen08.TipoSLU.A1_M1_R3)
+      m_fsa_g1f = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Favorevole, NorNTC14gen08.TipoSLU.STR)
+      m_fsa_g1s = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Sfavorevole, NorNTC14gen08.TipoSLU.STR)
       m_fsm_gfi = NorNTC14gen08.TabCap6p2pII.GammaFi(NorNTC14gen08.ColonnaMateriale.M1)
       m_fsm_gcoe = NorNTC14gen08.TabCap6p2pII.GammaCoe(NorNTC14gen08.ColonnaMateriale.M1)
       m_fsm_gsu = NorNTC14gen08.TabCap6p2pII.GammaSu(NorNTC14gen08.ColonnaMateriale.M1)
@@ -638,8 +638,8 @@ Partial Public NotInheritable Class ModSuperFond
     End Function
     Friend Sub ImpostaSluAppr1Comb1()
       m_dap = "NTC 08, SLU Appr. 1, Comb. 1"
-      m_fsa_g1f = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Favorevole, NorNTC14gen08.TipoSLU.A1_M1_R3)
-      m_fsa_g1s = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Sfavorevole, NorNTC14gen08.TipoSLU.A1_M1_R3)
+      m_fsa_g1f = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Favorevole, NorNTC14gen08.TipoSLU.STR)
+      m_fsa_g1s = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Sfavorevole, NorNTC14gen08.TipoSLU.STR)
       m_fsm_gfi = NorNTC14gen08.TabCap6p2pII.GammaFi(NorNTC14gen08.ColonnaMateriale.M1)
       m_fsm_gcoe = NorNTC14gen08.TabCap6p2pII.GammaCoe(NorNTC14gen08.ColonnaMateriale.M1)
       m_fsm_gsu = NorNTC14gen08.TabCap6p2pII.GammaSu(NorNTC14gen08.ColonnaMateriale.M1)
@@ -654,8 +654,8 @@ Partial Public NotInheritable Class ModSuperFond
     ''' </summary>
     Friend Sub ImpostaSluAppr1Comb2()
       m_dap = "NTC 08, SLU Appr. 1, Comb. 2"
-      m_fsa_g1f = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Favorevole, NorNTC14gen08.TipoSLU.A2_M2_R3)
-      m_fsa_g1s = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Sfavorevole, NorNTC14gen08.TipoSLU.A2_M2_R3)
+      m_fsa_g1f = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Favorevole, NorNTC14gen08.TipoSLU.GEO)
+      m_fsa_g1s = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Sfavorevole, NorNTC14gen08.TipoSLU.GEO)
       m_fsm_gfi = NorNTC14gen08.TabCap6p2pII.GammaFi(NorNTC14gen08.ColonnaMateriale.M2)
       m_fsm_gcoe = NorNTC14gen08.TabCap6p2pII.GammaCoe(NorNTC14gen08.ColonnaMateriale.M2)
       m_fsm_gsu = NorNTC14gen08.TabCap6p2pII.GammaSu(NorNTC14gen08.ColonnaMateriale.M2)
@@ -670,8 +670,8 @@ Partial Public NotInheritable Class ModSuperFond
     ''' </summary>
     Friend Sub ImpostaSluAppr2()
       m_dap = "NTC 08, SLU Appr. 2"
-      m_fsa_g1f = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Favorevole, NorNTC14gen08.TipoSLU.A1_M1_R3)
-      m_fsa_g1s = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Sfavorevole, NorNTC14gen08.TipoSLU.A1_M1_R3)
+      m_fsa_g1f = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Favorevole, NorNTC14gen08.TipoSLU.STR)
+      m_fsa_g1s = NorNTC14gen08.TabCap6p2pI.GammaG1(NorNTC14gen08.TipoEffetto.Sfavorevole, NorNTC14gen08.TipoSLU.STR)
       m_fsm_gfi = NorNTC14gen08.TabCap6p2pII.GammaFi(NorNTC14gen08.ColonnaMateriale.M1)
       m_fsm_gcoe = NorNTC14gen08.TabCap6p2pII.GammaCoe(NorNTC14gen08.ColonnaMateriale.M1)
       m_fsm_gsu = NorNTC14gen08.TabCap6p2pII.GammaSu(NorNTC14gen08.ColonnaMateriale.M1)

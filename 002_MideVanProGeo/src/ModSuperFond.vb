@@ -83,53 +83,53 @@ Partial Public NotInheritable Class ModSuperFond
         If qMez <= 0 Then qMez = 1.0F
         'Stili retino
         csre = dis.Stili.AggiungiStileRetino(False)
-        csre.DimensioniStile = Cad.DimensioniStile.Assolute
+        csre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         csre.UsaRiempimento = True
-        csre.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradLinCen
+        csre.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
         csre.Riempimento.GradLinColore0 = m_o.DisTerGrad0
         csre.Riempimento.GradLinColore1 = m_o.DisTerGrad1
         csre.Riempimento.GradLinAngolo = 90.0F
         m_sre_ter = csre.Indice
         csre = dis.Stili.AggiungiStileRetino(False)
-        csre.DimensioniStile = Cad.DimensioniStile.Assolute
+        csre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         csre.UsaRiempimento = True
-        csre.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradLinCen
+        csre.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
         csre.Riempimento.GradLinColore0 = m_o.DisFalGrad0
         csre.Riempimento.GradLinColore1 = m_o.DisFalGrad1
         csre.Riempimento.GradLinAngolo = 90.0F
         m_sre_fal = csre.Indice
         csre = dis.Stili.AggiungiStileRetino(False)
-        csre.DimensioniStile = Cad.DimensioniStile.Assolute
+        csre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         csre.UsaRiempimento = True
-        csre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+        csre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         csre.Riempimento.Piastrella = Risorse.NomeImmagine.calcestruzzo
         csre.Riempimento.PiastrellaScala = m_o.DisScaPiaFond
         m_sre_fon = csre.Indice
         csre = dis.Stili.AggiungiStileRetino(False)
-        csre.DimensioniStile = Cad.DimensioniStile.Assolute
+        csre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         csre.UsaRiempimento = True
-        csre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+        csre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
         csre.Riempimento.Piastrella = Risorse.NomeImmagine.gettoCLS
         csre.Riempimento.PiastrellaScala = m_o.DisScaPiaFond
         m_sre_sot = csre.Indice
         'Stili quota
         csqu = dis.Stili.AggiungiStileQuota(qMez * m_o.DisAltTesQuo, "Arial", False)
-        csqu.DimensioniStile = Cad.DimensioniStile.Assolute
+        csqu.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         csqu.AdattaTesto = True
         csqu.DimensioniPuntaFreccia = qMez * 0.25F * m_o.DisAltTesQuo
         csqu.LunghezzaMaxEstensione = qMez * 5.0F * m_o.DisAltTesQuo
         m_squ_fon = csqu.Indice
         'Stili vettore e testo per la sollecitazione di progetto
         csve = dis.Stili.AggiungiStileVettore(qMez * m_o.DisAltTesVet, "Arial", False)
-        csve.DimensioniStile = Cad.DimensioniStile.Assolute
+        csve.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         csve.UsaRiempimentoTesto = True
-        csve.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Tinta
+        csve.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         csve.RiempimentoTesto.Colore = Drawing.Color.Black
         csve.UsaSfondoTesto = True
-        csve.RiempimentoSfondoTesto.Tipo = CadDatiTinta.TipoRetino.Tinta
+        csve.RiempimentoSfondoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         csve.RiempimentoSfondoTesto.Colore = Drawing.Color.LemonChiffon
         csve.UsaBordoTesto = True
-        csve.RiempimentoBordoTesto.Tipo = CadDatiTinta.TipoRetino.Tinta
+        csve.RiempimentoBordoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         csve.RiempimentoBordoTesto.Colore = Drawing.Color.Black
         csve.DimensioniPuntaFreccia = qMez * 0.5F * m_o.DisAltTesVet
         ' For example, Base = 2 and DisAltTesVet = 1 give qMez = 0.03: minimum shaft 0.12, maximum
@@ -145,25 +145,25 @@ Partial Public NotInheritable Class ModSuperFond
         m_sve_sol = csve.Indice
         'Stile testo per la sollecitazione di progetto
         cst = dis.Stili.AggiungiStileTesto(qMez * m_o.DisAltTesRif, "Arial", False)
-        cst.DimensioniStile = Cad.DimensioniStile.Assolute
+        cst.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         cst.UsaSfondo = True
-        cst.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Tinta
+        cst.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         cst.RiempimentoSfondo.Colore = Drawing.Color.LemonChiffon
         cst.UsaBordo = True
-        cst.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Tinta
+        cst.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
         cst.RiempimentoBordo.Colore = Drawing.Color.Black
         m_ste_sol = cst.Indice
         'Stili retino precarichi
         csre = dis.Stili.AggiungiStileRetino(False)
-        csre.DimensioniStile = Cad.DimensioniStile.Assolute
-        csre.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradLinCen
+        csre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
+        csre.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
         csre.Riempimento.GradLinColore0 = m_o.DisPreGrad0
         csre.Riempimento.GradLinColore1 = m_o.DisPreGrad1
         csre.Riempimento.GradLinAngolo = 90.0F
         m_sre_pre = csre.Indice
         'Stili quota solo testo per le fondazioni
         csqu = dis.Stili.AggiungiStileQuota(qMez * m_o.DisAltTesPre, "Arial", False)
-        csqu.DimensioniStile = Cad.DimensioniStile.Assolute
+        csqu.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         csqu.AdattaTesto = True
         csqu.DisegnaSoloTesto = True
         csqu.DimensioniPuntaFreccia = qMez * 0.25F * m_o.DisAltTesPre
@@ -171,23 +171,23 @@ Partial Public NotInheritable Class ModSuperFond
         m_squ_pre = csqu.Indice
         'Stili testo per i risultati
         cst = dis.Stili.AggiungiStileTesto(qMez * m_o.DisAltTesRis, "Arial", False)
-        cst.DimensioniStile = Cad.DimensioniStile.Assolute
+        cst.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         cst.UsaSfondo = True
-        cst.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Tinta
+        cst.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         cst.RiempimentoSfondo.Colore = Drawing.Color.LemonChiffon
         cst.UsaBordo = True
         m_ste_ri0 = cst.Indice
         cst = dis.Stili.AggiungiStileTesto(qMez * m_o.DisAltTesRis, "Arial", False)
-        cst.DimensioniStile = Cad.DimensioniStile.Assolute
+        cst.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         cst.UsaSfondo = True
-        cst.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Tinta
+        cst.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         cst.RiempimentoSfondo.Colore = Drawing.Color.Lavender
         cst.UsaBordo = True
         m_ste_ri1 = cst.Indice
         cst = dis.Stili.AggiungiStileTesto(qMez * m_o.DisAltTesRis, "Arial", False)
-        cst.DimensioniStile = Cad.DimensioniStile.Assolute
+        cst.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         cst.UsaSfondo = True
-        cst.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Tinta
+        cst.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         cst.RiempimentoSfondo.Colore = Drawing.Color.LightYellow
         cst.UsaBordo = True
         m_ste_ri2 = cst.Indice
@@ -241,13 +241,13 @@ Partial Public NotInheritable Class ModSuperFond
         ' The width dimension sits 0.3 × Base above the top edge; for example, Base = 2 puts it
         ' 0.6 above.
         pq = m_d.Fondazione.PuntoSuperioreSinistro().Traslato(0.0, 0.3 * m_d.Fondazione.Base)
-        dis.AggiungiQuota(pi, pf, pq, Cad.TipoQuota.Lineare, all, String.Empty, Color.Black)
+        dis.AggiungiQuota(pi, pf, pq, Cad.TipoQuota.Allineata, all, String.Empty, Color.Black)
         pf = m_d.Fondazione.PuntoInferioreSinistroFon()
         pi = m_d.Fondazione.PuntoSuperioreSinistro()
         ' Height dimensions are offset 0.125 × Base to the side, 0.25 for Base = 2, clear of the
         ' foundation outline.
         pq = m_d.Fondazione.PuntoSuperioreSinistro().Traslato(-0.125 * m_d.Fondazione.Base, 0.0)
-        dis.AggiungiQuota(pi, pf, pq, Cad.TipoQuota.Lineare, all, String.Empty, Color.Black)
+        dis.AggiungiQuota(pi, pf, pq, Cad.TipoQuota.Allineata, all, String.Empty, Color.Black)
         If m_d.Fondazione.SottofondoAltezza > 0.0 Then
             pf = m_d.Fondazione.PuntoInferioreSinistroSot()
             pi = m_d.Fondazione.PuntoInferioreSinistroFon()
@@ -255,7 +255,7 @@ Partial Public NotInheritable Class ModSuperFond
             ' dimension then measures only the substrate thickness, not a slanted distance.
             pi.x = pf.x
             pq = m_d.Fondazione.PuntoInferioreSinistroFon().Traslato(-0.125 * m_d.Fondazione.Base, 0.0)
-            dis.AggiungiQuota(pi, pf, pq, Cad.TipoQuota.Lineare, all, String.Empty, Color.Black)
+            dis.AggiungiQuota(pi, pf, pq, Cad.TipoQuota.Allineata, all, String.Empty, Color.Black)
         End If
         ' The left-side dimensions cover a flat base. An inclined base also needs the heights on
         ' the right side.
@@ -263,7 +263,7 @@ Partial Public NotInheritable Class ModSuperFond
             pi = m_d.Fondazione.PuntoSuperioreDestro()
             pf = m_d.Fondazione.PuntoInferioreDestroFon()
             pq = m_d.Fondazione.PuntoSuperioreDestro().Traslato(0.125 * m_d.Fondazione.Base, 0.0)
-            dis.AggiungiQuota(pi, pf, pq, Cad.TipoQuota.Lineare, all, String.Empty, Color.Black)
+            dis.AggiungiQuota(pi, pf, pq, Cad.TipoQuota.Allineata, all, String.Empty, Color.Black)
             If m_d.Fondazione.SottofondoAltezza > 0.0 Then
                 pi = m_d.Fondazione.PuntoInferioreDestroFon()
                 pf = m_d.Fondazione.PuntoInferioreDestroSot()
@@ -271,7 +271,7 @@ Partial Public NotInheritable Class ModSuperFond
                 ' substrate thickness is dimensioned.
                 pf.x = pi.x
                 pq = m_d.Fondazione.PuntoInferioreDestroFon().Traslato(0.125 * m_d.Fondazione.Base, 0.0)
-                dis.AggiungiQuota(pi, pf, pq, Cad.TipoQuota.Lineare, all, String.Empty, Color.Black)
+                dis.AggiungiQuota(pi, pf, pq, Cad.TipoQuota.Allineata, all, String.Empty, Color.Black)
             End If
         End If
     End Sub
@@ -293,7 +293,7 @@ Partial Public NotInheritable Class ModSuperFond
         dis.Stili.AttivaStileTesto(m_ste_sol)
         dis.Stili.AttivaStileTratto("Nascosto")
         dis.Stili.AttivaStileRetino("Predefinito")
-        aln = New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Superiore)
+        aln = New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sopra)
         ' ******************* Sollecitazione Resistente Terreno
         If m_r(ite).RdEse Then
             pt = m_r(ite).RdqPa
@@ -329,7 +329,7 @@ Partial Public NotInheritable Class ModSuperFond
                 ' The moment text is aligned away from the H and N arrows so it does not sit on
                 ' them. vh and vn are read here even when H or N is zero; they are then the
                 ' unrotated unit vectors.
-                If vn.v < 0.0 Then all.AllinVe = G3d.AllinVert.Superiore Else all.AllinVe = G3d.AllinVert.Inferiore
+                If vn.v < 0.0 Then all.AllinVe = G3d.AllinVert.Sopra Else all.AllinVe = G3d.AllinVert.Sotto
                 If vh.u < 0.0 Then all.AllinOr = G3d.AllinOriz.Destra Else all.AllinOr = G3d.AllinOriz.Sinistra
                 tt = "M=" & ind.UMConvenzioni.TestoNumero(m_r(ite).RdM, UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniNumero)
                 tt &= Environment.NewLine
@@ -366,7 +366,7 @@ Partial Public NotInheritable Class ModSuperFond
                 dis.Stili.AttivaStileRetino("Nascosto")
                 all = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Centro)
                 pt = m_r(ite).RndqPa()
-                If vn.v < 0.0 Then all.AllinVe = G3d.AllinVert.Superiore Else all.AllinVe = G3d.AllinVert.Inferiore
+                If vn.v < 0.0 Then all.AllinVe = G3d.AllinVert.Sopra Else all.AllinVe = G3d.AllinVert.Sotto
                 If vh.u < 0.0 Then all.AllinOr = G3d.AllinOriz.Destra Else all.AllinOr = G3d.AllinOriz.Sinistra
                 tt = "M=" & ind.UMConvenzioni.TestoNumero(m_r(ite).RndM, UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniNumero)
                 tt &= Environment.NewLine
@@ -401,9 +401,9 @@ Partial Public NotInheritable Class ModSuperFond
             End If
             all = New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Centro)
             If vv.u < 0.0 Then
-                all.AllinVe = G3d.AllinVert.Inferiore
+                all.AllinVe = G3d.AllinVert.Sotto
             ElseIf vv.u > 0.0 Then
-                all.AllinVe = G3d.AllinVert.Superiore
+                all.AllinVe = G3d.AllinVert.Sopra
             End If
             If vv.v < 0.0 Then
                 all.AllinOr = G3d.AllinOriz.Sinistra
@@ -423,7 +423,7 @@ Partial Public NotInheritable Class ModSuperFond
     ''' </summary>
     Private Sub DisegnaAzioniFisse(ByVal dis As ICadDisegno, ByVal ind As Model.IndicazioniDisegno)
         Dim opt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
-        Dim aln As G2d.Allineamento = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Superiore)
+        Dim aln As G2d.Allineamento = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Sopra)
         Dim pt As G2dPunto
         Dim vv As G2dVettore
         dis.Stili.AttivaStileVettore(m_sve_sol)

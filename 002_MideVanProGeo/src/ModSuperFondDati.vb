@@ -16,7 +16,7 @@ Public NotInheritable Class ModSuperFondDati
 
   ' Oggetti dati interni
   Private m_met As ModSuperFond.ModMetodo = ModSuperFond.ModMetodo.Teorico 'versione 1.0 - Metodo
-  Private m_msi As Geo.MCalFondSupFattoriSisma = Geo.MCalFondSupFattoriSisma.Tabelle_Versione1995 'versione 1.0 - Modalità calcolo effetto sisma
+  Private m_msi As Geo.MCalFondSupFattoriSisma = Geo.MCalFondSupFattoriSisma.Nessuno 'versione 1.0 - Modalità calcolo effetto sisma
   ''' <summary>
   ''' Each code keeps its own data object, kept whatever code is in use. All of them are saved,
   ''' cloned and compared together.
@@ -1253,185 +1253,185 @@ Public NotInheritable Class ModSuperFondDati
     If m_nor_DM88.FsQAmm < 1.0 Or m_nor_DM88.FsQAmm > 10.0 Then
       ' Every factor of every code is checked, whichever method or code is in use. Each failure
       ' is reported as a blocking error, and the checks continue after the first failure.
-      aee.ErroreNumeroOltreLimiti("D.M.LL.PP. 13/03/1988: fattore di sicurezza per capacità portante non valido", m_nor_DM88.FsQAmm, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("D.M.LL.PP. 13/03/1988: fattore di sicurezza per capacità portante non valido", m_nor_DM88.FsQAmm, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_nor_DM88.FsSlit < 1.0 Or m_nor_DM88.FsSlit > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("D.M.LL.PP. 13/03/1988: fattore di sicurezza per capacità portante non valido", m_nor_DM88.FsSlit, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("D.M.LL.PP. 13/03/1988: fattore di sicurezza per capacità portante non valido", m_nor_DM88.FsSlit, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     ' The seismic coefficient has only a lower bound: zero is allowed and there is no upper
     ' limit.
     If m_nor_DM88.SismaKh < 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("D.M.LL.PP. 13/03/1988: coeff. sismico orizzontale non valido", m_nor_DM88.SismaKh, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("D.M.LL.PP. 13/03/1988: coeff. sismico orizzontale non valido", m_nor_DM88.SismaKh, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     ' EC7, NTC08 and NTC18 partial factors all share the inclusive range 1 to 10.
     If m_nor_EC7p1.GammaAzG < 1.0 Or m_nor_EC7p1.GammaAzG > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per azioni permanenti non valido", m_nor_EC7p1.GammaAzG, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per azioni permanenti non valido", m_nor_EC7p1.GammaAzG, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_nor_EC7p1.GammaFi < 1.0 Or m_nor_EC7p1.GammaFi > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per angolo di resistenza al taglio non valido", m_nor_EC7p1.GammaFi, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per angolo di resistenza al taglio non valido", m_nor_EC7p1.GammaFi, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_nor_EC7p1.GammaCoe < 1.0 Or m_nor_EC7p1.GammaCoe > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per coesione efficace non valido", m_nor_EC7p1.GammaCoe, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per coesione efficace non valido", m_nor_EC7p1.GammaCoe, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_nor_EC7p1.GammaSu < 1.0 Or m_nor_EC7p1.GammaSu > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per resistenza al taglio non drenata non valido", m_nor_EC7p1.GammaSu, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per resistenza al taglio non drenata non valido", m_nor_EC7p1.GammaSu, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_nor_EC7p1.GammaRv < 1.0 Or m_nor_EC7p1.GammaRv > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per capacità portante non valido", m_nor_EC7p1.GammaRv, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per capacità portante non valido", m_nor_EC7p1.GammaRv, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_nor_EC7p1.GammaRh < 1.0 Or m_nor_EC7p1.GammaRh > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per scivolamento non valido", m_nor_EC7p1.GammaRh, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per scivolamento non valido", m_nor_EC7p1.GammaRh, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_nor_EC7p1.GammaRe < 1.0 Or m_nor_EC7p1.GammaRe > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per resistenza passiva non valido", m_nor_EC7p1.GammaRe, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("EC7: coeff. di sicurezza parziale per resistenza passiva non valido", m_nor_EC7p1.GammaRe, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_nor_NTC08.FsAzG1f < 1.0 Or m_nor_NTC08.FsAzG1f > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per azioni permanenti favorevoli non valido", m_nor_NTC08.FsAzG1f, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per azioni permanenti favorevoli non valido", m_nor_NTC08.FsAzG1f, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC08.FsAzG1s < 1.0 Or m_nor_NTC08.FsAzG1s > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per azioni permanenti sfavorevoli non valido", m_nor_NTC08.FsAzG1s, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per azioni permanenti sfavorevoli non valido", m_nor_NTC08.FsAzG1s, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC08.FsMatFi < 1.0 Or m_nor_NTC08.FsMatFi > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per angolo di resistenza al taglio non valido", m_nor_NTC08.FsMatFi, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per angolo di resistenza al taglio non valido", m_nor_NTC08.FsMatFi, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC08.FsMatCoe < 1.0 Or m_nor_NTC08.FsMatCoe > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per coesione efficace non valido", m_nor_NTC08.FsMatCoe, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per coesione efficace non valido", m_nor_NTC08.FsMatCoe, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC08.FsMatSu < 1.0 Or m_nor_NTC08.FsMatSu > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per resistenza al taglio non drenata non valido", m_nor_NTC08.FsMatSu, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per resistenza al taglio non drenata non valido", m_nor_NTC08.FsMatSu, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC08.FsMatGt < 1.0 Or m_nor_NTC08.FsMatGt > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per peso di volume non valido", m_nor_NTC08.FsMatGt, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per peso di volume non valido", m_nor_NTC08.FsMatGt, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC08.FsResCPo < 1.0 Or m_nor_NTC08.FsResCPo > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per capacità portante non valido", m_nor_NTC08.FsResCPo, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per capacità portante non valido", m_nor_NTC08.FsResCPo, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC08.FsResSco < 1.0 Or m_nor_NTC08.FsResSco > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per scorrimento non valido", m_nor_NTC08.FsResSco, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC08: coeff. di sicurezza parziale per scorrimento non valido", m_nor_NTC08.FsResSco, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC08.SismaKh < 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("NTC08: coeff. sismico orizzontale non valido", m_nor_NTC08.SismaKh, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("NTC08: coeff. sismico orizzontale non valido", m_nor_NTC08.SismaKh, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_nor_NTC18.FsAzG1f < 1.0 Or m_nor_NTC18.FsAzG1f > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per azioni permanenti favorevoli non valido", m_nor_NTC18.FsAzG1f, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per azioni permanenti favorevoli non valido", m_nor_NTC18.FsAzG1f, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC18.FsAzG1s < 1.0 Or m_nor_NTC18.FsAzG1s > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per azioni permanenti sfavorevoli non valido", m_nor_NTC18.FsAzG1s, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per azioni permanenti sfavorevoli non valido", m_nor_NTC18.FsAzG1s, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC18.FsMatFi < 1.0 Or m_nor_NTC18.FsMatFi > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per angolo di resistenza al taglio non valido", m_nor_NTC18.FsMatFi, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per angolo di resistenza al taglio non valido", m_nor_NTC18.FsMatFi, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC18.FsMatCoe < 1.0 Or m_nor_NTC18.FsMatCoe > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per coesione efficace non valido", m_nor_NTC18.FsMatCoe, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per coesione efficace non valido", m_nor_NTC18.FsMatCoe, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC18.FsMatSu < 1.0 Or m_nor_NTC18.FsMatSu > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per resistenza al taglio non drenata non valido", m_nor_NTC18.FsMatSu, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per resistenza al taglio non drenata non valido", m_nor_NTC18.FsMatSu, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC18.FsMatGt < 1.0 Or m_nor_NTC18.FsMatGt > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per peso di volume non valido", m_nor_NTC18.FsMatGt, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per peso di volume non valido", m_nor_NTC18.FsMatGt, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC18.FsResCPo < 1.0 Or m_nor_NTC18.FsResCPo > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per capacità portante non valido", m_nor_NTC18.FsResCPo, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per capacità portante non valido", m_nor_NTC18.FsResCPo, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC18.FsResSco < 1.0 Or m_nor_NTC18.FsResSco > 10.0 Then
-      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per scorrimento non valido", m_nor_NTC18.FsResSco, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("NTC18: coeff. di sicurezza parziale per scorrimento non valido", m_nor_NTC18.FsResSco, 1.0, 10.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
     If m_nor_NTC18.SismaKh < 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("NTC18: coeff. sismico orizzontale non valido", m_nor_NTC18.SismaKh, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("NTC18: coeff. sismico orizzontale non valido", m_nor_NTC18.SismaKh, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_tef.z0 < m_fon.Z0Sot() Then
-      aee.ErroreNumeroOltreLimiteInf("Quota del piano campagna non valida.", m_tef.z0, m_fon.Z0Sot(), UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("Quota del piano campagna non valida.", m_tef.z0, m_fon.Z0Sot(), UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
 
     ' The upper limit is the current Fi, so lowering Fi can invalidate a ground slope that was
     ' accepted before. If Fi itself is out of range, both errors are reported.
     If m_tef.Inclinazione < 0.0 Or m_tef.Inclinazione > m_tef.Fi Then
-      aee.ErroreNumeroOltreLimiti("Inclinazione del piano campagna non valida.", m_tef.Inclinazione, 0.0, m_tef.Fi, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("Inclinazione del piano campagna non valida.", m_tef.Inclinazione, 0.0, m_tef.Fi, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Critico)
     End If
 
     If m_tef.Fi < 0.0 Or m_tef.Fi > 80.0 Then
-      aee.ErroreNumeroOltreLimiti("Angolo di resistenza al taglio non valido.", m_tef.Fi, 0.0, 80.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("Angolo di resistenza al taglio non valido.", m_tef.Fi, 0.0, 80.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Critico)
     End If
 
     If m_tef.Coe < 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("Coesione efficace non valida.", m_tef.Coe, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("Coesione efficace non valida.", m_tef.Coe, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Critico)
     End If
 
     If m_tef.Su < 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("Resistenza al taglio non drenata non valida.", m_tef.Su, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("Resistenza al taglio non drenata non valida.", m_tef.Su, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Critico)
     End If
 
     If m_tef.ModG < 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("Modulo di taglio non valido.", m_tef.ModG, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("Modulo di taglio non valido.", m_tef.ModG, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Critico)
     End If
 
     ' Dry unit weight must be strictly positive and at most 100.
     If m_tef.Gd <= 0.0 Or m_tef.Gd > 100.0 Then
-      aee.ErroreNumeroOltreLimiti("Peso di volume secco non valido.", m_tef.Gd, 0.0, 100.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("Peso di volume secco non valido.", m_tef.Gd, 0.0, 100.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
     End If
 
     ' The lower bound is Gd, so raising Gd above Gt reports an error on Gt, not on Gd.
     If m_tef.Gt < m_tef.Gd Or m_tef.Gt > 100.0 Then
-      aee.ErroreNumeroOltreLimiti("Peso di volume saturo non valido.", m_tef.Gt, m_tef.Gd, 100.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("Peso di volume saturo non valido.", m_tef.Gt, m_tef.Gd, 100.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
     End If
 
     If m_tef.RappAttrito < 0.0 Or m_tef.RappAttrito > 1.0 Then
-      aee.ErroreNumeroOltreLimiti("Rapporto di attrito non valido.", m_tef.RappAttrito, 0.0, 1.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("Rapporto di attrito non valido.", m_tef.RappAttrito, 0.0, 1.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
     End If
 
     If m_tef.AttivaResLatHmax < 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("Altezza spinta passiva non valida.", m_tef.AttivaResLatHmax, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("Altezza spinta passiva non valida.", m_tef.AttivaResLatHmax, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
 
     ' Only values greater than 0 and up to 0.001 pass.
     If m_tef.FaldaGw <= 0.0 Or m_tef.FaldaGw > 0.001 Then
-      aee.ErroreNumeroOltreLimiti("Peso di volume della falda non valido.", m_tef.FaldaGw, 0.0, 0.001, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("Peso di volume della falda non valido.", m_tef.FaldaGw, 0.0, 0.001, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
     End If
 
     If m_fon.Z0Sot() > m_tef.z0 Then
-      aee.ErroreNumeroOltreLimiteSup("Quota del piano di posa non valida.", m_fon.Z0Sot(), m_tef.z0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteSup("Quota del piano di posa non valida.", m_fon.Z0Sot(), m_tef.z0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
 
     If m_fon.Inclinazione < 0.0 Or m_fon.Inclinazione > 30.0 Then
-      aee.ErroreNumeroOltreLimiti("Inclinazione del piano di posa non valida.", m_fon.Inclinazione, 0.0, 30.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("Inclinazione del piano di posa non valida.", m_fon.Inclinazione, 0.0, 30.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Critico)
     End If
 
     ' Base must be positive and not exceed Lunghezza, so in checked data Base is never the
     ' longer plan side.
     If m_fon.Base <= 0.0 Or m_fon.Base > m_fon.Lunghezza Then
-      aee.ErroreNumeroOltreLimiti("Base fondazione non valida.", m_fon.Base, 0.0, m_fon.Lunghezza, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("Base fondazione non valida.", m_fon.Base, 0.0, m_fon.Lunghezza, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
 
     If m_fon.Lunghezza <= 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("Lunghezza fondazione non valida.", m_fon.Lunghezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("Lunghezza fondazione non valida.", m_fon.Lunghezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
 
     If m_fon.Altezza <= 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("Altezza fondazione non valida.", m_fon.Altezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("Altezza fondazione non valida.", m_fon.Altezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
 
     If m_fon.SottofondoAltezza < 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("Altezza sottofondo fondazione non valida.", m_fon.SottofondoAltezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("Altezza sottofondo fondazione non valida.", m_fon.SottofondoAltezza, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
 
     If m_fon.SottofondoFuoriuscita < 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("Fuoriuscita sottofondo fondazione non valida.", m_fon.SottofondoFuoriuscita, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("Fuoriuscita sottofondo fondazione non valida.", m_fon.SottofondoFuoriuscita, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
 
     If m_fon.Gamma <= 0.0 Then
-      aee.ErroreNumeroOltreLimiteInf("Peso di volume della fondazione non valido.", m_fon.Gamma, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiteInf("Peso di volume della fondazione non valido.", m_fon.Gamma, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Critico)
     End If
 
     Dim i As Integer
@@ -1439,14 +1439,14 @@ Public NotInheritable Class ModSuperFondDati
     Dim xma As Double = m_fon.XMaxFon()
     ' The load application point must lie between XMinFon and XMaxFon, bounds included.
     If m_sol.x0 < xmi Or m_sol.x0 > xma Then
-      aee.ErroreNumeroOltreLimiti("Coordinata di applicazione delle sollecitazioni non valida.", m_sol.x0, xmi, xma, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore_Bloccante)
+      aee.ErroreNumeroOltreLimiti("Coordinata di applicazione delle sollecitazioni non valida.", m_sol.x0, xmi, xma, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico)
     End If
 
     For i = 0 To m_sol.Numero - 1
       ' Any positive normal force in a load set is a blocking error, so only zero or negative
       ' values pass. The message numbers load sets from 1.
       If m_sol.Terna(i).Nor > 0.0 Then
-        aee.ErroreNumeroOltreLimiteSup(String.Format("Sforzo normale della terna {0} non valido.", i + 1), m_sol.Terna(i).Nor, 0.0, UMisGrandezza.Forza, Err.LivelloErrore.Errore_Bloccante)
+        aee.ErroreNumeroOltreLimiteSup(String.Format("Sforzo normale della terna {0} non valido.", i + 1), m_sol.Terna(i).Nor, 0.0, UMisGrandezza.Forza, Err.LivelloErrore.Critico)
       End If
     Next
 
@@ -1567,7 +1567,7 @@ Public NotInheritable Class ModSuperFondDati
     m_met = CType(Xml.XmlConvert.ToInt32(rdr.Value), ModSuperFond.ModMetodo)
 
     ' Valori predefiniti
-    m_msi = Geo.MCalFondSupFattoriSisma.Tabelle_Versione1995
+    m_msi = Geo.MCalFondSupFattoriSisma.Nessuno
 
     ' Altri attributi
     While rdr.MoveToNextAttribute()

@@ -204,27 +204,27 @@ Public NotInheritable Class ModSuperFondOpzioni
         ' Only the hatch scale and the five text factors are checked; colours accept any
         ' value. Each failure is reported through aee as fatal.
         If (m_dis_spfo <= 0) Then
-            aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino fondazione non valida.", m_dis_spfo, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
+            aee.ErroreNumeroOltreLimiteInf("Scala piastrella retino fondazione non valida.", m_dis_spfo, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
         ' ****
         If (m_dis_atpr <= 0) Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi pressioni non valida.", m_dis_atpr, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi pressioni non valida.", m_dis_atpr, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
         ' ****
         If (m_dis_atqu <= 0) Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi quote non valida.", m_dis_atqu, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi quote non valida.", m_dis_atqu, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
         ' ****
         If (m_dis_atve <= 0) Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi vettori non valida.", m_dis_atve, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi vettori non valida.", m_dis_atve, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
         ' ****
         If (m_dis_atrf <= 0) Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi riferimenti non valida.", m_dis_atrf, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi riferimenti non valida.", m_dis_atrf, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
         ' ****
         If (m_dis_atri <= 0) Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi risultati non valida.", m_dis_atri, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Fatale)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi risultati non valida.", m_dis_atri, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         End If
         ' ****
     End Sub
@@ -252,11 +252,11 @@ Public NotInheritable Class ModSuperFondOpzioni
     Protected Overrides Sub EseguiLetturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
         ' The set must reach Double index 6 and Color index 5, the highest indices read below.
         ' A smaller set is reported as fatal.
-        If (prm.IndiceMax(PrmParametro.TipoParametro.Double) < 6) Then
-            aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Fatale)
+        If (prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 6) Then
+            aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Critico)
         End If
-        If (prm.IndiceMax(PrmParametro.TipoParametro.Color) < 5) Then
-            aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Fatale)
+        If (prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 5) Then
+            aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Critico)
         End If
         ' ****
         m_dis_cgt0 = prm.ParColor(0)
@@ -280,11 +280,11 @@ Public NotInheritable Class ModSuperFondOpzioni
 
     ' ***************************
     Protected Overrides Sub EseguiScritturaValori(ByVal prm As PrmParametri, ByVal aee As IErrAscoltatoreEsteso)
-        If (prm.IndiceMax(PrmParametro.TipoParametro.Double) < 6) Then
-            aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Fatale)
+        If (prm.IndiceMax(PrmParametro.TipoParametro.ValDouble) < 6) Then
+            aee.Errore("Numero di parametri ""Double"" insufficiente.", Err.LivelloErrore.Critico)
         End If
-        If (prm.IndiceMax(PrmParametro.TipoParametro.Color) < 5) Then
-            aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Fatale)
+        If (prm.IndiceMax(PrmParametro.TipoParametro.ValRGBColor) < 5) Then
+            aee.Errore("Numero di parametri ""Color"" insufficiente.", Err.LivelloErrore.Critico)
         End If
         ' ****
         prm.ParColor(0) = m_dis_cgt0

@@ -540,7 +540,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         c_cad.CadSospendiDisegno = True
 
         ' Svuota i livelli
-        c_cad.SvuotaLivelliEStili()
+        c_cad.CadSvuotaLivelliEStili()
 
         ' Ricava coordinate dei punti
         Dim dp0 As NorNTC14gen08.ParSpeDatoPunto = m_ret.Dati(ip0)
@@ -574,29 +574,29 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         Dim dim_cer As Single = Convert.ToSingle(dis_max / 20)
 
         ' Aggiunge lo stile del tratto
-        Dim st As CadStileTratto = c_cad.Stili.AggiungiStileTratto(dim_cer / 10, True)
+        Dim st As CadStileTratto = c_cad.CadStili.AggiungiStileTratto(dim_cer / 10, True)
         st.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
 
         ' Attiva lo stile del retino
-        c_cad.Stili.AttivaStileRetino(0)
+        c_cad.CadStili.AttivaStileRetino(0)
 
         ' Aggiunge stile di testo
-        Dim sr As CadStileTesto = c_cad.Stili.AggiungiStileTesto(2 * dim_cer, "Arial", True)
+        Dim sr As CadStileTesto = c_cad.CadStili.AggiungiStileTesto(2 * dim_cer, "Arial", True)
         sr.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
 
         ' Disegna i punti del reticolo
-        c_cad.AggiungiCerchio(p0, dim_cer, String.Empty, Color.Red)
-        c_cad.AggiungiTesto(p0.Traslato(0, -0.5 * dim_cer), nome_p0, 0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
-        c_cad.AggiungiCerchio(p1, dim_cer, String.Empty, Color.Red)
-        c_cad.AggiungiTesto(p1.Traslato(0, -0.5 * dim_cer), nome_p1, 0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
-        c_cad.AggiungiCerchio(p2, dim_cer, String.Empty, Color.Red)
-        c_cad.AggiungiTesto(p2.Traslato(0, 0.5 * dim_cer), nome_p2, 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
-        c_cad.AggiungiCerchio(p3, dim_cer, String.Empty, Color.Red)
-        c_cad.AggiungiTesto(p3.Traslato(0, 0.5 * dim_cer), nome_p3, 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+        c_cad.CadAggiungiCerchio(p0, dim_cer, String.Empty, Color.Red)
+        c_cad.CadAggiungiTesto(p0.Traslato(0, -0.5 * dim_cer), nome_p0, 0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
+        c_cad.CadAggiungiCerchio(p1, dim_cer, String.Empty, Color.Red)
+        c_cad.CadAggiungiTesto(p1.Traslato(0, -0.5 * dim_cer), nome_p1, 0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
+        c_cad.CadAggiungiCerchio(p2, dim_cer, String.Empty, Color.Red)
+        c_cad.CadAggiungiTesto(p2.Traslato(0, 0.5 * dim_cer), nome_p2, 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+        c_cad.CadAggiungiCerchio(p3, dim_cer, String.Empty, Color.Red)
+        c_cad.CadAggiungiTesto(p3.Traslato(0, 0.5 * dim_cer), nome_p3, 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
 
         ' Disegna il punto considerato
-        c_cad.AggiungiCerchio(p, dim_cer, String.Empty, Color.Blue)
-        c_cad.AggiungiTesto(p, nome_p, 0, G2d.Allineamento.Centrato, String.Empty, Color.Black)
+        c_cad.CadAggiungiCerchio(p, dim_cer, String.Empty, Color.Blue)
+        c_cad.CadAggiungiTesto(p, nome_p, 0, G2d.Allineamento.Centrato, String.Empty, Color.Black)
 
         ' Sblocca aggiornamento
         c_cad.CadSospendiDisegno = False
@@ -612,14 +612,14 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         c_cad.CadSospendiDisegno = True
 
         ' Svuota i livelli
-        c_cad.SvuotaLivelliEStili()
+        c_cad.CadSvuotaLivelliEStili()
 
         ' Attiva lo stile standard
-        c_cad.Stili.AttivaStileTesto(0)
+        c_cad.CadStili.AttivaStileTesto(0)
 
         ' The message is drawn at the origin with the default text style, and the view is then
         ' fitted around it.
-        c_cad.AggiungiTesto(G2dPunto.Zero, c_txt.Text, 0, G2d.Allineamento.Centrato, String.Empty, Color.Red)
+        c_cad.CadAggiungiTesto(G2dPunto.Zero, c_txt.Text, 0, G2d.Allineamento.Centrato, String.Empty, Color.Red)
 
         ' Sblocca aggiornamento
         c_cad.CadSospendiDisegno = False

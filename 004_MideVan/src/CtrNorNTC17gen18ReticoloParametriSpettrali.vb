@@ -733,7 +733,7 @@ Imports System.ComponentModel
         ' the view fitted.
         c_cad.CadSospendiDisegno = True
 
-        c_cad.SvuotaLivelliEStili()
+        c_cad.CadSvuotaLivelliEStili()
 
         Dim pc, p0, p1, p2, p3 As G2dPunto
         Dim dim_sim As Single
@@ -776,27 +776,27 @@ Imports System.ComponentModel
 
         ' Real-world dimensions make line width and text size scale with the drawing, not the
         ' screen.
-        stile_tratto = c_cad.Stili.AggiungiStileTratto(dim_sim / 10.0F, True)
+        stile_tratto = c_cad.CadStili.AggiungiStileTratto(dim_sim / 10.0F, True)
         stile_tratto.DimensioniStile = Cad.DimensioniStile.DimensioniReali
-        c_cad.Stili.AttivaStileRetino(0)
-        stile_testo = c_cad.Stili.AggiungiStileTesto(2.0F * dim_sim, "Arial", True)
+        c_cad.CadStili.AttivaStileRetino(0)
+        stile_testo = c_cad.CadStili.AggiungiStileTesto(2.0F * dim_sim, "Arial", True)
         stile_testo.DimensioniStile = Cad.DimensioniStile.DimensioniReali
 
         ' Rappresenta i punti del reticolo.
-        c_cad.AggiungiCerchio(p0, dim_sim, String.Empty, Color.Red)
+        c_cad.CadAggiungiCerchio(p0, dim_sim, String.Empty, Color.Red)
         ' Labels of p0 and p1 sit half a symbol below the point, those of p2 and p3 half a symbol
         ' above.
-        c_cad.AggiungiTesto(p0.Traslato(0.0, -0.5 * dim_sim), stxt0, 0.0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
-        c_cad.AggiungiCerchio(p1, dim_sim, String.Empty, Color.Red)
-        c_cad.AggiungiTesto(p1.Traslato(0.0, -0.5 * dim_sim), stxt1, 0.0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
-        c_cad.AggiungiCerchio(p2, dim_sim, String.Empty, Color.Red)
-        c_cad.AggiungiTesto(p2.Traslato(0.0, 0.5 * dim_sim), stxt2, 0.0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
-        c_cad.AggiungiCerchio(p3, dim_sim, String.Empty, Color.Red)
-        c_cad.AggiungiTesto(p3.Traslato(0.0, 0.5 * dim_sim), stxt3, 0.0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+        c_cad.CadAggiungiTesto(p0.Traslato(0.0, -0.5 * dim_sim), stxt0, 0.0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
+        c_cad.CadAggiungiCerchio(p1, dim_sim, String.Empty, Color.Red)
+        c_cad.CadAggiungiTesto(p1.Traslato(0.0, -0.5 * dim_sim), stxt1, 0.0, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
+        c_cad.CadAggiungiCerchio(p2, dim_sim, String.Empty, Color.Red)
+        c_cad.CadAggiungiTesto(p2.Traslato(0.0, 0.5 * dim_sim), stxt2, 0.0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+        c_cad.CadAggiungiCerchio(p3, dim_sim, String.Empty, Color.Red)
+        c_cad.CadAggiungiTesto(p3.Traslato(0.0, 0.5 * dim_sim), stxt3, 0.0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
 
         ' Rappresenta il punto richiesto.
-        c_cad.AggiungiCerchio(pc, dim_sim, String.Empty, Color.Blue)
-        c_cad.AggiungiTesto(pc, stxt, 0.0, G2d.Allineamento.Centrato, String.Empty, Color.Black)
+        c_cad.CadAggiungiCerchio(pc, dim_sim, String.Empty, Color.Blue)
+        c_cad.CadAggiungiTesto(pc, stxt, 0.0, G2d.Allineamento.Centrato, String.Empty, Color.Black)
 
         c_cad.CadSospendiDisegno = False
         c_cad.CadVistaOttimizza()
@@ -809,11 +809,11 @@ Imports System.ComponentModel
 
         c_cad.CadSospendiDisegno = True
 
-        c_cad.SvuotaLivelliEStili()
+        c_cad.CadSvuotaLivelliEStili()
 
         ' Rappresenta il testo.
-        c_cad.Stili.AttivaStileTesto(0)
-        c_cad.AggiungiTesto(G2dPunto.Zero, c_txt.Text, 0.0, G2d.Allineamento.Centrato, String.Empty, Color.Red)
+        c_cad.CadStili.AttivaStileTesto(0)
+        c_cad.CadAggiungiTesto(G2dPunto.Zero, c_txt.Text, 0.0, G2d.Allineamento.Centrato, String.Empty, Color.Red)
 
         c_cad.CadSospendiDisegno = False
         c_cad.CadVistaOttimizza()

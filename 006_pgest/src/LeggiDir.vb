@@ -42,7 +42,7 @@ Public Class LeggiDir
             diroot = Trim(My.Computer.FileSystem.CurrentDirectory)
             ' The current directory must be the \progra subfolder, and its parent becomes the
             ' root. Example: "c:\app\progra" gives "c:\app".
-            If LCase(Right(diroot, 7)) = "\progra" Then
+            If LCase(Right(diroot, 7)).Replace("/", "\") = "\progra" Then
                 diroot = Left(diroot, Len(diroot) - 7)
             Else
                 MsgBox("Il direttorio della applicazione deve terminare con \progra", vbCritical, TITOLOLOC)

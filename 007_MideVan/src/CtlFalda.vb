@@ -195,12 +195,12 @@ Public Class CtlFalda
 		' Equal levels also count as invalid. The reported value is z0 - z1, checked against a
 		' lower limit of 0: for z0 = -100 and z1 = 50 it is -150.
 		If Me.m_z1 >= Me.m_z0 Then
-			aee.ErroreNumeroOltreLimiteInf("Altezza della falda non valida.", m_z0 - m_z1, 0, UMisGrandezza.Lunghezza)
+			aee.ErroreNumeroOltreLimiteInf("Altezza della falda non valida.", m_z0 - m_z1, 0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
 		End If
 
 		' A negative weight is reported only while GwDef is True.
 		If m_gw_def AndAlso Me.m_gw < 0 Then
-			aee.ErroreNumeroOltreLimiteInf("Peso di volume della falda non valido.", Me.m_gw, 0, UMisGrandezza.PesoDiVolume)
+			aee.ErroreNumeroOltreLimiteInf("Peso di volume della falda non valido.", Me.m_gw, 0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Normale)
 		End If
 	End Function
 

@@ -62,6 +62,59 @@ Public NotInheritable Class CtlStrato
     ''' <summary>
     ''' Costruttore di copia.
     ''' </summary>
+    ''' <summary>Strato vuoto: terreno, spessore 100, nessun dato geotecnico definito.</summary>
+    Public Sub New()
+        m_nome = String.Empty
+        m_desc = String.Empty
+        m_h = 100.0
+        m_cla = Geo.TipoTerreno.Terreno
+    End Sub
+
+    ''' <summary>Strato in condizioni drenate: nome, coesione, angolo di attrito, peso di volume e spessore.</summary>
+    Public Sub New(ByVal n As String, ByVal c As Double, ByVal fi As Double, ByVal gd As Double, ByVal h As Double)
+        Me.New()
+        m_nome = n
+        m_c = c : m_c_def = True
+        m_fi = fi : m_fi_def = True
+        m_gd = gd : m_gd_def = True
+        m_h = h
+    End Sub
+
+    ''' <summary>Strato in condizioni non drenate: nome, resistenza non drenata, peso di volume e spessore.</summary>
+    Public Sub New(ByVal n As String, ByVal su As Double, ByVal gd As Double, ByVal h As Double)
+        Me.New()
+        m_nome = n
+        m_su = su : m_su_def = True
+        m_gd = gd : m_gd_def = True
+        m_h = h
+    End Sub
+
+    ''' <summary>Rende non definiti tutti i dati geotecnici (nome, descrizione e spessore restano).</summary>
+    Public Sub ReimpostaDatiGeotecnici()
+        m_cla_def = False
+        m_c_def = False
+        m_fi_def = False
+        m_su_def = False
+        m_qu_def = False
+        m_rqd_def = False
+        m_gd_def = False
+        m_gt_def = False
+        m_ocr_def = False
+        m_mode1_def = False
+        m_modg1_def = False
+        m_conu1_def = False
+        m_modeu_def = False
+        m_modgu_def = False
+        m_kid_def = False
+        m_dr_def = False
+        m_d50_def = False
+        m_fc_def = False
+        m_wp_def = False
+        m_wl_def = False
+        m_ves_def = False
+        m_liq_def = False
+    End Sub
+
     Public Sub New(ByVal o As CtlStrato)
         ' Every field, flags included, is copied one by one. A field missing here would leave the
         ' copy with that field's default value, and Equals would then fail between the original
@@ -857,7 +910,7 @@ Public NotInheritable Class CtlStrato
         '
 
         'altezza dello strato
-        If m_h <= 0 Then aee.ErroreNumeroOltreLimiteInf("Altezza dello strato non valida.", m_h, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
+        If m_h <= 0 Then aee.ErroreNumeroOltreLimiteInf("Altezza dello strato non valida.", m_h, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
 
         'coesione efficace
         If m_c_def Then
@@ -866,26 +919,26 @@ Public NotInheritable Class CtlStrato
             ' range it is. Every check runs in turn, and what a report does next depends on the
             ' listener passed in.
             If m_c < 0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Coesione efficace non valida.", m_c, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Coesione efficace non valida.", m_c, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
         End If
 
         'angolo di resistenza al taglio
         If m_fi_def Then
             ' The angle is accepted from 0 to 90 degrees inclusive.
             If (m_fi < 0) Or (m_fi > 90) Then _
-                aee.ErroreNumeroOltreLimiti("Angolo di resistenza al taglio non valido.", m_fi, 0.0, 90.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiti("Angolo di resistenza al taglio non valido.", m_fi, 0.0, 90.0, UMisGrandezza.AngoloPiano, Err.LivelloErrore.Normale)
         End If
 
         'resistenza al taglio non drenata
         If m_su_def Then
             If m_su < 0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Resistenza al taglio non drenata non valida.", m_su, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Resistenza al taglio non drenata non valida.", m_su, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
         End If
 
         'resistenza a compressione uniassiale
         If m_qu_def Then
             If m_qu < 0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Resistenza a compressione uniassiale non valida.", m_qu, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Resistenza a compressione uniassiale non valida.", m_qu, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
         End If
 
         'indice RQD
@@ -893,26 +946,26 @@ Public NotInheritable Class CtlStrato
             ' RQD is checked as a fraction between 0 and 1, not as a percentage: 0.75 passes and
             ' 75 is reported.
             If (m_rqd < 0.0) OrElse (m_rqd > 1.0) Then _
-                aee.ErroreNumeroOltreLimiti("Indice RQD non valido.", m_rqd, 0.0, 1.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore) 'N.P.
+                aee.ErroreNumeroOltreLimiti("Indice RQD non valido.", m_rqd, 0.0, 1.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale) 'N.P.
         End If
 
         'peso di volume secco
         If m_gd_def Then
             If m_gd < 0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Peso di volume secco non valido.", m_gd, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Peso di volume secco non valido.", m_gd, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Normale)
         End If
 
         'peso di volume saturo
         If m_gt_def Then
             If m_gt < 0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Peso di volume saturo non valido.", m_gt, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Peso di volume saturo non valido.", m_gt, 0.0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Normale)
         End If
 
         'rapporto di preconsolidazione
         If m_ocr_def Then
             ' The lower bound is 1, not 0, so an OCR of 0.8 is reported.
             If m_ocr < 1 Then _
-                aee.ErroreNumeroOltreLimiteInf("Grado di preconsolidazione non valido.", m_ocr, 1.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore) 'N.P.
+                aee.ErroreNumeroOltreLimiteInf("Grado di preconsolidazione non valido.", m_ocr, 1.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale) 'N.P.
         End If
 
         '
@@ -922,25 +975,25 @@ Public NotInheritable Class CtlStrato
         'modulo elastico in condizioni drenate
         If m_mode1_def Then
             If m_mode1 < 0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Modulo elastico in condizioni drenate non valido.", m_mode1, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Modulo elastico in condizioni drenate non valido.", m_mode1, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
         End If
 
         'modulo di taglio in condizioni drenate
         If m_modg1_def Then
             If m_modg1 < 0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Modulo di taglio in condizioni drenate non valido.", m_modg1, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Modulo di taglio in condizioni drenate non valido.", m_modg1, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
         End If
 
         'modulo elastico in condizioni non drenate
         If m_modeu_def Then
             If m_modeu < 0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Modulo elastico in condizioni non drenate non valido.", m_modeu, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Modulo elastico in condizioni non drenate non valido.", m_modeu, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
         End If
 
         'modulo di taglio in condizioni non drenate
         If m_modgu_def Then
             If m_modgu < 0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Modulo di taglio in condizioni non drenate non valido.", m_modgu, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Modulo di taglio in condizioni non drenate non valido.", m_modgu, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
         End If
 
         '
@@ -952,13 +1005,13 @@ Public NotInheritable Class CtlStrato
             ' Dr and FC are percentages with an inclusive range of 0 to 100. Wp and wl only have a
             ' lower bound of 0.
             If (m_dr < 0.0) OrElse (m_dr > 100.0) Then _
-                aee.ErroreNumeroOltreLimiti("Densità relativa.", m_dr, 0.0, 100.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore) 'N.P.
+                aee.ErroreNumeroOltreLimiti("Densità relativa.", m_dr, 0.0, 100.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale) 'N.P.
         End If
 
         'd50 = Diametro del civello corrispondente al 50% di passante
         If m_d50_def Then
             If m_d50 < 0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Diametro corrispondente al 50% di passante non valido.", m_d50, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Diametro corrispondente al 50% di passante non valido.", m_d50, 0.0, UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
         End If
 
         '
@@ -968,31 +1021,31 @@ Public NotInheritable Class CtlStrato
         'FC = Frazione di Fine Contenuta
         If m_fc_def Then
             If (m_fc < 0.0) OrElse (m_fc > 100.0) Then _
-                aee.ErroreNumeroOltreLimiti("Frazione di fine contenuta non valida.", m_fc, 0.0, 100.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore) 'N.P.
+                aee.ErroreNumeroOltreLimiti("Frazione di fine contenuta non valida.", m_fc, 0.0, 100.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale) 'N.P.
         End If
 
         'wp = Limite di plasticità o di rotolamento
         If m_wp_def Then
             If m_wp < 0.0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Limite di plasticità o rotolamento non valido.", m_wp, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore) 'N.P.
+                aee.ErroreNumeroOltreLimiteInf("Limite di plasticità o rotolamento non valido.", m_wp, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale) 'N.P.
         End If
 
         'wl = Limite di liquidità o di fluidità
         If m_wl_def Then
             If m_wl < 0.0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Limite di liquidità o fluidità non valido.", m_wl, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore) 'N.P.
+                aee.ErroreNumeroOltreLimiteInf("Limite di liquidità o fluidità non valido.", m_wl, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale) 'N.P.
         End If
 
         'kid = coefficiente di conducibilità idraulica
         If m_kid_def Then
             If m_kid < 0.0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Coefficiente di conducibilità idraulica non valido.", m_kid, 0.0, UMisGrandezza.Velocita, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Coefficiente di conducibilità idraulica non valido.", m_kid, 0.0, UMisGrandezza.Velocita, Err.LivelloErrore.Normale)
         End If
 
         'Velocità (in m/s) delle onde di taglio
         If m_ves_def Then
             If m_ves < 0 Then _
-                aee.ErroreNumeroOltreLimiteInf("Velocità delle onde di talio non valido.", UMis.ConvertiVelocita(m_ves, UMis.UnitaVelocita.m_s, UMis.UnitaVelocita.cm_s), 0.0, UMisGrandezza.Velocita, Err.LivelloErrore.Errore)
+                aee.ErroreNumeroOltreLimiteInf("Velocità delle onde di talio non valido.", UMis.ConvertiVelocita(m_ves, UMis.UnitaVelocita.MetroAlSecondo, UMis.UnitaVelocita.CentimetroAlSecondo), 0.0, UMisGrandezza.Velocita, Err.LivelloErrore.Normale)
         End If
 
     End Function

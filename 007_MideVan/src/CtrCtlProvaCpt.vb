@@ -193,13 +193,13 @@ Public Class CtrCtlProvaCpt
                 wrt.Write("|")
 
                 ' Qc and Fs are handled as kPa and printed in MPa, e.g. 2500 kPa becomes 2.5.
-                s = String.Format(" {0:G10}", UMis.ConvertiPressione(m_cpt(i).Qc, UMis.UnitaPressione.kPa, UMis.UnitaPressione.MPa))
+                s = String.Format(" {0:G10}", UMis.ConvertiPressione(m_cpt(i).Qc, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal))
                 If s.Length > 12 Then s = s.Substring(0, 12)
                 s = s.PadRight(12, " "c)
                 wrt.Write(s)
                 wrt.Write("|")
 
-                s = String.Format(" {0:G10}", UMis.ConvertiPressione(m_cpt(i).Fs, UMis.UnitaPressione.kPa, UMis.UnitaPressione.MPa))
+                s = String.Format(" {0:G10}", UMis.ConvertiPressione(m_cpt(i).Fs, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal))
                 If s.Length > 12 Then s = s.Substring(0, 12)
                 s = s.PadRight(12, " "c)
                 wrt.Write(s)
@@ -225,7 +225,7 @@ Public Class CtrCtlProvaCpt
         c_cpt.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_cpt.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         c_cpt.GriTitoloColonne(0).TipoDatoIndiceUnita = CInt(UMis.UnitaLunghezza.metro)
-        c_cpt.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimale
+        c_cpt.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_cpt.GriTitoloColonne(0).TipoDatoOpzioniNumero.OrdineBase = -2
         c_cpt.GriTitoloColonne(1).Titolo = "qc"
         c_cpt.GriTitoloColonne(1).Descrizione = "Resistenza alla punta"
@@ -233,13 +233,13 @@ Public Class CtrCtlProvaCpt
         c_cpt.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_cpt.GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Pressione
         ' Pressures use significant-digit rounding, while z uses decimal rounding.
-        c_cpt.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significativo
+        c_cpt.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_cpt.GriTitoloColonne(2).Titolo = "fs"
         c_cpt.GriTitoloColonne(2).Descrizione = "Attrito laterale"
         c_cpt.GriTitoloColonne(2).Larghezza = 80
         c_cpt.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_cpt.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Pressione
-        c_cpt.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significativo
+        c_cpt.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
 
         CtrAggiorna()
     End Sub
@@ -389,23 +389,23 @@ Public Class CtrCtlProvaCpt
         Dim stzet As CadStileTratto
         Dim sttes As CadStileTesto
         sttop = dis.Stili.AggiungiStileTratto(spp * 0.001!, False)
-        sttop.DimensioniStile = Cad.DimensioniStile.Media
+        sttop.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         sttop.UsaRiempimento = False
         ststn = dis.Stili.AggiungiStileRetino(False)
-        ststn.DimensioniStile = Cad.DimensioniStile.Media
+        ststn.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         ststn.UsaRiempimento = True
-        ststn.Riempimento.Tipo = CadDatiTinta.TipoRetino.ColoreUnico
+        ststn.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         ststn.Riempimento.Colore = Col.MoltiplicaAlpha(Color.Blue, 0.6!)
 
         ' Stile lineare per isolinee.
         stzet = dis.Stili.AggiungiStileTratto(spp * 0.001!, False)
-        stzet.DimensioniStile = Cad.DimensioniStile.Media
+        stzet.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         stzet.UsaRiempimento = False
         stzet.Tratto.Tratteggio = New Single() {CSng(spp * 0.004!), CSng(spp * 0.002!)}
 
         ' Stile retino da selezione.
         sttsel = dis.Stili.AggiungiStileRetino(False)
-        sttsel.DimensioniStile = Cad.DimensioniStile.Media
+        sttsel.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         sttsel.UsaRiempimento = True
         sttsel.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
         sttsel.Riempimento.GradLinColore1 = Col.MoltiplicaAlpha(Color.Red, 0.8!)
@@ -414,9 +414,9 @@ Public Class CtrCtlProvaCpt
 
         ' Imposta lo stile testo.
         sttes = dis.Stili.AggiungiStileTesto(0.04! * spp, "Arial", False)
-        sttes.DimensioniStile = Cad.DimensioniStile.Media
+        sttes.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         sttes.UsaSfondo = True
-        sttes.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.ColoreUnico
+        sttes.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         sttes.RiempimentoSfondo.Colore = Col.MoltiplicaAlpha(Color.WhiteSmoke, 0.6!)
         sttes.UsaBordo = True
         sttes.TrattoBordo.Spessore = spp * 0.001!
@@ -461,7 +461,7 @@ Public Class CtrCtlProvaCpt
             pun = New G2dPunto(m_cpt(i).Qc * fasc, m_cpt(i).z)
             ' Labels sit at the bar end and show Qc converted from kPa to MPa with up to 7
             ' significant digits.
-            val = UMis.ConvertiPressione(m_cpt(i).Qc, UMis.UnitaPressione.kPa, UMis.UnitaPressione.MPa)
+            val = UMis.ConvertiPressione(m_cpt(i).Qc, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal)
             stringa = String.Format("{0:G7}[MPa]", val)
             dis.AggiungiTesto(pun, stringa, 0.0, G2d.Allineamento.CentroDestra, String.Empty, Color.Black)
         Next

@@ -214,19 +214,19 @@ Public Class CtrCtlProvaSpt
         Me.c_spt.GriTitoloColonne(0).Titolo = "z"
         Me.c_spt.GriTitoloColonne(0).Descrizione = "Quota"
         Me.c_spt.GriTitoloColonne(0).Larghezza = 80
-        Me.c_spt.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        Me.c_spt.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         Me.c_spt.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         Me.c_spt.GriTitoloColonne(0).TipoDatoIndiceUnita = 0
-        Me.c_spt.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.AncheValoriDecimali
+        Me.c_spt.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         ' Column 0 is a length in the first unit of the length quantity; column 1 is a plain
         ' number.
         Me.c_spt.GriTitoloColonne(0).TipoDatoOpzioniNumero.OrdineBase = -2
         Me.c_spt.GriTitoloColonne(1).Titolo = "Nspt"
         Me.c_spt.GriTitoloColonne(1).Descrizione = "Numero di colpi (N2+N3)"
         Me.c_spt.GriTitoloColonne(1).Larghezza = 80
-        Me.c_spt.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        Me.c_spt.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         Me.c_spt.GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Nessuna
-        Me.c_spt.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NessunoCifreSignificative
+        Me.c_spt.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         ' Called here with m_spt Nothing, so every input starts disabled.
         Me.CtrAggiorna()
 
@@ -412,20 +412,20 @@ Public Class CtrCtlProvaSpt
         ' Line and text sizes are fractions of the chart width in drawing units (0.1% for lines,
         ' 4% for text), so a width of 1600 gives lines of 1.6 and text 64 high.
         sfg = dis.Stili.AggiungiStileTratto(sp * 0.001!, False)
-        sfg.DimensioniStile = Cad.DimensioniStile.Assolute
+        sfg.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         sfg.UsaRiempimento = False
         Dim sft As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-        sft.DimensioniStile = Cad.DimensioniStile.Assolute
+        sft.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         sft.UsaRiempimento = True
-        sft.Riempimento.Tipo = CadDatiTinta.TipoRetino.Solido
+        sft.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         sft.Riempimento.Colore = Col.MoltiplicaAlpha(Drawing.Color.Blue, 0.6!)
 
         Dim sfs As CadStileTratto = dis.Stili.AggiungiStileTratto(sp * 0.001!, False)
-        sfs.DimensioniStile = Cad.DimensioniStile.Assolute
+        sfs.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         sfs.UsaRiempimento = False
         sfs.Tratto.Tratteggio = New Single() {sp * 0.004!, sp * 0.002!}
         Dim sfb As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-        sfb.DimensioniStile = Cad.DimensioniStile.Assolute
+        sfb.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         sfb.UsaRiempimento = True
         sfb.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
         sfb.Riempimento.GradLinColore1 = Col.MoltiplicaAlpha(Drawing.Color.Red, 0.8!)
@@ -433,9 +433,9 @@ Public Class CtrCtlProvaSpt
         sfb.Riempimento.GradLinAngolo = 0
 
         Dim tgl As CadStileTesto = dis.Stili.AggiungiStileTesto(0.04! * sp, "Arial", False)
-        tgl.DimensioniStile = Cad.DimensioniStile.Assolute
+        tgl.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         tgl.UsaSfondo = True
-        tgl.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Solido
+        tgl.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         tgl.RiempimentoSfondo.Colore = Col.MoltiplicaAlpha(Drawing.Color.WhiteSmoke, 0.6!)
         tgl.UsaBordo = True
         tgl.TrattoBordo.Spessore = sp * 0.001!

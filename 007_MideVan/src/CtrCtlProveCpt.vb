@@ -319,7 +319,7 @@ Public Class CtrCtlProveCpt
         If ics < 0 OrElse ics > m_cpt.CptNumero - 1 Then
             c_cpt.CtlDati = Nothing
         Else
-            c_cpt.CtlDati = m_cpt.Item(ics)
+            c_cpt.CtlDati = m_cpt.ProvaCpt(ics)
         End If
 
     End Sub
@@ -457,13 +457,13 @@ Public Class CtrCtlProveCpt
         ' Seleziona l'azione
         Select Case e.ColumnIndex
 
-            ' Rows map one to one onto tests: grid row i is m_cpt.Item(i).
+            ' Rows map one to one onto tests: grid row i is m_cpt.ProvaCpt(i).
             Case 0
                 '
                 ' Colonna 0 = nome
                 '
                 ' Imposta il nuovo nome e aggiorna il controllo
-                m_cpt.Item(e.RowIndex).Nome = dgc.Value.ToString()
+                m_cpt.ProvaCpt(e.RowIndex).Nome = dgc.Value.ToString()
                 ' The side panel is refreshed because it shows the same test's name.
                 c_cpt.CtlAggiorna()
 
@@ -475,7 +475,7 @@ Public Class CtrCtlProveCpt
                 ' Colonna 1 = note
                 '
                 ' Imposta le nuove note e aggiorna il controllo
-                m_cpt.Item(e.RowIndex).Note = dgc.Value.ToString()
+                m_cpt.ProvaCpt(e.RowIndex).Note = dgc.Value.ToString()
                 c_cpt.CtlAggiorna()
 
                 ' Segnala
@@ -800,7 +800,7 @@ Public Class CtrCtlProveCpt
         If si < 0 Then Exit Sub
 
         ' Duplica la prova selezionata
-        m_cpt.CptAggiungi(New CtlProvaCpt(m_cpt.Item(si)))
+        m_cpt.CptAggiungi(New CtlProvaCpt(m_cpt.ProvaCpt(si)))
 
         ' Aggiorna lo stato del controllo suscita la selezione
         m_eventoff = True

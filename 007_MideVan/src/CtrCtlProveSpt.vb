@@ -255,7 +255,7 @@ Public Class CtrCtlProveSpt
             If i < 0 OrElse i > m_spt.SptNumero - 1 Then
                 c_spt.CtlDati = Nothing
             Else
-                c_spt.CtlDati = m_spt.Item(i)
+                c_spt.CtlDati = m_spt.ProvaSpt(i)
             End If
         End If
 
@@ -347,7 +347,7 @@ Public Class CtrCtlProveSpt
         Select Case e.ColumnIndex
 
             Case 0 '- Nome
-                m_spt.Item(e.RowIndex).Nome = cell.Value.ToString
+                m_spt.ProvaSpt(e.RowIndex).Nome = cell.Value.ToString
 
                 c_spt.CtlAggiorna()
 
@@ -355,7 +355,7 @@ Public Class CtrCtlProveSpt
 
             Case 1 '- Note
 
-                m_spt.Item(e.RowIndex).Note = cell.Value.ToString
+                m_spt.ProvaSpt(e.RowIndex).Note = cell.Value.ToString
 
                 c_spt.CtlAggiorna()
 
@@ -595,7 +595,7 @@ Public Class CtrCtlProveSpt
 
         ' The new test is built from the selected one and appended at the end, where it is then
         ' selected.
-        m_spt.SptAggiungi(New CtlProvaSpt(m_spt.Item(i)))
+        m_spt.SptAggiungi(New CtlProvaSpt(m_spt.ProvaSpt(i)))
 
         m_eventoff = True
 

@@ -126,7 +126,7 @@ Partial Public Class CtrCtlStratigrafia
         Dim e_tab As RelETabella = CreaTabellaRelazione()
 
         ' Aggiungi la tabella alla relazione.
-        e_rel.EleInserisci(e_tab)
+        e_rel.Aggiungi(e_tab)
 
         Return e_rel
     End Function

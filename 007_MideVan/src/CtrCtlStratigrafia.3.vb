@@ -53,7 +53,7 @@ Partial Public Class CtrCtlStratigrafia
                 ' An undefined value prints " - " padded to the cell width, so the columns stay
                 ' aligned.
                 If m_str(i).GdDef Then
-                    s = String.Format(" {0:G9}", UMis.ConvertiPesoDiVolume(m_str(i).Gd, UMis.UnitaPesoDiVolume.kN_m3, UMis.UnitaPesoDiVolume.kg_m3))
+                    s = String.Format(" {0:G9}", UMis.ConvertiPesoDiVolume(m_str(i).Gd, UMis.UnitaPesoDiVolume.KiloNewtonAlMetro3, UMis.UnitaPesoDiVolume.KiloGrammoForzaAlMetro3))
                 Else
                     s = " - "
                 End If
@@ -73,7 +73,7 @@ Partial Public Class CtrCtlStratigrafia
                 f.Write(s)
                 f.Write("|")
                 If m_str(i).CoeDef Then
-                    s = String.Format(" {0:G8}", UMis.ConvertiPressione(m_str(i).Coe, UMis.UnitaPressione.Pa, UMis.UnitaPressione.kg_m2))
+                    s = String.Format(" {0:G8}", UMis.ConvertiPressione(m_str(i).Coe, UMis.UnitaPressione.Pascal, UMis.UnitaPressione.KiloGrammoForzaAlMetro2))
                 Else
                     s = " - "
                 End If
@@ -82,7 +82,7 @@ Partial Public Class CtrCtlStratigrafia
                 f.Write(s)
                 f.Write("|")
                 If m_str(i).SuDef Then
-                    s = String.Format(" {0:G8}", UMis.ConvertiPressione(m_str(i).Su, UMis.UnitaPressione.Pa, UMis.UnitaPressione.kg_m2))
+                    s = String.Format(" {0:G8}", UMis.ConvertiPressione(m_str(i).Su, UMis.UnitaPressione.Pascal, UMis.UnitaPressione.KiloGrammoForzaAlMetro2))
                 Else
                     s = " - "
                 End If
@@ -92,7 +92,7 @@ Partial Public Class CtrCtlStratigrafia
                 f.Write("|")
                 ' Only z0 goes into the report; z1 is read but never used.
                 m_str.QuoteStrato(i, z0, z1)
-                s = String.Format(" {0:G9}", UMis.ConvertiLunghezza(z0, UMis.UnitaLunghezza.m, UMis.UnitaLunghezza.cm))
+                s = String.Format(" {0:G9}", UMis.ConvertiLunghezza(z0, UMis.UnitaLunghezza.Metro, UMis.UnitaLunghezza.Centimetro))
                 If s.Length > 11 Then s = s.Substring(0, 11)
                 s = s.PadRight(11, " "c)
                 f.Write(s)
@@ -181,7 +181,7 @@ Partial Public Class CtrCtlStratigrafia
         c_str.GriTitoloColonne(0).Titolo = "Nome"
         c_str.GriTitoloColonne(0).Descrizione = "Nome dello strato"
         c_str.GriTitoloColonne(0).Larghezza = 120
-        c_str.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Testo
+        c_str.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
 
         c_str.GriTitoloColonne(1).Titolo = "H"
         c_str.GriTitoloColonne(1).Descrizione = "Altezza dello strato"

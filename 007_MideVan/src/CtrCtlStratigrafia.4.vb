@@ -167,7 +167,7 @@ Partial Public Class CtrCtlStratigrafia
     c_stra_vester.Enabled = c_stra_vester_def.Checked
     ' Vs is converted from MillimetriAlSecondo to MetriAlSecondo for display, so the control's
     ' unit differs from the stored one, e.g. 250000 becomes 250.
-    c_stra_vester.NumValore = UMis.ConvertiVelocita(m_str(riga).Vs, UMis.UnitaVelocita.MillimetriAlSecondo, UMis.UnitaVelocita.MetriAlSecondo)
+    c_stra_vester.NumValore = UMis.ConvertiVelocita(m_str(riga).Vs, UMis.UnitaVelocita.MillimetriAlSecondo, UMis.UnitaVelocita.MetroAlSecondo)
     c_stra_drter_def.Checked = m_str(riga).DrDef
     c_stra_drter.Enabled = c_stra_drter_def.Checked
     c_stra_drter.NumValore = m_str(riga).Dr

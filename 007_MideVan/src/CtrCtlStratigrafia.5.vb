@@ -26,7 +26,7 @@ Partial Public Class CtrCtlStratigrafia
             Const cnsfat As Single = 0.001
             ' Line thickness is 0.1% of the width, e.g. larst = 10 gives 0.01.
             Dim sttrsot As CadStileTratto = dis.Stili.AggiungiStileTratto(fatgeo * cnsfat, False)
-            sttrsot.DimensioniStile = Cad.DimensioniStile.Layout
+            sttrsot.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             sttrsot.UsaRiempimento = False
 
             'stili retino
@@ -35,17 +35,17 @@ Partial Public Class CtrCtlStratigrafia
             ' Gravel and sand hatches use a tile scale of 0.0005 * fatgeo. The later styles use
             ' half that.
             Dim stmpia1 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia1.DimensioniStile = Cad.DimensioniStile.Layout
+            stmpia1.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stmpia1.UsaRiempimento = True
-            stmpia1.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+            stmpia1.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia1.Riempimento.Colore = AppColoriStandard.ColoreTerrenoNonCoesivo
             stmpia1.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoGhiaia
             stmpia1.Riempimento.PiastrellaScala = mpiastra * fatgeo
 
             Dim stmpia2 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia2.DimensioniStile = Cad.DimensioniStile.Layout
+            stmpia2.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stmpia2.UsaRiempimento = True
-            stmpia2.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+            stmpia2.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia2.Riempimento.Colore = AppColoriStandard.ColoreTerrenoNonCoesivo
             stmpia2.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoSabbia
             stmpia2.Riempimento.PiastrellaScala = mpiastra * fatgeo
@@ -55,33 +55,33 @@ Partial Public Class CtrCtlStratigrafia
             mpiastra = 0.00025
 
             Dim stmpia3 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia3.DimensioniStile = Cad.DimensioniStile.Layout
+            stmpia3.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stmpia3.UsaRiempimento = True
-            stmpia3.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+            stmpia3.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia3.Riempimento.Colore = AppColoriStandard.ColoreTerrenoCoesivo
             stmpia3.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoLimo
             stmpia3.Riempimento.PiastrellaScala = mpiastra * fatgeo
 
             Dim stmpia4 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia4.DimensioniStile = Cad.DimensioniStile.Layout
+            stmpia4.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stmpia4.UsaRiempimento = True
-            stmpia4.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+            stmpia4.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia4.Riempimento.Colore = AppColoriStandard.ColoreTerrenoCoesivo
             stmpia4.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoArgilla
             stmpia4.Riempimento.PiastrellaScala = mpiastra * fatgeo
 
             Dim stmpia5 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia5.DimensioniStile = Cad.DimensioniStile.Layout
+            stmpia5.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stmpia5.UsaRiempimento = True
-            stmpia5.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+            stmpia5.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia5.Riempimento.Colore = AppColoriStandard.ColoreRoccia
             stmpia5.Riempimento.Piastrella = AppImmaginiStandard.RetinoRoccia
             stmpia5.Riempimento.PiastrellaScala = mpiastra * fatgeo
 
             Dim stmpia6 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia6.DimensioniStile = Cad.DimensioniStile.Layout
+            stmpia6.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stmpia6.UsaRiempimento = True
-            stmpia6.Riempimento.Tipo = CadDatiTinta.TipoRetino.Immagine
+            stmpia6.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia6.Riempimento.Colore = AppColoriStandard.ColoreTerrenoOrganico
             stmpia6.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoOrganico
             stmpia6.Riempimento.PiastrellaScala = mpiastra * fatgeo
@@ -89,23 +89,23 @@ Partial Public Class CtrCtlStratigrafia
             ' The water table fill is a translucent vertical gradient, so the layer hatching under
             ' it stays visible.
             Dim stmpia7 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia7.DimensioniStile = Cad.DimensioniStile.Layout
+            stmpia7.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stmpia7.UsaRiempimento = True
-            stmpia7.Riempimento.Tipo = CadDatiTinta.TipoRetino.RiempimentoSfumato
+            stmpia7.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
             stmpia7.Riempimento.GradLinColore0 = Color.FromArgb(120, 0, 0, 200)
             stmpia7.Riempimento.GradLinColore1 = Color.FromArgb(80, 0, 255, 255)
             stmpia7.Riempimento.GradLinAngolo = 90
 
             'stili testo
             Dim stq2 As CadStileTesto = dis.Stili.AggiungiStileTesto(fatgeo * 0.08!, "Arial", False)
-            stq2.DimensioniStile = Cad.DimensioniStile.Layout
+            stq2.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stq2.UsaSfondo = False
             stq2.UsaBordo = False
 
             ' stq1 frames the layer data boxes and stq3 the elevation labels. They are currently
             ' set up the same but kept as separate styles.
             Dim stq1 As CadStileTesto = dis.Stili.AggiungiStileTesto(fatgeo * 0.06!, "Arial", False)
-            stq1.DimensioniStile = Cad.DimensioniStile.Layout
+            stq1.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stq1.UsaSfondo = True
             stq1.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Vuoto
             stq1.RiempimentoSfondo.Colore = Color.WhiteSmoke
@@ -113,7 +113,7 @@ Partial Public Class CtrCtlStratigrafia
             stq1.TrattoBordo.Spessore = fatgeo * 0.001!
 
             Dim stq3 As CadStileTesto = dis.Stili.AggiungiStileTesto(fatgeo * 0.06!, "Arial", False)
-            stq3.DimensioniStile = Cad.DimensioniStile.Layout
+            stq3.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stq3.UsaSfondo = True
             stq3.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Vuoto
             stq3.RiempimentoSfondo.Colore = Color.WhiteSmoke
@@ -121,7 +121,7 @@ Partial Public Class CtrCtlStratigrafia
             stq3.TrattoBordo.Spessore = fatgeo * 0.001!
 
             Dim stql As CadStileQuota = dis.Stili.AggiungiStileQuota(fatgeo * 0.08!, "Arial", False)
-            stql.DimensioniStile = Cad.DimensioniStile.Layout
+            stql.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stql.Linea.Spessore = fatgeo * 0.001!
             stql.DimensioniPuntaFreccia = fatgeo * 0.05!
             stql.StilePuntaFreccia = Cad.TipoPuntaFreccia.Collegamento
@@ -144,13 +144,13 @@ Partial Public Class CtrCtlStratigrafia
             pis = New G2dPunto(larst, m_str.z0)
 
             For cp = 0 To m_str.StrNumero - 1
-                posh.y -= m_str.Item(cp).Altezza
-                pis.y -= m_str.Item(cp).Altezza
+                posh.y -= m_str.Strato(cp).Altezza
+                pis.y -= m_str.Strato(cp).Altezza
 
                 ' The top corners are rebuilt by adding the thickness back. The polygon therefore
                 ' runs bottom-left, bottom-right, top-right, top-left.
-                Dim pois As New G2dPunto(pis.x, posh.y + m_str.Item(cp).Altezza)
-                Dim poiv As New G2dPunto(posh.x, pis.y + m_str.Item(cp).Altezza)
+                Dim pois As New G2dPunto(pis.x, posh.y + m_str.Strato(cp).Altezza)
+                Dim poiv As New G2dPunto(posh.x, pis.y + m_str.Strato(cp).Altezza)
 
                 Dim poli As New G2dPoligono(4)
                 poli.Vertice(0) = posh
@@ -161,11 +161,11 @@ Partial Public Class CtrCtlStratigrafia
                 dis.Stili.AttivaStileTratto(sttrsot.Indice)
 
                 'set stile retino by tipo strato
-                Select Case m_str.Item(cp).Classe
+                Select Case m_str.Strato(cp).Classe
                     Case Geo.TipoTerreno.Roccia
                         dis.Stili.AttivaStileRetino(stmpia5.Indice)
                     Case Geo.TipoTerreno.Terreno
-                        Select Case m_str.Item(cp).ClasseTerreno.Sottogruppo
+                        Select Case m_str.Strato(cp).ClasseTerreno.Sottogruppo
                             Case GeoClasseTerreno.SUSottoGruppo.GW, _
                                  GeoClasseTerreno.SUSottoGruppo.GP, _
                                  GeoClasseTerreno.SUSottoGruppo.GM, _
@@ -209,9 +209,9 @@ Partial Public Class CtrCtlStratigrafia
                 'info strato
                 stx = TestoDatiStrato(cp, True)
                 If String.IsNullOrEmpty(stx) Then
-                    stx = m_str.Item(cp).Nome
+                    stx = m_str.Strato(cp).Nome
                 Else
-                    stx = String.Format("{0}: {1}.", m_str.Item(cp).Nome, stx)
+                    stx = String.Format("{0}: {1}.", m_str.Strato(cp).Nome, stx)
                 End If
                 ' qx is half the layer width and qy half its height. Shifting the centroid back by
                 ' half of each centres the box in the layer. Example: width 10 and thickness 4
@@ -239,7 +239,7 @@ Partial Public Class CtrCtlStratigrafia
                 dis.Stili.AttivaStileTesto(stq3.Indice)
                 Dim pot1 As G2dPunto = G2d.PuntoMedio(pof.Vertice(1), pof.Vertice(2), 0.5)
                 Dim tetx As String
-                Dim te As Double = UMis.ConvertiLunghezza(pois.y, UMis.UnitaLunghezza.m, UMis.UnitaLunghezza.cm)
+                Dim te As Double = UMis.ConvertiLunghezza(pois.y, UMis.UnitaLunghezza.Metro, UMis.UnitaLunghezza.Centimetro)
                 ' G7 limits the label to 7 significant digits.
                 tetx = String.Format("{0:G7} [m]", te)
                 dis.AggiungiTesto(pot1, tetx, 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
@@ -300,7 +300,7 @@ Partial Public Class CtrCtlStratigrafia
                 dis.AggiungiPoligono(spif, String.Empty, Color.Black)
                 'testo
                 dis.Stili.AttivaStileTesto(stq3.Indice)
-                Dim tquss As Double = UMis.ConvertiLunghezza(pisgdes.y, UMis.UnitaLunghezza.m, UMis.UnitaLunghezza.cm)
+                Dim tquss As Double = UMis.ConvertiLunghezza(pisgdes.y, UMis.UnitaLunghezza.Metro, UMis.UnitaLunghezza.Centimetro)
                 dis.AggiungiTesto(G2d.PuntoMedio(spif.Vertice(1), spif.Vertice(2), 0.5), String.Format("{0:G7} [m]", tquss), 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
 
                 'quota inferiore
@@ -315,7 +315,7 @@ Partial Public Class CtrCtlStratigrafia
                 dis.AggiungiPoligono(spif, String.Empty, Color.Black)
                 'testo
                 dis.Stili.AttivaStileTesto(stq3.Indice)
-                Dim tqssp As Double = UMis.ConvertiLunghezza(pisudes.y, UMis.UnitaLunghezza.m, UMis.UnitaLunghezza.cm)
+                Dim tqssp As Double = UMis.ConvertiLunghezza(pisudes.y, UMis.UnitaLunghezza.Metro, UMis.UnitaLunghezza.Centimetro)
                 dis.AggiungiTesto(G2d.PuntoMedio(spif.Vertice(1), spif.Vertice(2), 0.5), String.Format("{0:G7} [m]", tqssp), 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
 
                 'poligono zp
@@ -338,7 +338,7 @@ Partial Public Class CtrCtlStratigrafia
                     dis.AggiungiPoligono(spif, String.Empty, Color.Black)
                     'testo
                     dis.Stili.AttivaStileTesto(stq3.Indice)
-                    Dim tqzp As Double = UMis.ConvertiLunghezza(polzp.Vertice(2).y, UMis.UnitaLunghezza.m, UMis.UnitaLunghezza.cm)
+                    Dim tqzp As Double = UMis.ConvertiLunghezza(polzp.Vertice(2).y, UMis.UnitaLunghezza.Metro, UMis.UnitaLunghezza.Centimetro)
                     dis.AggiungiTesto(G2d.PuntoMedio(spif.Vertice(1), spif.Vertice(2), 0.5), String.Format("{0:G7} [m]", tqzp), 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
                 End If
 
@@ -359,11 +359,11 @@ Partial Public Class CtrCtlStratigrafia
         Dim nu As Double
         Dim po As New Text.StringBuilder
         'resistenza
-        If (m_str.Item(istr).CoeDef OrElse _
-            m_str.Item(istr).FiDef OrElse _
-            m_str.Item(istr).SuDef OrElse _
-            m_str.Item(istr).QuDef OrElse _
-            m_str.Item(istr).RQDDef) Then
+        If (m_str.Strato(istr).CoeDef OrElse _
+            m_str.Strato(istr).FiDef OrElse _
+            m_str.Strato(istr).SuDef OrElse _
+            m_str.Strato(istr).QuDef OrElse _
+            m_str.Strato(istr).RQDDef) Then
 
             If (acap) Then
                 po.AppendLine()
@@ -371,56 +371,56 @@ Partial Public Class CtrCtlStratigrafia
                 po.Append(" ")
             End If
 
-            If (m_str.Item(istr).CoeDef) Then
-                d = UMis.ConvertiPressione(m_str.Item(istr).Coe, UMis.UnitaPressione.kPa, UMis.UnitaPressione.kN_m2)
+            If (m_str.Strato(istr).CoeDef) Then
+                d = UMis.ConvertiPressione(m_str.Strato(istr).Coe, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.KiloNewtonAlMetro2)
                 po.AppendFormat("c'={0:G7}[kPa]", d)
                 ' A space is added only if a later item of the same group is defined, so no group
                 ' ends with a trailing space. The same pattern repeats for every item below.
-                If (m_str.Item(istr).FiDef OrElse _
-                    m_str.Item(istr).SuDef OrElse _
-                    m_str.Item(istr).QuDef OrElse _
-                    m_str.Item(istr).RQDDef) Then
+                If (m_str.Strato(istr).FiDef OrElse _
+                    m_str.Strato(istr).SuDef OrElse _
+                    m_str.Strato(istr).QuDef OrElse _
+                    m_str.Strato(istr).RQDDef) Then
                     po.Append(" ")
                 End If
             End If
-            If (m_str.Item(istr).FiDef) Then
-                d = m_str.Item(istr).Fi
+            If (m_str.Strato(istr).FiDef) Then
+                d = m_str.Strato(istr).Fi
                 po.AppendFormat("fi'={0:G7}[°]", d)
-                If (m_str.Item(istr).SuDef OrElse _
-                    m_str.Item(istr).QuDef OrElse _
-                    m_str.Item(istr).RQDDef) Then
+                If (m_str.Strato(istr).SuDef OrElse _
+                    m_str.Strato(istr).QuDef OrElse _
+                    m_str.Strato(istr).RQDDef) Then
                     po.Append(" ")
                 End If
             End If
-            If (m_str.Item(istr).SuDef) Then
-                d = UMis.ConvertiPressione(m_str.Item(istr).Su, UMis.UnitaPressione.kPa, UMis.UnitaPressione.kN_m2)
+            If (m_str.Strato(istr).SuDef) Then
+                d = UMis.ConvertiPressione(m_str.Strato(istr).Su, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.KiloNewtonAlMetro2)
                 po.AppendFormat("su={0:G7}[kPa]", d)
-                If (m_str.Item(istr).QuDef OrElse _
-                    m_str.Item(istr).RQDDef) Then
+                If (m_str.Strato(istr).QuDef OrElse _
+                    m_str.Strato(istr).RQDDef) Then
                     po.Append(" ")
                 End If
             End If
-            If (m_str.Item(istr).QuDef) Then
+            If (m_str.Strato(istr).QuDef) Then
                 'qu è in kPa lo porto a MPa
-                d = UMis.ConvertiPressione(m_str.Item(istr).Qu, UMis.UnitaPressione.kPa, UMis.UnitaPressione.MPa)
+                d = UMis.ConvertiPressione(m_str.Strato(istr).Qu, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal)
 
                 po.AppendFormat("qu={0:G7}[MPa]", d)
-                If (m_str.Item(istr).RQDDef) Then
+                If (m_str.Strato(istr).RQDDef) Then
                     po.Append(" ")
                 End If
             End If
-            If (m_str.Item(istr).RQDDef) Then
-                d = m_str.Item(istr).RQD
+            If (m_str.Strato(istr).RQDDef) Then
+                d = m_str.Strato(istr).RQD
                 po.AppendFormat("RQD={0:G7}", d)
             End If
         End If
 
         'modulo elastico
-        If (m_str.Item(istr).ModE1Def OrElse _
-            m_str.Item(istr).ModG1Def OrElse _
-            m_str.Item(istr).CoefNu1Def OrElse _
-            m_str.Item(istr).ModEuDef OrElse _
-            m_str.Item(istr).ModGuDef) Then
+        If (m_str.Strato(istr).ModE1Def OrElse _
+            m_str.Strato(istr).ModG1Def OrElse _
+            m_str.Strato(istr).CoefNu1Def OrElse _
+            m_str.Strato(istr).ModEuDef OrElse _
+            m_str.Strato(istr).ModGuDef) Then
 
             If (acap) Then
                 po.AppendLine()
@@ -428,49 +428,49 @@ Partial Public Class CtrCtlStratigrafia
                 po.Append(" ")
             End If
 
-            If (m_str.Item(istr).ModE1Def) Then
-                d = UMis.ConvertiPressione(m_str.Item(istr).ModE1, UMis.UnitaPressione.kPa, UMis.UnitaPressione.MPa)
+            If (m_str.Strato(istr).ModE1Def) Then
+                d = UMis.ConvertiPressione(m_str.Strato(istr).ModE1, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal)
                 po.AppendFormat("E'={0:G7}[MPa]", d)
-                If (m_str.Item(istr).ModG1Def OrElse _
-                    m_str.Item(istr).CoefNu1Def OrElse _
-                    m_str.Item(istr).ModEuDef OrElse _
-                    m_str.Item(istr).ModGuDef) Then
+                If (m_str.Strato(istr).ModG1Def OrElse _
+                    m_str.Strato(istr).CoefNu1Def OrElse _
+                    m_str.Strato(istr).ModEuDef OrElse _
+                    m_str.Strato(istr).ModGuDef) Then
                     po.Append(" ")
                 End If
             End If
-            If (m_str.Item(istr).ModG1Def) Then
-                d = UMis.ConvertiPressione(m_str.Item(istr).ModG1, UMis.UnitaPressione.kPa, UMis.UnitaPressione.MPa)
+            If (m_str.Strato(istr).ModG1Def) Then
+                d = UMis.ConvertiPressione(m_str.Strato(istr).ModG1, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal)
                 po.AppendFormat("G'={0:G7}[MPa]", d)
-                If (m_str.Item(istr).CoefNu1Def OrElse _
-                    m_str.Item(istr).ModEuDef OrElse _
-                    m_str.Item(istr).ModGuDef) Then
+                If (m_str.Strato(istr).CoefNu1Def OrElse _
+                    m_str.Strato(istr).ModEuDef OrElse _
+                    m_str.Strato(istr).ModGuDef) Then
                     po.Append(" ")
                 End If
             End If
-            If (m_str.Item(istr).CoefNu1Def) Then
+            If (m_str.Strato(istr).CoefNu1Def) Then
                 nu = nu
                 po.AppendFormat("nu'={0:G7}", nu)
-                If (m_str.Item(istr).ModEuDef OrElse _
-                    m_str.Item(istr).ModGuDef) Then
+                If (m_str.Strato(istr).ModEuDef OrElse _
+                    m_str.Strato(istr).ModGuDef) Then
                     po.Append(" ")
                 End If
             End If
-            If (m_str.Item(istr).ModEuDef) Then
-                d = UMis.ConvertiPressione(m_str.Item(istr).ModEu, UMis.UnitaPressione.kPa, UMis.UnitaPressione.MPa)
+            If (m_str.Strato(istr).ModEuDef) Then
+                d = UMis.ConvertiPressione(m_str.Strato(istr).ModEu, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal)
                 po.AppendFormat("Eu={0:G7}[MPa]", d)
-                If (m_str.Item(istr).ModGuDef) Then
+                If (m_str.Strato(istr).ModGuDef) Then
                     po.Append(" ")
                 End If
             End If
-            If (m_str.Item(istr).ModGuDef) Then
-                d = UMis.ConvertiPressione(m_str.Item(istr).ModGu, UMis.UnitaPressione.kPa, UMis.UnitaPressione.MPa)
+            If (m_str.Strato(istr).ModGuDef) Then
+                d = UMis.ConvertiPressione(m_str.Strato(istr).ModGu, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal)
                 po.AppendFormat("Gu={0:G7}[MPa]", d)
             End If
         End If
 
         'pesi di volumi
-        If (m_str.Item(istr).GdDef OrElse _
-            m_str.Item(istr).GtDef) Then
+        If (m_str.Strato(istr).GdDef OrElse _
+            m_str.Strato(istr).GtDef) Then
 
             If (acap) Then
                 po.AppendLine()
@@ -478,22 +478,22 @@ Partial Public Class CtrCtlStratigrafia
                 po.Append(" ")
             End If
 
-            If (m_str.Item(istr).GdDef) Then
-                d = UMis.ConvertiPesoDiVolume(m_str.Item(istr).Gd, UMis.UnitaPesoDiVolume.kN_m3, UMis.UnitaPesoDiVolume.tf_m3)
+            If (m_str.Strato(istr).GdDef) Then
+                d = UMis.ConvertiPesoDiVolume(m_str.Strato(istr).Gd, UMis.UnitaPesoDiVolume.KiloNewtonAlMetro3, UMis.UnitaPesoDiVolume.TonnellataForzaAlMetro3)
                 po.AppendFormat("gd={0:G7}[kN/m3]", d)
-                If (m_str.Item(istr).GtDef) Then
+                If (m_str.Strato(istr).GtDef) Then
                     po.Append(" ")
                 End If
             End If
-            If (m_str.Item(istr).GtDef) Then
-                d = UMis.ConvertiPesoDiVolume(m_str.Item(istr).Gt, UMis.UnitaPesoDiVolume.kN_m3, UMis.UnitaPesoDiVolume.tf_m3)
+            If (m_str.Strato(istr).GtDef) Then
+                d = UMis.ConvertiPesoDiVolume(m_str.Strato(istr).Gt, UMis.UnitaPesoDiVolume.KiloNewtonAlMetro3, UMis.UnitaPesoDiVolume.TonnellataForzaAlMetro3)
                 po.AppendFormat("gt={0:G7}[kN/m3]", d)
             End If
         End If
 
         'ocr coeff imbib
-        If (m_str.Item(istr).OCRDef OrElse _
-            m_str.Item(istr).KidDef) Then
+        If (m_str.Strato(istr).OCRDef OrElse _
+            m_str.Strato(istr).KidDef) Then
 
             If (acap) Then
                 po.AppendLine()
@@ -501,22 +501,22 @@ Partial Public Class CtrCtlStratigrafia
                 po.Append(" ")
             End If
 
-            If (m_str.Item(istr).OCRDef) Then
-                d = m_str.Item(istr).OCR
+            If (m_str.Strato(istr).OCRDef) Then
+                d = m_str.Strato(istr).OCR
                 po.AppendFormat("OCR={0:G7}", d)
-                If (m_str.Item(istr).KidDef) Then
+                If (m_str.Strato(istr).KidDef) Then
                     po.Append(" ")
                 End If
             End If
-            If (m_str.Item(istr).KidDef) Then
-                d = m_str.Item(istr).Kid
+            If (m_str.Strato(istr).KidDef) Then
+                d = m_str.Strato(istr).Kid
                 po.AppendFormat("kid={0:G7}[cm/s]", d)
             End If
         End If
 
         'vs liquefazione
-        If (m_str.Item(istr).VsDef OrElse _
-            m_str.Item(istr).LiquefDef) Then
+        If (m_str.Strato(istr).VsDef OrElse _
+            m_str.Strato(istr).LiquefDef) Then
 
             If (acap) Then
                 po.AppendLine()
@@ -524,16 +524,16 @@ Partial Public Class CtrCtlStratigrafia
                 po.Append(" ")
             End If
 
-            If (m_str.Item(istr).VsDef) Then
-                d = m_str.Item(istr).Vs
+            If (m_str.Strato(istr).VsDef) Then
+                d = m_str.Strato(istr).Vs
                 po.AppendFormat("Vs={0:G7}[m/s]", d)
                 ' Vs and the liquefaction flag are separated by a comma, unlike the other pairs.
-                If (m_str.Item(istr).LiquefDef) Then
+                If (m_str.Strato(istr).LiquefDef) Then
                     po.Append(", ")
                 End If
             End If
-            If (m_str.Item(istr).LiquefDef) Then
-                If (m_str.Item(istr).Liquef) Then
+            If (m_str.Strato(istr).LiquefDef) Then
+                If (m_str.Strato(istr).Liquef) Then
                     po.Append("potenzialmente liquefacibile")
                 Else
                     po.Append("non liquefacibile")
@@ -659,13 +659,13 @@ Partial Public Class CtrCtlStratigrafia
         ' in the model, but the refresh below still runs.
         Select Case e.ICol
             Case 0
-                If (m_str.Item(e.IRig).Nome <> c_str.GriValoreStringa(e.IRig, e.ICol)) Then
-                    m_str.Item(e.IRig).Nome = c_str.GriValoreStringa(e.IRig, e.ICol)
+                If (m_str.Strato(e.IRig).Nome <> c_str.GriValoreStringa(e.IRig, e.ICol)) Then
+                    m_str.Strato(e.IRig).Nome = c_str.GriValoreStringa(e.IRig, e.ICol)
                     SegnalaDatoCambiato()
                 End If
             Case 1
-                If (m_str.Item(e.IRig).Altezza <> c_str.GriValoreNumero(e.IRig, e.ICol)) Then
-                    m_str.Item(e.IRig).Altezza = c_str.GriValoreNumero(e.IRig, e.ICol)
+                If (m_str.Strato(e.IRig).Altezza <> c_str.GriValoreNumero(e.IRig, e.ICol)) Then
+                    m_str.Strato(e.IRig).Altezza = c_str.GriValoreNumero(e.IRig, e.ICol)
                     SegnalaDatoCambiato()
                 End If
         End Select

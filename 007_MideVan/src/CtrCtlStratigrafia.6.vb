@@ -743,8 +743,8 @@ Partial Public Class CtrCtlStratigrafia
         ' The field shows Vs in m/s and the layer stores it in km/s: 250 m/s is stored as 0.25.
         ' The comparison is made in stored units, so both conversions must use the same units.
         ' Otherwise every edit would look like a change.
-        If (m_str(c_str.GriSelRig).Vs <> UMis.ConvertiVelocita(c_stra_vester.NumValore, UMis.UnitaVelocita.m_s, UMis.UnitaVelocita.km_s)) Then
-            m_str(c_str.GriSelRig).Vs = UMis.ConvertiVelocita(c_stra_vester.NumValore, UMis.UnitaVelocita.m_s, UMis.UnitaVelocita.km_s)
+        If (m_str(c_str.GriSelRig).Vs <> UMis.ConvertiVelocita(c_stra_vester.NumValore, UMis.UnitaVelocita.MetroAlSecondo, UMis.UnitaVelocita.km_s)) Then
+            m_str(c_str.GriSelRig).Vs = UMis.ConvertiVelocita(c_stra_vester.NumValore, UMis.UnitaVelocita.MetroAlSecondo, UMis.UnitaVelocita.km_s)
             CtrDisegna(False)
             CtrCreaRelazioneWebCtr()
             SegnalaDatoCambiato()

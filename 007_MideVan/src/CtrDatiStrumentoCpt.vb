@@ -62,44 +62,44 @@ Partial Public Class CtrDatiStrumentoCpt
         End With
 
         With c_ac
-            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Generica, 1)
+            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1)
             With .NumOpzioni
-                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.tnrToDecimalPlace
+                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             End With
         End With
 
         With c_an
-            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Generica, 1)
+            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1)
             With .NumOpzioni
-                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.tnrToDecimalPlace
+                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             End With
         End With
 
         With c_as
-            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Generica, 1)
+            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1)
             With .NumOpzioni
-                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.tnrToDecimalPlace
+                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             End With
         End With
 
         With c_asb
-            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Generica, 1)
+            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1)
             With .NumOpzioni
-                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.tnrToDecimalPlace
+                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             End With
         End With
 
         With c_ast
-            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Generica, 1)
+            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1)
             With .NumOpzioni
-                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.tnrToDecimalPlace
+                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             End With
         End With
 
         With c_aa
-            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Generica, UMis.TipoDimensione.Generica, 1)
+            .NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
             With .NumOpzioni
-                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.tnrToDecimalPlace
+                .Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             End With
             ' The area ratio comes from RapportoAreePunta and no handler writes it, so the field
             ' is display only.

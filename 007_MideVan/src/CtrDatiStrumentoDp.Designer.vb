@@ -79,8 +79,8 @@ Partial Class CtrDatiStrumentoDp
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_mm.Location = New System.Drawing.Point(200, 30)
         Me.c_mm.Name = "c_mm"
-        Me.c_mm.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Peso, MideVan.UMis.TipoDimensione.Normale, 1.0R)
-        Me.c_mm.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso, 2, 6, -1, 0)
+        Me.c_mm.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_mm.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_mm.Size = New System.Drawing.Size(122, 20)
         Me.c_mm.TabIndex = 36
         '
@@ -99,8 +99,8 @@ Partial Class CtrDatiStrumentoDp
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_hc.Location = New System.Drawing.Point(200, 56)
         Me.c_hc.Name = "c_hc"
-        Me.c_hc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Normale, 1.0R)
-        Me.c_hc.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso, 2, 6, -1, 0)
+        Me.c_hc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_hc.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_hc.Size = New System.Drawing.Size(122, 20)
         Me.c_hc.TabIndex = 38
         '
@@ -119,8 +119,8 @@ Partial Class CtrDatiStrumentoDp
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_mt.Location = New System.Drawing.Point(200, 82)
         Me.c_mt.Name = "c_mt"
-        Me.c_mt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Peso, MideVan.UMis.TipoDimensione.Normale, 1.0R)
-        Me.c_mt.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso, 2, 6, -1, 0)
+        Me.c_mt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_mt.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_mt.Size = New System.Drawing.Size(122, 20)
         Me.c_mt.TabIndex = 40
         '
@@ -139,8 +139,8 @@ Partial Class CtrDatiStrumentoDp
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_dp.Location = New System.Drawing.Point(200, 108)
         Me.c_dp.Name = "c_dp"
-        Me.c_dp.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Normale, 1.0R)
-        Me.c_dp.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso, 2, 6, -1, 0)
+        Me.c_dp.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_dp.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_dp.Size = New System.Drawing.Size(122, 20)
         Me.c_dp.TabIndex = 42
         '
@@ -159,8 +159,8 @@ Partial Class CtrDatiStrumentoDp
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ap.Location = New System.Drawing.Point(200, 134)
         Me.c_ap.Name = "c_ap"
-        Me.c_ap.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Area, MideVan.UMis.TipoDimensione.Normale, 1.0R)
-        Me.c_ap.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso, 2, 6, -1, 0)
+        Me.c_ap.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Superficie, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_ap.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_ap.Size = New System.Drawing.Size(122, 20)
         Me.c_ap.TabIndex = 44
         '
@@ -179,8 +179,8 @@ Partial Class CtrDatiStrumentoDp
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_da.Location = New System.Drawing.Point(200, 186)
         Me.c_da.Name = "c_da"
-        Me.c_da.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Normale, 1.0R)
-        Me.c_da.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso, 2, 6, -1, 0)
+        Me.c_da.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_da.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_da.Size = New System.Drawing.Size(122, 20)
         Me.c_da.TabIndex = 48
         '
@@ -199,8 +199,8 @@ Partial Class CtrDatiStrumentoDp
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ma.Location = New System.Drawing.Point(200, 160)
         Me.c_ma.Name = "c_ma"
-        Me.c_ma.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Peso, MideVan.UMis.TipoDimensione.Normale, 1.0R)
-        Me.c_ma.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso, 2, 6, -1, 0)
+        Me.c_ma.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_ma.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_ma.Size = New System.Drawing.Size(122, 20)
         Me.c_ma.TabIndex = 46
         '
@@ -219,8 +219,8 @@ Partial Class CtrDatiStrumentoDp
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_er.Location = New System.Drawing.Point(200, 238)
         Me.c_er.Name = "c_er"
-        Me.c_er.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Indefinito, MideVan.UMis.TipoDimensione.Normale, 1.0R)
-        Me.c_er.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso, 2, 6, -1, 0)
+        Me.c_er.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_er.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_er.Size = New System.Drawing.Size(122, 20)
         Me.c_er.TabIndex = 50
         '
@@ -239,8 +239,8 @@ Partial Class CtrDatiStrumentoDp
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_pp.Location = New System.Drawing.Point(200, 212)
         Me.c_pp.Name = "c_pp"
-        Me.c_pp.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Normale, 1.0R)
-        Me.c_pp.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso, 2, 6, -1, 0)
+        Me.c_pp.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_pp.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_pp.Size = New System.Drawing.Size(122, 20)
         Me.c_pp.TabIndex = 52
         '

@@ -75,32 +75,32 @@ Public Class CtrDatiStrumentoDp
         ' Each field's quantity sets the kind of unit it handles. Masses use Peso, heights,
         ' diameters and the step use Lunghezza, the cone uses Area, and the efficiency uses
         ' Indefinito because it is a plain percentage.
-        c_mm.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Peso, UMis.TipoDimensione.Normale, 1.0)
-        c_mm.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso
+        c_mm.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Forza, UMis.TipoDimensione.Diretta, 1.0)
+        c_mm.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        c_hc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Normale, 1.0)
-        c_hc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso
+        c_hc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0)
+        c_hc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        c_mt.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Peso, UMis.TipoDimensione.Normale, 1.0)
-        c_mt.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso
+        c_mt.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Forza, UMis.TipoDimensione.Diretta, 1.0)
+        c_mt.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        c_dp.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Normale, 1.0)
-        c_dp.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso
+        c_dp.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0)
+        c_dp.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        c_ap.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Area, UMis.TipoDimensione.Normale, 1.0)
-        c_ap.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso
+        c_ap.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Superficie, UMis.TipoDimensione.Diretta, 1.0)
+        c_ap.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        c_ma.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Peso, UMis.TipoDimensione.Normale, 1.0)
-        c_ma.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso
+        c_ma.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Forza, UMis.TipoDimensione.Diretta, 1.0)
+        c_ma.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        c_da.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Normale, 1.0)
-        c_da.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso
+        c_da.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0)
+        c_da.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        c_pp.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Normale, 1.0)
-        c_pp.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso
+        c_pp.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0)
+        c_pp.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        c_er.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Indefinito, UMis.TipoDimensione.Normale, 1.0)
-        c_er.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.NumeroDecimaliFisso
+        c_er.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
+        c_er.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
         CtrAggiorna()
     End Sub

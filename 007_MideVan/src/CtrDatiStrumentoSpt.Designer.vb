@@ -73,8 +73,8 @@ Partial Class CtrDatiStrumentoSpt
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_dp.Location = New System.Drawing.Point(200, 30)
         Me.c_dp.Name = "c_dp"
-        Me.c_dp.NumGrandezza = New UMis.UMisGrandezza("", UMis.UMisGrandezza.Dimensione.Eng, UMis.UMisGrandezza.TipoDimensione.Normale, 1.0!)
-        Me.c_dp.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione, 2, 6, -1, 0)
+        Me.c_dp.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_dp.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_dp.Size = New System.Drawing.Size(122, 20)
         Me.c_dp.TabIndex = 32
         '
@@ -93,8 +93,8 @@ Partial Class CtrDatiStrumentoSpt
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_mm.Location = New System.Drawing.Point(200, 82)
         Me.c_mm.Name = "c_mm"
-        Me.c_mm.NumGrandezza = New UMis.UMisGrandezza("", UMis.UMisGrandezza.Dimensione.Vel, UMis.UMisGrandezza.TipoDimensione.Normale, 1.0!)
-        Me.c_mm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione, 2, 6, -1, 0)
+        Me.c_mm.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Massa, UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_mm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_mm.Size = New System.Drawing.Size(122, 20)
         Me.c_mm.TabIndex = 34
         '
@@ -113,8 +113,8 @@ Partial Class CtrDatiStrumentoSpt
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_hc.Location = New System.Drawing.Point(200, 108)
         Me.c_hc.Name = "c_hc"
-        Me.c_hc.NumGrandezza = New UMis.UMisGrandezza("", UMis.UMisGrandezza.Dimensione.Eng, UMis.UMisGrandezza.TipoDimensione.Normale, 1.0!)
-        Me.c_hc.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione, 2, 6, -1, 0)
+        Me.c_hc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_hc.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_hc.Size = New System.Drawing.Size(122, 20)
         Me.c_hc.TabIndex = 36
         '
@@ -133,8 +133,8 @@ Partial Class CtrDatiStrumentoSpt
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_pp.Location = New System.Drawing.Point(200, 56)
         Me.c_pp.Name = "c_pp"
-        Me.c_pp.NumGrandezza = New UMis.UMisGrandezza("", UMis.UMisGrandezza.Dimensione.Eng, UMis.UMisGrandezza.TipoDimensione.Normale, 1.0!)
-        Me.c_pp.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione, 2, 6, -1, 0)
+        Me.c_pp.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_pp.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_pp.Size = New System.Drawing.Size(122, 20)
         Me.c_pp.TabIndex = 38
         '
@@ -153,8 +153,8 @@ Partial Class CtrDatiStrumentoSpt
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_er.Location = New System.Drawing.Point(200, 134)
         Me.c_er.Name = "c_er"
-        Me.c_er.NumGrandezza = New UMis.UMisGrandezza("", UMis.UMisGrandezza.Dimensione.Nessuna, UMis.UMisGrandezza.TipoDimensione.Normale, 1.0!)
-        Me.c_er.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione, 2, 6, -1, 0)
+        Me.c_er.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_er.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_er.Size = New System.Drawing.Size(122, 20)
         Me.c_er.TabIndex = 40
         '
@@ -173,8 +173,8 @@ Partial Class CtrDatiStrumentoSpt
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_df.Location = New System.Drawing.Point(200, 160)
         Me.c_df.Name = "c_df"
-        Me.c_df.NumGrandezza = New UMis.UMisGrandezza("", UMis.UMisGrandezza.Dimensione.Eng, UMis.UMisGrandezza.TipoDimensione.Normale, 1.0!)
-        Me.c_df.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione, 2, 6, -1, 0)
+        Me.c_df.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_df.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_df.Size = New System.Drawing.Size(122, 20)
         Me.c_df.TabIndex = 44
         '

@@ -79,18 +79,18 @@ Public Class CtrDatiStrumentoSpt
         c_tp.Items.Add("Campionatore senza porta-campione")
         c_tp.Items.Add("Punta conica")
         c_tp.EndUpdate()
-        c_dp.NumGrandezza = New UMis.UMisGrandezza(String.Empty, UMis.UMisGrandezza.Dimensione.Eng, UMis.UMisGrandezza.TipoDimensione.Normale, 1)
-        c_dp.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione
-        c_mm.NumGrandezza = New UMis.UMisGrandezza(String.Empty, UMis.UMisGrandezza.Dimensione.Vel, UMis.UMisGrandezza.TipoDimensione.Normale, 1)
-        c_mm.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione
-        c_hc.NumGrandezza = New UMis.UMisGrandezza(String.Empty, UMis.UMisGrandezza.Dimensione.Eng, UMis.UMisGrandezza.TipoDimensione.Normale, 1)
-        c_hc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione
-        c_pp.NumGrandezza = New UMis.UMisGrandezza(String.Empty, UMis.UMisGrandezza.Dimensione.Eng, UMis.UMisGrandezza.TipoDimensione.Normale, 1)
-        c_pp.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione
-        c_er.NumGrandezza = New UMis.UMisGrandezza(String.Empty, UMis.UMisGrandezza.Dimensione.Nessuna, UMis.UMisGrandezza.TipoDimensione.Normale, 1)
-        c_er.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione
-        c_df.NumGrandezza = New UMis.UMisGrandezza(String.Empty, UMis.UMisGrandezza.Dimensione.Eng, UMis.UMisGrandezza.TipoDimensione.Normale, 1)
-        c_df.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConSottovalutazione
+        c_dp.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1)
+        c_dp.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_mm.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Massa, UMis.TipoDimensione.Diretta, 1)
+        c_mm.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_hc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1)
+        c_hc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_pp.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1)
+        c_pp.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_er.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_er.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_df.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1)
+        c_df.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         Me.CtrAggiorna()
     End Sub
     ''' <summary>

@@ -70,8 +70,8 @@ Partial Class CtrIntCptSu
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ag77_cmm.Location = New System.Drawing.Point(175, 27)
         Me.c_ag77_cmm.Name = "c_ag77_cmm"
-        Me.c_ag77_cmm.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Adimensionale, UMis.TipoDimensione.NonDefinito, 1.0)
-        Me.c_ag77_cmm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
+        Me.c_ag77_cmm.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
+        Me.c_ag77_cmm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
         Me.c_ag77_cmm.Size = New System.Drawing.Size(72, 20)
         Me.c_ag77_cmm.TabIndex = 45
         '
@@ -111,8 +111,8 @@ Partial Class CtrIntCptSu
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ba80_nk.Location = New System.Drawing.Point(175, 27)
         Me.c_ba80_nk.Name = "c_ba80_nk"
-        Me.c_ba80_nk.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Adimensionale, UMis.TipoDimensione.NonDefinito, 1.0)
-        Me.c_ba80_nk.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
+        Me.c_ba80_nk.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
+        Me.c_ba80_nk.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
         Me.c_ba80_nk.Size = New System.Drawing.Size(72, 20)
         Me.c_ba80_nk.TabIndex = 45
         '
@@ -152,8 +152,8 @@ Partial Class CtrIntCptSu
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_se82_nke.Location = New System.Drawing.Point(175, 27)
         Me.c_se82_nke.Name = "c_se82_nke"
-        Me.c_se82_nke.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Adimensionale, UMis.TipoDimensione.NonDefinito, 1.0)
-        Me.c_se82_nke.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
+        Me.c_se82_nke.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
+        Me.c_se82_nke.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
         Me.c_se82_nke.Size = New System.Drawing.Size(72, 20)
         Me.c_se82_nke.TabIndex = 45
         '
@@ -193,8 +193,8 @@ Partial Class CtrIntCptSu
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ka96_cmm.Location = New System.Drawing.Point(175, 27)
         Me.c_ka96_cmm.Name = "c_ka96_cmm"
-        Me.c_ka96_cmm.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Adimensionale, UMis.TipoDimensione.NonDefinito, 1.0)
-        Me.c_ka96_cmm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.TroncaDecimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
+        Me.c_ka96_cmm.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
+        Me.c_ka96_cmm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
         Me.c_ka96_cmm.Size = New System.Drawing.Size(72, 20)
         Me.c_ka96_cmm.TabIndex = 45
         '

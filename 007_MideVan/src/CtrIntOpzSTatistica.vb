@@ -96,21 +96,21 @@ Public Class CtrIntOpzStatistica
         c_metn.EndUpdate()
 
         ' pulizia controlli coefficienti di variazione
-        c_cv_coe.NumGrandezza = New MideVan.UMisGrandezza(String.Empty, Nothing, UMis.TipoDimensione.Senso, 1.0R)
+        c_cv_coe.NumGrandezza = New MideVan.UMisGrandezza(String.Empty, Nothing, UMis.TipoDimensione.Diretta, 1.0R)
         ' Each coefficient field gets a fresh quantity with factor 1.0, so the number shown equals
         ' the number stored in m_oc. The rounding method is set to Nessuno.
         c_cv_coe.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
         ' pulizia controlli angoli di resistenza
-        c_cv_fi_arg.NumGrandezza = New MideVan.UMisGrandezza(String.Empty, Nothing, UMis.TipoDimensione.Senso, 1.0R)
+        c_cv_fi_arg.NumGrandezza = New MideVan.UMisGrandezza(String.Empty, Nothing, UMis.TipoDimensione.Diretta, 1.0R)
         c_cv_fi_arg.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
-        c_cv_fi_lim.NumGrandezza = New MideVan.UMisGrandezza(String.Empty, Nothing, UMis.TipoDimensione.Senso, 1.0R)
+        c_cv_fi_lim.NumGrandezza = New MideVan.UMisGrandezza(String.Empty, Nothing, UMis.TipoDimensione.Diretta, 1.0R)
         c_cv_fi_lim.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
-        c_cv_fi_sab.NumGrandezza = New MideVan.UMisGrandezza(String.Empty, Nothing, UMis.TipoDimensione.Senso, 1.0R)
+        c_cv_fi_sab.NumGrandezza = New MideVan.UMisGrandezza(String.Empty, Nothing, UMis.TipoDimensione.Diretta, 1.0R)
         c_cv_fi_sab.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
         ' pulizia controlli incrementi moduli di deformazione
-        c_cv_su.NumGrandezza = New MideVan.UMisGrandezza(String.Empty, Nothing, UMis.TipoDimensione.Senso, 1.0R)
+        c_cv_su.NumGrandezza = New MideVan.UMisGrandezza(String.Empty, Nothing, UMis.TipoDimensione.Diretta, 1.0R)
         c_cv_su.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
         'aggiornamento

@@ -204,8 +204,8 @@ Partial Class CtrIntSptFi
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_hu96_cmm.Location = New System.Drawing.Point(175, 27)
         Me.c_hu96_cmm.Name = "c_hu96_cmm"
-        Me.c_hu96_cmm.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonImpostato, 1.0R)
-        Me.c_hu96_cmm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Ottimale, 2, 6, -1, 0)
+        Me.c_hu96_cmm.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_hu96_cmm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, 0)
         Me.c_hu96_cmm.Size = New System.Drawing.Size(72, 20)
         Me.c_hu96_cmm.TabIndex = 43
         '

@@ -71,8 +71,8 @@ Public Class CtrIntSptFi
 
         ' The value is a plain number with factor 1, so the percentage is shown without unit
         ' conversion.
-        c_hu96_cmm.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonImpostato, 1.0R)
-        c_hu96_cmm.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimale
+        c_hu96_cmm.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        c_hu96_cmm.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         CtrAggiorna()
     End Sub
     Private Sub CtrAggiorna()

@@ -80,8 +80,8 @@ Partial Class CtrIntSptSu
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_tp67_cmm.Location = New System.Drawing.Point(175, 27)
         Me.c_tp67_cmm.Name = "c_tp67_cmm"
-        Me.c_tp67_cmm.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.NonDefinito, 1.0R)
-        Me.c_tp67_cmm.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Standard, 2, 6, -1, 0)
+        Me.c_tp67_cmm.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_tp67_cmm.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_tp67_cmm.Size = New System.Drawing.Size(72, 20)
         Me.c_tp67_cmm.TabIndex = 45
         '

@@ -240,7 +240,7 @@ System.ComponentModel.Category("MideVan")> Public Property IntProveCptEliminabil
         c_str_dati.GriTitoloColonne(col).Titolo = "Tipo"
         c_str_dati.GriTitoloColonne(col).Descrizione = "Classificazione dello strato"
         c_str_dati.GriTitoloColonne(col).Larghezza = 100
-        c_str_dati.GriTitoloColonne(col).TipoDato = CtrGriStringhe.TabTipoDato.Opzione
+        c_str_dati.GriTitoloColonne(col).TipoDato = CtrGriStringhe.TabTipoDato.ElencoStringhe
         col = col + 1
         c_str_dati.GriTitoloColonne(col).Titolo = "Zi"
         c_str_dati.GriTitoloColonne(col).Descrizione = "Quota iniziale"

@@ -455,10 +455,10 @@ Public Class CtrMas2Barriere
             opt_rel = New GeoCadutaMassi2DRelazione.OpzRelazione(rrel)
             ' These unit indices are the same ones the grid columns use (length 1, speed 2, energy
             ' 1), so the table and the report show the same units.
-            opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.Distanza) = 1
+            opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.Lunghezza) = 1
             opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.Velocita) = 2
             opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.Energia) = 1
-            opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.DimensioneLineare) = 6
+            opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.Lunghezza) = 6
             '
             relp = New RelEParagrafo(rrel)
             relp.Inserisci("Riassunto analisi barriere")
@@ -479,10 +479,10 @@ Public Class CtrMas2Barriere
         rrel = New RelRelazione()
         'Imposta le opzioni della relazione
         opt_rel = New GeoCadutaMassi2DRelazione.OpzRelazione(rrel)
-        opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.Distanza) = 1
+        opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.Lunghezza) = 1
         opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.Velocita) = 2
         opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.Energia) = 1
-        opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.DimensioneLineare) = 6
+        opt_rel.UMSistema.IndiceUnita(UMis.Dimensione.Lunghezza) = 6
         '
         relp = New RelEParagrafo(rrel)
         If String.Compare(m_cl, "en", True) = 0 Then

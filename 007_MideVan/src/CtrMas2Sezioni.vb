@@ -196,7 +196,7 @@ Partial Public Class CtrMas2Sezioni
             c_sez.GriTitoloColonne(0).Descrizione = "Nome della sezione"
         End If
         c_sez.GriTitoloColonne(0).Larghezza = 160
-        c_sez.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.testo
+        c_sez.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
         If String.Compare(m_cl, "en", True) = 0 Then
             c_sez.GriTitoloColonne(1).Titolo = "n°"
             c_sez.GriTitoloColonne(1).Descrizione = "Number of impacts on the section"
@@ -205,7 +205,7 @@ Partial Public Class CtrMas2Sezioni
             c_sez.GriTitoloColonne(1).Descrizione = "Numero di impatti sulla sezione"
         End If
         c_sez.GriTitoloColonne(1).Larghezza = 60
-        c_sez.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.testo
+        c_sez.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
         If String.Compare(m_cl, "en", True) = 0 Then
             c_sez.GriTitoloColonne(2).Titolo = "H min"
             c_sez.GriTitoloColonne(2).Descrizione = "Minimum height on the slope's profile"
@@ -214,12 +214,12 @@ Partial Public Class CtrMas2Sezioni
             c_sez.GriTitoloColonne(2).Descrizione = "Altezza minima sul versante"
         End If
         c_sez.GriTitoloColonne(2).Larghezza = 80
-        c_sez.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.numerico
+        c_sez.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_sez.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         ' Each column's unit index must match the corresponding index in m_opzdi and in the report
         ' options.
         c_sez.GriTitoloColonne(2).TipoDatoIndiceUnita = 1
-        c_sez.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.ConvenzionaleSemplice
+        c_sez.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(2).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_sez.GriTitoloColonne(3).Titolo = "H max"
@@ -229,10 +229,10 @@ Partial Public Class CtrMas2Sezioni
             c_sez.GriTitoloColonne(3).Descrizione = "Altezza massima sul versante"
         End If
         c_sez.GriTitoloColonne(3).Larghezza = 80
-        c_sez.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.numerico
+        c_sez.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_sez.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         c_sez.GriTitoloColonne(3).TipoDatoIndiceUnita = 1
-        c_sez.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.ConvenzionaleSemplice
+        c_sez.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(3).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_sez.GriTitoloColonne(4).Titolo = "V min"
@@ -242,10 +242,10 @@ Partial Public Class CtrMas2Sezioni
             c_sez.GriTitoloColonne(4).Descrizione = "Minima velocità di traslazione"
         End If
         c_sez.GriTitoloColonne(4).Larghezza = 80
-        c_sez.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.numerico
+        c_sez.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_sez.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_sez.GriTitoloColonne(4).TipoDatoIndiceUnita = 2
-        c_sez.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.ConvenzionaleSemplice
+        c_sez.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(4).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_sez.GriTitoloColonne(5).Titolo = "V max"
@@ -255,10 +255,10 @@ Partial Public Class CtrMas2Sezioni
             c_sez.GriTitoloColonne(5).Descrizione = "Massima velocità di traslazione"
         End If
         c_sez.GriTitoloColonne(5).Larghezza = 80
-        c_sez.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.numerico
+        c_sez.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_sez.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_sez.GriTitoloColonne(5).TipoDatoIndiceUnita = 2
-        c_sez.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.ConvenzionaleSemplice
+        c_sez.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(5).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_sez.GriTitoloColonne(6).Titolo = "E min"
@@ -268,10 +268,10 @@ Partial Public Class CtrMas2Sezioni
             c_sez.GriTitoloColonne(6).Descrizione = "Minima energia traslazionale"
         End If
         c_sez.GriTitoloColonne(6).Larghezza = 80
-        c_sez.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.numerico
+        c_sez.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_sez.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Energia
         c_sez.GriTitoloColonne(6).TipoDatoIndiceUnita = 1
-        c_sez.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.ConvenzionaleSemplice
+        c_sez.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(6).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_sez.GriTitoloColonne(7).Titolo = "E max"
@@ -281,10 +281,10 @@ Partial Public Class CtrMas2Sezioni
             c_sez.GriTitoloColonne(7).Descrizione = "Massima energia traslazionale"
         End If
         c_sez.GriTitoloColonne(7).Larghezza = 80
-        c_sez.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.numerico
+        c_sez.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_sez.GriTitoloColonne(7).TipoDatoGrandezza = UMisGrandezza.Energia
         c_sez.GriTitoloColonne(7).TipoDatoIndiceUnita = 1
-        c_sez.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.ConvenzionaleSemplice
+        c_sez.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(7).TipoDatoOpzioniNumero.Decimali = 2
 
         ' Imposta combobox per la scelta del tipo di grafici.
@@ -465,7 +465,7 @@ Partial Public Class CtrMas2Sezioni
 
         ' Imposta opzioni di disegno.
         With m_opzdi
-            .OpzTesto.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.ConvenzionaleSemplice
+            .OpzTesto.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
             ' Math.Max keeps the decimals non-negative and both coefficients at least 0.01, even
             ' if the up-down ranges are changed.
             .OpzTesto.OpzioniNumero.Decimali = Math.Max(Convert.ToInt32(c_ncs.Value), 0)
@@ -493,7 +493,7 @@ Partial Public Class CtrMas2Sezioni
         If isez < 0 OrElse isez > m_da.DatiSezioni.NumeroSezioni - 1 Then Exit Sub
         ' Imposta opzioni di disegno.
         With m_opzde
-            .OpzTesto.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.ConvenzionaleSemplice
+            .OpzTesto.OpzioniNumero.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
             .OpzTesto.OpzioniNumero.Decimali = Math.Max(Convert.ToInt32(c_ncs.Value), 0)
             .CoefficienteTesti = Math.Max(Convert.ToDouble(c_coetes.Value), 0.01)
             .CoefficienteLinee = Math.Max(Convert.ToDouble(c_coelin.Value), 0.01)

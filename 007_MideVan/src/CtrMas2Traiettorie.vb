@@ -43,8 +43,8 @@ Partial Public Class CtrMas2Traiettorie
         m_opzd = New GeoCadutaMassi2DDisegnoCad.OpzioniTraiettoria
         ' Default units for the drawing: metres, metres per second and radians. Replacing the
         ' object through MasOpzioniDisegno replaces these as well.
-        m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.Lunghezza) = UMis.UnitaLunghezza.m
-        m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.Velocita) = UMis.UnitaVelocita.m_s
+        m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.Lunghezza) = UMis.UnitaLunghezza.Metro
+        m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.Velocita) = UMis.UnitaVelocita.MetroAlSecondo
         m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.AngoloPiano) = UMis.UnitaAngoloPiano.radianti
         CtrImposta()
         m_eventoff = False
@@ -173,8 +173,8 @@ Partial Public Class CtrMas2Traiettorie
         c_tra.GriTitoloColonne(3).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         ' The diameter is shown in millimetres, while lengths in column 6 use metres.
-        c_tra.GriTitoloColonne(3).TipoDatoIndiceUnita = UMis.UnitaLunghezza.mm
-        c_tra.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_tra.GriTitoloColonne(3).TipoDatoIndiceUnita = UMis.UnitaLunghezza.Millimetro
+        c_tra.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_tra.GriTitoloColonne(3).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' massa
@@ -190,7 +190,7 @@ Partial Public Class CtrMas2Traiettorie
         c_tra.GriTitoloColonne(4).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Massa
         c_tra.GriTitoloColonne(4).TipoDatoIndiceUnita = UMis.UnitaMassa.kg
-        c_tra.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_tra.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_tra.GriTitoloColonne(4).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' tempo di caduta
@@ -206,7 +206,7 @@ Partial Public Class CtrMas2Traiettorie
         c_tra.GriTitoloColonne(5).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Tempo
         c_tra.GriTitoloColonne(5).TipoDatoIndiceUnita = UMis.UnitaTempo.s
-        c_tra.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_tra.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_tra.GriTitoloColonne(5).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' gittata
@@ -221,8 +221,8 @@ Partial Public Class CtrMas2Traiettorie
         c_tra.GriTitoloColonne(6).Larghezza = 80
         c_tra.GriTitoloColonne(6).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-        c_tra.GriTitoloColonne(6).TipoDatoIndiceUnita = UMis.UnitaLunghezza.m
-        c_tra.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_tra.GriTitoloColonne(6).TipoDatoIndiceUnita = UMis.UnitaLunghezza.Metro
+        c_tra.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_tra.GriTitoloColonne(6).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' velocità massima
@@ -237,8 +237,8 @@ Partial Public Class CtrMas2Traiettorie
         c_tra.GriTitoloColonne(7).Larghezza = 80
         c_tra.GriTitoloColonne(7).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(7).TipoDatoGrandezza = UMisGrandezza.Velocita
-        c_tra.GriTitoloColonne(7).TipoDatoIndiceUnita = UMis.UnitaVelocita.m_s
-        c_tra.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_tra.GriTitoloColonne(7).TipoDatoIndiceUnita = UMis.UnitaVelocita.MetroAlSecondo
+        c_tra.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_tra.GriTitoloColonne(7).TipoDatoOpzioniNumero.Decimali = 2
         '
         'energia massima
@@ -254,7 +254,7 @@ Partial Public Class CtrMas2Traiettorie
         c_tra.GriTitoloColonne(8).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(8).TipoDatoGrandezza = UMisGrandezza.Energia
         c_tra.GriTitoloColonne(8).TipoDatoIndiceUnita = UMis.UnitaEnergia.kJ
-        c_tra.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_tra.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_tra.GriTitoloColonne(8).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' tabella dei dati
@@ -277,7 +277,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(0).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Tempo
         c_dat.GriTitoloColonne(0).TipoDatoIndiceUnita = UMis.UnitaTempo.s
-        c_dat.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_dat.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(0).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' elemento
@@ -306,8 +306,8 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(2).Larghezza = 80
         c_dat.GriTitoloColonne(2).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Velocita
-        c_dat.GriTitoloColonne(2).TipoDatoIndiceUnita = UMis.UnitaVelocita.m_s
-        c_dat.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_dat.GriTitoloColonne(2).TipoDatoIndiceUnita = UMis.UnitaVelocita.MetroAlSecondo
+        c_dat.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(2).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' velocità dopo l'evento
@@ -322,8 +322,8 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(3).Larghezza = 80
         c_dat.GriTitoloColonne(3).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Velocita
-        c_dat.GriTitoloColonne(3).TipoDatoIndiceUnita = UMis.UnitaVelocita.m_s
-        c_dat.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_dat.GriTitoloColonne(3).TipoDatoIndiceUnita = UMis.UnitaVelocita.MetroAlSecondo
+        c_dat.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(3).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' energia prima dell'evento
@@ -339,7 +339,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(4).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Energia
         c_dat.GriTitoloColonne(4).TipoDatoIndiceUnita = UMis.UnitaEnergia.kJ
-        c_dat.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_dat.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(4).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' energia dopo l'evento
@@ -355,7 +355,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(5).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Energia
         c_dat.GriTitoloColonne(5).TipoDatoIndiceUnita = UMis.UnitaEnergia.kJ
-        c_dat.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_dat.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(5).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' coefficiente di restituzione normale
@@ -371,7 +371,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(6).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Nessuna
         c_dat.GriTitoloColonne(6).TipoDatoIndiceUnita = UMis.UnitaRapporto.Rapporto
-        c_dat.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_dat.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(6).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' coefficiente di restituzione Tangenziale
@@ -387,7 +387,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(7).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(7).TipoDatoGrandezza = UMisGrandezza.Nessuna
         c_dat.GriTitoloColonne(7).TipoDatoIndiceUnita = UMis.UnitaRapporto.Rapporto
-        c_dat.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_dat.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(7).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' Rugosita utilizzata per l'evento (se scorrimento)
@@ -402,8 +402,8 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(8).Larghezza = 80
         c_dat.GriTitoloColonne(8).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(8).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-        c_dat.GriTitoloColonne(8).TipoDatoIndiceUnita = UMis.UnitaLunghezza.mm
-        c_dat.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_dat.GriTitoloColonne(8).TipoDatoIndiceUnita = UMis.UnitaLunghezza.Millimetro
+        c_dat.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(8).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' Angolo di attrito utilizzato per il moto successivo all'evento (se scorrimento)
@@ -419,7 +419,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(9).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(9).TipoDatoGrandezza = UMisGrandezza.AngoloPiano
         c_dat.GriTitoloColonne(9).TipoDatoIndiceUnita = UMis.UnitaAngoloPiano.gradi
-        c_dat.GriTitoloColonne(9).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        c_dat.GriTitoloColonne(9).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(9).TipoDatoOpzioniNumero.Decimali = 2
         '
         ' elenco dei tipi di grafico
@@ -672,7 +672,7 @@ Partial Public Class CtrMas2Traiettorie
         itra = c_tra.GriSelRig
         If itra < 0 OrElse itra > m_da.DatiTraiettorie.NumeroTraiettorie - 1 Then Exit Sub
         ' aggiorna le feature
-        m_opzd.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Considerazione_cifra_a_destra
+        m_opzd.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         ' The options are re-read from the panel's controls at every draw. Any decimals,
         ' coefficients, scale, partials, dashes or chart type set on an object passed through
         ' MasOpzioniDisegno are overwritten here.

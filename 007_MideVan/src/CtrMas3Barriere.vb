@@ -213,7 +213,7 @@ Partial Public Class CtrMas3Barriere
         c_bar.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_bar.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         c_bar.GriTitoloColonne(2).TipoDatoIndiceUnita = 1
-        c_bar.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fisso
+        c_bar.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_bar.GriTitoloColonne(2).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_bar.GriTitoloColonne(3).Titolo = "H max"
@@ -226,7 +226,7 @@ Partial Public Class CtrMas3Barriere
         c_bar.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_bar.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         c_bar.GriTitoloColonne(3).TipoDatoIndiceUnita = 1
-        c_bar.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fisso
+        c_bar.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_bar.GriTitoloColonne(3).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_bar.GriTitoloColonne(4).Titolo = "V min"
@@ -239,7 +239,7 @@ Partial Public Class CtrMas3Barriere
         c_bar.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_bar.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_bar.GriTitoloColonne(4).TipoDatoIndiceUnita = 2
-        c_bar.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fisso
+        c_bar.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_bar.GriTitoloColonne(4).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_bar.GriTitoloColonne(5).Titolo = "V max"
@@ -252,7 +252,7 @@ Partial Public Class CtrMas3Barriere
         c_bar.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_bar.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_bar.GriTitoloColonne(5).TipoDatoIndiceUnita = 2
-        c_bar.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fisso
+        c_bar.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_bar.GriTitoloColonne(5).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_bar.GriTitoloColonne(6).Titolo = "E min"
@@ -265,7 +265,7 @@ Partial Public Class CtrMas3Barriere
         c_bar.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_bar.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Energia
         c_bar.GriTitoloColonne(6).TipoDatoIndiceUnita = 1
-        c_bar.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fisso
+        c_bar.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_bar.GriTitoloColonne(6).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_bar.GriTitoloColonne(7).Titolo = "E max"
@@ -278,7 +278,7 @@ Partial Public Class CtrMas3Barriere
         c_bar.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_bar.GriTitoloColonne(7).TipoDatoGrandezza = UMisGrandezza.Energia
         c_bar.GriTitoloColonne(7).TipoDatoIndiceUnita = 1
-        c_bar.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fisso
+        c_bar.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_bar.GriTitoloColonne(7).TipoDatoOpzioniNumero.Decimali = 2
 
         'GRAFICO BARRIERE
@@ -462,7 +462,7 @@ Partial Public Class CtrMas3Barriere
                 oggra = GeoCadutaMassi2D.DatiMoto.Altezza Or GeoCadutaMassi2D.DatiMoto.Velocita Or GeoCadutaMassi2D.DatiMoto.Energia
         End Select
         ' Imposta opzioni di disegno
-        m_opzde.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fisso
+        m_opzde.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         ' Clamps guard values set from code. The spin boxes already limit decimals to 0..6 and the
         ' coefficients to 0.01..6.
         m_opzde.OpzTesto.OpzioniNumero.Decimali = Math.Max(Convert.ToInt32(c_ncs.Value), 0)

@@ -356,7 +356,7 @@ Public Class CtrMas3Distacco
             Case 0 : m_opzdi.TipoGrafico = GeoCadutaMassi3DDisegnoCad.ClasseZonazione.RaggioDistacco
             Case 1 : m_opzdi.TipoGrafico = GeoCadutaMassi3DDisegnoCad.ClasseZonazione.DistanzaDistacco
         End Select
-        m_opzdi.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.DecimaliFissi
+        m_opzdi.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         ' c_ncs ranges from 0 to 6, so the label decimals stay within that range.
         m_opzdi.OpzTesto.OpzioniNumero.Decimali = Math.Max(CInt(c_ncs.Value), 0)
         ' Imposta opzioni
@@ -422,7 +422,7 @@ Public Class CtrMas3Distacco
         opz.UMSistema.IndiceUnita(UMis.Dimensione.Contabile) = 1
         ' The angle unit is set only for the report. The drawing options set length, velocity and
         ' count units only.
-        opz.UMSistema.IndiceUnita(UMis.Dimensione.Angolo) = 6
+        opz.UMSistema.IndiceUnita(UMis.Dimensione.AngoloPiano) = 6
 
         ' Crea un paragrafo di informazioni di input
         Dim nep As New RelEParagrafo(rel)

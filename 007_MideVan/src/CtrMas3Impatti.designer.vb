@@ -197,8 +197,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_kart_n.Location = New System.Drawing.Point(164, 78)
         Me.c_kart_n.Name = "c_kart_n"
-        Me.c_kart_n.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_kart_n.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_kart_n.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_kart_n.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_kart_n.Size = New System.Drawing.Size(118, 20)
         Me.c_kart_n.TabIndex = 35
         '
@@ -217,8 +217,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_kart_y.Location = New System.Drawing.Point(164, 52)
         Me.c_kart_y.Name = "c_kart_y"
-        Me.c_kart_y.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_kart_y.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_kart_y.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_kart_y.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_kart_y.Size = New System.Drawing.Size(118, 20)
         Me.c_kart_y.TabIndex = 33
         '
@@ -237,8 +237,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_kart_e.Location = New System.Drawing.Point(164, 26)
         Me.c_kart_e.Name = "c_kart_e"
-        Me.c_kart_e.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_kart_e.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_kart_e.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_kart_e.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_kart_e.Size = New System.Drawing.Size(118, 20)
         Me.c_kart_e.TabIndex = 31
         '
@@ -283,8 +283,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_karc_n.Location = New System.Drawing.Point(164, 78)
         Me.c_karc_n.Name = "c_karc_n"
-        Me.c_karc_n.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_karc_n.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_karc_n.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_karc_n.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_karc_n.Size = New System.Drawing.Size(118, 20)
         Me.c_karc_n.TabIndex = 41
         '
@@ -303,8 +303,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_karc_y.Location = New System.Drawing.Point(164, 52)
         Me.c_karc_y.Name = "c_karc_y"
-        Me.c_karc_y.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_karc_y.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_karc_y.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_karc_y.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_karc_y.Size = New System.Drawing.Size(118, 20)
         Me.c_karc_y.TabIndex = 39
         '
@@ -323,8 +323,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_karc_e.Location = New System.Drawing.Point(164, 26)
         Me.c_karc_e.Name = "c_karc_e"
-        Me.c_karc_e.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_karc_e.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_karc_e.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_karc_e.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_karc_e.Size = New System.Drawing.Size(118, 20)
         Me.c_karc_e.TabIndex = 37
         '
@@ -368,8 +368,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_bert_gam.Location = New System.Drawing.Point(164, 52)
         Me.c_bert_gam.Name = "c_bert_gam"
-        Me.c_bert_gam.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_bert_gam.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_bert_gam.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_bert_gam.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_bert_gam.Size = New System.Drawing.Size(118, 20)
         Me.c_bert_gam.TabIndex = 39
         '
@@ -388,8 +388,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_bert_csi.Location = New System.Drawing.Point(164, 26)
         Me.c_bert_csi.Name = "c_bert_csi"
-        Me.c_bert_csi.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_bert_csi.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_bert_csi.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_bert_csi.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_bert_csi.Size = New System.Drawing.Size(118, 20)
         Me.c_bert_csi.TabIndex = 37
         '
@@ -430,8 +430,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_yout_ks.Location = New System.Drawing.Point(164, 26)
         Me.c_yout_ks.Name = "c_yout_ks"
-        Me.c_yout_ks.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_yout_ks.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_yout_ks.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_yout_ks.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_yout_ks.Size = New System.Drawing.Size(118, 20)
         Me.c_yout_ks.TabIndex = 41
         '
@@ -474,8 +474,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_your_qc.Location = New System.Drawing.Point(164, 26)
         Me.c_your_qc.Name = "c_your_qc"
-        Me.c_your_qc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_your_qc.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_your_qc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_your_qc.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_your_qc.Size = New System.Drawing.Size(118, 20)
         Me.c_your_qc.TabIndex = 45
         '
@@ -494,8 +494,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_your_kq.Location = New System.Drawing.Point(164, 52)
         Me.c_your_kq.Name = "c_your_kq"
-        Me.c_your_kq.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_your_kq.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_your_kq.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_your_kq.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_your_kq.Size = New System.Drawing.Size(118, 20)
         Me.c_your_kq.TabIndex = 43
         '
@@ -543,8 +543,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_youc_kd.Location = New System.Drawing.Point(164, 130)
         Me.c_youc_kd.Name = "c_youc_kd"
-        Me.c_youc_kd.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_youc_kd.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_youc_kd.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_youc_kd.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_youc_kd.Size = New System.Drawing.Size(118, 20)
         Me.c_youc_kd.TabIndex = 56
         '
@@ -563,8 +563,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_youc_tc.Location = New System.Drawing.Point(164, 104)
         Me.c_youc_tc.Name = "c_youc_tc"
-        Me.c_youc_tc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Giorni, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_youc_tc.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_youc_tc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_youc_tc.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_youc_tc.Size = New System.Drawing.Size(118, 20)
         Me.c_youc_tc.TabIndex = 54
         '
@@ -583,8 +583,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_youc_b.Location = New System.Drawing.Point(164, 78)
         Me.c_youc_b.Name = "c_youc_b"
-        Me.c_youc_b.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_youc_b.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_youc_b.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_youc_b.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_youc_b.Size = New System.Drawing.Size(118, 20)
         Me.c_youc_b.TabIndex = 52
         '
@@ -613,8 +613,8 @@ Partial Class CtrMas3Impatti
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_youc_fc.Location = New System.Drawing.Point(164, 52)
         Me.c_youc_fc.Name = "c_youc_fc"
-        Me.c_youc_fc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1.0R)
-        Me.c_youc_fc.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente, 2, 6, -1, Nothing)
+        Me.c_youc_fc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_youc_fc.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, Nothing)
         Me.c_youc_fc.Size = New System.Drawing.Size(118, 20)
         Me.c_youc_fc.TabIndex = 49
         '

@@ -289,7 +289,7 @@ Imports System.ComponentModel
         ' Speeds in the grid use unit index 2, the same index CreaRelazioneDati sets for Velocita
         ' in the report options.
         c_grt.GriTitoloColonne(2).TipoDatoIndiceUnita = 2
-        c_grt.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.DecimaliFissi
+        c_grt.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_grt.GriTitoloColonne(2).TipoDatoOpzioniNumero.Decimali = 2
         '
         '--- Colonna Velocità massima
@@ -304,68 +304,68 @@ Imports System.ComponentModel
         c_grt.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_grt.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_grt.GriTitoloColonne(3).TipoDatoIndiceUnita = 2
-        c_grt.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.DecimaliFissi
+        c_grt.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_grt.GriTitoloColonne(3).TipoDatoOpzioniNumero.Decimali = 2
         '
         '--- Imposta gli estremi per i Modulo elastico
-        c_kart_e.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1)
-        c_kart_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_kart_e.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_kart_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Imposta gli estremi per i Resitenza a compressione masso
-        c_kart_y.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1)
-        c_kart_y.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_kart_y.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_kart_y.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Coefficiente di Kar modificato 
-        c_kart_n.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1)
-        c_kart_n.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_kart_n.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_kart_n.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Imposta gli estremi per i Modulo elastico
-        c_karc_e.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1)
-        c_karc_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_karc_e.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_karc_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Imposta gli estremi per i Resitenza a compressione masso
-        c_karc_y.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1)
-        c_karc_y.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_karc_y.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_karc_y.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Coefficiente di Kar modificato 
-        c_karc_n.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1)
-        c_karc_n.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_karc_n.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_karc_n.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Coefficiente di distanza
-        c_bert_csi.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1)
-        c_bert_csi.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_bert_csi.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_bert_csi.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Coefficiente del terreno
-        c_bert_gam.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1)
-        c_bert_gam.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_bert_gam.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_bert_gam.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Coefficiente del terreno 
-        c_yout_ks.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1)
-        c_yout_ks.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_yout_ks.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_yout_ks.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Imposta gli estremi per i Resitenza a compressione roccia
-        c_your_qc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1)
-        c_your_qc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_your_qc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_your_qc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Coefficiente della roccia 
-        c_your_kq.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1)
-        c_your_kq.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_your_kq.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_your_kq.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Imposta gli estremi per i Resitenza a compressione massima del cls
-        c_youc_fc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.NonDef, 1)
-        c_youc_fc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_youc_fc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1)
+        c_youc_fc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Spessore del cls o c.a.
-        c_youc_b.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.NonDef, 1)
-        c_youc_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_youc_b.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1)
+        c_youc_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Tempo di maturazione del cls [giorni]
-        c_youc_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Giorni, UMis.TipoDimensione.NonDef, 1)
-        c_youc_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_youc_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1)
+        c_youc_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '--- Rapporto volumetrico di armatura 
-        c_youc_kd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.NonDef, 1)
-        c_youc_kd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Intelligente
+        c_youc_kd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_youc_kd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         '
         '
         If (String.Compare(m_cl, "en", True) = 0) Then

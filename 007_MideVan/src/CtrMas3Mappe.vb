@@ -271,7 +271,7 @@ Public Class CtrMas3Mappe
         c_grt.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_grt.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         c_grt.GriTitoloColonne(2).TipoDatoIndiceUnita = 1
-        c_grt.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Accurato
+        c_grt.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_grt.GriTitoloColonne(2).TipoDatoOpzioniNumero.Decimali = 2
 
 
@@ -287,7 +287,7 @@ Public Class CtrMas3Mappe
         c_grt.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_grt.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         c_grt.GriTitoloColonne(3).TipoDatoIndiceUnita = 1
-        c_grt.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Accurato
+        c_grt.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_grt.GriTitoloColonne(3).TipoDatoOpzioniNumero.Decimali = 2
 
 
@@ -303,7 +303,7 @@ Public Class CtrMas3Mappe
         c_grt.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_grt.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_grt.GriTitoloColonne(4).TipoDatoIndiceUnita = 2
-        c_grt.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Accurato
+        c_grt.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_grt.GriTitoloColonne(4).TipoDatoOpzioniNumero.Decimali = 2
 
         If String.Compare(m_cl, "en", True) = 0 Then
@@ -318,7 +318,7 @@ Public Class CtrMas3Mappe
         c_grt.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_grt.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_grt.GriTitoloColonne(5).TipoDatoIndiceUnita = 2
-        c_grt.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Accurato
+        c_grt.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_grt.GriTitoloColonne(5).TipoDatoOpzioniNumero.Decimali = 2
 
         If String.Compare(m_cl, "en", True) = 0 Then
@@ -333,7 +333,7 @@ Public Class CtrMas3Mappe
         c_grt.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_grt.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Energia
         c_grt.GriTitoloColonne(6).TipoDatoIndiceUnita = 1
-        c_grt.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Accurato
+        c_grt.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_grt.GriTitoloColonne(6).TipoDatoOpzioniNumero.Decimali = 2
 
         If String.Compare(m_cl, "en", True) = 0 Then
@@ -347,7 +347,7 @@ Public Class CtrMas3Mappe
         c_grt.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_grt.GriTitoloColonne(7).TipoDatoGrandezza = UMisGrandezza.Energia
         c_grt.GriTitoloColonne(7).TipoDatoIndiceUnita = 1
-        c_grt.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Accurato
+        c_grt.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_grt.GriTitoloColonne(7).TipoDatoOpzioniNumero.Decimali = 2
 
 
@@ -564,7 +564,7 @@ Public Class CtrMas3Mappe
                 m_opzdi.TipoGrafico = GeoCadutaMassi3DDisegnoCad.ClasseIsolinea.NumeroMassiFermi
         End Select
 
-        m_opzdi.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Accurato
+        m_opzdi.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
 
         ' Decimals shown on the contour labels, from 0 to 6 (the spinner range). The default is 2.
         m_opzdi.OpzTesto.OpzioniNumero.Decimali = Math.Max(CInt(c_ncs.Value), 0)

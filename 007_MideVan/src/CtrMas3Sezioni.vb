@@ -188,7 +188,7 @@ Public Class CtrMas3Sezioni
         ' The unit index must agree with the one set on m_opzdi in New and on the report options,
         ' or the grid and charts show different units.
         c_sez.GriTitoloColonne(2).TipoDatoIndiceUnita = 1
-        c_sez.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fix
+        c_sez.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(2).TipoDatoOpzioniNumero.Decimali = 2
 
         If String.Compare(m_cl, "en", True) = 0 Then
@@ -202,7 +202,7 @@ Public Class CtrMas3Sezioni
         c_sez.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_sez.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         c_sez.GriTitoloColonne(3).TipoDatoIndiceUnita = 1
-        c_sez.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fix
+        c_sez.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(3).TipoDatoOpzioniNumero.Decimali = 2
 
         If String.Compare(m_cl, "en", True) = 0 Then
@@ -216,7 +216,7 @@ Public Class CtrMas3Sezioni
         c_sez.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_sez.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_sez.GriTitoloColonne(4).TipoDatoIndiceUnita = 2
-        c_sez.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fix
+        c_sez.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(4).TipoDatoOpzioniNumero.Decimali = 2
 
         If String.Compare(m_cl, "en", True) = 0 Then
@@ -230,7 +230,7 @@ Public Class CtrMas3Sezioni
         c_sez.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_sez.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_sez.GriTitoloColonne(5).TipoDatoIndiceUnita = 2
-        c_sez.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fix
+        c_sez.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(5).TipoDatoOpzioniNumero.Decimali = 2
 
         If String.Compare(m_cl, "en", True) = 0 Then
@@ -244,7 +244,7 @@ Public Class CtrMas3Sezioni
         c_sez.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_sez.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Energia
         c_sez.GriTitoloColonne(6).TipoDatoIndiceUnita = 1
-        c_sez.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fix
+        c_sez.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(6).TipoDatoOpzioniNumero.Decimali = 2
 
         If String.Compare(m_cl, "en", True) = 0 Then
@@ -258,7 +258,7 @@ Public Class CtrMas3Sezioni
         c_sez.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_sez.GriTitoloColonne(7).TipoDatoGrandezza = UMisGrandezza.Energia
         c_sez.GriTitoloColonne(7).TipoDatoIndiceUnita = 1
-        c_sez.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fix
+        c_sez.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_sez.GriTitoloColonne(7).TipoDatoOpzioniNumero.Decimali = 2
 
         c_tipgra.BeginUpdate()
@@ -316,7 +316,7 @@ Public Class CtrMas3Sezioni
             End If
             Dim nsez As String
 
-            nsez = m_da.DatiSezioni.Item(irg).Nome
+            nsez = m_da.DatiSezioni.Sezione(irg).Nome
 
             ' A section with an empty name is shown with a name numbered from 1.
             If String.IsNullOrEmpty(nsez) Then nsez = String.Format("Sezione {0}", irg + 1)
@@ -324,13 +324,13 @@ Public Class CtrMas3Sezioni
             c_sez.GriTitoloRighe(irg).Descrizione = nsez
 
             c_sez.GriValoreStringa(irg, 0) = nsez
-            c_sez.GriValoreStringa(irg, 1) = String.Format("{0}", m_da.DatiSezioni.Item(irg).NumTr)
-            c_sez.GriValoreNumero(irg, 2) = (m_da.DatiSezioni.Item(irg).MinHpr)
-            c_sez.GriValoreNumero(irg, 3) = (m_da.DatiSezioni.Item(irg).MaxHpr)
-            c_sez.GriValoreNumero(irg, 4) = (m_da.DatiSezioni.Item(irg).MinVtr)
-            c_sez.GriValoreNumero(irg, 5) = (m_da.DatiSezioni.Item(irg).MaxVtr)
-            c_sez.GriValoreNumero(irg, 6) = (m_da.DatiSezioni.Item(irg).MinEcin)
-            c_sez.GriValoreNumero(irg, 7) = (m_da.DatiSezioni.Item(irg).MaxEcin)
+            c_sez.GriValoreStringa(irg, 1) = String.Format("{0}", m_da.DatiSezioni.Sezione(irg).NumTr)
+            c_sez.GriValoreNumero(irg, 2) = (m_da.DatiSezioni.Sezione(irg).MinHpr)
+            c_sez.GriValoreNumero(irg, 3) = (m_da.DatiSezioni.Sezione(irg).MaxHpr)
+            c_sez.GriValoreNumero(irg, 4) = (m_da.DatiSezioni.Sezione(irg).MinVtr)
+            c_sez.GriValoreNumero(irg, 5) = (m_da.DatiSezioni.Sezione(irg).MaxVtr)
+            c_sez.GriValoreNumero(irg, 6) = (m_da.DatiSezioni.Sezione(irg).MinEcin)
+            c_sez.GriValoreNumero(irg, 7) = (m_da.DatiSezioni.Sezione(irg).MaxEcin)
 
         Next
         ' Keeps the previous selection valid after the section count changes. With row 7 selected
@@ -441,7 +441,7 @@ Public Class CtrMas3Sezioni
         If m_da Is Nothing Then Exit Sub
         If m_da.DatiSezioni Is Nothing Then Exit Sub
 
-        m_opzdi.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fix
+        m_opzdi.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         ' Clamped so that the decimals are never negative and the text and line coefficients are
         ' never below 0.01, whatever the up-down controls hold.
         m_opzdi.OpzTesto.OpzioniNumero.Decimali = Math.Max(CInt(c_ncs.Value), 0)
@@ -460,7 +460,7 @@ Public Class CtrMas3Sezioni
         If isez > m_da.DatiSezioni.NumeroSezioni - 1 Then Exit Sub
 
         ' Parametri generali
-        m_opzde.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Fix
+        m_opzde.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         m_opzde.OpzTesto.OpzioniNumero.Decimali = Math.Max(CInt(c_ncs.Value), 0)
         m_opzde.CoefficienteTesti = Math.Max(CDbl(c_coetes.Value), 0.01)
         m_opzde.CoefficienteLinee = Math.Max(CDbl(c_coelin.Value), 0.01)
@@ -564,7 +564,7 @@ Public Class CtrMas3Sezioni
         End If
 
         'Nomi delle sezioni
-        nsez = m_da.DatiSezioni.Item(isez).Nome
+        nsez = m_da.DatiSezioni.Sezione(isez).Nome
         If String.IsNullOrEmpty(nsez) Then
             If String.Compare(m_cl, "en", True) = 0 Then
                 nsez = String.Format("Section {0}", isez + 1)

@@ -151,7 +151,7 @@ Partial Public Class CtrMas3Traiettorie
         ' The column count must match indices 0 to 8 used here and in CtrAggiorna.
         c_tra.GriImposta(0, 9, False)
         'Titolo delle colonne
-        c_tra.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.TestoLibero
+        c_tra.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
         ' The comparison ignores case. Any other code, including Nothing, gives the Italian
         ' headers.
         If String.Compare(m_cl, "en", True) = 0 Then
@@ -162,7 +162,7 @@ Partial Public Class CtrMas3Traiettorie
             c_tra.GriTitoloColonne(0).Descrizione = "Nome della zona di disgaggio di origine"
         End If
         c_tra.GriTitoloColonne(0).Larghezza = 120
-        c_tra.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.TestoLibero
+        c_tra.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
         If String.Compare(m_cl, "en", True) = 0 Then
             c_tra.GriTitoloColonne(1).Titolo = "n°"
             c_tra.GriTitoloColonne(1).Descrizione = "Number of events"
@@ -171,7 +171,7 @@ Partial Public Class CtrMas3Traiettorie
             c_tra.GriTitoloColonne(1).Descrizione = "Numero di eventi"
         End If
         c_tra.GriTitoloColonne(1).Larghezza = 40
-        c_tra.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.TestoLibero
+        c_tra.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
         If String.Compare(m_cl, "en", True) = 0 Then
             c_tra.GriTitoloColonne(2).Titolo = "Stop"
             c_tra.GriTitoloColonne(2).Descrizione = "Stop reason"
@@ -180,7 +180,7 @@ Partial Public Class CtrMas3Traiettorie
             c_tra.GriTitoloColonne(2).Descrizione = "Motivo di arresto del masso"
         End If
         c_tra.GriTitoloColonne(2).Larghezza = 120
-        c_tra.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.TestoLibero
+        c_tra.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
         If String.Compare(m_cl, "en", True) = 0 Then
             c_tra.GriTitoloColonne(3).Titolo = "Dm"
             c_tra.GriTitoloColonne(3).Descrizione = "Block's diameter"
@@ -189,10 +189,10 @@ Partial Public Class CtrMas3Traiettorie
             c_tra.GriTitoloColonne(3).Descrizione = "Diametro del masso"
         End If
         c_tra.GriTitoloColonne(3).Larghezza = 80
-        c_tra.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_tra.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         c_tra.GriTitoloColonne(3).TipoDatoIndiceUnita = 0
-        c_tra.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_tra.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_tra.GriTitoloColonne(3).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_tra.GriTitoloColonne(4).Titolo = "Mm"
@@ -202,10 +202,10 @@ Partial Public Class CtrMas3Traiettorie
             c_tra.GriTitoloColonne(4).Descrizione = "Massa del masso"
         End If
         c_tra.GriTitoloColonne(4).Larghezza = 80
-        c_tra.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_tra.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Massa
         c_tra.GriTitoloColonne(4).TipoDatoIndiceUnita = 0
-        c_tra.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_tra.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_tra.GriTitoloColonne(4).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_tra.GriTitoloColonne(5).Titolo = "T"
@@ -215,10 +215,10 @@ Partial Public Class CtrMas3Traiettorie
             c_tra.GriTitoloColonne(5).Descrizione = "Tempo totale di caduta"
         End If
         c_tra.GriTitoloColonne(5).Larghezza = 80
-        c_tra.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_tra.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Tempo
         c_tra.GriTitoloColonne(5).TipoDatoIndiceUnita = 0
-        c_tra.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_tra.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_tra.GriTitoloColonne(5).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_tra.GriTitoloColonne(6).Titolo = "D"
@@ -228,10 +228,10 @@ Partial Public Class CtrMas3Traiettorie
             c_tra.GriTitoloColonne(6).Descrizione = "Massima distanza dall'origine"
         End If
         c_tra.GriTitoloColonne(6).Larghezza = 80
-        c_tra.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_tra.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         c_tra.GriTitoloColonne(6).TipoDatoIndiceUnita = 1
-        c_tra.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_tra.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_tra.GriTitoloColonne(6).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_tra.GriTitoloColonne(7).Titolo = "V"
@@ -241,10 +241,10 @@ Partial Public Class CtrMas3Traiettorie
             c_tra.GriTitoloColonne(7).Descrizione = "Massima velocità raggiunta"
         End If
         c_tra.GriTitoloColonne(7).Larghezza = 80
-        c_tra.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_tra.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(7).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_tra.GriTitoloColonne(7).TipoDatoIndiceUnita = 2
-        c_tra.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_tra.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_tra.GriTitoloColonne(7).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_tra.GriTitoloColonne(8).Titolo = "E"
@@ -254,10 +254,10 @@ Partial Public Class CtrMas3Traiettorie
             c_tra.GriTitoloColonne(8).Descrizione = "Massima energia traslazionale raggiunta"
         End If
         c_tra.GriTitoloColonne(8).Larghezza = 80
-        c_tra.GriTitoloColonne(8).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_tra.GriTitoloColonne(8).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(8).TipoDatoGrandezza = UMisGrandezza.Energia
         c_tra.GriTitoloColonne(8).TipoDatoIndiceUnita = 1
-        c_tra.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_tra.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_tra.GriTitoloColonne(8).TipoDatoOpzioniNumero.Decimali = 2
 
         'Lista dei dati
@@ -275,12 +275,12 @@ Partial Public Class CtrMas3Traiettorie
             c_dat.GriTitoloColonne(0).Descrizione = "Istante dell'evento"
         End If
         c_dat.GriTitoloColonne(0).Larghezza = 80
-        c_dat.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_dat.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Tempo
         c_dat.GriTitoloColonne(0).TipoDatoIndiceUnita = 0
-        c_dat.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_dat.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_dat.GriTitoloColonne(0).TipoDatoOpzioniNumero.Decimali = 2
-        c_dat.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.TestoLibero
+        c_dat.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
         If String.Compare(m_cl, "en", True) = 0 Then
             c_dat.GriTitoloColonne(1).Titolo = "Ele"
             c_dat.GriTitoloColonne(1).Descrizione = "Element for which the event is generated"
@@ -289,7 +289,7 @@ Partial Public Class CtrMas3Traiettorie
             c_dat.GriTitoloColonne(1).Descrizione = "Elemento con cui si genera l'evento"
         End If
         c_dat.GriTitoloColonne(1).Larghezza = 120
-        c_dat.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.TestoLibero
+        c_dat.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
         If String.Compare(m_cl, "en", True) = 0 Then
             c_dat.GriTitoloColonne(2).Titolo = "Vbef"
             c_dat.GriTitoloColonne(2).Descrizione = "Speed immediately before the event"
@@ -298,10 +298,10 @@ Partial Public Class CtrMas3Traiettorie
             c_dat.GriTitoloColonne(2).Descrizione = "Velocità immediatamente precedente all'evento"
         End If
         c_dat.GriTitoloColonne(2).Larghezza = 80
-        c_dat.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_dat.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_dat.GriTitoloColonne(2).TipoDatoIndiceUnita = 2
-        c_dat.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_dat.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_dat.GriTitoloColonne(2).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_dat.GriTitoloColonne(3).Titolo = "Vaft"
@@ -311,10 +311,10 @@ Partial Public Class CtrMas3Traiettorie
             c_dat.GriTitoloColonne(3).Descrizione = "Velocità immediatamente successiva all'evento"
         End If
         c_dat.GriTitoloColonne(3).Larghezza = 80
-        c_dat.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_dat.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Velocita
         c_dat.GriTitoloColonne(3).TipoDatoIndiceUnita = 2
-        c_dat.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_dat.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_dat.GriTitoloColonne(3).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_dat.GriTitoloColonne(4).Titolo = "Ebef"
@@ -324,10 +324,10 @@ Partial Public Class CtrMas3Traiettorie
             c_dat.GriTitoloColonne(4).Descrizione = "Energia cinetica traslazionale immediatamente precedente all'evento"
         End If
         c_dat.GriTitoloColonne(4).Larghezza = 80
-        c_dat.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_dat.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Energia
         c_dat.GriTitoloColonne(4).TipoDatoIndiceUnita = 1
-        c_dat.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_dat.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_dat.GriTitoloColonne(4).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_dat.GriTitoloColonne(5).Titolo = "Eaft"
@@ -337,10 +337,10 @@ Partial Public Class CtrMas3Traiettorie
             c_dat.GriTitoloColonne(5).Descrizione = "Energia cinetica traslazionale immediatamente successiva all'evento"
         End If
         c_dat.GriTitoloColonne(5).Larghezza = 80
-        c_dat.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_dat.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Energia
         c_dat.GriTitoloColonne(5).TipoDatoIndiceUnita = 1
-        c_dat.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_dat.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_dat.GriTitoloColonne(5).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_dat.GriTitoloColonne(6).Titolo = "Rn"
@@ -350,10 +350,10 @@ Partial Public Class CtrMas3Traiettorie
             c_dat.GriTitoloColonne(6).Descrizione = "Coefficiente di restituzione normale utilizzato per l'evento (se rimbalzo)"
         End If
         c_dat.GriTitoloColonne(6).Larghezza = 80
-        c_dat.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_dat.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Nessuna
         c_dat.GriTitoloColonne(6).TipoDatoIndiceUnita = 0
-        c_dat.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_dat.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_dat.GriTitoloColonne(6).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_dat.GriTitoloColonne(7).Titolo = "Rt"
@@ -363,10 +363,10 @@ Partial Public Class CtrMas3Traiettorie
             c_dat.GriTitoloColonne(7).Descrizione = "Coefficiente di restituzione tangenziale utilizzato per l'evento (se rimbalzo)"
         End If
         c_dat.GriTitoloColonne(7).Larghezza = 80
-        c_dat.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_dat.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(7).TipoDatoGrandezza = UMisGrandezza.Nessuna
         c_dat.GriTitoloColonne(7).TipoDatoIndiceUnita = 0
-        c_dat.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_dat.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_dat.GriTitoloColonne(7).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_dat.GriTitoloColonne(8).Titolo = "Sr"
@@ -376,10 +376,10 @@ Partial Public Class CtrMas3Traiettorie
             c_dat.GriTitoloColonne(8).Descrizione = "Valore della rugosità utilizzata per l'evento (se rimbalzo)"
         End If
         c_dat.GriTitoloColonne(8).Larghezza = 80
-        c_dat.GriTitoloColonne(8).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_dat.GriTitoloColonne(8).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(8).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         c_dat.GriTitoloColonne(8).TipoDatoIndiceUnita = 0
-        c_dat.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_dat.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_dat.GriTitoloColonne(8).TipoDatoOpzioniNumero.Decimali = 2
         If String.Compare(m_cl, "en", True) = 0 Then
             c_dat.GriTitoloColonne(9).Titolo = "d"
@@ -389,10 +389,10 @@ Partial Public Class CtrMas3Traiettorie
             c_dat.GriTitoloColonne(9).Descrizione = "Angolo di attrito utilizzato per il moto successivo all'evento (se scorrimento)"
         End If
         c_dat.GriTitoloColonne(9).Larghezza = 80
-        c_dat.GriTitoloColonne(9).TipoDato = CtrGriStringhe.TabTipoDato.TestoNumero
+        c_dat.GriTitoloColonne(9).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(9).TipoDatoGrandezza = UMisGrandezza.AngoloPiano
         c_dat.GriTitoloColonne(9).TipoDatoIndiceUnita = 0
-        c_dat.GriTitoloColonne(9).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        c_dat.GriTitoloColonne(9).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         c_dat.GriTitoloColonne(9).TipoDatoOpzioniNumero.Decimali = 2
 
         'Tipo di grafico
@@ -639,7 +639,7 @@ Partial Public Class CtrMas3Traiettorie
         If itr > m_da.DatiTraiettorie.NumeroTraiettorie - 1 Then Exit Sub
 
         'Imposta le opzioni di disegno
-        m_opzd.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Ottimizzato
+        m_opzd.OpzTesto.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         ' The designer limits c_ncs to 0 to 6. The other three controls are limited to 0.01 to 6,
         ' and these floors repeat the lower limits.
         m_opzd.OpzTesto.OpzioniNumero.Decimali = Math.Max(CInt(c_ncs.Value), 0)

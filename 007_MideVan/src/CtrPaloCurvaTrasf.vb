@@ -60,16 +60,16 @@ Public Class CtrPaloCurvaTrasf
         c_pt.GriTitoloColonne(0).Titolo = "s/D"
         c_pt.GriTitoloColonne(0).Descrizione = "Cedimento/Diametro"
         c_pt.GriTitoloColonne(0).Larghezza = 60
-        c_pt.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.DOUBLE
+        c_pt.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_pt.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Nessuna
-        c_pt.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Solo_Decimali_Richiesti
+        c_pt.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
         c_pt.GriTitoloColonne(1).Titolo = "Qmob/Qlim"
         c_pt.GriTitoloColonne(1).Descrizione = "Portata mobilitata/Portata limite"
         c_pt.GriTitoloColonne(1).Larghezza = 120
-        c_pt.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.DOUBLE
+        c_pt.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_pt.GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Nessuna
-        c_pt.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Solo_Decimali_Richiesti
+        c_pt.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
         CtrAggiorna()
     End Sub
@@ -181,28 +181,28 @@ Public Class CtrPaloCurvaTrasf
         Dim [dim] As Single = Convert.ToSingle(Math.Max(xSup - xInf, ySup - yInf))
 
         Dim stt As CadStileTratto = dis.Stili.AggiungiStileTratto([dim] * 0.01F, False)
-        stt.DimensioniStile = Cad.DimensioniStile.Globali
+        stt.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         stt.UsaRiempimento = False
         Dim stp As CadStileTratto = dis.Stili.AggiungiStileTratto([dim] * 0.01F, False)
-        stp.DimensioniStile = Cad.DimensioniStile.Globali
+        stp.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         stp.UsaRiempimento = False
         Dim sts As CadStileTratto = dis.Stili.AggiungiStileTratto([dim] * 0.005F, False)
-        sts.DimensioniStile = Cad.DimensioniStile.Globali
+        sts.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         sts.Tratto.Tratteggio = New Single() {[dim] * 0.015F, [dim] * 0.01F}
         sts.UsaRiempimento = False
 
         ' Axis value text shrinks as points are added: up to 10 points it is dim/20, and with 40
         ' points it is dim/80.
         Dim stp1 As CadStileTesto = dis.Stili.AggiungiStileTesto([dim] / (2 * Math.Max(m_ct.Curva.Numero, 10)), "Arial", False)
-        stp1.DimensioniStile = Cad.DimensioniStile.Globali
+        stp1.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         stp1.UsaSfondo = False
         stp1.UsaBordo = False
         Dim stp2 As CadStileTesto = dis.Stili.AggiungiStileTesto([dim] * 0.05F, "Arial", False)
-        stp2.DimensioniStile = Cad.DimensioniStile.Globali
+        stp2.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         stp2.UsaSfondo = False
         stp2.UsaBordo = False
         Dim sts1 As CadStileTesto = dis.Stili.AggiungiStileTesto([dim] * 0.075F, "Arial", False)
-        sts1.DimensioniStile = Cad.DimensioniStile.Globali
+        sts1.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         sts1.UsaSfondo = False
         sts1.UsaBordo = False
 

@@ -1000,18 +1000,18 @@ Public Class CtrPaloKs
         'Calcolo
         Dim liv As Util.Scala5Valori
         ' Neu also covers the case where nothing is selected in c_wiz_liv.
-        liv = Util.Scala5Valori.Neu
+        liv = Util.Scala5Valori.LivelloMedio
         Select Case c_wiz_liv.SelectedIndex
             Case 0
-                liv = Util.Scala5Valori.min
+                liv = Util.Scala5Valori.LivelloMinimo
             Case 1
-                liv = Util.Scala5Valori.nmi
+                liv = Util.Scala5Valori.LivelloMinimo
             Case 2
-                liv = Util.Scala5Valori.Neu
+                liv = Util.Scala5Valori.LivelloMedio
             Case 3
-                liv = Util.Scala5Valori.nma
+                liv = Util.Scala5Valori.LivelloMassimo
             Case 4
-                liv = Util.Scala5Valori.max
+                liv = Util.Scala5Valori.LivelloMassimo
         End Select
 
         pr = New RelEParagrafo(rl)
@@ -1019,15 +1019,15 @@ Public Class CtrPaloKs
         pr.Inserisci(" I parametri che vanno definiti dal progettista, all'interno di un intervallo suggerito")
         pr.Inserisci(" dalla letteratura tecnica, sono stati impostati")
         Select Case liv
-            Case Util.Scala5Valori.min
+            Case Util.Scala5Valori.LivelloMinimo
                 pr.Inserisci(" al valore minimo (massima cautela).")
-            Case Util.Scala5Valori.nmi
+            Case Util.Scala5Valori.LivelloMinimo
                 pr.Inserisci(" ad un valore medio-basso (cautelativo).")
-            Case Util.Scala5Valori.Neu
+            Case Util.Scala5Valori.LivelloMedio
                 pr.Inserisci(" al valore medio.")
-            Case Util.Scala5Valori.nma
+            Case Util.Scala5Valori.LivelloMassimo
                 pr.Inserisci(" ad un valore medio alto (alta confidenza).")
-            Case Util.Scala5Valori.max
+            Case Util.Scala5Valori.LivelloMassimo
                 pr.Inserisci(" al valore massimo (massima confidenza).")
         End Select
 
@@ -1062,7 +1062,7 @@ Public Class CtrPaloKs
             pr.Inserisci("Impostazione automatica eseguita: nessun errore o indicazione.")
         Else
             pr.Inserisci("Impostazione automatica eseguita: sono presenti errori o indicazioni.")
-            rl.EleInserisci(rlms)
+            rl.Aggiungi(rlms)
         End If
 
         Return rl

@@ -154,18 +154,18 @@ Partial Public Class CtrPaloQb
         End If
 
         ' imposta il livello in base al wizard
-        imp = Util.Scala5Valori.Medio
+        imp = Util.Scala5Valori.LivelloMedio
         Select Case c_wiz_liv.SelectedIndex
             Case 0
-                imp = Util.Scala5Valori.Minimo
+                imp = Util.Scala5Valori.LivelloMinimo
             Case 1
-                imp = Util.Scala5Valori.MedioBasso
+                imp = Util.Scala5Valori.LivelloBasso
             Case 2
-                imp = Util.Scala5Valori.Medio
+                imp = Util.Scala5Valori.LivelloMedio
             Case 3
-                imp = Util.Scala5Valori.MedioAlto
+                imp = Util.Scala5Valori.LivelloAlto
             Case 4
-                imp = Util.Scala5Valori.Massimo
+                imp = Util.Scala5Valori.LivelloMassimo
         End Select
 
         ' The sentence is built in pieces, and the level wording below completes it, so the
@@ -175,15 +175,15 @@ Partial Public Class CtrPaloQb
         par.Inserisci(" I parametri che vanno definiti dal progettista, all'interno di un intervallo suggerito")
         par.Inserisci(" dalla letteratura tecnica, sono stati impostati")
         Select Case imp
-            Case Util.Scala5Valori.Minimo
+            Case Util.Scala5Valori.LivelloMinimo
                 par.Inserisci(" al valore minimo (massima cautela).")
-            Case Util.Scala5Valori.MedioBasso
+            Case Util.Scala5Valori.LivelloBasso
                 par.Inserisci(" ad un valore medio-basso (cautelativo).")
-            Case Util.Scala5Valori.Medio
+            Case Util.Scala5Valori.LivelloMedio
                 par.Inserisci(" al valore medio.")
-            Case Util.Scala5Valori.MedioAlto
+            Case Util.Scala5Valori.LivelloAlto
                 par.Inserisci(" ad un valore medio alto (alta confidenza).")
-            Case Util.Scala5Valori.Massimo
+            Case Util.Scala5Valori.LivelloMassimo
                 par.Inserisci(" al valore massimo (massima confidenza).")
         End Select
 
@@ -220,7 +220,7 @@ Partial Public Class CtrPaloQb
         Else
             par.Inserisci("Impostazione automatica eseguita: sono presenti errori o indicazioni.")
             ' ier goes into the report as it is, after the active methods list.
-            relaz.EleInserisci(CType(ier, IRelElemento))
+            relaz.Aggiungi(CType(ier, IRelElemento))
         End If
 
         Return relaz

@@ -353,8 +353,8 @@ Partial Class CtrPaloQs
         Me.c_meard_gc.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_meard_gc.Location = New System.Drawing.Point(284, 19)
         Me.c_meard_gc.Name = "c_meard_gc"
-        Me.c_meard_gc.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Peso, UMis.TipoDimensione.Non_Definito, 1.0R)
-        Me.c_meard_gc.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Solo_Decimali, 2, 6, -1, 0)
+        Me.c_meard_gc.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Forza, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_meard_gc.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_meard_gc.Size = New System.Drawing.Size(100, 20)
         Me.c_meard_gc.TabIndex = 30
         '
@@ -381,8 +381,8 @@ Partial Class CtrPaloQs
         Me.c_meard_zm.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_meard_zm.Location = New System.Drawing.Point(284, 53)
         Me.c_meard_zm.Name = "c_meard_zm"
-        Me.c_meard_zm.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Non_Definito, 1.0R)
-        Me.c_meard_zm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Solo_Decimali, 2, 6, -1, 0)
+        Me.c_meard_zm.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_meard_zm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_meard_zm.Size = New System.Drawing.Size(100, 20)
         Me.c_meard_zm.TabIndex = 32
         '
@@ -584,8 +584,8 @@ Partial Class CtrPaloQs
         Me.c_malfa_mt_2_p.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_malfa_mt_2_p.Location = New System.Drawing.Point(278, 65)
         Me.c_malfa_mt_2_p.Name = "c_malfa_mt_2_p"
-        Me.c_malfa_mt_2_p.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Coesione, UMis.TipoDimensione.Non_Definito, 1.0R)
-        Me.c_malfa_mt_2_p.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Solo_Decimali, 2, 6, -1, 0)
+        Me.c_malfa_mt_2_p.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_malfa_mt_2_p.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_malfa_mt_2_p.Size = New System.Drawing.Size(100, 20)
         Me.c_malfa_mt_2_p.TabIndex = 19
         '
@@ -749,8 +749,8 @@ Partial Class CtrPaloQs
         Me.c_mbeta_mb_0_d.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_mbeta_mb_0_d.Location = New System.Drawing.Point(324, 23)
         Me.c_mbeta_mb_0_d.Name = "c_mbeta_mb_0_d"
-        Me.c_mbeta_mb_0_d.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Angolo, UMis.TipoDimensione.Non_Definito, 1.0R)
-        Me.c_mbeta_mb_0_d.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Solo_Decimali, 2, 6, -1, 0)
+        Me.c_mbeta_mb_0_d.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_mbeta_mb_0_d.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_mbeta_mb_0_d.Size = New System.Drawing.Size(60, 20)
         Me.c_mbeta_mb_0_d.TabIndex = 28
         '
@@ -887,8 +887,8 @@ Partial Class CtrPaloQs
         Me.c_busdo_bp_cs.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_busdo_bp_cs.Location = New System.Drawing.Point(336, 327)
         Me.c_busdo_bp_cs.Name = "c_busdo_bp_cs"
-        Me.c_busdo_bp_cs.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.None, UMis.TipoDimensione.Non_Definito, 1.0R)
-        Me.c_busdo_bp_cs.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Solo_Decimali, 2, 6, -1, 0)
+        Me.c_busdo_bp_cs.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_busdo_bp_cs.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_busdo_bp_cs.Size = New System.Drawing.Size(60, 20)
         Me.c_busdo_bp_cs.TabIndex = 45
         '
@@ -897,8 +897,8 @@ Partial Class CtrPaloQs
         Me.c_busdo_bp_cn.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_busdo_bp_cn.Location = New System.Drawing.Point(336, 301)
         Me.c_busdo_bp_cn.Name = "c_busdo_bp_cn"
-        Me.c_busdo_bp_cn.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.None, UMis.TipoDimensione.Non_Definito, 1.0R)
-        Me.c_busdo_bp_cn.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Solo_Decimali, 2, 6, -1, 0)
+        Me.c_busdo_bp_cn.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_busdo_bp_cn.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
     End Sub
 
 End Class

@@ -486,8 +486,8 @@ Partial Class CtrPaloQs
         Me.c_asseg_fst.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_asseg_fst.Location = New System.Drawing.Point(284, 19)
         Me.c_asseg_fst.Name = "c_asseg_fst"
-        Me.c_asseg_fst.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttritoSpecifico, MideVan.UMis.TipoDimensione.Base, 1.0R)
-        Me.c_asseg_fst.NumOpzioni = New MideVan.UMis.OpzTestoNumero(CType(0, Byte), 2, 6, -1, MideVan.UMis.Dimensione.PressioneLarghezza)
+        Me.c_asseg_fst.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Pressione, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_asseg_fst.NumOpzioni = New MideVan.UMis.OpzTestoNumero(CType(0, Byte), 2, 6, -1, MideVan.UMis.Dimensione.CaricoLineare)
         Me.c_asseg_fst.Size = New System.Drawing.Size(100, 20)
         Me.c_asseg_fst.TabIndex = 26
         '
@@ -543,8 +543,8 @@ Partial Class CtrPaloQs
         Me.c_asseg_fsc.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_asseg_fsc.Location = New System.Drawing.Point(284, 19)
         Me.c_asseg_fsc.Name = "c_asseg_fsc"
-        Me.c_asseg_fsc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AttritoSpecifico, MideVan.UMis.TipoDimensione.Base, 1.0R)
-        Me.c_asseg_fsc.NumOpzioni = New MideVan.UMis.OpzTestoNumero(CType(0, Byte), 2, 6, -1, MideVan.UMis.Dimensione.PressioneLarghezza)
+        Me.c_asseg_fsc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Pressione, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_asseg_fsc.NumOpzioni = New MideVan.UMis.OpzTestoNumero(CType(0, Byte), 2, 6, -1, MideVan.UMis.Dimensione.CaricoLineare)
         Me.c_asseg_fsc.Size = New System.Drawing.Size(100, 20)
         Me.c_asseg_fsc.TabIndex = 26
         '
@@ -674,8 +674,8 @@ Partial Class CtrPaloQs
         Me.c_gener_d.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_gener_d.Location = New System.Drawing.Point(318, 19)
         Me.c_gener_d.Name = "c_gener_d"
-        Me.c_gener_d.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Angolo, MideVan.UMis.TipoDimensione.Base, 1.0R)
-        Me.c_gener_d.NumOpzioni = New MideVan.UMis.OpzTestoNumero(CType(0, Byte), 2, 6, -1, MideVan.UMis.Dimensione.PressioneLarghezza)
+        Me.c_gener_d.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AngoloPiano, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_gener_d.NumOpzioni = New MideVan.UMis.OpzTestoNumero(CType(0, Byte), 2, 6, -1, MideVan.UMis.Dimensione.CaricoLineare)
         Me.c_gener_d.Size = New System.Drawing.Size(60, 20)
         Me.c_gener_d.TabIndex = 10
         '

@@ -416,7 +416,7 @@ Partial Class CtrPaloRa
         Me.c_asseg_rat.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_asseg_rat.Location = New System.Drawing.Point(284, 19)
         Me.c_asseg_rat.Name = "c_asseg_rat"
-        Me.c_asseg_rat.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Forza, UMis.TipoDimensione.Intesa, 1.0R)
+        Me.c_asseg_rat.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Forza, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_asseg_rat.Size = New System.Drawing.Size(100, 20)
         Me.c_asseg_rat.TabIndex = 26
         '
@@ -464,7 +464,7 @@ Partial Class CtrPaloRa
         Me.c_meyad_nu0.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_meyad_nu0.Location = New System.Drawing.Point(284, 19)
         Me.c_meyad_nu0.Name = "c_meyad_nu0"
-        Me.c_meyad_nu0.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Intesa, 1.0R)
+        Me.c_meyad_nu0.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_meyad_nu0.Size = New System.Drawing.Size(100, 20)
         Me.c_meyad_nu0.TabIndex = 32
         '
@@ -537,8 +537,8 @@ Partial Class CtrPaloRa
         Me.c_ghaly_gd0.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ghaly_gd0.Location = New System.Drawing.Point(284, 18)
         Me.c_ghaly_gd0.Name = "c_ghaly_gd0"
-        Me.c_ghaly_gd0.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.PesoSpecifico, UMis.TipoDimensione.Intesa, 1.0R)
-        Me.c_ghaly_gd0.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.ToSignificativeDigit, 2, 6, -1, UMis.OpzTestoNumero.MetodoSegno.SoloNegativo)
+        Me.c_ghaly_gd0.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.PesoDiVolume, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_ghaly_gd0.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, UMis.OpzTestoNumero.MetodoSegno.SoloNegativo)
         Me.c_ghaly_gd0.Size = New System.Drawing.Size(100, 20)
         Me.c_ghaly_gd0.TabIndex = 31
         '
@@ -583,8 +583,8 @@ Partial Class CtrPaloRa
         Me.c_ghaly_fi0.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ghaly_fi0.Location = New System.Drawing.Point(284, 18)
         Me.c_ghaly_fi0.Name = "c_ghaly_fi0"
-        Me.c_ghaly_fi0.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Angolo, UMis.TipoDimensione.Intesa, 1.0R)
-        Me.c_ghaly_fi0.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.ToSignificativeDigit, 2, 6, -1, UMis.OpzTestoNumero.MetodoSegno.SoloNegativo)
+        Me.c_ghaly_fi0.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_ghaly_fi0.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, UMis.OpzTestoNumero.MetodoSegno.SoloNegativo)
         Me.c_ghaly_fi0.Size = New System.Drawing.Size(100, 20)
         Me.c_ghaly_fi0.TabIndex = 31
         '

@@ -885,18 +885,18 @@ Partial Public Class CtrPaloRa
 
         ' Medio is the fallback when no level is selected (index -1). Indices 0 to 4 follow the
         ' item order filled in CtrAggiorna.
-        Dim scl As MideVan.Util.Scala5Valori = Util.Scala5Valori.Medio
+        Dim scl As MideVan.Util.Scala5Valori = Util.Scala5Valori.LivelloMedio
         Select Case c_wiz_liv.SelectedIndex
             Case 0
-                scl = Util.Scala5Valori.MMinimo
+                scl = Util.Scala5Valori.LivelloMinimo
             Case 1
-                scl = Util.Scala5Valori.Minimo
+                scl = Util.Scala5Valori.LivelloMinimo
             Case 2
-                scl = Util.Scala5Valori.Medio
+                scl = Util.Scala5Valori.LivelloMedio
             Case 3
-                scl = Util.Scala5Valori.Massimo
+                scl = Util.Scala5Valori.LivelloMassimo
             Case 4
-                scl = Util.Scala5Valori.MMassimo
+                scl = Util.Scala5Valori.LivelloMassimo
         End Select
 
         ep = _
@@ -905,15 +905,15 @@ Partial Public Class CtrPaloRa
         ep.Inserisci(" I parametri che vanno definiti dal progettista, all'interno di un intervallo suggerito")
         ep.Inserisci(" dalla letteratura tecnica, sono stati impostati")
         Select Case scl
-            Case Util.Scala5Valori.MMinimo
+            Case Util.Scala5Valori.LivelloMinimo
                 ep.Inserisci(" al valore minimo (massima cautela).")
-            Case Util.Scala5Valori.Minimo
+            Case Util.Scala5Valori.LivelloMinimo
                 ep.Inserisci(" ad un valore medio-basso (cautelativo).")
-            Case Util.Scala5Valori.Medio
+            Case Util.Scala5Valori.LivelloMedio
                 ep.Inserisci(" al valore medio.")
-            Case Util.Scala5Valori.Massimo
+            Case Util.Scala5Valori.LivelloMassimo
                 ep.Inserisci(" ad un valore medio alto (alta confidenza).")
-            Case Util.Scala5Valori.MMassimo
+            Case Util.Scala5Valori.LivelloMassimo
                 ep.Inserisci(" al valore massimo (massima confidenza).")
         End Select
 
@@ -933,7 +933,7 @@ Partial Public Class CtrPaloRa
             ep.Inserisci("Impostazione automatica eseguita: nessun errore o indicazione.")
         Else
             ep.Inserisci("Impostazione automatica eseguita: sono presenti errori o indicazioni.")
-            rl.EleInserisci(ei)
+            rl.Aggiungi(ei)
         End If
         Return rl
     End Function

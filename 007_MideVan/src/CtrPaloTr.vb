@@ -1208,20 +1208,20 @@ Public Class CtrPaloTr
         End If
 
         'esegue
-        Dim lv As Util.Scala5Valori = Util.Scala5Valori.IndiceCentrale
+        Dim lv As Util.Scala5Valori = Util.Scala5Valori.LivelloMedio
 
         ' An index outside 0 to 4, as when nothing is selected, keeps IndiceCentrale.
         Select Case Me.c_wiz_liv.SelectedIndex
             Case 0
-                lv = Util.Scala5Valori.ValoreMinimo
+                lv = Util.Scala5Valori.LivelloMinimo
             Case 1
-                lv = Util.Scala5Valori.IndiceMedioInf
+                lv = Util.Scala5Valori.LivelloBasso
             Case 2
-                lv = Util.Scala5Valori.IndiceCentrale
+                lv = Util.Scala5Valori.LivelloMedio
             Case 3
-                lv = Util.Scala5Valori.IndiceMedioSup
+                lv = Util.Scala5Valori.LivelloAlto
             Case 4
-                lv = Util.Scala5Valori.ValoreMassimo
+                lv = Util.Scala5Valori.LivelloMassimo
         End Select
 
 
@@ -1231,15 +1231,15 @@ Public Class CtrPaloTr
         ple.Inserisci(" I parametri che vanno definiti dal progettista, all'interno di un intervallo suggerito")
         ple.Inserisci(" dalla letteratura tecnica, sono stati impostati")
         Select Case lv
-            Case Util.Scala5Valori.ValoreMinimo
+            Case Util.Scala5Valori.LivelloMinimo
                 ple.Inserisci(" al valore minimo (massima cautela).")
-            Case Util.Scala5Valori.IndiceMedioInf
+            Case Util.Scala5Valori.LivelloBasso
                 ple.Inserisci(" ad un valore medio-basso (cautelativo).")
-            Case Util.Scala5Valori.IndiceCentrale
+            Case Util.Scala5Valori.LivelloMedio
                 ple.Inserisci(" al valore medio.")
-            Case Util.Scala5Valori.IndiceMedioSup
+            Case Util.Scala5Valori.LivelloAlto
                 ple.Inserisci(" ad un valore medio alto (alta confidenza).")
-            Case Util.Scala5Valori.ValoreMassimo
+            Case Util.Scala5Valori.LivelloMassimo
                 ple.Inserisci(" al valore massimo (massima confidenza).")
         End Select
 
@@ -1273,7 +1273,7 @@ Public Class CtrPaloTr
             ple.Inserisci("Impostazione automatica eseguita: nessun errore o indicazione.")
         Else
             ple.Inserisci("Impostazione automatica eseguita: sono presenti errori o indicazioni.")
-            rle.EleInserisci(eae)
+            rle.Aggiungi(eae)
         End If
 
         Return rle

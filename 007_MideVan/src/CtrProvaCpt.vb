@@ -41,7 +41,7 @@ Public Class CtrProvaCpt
         Me.c_cpt_dati.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         Me.c_cpt_dati.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Lunghezza
         Me.c_cpt_dati.GriTitoloColonne(0).TipoDatoIndiceUnita = 0
-        Me.c_cpt_dati.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Cifre
+        Me.c_cpt_dati.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         Me.c_cpt_dati.GriTitoloColonne(0).TipoDatoOpzioniNumero.OrdineBase = -2
         'Rp
         Me.c_cpt_dati.GriTitoloColonne(1).Titolo = "qc"
@@ -49,35 +49,35 @@ Public Class CtrProvaCpt
         Me.c_cpt_dati.GriTitoloColonne(1).Larghezza = 80
         Me.c_cpt_dati.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         Me.c_cpt_dati.GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Pressione
-        Me.c_cpt_dati.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Assente
+        Me.c_cpt_dati.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         'Fs
         Me.c_cpt_dati.GriTitoloColonne(2).Titolo = "fs"
         Me.c_cpt_dati.GriTitoloColonne(2).Descrizione = "Attrito laterale"
         Me.c_cpt_dati.GriTitoloColonne(2).Larghezza = 80
         Me.c_cpt_dati.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         Me.c_cpt_dati.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Pressione
-        Me.c_cpt_dati.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Assente
+        Me.c_cpt_dati.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         'U1
         Me.c_cpt_dati.GriTitoloColonne(3).Titolo = "u1"
         Me.c_cpt_dati.GriTitoloColonne(3).Descrizione = "pressione interstiziale (vertice punta)"
         Me.c_cpt_dati.GriTitoloColonne(3).Larghezza = 80
         Me.c_cpt_dati.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         Me.c_cpt_dati.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Pressione
-        Me.c_cpt_dati.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Assente
+        Me.c_cpt_dati.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         'U2
         Me.c_cpt_dati.GriTitoloColonne(4).Titolo = "u2"
         Me.c_cpt_dati.GriTitoloColonne(4).Descrizione = "pressione interstiziale (base cono)"
         Me.c_cpt_dati.GriTitoloColonne(4).Larghezza = 80
         Me.c_cpt_dati.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         Me.c_cpt_dati.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Pressione
-        Me.c_cpt_dati.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Assente
+        Me.c_cpt_dati.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         'U3
         Me.c_cpt_dati.GriTitoloColonne(5).Titolo = "u3"
         Me.c_cpt_dati.GriTitoloColonne(5).Descrizione = "pressione interstiziale (dietro manicotto)"
         Me.c_cpt_dati.GriTitoloColonne(5).Larghezza = 80
         Me.c_cpt_dati.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         Me.c_cpt_dati.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Pressione
-        Me.c_cpt_dati.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Assente
+        Me.c_cpt_dati.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
         Me.CtrAggiorna()
     End Sub

@@ -154,8 +154,8 @@ Public Class CtrProvaSpt
             For i As Integer = 0 To m_spt.NumeroSondaggi - 1
                 c_spt_dati.GriTitoloRighe(i).Titolo = (i + 1).ToString
                 c_spt_dati.GriTitoloRighe(i).Descrizione = String.Format("Dato {0}", i + 1)
-                c_spt_dati.GriValoreNumero(i, 0) = m_spt.QuotaNDelibera(i)
-                c_spt_dati.GriValoreNumero(i, 1) = m_spt.NDelibera(i)
+                c_spt_dati.GriValoreNumero(i, 0) = m_spt.Z(i)
+                c_spt_dati.GriValoreNumero(i, 1) = Geo.NInd(m_spt, i)
                 ' Even indexes, shown as rows 1, 3, 5, get a lavender background. Odd ones fall
                 ' back to the grid colours.
                 If i Mod 2 = 0 Then
@@ -222,13 +222,13 @@ Public Class CtrProvaSpt
                 If e.IRig > 0 Then
                     ' The check uses the values stored in the test, not the grid text, so the
                     ' neighbours are always the last accepted values.
-                    If e.ValoreNumeroNuovo >= m_spt.QuotaNDelibera(e.IRig - 1) Then
+                    If e.ValoreNumeroNuovo >= m_spt.Z(e.IRig - 1) Then
                         e.ConsentiModifica = False
                     End If
                 End If
                 ' Non permette di definire una nuova elevazione del dato spt minore o uguale alla successiva.
                 If e.IRig < c_spt_dati.GriNumRig - 1 Then
-                    If e.ValoreNumeroNuovo <= m_spt.QuotaNDelibera(e.IRig + 1) Then
+                    If e.ValoreNumeroNuovo <= m_spt.Z(e.IRig + 1) Then
                         e.ConsentiModifica = False
                     End If
                 End If
@@ -263,9 +263,9 @@ Public Class CtrProvaSpt
 
         Select Case e.ICol
             Case 0  ' Elevazione della misura.
-                m_spt.QuotaNDelibera(e.IRig) = c_spt_dati.GriValoreNumero(e.IRig, e.ICol)
+                m_spt.Z(e.IRig) = c_spt_dati.GriValoreNumero(e.IRig, e.ICol)
             Case 1  ' Valore SPT.
-                m_spt.NDelibera(e.IRig) = c_spt_dati.GriValoreNumero(e.IRig, e.ICol)
+                Geo.NInd(m_spt, e.IRig, c_spt_dati.GriValoreNumero(e.IRig, e.ICol))
         End Select
 
         ' Disabilita la generazione di eventi.

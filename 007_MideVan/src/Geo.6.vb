@@ -114,7 +114,7 @@ Partial Public Module Geo
   Public Function LiqCRRSptTokimatsuYoshimi83(n78 As Double, sig1v0 As Double, fc As Double) As Double
     Dim fineq, nq, dm, stmdn As Double
 
-    sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.kPa, UMis.UnitaPressione.tsf)
+    sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.tsf)
     ' fattore di correzione contenuto di fine
     fineq = 0.0
     ' No correction is added below 5% fines; fc = 10 adds 5 to the sum under the root.
@@ -171,10 +171,10 @@ Partial Public Module Geo
     Dim it As Integer
 
     ' Inputs are taken in kPa and converted to kg/cm2 before the empirical expressions.
-    qc = UMis.ConvertiPressione(qc, UMis.UnitaPressione.kPa, UMis.UnitaPressione.kg_cm2)
-    fs = UMis.ConvertiPressione(fs, UMis.UnitaPressione.kPa, UMis.UnitaPressione.kg_cm2)
-    sigv0 = UMis.ConvertiPressione(sigv0, UMis.UnitaPressione.kPa, UMis.UnitaPressione.kg_cm2)
-    sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.kPa, UMis.UnitaPressione.kg_cm2)
+    qc = UMis.ConvertiPressione(qc, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
+    fs = UMis.ConvertiPressione(fs, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
+    sigv0 = UMis.ConvertiPressione(sigv0, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
+    sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
     ' fr and the logarithms need qc above sigv0; otherwise fr is zero, negative or infinite and
     ' the log terms give NaN or infinities.
     fr = 100 * fs / (qc - sigv0) ' ( da cui si risale alla classificazione del terreno )

@@ -115,22 +115,22 @@ Partial Public Module Geo
          ' Action factors are only required to be non-negative. Zero is accepted, so a factor may
          ' cancel a load completely.
          If Me.m_gg1_fav < 0.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi permanenti favorevoli minore 0.0.", Me.m_gg1_fav, 0.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi permanenti favorevoli minore 0.0.", Me.m_gg1_fav, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          If Me.m_gg1_sfa < 0.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi permanenti sfavorevoli minore 0.0.", Me.m_gg1_sfa, 0.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi permanenti sfavorevoli minore 0.0.", Me.m_gg1_sfa, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          If Me.m_gg2_fav < 0.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi permanenti non strutturali favorevoli minore 0.0.", Me.m_gg2_fav, 0.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi permanenti non strutturali favorevoli minore 0.0.", Me.m_gg2_fav, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          If Me.m_gg2_sfa < 0.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi permanenti non strutturali sfavorevoli minore 0.0.", Me.m_gg2_sfa, 0.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi permanenti non strutturali sfavorevoli minore 0.0.", Me.m_gg2_sfa, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          If Me.m_gqi_fav < 0.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi variabili favorevoli minore 0.0.", Me.m_gqi_fav, 0.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi variabili favorevoli minore 0.0.", Me.m_gqi_fav, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          If Me.m_gqi_sfa < 0.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi variabili sfavorevoli minore 0.0.", Me.m_gqi_sfa, 0.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi variabili sfavorevoli minore 0.0.", Me.m_gqi_sfa, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          Dim numerr As Integer = aee.NumeroErrori - numerr_prec
          Return numerr
@@ -387,21 +387,21 @@ Partial Public Module Geo
       Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
          Dim numerr_prec As Integer = aee.NumeroErrori
          If Me.m_gfi < 1.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato sulla tangente dell'angolo di resistenza al taglio minore di 1.0.", Me.m_gfi, 1.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato sulla tangente dell'angolo di resistenza al taglio minore di 1.0.", Me.m_gfi, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          If Me.m_gc1 < 1.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla coesione efficace minore di 1.0.", Me.m_gc1, 1.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla coesione efficace minore di 1.0.", Me.m_gc1, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          If Me.m_gsu < 1.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla resistenza al taglio non drenata minore di 1.0.", Me.m_gsu, 1.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla resistenza al taglio non drenata minore di 1.0.", Me.m_gsu, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          If Me.m_gqu < 1.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla resistenza a compressione monoassiale non confinata minore di 1.0.", Me.m_gqu, 1.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla resistenza a compressione monoassiale non confinata minore di 1.0.", Me.m_gqu, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          ' Unlike the other soil factors, the lower bound here is strict and set at 0.0 rather
          ' than 1.0.
          If Me.m_ggt <= 0.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla peso di volume del terreno negativo o nullo.", Me.m_ggt, 0.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla peso di volume del terreno negativo o nullo.", Me.m_ggt, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          Dim numerr As Integer = aee.NumeroErrori - numerr_prec
          Return numerr
@@ -725,26 +725,26 @@ Partial Public Module Geo
       Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
          Dim numerr_prec As Integer = aee.NumeroErrori
          If Me.m_np.Length <= 0 Then
-            aee.Errore("Non sono specificati i coefficienti di sicurezza per il numero di prove o sondaggi.")
+            aee.Errore("Non sono specificati i coefficienti di sicurezza per il numero di prove o sondaggi.", Err.LivelloErrore.Normale)
          End If
          Dim i As Integer
          ' Counts must be strictly increasing, so duplicates are reported too. Exit For makes the
          ' order error appear only once, however many pairs are out of order.
          For i = 0 To Me.m_np.Length - 2
             If Me.m_np(i) >= Me.m_np(i + 1) Then
-               aee.Errore("Il numero di prove o sondaggi non è specificato in ordine crescente.")
+               aee.Errore("Il numero di prove o sondaggi non è specificato in ordine crescente.", Err.LivelloErrore.Normale)
                Exit For
             End If
          Next i
          ' Every factor is checked, so each value below 1.0 adds its own error to the count.
          For i = 0 To Me.m_ximin.Length - 1
             If Me.m_ximin(i) < 1.0 Then
-               aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza per prove o indagini sul terreno minore di 1.0.", Me.m_ximin(i), 1.0#, UMisGrandezza.Nessuna)
+               aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza per prove o indagini sul terreno minore di 1.0.", Me.m_ximin(i), 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             End If
          Next i
          For i = 0 To Me.m_ximed.Length - 1
             If Me.m_ximed(i) < 1.0 Then
-               aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza per prove o indagini sul terreno minore di 1.0.", Me.m_ximed(i), 1.0#, UMisGrandezza.Nessuna)
+               aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza per prove o indagini sul terreno minore di 1.0.", Me.m_ximed(i), 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             End If
          Next i
          Dim numerr As Integer = aee.NumeroErrori - numerr_prec
@@ -959,13 +959,13 @@ Partial Public Module Geo
          Dim numerr_prec As Integer = aee.NumeroErrori
          ' Each factor must be at least 1.0. Each value below that adds one error.
          If Me.m_gre < 1.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla verifica di equilibrio (ribaltamento) minore di 1.0.", Me.m_gre, 1.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla verifica di equilibrio (ribaltamento) minore di 1.0.", Me.m_gre, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          If Me.m_gru < 1.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla verifica di sollevamento fondo scavo minore di 1.0.", Me.m_gru, 1.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla verifica di sollevamento fondo scavo minore di 1.0.", Me.m_gru, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          If Me.m_grh < 1.0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla verifica a sifonamento minore di 1.0.", Me.m_grh, 1.0#, UMisGrandezza.Nessuna)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla verifica a sifonamento minore di 1.0.", Me.m_grh, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
          Dim numerr As Integer = aee.NumeroErrori - numerr_prec
          Return numerr

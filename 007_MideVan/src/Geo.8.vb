@@ -317,7 +317,7 @@ Partial Public Module Geo
                Implements IErrAutoDiagnosi.Controlla
             ' This overload builds its own listener and returns the count from the extended
             ' overload. What happens to each error is decided by ErrAscoltaEccezione, not here.
-            Dim aee As New MideVan.Err.ErrAscoltaEccezione(Nothing, False)
+            Dim aee As New ErrAscoltaEccezione(Nothing, False)
             Return Controlla(aee)
         End Function
 
@@ -332,83 +332,83 @@ Partial Public Module Geo
             ' every failure is reported, not just the first.
             If m_gb0 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata di base (per palo infisso, in compressione) minore di 1.0.", _
-                           m_gb0, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gb0, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gb1 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata di base (per palo trivellato, in compressione) minore di 1.0.", _
-                           m_gb1, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gb1, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gb2 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata di base (per palo a elica continua, in compressione) minore di 1.0.", _
-                           m_gb2, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gb2, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gb3 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata di base (per micropalo, in compressione) minore di 1.0.", _
-                           m_gb3, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gb3, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gb4 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata di base (per palo avvitato, in compressione) minore di 1.0.", _
-                           m_gb4, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gb4, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
 
             If m_gs0 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata laterale (per palo infisso, in compressione) minore di 1.0.", _
-                           m_gs0, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gs0, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gs1 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata laterale (per palo trivellato, in compressione) minore di 1.0.", _
-                           m_gs1, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gs1, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gs2 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata laterale (per palo a elica continua, in compressione) minore di 1.0.", _
-                           m_gs2, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gs2, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gs3 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata laterale (per micropalo, in compressione) minore di 1.0.", _
-                           m_gs3, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gs3, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gs4 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata laterale (per palo avvitato, in compressione) minore di 1.0.", _
-                           m_gs4, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gs4, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
 
             If m_gt0 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla somma di portata di base e laterale (per palo infisso, in compressione) minore di 1.0.", _
-                           m_gt0, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gt0, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gt1 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla somma di portata di base e laterale (per palo trivellato, in compressione) minore di 1.0.", _
-                           m_gt1, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gt1, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gt2 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla somma di portata di base e laterale (per palo a elica continua, in compressione) minore di 1.0.", _
-                           m_gt2, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gt2, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gt3 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla somma di portata di base e laterale (per micropalo, in compressione) minore di 1.0.", _
-                           m_gt3, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gt3, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gt4 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla somma di portata di base e laterale (per palo avvitato, in compressione) minore di 1.0.", _
-                           m_gt4, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gt4, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
 
             If m_gst0 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata laterale (per palo infisso, in trazione) minore di 1.0.", _
-                           m_gst0, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gst0, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gst1 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata laterale (per palo trivellato, in trazione) minore di 1.0.", _
-                           m_gst1, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gst1, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gst2 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata laterale (per palo a elica continua, in trazione) minore di 1.0.", _
-                           m_gst2, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gst2, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gst3 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata laterale (per micropalo, in trazione) minore di 1.0.", _
-                           m_gst3, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gst3, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gst4 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla portata laterale (per palo avvitato, in trazione) minore di 1.0.", _
-                           m_gst4, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gst4, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
 
             If m_gtr0 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla resistenza trasversale laterale (per palo infisso) minore di 1.0.", _
-                           m_gtr0, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gtr0, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gtr1 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla resistenza trasversale laterale (per palo trivellato) minore di 1.0.", _
-                           m_gtr1, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gtr1, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gtr2 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla resistenza trasversale laterale (per palo a elica continua) minore di 1.0.", _
-                           m_gtr2, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gtr2, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gtr3 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla resistenza trasversale laterale (per micropalo) minore di 1.0.", _
-                           m_gtr3, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gtr3, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gtr4 < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla resistenza trasversale laterale (per palo avvitato) minore di 1.0.", _
-                           m_gtr4, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                           m_gtr4, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
 
             ' Zero means every factor is at least 1.
             Return aee.NumeroErrori - num_err
@@ -726,7 +726,7 @@ Partial Public Module Geo
 
         Public Function Controlla() As Integer _
             Implements IErrAutoDiagnosi.Controlla
-            Dim aee As New MideVan.Err.ErrAscoltaEccezione(Nothing, False)
+            Dim aee As New ErrAscoltaEccezione(Nothing, False)
             Return Controlla(aee)
         End Function
 
@@ -740,13 +740,13 @@ Partial Public Module Geo
             ' failure.
             If m_grv < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla capacità portante minore di 1.0.", _
-                   m_grv, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                   m_grv, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_grh < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla resistenza a scorrimento minore di 1.0.", _
-                   m_grh, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                   m_grh, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             If m_gre < 1 Then _
                 aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla resistenza passiva del terreno antistante minore di 1.0.", _
-                   m_gre, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+                   m_gre, 1, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
 
             Return aee.NumeroErrori - num_err
         End Function

@@ -201,11 +201,11 @@ Partial Public Module Geo
       '"Coefficiente di sicurezza applicato agli ancoraggi temporanei minore di 1.0.", maggiore di 1.0
       If (m_grt < 1.0F) Then
         ' Exactly 1.0 is accepted; only values strictly below it are reported.
-        aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato agli ancoraggi temporanei minore di 1.0.", m_grt, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+        aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato agli ancoraggi temporanei minore di 1.0.", m_grt, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
       End If
       '"Coefficiente di sicurezza applicato agli ancoraggi permanenti minore di 1.0.",maggiore di 1.0
       If (m_grp < 1.0F) Then
-        aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato agli ancoraggi permanenti minore di 1.0.", m_grp, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Errore)
+        aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato agli ancoraggi permanenti minore di 1.0.", m_grp, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
       End If
 
       ' Returns only the errors added by this call. Example: with 3 errors already in the listener

@@ -361,18 +361,18 @@ Partial Public Class CtrPaloQs
 
     ' Medio is kept when nothing is selected or the index falls outside 0 to 4. The combo items
     ' must run from lowest to highest in this order.
-    Dim lv As Util.Scala5Valori = Util.Scala5Valori.Medio
+    Dim lv As Util.Scala5Valori = Util.Scala5Valori.LivelloMedio
     Select Case c_wiz_liv.SelectedIndex
       Case 0
-        lv = Util.Scala5Valori.MoltoBasso
+        lv = Util.Scala5Valori.LivelloMinimo
       Case 1
-        lv = Util.Scala5Valori.Basso
+        lv = Util.Scala5Valori.LivelloBasso
       Case 2
-        lv = Util.Scala5Valori.Medio
+        lv = Util.Scala5Valori.LivelloMedio
       Case 3
-        lv = Util.Scala5Valori.Alto
+        lv = Util.Scala5Valori.LivelloAlto
       Case 4
-        lv = Util.Scala5Valori.MoltoAlto
+        lv = Util.Scala5Valori.LivelloMassimo
     End Select
 
     Dim ep1 As New RelEParagrafo(rl)
@@ -380,15 +380,15 @@ Partial Public Class CtrPaloQs
     ep1.Inserisci(" I parametri che vanno definiti dal progettista, all'interno di un intervallo suggerito")
     ep1.Inserisci(" dalla letteratura tecnica, sono stati impostati")
     Select Case lv
-      Case Util.Scala5Valori.MoltoBasso
+      Case Util.Scala5Valori.LivelloMinimo
         ep1.Inserisci(" al valore minimo (massima cautela).")
-      Case Util.Scala5Valori.Basso
+      Case Util.Scala5Valori.LivelloBasso
         ep1.Inserisci(" ad un valore medio-basso (cautelativo).")
-      Case Util.Scala5Valori.Medio
+      Case Util.Scala5Valori.LivelloMedio
         ep1.Inserisci(" al valore medio.")
-      Case Util.Scala5Valori.Alto
+      Case Util.Scala5Valori.LivelloAlto
         ep1.Inserisci(" ad un valore medio alto (alta confidenza).")
-      Case Util.Scala5Valori.MoltoAlto
+      Case Util.Scala5Valori.LivelloMassimo
         ep1.Inserisci(" al valore massimo (massima confidenza).")
     End Select
 
@@ -414,7 +414,7 @@ Partial Public Class CtrPaloQs
       ep1.Inserisci("Impostazione automatica eseguita: nessun errore o indicazione.")
     Else
       ep1.Inserisci("Impostazione automatica eseguita: sono presenti errori o indicazioni.")
-      rl.EleInserisci(err2)
+      rl.Aggiungi(err2)
     End If
 
     Return rl

@@ -103,7 +103,7 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
 
                 ' Flights get at least 5 samples, other motions at least 2. ntmax still caps the
                 ' count and must be at least 2, or nt - 1 below is zero or negative.
-                If m_ris_dt(itr).Item(ie).Moto1 = TipoMoto.Volo Then
+                If m_ris_dt(itr).Evento(ie).Moto1 = TipoMoto.Volo Then
                     nt = Math.Max(nt, 5)
                 Else
                     nt = Math.Max(nt, 2)

@@ -905,7 +905,7 @@ Public Module GeoCadutaMassi2DDisegnoCad
         End If
         ' The main line is twice the base thickness.
         st.Tratto.Spessore = sp * 2
-        st.DimensioniStile = Cad.DimensioniStile.Normale
+        st.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st.UsaRiempimento = False
         ' stile tratto1
         If Not dis.Stili.ContieneStileTratto(opz.Prefisso & "_Tratto1") Then
@@ -917,7 +917,7 @@ Public Module GeoCadutaMassi2DDisegnoCad
         ' The dash pattern is proportional to the thickness, 5 units on and 2.5 off.
         st1.Tratto.Tratteggio = {5.0! * sp, 2.5! * sp}
 
-        st1.DimensioniStile = Cad.DimensioniStile.Normale
+        st1.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st1.UsaRiempimento = False
         ' stile tratto2
         If Not dis.Stili.ContieneStileTratto(opz.Prefisso & "_Tratto2") Then
@@ -927,7 +927,7 @@ Public Module GeoCadutaMassi2DDisegnoCad
         End If
         st2.Tratto.Spessore = sp
         st2.Tratto.Tratteggio = {5.0! * sp, 2.5! * sp}
-        st2.DimensioniStile = Cad.DimensioniStile.Normale
+        st2.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st2.UsaRiempimento = False
 
         ' stile tratto3
@@ -937,9 +937,9 @@ Public Module GeoCadutaMassi2DDisegnoCad
             st3 = dis.Stili.StileTratto(opz.Prefisso & "_Tratto3")
         End If
         st3.Tratto.Spessore = sp
-        st3.DimensioniStile = Cad.DimensioniStile.Normale
+        st3.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st3.UsaRiempimento = True
-        st3.Riempimento.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st3.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         st3.Riempimento.Colore = Color.Red
         ' stile testo0
         If Not dis.Stili.ContieneStileTesto(opz.Prefisso & "_Testo0") Then
@@ -948,13 +948,13 @@ Public Module GeoCadutaMassi2DDisegnoCad
             st4 = dis.Stili.StileTesto(opz.Prefisso & "_Testo0")
         End If
         st4.Testo.Altezza = ht2
-        st4.DimensioniStile = Cad.DimensioniStile.Normale
+        st4.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st4.UsaSfondo = True
         st4.UsaBordo = True
         st4.TrattoBordo.Spessore = sp
-        st4.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st4.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
         st4.RiempimentoBordo.Colore = Color.Black
-        st4.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st4.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         st4.RiempimentoSfondo.Colore = Color.GreenYellow
         ' stile testo1
 
@@ -965,13 +965,13 @@ Public Module GeoCadutaMassi2DDisegnoCad
         End If
         ' The three text styles are 1, 2 and 4 times the base height.
         st5.Testo.Altezza = 2 * ht2
-        st5.DimensioniStile = Cad.DimensioniStile.Normale
+        st5.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st5.UsaSfondo = True
         st5.UsaBordo = True
         st5.TrattoBordo.Spessore = sp
-        st5.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st5.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
         st5.RiempimentoBordo.Colore = Color.Black
-        st5.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st5.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         st5.RiempimentoSfondo.Colore = Color.WhiteSmoke
         ' stile testo2
 
@@ -981,8 +981,8 @@ Public Module GeoCadutaMassi2DDisegnoCad
             st6 = dis.Stili.StileTesto(opz.Prefisso & "_Testo2")
         End If
         st6.Testo.Altezza = 4 * ht2
-        st6.DimensioniStile = Cad.DimensioniStile.Normale
-        st6.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st6.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+        st6.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         st6.RiempimentoTesto.Colore = Color.Black
 
         ' stile retino0
@@ -992,9 +992,9 @@ Public Module GeoCadutaMassi2DDisegnoCad
         Else
             sr0 = dis.Stili.StileRetino(opz.Prefisso & "_Retino0")
         End If
-        sr0.DimensioniStile = Cad.DimensioniStile.Normale
+        sr0.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         sr0.UsaRiempimento = True
-        sr0.Riempimento.Tipo = CadDatiTinta.TipoRetino.SfumaturaLineare
+        sr0.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
         sr0.Riempimento.GradLinAngolo = 90
         sr0.Riempimento.GradLinColore0 = Color.White
         sr0.Riempimento.GradLinColore1 = Color.WhiteSmoke
@@ -1277,12 +1277,12 @@ Public Module GeoCadutaMassi2DDisegnoCad
         ' The floor keeps the height positive when the path box is flat.
         Dim t As Single = Math.Max(Convert.ToSingle(opz.AltezzaTesto(r)), 0.001!)
 
-        st.DimensioniStile = Cad.DimensioniStile.Normale
+        st.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st.Testo.Altezza = t
 
 
         st.UsaRiempimentoTesto = True
-        st.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoTesto.Colore = Color.Black
 
         st.UsaSfondo = False
@@ -1306,19 +1306,19 @@ Public Module GeoCadutaMassi2DDisegnoCad
 
         Dim t As Single = Math.Max(Convert.ToSingle(opz.AltezzaTesto(r)), 0.001!)
 
-        st.DimensioniStile = Cad.DimensioniStile.Normale
+        st.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st.Testo.Altezza = t
 
         st.UsaRiempimentoTesto = True
-        st.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoTesto.Colore = Color.Black
 
         st.UsaSfondo = True
-        st.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoSfondo.Colore = Color.LightCyan
 
         st.UsaBordo = True
-        st.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoBordo.Colore = Color.Black
         st.TrattoBordo.Spessore = 0
 
@@ -1341,19 +1341,19 @@ Public Module GeoCadutaMassi2DDisegnoCad
         ' for negative ones in CreaStTesto3.
         Dim t As Single = Math.Max(Convert.ToSingle(0.75 * opz.AltezzaTesto(r)), 0.001!)
 
-        st.DimensioniStile = Cad.DimensioniStile.Normale
+        st.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st.Testo.Altezza = t
 
         st.UsaRiempimentoTesto = True
-        st.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoTesto.Colore = Color.Green
 
         st.UsaSfondo = True
-        st.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoSfondo.Colore = Color.WhiteSmoke
 
         st.UsaBordo = True
-        st.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoBordo.Colore = Color.Black
         st.TrattoBordo.Spessore = 0
 
@@ -1374,19 +1374,19 @@ Public Module GeoCadutaMassi2DDisegnoCad
 
         Dim t As Single = Math.Max(Convert.ToSingle(0.75 * opz.AltezzaTesto(r)), 0.001!)
 
-        st.DimensioniStile = Cad.DimensioniStile.Normale
+        st.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st.Testo.Altezza = t
 
         st.UsaRiempimentoTesto = True
-        st.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoTesto.Colore = Color.Red
 
         st.UsaSfondo = True
-        st.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoSfondo.Colore = Color.WhiteSmoke
 
         st.UsaBordo = True
-        st.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.TintaUnita
+        st.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoBordo.Colore = Color.Black
         st.TrattoBordo.Spessore = 0
 
@@ -1406,7 +1406,7 @@ Public Module GeoCadutaMassi2DDisegnoCad
         Dim t As Single = Math.Max(Convert.ToSingle(opz.SpessoreLinea(r)), 0.001!)
 
         st.Tratto.Spessore = t
-        st.DimensioniStile = Cad.DimensioniStile.Normale
+        st.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st.UsaRiempimento = False
         Return st.Indice
 
@@ -1426,7 +1426,7 @@ Public Module GeoCadutaMassi2DDisegnoCad
         st.Tratto.Spessore = t
         ' Dashed at full thickness, this style is used for the chords between events.
         st.Tratto.Tratteggio = {5.0! * t, 2.5! * t}
-        st.DimensioniStile = Cad.DimensioniStile.Normale
+        st.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st.UsaRiempimento = False
         Return st.Indice
 
@@ -1445,7 +1445,7 @@ Public Module GeoCadutaMassi2DDisegnoCad
         Dim t As Single = Math.Max(Convert.ToSingle(0.5 * opz.SpessoreLinea(r)), 0.001!)
 
         st.Tratto.Spessore = t
-        st.DimensioniStile = Cad.DimensioniStile.Normale
+        st.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         Return st.Indice
 
     End Function
@@ -1464,7 +1464,7 @@ Public Module GeoCadutaMassi2DDisegnoCad
 
         st.Tratto.Spessore = t
         st.Tratto.Tratteggio = {5.0! * t, 2.5! * t}
-        st.DimensioniStile = Cad.DimensioniStile.Normale
+        st.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         st.UsaRiempimento = False
         Return st.Indice
 

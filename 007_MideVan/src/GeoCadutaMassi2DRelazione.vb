@@ -128,38 +128,38 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.Inserisci("H")
 		' Each header label is built in one cell from three calls: the symbol, the qualifier
 		' placed with Sinistra, and the unit symbol for the active UMSistema.
-		ctab.Inserisci("MAX", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("MAX", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("H")
-		ctab.Inserisci("0.95", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("0.95", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("V")
-		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Velocita, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("V")
-		ctab.Inserisci("tr,0.95", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("tr,0.95", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Velocita, orel.UMSistema, otes.OpzioniSimbolo)
 
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("E")
-		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("E")
-		ctab.Inserisci("tr,0.95", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("tr,0.95", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniSimbolo)
 
 
@@ -408,21 +408,21 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("H")
-		ctab.Inserisci("MAX", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("MAX", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniSimbolo)
 
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("V")
-		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Velocita, orel.UMSistema, otes.OpzioniSimbolo)
 
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("E")
-		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniSimbolo)
 
 		For i As Integer = 0 To da.DatiSezioni.NumeroSezioni - 1
@@ -651,27 +651,27 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("n°")
-		ctab.Inserisci("tra", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("tra", RelStileTes.RelPosTesto.Normale)
 
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("H")
-		ctab.Inserisci("MAX", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("MAX", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniSimbolo)
 
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("V")
-		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Velocita, orel.UMSistema, otes.OpzioniSimbolo)
 
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("E")
-		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniSimbolo)
 
 		ctab = New RelTabCella(rtab)
@@ -679,23 +679,23 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.Stile.SfoColore = Color.LightGray
 		If String.Compare(orel.CodiceLingua, "en", True) = 0 Then
 			ctab.Inserisci("n°")
-			ctab.Inserisci("hit", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("hit", RelStileTes.RelPosTesto.Normale)
 		Else
 			ctab.Inserisci("n°")
-			ctab.Inserisci("col", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("col", RelStileTes.RelPosTesto.Normale)
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("V")
-		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Velocita, orel.UMSistema, otes.OpzioniSimbolo)
 
 		ctab = New RelTabCella(rtab)
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("E")
-		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("tr,MAX", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniSimbolo)
 
 		ctab = New RelTabCella(rtab)
@@ -703,10 +703,10 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.Stile.SfoColore = Color.LightGray
 		If String.Compare(orel.CodiceLingua, "en", True) = 0 Then
 			ctab.Inserisci("n°")
-			ctab.Inserisci("stp", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("stp", RelStileTes.RelPosTesto.Normale)
 		Else
 			ctab.Inserisci("n°")
-			ctab.Inserisci("fer", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("fer", RelStileTes.RelPosTesto.Normale)
 		End If
 
 		' Cells are appended in header order. Adding or removing a column needs a matching
@@ -1011,9 +1011,9 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("D")
 		If String.Compare(orel.CodiceLingua, "en", True) = 0 Then
-			ctab.Inserisci("avg", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("avg", RelStileTes.RelPosTesto.Normale)
 		Else
-			ctab.Inserisci("med", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("med", RelStileTes.RelPosTesto.Normale)
 		End If
 
 		ctab = New RelTabCella(rtab)
@@ -1034,9 +1034,9 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("M")
 		If String.Compare(orel.CodiceLingua, "en", True) = 0 Then
-			ctab.Inserisci("avg", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("avg", RelStileTes.RelPosTesto.Normale)
 		Else
-			ctab.Inserisci("med", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("med", RelStileTes.RelPosTesto.Normale)
 		End If
 
 		ctab = New RelTabCella(rtab)
@@ -1055,7 +1055,7 @@ Public Module GeoCadutaMassi2DRelazione
 
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("E")
-		ctab.Inserisci("95", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("95", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(da.DatiBarriere.StatEtr95(ibar), UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniNumero)
 
@@ -1072,7 +1072,7 @@ Public Module GeoCadutaMassi2DRelazione
 
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("H")
-		ctab.Inserisci("95", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("95", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(da.DatiBarriere.StatHim95(ibar), UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniNumero)
 
@@ -1088,7 +1088,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		' {0:N2} prints two decimals using the thread's current culture, not CodiceLingua. An
 		' English report produced on an Italian system still prints 1,10.
@@ -1105,7 +1105,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("db", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("db", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaDb))
 
@@ -1120,7 +1120,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("vb", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("vb", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaVb))
 
@@ -1135,7 +1135,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaMo))
 
@@ -1150,7 +1150,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("ei", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("ei", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaEi))
 
@@ -1164,15 +1164,15 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("D")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci(UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("D")
-		ctab.Inserisci("med", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("med", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("db", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("db", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(dd, UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniNumero)
 
@@ -1186,21 +1186,21 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("H")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci(UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("H")
-		ctab.Inserisci("95", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("95", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" + ")
 		ctab.Inserisci("0.5 D")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(hi_d, UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniNumero, New RelStileTes(False, True))
 
@@ -1215,24 +1215,24 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("E")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci(UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("E")
-		ctab.Inserisci("95", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("95", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("vb", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("vb", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("ei", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("ei", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(ed_d, UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniNumero, New RelStileTes(False, True))
 
@@ -1289,9 +1289,9 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("D")
 		If String.Compare(orel.CodiceLingua, "en", True) = 0 Then
-			ctab.Inserisci("avg", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("avg", RelStileTes.RelPosTesto.Normale)
 		Else
-			ctab.Inserisci("med", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("med", RelStileTes.RelPosTesto.Normale)
 		End If
 
 		ctab = New RelTabCella(rtab)
@@ -1310,9 +1310,9 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("M")
 		If String.Compare(orel.CodiceLingua, "en", True) = 0 Then
-			ctab.Inserisci("avg", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("avg", RelStileTes.RelPosTesto.Normale)
 		Else
-			ctab.Inserisci("med", RelStileTes.RelPosTesto.Sinistra)
+			ctab.Inserisci("med", RelStileTes.RelPosTesto.Normale)
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(da.DatiBarriere.StatMassaMasso(ibar).IndiciPosizione.MediaAritmetica, UMisGrandezza.Massa, orel.UMSistema, otes.OpzioniNumero)
@@ -1329,7 +1329,7 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.Inserisci(UMisGrandezza.Velocita, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("V")
-		ctab.Inserisci("95", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("95", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		' V95 feeds the design speed, and through it the design energy.
 		ctab.Inserisci(da.DatiBarriere.StatVel95(ibar), UMisGrandezza.Velocita, orel.UMSistema, otes.OpzioniNumero)
@@ -1346,7 +1346,7 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.Inserisci(UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("H")
-		ctab.Inserisci("95", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("95", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(da.DatiBarriere.StatHim95(ibar), UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniNumero)
 
@@ -1361,7 +1361,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaRt))
 
@@ -1376,7 +1376,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("db", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("db", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaDb))
 
@@ -1391,7 +1391,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("vb", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("vb", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaVb))
 
@@ -1406,7 +1406,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("pb", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("pb", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaPb))
 
@@ -1421,7 +1421,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaMo))
 
@@ -1436,7 +1436,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("ei", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("ei", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaEi))
 
@@ -1449,15 +1449,15 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("D")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci(UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("D")
-		ctab.Inserisci("med", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("med", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("db", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("db", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(dd, UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniNumero)
 
@@ -1471,18 +1471,18 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("M")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci(UMisGrandezza.Massa, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("M")
-		ctab.Inserisci("med", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("med", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("vb", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("vb", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("pb", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("pb", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(md_d, UMisGrandezza.Massa, orel.UMSistema, otes.OpzioniNumero)
 
@@ -1496,18 +1496,18 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("V")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci(UMisGrandezza.Velocita, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("V")
-		ctab.Inserisci("95", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("95", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(vd_d, UMisGrandezza.Velocita, orel.UMSistema, otes.OpzioniNumero)
 
@@ -1520,21 +1520,21 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("H")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci(UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("H")
-		ctab.Inserisci("95", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("95", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("rt", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("mo", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" + ")
 		ctab.Inserisci("0.5 D")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(hi_d, UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniNumero, New RelStileTes(False, True))
 
@@ -1550,19 +1550,19 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("E")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci(UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("0.5 M")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("V")
-		ctab.Inserisci("d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci("2", RelStileTes.RelPosTesto.Apice)
 		ctab.Inserisci(" ")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("ei", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("ei", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(ed_d, UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniNumero, New RelStileTes(False, True))
 
@@ -1613,7 +1613,7 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.Inserisci(UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("H")
-		ctab.Inserisci("b", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("b", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		' The same distance is computed again for the design height below. Both must use the
 		' same two endpoints, or the table would show a nominal height that does not match the
@@ -1632,7 +1632,7 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.Inserisci(UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("MEL")
-		ctab.Inserisci("b", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("b", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(da.OriBarriera(ibar).Tipologia.Mel, UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniNumero)
 
@@ -1647,7 +1647,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("ba", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("ba", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaBa))
 
@@ -1662,7 +1662,7 @@ Public Module GeoCadutaMassi2DRelazione
 		End If
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("br", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("br", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(String.Format("{0:N2}", fsb.GammaBr))
 
@@ -1677,14 +1677,14 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("H")
-		ctab.Inserisci("b,d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("b,d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("H")
-		ctab.Inserisci("b", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("b", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci("/")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("ba", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("ba", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(rd_h, UMisGrandezza.Lunghezza, orel.UMSistema, otes.OpzioniNumero, New RelStileTes(False, True))
 		' Equality counts as a pass. In that case the symbol printed is ">" even though the
@@ -1712,14 +1712,14 @@ Public Module GeoCadutaMassi2DRelazione
 		ctab.StileCrea()
 		ctab.Stile.SfoColore = Color.LightGray
 		ctab.Inserisci("MEL")
-		ctab.Inserisci("b,d", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("b,d", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci(UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniSimbolo)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci("MEL")
-		ctab.Inserisci("b", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("b", RelStileTes.RelPosTesto.Normale)
 		ctab.Inserisci("/")
 		ctab.Inserisci("g", RelStileTes.RelCarTipo.Greco)
-		ctab.Inserisci("br", RelStileTes.RelPosTesto.Sinistra)
+		ctab.Inserisci("br", RelStileTes.RelPosTesto.Normale)
 		ctab = New RelTabCella(rtab)
 		ctab.Inserisci(rd_melver, UMisGrandezza.Energia, orel.UMSistema, otes.OpzioniNumero, New RelStileTes(False, True))
 		' Same rule as for the height check: equality passes and prints ">".

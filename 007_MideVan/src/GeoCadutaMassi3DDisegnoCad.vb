@@ -671,7 +671,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
       iStileTratto0 = dis.Stili.StileTratto(opz.Prefisso & "_Tratto0")
     End If
     iStileTratto0.Tratto.Spessore = 2 * fattLin
-    iStileTratto0.DimensioniStile = Cad.DimensioniStile.Gestione
+    iStileTratto0.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     iStileTratto0.UsaRiempimento = False
 
     Dim iStileTratto1 As CadStileTratto
@@ -682,7 +682,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
     End If
     iStileTratto1.Tratto.Spessore = fattLin
     iStileTratto1.Tratto.Tratteggio = {5 * fattLin, 2.5F * fattLin}
-    iStileTratto1.DimensioniStile = Cad.DimensioniStile.Gestione
+    iStileTratto1.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     iStileTratto1.UsaRiempimento = False
 
     Dim iStileTratto2 As CadStileTratto
@@ -693,7 +693,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
     End If
     iStileTratto2.Tratto.Spessore = fattLin
     iStileTratto2.Tratto.Tratteggio = {5 * fattLin, 2.5F * fattLin}
-    iStileTratto2.DimensioniStile = Cad.DimensioniStile.Gestione
+    iStileTratto2.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     iStileTratto2.UsaRiempimento = False
 
     Dim iStileTratto3 As CadStileTratto
@@ -703,7 +703,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
       iStileTratto3 = dis.Stili.StileTratto(opz.Prefisso & "_Tratto3")
     End If
     iStileTratto3.Tratto.Spessore = fattLin
-    iStileTratto3.DimensioniStile = Cad.DimensioniStile.Gestione
+    iStileTratto3.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     iStileTratto3.UsaRiempimento = True
     iStileTratto3.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
     iStileTratto3.Riempimento.Colore = Drawing.Color.Red
@@ -715,7 +715,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
       iStileTesto0 = dis.Stili.StileTesto(opz.Prefisso & "_Testo0")
     End If
     iStileTesto0.Testo.Altezza = fattScl
-    iStileTesto0.DimensioniStile = Cad.DimensioniStile.Gestione
+    iStileTesto0.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     iStileTesto0.UsaSfondo = True
     iStileTesto0.UsaBordo = True
     iStileTesto0.TrattoBordo.Spessore = fattLin
@@ -731,7 +731,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
       iStileTesto1 = dis.Stili.StileTesto(opz.Prefisso & "_Testo1")
     End If
     iStileTesto1.Testo.Altezza = 2 * fattScl
-    iStileTesto1.DimensioniStile = Cad.DimensioniStile.Gestione
+    iStileTesto1.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     iStileTesto1.UsaSfondo = True
     iStileTesto1.UsaBordo = True
     iStileTesto1.TrattoBordo.Spessore = fattLin
@@ -747,7 +747,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
       iStileTesto2 = dis.Stili.StileTesto(opz.Prefisso & "_Testo2")
     End If
     iStileTesto2.Testo.Altezza = 4 * fattScl
-    iStileTesto2.DimensioniStile = Cad.DimensioniStile.Gestione
+    iStileTesto2.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     iStileTesto2.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
     iStileTesto2.RiempimentoTesto.Colore = Drawing.Color.Black
 
@@ -757,9 +757,9 @@ Public Module GeoCadutaMassi3DDisegnoCad
     Else
       iStileRet0 = dis.Stili.StileRetino(opz.Prefisso & "_Retino0")
     End If
-    iStileRet0.DimensioniStile = Cad.DimensioniStile.Gestione
+    iStileRet0.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     iStileRet0.UsaRiempimento = True
-    iStileRet0.Riempimento.Tipo = CadDatiTinta.TipoRetino.DegradeLineare
+    iStileRet0.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
     iStileRet0.Riempimento.GradLinAngolo = 90
     iStileRet0.Riempimento.GradLinColore0 = Drawing.Color.White
     iStileRet0.Riempimento.GradLinColore1 = Drawing.Color.WhiteSmoke
@@ -1058,7 +1058,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
       iStileTratto0 = dis.Stili.StileTratto(opz.Prefisso & "_Tratto0")
     End If
     iStileTratto0.Tratto.Spessore = fattLin
-    iStileTratto0.DimensioniStile = Cad.DimensioniStile.Gestione
+    iStileTratto0.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     iStileTratto0.UsaRiempimento = True
     iStileTratto0.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
     iStileTratto0.Riempimento.Colore = Drawing.Color.Black
@@ -1069,7 +1069,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
     Else
       iStileRetino0 = dis.Stili.StileRetino(opz.Prefisso & "_Retino0")
     End If
-    iStileRetino0.DimensioniStile = Cad.DimensioniStile.Gestione
+    iStileRetino0.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     iStileRetino0.UsaRiempimento = False
 
     Dim iStileTesto0 As CadStileTesto
@@ -1079,7 +1079,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
       iStileTesto0 = dis.Stili.StileTesto(opz.Prefisso & "_Testo0")
     End If
     iStileTesto0.Testo.Altezza = fattScl
-    iStileTesto0.DimensioniStile = Cad.DimensioniStile.Gestione
+    iStileTesto0.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     iStileTesto0.UsaSfondo = True
     iStileTesto0.UsaBordo = True
     iStileTesto0.TrattoBordo.Spessore = fattLin
@@ -1200,7 +1200,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
       IstileTra = dis.Stili.StileTesto(nomest)
     End If
     alt = Math.Max(CSng(opz.AltezzaTesto(r)), 0.001F)
-    IstileTra.DimensioniStile = Cad.DimensioniStile.Gestione
+    IstileTra.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     IstileTra.Testo.Altezza = alt
     IstileTra.UsaRiempimentoTesto = True
     IstileTra.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
@@ -1218,7 +1218,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
       IstileTra = dis.Stili.StileTesto(nomest)
     End If
     alt = Math.Max(CSng(opz.AltezzaTesto(r)), 0.001F)
-    IstileTra.DimensioniStile = Cad.DimensioniStile.Gestione
+    IstileTra.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     IstileTra.Testo.Altezza = alt
     IstileTra.UsaRiempimentoTesto = True
     IstileTra.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
@@ -1244,7 +1244,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
       IstileTra = dis.Stili.StileTesto(nomest)
     End If
     alt = Math.Max(CSng(0.75 * opz.AltezzaTesto(r)), 0.001F)
-    IstileTra.DimensioniStile = Cad.DimensioniStile.Gestione
+    IstileTra.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     IstileTra.Testo.Altezza = alt
     IstileTra.UsaRiempimentoTesto = True
     IstileTra.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
@@ -1270,7 +1270,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
       IstileTra = dis.Stili.StileTesto(nomest)
     End If
     alt = Math.Max(CSng(0.75 * opz.AltezzaTesto(r)), 0.001F)
-    IstileTra.DimensioniStile = Cad.DimensioniStile.Gestione
+    IstileTra.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     IstileTra.Testo.Altezza = alt
     IstileTra.UsaRiempimentoTesto = True
     IstileTra.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
@@ -1294,7 +1294,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
     End If
     alt = Math.Max(CSng(opz.SpessoreLinea(r)), 0.001F)
     IstileTra.Tratto.Spessore = alt
-    IstileTra.DimensioniStile = Cad.DimensioniStile.Gestione
+    IstileTra.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     IstileTra.UsaRiempimento = False
     Return IstileTra.Indice
   End Function
@@ -1310,7 +1310,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
     IstileTra.Tratto.Spessore = alt
     ' Dashes are 5 and gaps 2.5 times the thickness: a thickness of 0.4 gives dash 2 and gap 1.
     IstileTra.Tratto.Tratteggio = New Single() {5 * alt, 2.5F * alt}
-    IstileTra.DimensioniStile = Cad.DimensioniStile.Gestione
+    IstileTra.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     IstileTra.UsaRiempimento = False
     Return IstileTra.Indice
   End Function
@@ -1325,7 +1325,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
     ' Half the base thickness, used for the table separator lines.
     alt = Math.Max(CSng(0.5 * opz.SpessoreLinea(r)), 0.001F)
     IstileTra.Tratto.Spessore = alt
-    IstileTra.DimensioniStile = Cad.DimensioniStile.Gestione
+    IstileTra.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     Return IstileTra.Indice
   End Function
   Private Function CreaStTratto3(dis As ICadDisegno, nomest As String, opz As OpzioniTraiettoria, r As G2dRett) As Integer
@@ -1339,7 +1339,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
     alt = Math.Max(CSng(0.5 * opz.SpessoreLinea(r)), 0.001F)
     IstileTra.Tratto.Spessore = alt
     IstileTra.Tratto.Tratteggio = New Single() {5 * alt, 2.5F * alt}
-    IstileTra.DimensioniStile = Cad.DimensioniStile.Gestione
+    IstileTra.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
     IstileTra.UsaRiempimento = False
     Return IstileTra.Indice
   End Function

@@ -62,10 +62,10 @@ Partial Public NotInheritable Class GeoClaDouglasOlsen81
     ''' come definito da Douglas</remarks>
     Public Function Identifica(qc As Double, fs As Double) As Litologia
         ' Valore qc e fs in [kg/cmq] (mantiene gli stessi valori di Douglas & Olsen)
-        qc = 10 * UMis.ConvertiPressione(qc, UMis.UnitaPressione.kiloNewtonPerMetroQuadro, UMis.UnitaPressione.kiloGrammoForzaPerCentimetroQuadro)
+        qc = 10 * UMis.ConvertiPressione(qc, UMis.UnitaPressione.KiloNewtonAlMetro2, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
         ' Both values end up at ten times their kgf/cm2 value. The factor cancels in Rf but sets
         ' the scale of the qc limits and of the polygon y values.
-        fs = 10 * UMis.ConvertiPressione(fs, UMis.UnitaPressione.kiloNewtonPerMetroQuadro, UMis.UnitaPressione.kiloGrammoForzaPerCentimetroQuadro)
+        fs = 10 * UMis.ConvertiPressione(fs, UMis.UnitaPressione.KiloNewtonAlMetro2, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
         '
         If qc < 1 OrElse qc > 1000 Then Return Litologia.NonIdentificata
         ' qc >= 1 keeps the divisor non-zero. Example: qc = 200 and fs = 4 give Rf = 2.

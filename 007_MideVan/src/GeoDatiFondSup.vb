@@ -323,7 +323,7 @@ Public NotInheritable Class GeoDatiFondSupCircolare
         If r.Raggio <= 0 Then
             ' The check runs before any field is reset, so on False the object keeps the
             ' results of the previous call unchanged.
-            eer.Errore("DatiFondSupCircolare: il raggio della fondazione è minore o uguale a 0.", Err.LivelloErrore.Errore)
+            eer.Errore("DatiFondSupCircolare: il raggio della fondazione è minore o uguale a 0.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -335,7 +335,7 @@ Public NotInheritable Class GeoDatiFondSupCircolare
         ' branch returns.
         m_pqc = GeoFondSup.PuntiPianoPosa(r)
         m_cpp = r.Centro
-        m_spp = GeoFondSup.SollecitazioniPianoPosa(m_cpp, G3d.AsseCartesiano.X, 0, vs, ps)
+        m_spp = GeoFondSup.SollecitazioniPianoPosa(m_cpp, G3d.AsseCartesiano.AsseX, 0, vs, ps)
 
         '
         ' Se sotto sforzo normale di trazione
@@ -416,7 +416,7 @@ Public NotInheritable Class GeoDatiFondSupCircolare
             ' m_eccb hold the new values, while m_ppr and both walls keep those of the
             ' previous call.
             If cl <= 0 Then
-                eer.Errore("DatiFondSupCircolare: base ridotta nulla (fondazione instabile).", Err.LivelloErrore.Errore)
+                eer.Errore("DatiFondSupCircolare: base ridotta nulla (fondazione instabile).", Err.LivelloErrore.Normale)
                 Return False
             End If
 

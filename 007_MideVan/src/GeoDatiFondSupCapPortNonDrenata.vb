@@ -239,7 +239,7 @@ Public NotInheritable Class GeoDatiFondSupCapPortNonDrenata
             End If
             ' A negative overburden stops the calculation with m_cec still False.
             If m_qt < 0 Then
-                eer.Errore("GeoDatiFondSupCapPortNonDrenata: sovraccarico laterale totale negativo.")
+                eer.Errore("GeoDatiFondSupCapPortNonDrenata: sovraccarico laterale totale negativo.", Err.LivelloErrore.Normale)
                 Return False
             End If
             If alpha > 0 Then
@@ -328,7 +328,7 @@ Public NotInheritable Class GeoDatiFondSupCapPortNonDrenata
         ' A zero normal means a degenerate base. The method stops before any wedge field is
         ' written.
         If vn.Modulo2 <= 0 Then
-            eer.Errore("GeoDatiFondSupCapPortNonDrenata: il piano di posa ha area nulla (RIBALTAMENTO!).")
+            eer.Errore("GeoDatiFondSupCapPortNonDrenata: il piano di posa ha area nulla (RIBALTAMENTO!).", Err.LivelloErrore.Normale)
             Return False
         End If
         ' The wedge angle is fixed at 45°, so tan = 1 and the wedge depth is B/2. For example, B =
@@ -360,7 +360,7 @@ Public NotInheritable Class GeoDatiFondSupCapPortNonDrenata
         ' At least two points are needed to form a slice. A single point leaves atot at 0, which
         ' is caught further down.
         If it.Length < 1 Then
-            eer.Errore("GeoDatiFondSupCapPortDrenata: cuneo di rottura non calcolabile.")
+            eer.Errore("GeoDatiFondSupCapPortDrenata: cuneo di rottura non calcolabile.", Err.LivelloErrore.Normale)
             Return False
         End If
         sumed = 0
@@ -372,7 +372,7 @@ Public NotInheritable Class GeoDatiFondSupCapPortNonDrenata
         For i As Integer = 0 To it.Length - 2
             ' A negative layer index means there is no soil in that slice.
             If it(i).Ele2 < 0 Then
-                eer.Errore("GeoDatiFondSupCapPortNonDrenata: terreno assente nel cuneo di rottura.")
+                eer.Errore("GeoDatiFondSupCapPortNonDrenata: terreno assente nel cuneo di rottura.", Err.LivelloErrore.Normale)
                 Return False
             End If
             ' The wedge width is taken at the slice mid-depth, measured from the first point. For
@@ -399,7 +399,7 @@ Public NotInheritable Class GeoDatiFondSupCapPortNonDrenata
         Next
         ' This catches a single point and a wedge whose width has gone to zero or below.
         If atot <= 0 Then
-            eer.Errore("GeoDatiFondSupCapPortNonDrenata: cuneo di rottura non calcolabile.")
+            eer.Errore("GeoDatiFondSupCapPortNonDrenata: cuneo di rottura non calcolabile.", Err.LivelloErrore.Normale)
             Return False
         End If
         sumed /= atot

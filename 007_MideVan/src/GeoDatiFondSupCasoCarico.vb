@@ -265,10 +265,10 @@ Imports System.Xml
         ' values pass.
         If (Me.m_sism) Then
             If (Me.m_sikhx < 0) Then
-                aee.Errore("Coefficiente sismico orizzontale lungo X minore di 0.")
+                aee.Errore("Coefficiente sismico orizzontale lungo X minore di 0.", Err.LivelloErrore.Normale)
             End If
             If (Me.m_sikhy < 0) Then
-                aee.Errore("Coefficiente sismico orizzontale lungo Y minore di 0.")
+                aee.Errore("Coefficiente sismico orizzontale lungo Y minore di 0.", Err.LivelloErrore.Normale)
             End If
         End If
 

@@ -213,12 +213,12 @@ Public NotInheritable Class GeoDatiFondSupResScorDrenata
         ' calculation stops.
         m_dir = pp.VersoreParalleloBase
         If m_dir.Modulo2 <= 0 Then
-            eer.Errore("GeoDatiFondSupResScorDrenata: il piano di posa ha area nulla (RIBALTAMENTO!).", Err.LivelloErrore.Errore)
+            eer.Errore("GeoDatiFondSupResScorDrenata: il piano di posa ha area nulla (RIBALTAMENTO!).", Err.LivelloErrore.Normale)
             Return False
         End If
         h = pp.VersoreParalleloLunghezza
         If h.Modulo2 <= 0 Then
-            eer.Errore("GeoDatiFondSupResScorDrenata: il piano di posa ha area nulla (RIBALTAMENTO!).", Err.LivelloErrore.Errore)
+            eer.Errore("GeoDatiFondSupResScorDrenata: il piano di posa ha area nulla (RIBALTAMENTO!).", Err.LivelloErrore.Normale)
             Return False
         End If
         ' Combines the two horizontal load components into one vector. Its length is HD and
@@ -341,7 +341,7 @@ Public NotInheritable Class GeoDatiFondSupResScorDrenata
             Dim s0 As GeoTerreno
             s0 = Geo.StratoQuota(so, c.z)
             If s0 Is Nothing Then
-                eer.Errore("GeoDatiFondSupResScorDrenata: terreno assente alla base della fondazione.", Err.LivelloErrore.Errore)
+                eer.Errore("GeoDatiFondSupResScorDrenata: terreno assente alla base della fondazione.", Err.LivelloErrore.Normale)
                 Return False
             End If
             fimed = s0.FiMedio
@@ -362,7 +362,7 @@ Public NotInheritable Class GeoDatiFondSupResScorDrenata
         arr = Geo.IntersecaSondaggio(so, New G3dPunto(c.x, c.y, pp.ZMax), New G3dPunto(c.x, c.y, pp.ZMin))
         ' At least two points are needed to form a segment.
         If arr.Length < 2 Then
-            eer.Errore("GeoDatiFondSupResScorDrenata: terreno assente alla base della fondazione.", Err.LivelloErrore.Errore)
+            eer.Errore("GeoDatiFondSupResScorDrenata: terreno assente alla base della fondazione.", Err.LivelloErrore.Normale)
             Return False
         End If
         ' Each layer is weighted by its share of the thickness e. Example: e = 2 with 1.5 m at

@@ -175,13 +175,13 @@ Imports MideVanExtra
     ' Both directions must be non-zero because m_dir is built from them.
     If (vb.Modulo2 <= 0.0#) Then
       eer.Errore("GeoDatiFondSupResScorNonDrenata: il piano di posa ha area nulla (RIBALTAMENTO!).", _
-                 Err.LivelloErrore.ErroreUtente)
+                 Err.LivelloErrore.Normale)
       Return False
     End If
     Dim vl As G3dVettore = pp.VersoreParalleloLunghezza()
     If (vl.Modulo2 <= 0.0#) Then
       eer.Errore("GeoDatiFondSupResScorNonDrenata: il piano di posa ha area nulla (RIBALTAMENTO!).", _
-                 Err.LivelloErrore.ErroreUtente)
+                 Err.LivelloErrore.Normale)
       Return False
     End If
     ' The horizontal action is combined from its two components. Example: Hb = 3 and Hl = 4, with
@@ -307,7 +307,7 @@ Imports MideVanExtra
       Dim scl As GeoTerreno = Geo.StratoQuota(so, pc.z)
       If (scl Is Nothing) Then
         eer.Errore("GeoDatiFondSupResScorDrenata: terreno assente alla base della fondazione.", _
-                   Err.LivelloErrore.ErroreUtente)
+                   Err.LivelloErrore.Normale)
         Return False
       End If
       sumed = scl.SuMedio()
@@ -329,7 +329,7 @@ Imports MideVanExtra
     ' At least two intersection points are needed to form one segment.
     If (dr.Length < 2) Then
       eer.Errore("GeoDatiFondSupResScorDrenata: terreno assente alla base della fondazione.", _
-                 Err.LivelloErrore.ErroreUtente)
+                 Err.LivelloErrore.Normale)
       Return False
     End If
     For iis = 0 To dr.Length - 2

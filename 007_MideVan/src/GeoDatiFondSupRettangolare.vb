@@ -49,8 +49,8 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
         m_eccy = 0.0
         m_ppr_latox = 0.0
         m_ppr_latoy = 0.0
-        m_ppr_ab = G3d.AsseCartesiano.N
-        m_ppr_al = G3d.AsseCartesiano.N
+        m_ppr_ab = G3d.AsseCartesiano.Nessuno
+        m_ppr_al = G3d.AsseCartesiano.Nessuno
         m_ppr = New GeoDatiFondSupPianoPosaRettangolare()
 
         m_prs_x1 = New GeoDatiFondSupPareteRettangolare()
@@ -399,11 +399,11 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
         ' Invalid sides return False before any field is touched, so the object keeps its
         ' earlier results.
         If (r.LatoX <= 0.0) Then
-            eer.Errore("DatiFondSupRettangolare: il lato lungo X della fondazione è minore o uguale a 0.", Err.LivelloErrore.Errore)
+            eer.Errore("DatiFondSupRettangolare: il lato lungo X della fondazione è minore o uguale a 0.", Err.LivelloErrore.Normale)
             Return False
         End If
         If (r.LatoY <= 0.0) Then
-            eer.Errore("DatiFondSupRettangolare: il lato lungo Y della fondazione è minore o uguale a 0.", Err.LivelloErrore.Errore)
+            eer.Errore("DatiFondSupRettangolare: il lato lungo Y della fondazione è minore o uguale a 0.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -494,15 +494,15 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
         ' compilo i dati generali per fondazioni efficaci nell'analisi di capacita portante
         If (m_ppr_latox <= m_ppr_latoy) Then
             ' il lato b e' lungo x
-            m_ppr_ab = G3d.AsseCartesiano.X
-            m_ppr_al = G3d.AsseCartesiano.Y
+            m_ppr_ab = G3d.AsseCartesiano.AsseX
+            m_ppr_al = G3d.AsseCartesiano.AsseY
             ' Side b is always the shorter reduced side, and ties go to x. The axes (ux, uy),
             ' the sides and the shears (NorX, NorY) are passed in the same order.
             m_ppr = New GeoDatiFondSupPianoPosaRettangolare(pmy, ux, uy, m_ppr_latox, m_ppr_latoy, so.ZCampagna(), m_spp.NorZ, m_spp.NorX, m_spp.NorY)
         Else
             ' il lato b e' lungo y
-            m_ppr_ab = G3d.AsseCartesiano.Y
-            m_ppr_al = G3d.AsseCartesiano.X
+            m_ppr_ab = G3d.AsseCartesiano.AsseY
+            m_ppr_al = G3d.AsseCartesiano.AsseX
             ' The local frame turns so that its first axis is uy and its second is -ux. The
             ' sides swap, and the shears are projected onto the new axes as (NorY, -NorX), so
             ' they stay consistent with that frame.
@@ -536,8 +536,8 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
         m_eccy = 0.0
         m_ppr_latox = 0.0
         m_ppr_latoy = 0.0
-        m_ppr_ab = G3d.AsseCartesiano.N
-        m_ppr_al = G3d.AsseCartesiano.N
+        m_ppr_ab = G3d.AsseCartesiano.Nessuno
+        m_ppr_al = G3d.AsseCartesiano.Nessuno
         m_ppr = New GeoDatiFondSupPianoPosaRettangolare()
         m_prs_x1 = New GeoDatiFondSupPareteRettangolare()
         m_prs_x0 = New GeoDatiFondSupPareteRettangolare()

@@ -916,7 +916,7 @@ Public NotInheritable Class GeoDatiPalo
     m_so = m_st.SondaggioVerticale(pm.x, pm.y)
     '-----------------------------------------------------------------------------Vettore
     If Not m_vpt.Calcola(m_pa, m_so, m_pspt, m_pcpt, opzc) Then
-      eer.Errore("DatiPalo: impossibile calcolare gli intervalli lungo il palo.", Err.LivelloErrore.Errore)
+      eer.Errore("DatiPalo: impossibile calcolare gli intervalli lungo il palo.", Err.LivelloErrore.Normale)
       m_vpt.Svuota()
       m_pop.Svuota()
       m_cmb.Svuota()
@@ -969,10 +969,10 @@ Public NotInheritable Class GeoDatiPalo
   ''' </summary>
   Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
     Dim ner0 As Integer = aee.NumeroErrori
-    If m_pa Is Nothing Then aee.Errore("DatiPalo: il palo non è definito.", Err.LivelloErrore.Errore)
-    If m_st Is Nothing Then aee.Errore("DatiPalo: la stratigrafia non è definita.", Err.LivelloErrore.Errore)
+    If m_pa Is Nothing Then aee.Errore("DatiPalo: il palo non è definito.", Err.LivelloErrore.Normale)
+    If m_st Is Nothing Then aee.Errore("DatiPalo: la stratigrafia non è definita.", Err.LivelloErrore.Normale)
     ' DzEps must be strictly positive. Zero is rejected as well as negative values.
-    If m_dzeps <= 0.0 Then aee.Errore("DatiPalo: dz infinitesimo negativo.", Err.LivelloErrore.Errore)
+    If m_dzeps <= 0.0 Then aee.Errore("DatiPalo: dz infinitesimo negativo.", Err.LivelloErrore.Normale)
     Return aee.NumeroErrori - ner0
   End Function
 End Class

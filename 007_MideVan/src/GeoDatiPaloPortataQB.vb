@@ -165,6 +165,17 @@ Public NotInheritable Class GeoDatiPaloPortataQb
         End Set
     End Property
     ''' <summary>
+    ''' Indicizzatore predefinito: la pressione di base Plc(icu), come la leggono i metodi di calcolo.
+    ''' </summary>
+    Default Public Property Valore(ByVal icu As Integer) As Double
+        Get
+            Return m_c_plc(icu)
+        End Get
+        Set(ByVal value As Double)
+            m_c_plc(icu) = value
+        End Set
+    End Property
+    ''' <summary>
     ''' Carico di testa corrente Cuc
     ''' </summary>
     ReadOnly Property Plc() As Double

@@ -942,6 +942,17 @@ Public NotInheritable Class GeoDatiPaloResistenzaRa
     End Property
 
     ''' <summary>
+    ''' Indicizzatore predefinito: la resistenza Rat(icu), come la leggono i metodi di calcolo.
+    ''' </summary>
+    Default Public Property Valore(ByVal icu As Integer) As Double
+        Get
+            Return m_c_rat(icu)
+        End Get
+        Set(ByVal value As Double)
+            m_c_rat(icu) = value
+        End Set
+    End Property
+    ''' <summary>
     ''' Attrito laterale con metodi semi-empirici
     ''' </summary>
     ''' <param name="icu"></param>

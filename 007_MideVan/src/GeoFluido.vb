@@ -175,11 +175,11 @@ Public NotInheritable Class GeoFluido
     Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
         ' Only values marked as defined are checked; defaults are never reported as errors.
         If Me.m_nome_def AndAlso Me.m_nome.Length <= 0 Then
-            aee.Errore("Falda senza nome.", Err.LivelloErrore.Errore)
+            aee.Errore("Falda senza nome.", Err.LivelloErrore.Normale)
         End If
         If Me.m_gw_def AndAlso Me.m_gw < 0 Then
             ' A negative unit weight is only a warning, not an error.
-            aee.ErroreNumeroOltreLimiteInf("Peso di volume non valido.", Me.m_gw, 0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Avviso)
+            aee.ErroreNumeroOltreLimiteInf("Peso di volume non valido.", Me.m_gw, 0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Lieve)
         End If
     End Function
 

@@ -70,7 +70,7 @@ Partial Public Module GeoFondSup
             prg.Inserisci(rt)
             ' The subscripted letter in the special character type completes the symbol
             ' started by ", N" above.
-            rt = New RelTesto("g", New RelStileTes(RelStileTes.RelCarTipo.speciale, RelStileTes.RelPosTesto.aPedice))
+            rt = New RelTesto("g", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice))
             prg.Inserisci(rt)
             Select Case ocal.McCapPorDren.McNg
                 Case Geo.MCalFondSupFattoreNg.Terzaghi
@@ -194,7 +194,7 @@ Partial Public Module GeoFondSup
                     ' this file. The letter is set in the special character type, like the
                     ' gamma symbols in the table headers.
                     rt = New RelTesto("g") : rt.StileCrea
-                    rt.Stile.CarTipo = RelStileTes.RelCarTipo.speciale
+                    rt.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
                     prg.Inserisci(rt)
                     rt = New RelTesto(").")
                     prg.Inserisci(rt)
@@ -313,11 +313,11 @@ Partial Public Module GeoFondSup
         Dim prg As RelEParagrafo = Nothing
         prg = New RelEParagrafo(orel.Relazione)
         prg.Inserisci("La fondazione ha piano di posa rettangolare, con lato X di ")
-        prg.Inserisci(r.LatoX, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot)
+        prg.Inserisci(r.LatoX, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot)
         prg.Inserisci(", lato Y di ")
-        prg.Inserisci(r.LatoY, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot)
+        prg.Inserisci(r.LatoY, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot)
         prg.Inserisci(", e centro alla quota z = ")
-        prg.Inserisci(r.Centro.z, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot)
+        prg.Inserisci(r.Centro.z, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot)
         prg.Inserisci(".")
         ' The inclination is described only when both an axis and a nonzero angle are set. An
         ' axis other than X or Y still closes the sentence with a period through Case Else.
@@ -325,9 +325,9 @@ Partial Public Module GeoFondSup
             prg.Inserisci(" Il piano di posa è inclinato di ")
             prg.Inserisci(r.AngoloRotazione, UMisGrandezza.AngoloPiano, orel.UMSistema, ot)
             Select Case r.AsseRotazione
-                Case G3d.AsseCartesiano.X
+                Case G3d.AsseCartesiano.AsseX
                     prg.Inserisci(" attorno all'asse X passante per il suo centro.")
-                Case G3d.AsseCartesiano.Y
+                Case G3d.AsseCartesiano.AsseY
                     prg.Inserisci(" attorno all'asse Y passante per il suo centro.")
                 Case Else
                     prg.Inserisci(".")
@@ -344,9 +344,9 @@ Partial Public Module GeoFondSup
         Dim prg As RelEParagrafo = Nothing
         prg = New RelEParagrafo(orel.Relazione)
         prg.Inserisci("La fondazione ha piano di posa circolare, con raggio di ")
-        prg.Inserisci(c.Raggio, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot)
+        prg.Inserisci(c.Raggio, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot)
         prg.Inserisci(", e centro alla quota z = ")
-        prg.Inserisci(c.Centro.z, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot)
+        prg.Inserisci(c.Centro.z, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot)
         prg.Inserisci(".")
         ' The circular base is always described as horizontal. No rotation is read from it.
         prg.Inserisci(" Il piano di posa è orizzontale.")
@@ -429,35 +429,35 @@ Partial Public Module GeoFondSup
             cel = New RelTabCella(rig)
             cel.StileCrea()
             cel.Stile.SfoColore = Drawing.Color.LightGray
-            cel.Inserisci("z") : cel.Inserisci("i", RelStileTes.RelPosTesto.aPedice) : cel.Inserisci(" ")
-            cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot.OpzioniSimbolo)      'z i
+            cel.Inserisci("z") : cel.Inserisci("i", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ")
+            cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot.OpzioniSimbolo)      'z i
             cel = New RelTabCella(rig)
             cel.StileCrea()
             cel.Stile.SfoColore = Drawing.Color.LightGray
-            cel.Inserisci("z") : cel.Inserisci("f", RelStileTes.RelPosTesto.aPedice) : cel.Inserisci(" ")
-            cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot.OpzioniSimbolo)      'z f
+            cel.Inserisci("z") : cel.Inserisci("f", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ")
+            cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot.OpzioniSimbolo)      'z f
             cel = New RelTabCella(rig)
             cel.StileCrea()
             cel.Stile.SfoColore = Drawing.Color.LightGray
-            cel.Inserisci("g", RelStileTes.RelCarTipo.speciale)
-            cel.Inserisci("d", RelStileTes.RelPosTesto.aPedice) : cel.Inserisci(" ")
-            cel.Inserisci(UMisConvenzioni.Tipologia.PesoUnitaVolume, orel.UMConvenzioni, ot.OpzioniSimbolo)     'Gamma Secco
+            cel.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+            cel.Inserisci("d", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ")
+            cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ot.OpzioniSimbolo)     'Gamma Secco
             cel = New RelTabCella(rig)
             cel.StileCrea()
             cel.Stile.SfoColore = Drawing.Color.LightGray
-            cel.Inserisci("g", RelStileTes.RelCarTipo.speciale)
-            cel.Inserisci("t", RelStileTes.RelPosTesto.aPedice) : cel.Inserisci(" ")
-            cel.Inserisci(UMisConvenzioni.Tipologia.PesoUnitaVolume, orel.UMConvenzioni, ot.OpzioniSimbolo)     'Gamma Umido
+            cel.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+            cel.Inserisci("t", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ")
+            cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ot.OpzioniSimbolo)     'Gamma Umido
             If (tc And Geo.Comportamento.Drenato) = Geo.Comportamento.Drenato Then
                 cel = New RelTabCella(rig)
                 cel.StileCrea()
                 cel.Stile.SfoColore = Drawing.Color.LightGray
                 cel.Inserisci("c' ")
-                cel.Inserisci(UMisConvenzioni.Tipologia.AreaSuperficie, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Coesione efficace
+                cel.Inserisci(UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Coesione efficace
                 cel = New RelTabCella(rig)
                 cel.StileCrea()
                 cel.Stile.SfoColore = Drawing.Color.LightGray
-                cel.Inserisci("j", RelStileTes.RelCarTipo.speciale)
+                cel.Inserisci("j", RelStileTes.RelCarTipo.Greco)
                 cel.Inserisci("' ")
                 cel.Inserisci(UMisGrandezza.AngoloPiano, orel.UMSistema, ot.OpzioniSimbolo)                       'Angolo d'attrito interno efficace
             End If
@@ -465,15 +465,15 @@ Partial Public Module GeoFondSup
                 cel = New RelTabCella(rig)
                 cel.StileCrea()
                 cel.Stile.SfoColore = Drawing.Color.LightGray
-                cel.Inserisci("s") : cel.Inserisci("u", RelStileTes.RelPosTesto.aPedice) : cel.Inserisci(" ")
-                cel.Inserisci(UMisConvenzioni.Tipologia.AreaSuperficie, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Cu
+                cel.Inserisci("s") : cel.Inserisci("u", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ")
+                cel.Inserisci(UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Cu
             End If
             If StraBinFal Then
                 cel = New RelTabCella(rig)
                 cel.StileCrea()
                 cel.Stile.SfoColore = Drawing.Color.LightGray
                 cel.Inserisci("G' ")
-                cel.Inserisci(UMisConvenzioni.Tipologia.AreaSuperficie, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Rigidezza equivalente
+                cel.Inserisci(UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Rigidezza equivalente
             End If
             If StraRqd Then
                 cel = New RelTabCella(rig)
@@ -490,26 +490,26 @@ Partial Public Module GeoFondSup
             cel = New RelTabCella(rig)
             cel.Inserisci(so.StratoInd(istr).Nome)                                              'Nome
             cel = New RelTabCella(rig)
-            cel.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot.OpzioniNumero)            'z iniziale
+            cel.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot.OpzioniNumero)            'z iniziale
             cel = New RelTabCella(rig)
-            cel.Inserisci(zf, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot.OpzioniNumero)            'z finale
+            cel.Inserisci(zf, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot.OpzioniNumero)            'z finale
             cel = New RelTabCella(rig)
-            cel.Inserisci(so.StratoInd(istr).Gd, UMisConvenzioni.Tipologia.PesoUnitaVolume, orel.UMConvenzioni, ot.OpzioniNumero)           'Gamma Secco
+            cel.Inserisci(so.StratoInd(istr).Gd, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ot.OpzioniNumero)           'Gamma Secco
             cel = New RelTabCella(rig)
-            cel.Inserisci(so.StratoInd(istr).Gt, UMisConvenzioni.Tipologia.PesoUnitaVolume, orel.UMConvenzioni, ot.OpzioniNumero)           'Gamma Umido
+            cel.Inserisci(so.StratoInd(istr).Gt, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ot.OpzioniNumero)           'Gamma Umido
             If (tc And Geo.Comportamento.Drenato) = Geo.Comportamento.Drenato Then
                 cel = New RelTabCella(rig)
-                cel.Inserisci(so.StratoInd(istr).CoeMedio, UMisConvenzioni.Tipologia.AreaSuperficie, orel.UMConvenzioni, ot.OpzioniNumero)         'Coesione efficace
+                cel.Inserisci(so.StratoInd(istr).CoeMedio, UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniNumero)         'Coesione efficace
                 cel = New RelTabCella(rig)
                 cel.Inserisci(so.StratoInd(istr).FiMedio, UMisGrandezza.AngoloPiano, orel.UMSistema, ot.OpzioniNumero)   'Angolo d'attrito interno efficace
             End If
             If (tc And Geo.Comportamento.NonDrenato) = Geo.Comportamento.NonDrenato Then
                 cel = New RelTabCella(rig)
-                cel.Inserisci(so.StratoInd(istr).SuMedio, UMisConvenzioni.Tipologia.AreaSuperficie, orel.UMConvenzioni, ot.OpzioniNumero)         'Cu
+                cel.Inserisci(so.StratoInd(istr).SuMedio, UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniNumero)         'Cu
             End If
             If StraBinFal Then
                 cel = New RelTabCella(rig)
-                cel.Inserisci(so.StratoInd(istr).ModG1, UMisConvenzioni.Tipologia.AreaSuperficie, orel.UMConvenzioni, ot.OpzioniNumero)            'Rigidezza equivalente
+                cel.Inserisci(so.StratoInd(istr).ModG1, UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniNumero)            'Rigidezza equivalente
             End If
             If StraRqd Then
                 cel = New RelTabCella(rig)
@@ -546,19 +546,19 @@ Partial Public Module GeoFondSup
             cel = New RelTabCella(rig)
             cel.StileCrea()
             cel.Stile.SfoColore = Drawing.Color.LightGray
-            cel.Inserisci("z") : cel.Inserisci("i", RelStileTes.RelPosTesto.aPedice) : cel.Inserisci(" ")
-            cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot.OpzioniSimbolo)      'z i
+            cel.Inserisci("z") : cel.Inserisci("i", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ")
+            cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot.OpzioniSimbolo)      'z i
             cel = New RelTabCella(rig)
             cel.StileCrea()
             cel.Stile.SfoColore = Drawing.Color.LightGray
-            cel.Inserisci("z") : cel.Inserisci("f", RelStileTes.RelPosTesto.aPedice) : cel.Inserisci(" ")
-            cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot.OpzioniSimbolo)      'z f
+            cel.Inserisci("z") : cel.Inserisci("f", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ")
+            cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot.OpzioniSimbolo)      'z f
             cel = New RelTabCella(rig)
             cel.StileCrea()
             cel.Stile.SfoColore = Drawing.Color.LightGray
-            cel.Inserisci("g", RelStileTes.RelCarTipo.speciale)
-            cel.Inserisci("w", RelStileTes.RelPosTesto.aPedice) : cel.Inserisci(" ")
-            cel.Inserisci(UMisConvenzioni.Tipologia.PesoUnitaVolume, orel.UMConvenzioni, ot.OpzioniSimbolo)     'Gamma Acqua
+            cel.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+            cel.Inserisci("w", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ")
+            cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ot.OpzioniSimbolo)     'Gamma Acqua
         End If
         ' Each row's depths come from ZFaldaInd for the same index ifal.
         For ifal = 0 To so.NumeroFalde - 1
@@ -567,11 +567,11 @@ Partial Public Module GeoFondSup
             cel = New RelTabCella(rig)
             cel.Inserisci(String.Format("{0}", ifal + 1))                               'Numero
             cel = New RelTabCella(rig)
-            cel.Inserisci(zwc, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot.OpzioniNumero)         'z iniziale falda
+            cel.Inserisci(zwc, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot.OpzioniNumero)         'z iniziale falda
             cel = New RelTabCella(rig)
-            cel.Inserisci(zwf, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ot.OpzioniNumero)         'z finale falda
+            cel.Inserisci(zwf, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ot.OpzioniNumero)         'z finale falda
             cel = New RelTabCella(rig)
-            cel.Inserisci(so.FaldaInd(ifal).Gw, UMisConvenzioni.Tipologia.PesoUnitaVolume, orel.UMConvenzioni, ot.OpzioniNumero)        'Gamma Acqua
+            cel.Inserisci(so.FaldaInd(ifal).Gw, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ot.OpzioniNumero)        'Gamma Acqua
         Next
     End Sub
 

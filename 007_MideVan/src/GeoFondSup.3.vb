@@ -175,50 +175,50 @@ Partial Public Module GeoFondSup
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("Fx ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("Fy ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("Fz ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("Mx ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("My ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         If eccentrica Then
             rtc = New RelTabCella(rtr)
             rtc.StileCrea()
             rtc.Stile.SfoColore = Drawing.Color.LightGray
             rtc.Inserisci("dx ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
             rtc = New RelTabCella(rtr)
             rtc.StileCrea()
             rtc.Stile.SfoColore = Drawing.Color.LightGray
             rtc.Inserisci("dy ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
             rtc = New RelTabCella(rtr)
             rtc.StileCrea()
             rtc.Stile.SfoColore = Drawing.Color.LightGray
             rtc.Inserisci("dz ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniSimbolo)
         End If
 
         For i As Integer = 0 To nc - 1
@@ -237,19 +237,19 @@ Partial Public Module GeoFondSup
                 rtc.Inserisci(String.Format("{0}-{1}", i + 1, j + 1))
 
                 rtc = New RelTabCella(rtr)
-                rtc.Inserisci(vs(i)(j).NorX, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniNumero)
+                rtc.Inserisci(vs(i)(j).NorX, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                 rtc = New RelTabCella(rtr)
-                rtc.Inserisci(vs(i)(j).NorY, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniNumero)
+                rtc.Inserisci(vs(i)(j).NorY, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                 rtc = New RelTabCella(rtr)
-                rtc.Inserisci(vs(i)(j).NorZ, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniNumero)
+                rtc.Inserisci(vs(i)(j).NorZ, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                 rtc = New RelTabCella(rtr)
-                rtc.Inserisci(vs(i)(j).MomX, UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, ots.OpzioniNumero)
+                rtc.Inserisci(vs(i)(j).MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, ots.OpzioniNumero)
 
                 rtc = New RelTabCella(rtr)
-                rtc.Inserisci(vs(i)(j).MomY, UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, ots.OpzioniNumero)
+                rtc.Inserisci(vs(i)(j).MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, ots.OpzioniNumero)
 
                 If eccentrica Then
 
@@ -257,13 +257,13 @@ Partial Public Module GeoFondSup
                     ' Each offset is the application point minus the footing centre, per
                     ' component. For example, a point at x = 3.5 with the centre at x = 2.0 gives
                     ' dx = 1.5.
-                    rtc.Inserisci(ps(i)(j).x - cf(i)(j).x, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniNumero)
+                    rtc.Inserisci(ps(i)(j).x - cf(i)(j).x, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                     rtc = New RelTabCella(rtr)
-                    rtc.Inserisci(ps(i)(j).y - cf(i)(j).y, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniNumero)
+                    rtc.Inserisci(ps(i)(j).y - cf(i)(j).y, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                     rtc = New RelTabCella(rtr)
-                    rtc.Inserisci(ps(i)(j).z - cf(i)(j).z, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniNumero)
+                    rtc.Inserisci(ps(i)(j).z - cf(i)(j).z, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                 End If
 
@@ -297,50 +297,50 @@ Partial Public Module GeoFondSup
         ' Hx, Hy and Vz are read from the same NorX, NorY and NorZ fields as Fx, Fy and Fz. Only
         ' the heading changes for the local system.
         rtc.Inserisci("Hx ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("Hy ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("Vz ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("Mx ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("My ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         If eccentrica Then
             rtc = New RelTabCella(rtr)
             rtc.StileCrea()
             rtc.Stile.SfoColore = Drawing.Color.LightGray
             rtc.Inserisci("dx ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
             rtc = New RelTabCella(rtr)
             rtc.StileCrea()
             rtc.Stile.SfoColore = Drawing.Color.LightGray
             rtc.Inserisci("dy ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
             rtc = New RelTabCella(rtr)
             rtc.StileCrea()
             rtc.Stile.SfoColore = Drawing.Color.LightGray
             rtc.Inserisci("dz ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniSimbolo)
         End If
 
         For i As Integer = 0 To nc - 1
@@ -356,19 +356,19 @@ Partial Public Module GeoFondSup
                 rtc.Inserisci(String.Format("{0}-{1}", i + 1, j + 1))
 
                 rtc = New RelTabCella(rtr)
-                rtc.Inserisci(vf(i)(j).NorX, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniNumero)
+                rtc.Inserisci(vf(i)(j).NorX, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                 rtc = New RelTabCella(rtr)
-                rtc.Inserisci(vf(i)(j).NorY, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniNumero)
+                rtc.Inserisci(vf(i)(j).NorY, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                 rtc = New RelTabCella(rtr)
-                rtc.Inserisci(vf(i)(j).NorZ, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ots.OpzioniNumero)
+                rtc.Inserisci(vf(i)(j).NorZ, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                 rtc = New RelTabCella(rtr)
-                rtc.Inserisci(vf(i)(j).MomX, UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, ots.OpzioniNumero)
+                rtc.Inserisci(vf(i)(j).MomX, UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, ots.OpzioniNumero)
 
                 rtc = New RelTabCella(rtr)
-                rtc.Inserisci(vf(i)(j).MomY, UMisConvenzioni.Tipologia.Momento, orel.UMConvenzioni, ots.OpzioniNumero)
+                rtc.Inserisci(vf(i)(j).MomY, UMisConvenzioni.Tipologia.CoppieEMomenti, orel.UMConvenzioni, ots.OpzioniNumero)
 
                 ' Forces in the local part are already taken about the footing centre, so the
                 ' offset cells hold "-". They are still added so each row keeps the 9 columns of
@@ -467,17 +467,17 @@ Partial Public Module GeoFondSup
             rp.Inserisci("ma si adotta un'impronta rettangolare.")
         ElseIf ecMaxY = 0 Then
             rp.Inserisci("provocano un' eccentricità lungo X (max = ")
-            rp.Inserisci(ecMaxX, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots)
+            rp.Inserisci(ecMaxX, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots)
             rp.Inserisci("), percio' le verifiche vengono eseguite sulla fondazione ridotta rettangolare.")
         ElseIf ecMaxX = 0 Then
             rp.Inserisci("provocano un' eccentricità lungo Y (max = ")
-            rp.Inserisci(ecMaxY, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots)
+            rp.Inserisci(ecMaxY, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots)
             rp.Inserisci("), percio' le verifiche vengono eseguite sulla fondazione ridotta rettangolare.")
         Else
             rp.Inserisci("provocano un' eccentricità lungo X (max = ")
-            rp.Inserisci(ecMaxX, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots)
+            rp.Inserisci(ecMaxX, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots)
             rp.Inserisci(") e lungo Y (max = ")
-            rp.Inserisci(ecMaxY, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots)
+            rp.Inserisci(ecMaxY, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots)
             rp.Inserisci("), percio' le verifiche vengono eseguite sulla fondazione ridotta rettangolare.")
         End If
 
@@ -494,13 +494,13 @@ Partial Public Module GeoFondSup
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("ecc. X ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("ecc. Y ")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -523,18 +523,18 @@ Partial Public Module GeoFondSup
                 If dfs(i)(j).Instabilita = InstabilitaFondazione.Nessuno Then
 
                     rtc = New RelTabCella(rtr)
-                    rtc.Inserisci(dfs(i)(j).EccentricitaX, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniNumero)
+                    rtc.Inserisci(dfs(i)(j).EccentricitaX, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                     rtc = New RelTabCella(rtr)
-                    rtc.Inserisci(dfs(i)(j).EccentricitaY, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniNumero)
+                    rtc.Inserisci(dfs(i)(j).EccentricitaY, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                     rtc = New RelTabCella(rtr)
                     ' PprAsseB holds a cartesian axis. Any value other than X or Y is shown as
                     ' "-".
                     Select Case dfs(i)(j).PprAsseB
-                        Case G3d.AsseCartesiano.X
+                        Case G3d.AsseCartesiano.AsseX
                             rtc.Inserisci("asse X")
-                        Case G3d.AsseCartesiano.Y
+                        Case G3d.AsseCartesiano.AsseY
                             rtc.Inserisci("asse Y")
                         Case Else
                             rtc.Inserisci("-")
@@ -542,9 +542,9 @@ Partial Public Module GeoFondSup
 
                     rtc = New RelTabCella(rtr)
                     Select Case dfs(i)(j).PprAsseL
-                        Case G3d.AsseCartesiano.X
+                        Case G3d.AsseCartesiano.AsseX
                             rtc.Inserisci("asse X")
-                        Case G3d.AsseCartesiano.Y
+                        Case G3d.AsseCartesiano.AsseY
                             rtc.Inserisci("asse Y")
                         Case Else
                             rtc.Inserisci("-")
@@ -633,7 +633,7 @@ Partial Public Module GeoFondSup
             rp.Inserisci("ma si adotta un'impronta rettangolare equivalente.")
         Else
             rp.Inserisci("provocano un' eccentricità (max = ")
-            rp.Inserisci(ecMax, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots)
+            rp.Inserisci(ecMax, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots)
             rp.Inserisci("), percio' le verifiche vengono eseguite sulla fondazione ridotta rettangolare equivalente.")
         End If
 
@@ -650,7 +650,7 @@ Partial Public Module GeoFondSup
         rtc.StileCrea()
         rtc.Stile.SfoColore = Drawing.Color.LightGray
         rtc.Inserisci("ecc.")
-        rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniSimbolo)
+        rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniSimbolo)
 
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -673,21 +673,21 @@ Partial Public Module GeoFondSup
                 If dfs(i)(j).Instabilita = InstabilitaFondazione.Nessuno Then
 
                     rtc = New RelTabCella(rtr)
-                    rtc.Inserisci(dfs(i)(j).Eccentricita, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniNumero)
+                    rtc.Inserisci(dfs(i)(j).Eccentricita, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniNumero)
 
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci("(")
                     ' The B axis is shown as its u and v components, each formatted as a length.
-                    rtc.Inserisci(dfs(i)(j).PprAsseB.u, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniNumero)
+                    rtc.Inserisci(dfs(i)(j).PprAsseB.u, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniNumero)
                     rtc.Inserisci(", ")
-                    rtc.Inserisci(dfs(i)(j).PprAsseB.v, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniNumero)
+                    rtc.Inserisci(dfs(i)(j).PprAsseB.v, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniNumero)
                     rtc.Inserisci(")")
 
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci("(")
-                    rtc.Inserisci(dfs(i)(j).PprAsseL.u, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniNumero)
+                    rtc.Inserisci(dfs(i)(j).PprAsseL.u, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniNumero)
                     rtc.Inserisci(", ")
-                    rtc.Inserisci(dfs(i)(j).PprAsseL.v, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ots.OpzioniNumero)
+                    rtc.Inserisci(dfs(i)(j).PprAsseL.v, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ots.OpzioniNumero)
                     rtc.Inserisci(")")
 
                 Else

@@ -20,7 +20,7 @@ Partial Public Module GeoFondSup
         Dim opts1 As OpzTesto = OpzTesto.Predefinito
         Dim opnum As OpzTestoNumero = opts1.OpzioniNumero
         Dim opsim As OpzTestoSimbolo = opts1.OpzioniSimbolo
-        opnum.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.SuSoglia5
+        opnum.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         opnum.OrdinePredefinito = 1
 
         Dim n1, n2, i, n3 As Integer
@@ -61,22 +61,22 @@ Partial Public Module GeoFondSup
         rtc.Stile.SfoColore = Color.LightGray
         ' Ed and Rd are written as an italic letter followed by a raised d.
         rtc.Inserisci("E", New RelStileTes(False, True))
-        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiciCorsivo, _
+        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Apice, _
                                            False, True))
         ' The unit is appended only in the full report, not in the summary.
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(Tipologia.Lunghezza, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Color.LightGray
         rtc.Inserisci("R", New RelStileTes(False, True))
-        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiciCorsivo, _
+        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Apice, _
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(Tipologia.Lunghezza, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -86,21 +86,21 @@ Partial Public Module GeoFondSup
         rtc.StileCrea()
         rtc.Stile.SfoColore = Color.LightGray
         rtc.Inserisci("E", New RelStileTes(False, True))
-        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiciCorsivo, _
+        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Apice, _
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(Tipologia.Lunghezza, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Color.LightGray
         rtc.Inserisci("R", New RelStileTes(False, True))
-        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiciCorsivo, _
+        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Apice, _
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(Tipologia.Lunghezza, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -138,11 +138,11 @@ Partial Public Module GeoFondSup
                     ' The same formatted strings fill the cells and the full verdict text, so
                     ' the ratio quoted matches the table digit for digit.
                     s2 = orel.UMConvenzioni.TestoNumero( _
-                        dpd(i)(n3).PresNorApp, Tipologia.Lunghezza, opts1.OpzioniNumero)
+                        dpd(i)(n3).PresNorApp, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s2)
                     s3 = orel.UMConvenzioni.TestoNumero( _
-                        dpd(i)(n3).PresNorLim, Tipologia.Lunghezza, opts1.OpzioniNumero)
+                        dpd(i)(n3).PresNorLim, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s3)
                     rtc = New RelTabCella(rtr)
@@ -182,11 +182,11 @@ Partial Public Module GeoFondSup
                     rtc.Inserisci("Verifica non richiesta.")
                 ElseIf dpnd(i)(n3).CalcoloEseguitoCorrettamente Then
                     s4 = orel.UMConvenzioni.TestoNumero( _
-                        dpnd(i)(n3).PresNorApp, Tipologia.Lunghezza, opts1.OpzioniNumero)
+                        dpnd(i)(n3).PresNorApp, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s4)
                     s5 = orel.UMConvenzioni.TestoNumero( _
-                        dpnd(i)(n3).PresNorLim, Tipologia.Lunghezza, opts1.OpzioniNumero)
+                        dpnd(i)(n3).PresNorLim, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s5)
                     rtc = New RelTabCella(rtr)
@@ -231,7 +231,7 @@ Partial Public Module GeoFondSup
         Dim opts1 As OpzTesto = OpzTesto.Predefinito
         Dim opnum As OpzTestoNumero = opts1.OpzioniNumero
         Dim opsim As OpzTestoSimbolo = opts1.OpzioniSimbolo
-        opnum.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.SuSoglia5
+        opnum.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         opnum.OrdinePredefinito = 1
 
         Dim n1, n2, i, n3 As Integer
@@ -268,21 +268,21 @@ Partial Public Module GeoFondSup
         rtc.StileCrea()
         rtc.Stile.SfoColore = Color.LightGray
         rtc.Inserisci("E", New RelStileTes(False, True))
-        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiciCorsivo, _
+        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Apice, _
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(Tipologia.Lunghezza, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Color.LightGray
         rtc.Inserisci("R", New RelStileTes(False, True))
-        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiciCorsivo, _
+        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Apice, _
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(Tipologia.Lunghezza, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -292,21 +292,21 @@ Partial Public Module GeoFondSup
         rtc.StileCrea()
         rtc.Stile.SfoColore = Color.LightGray
         rtc.Inserisci("E", New RelStileTes(False, True))
-        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiciCorsivo, _
+        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Apice, _
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(Tipologia.Lunghezza, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
         rtc.Stile.SfoColore = Color.LightGray
         rtc.Inserisci("R", New RelStileTes(False, True))
-        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiciCorsivo, _
+        rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Apice, _
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(Tipologia.Lunghezza, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -340,11 +340,11 @@ Partial Public Module GeoFondSup
                     ' Values are formatted once and reused in the verdict text, so the quoted
                     ' ratio matches the cells.
                     s2 = orel.UMConvenzioni.TestoNumero( _
-                        dpd(i)(n3).ScorHapp, Tipologia.Lunghezza, opts1.OpzioniNumero)
+                        dpd(i)(n3).ScorHapp, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s2)
                     s3 = orel.UMConvenzioni.TestoNumero( _
-                        dpd(i)(n3).ScorHlim, Tipologia.Lunghezza, opts1.OpzioniNumero)
+                        dpd(i)(n3).ScorHlim, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s3)
                     rtc = New RelTabCella(rtr)
@@ -377,11 +377,11 @@ Partial Public Module GeoFondSup
                     rtc.Inserisci("Verifica non richiesta.")
                 ElseIf dpnd(i)(n3).CalcoloEseguitoCorrettamente Then
                     s4 = orel.UMConvenzioni.TestoNumero( _
-                        dpnd(i)(n3).ScorHapp, Tipologia.Lunghezza, opts1.OpzioniNumero)
+                        dpnd(i)(n3).ScorHapp, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s4)
                     s5 = orel.UMConvenzioni.TestoNumero( _
-                        dpnd(i)(n3).ScorHlim, Tipologia.Lunghezza, opts1.OpzioniNumero)
+                        dpnd(i)(n3).ScorHlim, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s5)
                     rtc = New RelTabCella(rtr)

@@ -11,7 +11,7 @@ Partial Public Module GeoFondSup
         'Opzioni di stampa del testo.
         Dim opt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
         'Visualizzo sempre zero.
-        opt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.DecimaliMantieni
+        opt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         ' dc and dpp are read in parallel: dc(c1) holds the load case data and dpp(c1) its
         ' sub-case results. A dpp entry that is Nothing throws when its Length is read. With ncz
         ' equal to 0, every table is written with its header row only.
@@ -199,7 +199,7 @@ Partial Public Module GeoFondSup
         cel.Stile.SfoColore = Drawing.Color.LightGray
         cel.Inserisci("g", RelStileTes.RelCarTipo.Greco)
         cel.Inserisci("' ")
-        cel.Inserisci(UMisConvenzioni.Tipologia.PesoVolume, orel.UMConvenzioni, opt.OpzioniSimbolo)
+        cel.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, opt.OpzioniSimbolo)
         '--- Ng.
         cel = New RelTabCella(riga)
         cel.StileCrea()
@@ -267,10 +267,10 @@ Partial Public Module GeoFondSup
         ' The three parts of the qlim,g header share the same style arguments so they read as one
         ' symbol.
         cel.Inserisci("q'", New RelStileTes(False, True))
-        cel.Inserisci("lim,", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+        cel.Inserisci("lim,", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cel.Inserisci("g", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice, False, True))
         cel.Inserisci(" ")
-        cel.Inserisci(UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+        cel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
         '-- creazione delle righe del corpo.
         For c1 As Integer = 0 To ncz - 1
             For c2 As Integer = 0 To dpp(c1).Length - 1
@@ -303,7 +303,7 @@ Partial Public Module GeoFondSup
                     cel.Inserisci(dpp(c1)(c2).TerFiMedio, UMisGrandezza.AngoloPiano, orel.UMSistema, opt.OpzioniNumero)
                     '--- peso di volume alleggerito [FLT].
                     cel = New RelTabCella(riga)
-                    cel.Inserisci(dpp(c1)(c2).TerG1Medio, UMisConvenzioni.Tipologia.PesoVolume, orel.UMConvenzioni, opt.OpzioniNumero)
+                    cel.Inserisci(dpp(c1)(c2).TerG1Medio, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, opt.OpzioniNumero)
                     'coefficente di carico verticale.
                     cel = New RelTabCella(riga)
                     cel.Inserisci(String.Format("{0:N2}", dpp(c1)(c2).CoefNg))
@@ -352,7 +352,7 @@ Partial Public Module GeoFondSup
                     End If
                     '-- qlim.
                     cel = New RelTabCella(riga)
-                    cel.Inserisci(dpp(c1)(c2).PresQlimg, UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, opt.OpzioniNumero)
+                    cel.Inserisci(dpp(c1)(c2).PresQlimg, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                 Else
                     '-- calcolo non eseguibile.
                     cel = New RelTabCella(riga)
@@ -394,7 +394,7 @@ Partial Public Module GeoFondSup
         cel.StileCrea()
         cel.Stile.SfoColore = Drawing.Color.LightGray
         cel.Inserisci("c' ")
-        cel.Inserisci(UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+        cel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
         '--- Nc.
         cel = New RelTabCella(riga)
         cel.StileCrea()
@@ -458,9 +458,9 @@ Partial Public Module GeoFondSup
         cel.StileCrea()
         cel.Stile.SfoColore = Drawing.Color.LightGray
         cel.Inserisci("q'", New RelStileTes(False, True))
-        cel.Inserisci("lim,c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+        cel.Inserisci("lim,c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cel.Inserisci(" ")
-        cel.Inserisci(UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+        cel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
         '-- creazione delle righe del corpo.
         For c1 As Integer = 0 To ncz - 1
             For c2 As Integer = 0 To dpp(c1).Length - 1
@@ -478,7 +478,7 @@ Partial Public Module GeoFondSup
                     End If
                     '--- coesione efficace.
                     cel = New RelTabCella(riga)
-                    cel.Inserisci(dpp(c1)(c2).TerCoeMedio, UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, opt.OpzioniNumero)
+                    cel.Inserisci(dpp(c1)(c2).TerCoeMedio, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                     'coefficente di carico verticale.
                     cel = New RelTabCella(riga)
                     cel.Inserisci(String.Format("{0:N2}", dpp(c1)(c2).CoefNc))
@@ -526,7 +526,7 @@ Partial Public Module GeoFondSup
                     End If
                     '--- qlimc.
                     cel = New RelTabCella(riga)
-                    cel.Inserisci(dpp(c1)(c2).PresQlimc, UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, opt.OpzioniNumero)
+                    cel.Inserisci(dpp(c1)(c2).PresQlimc, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                 Else
                     '-- calcolo non eseguibile.
                     cel = New RelTabCella(riga)
@@ -562,7 +562,7 @@ Partial Public Module GeoFondSup
         cel.StileCrea()
         cel.Stile.SfoColore = Drawing.Color.LightGray
         cel.Inserisci("q' ")
-        cel.Inserisci(UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+        cel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
         '--- Nq.
         cel = New RelTabCella(riga)
         cel.StileCrea()
@@ -626,9 +626,9 @@ Partial Public Module GeoFondSup
         cel.StileCrea()
         cel.Stile.SfoColore = Drawing.Color.LightGray
         cel.Inserisci("q'", New RelStileTes(False, True))
-        cel.Inserisci("lim,q", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+        cel.Inserisci("lim,q", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cel.Inserisci(" ")
-        cel.Inserisci(UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+        cel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
         '-- creazione delle righe del corpo.
         For c1 As Integer = 0 To ncz - 1
             For c2 As Integer = 0 To dpp(c1).Length - 1
@@ -641,7 +641,7 @@ Partial Public Module GeoFondSup
                     cel = New RelTabCella(riga)
                     ' q' is formatted with the same stress convention used in the header of this
                     ' column.
-                    cel.Inserisci(dpp(c1)(c2).PresQ1, UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, opt.OpzioniNumero)
+                    cel.Inserisci(dpp(c1)(c2).PresQ1, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                     ' "(trascurato)" is added only when q' is exactly zero and lateral load is set
                     ' to be neglected. A zero q' without that option is shown as zero alone.
                     If dpp(c1)(c2).PresQ1 = 0.0# AndAlso ocal.TrascuraCaricoLaterale Then
@@ -694,7 +694,7 @@ Partial Public Module GeoFondSup
                     End If
                     '--- qlimq.
                     cel = New RelTabCella(riga)
-                    cel.Inserisci(dpp(c1)(c2).PresQlimq, UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, opt.OpzioniNumero)
+                    cel.Inserisci(dpp(c1)(c2).PresQlimq, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                 Else
                     '-- calcolo non eseguibile.
                     cel = New RelTabCella(riga)
@@ -747,30 +747,30 @@ Partial Public Module GeoFondSup
         cel.Inserisci("q'")
         cel.Inserisci("lim", RelStileTes.RelPosTesto.Pedice)
         cel.Inserisci(" ")
-        cel.Inserisci(UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+        cel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
         '-- area ripartizione del carico.
         cel = New RelTabCella(riga)
         cel.StileCrea()
         cel.Stile.SfoColore = Drawing.Color.LightGray
         cel.Inserisci("A")
         cel.Inserisci(" ")
-        cel.Inserisci(UMisConvenzioni.Tipologia.Area, orel.UMConvenzioni, opt.OpzioniSimbolo)
+        cel.Inserisci(UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, opt.OpzioniSimbolo)
         '-- forza normale resistente.
         cel = New RelTabCella(riga)
         cel.StileCrea()
         cel.Stile.SfoColore = Drawing.Color.LightGray
         cel.Inserisci("R", New RelStileTes(False, True))
-        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cel.Inserisci(" ")
-        cel.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, opt.OpzioniSimbolo)
+        cel.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opt.OpzioniSimbolo)
         '-- forza applicata.
         cel = New RelTabCella(riga)
         cel.StileCrea()
         cel.Stile.SfoColore = Drawing.Color.LightGray
         cel.Inserisci("E", New RelStileTes(False, True))
-        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+        cel.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cel.Inserisci(" ")
-        cel.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, opt.OpzioniSimbolo)
+        cel.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opt.OpzioniSimbolo)
         '--- verifica.
         cel = New RelTabCella(riga)
         cel.StileCrea()
@@ -799,22 +799,22 @@ Partial Public Module GeoFondSup
                         cel.Inserisci(" - ")
                     End If
                     '-- qlim.
-                    Dim str1 As String = orel.UMConvenzioni.TestoNumero(dpp(c1)(c2).PresQlim, UMisConvenzioni.Tipologia.Tensione, opt.OpzioniNumero)
+                    Dim str1 As String = orel.UMConvenzioni.TestoNumero(dpp(c1)(c2).PresQlim, UMisConvenzioni.Tipologia.Tensioni, opt.OpzioniNumero)
                     cel = New RelTabCella(riga)
                     cel.Inserisci(str1)
                     '-- area ripartizione del carico.
-                    Dim str2 As String = orel.UMConvenzioni.TestoNumero(dpp(c1)(c2).PresArea, UMisConvenzioni.Tipologia.Area, opt.OpzioniNumero)
+                    Dim str2 As String = orel.UMConvenzioni.TestoNumero(dpp(c1)(c2).PresArea, UMisConvenzioni.Tipologia.Superfici, opt.OpzioniNumero)
                     cel = New RelTabCella(riga)
                     cel.Inserisci(str2)
                     '-- forza normale resistente.
                     opt.OpzioniNumero.OrdinePredefinito = 1
-                    Dim str3 As String = orel.UMConvenzioni.TestoNumero(dpp(c1)(c2).PresNorLim, UMisConvenzioni.Tipologia.Forza, opt.OpzioniNumero)
+                    Dim str3 As String = orel.UMConvenzioni.TestoNumero(dpp(c1)(c2).PresNorLim, UMisConvenzioni.Tipologia.Forze, opt.OpzioniNumero)
                     opt.OpzioniNumero.OrdinePredefinito = 0
                     cel = New RelTabCella(riga)
                     cel.Inserisci(str3)
                     '-- forza applicata.
                     opt.OpzioniNumero.OrdinePredefinito = 1
-                    Dim str4 As String = orel.UMConvenzioni.TestoNumero(dpp(c1)(c2).PresNorApp, UMisConvenzioni.Tipologia.Forza, opt.OpzioniNumero)
+                    Dim str4 As String = orel.UMConvenzioni.TestoNumero(dpp(c1)(c2).PresNorApp, UMisConvenzioni.Tipologia.Forze, opt.OpzioniNumero)
                     opt.OpzioniNumero.OrdinePredefinito = 0
                     cel = New RelTabCella(riga)
                     cel.Inserisci(str4)

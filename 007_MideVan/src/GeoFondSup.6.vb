@@ -26,7 +26,7 @@ Partial Public Module GeoFondSup
         'Imposto gli Opzioni di testo
         Dim ot As UMis.OpzTesto = OpzTesto.Predefinito
         Dim par As RelEParagrafo = Nothing
-        Dim tab As RelTabella = Nothing
+        Dim tab As RelETabella = Nothing
         Dim riga As RelTabRiga = Nothing
         Dim cella As RelTabCella = Nothing
 
@@ -69,103 +69,103 @@ Partial Public Module GeoFondSup
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         ' In the Symbol character set "g" renders as gamma.
-        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("su", RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+        cella.Inserisci("su", RelStileTes.RelPosTesto.Pedice)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo, RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("s")
-        cella.Inserisci("u", RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.PesoVolume, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("q")
-        cella.Inserisci("t", RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("t", RelStileTes.RelPosTesto.Pedice)
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("N")
-        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("s")
-        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("d")
-        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("i")
-        cella.Inserisci("bc", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("bc", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("i")
-        cella.Inserisci("lc", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("lc", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("b")
-        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("g")
-        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Indice))
+        cella.Inserisci("c", New RelStileTes(RelStileTes.RelPosTesto.Pedice))
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("t")
-        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo, RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("q", New RelStileTes(False, True))
-        cella.Inserisci("lim,c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("lim,c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("q", New RelStileTes(False, True))
-        cella.Inserisci("lim,q", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("lim,q", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         ' One row per sub-case, grouped by case.
         For i = 0 To n - 1
@@ -198,11 +198,11 @@ Partial Public Module GeoFondSup
                     End If
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(dpp(i)(j).TerSuMedio, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
+                    cella.Inserisci(dpp(i)(j).TerSuMedio, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniNumero)
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(dpp(i)(j).TerGtMedio, UMisConvenzioni.Tipologia.PesoVolume, orel.UMConvenzioni, ot.OpzioniNumero)
+                    cella.Inserisci(dpp(i)(j).TerGtMedio, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ot.OpzioniNumero)
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(dpp(i)(j).PresQt, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
+                    cella.Inserisci(dpp(i)(j).PresQt, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniNumero)
                     ' The note is added only when the value is exactly zero and the option to
                     ' ignore lateral load is set.
                     If dpp(i)(j).PresQt = 0 AndAlso ocal.TrascuraCaricoLaterale = True Then cella.Inserisci(" (trascurato)")
@@ -225,12 +225,12 @@ Partial Public Module GeoFondSup
                     cella.Inserisci(String.Format("{0:N2}", dpp(i)(j).CoefGc))
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(dpp(i)(j).CoefQg, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
+                    cella.Inserisci(dpp(i)(j).CoefQg, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(dpp(i)(j).PresQlimc, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
+                    cella.Inserisci(dpp(i)(j).PresQlimc, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniNumero)
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(dpp(i)(j).PresQlimq, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
+                    cella.Inserisci(dpp(i)(j).PresQlimq, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniNumero)
 
                 Else
 
@@ -261,39 +261,39 @@ Partial Public Module GeoFondSup
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("R;v", RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+        cella.Inserisci("R;v", RelStileTes.RelPosTesto.Pedice)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("q")
-        cella.Inserisci("lim", RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("lim", RelStileTes.RelPosTesto.Pedice)
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("A")
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.AreaNumeroNoDimensione, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Nessuna, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("R", New RelStileTes(False, True))
-        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("E", New RelStileTes(False, True))
-        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
@@ -322,10 +322,10 @@ Partial Public Module GeoFondSup
                     ' dg is reused for the limit pressure, the area and then the limit force.
                     ' Only the last assignment reaches the verdict text, so this order must be
                     ' kept.
-                    dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresQlim, UMisConvenzioni.Tipologia.Pressione, ot.OpzioniNumero)
+                    dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresQlim, UMisConvenzioni.Tipologia.Tensioni, ot.OpzioniNumero)
                     cella = New RelTabCella(riga)
                     cella.Inserisci(dg)
-                    dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresArea, UMisConvenzioni.Tipologia.AreaNumeroNoDimensione, ot.OpzioniNumero)
+                    dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresArea, UMisConvenzioni.Tipologia.Nessuna, ot.OpzioniNumero)
                     cella = New RelTabCella(riga)
                     cella.Inserisci(dg)
 
@@ -334,13 +334,13 @@ Partial Public Module GeoFondSup
                     ' so leaving it at 1 would also change the pressures and areas of the
                     ' following rows.
                     ot.OpzioniNumero.OrdinePredefinito = 1
-                    dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresNorLim, UMisConvenzioni.Tipologia.Forza, ot.OpzioniNumero)
+                    dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresNorLim, UMisConvenzioni.Tipologia.Forze, ot.OpzioniNumero)
                     ot.OpzioniNumero.OrdinePredefinito = 0
                     cella = New RelTabCella(riga)
                     cella.Inserisci(dg)
 
                     ot.OpzioniNumero.OrdinePredefinito = 1
-                    dm = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresNorApp, UMisConvenzioni.Tipologia.Forza, ot.OpzioniNumero)
+                    dm = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresNorApp, UMisConvenzioni.Tipologia.Forze, ot.OpzioniNumero)
                     ot.OpzioniNumero.OrdinePredefinito = 0
                     cella = New RelTabCella(riga)
                     cella.Inserisci(dm)
@@ -388,9 +388,9 @@ Partial Public Module GeoFondSup
         Dim ot As UMis.OpzTesto = OpzTesto.Predefinito
         ' This rounding method applies to every number formatted with ot in this routine. The
         ' bearing-capacity routine keeps the default.
-        ot.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.ConvenzionaleElettronica
+        ot.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
         Dim par As RelEParagrafo = Nothing
-        Dim tab As RelTabella = Nothing
+        Dim tab As RelETabella = Nothing
         Dim riga As RelTabRiga = Nothing
         Dim cella As RelTabCella = Nothing
 
@@ -428,20 +428,20 @@ Partial Public Module GeoFondSup
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
         ' "g" and "j" in the Symbol character set render as gamma and phi.
-        cella.Inserisci("j", RelStileTes.RelCarTipo.Simbolo, RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("j", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("c'", RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+        cella.Inserisci("c'", RelStileTes.RelPosTesto.Pedice)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("j", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         cella.Inserisci(" ")
         ' Angles take their unit from the unit system through UMisGrandezza, while pressures
         ' and forces go through the conventions. Data cells in the same column must use the
@@ -452,13 +452,13 @@ Partial Public Module GeoFondSup
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("c' ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         ' "d" in the Symbol character set renders as delta.
-        cella.Inserisci("d", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("d", RelStileTes.RelCarTipo.Greco)
         cella.Inserisci(" ")
         cella.Inserisci(UMisGrandezza.AngoloPiano, orel.UMSistema, ot.OpzioniSimbolo)
 
@@ -466,35 +466,35 @@ Partial Public Module GeoFondSup
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("a ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("R;h", RelStileTes.RelPosTesto.Indice)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+        cella.Inserisci("R;h", RelStileTes.RelPosTesto.Pedice)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
-        cella.Inserisci("R;e", RelStileTes.RelPosTesto.Indice)
-
-        cella = New RelTabCella(riga)
-        cella.StileCrea()
-        cella.Stile.SfoColore = Color.LightGray
-        cella.Inserisci("R", New RelStileTes(False, True))
-        cella.Inserisci("h", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
-        cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+        cella.Inserisci("R;e", RelStileTes.RelPosTesto.Pedice)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("R", New RelStileTes(False, True))
-        cella.Inserisci("e", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("h", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ot.OpzioniSimbolo)
+
+        cella = New RelTabCella(riga)
+        cella.StileCrea()
+        cella.Stile.SfoColore = Color.LightGray
+        cella.Inserisci("R", New RelStileTes(False, True))
+        cella.Inserisci("e", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
+        cella.Inserisci(" ")
+        cella.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         For i = 0 To n - 1
 
@@ -528,11 +528,11 @@ Partial Public Module GeoFondSup
                     ' The angle is formatted with orel.UMSistema to match its header unit.
                     cella.Inserisci(dsc(i)(j).TerFiMedio, UMisGrandezza.AngoloPiano, orel.UMSistema, ot.OpzioniNumero)
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(dsc(i)(j).TerCoeMedio, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
+                    cella.Inserisci(dsc(i)(j).TerCoeMedio, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniNumero)
                     cella = New RelTabCella(riga)
                     cella.Inserisci(dsc(i)(j).PpDeltaMedio, UMisGrandezza.AngoloPiano, orel.UMSistema, ot.OpzioniNumero)
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(dsc(i)(j).PpAdeMedio, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, ot.OpzioniNumero)
+                    cella.Inserisci(dsc(i)(j).PpAdeMedio, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniNumero)
 
                     cella = New RelTabCella(riga)
                     ' Resistance factors on base and sides depend on UsaFsFondSup, separately
@@ -553,9 +553,9 @@ Partial Public Module GeoFondSup
                     cella = New RelTabCella(riga)
                     ' Base and side resistances are listed separately here. The verification
                     ' table shows only their combined limit ScorHlim.
-                    cella.Inserisci(dsc(i)(j).ScorHlimb, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniNumero)
+                    cella.Inserisci(dsc(i)(j).ScorHlimb, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ot.OpzioniNumero)
                     cella = New RelTabCella(riga)
-                    cella.Inserisci(dsc(i)(j).ScorHlimp, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniNumero)
+                    cella.Inserisci(dsc(i)(j).ScorHlimp, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ot.OpzioniNumero)
 
                 Else
 
@@ -586,17 +586,17 @@ Partial Public Module GeoFondSup
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("R", New RelStileTes(False, True))
-        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("E", New RelStileTes(False, True))
-        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Indice, False, True))
+        cella.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
@@ -617,13 +617,13 @@ Partial Public Module GeoFondSup
                     ' and is restored at once, because ot is reused for every following row.
                     ot.OpzioniNumero.OrdinePredefinito = 1
                     ' dg now holds the text of the limit force that the verdict quotes next.
-                    dg = orel.UMConvenzioni.TestoNumero(dsc(i)(j).ScorHlim, UMisConvenzioni.Tipologia.Forza, ot.OpzioniNumero)
+                    dg = orel.UMConvenzioni.TestoNumero(dsc(i)(j).ScorHlim, UMisConvenzioni.Tipologia.Forze, ot.OpzioniNumero)
                     ot.OpzioniNumero.OrdinePredefinito = 0
                     cella = New RelTabCella(riga)
                     cella.Inserisci(dg)
 
                     ot.OpzioniNumero.OrdinePredefinito = 1
-                    dm = orel.UMConvenzioni.TestoNumero(dsc(i)(j).ScorHapp, UMisConvenzioni.Tipologia.Forza, ot.OpzioniNumero)
+                    dm = orel.UMConvenzioni.TestoNumero(dsc(i)(j).ScorHapp, UMisConvenzioni.Tipologia.Forze, ot.OpzioniNumero)
                     ot.OpzioniNumero.OrdinePredefinito = 0
                     cella = New RelTabCella(riga)
                     cella.Inserisci(dm)

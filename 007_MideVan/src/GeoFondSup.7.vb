@@ -177,43 +177,43 @@ Partial Public Module GeoFondSup
     rtc.Stile.SfoColore = Color.LightGray
     ' The Symbol character type makes "g" print as the Greek gamma. The same holds for every "g"
     ' in the headers below.
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("su", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
     rtc.Inserisci("s")
     rtc.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
-    rtc.Inserisci(Tipologia.LUnitaTens, orel.UMConvenzioni, tms.OpzioniSimbolo)
+    rtc.Inserisci(Tipologia.Tensioni, orel.UMConvenzioni, tms.OpzioniSimbolo)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
     rtc.Inserisci("a ")
-    rtc.Inserisci(Tipologia.LUnitaTens, orel.UMConvenzioni, tms.OpzioniSimbolo)
+    rtc.Inserisci(Tipologia.Tensioni, orel.UMConvenzioni, tms.OpzioniSimbolo)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("R;h", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("R;e", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
     rtc.Inserisci("R", New RelStileTes(False, True))
-    rtc.Inserisci("h", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+    rtc.Inserisci("h", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
     rtc.Inserisci(" ")
-    rtc.Inserisci(Tipologia.LUnitaFrz, orel.UMConvenzioni, tms.OpzioniSimbolo)
+    rtc.Inserisci(Tipologia.Forze, orel.UMConvenzioni, tms.OpzioniSimbolo)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
     rtc.Inserisci("R", New RelStileTes(False, True))
-    rtc.Inserisci("e", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+    rtc.Inserisci("e", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
     rtc.Inserisci(" ")
-    rtc.Inserisci(Tipologia.LUnitaFrz, orel.UMConvenzioni, tms.OpzioniSimbolo)
+    rtc.Inserisci(Tipologia.Forze, orel.UMConvenzioni, tms.OpzioniSimbolo)
 
     ' If dsc(i) is Nothing, reading Length throws. An empty array gives that case no rows.
     For i As Integer = 0 To nmax - 1
@@ -236,9 +236,9 @@ Partial Public Module GeoFondSup
             rtc.Inserisci(" - ")
           End If
           rtc = New RelTabCella(rtr)
-          rtc.Inserisci(dsc(i)(j).TerSuMedio, Tipologia.LUnitaTens, orel.UMConvenzioni, tms.OpzioniNumero)
+          rtc.Inserisci(dsc(i)(j).TerSuMedio, Tipologia.Tensioni, orel.UMConvenzioni, tms.OpzioniNumero)
           rtc = New RelTabCella(rtr)
-          rtc.Inserisci(dsc(i)(j).PpAdeMedio, Tipologia.LUnitaTens, orel.UMConvenzioni, tms.OpzioniNumero)
+          rtc.Inserisci(dsc(i)(j).PpAdeMedio, Tipologia.Tensioni, orel.UMConvenzioni, tms.OpzioniNumero)
           rtc = New RelTabCella(rtr)
           If dc(i).UsaFsFondSup Then
             rtc.Inserisci(String.Format("{0:N2}", dc(i).FsFondSup.GammaRh))
@@ -252,9 +252,9 @@ Partial Public Module GeoFondSup
             rtc.Inserisci(" - ")
           End If
           rtc = New RelTabCella(rtr)
-          rtc.Inserisci(dsc(i)(j).ScorHlimb, Tipologia.LUnitaFrz, orel.UMConvenzioni, tms.OpzioniNumero)
+          rtc.Inserisci(dsc(i)(j).ScorHlimb, Tipologia.Forze, orel.UMConvenzioni, tms.OpzioniNumero)
           rtc = New RelTabCella(rtr)
-          rtc.Inserisci(dsc(i)(j).ScorHlimp, Tipologia.LUnitaFrz, orel.UMConvenzioni, tms.OpzioniNumero)
+          rtc.Inserisci(dsc(i)(j).ScorHlimp, Tipologia.Forze, orel.UMConvenzioni, tms.OpzioniNumero)
         Else
           rtc = New RelTabCella(rtr)
           rtc.IntervalloColonne = 8
@@ -276,16 +276,16 @@ Partial Public Module GeoFondSup
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
     rtc.Inserisci("R", New RelStileTes(False, True))
-    rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+    rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
     rtc.Inserisci(" ")
-    rtc.Inserisci(Tipologia.LUnitaFrz, orel.UMConvenzioni, tms.OpzioniSimbolo)
+    rtc.Inserisci(Tipologia.Forze, orel.UMConvenzioni, tms.OpzioniSimbolo)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
     rtc.Inserisci("E", New RelStileTes(False, True))
-    rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.Pedice, False, True))
+    rtc.Inserisci("d", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
     rtc.Inserisci(" ")
-    rtc.Inserisci(Tipologia.LUnitaFrz, orel.UMConvenzioni, tms.OpzioniSimbolo)
+    rtc.Inserisci(Tipologia.Forze, orel.UMConvenzioni, tms.OpzioniSimbolo)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
@@ -305,12 +305,12 @@ Partial Public Module GeoFondSup
           ' same strings fill the R_d and E_d cells and the check text, so the ratio shown quotes
           ' exactly the cell values.
           tms.OpzioniNumero.OrdinePredefinito = 1
-          st_R = orel.UMConvenzioni.TestoNumero(dsc(i)(j).ScorHlim, Tipologia.LUnitaFrz, tms.OpzioniNumero)
+          st_R = orel.UMConvenzioni.TestoNumero(dsc(i)(j).ScorHlim, Tipologia.Forze, tms.OpzioniNumero)
           tms.OpzioniNumero.OrdinePredefinito = 0
           rtc = New RelTabCella(rtr)
           rtc.Inserisci(st_R)
           tms.OpzioniNumero.OrdinePredefinito = 1
-          st_E = orel.UMConvenzioni.TestoNumero(dsc(i)(j).ScorHapp, Tipologia.LUnitaFrz, tms.OpzioniNumero)
+          st_E = orel.UMConvenzioni.TestoNumero(dsc(i)(j).ScorHapp, Tipologia.Forze, tms.OpzioniNumero)
           tms.OpzioniNumero.OrdinePredefinito = 0
           rtc = New RelTabCella(rtr)
           rtc.Inserisci(st_E)
@@ -347,20 +347,20 @@ Partial Public Module GeoFondSup
     If dc.UsaFsTerreno Then
       Dim rp As RelEParagrafo = New RelEParagrafo(orel.Relazione)
       rp.Inserisci("Si applicano i seguenti coefficienti di sicurezza parziali alle caratteristiche meccaniche del terreno: ")
-      rp.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
-      rp.Inserisci("g", RelStileTes.RelCarTipo.Simbolo, RelStileTes.RelPosTesto.Pedice)
+      rp.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+      rp.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
       rp.Inserisci(String.Format("={0:N2}, ", dc.FsTerreno.GammaGt))
-      rp.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+      rp.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       ' "j" in the Symbol character type prints as phi, matching GammaFi.
-      rp.Inserisci("j", RelStileTes.RelCarTipo.Simbolo, RelStileTes.RelPosTesto.Pedice)
+      rp.Inserisci("j", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
       rp.Inserisci(String.Format("={0:N2}, ", dc.FsTerreno.GammaFi))
-      rp.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+      rp.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rp.Inserisci("c'", RelStileTes.RelPosTesto.Pedice)
       rp.Inserisci(String.Format("={0:N2}, ", dc.FsTerreno.GammaCoe))
-      rp.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+      rp.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rp.Inserisci("su", RelStileTes.RelPosTesto.Pedice)
       rp.Inserisci(String.Format("={0:N2}, ", dc.FsTerreno.GammaSu))
-      rp.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+      rp.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rp.Inserisci("qu", RelStileTes.RelPosTesto.Pedice)
       rp.Inserisci(String.Format("={0:N2}.", dc.FsTerreno.GammaQu))
     End If
@@ -368,13 +368,13 @@ Partial Public Module GeoFondSup
     If dc.UsaFsFondSup Then
       Dim rp As RelEParagrafo = New RelEParagrafo(orel.Relazione)
       rp.Inserisci("Si applicano i seguenti coefficienti di sicurezza parziali alla capacità portante calcolata: ")
-      rp.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+      rp.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rp.Inserisci("R;v", RelStileTes.RelPosTesto.Pedice)
       rp.Inserisci(String.Format("={0:N2}, ", dc.FsFondSup.GammaRv))
-      rp.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+      rp.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rp.Inserisci("R;h", RelStileTes.RelPosTesto.Pedice)
       rp.Inserisci(String.Format("={0:N2}, ", dc.FsFondSup.GammaRh))
-      rp.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+      rp.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rp.Inserisci("R;e", RelStileTes.RelPosTesto.Pedice)
       rp.Inserisci(String.Format("={0:N2}.", dc.FsFondSup.GammaRe))
     End If
@@ -413,32 +413,32 @@ Partial Public Module GeoFondSup
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("G1,fav", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("G1,sfa", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("G2,fav", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("G2,sfa", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("Qi,fav", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("Qi,sfa", RelStileTes.RelPosTesto.Pedice)
 
     ' Each row writes exactly six cells after "Caso", either values or " - ", to match the six
@@ -488,53 +488,53 @@ Partial Public Module GeoFondSup
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo, RelStileTes.RelPosTesto.Pedice)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
     ' The same flag tests must be repeated in both row branches below. Adding a column means
     ' changing the header and both branches together, or the cells misalign.
     If (tc And Geo.Comportamento.Drenato) = Geo.Comportamento.Drenato Then
       rtc = New RelTabCella(rtr)
       rtc.StileCrea()
       rtc.Stile.SfoColore = Color.LightGray
-      rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
-      rtc.Inserisci("j", RelStileTes.RelCarTipo.Simbolo, RelStileTes.RelPosTesto.Pedice)
+      rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+      rtc.Inserisci("j", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
       rtc = New RelTabCella(rtr)
       rtc.StileCrea()
       rtc.Stile.SfoColore = Color.LightGray
-      rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+      rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rtc.Inserisci("c'", RelStileTes.RelPosTesto.Pedice)
     End If
     If (tc And Geo.Comportamento.NonDrenato) = Geo.Comportamento.NonDrenato Then
       rtc = New RelTabCella(rtr)
       rtc.StileCrea()
       rtc.Stile.SfoColore = Color.LightGray
-      rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+      rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rtc.Inserisci("su", RelStileTes.RelPosTesto.Pedice)
     End If
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("R;v", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("R;h", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("R;e", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("R;equ", RelStileTes.RelPosTesto.Pedice)
     rtc = New RelTabCella(rtr)
     rtc.StileCrea()
     rtc.Stile.SfoColore = Color.LightGray
-    rtc.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+    rtc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
     rtc.Inserisci("R;upl", RelStileTes.RelPosTesto.Pedice)
 
     ' Factor groups are filled in header order: soil, then bearing/sliding, then equilibrium. Each
@@ -800,12 +800,12 @@ Partial Public Module GeoFondSup
       ' Only negative inclinations are rejected; there is no upper limit.
       If m_ipcx < 0.0# Then
         aee.Errore("Inclinazione del piano campagna minore di 0.", _
-                  Err.LivelloErrore.Grave)
+                  Err.LivelloErrore.Critico)
       End If
 
       If m_ipcy < 0.0# Then
         aee.Errore("Inclinazione del piano campagna minore di 0.", _
-                  Err.LivelloErrore.Grave)
+                  Err.LivelloErrore.Critico)
       End If
 
       ' The four sliding coefficients must lie in [0, 1], both ends included. BaseDeltaSuFi,
@@ -813,25 +813,25 @@ Partial Public Module GeoFondSup
       If m_sckap < 0.0# OrElse m_sckap > 1.0# Then
         aee.Errore("Scorrimento: percentuale di spinta attiva attivata " & _
                   "non compresa tra 0% e 100%.", _
-                  Err.LivelloErrore.Grave)
+                  Err.LivelloErrore.Critico)
       End If
 
       If m_sckadf < 0.0# OrElse m_sckadf > 1.0# Then
         aee.Errore("Scorrimento: rapporto tra angolo di attrito fondazione " & _
                   "terreno e angolo di resistenza al taglio del terreno " & _
-                  "non adatto.", Err.LivelloErrore.Grave)
+                  "non adatto.", Err.LivelloErrore.Critico)
       End If
 
       If m_sckpp < 0.0# OrElse m_sckpp > 1.0# Then
         aee.Errore("Scorrimento: percentuale di spinta passiva attivata " & _
                   "non compresa tra 0% e 100%.", _
-                  Err.LivelloErrore.Grave)
+                  Err.LivelloErrore.Critico)
       End If
 
       If m_sckpdf < 0.0# OrElse m_sckpdf > 1.0# Then
         aee.Errore("Scorrimento: rapporto tra angolo di attrito fondazione " & _
                   "terreno e angolo di resistenza al taglio del terreno " & _
-                  "non adatto.", Err.LivelloErrore.Grave)
+                  "non adatto.", Err.LivelloErrore.Critico)
       End If
 
       Return aee.NumeroErrori - n

@@ -173,7 +173,7 @@ Public NotInheritable Class GeoIntStrato
             par.Inserisci("Prova SPT (Standard Penetration Test) - ", New RelStileTes(False, True))
             par.Inserisci("Correlazioni N - D", New RelStileTes(False, True))
             ' The subscript R makes the title read D with subscript R.
-            par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiceBasso, False, True))
+            par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             If nspt > 0 Then
                 'Tabella correlazione - D
                 Dim zt, zb As Double
@@ -189,9 +189,9 @@ Public NotInheritable Class GeoIntStrato
                     ' Layers are shown one-based: istr = 0 prints "Strato 1".
                     par.Inserisci(String.Format("Strato {0},", istr + 1))
                     par.Inserisci(" da z=")
-                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     par.Inserisci(" a z=")
-                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     ' The name is appended only when set, so the caption of an unnamed layer
                     ' ends at the bottom depth.
                     If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
@@ -205,9 +205,9 @@ Public NotInheritable Class GeoIntStrato
                 par = New RelEParagrafo(orl.Relazione)
                 par.Inserisci(String.Format("Strato {0},", istr + 1))
                 par.Inserisci(" da z=")
-                par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 par.Inserisci(" a z=")
-                par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                 ' Results are computed on every call; CreaDisegnoCad computes them again
                 ' separately.
@@ -229,9 +229,9 @@ Public NotInheritable Class GeoIntStrato
             par.Inserisci("Prova CPT (Cone Penetration Test) - ", New RelStileTes(False, True))
             par.Inserisci("Correlazioni q", New RelStileTes(False, True))
             ' q carries subscript c, and D carries subscript R below.
-            par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiceBasso, False, True))
+            par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             par.Inserisci(" - D", New RelStileTes(False, True))
-            par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiceBasso, False, True))
+            par.Inserisci("R", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             ' With no CPT records in the layer, only the heading and the explanatory sentence
             ' are written.
             If ncpt > 0 Then
@@ -245,9 +245,9 @@ Public NotInheritable Class GeoIntStrato
                     par = New RelEParagrafo(orl.Relazione)
                     par.Inserisci(String.Format("Strato {0},", istr + 1))
                     par.Inserisci(" da z=")
-                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     par.Inserisci(" a z=")
-                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                     ' The table receives only the CPT options, while CalcolaDr below receives
                     ' m_opz.
@@ -257,9 +257,9 @@ Public NotInheritable Class GeoIntStrato
                 par = New RelEParagrafo(orl.Relazione)
                 par.Inserisci(String.Format("Strato {0},", istr + 1))
                 par.Inserisci(" da z=")
-                par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 par.Inserisci(" a z=")
-                par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                 Dim ris As GeoIntCptDr.Risultati = m_int.IntCptDr.CalcolaDr(m_str, istr, m_cpt(icpt), m_opz)
                 m_int.IntCptDr.RelazioneCalcoloDr(m_str, istr, m_cpt(icpt), m_opz, ris, orl)
@@ -289,9 +289,9 @@ Public NotInheritable Class GeoIntStrato
                     par = New RelEParagrafo(orl.Relazione)
                     par.Inserisci(String.Format("Strato {0},", istr + 1))
                     par.Inserisci(" da z=")
-                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     par.Inserisci(" a z=")
-                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                     m_int.IntSptFi.TabellaFi(m_str, istr, m_spt(ispt), m_opz.OpzioniSpt, orl)
                 End If
@@ -299,9 +299,9 @@ Public NotInheritable Class GeoIntStrato
                 par = New RelEParagrafo(orl.Relazione)
                 par.Inserisci(String.Format("Strato {0},", istr + 1))
                 par.Inserisci(" da z=")
-                par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 par.Inserisci(" a z=")
-                par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                 Dim ris As GeoIntSptFi.Risultati = m_int.IntSptFi.CalcolaFi(m_str, istr, m_spt(ispt), m_opz)
                 m_int.IntSptFi.RelazioneCalcoloFi(m_str, istr, m_spt(ispt), m_opz, ris, orl)
@@ -318,7 +318,7 @@ Public NotInheritable Class GeoIntStrato
             par = New RelEParagrafo(orl.Relazione)
             par.Inserisci("Prova CPT (Cone Penetration Test) - ", New RelStileTes(False, True))
             par.Inserisci("Correlazioni q", New RelStileTes(False, True))
-            par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiceBasso, False, True))
+            par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             par.Inserisci(" - ", New RelStileTes(False, True))
             par.Inserisci("j", New RelStileTes(RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Normale, False, True))
             If ncpt > 0 Then
@@ -331,9 +331,9 @@ Public NotInheritable Class GeoIntStrato
                     par = New RelEParagrafo(orl.Relazione)
                     par.Inserisci(String.Format("Strato {0},", istr + 1))
                     par.Inserisci(" da z=")
-                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     par.Inserisci(" a z=")
-                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                     m_int.IntCptFi.TabellaFi(m_str, istr, m_cpt(icpt), m_opz.OpzioniCpt, orl)
                 End If
@@ -341,9 +341,9 @@ Public NotInheritable Class GeoIntStrato
                 par = New RelEParagrafo(orl.Relazione)
                 par.Inserisci(String.Format("Strato {0},", istr + 1))
                 par.Inserisci(" da z=")
-                par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 par.Inserisci(" a z=")
-                par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                 Dim ris As GeoIntCptFi.Risultati = m_int.IntCptFi.CalcolaFi(m_str, istr, m_cpt(icpt), m_opz)
                 m_int.IntCptFi.RelazioneCalcoloFi(m_str, istr, m_cpt(icpt), m_opz, ris, orl)
@@ -360,7 +360,7 @@ Public NotInheritable Class GeoIntStrato
             par = New RelEParagrafo(orl.Relazione)
             par.Inserisci("Prova SPT (Standard Penetration Test) - ", New RelStileTes(False, True))
             par.Inserisci("Correlazioni N - s", New RelStileTes(False, True))
-            par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiceBasso, False, True))
+            par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             If nspt > 0 Then
                 Dim zt, zb As Double
                 m_str.ZStratoInd(istr, zt, zb)
@@ -371,9 +371,9 @@ Public NotInheritable Class GeoIntStrato
                     par = New RelEParagrafo(orl.Relazione)
                     par.Inserisci(String.Format("Strato {0},", istr + 1))
                     par.Inserisci(" da z=")
-                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     par.Inserisci(" a z=")
-                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                     m_int.IntSptSu.TabellaSu(m_str, istr, m_spt(ispt), m_opz.OpzioniSpt, orl)
                 End If
@@ -381,9 +381,9 @@ Public NotInheritable Class GeoIntStrato
                 par = New RelEParagrafo(orl.Relazione)
                 par.Inserisci(String.Format("Strato {0},", istr + 1))
                 par.Inserisci(" da z=")
-                par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 par.Inserisci(" a z=")
-                par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                 Dim ris As GeoIntSptSu.Risultati = m_int.IntSptSu.CalcolaSu(m_str, istr, m_spt(ispt), m_opz)
                 m_int.IntSptSu.RelazioneCalcoloSu(m_str, istr, m_spt(ispt), m_opz, ris, orl)
@@ -400,9 +400,9 @@ Public NotInheritable Class GeoIntStrato
             par = New RelEParagrafo(orl.Relazione)
             par.Inserisci("Prova CPT (Cone Penetration Test) - ", New RelStileTes(False, True))
             par.Inserisci("Correlazioni q", New RelStileTes(False, True))
-            par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiceBasso, False, True))
+            par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             par.Inserisci(" - s", New RelStileTes(False, True))
-            par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiceBasso, False, True))
+            par.Inserisci("u", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             If ncpt > 0 Then
                 Dim zt, zb As Double
                 m_str.ZStratoInd(istr, zt, zb)
@@ -413,9 +413,9 @@ Public NotInheritable Class GeoIntStrato
                     par = New RelEParagrafo(orl.Relazione)
                     par.Inserisci(String.Format("Strato {0},", istr + 1))
                     par.Inserisci(" da z=")
-                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     par.Inserisci(" a z=")
-                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                     m_int.IntCptSu.TabellaSu(m_str, istr, m_cpt(icpt), m_opz.OpzioniCpt, orl)
                 End If
@@ -423,9 +423,9 @@ Public NotInheritable Class GeoIntStrato
                 par = New RelEParagrafo(orl.Relazione)
                 par.Inserisci(String.Format("Strato {0},", istr + 1))
                 par.Inserisci(" da z=")
-                par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 par.Inserisci(" a z=")
-                par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                 Dim ris As GeoIntCptSu.Risultati = m_int.IntCptSu.CalcolaSu(m_str, istr, m_cpt(icpt), m_opz)
                 m_int.IntCptSu.RelazioneCalcoloSu(m_str, istr, m_cpt(icpt), m_opz, ris, orl)
@@ -442,7 +442,7 @@ Public NotInheritable Class GeoIntStrato
             par = New RelEParagrafo(orl.Relazione)
             par.Inserisci("Prova SPT (Standard Penetration Test) - ", New RelStileTes(False, True))
             par.Inserisci("Correlazioni N - v", New RelStileTes(False, True))
-            par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiceBasso, False, True))
+            par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             If nspt > 0 Then
                 Dim zt, zb As Double
                 m_str.ZStratoInd(istr, zt, zb)
@@ -453,9 +453,9 @@ Public NotInheritable Class GeoIntStrato
                     par = New RelEParagrafo(orl.Relazione)
                     par.Inserisci(String.Format("Strato {0},", istr + 1))
                     par.Inserisci(" da z=")
-                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     par.Inserisci(" a z=")
-                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                     m_int.IntSptVs.TabellaVs(m_str, istr, m_spt(ispt), m_opz.OpzioniSpt, orl)
                 End If
@@ -463,9 +463,9 @@ Public NotInheritable Class GeoIntStrato
                 par = New RelEParagrafo(orl.Relazione)
                 par.Inserisci(String.Format("Strato {0},", istr + 1))
                 par.Inserisci(" da z=")
-                par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 par.Inserisci(" a z=")
-                par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                 Dim ris As GeoIntSptVs.Risultati = m_int.IntSptVs.CalcolaVs(m_str, istr, m_spt(ispt), m_opz)
                 m_int.IntSptVs.RelazioneCalcoloVs(m_str, istr, m_spt(ispt), m_opz, ris, orl)
@@ -482,9 +482,9 @@ Public NotInheritable Class GeoIntStrato
             par = New RelEParagrafo(orl.Relazione)
             par.Inserisci("Prova CPT (Cone Penetration Test) - ", New RelStileTes(False, True))
             par.Inserisci("Correlazioni q", New RelStileTes(False, True))
-            par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiceBasso, False, True))
+            par.Inserisci("c", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             par.Inserisci(" - v", New RelStileTes(False, True))
-            par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.Normale, RelStileTes.RelPosTesto.ApiceBasso, False, True))
+            par.Inserisci("s", New RelStileTes(RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice, False, True))
             If ncpt > 0 Then
                 Dim zt, zb As Double
                 m_str.ZStratoInd(istr, zt, zb)
@@ -495,9 +495,9 @@ Public NotInheritable Class GeoIntStrato
                     par = New RelEParagrafo(orl.Relazione)
                     par.Inserisci(String.Format("Strato {0},", istr + 1))
                     par.Inserisci(" da z=")
-                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     par.Inserisci(" a z=")
-                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                    par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                     If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                     m_int.IntCptVs.TabellaVs(m_str, istr, m_cpt(icpt), m_opz.OpzioniCpt, orl)
                 End If
@@ -505,9 +505,9 @@ Public NotInheritable Class GeoIntStrato
                 par = New RelEParagrafo(orl.Relazione)
                 par.Inserisci(String.Format("Strato {0},", istr + 1))
                 par.Inserisci(" da z=")
-                par.Inserisci(zt, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zt, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 par.Inserisci(" a z=")
-                par.Inserisci(zb, UMisConvenzioni.Tipologia.Spostamento, orl.UMConvenzioni, octa)
+                par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orl.UMConvenzioni, octa)
                 If Not String.IsNullOrEmpty(m_str.StratoInd(istr).Nome) Then par.Inserisci(String.Format(" : {0}", m_str.StratoInd(istr).Nome))
                 Dim ris As GeoIntCptVs.Risultati = m_int.IntCptVs.CalcolaVs(m_str, istr, m_cpt(icpt), m_opz)
                 m_int.IntCptVs.RelazioneCalcoloVs(m_str, istr, m_cpt(icpt), m_opz, ris, orl)
@@ -647,7 +647,7 @@ Public NotInheritable Class GeoIntStrato
             If m_spt.Count > 0 AndAlso ispt >= 0 AndAlso ispt <= m_spt.Count - 1 AndAlso m_int.IntSptFiAttivo AndAlso m_int.IntSptFi.NumeroMetodiAttivi() > 0 AndAlso nspt > 0 Then
                 ' Ø values are taken as degrees and converted to the report's angle unit. The
                 ' axis title symbol comes from the same unit system, so scale and label agree.
-                popzgr.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Gradi, orl.UMSistema.UMAngoloPiano)
+                popzgr.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Grado, orl.UMSistema.UMAngoloPiano)
                 popzgr.CoefValoriY = 100.0#
                 Dim ris As GeoIntSptFi.Risultati = m_int.IntSptFi.CalcolaFi(m_str, istr, m_spt(ispt), m_opz)
                 Dim metodi() As Geo.SptCorrelazioneFi = m_int.IntSptFi.ElencoMetodiAttivi()
@@ -671,7 +671,7 @@ Public NotInheritable Class GeoIntStrato
 
             popzgr.Origine = New G2dPunto(0, popzgr.Origine.y - 1.5 * popzgr.Altezza)
             If m_cpt.Count > 0 AndAlso icpt >= 0 AndAlso icpt <= m_cpt.Count - 1 AndAlso m_int.IntCptFiAttivo AndAlso m_int.IntCptFi.NumeroMetodiAttivi() > 0 AndAlso ncpt > 0 Then
-                popzgr.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Gradi, orl.UMSistema.UMAngoloPiano)
+                popzgr.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Grado, orl.UMSistema.UMAngoloPiano)
                 popzgr.CoefValoriY = 100.0#
                 Dim ris As GeoIntCptFi.Risultati = m_int.IntCptFi.CalcolaFi(m_str, istr, m_cpt(icpt), m_opz)
                 Dim metodi() As Geo.CptCorrelazioneFi = m_int.IntCptFi.ElencoMetodiAttivi()
@@ -699,13 +699,13 @@ Public NotInheritable Class GeoIntStrato
             If m_spt.Count > 0 AndAlso ispt >= 0 AndAlso ispt <= m_spt.Count - 1 AndAlso m_int.IntSptSuAttivo AndAlso m_int.IntSptSu.NumeroMetodiAttivi() > 0 AndAlso nspt > 0 Then
                 ' Su values are taken as kPa and converted to the stress unit of the report
                 ' conventions. The title symbol comes from the same conventions.
-                popzgr.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.kPa, orl.UMConvenzioni.UMTensioni)
+                popzgr.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.KiloPascal, orl.UMConvenzioni.UMTensioni)
                 popzgr.CoefValoriY = 100.0#
                 Dim ris As GeoIntSptSu.Risultati = m_int.IntSptSu.CalcolaSu(m_str, istr, m_spt(ispt), m_opz)
                 Dim metodi() As Geo.SptCorrelazioneSu = m_int.IntSptSu.ElencoMetodiAttivi()
                 For i As Integer = 0 To metodi.Length - 1
                     popzgr.TitoloDiagramma = String.Format("Prova SPT - Su{0}{1}", Environment.NewLine, GeoInterpretazione.SptSuNome(metodi(i)))
-                    popzgr.TitoloAsseX = String.Format("Su [{0}]", orl.UMConvenzioni.Simbolo(UMisConvenzioni.Tipologia.Tensione))
+                    popzgr.TitoloAsseX = String.Format("Su [{0}]", orl.UMConvenzioni.Simbolo(UMisConvenzioni.Tipologia.Tensioni))
                     popzgr.TitoloAsseY = "Densità di probabilità [%]"
                     Dim dmed As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(ris.IndiciStatistici(metodi(i)), m_opz.OpzioniStatistica, m_str.StratoInd(istr).ClasseTerreno, Geo.Parametro.Su)
                     Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(ris.IndiciStatistici(metodi(i)), m_opz.OpzioniStatistica, m_str.StratoInd(istr).ClasseTerreno, Geo.Parametro.Su)
@@ -723,13 +723,13 @@ Public NotInheritable Class GeoIntStrato
 
             popzgr.Origine = New G2dPunto(0, popzgr.Origine.y - 1.5 * popzgr.Altezza)
             If m_cpt.Count > 0 AndAlso icpt >= 0 AndAlso icpt <= m_cpt.Count - 1 AndAlso m_int.IntCptSuAttivo AndAlso m_int.IntCptSu.NumeroMetodiAttivi() > 0 AndAlso ncpt > 0 Then
-                popzgr.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.kPa, orl.UMConvenzioni.UMTensioni)
+                popzgr.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.KiloPascal, orl.UMConvenzioni.UMTensioni)
                 popzgr.CoefValoriY = 100.0#
                 Dim ris As GeoIntCptSu.Risultati = m_int.IntCptSu.CalcolaSu(m_str, istr, m_cpt(icpt), m_opz)
                 Dim metodi() As Geo.CptCorrelazioneSu = m_int.IntCptSu.ElencoMetodiAttivi()
                 For i As Integer = 0 To metodi.Length - 1
                     popzgr.TitoloDiagramma = String.Format("Prova CPT - Su{0}{1}", Environment.NewLine, GeoInterpretazione.CptSuNome(metodi(i)))
-                    popzgr.TitoloAsseX = String.Format("Su [{0}]", orl.UMConvenzioni.Simbolo(UMisConvenzioni.Tipologia.Tensione))
+                    popzgr.TitoloAsseX = String.Format("Su [{0}]", orl.UMConvenzioni.Simbolo(UMisConvenzioni.Tipologia.Tensioni))
                     popzgr.TitoloAsseY = "Densità di probabilità [%]"
                     Dim dmed As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(ris.IndiciStatistici(metodi(i)), m_opz.OpzioniStatistica, m_str.StratoInd(istr).ClasseTerreno, Geo.Parametro.Su)
                     Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(ris.IndiciStatistici(metodi(i)), m_opz.OpzioniStatistica, m_str.StratoInd(istr).ClasseTerreno, Geo.Parametro.Su)
@@ -751,7 +751,7 @@ Public NotInheritable Class GeoIntStrato
             If m_spt.Count > 0 AndAlso ispt >= 0 AndAlso ispt <= m_spt.Count - 1 AndAlso m_int.IntSptVsAttivo AndAlso m_int.IntSptVs.NumeroMetodiAttivi() > 0 AndAlso nspt > 0 Then
                 ' Vs values are taken as m/s and converted to the report's velocity unit,
                 ' matching the symbol in the axis title.
-                popzgr.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.MetriSecondo, orl.UMSistema.UMVelocita)
+                popzgr.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.MetroAlSecondo, orl.UMSistema.UMVelocita)
                 popzgr.CoefValoriY = 100.0#
                 Dim ris As GeoIntSptVs.Risultati = m_int.IntSptVs.CalcolaVs(m_str, istr, m_spt(ispt), m_opz)
                 Dim metodi() As Geo.SptCorrelazioneVs = m_int.IntSptVs.ElencoMetodiAttivi()
@@ -775,7 +775,7 @@ Public NotInheritable Class GeoIntStrato
 
             popzgr.Origine = New G2dPunto(0, popzgr.Origine.y - 1.5 * popzgr.Altezza)
             If m_cpt.Count > 0 AndAlso icpt >= 0 AndAlso icpt <= m_cpt.Count - 1 AndAlso m_int.IntCptVsAttivo AndAlso m_int.IntCptVs.NumeroMetodiAttivi() > 0 AndAlso ncpt > 0 Then
-                popzgr.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.MetriSecondo, orl.UMSistema.UMVelocita)
+                popzgr.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.MetroAlSecondo, orl.UMSistema.UMVelocita)
                 popzgr.CoefValoriY = 100.0#
                 Dim ris As GeoIntCptVs.Risultati = m_int.IntCptVs.CalcolaVs(m_str, istr, m_cpt(icpt), m_opz)
                 Dim metodi() As Geo.CptCorrelazioneVs = m_int.IntCptVs.ElencoMetodiAttivi()

@@ -27,7 +27,7 @@ Public Module GeoInterpretazione
             m_umc = UMisConvenzioni.Predefinito
             m_usp = UMisSistema.Predefinito
             ' Displacement is shown with the unit at index 2 of the chosen unit system.
-            m_usp.IndiceUnita(UMis.Dimensione.Spostamento) = 2
+            m_usp.IndiceUnita(UMis.Dimensione.Lunghezza) = 2
             m_dip = 800
         End Sub
 
@@ -281,33 +281,33 @@ Public Module GeoInterpretazione
                 p.ACapo()
                 p.Inserisci("In questo caso, si ipotizza che il campione sia rappresentativo della variabilità della popolazione. ")
                 p.Inserisci("Per un campione di n dati estratto casualmente da una popolazione con distribuzione Normale, della quale a priori non si conoscano la media ")
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci(" e lo scarto quadratico medio ")
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci(", la distribuzione dell'incertezza della vera media è calcolata con la distribuzione t di Student:")
                 p.ACapo()
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = ")
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" + t(n-1) ")
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci("/n")
                 p.Inserisci("0.5", RelStileTes.RelPosTesto.Apice)
                 p.ACapo()
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = valore caratteristico della media del parametro geotecnico (popolazione)")
                 p.ACapo()
                 p.Inserisci(" t(n-1) = distribuzione t di Student a n-1 gradi di libertà (con probabilità p=95%)")
                 p.ACapo()
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = stima della media della popolazione (ottenuta dal campione)")
                 p.ACapo()
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = stimatore corretto (non distorto) dello scarto quadratico medio della popolazione (ottenuto dal campione)")
                 p.ACapo()
@@ -320,32 +320,32 @@ Public Module GeoInterpretazione
                 p.ACapo()
                 p.Inserisci("In questo caso, data l'esigua numerosità del campione, si fa riferimento al coefficiente di variazione CV (noto da letteratura o da informazioni locali) per esprimere la variabilità della popolazione. ")
                 p.Inserisci("Per un campione di n dati estratto casualmente da una popolazione con distribuzione Normale, della quale a priori non si conosca la media ")
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci(" ma sia noto lo scarto quadratico medio ")
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci(", la distribuzione dell'incertezza della vera media è calcolata con la distribuzione Normale standardizzata:")
                 p.ACapo()
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = ")
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" + z ")
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("/n")
                 p.Inserisci("0.5", RelStileTes.RelPosTesto.Apice)
                 p.ACapo()
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = valore caratteristico della media del parametro geotecnico (popolazione)")
                 p.ACapo()
                 p.Inserisci(" z = distribuzione Normale standardizzata (con probabilità p=5%)")
                 p.ACapo()
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = stima della media della popolazione (ottenuta dal campione)")
                 p.ACapo()
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci(" = scarto quadratico medio vero della popolazione, ottenuto da coefficiente di variazione noto e dalla media campionaria")
                 p.ACapo()
                 p.Inserisci("n")
@@ -364,18 +364,18 @@ Public Module GeoInterpretazione
                 p.ACapo()
                 p.Inserisci("In questo caso, si ipotizza che il campione sia rappresentativo della variabilità della popolazione. ")
                 p.Inserisci("Per un campione di n dati estratto casualmente da una popolazione con distribuzione Normale, della quale a priori non si conoscano la media ")
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci(" e lo scarto quadratico medio ")
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci(", il valore caratteristico è calcolato con la distribuzione Normale standardizzata:")
                 p.ACapo()
                 p.Inserisci("x")
                 p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = ")
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" + z ")
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.ACapo()
                 p.Inserisci("x")
@@ -384,11 +384,11 @@ Public Module GeoInterpretazione
                 p.ACapo()
                 p.Inserisci("z = distribuzione Normale standardizzata (con probabilità p=5%)")
                 p.ACapo()
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = stima della media della popolazione (ottenuta dal campione)")
                 p.ACapo()
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = stimatore distorto dello scarto quadratico medio della popolazione (ottenuto dal campione).")
                 p.ACapo()
@@ -397,18 +397,18 @@ Public Module GeoInterpretazione
                 p.ACapo()
                 p.Inserisci("In questo caso, data l'esigua numerosità del campione, si fa riferimento al coefficiente di variazione CV (noto da letteratura o da informazioni locali) per esprimere la variabilità della popolazione. ")
                 p.Inserisci("Per un campione di n dati estratto casualmente da una popolazione con distribuzione Normale, della quale a priori non si conosca la media ")
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci(" ma sia noto lo scarto quadratico medio ")
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci(", il valore caratteristico è calcolato con la distribuzione Normale standardizzata:")
                 p.ACapo()
                 p.Inserisci("x")
                 p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = ")
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" + z ")
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.ACapo()
                 p.Inserisci("x")
                 p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
@@ -416,11 +416,11 @@ Public Module GeoInterpretazione
                 p.ACapo()
                 p.Inserisci("z = distribuzione Normale standardizzata (con probabilità p=5%)")
                 p.ACapo()
-                p.Inserisci("m", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 p.Inserisci(" = stima della media della popolazione (ottenuta dal campione)")
                 p.ACapo()
-                p.Inserisci("s", RelStileTes.RelCarTipo.CarSpecialeGreco)
+                p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 p.Inserisci(" = scarto quadratico medio vero della popolazione, ottenuto da coefficiente di variazione noto e dalla media campionaria.")
             Else
                 Dim p As New RelEParagrafo(orel.Relazione)
@@ -1071,7 +1071,7 @@ Public Module GeoInterpretazione
 
     Public Function DrFiBolton86(ByVal dr As Double, ByVal sig1ff As Double, ByVal ts_ficv As Integer, ByVal tp As Integer) As Double
         ' The stress goes from bar to kPa, because the logarithm term is calibrated in kPa.
-        sig1ff = UMis.ConvertiPressione(sig1ff, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KPa)
+        sig1ff = UMis.ConvertiPressione(sig1ff, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloPascal)
         Dim ficv As Double = FiCvStroud88(ts_ficv)
         ' An unknown soil index gives zero from FiCvStroud88, and zero is returned before any
         ' other step.
@@ -1285,7 +1285,7 @@ Public Module GeoInterpretazione
     Public Function SptDrGibbsHoltz57(ByVal Nspt As Double, ByVal sigv0 As Double) As Double
         ' The stress goes from bar to t/m² (1 bar is about 10.2 t/m²), the scale of the quadratic
         ' mln.
-        sigv0 = UMis.ConvertiPressione(sigv0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.TonM2)
+        sigv0 = UMis.ConvertiPressione(sigv0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.TonnellataForzaAlMetro2)
         Dim dr As Double
         Dim mln As Double = 0.0065R * sigv0 * sigv0 + 1.68R * sigv0 + 14.0R
         ' Worked example: 1 bar gives mln of about 31.8. Nspt 20 then gives 1.5*(20/31.8)^0.222 -
@@ -1303,7 +1303,7 @@ Public Module GeoInterpretazione
     'Meyerhof (1957): Dr (%) da Nspt e tensione verticale efficace.
     Public Function SptDrMeyerhof57(ByVal Nspt As Double, ByVal sig1v0 As Double) As Double
         ' The stress is in kg/cm², so 1 bar is about 1.02.
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KgCm2)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
         ' Worked example: Nspt 20 at 1 kg/cm² gives 0.21*Sqrt(20/1.7), about 0.72, which is
         ' returned as 72%.
         Dim dr As Double = 0.21R * Sqrt(Nspt / (sig1v0 + 0.7R))
@@ -1544,7 +1544,7 @@ Public Module GeoInterpretazione
         Return 50.0R
     End Function
     Private Function SptFiDeMello71_25(ByVal sig1v0 As Double) As Double
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KgCm2)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
         ' A negative stress makes every helper return zero, so any positive N then falls through
         ' to 50 degrees.
         If sig1v0 < 0.0R Then Return 0.0R
@@ -1562,7 +1562,7 @@ Public Module GeoInterpretazione
         Return 17.0R
     End Function
     Private Function SptFiDeMello71_30(ByVal sig1v0 As Double) As Double
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KgCm2)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
         If sig1v0 < 0.0R Then Return 0.0R
         If sig1v0 <= 0.5R Then Return Mat.InterpolaLin(sig1v0, 0.0R, 2.7R, 0.5R, 4.0R)
         If sig1v0 <= 1.0R Then Return Mat.InterpolaLin(sig1v0, 0.5R, 4.0R, 1.0R, 5.7R)
@@ -1577,7 +1577,7 @@ Public Module GeoInterpretazione
         Return 26.5R
     End Function
     Private Function SptFiDeMello71_35(ByVal sig1v0 As Double) As Double
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KgCm2)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
         If sig1v0 < 0.0R Then Return 0.0R
         If sig1v0 <= 0.5R Then Return Mat.InterpolaLin(sig1v0, 0.0R, 2.95R, 0.5R, 5.8R)
         If sig1v0 <= 1.0R Then Return Mat.InterpolaLin(sig1v0, 0.5R, 5.8R, 1.0R, 8.1R)
@@ -1592,7 +1592,7 @@ Public Module GeoInterpretazione
         Return 41.0R
     End Function
     Private Function SptFiDeMello71_40(ByVal sig1v0 As Double) As Double
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KgCm2)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
         If sig1v0 < 0.0R Then Return 0.0R
         If sig1v0 <= 0.5R Then Return Mat.InterpolaLin(sig1v0, 0.0R, 8.0R, 0.5R, 12.4R)
         If sig1v0 <= 1.0R Then Return Mat.InterpolaLin(sig1v0, 0.5R, 12.4R, 1.0R, 17.5R)
@@ -1607,7 +1607,7 @@ Public Module GeoInterpretazione
         Return 72.0R
     End Function
     Private Function SptFiDeMello71_45(ByVal sig1v0 As Double) As Double
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KgCm2)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
         If sig1v0 < 0.0R Then Return 0.0R
         If sig1v0 <= 0.5R Then Return Mat.InterpolaLin(sig1v0, 0.0R, 11.0R, 0.5R, 19.0R)
         If sig1v0 <= 1.0R Then Return Mat.InterpolaLin(sig1v0, 0.5R, 19.0R, 1.0R, 27.0R)
@@ -1620,7 +1620,7 @@ Public Module GeoInterpretazione
         Return 90.0R
     End Function
     Private Function SptFiDeMello71_50(ByVal sig1v0 As Double) As Double
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KgCm2)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
         If sig1v0 < 0.0R Then Return 0.0R
         If sig1v0 <= 0.5R Then Return Mat.InterpolaLin(sig1v0, 0.0R, 19.5R, 0.5R, 40.0R)
         If sig1v0 <= 1.0R Then Return Mat.InterpolaLin(sig1v0, 0.5R, 40.0R, 1.0R, 61.0R)
@@ -1646,7 +1646,7 @@ Public Module GeoInterpretazione
     End Sub
     'Schmertmann (1975).
     Public Function SptFiSchmertmann75(ByVal Nspt As Double, ByVal sig1v0 As Double) As Double
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KPa)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloPascal)
         ' The stress goes to kPa and is divided by 100, which makes it about 1 at one atmosphere.
         Dim a As Double = Nspt / (12.2R + 20.3R * (sig1v0 / 100.0R))
         Dim b As Double = a ^ 0.34R
@@ -1679,7 +1679,7 @@ Public Module GeoInterpretazione
         Return 50.0R
     End Function
     Private Function SptFiMitchell78_25(ByVal sig1v As Double) As Double
-        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KPa)
+        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloPascal)
         ' The stress is in kPa here. A negative stress returns zero.
         If sig1v < 0.0R Then Return 0.0R
         If sig1v <= 100.0R Then Return Mat.InterpolaLin(sig1v, 0.0R, 0.0R, 100.0R, 2.0R)
@@ -1688,7 +1688,7 @@ Public Module GeoInterpretazione
         Return 8.0R
     End Function
     Private Function SptFiMitchell78_30(ByVal sig1v As Double) As Double
-        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KPa)
+        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloPascal)
         If sig1v < 0.0R Then Return 0.0R
         If sig1v <= 100.0R Then Return Mat.InterpolaLin(sig1v, 0.0R, 2.0R, 100.0R, 5.0R)
         If sig1v <= 200.0R Then Return Mat.InterpolaLin(sig1v, 100.0R, 5.0R, 200.0R, 9.0R)
@@ -1696,7 +1696,7 @@ Public Module GeoInterpretazione
         Return 12.0R
     End Function
     Private Function SptFiMitchell78_35(ByVal sig1v As Double) As Double
-        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KPa)
+        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloPascal)
         If sig1v < 0.0R Then Return 0.0R
         If sig1v <= 100.0R Then Return Mat.InterpolaLin(sig1v, 0.0R, 4.0R, 100.0R, 9.0R)
         If sig1v <= 200.0R Then Return Mat.InterpolaLin(sig1v, 100.0R, 9.0R, 200.0R, 14.0R)
@@ -1704,7 +1704,7 @@ Public Module GeoInterpretazione
         Return 22.0R
     End Function
     Private Function SptFiMitchell78_40(ByVal sig1v As Double) As Double
-        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KPa)
+        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloPascal)
         If sig1v < 0.0R Then Return 0.0R
         If sig1v <= 100.0R Then Return Mat.InterpolaLin(sig1v, 0.0R, 8.0R, 100.0R, 17.0R)
         If sig1v <= 200.0R Then Return Mat.InterpolaLin(sig1v, 100.0R, 17.0R, 200.0R, 24.0R)
@@ -1712,7 +1712,7 @@ Public Module GeoInterpretazione
         Return 40.0R
     End Function
     Private Function SptFiMitchell78_45(ByVal sig1v As Double) As Double
-        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KPa)
+        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloPascal)
         If sig1v < 0.0R Then Return 0.0R
         If sig1v <= 100.0R Then Return Mat.InterpolaLin(sig1v, 0.0R, 12.0R, 100.0R, 27.0R)
         If sig1v <= 200.0R Then Return Mat.InterpolaLin(sig1v, 100.0R, 27.0R, 200.0R, 45.0R)
@@ -1720,7 +1720,7 @@ Public Module GeoInterpretazione
         Return 60.0R
     End Function
     Private Function SptFiMitchell78_50(ByVal sig1v As Double) As Double
-        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KPa)
+        sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloPascal)
         If sig1v < 0.0R Then Return 0.0R
         If sig1v <= 110.0R Then Return Mat.InterpolaLin(sig1v, 0.0R, 20.0R, 100.0R, 60.0R)
         Return 60.0R
@@ -1748,7 +1748,7 @@ Public Module GeoInterpretazione
     End Sub
     'Hatanaka e Uchida (1996).
     Public Function SptFiHatanakaUchida96(ByVal N78 As Double, ByVal sig1v0 As Double, Optional ByVal c_min_max As Double = 0.5R) As Double
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KPa)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloPascal)
         Dim n1_78 As Double = N78
         ' N is normalized to 98.1 kPa. For zero or negative stress the raw N78 is used unchanged.
         If sig1v0 > 0.0R Then n1_78 = N78 / Sqrt(sig1v0 / 98.1R)
@@ -1783,7 +1783,7 @@ Public Module GeoInterpretazione
         If N60 <= 30.0R Then Return Mat.InterpolaLin(N60, 10.0R, min3080, 30.0R, sab3080)
         If N60 <= 60.0R Then Return Mat.InterpolaLin(N60, 30.0R, sab3080, 60.0R, sab80)
         mo = sab80
-        mo = UMis.ConvertiPressione(mo, UMis.UnitaPressione.MPa, UMis.UnitaPressione.Bar)
+        mo = UMis.ConvertiPressione(mo, UMis.UnitaPressione.MegaPascal, UMis.UnitaPressione.Bar)
         Return mo
     End Function
     'Jamiolkowski e altri (1988).
@@ -1794,7 +1794,7 @@ Public Module GeoInterpretazione
             Case 0 : mo = (10.5R - 3.5R * dr) * N60
             Case 1 : mo = (52.5R - 35.0R * dr) * N60
         End Select
-        mo = UMis.ConvertiPressione(mo, UMis.UnitaPressione.KgCm2, UMis.UnitaPressione.Bar)
+        mo = UMis.ConvertiPressione(mo, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2, UMis.UnitaPressione.Bar)
         Return mo
     End Function
     'Stroud (1989).
@@ -1806,7 +1806,7 @@ Public Module GeoInterpretazione
             Case 1 : mo = (c_min_max * 16) * N60
             Case 2 : mo = 0.9R * N60
         End Select
-        mo = UMis.ConvertiPressione(mo, UMis.UnitaPressione.MPa, UMis.UnitaPressione.Bar)
+        mo = UMis.ConvertiPressione(mo, UMis.UnitaPressione.MegaPascal, UMis.UnitaPressione.Bar)
         Return mo
     End Function
 
@@ -1816,10 +1816,10 @@ Public Module GeoInterpretazione
 
     'Otha e Goto (1978): G0 da peso di volume e Vs.
     Public Function SptModG0OthaGoto78(ByVal N60 As Double, ByVal z As Double, ByVal gt As Double, ByVal ed As Integer, ByVal cg As Integer) As Double
-        gt = UMis.ConvertiPesoDiVolume(gt, UMis.UnitaPesoDiVolume.DaNCm3, UMis.UnitaPesoDiVolume.KNm3)
+        gt = UMis.ConvertiPesoDiVolume(gt, UMis.UnitaPesoDiVolume.DecaNewtonAlCentimetro3, UMis.UnitaPesoDiVolume.KiloNewtonAlMetro3)
         Dim vs As Double = SptVsOthaGoto78(N60, z, ed, cg)
         Dim g0 As Double = gt / 9.81R * vs * vs
-        g0 = UMis.ConvertiPressione(g0, UMis.UnitaPressione.KPa, UMis.UnitaPressione.Bar)
+        g0 = UMis.ConvertiPressione(g0, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.Bar)
         Return g0
     End Function
 
@@ -1907,7 +1907,7 @@ Public Module GeoInterpretazione
     'Yoshida e Motonori (1988).
     Public Function SptVsYoshidaMotonori88(ByVal Nspt As Double, ByVal sig1v0 As Double, ByVal ts As Integer) As Double
         ' The stress is in kPa. An unknown ts returns zero.
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KPa)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloPascal)
         Dim c1 As Double = 0.0R
         Select Case ts
             Case 0 : c1 = 49.0R
@@ -1984,7 +1984,7 @@ Public Module GeoInterpretazione
         ' This is 0.067 kg/cm² per blow, converted to bar. For example, N 15 gives about 1.0
         ' kg/cm².
         Dim su As Double = 0.067R * Nspt
-        su = UMis.ConvertiPressione(su, UMis.UnitaPressione.KgCm2, UMis.UnitaPressione.Bar)
+        su = UMis.ConvertiPressione(su, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2, UMis.UnitaPressione.Bar)
         Return su
     End Function
     Public Sub TestoSptSuTerzaghiPeck48(ByVal rel As IRelInsTesti)
@@ -2008,7 +2008,7 @@ Public Module GeoInterpretazione
         ElseIf Nspt > 30 Then
             su = 200.0R
         End If
-        su = UMis.ConvertiPressione(su, UMis.UnitaPressione.KNm2, UMis.UnitaPressione.Bar)
+        su = UMis.ConvertiPressione(su, UMis.UnitaPressione.KiloNewtonAlMetro2, UMis.UnitaPressione.Bar)
         Return su
     End Function
     Public Sub TestoSptSuTerzaghiPeck67(ByVal rel As IRelInsTesti)
@@ -2047,7 +2047,7 @@ Public Module GeoInterpretazione
         End If
         ' Worked example: Ip 20 gives 5.7, and N 10 then gives 57 kPa, returned as 0.57 bar.
         Dim su As Double = psu * Nspt
-        su = UMis.ConvertiPressione(su, UMis.UnitaPressione.KNm2, UMis.UnitaPressione.Bar)
+        su = UMis.ConvertiPressione(su, UMis.UnitaPressione.KiloNewtonAlMetro2, UMis.UnitaPressione.Bar)
         Return su
     End Function
     Public Sub TestoSptSuStroud74(ByVal rel As IRelInsTesti)
@@ -2115,8 +2115,8 @@ Public Module GeoInterpretazione
     End Sub
     'Schmertmann (1978) per Dr(%).
     Public Function CptDrSchmertmann78(ByVal qc As Double, ByVal sig1v0 As Double) As Double
-        qc = UMis.ConvertiPressione(qc, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KgCm2)
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KgCm2)
+        qc = UMis.ConvertiPressione(qc, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
         ' Natural logarithms of values in kg/cm². Worked example: qc 100 at 1 kg/cm² gives -97.8 +
         ' 168.6, about 70.8%. A qc of zero gives minus infinity, which the clamp turns into 0.
         Dim dr As Double = -97.8R + 36.6R * Log(qc) - 26.9R * Log(sig1v0)
@@ -2147,8 +2147,8 @@ Public Module GeoInterpretazione
     End Sub
     'Jamiolkowski (1985) per Dr(%): sabbie silicee non cementate e di recente deposizione (NC).
     Public Function CptDrJamiolkowski85(ByVal qc As Double, ByVal sig1v0 As Double) As Double
-        qc = UMis.ConvertiPressione(qc, UMis.UnitaPressione.Bar, UMis.UnitaPressione.TonM2)
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.TonM2)
+        qc = UMis.ConvertiPressione(qc, UMis.UnitaPressione.Bar, UMis.UnitaPressione.TonnellataForzaAlMetro2)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.TonnellataForzaAlMetro2)
         ' Both values are in t/m². Worked example: qc 1000 at 10 t/m² gives -98 + 66*2.5 = 67%.
         Dim dr As Double = -98.0R + 66.0R * Log10(qc / Sqrt(sig1v0))
         dr = Max(dr, 0.0R)
@@ -2218,8 +2218,8 @@ Public Module GeoInterpretazione
     End Sub
     'Durgunoglu e Mitchell (1975) Fi=f(qc, sv0).
     Public Function CptFiDurgunogluMitchell75(ByVal qc As Double, ByVal sig1v0 As Double) As Double
-        qc = UMis.ConvertiPressione(qc, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KgCm2)
-        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KgCm2)
+        qc = UMis.ConvertiPressione(qc, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
+        sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloGrammoForzaAlCentimetro2)
         ' Non-positive inputs return zero before the logarithms.
         If qc <= 0.0R OrElse sig1v0 <= 0.0R Then Return 0.0R
         ' Worked example: qc 100 at 1 kg/cm² gives 14.4 + 22.1, about 36.5 degrees. The result is
@@ -2331,8 +2331,8 @@ Public Module GeoInterpretazione
     'Rix e Stokoe (1992).
     Public Function CptVsRixStokoe92(ByVal qc As Double, ByVal gt As Double, ByVal sig1v0 As Double) As Double
         Dim go As Double = CptModG0RixStokoe92(qc, sig1v0)
-        go = UMis.ConvertiPressione(go, UMis.UnitaPressione.Bar, UMis.UnitaPressione.Pa)
-        gt = UMis.ConvertiPesoDiVolume(gt, UMis.UnitaPesoDiVolume.DaNCm3, UMis.UnitaPesoDiVolume.Nm3)
+        go = UMis.ConvertiPressione(go, UMis.UnitaPressione.Bar, UMis.UnitaPressione.Pascal)
+        gt = UMis.ConvertiPesoDiVolume(gt, UMis.UnitaPesoDiVolume.DecaNewtonAlCentimetro3, UMis.UnitaPesoDiVolume.NewtonAlMetro3)
         ' Dividing the unit weight in N/m³ by g gives the density in kg/m³. Vs = Sqrt(G/ρ) then
         ' comes out in m/s.
         Dim rapp As Double = gt / 9.80665R
@@ -2471,7 +2471,7 @@ Public Module GeoInterpretazione
         ' Worked example: 63.5 kg falling 75 cm on 20 cm² with 10 cm per blow gives about 467 J /
         ' 0.0002 m³, about 2.34e6 Pa, which is 23.4 bar. A penetration of zero gives infinity.
         Dim rd As Double = num / den
-        rd = UMis.ConvertiPressione(rd, UMis.UnitaPressione.Pa, UMis.UnitaPressione.Bar)
+        rd = UMis.ConvertiPressione(rd, UMis.UnitaPressione.Pascal, UMis.UnitaPressione.Bar)
         Return rd
     End Function
     'Resistenza dinamica unitaria corretta della punta Qd.
@@ -2512,7 +2512,7 @@ Public Module GeoInterpretazione
             Dim p As New RelEParagrafo(rel.Relazione)
             p.Inserisci(String.Format("Errore: {0}.", txt), New RelStileTes(System.Drawing.Color.Red, False, True))
         End If
-        If eer IsNot Nothing Then eer.Errore(String.Format("Errore: {0}.", txt), Err.LivelloErrore.Grave)
+        If eer IsNot Nothing Then eer.Errore(String.Format("Errore: {0}.", txt), Err.LivelloErrore.Critico)
     End Sub
 
 #End Region
@@ -2738,7 +2738,7 @@ Public Module GeoInterpretazione
             rel.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         End If
         rel.Inserisci(" = ")
-        rel.Inserisci(qc, UMisConvenzioni.Tipologia.Pressione, opr, oto.OpzioniNumero)
+        rel.Inserisci(qc, UMisConvenzioni.Tipologia.Tensioni, opr, oto.OpzioniNumero)
     End Sub
     'Qt
     Friend Function CalcolaQt(ByVal str As IGeoSondaggioVerticale, ByVal qc As Double, ByVal u2 As Double, ByVal z As Double, ByVal ds As GeoDatiStrumentoCpt, ByVal opz As GeoInterpretazione.OpzCalcoloCpt) As Double
@@ -2756,7 +2756,7 @@ Public Module GeoInterpretazione
         rel.Inserisci("q")
         rel.Inserisci("t", RelStileTes.RelPosTesto.Pedice)
         rel.Inserisci(" = ")
-        rel.Inserisci(qc, UMisConvenzioni.Tipologia.Pressione, opr, oto.OpzioniNumero)
+        rel.Inserisci(qc, UMisConvenzioni.Tipologia.Tensioni, opr, oto.OpzioniNumero)
     End Sub
 
     'Correzione della resistenza laterale con il metodo specificato.
@@ -2791,7 +2791,7 @@ Public Module GeoInterpretazione
             rel.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
         End If
         rel.Inserisci(" = ")
-        rel.Inserisci(fs, UMisConvenzioni.Tipologia.Pressione, opr, oto.OpzioniNumero)
+        rel.Inserisci(fs, UMisConvenzioni.Tipologia.Tensioni, opr, oto.OpzioniNumero)
     End Sub
 
 #End Region

@@ -117,12 +117,12 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
         Dim m_err As Integer = aee.NumeroErrori
         '' controllo per numero minimo di punti di definizione del profilo del muro e del terreno
         If (m_prf_mur.NumVertici <= 1) Then
-            aee.Errore("Il profilo del muro contiene meno di 2 punti.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Il profilo del muro contiene meno di 2 punti.", Err.LivelloErrore.Critico)
         End If
         ' Every later check still runs when a profile is too short, so each loop and index
         ' below must cope with 0 or 1 vertices.
         If (m_prf_ter.NumVertici <= 1) Then
-            aee.Errore("Il profilo del terreno contiene meno di 2 punti.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Il profilo del terreno contiene meno di 2 punti.", Err.LivelloErrore.Critico)
         End If
         '' controllo per ordinamenti y e x punti profilo muro e terreno
         For i As Integer = 0 To m_prf_mur.NumVertici - 2
@@ -130,7 +130,7 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
             ' wall segments are allowed. One error is reported, however many pairs are out of
             ' order.
             If (m_prf_mur.Vertice(i).y < m_prf_mur.Vertice(i + 1).y) Then
-                aee.Errore("I punti del profilo del muro non sono ordinati secondo y decrescente.", Err.LivelloErrore.Bloccante)
+                aee.Errore("I punti del profilo del muro non sono ordinati secondo y decrescente.", Err.LivelloErrore.Critico)
                 Exit For
             End If
         Next i
@@ -138,13 +138,13 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
             ' Only a strict decrease fails. Equal x passes, so vertical steps in the ground
             ' profile are allowed.
             If (m_prf_ter.Vertice(i).x > m_prf_ter.Vertice(i + 1).x) Then
-                aee.Errore("I punti del profilo del terreno non sono ordinati secondo x crescente.", Err.LivelloErrore.Bloccante)
+                aee.Errore("I punti del profilo del terreno non sono ordinati secondo x crescente.", Err.LivelloErrore.Critico)
                 Exit For
             End If
         Next i
         '' controllo per presenza dei dati per i terreni
         If (m_str_ds.Count <= 0) Then
-            aee.Errore("Non sono definiti dati per il terreno.", Err.LivelloErrore.Bloccante)
+            aee.Errore("Non sono definiti dati per il terreno.", Err.LivelloErrore.Critico)
         End If
         '' controllo quota minimo deltay di input e profilo terreno a valle
         For i As Integer = 0 To m_str_ds.Count - 1
@@ -154,7 +154,7 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
                 ' A layer origin may lie on the first ground point but not above it. The
                 ' message numbers layers from 1.
                 If (m_str_ds(i).PuntoStrato.y > m_prf_ter.Vertice(0).y) Then
-                    aee.Errore(String.Format("Quota inferiore del punto di origine dello strato {0} superiore al profilo del terreno.", i + 1), Err.LivelloErrore.Bloccante)
+                    aee.Errore(String.Format("Quota inferiore del punto di origine dello strato {0} superiore al profilo del terreno.", i + 1), Err.LivelloErrore.Critico)
                 End If
             End If
         Next
@@ -163,7 +163,7 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
             ' Layers are expected from the top down. Equal origin heights pass, and only the
             ' first out-of-order pair is reported.
             If (m_str_ds(i).PuntoStrato.y < m_str_ds(i + 1).PuntoStrato.y) Then
-                aee.Errore("I punti di origine degli strati non sono ordinati secondo y decrescente.", Err.LivelloErrore.Bloccante)
+                aee.Errore("I punti di origine degli strati non sono ordinati secondo y decrescente.", Err.LivelloErrore.Critico)
                 Exit For
             End If
         Next
@@ -176,7 +176,7 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
             Dim ptdx As G2dPunto = CalcolaPuntoDestraMax()
             For i As Integer = 1 To m_str_ds.Count - 2
                 If G2d.IntersecaRaggi(m_str_ds(i).PuntoStrato, m_str_ds(i).VettoreStrato, m_str_ds(i + 1).PuntoStrato, m_str_ds(i + 1).VettoreStrato, pts) <> 0 Then
-                    aee.Errore(String.Format("Intersezione tra gli strati {0} e {1}.", i + 1, i + 2), Err.LivelloErrore.Bloccante)
+                    aee.Errore(String.Format("Intersezione tra gli strati {0} e {1}.", i + 1, i + 2), Err.LivelloErrore.Critico)
                 End If
             Next i
         End If

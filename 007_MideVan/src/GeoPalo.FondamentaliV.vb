@@ -1360,124 +1360,124 @@ Public Module GeoPalo
       'Attrito laterale in trazione
       If m_qscit <= 0.0# Then
         ' Zero is rejected too, not only negative values.
-        aee.Errore("Rapporto attrito laterale in trazione/in compressione minore di 0.", Err.LivelloErrore.BLOCCANTE)
+        aee.Errore("Rapporto attrito laterale in trazione/in compressione minore di 0.", Err.LivelloErrore.Critico)
       End If
       'Profondità massima di ogni punto
       If m_dzmax <= 0.0# Then
-        aee.Errore("Distanza massima tra le quote di calcolo infinitesima.", Err.LivelloErrore.BLOCCANTE)
+        aee.Errore("Distanza massima tra le quote di calcolo infinitesima.", Err.LivelloErrore.Critico)
       End If
       'Coefficienti e correlazione per zona di influenza
       If m_qdnds < 0.0# Then
-        aee.Errore("Coefficiente per zona di influenza della portata di base minore di 0.", Err.LivelloErrore.BLOCCANTE)
+        aee.Errore("Coefficiente per zona di influenza della portata di base minore di 0.", Err.LivelloErrore.Critico)
       End If
       ' The zone coefficients accept zero; only negative values are blocked.
       If m_qdndi < 0.0# Then
-        aee.Errore("Coefficiente per zona di influenza della portata di base minore di 0.", Err.LivelloErrore.BLOCCANTE)
+        aee.Errore("Coefficiente per zona di influenza della portata di base minore di 0.", Err.LivelloErrore.Critico)
       End If
       If m_qacnds < 0.0# Then
-        aee.Errore("Coefficiente per zona di influenza degli allargamenti anulari minore di 0.", Err.LivelloErrore.BLOCCANTE)
+        aee.Errore("Coefficiente per zona di influenza degli allargamenti anulari minore di 0.", Err.LivelloErrore.Critico)
       End If
       If m_qacndi < 0.0# Then
-        aee.Errore("Coefficiente per zona di influenza degli allargamenti anulari minore di 0.", Err.LivelloErrore.BLOCCANTE)
+        aee.Errore("Coefficiente per zona di influenza degli allargamenti anulari minore di 0.", Err.LivelloErrore.Critico)
       End If
       If m_qanddsc < 0.0# Then
-        aee.Errore("Coefficiente per zona di disturbo degli allargamenti anulari minore di 0.", Err.LivelloErrore.BLOCCANTE)
+        aee.Errore("Coefficiente per zona di disturbo degli allargamenti anulari minore di 0.", Err.LivelloErrore.Critico)
       End If
       If m_qanddst < 0.0# Then
-        aee.Errore("Coefficiente per zona di disturbo degli allargamenti anulari minore di 0.", Err.LivelloErrore.BLOCCANTE)
+        aee.Errore("Coefficiente per zona di disturbo degli allargamenti anulari minore di 0.", Err.LivelloErrore.Critico)
       End If
       'Rapporto s/D per la completa mobilitazione
       If m_sdbin0 <= 0.0# Then
         ' The s/D ratios must be strictly positive, since zero is rejected.
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno non coesivo - per palo infisso) minore di 0.0.", m_sdbin0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno non coesivo - per palo infisso) minore di 0.0.", m_sdbin0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbin1 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno non coesivo - per palo trivellato) minore di 0.0.", m_sdbin1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno non coesivo - per palo trivellato) minore di 0.0.", m_sdbin1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbin2 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno non coesivo - per palo a elica continua) minore di 0.0.", m_sdbin2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno non coesivo - per palo a elica continua) minore di 0.0.", m_sdbin2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbin3 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno non coesivo - per micropalo) minore di 0.0.", m_sdbin3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno non coesivo - per micropalo) minore di 0.0.", m_sdbin3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbin4 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno non coesivo - per palo avvitato) minore di 0.0.", m_sdbin4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno non coesivo - per palo avvitato) minore di 0.0.", m_sdbin4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbic0 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno coesivo - per palo infisso) minore di 0.0.", m_sdbic0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno coesivo - per palo infisso) minore di 0.0.", m_sdbic0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbic1 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno coesivo - per palo trivellato) minore di 0.0.", m_sdbic1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno coesivo - per palo trivellato) minore di 0.0.", m_sdbic1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbic2 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno coesivo - per palo a elica continua) minore di 0.0.", m_sdbic2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno coesivo - per palo a elica continua) minore di 0.0.", m_sdbic2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbic3 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno coesivo - per micropalo) minore di 0.0.", m_sdbic3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno coesivo - per micropalo) minore di 0.0.", m_sdbic3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbic4 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno coesivo - per palo avvitato) minore di 0.0.", m_sdbic4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (terreno coesivo - per palo avvitato) minore di 0.0.", m_sdbic4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbir0 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (roccia - per palo infisso) minore di 0.0.", m_sdbir0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (roccia - per palo infisso) minore di 0.0.", m_sdbir0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbir1 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (roccia - per palo trivellato) minore di 0.0.", m_sdbir1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (roccia - per palo trivellato) minore di 0.0.", m_sdbir1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbir2 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (roccia - per palo a elica continua) minore di 0.0.", m_sdbir2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (roccia - per palo a elica continua) minore di 0.0.", m_sdbir2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbir3 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (roccia - per micropalo) minore di 0.0.", m_sdbir3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (roccia - per micropalo) minore di 0.0.", m_sdbir3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdbir4 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (roccia - per palo avvitato) minore di 0.0.", m_sdbir4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata di base (roccia - per palo avvitato) minore di 0.0.", m_sdbir4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       'Set di coefficienti s/D per la definizione dello S-D di mobilitazione della portata laterale dei pali
       If m_sdsin0 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno non coesivo - per palo infisso) minore di 0.0.", m_sdsin0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno non coesivo - per palo infisso) minore di 0.0.", m_sdsin0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsin1 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno non coesivo - per palo trivellato) minore di 0.0.", m_sdsin1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno non coesivo - per palo trivellato) minore di 0.0.", m_sdsin1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsin2 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno non coesivo - per palo a elica continua) minore di 0.0.", m_sdsin2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno non coesivo - per palo a elica continua) minore di 0.0.", m_sdsin2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsin3 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno non coesivo - per micropalo) minore di 0.0.", m_sdsin3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno non coesivo - per micropalo) minore di 0.0.", m_sdsin3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsin4 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno non coesivo - per palo avvitato) minore di 0.0.", m_sdsin4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno non coesivo - per palo avvitato) minore di 0.0.", m_sdsin4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsic0 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno coesivo - per palo infisso) minore di 0.0.", m_sdsic0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno coesivo - per palo infisso) minore di 0.0.", m_sdsic0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsic1 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno coesivo - per palo trivellato) minore di 0.0.", m_sdsic1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno coesivo - per palo trivellato) minore di 0.0.", m_sdsic1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsic2 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno coesivo - per palo a elica continua) minore di 0.0.", m_sdsic2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno coesivo - per palo a elica continua) minore di 0.0.", m_sdsic2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsic3 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno coesivo - per micropalo) minore di 0.0.", m_sdsic3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno coesivo - per micropalo) minore di 0.0.", m_sdsic3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsic4 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno coesivo - per palo avvitato) minore di 0.0.", m_sdsic4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (terreno coesivo - per palo avvitato) minore di 0.0.", m_sdsic4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsir0 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (roccia - per palo infisso) minore di 0.0.", m_sdsir0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (roccia - per palo infisso) minore di 0.0.", m_sdsir0, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsir1 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (roccia - per palo trivellato) minore di 0.0.", m_sdsir1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (roccia - per palo trivellato) minore di 0.0.", m_sdsir1, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsir2 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (roccia - per palo a elica continua) minore di 0.0.", m_sdsir2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (roccia - per palo a elica continua) minore di 0.0.", m_sdsir2, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsir3 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (roccia - per micropalo) minore di 0.0.", m_sdsir3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (roccia - per micropalo) minore di 0.0.", m_sdsir3, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       If m_sdsir4 <= 0.0# Then
-        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (roccia - per palo avvitato) minore di 0.0.", m_sdsir4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.BLOCCANTE)
+        aee.ErroreNumeroOltreLimiteInf("Rapporto s/D INDICATIVO per la completa mobilitazione della portata laterale (roccia - per palo avvitato) minore di 0.0.", m_sdsir4, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
       End If
       'Coefficienti parziali
       If m_aa Then m_fa.Controlla(aee)
@@ -1627,20 +1627,20 @@ Public Module GeoPalo
       If m_liq <> Geo.MCalLiquefazione.Nessuno Then
         ' The seismic values are checked only when a liquefaction method is set.
         If m_amaxs <= 0.0# Then
-          aee.Errore("Sisma: accelerazione di picco al piano campagna nulla o negativa.", Err.LivelloErrore.BLOCCANTE)
+          aee.Errore("Sisma: accelerazione di picco al piano campagna nulla o negativa.", Err.LivelloErrore.Critico)
         End If
         If m_mw <= 0.0# Then
-          aee.Errore("Sisma: magnitudo momento del sisma nulla o negativa.", Err.LivelloErrore.BLOCCANTE)
+          aee.Errore("Sisma: magnitudo momento del sisma nulla o negativa.", Err.LivelloErrore.Critico)
         End If
         If m_liq_z <= 0.0# Then
-          aee.Errore("Liquefazione: approfondimento di verifica nullo.", Err.LivelloErrore.BLOCCANTE)
+          aee.Errore("Liquefazione: approfondimento di verifica nullo.", Err.LivelloErrore.Critico)
         End If
         If m_liq_z <= 0.0# Then
-          aee.Errore("Liquefazione: approfondimento di verifica nullo.", Err.LivelloErrore.BLOCCANTE)
+          aee.Errore("Liquefazione: approfondimento di verifica nullo.", Err.LivelloErrore.Critico)
         End If
         ' The minimum safety factor may equal 1.0.
         If m_liq_fsmin < 1.0# Then
-          aee.Errore("Liquefazione: coefficiente di sicurezza minimo minore di 1.0.", Err.LivelloErrore.BLOCCANTE)
+          aee.Errore("Liquefazione: coefficiente di sicurezza minimo minore di 1.0.", Err.LivelloErrore.Critico)
         End If
       End If
       ' The count is the difference from the value at entry, as in OpzCalcolo.
@@ -1988,11 +1988,11 @@ Public Module GeoPalo
         rpaq.Inserisci("sc,d", RelStileTes.RelPosTesto.Pedice)
         rpaq.Inserisci(" è ")
         ' The totals printed are dp.Portate.Qsc and Qst as they stand after the layer loop.
-        rpaq.Inserisci(dp.Portate.Qsc, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ous, New RelStileTes(False, True))
+        rpaq.Inserisci(dp.Portate.Qsc, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ous, New RelStileTes(False, True))
         rpaq.Inserisci(", Q")
         rpaq.Inserisci("st,d", RelStileTes.RelPosTesto.Pedice)
         rpaq.Inserisci(" è ")
-        rpaq.Inserisci(dp.Portate.Qst, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ous, New RelStileTes(False, True))
+        rpaq.Inserisci(dp.Portate.Qst, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ous, New RelStileTes(False, True))
         rpaq.Inserisci(".")
       End If
     ElseIf Not orel Is Nothing Then
@@ -2014,11 +2014,11 @@ Public Module GeoPalo
       rps.Inserisci("La portata di calcolo Q")
       rps.Inserisci("tc,d", RelStileTes.RelPosTesto.Pedice)
       rps.Inserisci(" è ")
-      rps.Inserisci(dp.Portate.Qtc, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ous, New RelStileTes(False, True))
+      rps.Inserisci(dp.Portate.Qtc, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ous, New RelStileTes(False, True))
       rps.Inserisci(", Q")
       rps.Inserisci("tt,d", RelStileTes.RelPosTesto.Pedice)
       rps.Inserisci(" è ")
-      rps.Inserisci(dp.Portate.Qtt, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ous, New RelStileTes(False, True))
+      rps.Inserisci(dp.Portate.Qtt, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ous, New RelStileTes(False, True))
       rps.Inserisci(".")
     End If
     '--------- KSO ---------------
@@ -2151,11 +2151,11 @@ Public Module GeoPalo
           rpaq.Inserisci("Per palo in grado di traslare rigidamente (meccanismo di palo ""corto"", assumendo che non via sia rottura strutturale), la resistenza laterale di calcolo R")
           rpaq.Inserisci("tr,d", RelStileTes.RelPosTesto.Pedice)
           rpaq.Inserisci(" è ")
-          rpaq.Inserisci(dp.Portate.TrcTrasl, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ous, New RelStileTes(False, True))
+          rpaq.Inserisci(dp.Portate.TrcTrasl, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ous, New RelStileTes(False, True))
           rpaq.Inserisci(". Per palo che ruota in testa (meccanismo di palo ""intermedio"" o ""lungo"", assumendo che non via sia rottura strutturale), la resistenza laterale di calcolo R")
           rpaq.Inserisci("tr,d", RelStileTes.RelPosTesto.Pedice)
           rpaq.Inserisci(" è ")
-          rpaq.Inserisci(dp.Portate.TrcRotaz, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ous, New RelStileTes(False, True))
+          rpaq.Inserisci(dp.Portate.TrcRotaz, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ous, New RelStileTes(False, True))
           rpaq.Inserisci(".")
         End If
       ElseIf Not orel Is Nothing Then
@@ -2535,11 +2535,11 @@ Public Module GeoPalo
       Dim ous As UMis.OpzTesto = UMis.OpzTesto.Predefinito
       Dim rpcm As New RelEParagrafo(orel.Relazione)
       rpcm.Inserisci("La curva di mobilitazione del palo è definita dalle seguenti coppie di valori, dove s è il cedimento, misurato in ")
-      rpcm.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous.OpzioniSimbolo)
+      rpcm.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous.OpzioniSimbolo)
       rpcm.Inserisci(", ed E")
       rpcm.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
       rpcm.Inserisci(" è la sollecitazione di sforzo normale (comprensiva del peso proprio del palo), espressa in ")
-      rpcm.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ous.OpzioniSimbolo)
+      rpcm.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ous.OpzioniSimbolo)
       rpcm.Inserisci(".")
       'Crea la tabella
       Dim rpctb As New RelETabella(orel.Relazione)
@@ -2565,7 +2565,7 @@ Public Module GeoPalo
       rpccl.Inserisci("s")
       For j As Int32 = 0 To dp.CurvaDiMobilitazione.Curva.Numero - 1
         rpccl = New RelTabCella(rpcrg)
-        rpccl.Inserisci(dp.CurvaDiMobilitazione.Curva.PuntoX(j), UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous.OpzioniNumero)
+        rpccl.Inserisci(dp.CurvaDiMobilitazione.Curva.PuntoX(j), UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous.OpzioniNumero)
       Next
       '-Terza riga
       rpcrg = New RelTabRiga(rpctb)
@@ -2576,7 +2576,7 @@ Public Module GeoPalo
       rpccl.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
       For j As Int32 = 0 To dp.CurvaDiMobilitazione.Curva.Numero - 1
         rpccl = New RelTabCella(rpcrg)
-        rpccl.Inserisci(dp.CurvaDiMobilitazione.Curva.PuntoY(j), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ous.OpzioniNumero)
+        rpccl.Inserisci(dp.CurvaDiMobilitazione.Curva.PuntoY(j), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ous.OpzioniNumero)
       Next
     End If
     ' This always returns True. Missing curves are only reported, never treated as a failure.
@@ -3023,41 +3023,41 @@ Public Module GeoPalo
     If osic.UsaFsAzioni Then
       rpr = New RelEParagrafo(orel.Relazione)
       rpr.Inserisci("Si applicano i seguenti coefficienti di sicurezza parziali per le azioni: ")
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpr.Inserisci("G1,f", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsAzioni.GammaG1Fav))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpr.Inserisci("G1,s", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsAzioni.GammaG1Sfa))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpr.Inserisci("G2,f", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsAzioni.GammaG2Fav))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpr.Inserisci("G2,s", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsAzioni.GammaG2Sfa))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpr.Inserisci("Qi,f", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsAzioni.GammaQiFav))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpr.Inserisci("Qi,s", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}.", osic.FsAzioni.GammaQiSfa))
     End If
     If osic.UsaFsTerreno Then
       rpr = New RelEParagrafo(orel.Relazione)
       rpr.Inserisci("Si applicano i seguenti coefficienti di sicurezza parziali alle caratteristiche meccaniche del terreno: ")
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif, RelStileTes.RelPosTesto.Pedice)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsTerreno.GammaGt))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
-      rpr.Inserisci("j", RelStileTes.RelCarTipo.SenzaSerif, RelStileTes.RelPosTesto.Pedice)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpr.Inserisci("j", RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsTerreno.GammaFi))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpr.Inserisci("c'", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsTerreno.GammaCoe))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpr.Inserisci("su", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsTerreno.GammaSu))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpr.Inserisci("qu", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}.", osic.FsTerreno.GammaQu))
     End If
@@ -3084,7 +3084,7 @@ Public Module GeoPalo
       rpc = New RelTabCella(rrg)
       rpc.StileCrea()
       rpc.Stile.SfoColore = Color.LightGray
-      rpc.Inserisci("x", RelStileTes.RelCarTipo.SenzaSerif)
+      rpc.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
       rpc.Inserisci("med", RelStileTes.RelPosTesto.Pedice)
       For i As Int32 = 0 To osic.FsProve.NumeroCoppie - 1
         rpc = New RelTabCella(rrg)
@@ -3094,7 +3094,7 @@ Public Module GeoPalo
       rpc = New RelTabCella(rrg)
       rpc.StileCrea()
       rpc.Stile.SfoColore = Color.LightGray
-      rpc.Inserisci("x", RelStileTes.RelCarTipo.SenzaSerif)
+      rpc.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
       rpc.Inserisci("min", RelStileTes.RelPosTesto.Pedice)
       For i As Int32 = 0 To osic.FsProve.NumeroCoppie - 1
         rpc = New RelTabCella(rrg)
@@ -3136,7 +3136,7 @@ Public Module GeoPalo
       rpc = New RelTabCella(rrg)
       rpc.StileCrea()
       rpc.Stile.SfoColore = Color.LightGray
-      rpc.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpc.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpc.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
       rpc = New RelTabCella(rrg)
       ' The first row uses FsPalo's default indexer, and the next rows use GammaS and GammaSt. The
@@ -3155,7 +3155,7 @@ Public Module GeoPalo
       rpc = New RelTabCella(rrg)
       rpc.StileCrea()
       rpc.Stile.SfoColore = Color.LightGray
-      rpc.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpc.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpc.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
       rpc = New RelTabCella(rrg)
       rpc.Inserisci(String.Format("{0:N2}", osic.FsPalo.GammaS(Geo.ModEsecPalo.Infisso)))
@@ -3171,7 +3171,7 @@ Public Module GeoPalo
       rpc = New RelTabCella(rrg)
       rpc.StileCrea()
       rpc.Stile.SfoColore = Color.LightGray
-      rpc.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpc.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpc.Inserisci("st", RelStileTes.RelPosTesto.Pedice)
       rpc = New RelTabCella(rrg)
       rpc.Inserisci(String.Format("{0:N2}", osic.FsPalo.GammaSt(Geo.ModEsecPalo.Infisso)))
@@ -3208,7 +3208,7 @@ Public Module GeoPalo
         rpc = New RelTabCella(rrg)
         rpc.StileCrea()
         rpc.Stile.SfoColore = Color.LightGray
-        rpc.Inserisci("x", RelStileTes.RelCarTipo.SenzaSerif)
+        rpc.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
         rpc.Inserisci("med", RelStileTes.RelPosTesto.Pedice)
         For i As Int32 = 0 To osic.FsProveAncoraggio.NumeroCoppie - 1
           rpc = New RelTabCella(rrg)
@@ -3218,7 +3218,7 @@ Public Module GeoPalo
         rpc = New RelTabCella(rrg)
         rpc.StileCrea()
         rpc.Stile.SfoColore = Color.LightGray
-        rpc.Inserisci("x", RelStileTes.RelCarTipo.SenzaSerif)
+        rpc.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
         rpc.Inserisci("min", RelStileTes.RelPosTesto.Pedice)
         For i As Int32 = 0 To osic.FsProveAncoraggio.NumeroCoppie - 1
           rpc = New RelTabCella(rrg)
@@ -3246,7 +3246,7 @@ Public Module GeoPalo
         rpc.Inserisci("Permanente")
         rrg = New RelTabRiga(rtb)
         rpc = New RelTabCella(rrg)
-        rpc.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+        rpc.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
         rpc.Inserisci("Ra", RelStileTes.RelPosTesto.Pedice)
         rpc = New RelTabCella(rrg)
         ' GammaRat fills the Temporaneo column and GammaRap fills the Permanente column.
@@ -3267,12 +3267,12 @@ Public Module GeoPalo
     ' orel is used without a Nothing check, so callers must pass one.
     rpas = New RelEParagrafo(orel.Relazione)
     rpas.Inserisci("Il palo è lungo ")
-    rpas.Inserisci(p.Lunghezza, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous)
+    rpas.Inserisci(p.Lunghezza, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous)
     rpas.Inserisci(", ha un diametro di ")
-    rpas.Inserisci(p.Diametro, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous)
+    rpas.Inserisci(p.Diametro, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous)
     rpas.Inserisci(", e centro alla quota z = ")
     ' The elevation printed is that of P0.
-    rpas.Inserisci(p.P0.z, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous)
+    rpas.Inserisci(p.P0.z, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous)
     rpas.Inserisci(". Tipologia:")
     rpas.Inserisci(Geo.DescrizioneTipoPalo(p.Tipo))
     rpas.Inserisci(".")
@@ -3319,14 +3319,14 @@ Public Module GeoPalo
       rpct.Inserisci("z")
       rpct.Inserisci("i", RelStileTes.RelPosTesto.Pedice)
       rpct.Inserisci(" ")
-      rpct.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous.OpzioniSimbolo)
+      rpct.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous.OpzioniSimbolo)
       rpct = New RelTabCella(rprg)
       rpct.StileCrea()
       rpct.Stile.SfoColore = Color.LightGray
       rpct.Inserisci("z")
       rpct.Inserisci("f", RelStileTes.RelPosTesto.Pedice)
       rpct.Inserisci(" ")
-      rpct.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous.OpzioniSimbolo)
+      rpct.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous.OpzioniSimbolo)
       rpct = New RelTabCella(rprg)
       rpct.StileCrea()
       rpct.Stile.SfoColore = Color.LightGray
@@ -3343,7 +3343,7 @@ Public Module GeoPalo
       If dp.StQc0(i) >= 0 Then
         Dim zqc As MatCoordLim = dp.QcZ(dp.StQc0(i))
         Dim zia As Double = zqc.Coordinata
-        rpct.Inserisci(zia, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous.OpzioniNumero)
+        rpct.Inserisci(zia, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous.OpzioniNumero)
       Else
         rpct.Inserisci("indeterminato")
       End If
@@ -3351,7 +3351,7 @@ Public Module GeoPalo
       If dp.StQc1(i) >= 0 Then
         Dim zqc As MatCoordLim = dp.QcZ(dp.StQc1(i))
         Dim ziu As Double = zqc.Coordinata
-        rpct.Inserisci(ziu, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous.OpzioniNumero)
+        rpct.Inserisci(ziu, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous.OpzioniNumero)
       Else
         rpct.Inserisci("indeterminato")
       End If
@@ -3366,21 +3366,21 @@ Public Module GeoPalo
             Case GeoClasseTerreno.SUCategoria.TerraAGranaGrossa
               rpct.Inserisci("non coesivo: ")
           End Select
-          rpct.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+          rpct.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
           rpct.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
           rpct.Inserisci("=")
-          rpct.Inserisci(dp.StTerreno(i).Gd, UMisConvenzioni.Tipologia.PesoSpecifico, orel.UMConvenzioni, ous)
+          rpct.Inserisci(dp.StTerreno(i).Gd, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ous)
           ' γt is printed only when there is at least one water table.
           If dp.FalNumero > 0 Then
-            rpct.Inserisci("; g", RelStileTes.RelCarTipo.SenzaSerif)
+            rpct.Inserisci("; g", RelStileTes.RelCarTipo.PreDef)
             rpct.Inserisci("t", RelStileTes.RelPosTesto.Pedice)
             rpct.Inserisci("=")
-            rpct.Inserisci(dp.StTerreno(i).Gt, UMisConvenzioni.Tipologia.PesoSpecifico, orel.UMConvenzioni, ous)
+            rpct.Inserisci(dp.StTerreno(i).Gt, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ous)
           End If
           rpct.Inserisci("; c'=")
-          rpct.Inserisci(dp.StTerreno(i).CoeMedio, UMisConvenzioni.Tipologia.TensioneSezioneA, orel.UMConvenzioni, ous)
+          rpct.Inserisci(dp.StTerreno(i).CoeMedio, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ous)
           rpct.Inserisci("; ")
-          rpct.Inserisci("j", RelStileTes.RelCarTipo.SenzaSerif)
+          rpct.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
           rpct.Inserisci("'=")
           rpct.Inserisci(dp.StTerreno(i).FiMedio, UMisGrandezza.AngoloPiano, orel.UMSistema, ous)
           ' su is printed only for fine-grained soil.
@@ -3389,24 +3389,24 @@ Public Module GeoPalo
               rpct.Inserisci("; s")
               rpct.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
               rpct.Inserisci("=")
-              rpct.Inserisci(dp.StTerreno(i).SuMedio, UMisConvenzioni.Tipologia.TensioneSezioneA, orel.UMConvenzioni, ous)
+              rpct.Inserisci(dp.StTerreno(i).SuMedio, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ous)
           End Select
         Case Geo.TipoTerreno.Roccia
           rpct.Inserisci("roccia: ")
-          rpct.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+          rpct.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
           rpct.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
           rpct.Inserisci("=")
-          rpct.Inserisci(dp.StTerreno(i).Gd, UMisConvenzioni.Tipologia.PesoSpecifico, orel.UMConvenzioni, ous)
+          rpct.Inserisci(dp.StTerreno(i).Gd, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ous)
           If dp.FalNumero > 0 Then
-            rpct.Inserisci("; g", RelStileTes.RelCarTipo.SenzaSerif)
+            rpct.Inserisci("; g", RelStileTes.RelCarTipo.PreDef)
             rpct.Inserisci("t", RelStileTes.RelPosTesto.Pedice)
             rpct.Inserisci("=")
-            rpct.Inserisci(dp.StTerreno(i).Gt, UMisConvenzioni.Tipologia.PesoSpecifico, orel.UMConvenzioni, ous)
+            rpct.Inserisci(dp.StTerreno(i).Gt, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ous)
           End If
           rpct.Inserisci("; q")
           rpct.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
           rpct.Inserisci("=")
-          rpct.Inserisci(dp.StTerreno(i).QuMedio, UMisConvenzioni.Tipologia.TensioneSezioneA, orel.UMConvenzioni, ous)
+          rpct.Inserisci(dp.StTerreno(i).QuMedio, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ous)
         Case Else
           rpct.Inserisci("indefinito")
       End Select
@@ -3439,21 +3439,21 @@ Public Module GeoPalo
       rpct.Inserisci("z")
       rpct.Inserisci("i", RelStileTes.RelPosTesto.Pedice)
       rpct.Inserisci(" ")
-      rpct.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous.OpzioniSimbolo)
+      rpct.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous.OpzioniSimbolo)
       rpct = New RelTabCella(rprg)
       rpct.StileCrea()
       rpct.Stile.SfoColore = Color.LightGray
       rpct.Inserisci("z")
       rpct.Inserisci("f", RelStileTes.RelPosTesto.Pedice)
       rpct.Inserisci(" ")
-      rpct.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous.OpzioniSimbolo)
+      rpct.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous.OpzioniSimbolo)
       rpct = New RelTabCella(rprg)
       rpct.StileCrea()
       rpct.Stile.SfoColore = Color.LightGray
-      rpct.Inserisci("g", RelStileTes.RelCarTipo.SenzaSerif)
+      rpct.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
       rpct.Inserisci("w", RelStileTes.RelPosTesto.Pedice)
       rpct.Inserisci(" ")
-      rpct.Inserisci(UMisConvenzioni.Tipologia.PesoSpecifico, orel.UMConvenzioni, ous.OpzioniSimbolo)
+      rpct.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ous.OpzioniSimbolo)
     End If
     For i As Int32 = 0 To dp.FalNumero - 1
       rprg = New RelTabRiga(rptb)
@@ -3463,7 +3463,7 @@ Public Module GeoPalo
       If dp.FalQc0(i) >= 0 Then
         Dim zqc As MatCoordLim = dp.QcZ(dp.FalQc0(i))
         Dim zia As Double = zqc.Coordinata
-        rpct.Inserisci(zia, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous.OpzioniNumero)
+        rpct.Inserisci(zia, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous.OpzioniNumero)
       Else
         rpct.Inserisci("indeterminato")
       End If
@@ -3471,12 +3471,12 @@ Public Module GeoPalo
       If dp.FalQc1(i) >= 0 Then
         Dim zqc As MatCoordLim = dp.QcZ(dp.FalQc1(i))
         Dim ziu As Double = zqc.Coordinata
-        rpct.Inserisci(ziu, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ous.OpzioniNumero)
+        rpct.Inserisci(ziu, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ous.OpzioniNumero)
       Else
         rpct.Inserisci("indeterminato")
       End If
       rpct = New RelTabCella(rprg)
-      rpct.Inserisci(dp.FalFluido(i).Gw, UMisConvenzioni.Tipologia.PesoSpecifico, orel.UMConvenzioni, ous.OpzioniNumero)
+      rpct.Inserisci(dp.FalFluido(i).Gw, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ous.OpzioniNumero)
     Next
   End Sub
 #End Region
@@ -3492,7 +3492,7 @@ Public Module GeoPalo
       Dim rpar As New RelEParagrafo(rel.Relazione)
       rpar.Inserisci(String.Format("Errore: {0}.", txt), New RelStileTes(Color.Red, False, True))
     End If
-    eer.Errore(String.Format("Metodo {0}: {1}.", nome, txt), Err.LivelloErrore.BLOCCANTE)
+    eer.Errore(String.Format("Metodo {0}: {1}.", nome, txt), Err.LivelloErrore.Critico)
   End Sub
   ''' <summary>Aggiunge un paragrafo di testo alla relazione.</summary>
   Friend Sub AggiungiTestoRel(ByVal txt As String, ByVal rl As IRelInsElementi)
@@ -3586,9 +3586,9 @@ Public Module GeoPalo
       Else
         stq = New RelStileTes(Color.Blue, False, True)
       End If
-      rl.Inserisci(qbc, UMisConvenzioni.Tipologia.Forza, umc, ous, stq)
+      rl.Inserisci(qbc, UMisConvenzioni.Tipologia.Forze, umc, ous, stq)
     Else
-      rl.Inserisci(qbc, UMisConvenzioni.Tipologia.Forza, umc, ous)
+      rl.Inserisci(qbc, UMisConvenzioni.Tipologia.Forze, umc, ous)
     End If
     rl.Inserisci(" (s/D=")
     If ftesc OrElse ftesg Then
@@ -3624,9 +3624,9 @@ Public Module GeoPalo
       Else
         stq = New RelStileTes(Color.Blue, False, True)
       End If
-      rl.Inserisci(rat, UMisConvenzioni.Tipologia.Forza, umc, ous, stq)
+      rl.Inserisci(rat, UMisConvenzioni.Tipologia.Forze, umc, ous, stq)
     Else
-      rl.Inserisci(rat, UMisConvenzioni.Tipologia.Forza, umc, ous)
+      rl.Inserisci(rat, UMisConvenzioni.Tipologia.Forze, umc, ous)
     End If
     rl.Inserisci(" (s/D=")
     If ftesc OrElse ftesg Then
@@ -3660,9 +3660,9 @@ Public Module GeoPalo
       Else
         stqc = New RelStileTes(Color.Blue, False, True)
       End If
-      rl.Inserisci(qsc, UMisConvenzioni.Tipologia.Forza, umc, ous, stqc)
+      rl.Inserisci(qsc, UMisConvenzioni.Tipologia.Forze, umc, ous, stqc)
     Else
-      rl.Inserisci(qsc, UMisConvenzioni.Tipologia.Forza, umc, ous)
+      rl.Inserisci(qsc, UMisConvenzioni.Tipologia.Forze, umc, ous)
     End If
     rl.Inserisci(" (s/D=")
     If ftesc OrElse ftesg Then
@@ -3692,9 +3692,9 @@ Public Module GeoPalo
       Else
         stqt = New RelStileTes(Color.Blue, False, True)
       End If
-      rl.Inserisci(qst, UMisConvenzioni.Tipologia.Forza, umc, ous, stqt)
+      rl.Inserisci(qst, UMisConvenzioni.Tipologia.Forze, umc, ous, stqt)
     Else
-      rl.Inserisci(qst, UMisConvenzioni.Tipologia.Forza, umc, ous)
+      rl.Inserisci(qst, UMisConvenzioni.Tipologia.Forze, umc, ous)
     End If
     rl.Inserisci(" (s/D=")
     If ftesc OrElse ftesg Then
@@ -3728,9 +3728,9 @@ Public Module GeoPalo
       Else
         stt = New RelStileTes(Color.Blue, False, True)
       End If
-      rl.Inserisci(trc, UMisConvenzioni.Tipologia.Forza, umc, ous, stt)
+      rl.Inserisci(trc, UMisConvenzioni.Tipologia.Forze, umc, ous, stt)
     Else
-      rl.Inserisci(trc, UMisConvenzioni.Tipologia.Forza, umc, ous)
+      rl.Inserisci(trc, UMisConvenzioni.Tipologia.Forze, umc, ous)
     End If
     rl.Inserisci(".")
   End Sub
@@ -3755,9 +3755,9 @@ Public Module GeoPalo
       End If
       ' The unit type is PesoSpecifico, force per volume, which is the dimension of a subgrade
       ' modulus.
-      rl.Inserisci(mrom, UMisConvenzioni.Tipologia.PesoSpecifico, umc, ous, stk)
+      rl.Inserisci(mrom, UMisConvenzioni.Tipologia.PesiDiVolume, umc, ous, stk)
     Else
-      rl.Inserisci(mrom, UMisConvenzioni.Tipologia.PesoSpecifico, umc, ous)
+      rl.Inserisci(mrom, UMisConvenzioni.Tipologia.PesiDiVolume, umc, ous)
     End If
     rl.Inserisci(".")
   End Sub

@@ -494,11 +494,11 @@ Public MustInherit Class GeoPaloMetRa
             r = New RelEParagrafo(orel.Relazione)
 
             r.Inserisci("Lo strato in cui si immorsa l'allargamento anulare si estende da quota ")
-            r.Inserisci(dp.QcZ(icl).Coordinata, UMisConvenzioni.Tipologia.Coordinata, orel.UMConvenzioni, oti)
+            r.Inserisci(dp.QcZ(icl).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oti)
             r.Inserisci(" a quota ")
-            r.Inserisci(dp.QcZ(ics).Coordinata, UMisConvenzioni.Tipologia.Coordinata, orel.UMConvenzioni, oti)
+            r.Inserisci(dp.QcZ(ics).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oti)
             r.Inserisci(". Segue il calcolo alla quota dell'allargamento anulare, ")
-            r.Inserisci(dp.QcZ(icos).Coordinata, UMisConvenzioni.Tipologia.Coordinata, orel.UMConvenzioni, oti)
+            r.Inserisci(dp.QcZ(icos).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oti)
             r.Inserisci(".")
         End If
 
@@ -567,7 +567,7 @@ Public MustInherit Class GeoPaloMetRa
             re = New RelEParagrafo(orel.Relazione)
             'descrive il risultato ottenuto - area netta di base
             re.Inserisci("L'area netta dell'allargamento anulare vale ")
-            re.Inserisci(rat, UMisConvenzioni.Tipologia.Area, orel.UMConvenzioni, oti)
+            re.Inserisci(rat, UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, oti)
             re.Inserisci(".")
         End If
 
@@ -677,12 +677,12 @@ Public MustInherit Class GeoPaloMetRa
                 If dp.Portate.RaatDati(iaat, ida).CuNumero = 1 Then
                     'relazione di caviglia
                     re.Inserisci("La resistenza dell'allargamento anulare calcolata vale ")
-                    re.Inserisci(dp.Portate.RaatDati(iaat, ida)(0), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, oti)
+                    re.Inserisci(dp.Portate.RaatDati(iaat, ida)(0), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, oti)
 
                     'esplicita il coefficiente moltiplicativo
                     If fct <> 1 AndAlso mkt <> 1 Then
                         re.Inserisci(". Si applica ")
-                        re.Inserisci("x", RelStileTes.RelCarTipo.CarGreco)
+                        re.Inserisci("x", RelStileTes.RelCarTipo.Greco)
 
                         If fct > mkt Then
                             re.Inserisci("min", RelStileTes.RelPosTesto.Pedice)
@@ -698,15 +698,15 @@ Public MustInherit Class GeoPaloMetRa
 
                     For i1 = 0 To dp.Portate.RaatDati(iaat, ida).CuNumero - 1
                         If i1 > 0 Then re.Inserisci(", ")
-                        re.Inserisci(dp.Portate.RaatDati(iaat, ida)(i1), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, oti.OpzioniNumero)
+                        re.Inserisci(dp.Portate.RaatDati(iaat, ida)(i1), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, oti.OpzioniNumero)
                     Next
 
                     re.Inserisci(". Si sceglie il valore minore tra la resistenza minima e la resistenza media, applicando ")
-                    re.Inserisci("x", RelStileTes.RelCarTipo.CarGreco)
+                    re.Inserisci("x", RelStileTes.RelCarTipo.Greco)
                     re.Inserisci("min", RelStileTes.RelPosTesto.Pedice)
                     re.Inserisci(String.Format("={0:N2}", fct))
                     re.Inserisci(" e ")
-                    re.Inserisci("x", RelStileTes.RelCarTipo.CarGreco)
+                    re.Inserisci("x", RelStileTes.RelCarTipo.Greco)
                     re.Inserisci("med", RelStileTes.RelPosTesto.Pedice)
                     re.Inserisci(String.Format("={0:N2}", mkt))
                 End If
@@ -715,7 +715,7 @@ Public MustInherit Class GeoPaloMetRa
             If fsic.UsaFsAncoraggio Then
                 re.Inserisci(". Si applica ")
 
-                re.Inserisci("g", RelStileTes.RelCarTipo.CarGreco)
+                re.Inserisci("g", RelStileTes.RelCarTipo.Greco)
                 re.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
 
                 re.Inserisci(String.Format("={0:N2}", fsic.FsAncoraggio.GammaRap))

@@ -564,7 +564,7 @@ Public NotInheritable Class GeoPaloInsMetKs
         ' idm below 0 means the method left no entry in dp.Portate for this layer. The value
         ' then shows as the red word "errore", and the overall result becomes False.
         If rcm AndAlso idm >= 0 Then
-          rpp.Inserisci(dp.Portate.KsDati(ist, idm).KsoMed, UMisConvenzioni.Tipologia.ModuloReazioneOrizzontale, rel.UMConvenzioni, opt)
+          rpp.Inserisci(dp.Portate.KsDati(ist, idm).KsoMed, UMisConvenzioni.Tipologia.CoefficientiDiWinkler, rel.UMConvenzioni, opt)
         Else
           rpp.Inserisci("errore", New RelStileTes(Drawing.Color.Red))
         End If
@@ -648,7 +648,7 @@ Public NotInheritable Class GeoPaloInsMetKs
         rpp.Inserisci("ks")
         rpp.Inserisci("o,med", RelStileTes.RelPosTesto.Pedice)
         rpp.Inserisci(String.Format(" medio, su {0} metodi, vale ", dp.Portate.KsDatiNumero(ist)))
-        rpp.Inserisci(dp.Portate.KsoMed(ist), UMisConvenzioni.Tipologia.ModuloReazioneOrizzontale, rel.UMConvenzioni, opt)
+        rpp.Inserisci(dp.Portate.KsoMed(ist), UMisConvenzioni.Tipologia.CoefficientiDiWinkler, rel.UMConvenzioni, opt)
         rpp.Inserisci(".")
       Else
         rpp.Inserisci("Non è possibile calcolare il modulo di reazione orizzontale medio, a causa degli errori.")
@@ -737,7 +737,7 @@ Public NotInheritable Class GeoPaloInsMetKs
           rpp.Inserisci("ks")
           rpp.Inserisci("o,med", RelStileTes.RelPosTesto.Pedice)
           rpp.Inserisci(String.Format(" medio pesato, su {0} metodi, vale ", dp.Portate.KsDatiNumero(ist)))
-          rpp.Inserisci(dp.Portate.KsoMed(ist), UMisConvenzioni.Tipologia.ModuloReazioneOrizzontale, rel.UMConvenzioni, opt)
+          rpp.Inserisci(dp.Portate.KsoMed(ist), UMisConvenzioni.Tipologia.CoefficientiDiWinkler, rel.UMConvenzioni, opt)
           rpp.Inserisci(".")
         Else
           rpp.Inserisci("Non è possibile calcolare il modulo di reazione orizzontale medio pesato, la somma dei pesi è uguale a 0.")
@@ -816,7 +816,7 @@ Public NotInheritable Class GeoPaloInsMetKs
         rpp.Inserisci("ks")
         rpp.Inserisci("o,med", RelStileTes.RelPosTesto.Pedice)
         rpp.Inserisci(String.Format(" minimo, su {0} metodi, vale ", dp.Portate.KsDatiNumero(ist)))
-        rpp.Inserisci(dp.Portate.KsoMed(ist), UMisConvenzioni.Tipologia.ModuloReazioneOrizzontale, rel.UMConvenzioni, opt)
+        rpp.Inserisci(dp.Portate.KsoMed(ist), UMisConvenzioni.Tipologia.CoefficientiDiWinkler, rel.UMConvenzioni, opt)
         rpp.Inserisci(".")
       Else
         rpp.Inserisci("Non è possibile calcolare il modulo di reazione orizzontale minimo, a causa degli errori.")
@@ -892,7 +892,7 @@ Public NotInheritable Class GeoPaloInsMetKs
         rpp.Inserisci("ks")
         rpp.Inserisci("o,med", RelStileTes.RelPosTesto.Pedice)
         rpp.Inserisci(String.Format(" massimo, su {0} metodi, vale ", dp.Portate.KsDatiNumero(ist)))
-        rpp.Inserisci(dp.Portate.KsoMed(ist), UMisConvenzioni.Tipologia.ModuloReazioneOrizzontale, rel.UMConvenzioni, opt)
+        rpp.Inserisci(dp.Portate.KsoMed(ist), UMisConvenzioni.Tipologia.CoefficientiDiWinkler, rel.UMConvenzioni, opt)
         rpp.Inserisci(".")
       Else
         rpp.Inserisci("Non è possibile calcolare il modulo di reazione orizzontale massimo, a causa degli errori.")

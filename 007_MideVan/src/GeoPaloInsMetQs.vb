@@ -60,6 +60,8 @@ Public NotInheritable Class GeoPaloInsMetQs
     MediaPesata
     Minima
     Massima
+    ''' <summary>Nessuna combinazione: con più metodi attivi la portata è trascurata.</summary>
+    Nessuno
   End Enum
   Private m_mc As MetCalPortata = MetCalPortata.Media
   ''' <summary>
@@ -1610,9 +1612,9 @@ lblVaiA:
         If tt1 AndAlso ix >= 0 Then
           ' Values are printed after dividing by the method's CoeffCuC and CoeffCuT, the same
           ' reduced values the combining routines use.
-          pr.Inserisci(dp.Portate.QsDati(ist, ix).Qsc / dp.Portate.QsDati(ist, ix).CoeffCuC, UMisConvenzioni.Tipologia.ForzaSuSup, rel.UMConvenzioni, uot)
+          pr.Inserisci(dp.Portate.QsDati(ist, ix).Qsc / dp.Portate.QsDati(ist, ix).CoeffCuC, UMisConvenzioni.Tipologia.CarichiDiSuperficie, rel.UMConvenzioni, uot)
           pr.Inserisci(" (")
-          pr.Inserisci(dp.Portate.QsDati(ist, ix).Qst / dp.Portate.QsDati(ist, ix).CoeffCuT, UMisConvenzioni.Tipologia.ForzaSuSup, rel.UMConvenzioni, uot)
+          pr.Inserisci(dp.Portate.QsDati(ist, ix).Qst / dp.Portate.QsDati(ist, ix).CoeffCuT, UMisConvenzioni.Tipologia.CarichiDiSuperficie, rel.UMConvenzioni, uot)
           pr.Inserisci(")")
         Else
           pr.Inserisci("errore", New RelStileTes(Color.Red))
@@ -1695,17 +1697,17 @@ lblVaiA:
       pr = New RelEParagrafo(rel.Relazione)
       If tt Then
         pr.Inserisci("Q")
-        pr.Inserisci("sc,d", RelStileTes.RelPosTesto.Deponente)
+        pr.Inserisci("sc,d", RelStileTes.RelPosTesto.Pedice)
         ' The count printed is the number of stored results, which equals lma.Length whenever
         ' the mean was built.
         pr.Inserisci(String.Format(" media, su {0} metodi, vale ", dp.Portate.QsDatiNumero(ist)))
-        pr.Inserisci(dp.Portate.QscParz(ist), UMisConvenzioni.Tipologia.ForzaSuSup, rel.UMConvenzioni, uot)
+        pr.Inserisci(dp.Portate.QscParz(ist), UMisConvenzioni.Tipologia.CarichiDiSuperficie, rel.UMConvenzioni, uot)
         ' s/D is stored as a fraction and printed as a percentage with two decimals, so 0.0125
         ' shows as 1.25%.
         pr.Inserisci(String.Format(" (s/D={0:N2}%), ", dp.Portate.QsSDcParz(ist) * 100))
         pr.Inserisci("Q")
-        pr.Inserisci("st,d", RelStileTes.RelPosTesto.Deponente)
-        pr.Inserisci(dp.Portate.QstParz(ist), UMisConvenzioni.Tipologia.ForzaSuSup, rel.UMConvenzioni, uot)
+        pr.Inserisci("st,d", RelStileTes.RelPosTesto.Pedice)
+        pr.Inserisci(dp.Portate.QstParz(ist), UMisConvenzioni.Tipologia.CarichiDiSuperficie, rel.UMConvenzioni, uot)
         pr.Inserisci(String.Format(" (s/D={0:N2}%).", dp.Portate.QsSDtParz(ist) * 100))
       Else
         pr.Inserisci("Non è possibile calcolare la portata laterale media, a causa degli errori.")
@@ -1784,13 +1786,13 @@ lblVaiA:
       If tt Then
         If c > 0 Then
           pr.Inserisci("Q")
-          pr.Inserisci("sc,d", RelStileTes.RelPosTesto.Deponente)
+          pr.Inserisci("sc,d", RelStileTes.RelPosTesto.Pedice)
           pr.Inserisci(String.Format(" media pesata, su {0} metodi, vale ", dp.Portate.QsDatiNumero(ist)))
-          pr.Inserisci(dp.Portate.QscParz(ist), UMisConvenzioni.Tipologia.ForzaSuSup, rel.UMConvenzioni, uot)
+          pr.Inserisci(dp.Portate.QscParz(ist), UMisConvenzioni.Tipologia.CarichiDiSuperficie, rel.UMConvenzioni, uot)
           pr.Inserisci(String.Format(" (s/D={0:N2}%), ", dp.Portate.QsSDcParz(ist) * 100))
           pr.Inserisci("Q")
-          pr.Inserisci("st,d", RelStileTes.RelPosTesto.Deponente)
-          pr.Inserisci(dp.Portate.QstParz(ist), UMisConvenzioni.Tipologia.ForzaSuSup, rel.UMConvenzioni, uot)
+          pr.Inserisci("st,d", RelStileTes.RelPosTesto.Pedice)
+          pr.Inserisci(dp.Portate.QstParz(ist), UMisConvenzioni.Tipologia.CarichiDiSuperficie, rel.UMConvenzioni, uot)
           pr.Inserisci(String.Format(" (s/D={0:N2}%).", dp.Portate.QsSDtParz(ist) * 100))
         Else
           ' Reached when every method succeeded but the weight sum c is zero or negative.
@@ -1871,13 +1873,13 @@ lblVaiA:
       pr = New RelEParagrafo(rel.Relazione)
       If tt Then
         pr.Inserisci("Q")
-        pr.Inserisci("sc,d", RelStileTes.RelPosTesto.Deponente)
+        pr.Inserisci("sc,d", RelStileTes.RelPosTesto.Pedice)
         pr.Inserisci(String.Format(" minima, su {0} metodi, vale ", dp.Portate.QsDatiNumero(ist)))
-        pr.Inserisci(dp.Portate.QscParz(ist), UMisConvenzioni.Tipologia.ForzaSuSup, rel.UMConvenzioni, uot)
+        pr.Inserisci(dp.Portate.QscParz(ist), UMisConvenzioni.Tipologia.CarichiDiSuperficie, rel.UMConvenzioni, uot)
         pr.Inserisci(String.Format(" (s/D={0:N2}%), ", dp.Portate.QsSDcParz(ist) * 100))
         pr.Inserisci("Q")
-        pr.Inserisci("st,d", RelStileTes.RelPosTesto.Deponente)
-        pr.Inserisci(dp.Portate.QstParz(ist), UMisConvenzioni.Tipologia.ForzaSuSup, rel.UMConvenzioni, uot)
+        pr.Inserisci("st,d", RelStileTes.RelPosTesto.Pedice)
+        pr.Inserisci(dp.Portate.QstParz(ist), UMisConvenzioni.Tipologia.CarichiDiSuperficie, rel.UMConvenzioni, uot)
         pr.Inserisci(String.Format(" (s/D={0:N2}%).", dp.Portate.QsSDtParz(ist) * 100))
       Else
         pr.Inserisci("Non è possibile calcolare la portata laterale minima, a causa degli errori.")
@@ -1948,13 +1950,13 @@ lblVaiA:
       pr = New RelEParagrafo(rel.Relazione)
       If tt Then
         pr.Inserisci("Q")
-        pr.Inserisci("sc,d", RelStileTes.RelPosTesto.Deponente)
+        pr.Inserisci("sc,d", RelStileTes.RelPosTesto.Pedice)
         pr.Inserisci(String.Format(" massima, su {0} metodi, vale ", dp.Portate.QsDatiNumero(ist)))
-        pr.Inserisci(dp.Portate.QscParz(ist), UMisConvenzioni.Tipologia.ForzaSuSup, rel.UMConvenzioni, uot)
+        pr.Inserisci(dp.Portate.QscParz(ist), UMisConvenzioni.Tipologia.CarichiDiSuperficie, rel.UMConvenzioni, uot)
         pr.Inserisci(String.Format(" (s/D={0:N2}%), ", dp.Portate.QsSDcParz(ist) * 100))
         pr.Inserisci("Q")
-        pr.Inserisci("st,d", RelStileTes.RelPosTesto.Deponente)
-        pr.Inserisci(dp.Portate.QstParz(ist), UMisConvenzioni.Tipologia.ForzaSuSup, rel.UMConvenzioni, uot)
+        pr.Inserisci("st,d", RelStileTes.RelPosTesto.Pedice)
+        pr.Inserisci(dp.Portate.QstParz(ist), UMisConvenzioni.Tipologia.CarichiDiSuperficie, rel.UMConvenzioni, uot)
         pr.Inserisci(String.Format(" (s/D={0:N2}%).", dp.Portate.QsSDtParz(ist) * 100))
       Else
         pr.Inserisci("Non è possibile calcolare la portata laterale massima, a causa degli errori.")

@@ -518,7 +518,7 @@ Public NotInheritable Class GeoPaloInsMetTr
                                    ByVal fsic As GeoPalo.OpzCalcolo, _
                                    ByVal rel As GeoPalo.OpzRelazione, _
                                    ByVal eer As IErrAscoltatoreEsteso) As Boolean
-    Const opzt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
+    Dim opzt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
 
     Dim r0 As Boolean
     Dim rp As RelEParagrafo
@@ -556,7 +556,7 @@ Public NotInheritable Class GeoPaloInsMetTr
           ' MediaPesata, Minima and Massima branches. The single-method path in CalcolaTrUno does
           ' not do this division itself.
           rp.Inserisci(dp.Portate.TrDati(ist, jt).Trc / dp.Portate.TrDati(ist, jt).CoeffCuC, _
-                       UMisConvenzioni.Tipologia.ResTaglPerim, rel.UMConvenzioni, opzt)
+                       UMisConvenzioni.Tipologia.CarichiLineari, rel.UMConvenzioni, opzt)
         Else
           rp.Inserisci("errore", New RelStileTes(System.Drawing.Color.Red))
         End If
@@ -576,7 +576,7 @@ Public NotInheritable Class GeoPaloInsMetTr
                                   ByVal fsic As GeoPalo.OpzCalcolo, _
                                   ByVal rel As GeoPalo.OpzRelazione, _
                                   ByVal eer As IErrAscoltatoreEsteso) As Boolean
-    Const opzt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
+    Dim opzt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
 
     Dim kp, ki As Integer
     Dim r0 As Boolean
@@ -640,7 +640,7 @@ Public NotInheritable Class GeoPaloInsMetTr
         rp.Inserisci("R")
         rp.Inserisci("tr,d", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci(String.Format(" media, su {0} metodi, vale ", dp.Portate.TrDatiNumero(ist)))
-        rp.Inserisci(dp.Portate.TrcParz(ist), UMisConvenzioni.Tipologia.ResTaglPerim, rel.UMConvenzioni, opzt)
+        rp.Inserisci(dp.Portate.TrcParz(ist), UMisConvenzioni.Tipologia.CarichiLineari, rel.UMConvenzioni, opzt)
         rp.Inserisci(".")
       Else
         rp.Inserisci("Non è possibile calcolare la resistenza trasversale " & _
@@ -656,7 +656,7 @@ Public NotInheritable Class GeoPaloInsMetTr
                                         ByVal fsic As GeoPalo.OpzCalcolo, _
                                         ByVal rel As GeoPalo.OpzRelazione, _
                                         ByVal eer As IErrAscoltatoreEsteso) As Boolean
-    Const opzt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
+    Dim opzt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
 
     Dim uu, s As Double
     Dim jm, ki, kp As Integer
@@ -735,7 +735,7 @@ Public NotInheritable Class GeoPaloInsMetTr
           rp.Inserisci("R")
           rp.Inserisci("tr,d", RelStileTes.RelPosTesto.Pedice)
           rp.Inserisci(String.Format(" media pesata, su {0} metodi, vale ", dp.Portate.TrDatiNumero(ist)))
-          rp.Inserisci(dp.Portate.TrcParz(ist), UMisConvenzioni.Tipologia.ResTaglPerim, rel.UMConvenzioni, opzt)
+          rp.Inserisci(dp.Portate.TrcParz(ist), UMisConvenzioni.Tipologia.CarichiLineari, rel.UMConvenzioni, opzt)
           rp.Inserisci(".")
         Else
           rp.Inserisci("Non è possibile calcolare " & _
@@ -757,7 +757,7 @@ Public NotInheritable Class GeoPaloInsMetTr
                                    ByVal fsic As GeoPalo.OpzCalcolo, _
                                    ByVal rel As GeoPalo.OpzRelazione, _
                                    ByVal eer As IErrAscoltatoreEsteso) As Boolean
-    Const opzt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
+    Dim opzt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
 
     Dim kpa, kpi As Integer
     Dim r0 As Boolean
@@ -825,7 +825,7 @@ Public NotInheritable Class GeoPaloInsMetTr
         rp.Inserisci("R")
         rp.Inserisci("tr,d", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci(String.Format(" minima, su {0} metodi, vale ", dp.Portate.TrDatiNumero(ist)))
-        rp.Inserisci(dp.Portate.TrcParz(ist), UMisConvenzioni.Tipologia.ResTaglPerim, rel.UMConvenzioni, opzt)
+        rp.Inserisci(dp.Portate.TrcParz(ist), UMisConvenzioni.Tipologia.CarichiLineari, rel.UMConvenzioni, opzt)
         rp.Inserisci(".")
       Else
         rp.Inserisci("Non è possibile calcolare " & _
@@ -842,7 +842,7 @@ Public NotInheritable Class GeoPaloInsMetTr
                                     ByVal fsic As GeoPalo.OpzCalcolo, _
                                     ByVal rel As GeoPalo.OpzRelazione, _
                                     ByVal eer As IErrAscoltatoreEsteso) As Boolean
-    Const opzt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
+    Dim opzt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
 
     Dim kpa, kpi As Integer
     Dim r0 As Boolean
@@ -910,7 +910,7 @@ Public NotInheritable Class GeoPaloInsMetTr
         rp.Inserisci("R")
         rp.Inserisci("tr,d", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci(String.Format(" massima, su {0} metodi, vale ", dp.Portate.TrDatiNumero(ist)))
-        rp.Inserisci(dp.Portate.TrcParz(ist), UMisConvenzioni.Tipologia.ResTaglPerim, rel.UMConvenzioni, opzt)
+        rp.Inserisci(dp.Portate.TrcParz(ist), UMisConvenzioni.Tipologia.CarichiLineari, rel.UMConvenzioni, opzt)
         rp.Inserisci(".")
       Else
         rp.Inserisci("Non è possibile calcolare " & _

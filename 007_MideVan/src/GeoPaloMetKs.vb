@@ -214,15 +214,15 @@ Public MustInherit Class GeoPaloMetKs
             With New IG.RelEParagrafo(orel.Relazione)
                 .Inserisci("Il palo attraversa questo strato da quota ")
                 .Inserisci( _
-                    dp.QcZ(iqW_I).Coordinata, UMisConvenzioni.Tipologia.Profondita, _
+                    dp.QcZ(iqW_I).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, _
                     orel.UMConvenzioni, UMis.OpzTesto.Predefinito)
                 .Inserisci(" a quota ")
                 .Inserisci( _
-                    dp.QcZ(iqW_F).Coordinata, UMisConvenzioni.Tipologia.Profondita, _
+                    dp.QcZ(iqW_F).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, _
                     orel.UMConvenzioni, UMis.OpzTesto.Predefinito)
                 .Inserisci(". Segue il calcolo alla quota intermedia di ")
                 .Inserisci( _
-                    dp.QcZ((iqW_I + iqW_F) \ 2).Coordinata, UMisConvenzioni.Tipologia.Profondita, _
+                    dp.QcZ((iqW_I + iqW_F) \ 2).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, _
                     orel.UMConvenzioni, UMis.OpzTesto.Predefinito)
                 .Inserisci(".")
             End With
@@ -792,7 +792,7 @@ Public NotInheritable Class GeoPaloMetKsAssegnato
         If Not (rel Is Nothing) Then
             With New IG.RelEParagrafo(rel.Relazione)
                 .Inserisci("Il modulo di reazione orizzontale assegnato vale ")
-                .Inserisci(Me.m_kso, UMisConvenzioni.Tipologia.ModReazKs, rel.UMConvenzioni, UMis.OpzTesto.Predefinito)
+                .Inserisci(Me.m_kso, UMisConvenzioni.Tipologia.CoefficientiDiWinkler, rel.UMConvenzioni, UMis.OpzTesto.Predefinito)
                 .Inserisci(".")
             End With
         End If

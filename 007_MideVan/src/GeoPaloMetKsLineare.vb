@@ -272,11 +272,11 @@ Public NotInheritable Class GeoPaloMetKsLineare : Inherits GeoPaloMetKs
                     Dim rp As New RelEParagrafo(orel.Relazione)
                     If zf > z Then
                         rp.Inserisci("L'approfondimento vale ")
-                        rp.Inserisci(zf - z, Tipologia.Lunghezza, orel.UMConvenzioni, ou)
+                        rp.Inserisci(zf - z, Tipologia.Lunghezze, orel.UMConvenzioni, ou)
                         rp.Inserisci(". ")
                     End If
                     rp.Inserisci("Il modulo di reazione orizzontale calcolato vale ")
-                    rp.Inserisci(ks, Tipologia.ModuloReazione, orel.UMConvenzioni, ou)
+                    rp.Inserisci(ks, Tipologia.CoefficientiDiWinkler, orel.UMConvenzioni, ou)
                     rp.Inserisci(".")
                 End If
             Case Else
@@ -296,11 +296,11 @@ Public NotInheritable Class GeoPaloMetKsLineare : Inherits GeoPaloMetKs
                     Dim rp As New RelEParagrafo(orel.Relazione)
                     If zf > z Then
                         rp.Inserisci("L'approfondimento vale ")
-                        rp.Inserisci(zf - z, Tipologia.Lunghezza, orel.UMConvenzioni, ou)
+                        rp.Inserisci(zf - z, Tipologia.Lunghezze, orel.UMConvenzioni, ou)
                         rp.Inserisci(". ")
                     End If
                     rp.Inserisci("Il modulo di reazione orizzontale calcolato vale ")
-                    rp.Inserisci(ks, Tipologia.ModuloReazione, orel.UMConvenzioni, ou)
+                    rp.Inserisci(ks, Tipologia.CoefficientiDiWinkler, orel.UMConvenzioni, ou)
                     rp.Inserisci(".")
                 End If
         End Select

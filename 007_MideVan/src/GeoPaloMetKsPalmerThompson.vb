@@ -335,11 +335,11 @@ Public NotInheritable Class GeoPaloMetKsPalmerThompson : Inherits GeoPaloMetKs
             Dim rp As New RelEParagrafo(orel.Relazione)
             If zf > z0 Then
                 rp.Inserisci("L'approfondimento vale ")
-                rp.Inserisci(zf - z0, Tipologia.Lunghezza, orel.UMConvenzioni, ou)
+                rp.Inserisci(zf - z0, Tipologia.Lunghezze, orel.UMConvenzioni, ou)
                 rp.Inserisci(". ")
             End If
             rp.Inserisci("Il modulo di reazione orizzontale calcolato vale ")
-            rp.Inserisci(ks, Tipologia.ModuloReazione, orel.UMConvenzioni, ou)
+            rp.Inserisci(ks, Tipologia.CoefficientiDiWinkler, orel.UMConvenzioni, ou)
             rp.Inserisci(".")
         End If
         Return True

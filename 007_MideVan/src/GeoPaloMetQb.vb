@@ -429,11 +429,11 @@ Public MustInherit Class GeoPaloMetQb
       Dim ut As UMis.OpzTesto = UMis.OpzTesto.Predefinito
       Dim orl As New RelEParagrafo(orel.Relazione)
       orl.Inserisci("Lo strato in cui si immorsa la base del palo si estende da quota ")
-      orl.Inserisci(dp.QcZ(zmin).Coordinata, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ut)
+      orl.Inserisci(dp.QcZ(zmin).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ut)
       orl.Inserisci(" a quota ")
-      orl.Inserisci(dp.QcZ(zmax).Coordinata, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ut)
+      orl.Inserisci(dp.QcZ(zmax).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ut)
       orl.Inserisci(". Segue il calcolo alla quota di base del palo, ")
-      orl.Inserisci(dp.QcZ(iqb0).Coordinata, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ut)
+      orl.Inserisci(dp.QcZ(iqb0).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ut)
       orl.Inserisci(".")
     End If
 
@@ -487,7 +487,7 @@ Public MustInherit Class GeoPaloMetQb
       Dim ut As UMis.OpzTesto = UMis.OpzTesto.Predefinito
       Dim orl As New RelEParagrafo(orel.Relazione)
       orl.Inserisci("L'area di base vale ")
-      orl.Inserisci(ab, UMisConvenzioni.Tipologia.Area, orel.UMConvenzioni, ut)
+      orl.Inserisci(ab, UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ut)
       orl.Inserisci(".")
     End If
 
@@ -554,17 +554,17 @@ Public MustInherit Class GeoPaloMetQb
       If fsic.UsaFsProve Then
         If dp.Portate.QbDati(ida).CuNumero = 1 Then
           orl.Inserisci("La portata di base calcolata vale ")
-          orl.Inserisci(dp.Portate.QbDati(ida).Qbc(0), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ut)
+          orl.Inserisci(dp.Portate.QbDati(ida).Qbc(0), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ut)
           ' For a single curve a factor is printed only when both smin and smed differ from 1. The
           ' larger of the two is the one named.
           If smin <> 1 AndAlso smed <> 1 Then
             orl.Inserisci(". Si applica ")
-            orl.Inserisci("x", RelStileTes.RelCarTipo.Simbolo)
+            orl.Inserisci("x", RelStileTes.RelCarTipo.Greco)
             If smin > smed Then
-              orl.Inserisci("min", RelStileTes.RelPosTesto.ApTesto)
+              orl.Inserisci("min", RelStileTes.RelPosTesto.Apice)
               orl.Inserisci(String.Format("={0:N2}", smin))
             Else
-              orl.Inserisci("med", RelStileTes.RelPosTesto.ApTesto)
+              orl.Inserisci("med", RelStileTes.RelPosTesto.Apice)
               orl.Inserisci(String.Format("={0:N2}", smed))
             End If
           End If
@@ -572,22 +572,22 @@ Public MustInherit Class GeoPaloMetQb
           orl.Inserisci("Le portate di base calcolate sono ")
           For i As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
             If i > 0 Then orl.Inserisci(", ")
-            orl.Inserisci(dp.Portate.QbDati(ida).Qbc(i), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ut.OpzioniNumero)
+            orl.Inserisci(dp.Portate.QbDati(ida).Qbc(i), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ut.OpzioniNumero)
           Next
           orl.Inserisci(". Si sceglie il valore minore tra la portata minima e la portata media, applicando ")
-          orl.Inserisci("x", RelStileTes.RelCarTipo.Simbolo)
-          orl.Inserisci("min", RelStileTes.RelPosTesto.ApTesto)
+          orl.Inserisci("x", RelStileTes.RelCarTipo.Greco)
+          orl.Inserisci("min", RelStileTes.RelPosTesto.Apice)
           orl.Inserisci(String.Format("={0:N2}", smin))
           orl.Inserisci(" e ")
-          orl.Inserisci("x", RelStileTes.RelCarTipo.Simbolo)
-          orl.Inserisci("med", RelStileTes.RelPosTesto.ApTesto)
+          orl.Inserisci("x", RelStileTes.RelCarTipo.Greco)
+          orl.Inserisci("med", RelStileTes.RelPosTesto.Apice)
           orl.Inserisci(String.Format("={0:N2}", smed))
         End If
       End If
       If fsic.UsaFsPalo Then
         orl.Inserisci(". Si applica ")
-        orl.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
-        orl.Inserisci("b", RelStileTes.RelPosTesto.ApTesto)
+        orl.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+        orl.Inserisci("b", RelStileTes.RelPosTesto.Apice)
         orl.Inserisci(String.Format("={0:N2}", fsic.FsPalo(dp.Palo.Tipo)))
         orl.Inserisci(". ")
       End If
@@ -753,11 +753,11 @@ Public MustInherit Class GeoPaloMetQb
       Dim ut As UMis.OpzTesto = UMis.OpzTesto.Predefinito
       Dim orl As New RelEParagrafo(orel.Relazione)
       orl.Inserisci("Lo strato in cui si immorsa l'allargamento anulare si estende da quota ")
-      orl.Inserisci(dp.QcZ(zmin).Coordinata, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ut)
+      orl.Inserisci(dp.QcZ(zmin).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ut)
       orl.Inserisci(" a quota ")
-      orl.Inserisci(dp.QcZ(zmax).Coordinata, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ut)
+      orl.Inserisci(dp.QcZ(zmax).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ut)
       orl.Inserisci(". Segue il calcolo alla quota dell'allargamento anulare, ")
-      orl.Inserisci(dp.QcZ(iqb0).Coordinata, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, ut)
+      orl.Inserisci(dp.QcZ(iqb0).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, ut)
       orl.Inserisci(".")
     End If
 
@@ -799,7 +799,7 @@ Public MustInherit Class GeoPaloMetQb
       Dim ut As UMis.OpzTesto = UMis.OpzTesto.Predefinito
       Dim orl As New RelEParagrafo(orel.Relazione)
       orl.Inserisci("L'area netta dell'allargamento anulare vale ")
-      orl.Inserisci(ab, UMisConvenzioni.Tipologia.Area, orel.UMConvenzioni, ut)
+      orl.Inserisci(ab, UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ut)
       orl.Inserisci(".")
     End If
 
@@ -861,15 +861,15 @@ Public MustInherit Class GeoPaloMetQb
       If fsic.UsaFsProve Then
         If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
           orl.Inserisci("La portata dell'allargamento anulare calcolata vale ")
-          orl.Inserisci(dp.Portate.QaacDati(iaac, ida).Qbc(0), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ut)
+          orl.Inserisci(dp.Portate.QaacDati(iaac, ida).Qbc(0), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ut)
           If smin <> 1 AndAlso smed <> 1 Then
             orl.Inserisci(". Si applica ")
-            orl.Inserisci("x", RelStileTes.RelCarTipo.Simbolo)
+            orl.Inserisci("x", RelStileTes.RelCarTipo.Greco)
             If smin > smed Then
-              orl.Inserisci("min", RelStileTes.RelPosTesto.ApTesto)
+              orl.Inserisci("min", RelStileTes.RelPosTesto.Apice)
               orl.Inserisci(String.Format("={0:N2}", smin))
             Else
-              orl.Inserisci("med", RelStileTes.RelPosTesto.ApTesto)
+              orl.Inserisci("med", RelStileTes.RelPosTesto.Apice)
               orl.Inserisci(String.Format("={0:N2}", smed))
             End If
           End If
@@ -877,22 +877,22 @@ Public MustInherit Class GeoPaloMetQb
           orl.Inserisci("Le portate di base calcolate sono ")
           For i As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
             If i > 0 Then orl.Inserisci(", ")
-            orl.Inserisci(dp.Portate.QaacDati(iaac, ida).Qbc(i), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, ut.OpzioniNumero)
+            orl.Inserisci(dp.Portate.QaacDati(iaac, ida).Qbc(i), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, ut.OpzioniNumero)
           Next
           orl.Inserisci(". Si sceglie il valore minore tra la portata minima e la portata media, applicando ")
-          orl.Inserisci("x", RelStileTes.RelCarTipo.Simbolo)
-          orl.Inserisci("min", RelStileTes.RelPosTesto.ApTesto)
+          orl.Inserisci("x", RelStileTes.RelCarTipo.Greco)
+          orl.Inserisci("min", RelStileTes.RelPosTesto.Apice)
           orl.Inserisci(String.Format("={0:N2}", smin))
           orl.Inserisci(" e ")
-          orl.Inserisci("x", RelStileTes.RelCarTipo.Simbolo)
-          orl.Inserisci("med", RelStileTes.RelPosTesto.ApTesto)
+          orl.Inserisci("x", RelStileTes.RelCarTipo.Greco)
+          orl.Inserisci("med", RelStileTes.RelPosTesto.Apice)
           orl.Inserisci(String.Format("={0:N2}", smed))
         End If
       End If
       If fsic.UsaFsPalo Then
         orl.Inserisci(". Si applica ")
-        orl.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
-        orl.Inserisci("b", RelStileTes.RelPosTesto.ApTesto)
+        orl.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+        orl.Inserisci("b", RelStileTes.RelPosTesto.Apice)
         orl.Inserisci(String.Format("={0:N2}", fsic.FsPalo(dp.Palo.Tipo)))
         orl.Inserisci(". ")
       End If

@@ -438,14 +438,14 @@ Public NotInheritable Class GeoPaloMetQbAgi
             eps.Inserisci("La base del palo si trova alla quota z")
             eps.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             eps.Inserisci(" = ")
-            eps.Inserisci(zb, UMisConvenzioni.Tipologia.UGeoLung, orel.UMConvenzioni, oTes)
+            eps.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oTes)
             ' The wording follows m_mzc. With Nessuno, zc equals zb and the stress is always taken
             ' at the base.
             If m_mzc <> MetodoZcSuD.Nessuno Then
                 eps.Inserisci(", e la profondità critica è z")
                 eps.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(" = ")
-                eps.Inserisci(zc, UMisConvenzioni.Tipologia.UGeoLung, orel.UMConvenzioni, oTes)
+                eps.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". In questo caso la tensione verticale efficace ")
                 If zb < zc Then
                     eps.Inserisci(" viene calcolata alla quota critica")
@@ -525,7 +525,7 @@ Public NotInheritable Class GeoPaloMetQbAgi
                     eps.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 eps.Inserisci(" = ")
-                eps.Inserisci(coemed(0), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(coemed(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". N")
                 eps.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(String.Format(" = {0:N3}. ", nc(0)))
@@ -536,10 +536,10 @@ Public NotInheritable Class GeoPaloMetQbAgi
                 eps.Inserisci("'")
                 eps.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(" = ")
-                eps.Inserisci(s1v, UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(s1v, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". ")
                 eps.Inserisci("Il valore della capacità portante calcolato è pari a ")
-                eps.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(".")
             Else
                 Dim ets As RelETabella
@@ -569,7 +569,7 @@ Public NotInheritable Class GeoPaloMetQbAgi
                 Else
                     ctb.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
-                ctb.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                ctb.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
                 ctb = New RelTabCella(rtb)
                 ctb.StileCrea()
                 ctb.Stile.SfoColore = System.Drawing.Color.LightGray
@@ -586,7 +586,7 @@ Public NotInheritable Class GeoPaloMetQbAgi
                 ctb.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 ctb.Inserisci("'")
                 ctb.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
-                ctb.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                ctb.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
 
                 ' Rows follow the order of the value sets, so row ics matches capacity ics listed
                 ' below.
@@ -595,23 +595,23 @@ Public NotInheritable Class GeoPaloMetQbAgi
                     ctb = New RelTabCella(rtb)
                     ctb.Inserisci(fimed(ics), UMisGrandezza.AngoloPiano, orel.UMSistema, oTes.OpzioniNumero)
                     ctb = New RelTabCella(rtb)
-                    ctb.Inserisci(coemed(ics), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    ctb.Inserisci(coemed(ics), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                     ctb = New RelTabCella(rtb)
                     ctb.Inserisci(String.Format("{0:N3}", nc(ics)))
                     ctb = New RelTabCella(rtb)
                     ctb.Inserisci(String.Format("{0:N3}", nq(ics)))
                     ctb = New RelTabCella(rtb)
-                    ctb.Inserisci(s1v, UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    ctb.Inserisci(s1v, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                 Next
 
                 eps = New RelEParagrafo(orel.Relazione)
                 eps.Inserisci("I valori di capacità portante calcolati sono: ")
                 For ics As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                     If ics > 0 Then eps.Inserisci(", ")
-                    eps.Inserisci(dp.Portate.QbDati(ida)(ics), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    eps.Inserisci(dp.Portate.QbDati(ida)(ics), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                 Next
                 eps.Inserisci(" ")
-                eps.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                eps.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
                 eps.Inserisci(".")
             End If
         End If
@@ -663,12 +663,12 @@ Public NotInheritable Class GeoPaloMetQbAgi
             eps.Inserisci("La base del palo si trova alla quota z")
             eps.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             eps.Inserisci(" = ")
-            eps.Inserisci(zb, UMisConvenzioni.Tipologia.UGeoLung, orel.UMConvenzioni, oTes)
+            eps.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oTes)
             If m_mzc <> MetodoZcSuD.Nessuno Then
                 eps.Inserisci(", e la profondità critica è z")
                 eps.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(" = ")
-                eps.Inserisci(zc, UMisConvenzioni.Tipologia.UGeoLung, orel.UMConvenzioni, oTes)
+                eps.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". In questo caso la tensione verticale totale ")
                 If zb < zc Then
                     eps.Inserisci(" viene calcolata alla quota critica")
@@ -697,17 +697,17 @@ Public NotInheritable Class GeoPaloMetQbAgi
                     eps.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 eps.Inserisci(" = ")
-                eps.Inserisci(sumed(0), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(sumed(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". N")
                 eps.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(String.Format(" = {0:N3}. ", nc))
                 eps.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 eps.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(" = ")
-                eps.Inserisci(s1v, UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(s1v, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". ")
                 eps.Inserisci("Il valore della capacità portante calcolato è pari a ")
-                eps.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(".")
             Else
                 Dim ets As RelETabella
@@ -726,7 +726,7 @@ Public NotInheritable Class GeoPaloMetQbAgi
                 Else
                     ctb.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
-                ctb.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                ctb.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
                 ctb = New RelTabCella(rtb)
                 ctb.StileCrea()
                 ctb.Stile.SfoColore = System.Drawing.Color.LightGray
@@ -737,26 +737,26 @@ Public NotInheritable Class GeoPaloMetQbAgi
                 ctb.Stile.SfoColore = System.Drawing.Color.LightGray
                 ctb.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 ctb.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
-                ctb.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                ctb.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
 
                 For ics As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                     rtb = New RelTabRiga(ets)
                     ctb = New RelTabCella(rtb)
-                    ctb.Inserisci(sumed(ics), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    ctb.Inserisci(sumed(ics), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                     ctb = New RelTabCella(rtb)
                     ctb.Inserisci(String.Format("{0:N3}", nc))
                     ctb = New RelTabCella(rtb)
-                    ctb.Inserisci(s1v, UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    ctb.Inserisci(s1v, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                 Next
 
                 eps = New RelEParagrafo(orel.Relazione)
                 eps.Inserisci("I valori di capacità portante calcolati sono: ")
                 For ics As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                     If ics > 0 Then eps.Inserisci(", ")
-                    eps.Inserisci(dp.Portate.QbDati(ida)(ics), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    eps.Inserisci(dp.Portate.QbDati(ida)(ics), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                 Next
                 eps.Inserisci(" ")
-                eps.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                eps.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
                 eps.Inserisci(".")
             End If
         End If
@@ -814,12 +814,12 @@ Public NotInheritable Class GeoPaloMetQbAgi
             eps.Inserisci("L'allargamento anulare si trova alla quota z")
             eps.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             eps.Inserisci(" = ")
-            eps.Inserisci(za, UMisConvenzioni.Tipologia.UGeoLung, orel.UMConvenzioni, oTes)
+            eps.Inserisci(za, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oTes)
             If m_mzc <> MetodoZcSuD.Nessuno Then
                 eps.Inserisci(", e la profondità critica è z")
                 eps.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(" = ")
-                eps.Inserisci(zc, UMisConvenzioni.Tipologia.UGeoLung, orel.UMConvenzioni, oTes)
+                eps.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". In questo caso la tensione verticale efficace ")
                 If za < zc Then
                     eps.Inserisci(" viene calcolata alla quota critica")
@@ -895,7 +895,7 @@ Public NotInheritable Class GeoPaloMetQbAgi
                     eps.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 eps.Inserisci(" = ")
-                eps.Inserisci(coemed(0), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(coemed(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". N")
                 eps.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(String.Format(" = {0:N3}. ", nc(0)))
@@ -906,10 +906,10 @@ Public NotInheritable Class GeoPaloMetQbAgi
                 eps.Inserisci("'")
                 eps.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(" = ")
-                eps.Inserisci(s1v, UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(s1v, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". ")
                 eps.Inserisci("Il valore della capacità portante calcolato è pari a ")
-                eps.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(".")
             Else
                 Dim ets As RelETabella
@@ -938,7 +938,7 @@ Public NotInheritable Class GeoPaloMetQbAgi
                 Else
                     ctb.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
-                ctb.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                ctb.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
                 ctb = New RelTabCella(rtb)
                 ctb.StileCrea()
                 ctb.Stile.SfoColore = System.Drawing.Color.LightGray
@@ -955,30 +955,30 @@ Public NotInheritable Class GeoPaloMetQbAgi
                 ctb.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 ctb.Inserisci("'")
                 ctb.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
-                ctb.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                ctb.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
 
                 For ics As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     rtb = New RelTabRiga(ets)
                     ctb = New RelTabCella(rtb)
                     ctb.Inserisci(fimed(ics), UMisGrandezza.AngoloPiano, orel.UMSistema, oTes.OpzioniNumero)
                     ctb = New RelTabCella(rtb)
-                    ctb.Inserisci(coemed(ics), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    ctb.Inserisci(coemed(ics), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                     ctb = New RelTabCella(rtb)
                     ctb.Inserisci(String.Format("{0:N3}", nc(ics)))
                     ctb = New RelTabCella(rtb)
                     ctb.Inserisci(String.Format("{0:N3}", nq(ics)))
                     ctb = New RelTabCella(rtb)
-                    ctb.Inserisci(s1v, UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    ctb.Inserisci(s1v, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                 Next
 
                 eps = New RelEParagrafo(orel.Relazione)
                 eps.Inserisci("I valori di capacità portante calcolati sono: ")
                 For ics As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     If ics > 0 Then eps.Inserisci(", ")
-                    eps.Inserisci(dp.Portate.QaacDati(iaac, ida)(ics), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    eps.Inserisci(dp.Portate.QaacDati(iaac, ida)(ics), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                 Next
                 eps.Inserisci(" ")
-                eps.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                eps.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
                 eps.Inserisci(".")
             End If
         End If
@@ -1028,12 +1028,12 @@ Public NotInheritable Class GeoPaloMetQbAgi
             eps.Inserisci("L'allargamento anulare si trova alla quota z")
             eps.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             eps.Inserisci(" = ")
-            eps.Inserisci(za, UMisConvenzioni.Tipologia.UGeoLung, orel.UMConvenzioni, oTes)
+            eps.Inserisci(za, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oTes)
             If m_mzc <> MetodoZcSuD.Nessuno Then
                 eps.Inserisci(", e la profondità critica è z")
                 eps.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(" = ")
-                eps.Inserisci(zc, UMisConvenzioni.Tipologia.UGeoLung, orel.UMConvenzioni, oTes)
+                eps.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". In questo caso la tensione verticale totale ")
                 If za < zc Then
                     eps.Inserisci(" viene calcolata alla quota critica")
@@ -1062,17 +1062,17 @@ Public NotInheritable Class GeoPaloMetQbAgi
                     eps.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 eps.Inserisci(" = ")
-                eps.Inserisci(sumed(0), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(sumed(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". N")
                 eps.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(String.Format(" = {0:N3}. ", nc))
                 eps.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 eps.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 eps.Inserisci(" = ")
-                eps.Inserisci(s1v, UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(s1v, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(". ")
                 eps.Inserisci("Il valore della capacità portante calcolato è pari a ")
-                eps.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes)
+                eps.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes)
                 eps.Inserisci(".")
             Else
                 Dim ets As RelETabella
@@ -1091,7 +1091,7 @@ Public NotInheritable Class GeoPaloMetQbAgi
                 Else
                     ctb.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
-                ctb.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                ctb.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
                 ctb = New RelTabCella(rtb)
                 ctb.StileCrea()
                 ctb.Stile.SfoColore = System.Drawing.Color.LightGray
@@ -1102,26 +1102,26 @@ Public NotInheritable Class GeoPaloMetQbAgi
                 ctb.Stile.SfoColore = System.Drawing.Color.LightGray
                 ctb.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 ctb.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
-                ctb.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                ctb.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
 
                 For ics As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     rtb = New RelTabRiga(ets)
                     ctb = New RelTabCella(rtb)
-                    ctb.Inserisci(sumed(ics), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    ctb.Inserisci(sumed(ics), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                     ctb = New RelTabCella(rtb)
                     ctb.Inserisci(String.Format("{0:N3}", nc))
                     ctb = New RelTabCella(rtb)
-                    ctb.Inserisci(s1v, UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    ctb.Inserisci(s1v, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                 Next
 
                 eps = New RelEParagrafo(orel.Relazione)
                 eps.Inserisci("I valori di capacità portante calcolati sono: ")
                 For ics As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     If ics > 0 Then eps.Inserisci(", ")
-                    eps.Inserisci(dp.Portate.QaacDati(iaac, ida)(ics), UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniNumero)
+                    eps.Inserisci(dp.Portate.QaacDati(iaac, ida)(ics), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniNumero)
                 Next
                 eps.Inserisci(" ")
-                eps.Inserisci(UMisConvenzioni.Tipologia.UGeoPrCap, orel.UMConvenzioni, oTes.OpzioniSimbolo)
+                eps.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oTes.OpzioniSimbolo)
                 eps.Inserisci(".")
             End If
         End If
@@ -1541,13 +1541,13 @@ Public NotInheritable Class GeoPaloMetQbAgi
     Public Overrides Sub Imposta(ByVal dp As GeoDatiPalo, ByVal ist As Integer, ByVal liv As Util.Scala5Valori)
         m_mqb = MetodoQb.DaClassificazione
         Select Case liv
-            Case Util.Scala5Valori.Molto_basso
+            Case Util.Scala5Valori.LivelloMinimo
                 m_nqn = MetodoNqNon.Meyerhof
-            Case Util.Scala5Valori.Basso
+            Case Util.Scala5Valori.LivelloBasso
                 m_nqn = MetodoNqNon.Terzaghi
-            Case Util.Scala5Valori.Medio
+            Case Util.Scala5Valori.LivelloMedio
                 m_nqn = MetodoNqNon.Vesic
-            Case Util.Scala5Valori.Alto, Util.Scala5Valori.Molto_alto
+            Case Util.Scala5Valori.LivelloAlto, Util.Scala5Valori.LivelloMassimo
                 m_nqn = MetodoNqNon.Berezantzev
             Case Else
                 m_nqn = MetodoNqNon.Utente

@@ -140,7 +140,7 @@ Public NotInheritable Class GeoPaloMetQbAssegnato
       Dim re As New RelEParagrafo(rel.Relazione)
       re.Inserisci("Il valore della capacità portante assegnato è pari a ")
       ' The value is formatted as type ForzaNormLinea using the report's unit conventions.
-      re.Inserisci(m_pll, UMisConvenzioni.Tipologia.ForzaNormLinea, rel.UMConvenzioni, ot)
+      re.Inserisci(m_pll, UMisConvenzioni.Tipologia.CarichiLineari, rel.UMConvenzioni, ot)
       re.Inserisci(".")
     End If
 
@@ -240,7 +240,7 @@ Public NotInheritable Class GeoPaloMetQbAssegnato
       Dim ot As UMis.OpzTesto = UMis.OpzTesto.Predefinito
       Dim re As New RelEParagrafo(rel.Relazione)
       re.Inserisci("Il valore della capacità portante assegnato è pari a ")
-      re.Inserisci(m_pll, UMisConvenzioni.Tipologia.ForzaNormLinea, rel.UMConvenzioni, ot)
+      re.Inserisci(m_pll, UMisConvenzioni.Tipologia.CarichiLineari, rel.UMConvenzioni, ot)
       re.Inserisci(".")
     End If
 

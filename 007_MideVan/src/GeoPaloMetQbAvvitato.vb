@@ -40,7 +40,7 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
         prg.Inserisci(", ad un coefficiente di capacità portante N")
         prg.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         prg.Inserisci(" (normalmente assunto pari a 9) ed alla tensione verticale totale ")
-        prg.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+        prg.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         prg.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
         prg.Inserisci(". Questo metodo e' applicabile a terreni non coesivi e coesivi, solo per pali infissi per avvitamento (s/D~8÷10%).")
         RelFormula(rl)
@@ -108,7 +108,7 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
         tes.StileCrea()
         ' The symbol character style is what makes this letter appear as the stress symbol rather
         ' than a plain s.
-        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         prg.Inserisci(tes)
         tes = New RelTesto
         tes.Stringa = "v0"
@@ -208,19 +208,19 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
         If Not orel Is Nothing Then
             Dim oton As UMis.OpzTesto = UMis.OpzTesto.Predefinito
             ' All numbers in this paragraph use one decimal with scientific notation.
-            oton.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnaDecimaleNotazioneScientifica
+            oton.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
             Dim prel As New RelEParagrafo(orel.Relazione)
             prel.Inserisci("La base del palo si trova alla quota z")
             prel.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             prel.Inserisci(" = ")
-            prel.Inserisci(qc0, UMisConvenzioni.Tipologia.Quote, orel.UMConvenzioni, oton)
+            prel.Inserisci(qc0, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oton)
             ' A single test is shown with its unit inline. Several tests are listed with a count
             ' and a shared unit.
             If dp.Portate.QbDati(ida).CuNumero = 1 Then
                 prel.Inserisci(", dove si riscontra una resistenza alla punta q")
                 prel.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 prel.Inserisci(" = ")
-                prel.Inserisci(qcmp(0), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+                prel.Inserisci(qcmp(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
             Else
                 prel.Inserisci(", dove si riscontrano i seguenti valori di resistenza alla punta q")
                 prel.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
@@ -228,27 +228,27 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
                 For i As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                     If i > 0 Then prel.Inserisci(", ")
                     ' List items carry numbers only, and the unit is written once after the list.
-                    prel.Inserisci(qcmp(i), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniNumero)
+                    prel.Inserisci(qcmp(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniNumero)
                 Next
                 prel.Inserisci(" ")
-                prel.Inserisci(UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniSimbolo)
+                prel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniSimbolo)
             End If
             prel.Inserisci(", ed ha un diametro D = ")
-            prel.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Quote, orel.UMConvenzioni, oton)
+            prel.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oton)
             prel.Inserisci(". Si considera comunque che la capacità portante non possa essere maggiore di ")
-            prel.Inserisci(m_ncqcm, UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+            prel.Inserisci(m_ncqcm, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
             prel.Inserisci(". ")
             If dp.Portate.QbDati(ida).CuNumero = 1 Then
                 prel.Inserisci("Il valore della capacità portante calcolato è pari a ")
-                prel.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+                prel.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
             Else
                 prel.Inserisci("I valori di capacità portante calcolati sono: ")
                 For i As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                     If i > 0 Then prel.Inserisci(", ")
-                    prel.Inserisci(dp.Portate.QbDati(ida)(i), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniNumero)
+                    prel.Inserisci(dp.Portate.QbDati(ida)(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniNumero)
                 Next
                 prel.Inserisci(" ")
-                prel.Inserisci(UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniSimbolo)
+                prel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniSimbolo)
             End If
             prel.Inserisci(".")
         End If
@@ -279,23 +279,23 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
         Next
         If Not orel Is Nothing Then
             Dim oton As UMis.OpzTesto = UMis.OpzTesto.Predefinito
-            oton.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnaDecimaleNotazioneScientifica
+            oton.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
             Dim prel As New RelEParagrafo(orel.Relazione)
             prel.Inserisci("La base del palo si trova alla quota z")
             prel.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             prel.Inserisci(" = ")
-            prel.Inserisci(qc0, UMisConvenzioni.Tipologia.Quote, orel.UMConvenzioni, oton)
+            prel.Inserisci(qc0, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oton)
             prel.Inserisci(", ed ha un diametro D = ")
-            prel.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Quote, orel.UMConvenzioni, oton)
+            prel.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oton)
             prel.Inserisci(". ")
             prel.Inserisci("Il coefficiente di capacità portante N")
             prel.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             ' Nc is shown with three decimals in the current culture.
             prel.Inserisci(String.Format(" è {0:N3}. ", m_conc0))
-            prel.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+            prel.Inserisci("s", RelStileTes.RelCarTipo.Greco)
             prel.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
             prel.Inserisci(" alla base vale ")
-            prel.Inserisci(sig0, UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+            prel.Inserisci(sig0, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
             prel.Inserisci(", ")
             If dp.Portate.QbDati(ida).CuNumero = 1 Then
                 prel.Inserisci("la resistenza al taglio non drenata s")
@@ -306,9 +306,9 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
                     prel.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 prel.Inserisci(" è ")
-                prel.Inserisci(qcms(0), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+                prel.Inserisci(qcms(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
                 prel.Inserisci(". Il valore della capacità portante calcolato è pari a ")
-                prel.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+                prel.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
                 prel.Inserisci(".")
             Else
                 prel.Inserisci(String.Format("I {0} valori di s", dp.Portate.QbDati(ida).CuNumero))
@@ -321,7 +321,7 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
                 prel.Inserisci(" sono ")
                 For i As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                     If i > 0 Then prel.Inserisci(", ")
-                    prel.Inserisci(qcms(i), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniNumero)
+                    prel.Inserisci(qcms(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniNumero)
                 Next
                 prel.Inserisci(". ")
                 ' With several values, the results start a new paragraph after the su list.
@@ -329,10 +329,10 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
                 prel.Inserisci("I valori di capacità portante calcolati sono: ")
                 For i As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                     If i > 0 Then prel.Inserisci(", ")
-                    prel.Inserisci(dp.Portate.QbDati(ida)(i), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniNumero)
+                    prel.Inserisci(dp.Portate.QbDati(ida)(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniNumero)
                 Next
                 prel.Inserisci(" ")
-                prel.Inserisci(UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniSimbolo)
+                prel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniSimbolo)
                 prel.Inserisci(".")
             End If
         End If
@@ -359,44 +359,44 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
         Next
         If Not orel Is Nothing Then
             Dim oton As UMis.OpzTesto = UMis.OpzTesto.Predefinito
-            oton.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnaDecimaleNotazioneScientifica
+            oton.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
             Dim prel As New RelEParagrafo(orel.Relazione)
             prel.Inserisci("L'allargamento anulare si trova alla quota z")
             prel.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             prel.Inserisci(" = ")
-            prel.Inserisci(qc0, UMisConvenzioni.Tipologia.Quote, orel.UMConvenzioni, oton)
+            prel.Inserisci(qc0, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oton)
             If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                 prel.Inserisci(", dove si riscontra una resistenza alla punta q")
                 prel.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 prel.Inserisci(" = ")
-                prel.Inserisci(qcmp(0), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+                prel.Inserisci(qcmp(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
             Else
                 prel.Inserisci(", dove si riscontrano i seguenti valori di resistenza alla punta q")
                 prel.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 prel.Inserisci(String.Format(" ({0} prove): ", dp.Portate.QaacDati(iaac, ida).CuNumero))
                 For i As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     If i > 0 Then prel.Inserisci(", ")
-                    prel.Inserisci(qcmp(i), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniNumero)
+                    prel.Inserisci(qcmp(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniNumero)
                 Next
                 prel.Inserisci(" ")
-                prel.Inserisci(UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniSimbolo)
+                prel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniSimbolo)
             End If
             prel.Inserisci(", ed ha un diametro D = ")
-            prel.Inserisci(dp.QaacDe(iaac), UMisConvenzioni.Tipologia.Quote, orel.UMConvenzioni, oton)
+            prel.Inserisci(dp.QaacDe(iaac), UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oton)
             prel.Inserisci(". Si considera comunque che la capacità portante non possa essere maggiore di ")
-            prel.Inserisci(m_ncqcm, UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+            prel.Inserisci(m_ncqcm, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
             prel.Inserisci(". ")
             If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                 prel.Inserisci("Il valore della capacità portante calcolato è pari a ")
-                prel.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+                prel.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
             Else
                 prel.Inserisci("I valori di capacità portante calcolati sono: ")
                 For i As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     If i > 0 Then prel.Inserisci(", ")
-                    prel.Inserisci(dp.Portate.QaacDati(iaac, ida)(i), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniNumero)
+                    prel.Inserisci(dp.Portate.QaacDati(iaac, ida)(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniNumero)
                 Next
                 prel.Inserisci(" ")
-                prel.Inserisci(UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniSimbolo)
+                prel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniSimbolo)
             End If
             prel.Inserisci(".")
         End If
@@ -425,22 +425,22 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
         Next
         If Not orel Is Nothing Then
             Dim oton As UMis.OpzTesto = UMis.OpzTesto.Predefinito
-            oton.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnaDecimaleNotazioneScientifica
+            oton.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
             Dim prel As New RelEParagrafo(orel.Relazione)
             prel.Inserisci("L'allargamento anulare si trova alla quota z")
             prel.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             prel.Inserisci(" = ")
-            prel.Inserisci(qc0, UMisConvenzioni.Tipologia.Quote, orel.UMConvenzioni, oton)
+            prel.Inserisci(qc0, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oton)
             prel.Inserisci(", ed ha un diametro D = ")
-            prel.Inserisci(dp.QaacDe(iaac), UMisConvenzioni.Tipologia.Quote, orel.UMConvenzioni, oton)
+            prel.Inserisci(dp.QaacDe(iaac), UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, oton)
             prel.Inserisci(". ")
             prel.Inserisci("Il coefficiente di capacità portante N")
             prel.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             prel.Inserisci(String.Format(" è {0:N3}. ", m_conc0))
-            prel.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+            prel.Inserisci("s", RelStileTes.RelCarTipo.Greco)
             prel.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
             prel.Inserisci(" vale ")
-            prel.Inserisci(sig0, UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+            prel.Inserisci(sig0, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
             prel.Inserisci(", ")
             If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                 prel.Inserisci("la resistenza al taglio non drenata s")
@@ -451,9 +451,9 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
                     prel.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 prel.Inserisci(" è ")
-                prel.Inserisci(qcms(0), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+                prel.Inserisci(qcms(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
                 prel.Inserisci(". Il valore della capacità portante calcolato è pari a ")
-                prel.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton)
+                prel.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton)
                 prel.Inserisci(".")
             Else
                 prel.Inserisci(String.Format("I {0} valori di s", dp.Portate.QaacDati(iaac, ida).CuNumero))
@@ -466,17 +466,17 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
                 prel.Inserisci(" sono ")
                 For i As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     If i > 0 Then prel.Inserisci(", ")
-                    prel.Inserisci(qcms(i), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniNumero)
+                    prel.Inserisci(qcms(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniNumero)
                 Next
                 prel.Inserisci(". ")
                 prel = New RelEParagrafo(orel.Relazione)
                 prel.Inserisci("I valori di capacità portante calcolati sono: ")
                 For i As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     If i > 0 Then prel.Inserisci(", ")
-                    prel.Inserisci(dp.Portate.QaacDati(iaac, ida)(i), UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniNumero)
+                    prel.Inserisci(dp.Portate.QaacDati(iaac, ida)(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniNumero)
                 Next
                 prel.Inserisci(" ")
-                prel.Inserisci(UMisConvenzioni.Tipologia.PressioneTensioneSforzo, orel.UMConvenzioni, oton.OpzioniSimbolo)
+                prel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, oton.OpzioniSimbolo)
                 prel.Inserisci(".")
             End If
         End If

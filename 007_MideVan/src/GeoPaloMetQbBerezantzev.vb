@@ -42,13 +42,13 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
         par.Inserisci("Berezantzev (1965,1970) propone un metodo di calcolo semiempirico per pali trivellati, " & _
                       "basato su un fattore adimensionale di capacità portante M, funzione " & _
                       "dell'angolo di resistenza al taglio ")
-        par.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
+        par.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
         par.Inserisci("', e sulla tensione verticale efficace ")
-        par.Inserisci("s", RelStileTes.RelCarTipo.Corsivo)
+        par.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
         par.Inserisci("'")
-        par.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
+        par.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
         par.Inserisci(" agente alla profondità critica z")
-        par.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
+        par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         par.Inserisci(". Questo metodo e' applicabile a terreni non coesivi, solo nel caso di pali trivellati, " & _
                       "e fornisce la portata di base corrispondente ad un s/D " & _
                       "pari a 0.05 (5%).")
@@ -57,7 +57,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
 
         par.Inserisci("Il valore di M e della profondità critica viene ricavato dalla " & _
                       "seguente tabella, con interpolazione lineare, utilizzando il valore di ")
-        par.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
+        par.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
         par.Inserisci("' del terreno.")
 
         Dim tab As RelETabella = RelTabella()
@@ -83,7 +83,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
         tes = New RelTesto
         tes.Stringa = "lim"
         tes.StileCrea()
-        tes.Stile.Posizione = RelStileTes.RelPosTesto.ApicePedice
+        tes.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         par.Inserisci(tes)
 
         tes = New RelTesto
@@ -94,7 +94,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
         tes = New RelTesto
         tes.Stringa = "s"
         tes.StileCrea()
-        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Corsivo
+        tes.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
         par.Inserisci(tes)
 
         tes = New RelTesto
@@ -104,7 +104,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
         tes = New RelTesto
         tes.Stringa = "c"
         tes.StileCrea()
-        tes.Stile.Posizione = RelStileTes.RelPosTesto.ApicePedice
+        tes.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         par.Inserisci(tes)
 
 
@@ -135,7 +135,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
         tes = New RelTesto
         tes.Stringa = "j"
         tes.StileCrea()
-        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Corsivo
+        tes.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
         tce.Inserisci(tes)
         tes = New RelTesto
         tes.Stringa = "' [°]"
@@ -287,7 +287,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
         tes = New RelTesto
         tes.Stringa = "c"
         tes.StileCrea()
-        tes.Stile.Posizione = RelStileTes.RelPosTesto.ApicePedice
+        tes.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         tce.Inserisci(tes)
         tes = New RelTesto
         tes.Stringa = "/D"
@@ -624,24 +624,24 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
             par = New RelEParagrafo(orel.Relazione)
 
             par.Inserisci("La base del palo si trova alla quota z")
-            par.Inserisci("b", RelStileTes.RelPosTesto.ApicePedice)
+            par.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             par.Inserisci(" = ")
-            par.Inserisci(zb, UMisConvenzioni.Tipologia.Quota, orel.UMConvenzioni, tau)
+            par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, tau)
             par.Inserisci(", ed ha un diametro D = ")
-            par.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Quota, _
+            par.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Lunghezze, _
                                      orel.UMConvenzioni, tau)
             par.Inserisci(". Il coefficiente adimensionale M e la profondità critica z")
-            par.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
+            par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             par.Inserisci(", vengono ricavati dalla tabella di " & _
                     "Berezantzev, con interpolazione lineare, utilizzando il valore di ")
-            par.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
+            par.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
             par.Inserisci("'")
             ' d when the corrected angle was used, k otherwise. This must match the choice
             ' made in the calculation loop.
             If fsic.UsaFsTerreno Then
-                par.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
             Else
-                par.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
             End If
 
             ' A single case is described inline in the paragraph. Several cases go into a
@@ -653,26 +653,26 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 par.Inserisci(fi(0), UMisGrandezza.AngoloPiano, orel.UMSistema, tau)
                 par.Inserisci(String.Format("). M vale {0:N2}, ", m(0)))
                 par.Inserisci("z")
-                par.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(" vale ")
-                par.Inserisci(z1(0), UMisConvenzioni.Tipologia.Quota, orel.UMConvenzioni, tau)
+                par.Inserisci(z1(0), UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, tau)
                 par.Inserisci(". z")
-                par.Inserisci("b", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
                 If zb < z1(0) Then
                     par.Inserisci(" < ")
                 Else
                     par.Inserisci(" >= ")
                 End If
                 par.Inserisci("z")
-                par.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(", quindi ")
-                par.Inserisci("s", RelStileTes.RelCarTipo.Corsivo)
+                par.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 par.Inserisci("'")
-                par.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(" = ")
-                par.Inserisci(sigv(0), UMisConvenzioni.Tipologia.Carico, orel.UMConvenzioni, tau)
+                par.Inserisci(sigv(0), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, tau)
                 par.Inserisci(". Il valore della capacità portante calcolato è pari a ")
-                par.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Carico, _
+                par.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Forze, _
                                   orel.UMConvenzioni, tau)
                 par.Inserisci(".")
 
@@ -692,12 +692,12 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
+                cel.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
                 cel.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
-                    cel.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+                    cel.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    cel.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+                    cel.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 cel.Inserisci(UMisGrandezza.AngoloPiano, orel.UMSistema, tau.OpzioniSimbolo)
 
@@ -710,16 +710,16 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
                 cel.Inserisci("z")
-                cel.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
-                cel.Inserisci(UMisConvenzioni.Tipologia.Quota, orel.UMConvenzioni, tau.OpzioniSimbolo)
+                cel.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
+                cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, tau.OpzioniSimbolo)
 
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("s", RelStileTes.RelCarTipo.Corsivo)
+                cel.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 cel.Inserisci("'")
-                cel.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
-                cel.Inserisci(UMisConvenzioni.Tipologia.Carico, orel.UMConvenzioni, tau.OpzioniSimbolo)
+                cel.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
+                cel.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, tau.OpzioniSimbolo)
 
                 ' Colonne con i dati del problema
                 For k = 0 To dp.Portate.QbDati(ida).CuNumero - 1
@@ -735,10 +735,10 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                     cel.Inserisci(String.Format("{0:N2}", m(k)))
 
                     cel = New RelTabCella(riga)
-                    cel.Inserisci(z1(k), UMisConvenzioni.Tipologia.Quota, _
+                    cel.Inserisci(z1(k), UMisConvenzioni.Tipologia.Lunghezze, _
                                                  orel.UMConvenzioni, tau.OpzioniNumero)
                     cel = New RelTabCella(riga)
-                    cel.Inserisci(sigv(k), UMisConvenzioni.Tipologia.Carico, _
+                    cel.Inserisci(sigv(k), UMisConvenzioni.Tipologia.Forze, _
                                                   orel.UMConvenzioni, tau.OpzioniNumero)
 
                 Next
@@ -752,11 +752,11 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                         par.Inserisci(", ")
                     End If
 
-                    par.Inserisci(dp.Portate.QbDati(ida)(n), UMisConvenzioni.Tipologia.Carico, _
+                    par.Inserisci(dp.Portate.QbDati(ida)(n), UMisConvenzioni.Tipologia.Forze, _
                                       orel.UMConvenzioni, tau.OpzioniNumero)
                 Next
                 par.Inserisci(" ")
-                par.Inserisci(UMisConvenzioni.Tipologia.Carico, _
+                par.Inserisci(UMisConvenzioni.Tipologia.Forze, _
                                   orel.UMConvenzioni, tau.OpzioniSimbolo)
                 par.Inserisci(".")
 
@@ -944,24 +944,24 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
             par = New RelEParagrafo(orel.Relazione)
 
             par.Inserisci("L'allargamento anulare si trova alla quota z")
-            par.Inserisci("b", RelStileTes.RelPosTesto.ApicePedice)
+            par.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             par.Inserisci(" = ")
-            par.Inserisci(zb, UMisConvenzioni.Tipologia.Quota, orel.UMConvenzioni, tau)
+            par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, tau)
             par.Inserisci(", ed ha un diametro D = ")
-            par.Inserisci(dp.QaacDe(iaac), UMisConvenzioni.Tipologia.Quota, _
+            par.Inserisci(dp.QaacDe(iaac), UMisConvenzioni.Tipologia.Lunghezze, _
                                      orel.UMConvenzioni, tau)
             par.Inserisci(". Il coefficiente adimensionale M e la profondità critica z")
-            par.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
+            par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             par.Inserisci(", vengono ricavati dalla tabella di " & _
                     "Berezantzev, con interpolazione lineare, utilizzando il valore di ")
-            par.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
+            par.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
 
             par.Inserisci("'")
             ' d or k follows UsaFsTerreno, as in the calculation loop.
             If fsic.UsaFsTerreno Then
-                par.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
             Else
-                par.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
             End If
 
             ' A single case is written inline. Several cases produce a table and a list, as
@@ -973,26 +973,26 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 par.Inserisci(fi(0), UMisGrandezza.AngoloPiano, orel.UMSistema, tau)
                 par.Inserisci(String.Format("). M vale {0:N2}, ", m(0)))
                 par.Inserisci("z")
-                par.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(" vale ")
-                par.Inserisci(z1(0), UMisConvenzioni.Tipologia.Quota, orel.UMConvenzioni, tau)
+                par.Inserisci(z1(0), UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, tau)
                 par.Inserisci(". z")
-                par.Inserisci("b", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
                 If zb < z1(0) Then
                     par.Inserisci(" < ")
                 Else
                     par.Inserisci(" >= ")
                 End If
                 par.Inserisci("z")
-                par.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(", quindi ")
-                par.Inserisci("s", RelStileTes.RelCarTipo.Corsivo)
+                par.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 par.Inserisci("'")
-                par.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
+                par.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(" = ")
-                par.Inserisci(sigv(0), UMisConvenzioni.Tipologia.Carico, orel.UMConvenzioni, tau)
+                par.Inserisci(sigv(0), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, tau)
                 par.Inserisci(". Il valore della capacità portante calcolato è pari a ")
-                par.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Carico, _
+                par.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Forze, _
                                   orel.UMConvenzioni, tau)
                 par.Inserisci(".")
 
@@ -1010,12 +1010,12 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("j", RelStileTes.RelCarTipo.Corsivo)
+                cel.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
                 cel.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
-                    cel.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+                    cel.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    cel.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+                    cel.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 cel.Inserisci(UMisGrandezza.AngoloPiano, orel.UMSistema, tau.OpzioniSimbolo)
 
@@ -1028,16 +1028,16 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
                 cel.Inserisci("z")
-                cel.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
-                cel.Inserisci(UMisConvenzioni.Tipologia.Quota, orel.UMConvenzioni, tau.OpzioniSimbolo)
+                cel.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
+                cel.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, tau.OpzioniSimbolo)
 
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("s", RelStileTes.RelCarTipo.Corsivo)
+                cel.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 cel.Inserisci("'")
-                cel.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
-                cel.Inserisci(UMisConvenzioni.Tipologia.Carico, orel.UMConvenzioni, tau.OpzioniSimbolo)
+                cel.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
+                cel.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, tau.OpzioniSimbolo)
 
                 ' Colonne con i dati del problema
                 For k = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
@@ -1052,10 +1052,10 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                     cel.Inserisci(String.Format("{0:N2}", m(k)))
 
                     cel = New RelTabCella(riga)
-                    cel.Inserisci(z1(k), UMisConvenzioni.Tipologia.Quota, _
+                    cel.Inserisci(z1(k), UMisConvenzioni.Tipologia.Lunghezze, _
                                                  orel.UMConvenzioni, tau.OpzioniNumero)
                     cel = New RelTabCella(riga)
-                    cel.Inserisci(sigv(k), UMisConvenzioni.Tipologia.Carico, _
+                    cel.Inserisci(sigv(k), UMisConvenzioni.Tipologia.Forze, _
                                                   orel.UMConvenzioni, tau.OpzioniNumero)
 
                 Next
@@ -1067,11 +1067,11 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                         par.Inserisci(", ")
                     End If
 
-                    par.Inserisci(dp.Portate.QaacDati(iaac, ida)(n), UMisConvenzioni.Tipologia.Carico, _
+                    par.Inserisci(dp.Portate.QaacDati(iaac, ida)(n), UMisConvenzioni.Tipologia.Forze, _
                                       orel.UMConvenzioni, tau.OpzioniNumero)
                 Next
                 par.Inserisci(" ")
-                par.Inserisci(UMisConvenzioni.Tipologia.Carico, _
+                par.Inserisci(UMisConvenzioni.Tipologia.Forze, _
                                   orel.UMConvenzioni, tau.OpzioniSimbolo)
                 par.Inserisci(".")
 

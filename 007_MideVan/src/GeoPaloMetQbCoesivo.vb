@@ -36,7 +36,7 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
     par.Inserisci(", da un coefficiente di capacità portante N")
     par.Inserisci("c", RelStileTes.RelPosTesto.pedice)
     par.Inserisci("e dalla tensione verticale totale ")
-    par.Inserisci("s", RelStileTes.RelCarTipo.grecocor)
+    par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
     par.Inserisci("v", RelStileTes.RelPosTesto.pedice)
     par.Inserisci(". Questo metodo e' applicabile a terreni coesivi, sia per pali infissi " & _
       "(s/D~8÷10%) che per pali trivellati (s/D~25÷30%).")
@@ -75,7 +75,7 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
     tes = New RelTesto
     tes.Stringa = "s"
     tes.StileCrea()
-    tes.Stile.CarTipo = RelStileTes.RelCarTipo.grecocor
+    tes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
     par.Inserisci(tes)
     tes = New RelTesto
     tes.Stringa = "v0"
@@ -291,17 +291,17 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
       par.Inserisci("La base del palo si trova alla quota z")
       par.Inserisci("b", RelStileTes.RelPosTesto.pedice)
       par.Inserisci(" = ")
-      par.Inserisci(zb, UMisConvenzioni.Tipologia.Generica, orel.UMConvenzioni, opu)
+      par.Inserisci(zb, UMisConvenzioni.Tipologia.Nessuna, orel.UMConvenzioni, opu)
       par.Inserisci(", ed ha un diametro D = ")
-      par.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Generica, orel.UMConvenzioni, opu)
+      par.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Nessuna, orel.UMConvenzioni, opu)
       par.Inserisci(". ")
       par.Inserisci("Il coefficiente di capacità portante N")
       par.Inserisci("c", RelStileTes.RelPosTesto.pedice)
       par.Inserisci(String.Format(" è {0:N3}. ", nc0))
-      par.Inserisci("s", RelStileTes.RelCarTipo.grecocor)
+      par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
       par.Inserisci("v", RelStileTes.RelPosTesto.pedice)
       par.Inserisci(" alla base vale ")
-      par.Inserisci(sv, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu)
+      par.Inserisci(sv, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu)
       par.Inserisci(". ")
       ' A single value is printed with both number and unit. With several values, each number is
       ' printed bare and the unit symbol is appended once after the list.
@@ -314,7 +314,7 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
           par.Inserisci(",k", RelStileTes.RelPosTesto.pedice)
         End If
         par.Inserisci(" (")
-        par.Inserisci(su(0), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu)
+        par.Inserisci(su(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu)
         If m_urc Then
           par.Inserisci(") è corretto")
           par.Inserisci(String.Format(" col coefficiente {0:N3} ", rc))
@@ -328,7 +328,7 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
         End If
         par.Inserisci("Il valore della capacità " & _
           "portante calcolato è pari a ")
-        par.Inserisci(dp.Portate.QbDati(ida)(i0), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu)
+        par.Inserisci(dp.Portate.QbDati(ida)(i0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu)
         par.Inserisci(".")
       Else
         par.Inserisci(String.Format("I {0} valori di s", _
@@ -342,10 +342,10 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
         par.Inserisci(" sono ")
         For i = 0 To dp.Portate.QbDati(ida).CuNumero - 1
           If i > 0 Then par.Inserisci(", ")
-          par.Inserisci(su(i), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu.OpzioniNumero)
+          par.Inserisci(su(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu.OpzioniNumero)
         Next
         par.Inserisci(" ")
-        par.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu.OpzioniSimbolo)
+        par.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu.OpzioniSimbolo)
         If m_urc Then
           par.Inserisci(", corretti")
           par.Inserisci(String.Format(" col coefficiente {0:N3}", rc))
@@ -363,10 +363,10 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
           "calcolati sono: ")
         For i = 0 To dp.Portate.QbDati(ida).CuNumero - 1
           If i > 0 Then par.Inserisci(", ")
-          par.Inserisci(dp.Portate.QbDati(ida)(i), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu.OpzioniNumero)
+          par.Inserisci(dp.Portate.QbDati(ida)(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu.OpzioniNumero)
         Next
         par.Inserisci(" ")
-        par.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu.OpzioniSimbolo)
+        par.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu.OpzioniSimbolo)
         par.Inserisci(".")
       End If
     End If
@@ -459,17 +459,17 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
       par.Inserisci("L'allargamento anulare si trova alla quota z")
       par.Inserisci("b", RelStileTes.RelPosTesto.pedice)
       par.Inserisci(" = ")
-      par.Inserisci(zb, UMisConvenzioni.Tipologia.Generica, orel.UMConvenzioni, opu)
+      par.Inserisci(zb, UMisConvenzioni.Tipologia.Nessuna, orel.UMConvenzioni, opu)
       par.Inserisci(", ed ha un diametro D = ")
-      par.Inserisci(dp.QaacDe(iaac), UMisConvenzioni.Tipologia.Generica, orel.UMConvenzioni, opu)
+      par.Inserisci(dp.QaacDe(iaac), UMisConvenzioni.Tipologia.Nessuna, orel.UMConvenzioni, opu)
       par.Inserisci(". ")
       par.Inserisci("Il coefficiente di capacità portante N")
       par.Inserisci("c", RelStileTes.RelPosTesto.pedice)
       par.Inserisci(String.Format(" è {0:N3}. ", nc0))
-      par.Inserisci("s", RelStileTes.RelCarTipo.grecocor)
+      par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
       par.Inserisci("v", RelStileTes.RelPosTesto.pedice)
       par.Inserisci(" all'allargamento anulare vale ")
-      par.Inserisci(sv, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu)
+      par.Inserisci(sv, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu)
       par.Inserisci(". ")
       If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
         par.Inserisci("Il valore di s")
@@ -480,7 +480,7 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
           par.Inserisci(",k", RelStileTes.RelPosTesto.pedice)
         End If
         par.Inserisci(" (")
-        par.Inserisci(su(0), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu)
+        par.Inserisci(su(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu)
         If m_urc Then
           par.Inserisci(") è corretto")
           par.Inserisci(String.Format(" col coefficiente {0:N3} ", rc))
@@ -494,7 +494,7 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
         End If
         par.Inserisci("Il valore della capacità " & _
           "portante calcolato è pari a ")
-        par.Inserisci(dp.Portate.QaacDati(iaac, ida)(i0), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu)
+        par.Inserisci(dp.Portate.QaacDati(iaac, ida)(i0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu)
         par.Inserisci(".")
       Else
         par.Inserisci(String.Format("I {0} valori di s", _
@@ -508,10 +508,10 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
         par.Inserisci(" sono ")
         For i = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
           If i > 0 Then par.Inserisci(", ")
-          par.Inserisci(su(i), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu.OpzioniNumero)
+          par.Inserisci(su(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu.OpzioniNumero)
         Next
         par.Inserisci(" ")
-        par.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu.OpzioniSimbolo)
+        par.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu.OpzioniSimbolo)
         If m_urc Then
           par.Inserisci(", corretti")
           par.Inserisci(String.Format(" col coefficiente {0:N3}", rc))
@@ -528,10 +528,10 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
           "calcolati sono: ")
         For i = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
           If i > 0 Then par.Inserisci(", ")
-          par.Inserisci(dp.Portate.QaacDati(iaac, ida)(i), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu.OpzioniNumero)
+          par.Inserisci(dp.Portate.QaacDati(iaac, ida)(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu.OpzioniNumero)
         Next
         par.Inserisci(" ")
-        par.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opu.OpzioniSimbolo)
+        par.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opu.OpzioniSimbolo)
         par.Inserisci(".")
       End If
     End If
@@ -606,11 +606,11 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
     ' Every level resets nc0 to 9. Ottimo computes Nc and applies rc, Buono computes Nc without
     ' rc, and every other level uses the assigned Nc = 9 with rc.
     Select Case liv
-      Case Util.Scala5Valori.Ottimo
+      Case Util.Scala5Valori.LivelloMassimo
         m_tnc = MetodoNc.Calcolato
         m_nc0 = 9
         m_urc = True
-      Case Util.Scala5Valori.Buono
+      Case Util.Scala5Valori.LivelloAlto
         m_tnc = MetodoNc.Calcolato
         m_nc0 = 9
         m_urc = False

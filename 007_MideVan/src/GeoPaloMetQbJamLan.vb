@@ -133,41 +133,41 @@ Public NotInheritable Class GeoPaloMetQbJamLan
             Dim tesR As UMis.OpzTesto = UMis.OpzTesto.Predefinito
             Dim rp As New RelEParagrafo(orel.Relazione)
             rp.Inserisci("La base del palo si trova alla quota z")
-            rp.Inserisci("b", True)
+            rp.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             rp.Inserisci(" = ")
-            rp.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, tesR)
+            rp.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, tesR)
             ' A single test is written with its own unit. With several tests the values are listed
             ' and the unit symbol is written once after the list.
             If dp.Portate.QbDati(ida).CuNumero = 1 Then
                 rp.Inserisci(", dove si riscontra una resistenza alla punta q")
-                rp.Inserisci("c", True)
+                rp.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 rp.Inserisci(" = ")
-                rp.Inserisci(dp.QcQcCpt(0, dp.PaQc1), UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR)
+                rp.Inserisci(dp.QcQcCpt(0, dp.PaQc1), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR)
             Else
                 rp.Inserisci(", dove si riscontrano i seguenti valori di resistenza alla punta q")
-                rp.Inserisci("c", True)
+                rp.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 rp.Inserisci(String.Format(" ({0} prove): ", dp.Portate.QbDati(ida).CuNumero))
                 For i = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                     If i > 0 Then rp.Inserisci(", ")
-                    rp.Inserisci(dp.QcQcCpt(i, dp.PaQc1), UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR.OpzioniNumero)
+                    rp.Inserisci(dp.QcQcCpt(i, dp.PaQc1), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR.OpzioniNumero)
                 Next
                 rp.Inserisci(" ")
-                rp.Inserisci(UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR.OpzioniSimbolo)
+                rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR.OpzioniSimbolo)
             End If
             rp.Inserisci(". Il diametro della base è D = ")
-            rp.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, tesR)
+            rp.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, tesR)
             rp.Inserisci(". La capacit" & ChrW(224) & " portante viene assunta pari ad una frazione della resistenza alla punta, secondo il diametro del palo. ")
             If dp.Portate.QbDati(ida).CuNumero = 1 Then
                 rp.Inserisci("Il valore calcolato è pari a ")
-                rp.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR)
+                rp.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR)
             Else
                 rp.Inserisci("I valori calcolati sono ")
                 For i = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                     If i > 0 Then rp.Inserisci(", ")
-                    rp.Inserisci(dp.Portate.QbDati(ida)(i), UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR.OpzioniNumero)
+                    rp.Inserisci(dp.Portate.QbDati(ida)(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR.OpzioniNumero)
                 Next
                 rp.Inserisci(" ")
-                rp.Inserisci(UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR.OpzioniSimbolo)
+                rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR.OpzioniSimbolo)
             End If
             rp.Inserisci(".")
         End If
@@ -253,39 +253,39 @@ Public NotInheritable Class GeoPaloMetQbJamLan
             Dim tesR As UMis.OpzTesto = UMis.OpzTesto.Predefinito
             Dim rp As New RelEParagrafo(orel.Relazione)
             rp.Inserisci("L'allargamento anulare si trova alla quota z")
-            rp.Inserisci("b", True)
+            rp.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             rp.Inserisci(" = ")
-            rp.Inserisci(za, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, tesR)
+            rp.Inserisci(za, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, tesR)
             If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                 rp.Inserisci(", dove si riscontra una resistenza alla punta q")
-                rp.Inserisci("c", True)
+                rp.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 rp.Inserisci(" = ")
-                rp.Inserisci(dp.QcQcCpt(0, dp.QaacQc(iaac)), UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR)
+                rp.Inserisci(dp.QcQcCpt(0, dp.QaacQc(iaac)), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR)
             Else
                 rp.Inserisci(", dove si riscontrano i seguenti valori di resistenza alla punta q")
-                rp.Inserisci("c", True)
+                rp.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 rp.Inserisci(String.Format(" ({0} prove): ", dp.Portate.QaacDati(iaac, ida).CuNumero))
                 For i = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     If i > 0 Then rp.Inserisci(", ")
-                    rp.Inserisci(dp.QcQcCpt(i, dp.QaacQc(iaac)), UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR.OpzioniNumero)
+                    rp.Inserisci(dp.QcQcCpt(i, dp.QaacQc(iaac)), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR.OpzioniNumero)
                 Next
                 rp.Inserisci(" ")
-                rp.Inserisci(UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR.OpzioniSimbolo)
+                rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR.OpzioniSimbolo)
             End If
             rp.Inserisci(". L'area netta dell'allargamento anulare è Ab = ")
-            rp.Inserisci(dp.QaacAb(iaac), UMisConvenzioni.Tipologia.Area, orel.UMConvenzioni, tesR)
+            rp.Inserisci(dp.QaacAb(iaac), UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, tesR)
             rp.Inserisci(". La capacit" & ChrW(224) & " portante viene assunta pari ad una frazione della resistenza alla punta, secondo il diametro del palo. ")
             If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                 rp.Inserisci("Il valore calcolato è pari a ")
-                rp.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR)
+                rp.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR)
             Else
                 rp.Inserisci("I valori calcolati sono ")
                 For i = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     If i > 0 Then rp.Inserisci(", ")
-                    rp.Inserisci(dp.Portate.QaacDati(iaac, ida)(i), UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR.OpzioniNumero)
+                    rp.Inserisci(dp.Portate.QaacDati(iaac, ida)(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR.OpzioniNumero)
                 Next
                 rp.Inserisci(" ")
-                rp.Inserisci(UMisConvenzioni.Tipologia.Tensione, orel.UMConvenzioni, tesR.OpzioniSimbolo)
+                rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, tesR.OpzioniSimbolo)
             End If
             rp.Inserisci(".")
         End If

@@ -50,7 +50,7 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
         tes = New RelTesto
         tes.Stringa = "lim"
         tes.StileCrea()
-        tes.Stile.Posizione = RelStileTes.RelPosTesto.Indice
+        tes.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         prf.Inserisci(tes)
         ' =
         tes = New RelTesto
@@ -64,7 +64,7 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
         tes = New RelTesto
         tes.Stringa = "c"
         tes.StileCrea()
-        tes.Stile.Posizione = RelStileTes.RelPosTesto.Indice
+        tes.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         prf.Inserisci(tes)
         ' q
         tes = New RelTesto
@@ -74,7 +74,7 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
         tes = New RelTesto
         tes.Stringa = "c"
         tes.StileCrea()
-        tes.Stile.Posizione = RelStileTes.RelPosTesto.Indice
+        tes.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         prf.Inserisci(tes)
         tes = New RelTesto
         tes.Stringa = " < 15 MPa"
@@ -503,31 +503,31 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
                 ' The report gives qcr before reduction and cr separately. The stored product
                 ' appears only in the closing sentence.
                 p1.Inserisci("La base del palo si trova alla quota z")
-                p1.Inserisci("b", RelStileTes.RelPosTesto.Indice)
+                p1.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
                 p1.Inserisci(" = ")
-                p1.Inserisci(zb1, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+                p1.Inserisci(zb1, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
                 ' A single test prints the value with its unit. Several tests print bare
                 ' numbers and the unit symbol once at the end.
                 If dp.Portate.QbDati(ida).CuNumero = 1 Then
                     p1.Inserisci(", dove si riscontra una resistenza alla punta q")
-                    p1.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+                    p1.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                     p1.Inserisci(" = ")
-                    p1.Inserisci(qcr(0), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt)
+                    p1.Inserisci(qcr(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt)
                 Else
                     p1.Inserisci(", dove si riscontrano i seguenti valori di resistenza alla punta q")
-                    p1.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+                    p1.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                     p1.Inserisci(String.Format(" ({0} prove): ", dp.Portate.QbDati(ida).CuNumero))
                     For i = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                         If i > 0 Then p1.Inserisci(", ")
-                        p1.Inserisci(qcr(i), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniNumero)
+                        p1.Inserisci(qcr(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                     Next
                     p1.Inserisci(" ")
-                    p1.Inserisci(UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+                    p1.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
                 End If
                 p1.Inserisci(". Dato il diametro di base del palo Db = ")
-                p1.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+                p1.Inserisci(dp.QcDiamPaloQb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
                 p1.Inserisci(", si considera che l'effetto scala possa avvertirsi ad una distanza di ")
-                p1.Inserisci(dz, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+                p1.Inserisci(dz, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
                 p1.Inserisci(" dalla sua base. ")
                 If dp.Portate.QbDati(ida).CuNumero = 1 Then
                     ' Exact comparison: any reduction, however small, is reported as
@@ -567,7 +567,7 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
                     ' stored value.
                     If qcr(0) * cr(0) > rlm(0) Then
                         p1.Inserisci("si considera che la capacità portante non possa essere maggiore di ")
-                        p1.Inserisci(rlm(0), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt)
+                        p1.Inserisci(rlm(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt)
                         p1.Inserisci(". ")
                     Else
                         p1.Inserisci("non occorre correggere il valore stimato. ")
@@ -576,31 +576,31 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
                     p1.Inserisci("si considerano i seguenti valori massimi di capacità portante: ")
                     For i = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                         If i > 0 Then p1.Inserisci(", ")
-                        p1.Inserisci(rlm(i), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniNumero)
+                        p1.Inserisci(rlm(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                     Next
                     p1.Inserisci(" ")
-                    p1.Inserisci(UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+                    p1.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
                     p1.Inserisci(". ")
                 End If
             Else
                 ' Shown only when CalcolaCr failed. No coefficients or limits are reported
                 ' then.
                 p1.Inserisci("Non è possibile calcolare il coefficiente di riduzione della restistenza alla punta, per la quota di base del palo (")
-                p1.Inserisci(zb1, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+                p1.Inserisci(zb1, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
                 p1.Inserisci("). ")
             End If
             If dp.Portate.QbDati(ida).CuNumero = 1 Then
                 ' Reports the stored values, after the limit was applied.
                 p1.Inserisci("Il valore della capacità portante calcolato è pari a ")
-                p1.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt)
+                p1.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt)
             Else
                 p1.Inserisci("I valori di capacità portante calcolati sono: ")
                 For i = 0 To dp.Portate.QbDati(ida).CuNumero - 1
                     If i > 0 Then p1.Inserisci(", ")
-                    p1.Inserisci(dp.Portate.QbDati(ida)(i), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniNumero)
+                    p1.Inserisci(dp.Portate.QbDati(ida)(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 p1.Inserisci(" ")
-                p1.Inserisci(UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+                p1.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
             End If
             p1.Inserisci(".")
         End If
@@ -709,29 +709,29 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
                 ' The report lists the readings before reduction, with the coefficients given
                 ' separately.
                 p1.Inserisci("L'allargamento anulare si trova alla quota z")
-                p1.Inserisci("b", RelStileTes.RelPosTesto.Indice)
+                p1.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
                 p1.Inserisci(" = ")
-                p1.Inserisci(zca, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+                p1.Inserisci(zca, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
                 If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                     p1.Inserisci(", dove si riscontra una resistenza alla punta q")
-                    p1.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+                    p1.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                     p1.Inserisci(" = ")
-                    p1.Inserisci(qcr(0), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt)
+                    p1.Inserisci(qcr(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt)
                 Else
                     p1.Inserisci(", dove si riscontrano i seguenti valori di resistenza alla punta q")
-                    p1.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+                    p1.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                     p1.Inserisci(String.Format(" ({0} prove): ", dp.Portate.QaacDati(iaac, ida).CuNumero))
                     For i = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                         If i > 0 Then p1.Inserisci(", ")
-                        p1.Inserisci(qcr(i), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniNumero)
+                        p1.Inserisci(qcr(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                     Next
                     p1.Inserisci(" ")
-                    p1.Inserisci(UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+                    p1.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
                 End If
                 p1.Inserisci(". Dato il diametro dell'allargamento anulare Db = ")
-                p1.Inserisci(dp.QaacDe(iaac), UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+                p1.Inserisci(dp.QaacDe(iaac), UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
                 p1.Inserisci(", si considera che l'effetto scala possa avvertirsi ad una distanza di ")
-                p1.Inserisci(dz, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+                p1.Inserisci(dz, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
                 p1.Inserisci(" dall'allargamento anulare. ")
                 If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                     If cr(0) <> 1.0# Then
@@ -767,7 +767,7 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
                 If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                     If qcr(0) * cr(0) > rlm(0) Then
                         p1.Inserisci("si considera che la capacità portante non possa essere maggiore di ")
-                        p1.Inserisci(rlm(0), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt)
+                        p1.Inserisci(rlm(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt)
                         p1.Inserisci(". ")
                     Else
                         p1.Inserisci("non occorre correggere il valore stimato. ")
@@ -776,28 +776,28 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
                     p1.Inserisci("si considerano i seguenti valori massimi di capacità portante: ")
                     For i = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                         If i > 0 Then p1.Inserisci(", ")
-                        p1.Inserisci(rlm(i), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniNumero)
+                        p1.Inserisci(rlm(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                     Next
                     p1.Inserisci(" ")
-                    p1.Inserisci(UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+                    p1.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
                     p1.Inserisci(". ")
                 End If
             Else
                 p1.Inserisci("Non è possibile calcolare il coefficiente di riduzione della restistenza alla punta, per la quota ddell'allargamento anulare (")
-                p1.Inserisci(zca, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+                p1.Inserisci(zca, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
                 p1.Inserisci("). ")
             End If
             If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                 p1.Inserisci("Il valore della capacità portante calcolato è pari a ")
-                p1.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt)
+                p1.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt)
             Else
                 p1.Inserisci("I valori di capacità portante calcolati sono: ")
                 For i = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     If i > 0 Then p1.Inserisci(", ")
-                    p1.Inserisci(dp.Portate.QaacDati(iaac, ida)(i), UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniNumero)
+                    p1.Inserisci(dp.Portate.QaacDati(iaac, ida)(i), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 p1.Inserisci(" ")
-                p1.Inserisci(UMisConvenzioni.Tipologia.cPressione, orel.UMConvenzioni, opt.OpzioniSimbolo)
+                p1.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
             End If
             p1.Inserisci(".")
         End If

@@ -85,7 +85,7 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
     t = New RelTesto
     t.Stringa = "a"
     t.StileCrea()
-    t.Stile.CarTipo = RelStileTes.RelCarTipo.Corsivo
+    t.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
     p.Inserisci(t)
     'R N 
     t = New RelTesto
@@ -365,7 +365,7 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
       p.Inserisci("La base del palo si trova alla quota z")
       p.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
       p.Inserisci(" = ")
-      p.Inserisci(z, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, uo)
+      p.Inserisci(z, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, uo)
       ' A single test gets a sentence with one value. Several tests get a comma-separated list
       ' with the count.
       If dp.Portate.QbDati(ida).CuNumero = 1 Then
@@ -401,11 +401,11 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
       p.Inserisci(String.Format("viene scelto un coefficiente di correlazione R = {0:N2} ", vR))
       If dp.Portate.QbDati(ida).CuNumero = 1 Then
         p.Inserisci("e un coefficiente correttivo ")
-        p.Inserisci("a", RelStileTes.RelCarTipo.Corsivo)
+        p.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
         p.Inserisci(String.Format(" = {0:N3} (Weltman e Healy, 1978). ", vAlpha(0)))
       Else
         p.Inserisci("ed i seguenti coefficienti correttivi ")
-        p.Inserisci("a", RelStileTes.RelCarTipo.Corsivo)
+        p.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
         p.Inserisci(" (Weltman e Healy, 1978): ")
         For j As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
           If j > 0 Then
@@ -417,14 +417,14 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
       End If
       If dp.Portate.QbDati(ida).CuNumero = 1 Then
         p.Inserisci("Il valore della capacità portante teorico è pari a ")
-        p.Inserisci(vq(0), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo)
+        p.Inserisci(vq(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo)
         p.Inserisci(" (Il valore massimo consentito è ")
         ' Only the number is printed here, because the unit follows the list in the multi-test
         ' branch.
-        p.Inserisci(150.0R, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniNumero)
+        p.Inserisci(150.0R, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniNumero)
         p.Inserisci("). ")
         p.Inserisci("Il valore della capacità portante calcolato è pari a ")
-        p.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo)
+        p.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo)
         p.Inserisci(".")
       Else
         p.Inserisci("I valori di capacità portante teorici calcolati sono: ")
@@ -434,21 +434,21 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
           End If
           ' The values are written as numbers only. The unit symbol is written once after the
           ' list.
-          p.Inserisci(vq(j), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniNumero)
+          p.Inserisci(vq(j), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniNumero)
         Next
         p.Inserisci(" ")
-        p.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniSimbolo)
+        p.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniSimbolo)
         p.Inserisci("; il valore massimo consentito è ")
-        p.Inserisci(150.0R, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniNumero)
+        p.Inserisci(150.0R, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniNumero)
         p.Inserisci(", perciò i valori utilizzati sono: ")
         For j As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
           If j > 0 Then
             p.Inserisci(", ")
           End If
-          p.Inserisci(dp.Portate.QbDati(ida)(j), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniNumero)
+          p.Inserisci(dp.Portate.QbDati(ida)(j), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniNumero)
         Next
         p.Inserisci(" ")
-        p.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniSimbolo)
+        p.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniSimbolo)
         p.Inserisci(".")
       End If
     End If
@@ -569,7 +569,7 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
       p.Inserisci("L'allargamento anulare si trova alla quota z")
       p.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
       p.Inserisci(" = ")
-      p.Inserisci(z, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, uo)
+      p.Inserisci(z, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, uo)
       If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
         p.Inserisci(String.Format(", dove si ha un Nspt di {0} [colpi/piede]. ", vNspt(0)))
       Else
@@ -601,11 +601,11 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
       p.Inserisci(String.Format("viene scelto un coefficiente di correlazione R = {0:N2} ", vR))
       If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
         p.Inserisci("e un coefficiente correttivo ")
-        p.Inserisci("a", RelStileTes.RelCarTipo.Corsivo)
+        p.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
         p.Inserisci(String.Format(" = {0:N3} (Weltman e Healy, 1978). ", vAlpha(0)))
       Else
         p.Inserisci("ed i seguenti coefficienti correttivi ")
-        p.Inserisci("a", RelStileTes.RelCarTipo.Corsivo)
+        p.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
         p.Inserisci(" (Weltman e Healy, 1978): ")
         For j As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
           If j > 0 Then
@@ -617,12 +617,12 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
       End If
       If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
         p.Inserisci("Il valore della capacità portante teorico è pari a ")
-        p.Inserisci(vq(0), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo)
+        p.Inserisci(vq(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo)
         p.Inserisci(" (Il valore massimo consentito è ")
-        p.Inserisci(150.0R, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniNumero)
+        p.Inserisci(150.0R, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniNumero)
         p.Inserisci("). ")
         p.Inserisci("Il valore della capacità portante calcolato è pari a ")
-        p.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo)
+        p.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo)
         p.Inserisci(".")
       Else
         p.Inserisci("I valori di capacità portante teorici calcolati sono: ")
@@ -630,21 +630,21 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
           If j > 0 Then
             p.Inserisci(", ")
           End If
-          p.Inserisci(vq(j), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniNumero)
+          p.Inserisci(vq(j), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniNumero)
         Next
         p.Inserisci(" ")
-        p.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniSimbolo)
+        p.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniSimbolo)
         p.Inserisci("; il valore massimo consentito è ")
-        p.Inserisci(150.0R, UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniNumero)
+        p.Inserisci(150.0R, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniNumero)
         p.Inserisci(", perciò i valori utilizzati sono: ")
         For j As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
           If j > 0 Then
             p.Inserisci(", ")
           End If
-          p.Inserisci(dp.Portate.QaacDati(iaac, ida)(j), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniNumero)
+          p.Inserisci(dp.Portate.QaacDati(iaac, ida)(j), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniNumero)
         Next
         p.Inserisci(" ")
-        p.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, uo.OpzioniSimbolo)
+        p.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, uo.OpzioniSimbolo)
         p.Inserisci(".")
       End If
     End If

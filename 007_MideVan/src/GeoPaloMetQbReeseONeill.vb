@@ -184,7 +184,7 @@ Public NotInheritable Class GeoPaloMetQbReeseONeill
             par.Inserisci("La base del palo si trova alla quota z")
             par.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             par.Inserisci(" = ")
-            par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+            par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
             ' A single entry is described as one value. Several entries are listed with their
             ' count, separated by commas.
             If dp.Portate.QbDati(ida).CuNumero = 1 Then
@@ -202,11 +202,11 @@ Public NotInheritable Class GeoPaloMetQbReeseONeill
                           "con limite superiore di ")
             ' The cap is passed as a bearing capacity value, so the unit conventions convert it
             ' into the report units. It must stay equal to the limit in CalcolaReOn.
-            par.Inserisci(43, UMisConvenzioni.Tipologia.CapPortante, orel.UMConvenzioni, opt)
+            par.Inserisci(43, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt)
             par.Inserisci(". ")
             If dp.Portate.QbDati(ida).CuNumero = 1 Then
                 par.Inserisci("Il valore della capacità portante calcolato è pari a ")
-                par.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.CapPortante, orel.UMConvenzioni, opt)
+                par.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt)
                 par.Inserisci(".")
             Else
                 par.Inserisci("I valori di capacità portante calcolati sono: ")
@@ -214,10 +214,10 @@ Public NotInheritable Class GeoPaloMetQbReeseONeill
                     If r > 0 Then par.Inserisci(", ")
                     ' In the list only the numbers are written. The unit symbol follows once after
                     ' the list.
-                    par.Inserisci(dp.Portate.QbDati(ida)(r), UMisConvenzioni.Tipologia.CapPortante, orel.UMConvenzioni, opt.OpzioniNumero)
+                    par.Inserisci(dp.Portate.QbDati(ida)(r), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                 Next r
                 par.Inserisci(" ")
-                par.Inserisci(UMisConvenzioni.Tipologia.CapPortante, orel.UMConvenzioni, opt.OpzioniSimbolo)
+                par.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
                 par.Inserisci(".")
             End If
         End If
@@ -351,7 +351,7 @@ Public NotInheritable Class GeoPaloMetQbReeseONeill
             par.Inserisci("L'allargamento anulare si trova alla quota z")
             par.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
             par.Inserisci(" = ")
-            par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+            par.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
             If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                 par.Inserisci(String.Format(", dove si ha un Nspt di {0} [colpi/piede]. ", nspt(0)))
             Else
@@ -366,20 +366,20 @@ Public NotInheritable Class GeoPaloMetQbReeseONeill
             par.Inserisci("Il numero di colpi viene moltiplicato per il coefficiente 0.6, " & _
                           "con limite superiore di ")
             ' This is the same cap as in CalcolaReOn and in the base report. Keep them equal.
-            par.Inserisci(43, UMisConvenzioni.Tipologia.CapPortante, orel.UMConvenzioni, opt)
+            par.Inserisci(43, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt)
             par.Inserisci(". ")
             If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                 par.Inserisci("Il valore della capacità portante calcolato è pari a ")
-                par.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.CapPortante, orel.UMConvenzioni, opt)
+                par.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt)
                 par.Inserisci(".")
             Else
                 par.Inserisci("I valori di capacità portante calcolati sono: ")
                 For r = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
                     If r > 0 Then par.Inserisci(", ")
-                    par.Inserisci(dp.Portate.QaacDati(iaac, ida)(r), UMisConvenzioni.Tipologia.CapPortante, orel.UMConvenzioni, opt.OpzioniNumero)
+                    par.Inserisci(dp.Portate.QaacDati(iaac, ida)(r), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniNumero)
                 Next r
                 par.Inserisci(" ")
-                par.Inserisci(UMisConvenzioni.Tipologia.CapPortante, orel.UMConvenzioni, opt.OpzioniSimbolo)
+                par.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opt.OpzioniSimbolo)
                 par.Inserisci(".")
             End If
         End If

@@ -50,7 +50,7 @@ Public NotInheritable Class GeoPaloMetQbRoccia
         p1.Inserisci("Le massime pressioni ammissibili sono normalmente comprese " & _
                      "fra 0.2 e 0.5 q")
         ' The subscript is appended to the same paragraph to form q with subscript u.
-        p1.Inserisci("u", RelStileTes.RelPosTesto.ApiceInferiore)
+        p1.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
         p1.Inserisci(".")
     End Sub
 
@@ -86,7 +86,7 @@ Public NotInheritable Class GeoPaloMetQbRoccia
         s = New RelTesto
         s.Stringa = "u"
         s.StileCrea()
-        s.Stile.Posizione = RelStileTes.RelPosTesto.ApiceInferiore
+        s.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         c.Inserisci(s)
         s = New RelTesto
         s.Stringa = " min. [MPa]"
@@ -102,7 +102,7 @@ Public NotInheritable Class GeoPaloMetQbRoccia
         s = New RelTesto
         s.Stringa = "u"
         s.StileCrea()
-        s.Stile.Posizione = RelStileTes.RelPosTesto.ApiceInferiore
+        s.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         c.Inserisci(s)
         s = New RelTesto
         s.Stringa = " max. [MPa]"
@@ -520,23 +520,23 @@ Public NotInheritable Class GeoPaloMetQbRoccia
             ' the end.
             If dp.Portate.QbDati(ida).CuNumero = 1 Then
                 p2.Inserisci("La resistenza a compressione monoassiale della roccia è q")
-                p2.Inserisci("u", RelStileTes.RelPosTesto.ApiceInferiore)
+                p2.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
                 ' The subscript records whether qu passed through QuCorretto: ",d" when
                 ' corrected, ",k" when not. It must follow the same UsaFsTerreno test as the
                 ' calculation loop.
                 If fsic.UsaFsTerreno Then
-                    p2.Inserisci(",d", RelStileTes.RelPosTesto.ApiceInferiore)
+                    p2.Inserisci(",d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    p2.Inserisci(",k", RelStileTes.RelPosTesto.ApiceInferiore)
+                    p2.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 p2.Inserisci(" = ")
                 p2.Inserisci(qu(0), _
-                             UMisConvenzioni.Tipologia.PressioneForza, _
+                             UMisConvenzioni.Tipologia.Tensioni, _
                              orel.UMConvenzioni, oconum)
                 p2.Inserisci(". Il valore della capacità portante calcolato è " & _
                              "pari a ")
                 p2.Inserisci(dp.Portate.QbDati(ida)(0), _
-                             UMisConvenzioni.Tipologia.PressioneForza, _
+                             UMisConvenzioni.Tipologia.Tensioni, _
                              orel.UMConvenzioni, oconum)
                 p2.Inserisci(".")
             Else
@@ -544,11 +544,11 @@ Public NotInheritable Class GeoPaloMetQbRoccia
                                            "monoassiale della roccia è " & _
                                            "({0} valori) q", _
                                            dp.Portate.QbDati(ida).CuNumero))
-                p2.Inserisci("u", RelStileTes.RelPosTesto.ApiceInferiore)
+                p2.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
                 If fsic.UsaFsTerreno Then
-                    p2.Inserisci(",d", RelStileTes.RelPosTesto.ApiceInferiore)
+                    p2.Inserisci(",d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    p2.Inserisci(",k", RelStileTes.RelPosTesto.ApiceInferiore)
+                    p2.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 p2.Inserisci(" = ")
                 For j = 0 To dp.Portate.QbDati(ida).CuNumero - 1
@@ -556,11 +556,11 @@ Public NotInheritable Class GeoPaloMetQbRoccia
                         p2.Inserisci(", ")
                     End If
                     p2.Inserisci(qu(j), _
-                                 UMisConvenzioni.Tipologia.PressioneForza, _
+                                 UMisConvenzioni.Tipologia.Tensioni, _
                                  orel.UMConvenzioni, oconum.OpzioniNumero)
                 Next
                 p2.Inserisci(" ")
-                p2.Inserisci(UMisConvenzioni.Tipologia.PressioneForza, _
+                p2.Inserisci(UMisConvenzioni.Tipologia.Tensioni, _
                              orel.UMConvenzioni, oconum.OpzioniSimbolo)
                 p2.Inserisci(".")
                 p2.Inserisci("I valori di capacità portante calcolati sono: ")
@@ -569,11 +569,11 @@ Public NotInheritable Class GeoPaloMetQbRoccia
                         p2.Inserisci(", ")
                     End If
                     p2.Inserisci(dp.Portate.QbDati(ida)(k), _
-                                 UMisConvenzioni.Tipologia.PressioneForza, _
+                                 UMisConvenzioni.Tipologia.Tensioni, _
                                  orel.UMConvenzioni, oconum.OpzioniNumero)
                 Next
                 p2.Inserisci(" ")
-                p2.Inserisci(UMisConvenzioni.Tipologia.PressioneForza, _
+                p2.Inserisci(UMisConvenzioni.Tipologia.Tensioni, _
                              orel.UMConvenzioni, oconum.OpzioniSimbolo)
                 p2.Inserisci(".")
             End If
@@ -709,20 +709,20 @@ Public NotInheritable Class GeoPaloMetQbRoccia
                                        ptplq * 100))
             If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
                 p3.Inserisci("La resistenza a compressione monoassiale della roccia è q")
-                p3.Inserisci("u", RelStileTes.RelPosTesto.ApiceInferiore)
+                p3.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
                 If fsic.UsaFsTerreno Then
-                    p3.Inserisci(",d", RelStileTes.RelPosTesto.ApiceInferiore)
+                    p3.Inserisci(",d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    p3.Inserisci(",k", RelStileTes.RelPosTesto.ApiceInferiore)
+                    p3.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 p3.Inserisci(" = ")
                 p3.Inserisci(qu(0), _
-                             UMisConvenzioni.Tipologia.PressioneForza, _
+                             UMisConvenzioni.Tipologia.Tensioni, _
                              orel.UMConvenzioni, oconum)
                 p3.Inserisci(". Il valore della capacità portante calcolato è " & _
                              "pari a ")
                 p3.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), _
-                             UMisConvenzioni.Tipologia.PressioneForza, _
+                             UMisConvenzioni.Tipologia.Tensioni, _
                              orel.UMConvenzioni, oconum)
                 p3.Inserisci(".")
             Else
@@ -730,11 +730,11 @@ Public NotInheritable Class GeoPaloMetQbRoccia
                                            "monoassiale della roccia è " & _
                                            "({0} valori) q", _
                                            dp.Portate.QaacDati(iaac, ida).CuNumero))
-                p3.Inserisci("u", RelStileTes.RelPosTesto.ApiceInferiore)
+                p3.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
                 If fsic.UsaFsTerreno Then
-                    p3.Inserisci(",d", RelStileTes.RelPosTesto.ApiceInferiore)
+                    p3.Inserisci(",d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    p3.Inserisci(",k", RelStileTes.RelPosTesto.ApiceInferiore)
+                    p3.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 p3.Inserisci(" = ")
                 For j = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
@@ -742,11 +742,11 @@ Public NotInheritable Class GeoPaloMetQbRoccia
                         p3.Inserisci(", ")
                     End If
                     p3.Inserisci(qu(j), _
-                                 UMisConvenzioni.Tipologia.PressioneForza, _
+                                 UMisConvenzioni.Tipologia.Tensioni, _
                                  orel.UMConvenzioni, oconum.OpzioniNumero)
                 Next
                 p3.Inserisci(" ")
-                p3.Inserisci(UMisConvenzioni.Tipologia.PressioneForza, _
+                p3.Inserisci(UMisConvenzioni.Tipologia.Tensioni, _
                              orel.UMConvenzioni, oconum.OpzioniSimbolo)
                 p3.Inserisci(".")
                 p3.Inserisci("I valori di capacità portante calcolati sono: ")
@@ -755,11 +755,11 @@ Public NotInheritable Class GeoPaloMetQbRoccia
                         p3.Inserisci(", ")
                     End If
                     p3.Inserisci(dp.Portate.QaacDati(iaac, ida)(k), _
-                                 UMisConvenzioni.Tipologia.PressioneForza, _
+                                 UMisConvenzioni.Tipologia.Tensioni, _
                                  orel.UMConvenzioni, oconum.OpzioniNumero)
                 Next
                 p3.Inserisci(" ")
-                p3.Inserisci(UMisConvenzioni.Tipologia.PressioneForza, _
+                p3.Inserisci(UMisConvenzioni.Tipologia.Tensioni, _
                              orel.UMConvenzioni, oconum.OpzioniSimbolo)
                 p3.Inserisci(".")
             End If

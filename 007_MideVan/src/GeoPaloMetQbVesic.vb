@@ -54,20 +54,20 @@ Public NotInheritable Class GeoPaloMetQbVesic
     p.Inserisci("Vesic (1972, 1975, 1977) ha sviluppato un metodo di calcolo teorico per terreni sciolti, " & _
                 "basato su un fattore adimensionale di capacit" & _
                 ChrW(224) & " portante N")
-    p.Inserisci("q", RelStileTes.RelPosTesto.ApicePedice)
+    p.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
     p.Inserisci(", funzione dell'angolo di resistenza al taglio ")
     p.Inserisci("j", RelStileTes.RelCarTipo.Greco)
     p.Inserisci("', e sulla tensione verticale efficace ")
     p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
     p.Inserisci("'")
-    p.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
+    p.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
     p.Inserisci(" agente alla profondit" & ChrW(224) & " della base z")
-    p.Inserisci("b", RelStileTes.RelPosTesto.ApicePedice)
+    p.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
     p.Inserisci(". " & _
                 "Considerazioni di carattere empirico hanno reso evidente la necessit" & ChrW(224) & " di " & _
                 "introdurre dei fattori correttivi nel calcolo, secondo la densit" & ChrW(224) & " relativa " & _
                 "del terreno, e di considerare l'esistenza di una profondit" & ChrW(224) & " critica z")
-    p.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
+    p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
     p.Inserisci(". Questo metodo e' applicabile a terreni non coesivi, sia " & _
                 "per pali infissi (s/D~8" & ChrW(247) & "10%) che per pali trivellati (s/D~25" & ChrW(247) & "30%).")
     RelFormula(rl)
@@ -88,7 +88,7 @@ Public NotInheritable Class GeoPaloMetQbVesic
     t = New RelTesto
     t.Stringa = "lim"
     t.StileCrea()
-    t.Stile.Posizione = RelStileTes.RelPosTesto.ApicePedice
+    t.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
     p.Inserisci(t)
     t = New RelTesto
     t.Stringa = " = N"
@@ -96,7 +96,7 @@ Public NotInheritable Class GeoPaloMetQbVesic
     t = New RelTesto
     t.Stringa = "q"
     t.StileCrea()
-    t.Stile.Posizione = RelStileTes.RelPosTesto.ApicePedice
+    t.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
     p.Inserisci(t)
     t = New RelTesto
     t.Stringa = " "
@@ -112,7 +112,7 @@ Public NotInheritable Class GeoPaloMetQbVesic
     t = New RelTesto
     t.Stringa = "c"
     t.StileCrea()
-    t.Stile.Posizione = RelStileTes.RelPosTesto.ApicePedice
+    t.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
     p.Inserisci(t)
 
     ' The paragraph is built without a target and only attached here, after all runs are in
@@ -457,7 +457,7 @@ Public NotInheritable Class GeoPaloMetQbVesic
 
     ' Controlla presenza terreno sotto punta palo
     If dp.PaQc1 < 0 OrElse dp.QcStrato(dp.PaQc1) Is Nothing Then
-      SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota di base", orel, eer)
+      GeoPalo.SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota di base", orel, eer)
     End If
 
     ' Controlla metodo di calcolo
@@ -541,18 +541,18 @@ Public NotInheritable Class GeoPaloMetQbVesic
       Dim p As New RelEParagrafo(orel.Relazione)
 
       p.Inserisci("La base del palo si trova alla quota z")
-      p.Inserisci("b", RelStileTes.RelPosTesto.ApicePedice)
+      p.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
       p.Inserisci(" = ")
-      p.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, upt)
+      p.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, upt)
       p.Inserisci(", e la profondit" & ChrW(224) & " critica " & _
                   "è z")
-      p.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
+      p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
       p.Inserisci(" = ")
-      p.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, upt)
+      p.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, upt)
       p.Inserisci(". In questo caso la tensione verticale efficace ")
       p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
       p.Inserisci("'")
-      p.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
+      p.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
 
       ' This branch mirrors the zone test used for CalcolaFi and CalcolaS1v, so the report text
       ' matches the values computed above.
@@ -564,9 +564,9 @@ Public NotInheritable Class GeoPaloMetQbVesic
         ' The subscript is "d" when the soil safety factor was applied and "k" otherwise,
         ' matching the correction made in the loop.
         If fsic.UsaFsTerreno Then
-          p.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
         Else
-          p.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
         End If
         p.Inserisci(" da utilizzare nella formula teorica " & _
                     "viene")
@@ -586,9 +586,9 @@ Public NotInheritable Class GeoPaloMetQbVesic
         p.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         p.Inserisci("'")
         If fsic.UsaFsTerreno Then
-          p.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
         Else
-          p.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
         End If
         p.Inserisci(" da utilizzare nella la formula teorica " & _
                     "viene ricavato dallo strato interessato. ")
@@ -600,23 +600,23 @@ Public NotInheritable Class GeoPaloMetQbVesic
         p.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         p.Inserisci("'")
         If fsic.UsaFsTerreno Then
-          p.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
         Else
-          p.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
         End If
         p.Inserisci(" = ")
         p.Inserisci(ca(0), UMisGrandezza.AngoloPiano, orel.UMSistema, upt)
         p.Inserisci(". ")
         p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         p.Inserisci("'")
-        p.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
+        p.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
         p.Inserisci(" = ")
-        p.Inserisci(ss(0), UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt)
+        p.Inserisci(ss(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt)
         p.Inserisci(". Il valore del coefficiente N")
-        p.Inserisci("q", RelStileTes.RelPosTesto.ApicePedice)
+        p.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
         p.Inserisci(String.Format(" calcolato è pari a {0:N3}. ", nq(0)))
         p.Inserisci("Il valore della capacit" & ChrW(224) & " portante calcolato è pari a ")
-        p.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt)
+        p.Inserisci(dp.Portate.QbDati(ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt)
         p.Inserisci(".")
       Else
         Dim t As RelETabella = New RelETabella(orel.Relazione)
@@ -629,23 +629,23 @@ Public NotInheritable Class GeoPaloMetQbVesic
         tc.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         tc.Inserisci("'")
         If fsic.UsaFsTerreno Then
-          tc.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+          tc.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
         Else
-          tc.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+          tc.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
         End If
         tc.Inserisci(UMisGrandezza.AngoloPiano, orel.UMSistema, upt.OpzioniSimbolo)
         tc = New RelTabCella(tr)
         tc.StileCrea()
         tc.Stile.SfoColore = Color.LightGray
         tc.Inserisci("N")
-        tc.Inserisci("q", RelStileTes.RelPosTesto.ApicePedice)
+        tc.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
         tc = New RelTabCella(tr)
         tc.StileCrea()
         tc.Stile.SfoColore = Color.LightGray
         tc.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         tc.Inserisci("'")
-        tc.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
-        tc.Inserisci(UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt.OpzioniSimbolo)
+        tc.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
+        tc.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt.OpzioniSimbolo)
         For ivq As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
           tr = New RelTabRiga(t)
           tc = New RelTabCella(tr)
@@ -653,17 +653,17 @@ Public NotInheritable Class GeoPaloMetQbVesic
           tc = New RelTabCella(tr)
           tc.Inserisci(String.Format("{0:N3}", nq(ivq)))
           tc = New RelTabCella(tr)
-          tc.Inserisci(ss(ivq), UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt.OpzioniNumero)
+          tc.Inserisci(ss(ivq), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt.OpzioniNumero)
         Next ivq
 
         p = New RelEParagrafo(orel.Relazione)
         p.Inserisci("I valori di capacit" & ChrW(224) & " portante calcolati sono: ")
         For ivq As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
           If ivq > 0 Then p.Inserisci(", ")
-          p.Inserisci(dp.Portate.QbDati(ida)(ivq), UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt.OpzioniNumero)
+          p.Inserisci(dp.Portate.QbDati(ida)(ivq), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt.OpzioniNumero)
         Next ivq
         p.Inserisci(" ")
-        p.Inserisci(UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt.OpzioniSimbolo)
+        p.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt.OpzioniSimbolo)
         p.Inserisci(".")
       End If
     End If
@@ -690,7 +690,7 @@ Public NotInheritable Class GeoPaloMetQbVesic
 
     ' Controlla presenza terreno sotto punta palo
     If dp.PaQc1 < 0 OrElse dp.QcStrato(dp.PaQc1) Is Nothing Then
-      SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota di base", orel, eer)
+      GeoPalo.SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota di base", orel, eer)
     Else
       ' Controlla metodo di calcolo
       Dim ter As GeoTerreno = dp.QcStrato(dp.PaQc1)
@@ -755,7 +755,7 @@ Public NotInheritable Class GeoPaloMetQbVesic
 
     ' Controlla presenza terreno sotto allargamanto anulare
     If dp.QaacQc(iaac) < 0 OrElse dp.QcStrato(dp.QaacQc(iaac)) Is Nothing Then
-      SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota dell'allargamento anulare", _
+      GeoPalo.SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota dell'allargamento anulare", _
                           orel, eer)
     End If
 
@@ -845,18 +845,18 @@ Public NotInheritable Class GeoPaloMetQbVesic
       Dim p As New RelEParagrafo(orel.Relazione)
 
       p.Inserisci("L'allargamento anulare si trova alla quota z")
-      p.Inserisci("b", RelStileTes.RelPosTesto.ApicePedice)
+      p.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
       p.Inserisci(" = ")
-      p.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, upt)
+      p.Inserisci(zb, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, upt)
       p.Inserisci(", e la profondit" & ChrW(224) & " critica " & _
                   "è z")
-      p.Inserisci("c", RelStileTes.RelPosTesto.ApicePedice)
+      p.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
       p.Inserisci(" = ")
-      p.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, upt)
+      p.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, upt)
       p.Inserisci(". In questo caso la tensione verticale efficace ")
       p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
       p.Inserisci("'")
-      p.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
+      p.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
 
       If zb < zc Then
         p.Inserisci(" viene calcolata alla quota critica, ed il valore " & _
@@ -864,9 +864,9 @@ Public NotInheritable Class GeoPaloMetQbVesic
         p.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         p.Inserisci("'")
         If fsic.UsaFsTerreno Then
-          p.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
         Else
-          p.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
         End If
         p.Inserisci(" da utilizzare nella formula teorica " & _
                     "viene")
@@ -886,9 +886,9 @@ Public NotInheritable Class GeoPaloMetQbVesic
         p.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         p.Inserisci("'")
         If fsic.UsaFsTerreno Then
-          p.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
         Else
-          p.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
         End If
         p.Inserisci(" da utilizzare nella la formula teorica " & _
                     "viene ricavato dallo strato interessato. ")
@@ -898,23 +898,23 @@ Public NotInheritable Class GeoPaloMetQbVesic
         p.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         p.Inserisci("'")
         If fsic.UsaFsTerreno Then
-          p.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
         Else
-          p.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+          p.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
         End If
         p.Inserisci(" = ")
         p.Inserisci(ca(0), UMisGrandezza.AngoloPiano, orel.UMSistema, upt)
         p.Inserisci(". ")
         p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         p.Inserisci("'")
-        p.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
+        p.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
         p.Inserisci(" = ")
-        p.Inserisci(ss(0), UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt)
+        p.Inserisci(ss(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt)
         p.Inserisci(". Il valore del coefficiente N")
-        p.Inserisci("q", RelStileTes.RelPosTesto.ApicePedice)
+        p.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
         p.Inserisci(String.Format(" calcolato è pari a {0:N3}. ", nq(0)))
         p.Inserisci("Il valore della capacit" & ChrW(224) & " portante calcolato è pari a ")
-        p.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt)
+        p.Inserisci(dp.Portate.QaacDati(iaac, ida)(0), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt)
         p.Inserisci(".")
       Else
         Dim t As RelETabella = New RelETabella(orel.Relazione)
@@ -925,23 +925,23 @@ Public NotInheritable Class GeoPaloMetQbVesic
         tc.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         tc.Inserisci("'")
         If fsic.UsaFsTerreno Then
-          tc.Inserisci("d", RelStileTes.RelPosTesto.ApicePedice)
+          tc.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
         Else
-          tc.Inserisci("k", RelStileTes.RelPosTesto.ApicePedice)
+          tc.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
         End If
         tc.Inserisci(UMisGrandezza.AngoloPiano, orel.UMSistema, upt.OpzioniSimbolo)
         tc = New RelTabCella(tr)
         tc.StileCrea()
         tc.Stile.SfoColore = Color.LightGray
         tc.Inserisci("N")
-        tc.Inserisci("q", RelStileTes.RelPosTesto.ApicePedice)
+        tc.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
         tc = New RelTabCella(tr)
         tc.StileCrea()
         tc.Stile.SfoColore = Color.LightGray
         tc.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         tc.Inserisci("'")
-        tc.Inserisci("v", RelStileTes.RelPosTesto.ApicePedice)
-        tc.Inserisci(UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt.OpzioniSimbolo)
+        tc.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
+        tc.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt.OpzioniSimbolo)
         For ivq As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
           tr = New RelTabRiga(t)
           tc = New RelTabCella(tr)
@@ -949,17 +949,17 @@ Public NotInheritable Class GeoPaloMetQbVesic
           tc = New RelTabCella(tr)
           tc.Inserisci(String.Format("{0:N3}", nq(ivq)))
           tc = New RelTabCella(tr)
-          tc.Inserisci(ss(ivq), UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt.OpzioniNumero)
+          tc.Inserisci(ss(ivq), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt.OpzioniNumero)
         Next ivq
 
         p = New RelEParagrafo(orel.Relazione)
         p.Inserisci("I valori di capacit" & ChrW(224) & " portante calcolati sono: ")
         For ivq As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
           If ivq > 0 Then p.Inserisci(", ")
-          p.Inserisci(dp.Portate.QaacDati(iaac, ida)(ivq), UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt.OpzioniNumero)
+          p.Inserisci(dp.Portate.QaacDati(iaac, ida)(ivq), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt.OpzioniNumero)
         Next ivq
         p.Inserisci(" ")
-        p.Inserisci(UMisConvenzioni.Tipologia.TensioneLin, orel.UMConvenzioni, upt.OpzioniSimbolo)
+        p.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, upt.OpzioniSimbolo)
         p.Inserisci(".")
       End If
     End If
@@ -987,7 +987,7 @@ Public NotInheritable Class GeoPaloMetQbVesic
 
     ' Controlla presenza terreno sotto allargamanto anulare
     If dp.QaacQc(iaac) < 0 OrElse dp.QcStrato(dp.QaacQc(iaac)) Is Nothing Then
-      SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota dell'allargamento anulare", _
+      GeoPalo.SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota dell'allargamento anulare", _
                           orel, eer)
     Else
       ' Controlla metodo di calcolo
@@ -1121,16 +1121,16 @@ Public NotInheritable Class GeoPaloMetQbVesic
     Dim nerr As Integer = aee.NumeroErrori
 
     ' Rapporto zc / D
-    If m_dp0 < 0.0 Then SegnalaErroreRelMsg(Nome(True), "Rapporto profondità critica/diametro non valido", Nothing, aee)
+    If m_dp0 < 0.0 Then GeoPalo.SegnalaErroreRelMsg(Nome(True), "Rapporto profondità critica/diametro non valido", Nothing, aee)
 
     ' Coefficiente rapporto zc / D
-    If m_dp1 < 0.0 OrElse m_dp1 > 1.0 Then SegnalaErroreRelMsg(Nome(True), "Rapporto profondità critica/diametro non valido", Nothing, aee)
+    If m_dp1 < 0.0 OrElse m_dp1 > 1.0 Then GeoPalo.SegnalaErroreRelMsg(Nome(True), "Rapporto profondità critica/diametro non valido", Nothing, aee)
 
     ' Angolo di resistenza al taglio
-    If m_fp0 < 0.0 OrElse m_fp0 > 90.0 Then SegnalaErroreRelMsg(Nome(True), "Angolo di resistenza al taglio non valido", Nothing, aee)
+    If m_fp0 < 0.0 OrElse m_fp0 > 90.0 Then GeoPalo.SegnalaErroreRelMsg(Nome(True), "Angolo di resistenza al taglio non valido", Nothing, aee)
 
     ' Coefficiente angolo resistenza  al taglio
-    If m_fp1 < 0.0 OrElse m_fp1 > 1.0 Then SegnalaErroreRelMsg(Nome(True), "Coefficiente per angolo di resistenza al taglio non valido", Nothing, aee)
+    If m_fp1 < 0.0 OrElse m_fp1 > 1.0 Then GeoPalo.SegnalaErroreRelMsg(Nome(True), "Coefficiente per angolo di resistenza al taglio non valido", Nothing, aee)
 
     ' Ranges are checked for every parameter, whether or not the selected methods use it.
     Return aee.NumeroErrori - nerr

@@ -193,15 +193,15 @@ Imports System.Xml
             ' written as a number only, and the unit symbol is added once at the end.
             If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
                 rl.Inserisci("L'attrito laterale calcolato è ")
-                rl.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Attrito, rel.UMConvenzioni, oum)
+                rl.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum)
             Else
                 rl.Inserisci("I valori di attrito laterale calcolati sono: ")
                 For i = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If i > 0 Then rl.Inserisci(", ")
-                    rl.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc), UMisConvenzioni.Tipologia.Attrito, rel.UMConvenzioni, oum.OpzioniNumero)
+                    rl.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum.OpzioniNumero)
                 Next i
                 rl.Inserisci(" ")
-                rl.Inserisci(UMisConvenzioni.Tipologia.Attrito, rel.UMConvenzioni, oum.OpzioniSimbolo)
+                rl.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum.OpzioniSimbolo)
             End If
             rl.Inserisci(".")
         End If
@@ -537,15 +537,15 @@ End Class
             rl.Inserisci("L'attrito palo-terreno è valutato moltiplicando questo valore per un opportuno coefficiente, a cui viene applicato un limite superiore. ")
             If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
                 rl.Inserisci("L'attrito laterale calcolato è ")
-                rl.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Attrito, rel.UMConvenzioni, oum)
+                rl.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum)
             Else
                 rl.Inserisci("I valori di attrito laterale calcolati sono: ")
                 For i = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If i > 0 Then rl.Inserisci(", ")
-                    rl.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc), UMisConvenzioni.Tipologia.Attrito, rel.UMConvenzioni, oum.OpzioniNumero)
+                    rl.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum.OpzioniNumero)
                 Next i
                 rl.Inserisci(" ")
-                rl.Inserisci(UMisConvenzioni.Tipologia.Attrito, rel.UMConvenzioni, oum.OpzioniSimbolo)
+                rl.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum.OpzioniSimbolo)
             End If
             rl.Inserisci(".")
         End If

@@ -24,18 +24,18 @@ Public NotInheritable Class GeoPaloMetQsAgi
         par.Inserisci("di un coefficiente di spinta orizzontale k, dell'angolo di attrito palo-terreno ")
         ' Letters styled as Simbolo stand for Greek symbols: m for mu, s for sigma, j for phi.
         ' Subscripts are separate Pedice runs.
-        par.Inserisci("m", RelStileTes.RelCarTipo.Simbolo)
+        par.Inserisci("m", RelStileTes.RelCarTipo.Greco)
         par.Inserisci(" e della tensione verticale efficace ")
-        par.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+        par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         par.Inserisci("'")
         par.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
         par.Inserisci(". Per terreni coesivi, il metodo si basa sulla resistenza al taglio non drenata s")
         par.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
         par.Inserisci(", o, in alternativa, sull'angolo di resistenza al taglio ")
-        par.Inserisci("j", RelStileTes.RelCarTipo.Simbolo)
+        par.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         par.Inserisci("'")
         par.Inserisci(" e sulla tensione verticale efficace ")
-        par.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+        par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         par.Inserisci("'")
         par.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
         par.Inserisci(". Viene inoltre valutata la profondità critica z")
@@ -65,7 +65,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
         tes = New RelTesto()
         tes.Stringa = "m"
         tes.StileCrea()
-        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         par.Inserisci(tes)
         tes = New RelTesto()
         tes.Stringa = " k "
@@ -73,7 +73,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
         tes = New RelTesto()
         tes.Stringa = "s"
         tes.StileCrea()
-        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         par.Inserisci(tes)
         tes = New RelTesto()
         tes.Stringa = "'"
@@ -105,7 +105,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
         tes = New RelTesto()
         tes.Stringa = "a"
         tes.StileCrea()
-        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         par.Inserisci(tes)
         tes = New RelTesto()
         tes.Stringa = " s"
@@ -129,7 +129,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
         tes = New RelTesto()
         tes.Stringa = "j"
         tes.StileCrea()
-        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         par.Inserisci(tes)
         tes = New RelTesto()
         tes.Stringa = "') tan"
@@ -137,7 +137,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
         tes = New RelTesto()
         tes.Stringa = "j"
         tes.StileCrea()
-        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         par.Inserisci(tes)
         tes = New RelTesto()
         tes.Stringa = "' "
@@ -145,7 +145,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
         tes = New RelTesto()
         tes.Stringa = "s"
         tes.StileCrea()
-        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         par.Inserisci(tes)
         tes = New RelTesto()
         tes.Stringa = "'"
@@ -455,9 +455,9 @@ Public NotInheritable Class GeoPaloMetQsAgi
                 eqs.Inserisci("La quota critica z")
                 eqs.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 eqs.Inserisci(" vale ")
-                eqs.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezza, rel.UMConvenzioni, opt)
+                eqs.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, opt)
                 eqs.Inserisci(". La quota di interesse (")
-                eqs.Inserisci(qcz, UMisConvenzioni.Tipologia.Lunghezza, rel.UMConvenzioni, opt)
+                eqs.Inserisci(qcz, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, opt)
                 ' The point is deeper than zc, where the stress used is the one at zc.
                 If qcz < zc Then
                     eqs.Inserisci(") è al di sotto della profondità critica, perciò nei calcoli si usa z")
@@ -471,7 +471,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
             ' friction values.
             If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
                 eqs.Inserisci("L'angolo di resistenza al taglio ")
-                eqs.Inserisci("j", RelStileTes.RelCarTipo.Simbolo)
+                eqs.Inserisci("j", RelStileTes.RelCarTipo.Greco)
                 eqs.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
                     eqs.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
@@ -481,18 +481,18 @@ Public NotInheritable Class GeoPaloMetQsAgi
                 eqs.Inserisci(" vale ")
                 eqs.Inserisci(fi(0), UMisGrandezza.AngoloPiano, rel.UMSistema, opt.OpzioniNumero)
                 eqs.Inserisci(". Il coefficiente di attrito ")
-                eqs.Inserisci("m", RelStileTes.RelCarTipo.Simbolo)
+                eqs.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 eqs.Inserisci(String.Format(" vale {0:N3}. ", muc(0)))
                 eqs.Inserisci(String.Format("Il coefficiente di spinta k vale {0:N3}. ", kc))
                 eqs.Inserisci("La tensione verticale efficace vale ")
-                eqs.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+                eqs.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 eqs.Inserisci("'")
                 eqs.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 eqs.Inserisci(" = ")
-                eqs.Inserisci(s1v(0), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt)
+                eqs.Inserisci(s1v(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt)
                 eqs.Inserisci(". ")
                 eqs.Inserisci("L'attrito laterale calcolato vale ")
-                eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt)
+                eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt)
                 eqs.Inserisci(".")
             Else
                 Dim tab As New RelETabella(rel.Relazione)
@@ -502,7 +502,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
                 tce = New RelTabCella(tre)
                 tce.StileCrea()
                 tce.Stile.SfoColore = Drawing.Color.LightGray
-                tce.Inserisci("j", RelStileTes.RelCarTipo.Simbolo)
+                tce.Inserisci("j", RelStileTes.RelCarTipo.Greco)
                 tce.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
                     tce.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
@@ -513,7 +513,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
                 tce = New RelTabCella(tre)
                 tce.StileCrea()
                 tce.Stile.SfoColore = Drawing.Color.LightGray
-                tce.Inserisci("m", RelStileTes.RelCarTipo.Simbolo)
+                tce.Inserisci("m", RelStileTes.RelCarTipo.Greco)
                 tce = New RelTabCella(tre)
                 tce.StileCrea()
                 tce.Stile.SfoColore = Drawing.Color.LightGray
@@ -521,10 +521,10 @@ Public NotInheritable Class GeoPaloMetQsAgi
                 tce = New RelTabCella(tre)
                 tce.StileCrea()
                 tce.Stile.SfoColore = Drawing.Color.LightGray
-                tce.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+                tce.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 tce.Inserisci("'")
                 tce.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
-                tce.Inserisci(UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                tce.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
                 For iCu As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     tre = New RelTabRiga(tab)
                     tce = New RelTabCella(tre)
@@ -535,16 +535,16 @@ Public NotInheritable Class GeoPaloMetQsAgi
                     ' k does not vary between cu sets, so the column repeats the same value.
                     tce.Inserisci(String.Format("{0:N3}", kc))
                     tce = New RelTabCella(tre)
-                    tce.Inserisci(s1v(iCu), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniNumero)
+                    tce.Inserisci(s1v(iCu), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 eqs = New RelEParagrafo(rel.Relazione)
                 eqs.Inserisci("I valori di attrito laterale calcolati sono: ")
                 For iCu As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If iCu > 0 Then eqs.Inserisci(", ")
-                    eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(iCu, iqc), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniNumero)
+                    eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(iCu, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 eqs.Inserisci(" ")
-                eqs.Inserisci(UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                eqs.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
                 eqs.Inserisci(".")
             End If
         End If
@@ -584,9 +584,9 @@ Public NotInheritable Class GeoPaloMetQsAgi
                 eqs.Inserisci("La quota critica z")
                 eqs.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 eqs.Inserisci(" vale ")
-                eqs.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezza, rel.UMConvenzioni, opt)
+                eqs.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, opt)
                 eqs.Inserisci(". La quota di interesse (")
-                eqs.Inserisci(qcz, UMisConvenzioni.Tipologia.Lunghezza, rel.UMConvenzioni, opt)
+                eqs.Inserisci(qcz, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, opt)
                 If qcz < zc Then
                     eqs.Inserisci(") è al di sotto della profondità critica, perciò nei calcoli si usa z")
                     eqs.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
@@ -597,7 +597,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
             End If
             If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
                 eqs.Inserisci("L'angolo di resistenza al taglio ")
-                eqs.Inserisci("j", RelStileTes.RelCarTipo.Simbolo)
+                eqs.Inserisci("j", RelStileTes.RelCarTipo.Greco)
                 eqs.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
                     eqs.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
@@ -607,17 +607,17 @@ Public NotInheritable Class GeoPaloMetQsAgi
                 eqs.Inserisci(" vale ")
                 eqs.Inserisci(fi(0), UMisGrandezza.AngoloPiano, rel.UMSistema, opt.OpzioniNumero)
                 eqs.Inserisci(". Il coefficiente ")
-                eqs.Inserisci("b", RelStileTes.RelCarTipo.Simbolo)
+                eqs.Inserisci("b", RelStileTes.RelCarTipo.Greco)
                 eqs.Inserisci(String.Format(" vale {0:N3}. ", fib(0)))
                 eqs.Inserisci("La tensione verticale efficace vale ")
-                eqs.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+                eqs.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 eqs.Inserisci("'")
                 eqs.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 eqs.Inserisci(" = ")
-                eqs.Inserisci(s1v(0), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt)
+                eqs.Inserisci(s1v(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt)
                 eqs.Inserisci(".")
                 eqs.Inserisci("L'attrito laterale calcolato vale ")
-                eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt)
+                eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt)
                 eqs.Inserisci(".")
             Else
                 Dim tab As New RelETabella(rel.Relazione)
@@ -627,7 +627,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
                 tce = New RelTabCella(tre)
                 tce.StileCrea()
                 tce.Stile.SfoColore = Drawing.Color.LightGray
-                tce.Inserisci("j", RelStileTes.RelCarTipo.Simbolo)
+                tce.Inserisci("j", RelStileTes.RelCarTipo.Greco)
                 tce.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
                     tce.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
@@ -638,14 +638,14 @@ Public NotInheritable Class GeoPaloMetQsAgi
                 tce = New RelTabCella(tre)
                 tce.StileCrea()
                 tce.Stile.SfoColore = Drawing.Color.LightGray
-                tce.Inserisci("b", RelStileTes.RelCarTipo.Simbolo)
+                tce.Inserisci("b", RelStileTes.RelCarTipo.Greco)
                 tce = New RelTabCella(tre)
                 tce.StileCrea()
                 tce.Stile.SfoColore = Drawing.Color.LightGray
-                tce.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+                tce.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 tce.Inserisci("'")
                 tce.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
-                tce.Inserisci(UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                tce.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
                 For iCu As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     tre = New RelTabRiga(tab)
                     tce = New RelTabCella(tre)
@@ -653,16 +653,16 @@ Public NotInheritable Class GeoPaloMetQsAgi
                     tce = New RelTabCella(tre)
                     tce.Inserisci(String.Format("{0:N3}", fib(iCu)))
                     tce = New RelTabCella(tre)
-                    tce.Inserisci(s1v(iCu), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniNumero)
+                    tce.Inserisci(s1v(iCu), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 eqs = New RelEParagrafo(rel.Relazione)
                 eqs.Inserisci("I valori di attrito laterale calcolati sono: ")
                 For iCu As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If iCu > 0 Then eqs.Inserisci(", ")
-                    eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(iCu, iqc), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniNumero)
+                    eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(iCu, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 eqs.Inserisci(" ")
-                eqs.Inserisci(UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                eqs.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
                 eqs.Inserisci(".")
             End If
         End If
@@ -707,7 +707,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
             Dim eqs As New RelEParagrafo(rel.Relazione)
             If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
                 eqs.Inserisci("Il coefficiente di adesione ")
-                eqs.Inserisci("a", RelStileTes.RelCarTipo.Simbolo)
+                eqs.Inserisci("a", RelStileTes.RelCarTipo.Greco)
                 eqs.Inserisci(String.Format(" vale {0:N3}. ", aca(0)))
                 eqs.Inserisci("La resistenza al taglio non drenata vale ")
                 eqs.Inserisci("s")
@@ -718,17 +718,17 @@ Public NotInheritable Class GeoPaloMetQsAgi
                     eqs.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 eqs.Inserisci(" = ")
-                eqs.Inserisci(su(0), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt)
+                eqs.Inserisci(su(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt)
                 eqs.Inserisci(". ")
                 ' Only the compression cap of the first cu set is reported. It is printed only
                 ' when the limit is active.
                 If m_lqn Then
                     eqs.Inserisci("L'attrito è limitato al valore massimo ")
-                    eqs.Inserisci(sac(0), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt)
+                    eqs.Inserisci(sac(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt)
                     eqs.Inserisci(". ")
                 End If
                 eqs.Inserisci("L'attrito laterale calcolato vale ")
-                eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt)
+                eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt)
                 eqs.Inserisci(".")
             Else
                 Dim tab As New RelETabella(rel.Relazione)
@@ -738,7 +738,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
                 tce = New RelTabCella(tre)
                 tce.StileCrea()
                 tce.Stile.SfoColore = Drawing.Color.LightGray
-                tce.Inserisci("a", RelStileTes.RelCarTipo.Simbolo)
+                tce.Inserisci("a", RelStileTes.RelCarTipo.Greco)
                 tce = New RelTabCella(tre)
                 tce.StileCrea()
                 tce.Stile.SfoColore = Drawing.Color.LightGray
@@ -749,22 +749,22 @@ Public NotInheritable Class GeoPaloMetQsAgi
                 Else
                     tce.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
-                tce.Inserisci(UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                tce.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
                 For iCu As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     tre = New RelTabRiga(tab)
                     tce = New RelTabCella(tre)
                     tce.Inserisci(String.Format("{0:N3}", aca(iCu)))
                     tce = New RelTabCella(tre)
-                    tce.Inserisci(su(iCu), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniNumero)
+                    tce.Inserisci(su(iCu), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 eqs = New RelEParagrafo(rel.Relazione)
                 eqs.Inserisci("I valori di attrito laterale calcolati sono: ")
                 For iCu As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If iCu > 0 Then eqs.Inserisci(", ")
-                    eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(iCu, iqc), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniNumero)
+                    eqs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(iCu, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 eqs.Inserisci(" ")
-                eqs.Inserisci(UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                eqs.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
                 eqs.Inserisci(".")
             End If
         End If

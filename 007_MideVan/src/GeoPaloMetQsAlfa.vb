@@ -51,7 +51,7 @@ Public NotInheritable Class GeoPaloMetQsAlfa
                    "Il suo valore dipende dalla resistenza al taglio non drenata s")
       rp.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
       rp.Inserisci(", e da un coefficiente empirico ")
-      rp.Inserisci("a", RelStileTes.RelCarTipo.Speciale)
+      rp.Inserisci("a", RelStileTes.RelCarTipo.Greco)
       rp.Inserisci(" il cui valore varia secondo la natura del terreno e del palo, " & _
                    "come indicato da molti Autori (Skempton 1969, Reese e O'Neill 1989, " & _
                    "Stas e Kulhavy 1984, Olson e Dennis 1982).")
@@ -78,7 +78,7 @@ Public NotInheritable Class GeoPaloMetQsAlfa
          r = New RelTesto
          r.Stringa = "a"
          r.StileCrea()
-         r.Stile.CarTipo = RelStileTes.RelCarTipo.Speciale
+         r.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
          .Inserisci(r)
          r = New RelTesto
          r.Stringa = " s"
@@ -638,7 +638,7 @@ Public NotInheritable Class GeoPaloMetQsAlfa
          rp = New RelEParagrafo(rel.Relazione)
          With rp
             .Inserisci("Il coefficiente empirico ")
-            .Inserisci("a", RelStileTes.RelCarTipo.Speciale)
+            .Inserisci("a", RelStileTes.RelCarTipo.Greco)
             ' Only alfac(0) is quoted, which is the compression coefficient of the first su value.
             .Inserisci(String.Format(" utilizzato è {0:N3}. ", alfac(0)))
             If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
@@ -651,12 +651,12 @@ Public NotInheritable Class GeoPaloMetQsAlfa
                   .Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                End If
                .Inserisci(" " & "vale ")
-               .Inserisci(su(0), UMisConvenzioni.Tipologia.Tesso, _
+               .Inserisci(su(0), UMisConvenzioni.Tipologia.Tensioni, _
                           rel.UMConvenzioni, osp)
                .Inserisci(". ")
                .Inserisci("L'attrito laterale calcolato vale ")
                .Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), _
-                          UMisConvenzioni.Tipologia.Tesso, rel.UMConvenzioni, osp)
+                          UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, osp)
                .Inserisci(".")
             Else
                .Inserisci(String.Format("I {0} valori di resistenza al taglio non drenata s", _
@@ -674,11 +674,11 @@ Public NotInheritable Class GeoPaloMetQsAlfa
                   End If
                   ' In the list each number is written without its unit. The unit symbol is added
                   ' once after the last number.
-                  .Inserisci(su(irs), UMisConvenzioni.Tipologia.Tesso, _
+                  .Inserisci(su(irs), UMisConvenzioni.Tipologia.Tensioni, _
                              rel.UMConvenzioni, osp.OpzioniNumero)
                Next
                .Inserisci(" ")
-               .Inserisci(UMisConvenzioni.Tipologia.Tesso, _
+               .Inserisci(UMisConvenzioni.Tipologia.Tensioni, _
                           rel.UMConvenzioni, osp.OpzioniSimbolo)
                .Inserisci(".")
 
@@ -690,11 +690,11 @@ Public NotInheritable Class GeoPaloMetQsAlfa
                      rp.Inserisci(", ")
                   End If
                   rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(irs, iqc), _
-                               UMisConvenzioni.Tipologia.Tesso, _
+                               UMisConvenzioni.Tipologia.Tensioni, _
                                rel.UMConvenzioni, osp.OpzioniNumero)
                Next
                rp.Inserisci(" ")
-               rp.Inserisci(UMisConvenzioni.Tipologia.Tesso, _
+               rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, _
                             rel.UMConvenzioni, osp.OpzioniSimbolo)
                rp.Inserisci(".")
             End If

@@ -127,7 +127,7 @@ Public NotInheritable Class GeoPaloMetQsAssegnato
                 ' Only the compression friction goes into the report. The tension value is stored
                 ' but not written.
                 prl.Inserisci("L'attrito laterale assegnato vale ")
-                prl.Inserisci(m_fsc, UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, otx)
+                prl.Inserisci(m_fsc, UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, otx)
                 prl.Inserisci(".")
             End If
         End If

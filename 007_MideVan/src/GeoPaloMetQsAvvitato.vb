@@ -120,39 +120,39 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
             "tensioni efficaci, in funzione ")
         r1.Inserisci("di un coefficiente di spinta orizzontale k, dell'angolo " & _
             "di attrito palo-terreno ")
-        r1.Inserisci("d", RelStileTes.RelCarTipo.Interno)
+        r1.Inserisci("d", RelStileTes.RelCarTipo.PreDef)
         r1.Inserisci(" e della tensione verticale efficace ")
-        r1.Inserisci("s", RelStileTes.RelCarTipo.Interno)
+        r1.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
         r1.Inserisci("'")
-        r1.Inserisci("v", RelStileTes.RelPosTesto.Indice)
+        r1.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
         r1.Inserisci(". " & _
             "Nel tratto a spirale, usualmente si può porre k = k")
-        r1.Inserisci("0", RelStileTes.RelPosTesto.Indice)
+        r1.Inserisci("0", RelStileTes.RelPosTesto.Pedice)
         r1.Inserisci(", ")
-        r1.Inserisci("d", RelStileTes.RelCarTipo.Interno)
+        r1.Inserisci("d", RelStileTes.RelCarTipo.PreDef)
         r1.Inserisci(" = ")
-        r1.Inserisci("j", RelStileTes.RelCarTipo.Interno)
+        r1.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
         r1.Inserisci("'" & _
             ", e superficie laterale valutata " & _
             "in funzione del diametro della spira. ")
         r1.Inserisci("Lungo l'asta del palo (tratto privo di spire), normalmente si pone k = 0.7" & _
             "k")
-        r1.Inserisci("0", RelStileTes.RelPosTesto.Indice)
+        r1.Inserisci("0", RelStileTes.RelPosTesto.Pedice)
         r1.Inserisci(", ")
-        r1.Inserisci("d", RelStileTes.RelCarTipo.Interno)
+        r1.Inserisci("d", RelStileTes.RelCarTipo.PreDef)
         r1.Inserisci("=2/3")
-        r1.Inserisci("j", RelStileTes.RelCarTipo.Interno)
+        r1.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
         r1.Inserisci("'" & _
             ", e superficie laterale valutata " & _
             "in funzione del diametro dell'asta. ")
         r1.Inserisci("Per terreni coesivi, l'attrito laterale è valutato in termini di " & _
             "tensioni totali, utilizzando la resistenza al " & _
             "taglio non drenata s")
-        r1.Inserisci("u", RelStileTes.RelPosTesto.Indice)
+        r1.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
         r1.Inserisci(", moltiplicata per un coefficiente di adesione ")
-        r1.Inserisci("a", RelStileTes.RelCarTipo.Interno)
+        r1.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
         r1.Inserisci(". In condizioni drenate, viene inoltre valutata la profondità critica z")
-        r1.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+        r1.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         r1.Inserisci(" oltre cui l'attrito rimane costante, secondo il diametro del palo.")
         r1.Inserisci(" Questo metodo e' applicabile a terreni non coesivi e coesivi, solo per pali infissi per avvitamento.")
         RelFormula(rl)
@@ -172,7 +172,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         t = New RelTesto()
         t.Stringa = "s,lim"
         t.StileCrea()
-        t.Stile.Posizione = RelStileTes.RelPosTesto.Indice
+        t.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         r1.Inserisci(t)
         t = New RelTesto()
         t.Stringa = " = k tan("
@@ -180,7 +180,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         t = New RelTesto()
         t.Stringa = "d"
         t.StileCrea()
-        t.Stile.CarTipo = RelStileTes.RelCarTipo.Interno
+        t.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
         r1.Inserisci(t)
         t = New RelTesto()
         t.Stringa = ") "
@@ -188,7 +188,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         t = New RelTesto()
         t.Stringa = "s"
         t.StileCrea()
-        t.Stile.CarTipo = RelStileTes.RelCarTipo.Interno
+        t.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
         r1.Inserisci(t)
         t = New RelTesto()
         t.Stringa = "'"
@@ -196,7 +196,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         t = New RelTesto()
         t.Stringa = "v0"
         t.StileCrea()
-        t.Stile.Posizione = RelStileTes.RelPosTesto.Indice
+        t.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         r1.Inserisci(t)
         t = New RelTesto()
         t.Stringa = " (terreno non coesivo)"
@@ -210,7 +210,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         t = New RelTesto()
         t.Stringa = "s,lim"
         t.StileCrea()
-        t.Stile.Posizione = RelStileTes.RelPosTesto.Indice
+        t.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         r1.Inserisci(t)
         t = New RelTesto()
         t.Stringa = " = "
@@ -218,7 +218,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         t = New RelTesto()
         t.Stringa = "a"
         t.StileCrea()
-        t.Stile.CarTipo = RelStileTes.RelCarTipo.Interno
+        t.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
         r1.Inserisci(t)
         t = New RelTesto()
         t.Stringa = " s"
@@ -226,7 +226,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         t = New RelTesto()
         t.Stringa = "u"
         t.StileCrea()
-        t.Stile.Posizione = RelStileTes.RelPosTesto.Indice
+        t.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         r1.Inserisci(t)
         t = New RelTesto()
         t.Stringa = " (terreno coesivo)"
@@ -659,21 +659,21 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
             Dim rg As RelTabRiga
             Dim cl As RelTabCella
 
-            opt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.FES
+            opt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
 
             r1 = New RelEParagrafo(rel.Relazione)
             ' The critical-depth sentence appears only when a critical depth method is active; zc
             ' is still applied in the calculation when it is not.
             If m_mzc <> MetodoZcSuD.Nessuno Then
                 r1.Inserisci("La quota critica z")
-                r1.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+                r1.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 r1.Inserisci(" vale ")
-                r1.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezza, rel.UMConvenzioni, opt)
+                r1.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, opt)
                 r1.Inserisci(". La quota di interesse (")
-                r1.Inserisci(z, UMisConvenzioni.Tipologia.Lunghezza, rel.UMConvenzioni, opt)
+                r1.Inserisci(z, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, opt)
                 If (z < zc) Then
                     r1.Inserisci(") è al di sotto della profondità critica, perciò nei calcoli si usa z")
-                    r1.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+                    r1.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                     r1.Inserisci(". ")
                 Else
                     r1.Inserisci(") è al di sopra della profondità critica. ")
@@ -688,12 +688,12 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                 If (dc <> 1.0#) Then
                     r1.Inserisci(String.Format("{0:N3}×", dc))
                 End If
-                r1.Inserisci("j", RelStileTes.RelCarTipo.Interno)
+                r1.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
                 r1.Inserisci("'")
                 If fsic.UsaFsTerreno Then
-                    r1.Inserisci("d", RelStileTes.RelPosTesto.Indice)
+                    r1.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    r1.Inserisci("k", RelStileTes.RelPosTesto.Indice)
+                    r1.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 r1.Inserisci(" (angolo di resistenza al taglio) = ")
                 If (dc <> 1.0#) Then
@@ -709,7 +709,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                     r1.Inserisci(String.Format("{0:N3}×", kc))
                 End If
                 r1.Inserisci("K")
-                r1.Inserisci("0", RelStileTes.RelPosTesto.Indice)
+                r1.Inserisci("0", RelStileTes.RelPosTesto.Pedice)
                 r1.Inserisci(" (coeff. di spinta a riposo) = ")
                 If (kc <> 1.0#) Then
                     r1.Inserisci(String.Format("{0:N3}×{1:N3} = {2:N3}. ", kc, k0(0), kc * k0(0)))
@@ -717,14 +717,14 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                     r1.Inserisci(String.Format("{0:N3}. ", k0(0)))
                 End If
                 r1.Inserisci("La tensione verticale efficace vale ")
-                r1.Inserisci("s", RelStileTes.RelCarTipo.Interno)
+                r1.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 r1.Inserisci("'")
-                r1.Inserisci("v", RelStileTes.RelPosTesto.Indice)
+                r1.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 r1.Inserisci(" = ")
-                r1.Inserisci(s1v(0), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt)
+                r1.Inserisci(s1v(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt)
                 r1.Inserisci(". ")
                 r1.Inserisci("L'attrito laterale calcolato vale ")
-                r1.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt)
+                r1.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt)
                 r1.Inserisci(".")
             Else
                 tab = New RelETabella(rel.Relazione)
@@ -732,17 +732,17 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
-                cl.Inserisci("j", RelStileTes.RelCarTipo.Interno)
+                cl.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
                 cl.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
-                    cl.Inserisci("d", RelStileTes.RelPosTesto.Indice)
+                    cl.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    cl.Inserisci("k", RelStileTes.RelPosTesto.Indice)
+                    cl.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
-                cl.Inserisci("d", RelStileTes.RelCarTipo.Interno)
+                cl.Inserisci("d", RelStileTes.RelCarTipo.PreDef)
                 cl.Inserisci(UMisGrandezza.AngoloPiano, rel.UMSistema, opt.OpzioniSimbolo)
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
@@ -752,14 +752,14 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
                 cl.Inserisci("K")
-                cl.Inserisci("0", RelStileTes.RelPosTesto.Indice)
+                cl.Inserisci("0", RelStileTes.RelPosTesto.Pedice)
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
-                cl.Inserisci("s", RelStileTes.RelCarTipo.Interno)
+                cl.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 cl.Inserisci("'")
-                cl.Inserisci("v", RelStileTes.RelPosTesto.Indice)
-                cl.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                cl.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
+                cl.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
                 For icu = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     rg = New RelTabRiga(tab)
                     cl = New RelTabCella(rg)
@@ -773,16 +773,16 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                     cl = New RelTabCella(rg)
                     cl.Inserisci(String.Format("{0:N3}", kc * k0(icu)))
                     cl = New RelTabCella(rg)
-                    cl.Inserisci(s1v(icu), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt.OpzioniNumero)
+                    cl.Inserisci(s1v(icu), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 r1 = New RelEParagrafo(rel.Relazione)
                 r1.Inserisci("I valori di attrito laterale calcolati sono: ")
                 For icu = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If icu > 0 Then r1.Inserisci(", ")
-                    r1.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(icu, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt.OpzioniNumero)
+                    r1.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(icu, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 r1.Inserisci(" ")
-                r1.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                r1.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
                 r1.Inserisci(".")
             End If
         End If
@@ -823,28 +823,28 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
             Dim rg As RelTabRiga
             Dim cl As RelTabCella
 
-            opt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.FES
+            opt.OpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
 
             r1 = New RelEParagrafo(rel.Relazione)
             ' This follows the same single-value versus table layout as the non-cohesive report,
             ' showing compression alfa only.
             If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
                 r1.Inserisci("Il coefficiente di adesione ")
-                r1.Inserisci("a", RelStileTes.RelCarTipo.Interno)
+                r1.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
                 r1.Inserisci(String.Format(" vale {0:N3}. ", ga(0)))
                 r1.Inserisci("La resistenza al taglio non drenata vale ")
                 r1.Inserisci("s")
-                r1.Inserisci("u", RelStileTes.RelPosTesto.Indice)
+                r1.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
                 If fsic.UsaFsTerreno Then
-                    r1.Inserisci(",d", RelStileTes.RelPosTesto.Indice)
+                    r1.Inserisci(",d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    r1.Inserisci(",k", RelStileTes.RelPosTesto.Indice)
+                    r1.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 r1.Inserisci(" = ")
-                r1.Inserisci(su(0), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt)
+                r1.Inserisci(su(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt)
                 r1.Inserisci(". ")
                 r1.Inserisci("L'attrito laterale calcolato vale ")
-                r1.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt)
+                r1.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt)
                 r1.Inserisci(".")
             Else
                 tab = New RelETabella(rel.Relazione)
@@ -852,33 +852,33 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
-                cl.Inserisci("a", RelStileTes.RelCarTipo.Interno)
+                cl.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
                 cl.Inserisci("s")
-                cl.Inserisci("u", RelStileTes.RelPosTesto.Indice)
+                cl.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
                 If fsic.UsaFsTerreno Then
-                    cl.Inserisci(",d", RelStileTes.RelPosTesto.Indice)
+                    cl.Inserisci(",d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    cl.Inserisci(",k", RelStileTes.RelPosTesto.Indice)
+                    cl.Inserisci(",k", RelStileTes.RelPosTesto.Pedice)
                 End If
-                cl.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                cl.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
                 For icu = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     rg = New RelTabRiga(tab)
                     cl = New RelTabCella(rg)
                     cl.Inserisci(String.Format("{0:N3}", ga(icu)))
                     cl = New RelTabCella(rg)
-                    cl.Inserisci(su(icu), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt.OpzioniNumero)
+                    cl.Inserisci(su(icu), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 r1 = New RelEParagrafo(rel.Relazione)
                 r1.Inserisci("I valori di attrito laterale calcolati sono: ")
                 For icu = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If icu > 0 Then r1.Inserisci(", ")
-                    r1.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(icu, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt.OpzioniNumero)
+                    r1.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(icu, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 r1.Inserisci(" ")
-                r1.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                r1.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
                 r1.Inserisci(".")
             End If
         End If

@@ -69,7 +69,7 @@ Public NotInheritable Class GeoPaloMetQsBeta
 			 "coefficiente di spinta orizzontale K e dell'angolo di attrito palo-terreno ")
 		' Letters in the Greek style print as symbols. This "d" is the pile-soil angle named just
 		' before it.
-		rs.Inserisci("d", RelStileTes.RelCarTipo.Greca)
+		rs.Inserisci("d", RelStileTes.RelCarTipo.Greco)
 		rs.Inserisci(". Il valore di K dipende dalla natura del terreno e dal metodo di installazione del palo, " & _
 								 "come indicato da molti Autori (Burland 1973, Flaate e Selnes 1977, Fleming 1985).")
 		rs.Inserisci(" Questo metodo e' applicabile a terreni coesivi, per pali infissi o trivellati.")
@@ -90,7 +90,7 @@ Public NotInheritable Class GeoPaloMetQsBeta
 		' Every piece that sets Stile calls StileCrea first, and each styled piece is a new
 		' RelTesto.
 		rt.StileCrea()
-		rt.Stile.Posizione = RelStileTes.RelPosTesto.Deponente
+		rt.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
 		rp.Inserisci(rt)
 
 		rt = New RelTesto
@@ -100,7 +100,7 @@ Public NotInheritable Class GeoPaloMetQsBeta
 		rt = New RelTesto
 		rt.Stringa = "s"
 		rt.StileCrea()
-		rt.Stile.CarTipo = RelStileTes.RelCarTipo.Greca
+		rt.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
 		rp.Inserisci(rt)
 
 		rt = New RelTesto
@@ -110,7 +110,7 @@ Public NotInheritable Class GeoPaloMetQsBeta
 		rt = New RelTesto
 		rt.Stringa = "v0"
 		rt.StileCrea()
-		rt.Stile.Posizione = RelStileTes.RelPosTesto.Deponente
+		rt.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
 		rp.Inserisci(rt)
 
 		rt = New RelTesto
@@ -120,7 +120,7 @@ Public NotInheritable Class GeoPaloMetQsBeta
 		rt = New RelTesto
 		rt.Stringa = "d"
 		rt.StileCrea()
-		rt.Stile.CarTipo = RelStileTes.RelCarTipo.Greca
+		rt.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
 		rp.Inserisci(rt)
 
 		rl.Aggiungi(rp)
@@ -387,25 +387,25 @@ Public NotInheritable Class GeoPaloMetQsBeta
 			Dim rs As New RelEParagrafo(rel.Relazione)
 			rs.Inserisci("L'attrito laterale è valutato proporzionalmente alla tensione orizzontale efficace " & _
 			"del terreno a contatto del palo, ottenuta moltiplicando la tensione verticale efficace ")
-			rs.Inserisci("s", RelStileTes.RelCarTipo.Greca)
+			rs.Inserisci("s", RelStileTes.RelCarTipo.Greco)
 			rs.Inserisci("'")
-			rs.Inserisci("v", RelStileTes.RelPosTesto.Deponente)
+			rs.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
 			rs.Inserisci(" = ")
-			rs.Inserisci(v, UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opn)
+			rs.Inserisci(v, UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opn)
 			rs.Inserisci(", per un coefficiente di spinta ")
-			rs.Inserisci("b", RelStileTes.RelCarTipo.Greca)
+			rs.Inserisci("b", RelStileTes.RelCarTipo.Greco)
 			Select Case m_mb
 				Case MetodoBeta.Utente
 					rs.Inserisci(", ricavato dall'angolo di attrito palo-terreno e dal coefficiente di spinta orizzontale. ")
 				Case MetodoBeta.Burland
 					rs.Inserisci(", ricavato dall'angolo di resistenza al taglio ")
 					' "j" in the Greek style is the shear-resistance angle symbol.
-					rs.Inserisci("j", RelStileTes.RelCarTipo.Greca)
+					rs.Inserisci("j", RelStileTes.RelCarTipo.Greco)
 					rs.Inserisci("'")
 					If fsic.UsaFsTerreno Then
-						rs.Inserisci("d", RelStileTes.RelPosTesto.Deponente)
+						rs.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
 					Else
-						rs.Inserisci("k", RelStileTes.RelPosTesto.Deponente)
+						rs.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
 					End If
 					rs.Inserisci(". ")
 			End Select
@@ -413,14 +413,14 @@ Public NotInheritable Class GeoPaloMetQsBeta
 			' A single value is printed inline with its beta. Several values get two separate
 			' lists.
 			If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
-				rs.Inserisci("b", RelStileTes.RelCarTipo.Greca)
+				rs.Inserisci("b", RelStileTes.RelCarTipo.Greco)
 				rs.Inserisci(String.Format(" = {0:N3}", b(0)))
 				rs.Inserisci(". L'attrito laterale calcolato vale ")
-				rs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opn)
+				rs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opn)
 				rs.Inserisci(".")
 			Else
 				rs.Inserisci(String.Format("I {0} valori di ", dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero))
-				rs.Inserisci("b", RelStileTes.RelCarTipo.Greca)
+				rs.Inserisci("b", RelStileTes.RelCarTipo.Greco)
 				rs.Inserisci(" calcolati sono ")
 				For j As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
 					If j > 0 Then
@@ -438,10 +438,10 @@ Public NotInheritable Class GeoPaloMetQsBeta
 					End If
 					' Each value is printed as a number only, and the unit symbol is added once
 					' after the list.
-					rs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(j, iqc), UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opn.OpzioniNumero)
+					rs.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(j, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opn.OpzioniNumero)
 				Next
 				rs.Inserisci(" ")
-				rs.Inserisci(UMisConvenzioni.Tipologia.Tensione, rel.UMConvenzioni, opn.OpzioniSimbolo)
+				rs.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opn.OpzioniSimbolo)
 				rs.Inserisci(".")
 			End If
 

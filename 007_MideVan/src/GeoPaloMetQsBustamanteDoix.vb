@@ -639,7 +639,7 @@ Public NotInheritable Class GeoPaloMetQsBustamanteDoix
                 ' parte sul diametro di iniezione
                 If cdc > 1 Then
                     rp.Inserisci("Il diametro della perforazione vale ")
-                    rp.Inserisci(diac, UMisConvenzioni.Tipologia.DiamMicroDatiGeometrici, rel.UMConvenzioni, co)
+                    rp.Inserisci(diac, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, co)
                     rp.Inserisci(". Nel terreno interessato da un'iniezione in pressione")
                     Select Case i_ig_ir
                         Case BustDoixTipoIniezione.IGU
@@ -661,7 +661,7 @@ Public NotInheritable Class GeoPaloMetQsBustamanteDoix
                                                    100.0 * (cdc - 1)))
                     End If
                     rp.Inserisci("Il diametro medio del bulbo di malta pari a ")
-                    rp.Inserisci(dic, UMisConvenzioni.Tipologia.DiamMicroDatiGeometrici, rel.UMConvenzioni, co)
+                    rp.Inserisci(dic, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, co)
                     rp.Inserisci(String.Format(", il che equivale ad incrementare l'attrito per {0:N2}. ", cdc))
                 End If
 
@@ -691,12 +691,12 @@ Public NotInheritable Class GeoPaloMetQsBustamanteDoix
                         If fsic.UsaFsTerreno Then
                             rp.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                             rp.Inserisci(" (")
-                            rp.Inserisci(fsic.FsTerreno.SuCorretto(gt.Su(0)), UMisConvenzioni.Tipologia.TensioniTerreno, rel.UMConvenzioni, co)
+                            rp.Inserisci(fsic.FsTerreno.SuCorretto(gt.Su(0)), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, co)
                             rp.Inserisci("). ")
                         Else
                             rp.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                             rp.Inserisci(" (")
-                            rp.Inserisci(gt.Su(0), UMisConvenzioni.Tipologia.TensioniTerreno, rel.UMConvenzioni, co)
+                            rp.Inserisci(gt.Su(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, co)
                             rp.Inserisci("). ")
                         End If
                     Else
@@ -711,9 +711,9 @@ Public NotInheritable Class GeoPaloMetQsBustamanteDoix
                                 rp.Inserisci(", ")
                             End If
                             If fsic.UsaFsTerreno Then
-                                rp.Inserisci(fsic.FsTerreno.SuCorretto(gt.Su(j)), UMisConvenzioni.Tipologia.TensioniTerreno, rel.UMConvenzioni, co)
+                                rp.Inserisci(fsic.FsTerreno.SuCorretto(gt.Su(j)), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, co)
                             Else
-                                rp.Inserisci(gt.Su(j), UMisConvenzioni.Tipologia.TensioniTerreno, rel.UMConvenzioni, co)
+                                rp.Inserisci(gt.Su(j), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, co)
                             End If
                         Next
                         rp.Inserisci("). ")
@@ -751,12 +751,12 @@ Public NotInheritable Class GeoPaloMetQsBustamanteDoix
                         If fsic.UsaFsTerreno Then
                             rp.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                             rp.Inserisci(" (")
-                            rp.Inserisci(fsic.FsTerreno.SuCorretto(gt.Su(0)), UMisConvenzioni.Tipologia.TensioniTerreno, rel.UMConvenzioni, co)
+                            rp.Inserisci(fsic.FsTerreno.SuCorretto(gt.Su(0)), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, co)
                             rp.Inserisci(") ")
                         Else
                             rp.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                             rp.Inserisci(" (")
-                            rp.Inserisci(gt.Su(0), UMisConvenzioni.Tipologia.TensioniTerreno, rel.UMConvenzioni, co)
+                            rp.Inserisci(gt.Su(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, co)
                             rp.Inserisci(") ")
                         End If
                         rp.Inserisci(", come per un palo trivellato, tramite un coefficiente pari a ")
@@ -773,9 +773,9 @@ Public NotInheritable Class GeoPaloMetQsBustamanteDoix
                                 rp.Inserisci(", ")
                             End If
                             If fsic.UsaFsTerreno Then
-                                rp.Inserisci(fsic.FsTerreno.SuCorretto(gt.Su(j)), UMisConvenzioni.Tipologia.TensioniTerreno, rel.UMConvenzioni, co)
+                                rp.Inserisci(fsic.FsTerreno.SuCorretto(gt.Su(j)), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, co)
                             Else
-                                rp.Inserisci(gt.Su(j), UMisConvenzioni.Tipologia.TensioniTerreno, rel.UMConvenzioni, co)
+                                rp.Inserisci(gt.Su(j), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, co)
                             End If
                         Next
                         rp.Inserisci("). ")
@@ -786,7 +786,7 @@ Public NotInheritable Class GeoPaloMetQsBustamanteDoix
 
             If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
                 rp.Inserisci("Il valore complessivo dell'attrito laterale calcolato è ")
-                rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.TensioniTerreno, rel.UMConvenzioni, co)
+                rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, co)
             Else
                 rp.Inserisci("I valori di attrito laterale calcolati sono: ")
                 For j = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
@@ -795,11 +795,11 @@ Public NotInheritable Class GeoPaloMetQsBustamanteDoix
                     End If
                     ' In a list only the numbers are printed. The unit symbol is added once after
                     ' the last value.
-                    rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(j, iqc), UMisConvenzioni.Tipologia.TensioniTerreno, rel.UMConvenzioni, co.OpzioniNumero)
+                    rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(j, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, co.OpzioniNumero)
                 Next
 
                 rp.Inserisci(" ")
-                rp.Inserisci(UMisConvenzioni.Tipologia.TensioniTerreno, rel.UMConvenzioni, co.OpzioniSimbolo)
+                rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, co.OpzioniSimbolo)
             End If
             rp.Inserisci(".")
 
@@ -891,16 +891,16 @@ Public NotInheritable Class GeoPaloMetQsBustamanteDoix
         m_cd = Util.CalcolaLivello(0, 1, liv)
         m_ti = TipoIniezione.IniezioneIGU
         Select Case liv
-            Case Util.Scala5Valori.MoltoBasso
+            Case Util.Scala5Valori.LivelloMinimo
                 m_bp_cn = 0.01
                 m_bp_cs = 0.3
-            Case Util.Scala5Valori.Basso
+            Case Util.Scala5Valori.LivelloBasso
                 m_bp_cn = 0.012
                 m_bp_cs = 0.4
-            Case Util.Scala5Valori.Moderato
+            Case Util.Scala5Valori.LivelloMedio
                 m_bp_cn = 0.015
                 m_bp_cs = 0.45
-            Case Util.Scala5Valori.Alto
+            Case Util.Scala5Valori.LivelloAlto
                 m_bp_cn = 0.017
                 m_bp_cs = 0.5
             Case Else

@@ -788,31 +788,31 @@ Public Class GeoPaloMetQsBustamanteGianeselli
         rp.Inserisci("Alla quota di interesse si ha una resistenza alla punta q")
         rp.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci(" di ")
-        rp.Inserisci(dp.QcQcCpt(0, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, sp)
+        rp.Inserisci(dp.QcQcCpt(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, sp)
       Else
         rp.Inserisci("Alla quota di interesse si riscontrano i seguenti valori di resistenza alla punta q")
         rp.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci(String.Format(" ({0} prove): ", dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero))
         For k As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
           If k > 0 Then rp.Inserisci(", ")
-          rp.Inserisci(dp.QcQcCpt(k, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, sp.OpzioniNumero)
+          rp.Inserisci(dp.QcQcCpt(k, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, sp.OpzioniNumero)
         Next
         rp.Inserisci(" ")
-        rp.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, sp.OpzioniSimbolo)
+        rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, sp.OpzioniSimbolo)
       End If
       rp.Inserisci(". L'attrito palo-terreno è valutato come una frazione di questo valore, a cui " _
                    & "è applicato un limite superiore. ")
       If (dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero) = 1 Then
         rp.Inserisci("L'attrito laterale calcolato è ")
-        rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, sp)
+        rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, sp)
       Else
         rp.Inserisci("I valori di attrito laterale calcolati sono: ")
         For k As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
           If k > 0 Then rp.Inserisci(", ")
-          rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(k, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, sp.OpzioniNumero)
+          rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(k, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, sp.OpzioniNumero)
         Next
         rp.Inserisci(" ")
-        rp.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, sp.OpzioniSimbolo)
+        rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, sp.OpzioniSimbolo)
       End If
       rp.Inserisci(".")
 

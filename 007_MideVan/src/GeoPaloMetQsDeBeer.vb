@@ -47,7 +47,7 @@ Imports Risorse
         Dim ts1 As New RelTesto : ts1.Stringa = "f"
         par.Inserisci(ts1)
         Dim ts2 As New RelTesto : ts2.Stringa = "s,lim" : ts2.StileCrea()
-        ts2.Stile.Posizione = RelStileTes.RelPosTesto.PedicePosizionato
+        ts2.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         par.Inserisci(ts2)
 
         Dim ts3 As New RelTesto : ts3.Stringa = " = "
@@ -55,14 +55,14 @@ Imports Risorse
         Dim ts4 As New RelTesto : ts4.Stringa = "q"
         par.Inserisci(ts4)
         Dim ts5 As New RelTesto : ts5.Stringa = "c" : ts5.StileCrea()
-        ts5.Stile.Posizione = RelStileTes.RelPosTesto.PedicePosizionato
+        ts5.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         par.Inserisci(ts5)
         ' The report states the rule only for qc above 20 MPa and below 10 MPa; the interpolation
         ' in CalcolaAttr between those limits is not written out.
         Dim ts6 As New RelTesto : ts6.Stringa = "/200 se q"
         par.Inserisci(ts6)
         Dim ts7 As New RelTesto : ts7.Stringa = "c" : ts7.StileCrea()
-        ts7.Stile.Posizione = RelStileTes.RelPosTesto.PedicePosizionato
+        ts7.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         par.Inserisci(ts7)
         Dim ts6a As New RelTesto : ts6a.Stringa = "> 20 MPa, "
         par.Inserisci(ts6a)
@@ -70,19 +70,19 @@ Imports Risorse
         Dim ts8 As New RelTesto : ts8.Stringa = "f"
         par.Inserisci(ts8)
         Dim ts9 As New RelTesto : ts9.Stringa = "s,lim" : ts9.StileCrea()
-        ts9.Stile.Posizione = RelStileTes.RelPosTesto.PedicePosizionato
+        ts9.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         par.Inserisci(ts9)
         Dim ts10 As New RelTesto : ts10.Stringa = " = "
         par.Inserisci(ts10)
         Dim ts11 As New RelTesto : ts11.Stringa = "q"
         par.Inserisci(ts11)
         Dim ts12 As New RelTesto : ts12.Stringa = "c" : ts12.StileCrea()
-        ts12.Stile.Posizione = RelStileTes.RelPosTesto.PedicePosizionato
+        ts12.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         par.Inserisci(ts12)
         Dim ts13 As New RelTesto : ts13.Stringa = "/150 se q"
         par.Inserisci(ts13)
         Dim ts14 As New RelTesto : ts14.Stringa = "c" : ts14.StileCrea()
-        ts14.Stile.Posizione = RelStileTes.RelPosTesto.PedicePosizionato
+        ts14.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         par.Inserisci(ts14)
         Dim ts15 As New RelTesto : ts15.Stringa = "< 10 MPa."
         par.Inserisci(ts15)
@@ -225,16 +225,16 @@ Imports Risorse
 
                 ' un valore con nome
                 pf.Inserisci("Alla quota di interesse si ha una resistenza alla punta q")
-                pf.Inserisci("c", RelStileTes.RelPosTesto.PedicePosizionato)
+                pf.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 pf.Inserisci(" di ")
-                pf.Inserisci(dp.QcQcCpt(0, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oum)
+                pf.Inserisci(dp.QcQcCpt(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum)
 
             Else
 
                 ' piu' valori con nome
                 pf.Inserisci("Alla quota di interesse si riscontrano i seguenti valori " & _
                              "di resistenza alla punta q")
-                pf.Inserisci("c", RelStileTes.RelPosTesto.PedicePosizionato)
+                pf.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 pf.Inserisci(String.Format(" ({0} prove): ", _
                                            dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero))
 
@@ -243,11 +243,11 @@ Imports Risorse
                     If i > 0 Then pf.Inserisci(", ")
                     ' With several values, only the numbers are written here; the unit symbol is
                     ' added once after the list.
-                    pf.Inserisci(dp.QcQcCpt(i, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oum.OpzioniNumero)
+                    pf.Inserisci(dp.QcQcCpt(i, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum.OpzioniNumero)
                 Next
                 ' um x tutti
                 pf.Inserisci(" ")
-                pf.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oum.OpzioniSimbolo)
+                pf.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum.OpzioniSimbolo)
 
             End If
 
@@ -258,7 +258,7 @@ Imports Risorse
             If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
 
                 pf.Inserisci("L'attrito laterale calcolato è ")
-                pf.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oum)
+                pf.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum)
 
             Else
 
@@ -266,12 +266,12 @@ Imports Risorse
                 pf.Inserisci("I valori di attrito laterale calcolati sono: ")
                 For i As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If i > 0 Then pf.Inserisci(", ")
-                    pf.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oum.OpzioniNumero)
+                    pf.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum.OpzioniNumero)
                 Next
 
                 ' um x tutti
                 pf.Inserisci(" ")
-                pf.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oum.OpzioniSimbolo)
+                pf.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oum.OpzioniSimbolo)
 
             End If
 

@@ -60,13 +60,13 @@ Public NotInheritable Class GeoPaloMetQsGenerale
 
         ppar.Inserisci("L'attrito laterale è valutato in termini di tensioni efficaci, in funzione di " & _
                        "un coefficiente di spinta orizzontale K, dell'angolo di attrito palo-terreno ")
-        ppar.Inserisci("d", RelStileTes.RelCarTipo.Simbolo)
+        ppar.Inserisci("d", RelStileTes.RelCarTipo.Greco)
         ppar.Inserisci(" e della tensione verticale efficace ")
-        ppar.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+        ppar.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         ppar.Inserisci("'")
-        ppar.Inserisci("v", RelStileTes.RelPosTesto.ApPedice)
+        ppar.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
         ppar.Inserisci(". Viene inoltre valutata la profondità critica z")
-        ppar.Inserisci("c", RelStileTes.RelPosTesto.ApPedice)
+        ppar.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         ppar.Inserisci(" oltre cui l'attrito rimane costante, secondo il diametro del palo.")
         ppar.Inserisci(" Questo metodo e' applicabile a terreni non coesivi, sia per pali infissi che per pali trivellati.")
 
@@ -87,7 +87,7 @@ Public NotInheritable Class GeoPaloMetQsGenerale
         rtes = New RelTesto
         rtes.Stringa = "s,lim"
         rtes.StileCrea()
-        rtes.Stile.Posizione = RelStileTes.RelPosTesto.ApPedice
+        rtes.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         ppar.Inserisci(rtes)
 
         rtes = New RelTesto
@@ -97,7 +97,7 @@ Public NotInheritable Class GeoPaloMetQsGenerale
         rtes = New RelTesto
         rtes.Stringa = "s"
         rtes.StileCrea()
-        rtes.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+        rtes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         ppar.Inserisci(rtes)
 
         rtes = New RelTesto
@@ -107,7 +107,7 @@ Public NotInheritable Class GeoPaloMetQsGenerale
         rtes = New RelTesto
         rtes.Stringa = "v0"
         rtes.StileCrea()
-        rtes.Stile.Posizione = RelStileTes.RelPosTesto.ApPedice
+        rtes.Stile.Posizione = RelStileTes.RelPosTesto.Pedice
         ppar.Inserisci(rtes)
 
         rtes = New RelTesto
@@ -117,7 +117,7 @@ Public NotInheritable Class GeoPaloMetQsGenerale
         rtes = New RelTesto
         rtes.Stringa = "d"
         rtes.StileCrea()
-        rtes.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+        rtes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         ppar.Inserisci(rtes)
 
         ' The paragraph is created without a target and only attached to the report here,
@@ -984,15 +984,15 @@ Public NotInheritable Class GeoPaloMetQsGenerale
             Dim opt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
             Dim ppar As New RelEParagrafo(rel.Relazione)
             ppar.Inserisci("La quota critica z")
-            ppar.Inserisci("c", RelStileTes.RelPosTesto.ApPedice)
+            ppar.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             ppar.Inserisci(" vale ")
-            ppar.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezza, rel.UMConvenzioni, opt)
+            ppar.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, opt)
 
             ppar.Inserisci(". La quota di interesse (")
-            ppar.Inserisci(qz, UMisConvenzioni.Tipologia.Lunghezza, rel.UMConvenzioni, opt)
+            ppar.Inserisci(qz, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, opt)
             If qz < zc Then
                 ppar.Inserisci(") è al di sotto della profondità critica, perciò nei calcoli si usa z")
-                ppar.Inserisci("c", RelStileTes.RelPosTesto.ApPedice)
+                ppar.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 ppar.Inserisci(".")
             Else
                 ppar.Inserisci(") è al di sopra della profondità critica.")
@@ -1005,21 +1005,21 @@ Public NotInheritable Class GeoPaloMetQsGenerale
             If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
 
                 ppar.Inserisci(" La tensione verticale efficace vale ")
-                ppar.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+                ppar.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 ppar.Inserisci("'")
-                ppar.Inserisci("v", RelStileTes.RelPosTesto.ApPedice)
+                ppar.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 ppar.Inserisci(" = ")
-                ppar.Inserisci(s1v(0), UMisConvenzioni.Tipologia.Pressione, _
+                ppar.Inserisci(s1v(0), UMisConvenzioni.Tipologia.Tensioni, _
                                rel.UMConvenzioni, opt)
                 ppar.Inserisci(". ")
                 ppar.Inserisci("Il coefficiente ")
-                ppar.Inserisci("b", RelStileTes.RelCarTipo.Simbolo)
+                ppar.Inserisci("b", RelStileTes.RelCarTipo.Greco)
                 ppar.Inserisci(" = K tan(")
-                ppar.Inserisci("d", RelStileTes.RelCarTipo.Simbolo)
+                ppar.Inserisci("d", RelStileTes.RelCarTipo.Greco)
                 ppar.Inserisci(String.Format(") vale {0:N3}. ", betac(0)))
                 ppar.Inserisci("L'attrito laterale calcolato è ")
                 ppar.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), _
-                               UMisConvenzioni.Tipologia.Pressione, _
+                               UMisConvenzioni.Tipologia.Tensioni, _
                                rel.UMConvenzioni, opt)
                 ppar.Inserisci(".")
 
@@ -1030,15 +1030,15 @@ Public NotInheritable Class GeoPaloMetQsGenerale
                 Dim cl As New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
-                cl.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+                cl.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 cl.Inserisci("'")
-                cl.Inserisci("v", RelStileTes.RelPosTesto.ApPedice)
-                cl.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                cl.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
+                cl.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
 
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
-                cl.Inserisci("d", RelStileTes.RelCarTipo.Simbolo)
+                cl.Inserisci("d", RelStileTes.RelCarTipo.Greco)
                 cl.Inserisci(UMisGrandezza.AngoloPiano, rel.UMSistema, opt.OpzioniSimbolo)
 
                 cl = New RelTabCella(rg)
@@ -1049,12 +1049,12 @@ Public NotInheritable Class GeoPaloMetQsGenerale
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
-                cl.Inserisci("b", RelStileTes.RelCarTipo.Simbolo)
+                cl.Inserisci("b", RelStileTes.RelCarTipo.Greco)
 
                 For i = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     rg = New RelTabRiga(tab)
                     cl = New RelTabCella(rg)
-                    cl.Inserisci(s1v(i), UMisConvenzioni.Tipologia.Pressione, _
+                    cl.Inserisci(s1v(i), UMisConvenzioni.Tipologia.Tensioni, _
                                  rel.UMConvenzioni, opt.OpzioniNumero)
                     cl = New RelTabCella(rg)
                     cl.Inserisci(deltac(i), UMisGrandezza.AngoloPiano, _
@@ -1072,11 +1072,11 @@ Public NotInheritable Class GeoPaloMetQsGenerale
                 For i = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If i > 0 Then ppar.Inserisci(", ")
                     ppar.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc), _
-                                   UMisConvenzioni.Tipologia.Pressione, _
+                                   UMisConvenzioni.Tipologia.Tensioni, _
                                    rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
                 ppar.Inserisci(" ")
-                ppar.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, opt.OpzioniSimbolo)
+                ppar.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
                 ppar.Inserisci(".")
 
             End If

@@ -507,9 +507,9 @@ Partial Public NotInheritable Class GeoPaloMetQsKulhavy
             par.Inserisci("La quota critica z")
             par.Inserisci("c", RelStileTes.RelPosTesto.Apice)
             par.Inserisci(" vale ")
-            par.Inserisci(zc, UMisConvenzioni.Tipologia.Quote, rel.UMConvenzioni, fmt)
+            par.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, fmt)
             par.Inserisci(". La quota di interesse (")
-            par.Inserisci(z_100, UMisConvenzioni.Tipologia.Quote, rel.UMConvenzioni, fmt)
+            par.Inserisci(z_100, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, fmt)
             ' A lower elevation means a deeper point, so being below zc means the stress at zc was
             ' used.
             If z_100 < zc Then
@@ -745,7 +745,7 @@ Partial Public NotInheritable Class GeoPaloMetQsKulhavy
         '
         Select Case liv
             ' Only the two highest levels switch to significant compaction.
-            Case Util.Scala5Valori.Alto, Util.Scala5Valori.MoltoAlto
+            Case Util.Scala5Valori.LivelloAlto, Util.Scala5Valori.LivelloMassimo
                 m_pk = GeoPaloMetQsKulhavy.TipoCompattazione.Significativa
             Case Else
                 m_pk = GeoPaloMetQsKulhavy.TipoCompattazione.Trascurabile

@@ -311,9 +311,9 @@ Public NotInheritable Class GeoPaloMetQsMeardi
         rp.Inserisci(")")
         rp.Inserisci(" = ")
         rp.Inserisci("(")
-        rp.Inserisci(s, UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oUmis.OpzioniNumero)
+        rp.Inserisci(s, UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oUmis.OpzioniNumero)
         rp.Inserisci(" - ")
-        rp.Inserisci(un, UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oUmis.OpzioniNumero)
+        rp.Inserisci(un, UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oUmis.OpzioniNumero)
         rp.Inserisci(") = ")
       Else
         rp.Inserisci("(")
@@ -321,7 +321,7 @@ Public NotInheritable Class GeoPaloMetQsMeardi
         rp.Inserisci("cls", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci(" × z) = ")
       End If
-      rp.Inserisci(sh, UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oUmis)
+      rp.Inserisci(sh, UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oUmis)
       rp.Inserisci(". ")
 
       ' A single angle gets the full sentence with its tangent. Several angles are listed as
@@ -344,7 +344,7 @@ Public NotInheritable Class GeoPaloMetQsMeardi
         ' The tangent is recomputed here from fi(0) only for display, rounded to two decimals.
         rp.Inserisci(String.Format(") = {0:N2}", Math.Tan(fi(0) * Math.PI / 180.0)))
         rp.Inserisci(". L'attrito laterale calcolato vale ")
-        rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oUmis)
+        rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oUmis)
         rp.Inserisci(".")
       Else
         ' Valori multipli
@@ -370,10 +370,10 @@ Public NotInheritable Class GeoPaloMetQsMeardi
         rp.Inserisci("I valori di attrito laterale calcolati sono: ")
         For i = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
           If i > 0 Then rp.Inserisci(", ")
-          rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oUmis.OpzioniNumero)
+          rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oUmis.OpzioniNumero)
         Next
         rp.Inserisci(" ")
-        rp.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oUmis.OpzioniSimbolo)
+        rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oUmis.OpzioniSimbolo)
         rp.Inserisci(".")
       End If
 

@@ -172,8 +172,8 @@ Public NotInheritable Class GeoPaloMetQsReeseONeill
       ' writing, so it leaves these zeros as the result. Nothing is reset when the stratum index
       ' is negative.
       For i As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
-        dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).SetQcFsc(i, iqc, 0)
-        dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).SetQcFst(i, iqc, 0)
+        dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc) = 0
+        dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFst(i, iqc) = 0
       Next
     End If
 
@@ -209,8 +209,8 @@ Public NotInheritable Class GeoPaloMetQsReeseONeill
     qsFs = qs * fsic.QsCoeffTraz
 
     ' Only entry 0 is written. Any further entries keep the zero set by the reset loop.
-    dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).SetQcFsc(0, iqc, qs)
-    dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).SetQcFst(0, iqc, qsFs)
+    dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc) = qs
+    dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFst(0, iqc) = qsFs
 
     If rel IsNot Nothing Then
       Dim tpt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
@@ -223,9 +223,9 @@ Public NotInheritable Class GeoPaloMetQsReeseONeill
       prr.Inserisci("'")
       prr.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
       prr.Inserisci(" è ")
-      prr.Inserisci(sigmav, UMisConvenzioni.Tipologia.tensione, rel.UMConvenzioni, tpt)
+      prr.Inserisci(sigmav, UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, tpt)
       prr.Inserisci(". L'attrito laterale calcolato vale ")
-      prr.Inserisci(qs, UMisConvenzioni.Tipologia.tensione, rel.UMConvenzioni, tpt)
+      prr.Inserisci(qs, UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, tpt)
       prr.Inserisci(".")
     End If
 

@@ -564,7 +564,7 @@ Public NotInheritable Class GeoPaloMetQsRoccia
                 rp.Inserisci(String.Format(" è {0:N3} f", m_mfm1r))
                 rp.Inserisci("cd", RelStileTes.RelPosTesto.Pedice)
                 rp.Inserisci(" = ")
-                rp.Inserisci(m_mfm1r * m_mfm1f, UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oft)
+                rp.Inserisci(m_mfm1r * m_mfm1f, UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oft)
                 rp.Inserisci(". ")
             End If
             ' A single value is reported inline. Several values are listed, with the unit symbol
@@ -580,11 +580,11 @@ Public NotInheritable Class GeoPaloMetQsRoccia
                 rp.Inserisci(" = ")
                 ' This prints the uncapped rfq * qu. The value stored in QcFsc, cap included, is
                 ' printed only when the cap method is not Trascura.
-                rp.Inserisci(m_rfq * qu(0), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oft)
+                rp.Inserisci(m_rfq * qu(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oft)
                 rp.Inserisci(". ")
                 If m_mfm <> MetodoFsMalta.Trascura Then
                     rp.Inserisci("L'attrito laterale calcolato vale ")
-                    rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oft)
+                    rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oft)
                     rp.Inserisci(".")
                 End If
             Else
@@ -599,10 +599,10 @@ Public NotInheritable Class GeoPaloMetQsRoccia
                 For i As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If i > 0 Then rp.Inserisci(", ")
                     ' Values are written as numbers only; the symbol follows the whole list.
-                    rp.Inserisci(m_rfq * qu(i), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oft.OpzioniNumero)
+                    rp.Inserisci(m_rfq * qu(i), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oft.OpzioniNumero)
                 Next
                 rp.Inserisci(" ")
-                rp.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oft.OpzioniSimbolo)
+                rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oft.OpzioniSimbolo)
                 rp.Inserisci(".")
                 If m_mfm <> MetodoFsMalta.Trascura Then
                     ' The computed values open their own paragraph, after the one listing the
@@ -611,10 +611,10 @@ Public NotInheritable Class GeoPaloMetQsRoccia
                     rp.Inserisci(" I valori di attrito laterale calcolati sono: ")
                     For i As Integer = 0 To dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                         If i > 0 Then rp.Inserisci(", ")
-                        rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc), UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oft.OpzioniNumero)
+                        rp.Inserisci(dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).QcFsc(i, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oft.OpzioniNumero)
                     Next
                     rp.Inserisci(" ")
-                    rp.Inserisci(UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, oft.OpzioniSimbolo)
+                    rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, oft.OpzioniSimbolo)
                     rp.Inserisci(".")
                 End If
             End If
@@ -662,7 +662,7 @@ Public NotInheritable Class GeoPaloMetQsRoccia
             Dim rp As New RelEParagrafo(rel.Relazione)
             rp.Inserisci("La roccia si presenta notevolmente fratturata, perciò si assume ")
             rp.Inserisci(" l'attrito laterale pari a ")
-            rp.Inserisci(fs, UMisConvenzioni.Tipologia.Pressione, rel.UMConvenzioni, ft)
+            rp.Inserisci(fs, UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ft)
             rp.Inserisci(".")
         End If
         Return True
@@ -695,7 +695,7 @@ Public NotInheritable Class GeoPaloMetQsRoccia
         End If
         'Controlla che il terreno esista ed i dati siano completi
         If iqc < 0 OrElse dp.QcStrato(iqc) Is Nothing Then
-            SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota indicata", rel, eer)
+            GeoPalo.SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota indicata", rel, eer)
             Return False
         End If
         ' The fractured test runs before the qu check. A fractured layer with a method other than
@@ -704,14 +704,14 @@ Public NotInheritable Class GeoPaloMetQsRoccia
         If dp.QcStrato(iqc).Tipo = TipoTerreno.Roccia Then
             If dp.QcStrato(iqc).ClasseRoccia.ClasseContinuita = GeoClasseRoccia.CRClasseContinuita.CompletamenteFratturata Then
                 If m_mrf <> MetodoFsRocFra.ComeRocciaNormale Then
-                    If Not ControllaDatiPerQs(dp, ida, iqc, Geo.GeoTerreno.GRVario, rel, eer) Then
+                    If Not ControllaDatiPerQs(dp, ida, iqc, 0, rel, eer) Then
                         Return False
                     End If
                     Return CalcolaFsFra(dp, ida, iqc, fsic, rel, eer)
                 End If
             End If
         End If
-        If Not ControllaDatiPerQs(dp, ida, iqc, GeoCPT.GCpOpzionali.Qu, rel, eer) Then
+        If Not ControllaDatiPerQs(dp, ida, iqc, 5, rel, eer) Then
             Return False
         End If
         'Considera la liquefazione
@@ -751,12 +751,12 @@ Public NotInheritable Class GeoPaloMetQsRoccia
             If dp.StTerreno(ist).Tipo = TipoTerreno.Roccia Then
                 If dp.StTerreno(ist).ClasseRoccia.ClasseContinuita = GeoClasseRoccia.CRClasseContinuita.CompletamenteFratturata AndAlso _
                    m_mrf <> MetodoFsRocFra.ComeRocciaNormale Then
-                    casoTrat = CalcolaQsConSommaFs1(dp, ist, MCalPaloQs.Roccia, GeoCPT.GCpOpzionali.Qu, fsic, orel, eer)
+                    casoTrat = CalcolaQsConSommaFs1(dp, ist, MCalPaloQs.Roccia, 5, fsic, orel, eer)
                 Else
-                    casoTrat = CalcolaQsConSommaFs1(dp, ist, MCalPaloQs.Roccia, Geo.GeoTerreno.GRVario, fsic, orel, eer)
+                    casoTrat = CalcolaQsConSommaFs1(dp, ist, MCalPaloQs.Roccia, 0, fsic, orel, eer)
                 End If
             Else
-                casoTrat = CalcolaQsConSommaFs1(dp, ist, MCalPaloQs.Roccia, Geo.GeoTerreno.GRVario, fsic, orel, eer)
+                casoTrat = CalcolaQsConSommaFs1(dp, ist, MCalPaloQs.Roccia, 0, fsic, orel, eer)
             End If
         End If
         If casoTrat < 0 Then Return False
@@ -854,13 +854,13 @@ Public NotInheritable Class GeoPaloMetQsRoccia
         ' Returns only the errors added by this call, as the difference from the count on entry.
         ' Every field is checked whatever method is selected.
         Dim nerr0 As Integer = aee.NumeroErrori
-        If m_rfq < 0 Then SegnalaErroreRelMsg(Nome(True), "rapporto tra attrito limite fs e resistenza a compressione monoassiale della roccia qu negativo", Nothing, aee)
-        If m_mfm1r < 0 Then SegnalaErroreRelMsg(Nome(True), "rapporto tra attrito limite fs e resistenza a compressione di calcolo del cls fcd negativo", Nothing, aee)
-        If m_mfm1f < 0 Then SegnalaErroreRelMsg(Nome(True), "resistenza a compressione di calcolo del cls fcd negativo", Nothing, aee)
-        If m_mrf1 < 0 Then SegnalaErroreRelMsg(Nome(True), "valore di fs specificato dall'utente negativo", Nothing, aee)
+        If m_rfq < 0 Then GeoPalo.SegnalaErroreRelMsg(Nome(True), "rapporto tra attrito limite fs e resistenza a compressione monoassiale della roccia qu negativo", Nothing, aee)
+        If m_mfm1r < 0 Then GeoPalo.SegnalaErroreRelMsg(Nome(True), "rapporto tra attrito limite fs e resistenza a compressione di calcolo del cls fcd negativo", Nothing, aee)
+        If m_mfm1f < 0 Then GeoPalo.SegnalaErroreRelMsg(Nome(True), "resistenza a compressione di calcolo del cls fcd negativo", Nothing, aee)
+        If m_mrf1 < 0 Then GeoPalo.SegnalaErroreRelMsg(Nome(True), "valore di fs specificato dall'utente negativo", Nothing, aee)
         ' The Suggerito coefficient must lie in [0, 1], which keeps the derived fs within
         ' 0.75..1.25.
-        If m_mrf2 < 0.0R OrElse m_mrf2 > 1.0R Then SegnalaErroreRelMsg(Nome(True), "valore di fs suggerito non valido", Nothing, aee)
+        If m_mrf2 < 0.0R OrElse m_mrf2 > 1.0R Then GeoPalo.SegnalaErroreRelMsg(Nome(True), "valore di fs suggerito non valido", Nothing, aee)
         Return aee.NumeroErrori - nerr0
     End Function
 

@@ -99,7 +99,7 @@ Public NotInheritable Class GeoPaloMetRaAssegnato
       opt = UMis.OpzTesto.Predefinito
       With New RelEParagrafo(orel.Relazione)
         .Inserisci("Il valore della resistenza dell'ancoraggio assegnato è pari a ")
-        .Inserisci(m_rat, UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, opt)
+        .Inserisci(m_rat, UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opt)
         .Inserisci(".")
       End With
     End If

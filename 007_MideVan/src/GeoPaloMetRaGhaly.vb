@@ -81,11 +81,11 @@ Public NotInheritable Class GeoPaloMetRaGhaly
       "con riferimento alle condizioni drenate. Il suo valore dipende dall'angolo di " & _
       "resistenza a taglio ")
     ' In the Symbol font "j" renders as phi and "s" as sigma.
-    p.Inserisci("j", RelStileTes.RelCarTipo.Simbolo)
+    p.Inserisci("j", RelStileTes.RelCarTipo.Greco)
     p.Inserisci(" (da cui si ricavano diversi fattori)")
     p.Inserisci(" dall'approfondimento H,")
     p.Inserisci(" dalla tensione verticale efficace ")
-    p.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+    p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
     p.Inserisci("'")
     p.Inserisci("v", RelStileTes.RelPosTesto.Apice)
     p.Inserisci(" oltre che dall'area netta della piastra di ancoraggio. ")
@@ -119,7 +119,7 @@ Public NotInheritable Class GeoPaloMetRaGhaly
     ' In the Symbol font "g" renders as gamma.
     t.Stringa = "g"
     t.StileCrea()
-    t.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+    t.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
     p.Inserisci(t)
     t = New RelTesto
     t.Stringa = " H"
@@ -144,7 +144,7 @@ Public NotInheritable Class GeoPaloMetRaGhaly
     t = New RelTesto
     t.Stringa = "g"
     t.StileCrea()
-    t.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+    t.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
     p.Inserisci(t)
     t = New RelTesto
     t.Stringa = " H"
@@ -184,7 +184,7 @@ Public NotInheritable Class GeoPaloMetRaGhaly
     t = New RelTesto
     t.Stringa = "g"
     t.StileCrea()
-    t.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+    t.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
     p.Inserisci(t)
     t = New RelTesto
     t.Stringa = " h"
@@ -209,7 +209,7 @@ Public NotInheritable Class GeoPaloMetRaGhaly
     t = New RelTesto
     t.Stringa = "g"
     t.StileCrea()
-    t.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+    t.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
     p.Inserisci(t)
     t = New RelTesto
     t.Stringa = " h"
@@ -235,7 +235,7 @@ Public NotInheritable Class GeoPaloMetRaGhaly
     ' In the Symbol font "g p" renders as gamma and pi.
     t.Stringa = "g p"
     t.StileCrea()
-    t.Stile.CarTipo = RelStileTes.RelCarTipo.Simbolo
+    t.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
     p.Inserisci(t)
     t = New RelTesto
     t.Stringa = " Rt"
@@ -512,20 +512,20 @@ Public NotInheritable Class GeoPaloMetRaGhaly
       p.Inserisci("L'allargamento anulare si trova alla quota z")
       p.Inserisci("b", RelStileTes.RelPosTesto.Apice)
       p.Inserisci(" = ")
-      p.Inserisci(prof, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, t)
+      p.Inserisci(prof, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, t)
       p.Inserisci(", ed ha un diametro D = ")
-      p.Inserisci(dp.RaatDe(iaat), UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, t)
+      p.Inserisci(dp.RaatDe(iaat), UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, t)
       p.Inserisci(". ")
       p.Inserisci("La profondità di infissione H è ")
-      p.Inserisci(dfi, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, t)
+      p.Inserisci(dfi, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, t)
       p.Inserisci(", il peso di volume del terreno è ")
-      p.Inserisci(gd, UMisConvenzioni.Tipologia.PesoDiVolume, orel.UMConvenzioni, t)
+      p.Inserisci(gd, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, t)
       p.Inserisci(".")
       ' A single value is written inline with its unit. Several values are listed as plain
       ' numbers followed by one unit symbol.
       If dp.Portate.RaatDati(iaat, ida).CuNumero = 1 Then
         p.Inserisci("Il valore di ")
-        p.Inserisci("j", RelStileTes.RelCarTipo.Simbolo) : p.Inserisci("'")
+        p.Inserisci("j", RelStileTes.RelCarTipo.Greco) : p.Inserisci("'")
         ' The superscript marks a design value (d) when the soil safety factor is used,
         ' otherwise a characteristic value (k).
         If fsic.UsaFsTerreno Then
@@ -536,11 +536,11 @@ Public NotInheritable Class GeoPaloMetRaGhaly
         p.Inserisci(" è ")
         p.Inserisci(fi(0), UMisGrandezza.AngoloPiano, orel.UMSistema, t)
         p.Inserisci(". Il valore della resistenza dell'ancoraggio calcolata è pari a ")
-        p.Inserisci(dp.Portate.RaatDati(iaat, ida)(0), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, t)
+        p.Inserisci(dp.Portate.RaatDati(iaat, ida)(0), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, t)
         p.Inserisci(".")
       Else
         p.Inserisci(String.Format("I {0} valori di ", dp.Portate.RaatDati(iaat, ida).CuNumero))
-        p.Inserisci("j", RelStileTes.RelCarTipo.Simbolo) : p.Inserisci("'")
+        p.Inserisci("j", RelStileTes.RelCarTipo.Greco) : p.Inserisci("'")
         If fsic.UsaFsTerreno Then
           p.Inserisci(",d", RelStileTes.RelPosTesto.Apice)
         Else
@@ -552,17 +552,17 @@ Public NotInheritable Class GeoPaloMetRaGhaly
           p.Inserisci(fi(ica), UMisGrandezza.AngoloPiano, orel.UMSistema, t.OpzioniNumero)
         Next ica
         p.Inserisci(" ")
-        p.Inserisci(UMisConvenzioni.Tipologia.Angolo, orel.UMConvenzioni, t.OpzioniSimbolo)
+        p.Inserisci(UMisConvenzioni.Tipologia.Nessuna, orel.UMConvenzioni, t.OpzioniSimbolo)
         p.Inserisci(".")
         'valori resistenza ancoraggio calcolati
         p = New RelEParagrafo(orel.Relazione)
         p.Inserisci("I valori di resistenza dell'ancoraggio calcolati sono: ")
         For ic = 0 To dp.Portate.RaatDati(iaat, ida).CuNumero - 1
           If ic > 0 Then p.Inserisci(", ")
-          p.Inserisci(dp.Portate.RaatDati(iaat, ida)(ic), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, t.OpzioniNumero)
+          p.Inserisci(dp.Portate.RaatDati(iaat, ida)(ic), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, t.OpzioniNumero)
         Next
         p.Inserisci(" ")
-        p.Inserisci(UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, t.OpzioniSimbolo)
+        p.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, t.OpzioniSimbolo)
         p.Inserisci(".")
       End If
     End If

@@ -26,11 +26,11 @@ Imports System.Xml
     p = New RelEParagrafo(rl)
     p.Inserisci("La resistenza dell'ancoraggio è valutata in termini di tensioni totali, con riferimento alle condizioni non drenate. " & _
   "Il suo valore dipende dalla resistenza al taglio non drenata s")
-    p.Inserisci("u", RelStileTes.RelPosTesto.ApiceApice)
+    p.Inserisci("u", RelStileTes.RelPosTesto.Apice)
     p.Inserisci(", da un coefficiente di sfilamento N")
-    p.Inserisci("u", RelStileTes.RelPosTesto.ApiceApice)
+    p.Inserisci("u", RelStileTes.RelPosTesto.Apice)
     p.Inserisci(" (usualmente posto pari al coefficiente di capacità portante N")
-    p.Inserisci("c", RelStileTes.RelPosTesto.ApiceApice)
+    p.Inserisci("c", RelStileTes.RelPosTesto.Apice)
     p.Inserisci("e dall'area netta della piastra di ancoraggio. ")
     p.Inserisci("Questo metodo e' applicabile a terreni coesivi.")
 
@@ -50,7 +50,7 @@ Imports System.Xml
     rt = New RelTesto
     rt.Stringa = "a"
     rt.StileCrea()
-    rt.Stile.Posizione = RelStileTes.RelPosTesto.ApiceApice
+    rt.Stile.Posizione = RelStileTes.RelPosTesto.Apice
     pt.Inserisci(rt)
     rt = New RelTesto
     rt.Stringa = " = s"
@@ -58,7 +58,7 @@ Imports System.Xml
     rt = New RelTesto
     rt.Stringa = "u"
     rt.StileCrea()
-    rt.Stile.Posizione = RelStileTes.RelPosTesto.ApiceApice
+    rt.Stile.Posizione = RelStileTes.RelPosTesto.Apice
     pt.Inserisci(rt)
     rt = New RelTesto
     rt.Stringa = " N"
@@ -66,7 +66,7 @@ Imports System.Xml
     rt = New RelTesto
     rt.Stringa = "u"
     rt.StileCrea()
-    rt.Stile.Posizione = RelStileTes.RelPosTesto.ApiceApice
+    rt.Stile.Posizione = RelStileTes.RelPosTesto.Apice
     pt.Inserisci(rt)
     rt = New RelTesto
     rt.Stringa = " A"
@@ -75,7 +75,7 @@ Imports System.Xml
     rt = New RelTesto
     rt.Stringa = "t"
     rt.StileCrea()
-    rt.Stile.Posizione = RelStileTes.RelPosTesto.ApiceApice
+    rt.Stile.Posizione = RelStileTes.RelPosTesto.Apice
     pt.Inserisci(rt)
 
     rl.Aggiungi(pt)
@@ -143,7 +143,7 @@ Imports System.Xml
     Dim j As Integer, sun As Integer
 
     ' When CuNumero is 0, sun is -1 and the reset loop does not run.
-    sun = dp.Portate.get_RaatDati(iaat, ida).CuNumero - 1
+    sun = dp.Portate.RaatDati(iaat, ida).CuNumero - 1
 
     '------------------------------
     '--- Valori di default
@@ -151,7 +151,7 @@ Imports System.Xml
     For j = 0 To sun
       ' Results are zeroed before any check, so the early exits below leave a zero resistance
       ' rather than stale values.
-      dp.Portate.get_RaatDati(iaat, ida)(j) = 0
+      dp.Portate.RaatDati(iaat, ida)(j) = 0
     Next j
 
     '------------------------------
@@ -160,7 +160,7 @@ Imports System.Xml
     '--- Controlla
     If Not ControllaDatiPerRaat(dp, ida, iaat, 2, orel, eer) Then Return False
     '--- Interferenza con bulbi a quota inferiore > non calcola
-    If Not dp.get_RaatIs(iaat) Then
+    If Not dp.RaatIs(iaat) Then
       ' This exit returns True: the calculation counts as done, with zero resistance, and is not
       ' reported as an error.
       If Not orel Is Nothing Then
@@ -172,7 +172,7 @@ Imports System.Xml
       Return True
     End If
     '--- Terreni soggetti a liquefazione > non calcola
-    If Not dp.QcMedLiqOk(dp.get_RaatQcDistQt(iaat), dp.get_RaatQc(iaat)) Then
+    If Not dp.QcMedLiqOk(dp.RaatQcDistQt(iaat), dp.RaatQc(iaat)) Then
       If Not orel Is Nothing Then
         Dim pc As RelEParagrafo
         pc = New RelEParagrafo(orel.Relazione)
@@ -186,20 +186,20 @@ Imports System.Xml
     '--- Calcolo
     '------------------------------
     'Quota media
-    z = dp.get_RaatZ(iaat)
+    z = dp.RaatZ(iaat)
 
     'Coefficiente NU
     nu0 = m_nu0
 
     '--- Caratteristiche del terreno
     '--- Valori di coesione in x
-    ReDim su(0 To dp.Portate.get_RaatDati(iaat, ida).CuNumero - 1)
+    ReDim su(0 To dp.Portate.RaatDati(iaat, ida).CuNumero - 1)
     ' su has one slot per strength value so the report can list the values used.
     Dim i As Integer
     Dim r As Double
-    For i = 0 To dp.Portate.get_RaatDati(iaat, ida).CuNumero - 1
+    For i = 0 To dp.Portate.RaatDati(iaat, ida).CuNumero - 1
       'estraggo i valori...
-      su(i) = dp.QcMedTerSu(dp.get_RaatQcDistQt(iaat), dp.get_RaatQc(iaat), i)
+      su(i) = dp.QcMedTerSu(dp.RaatQcDistQt(iaat), dp.RaatQc(iaat), i)
       'considero le resistenze
       If fsic.UsaFsTerreno Then
         ' The corrected value replaces the original in su, so the report below prints the
@@ -207,10 +207,10 @@ Imports System.Xml
         su(i) = fsic.FsTerreno.SuCorretto(su(i))
       End If
       'calcolo le portate
-      r = su(i) * nu0 * dp.get_RaatAb(iaat)
+      r = su(i) * nu0 * dp.RaatAb(iaat)
       ' One resistance for each strength value, at the same index. For example, su = 50,
       ' coefficient 9 and area 0.5 give 225, in consistent units.
-      dp.Portate.get_RaatDati(iaat, ida)(i) = r
+      dp.Portate.RaatDati(iaat, ida)(i) = r
     Next i
 
     '------------------------------
@@ -225,44 +225,44 @@ Imports System.Xml
       pc = New RelEParagrafo(orel.Relazione)
       '--- quota
       pc.Inserisci("L'allargamento anulare si trova alla quota z")
-      pc.Inserisci("b", RelStileTes.RelPosTesto.ApiceApice)
+      pc.Inserisci("b", RelStileTes.RelPosTesto.Apice)
       pc.Inserisci(" = ")
-      pc.Inserisci(z, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opzt)
+      pc.Inserisci(z, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opzt)
       pc.Inserisci(", ed ha un diametro D = ")
-      pc.Inserisci(dp.get_RaatDe(iaat), UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opzt)
+      pc.Inserisci(dp.RaatDe(iaat), UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opzt)
       pc.Inserisci(". ")
       pc.Inserisci("Il coefficiente di sfilamento N")
-      pc.Inserisci("u", RelStileTes.RelPosTesto.ApiceApice)
+      pc.Inserisci("u", RelStileTes.RelPosTesto.Apice)
       pc.Inserisci(String.Format(" è {0:N3}. ", nu0))
       ' The singular and plural texts depend on CuNumero. When it is 0, neither opening is
       ' written.
-      If dp.Portate.get_RaatDati(iaat, ida).CuNumero = 1 Then pc.Inserisci("Il valore di s")
-      If dp.Portate.get_RaatDati(iaat, ida).CuNumero > 1 Then pc.Inserisci(String.Format("I {0} valori di s", dp.Portate.get_RaatDati(iaat, ida).CuNumero))
-      pc.Inserisci("u", RelStileTes.RelPosTesto.ApiceApice)
+      If dp.Portate.RaatDati(iaat, ida).CuNumero = 1 Then pc.Inserisci("Il valore di s")
+      If dp.Portate.RaatDati(iaat, ida).CuNumero > 1 Then pc.Inserisci(String.Format("I {0} valori di s", dp.Portate.RaatDati(iaat, ida).CuNumero))
+      pc.Inserisci("u", RelStileTes.RelPosTesto.Apice)
       If fsic.UsaFsTerreno Then
-        pc.Inserisci(",d", RelStileTes.RelPosTesto.ApiceApice)
+        pc.Inserisci(",d", RelStileTes.RelPosTesto.Apice)
       Else
-        pc.Inserisci(",k", RelStileTes.RelPosTesto.ApiceApice)
+        pc.Inserisci(",k", RelStileTes.RelPosTesto.Apice)
       End If
-      If dp.Portate.get_RaatDati(iaat, ida).CuNumero = 1 Then pc.Inserisci(" è ")
-      If dp.Portate.get_RaatDati(iaat, ida).CuNumero > 1 Then pc.Inserisci(" sono ")
-      For j = 0 To dp.Portate.get_RaatDati(iaat, ida).CuNumero - 1
+      If dp.Portate.RaatDati(iaat, ida).CuNumero = 1 Then pc.Inserisci(" è ")
+      If dp.Portate.RaatDati(iaat, ida).CuNumero > 1 Then pc.Inserisci(" sono ")
+      For j = 0 To dp.Portate.RaatDati(iaat, ida).CuNumero - 1
         If j > 0 Then pc.Inserisci(", ")
-        pc.Inserisci(su(j), UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opzt.OpzioniNumero)
+        pc.Inserisci(su(j), UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opzt.OpzioniNumero)
       Next j
       pc.Inserisci(" ")
-      pc.Inserisci(UMisConvenzioni.Tipologia.Pressione, orel.UMConvenzioni, opzt.OpzioniSimbolo)
+      pc.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, opzt.OpzioniSimbolo)
       pc.Inserisci(".")
       '--- relazione
       pc = New RelEParagrafo(orel.Relazione)
-      If dp.Portate.get_RaatDati(iaat, ida).CuNumero = 1 Then pc.Inserisci("Il valore della resistenza dell'ancoraggio calcolata è pari a ")
-      If dp.Portate.get_RaatDati(iaat, ida).CuNumero > 1 Then pc.Inserisci("I valori di resistenza dell'ancoraggio calcolati sono: ")
-      For j = 0 To dp.Portate.get_RaatDati(iaat, ida).CuNumero - 1
+      If dp.Portate.RaatDati(iaat, ida).CuNumero = 1 Then pc.Inserisci("Il valore della resistenza dell'ancoraggio calcolata è pari a ")
+      If dp.Portate.RaatDati(iaat, ida).CuNumero > 1 Then pc.Inserisci("I valori di resistenza dell'ancoraggio calcolati sono: ")
+      For j = 0 To dp.Portate.RaatDati(iaat, ida).CuNumero - 1
         If j > 0 Then pc.Inserisci(", ")
-        pc.Inserisci(dp.Portate.get_RaatDati(iaat, ida)(j), UMisConvenzioni.Tipologia.Carico, orel.UMConvenzioni, opzt.OpzioniNumero)
+        pc.Inserisci(dp.Portate.RaatDati(iaat, ida)(j), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opzt.OpzioniNumero)
       Next j
       pc.Inserisci(" ")
-      pc.Inserisci(UMisConvenzioni.Tipologia.Carico, orel.UMConvenzioni, opzt.OpzioniSimbolo)
+      pc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opzt.OpzioniSimbolo)
       pc.Inserisci(".")
     End If
 
@@ -297,7 +297,7 @@ Imports System.Xml
     '--- Aggiunge il titolo
     GeoPalo.AggiungiTestoRelMetodo(Nome(True), rl)
     '--- controlla tipo terreno
-    t = dp.get_StTerreno(ist)
+    t = dp.StTerreno(ist)
     If t Is Nothing Then
       GeoPalo.AggiungiTestoRelErrore(String.Format("Terreno non definito per lo strato {0}.", ist + 1), rl)
       Return Geo.MCalIndicazione.NonIndicato

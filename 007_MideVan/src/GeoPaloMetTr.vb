@@ -193,11 +193,11 @@ Public MustInherit Class GeoPaloMetTr
             Dim cqc As Integer = (ip0 + ip1) \ 2, udmris As UMis.OpzTesto = UMis.OpzTesto.Predefinito
             With New RelEParagrafo(orel.Relazione)
                 .Inserisci("Il palo attraversa questo strato da quota ")
-                .Inserisci(dp.QcZ(ip0).Coordinata, UMisConvenzioni.Tipologia.L, orel.UMConvenzioni, udmris)
+                .Inserisci(dp.QcZ(ip0).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, udmris)
                 .Inserisci(" a quota ")
-                .Inserisci(dp.QcZ(ip1).Coordinata, UMisConvenzioni.Tipologia.L, orel.UMConvenzioni, udmris)
+                .Inserisci(dp.QcZ(ip1).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, udmris)
                 .Inserisci(". Segue il calcolo alla quota intermedia di ")
-                .Inserisci(dp.QcZ(cqc).Coordinata, UMisConvenzioni.Tipologia.L, orel.UMConvenzioni, udmris)
+                .Inserisci(dp.QcZ(cqc).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, udmris)
                 .Inserisci(".")
             End With
             ' This call only produces the report, at a single quote. Its errors go to
@@ -361,13 +361,13 @@ Public MustInherit Class GeoPaloMetTr
                 If (fsic.UsaFsProve) Then
                     If (dp.Portate.TrDati(ist, ida).CuNumero = 1) Then
                         .Inserisci("La resistenza trasversale laterale calcolata vale ")
-                        .Inserisci(dp.Portate.TrDati(ist, ida).Trc(0), UMisConvenzioni.Tipologia.T, orel.UMConvenzioni, udms)
+                        .Inserisci(dp.Portate.TrDati(ist, ida).Trc(0), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, udms)
                         ' The xi factor appears in the text only when both factors differ from 1.
                         ' The larger one is shown, labelled min when csi1 > csi2 and med
                         ' otherwise.
                         If (csi1 <> 1 AndAlso csi2 <> 1) Then
                             .Inserisci(". Si applica ")
-                            .Inserisci("x", RelStileTes.RelCarTipo.Variabile)
+                            .Inserisci("x", RelStileTes.RelCarTipo.PreDef)
                             If (csi1 > csi2) Then
                                 .Inserisci("min", RelStileTes.RelPosTesto.Pedice)
                                 .Inserisci(String.Format("={0:N2}", csi1))
@@ -380,21 +380,21 @@ Public MustInherit Class GeoPaloMetTr
                         .Inserisci("Le resistenze trasversali laterali calcolate sono ")
                         For tmp = 0 To dp.Portate.TrDati(ist, ida).CuNumero - 1
                             If (tmp > 0) Then .Inserisci(", ")
-                            .Inserisci(dp.Portate.TrDati(ist, ida).Trc(tmp), UMisConvenzioni.Tipologia.T, orel.UMConvenzioni, udms.OpzioniNumero)
+                            .Inserisci(dp.Portate.TrDati(ist, ida).Trc(tmp), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, udms.OpzioniNumero)
                         Next
                         .Inserisci(". Si sceglie il valore minore tra la resistenza trasversale minima e la resistenza trasversale media, applicando ")
-                        .Inserisci("x", RelStileTes.RelCarTipo.Variabile)
+                        .Inserisci("x", RelStileTes.RelCarTipo.PreDef)
                         .Inserisci("min", RelStileTes.RelPosTesto.Pedice)
                         .Inserisci(String.Format("={0:N2}", csi1))
                         .Inserisci(" e ")
-                        .Inserisci("x", RelStileTes.RelCarTipo.Variabile)
+                        .Inserisci("x", RelStileTes.RelCarTipo.PreDef)
                         .Inserisci("med", RelStileTes.RelPosTesto.Pedice)
                         .Inserisci(String.Format("={0:N2}", csi2))
                     End If
                 End If
                 If (fsic.UsaFsPalo) Then
                     .Inserisci(". Si applica ")
-                    .Inserisci("g", RelStileTes.RelCarTipo.Variabile)
+                    .Inserisci("g", RelStileTes.RelCarTipo.PreDef)
                     .Inserisci("tr", RelStileTes.RelPosTesto.Pedice)
                     .Inserisci(String.Format("={0:N2}", fsic.FsPalo.GammaTr(dp.Palo.Tipo)))
                     .Inserisci(". ")
@@ -495,10 +495,10 @@ Public MustInherit Class GeoPaloMetTr
 
         ' The reader must be on the element itself. The version must be its first attribute and
         ' exactly "1.0".
-        If rdr.NodeType <> Xml.XmlNodeType.Element OrElse rdr.LocalName <> "GeoPaloMetTr" Then Throw New Errori_OmniaXml.ErrXmlConvNomeElementoException("GeoPaloMetTr", rdr.LocalName)
+        If rdr.NodeType <> Xml.XmlNodeType.Element OrElse rdr.LocalName <> "GeoPaloMetTr" Then Throw New ErrXmlConvNomeElementoException("GeoPaloMetTr", rdr.LocalName)
 
-        If Not (rdr.MoveToFirstAttribute() AndAlso rdr.LocalName = "versione") Then Throw New Errori_OmniaXml.ErrXmlConvAttributoMancanteException("GeoPaloMetTr", "versione")
-        If rdr.Value <> "1.0" Then Throw New Errori_OmniaXml.ErrXmlConvVersioneException("GeoPaloMetTr", rdr.Value)
+        If Not (rdr.MoveToFirstAttribute() AndAlso rdr.LocalName = "versione") Then Throw New ErrXmlConvAttributoMancanteException("GeoPaloMetTr", "versione")
+        If rdr.Value <> "1.0" Then Throw New ErrXmlConvVersioneException("GeoPaloMetTr", rdr.Value)
 
         rdr.Skip()
 
@@ -733,10 +733,10 @@ Public NotInheritable Class GeoPaloMetTrDisattivo
     ''' <summary> Importa il contenuto dell'oggetto dall'oggetto XmlReader specificato. </summary>
     Public Overloads Overrides Sub ConvertiDaXml(ByVal rdr As System.Xml.XmlReader, ByVal ns_uri As String)
 
-        If rdr.NodeType <> Xml.XmlNodeType.Element OrElse rdr.LocalName <> "GeoPaloMetTrDisattivo" Then Throw New Errori_OmniaXml.ErrXmlConvNomeElementoException("GeoPaloMetTrDisattivo", rdr.LocalName)
+        If rdr.NodeType <> Xml.XmlNodeType.Element OrElse rdr.LocalName <> "GeoPaloMetTrDisattivo" Then Throw New ErrXmlConvNomeElementoException("GeoPaloMetTrDisattivo", rdr.LocalName)
 
-        If Not (rdr.MoveToFirstAttribute() AndAlso rdr.LocalName = "versione") Then Throw New Errori_OmniaXml.ErrXmlConvAttributoMancanteException("GeoPaloMetTrDisattivo", "versione")
-        If rdr.Value <> "1.0" Then Throw New Errori_OmniaXml.ErrXmlConvVersioneException("GeoPaloMetTrDisattivo", rdr.Value)
+        If Not (rdr.MoveToFirstAttribute() AndAlso rdr.LocalName = "versione") Then Throw New ErrXmlConvAttributoMancanteException("GeoPaloMetTrDisattivo", "versione")
+        If rdr.Value <> "1.0" Then Throw New ErrXmlConvVersioneException("GeoPaloMetTrDisattivo", rdr.Value)
 
         ' Returns from the attribute to the element so that Depth and Read refer to the element.
         rdr.MoveToElement()

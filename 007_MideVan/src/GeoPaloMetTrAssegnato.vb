@@ -140,7 +140,7 @@ Public NotInheritable Class GeoPaloMetTrAssegnato
             Dim rp As RelEParagrafo = New RelEParagrafo(rel.Relazione)
 
             rp.Inserisci("La pressione trasversale limite assegnata vale ")
-            rp.Inserisci(m_plc, UMisConvenzioni.Tipologia.TensioneForza, rel.UMConvenzioni, ot)
+            rp.Inserisci(m_plc, UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot)
             rp.Inserisci(".")
 
         End If

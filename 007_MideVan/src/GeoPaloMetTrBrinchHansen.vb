@@ -34,16 +34,16 @@ Public NotInheritable Class GeoPaloMetTrBrinchHansen
         ' Text inserted with Indice is set as a subscript, so the sentence reads pl = q Kq +
         ' c' Kc.
         rp.Inserisci("In questo caso la variazione della resistenza limite laterale con la profondità lungo il palo assume l'espressione p")
-        rp.Inserisci("l", RelStileTes.RelPosTesto.Indice)
+        rp.Inserisci("l", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci(" = q K")
-        rp.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+        rp.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci(" + c' K")
-        rp.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+        rp.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci(" dove q è la pressione verticale efficace litostatica, c' la coesione efficace")
         rp.Inserisci(" ed i coefficienti K")
-        rp.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+        rp.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci("e K")
-        rp.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+        rp.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci("sono funzioni dell’angolo di attrito ")
         ' The letter is written in the Greek character type to show the friction angle symbol.
         rp.Inserisci("j", RelStileTes.RelCarTipo.Greco)
@@ -346,7 +346,7 @@ Public NotInheritable Class GeoPaloMetTrBrinchHansen
             If geor IsNot Nothing Then
 
                 ' Valore non corretto
-                nta(ipl) = geor.Cu(ipl)
+                nta(ipl) = geor.Coe(ipl)
 
                 ' Valore corretto
                 If fsic.UsaFsTerreno Then nta(ipl) = fsic.FsTerreno.CoeCorretto(nta(ipl))
@@ -395,37 +395,37 @@ Public NotInheritable Class GeoPaloMetTrBrinchHansen
                 If fsic.UsaFsTerreno Then
                     ' Subscript d marks values corrected by the soil factors and k marks
                     ' uncorrected ones. The table header makes the same choice.
-                    rp.Inserisci("d", RelStileTes.RelPosTesto.Indice)
+                    rp.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    rp.Inserisci("k", RelStileTes.RelPosTesto.Indice)
+                    rp.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 rp.Inserisci(" vale ")
-                rp.Inserisci(nta(0), UMisConvenzioni.Tipologia.TensioneForza, rel.UMConvenzioni, ot)
+                rp.Inserisci(nta(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot)
                 rp.Inserisci(". L'angolo di resistenza al taglio ")
                 rp.Inserisci("j", RelStileTes.RelCarTipo.Greco)
                 rp.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
-                    rp.Inserisci("d", RelStileTes.RelPosTesto.Indice)
+                    rp.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    rp.Inserisci("k", RelStileTes.RelPosTesto.Indice)
+                    rp.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 rp.Inserisci(" vale ")
                 rp.Inserisci(ntfi(0), UMisGrandezza.AngoloPiano, rel.UMSistema, ot.OpzioniNumero)
                 rp.Inserisci(". La tensione verticale efficace vale ")
                 rp.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 rp.Inserisci("'")
-                rp.Inserisci("v", RelStileTes.RelPosTesto.Indice)
+                rp.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 rp.Inserisci(" = ")
-                rp.Inserisci(ntgv(0), UMisConvenzioni.Tipologia.TensioneForza, rel.UMConvenzioni, ot)
+                rp.Inserisci(ntgv(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot)
                 rp.Inserisci(". I coefficienti derivati sono K")
-                rp.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+                rp.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 ' The coefficients have no unit and are printed with two decimals in the
                 ' current culture.
                 rp.Inserisci(String.Format(" = {0:N2} e K", ntkc(0)))
-                rp.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+                rp.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
                 rp.Inserisci(String.Format(" = {0:N2}. ", ntkq(0)))
                 rp.Inserisci("La pressione limite laterale calcolata vale ")
-                rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(0, iqc), UMisConvenzioni.Tipologia.TensioneForza, rel.UMConvenzioni, ot)
+                rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot)
                 rp.Inserisci(".")
 
             Else
@@ -438,7 +438,7 @@ Public NotInheritable Class GeoPaloMetTrBrinchHansen
                 tc_tab.StileCrea()
                 tc_tab.Stile.SfoColore = Color.LightGray
                 tc_tab.Inserisci("c'")
-                tc_tab.Inserisci(UMisConvenzioni.Tipologia.TensioneForza, rel.UMConvenzioni, ot.OpzioniSimbolo)
+                tc_tab.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniSimbolo)
 
                 tc_tab = New RelTabCella(tr_tab)
                 tc_tab.StileCrea()
@@ -446,9 +446,9 @@ Public NotInheritable Class GeoPaloMetTrBrinchHansen
                 tc_tab.Inserisci("j", RelStileTes.RelCarTipo.Greco)
                 tc_tab.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
-                    tc_tab.Inserisci("d", RelStileTes.RelPosTesto.Indice)
+                    tc_tab.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    tc_tab.Inserisci("k", RelStileTes.RelPosTesto.Indice)
+                    tc_tab.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 tc_tab.Inserisci(UMisGrandezza.AngoloPiano, rel.UMSistema, ot.OpzioniSimbolo)
 
@@ -457,29 +457,29 @@ Public NotInheritable Class GeoPaloMetTrBrinchHansen
                 tc_tab.Stile.SfoColore = Color.LightGray
                 tc_tab.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 tc_tab.Inserisci("'")
-                tc_tab.Inserisci("v", RelStileTes.RelPosTesto.Indice)
-                tc_tab.Inserisci(UMisConvenzioni.Tipologia.TensioneForza, rel.UMConvenzioni, ot.OpzioniSimbolo)
+                tc_tab.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
+                tc_tab.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniSimbolo)
 
                 tc_tab = New RelTabCella(tr_tab)
                 tc_tab.StileCrea()
                 tc_tab.Stile.SfoColore = Color.LightGray
                 tc_tab.Inserisci("K")
-                tc_tab.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+                tc_tab.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
 
                 tc_tab = New RelTabCella(tr_tab)
                 tc_tab.StileCrea()
                 tc_tab.Stile.SfoColore = Color.LightGray
                 tc_tab.Inserisci("K")
-                tc_tab.Inserisci("q", RelStileTes.RelPosTesto.Indice)
+                tc_tab.Inserisci("q", RelStileTes.RelPosTesto.Pedice)
 
                 For i As Integer = 0 To dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     tr_tab = New RelTabRiga(tab)
                     tc_tab = New RelTabCella(tr_tab)
-                    tc_tab.Inserisci(nta(i), UMisConvenzioni.Tipologia.TensioneForza, rel.UMConvenzioni, ot.OpzioniNumero)
+                    tc_tab.Inserisci(nta(i), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniNumero)
                     tc_tab = New RelTabCella(tr_tab)
                     tc_tab.Inserisci(ntfi(i), UMisGrandezza.AngoloPiano, rel.UMSistema, ot.OpzioniNumero)
                     tc_tab = New RelTabCella(tr_tab)
-                    tc_tab.Inserisci(ntgv(i), UMisConvenzioni.Tipologia.TensioneForza, rel.UMConvenzioni, ot.OpzioniNumero)
+                    tc_tab.Inserisci(ntgv(i), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniNumero)
                     tc_tab = New RelTabCella(tr_tab)
                     tc_tab.Inserisci(String.Format("{0:N2}", ntkc(i)))
                     tc_tab = New RelTabCella(tr_tab)
@@ -490,11 +490,11 @@ Public NotInheritable Class GeoPaloMetTrBrinchHansen
                 rp.Inserisci("I valori di pressione limite laterale calcolati sono: ")
                 For i As Integer = 0 To dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If i > 0 Then rp.Inserisci(", ")
-                    rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(i, iqc), UMisConvenzioni.Tipologia.TensioneForza, rel.UMConvenzioni, ot.OpzioniNumero)
+                    rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(i, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniNumero)
                 Next
                 rp.Inserisci(" ")
                 ' The unit symbol is written once, after the whole list of pressures.
-                rp.Inserisci(UMisConvenzioni.Tipologia.TensioneForza, rel.UMConvenzioni, ot.OpzioniSimbolo)
+                rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniSimbolo)
                 rp.Inserisci(".")
 
             End If

@@ -271,10 +271,10 @@ Public NotInheritable Class GeoPaloMetTrBroms
         rp.Inserisci("'")
         rp.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
         rp.Inserisci(" = ")
-        rp.Inserisci(s1v0(0), UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot)
+        rp.Inserisci(s1v0(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot)
         rp.Inserisci(". ")
         rp.Inserisci("La pressione limite laterale calcolata vale ")
-        rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(0, iqc), UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot)
+        rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot)
         rp.Inserisci(".")
       Else
         rtb = New RelETabella(rel.Relazione)
@@ -296,22 +296,22 @@ Public NotInheritable Class GeoPaloMetTrBroms
         rc.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         rc.Inserisci("'")
         rc.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
-        rc.Inserisci(UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot.OpzioniSimbolo)
+        rc.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniSimbolo)
         For k = 0 To dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
           rt = New RelTabRiga(rtb)
           rc = New RelTabCella(rt)
           rc.Inserisci(fi(k), UMisGrandezza.AngoloPiano, rel.UMSistema, ot.OpzioniNumero)
           rc = New RelTabCella(rt)
-          rc.Inserisci(s1v0(k), UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot.OpzioniNumero)
+          rc.Inserisci(s1v0(k), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniNumero)
         Next
         rp = New RelEParagrafo(rel.Relazione)
         rp.Inserisci("I valori di pressione limite laterale calcolati sono: ")
         For k = 0 To dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
           If k > 0 Then rp.Inserisci(", ")
-          rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(k, iqc), UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot.OpzioniNumero)
+          rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(k, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniNumero)
         Next
         rp.Inserisci(" ")
-        rp.Inserisci(UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot.OpzioniSimbolo)
+        rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniSimbolo)
         rp.Inserisci(".")
       End If
     End If
@@ -360,10 +360,10 @@ Public NotInheritable Class GeoPaloMetTrBroms
           rp.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
         End If
         rp.Inserisci(" vale ")
-        rp.Inserisci(su(0), UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot)
+        rp.Inserisci(su(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot)
         rp.Inserisci(". ")
         rp.Inserisci("La pressione limite laterale calcolata vale ")
-        rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(0, iqc), UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot)
+        rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot)
         rp.Inserisci(".")
       Else
         rtb = New RelETabella(rel.Relazione)
@@ -378,20 +378,20 @@ Public NotInheritable Class GeoPaloMetTrBroms
         Else
           rc.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
         End If
-        rc.Inserisci(UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot.OpzioniSimbolo)
+        rc.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniSimbolo)
         For k = 0 To dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
           rt = New RelTabRiga(rtb)
           rc = New RelTabCella(rt)
-          rc.Inserisci(su(k), UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot.OpzioniNumero)
+          rc.Inserisci(su(k), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniNumero)
         Next
         rp = New RelEParagrafo(rel.Relazione)
         rp.Inserisci("I valori di pressione limite laterale calcolati sono: ")
         For k = 0 To dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
           If k > 0 Then rp.Inserisci(", ")
-          rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(k, iqc), UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot.OpzioniNumero)
+          rp.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(k, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniNumero)
         Next
         rp.Inserisci(" ")
-        rp.Inserisci(UMisConvenzioni.Tipologia.TensioneIntensita, rel.UMConvenzioni, ot.OpzioniSimbolo)
+        rp.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, ot.OpzioniSimbolo)
         rp.Inserisci(".")
       End If
     End If

@@ -23,12 +23,12 @@
         Dim par As New RelEParagrafo(rl)
         par.Inserisci("Nel caso di un terreno puramente coesivo, si può assumere un andamento asintotico della resistenza laterale limite. ")
         par.Inserisci("La resistenza ultima p")
-        par.Inserisci("l", RelStileTes.RelPosTesto.Indice)
+        par.Inserisci("l", RelStileTes.RelPosTesto.Pedice)
         par.Inserisci(" parte da un valore pari a 2s")
-        par.Inserisci("u", RelStileTes.RelPosTesto.Indice)
+        par.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
         par.Inserisci(" (resistenza al taglio non drenata) e cresce fino ad una profondità pari a circa 3 diametri, per poi restare costante")
         par.Inserisci(" ad un valore pari a 8÷12s")
-        par.Inserisci("u", RelStileTes.RelPosTesto.Indice)
+        par.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
         par.Inserisci(".")
 
     End Sub
@@ -162,14 +162,14 @@
 
             par = New RelEParagrafo(rel.Relazione)
             par.Inserisci("La quota critica z")
-            par.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+            par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             par.Inserisci(" vale ")
-            par.Inserisci(zc, UMisConvenzioni.Tipologia.Lun, rel.UMConvenzioni, unop)
+            par.Inserisci(zc, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, unop)
             par.Inserisci(". La quota di interesse (")
-            par.Inserisci(d, UMisConvenzioni.Tipologia.Lun, rel.UMConvenzioni, unop)
+            par.Inserisci(d, UMisConvenzioni.Tipologia.Lunghezze, rel.UMConvenzioni, unop)
             If d < zc Then
                 par.Inserisci(") è al di sotto della profondità critica, perciò nei calcoli si usa z")
-                par.Inserisci("c", RelStileTes.RelPosTesto.Indice)
+                par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(".")
             Else
                 par.Inserisci(") è al di sopra della profondità critica.")
@@ -180,18 +180,18 @@
                 'Dubbio calcolo con zc o d
                 par.Inserisci("La resistenza al taglio non drenata ")
                 par.Inserisci("s")
-                par.Inserisci("u", RelStileTes.RelPosTesto.Indice)
+                par.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
                 If fsic.UsaFsTerreno Then
-                    par.Inserisci("d", RelStileTes.RelPosTesto.Indice)
+                    par.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    par.Inserisci("k", RelStileTes.RelPosTesto.Indice)
+                    par.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 par.Inserisci(" vale ")
-                par.Inserisci(per(0), UMisConvenzioni.Tipologia.PreU, rel.UMConvenzioni, unop)
+                par.Inserisci(per(0), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, unop)
                 par.Inserisci(". ")
 
                 par.Inserisci("La pressione limite laterale calcolata vale ")
-                par.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(0, iqc), UMisConvenzioni.Tipologia.PreU, rel.UMConvenzioni, unop)
+                par.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(0, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, unop)
                 par.Inserisci(".")
             Else
                 Dim tb As RelETabella
@@ -203,27 +203,27 @@
                 c.StileCrea()
                 c.Stile.SfoColore = Drawing.Color.LightGray
                 par.Inserisci("s")
-                par.Inserisci("u", RelStileTes.RelPosTesto.Indice)
+                par.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
                 If fsic.UsaFsTerreno Then
-                    par.Inserisci("d", RelStileTes.RelPosTesto.Indice)
+                    par.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    par.Inserisci("k", RelStileTes.RelPosTesto.Indice)
+                    par.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 c.Inserisci(UMisGrandezza.AngoloPiano, rel.UMSistema, unop.OpzioniSimbolo)
                 For i As Integer = 0 To dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     r = New RelTabRiga(tb)
                     c = New RelTabCella(r)
-                    c.Inserisci(per(i), UMisConvenzioni.Tipologia.PreU, rel.UMConvenzioni, unop.OpzioniNumero)
+                    c.Inserisci(per(i), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, unop.OpzioniNumero)
                 Next
                 'Dubbio calcolo con zc o d
                 par = New RelEParagrafo(rel.Relazione)
                 par.Inserisci("I valori di pressione limite laterale calcolati sono: ")
                 For i As Integer = 0 To dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     If i > 0 Then par.Inserisci(", ")
-                    par.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(i, iqc), UMisConvenzioni.Tipologia.PreU, rel.UMConvenzioni, unop.OpzioniNumero)
+                    par.Inserisci(dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).QcPlc(i, iqc), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, unop.OpzioniNumero)
                 Next
                 par.Inserisci(" ")
-                par.Inserisci(UMisConvenzioni.Tipologia.PreU, rel.UMConvenzioni, unop.OpzioniSimbolo)
+                par.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, unop.OpzioniSimbolo)
                 par.Inserisci(".")
             End If
         End If

@@ -353,22 +353,22 @@ Public NotInheritable Class GeoProvaCPT
 			' Depths must strictly decrease with the index (index 0 is the shallowest point),
 			' so equal or rising neighbours are an error.
 			If (i < m_z.Numero - 1 AndAlso m_z(i) <= m_z(i + 1)) Then
-				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: sondaggi {0},{1} in ordine errato.", i + 1, i + 2), m_z(i), m_z(i + 1), UMisGrandezza.Lunghezza)
+				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: sondaggi {0},{1} in ordine errato.", i + 1, i + 2), m_z(i), m_z(i + 1), UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
 			End If
 			If (Qc(i) < 0) Then
-				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: qc {0} non valido.", (i + 1)), Qc(i), 0, UMisGrandezza.Pressione)
+				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: qc {0} non valido.", (i + 1)), Qc(i), 0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
 			End If
 			If (m_fs(i) < 0) Then
-				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: fs {0} non valido.", (i + 1)), m_fs(i), 0, UMisGrandezza.Pressione)
+				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: fs {0} non valido.", (i + 1)), m_fs(i), 0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
 			End If
 			If (m_u1(i) < 0) Then
-				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: u1 {0} non valido.", (i + 1)), m_u1(i), 0, UMisGrandezza.Pressione)
+				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: u1 {0} non valido.", (i + 1)), m_u1(i), 0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
 			End If
 			If (m_u2(i) < 0) Then
-				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: u2 {0} non valido.", (i + 1)), m_u2(i), 0, UMisGrandezza.Pressione)
+				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: u2 {0} non valido.", (i + 1)), m_u2(i), 0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
 			End If
 			If (m_u3(i) < 0) Then
-				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: u3 {0} non valido.", (i + 1)), m_u3(i), 0, UMisGrandezza.Pressione)
+				aee.ErroreNumeroOltreLimiteInf(String.Format("Prova CPT: u3 {0} non valido.", (i + 1)), m_u3(i), 0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
 			End If
 		Next
 		' Only errors added by this check are counted, since the listener may already hold

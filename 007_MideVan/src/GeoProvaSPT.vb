@@ -232,9 +232,9 @@ Public NotInheritable Class GeoProvaSPT
                         m_z(i), m_z(i + 1), UMisGrandezza.Lunghezza)
             End If
 
-            If (m_N1(i) < 0.0) Then aee.ErroreNumeroOltreLimiteInf(String.Format("Prova SPT: N1 {0} non valido.", i + 1), m_N1(i), 0.0, UMisGrandezza.Nessuna)
-            If (m_N2(i) < 0.0) Then aee.ErroreNumeroOltreLimiteInf(String.Format("Prova SPT: N2 {0} non valido.", i + 1), m_N2(i), 0.0, UMisGrandezza.Nessuna)
-            If (m_N3(i) < 0.0) Then aee.ErroreNumeroOltreLimiteInf(String.Format("Prova SPT: N3 {0} non valido.", i + 1), m_N3(i), 0.0, UMisGrandezza.Nessuna)
+            If (m_N1(i) < 0.0) Then aee.ErroreNumeroOltreLimiteInf(String.Format("Prova SPT: N1 {0} non valido.", i + 1), m_N1(i), 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
+            If (m_N2(i) < 0.0) Then aee.ErroreNumeroOltreLimiteInf(String.Format("Prova SPT: N2 {0} non valido.", i + 1), m_N2(i), 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
+            If (m_N3(i) < 0.0) Then aee.ErroreNumeroOltreLimiteInf(String.Format("Prova SPT: N3 {0} non valido.", i + 1), m_N3(i), 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
         Next i
         ' Returns only the errors added by this call, since the listener may already hold earlier
         ' ones.

@@ -551,7 +551,7 @@ Partial Public NotInheritable Class GeoSondStrPiana2d
             ' se non popolatto all'interno dell'intervallo
             If Me.m_si(i) < 0 AndAlso Me.m_fi(i) < 0 Then
                 ' errore
-                aee.Errore(String.Format("Sondaggio: l'intervallo {0} è vuoto.", i + 1), Err.LivelloErrore.Fatale)
+                aee.Errore(String.Format("Sondaggio: l'intervallo {0} è vuoto.", i + 1), Err.LivelloErrore.Critico)
             End If
         Next
 

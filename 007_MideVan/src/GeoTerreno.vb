@@ -35,6 +35,55 @@ Partial Public NotInheritable Class GeoTerreno
         Me.ImpostaPredefinito()
     End Sub
 
+    ''' <summary>
+    ''' Imposta i valori predefiniti: terreno senza nome e nessun dato definito (come GeoFluido).
+    ''' </summary>
+    Private Sub ImpostaPredefinito()
+        m_nome = "Terreno"
+        m_desc = String.Empty
+        m_tip = Geo.TipoTerreno.Terreno
+        m_nome_def = False
+        m_desc_def = False
+        m_tip_def = False
+        m_cla_def = False
+        m_clr_def = False
+        m_c_def = False
+        m_fi_def = False
+        m_su_def = False
+        m_qum_def = False
+        m_gd_def = False
+        m_gt_def = False
+        m_ocr_def = False
+        m_e_def = False
+        m_emin_def = False
+        m_emax_def = False
+        m_dr_def = False
+        m_d50_def = False
+        m_fc_def = False
+        m_kid_def = False
+        m_ws_def = False
+        m_wp_def = False
+        m_wl_def = False
+        m_mode1_def = False
+        m_modg1_def = False
+        m_conu1_def = False
+        m_modeu_def = False
+        m_modgu_def = False
+        m_rqd_def = False
+        m_ves_def = False
+        m_liq_def = False
+        m_mvmc_def = False
+        m_mv0mv_def = False
+        m_mv1rr_def = False
+        m_mv1cr_def = False
+        m_mv2cr_def = False
+        m_mv2cc_def = False
+        m_k0mc_def = False
+        m_k00k0_def = False
+        m_k01a_def = False
+        m_k02a_def = False
+    End Sub
+
     '------ Proprieta' pubbliche ------------------------
 
     ''' <summary>
@@ -1576,7 +1625,7 @@ Partial Public NotInheritable Class GeoTerreno
             ' Only values whose flag is set are checked. An undefined value is never reported,
             ' however far out of range it is.
             If (m_nome.Length <= 0) Then
-                aee.Errore("Strato senza nome.", Err.LivelloErrore.Errore)
+                aee.Errore("Strato senza nome.", Err.LivelloErrore.Normale)
             End If
         End If
 
@@ -1585,7 +1634,7 @@ Partial Public NotInheritable Class GeoTerreno
             ' A different number of cohesion and friction readings is only a warning. Each array
             ' is still checked element by element below.
             If (m_c.Length <> m_fi.Length) Then
-                aee.Errore("Il numero di dati di coesione efficace e angolo di resistenza al taglio non è uguale", Err.LivelloErrore.Avviso)
+                aee.Errore("Il numero di dati di coesione efficace e angolo di resistenza al taglio non è uguale", Err.LivelloErrore.Lieve)
             End If
         End If
 
@@ -1595,7 +1644,7 @@ Partial Public NotInheritable Class GeoTerreno
             ' notices.
             For i = 0 To m_c.Length - 1
                 If (m_c(i) < 0.0) Then
-                    aee.ErroreNumeroOltreLimiteInf("Coesione efficace non valida.", m_c(i), 0.0, UMisGrandezza.Pressione, LivelloErrore.Avviso)
+                    aee.ErroreNumeroOltreLimiteInf("Coesione efficace non valida.", m_c(i), 0.0, UMisGrandezza.Pressione, LivelloErrore.Lieve)
                 End If
             Next
         End If
@@ -1605,7 +1654,7 @@ Partial Public NotInheritable Class GeoTerreno
             For i = 0 To m_fi.Length - 1
                 ' The friction angle is accepted from 0 to 90 degrees inclusive.
                 If (m_fi(i) < 0.0 Or m_fi(i) > 90.0) Then
-                    aee.ErroreNumeroOltreLimiti("Angolo di resistenza al taglio non valido.", m_fi(i), 0.0, 90.0, UMisGrandezza.AngoloPiano, LivelloErrore.Avviso)
+                    aee.ErroreNumeroOltreLimiti("Angolo di resistenza al taglio non valido.", m_fi(i), 0.0, 90.0, UMisGrandezza.AngoloPiano, LivelloErrore.Lieve)
                 End If
             Next
         End If
@@ -1614,7 +1663,7 @@ Partial Public NotInheritable Class GeoTerreno
         If m_su_def Then
             For i = 0 To m_su.Length - 1
                 If (m_su(i) < 0.0) Then
-                    aee.ErroreNumeroOltreLimiteInf("Resistenza al taglio non drenata non valida.", m_su(i), 0.0, UMisGrandezza.Pressione, LivelloErrore.Avviso)
+                    aee.ErroreNumeroOltreLimiteInf("Resistenza al taglio non drenata non valida.", m_su(i), 0.0, UMisGrandezza.Pressione, LivelloErrore.Lieve)
                 End If
             Next
         End If
@@ -1623,7 +1672,7 @@ Partial Public NotInheritable Class GeoTerreno
         If m_qum_def Then
             For i = 0 To m_qum.Length - 1
                 If (m_qum(i) < 0.0) Then
-                    aee.ErroreNumeroOltreLimiteInf("Resistenza a compressione uniassiale non valida.", m_qum(i), 0.0, UMisGrandezza.Pressione, LivelloErrore.Avviso)
+                    aee.ErroreNumeroOltreLimiteInf("Resistenza a compressione uniassiale non valida.", m_qum(i), 0.0, UMisGrandezza.Pressione, LivelloErrore.Lieve)
                 End If
             Next
         End If
@@ -1631,12 +1680,12 @@ Partial Public NotInheritable Class GeoTerreno
         ' Peso di volume 
         If m_gd_def Then
             If (m_gd < 0) Then
-                aee.ErroreNumeroOltreLimiteInf("Peso di volume secco non valido.", m_gd, 0.0, UMisGrandezza.PesoDiVolume, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Peso di volume secco non valido.", m_gd, 0.0, UMisGrandezza.PesoDiVolume, LivelloErrore.Lieve)
             End If
         End If
         If m_gt_def Then
             If (m_gt < 0) Then
-                aee.ErroreNumeroOltreLimiteInf("Peso di volume saturo non valido.", m_gt, 0.0, UMisGrandezza.PesoDiVolume, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Peso di volume saturo non valido.", m_gt, 0.0, UMisGrandezza.PesoDiVolume, LivelloErrore.Lieve)
             End If
         End If
 
@@ -1644,24 +1693,24 @@ Partial Public NotInheritable Class GeoTerreno
         If m_ocr_def Then
             ' OCR below 1 is rejected, so a normally consolidated layer must have exactly 1.
             If (m_ocr < 1.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Grado di preconsolidazione non valido.", m_ocr, 1.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Grado di preconsolidazione non valido.", m_ocr, 1.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
 
         ' Indici dei vuoti
         If m_e_def Then
             If (m_e < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Indice dei vuoti non valido.", m_e, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Indice dei vuoti non valido.", m_e, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
         If m_emin_def Then
             If (m_emin < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Indice dei vuoti minimo non valido.", m_emin, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Indice dei vuoti minimo non valido.", m_emin, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
         If m_emax_def Then
             If (m_emax < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Indice dei vuoti massimo non valido.", m_emax, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Indice dei vuoti massimo non valido.", m_emax, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
 
@@ -1669,69 +1718,69 @@ Partial Public NotInheritable Class GeoTerreno
         If m_dr_def Then
             ' Dr and FC are percentages, valid from 0 to 100 inclusive.
             If (m_dr < 0.0 OrElse m_dr > 100.0) Then
-                aee.ErroreNumeroOltreLimiti("Densità relativa non valida.", m_dr, 0.0, 100.0, UMisGrandezza.Lunghezza, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiti("Densità relativa non valida.", m_dr, 0.0, 100.0, UMisGrandezza.Lunghezza, LivelloErrore.Lieve)
             End If
         End If
 
         ' Diametro al 50% di passante
         If m_d50_def Then
             If (m_d50 < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Diametro al 50% di passante non valido.", m_d50, 0.0, UMisGrandezza.Lunghezza, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Diametro al 50% di passante non valido.", m_d50, 0.0, UMisGrandezza.Lunghezza, LivelloErrore.Lieve)
             End If
         End If
 
         ' Frazione di fine
         If m_fc_def Then
             If (m_fc < 0.0 OrElse m_fc > 100.0) Then
-                aee.ErroreNumeroOltreLimiti("Frazione di fine non valida.", m_fc, 0.0, 100.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiti("Frazione di fine non valida.", m_fc, 0.0, 100.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
 
         ' Coefficiente di permeabilita'
         If m_kid_def Then
             If (m_kid < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Coefficiente di conducibilità idraulica non valido.", m_kid, 0.0, UMisGrandezza.Velocita, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Coefficiente di conducibilità idraulica non valido.", m_kid, 0.0, UMisGrandezza.Velocita, LivelloErrore.Lieve)
             End If
         End If
 
         ' Limiti di Atterberg
         If m_ws_def Then
             If (m_ws < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Limite di ritiro o semisolido non valido.", m_ws, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Limite di ritiro o semisolido non valido.", m_ws, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
 
         If m_wp_def Then
             If (m_wp < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Limite di plasticità o rotolamento non valido.", m_wp, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Limite di plasticità o rotolamento non valido.", m_wp, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
 
         If m_wl_def Then
             If (m_wl < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Limite di liquidità o fluidità non valido.", m_wl, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Limite di liquidità o fluidità non valido.", m_wl, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
 
         ' Modulo elastico
         If m_mode1_def Then
             If (m_mode1 < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Modulo elastico in condizioni drenate non valido.", m_mode1, 0.0, UMisGrandezza.Pressione, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Modulo elastico in condizioni drenate non valido.", m_mode1, 0.0, UMisGrandezza.Pressione, LivelloErrore.Lieve)
             End If
         End If
         If m_modg1_def Then
             If (m_modg1 < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Modulo di taglio in condizioni drenate non valido.", m_modg1, 0.0, UMisGrandezza.Pressione, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Modulo di taglio in condizioni drenate non valido.", m_modg1, 0.0, UMisGrandezza.Pressione, LivelloErrore.Lieve)
             End If
         End If
         If m_modeu_def Then
             If (m_modeu < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Modulo elastico in condizioni non drenate non valido.", m_modeu, 0.0, UMisGrandezza.Pressione, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Modulo elastico in condizioni non drenate non valido.", m_modeu, 0.0, UMisGrandezza.Pressione, LivelloErrore.Lieve)
             End If
         End If
         If m_modgu_def Then
             If (m_modgu < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Modulo di taglio in condizioni non drenate non valido.", m_modgu, 0.0, UMisGrandezza.Pressione, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Modulo di taglio in condizioni non drenate non valido.", m_modgu, 0.0, UMisGrandezza.Pressione, LivelloErrore.Lieve)
             End If
         End If
 
@@ -1739,7 +1788,7 @@ Partial Public NotInheritable Class GeoTerreno
         If m_rqd_def Then
             ' RQD is checked as a fraction from 0 to 1, not as a percentage.
             If (m_rqd < 0.0 OrElse m_rqd > 1.0) Then
-                aee.ErroreNumeroOltreLimiti("Indice RQD non valido.", m_rqd, 0.0, 1.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiti("Indice RQD non valido.", m_rqd, 0.0, 1.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
 
@@ -1748,51 +1797,51 @@ Partial Public NotInheritable Class GeoTerreno
             If (m_ves < 0.0) Then
                 ' Vs is held in m/s and reported in mm/s. For example, -2 m/s appears as -2000
                 ' mm/s.
-                aee.ErroreNumeroOltreLimiteInf("Velocità delle onde di talio non valido.", ConvertiVelocita(m_ves, UnitaVelocita.mPerS, UnitaVelocita.mmPerS), 0.0, UMisGrandezza.Velocita, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Velocità delle onde di talio non valido.", ConvertiVelocita(m_ves, UnitaVelocita.MetroAlSecondo, UnitaVelocita.mmPerS), 0.0, UMisGrandezza.Velocita, LivelloErrore.Lieve)
             End If
         End If
 
         ' Coeff Mv
         If m_mv0mv_def Then
             If (m_mv0mv < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Coefficiente di compressibilità non valido.", m_mv0mv, 0.0, UMisGrandezza.InversoPressione, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Coefficiente di compressibilità non valido.", m_mv0mv, 0.0, UMisGrandezza.InversoPressione, LivelloErrore.Lieve)
             End If
         End If
         If m_mv1rr_def Then
             If (m_mv1rr < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Rapporto di ricompressione non valido.", m_mv1rr, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Rapporto di ricompressione non valido.", m_mv1rr, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
         If m_mv1cr_def Then
             If (m_mv1cr < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Rapporto di compressione non valido.", m_mv1cr, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Rapporto di compressione non valido.", m_mv1cr, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
         If m_mv2cr_def Then
             If (m_mv2cr < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Indice di ricompressione non valido.", m_mv2cr, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Indice di ricompressione non valido.", m_mv2cr, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
         If m_mv2cc_def Then
             If (m_mv2cc < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Indice di compressione non valido.", m_mv2cc, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Indice di compressione non valido.", m_mv2cc, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
 
         ' Coeff K0
         If m_k00k0_def Then
             If (m_k00k0 < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Coefficiente di spinta a riposo non valido.", m_k00k0, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Coefficiente di spinta a riposo non valido.", m_k00k0, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
         If m_k01a_def Then
             If (m_k01a < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Esponente per spinta a riposo OCR non valido.", m_k01a, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Esponente per spinta a riposo OCR non valido.", m_k01a, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
         If m_k02a_def Then
             If (m_k02a < 0.0) Then
-                aee.ErroreNumeroOltreLimiteInf("Esponente per spinta a riposo OCR non valido.", m_k02a, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Avviso)
+                aee.ErroreNumeroOltreLimiteInf("Esponente per spinta a riposo OCR non valido.", m_k02a, 0.0, UMisGrandezza.Nessuna, LivelloErrore.Lieve)
             End If
         End If
 

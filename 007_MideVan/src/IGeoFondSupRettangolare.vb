@@ -2,6 +2,7 @@
 ''' Fondazione superficiale rettangolare: lati e pareti laterali.
 ''' </summary>
 Public Interface IGeoFondSupRettangolare
+    Inherits IGeoFondSup, IGeoFondSupInclinata
 
     ReadOnly Property LatoX() As Double
     ReadOnly Property LatoY() As Double

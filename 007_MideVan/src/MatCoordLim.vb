@@ -4,7 +4,7 @@
 ''' Serve dove una grandezza ha un salto: lo stesso valore compare più volte, una per lato.
 ''' </summary>
 <Serializable()> Public Structure MatCoordLim
-    Implements IEquatable(Of MatCoordLim)
+    Implements IEquatable(Of MatCoordLim), IXmlConvertibile
 
     ''' <summary>Posizione rispetto alla coordinata.</summary>
     Public Enum TipoPosizione
@@ -87,6 +87,11 @@
         Return m_c.GetHashCode() Xor m_p.GetHashCode()
     End Function
 
+    ''' <summary>Una quota semplice è una coordinata esatta.</summary>
+    Public Shared Widening Operator CType(ByVal c As Double) As MatCoordLim
+        Return New MatCoordLim(c, TipoPosizione.Esatta)
+    End Operator
+
     Public Shared Operator =(ByVal a As MatCoordLim, ByVal b As MatCoordLim) As Boolean
         Return a.Equals(b)
     End Operator
@@ -94,5 +99,27 @@
     Public Shared Operator <>(ByVal a As MatCoordLim, ByVal b As MatCoordLim) As Boolean
         Return Not a.Equals(b)
     End Operator
+
+    Public Sub ConvertiInXml(ByVal wrt As System.Xml.XmlWriter, ByVal ns_uri As String) Implements IXmlConvertibile.ConvertiInXml
+        wrt.WriteStartElement("MatCoordLim", ns_uri)
+        wrt.WriteAttributeString("versione", ns_uri, "1.0")
+        wrt.WriteAttributeString("c", ns_uri, System.Xml.XmlConvert.ToString(m_c))
+        wrt.WriteAttributeString("p", ns_uri, System.Xml.XmlConvert.ToString(CInt(m_p)))
+        wrt.WriteEndElement()
+    End Sub
+
+    Public Sub ConvertiDaXml(ByVal rdr As System.Xml.XmlReader, ByVal ns_uri As String) Implements IXmlConvertibile.ConvertiDaXml
+        If rdr.NodeType <> System.Xml.XmlNodeType.Element OrElse rdr.LocalName <> "MatCoordLim" Then Throw New ErrXmlConvNomeElementoException("MatCoordLim", rdr.LocalName)
+        If Not rdr.MoveToFirstAttribute OrElse rdr.LocalName <> "versione" Then Throw New ErrXmlConvAttributoMancanteException("MatCoordLim", "versione")
+        If rdr.Value <> "1.0" Then Throw New ErrXmlConvVersioneException("MatCoordLim", rdr.Value)
+        While rdr.MoveToNextAttribute
+            Select Case rdr.LocalName
+                Case "c" : m_c = System.Xml.XmlConvert.ToDouble(rdr.Value)
+                Case "p" : m_p = CType(System.Xml.XmlConvert.ToInt32(rdr.Value), TipoPosizione)
+            End Select
+        End While
+        rdr.MoveToElement()
+        rdr.Skip()
+    End Sub
 
 End Structure

@@ -339,11 +339,11 @@ Public MustInherit Class GeoPaloMetQs
 
                Dim paragr As New RelEParagrafo(orel.Relazione)
                paragr.Inserisci("Il palo attraversa questo strato da quota ")
-               paragr.Inserisci(dp.QcZ(ipi).Coordinata, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+               paragr.Inserisci(dp.QcZ(ipi).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
                paragr.Inserisci(" a quota ")
-               paragr.Inserisci(dp.QcZ(ipf).Coordinata, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+               paragr.Inserisci(dp.QcZ(ipf).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
                paragr.Inserisci(". Segue il calcolo alla quota intermedia di ")
-               paragr.Inserisci(dp.QcZ(ic).Coordinata, UMisConvenzioni.Tipologia.Lunghezza, orel.UMConvenzioni, opt)
+               paragr.Inserisci(dp.QcZ(ic).Coordinata, UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opt)
                paragr.Inserisci(".")
 
                ' Runs only to write report text for the mid station. Its return value is ignored,
@@ -544,15 +544,15 @@ Public MustInherit Class GeoPaloMetQs
 			If fsic.UsaFsProve Then
 				If dp.Portate.QsDati(ist, ida).CuNumero = 1 Then
 					paragr.Inserisci("La portata laterale calcolata vale ")
-					paragr.Inserisci(dp.Portate.QsDati(ist, ida).Qsc(0), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, opt)
+					paragr.Inserisci(dp.Portate.QsDati(ist, ida).Qsc(0), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opt)
 					paragr.Inserisci(" (")
-					paragr.Inserisci(dp.Portate.QsDati(ist, ida).Qst(0), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, opt)
+					paragr.Inserisci(dp.Portate.QsDati(ist, ida).Qst(0), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opt)
 					paragr.Inserisci(")")
 					' A factor is shown only when both differ from 1, and only the larger of
 					' the two is printed.
 					If qstt <> 1 AndAlso qsct <> 1 Then
 						paragr.Inserisci(". Si applica ")
-						paragr.Inserisci("x", RelStileTes.RelCarTipo.Variabile)
+						paragr.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
 						If qstt > qsct Then
 							paragr.Inserisci("min", RelStileTes.RelPosTesto.Pedice)
 							paragr.Inserisci(String.Format("={0:N2}", qstt))
@@ -565,17 +565,17 @@ Public MustInherit Class GeoPaloMetQs
 					paragr.Inserisci("Le portate laterali calcolate sono ")
 					For i As Integer = 0 To dp.Portate.QsDati(ist, ida).CuNumero - 1
 						If i > 0 Then paragr.Inserisci(", ")
-						paragr.Inserisci(dp.Portate.QsDati(ist, ida).Qsc(i), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, opt.OpzioniNumero)
+						paragr.Inserisci(dp.Portate.QsDati(ist, ida).Qsc(i), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opt.OpzioniNumero)
 						paragr.Inserisci(" (")
-						paragr.Inserisci(dp.Portate.QsDati(ist, ida).Qst(i), UMisConvenzioni.Tipologia.Forza, orel.UMConvenzioni, opt)
+						paragr.Inserisci(dp.Portate.QsDati(ist, ida).Qst(i), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opt)
 						paragr.Inserisci(")")
 					Next
 					paragr.Inserisci(". Si sceglie il valore minore tra la portata minima e la portata media, applicando ")
-					paragr.Inserisci("x", RelStileTes.RelCarTipo.Variabile)
+					paragr.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
 					paragr.Inserisci("min", RelStileTes.RelPosTesto.Pedice)
 					paragr.Inserisci(String.Format("={0:N2}", qstt))
 					paragr.Inserisci(" e ")
-					paragr.Inserisci("x", RelStileTes.RelCarTipo.Variabile)
+					paragr.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
 					paragr.Inserisci("med", RelStileTes.RelPosTesto.Pedice)
 					paragr.Inserisci(String.Format("={0:N2}", qsct))
 				End If
@@ -583,10 +583,10 @@ Public MustInherit Class GeoPaloMetQs
 
 			If fsic.UsaFsPalo Then
 				paragr.Inserisci(". Si applicano ")
-				paragr.Inserisci("g", RelStileTes.RelCarTipo.Variabile)
+				paragr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
 				paragr.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
 				paragr.Inserisci(String.Format("={0:N2} e ", fsic.FsPalo.GammaS(dp.Palo.Tipo)))
-				paragr.Inserisci("g", RelStileTes.RelCarTipo.Variabile)
+				paragr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
 				paragr.Inserisci("st", RelStileTes.RelPosTesto.Pedice)
 				paragr.Inserisci(String.Format("={0:N2}", fsic.FsPalo.GammaSt(dp.Palo.Tipo)))
 				paragr.Inserisci(". ")

@@ -35,6 +35,30 @@ Imports System.Xml
         MomZ += dx * f.v - dy * f.u
     End Sub
 
+    ''' <summary>
+    ''' Momento del sestetto attorno all'asse di direzione asse passante per polo, con le forze
+    ''' applicate in pf. Ogni componente (tre forze e tre momenti) dà un contributo: con
+    ''' negativi falso si sommano i contributi positivi, con negativi vero quelli negativi.
+    ''' </summary>
+    Public Function ComponenteMomenti(ByVal asse As G3dVettore, ByVal pf As G3dPunto, ByVal polo As G3dPunto, ByVal negativi As Boolean) As Double
+        Dim u As G3dVettore = asse
+        u.Versore()
+        Dim r As New G3dVettore(polo, pf)
+        Dim c(5) As Double
+        c(0) = r.ProdVett(New G3dVettore(NorX, 0, 0)) * u
+        c(1) = r.ProdVett(New G3dVettore(0, NorY, 0)) * u
+        c(2) = r.ProdVett(New G3dVettore(0, 0, NorZ)) * u
+        c(3) = MomX * u.u
+        c(4) = MomY * u.v
+        c(5) = MomZ * u.w
+        Dim s As Double = 0.0
+        For Each v As Double In c
+            If negativi AndAlso v < 0 Then s += v
+            If Not negativi AndAlso v > 0 Then s += v
+        Next
+        Return s
+    End Function
+
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
         Dim o As SdcSestettoSol = TryCast(obj, SdcSestettoSol)
         If o Is Nothing Then Return False

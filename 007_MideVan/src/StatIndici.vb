@@ -74,6 +74,29 @@
         End Get
     End Property
 
+    ''' <summary>Valori in ordine crescente.</summary>
+    Public ReadOnly Property CampioneOrdinato As IList(Of Double)
+        Get
+            Dim l As New List(Of Double)(m_val)
+            l.Sort()
+            Return l
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Quantile empirico di ordine p (0..1), interpolando linearmente fra i valori ordinati;
+    ''' 0 senza valori.
+    ''' </summary>
+    Public Function Quantile(ByVal p As Double) As Double
+        Dim l As IList(Of Double) = CampioneOrdinato
+        If l.Count = 0 Then Return 0.0R
+        If l.Count = 1 Then Return l(0)
+        Dim h As Double = Math.Max(0.0R, Math.Min(1.0R, p)) * (l.Count - 1)
+        Dim i As Integer = CInt(Math.Floor(h))
+        If i >= l.Count - 1 Then Return l(l.Count - 1)
+        Return l(i) + (h - i) * (l(i + 1) - l(i))
+    End Function
+
     Public ReadOnly Property IndiciPosizione As Posizione
         Get
             Return m_pos

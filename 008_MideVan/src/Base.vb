@@ -903,6 +903,8 @@ Public Interface ICadDisegno
 
     ReadOnly Property Stili() As ICadStili
 
+    ReadOnly Property Livelli() As ICadLivelli
+
 End Interface
 
 Public Interface ICadDxf

@@ -964,6 +964,213 @@ Partial Public Module Cad
 
 #End Region
 
+#Region "Calcolo Elementi: geometria comune"
+
+    ''' <summary>
+    ''' Punti della quota: dcopt sono i punti quotati p0, p1; depe le loro proiezioni sulla linea di
+    ''' quota, che passa per pt ed e' parallela a p0-p1 (Allineata), orizzontale o verticale.
+    ''' </summary>
+    Friend Sub CalcEleQuotaCalcolaPunti(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto, ByVal taq As TipoQuota,
+                                        ByVal dcopt() As G2dPunto, ByVal depe() As G2dPunto)
+        dcopt(0) = p0
+        dcopt(1) = p1
+        Select Case taq
+            Case TipoQuota.Orizzontale
+                depe(0) = New G2dPunto(p0.x, pt.y)
+                depe(1) = New G2dPunto(p1.x, pt.y)
+            Case TipoQuota.Verticale
+                depe(0) = New G2dPunto(pt.x, p0.y)
+                depe(1) = New G2dPunto(pt.x, p1.y)
+            Case Else
+                Dim v As New G2dVettore(p0, p1)
+                If v.Nullo Then
+                    depe(0) = pt
+                    depe(1) = pt
+                Else
+                    G2d.ProiettaPuntoSuRetta(pt, v, p0, depe(0))
+                    G2d.ProiettaPuntoSuRetta(pt, v, p1, depe(1))
+                End If
+        End Select
+    End Sub
+
+    'Linea di estensione dal punto quotato pq al punto pe sulla linea di quota: inizia a distanza
+    'lte da pq ed e' lunga al piu' ltm. Restituisce il punto iniziale pin e vero se ha lunghezza.
+    Private Function CalcEleEstensione(ByVal lte As Double, ByVal ltm As Double, ByVal pq As G2dPunto, ByVal pe As G2dPunto, ByRef pin As G2dPunto) As Boolean
+        Dim v As New G2dVettore(pq, pe)
+        Dim l As Double = v.Modulo
+        Dim le As Double = Math.Min(l - lte, ltm)
+        If le <= 0 Then
+            pin = pe
+            Return False
+        End If
+        v.Versore()
+        pin = New G2dPunto(pe, v, -le)
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Linee di estensione della quota: da pini(i) a depe(i); clein e cless indicano se esistono.
+    ''' </summary>
+    Friend Sub CalcEleQuotaCalcolaEstensione(ByVal lte As Double, ByVal ltm As Double, ByVal dcopt() As G2dPunto, ByVal depe() As G2dPunto,
+                                             ByVal pini() As G2dPunto, ByRef clein As Boolean, ByRef cless As Boolean)
+        clein = CalcEleEstensione(lte, ltm, dcopt(0), depe(0), pini(0))
+        cless = CalcEleEstensione(lte, ltm, dcopt(1), depe(1), pini(1))
+    End Sub
+
+    ''' <summary>
+    ''' Linea di estensione del punto pq(i) della quota connessa, da p0e al punto p1e proiezione di
+    ''' pq(i) sulla linea p0l-p1l. Vero se ha lunghezza.
+    ''' </summary>
+    Friend Function CalcEleQuotaConnessaCalcolaEstensione(ByVal lte As Double, ByVal ltm As Double, ByVal p0l As G2dPunto, ByVal p1l As G2dPunto,
+                                                          ByVal pq() As G2dPunto, ByVal i As Integer, ByRef p0e As G2dPunto, ByRef p1e As G2dPunto) As Boolean
+        G2d.ProiettaPuntoSuRetta(p0l, New G2dVettore(p0l, p1l), pq(i), p1e)
+        Return CalcEleEstensione(lte, ltm, pq(i), p1e, p0e)
+    End Function
+
+    'Quadrilatero della punta in pa, rivolta verso pa, lungo la direzione u (versore) e di lato l:
+    'lati 1-2 e 0-3 perpendicolari a u, con 1-2 a distanza dap da pa e 0-3 a distanza dap - l.
+    Private Sub CalcEleQuadroPunta(ByVal pa As G2dPunto, ByVal u As G2dVettore, ByVal l As Double, ByVal dap As Double, ByVal pf() As G2dPunto)
+        Dim n As G2dVettore = u.Ruotato90a
+        Dim h As Double = 0.5 * l
+        pf(0) = New G2dPunto(New G2dPunto(pa, u, dap - l), n, h)
+        pf(1) = New G2dPunto(New G2dPunto(pa, u, dap), n, h)
+        pf(2) = New G2dPunto(New G2dPunto(pa, u, dap), n, -h)
+        pf(3) = New G2dPunto(New G2dPunto(pa, u, dap - l), n, -h)
+    End Sub
+
+    ''' <summary>
+    ''' Frecce della linea di quota da pa a pb: pfi in pa (apice a meta' del lato 0-3, base 1-2),
+    ''' pff in pb (apice a meta' del lato 1-2, base 0-3); lato lpf, nullo per lo stile Nessuno.
+    ''' </summary>
+    Friend Sub CalcEleFrecceIniFin(ByVal lpf As Double, ByVal pa As G2dPunto, ByVal pb As G2dPunto, ByVal sfi As TipoPuntaFreccia, ByVal sff As TipoPuntaFreccia,
+                                   ByVal pfi() As G2dPunto, ByVal pff() As G2dPunto)
+        Dim u As New G2dVettore(pa, pb)
+        If u.Nullo Then u = G2dVettore.VersoreIx Else u.Versore()
+        Dim li As Double = If(sfi = TipoPuntaFreccia.Nessuno, 0.0, lpf)
+        Dim lf As Double = If(sff = TipoPuntaFreccia.Nessuno, 0.0, lpf)
+        CalcEleQuadroPunta(pa, u, li, li, pfi)
+        CalcEleQuadroPunta(pb, u, lf, 0.0, pff)
+    End Sub
+
+    ''' <summary>
+    ''' Punta della freccia del vettore pv(0)-pv(1) in pv(1): apice a meta' del lato 1-2, base 0-3.
+    ''' </summary>
+    Friend Sub CalcEleFrecciaPunta(ByVal lf As Double, ByVal stf As TipoPuntaFreccia, ByVal pv() As G2dPunto, ByVal pf() As G2dPunto)
+        Dim u As New G2dVettore(pv(0), pv(1))
+        If u.Nullo Then u = G2dVettore.VersoreIx Else u.Versore()
+        CalcEleQuadroPunta(pv(1), u, If(stf = TipoPuntaFreccia.Nessuno, 0.0, lf), 0.0, pf)
+    End Sub
+
+    ''' <summary>
+    ''' Punti della tacca di dimensione d nel punto p della linea l0-l1: quattro vertici del
+    ''' quadrato centrato in p per i pallini, estremi del segmento perpendicolare alla linea per le
+    ''' tacche verticali (sopra e' a sinistra del verso l0-l1), il solo p per Nessuno.
+    ''' </summary>
+    Friend Function CalcEleTaccaCalcola(ByVal d As Double, ByVal l0 As G2dPunto, ByVal l1 As G2dPunto, ByVal p As G2dPunto, ByVal stt As TipoTacca) As G2dPunto()
+        Dim u As New G2dVettore(l0, l1)
+        If u.Nullo Then u = G2dVettore.VersoreIx Else u.Versore()
+        Dim n As G2dVettore = u.Ruotato90a
+        Dim h As Double = 0.5 * d
+        Select Case stt
+            Case TipoTacca.PallinoVuoto, TipoTacca.PallinoPieno
+                Return New G2dPunto() {New G2dPunto(New G2dPunto(p, u, -h), n, -h), New G2dPunto(New G2dPunto(p, u, h), n, -h),
+                                       New G2dPunto(New G2dPunto(p, u, h), n, h), New G2dPunto(New G2dPunto(p, u, -h), n, h)}
+            Case TipoTacca.Verticale
+                Return New G2dPunto() {New G2dPunto(p, n, -h), New G2dPunto(p, n, h)}
+            Case TipoTacca.VerticaleSotto
+                Return New G2dPunto() {p, New G2dPunto(p, n, -d)}
+            Case TipoTacca.VerticaleSopra
+                Return New G2dPunto() {p, New G2dPunto(p, n, d)}
+            Case Else
+                Return New G2dPunto() {p}
+        End Select
+    End Function
+
+    'Testo posto a meta' della linea l0-l1, parallelo ad essa e leggibile (angolo in ]-pi/2, pi/2]),
+    'a distanza dtl dalla linea dalla parte indicata dall'allineamento verticale.
+    Private Sub CalcEleTestoSuLinea(ByVal l0 As G2dPunto, ByVal l1 As G2dPunto, ByVal dtl As Double, ByVal all As G2d.Allineamento,
+                                    ByVal allineato As Boolean, ByRef pt As G2dPunto, ByRef angt As Double, ByRef allt As G2d.Allineamento)
+        Dim u As New G2dVettore(l0, l1)
+        angt = 0.0
+        If allineato AndAlso Not u.Nullo Then
+            angt = u.Angolo
+            If angt > 1.5 * Math.PI Then
+                angt -= 2 * Math.PI
+            ElseIf angt > 0.5 * Math.PI Then
+                angt -= Math.PI
+            End If
+        End If
+        Dim n As New G2dVettore(-Math.Sin(angt), Math.Cos(angt))
+        Dim s As Double = 0.0
+        If all.AllinVe = AllinVert.Sopra Then s = dtl
+        If all.AllinVe = AllinVert.Sotto Then s = -dtl
+        pt = New G2dPunto(G2d.PuntoMedio(l0, l1), n, s)
+        allt = all
+    End Sub
+
+    ''' <summary>
+    ''' Punto, angolo e allineamento del testo della quota, a distanza ltl dalla linea di quota;
+    ''' lunt e' la lunghezza disponibile per il testo (linea tra le frecce).
+    ''' </summary>
+    Friend Sub CalcEleQuotaCalcolaTesto(ByVal ltl As Double, ByVal all As G2d.Allineamento, ByVal dcopt() As G2dPunto, ByVal depe() As G2dPunto,
+                                        ByVal pli() As G2dPunto, ByVal pfi() As G2dPunto, ByVal pff() As G2dPunto,
+                                        ByRef pt As G2dPunto, ByRef angt As Double, ByRef allt As G2d.Allineamento, ByRef lunt As Double)
+        CalcEleTestoSuLinea(depe(0), depe(1), ltl, all, True, pt, angt, allt)
+        lunt = Math.Sqrt(G2d.DistanzaPuntoPunto2(pli(0), pli(1)))
+        If lunt <= 0 Then lunt = Math.Sqrt(G2d.DistanzaPuntoPunto2(depe(0), depe(1)))
+    End Sub
+
+    ''' <summary>
+    ''' Punti iniziale e finale dell'asta del vettore fl applicato in p (in coda se ac, altrimenti
+    ''' in punta), con lunghezza limitata tra lmi e lma. Falso se il vettore e' nullo.
+    ''' </summary>
+    Friend Function CalcEleVettoreCalcolaPunti(ByVal p As G2dPunto, ByVal fl As G2dVettore, ByVal ac As Boolean,
+                                               ByVal lmi As Double, ByVal lma As Double, ByVal pv() As G2dPunto) As Boolean
+        Dim l As Double = fl.Modulo
+        If l <= 0 Then
+            pv(0) = p
+            pv(1) = p
+            Return False
+        End If
+        Dim v As G2dVettore = fl
+        If l < lmi Then v.Modulo = lmi
+        If l > lma Then v.Modulo = lma
+        If ac Then
+            pv(0) = p
+            pv(1) = p + v
+        Else
+            pv(0) = p - v
+            pv(1) = p
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Punto, angolo e allineamento del testo del vettore lungo l'asta pa(0)-pa(1): allineato
+    ''' all'asta o orizzontale (Lettura); lunt e' la lunghezza dell'asta.
+    ''' </summary>
+    Friend Sub CalcEleVettoreCalcolaTesto(ByVal dtl As Double, ByVal all As G2d.Allineamento, ByVal pa() As G2dPunto,
+                                          ByRef pt As G2dPunto, ByRef angt As Double, ByRef allt As G2d.Allineamento,
+                                          ByVal tdt As TipoDisposizioneTesto, ByRef lunt As Double)
+        CalcEleTestoSuLinea(pa(0), pa(1), dtl, all, tdt = TipoDisposizioneTesto.Allineato, pt, angt, allt)
+        lunt = Math.Sqrt(G2d.DistanzaPuntoPunto2(pa(0), pa(1)))
+    End Sub
+
+    ''' <summary>
+    ''' Vertici della casella di testo di base bas e altezza alt con vertice in basso a sinistra p0,
+    ''' ruotata di ang: in basso a sinistra, in basso a destra, in alto a destra, in alto a sinistra.
+    ''' </summary>
+    Friend Sub CalcEleCasellaTestoPuntiContorno(ByVal p0 As G2dPunto, ByVal bas As Double, ByVal alt As Double, ByVal ang As Double, ByVal pp() As G2dPunto)
+        Dim ub As New G2dVettore(Math.Cos(ang), Math.Sin(ang))
+        Dim ua As G2dVettore = ub.Ruotato90a
+        pp(0) = p0
+        pp(1) = New G2dPunto(p0, ub, bas)
+        pp(2) = New G2dPunto(pp(1), ua, alt)
+        pp(3) = New G2dPunto(p0, ua, alt)
+    End Sub
+
+#End Region
+
 #Region "Calcolo Elementi"
 
     ''' <summary>

@@ -243,7 +243,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
     ''' <summary>
     ''' Restituisce la tabella dei livelli.
     ''' </summary>
-    Public ReadOnly Property Livelli As ICadLivelli
+    Public ReadOnly Property Livelli As ICadLivelli Implements ICadDisegno.Livelli
         Get
             Return m_liv
         End Get

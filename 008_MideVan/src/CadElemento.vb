@@ -39,6 +39,16 @@ Public MustInherit Class CadElemento
     Public MustOverride ReadOnly Property Nome() As String
 
     ''' <summary>
+    ''' Vero per gli elementi disegnati come immagine rasterizzata, esclusi dalla trappola. Falso
+    ''' per gli elementi geometrici.
+    ''' </summary>
+    Public Overridable ReadOnly Property ImmagineRasterizzata() As Boolean
+        Get
+            Return False
+        End Get
+    End Property
+
+    ''' <summary>
     ''' True se l'elemento ha i limiti definiti
     ''' </summary>
     Default Public MustOverride ReadOnly Property HaLimiti(ByVal fog As Boolean) As Boolean

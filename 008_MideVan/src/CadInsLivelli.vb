@@ -1265,7 +1265,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   '... TUTTI
 
   'Seleziona l'insieme degli elementi che verifichino una condizione con modalità alternativa specificata
-  Friend Function SelTutti(ByVal ss As Boolean, ByVal s As EleStato) As Integer
+  Friend Function SelTutti(ByVal ss As Boolean, ByVal s As Cad.EleStato) As Integer
     SelTutti = 0
     For Each l As CadLivello In m_il
       ' The total counts only selectable layers; readability is not tested here.
@@ -1280,7 +1280,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   '... INVERTI
 
   'Inverte l'insieme degli elementi che verifichino una condizione con modalità alternativa specificata
-  Friend Function SelInverti(ByVal s As EleStato) As Integer
+  Friend Function SelInverti(ByVal s As Cad.EleStato) As Integer
     SelInverti = 0
     For Each l As CadLivello In m_il
       If l.StatoSelezionabileAttivo Then SelInverti += l.EleSelezioneInverti(s)
@@ -1296,7 +1296,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   'Determina l'unione con l'insieme di selezione di tutti gli elementi che verificano una condizione con modalità alternativa specificata
   'sullo stato corrente e alla quale viene assegnato uno stato di selezione specificato.
   'Restituisce il numero di elementi correntemente selezionati a cui modalità alternativa è stata modificata
-  Friend Function SelCreaUnisci(ByVal i As Integer, ByVal c As ICadCondizione, ByVal s As EleStato) As Integer
+  Friend Function SelCreaUnisci(ByVal i As Integer, ByVal c As ICadCondizione, ByVal s As Cad.EleStato) As Integer
     ' Exit Function without a value returns 0 for a non-selectable layer.
     Dim l As CadLivello = Me(i)
     'Esce se il livello non è selezionabile
@@ -1304,7 +1304,7 @@ Partial Friend NotInheritable Class CadInsLivelli
     'Esegue la selezione
     Return l.EleSelezionaUnisci(c, s, i)
   End Function
-  Friend Function SelCreaUnisci(ByVal nome As String, ByVal c As ICadCondizione, ByVal s As EleStato) As Integer
+  Friend Function SelCreaUnisci(ByVal nome As String, ByVal c As ICadCondizione, ByVal s As Cad.EleStato) As Integer
     ' An unknown name gives -1, and Me(-1) throws.
     Dim il As Integer = LivIndiceDi(nome)
     Dim l As CadLivello = Me(il)
@@ -1313,7 +1313,7 @@ Partial Friend NotInheritable Class CadInsLivelli
     'Esegue la selezione
     Return l.EleSelezionaUnisci(c, s, il)
   End Function
-  Friend Function SelCreaUnisci(ByVal c As ICadCondizione, ByVal s As EleStato) As Integer
+  Friend Function SelCreaUnisci(ByVal c As ICadCondizione, ByVal s As Cad.EleStato) As Integer
     SelCreaUnisci = 0
     Dim il As Integer
     Dim l As CadLivello
@@ -1333,14 +1333,14 @@ Partial Friend NotInheritable Class CadInsLivelli
   'Determina l'intersezione con l'insieme di selezione di tutti gli elementi che verificano una condizione con modalità alternativa specificata
   'sullo stato corrente e alla quale viene assegnato uno stato di selezione specificato.
   'Restituisce il numero di elementi correntemente selezionati a cui modalità alternativa è stata modificata
-  Friend Function SelCreaInterseca(ByVal i As Integer, ByVal c As ICadCondizione, ByVal s As EleStato) As Integer
+  Friend Function SelCreaInterseca(ByVal i As Integer, ByVal c As ICadCondizione, ByVal s As Cad.EleStato) As Integer
     Dim l As CadLivello = Me(i)
     'Esce se il livello non è selezionabile
     If Not l.StatoSelezionabileAttivo Then Exit Function
     'Esegue la selezione
     Return l.EleSelezionaInterseca(c, s, i)
   End Function
-  Friend Function SelCreaInterseca(ByVal nome As String, ByVal c As ICadCondizione, ByVal s As EleStato) As Integer
+  Friend Function SelCreaInterseca(ByVal nome As String, ByVal c As ICadCondizione, ByVal s As Cad.EleStato) As Integer
     Dim il As Integer = LivIndiceDi(nome)
     Dim l As CadLivello = Me(il)
     'Esce se il livello non è selezionabile
@@ -1348,7 +1348,7 @@ Partial Friend NotInheritable Class CadInsLivelli
     'Esegue la selezione
     Return l.EleSelezionaInterseca(c, s, il)
   End Function
-  Friend Function SelCreaInterseca(ByVal c As ICadCondizione, ByVal s As EleStato) As Integer
+  Friend Function SelCreaInterseca(ByVal c As ICadCondizione, ByVal s As Cad.EleStato) As Integer
     SelCreaInterseca = 0
     Dim il As Integer
     Dim l As CadLivello
@@ -1367,14 +1367,14 @@ Partial Friend NotInheritable Class CadInsLivelli
   'Determina l'esclusione dall'insieme di selezione di tutti gli elementi che verificano una condizione con modalità alternativa specificata
   'sullo stato corrente e alla quale viene assegnato uno stato di selezione specificato.
   'Restituisce il numero di elementi correntemente selezionati a cui modalità alternativa è stata modificata
-  Friend Function SelCreaEscludi(ByVal i As Integer, ByVal c As ICadCondizione, ByVal s As EleStato) As Integer
+  Friend Function SelCreaEscludi(ByVal i As Integer, ByVal c As ICadCondizione, ByVal s As Cad.EleStato) As Integer
     Dim l As CadLivello = Me(i)
     'Esce se il livello non è selezionabile
     If Not l.StatoSelezionabileAttivo Then Exit Function
     'Esegue la selezione
     Return l.EleSelezionaEscludi(c, s, i)
   End Function
-  Friend Function SelCreaEscludi(ByVal nome As String, ByVal c As ICadCondizione, ByVal s As EleStato) As Integer
+  Friend Function SelCreaEscludi(ByVal nome As String, ByVal c As ICadCondizione, ByVal s As Cad.EleStato) As Integer
     Dim il As Integer = LivIndiceDi(nome)
     Dim l As CadLivello = Me(il)
     'Esce se il livello non è selezionabile
@@ -1382,7 +1382,7 @@ Partial Friend NotInheritable Class CadInsLivelli
     'Esegue la selezione
     Return l.EleSelezionaEscludi(c, s, il)
   End Function
-  Friend Function SelCreaEscludi(ByVal c As ICadCondizione, ByVal s As EleStato) As Integer
+  Friend Function SelCreaEscludi(ByVal c As ICadCondizione, ByVal s As Cad.EleStato) As Integer
     SelCreaEscludi = 0
     Dim il As Integer
     Dim l As CadLivello
@@ -1405,7 +1405,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   'Seleziona il primo elemento ad essere incluso in un insieme di ricerca, in base all'ordine con cui gli elementi sono memorizzati nella collezione
   'e alla quale modalità alternativa è assegnata un modalità alternativa specificata
   'Restituisce il numero di elementi correntemente selezionati a cui modalità alternativa è stata modificata
-  Friend Function SelUnoUnisci(ByVal r As ICadRicerca, ByVal s As EleStato) As Integer
+  Friend Function SelUnoUnisci(ByVal r As ICadRicerca, ByVal s As Cad.EleStato) As Integer
     ' The search covers readable layers only.
     Ricerca(r)
     ' Without any match the function returns 0.
@@ -1427,7 +1427,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   'Seleziona il primo elemento ad essere incluso in un insieme di ricerca, in base all'ordine con cui gli elementi sono memorizzati nella collezione
   'e alla quale modalità alternativa è assegnata un modalità alternativa specificata
   'Restituisce il numero di elementi correntemente selezionati a cui modalità alternativa è stata modificata
-  Friend Function SelUnoInterseca(ByVal r As ICadRicerca, ByVal s As EleStato) As Integer
+  Friend Function SelUnoInterseca(ByVal r As ICadRicerca, ByVal s As Cad.EleStato) As Integer
     Ricerca(r)
     If r.Numero > 0 Then
       Dim il As Integer = r.IndiceLivello(0)
@@ -1444,7 +1444,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   'Seleziona il primo elemento ad essere incluso in un insieme di ricerca, in base all'ordine con cui gli elementi sono memorizzati nella collezione
   'e alla quale modalità alternativa è assegnata un modalità alternativa specificata
   'Restituisce il numero di elementi correntemente selezionati a cui modalità alternativa è stata modificata
-  Friend Function SelUnoEscludi(ByVal r As ICadRicerca, ByVal s As EleStato) As Integer
+  Friend Function SelUnoEscludi(ByVal r As ICadRicerca, ByVal s As Cad.EleStato) As Integer
     Ricerca(r)
     If r.Numero > 0 Then
       Dim il As Integer = r.IndiceLivello(0)
@@ -1735,7 +1735,7 @@ Partial Friend NotInheritable Class CadInsLivelli
 
   'Restituisce il numero degli elementi sull'intera collezione 
   'con stato appartenente allo stato specificato
-  Friend Function LivEleNumero(ByVal s As EleStato) As Integer
+  Friend Function LivEleNumero(ByVal s As Cad.EleStato) As Integer
     LivEleNumero = 0
     For Each l As CadLivello In m_il
       LivEleNumero += l.Numero(s)
@@ -1761,7 +1761,7 @@ Partial Friend NotInheritable Class CadInsLivelli
 
   '...su tutti i livelli con una trasformazione tr
   '(solo elementi il cui stato lo consente, comunque non proibiti !)
-  Friend Sub LivEleTrasforma(ByVal tr As G2dTrasf, ByVal s As EleStato)
+  Friend Sub LivEleTrasforma(ByVal tr As G2dTrasf, ByVal s As Cad.EleStato)
     For Each l As CadLivello In m_il
       ' Non-modifiable layers keep their elements unchanged.
       If l.StatoModificabileAttivo Then l.EleTrasforma(tr, s)
@@ -1778,7 +1778,7 @@ Partial Friend NotInheritable Class CadInsLivelli
 
   '...su tutti i livelli con un'altra trasformazione tr
   '(solo oggetti il cui stato lo consente, comunque non proibiti !)
-  Friend Sub LivEleDuplica(ByVal tr As G2dTrasf, ByVal s As EleStato, ByVal ms As Boolean)
+  Friend Sub LivEleDuplica(ByVal tr As G2dTrasf, ByVal s As Cad.EleStato, ByVal ms As Boolean)
     For Each l As CadLivello In m_il
       ' Only copyable layers duplicate; the other layers are left as they are.
       If l.StatoCopiabileAttivo Then l.EleDuplica(tr, s, ms)
@@ -1798,7 +1798,7 @@ Partial Friend NotInheritable Class CadInsLivelli
 
   '...su tutti i livelli
   '(solo elementi il cui stato lo consente, comunque non proibiti !)
-  Friend Sub LivEleElimina(ByVal s As EleStato)
+  Friend Sub LivEleElimina(ByVal s As Cad.EleStato)
     For Each l As CadLivello In m_il
       If l.StatoEliminabileAttivo Then l.EleElimina(s)
     Next l
@@ -1816,7 +1816,7 @@ Partial Friend NotInheritable Class CadInsLivelli
                            ByVal tr_rf As G2dTrasf, _
                            ByVal tr_fd As G2dTrasf, _
                            ByVal ist As CadInsStili, _
-                           ByVal opzd As OpzDisegno)
+                           ByVal opzd As Cad.OpzDisegno)
     For Each l As CadLivello In m_il
       ' Hidden layers are not drawn. The print method below makes the same call and tests
       ' StatoStampabileAttivo instead.
@@ -1829,8 +1829,8 @@ Partial Friend NotInheritable Class CadInsLivelli
                            ByVal tr_rf As G2dTrasf, _
                            ByVal tr_fd As G2dTrasf, _
                            ByVal ist As CadInsStili, _
-                           ByVal opzd As OpzDisegno, _
-                           ByVal s As EleStato)
+                           ByVal opzd As Cad.OpzDisegno, _
+                           ByVal s As Cad.EleStato)
     For Each l As CadLivello In m_il
       If l.StatoVisibileAttivo Then l.EleDisegna(dis, tr_rf, tr_fd, ist, opzd, s)
     Next l
@@ -1840,7 +1840,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   Friend Sub LivEleDisegnaNodi(ByVal dis As WGdiDisegnatore, _
                                ByVal tr_rf As G2dTrasf, _
                                ByVal tr_fd As G2dTrasf, _
-                               ByVal opzd As OpzDisegno)
+                               ByVal opzd As Cad.OpzDisegno)
     For Each l As CadLivello In m_il
       If l.StatoVisibileAttivo Then l.EleDisegnaNodi(dis, tr_rf, tr_fd, opzd)
     Next l
@@ -1851,7 +1851,7 @@ Partial Friend NotInheritable Class CadInsLivelli
                           ByVal tr_rf As G2dTrasf, _
                           ByVal tr_fd As G2dTrasf, _
                           ByVal ist As CadInsStili, _
-                          ByVal opzd As OpzDisegno)
+                          ByVal opzd As Cad.OpzDisegno)
     For Each l As CadLivello In m_il
       If l.StatoStampabileAttivo Then l.EleDisegna(dis, tr_rf, tr_fd, ist, opzd)
     Next l
@@ -1894,7 +1894,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   End Sub
   'Imposta il colore sull'insieme degli elementi
   '(solo elementi il cui stato lo consente !)
-  Friend Sub LivEleColore(ByVal col As System.Drawing.Color, ByVal s As EleStato)
+  Friend Sub LivEleColore(ByVal col As System.Drawing.Color, ByVal s As Cad.EleStato)
     For Each l As CadLivello In m_il
       If l.StatoModificabileAttivo Then l.EleColore(col, s)
     Next l
@@ -1916,7 +1916,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   End Sub
   'Assegna lo stile sull'insieme degli elementi
   '(solo elementi il cui stato lo consente !)
-  Friend Sub LivEleStileAssegna(ByVal ts As CadStile.TipologiaStile, ByVal i As Integer, ByVal s As EleStato)
+  Friend Sub LivEleStileAssegna(ByVal ts As CadStile.TipologiaStile, ByVal i As Integer, ByVal s As Cad.EleStato)
     For Each l As CadLivello In m_il
       If l.StatoModificabileAttivo Then l.EleStileAssegna(ts, i, s)
     Next l
@@ -1966,7 +1966,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   End Sub
   'Imposta l'allineamento sull'insieme degli elementi
   '(solo elementi il cui stato lo consente !)
-  Friend Sub LivEleAllineamento(ByVal al As G2d.Allineamento, ByVal s As EleStato)
+  Friend Sub LivEleAllineamento(ByVal al As G2d.Allineamento, ByVal s As Cad.EleStato)
     For Each l As CadLivello In m_il
       If l.StatoModificabileAttivo Then l.EleAllineamento(al, s)
     Next l
@@ -1987,7 +1987,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   End Sub
   'Imposta l'allineamento rispetto a ao sull'insieme degli elementi
   '(solo elementi il cui stato lo consente !)
-  Friend Sub LivEleAllineamento(ByVal ao As G3d.AllinOriz, ByVal s As EleStato)
+  Friend Sub LivEleAllineamento(ByVal ao As G3d.AllinOriz, ByVal s As Cad.EleStato)
     For Each l As CadLivello In m_il
       If l.StatoModificabileAttivo Then l.EleAllineamento(ao, s)
     Next l
@@ -2008,7 +2008,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   End Sub
   'Imposta l'allineamento rispetto a av sull'insieme degli elementi
   '(solo elementi il cui stato lo consente !)
-  Friend Sub LivEleAllineamento(ByVal av As G3d.AllinVert, ByVal s As EleStato)
+  Friend Sub LivEleAllineamento(ByVal av As G3d.AllinVert, ByVal s As Cad.EleStato)
     For Each l As CadLivello In m_il
       If l.StatoModificabileAttivo Then l.EleAllineamento(av, s)
     Next l
@@ -2019,7 +2019,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   'Sposta sul livello i tutti gli elementi con stato s
   'Lascia intatto il resto
   'Anche elementi con stato s non selezionabile ed appartenenti a livello non modificabile
-  Friend Sub LivEleLivello(ByVal i As Integer, ByVal s As EleStato)
+  Friend Sub LivEleLivello(ByVal i As Integer, ByVal s As Cad.EleStato)
     Dim l As CadLivello = Me(i)
     ' Tests the plain flags, not the Attivo ones. The target layer is itself visited as a source
     ' when it is eliminable.
@@ -2034,7 +2034,7 @@ Partial Friend NotInheritable Class CadInsLivelli
   'Sposta sul livello di nome nome tutti gli elementi con stato s
   'Lascia intatto il resto
   'Anche elementi con stato s non selezionabile ed appartenenti a livello non modificabile
-  Friend Sub LivEleLivello(ByVal nome As String, ByVal s As EleStato)
+  Friend Sub LivEleLivello(ByVal nome As String, ByVal s As Cad.EleStato)
     Dim l As CadLivello = Me(nome)
     If l.StatoAggiungibile Then
       For Each ol As CadLivello In m_il

@@ -475,7 +475,7 @@ Partial Public Class CtrMiniCad
     End Property
     <System.ComponentModel.Browsable(False)> _
        <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property ColoreSfondo() As Color
+    Public Property CadColoreSfondo() As Color
         Get
             ' The getter reads the drawing's color, while the setter goes through BackColor.
             ' OnBackColorChanged copies the new color into the drawing, so the two stay equal.
@@ -487,14 +487,14 @@ Partial Public Class CtrMiniCad
     End Property
     <System.ComponentModel.Browsable(False)> _
      <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public ReadOnly Property Stili() As ICadStili Implements ICadDisegno.Stili
+    Public ReadOnly Property CadStili() As ICadStili Implements ICadDisegno.Stili
         Get
             Return m_cad.Stili
         End Get
     End Property
     <System.ComponentModel.Browsable(False)> _
    <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public ReadOnly Property Livelli() As ICadLivelli
+    Public ReadOnly Property CadLivelli() As ICadLivelli Implements ICadDisegno.Livelli
         Get
             Return m_cad.Livelli
         End Get
@@ -594,51 +594,51 @@ Partial Public Class CtrMiniCad
         m_cad.AggiungiArco(p0, p1, p2, info, col, isttr)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiCerchio(ByVal c As G2dPunto, ByVal d As Double, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiCerchio
+    Public Sub CadAggiungiCerchio(ByVal c As G2dPunto, ByVal d As Double, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiCerchio
         m_cad.AggiungiCerchio(c, d, info, col)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiCerchio(ByVal c As G2dPunto, ByVal d As Double, ByVal info As String, ByVal col As Color, ByVal isttr As Integer, ByVal istre As Integer) Implements ICadBlocco.AggiungiCerchio
+    Public Sub CadAggiungiCerchio(ByVal c As G2dPunto, ByVal d As Double, ByVal info As String, ByVal col As Color, ByVal isttr As Integer, ByVal istre As Integer) Implements ICadBlocco.AggiungiCerchio
         m_cad.AggiungiCerchio(c, d, info, col, isttr, istre)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiPoligono(ByVal pol As G2dPoligono, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiPoligono
+    Public Sub CadAggiungiPoligono(ByVal pol As G2dPoligono, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiPoligono
         m_cad.AggiungiPoligono(pol, info, col)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiPoligono(ByVal pol As G2dPoligono, ByVal info As String, ByVal col As Color, ByVal isttr As Integer, ByVal istre As Integer) Implements ICadBlocco.AggiungiPoligono
+    Public Sub CadAggiungiPoligono(ByVal pol As G2dPoligono, ByVal info As String, ByVal col As Color, ByVal isttr As Integer, ByVal istre As Integer) Implements ICadBlocco.AggiungiPoligono
         m_cad.AggiungiPoligono(pol, info, col, isttr, istre)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiPolilinea(ByVal pol As G2dPolilinea, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiPolilinea
+    Public Sub CadAggiungiPolilinea(ByVal pol As G2dPolilinea, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiPolilinea
         m_cad.AggiungiPolilinea(pol, info, col)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiPolilinea(ByVal pol As G2dPolilinea, ByVal info As String, ByVal col As Color, ByVal isttr As Integer) Implements ICadBlocco.AggiungiPolilinea
+    Public Sub CadAggiungiPolilinea(ByVal pol As G2dPolilinea, ByVal info As String, ByVal col As Color, ByVal isttr As Integer) Implements ICadBlocco.AggiungiPolilinea
         m_cad.AggiungiPolilinea(pol, info, col, isttr)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiSegmento
+    Public Sub CadAggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiSegmento
         m_cad.AggiungiSegmento(p0, p1, info, col)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal info As String, ByVal col As Color, ByVal isttr As Integer) Implements ICadBlocco.AggiungiSegmento
+    Public Sub CadAggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal info As String, ByVal col As Color, ByVal isttr As Integer) Implements ICadBlocco.AggiungiSegmento
         m_cad.AggiungiSegmento(p0, p1, info, col, isttr)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiRetta(ByVal pr As G2dPunto, ByVal vr As G2dVettore, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiRetta
+    Public Sub CadAggiungiRetta(ByVal pr As G2dPunto, ByVal vr As G2dVettore, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiRetta
         m_cad.AggiungiRetta(pr, vr, info, col)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiRetta(ByVal pr As G2dPunto, ByVal vr As G2dVettore, ByVal info As String, ByVal col As Color, ByVal isttr As Integer) Implements ICadBlocco.AggiungiRetta
+    Public Sub CadAggiungiRetta(ByVal pr As G2dPunto, ByVal vr As G2dVettore, ByVal info As String, ByVal col As Color, ByVal isttr As Integer) Implements ICadBlocco.AggiungiRetta
         m_cad.AggiungiRetta(pr, vr, info, col, isttr)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiTesto(ByVal p0 As G2dPunto, ByVal s As String, ByVal ang As Double, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiTesto
+    Public Sub CadAggiungiTesto(ByVal p0 As G2dPunto, ByVal s As String, ByVal ang As Double, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiTesto
         m_cad.AggiungiTesto(p0, s, ang, all, info, col)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiTesto(ByVal p0 As G2dPunto, ByVal s As String, ByVal ang As Double, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color, ByVal istte As Integer) Implements ICadBlocco.AggiungiTesto
+    Public Sub CadAggiungiTesto(ByVal p0 As G2dPunto, ByVal s As String, ByVal ang As Double, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color, ByVal istte As Integer) Implements ICadBlocco.AggiungiTesto
         m_cad.AggiungiTesto(p0, s, ang, all, info, col, istte)
         Ridisegna(True, False)
     End Sub
@@ -746,7 +746,7 @@ Partial Public Class CtrMiniCad
     End Sub
 
     ' Svuotamento del disegno
-    Public Sub SvuotaLivelloAttivo() Implements ICadDisegno.SvuotaLivelloAttivo
+    Public Sub CadSvuotaLivelloAttivo() Implements ICadDisegno.SvuotaLivelloAttivo
         ' Nothing is cleared when the active level holds no elements, so trap results and locked
         ' nodes survive in that case.
         If m_cad.LivAttEleNumero() > 0 Then
@@ -768,7 +768,7 @@ Partial Public Class CtrMiniCad
         m_cad.SvuotaLivelli()
         Ridisegna(True, False)
     End Sub
-    Public Sub SvuotaLivelliEStili() Implements ICadDisegno.SvuotaLivelliEStili
+    Public Sub CadSvuotaLivelliEStili() Implements ICadDisegno.SvuotaLivelliEStili
         ' If drawing is already suspended, the caller owns the suspension and no redraw happens
         ' here.
         If m_sr Then
@@ -788,7 +788,7 @@ Partial Public Class CtrMiniCad
             Ridisegna(True, False)
         End If
     End Sub
-    Public Sub SvuotaTutto(Optional ByVal soloele As Boolean = False) Implements ICadDisegno.SvuotaTutto
+    Public Sub CadSvuotaTutto(Optional ByVal soloele As Boolean = False) Implements ICadDisegno.SvuotaTutto
         ' Same suspension pattern as SvuotaLivelliEStili.
         If m_sr Then
             m_trap.Svuota()

@@ -129,6 +129,68 @@ Public NotInheritable Class DXFEntities
         End Get
     End Property
 
+    ' Entita' di indice i di ciascun tipo
+    Public ReadOnly Property EntLine(ByVal i As Integer) As DXFEntLine
+        Get
+            Return m_entline(i)
+        End Get
+    End Property
+    Public ReadOnly Property EntPoint(ByVal i As Integer) As DXFEntPoint
+        Get
+            Return m_entpoint(i)
+        End Get
+    End Property
+    Public ReadOnly Property EntCircle(ByVal i As Integer) As DXFEntCircle
+        Get
+            Return m_entcircle(i)
+        End Get
+    End Property
+    Public ReadOnly Property EntEllipse(ByVal i As Integer) As DXFEntEllipse
+        Get
+            Return m_entellipse(i)
+        End Get
+    End Property
+    Public ReadOnly Property EntText(ByVal i As Integer) As DXFEntText
+        Get
+            Return m_enttext(i)
+        End Get
+    End Property
+    Public ReadOnly Property EntMText(ByVal i As Integer) As DXFEntMText
+        Get
+            Return m_entmtext(i)
+        End Get
+    End Property
+    Public ReadOnly Property EntSolid(ByVal i As Integer) As DXFEntSolid
+        Get
+            Return m_entsolid(i)
+        End Get
+    End Property
+    Public ReadOnly Property EntArc(ByVal i As Integer) As DXFEntArc
+        Get
+            Return m_entarc(i)
+        End Get
+    End Property
+    Public ReadOnly Property EntInsert(ByVal i As Integer) As DXFEntInsert
+        Get
+            Return m_entinsert(i)
+        End Get
+    End Property
+    Public ReadOnly Property EntLWPolyline(ByVal i As Integer) As DXFEntLWPolyline
+        Get
+            Return m_entlwpolyline(i)
+        End Get
+    End Property
+    Public ReadOnly Property EntPolyline(ByVal i As Integer) As DXFEntPolyline
+        Get
+            Return m_entpolyline(i)
+        End Get
+    End Property
+    Public ReadOnly Property EntDimension(ByVal i As Integer) As DXFEntDimension
+        Get
+            Return m_entdimension(i)
+        End Get
+    End Property
+
 
     ''' <summary>
     ''' Clears all twelve lists in one call. Removed entities keep whatever Handle and OwnerHandle

@@ -807,6 +807,7 @@ Public NotInheritable Class G2dInsVettApp
         Dim vr As New G2dVettore(rx, ry)
         ' ... lo applica
         Dim p As G2dPunto = G2d.PuntoApplicazione(vr, p0, rm, p0, p1)
+        Return New G2dVettApp(p, vr)
 
     End Function
 

@@ -124,6 +124,13 @@ Public Structure G2dPunto
   '-                     Trasformazioni                   - 
   '--------------------------------------------------------
   ''' <summary>
+  ''' Copia nel punto le coordinate di p.
+  ''' </summary>
+  Public Sub CopiaDa(ByVal p As G2dPunto)
+    m_x = p.m_x
+    m_y = p.m_y
+  End Sub
+  ''' <summary>
   ''' Somma i delta al punto
   ''' </summary>
   ''' <param name="u">delta X</param>

@@ -1272,7 +1272,7 @@ Public Module DirX
                 m_tru = value
             End Set
         End Property
-        Private m_trg3d As G3dTrasf
+        Private m_trg3d As New G3dTrasf
         Public Property TrasfG3d() As G3dTrasf
             Get
                 Return m_trg3d

@@ -1,4 +1,4 @@
-Imports MideVan03.Direttori
+Imports QuasaRix.Direttori
 <System.ComponentModel.DefaultEvent("ISDatoCambiato")> _
 Public Class EstCtrImportaAzioniCsv
     'Segnala modifiche dei dati letti
@@ -122,7 +122,7 @@ Public Class EstCtrImportaAzioniCsv
             .GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Forza
             .GriTitoloColonne(0).TipoDatoIndiceUnita = 0
             .GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = _
-                UMis.OpzTestoNumero.MetodoArrotondamento.Decimale
+                UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             '
             .GriTitoloColonne(1).Titolo = "Mx"
             .GriTitoloColonne(1).Descrizione = "Momento flettente X"
@@ -131,7 +131,7 @@ Public Class EstCtrImportaAzioniCsv
             .GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Coppia
             .GriTitoloColonne(1).TipoDatoIndiceUnita = 0
             .GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = _
-                UMis.OpzTestoNumero.MetodoArrotondamento.Decimale
+                UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             '
             .GriTitoloColonne(2).Titolo = "My"
             .GriTitoloColonne(2).Descrizione = "Momento flettente Y"
@@ -140,7 +140,7 @@ Public Class EstCtrImportaAzioniCsv
             .GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Coppia
             .GriTitoloColonne(2).TipoDatoIndiceUnita = 0
             .GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = _
-                UMis.OpzTestoNumero.MetodoArrotondamento.Decimale
+                UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             '
             .GriTitoloColonne(3).Titolo = "Tx"
             .GriTitoloColonne(3).Descrizione = "Sforzo tagliante X"
@@ -149,7 +149,7 @@ Public Class EstCtrImportaAzioniCsv
             .GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Forza
             .GriTitoloColonne(3).TipoDatoIndiceUnita = 0
             .GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = _
-                UMis.OpzTestoNumero.MetodoArrotondamento.Decimale
+                UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             '
             .GriTitoloColonne(4).Titolo = "Ty"
             .GriTitoloColonne(4).Descrizione = "Sforzo tagliante Y"
@@ -158,7 +158,7 @@ Public Class EstCtrImportaAzioniCsv
             .GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Forza
             .GriTitoloColonne(4).TipoDatoIndiceUnita = 0
             .GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = _
-                UMis.OpzTestoNumero.MetodoArrotondamento.Decimale
+                UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             '
             .GriTitoloColonne(5).Titolo = "Mz"
             .GriTitoloColonne(5).Descrizione = "Momento torcente Z"
@@ -167,7 +167,7 @@ Public Class EstCtrImportaAzioniCsv
             .GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Coppia
             .GriTitoloColonne(5).TipoDatoIndiceUnita = 0
             .GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = _
-                UMis.OpzTestoNumero.MetodoArrotondamento.Decimale
+                UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
             '
             .GriTitoloColonne(6).Titolo = "Caso"
             .GriTitoloColonne(6).Descrizione = "Combinazione che produce questo gruppo di azioni"

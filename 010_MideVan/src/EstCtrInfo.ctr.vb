@@ -12,7 +12,7 @@ Partial Public Class EstCtrInfo
     Private m_titolo As String = "mideVan"
     Private m_info As String = "Programma di calcolo strutturale"
     Private m_ver As String = "1.0"
-    Private m_mod() As IndiceModulo = {IndiceModulo.Base}
+    Private m_mod() As IndiceModulo = {IndiceModulo.Nessuno}
     Private m_cmd As String = ""
     Private m_cod As String = ""
     ''' <summary>
@@ -264,10 +264,10 @@ Partial Public Class EstCtrInfo
         End If
 
         'Leggi direttori
-        progAutonomo = MideVan03.Direttori.ProgAutonomo(macroprog, m_titolo, dir)
+        progAutonomo = QuasaRix.Direttori.ProgAutonomo(macroprog, m_titolo, dir)
 
         If progAutonomo Then
-            ok = MideVan03.Direttori.LeggiDirAutonomo(m_titolo, String.Empty, False, dir, dc, macroprog)
+            ok = QuasaRix.Direttori.LeggiDirAutonomo(m_titolo, String.Empty, False, dir, dc, macroprog)
 
             ' If the folders cannot be read, the method stops here. The box then holds only the
             ' messages written so far, with no version line and no links.
@@ -276,7 +276,7 @@ Partial Public Class EstCtrInfo
             End If
             ProtezioneSoft = False
         Else
-            ok = MideVan03.Direttori.LeggiDirPrinera(m_titolo, dir, dc, macroprog)
+            ok = QuasaRix.Direttori.LeggiDirPrinera(m_titolo, dir, dc, macroprog)
 
             If ok = False Then
                 Return
@@ -298,13 +298,13 @@ Partial Public Class EstCtrInfo
         Select Case m_pro
             Case Est.LivelloProtezione.ChiaveHW
                 If m_dkey Is Nothing Then
-                    dir.Messaggio("Chiave HW: nessuna informazione disponibile.", m_titolo, MideVan03.TipoMessaggio.Warning)
+                    dir.Messaggio("Chiave HW: nessuna informazione disponibile.", m_titolo, MideVan03.TipoMessaggio.Avviso)
 
                     ChiaveViolata = True
                 Else
-                    dir.Messaggio("IDC: " & m_dkey.idc, m_titolo, MideVan03.TipoMessaggio.Verbose)
-                    dir.Messaggio("IDM: " & m_dkey.idm, m_titolo, MideVan03.TipoMessaggio.Verbose)
-                    dir.Messaggio("dachi: " & m_dkey.dachi, m_titolo, MideVan03.TipoMessaggio.Verbose)
+                    dir.Messaggio("IDC: " & m_dkey.idc, m_titolo, MideVan03.TipoMessaggio.Informazione)
+                    dir.Messaggio("IDM: " & m_dkey.idm, m_titolo, MideVan03.TipoMessaggio.Informazione)
+                    dir.Messaggio("dachi: " & m_dkey.dachi, m_titolo, MideVan03.TipoMessaggio.Informazione)
                     ' A hardware key counts as valid only when it was found and the program is not
                     ' running on its own.
                     If m_dkey.trovata And progAutonomo = False Then
@@ -376,11 +376,11 @@ Partial Public Class EstCtrInfo
 
         ' Demo takes precedence over free, and free over full.
         If ChiaveViolata Then
-            ascoltatore.Messaggio("VERSIONE DEMO", m_titolo, Msg.TipoMessaggio.Verbose)
+            ascoltatore.Messaggio("VERSIONE DEMO", m_titolo, Msg.TipoMessaggio.Informazione)
         ElseIf ChiaveLibera Then
-            ascoltatore.Messaggio("VERSIONE LIBERA", m_titolo, Msg.TipoMessaggio.Verbose)
+            ascoltatore.Messaggio("VERSIONE LIBERA", m_titolo, Msg.TipoMessaggio.Informazione)
         Else
-            ascoltatore.Messaggio("VERSIONE COMPLETA", m_titolo, Msg.TipoMessaggio.Verbose)
+            ascoltatore.Messaggio("VERSIONE COMPLETA", m_titolo, Msg.TipoMessaggio.Informazione)
         End If
 
         ' The link texts appended here must match, character for character, the texts compared in

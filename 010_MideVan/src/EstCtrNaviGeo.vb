@@ -324,7 +324,7 @@ Public Class EstCtrNaviGeo
         Friend Function AggiornaDati(ByVal ies As IMsgEsecuzione) As Boolean
             ' With parallel calculation this runs on a worker task and writes only this entry's
             ' fields. The list reads them only when redrawn after the dialog closes.
-            ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Testo)
+            ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Nessuno)
 
             ' Cleared before the Try, so a file that cannot be opened or calculated ends up in the
             ' not-run group rather than with stale results.
@@ -365,7 +365,7 @@ Public Class EstCtrNaviGeo
         ''' <returns></returns>
         ''' <remarks></remarks>
         Friend Function CreaRelazione(ByVal ind As Model.IndicazioniRelazione, ByVal riass As Boolean, ByVal ies As IMsgEsecuzione) As RelRelazione
-            ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Testo)
+            ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Nessuno)
 
             ' Unlike AggiornaDati, the results are read after CreaRelazione without testing
             ' Calcola. An exception discards the report and leaves the values empty.
@@ -475,9 +475,9 @@ Public Class EstCtrNaviGeo
                     ' working folder.
                     dbp.SalvaTutto(dp, "fondaz", "pg", "ifo")
 
-                    ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}, processato e salvato nella sottocartella ""fondaz"" del lavoro corrente.", m_nf), Msg.TipoMessaggio.Testo)
+                    ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}, processato e salvato nella sottocartella ""fondaz"" del lavoro corrente.", m_nf), Msg.TipoMessaggio.Nessuno)
                 Else
-                    ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Testo)
+                    ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Nessuno)
                 End If
             Catch ex As Exception
                 ies.MsgAscoltatore.Messaggio(String.Format(" - File {0} | {1}.", m_nf, ex.Message), Msg.TipoMessaggio.Errore)
@@ -683,7 +683,7 @@ Public Class EstCtrNaviGeo
         Friend Function AggiornaDati(ByVal ies As IMsgEsecuzione) As Boolean
             ' Runs on a worker task when parallel calculation is on. It writes only this entry's
             ' fields.
-            ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Testo)
+            ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Nessuno)
 
             m_cdmax_imm = Nothing
             m_cdmax_lun = Nothing
@@ -718,7 +718,7 @@ Public Class EstCtrNaviGeo
         ''' <returns></returns>
         ''' <remarks></remarks>
         Friend Function CreaRelazione(ByVal ind As Model.IndicazioniRelazione, ByVal riass As Boolean, ByVal ies As IMsgEsecuzione) As RelRelazione
-            ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Testo)
+            ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Nessuno)
 
             m_cdmax_imm = Nothing
             m_cdmax_lun = Nothing
@@ -813,9 +813,9 @@ Public Class EstCtrNaviGeo
                 If (st) Then
                     dbp.SalvaTutto(dp, "fondaz", "pg", "cgr")
 
-                    ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}, processato e salvato nella sottocartella ""fondaz"" del lavoro corrente.", m_nf), Msg.TipoMessaggio.Testo)
+                    ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}, processato e salvato nella sottocartella ""fondaz"" del lavoro corrente.", m_nf), Msg.TipoMessaggio.Nessuno)
                 Else
-                    ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Testo)
+                    ies.MsgAscoltatore.Messaggio(String.Format(" - File {0}.", m_nf), Msg.TipoMessaggio.Nessuno)
                 End If
             Catch ex As Exception
                 ies.MsgAscoltatore.Messaggio(String.Format(" - File {0} | {1}.", m_nf, ex.Message), Msg.TipoMessaggio.Errore)
@@ -1665,9 +1665,9 @@ Public Class EstCtrNaviGeo
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub AggiornaDatiTutto(ByVal ies As IMsgEsecuzione)
-        ies.MsgAscoltatore.Messaggio("*** AVVIO LETTURA ***", Msg.TipoMessaggio.Testo)
+        ies.MsgAscoltatore.Messaggio("*** AVVIO LETTURA ***", Msg.TipoMessaggio.Nessuno)
         EseguiAggiornaDatiTutto(ies)
-        ies.MsgAscoltatore.Messaggio("*** LETTURA TERMINATA ***", Msg.TipoMessaggio.Testo)
+        ies.MsgAscoltatore.Messaggio("*** LETTURA TERMINATA ***", Msg.TipoMessaggio.Nessuno)
     End Sub
 
     ''' <summary>
@@ -1736,23 +1736,23 @@ Public Class EstCtrNaviGeo
     Private Sub CreaRelazioneTutto(ByVal ies As IMsgEsecuzione)
         '
         ' Fase di calcolo delle relazioni
-        ies.MsgAscoltatore.Messaggio("*** AVVIO CREAZIONE RELAZIONI ***", Msg.TipoMessaggio.Testo)
+        ies.MsgAscoltatore.Messaggio("*** AVVIO CREAZIONE RELAZIONI ***", Msg.TipoMessaggio.Nessuno)
         ' Every listed file is recalculated, checked or not, through the same routine as the
         ' reread command. The indices saved in CtrCreaRelazione only choose which rows enter the
         ' summary.
         EseguiAggiornaDatiTutto(ies)
-        ies.MsgAscoltatore.Messaggio("*** CREAZIONE TERMINATA ***", Msg.TipoMessaggio.Testo)
+        ies.MsgAscoltatore.Messaggio("*** CREAZIONE TERMINATA ***", Msg.TipoMessaggio.Nessuno)
 
         '
         ' Fase di composizione delle relazioni
-        ies.MsgAscoltatore.Messaggio("*** AVVIO COMPOSIZIONE RELAZIONE ***", Msg.TipoMessaggio.Testo)
+        ies.MsgAscoltatore.Messaggio("*** AVVIO COMPOSIZIONE RELAZIONE ***", Msg.TipoMessaggio.Nessuno)
 
         ' A new report object is built for each run. The close handler reads m_tmp_rel after the
         ' dialog has closed and saves it.
         m_tmp_rel = New RelRelazione
         ComponiRelazioneTutto(m_tmp_rel, ies)
 
-        ies.MsgAscoltatore.Messaggio("*** COMPOSIZIONE TERMINATA ***", Msg.TipoMessaggio.Testo)
+        ies.MsgAscoltatore.Messaggio("*** COMPOSIZIONE TERMINATA ***", Msg.TipoMessaggio.Nessuno)
     End Sub
 
     ''' <summary>
@@ -1958,12 +1958,12 @@ Public Class EstCtrNaviGeo
             a_tabc.StileCrea()
             a_tabc.Stile.SfoColore = Drawing.Color.LightGray
             a_tabc.Inserisci("Ced.immediato ")
-            a_tabc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, m_indrel.UMConvenzioni, opzt.OpzioniSimbolo)
+            a_tabc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, m_indrel.UMConvenzioni, opzt.OpzioniSimbolo)
             a_tabc = New RelTabCella(a_tabr)
             a_tabc.StileCrea()
             a_tabc.Stile.SfoColore = Drawing.Color.LightGray
             a_tabc.Inserisci("Ced. lungo termine ")
-            a_tabc.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, m_indrel.UMConvenzioni, opzt.OpzioniSimbolo)
+            a_tabc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, m_indrel.UMConvenzioni, opzt.OpzioniSimbolo)
             a_tabc = New RelTabCella(a_tabr)
             a_tabc.StileCrea()
             a_tabc.Stile.SfoColore = Drawing.Color.LightGray
@@ -1975,13 +1975,13 @@ Public Class EstCtrNaviGeo
                     a_tabc.Inserisci(m_fcg(i).NomeFile)
                     a_tabc = New RelTabCella(a_tabr)
                     If m_fcg(i).CedMaxImm.HasValue() Then
-                        a_tabc.Inserisci(m_fcg(i).CedMaxImm.Value, UMisConvenzioni.Tipologia.Lunghezza, m_indrel.UMConvenzioni, opzt.OpzioniNumero)
+                        a_tabc.Inserisci(m_fcg(i).CedMaxImm.Value, UMisConvenzioni.Tipologia.Lunghezze, m_indrel.UMConvenzioni, opzt.OpzioniNumero)
                     Else
                         a_tabc.Inserisci("-")
                     End If
                     a_tabc = New RelTabCella(a_tabr)
                     If m_fcg(i).CedMaxLunTer.HasValue() Then
-                        a_tabc.Inserisci(m_fcg(i).CedMaxLunTer.Value, UMisConvenzioni.Tipologia.Lunghezza, m_indrel.UMConvenzioni, opzt.OpzioniNumero)
+                        a_tabc.Inserisci(m_fcg(i).CedMaxLunTer.Value, UMisConvenzioni.Tipologia.Lunghezze, m_indrel.UMConvenzioni, opzt.OpzioniNumero)
                     Else
                         a_tabc.Inserisci("-")
                     End If
@@ -2023,9 +2023,9 @@ Public Class EstCtrNaviGeo
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub AggiornaSollecitazioniTutto(ByVal ies As IMsgEsecuzione)
-        ies.MsgAscoltatore.Messaggio("*** AVVIO LETTURA ***", Msg.TipoMessaggio.Testo)
+        ies.MsgAscoltatore.Messaggio("*** AVVIO LETTURA ***", Msg.TipoMessaggio.Nessuno)
         EseguiAggiornaSollecitazioniTutto(ies)
-        ies.MsgAscoltatore.Messaggio("*** LETTURA TERMINATA ***", Msg.TipoMessaggio.Testo)
+        ies.MsgAscoltatore.Messaggio("*** LETTURA TERMINATA ***", Msg.TipoMessaggio.Nessuno)
     End Sub
 
     ''' <summary>

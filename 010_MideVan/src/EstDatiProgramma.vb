@@ -1118,7 +1118,7 @@ Public Class EstDatiProgramma
                 m_demo_attiva = True
                 m_libera_attiva = False
 
-            ElseIf Not AsmControl.AsmStatusCheck() Then
+            ElseIf Not AsmControl.AsmStatusCheck(Me.GetType(), Me, False) Then
 
                 Trace.WriteLine("RELEASE NON CORRETTA")
                 m_demo_attiva = True

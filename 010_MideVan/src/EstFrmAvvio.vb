@@ -118,11 +118,11 @@ Public Class EstFrmAvvio
         Select Case m_msg_tipo
             Case Msg.TipoMessaggio.Errore
                 Threading.Thread.Sleep(2000)
-            Case Msg.TipoMessaggio.Attenzione
+            Case Msg.TipoMessaggio.Avviso
                 Threading.Thread.Sleep(750)
             Case Msg.TipoMessaggio.Informazione
                 Threading.Thread.Sleep(500)
-            Case Msg.TipoMessaggio.Operazione
+            Case Msg.TipoMessaggio.Informazione
                 Threading.Thread.Sleep(500)
             Case Else
                 Threading.Thread.Sleep(250)
@@ -231,7 +231,7 @@ Public Class EstFrmAvvio
         fst.Alignment = StringAlignment.Near
         fst.LineAlignment = StringAlignment.Near
         Select Case m_msg_tipo
-            Case Msg.TipoMessaggio.Attenzione
+            Case Msg.TipoMessaggio.Avviso
                 g.DrawString(stg, fnt, Brushes.Orange, rcf, fst)
             Case Msg.TipoMessaggio.Errore
                 g.DrawString(stg, fnt, Brushes.Red, rcf, fst)

@@ -22,11 +22,11 @@ Public Class EstFrmCtlProveCpt
         ' Aggiungere il codice di inizializzazione dopo la chiamata a InitializeComponent
         ' Dati di default
         ' Titolo del programma
-        m_titoloprog = MideVan03.Direttori.titoloprog
+        m_titoloprog = QuasaRix.Direttori.titoloprog
         ' Cartella di ricerca computi
-        m_cartel = MideVan03.Direttori.ddol.dircus
+        m_cartel = QuasaRix.Direttori.ddol.dircus
         ' Cartella di ricerca computi metrici importati
-        m_carimp = MideVan03.Direttori.ddol.dirlav
+        m_carimp = QuasaRix.Direttori.ddol.dirlav
         ' Carica la lista delle prove CPT
         m_cp = Nothing
         ' m_eventoff is True while the form is built and loaded, so button handlers do nothing

@@ -13,8 +13,8 @@ Public Class EstFrmCtlProveCptAggiungi
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        m_titoloprog = MideVan03.Direttori.titoloprog
-        m_cartel = MideVan03.Direttori.ddol.dircus
+        m_titoloprog = QuasaRix.Direttori.titoloprog
+        m_cartel = QuasaRix.Direttori.ddol.dircus
 
         m_ps = Nothing
         m_cp = CtlCarica()

@@ -15,9 +15,9 @@ Partial Public Class EstFrmCtlProveCptCopia
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
 
-        m_titoloprog = MideVan03.Direttori.titoloprog
-        m_carp = MideVan03.Direttori.ddol.dircus
-        m_cars = MideVan03.Direttori.ddol.dirlav
+        m_titoloprog = QuasaRix.Direttori.titoloprog
+        m_carp = QuasaRix.Direttori.ddol.dircus
+        m_cars = QuasaRix.Direttori.ddol.dirlav
         m_cpp = Nothing
         m_cps = Nothing
         'Legge i dati e li assegna ai controlli

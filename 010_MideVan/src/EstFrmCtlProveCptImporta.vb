@@ -11,7 +11,7 @@ Public Class EstFrmCtlProveCptImporta
 
    Friend Sub New()
       InitializeComponent()
-      m_cr = MideVan03.Direttori.ddol.dirlav
+      m_cr = QuasaRix.Direttori.ddol.dirlav
       m_ef = New List(Of FileDati)
       CtlAggiornaLista()
       c_carlav.Text = m_cr
@@ -225,13 +225,13 @@ Public Class EstFrmCtlProveCptImporta
          EseguiElencoFileCartella(m_cr, msg_dir)
          ' Files found before the interruption are kept, sorted and listed like a complete search.
          If msg_dir.MsgAvanzamento.CancellazioneRichiesta Then
-            msg_dir.MsgAscoltatore.Messaggio("Operazione interrotta", Msg.TipoMessaggio.Attenzione)
+            msg_dir.MsgAscoltatore.Messaggio("Operazione interrotta", Msg.TipoMessaggio.Avviso)
          End If
          m_ef.Sort(AddressOf FileDati.ConfrontaPerTipoCartellaNomeData)
          If m_ef.Count > 0 Then
             msg_dir.MsgAscoltatore.Messaggio(String.Format("Ricerca eseguita ({0} file validi).", m_ef.Count), Msg.TipoMessaggio.Informazione)
          Else
-            msg_dir.MsgAscoltatore.Messaggio("Non vi sono file contenenti prove CPT!", Msg.TipoMessaggio.Attenzione)
+            msg_dir.MsgAscoltatore.Messaggio("Non vi sono file contenenti prove CPT!", Msg.TipoMessaggio.Avviso)
          End If
       Catch ex As Exception
          msg_dir.MsgAscoltatore.Messaggio(ex.Message, Msg.TipoMessaggio.Errore)

@@ -15,8 +15,8 @@ Public Class EstFrmCtlProveCptSeleziona
     Public Sub New()
         m_eventoff = True
         Me.InitializeComponent()
-        m_titoloprog = MideVan03.Direttori.titoloprog
-        m_cartel = MideVan03.Direttori.ddol.dircus
+        m_titoloprog = QuasaRix.Direttori.titoloprog
+        m_cartel = QuasaRix.Direttori.ddol.dircus
         m_cp = Nothing
         CtlCarica()
         c_cpt.CtlDati = m_cp

@@ -18,9 +18,9 @@ Public Class EstFrmCtlProveSpt
         ' once.
         m_eventoff = True
         Me.InitializeComponent()
-        m_titoloprog = MideVan03.Direttori.titoloprog
-        m_cartel = MideVan03.Direttori.ddol.dircus
-        m_carimp = MideVan03.Direttori.ddol.dirlav
+        m_titoloprog = QuasaRix.Direttori.titoloprog
+        m_cartel = QuasaRix.Direttori.ddol.dircus
+        m_carimp = QuasaRix.Direttori.ddol.dirlav
         m_cp = Nothing
         CtlCarica()
         c_spt.CtlDati = m_cp

@@ -13,8 +13,8 @@ Public Class EstFrmCtlProveSptAggiungi
 
     Public Sub New()
         Me.InitializeComponent()
-        m_titoloprog = MideVan03.Direttori.titoloprog
-        m_cartel = MideVan03.Direttori.ddol.dircus
+        m_titoloprog = QuasaRix.Direttori.titoloprog
+        m_cartel = QuasaRix.Direttori.ddol.dircus
         m_ps = Nothing
         m_cp = CtlCarica()
         c_bt_ok.Enabled = False

@@ -6,11 +6,11 @@ Public Class EstFrmCtlProveSptCopia
     Private m_eventoff As Boolean = True
     Public Sub New()
         InitializeComponent()
-        ' The starting title and folders are read from MideVan03.Direttori; callers can change
+        ' The starting title and folders are read from QuasaRix.Direttori; callers can change
         ' them afterwards through the properties.
-        m_titoloprog = MideVan03.Direttori.titoloprog
-        m_carp = MideVan03.Direttori.ddol.dircus
-        m_cars = MideVan03.Direttori.ddol.dirlav
+        m_titoloprog = QuasaRix.Direttori.titoloprog
+        m_carp = QuasaRix.Direttori.ddol.dircus
+        m_cars = QuasaRix.Direttori.ddol.dirlav
         m_cpp = Nothing
         m_cps = Nothing
         ' Both archives must be loaded before CtrImposta, because CtrImposta binds m_cpp and m_cps

@@ -16,7 +16,7 @@ Public Class EstFrmCtlProveSptImporta
         InitializeComponent()
 
         ' Imposta la cartella di lavoro
-        m_cr = MideVan03.Direttori.ddol.dirlav
+        m_cr = QuasaRix.Direttori.ddol.dirlav
 
         ' Svuota l'elenco file trovati
         m_ef = New List(Of FileDati)()
@@ -303,7 +303,7 @@ Public Class EstFrmCtlProveSptImporta
 
             ' Segnala il successo dell'operazione
             If (m_ef.Count > 0) Then
-                msg_dir.MsgAscoltatore.Messaggio(String.Format("Ricerca eseguita ({0} file validi).", m_ef.Count), Msg.TipoMessaggio.Normale)
+                msg_dir.MsgAscoltatore.Messaggio(String.Format("Ricerca eseguita ({0} file validi).", m_ef.Count), Msg.TipoMessaggio.Informazione)
                 Return
             Else
                 msg_dir.MsgAscoltatore.Messaggio("Non vi sono file contenenti prove SPT!", Msg.TipoMessaggio.Avviso)
@@ -327,14 +327,14 @@ Public Class EstFrmCtlProveSptImporta
         ' Legge ogni file in cartella trattando correttamente i file da importare
         Dim fs() As String = IO.Directory.GetFiles(cr)
         ' Reported for every folder visited, including folders with zero files.
-        msg_dir.MsgAscoltatore.Messaggio(String.Format("Cartella {0}, {1} file.", cr, fs.Length), Msg.TipoMessaggio.Normale)
+        msg_dir.MsgAscoltatore.Messaggio(String.Format("Cartella {0}, {1} file.", cr, fs.Length), Msg.TipoMessaggio.Informazione)
         Dim x As FileDati
         For Each f As String In fs
             If (msg_dir.MsgAvanzamento.CancellazioneRichiesta) Then Return
             x = FileDati.CreaDaNomeFile(f)
             If (x IsNot Nothing) Then
                 m_ef.Add(x)
-                msg_dir.MsgAscoltatore.Messaggio(String.Format("File letto: {0}", Path.GetFileName(f)), Msg.TipoMessaggio.Normale)
+                msg_dir.MsgAscoltatore.Messaggio(String.Format("File letto: {0}", Path.GetFileName(f)), Msg.TipoMessaggio.Informazione)
             End If
         Next
 
@@ -391,7 +391,7 @@ Public Class EstFrmCtlProveSptImporta
             c_legint.Enabled = False
             c_sotcar.Enabled = True
             c_msg.MsgSvuota()
-            c_msg.MsgAggiungi("Nuova cartella di lavoro: " & m_cr, String.Empty, Msg.TipoMessaggio.Normale)
+            c_msg.MsgAggiungi("Nuova cartella di lavoro: " & m_cr, String.Empty, Msg.TipoMessaggio.Informazione)
             c_msg.MsgAggiungi("Avviare la ricerca delle prove SPT!", String.Empty, Msg.TipoMessaggio.Nessuno)
 
         End If
@@ -467,7 +467,7 @@ Public Class EstFrmCtlProveSptImporta
         c_legint.Enabled = False
         c_sotcar.Enabled = True
         c_msg.MsgSvuota()
-        c_msg.MsgAggiungi("Nuove opzioni per la cartella di lavoro: " & m_cr, String.Empty, Msg.TipoMessaggio.Normale)
+        c_msg.MsgAggiungi("Nuove opzioni per la cartella di lavoro: " & m_cr, String.Empty, Msg.TipoMessaggio.Informazione)
         c_msg.MsgAggiungi("Avviare la ricerca delle prove SPT!", String.Empty, Msg.TipoMessaggio.Nessuno)
 
     End Sub

@@ -17,8 +17,8 @@ Public Class EstFrmCtlProveSptSeleziona
 
         InitializeComponent()
 
-        m_titoloprog = MideVan03.Direttori.titoloprog
-        m_cartel = MideVan03.Direttori.ddol.dircus
+        m_titoloprog = QuasaRix.Direttori.titoloprog
+        m_cartel = QuasaRix.Direttori.ddol.dircus
         m_cp = Nothing
         CtlCarica()
 

@@ -14,9 +14,9 @@ Public Class EstFrmCtlStratigrafie
         InitializeComponent()
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
-        m_titoloprog = MideVan03.Direttori.titoloprog
-        m_cartel = MideVan03.Direttori.ddol.dircus
-        m_carimp = MideVan03.Direttori.ddol.dirlav
+        m_titoloprog = QuasaRix.Direttori.titoloprog
+        m_cartel = QuasaRix.Direttori.ddol.dircus
+        m_carimp = QuasaRix.Direttori.ddol.dirlav
         m_cs = Nothing
         CtlCarica()
         c_str.CtlDati = m_cs
@@ -142,7 +142,7 @@ Public Class EstFrmCtlStratigrafie
         If rel Is Nothing Then Exit Sub
 
         Dim rip As String = String.Empty
-        Dim ok As Boolean = EstDatiProgramma.ImpostaSalvaRelazione(c_sfd, MideVan03.Direttori.ddol.dirlav, rip)
+        Dim ok As Boolean = EstDatiProgramma.ImpostaSalvaRelazione(c_sfd, QuasaRix.Direttori.ddol.dirlav, rip)
         If Not ok Then Exit Sub
 
         EstDatiProgramma.EseguiSalvaRelazione(c_sfd, String.Empty, rel)

@@ -15,8 +15,8 @@ Public Class EstFrmCtlStratigrafieAggiungi
         ' Chiamata richiesta dalla finestra di progettazione.
         InitializeComponent()
 
-        m_titoloprog = MideVan03.Direttori.titoloprog
-        m_cartel = MideVan03.Direttori.ddol.dircus
+        m_titoloprog = QuasaRix.Direttori.titoloprog
+        m_cartel = QuasaRix.Direttori.ddol.dircus
         m_st = Nothing
         m_cs = CtlCarica()
         c_bt_ok.Enabled = False

@@ -14,9 +14,9 @@ Public Class EstFrmCtlStratigrafieCopia
 
     Public Sub New()
         InitializeComponent()
-        m_titoloprog = MideVan03.Direttori.titoloprog
-        m_carp = MideVan03.Direttori.ddol.dircus
-        m_cars = MideVan03.Direttori.ddol.dirlav
+        m_titoloprog = QuasaRix.Direttori.titoloprog
+        m_carp = QuasaRix.Direttori.ddol.dircus
+        m_cars = QuasaRix.Direttori.ddol.dirlav
         m_csp = Nothing
         m_css = Nothing
         ' Both collections must be loaded before CtrImposta, which binds them to the grids and

@@ -10,7 +10,7 @@ Friend Class EstFrmCtlStratigrafieImporta
         ' Chiamata richiesta da Progettazione Windows Form.
         InitializeComponent()
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
-        m_cr = MideVan03.Direttori.ddol.dirlav
+        m_cr = QuasaRix.Direttori.ddol.dirlav
         ' Must exist before CtlAggiornaLista, which reads it.
         m_ef = New List(Of FileDati)
 
@@ -277,15 +277,15 @@ Friend Class EstFrmCtlStratigrafieImporta
 
             ' After an interruption the partial results are still sorted and reported.
             If msg_dir.MsgAvanzamento.CancellazioneRichiesta Then
-                msg_dir.MsgAscoltatore.Messaggio("Operazione interrotta", Msg.TipoMessaggio.Attenzione)
+                msg_dir.MsgAscoltatore.Messaggio("Operazione interrotta", Msg.TipoMessaggio.Avviso)
             End If
 
             m_ef.Sort(AddressOf FileDati.ConfrontaPerTipoCartellaNomeData)
 
             If m_ef.Count > 0 Then
-                msg_dir.MsgAscoltatore.Messaggio(String.Format("Ricerca eseguita ({0} file validi).", m_ef.Count), Msg.TipoMessaggio.Normale)
+                msg_dir.MsgAscoltatore.Messaggio(String.Format("Ricerca eseguita ({0} file validi).", m_ef.Count), Msg.TipoMessaggio.Informazione)
             Else
-                msg_dir.MsgAscoltatore.Messaggio("Non vi sono file contenenti stratigrafie!", Msg.TipoMessaggio.Attenzione)
+                msg_dir.MsgAscoltatore.Messaggio("Non vi sono file contenenti stratigrafie!", Msg.TipoMessaggio.Avviso)
             End If
 
         Catch ex As Exception
@@ -300,7 +300,7 @@ Friend Class EstFrmCtlStratigrafieImporta
 
         ' GetFiles is not recursive. Subfolders are handled by the recursive call below.
         fl = IO.Directory.GetFiles(cr)
-        msg_dir.MsgAscoltatore.Messaggio(String.Format("Cartella {0}, {1} file.", cr, fl.Length), Msg.TipoMessaggio.Normale)
+        msg_dir.MsgAscoltatore.Messaggio(String.Format("Cartella {0}, {1} file.", cr, fl.Length), Msg.TipoMessaggio.Informazione)
 
         For Each s As String In fl
             ' Cancellation is checked before each file and each subfolder, and every level of the
@@ -309,7 +309,7 @@ Friend Class EstFrmCtlStratigrafieImporta
             fd = FileDati.CreaDaNomeFile(s)
             If fd IsNot Nothing Then
                 m_ef.Add(fd)
-                msg_dir.MsgAscoltatore.Messaggio(String.Format("File letto: {0}", IO.Path.GetFileName(s)), Msg.TipoMessaggio.Normale)
+                msg_dir.MsgAscoltatore.Messaggio(String.Format("File letto: {0}", IO.Path.GetFileName(s)), Msg.TipoMessaggio.Informazione)
             End If
         Next
 
@@ -357,7 +357,7 @@ Friend Class EstFrmCtlStratigrafieImporta
         c_sotcar.Enabled = True
 
         c_msg.MsgSvuota()
-        c_msg.MsgAggiungi("Nuova cartella di lavoro: " & m_cr, String.Empty, Msg.TipoMessaggio.Normale)
+        c_msg.MsgAggiungi("Nuova cartella di lavoro: " & m_cr, String.Empty, Msg.TipoMessaggio.Informazione)
         c_msg.MsgAggiungi("Avviare la ricerca delle stratigrafie!", String.Empty, Msg.TipoMessaggio.Informazione)
 
 
@@ -415,7 +415,7 @@ Friend Class EstFrmCtlStratigrafieImporta
         c_sotcar.Enabled = True
 
         c_msg.MsgSvuota()
-        c_msg.MsgAggiungi("Nuove opzioni per la cartella di lavoro: " & m_cr, String.Empty, Msg.TipoMessaggio.Normale)
+        c_msg.MsgAggiungi("Nuove opzioni per la cartella di lavoro: " & m_cr, String.Empty, Msg.TipoMessaggio.Informazione)
         c_msg.MsgAggiungi("Avviare la ricerca delle stratigrafie!", String.Empty, Msg.TipoMessaggio.Informazione)
 
     End Sub

@@ -26,8 +26,8 @@ Public Class EstFrmCtlStratigrafieSeleziona
         InitializeComponent()
 
         ' Imposta le proprietà
-        m_titoloprog = MideVan03.Direttori.titoloprog
-        m_cartel = MideVan03.Direttori.ddol.dircus
+        m_titoloprog = QuasaRix.Direttori.titoloprog
+        m_cartel = QuasaRix.Direttori.ddol.dircus
 
         ' Carica l'archivio 
         m_cs = Nothing

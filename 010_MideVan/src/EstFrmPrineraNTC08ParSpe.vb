@@ -54,9 +54,9 @@ Public Class EstFrmPrineraNTC08ParSpe
         m_eventoff = True
         InitializeComponent()
 
-        m_dirpro = MideVan03.Direttori.ddol.dirpro
-        m_dirlav = MideVan03.Direttori.ddol.dirlav
-        m_titprg = MideVan03.Direttori.titoloprog
+        m_dirpro = QuasaRix.Direttori.ddol.dirpro
+        m_dirlav = QuasaRix.Direttori.ddol.dirlav
+        m_titprg = QuasaRix.Direttori.titoloprog
 
         m_loc_nom = String.Empty
         m_loc_lon = 0
@@ -229,13 +229,13 @@ Public Class EstFrmPrineraNTC08ParSpe
     ''' </summary>
     Public ReadOnly Property SpeSLUAgInG() As Double
         Get
-            Return UMis.ConvertiAccelerazione(m_slu_ag, UMis.UnitaAccelerazione.cmss, UMis.UnitaAccelerazione.g)
+            Return UMis.ConvertiAccelerazione(m_slu_ag, UMis.UnitaAccelerazione.CentimetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
         End Get
     End Property
 
     Public ReadOnly Property SpeSLUAgInGDecimi() As Double
         Get
-            Return UMis.ConvertiAccelerazione(m_slu_ag, UMis.UnitaAccelerazione.cmss, UMis.UnitaAccelerazione.gdecimi)
+            Return UMis.ConvertiAccelerazione(m_slu_ag, UMis.UnitaAccelerazione.CentimetroAlSecondo2, UMis.UnitaAccelerazione.GnDecimi)
         End Get
     End Property
 
@@ -265,13 +265,13 @@ Public Class EstFrmPrineraNTC08ParSpe
 
     Public ReadOnly Property SpeSLEAgInG() As Double
         Get
-            Return UMis.ConvertiAccelerazione(m_sle_ag, UMis.UnitaAccelerazione.cmss, UMis.UnitaAccelerazione.g)
+            Return UMis.ConvertiAccelerazione(m_sle_ag, UMis.UnitaAccelerazione.CentimetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
         End Get
     End Property
 
     Public ReadOnly Property SpeSLEAgInGDecimi() As Double
         Get
-            Return UMis.ConvertiAccelerazione(m_sle_ag, UMis.UnitaAccelerazione.cmss, UMis.UnitaAccelerazione.gdecimi)
+            Return UMis.ConvertiAccelerazione(m_sle_ag, UMis.UnitaAccelerazione.CentimetroAlSecondo2, UMis.UnitaAccelerazione.GnDecimi)
         End Get
     End Property
 
@@ -289,37 +289,37 @@ Public Class EstFrmPrineraNTC08ParSpe
 
     Private Sub CtrImposta()
 
-        c_loc_lon.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.AngCerchio, UMis.TipoDimensione.Posizione, 1)
-        c_loc_lon.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.TroncamentoNoExp
+        c_loc_lon.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1)
+        c_loc_lon.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_loc_lon.NumValore = 12.4818
-        c_loc_lat.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.AngCerchio, UMis.TipoDimensione.Posizione, 1)
-        c_loc_lat.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.TroncamentoNoExp
+        c_loc_lat.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1)
+        c_loc_lat.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_loc_lat.NumValore = 41.9109
 
-        c_st.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Posizione, 1)
-        c_st.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.TroncamentoNoExp
+        c_st.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_st.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        c_slu_ss.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Posizione, 1)
-        c_slu_ss.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.TroncamentoNoExp
-        c_slu_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Posizione, 1)
+        c_slu_ss.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_slu_ss.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_slu_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Diretta, 1)
         ' Each ag control is given cm/s² as its unit index, while its NumValore is written and
         ' read in m/s².
-        c_slu_ag.NumIndiceUnita = UMis.UnitaAccelerazione.cmss
-        c_slu_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.TroncamentoNoExp
-        c_slu_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Posizione, 1)
-        c_slu_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.TroncamentoNoExp
-        c_slu_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Posizione, 1)
-        c_slu_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.TroncamentoNoExp
+        c_slu_ag.NumIndiceUnita = UMis.UnitaAccelerazione.CentimetroAlSecondo2
+        c_slu_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_slu_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_slu_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_slu_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1)
+        c_slu_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        c_sle_ss.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Posizione, 1)
-        c_sle_ss.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.TroncamentoNoExp
-        c_sle_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Posizione, 1)
-        c_sle_ag.NumIndiceUnita = UMis.UnitaAccelerazione.cmss
-        c_sle_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.TroncamentoNoExp
-        c_sle_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Adimensionale, UMis.TipoDimensione.Posizione, 1)
-        c_sle_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.TroncamentoNoExp
-        c_sle_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Posizione, 1)
-        c_sle_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.TroncamentoNoExp
+        c_sle_ss.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_sle_ss.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_sle_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Diretta, 1)
+        c_sle_ag.NumIndiceUnita = UMis.UnitaAccelerazione.CentimetroAlSecondo2
+        c_sle_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_sle_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1)
+        c_sle_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_sle_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1)
+        c_sle_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
         c_cato.BeginUpdate()
         c_cato.Items.Clear()
@@ -412,11 +412,11 @@ Public Class EstFrmPrineraNTC08ParSpe
         c_sle_ss.NumValore = m_sle_ss
 
         ' Example: 250 cm/s² is stored and shown as 2.5 m/s² in the control value.
-        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(m_slu_ag, UMis.UnitaAccelerazione.cmss, UMis.UnitaAccelerazione.mss)
+        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(m_slu_ag, UMis.UnitaAccelerazione.CentimetroAlSecondo2, UMis.UnitaAccelerazione.MetroAlSecondo2)
         c_slu_f0.NumValore = m_slu_f0
         c_slu_tc.NumValore = m_slu_tc
 
-        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(m_sle_ag, UMis.UnitaAccelerazione.cmss, UMis.UnitaAccelerazione.mss)
+        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(m_sle_ag, UMis.UnitaAccelerazione.CentimetroAlSecondo2, UMis.UnitaAccelerazione.MetroAlSecondo2)
         c_sle_f0.NumValore = m_sle_f0
         c_sle_tc.NumValore = m_sle_tc
 
@@ -448,13 +448,13 @@ Public Class EstFrmPrineraNTC08ParSpe
                 m_slu_ss = Math.Round(p_struttu.m3d_s8_SSori, 4)
                 ' The file gives ag in g. It is converted to cm/s² and rounded to 4 decimals, like
                 ' the other imported values.
-                m_slu_ag = Math.Round(UMis.ConvertiAccelerazione(p_struttu.m3d_srel_ag_ProgettoOri, UMis.UnitaAccelerazione.g, UMis.UnitaAccelerazione.cmss), 4)
+                m_slu_ag = Math.Round(UMis.ConvertiAccelerazione(p_struttu.m3d_srel_ag_ProgettoOri, UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.CentimetroAlSecondo2), 4)
                 m_slu_f0 = Math.Round(p_struttu.m3d_srel_F_ProgettoOri, 4)
                 m_slu_tc = Math.Round(p_struttu.m3d_srel_TcStella_ProgettoOri, 4)
 
                 ' The limit states share the same file field, so SLU and SLE get the same Ss.
                 m_sle_ss = Math.Round(p_struttu.m3d_s8_SSori, 4)
-                m_sle_ag = Math.Round(UMis.ConvertiAccelerazione(p_struttu.m3d_srel_ag_EsercizioOri, UMis.UnitaAccelerazione.g, UMis.UnitaAccelerazione.cmss), 4)
+                m_sle_ag = Math.Round(UMis.ConvertiAccelerazione(p_struttu.m3d_srel_ag_EsercizioOri, UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.CentimetroAlSecondo2), 4)
                 m_sle_f0 = Math.Round(p_struttu.m3d_srel_F_EsercizioOri, 4)
                 m_sle_tc = Math.Round(p_struttu.m3d_srel_TcStella_EsercizioOri, 4)
 
@@ -726,7 +726,7 @@ Public Class EstFrmPrineraNTC08ParSpe
 
         ' Converted back from the control's m/s² to the stored cm/s². The refresh then recomputes
         ' Ss from it.
-        m_slu_ag = UMis.ConvertiAccelerazione(c_slu_ag.NumValore, UMis.UnitaAccelerazione.mss, UMis.UnitaAccelerazione.cmss)
+        m_slu_ag = UMis.ConvertiAccelerazione(c_slu_ag.NumValore, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
 
         m_eventoff = True
         CtrAggiorna()
@@ -836,7 +836,7 @@ Public Class EstFrmPrineraNTC08ParSpe
             Exit Sub
         End If
 
-        m_sle_ag = UMis.ConvertiAccelerazione(c_sle_ag.NumValore, UMis.UnitaAccelerazione.mss, UMis.UnitaAccelerazione.cmss)
+        m_sle_ag = UMis.ConvertiAccelerazione(c_sle_ag.NumValore, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
 
         m_eventoff = True
         CtrAggiorna()

@@ -23,9 +23,9 @@ Public Class EstFrmPrineraNTC08ParSpeRet
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo InitializeComponent().
         '
-        m_dirpro = MideVan03.Direttori.ddol.dirpro
-        m_dirlav = MideVan03.Direttori.ddol.dirlav
-        m_titprg = MideVan03.Direttori.titoloprog
+        m_dirpro = QuasaRix.Direttori.ddol.dirpro
+        m_dirlav = QuasaRix.Direttori.ddol.dirlav
+        m_titprg = QuasaRix.Direttori.titoloprog
         '
         CtrAggiornaDatiLocalita()
         ' CtrAggiorna runs after both loads, so the selected town reaches c_ps once the grid is

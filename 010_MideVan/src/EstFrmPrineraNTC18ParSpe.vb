@@ -41,9 +41,9 @@ Public Class EstFrmPrineraNTC18ParSpe
 
         ' The directories and title come from the shared settings. The properties can replace them
         ' after construction.
-        m_dirpro = MideVan03.Direttori.ddol.dirpro
-        m_dirlav = MideVan03.Direttori.ddol.dirlav
-        m_titprg = MideVan03.Direttori.titoloprog
+        m_dirpro = QuasaRix.Direttori.ddol.dirpro
+        m_dirlav = QuasaRix.Direttori.ddol.dirlav
+        m_titprg = QuasaRix.Direttori.titoloprog
 
         'inizializzazione m_valori
         m_loc_nom = String.Empty
@@ -276,7 +276,7 @@ Public Class EstFrmPrineraNTC18ParSpe
     ReadOnly Property SpeSLUAgInG() As Double
         Get
             ' m_slu_ag is kept in m/s². For example, 2.45 m/s² gives about 0.25 g.
-            Return ConvertiAccelerazione(m_slu_ag, UnitaAccelerazione.m_sec2, UnitaAccelerazione.g)
+            Return ConvertiAccelerazione(m_slu_ag, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.Gn)
         End Get
     End Property
 
@@ -289,7 +289,7 @@ Public Class EstFrmPrineraNTC18ParSpe
     ReadOnly Property SpeSLUAgInGDecimi() As Double
         Get
             ' Same source value in tenths of g: 2.45 m/s² gives about 2.5.
-            Return ConvertiAccelerazione(m_slu_ag, UnitaAccelerazione.m_sec2, UnitaAccelerazione.decimiG)
+            Return ConvertiAccelerazione(m_slu_ag, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.GnDecimi)
         End Get
     End Property
 
@@ -350,7 +350,7 @@ Public Class EstFrmPrineraNTC18ParSpe
     ReadOnly Property SpeSLEAgInG() As Double
         Get
             ' m_sle_ag is kept in m/s². For example, 2.45 m/s² gives about 0.25 g.
-            Return ConvertiAccelerazione(m_sle_ag, UnitaAccelerazione.m_sec2, UnitaAccelerazione.g)
+            Return ConvertiAccelerazione(m_sle_ag, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.Gn)
         End Get
     End Property
 
@@ -363,7 +363,7 @@ Public Class EstFrmPrineraNTC18ParSpe
     ReadOnly Property SpeSLEAgInGDecimi() As Double
         Get
             ' Same source value in tenths of g: 2.45 m/s² gives about 2.5.
-            Return ConvertiAccelerazione(m_sle_ag, UnitaAccelerazione.m_sec2, UnitaAccelerazione.decimiG)
+            Return ConvertiAccelerazione(m_sle_ag, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.GnDecimi)
         End Get
     End Property
 
@@ -402,36 +402,36 @@ Public Class EstFrmPrineraNTC18ParSpe
     Private Sub CtrImposta()
 
         'campi numerici grandezza
-        c_loc_lon.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Angolo, TipoDimensione.Assoluta, 1.0R)
-        c_loc_lon.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Round
+        c_loc_lon.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.AngoloPiano, TipoDimensione.Diretta, 1.0R)
+        c_loc_lon.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         c_loc_lon.NumValore = 12.4818 'valore di default
-        c_loc_lat.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Angolo, TipoDimensione.Assoluta, 1.0R)
-        c_loc_lat.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Round
+        c_loc_lat.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.AngoloPiano, TipoDimensione.Diretta, 1.0R)
+        c_loc_lat.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         c_loc_lat.NumValore = 41.9109 'valore di default
-        c_st.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nulla, TipoDimensione.Assoluta, 1.0R)
-        c_st.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Round
+        c_st.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nessuna, TipoDimensione.Diretta, 1.0R)
+        c_st.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
 
         'stati limite ultimi
-        c_slu_ss.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nulla, TipoDimensione.Assoluta, 1.0R)
-        c_slu_ss.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Round
-        c_slu_ag.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Accelerazione, TipoDimensione.Assoluta, 1.0R)
+        c_slu_ss.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nessuna, TipoDimensione.Diretta, 1.0R)
+        c_slu_ss.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_slu_ag.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Accelerazione, TipoDimensione.Diretta, 1.0R)
         c_slu_ag.NumIndiceUnita = 1
-        c_slu_ag.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Round
-        c_slu_f0.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nulla, TipoDimensione.Assoluta, 1.0R)
-        c_slu_f0.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Round
-        c_slu_tc.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Tempo, TipoDimensione.Assoluta, 1.0R)
-        c_slu_tc.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Round
+        c_slu_ag.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_slu_f0.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nessuna, TipoDimensione.Diretta, 1.0R)
+        c_slu_f0.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_slu_tc.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Tempo, TipoDimensione.Diretta, 1.0R)
+        c_slu_tc.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
 
         'stati limite di esercizio
-        c_sle_ss.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nulla, TipoDimensione.Assoluta, 1.0R)
-        c_sle_ss.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Round
-        c_sle_ag.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Accelerazione, TipoDimensione.Assoluta, 1.0R)
+        c_sle_ss.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nessuna, TipoDimensione.Diretta, 1.0R)
+        c_sle_ss.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_sle_ag.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Accelerazione, TipoDimensione.Diretta, 1.0R)
         c_sle_ag.NumIndiceUnita = 1
-        c_sle_ag.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Round
-        c_sle_f0.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nulla, TipoDimensione.Assoluta, 1.0R)
-        c_sle_f0.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Round
-        c_sle_tc.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Tempo, TipoDimensione.Assoluta, 1.0R)
-        c_sle_tc.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Round
+        c_sle_ag.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_sle_f0.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nessuna, TipoDimensione.Diretta, 1.0R)
+        c_sle_f0.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_sle_tc.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Tempo, TipoDimensione.Diretta, 1.0R)
+        c_sle_tc.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
 
         'scelte default - scelte stringa possibili
         c_cato.BeginUpdate()
@@ -530,11 +530,11 @@ Public Class EstFrmPrineraNTC18ParSpe
 
         'campi espettro elastico
         'statolimiteUltimo
-        c_slu_ag.NumValore = ConvertiAccelerazione(m_slu_ag, UnitaAccelerazione.m_sec2, UnitaAccelerazione.unit)
+        c_slu_ag.NumValore = ConvertiAccelerazione(m_slu_ag, UnitaAccelerazione.MetroAlSecondo2, BaseAccelerazione())
         c_slu_f0.NumValore = m_slu_f0
         c_slu_tc.NumValore = m_slu_tc
         'statolimiteEsercizio
-        c_sle_ag.NumValore = ConvertiAccelerazione(m_sle_ag, UnitaAccelerazione.m_sec2, UnitaAccelerazione.unit)
+        c_sle_ag.NumValore = ConvertiAccelerazione(m_sle_ag, UnitaAccelerazione.MetroAlSecondo2, BaseAccelerazione())
         c_sle_f0.NumValore = m_sle_f0
         c_sle_tc.NumValore = m_sle_tc
 
@@ -567,12 +567,12 @@ Public Class EstFrmPrineraNTC18ParSpe
                 m_slu_ss = Math.Round(struttur.m3d_s8_SSori, 4)
                 ' The file holds ag in g, while the fields keep m/s². Every imported value is
                 ' rounded to 4 decimals.
-                m_slu_ag = Math.Round(ConvertiAccelerazione(struttur.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.g, UnitaAccelerazione.m_sec2), 4)
+                m_slu_ag = Math.Round(ConvertiAccelerazione(struttur.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2), 4)
                 m_slu_f0 = Math.Round(struttur.m3d_srel_F_ProgettoOri, 4)
                 m_slu_tc = Math.Round(struttur.m3d_srel_TcStella_ProgettoOri, 4)
                 'sle
                 m_sle_ss = Math.Round(struttur.m3d_s8_SSori, 4)
-                m_sle_ag = Math.Round(ConvertiAccelerazione(struttur.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.g, UnitaAccelerazione.m_sec2), 4)
+                m_sle_ag = Math.Round(ConvertiAccelerazione(struttur.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2), 4)
                 m_sle_f0 = Math.Round(struttur.m3d_srel_F_EsercizioOri, 4)
                 m_sle_tc = Math.Round(struttur.m3d_srel_TcStella_EsercizioOri, 4)
             End If
@@ -844,7 +844,7 @@ Public Class EstFrmPrineraNTC18ParSpe
         If m_eventoff Then Exit Sub
 
         'assegnamento campo solo se modificato
-        m_slu_ag = ConvertiAccelerazione(c_slu_ag.NumValore, UnitaAccelerazione.unit, UnitaAccelerazione.m_sec2)
+        m_slu_ag = ConvertiAccelerazione(c_slu_ag.NumValore, BaseAccelerazione(), UnitaAccelerazione.MetroAlSecondo2)
 
         'impostazione campi form
         m_eventoff = True
@@ -947,7 +947,7 @@ Public Class EstFrmPrineraNTC18ParSpe
         If m_eventoff Then Exit Sub
 
         'assegnamento campo solo se modificato
-        m_sle_ag = ConvertiAccelerazione(c_sle_ag.NumValore, UnitaAccelerazione.unit, UnitaAccelerazione.m_sec2)
+        m_sle_ag = ConvertiAccelerazione(c_sle_ag.NumValore, BaseAccelerazione(), UnitaAccelerazione.MetroAlSecondo2)
 
         'impostazione campi form
         m_eventoff = True

@@ -20,9 +20,9 @@ Public Class EstFrmPrineraNTC18ParSpeRet
         m_eventoff = True
         ' Chiamata richiesta da Progettazione Windows Form.
         InitializeComponent()
-        m_dirpro = MideVan03.Direttori.ddol.dirpro
-        m_dirlav = MideVan03.Direttori.ddol.dirlav
-        m_titprg = MideVan03.Direttori.titoloprog
+        m_dirpro = QuasaRix.Direttori.ddol.dirpro
+        m_dirlav = QuasaRix.Direttori.ddol.dirlav
+        m_titprg = QuasaRix.Direttori.titoloprog
         ' The grid is assigned before CtrAggiorna, so coordinates pushed to c_ps from a locality
         ' meet a loaded grid.
         CtrAggiornaDatiLocalita()

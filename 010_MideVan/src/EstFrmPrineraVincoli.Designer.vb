@@ -90,8 +90,8 @@ Partial Class EstFrmPrineraVincoli
         '
         Me.c_gen_sx.Location = New System.Drawing.Point(163, 49)
         Me.c_gen_sx.Name = "c_gen_sx"
-        Me.c_gen_sx.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Spostamento, 1.0R)
-        Me.c_gen_sx.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimale, 2, 6, -1, 0)
+        Me.c_gen_sx.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_gen_sx.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_gen_sx.Size = New System.Drawing.Size(130, 20)
         Me.c_gen_sx.TabIndex = 5
         '
@@ -133,8 +133,8 @@ Partial Class EstFrmPrineraVincoli
         '
         Me.c_gen_sy.Location = New System.Drawing.Point(163, 75)
         Me.c_gen_sy.Name = "c_gen_sy"
-        Me.c_gen_sy.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Spostamento, 1.0R)
-        Me.c_gen_sy.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimale, 2, 6, -1, 0)
+        Me.c_gen_sy.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_gen_sy.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_gen_sy.Size = New System.Drawing.Size(130, 20)
         Me.c_gen_sy.TabIndex = 8
         '
@@ -154,8 +154,8 @@ Partial Class EstFrmPrineraVincoli
         '
         Me.c_gen_sz.Location = New System.Drawing.Point(163, 101)
         Me.c_gen_sz.Name = "c_gen_sz"
-        Me.c_gen_sz.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Spostamento, 1.0R)
-        Me.c_gen_sz.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimale, 2, 6, -1, 0)
+        Me.c_gen_sz.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_gen_sz.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_gen_sz.Size = New System.Drawing.Size(130, 20)
         Me.c_gen_sz.TabIndex = 10
         '
@@ -175,8 +175,8 @@ Partial Class EstFrmPrineraVincoli
         '
         Me.c_gen_rx.Location = New System.Drawing.Point(469, 49)
         Me.c_gen_rx.Name = "c_gen_rx"
-        Me.c_gen_rx.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Angolo, UMis.TipoDimensione.Spostamento, 1.0R)
-        Me.c_gen_rx.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimale, 2, 6, -1, 0)
+        Me.c_gen_rx.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_gen_rx.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_gen_rx.Size = New System.Drawing.Size(140, 20)
         Me.c_gen_rx.TabIndex = 12
         '
@@ -196,8 +196,8 @@ Partial Class EstFrmPrineraVincoli
         '
         Me.c_gen_ry.Location = New System.Drawing.Point(469, 75)
         Me.c_gen_ry.Name = "c_gen_ry"
-        Me.c_gen_ry.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Angolo, UMis.TipoDimensione.Spostamento, 1.0R)
-        Me.c_gen_ry.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimale, 2, 6, -1, 0)
+        Me.c_gen_ry.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_gen_ry.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_gen_ry.Size = New System.Drawing.Size(140, 20)
         Me.c_gen_ry.TabIndex = 14
         '
@@ -217,8 +217,8 @@ Partial Class EstFrmPrineraVincoli
         '
         Me.c_gen_rz.Location = New System.Drawing.Point(469, 101)
         Me.c_gen_rz.Name = "c_gen_rz"
-        Me.c_gen_rz.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Angolo, UMis.TipoDimensione.Spostamento, 1.0R)
-        Me.c_gen_rz.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimale, 2, 6, -1, 0)
+        Me.c_gen_rz.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_gen_rz.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_gen_rz.Size = New System.Drawing.Size(140, 20)
         Me.c_gen_rz.TabIndex = 16
         '

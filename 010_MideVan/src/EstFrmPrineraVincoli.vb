@@ -23,8 +23,8 @@ Public Class EstFrmPrineraVincoli
     '
     Public Sub New()
         InitializeComponent()
-        m_dirlav = MideVan03.Direttori.ddol.dirlav
-        m_titprg = MideVan03.Direttori.titoloprog
+        m_dirlav = QuasaRix.Direttori.ddol.dirlav
+        m_titprg = QuasaRix.Direttori.titoloprog
         m_vin_nome = String.Empty
         m_gen_sx = 0.0
         m_gen_sy = 0.0

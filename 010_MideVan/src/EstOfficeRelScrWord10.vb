@@ -131,7 +131,10 @@ Public Class EstOfficeRelScrWord10
         If (Not m_visword) Then
             m_app.Quit()
         End If
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(m_app)
+        ' Only a COM object can be released: the stand-in of Word (stubs/Word) is not one.
+        If System.Runtime.InteropServices.Marshal.IsComObject(m_app) Then
+            System.Runtime.InteropServices.Marshal.ReleaseComObject(m_app)
+        End If
     End Sub
 
 #End Region
@@ -453,8 +456,8 @@ Public Class EstOfficeRelScrWord10
                 .Collapse(Word.WdCollapseDirection.wdCollapseEnd)
             End With
             For id = 0 To i.DidNumeroInlinea - 1
-                If (i.DidLeggi(id).UsaTesto) Then
-                    rtes = i.DidLeggi(id).Testo
+                If (i.Leggi(id).UsaTesto) Then
+                    rtes = i.Leggi(id).Testo
                     m_ran.InsertAfter(rtes.Stringa)
                     WRanApplicaStileImgGen(m_ran, i)
                     If (rtes.StileProprio) Then
@@ -464,14 +467,14 @@ Public Class EstOfficeRelScrWord10
                         .Collapse(Word.WdCollapseDirection.wdCollapseEnd)
                     End With
                 End If
-                If (i.DidLeggi(id).UsaImmagine) Then
-                    drpath = i.DidLeggi(id).Immagine.FileNomeCompleto()
+                If (i.Leggi(id).UsaImmagine) Then
+                    drpath = i.Leggi(id).Immagine.FileNomeCompleto()
                     WordPic = m_doc.InlineShapes.AddPicture(drpath, False, True, m_ran)
                     With m_ran
                         .Collapse(Word.WdCollapseDirection.wdCollapseEnd)
                     End With
                 End If
-                If (i.DidLeggi(id).UsaACapo) Then
+                If (i.Leggi(id).UsaACapo) Then
                     m_ran.InsertAfter(Environment.NewLine)
                     With m_ran
                         .Collapse(Word.WdCollapseDirection.wdCollapseEnd)
@@ -570,15 +573,83 @@ Public Class EstOfficeRelScrWord10
 
 #Region "Applicazione stile per WORD"
 
+    ''' <summary>
+    ''' Creates one Word style for each named style of the report (paragraph, table and image
+    ''' styles), so that the elements that name a style take it.
+    ''' </summary>
+    Private Sub RelScriviStili(ByVal st As RelInsStili)
+        Dim ind As Integer
+        For ind = 0 To st.StiParNumero - 1
+            Dim stp As RelStilePar = st.StiPar(ind)
+            Dim wst As Word.Style = m_doc.Styles.Add(stp.Nome, Word.WdStyleType.wdStyleTypeParagraph)
+            StiParImpostaStiWord(stp, wst)
+        Next
+        For ind = 0 To st.StiTabNumero - 1
+            Dim stt As RelStileTab = st.StiTab(ind)
+            Dim wst As Word.Style = m_doc.Styles.Add(stt.Nome, Word.WdStyleType.wdStyleTypeTable)
+            StiTabImpostaStiWord(stt, wst)
+        Next
+        For ind = 0 To st.StiImgNumero - 1
+            Dim sti As RelStileImg = st.StiImg(ind)
+            Dim wst As Word.Style = m_doc.Styles.Add(sti.Nome, Word.WdStyleType.wdStyleTypeParagraph)
+            StiImgImpostaStiWord(sti, wst)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A paragraph that names a style takes the Word style made by RelScriviStili; any other
+    ''' takes Normal.
+    ''' </summary>
+    Private Sub WRanApplicaStileParGen(ByRef wran As Word.Range, ByVal p As RelEParagrafo)
+        If p.TipoStile = RelEParagrafo.RelStiParTipo.Nome Then
+            wran.Style = m_doc.Styles(p.NomeStile)
+        Else
+            wran.Style = Word.WdBuiltinStyle.wdStyleNormal
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A table that names a style takes the Word table style made by RelScriviStili; any other
+    ''' keeps the table behaviour it was created with.
+    ''' </summary>
+    Private Sub WRanApplicaStileTabGen(ByVal wtab As Word.Table, ByVal t As RelETabella)
+        If t.TipoStile = RelETabella.RelStiTabTipo.Nome Then
+            wtab.Style = t.NomeStile
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Headings of level 1 to 9 take Word's built-in heading styles, which the table of
+    ''' contents reads; any other level stays plain text.
+    ''' </summary>
+    Private Sub WRanApplicaTitolo(ByRef wran As Word.Range, ByVal livello As Integer)
+        If livello >= 1 AndAlso livello <= 9 Then
+            wran.Style = CType(Word.WdBuiltinStyle.wdStyleHeading1 - (livello - 1), Word.WdBuiltinStyle)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A picture (and its caption) that names a style takes the Word style made by
+    ''' RelScriviStili; any other takes Normal, centred.
+    ''' </summary>
+    Private Sub WRanApplicaStileImgGen(ByRef wran As Word.Range, ByVal i As RelEImmagine)
+        If i.TipoStile = RelEImmagine.RelStiImgTipo.Nome Then
+            wran.Style = m_doc.Styles(i.NomeStile)
+        Else
+            wran.Style = Word.WdBuiltinStyle.wdStyleNormal
+            wran.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphCenter
+        End If
+    End Sub
+
     Private Sub WRanApplicaStile(ByRef wran As Word.Range, ByRef t As RelStileTes)
         With wran.Font
             ' Only the parts flagged as in use are changed; everything else keeps what the
             ' range already has. Italic and bold are only ever switched on by this method.
             If (t.UsaCar) Then
                 Select Case t.CarTipo
-                    Case RelStileTes.RelCarTipo.SIMBOLO
+                    Case RelStileTes.RelCarTipo.Greco
                         .Name = "Symbol"
-                    Case RelStileTes.RelCarTipo.SPECIFICATO
+                    Case RelStileTes.RelCarTipo.Nome
                         .Name = t.CarNome
                     Case Else
                         .Name = "Times New Roman"
@@ -596,15 +667,15 @@ Public Class EstOfficeRelScrWord10
             If (t.UsaGrassetto) Then
                 .Bold = WordBooleano(True)
             End If
-            ' NESSUNA clears both superscript and subscript; SOPRA and SOTTO set one without
+            ' Normale clears both superscript and subscript; Apice and Pedice set one without
             ' clearing the other.
             If (t.UsaPosizione) Then
                 Select Case t.Posizione
-                    Case RelStileTes.RelPosTesto.SOPRA
+                    Case RelStileTes.RelPosTesto.Apice
                         .Superscript = WordBooleano(True)
-                    Case RelStileTes.RelPosTesto.SOTTO
+                    Case RelStileTes.RelPosTesto.Pedice
                         .Subscript = WordBooleano(True)
-                    Case RelStileTes.RelPosTesto.NESSUNA
+                    Case RelStileTes.RelPosTesto.Normale
                         .Superscript = WordBooleano(False)
                         .Subscript = WordBooleano(False)
                 End Select
@@ -618,39 +689,39 @@ Public Class EstOfficeRelScrWord10
         ' alignment; with no flag set neither is touched.
         If (t.UsaAllineamento) Then
             Select Case t.Allineamento
-                Case RelStileCel.RelAllCella.SopraCentro
+                Case RelStileCel.RelAllCella.VCentroHCentro
                     wcel.Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphCenter
                     wcel.VerticalAlignment = Word.WdCellVerticalAlignment.wdCellAlignVerticalCenter
 
-                Case RelStileCel.RelAllCella.SopraSinistra
+                Case RelStileCel.RelAllCella.VCentroHSinistra
                     wcel.Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphLeft
                     wcel.VerticalAlignment = Word.WdCellVerticalAlignment.wdCellAlignVerticalCenter
 
-                Case RelStileCel.RelAllCella.SopraDestra
+                Case RelStileCel.RelAllCella.VCentroHDestra
                     wcel.Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphRight
                     wcel.VerticalAlignment = Word.WdCellVerticalAlignment.wdCellAlignVerticalCenter
 
-                Case RelStileCel.RelAllCella.CentroCentro
+                Case RelStileCel.RelAllCella.VAltoHCentro
                     wcel.Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphCenter
                     wcel.VerticalAlignment = Word.WdCellVerticalAlignment.wdCellAlignVerticalTop
 
-                Case RelStileCel.RelAllCella.CentroSinistra
+                Case RelStileCel.RelAllCella.VAltoHSinistra
                     wcel.Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphLeft
                     wcel.VerticalAlignment = Word.WdCellVerticalAlignment.wdCellAlignVerticalTop
 
-                Case RelStileCel.RelAllCella.CentroDestra
+                Case RelStileCel.RelAllCella.VAltoHDestra
                     wcel.Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphRight
                     wcel.VerticalAlignment = Word.WdCellVerticalAlignment.wdCellAlignVerticalTop
 
-                Case RelStileCel.RelAllCella.SottoCentro
+                Case RelStileCel.RelAllCella.VBassoHCentro
                     wcel.Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphCenter
                     wcel.VerticalAlignment = Word.WdCellVerticalAlignment.wdCellAlignVerticalBottom
 
-                Case RelStileCel.RelAllCella.SottoSinistra
+                Case RelStileCel.RelAllCella.VBassoHSinistra
                     wcel.Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphLeft
                     wcel.VerticalAlignment = Word.WdCellVerticalAlignment.wdCellAlignVerticalBottom
 
-                Case RelStileCel.RelAllCella.SottoDestra
+                Case RelStileCel.RelAllCella.VBassoHDestra
                     wcel.Range.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphRight
                     wcel.VerticalAlignment = Word.WdCellVerticalAlignment.wdCellAlignVerticalBottom
 
@@ -685,9 +756,9 @@ Public Class EstOfficeRelScrWord10
         With wst.Font
             If (stp.StileTesto.UsaCar) Then
                 Select Case stp.StileTesto.CarTipo
-                    Case RelStileTes.RelCarTipo.SIMBOLO
+                    Case RelStileTes.RelCarTipo.Greco
                         .Name = "Symbol"
-                    Case RelStileTes.RelCarTipo.SPECIFICATO
+                    Case RelStileTes.RelCarTipo.Nome
                         .Name = stp.StileTesto.CarNome
                     Case Else
                         .Name = "Times New Roman"
@@ -707,11 +778,11 @@ Public Class EstOfficeRelScrWord10
             End If
             If (stp.StileTesto.UsaPosizione) Then
                 Select Case stp.StileTesto.Posizione
-                    Case RelStileTes.RelPosTesto.SOPRA
+                    Case RelStileTes.RelPosTesto.Apice
                         .Superscript = WordBooleano(True)
-                    Case RelStileTes.RelPosTesto.SOTTO
+                    Case RelStileTes.RelPosTesto.Pedice
                         .Subscript = WordBooleano(True)
-                    Case RelStileTes.RelPosTesto.NESSUNA
+                    Case RelStileTes.RelPosTesto.Normale
                         .Superscript = WordBooleano(False)
                         .Subscript = WordBooleano(False)
                 End Select
@@ -720,13 +791,13 @@ Public Class EstOfficeRelScrWord10
         With wst.ParagraphFormat
             ' An alignment value not listed leaves the style's alignment unchanged.
             Select Case stp.Allineamento
-                Case RelStilePar.RelAllPara.Destra
+                Case RelStilePar.RelAllTesto.Destra
                     .Alignment = Word.WdParagraphAlignment.wdAlignParagraphRight
-                Case RelStilePar.RelAllPara.Giustificato
+                Case RelStilePar.RelAllTesto.Giustificato
                     .Alignment = Word.WdParagraphAlignment.wdAlignParagraphJustify
-                Case RelStilePar.RelAllPara.Sinistra
+                Case RelStilePar.RelAllTesto.Sinistra
                     .Alignment = Word.WdParagraphAlignment.wdAlignParagraphLeft
-                Case RelStilePar.RelAllPara.Centrato
+                Case RelStilePar.RelAllTesto.Centro
                     .Alignment = Word.WdParagraphAlignment.wdAlignParagraphCenter
             End Select
         End With
@@ -736,9 +807,9 @@ Public Class EstOfficeRelScrWord10
         With wst.Font
             If (stp.StileTesto.UsaCar) Then
                 Select Case stp.StileTesto.CarTipo
-                    Case RelStileTes.RelCarTipo.SIMBOLO
+                    Case RelStileTes.RelCarTipo.Greco
                         .Name = "Symbol"
-                    Case RelStileTes.RelCarTipo.SPECIFICATO
+                    Case RelStileTes.RelCarTipo.Nome
                         .Name = stp.StileTesto.CarNome
                     Case Else
                         .Name = "Times New Roman"
@@ -758,11 +829,11 @@ Public Class EstOfficeRelScrWord10
             End If
             If (stp.StileTesto.UsaPosizione) Then
                 Select Case stp.StileTesto.Posizione
-                    Case RelStileTes.RelPosTesto.SOPRA
+                    Case RelStileTes.RelPosTesto.Apice
                         .Superscript = WordBooleano(True)
-                    Case RelStileTes.RelPosTesto.SOTTO
+                    Case RelStileTes.RelPosTesto.Pedice
                         .Subscript = WordBooleano(True)
-                    Case RelStileTes.RelPosTesto.NESSUNA
+                    Case RelStileTes.RelPosTesto.Normale
                         .Superscript = WordBooleano(False)
                         .Subscript = WordBooleano(False)
                 End Select
@@ -770,7 +841,7 @@ Public Class EstOfficeRelScrWord10
         End With
         With wst.Table
             Select Case stp.Allineamento
-                Case RelStileTab.RelAllTabella.Centrato
+                Case RelStileTab.RelAllTabella.Centro
                     .Alignment = Word.WdRowAlignment.wdAlignRowCenter
                 Case RelStileTab.RelAllTabella.Sinistra
                     .Alignment = Word.WdRowAlignment.wdAlignRowLeft
@@ -823,9 +894,9 @@ Public Class EstOfficeRelScrWord10
         With wst.Font
             If (sti.StileTesto.UsaCar) Then
                 Select Case sti.StileTesto.CarTipo
-                    Case RelStileTes.RelCarTipo.SIMBOLO
+                    Case RelStileTes.RelCarTipo.Greco
                         .Name = "Symbol"
-                    Case RelStileTes.RelCarTipo.SPECIFICATO
+                    Case RelStileTes.RelCarTipo.Nome
                         .Name = sti.StileTesto.CarNome
                     Case Else
                         .Name = "Times New Roman"
@@ -845,11 +916,11 @@ Public Class EstOfficeRelScrWord10
             End If
             If (sti.StileTesto.UsaPosizione) Then
                 Select Case sti.StileTesto.Posizione
-                    Case RelStileTes.RelPosTesto.SOPRA
+                    Case RelStileTes.RelPosTesto.Apice
                         .Superscript = WordBooleano(True)
-                    Case RelStileTes.RelPosTesto.SOTTO
+                    Case RelStileTes.RelPosTesto.Pedice
                         .Subscript = WordBooleano(True)
-                    Case RelStileTes.RelPosTesto.NESSUNA
+                    Case RelStileTes.RelPosTesto.Normale
                         .Superscript = WordBooleano(False)
                         .Subscript = WordBooleano(False)
                 End Select
@@ -861,7 +932,7 @@ Public Class EstOfficeRelScrWord10
             Select Case sti.Allineamento
                 Case RelStileImg.RelAllImmagine.Sinistra
                     .Alignment = Word.WdParagraphAlignment.wdAlignParagraphLeft
-                Case RelStileImg.RelAllImmagine.Centrato
+                Case RelStileImg.RelAllImmagine.Centro
                     .Alignment = Word.WdParagraphAlignment.wdAlignParagraphCenter
                 Case RelStileImg.RelAllImmagine.Destra
                     .Alignment = Word.WdParagraphAlignment.wdAlignParagraphRight

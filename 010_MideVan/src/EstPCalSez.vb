@@ -1,5 +1,5 @@
 Imports System.Drawing
-Imports IS_MideVanBase.MideVan03
+Imports MideVan03
 
 Imports p_calsez
 Imports p_calsez.materialiCA08_funzioniedati

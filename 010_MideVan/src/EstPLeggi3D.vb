@@ -944,7 +944,7 @@ Partial Public Module EstPLeggi3D
       ' The first unresolved bar aborts with 0.0, and an empty list also gives 0.0, so 0.0 alone
       ' does not tell the two apart.
       If ind < 0 Then
-        eer.Errore(String.Format("L'asta n° {0} della travata non esiste.", ia + 1), Err.LivelloErrore.Errore)
+        eer.Errore(String.Format("L'asta n° {0} della travata non esiste.", ia + 1), Err.LivelloErrore.Normale)
         Return 0.0
       End If
       sda += EstPLeggi3D.AltelinLunghezzaAsta(ind, lst)
@@ -1157,7 +1157,7 @@ Partial Public Module EstPLeggi3D
       lsp.LegSpo(dp.DirLavoro, 1, lcs.nomcas_cas(lca(ics)), ierr)
       ' Here ierr = 0 is taken as a failed read. Any nonzero value lets the scan go on.
       If ierr = 0 Then
-        eer.Errore(String.Format("Impossibile leggere il file spostamenti di PrineraWin (caso {0}).", lcs.nomcas_cas(lca(ics))), Err.LivelloErrore.Errore)
+        eer.Errore(String.Format("Impossibile leggere il file spostamenti di PrineraWin (caso {0}).", lcs.nomcas_cas(lca(ics))), Err.LivelloErrore.Normale)
         ' Returning False leaves in the output lists the entries already added for earlier cases.
         ' Those lists are then not complete for lca.
         Return False
@@ -1174,14 +1174,14 @@ Partial Public Module EstPLeggi3D
 
         ' individua nome asta
         If na < 0 Then
-          eer.Errore(String.Format("L'asta n° {0} della travata non esiste.", ia + 1), Err.LivelloErrore.Errore)
+          eer.Errore(String.Format("L'asta n° {0} della travata non esiste.", ia + 1), Err.LivelloErrore.Normale)
           Return False
         End If
 
         ' individua posizioni nodi
         EstPLeggi3D.AltelinCercaNodiAsta(na, lst, pa0, pa1)
         If pa0 < 0 OrElse pa1 < 0 Then
-          eer.Errore(String.Format("L'asta ID{0} della travata non è collegata a nodi.", lst.m3d_nomast(na)), Err.LivelloErrore.Errore)
+          eer.Errore(String.Format("L'asta ID{0} della travata non è collegata a nodi.", lst.m3d_nomast(na)), Err.LivelloErrore.Normale)
           Return False
         End If
 
@@ -1190,7 +1190,7 @@ Partial Public Module EstPLeggi3D
         ' Only section codes R, O, L, T and H give a Winkler constant. Any other code, or kw <= 0,
         ' stops the whole scan at this bar.
         If Not EstPLeggi3D.AltelinWinklerSezione(lst.m3d_punsez(na), lsz, kw) OrElse kw <= 0.0 Then
-          eer.Errore(String.Format("L'asta ID{0} della travata non è su suolo elastico.", lst.m3d_nomast(na)), Err.LivelloErrore.Errore)
+          eer.Errore(String.Format("L'asta ID{0} della travata non è su suolo elastico.", lst.m3d_nomast(na)), Err.LivelloErrore.Normale)
           Return False
         End If
 
@@ -1198,7 +1198,7 @@ Partial Public Module EstPLeggi3D
         sso = Nothing
         sso = EstPLeggi3D.AltelinCercaSpostamentiNodali(lst.m3d_nomnod(pa0), lsp)
         If sso Is Nothing OrElse sso.Length <= 0 Then
-          eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", lca(ics) + 1, lst.m3d_nomnod(pa0)), Err.LivelloErrore.Errore)
+          eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", lca(ics) + 1, lst.m3d_nomnod(pa0)), Err.LivelloErrore.Normale)
           Return False
         End If
         For ic = 0 To sso.Length - 1
@@ -1219,7 +1219,7 @@ Partial Public Module EstPLeggi3D
         ' individua spostamenti di pa1
         sso = EstPLeggi3D.AltelinCercaSpostamentiNodali(lst.m3d_nomnod(pa1), lsp)
         If sso Is Nothing OrElse sso.Length <= 0 Then
-          eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", lca(ics) + 1, lst.m3d_nomnod(pa1)), Err.LivelloErrore.Errore)
+          eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", lca(ics) + 1, lst.m3d_nomnod(pa1)), Err.LivelloErrore.Normale)
           Return False
         End If
         For iv = 0 To sso.Length - 1
@@ -1317,7 +1317,7 @@ Partial Public Module EstPLeggi3D
     ' The bar file of the case is read on every call, and isol = 0 marks a failed read.
     la.LegAst(dp.DirLavoro, 1, lcs.nomcas_cas(icas), isol)
     If isol = 0 Then
-      eer.Errore(String.Format("Impossibile leggere il file aste di PrineraWin (caso {0}).", lcs.nomcas_cas(icas)), Err.LivelloErrore.Errore)
+      eer.Errore(String.Format("Impossibile leggere il file aste di PrineraWin (caso {0}).", lcs.nomcas_cas(icas)), Err.LivelloErrore.Normale)
       Return Nothing
     End If
 
@@ -1333,7 +1333,7 @@ Partial Public Module EstPLeggi3D
       ' the search.
       pst = la.punPosSol_(la.nomast(indast), ises, ipr, isol)
       If isol = 0 Then
-        eer.Errore(String.Format("Impossibile leggere le sollecitazioni di un'asta di PrineraWin (caso {0}, asta {1}).", lcs.nomcas_cas(icas), la.nomast(indast)), Err.LivelloErrore.Errore)
+        eer.Errore(String.Format("Impossibile leggere le sollecitazioni di un'asta di PrineraWin (caso {0}, asta {1}).", lcs.nomcas_cas(icas), la.nomast(indast)), Err.LivelloErrore.Normale)
         Return Nothing
       End If
       sdc(ipr) = New SdcSestettoSol
@@ -1391,14 +1391,14 @@ Partial Public Module EstPLeggi3D
       ' individua indice del guscio
       pg = indgus(ii)
       If pg < 0 Then
-        eer.Errore(String.Format("Il guscio n° {0} dell'insieme non esiste.", ii + 1), Err.LivelloErrore.Errore)
+        eer.Errore(String.Format("Il guscio n° {0} dell'insieme non esiste.", ii + 1), Err.LivelloErrore.Normale)
         Return False
       End If
       ' individua posizioni nodi
       res = AltelinCercaNodiGuscio(pg, lst, pn00, pn01, pn02, pn03)
       ' A shell with fewer than three resolved corners stops the whole evaluation.
       If res <= 0 Then
-        eer.Errore(String.Format("Il guscio ID {0} dell'insieme non è collegato a nodi.", lst.m3d_nomgus(pg)), Err.LivelloErrore.Errore)
+        eer.Errore(String.Format("Il guscio ID {0} dell'insieme non è collegato a nodi.", lst.m3d_nomgus(pg)), Err.LivelloErrore.Normale)
         Return False
       End If
       pn0 = AltelinCoordinateNodo(pn00, lst)
@@ -1438,7 +1438,7 @@ Partial Public Module EstPLeggi3D
     poliv = G2dPoligono.ConvessoCircoscritto(ptakd, False)
     ramcc = poliv.RettangoloAreaMin()
     If ramcc Is Nothing Then
-      eer.Errore("Impossibile stabilire il contorno complessivo dei gusci.", Err.LivelloErrore.Errore)
+      eer.Errore("Impossibile stabilire il contorno complessivo dei gusci.", Err.LivelloErrore.Normale)
       Return False
     End If
 
@@ -1477,7 +1477,7 @@ Partial Public Module EstPLeggi3D
       ' individua indice del guscio
       Dim pg As Integer = indgus(ig)
       If pg < 0 Then
-        eer.Errore(String.Format("Il guscio n° {0} del macroguscio non esiste.", ig + 1), Err.LivelloErrore.Errore)
+        eer.Errore(String.Format("Il guscio n° {0} del macroguscio non esiste.", ig + 1), Err.LivelloErrore.Normale)
         Return Nothing
       End If
       ' individua posizioni nodi
@@ -1487,7 +1487,7 @@ Partial Public Module EstPLeggi3D
       Dim pn03 As Integer
       Dim res As Integer = AltelinCercaNodiGuscio(pg, lst, pn00, pn01, pn02, pn03)
       If res <= 0 Then
-        eer.Errore(String.Format("Il guscio ID {0} del macroguscio non è collegato a nodi.", lst.m3d_nomgus(pg)), Err.LivelloErrore.Errore)
+        eer.Errore(String.Format("Il guscio ID {0} del macroguscio non è collegato a nodi.", lst.m3d_nomgus(pg)), Err.LivelloErrore.Normale)
         Return Nothing
       End If
       ' individua costante di Winkler
@@ -1495,13 +1495,13 @@ Partial Public Module EstPLeggi3D
       ' A single shell without soil stiffness aborts the whole sum and returns Nothing, never a
       ' partial resultant.
       If kw <= 0.0 Then
-        eer.Errore(String.Format("Il guscio ID {0} del macroguscio non è su suolo elastico.", lst.m3d_nomgus(pg)), Err.LivelloErrore.Errore)
+        eer.Errore(String.Format("Il guscio ID {0} del macroguscio non è su suolo elastico.", lst.m3d_nomgus(pg)), Err.LivelloErrore.Normale)
         Return Nothing
       End If
       ' individua spostamenti
       sp1 = EstPLeggi3D.AltelinCercaSpostamentiNodali(lst.m3d_nomnod(pn00), lsp, ises)
       If sp1 Is Nothing Then
-        eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", pcas + 1, lst.m3d_nomnod(pn00)), Err.LivelloErrore.Errore)
+        eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", pcas + 1, lst.m3d_nomnod(pn00)), Err.LivelloErrore.Normale)
         Return Nothing
       End If
       ' Unlike the beam scan, the pressure is not clipped at zero here, so an upward displacement
@@ -1509,13 +1509,13 @@ Partial Public Module EstPLeggi3D
       Dim pr0 As Double = -kw * sp1.SpoZ
       sp1 = EstPLeggi3D.AltelinCercaSpostamentiNodali(lst.m3d_nomnod(pn01), lsp, ises)
       If sp1 Is Nothing Then
-        eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", pcas + 1, lst.m3d_nomnod(pn01)), Err.LivelloErrore.Errore)
+        eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", pcas + 1, lst.m3d_nomnod(pn01)), Err.LivelloErrore.Normale)
         Return Nothing
       End If
       Dim pr1 As Double = -kw * sp1.SpoZ
       sp1 = EstPLeggi3D.AltelinCercaSpostamentiNodali(lst.m3d_nomnod(pn02), lsp, ises)
       If sp1 Is Nothing Then
-        eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", pcas + 1, lst.m3d_nomnod(pn02)), Err.LivelloErrore.Errore)
+        eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", pcas + 1, lst.m3d_nomnod(pn02)), Err.LivelloErrore.Normale)
         Return Nothing
       End If
       Dim pr2 As Double = -kw * sp1.SpoZ
@@ -1530,7 +1530,7 @@ Partial Public Module EstPLeggi3D
       If res = 4 Then
         sp1 = EstPLeggi3D.AltelinCercaSpostamentiNodali(lst.m3d_nomnod(pn03), lsp, ises)
         If sp1 Is Nothing Then
-          eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", pcas + 1, lst.m3d_nomnod(pn03)), Err.LivelloErrore.Errore)
+          eer.Errore(String.Format("Impossibile leggere gli spostamenti nodali (caso {0} nodo {1}).", pcas + 1, lst.m3d_nomnod(pn03)), Err.LivelloErrore.Normale)
           Return Nothing
         End If
         Dim pr3 As Double = -kw * sp1.SpoZ

@@ -181,103 +181,103 @@ Public Module EstPrinera
             ' The numbers are positions in UMisConvenzioni for each category and do not follow the
             ' order of the Case lines. For forces, "N" is 2 and "kN" is 1.
             Select Case param
-                Case "cm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza) = 0
-                Case "m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza) = 1
-                Case "mm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza) = 2
+                Case "cm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze) = 0
+                Case "m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze) = 1
+                Case "mm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze) = 2
             End Select
         End If
         If LeggiParametriLavoro("forze", param, dirlav, titprg, messaggi) Then
             Select Case param
-                Case "daN" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Forza) = 0
-                Case "N" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Forza) = 2
-                Case "kN" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Forza) = 1
-                Case "kgf" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Forza) = 5
-                Case "tf" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Forza) = 4
+                Case "daN" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Forze) = 0
+                Case "N" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Forze) = 2
+                Case "kN" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Forze) = 1
+                Case "kgf" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Forze) = 5
+                Case "tf" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Forze) = 4
             End Select
         End If
         If LeggiParametriLavoro("coppie_momenti", param, dirlav, titprg, messaggi) Then
             Select Case param
-                Case "daNcm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Coppia) = 0
-                Case "daNm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Coppia) = 1
-                Case "Nm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Coppia) = 2
-                Case "kNm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Coppia) = 3
-                Case "kgfm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Coppia) = 5
-                Case "tm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Coppia) = 6
+                Case "daNcm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoppieEMomenti) = 0
+                Case "daNm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoppieEMomenti) = 1
+                Case "Nm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoppieEMomenti) = 2
+                Case "kNm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoppieEMomenti) = 3
+                Case "kgfm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoppieEMomenti) = 5
+                Case "tm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoppieEMomenti) = 6
             End Select
         End If
         If LeggiParametriLavoro("carichi_lineari", param, dirlav, titprg, messaggi) Then
             Select Case param
-                Case "daN8cm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoLineare) = 0
-                Case "daN8m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoLineare) = 1
-                Case "N8m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoLineare) = 3
-                Case "kN8m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoLineare) = 2
-                Case "tf8m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoLineare) = 6
-                Case "kgf8m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoLineare) = 5
+                Case "daN8cm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiLineari) = 0
+                Case "daN8m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiLineari) = 1
+                Case "N8m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiLineari) = 3
+                Case "kN8m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiLineari) = 2
+                Case "tf8m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiLineari) = 6
+                Case "kgf8m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiLineari) = 5
             End Select
         End If
         If LeggiParametriLavoro("carichi_superficie", param, dirlav, titprg, messaggi) Then
             Select Case param
-                Case "daN8cm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoSuperficie) = 0
-                Case "daN8m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoSuperficie) = 3
-                Case "N8m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoSuperficie) = 8
-                Case "kN8m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoSuperficie) = 7
-                Case "tf8m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoSuperficie) = 11
-                Case "kgf8m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CaricoSuperficie) = 13
+                Case "daN8cm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiDiSuperficie) = 0
+                Case "daN8m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiDiSuperficie) = 3
+                Case "N8m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiDiSuperficie) = 8
+                Case "kN8m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiDiSuperficie) = 7
+                Case "tf8m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiDiSuperficie) = 11
+                Case "kgf8m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiDiSuperficie) = 13
             End Select
         End If
         If LeggiParametriLavoro("pesi_specifici", param, dirlav, titprg, messaggi) Then
             Select Case param
-                Case "daN8cm3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesoSpecifico) = 0
-                Case "daN8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesoSpecifico) = 3
-                Case "N8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesoSpecifico) = 2
-                Case "kN8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesoSpecifico) = 1
-                Case "kgf8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesoSpecifico) = 5
-                Case "tf8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesoSpecifico) = 4
+                Case "daN8cm3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 0
+                Case "daN8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 3
+                Case "N8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 2
+                Case "kN8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 1
+                Case "kgf8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 5
+                Case "tf8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 4
             End Select
         End If
         If LeggiParametriLavoro("coeff_winkler", param, dirlav, titprg, messaggi) Then
             Select Case param
-                Case "daN8cm3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoeffWinkler) = 0
-                Case "daN8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesoSpecifico) = 3
-                Case "N8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesoSpecifico) = 2
-                Case "kN8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoeffWinkler) = 1
-                Case "kgf8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesoSpecifico) = 5
-                Case "tf8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoeffWinkler) = 4
+                Case "daN8cm3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoefficientiDiWinkler) = 0
+                Case "daN8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 3
+                Case "N8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 2
+                Case "kN8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoefficientiDiWinkler) = 1
+                Case "kgf8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 5
+                Case "tf8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoefficientiDiWinkler) = 4
             End Select
         End If
         If LeggiParametriLavoro("tensioni", param, dirlav, titprg, messaggi) Then
             Select Case param
-                Case "daN8cm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Pressione) = 0
-                Case "daN8mm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Pressione) = 2
-                Case "N8mm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Pressione) = 4
-                Case "kgf8cm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Pressione) = 12
-                Case "kPa" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Pressione) = 7
-                Case "MPa" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Pressione) = 6
+                Case "daN8cm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni) = 0
+                Case "daN8mm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni) = 2
+                Case "N8mm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni) = 4
+                Case "kgf8cm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni) = 12
+                Case "kPa" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni) = 7
+                Case "MPa" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni) = 6
             End Select
         End If
         If LeggiParametriLavoro("superfici", param, dirlav, titprg, messaggi) Then
             Select Case param
-                Case "cm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Area) = 0
-                Case "m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Area) = 1
+                Case "cm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Superfici) = 0
+                Case "m2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Superfici) = 1
             End Select
         End If
         If LeggiParametriLavoro("volumi", param, dirlav, titprg, messaggi) Then
             Select Case param
-                Case "cm3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Volume) = 0
-                Case "m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Volume) = 1
+                Case "cm3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Volumi) = 0
+                Case "m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.Volumi) = 1
             End Select
         End If
         If LeggiParametriLavoro("aree_ferri", param, dirlav, titprg, messaggi) Then
             Select Case param
-                Case "cm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.AreaFerri) = 0
-                Case "mm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.AreaFerri) = 2
+                Case "cm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.AreeFerri) = 0
+                Case "mm2" : con.IndiceTipologia(UMisConvenzioni.Tipologia.AreeFerri) = 2
             End Select
         End If
         If LeggiParametriLavoro("dati_sezioni", param, dirlav, titprg, messaggi) Then
             Select Case param
-                Case "cm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.DatiSezione) = 0
-                Case "m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.DatiSezione) = 1
-                Case "mm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.DatiSezione) = 2
+                Case "cm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.DatiSezioni) = 0
+                Case "m" : con.IndiceTipologia(UMisConvenzioni.Tipologia.DatiSezioni) = 1
+                Case "mm" : con.IndiceTipologia(UMisConvenzioni.Tipologia.DatiSezioni) = 2
             End Select
         End If
     End Sub
@@ -982,7 +982,7 @@ Public Module EstPrinera
             Try
                 param(k) = valdef(nomcat(k))
             Catch ex As Exception
-                If messaggi IsNot Nothing Then messaggi.Messaggio("Impossibile generare i valori predefiniti dei parametri per la categoria " & nomcat(k) & ".", titprg, Msg.TipoMessaggio.Fatale)
+                If messaggi IsNot Nothing Then messaggi.Messaggio("Impossibile generare i valori predefiniti dei parametri per la categoria " & nomcat(k) & ".", titprg, Msg.TipoMessaggio.Errore)
                 param(k) = Nothing
             End Try
         Next
@@ -994,7 +994,7 @@ Public Module EstPrinera
         Try
             App.SalvaParametri(nf, titprg, verprg, nomcat, param)
         Catch ex As Exception
-            If messaggi IsNot Nothing Then messaggi.Messaggio(ex.Message, titprg, Msg.TipoMessaggio.Fatale)
+            If messaggi IsNot Nothing Then messaggi.Messaggio(ex.Message, titprg, Msg.TipoMessaggio.Errore)
         End Try
         Return True
     End Function
@@ -1012,7 +1012,7 @@ Public Module EstPrinera
             Try
                 param(k) = valdef(nomcat(k))
             Catch ex As Exception
-                If messaggi IsNot Nothing Then messaggi.Messaggio("Impossibile generare i valori predefiniti dei parametri per la categoria " & nomcat(k) & ".", titprg, Msg.TipoMessaggio.Fatale)
+                If messaggi IsNot Nothing Then messaggi.Messaggio("Impossibile generare i valori predefiniti dei parametri per la categoria " & nomcat(k) & ".", titprg, Msg.TipoMessaggio.Errore)
                 param(k) = Nothing
             End Try
             car = Nothing
@@ -1025,12 +1025,12 @@ Public Module EstPrinera
                     car = Nothing
                 End If
             Catch ex As Exception
-                If messaggi IsNot Nothing Then messaggi.Messaggio(ex.Message, titprg, Msg.TipoMessaggio.Fatale)
+                If messaggi IsNot Nothing Then messaggi.Messaggio(ex.Message, titprg, Msg.TipoMessaggio.Errore)
                 car = Nothing
             End Try
             If param(k) Is Nothing Then
                 If car Is Nothing Then
-                    If messaggi IsNot Nothing Then messaggi.Messaggio("Errore grave nella definizione dei parametri per la categoria " & nomcat(k) & ".", titprg, Msg.TipoMessaggio.Fatale)
+                    If messaggi IsNot Nothing Then messaggi.Messaggio("Errore grave nella definizione dei parametri per la categoria " & nomcat(k) & ".", titprg, Msg.TipoMessaggio.Errore)
                 Else
                     param(k) = car
                 End If
@@ -1048,7 +1048,7 @@ Public Module EstPrinera
             Try
                 App.SalvaParametri(nf, titprg, verprg, nomcat(k), param(k))
             Catch ex As Exception
-                If messaggi IsNot Nothing Then messaggi.Messaggio(ex.Message, titprg, Msg.TipoMessaggio.Fatale)
+                If messaggi IsNot Nothing Then messaggi.Messaggio(ex.Message, titprg, Msg.TipoMessaggio.Errore)
             End Try
         Next
         Return True
@@ -1059,7 +1059,7 @@ Public Module EstPrinera
         Try
             App.SalvaParametri(nf, titprg, verprg, nomcat, param)
         Catch ex As Exception
-            If messaggi IsNot Nothing Then messaggi.Messaggio(ex.Message, titprg, Msg.TipoMessaggio.Fatale)
+            If messaggi IsNot Nothing Then messaggi.Messaggio(ex.Message, titprg, Msg.TipoMessaggio.Errore)
         End Try
     End Sub
 
@@ -1444,17 +1444,17 @@ Public Module EstPrinera
 
         Private Function ConvertiTipoMessaggio(tipo As MideVan03.TipoMessaggio) As Msg.TipoMessaggio
             Select Case tipo
-                Case MideVan03.TipoMessaggio.Attenzione
-                    Return Msg.TipoMessaggio.Attenzione
-                Case MideVan03.TipoMessaggio.Fatale
-                    Return Msg.TipoMessaggio.Fatale
+                Case MideVan03.TipoMessaggio.Avviso
+                    Return Msg.TipoMessaggio.Avviso
+                Case MideVan03.TipoMessaggio.Errore
+                    Return Msg.TipoMessaggio.Errore
                 Case MideVan03.TipoMessaggio.Errore
                     Return Msg.TipoMessaggio.Errore
                 Case MideVan03.TipoMessaggio.Informazione
                     Return Msg.TipoMessaggio.Informazione
                 ' Any type without a match becomes Ok.
                 Case Else
-                    Return Msg.TipoMessaggio.Ok
+                    Return Msg.TipoMessaggio.Nessuno
             End Select
         End Function
 

@@ -74,8 +74,8 @@ Public Module EstWinRegistry
 
         If (dmod.Ritorno = 0) Then
             If (Not messaggi Is Nothing) Then
-                messaggi.Messaggio("Chiave modulo trovata (" & ctit & ", " & ccod & ")", titprg, Msg.TipoMessaggio.Corretto)
-                messaggi.Messaggio("Modulo registrato a: " & cnome & " " & ccognome & ", " & cemail, titprg, Msg.TipoMessaggio.Corretto)
+                messaggi.Messaggio("Chiave modulo trovata (" & ctit & ", " & ccod & ")", titprg, Msg.TipoMessaggio.Informazione)
+                messaggi.Messaggio("Modulo registrato a: " & cnome & " " & ccognome & ", " & cemail, titprg, Msg.TipoMessaggio.Informazione)
             End If
         Else
             If (Not messaggi Is Nothing) Then
@@ -112,7 +112,7 @@ Public Module EstWinRegistry
         If (rois Is Nothing) Then
             rois = rbase.CreateSubKey("mideVan")
             If (Not messaggi Is Nothing) Then
-                messaggi.Messaggio("Chiave di registro ""mideVan"" creata", titprg, Msg.TipoMessaggio.Corretto)
+                messaggi.Messaggio("Chiave di registro ""mideVan"" creata", titprg, Msg.TipoMessaggio.Informazione)
             End If
         End If
 
@@ -120,7 +120,7 @@ Public Module EstWinRegistry
         If (rmod Is Nothing) Then
             rmod = rois.CreateSubKey("Moduli")
             If (Not messaggi Is Nothing) Then
-                messaggi.Messaggio("Chiave di registro ""Moduli"" creata", titprg, Msg.TipoMessaggio.Corretto)
+                messaggi.Messaggio("Chiave di registro ""Moduli"" creata", titprg, Msg.TipoMessaggio.Informazione)
             End If
         End If
 
@@ -139,7 +139,7 @@ Public Module EstWinRegistry
 
         If (ins) Then
             If (Not messaggi Is Nothing) Then
-                messaggi.Messaggio("Chiave già registrata", titprg, Msg.TipoMessaggio.Corretto)
+                messaggi.Messaggio("Chiave già registrata", titprg, Msg.TipoMessaggio.Informazione)
             End If
             rmod.Close()
             rois.Close()
@@ -150,7 +150,7 @@ Public Module EstWinRegistry
         Dim fatto As Boolean = CreaChiaveConDati(rmod, nome, cognome, email, titprg, cod)
         If (fatto) Then
             If (Not messaggi Is Nothing) Then
-                messaggi.Messaggio("Chiave aggiunta", titprg, Msg.TipoMessaggio.Corretto)
+                messaggi.Messaggio("Chiave aggiunta", titprg, Msg.TipoMessaggio.Informazione)
             End If
         Else
             If (Not messaggi Is Nothing) Then

@@ -418,7 +418,7 @@ Partial Public Class IperFondForm
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
 
         'attiva la maschera demo
-        If g_dp.Protezione = Est.LivelloProtezione.None AndAlso g_dp.DemoAttiva Then
+        If g_dp.Protezione = Est.LivelloProtezione.Nessuno AndAlso g_dp.DemoAttiva Then
             Dim dlgdemo As New DlgAttivazione
             Dim k As DialogResult = dlgdemo.ShowDialog(Me)
             If k = Windows.Forms.DialogResult.Cancel Then

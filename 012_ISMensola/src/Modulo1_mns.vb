@@ -249,7 +249,7 @@ Module Modulo1_mns
     <STAThread()>
     Public Sub Main()
         Dim frm As Principale
-        Dim moduli() As MideVan03.Chiave.IndiceModulo = {MideVan03.Chiave.IndiceModulo.Base}
+        Dim moduli() As MideVan03.Chiave.IndiceModulo = {MideVan03.Chiave.IndiceModulo.Nessuno}
         Dim genPrm As MideVan.App.GeneraParametriDefault = Nothing
         Dim catPrm() As String = {"Generali"}
         Dim genPrmUt As MideVan.App.GeneraParametriDefault = Nothing
@@ -259,7 +259,7 @@ Module Modulo1_mns
         Dim msg As String
         Dim proc As Process
 
-        g_dp = New MideVan.EstDatiProgramma("", MideVan.Est.LivelloProtezione.Nessuna, "IS Mensola", "ms", "mns", "", "19", moduli, "0001", genPrm, catPrm, genPrmUt, catPrmUt)
+        g_dp = New MideVan.EstDatiProgramma("", MideVan.Est.LivelloProtezione.Nessuno, "IS Mensola", "ms", "mns", "", "19", moduli, "0001", genPrm, catPrm, genPrmUt, catPrmUt)
         ' Startup stops here when AvvioProgramma returns False.
         If Not g_dp.AvvioProgramma() Then Exit Sub
 

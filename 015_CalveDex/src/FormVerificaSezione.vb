@@ -108,7 +108,7 @@ Public Class FormVerificaSezione
         Me.c_cad.CadSospendiDisegno = False
 
         ' CtrAggiornaCasi later also requires c_orisol to be checked for this button.
-        Me.c_espfuo.Enabled = g_dp.ControllaModuloProtetto(MideVan03.Chiave.IndiceModulo.OMNIAfuoco)
+        Me.c_espfuo.Enabled = g_dp.ControllaModuloProtetto(MideVan03.Chiave.IndiceModulo.ISFuoco)
 
     End Sub
     ''' <summary>
@@ -191,7 +191,7 @@ Public Class FormVerificaSezione
 
         'Legge lo stato del controllo che definisce se le sollecitazioni arrivano da un caso di carico
         'oppure no
-        Me.c_espfuo.Enabled = Me.c_orisol.Checked AndAlso g_dp.ControllaModuloProtetto(MideVan03.Chiave.IndiceModulo.OMNIAfuoco)
+        Me.c_espfuo.Enabled = Me.c_orisol.Checked AndAlso g_dp.ControllaModuloProtetto(MideVan03.Chiave.IndiceModulo.ISFuoco)
     End Sub
     ''' <summary>
     ''' Callers must hold m_DisattivaEvento, because ticking c_slu/c_sle here raises their
@@ -409,7 +409,7 @@ Public Class FormVerificaSezione
             MessageBox.Show("Impossibile salvare il file " & Nf & "." & Chr(13) & Chr(10) _
                             & ex.Message, g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
-        g_dp.AvviaModuloProtetto("IS_Fuoco.exe", MideVan03.Chiave.IndiceModulo.OMNIAfuoco, "is_fuoco_tcp.tmp")
+        g_dp.AvviaModuloProtetto("IS_Fuoco.exe", MideVan03.Chiave.IndiceModulo.ISFuoco, "is_fuoco_tcp.tmp")
     End Sub
 
 #End Region

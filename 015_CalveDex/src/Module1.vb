@@ -32,12 +32,12 @@ Module Module1
 
         ' Main passes an empty command string, so no "|diroot=" is found and the base folder comes
         ' from the startup path.
-        VersioneInternet("", MideVan.Est.LivelloProtezione.RegistrazioneClienteDimo)
+        VersioneInternet("", MideVan.Est.LivelloProtezione.Crittografia)
         ' The two category names must match the Case labels in GeneraParametriGlobaliDefault,
         ' because any other name gets Nothing back. The "19" here is the same literal that
         ' VersioneInternet writes to release.txt.
-        g_dp = New MideVan.EstDatiProgramma("", MideVan.Est.LivelloProtezione.RegistrazioneClienteDimo, "IS TraveCAP", "tp", "tcp", "19",
-                                                   New MideVan03.Chiave.IndiceModulo() {MideVan03.Chiave.IndiceModulo.Cem},
+        g_dp = New MideVan.EstDatiProgramma("", MideVan.Est.LivelloProtezione.Crittografia, "IS TraveCAP", "tp", "tcp", "19",
+                                                   New MideVan03.Chiave.IndiceModulo() {MideVan03.Chiave.IndiceModulo.CalveDex},
                                                    "0001", AddressOf GeneraParametriGlobaliDefault,
                                                    {"CalveDex", "CalveDex_Relazione"}, Nothing, Nothing)
         g_dp.ControllaPrimaEsecuzione = False
@@ -73,7 +73,7 @@ Module Module1
     Public Sub VersioneInternet(ByVal datcmd As String, ByVal parpro As Integer)
 
         ' Only RegistrazioneClienteDimo is accepted, and Main passes exactly that value.
-        If parpro <> MideVan.Est.LivelloProtezione.RegistrazioneClienteDimo Then
+        If parpro <> MideVan.Est.LivelloProtezione.Crittografia Then
             MsgBox("Errore 1", MsgBoxStyle.Critical, "Is TraveCap - Versione Internet")
             End
         End If

@@ -50,7 +50,7 @@ Namespace Microsoft.DirectX
             Return m
         End Function
 
-        Public Shared Function Multiply(ByVal left As Matrix, ByVal right As Matrix) As Matrix
+        Private Shared Function Multiply(ByVal left As Matrix, ByVal right As Matrix) As Matrix
             Dim a(3, 3) As Double
             For r As Integer = 0 To 3
                 For c As Integer = 0 To 3

@@ -28,10 +28,6 @@ Namespace Microsoft.DirectX
             Return CSng(Math.Sqrt(CDbl(X) * X + CDbl(Y) * Y + CDbl(Z) * Z))
         End Function
 
-        Public Function LengthSq() As Single
-            Return X * X + Y * Y + Z * Z
-        End Function
-
         ''' <summary>Scales this vector to unit length; a zero vector stays zero.</summary>
         Public Sub Normalize()
             Dim r As Vector3 = Normalize(Me)
@@ -103,10 +99,6 @@ Namespace Microsoft.DirectX
             Return New Vector3(left.X * right, left.Y * right, left.Z * right)
         End Operator
 
-        Public Shared Operator *(ByVal left As Single, ByVal right As Vector3) As Vector3
-            Return right * left
-        End Operator
-
         Public Shared Operator =(ByVal left As Vector3, ByVal right As Vector3) As Boolean
             Return left.X = right.X AndAlso left.Y = right.Y AndAlso left.Z = right.Z
         End Operator
@@ -124,9 +116,6 @@ Namespace Microsoft.DirectX
             Return X.GetHashCode() Xor (Y.GetHashCode() << 7) Xor (Z.GetHashCode() << 14)
         End Function
 
-        Public Overrides Function ToString() As String
-            Return String.Format(System.Globalization.CultureInfo.InvariantCulture, "X: {0} Y: {1} Z: {2}", X, Y, Z)
-        End Function
     End Structure
 
 End Namespace

@@ -22,7 +22,10 @@ Public Class PGestTests
         Try
             Environment.CurrentDirectory = Path.Combine(root, "progra")
             Dim ld As New p_gest.LeggiDir
-            ld.a("", ritorno)
+            Using d As New Dialogs()
+                ld.a("", ritorno)
+                Assert.Empty(d.Seen)
+            End Using
             Assert.Equal(1, ritorno)
             Assert.Equal(root, ld.diroot)
             Assert.Equal(root & "\Manuali", ld.dirMan)

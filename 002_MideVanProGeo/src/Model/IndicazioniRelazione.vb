@@ -16,8 +16,10 @@ Namespace Global.MideVan.Model
         Private m_imgall As RelStileImg.RelAllImmagine = RelStileImg.RelAllImmagine.Centro
         Private m_imgalt As Integer = 8
         Private m_imgfont As String = "Times New Roman"
+        Private m_parall As RelStilePar.RelAllTesto = RelStilePar.RelAllTesto.Sinistra
         Private m_paralt As Integer = 12
         Private m_parfont As String = "Times New Roman"
+        Private m_taball As RelStileTab.RelAllTabella = RelStileTab.RelAllTabella.Centro
         Private m_tabalt As Integer = 8
         Private m_tabfont As String = "Times New Roman"
 
@@ -33,8 +35,10 @@ Namespace Global.MideVan.Model
             m_imgall = ir.m_imgall
             m_imgalt = ir.m_imgalt
             m_imgfont = ir.m_imgfont
+            m_parall = ir.m_parall
             m_paralt = ir.m_paralt
             m_parfont = ir.m_parfont
+            m_taball = ir.m_taball
             m_tabalt = ir.m_tabalt
             m_tabfont = ir.m_tabfont
         End Sub
@@ -111,6 +115,15 @@ Namespace Global.MideVan.Model
             End Set
         End Property
 
+        Public Property StiParAllineamento() As RelStilePar.RelAllTesto
+            Get
+                Return m_parall
+            End Get
+            Set(ByVal value As RelStilePar.RelAllTesto)
+                m_parall = value
+            End Set
+        End Property
+
         Public Property StiParAltezzaTesto() As Integer
             Get
                 Return m_paralt
@@ -126,6 +139,15 @@ Namespace Global.MideVan.Model
             End Get
             Set(ByVal value As String)
                 m_parfont = value
+            End Set
+        End Property
+
+        Public Property StiTabAllineamento() As RelStileTab.RelAllTabella
+            Get
+                Return m_taball
+            End Get
+            Set(ByVal value As RelStileTab.RelAllTabella)
+                m_taball = value
             End Set
         End Property
 
@@ -157,8 +179,8 @@ Namespace Global.MideVan.Model
             Return m_insimg = ir.m_insimg AndAlso m_piximg = ir.m_piximg AndAlso
                    m_maxlarimg = ir.m_maxlarimg AndAlso m_maxaltimg = ir.m_maxaltimg AndAlso
                    m_imgall = ir.m_imgall AndAlso m_imgalt = ir.m_imgalt AndAlso m_imgfont = ir.m_imgfont AndAlso
-                   m_paralt = ir.m_paralt AndAlso m_parfont = ir.m_parfont AndAlso
-                   m_tabalt = ir.m_tabalt AndAlso m_tabfont = ir.m_tabfont
+                   m_parall = ir.m_parall AndAlso m_paralt = ir.m_paralt AndAlso m_parfont = ir.m_parfont AndAlso
+                   m_taball = ir.m_taball AndAlso m_tabalt = ir.m_tabalt AndAlso m_tabfont = ir.m_tabfont
         End Function
 
         Public Overrides Function GetHashCode() As Integer

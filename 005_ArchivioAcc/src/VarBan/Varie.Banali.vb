@@ -659,7 +659,7 @@ Module VarieBanali
         Dim isl As Integer
         isl = 1
         Do While isl <> 0
-            isl = InStr(1, Replace(nomtot, "/", "\"), "\")
+            isl = InStr(1, nomtot, "\")
             nomtot = Right(nomtot, Len(nomtot) - isl)
         Loop
         nomefilesenzapath_ = nomtot

@@ -442,7 +442,7 @@ Namespace ProGeo
             Me.m_mod.Dati.ControllaOgniDatoInserito = False
 
             If idgus.Length <= 0 Then
-                eer.Errore("L'insieme di gusci è vuoto.", LivelloErrore.Errore)
+                eer.Errore("L'insieme di gusci è vuoto.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -451,7 +451,7 @@ Namespace ProGeo
             lst.legstr(dp.DirLavoro, "struttur.str", i3d, 1, 0)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -464,7 +464,7 @@ Namespace ProGeo
                 ingus(i) = EstPLeggi3D.AltelinCercaGuscioDaNome(idgus(i), lst)
 
                 If ingus(i) < 0 Then
-                    eer.Errore("Nessun guscio ha l'ID specificato.", LivelloErrore.Errore)
+                    eer.Errore("Nessun guscio ha l'ID specificato.", LivelloErrore.Normale)
                     Return False
                 End If
             Next
@@ -553,7 +553,7 @@ Namespace ProGeo
                Me.m_du.Origine <> DatiIperFond.OrigineDati.TravataPrinera AndAlso
                Me.m_du.Origine <> DatiIperFond.OrigineDati.MacroguscioPrinera AndAlso
                Me.m_du.Origine <> DatiIperFond.OrigineDati.GusciPrinera Then
-                eer.Errore("Occorre importare i dati completi almeno una volta, prima di poter aggiornare le sollecitazioni.", LivelloErrore.Errore)
+                eer.Errore("Occorre importare i dati completi almeno una volta, prima di poter aggiornare le sollecitazioni.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -601,7 +601,7 @@ Namespace ProGeo
                     lst.legstr(dp.DirLavoro, "struttur.str", i3d, 1, 0)
 
                     If i3d = 0 Then
-                        eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Errore)
+                        eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Normale)
                         Return False
                     End If
 
@@ -641,7 +641,7 @@ Namespace ProGeo
             sy = 0.0
 
             If nnod < 0 Then
-                eer.Errore("Il nome del nodo non è valido.", LivelloErrore.Errore)
+                eer.Errore("Il nome del nodo non è valido.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -650,7 +650,7 @@ Namespace ProGeo
             lst.legstr(dp.DirLavoro, "struttur.str", i3d, 1, 0)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -658,7 +658,7 @@ Namespace ProGeo
             inod = EstPLeggi3D.AltelinCercaNodoDaNome(nnod, lst)
 
             If inod < 0 Then
-                eer.Errore("Nessun nodo ha il nome specificato.", LivelloErrore.Errore)
+                eer.Errore("Nessun nodo ha il nome specificato.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -667,14 +667,14 @@ Namespace ProGeo
             lvi.LegVin(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
             ' A constraint of type "L" is rejected, with the error stating that the node is not
             ' constrained.
             If lvi.tipvin(lst.m3d_vinnod(inod)) = "L"c Then
-                eer.Errore("Il nodo selezionato non è vincolato.", LivelloErrore.Errore)
+                eer.Errore("Il nodo selezionato non è vincolato.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -760,7 +760,7 @@ Namespace ProGeo
             Dim i3d As Integer = 0
 
             If nnod < 0 Then
-                eer.Errore("Il nome del nodo non è valido.", LivelloErrore.Errore)
+                eer.Errore("Il nome del nodo non è valido.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -769,7 +769,7 @@ Namespace ProGeo
             lst.legstr(dp.DirLavoro, "struttur.str", i3d, 1, 0)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -777,7 +777,7 @@ Namespace ProGeo
             inod = EstPLeggi3D.AltelinCercaNodoDaNome(nnod, lst)
 
             If inod < 0 Then
-                eer.Errore("Nessun nodo ha il nome specificato.", LivelloErrore.Errore)
+                eer.Errore("Nessun nodo ha il nome specificato.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -786,12 +786,12 @@ Namespace ProGeo
             lvi.LegVin(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
             If lvi.tipvin(lst.m3d_vinnod(inod)) = "L"c Then
-                eer.Errore("Il nodo selezionato non è vincolato.", LivelloErrore.Errore)
+                eer.Errore("Il nodo selezionato non è vincolato.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -811,12 +811,12 @@ Namespace ProGeo
 
             cmp = 0.0                   'accelerazione di progetto amplificata con B so e mod_ST
             If lst.m3d_srel_ag_ProgettoOri > 0.0 Then
-                cmp = ConvertiAccelerazione(lst.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.G, UnitaAccelerazione.MetroAlQuadrato)
+                cmp = ConvertiAccelerazione(lst.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
 
             apc = 0.0                   'accelerazione allo SLE amplificata con B so e mod_ST
             If lst.m3d_srel_ag_EsercizioOri > 0.0 Then
-                apc = ConvertiAccelerazione(lst.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.G, UnitaAccelerazione.MetroAlQuadrato)
+                apc = ConvertiAccelerazione(lst.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
 
             cts = CategoriaSottosuolo.A
@@ -837,8 +837,8 @@ Namespace ProGeo
 
             ' Converting to m/s² and back cancels, so bb = ag × msso × mst in g. For example, ag
             ' 0.2, msso 1.2 and mst 1.0 give 0.24, and su = dk × 0.24.
-            bb = ConvertiAccelerazione(cmp, UnitaAccelerazione.MetroAlQuadrato, UnitaAccelerazione.G)
-            ab = ConvertiAccelerazione(apc, UnitaAccelerazione.MetroAlQuadrato, UnitaAccelerazione.G)
+            bb = ConvertiAccelerazione(cmp, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.Gn)
+            ab = ConvertiAccelerazione(apc, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.Gn)
 
             ' su feeds dynamic ultimate cases and sx dynamic SLD cases. mx and sy are the same
             ' clamped value and feed static ultimate and static SLD cases respectively. Negative
@@ -860,7 +860,7 @@ Namespace ProGeo
             lcs.legcas(dp.DirLavoro, "", i3d)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file casi di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file casi di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -887,7 +887,7 @@ Namespace ProGeo
             icsls = EstPLeggi3D.AltelinListaCasiDaTipo({"slu", "slu_fon"}, lcs)
 
             If icsls Is Nothing OrElse icsls.Length <= 0 Then        'se non trova casi di tipo slu o slu_fon, esce!
-                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU o SLU FON).", LivelloErrore.Errore)
+                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU o SLU FON).", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -972,7 +972,7 @@ Namespace ProGeo
                 sls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                 If i3d = 0 Then
-                    eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                    eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                     Return False
                 End If
 
@@ -1048,7 +1048,7 @@ Namespace ProGeo
                 icsls = EstPLeggi3D.AltelinListaCasiDaTipo("slu_geo", lcs)
 
                 If icsls Is Nothing OrElse icsls.Length <= 0 Then        'se non trova casi di tipo slu_geo, esce!
-                    eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU GEO).", LivelloErrore.Errore)
+                    eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU GEO).", LivelloErrore.Normale)
                     Return False
                 End If
 
@@ -1106,7 +1106,7 @@ Namespace ProGeo
                     sls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                     If i3d = 0 Then
-                        eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                        eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                         Return False
                     End If
 
@@ -1135,7 +1135,7 @@ Namespace ProGeo
 
                 If icsls Is Nothing OrElse icsls.Length <= 0 Then        'se non trova casi di tipo slu_equ, esce con un warning
                     ' EQU is optional: a missing slu_equ list only warns, and the import goes on.
-                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLU EQU).", LivelloErrore.Avvertimento)
+                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLU EQU).", LivelloErrore.Lieve)
                 Else
                     For nrc = 0 To icsls.Length - 1
 
@@ -1193,7 +1193,7 @@ Namespace ProGeo
                         sls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
-                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                             Return False
                         End If
 
@@ -1223,7 +1223,7 @@ Namespace ProGeo
 
                 If icsls Is Nothing OrElse icsls.Length <= 0 Then        'se non trova casi di tipo sld, esce con un warning
                     ' SLD is optional as well: a missing sld list only warns.
-                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLD).", LivelloErrore.Avvertimento)
+                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLD).", LivelloErrore.Lieve)
                 Else
                     For nrc = 0 To icsls.Length - 1
 
@@ -1274,7 +1274,7 @@ Namespace ProGeo
                         sls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
-                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                             Return False
                         End If
 
@@ -1316,7 +1316,7 @@ Namespace ProGeo
             Dim i3d As Integer = 0
 
             If idtr < 0 Then
-                eer.Errore("L'ID della travata non è valido.", LivelloErrore.Errore)
+                eer.Errore("L'ID della travata non è valido.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1325,7 +1325,7 @@ Namespace ProGeo
             lst.legstr(dp.DirLavoro, "struttur.str", i3d, 1, 0)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1333,7 +1333,7 @@ Namespace ProGeo
             itr = EstPLeggi3D.AltelinCercaTravataDaId(idtr, lst)
 
             If itr < 0 Then
-                eer.Errore("Nessuna travata ha l'ID specificato.", LivelloErrore.Errore)
+                eer.Errore("Nessuna travata ha l'ID specificato.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1341,7 +1341,7 @@ Namespace ProGeo
             ast = EstPLeggi3D.AltelinListaAsteDaTravata(itr, lst)
 
             If ast.Length <= 0 Then
-                eer.Errore("La travata specificata è vuota.", LivelloErrore.Errore)
+                eer.Errore("La travata specificata è vuota.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1351,7 +1351,7 @@ Namespace ProGeo
             lv = 0.0
 
             If ast(0) < 0 Then
-                eer.Errore("La prima asta della travata non esiste.", LivelloErrore.Errore)
+                eer.Errore("La prima asta della travata non esiste.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1360,7 +1360,7 @@ Namespace ProGeo
             lsz.legsez(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file sezioni di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file sezioni di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1368,7 +1368,7 @@ Namespace ProGeo
             EstPLeggi3D.AltelinIngombroSezione(lst.m3d_punsez(ast(0)), lsz, lx, lv)
 
             If lx <= 0.0 OrElse lv <= 0.0 Then
-                eer.Errore("La sezione della prima asta della travata non è compatibile.", LivelloErrore.Errore)
+                eer.Errore("La sezione della prima asta della travata non è compatibile.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1377,7 +1377,7 @@ Namespace ProGeo
             lox.legori(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file orientamenti di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file orientamenti di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1404,7 +1404,7 @@ Namespace ProGeo
             ddan = EstPLeggi3D.AltelinLunghezzaTotaleTravata(ast, lst, eer)
 
             If ddan <= 0.0 Then
-                eer.Errore("La travata ha lunghezza negativa o nulla.", LivelloErrore.Errore)
+                eer.Errore("La travata ha lunghezza negativa o nulla.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1524,7 +1524,7 @@ Namespace ProGeo
             Dim dkhy As New List(Of Double)     'coefficiente sismico Kh nella direzione Y
 
             If idtr < 0 Then
-                eer.Errore("L'ID della travata non è valido.", LivelloErrore.Errore)
+                eer.Errore("L'ID della travata non è valido.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1533,7 +1533,7 @@ Namespace ProGeo
             lst.legstr(dp.DirLavoro, "struttur.str", i3d, 1, 0)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1541,7 +1541,7 @@ Namespace ProGeo
             itr = EstPLeggi3D.AltelinCercaTravataDaId(idtr, lst)
 
             If itr < 0 Then
-                eer.Errore("Nessuna travata ha l'ID specificato.", LivelloErrore.Errore)
+                eer.Errore("Nessuna travata ha l'ID specificato.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1549,7 +1549,7 @@ Namespace ProGeo
             ast = EstPLeggi3D.AltelinListaAsteDaTravata(itr, lst)
 
             If ast.Length <= 0 Then
-                eer.Errore("La travata specificata è vuota.", LivelloErrore.Errore)
+                eer.Errore("La travata specificata è vuota.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1557,7 +1557,7 @@ Namespace ProGeo
             lv = 0.0
 
             If ast(0) < 0 Then
-                eer.Errore("La prima asta della travata non esiste.", LivelloErrore.Errore)
+                eer.Errore("La prima asta della travata non esiste.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1566,7 +1566,7 @@ Namespace ProGeo
             lsz.legsez(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file sezioni di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file sezioni di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1576,7 +1576,7 @@ Namespace ProGeo
             ddan = EstPLeggi3D.AltelinLunghezzaTotaleTravata(ast, lst, eer)
 
             If ddan <= 0.0 Then
-                eer.Errore("La travata ha lunghezza negativa o nulla.", LivelloErrore.Errore)
+                eer.Errore("La travata ha lunghezza negativa o nulla.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1585,7 +1585,7 @@ Namespace ProGeo
 
             ' At least two nodes are needed to define the ends.
             If inod.Length < 2 Then
-                eer.Errore("La travata non è collegata a dei nodi.", LivelloErrore.Errore)
+                eer.Errore("La travata non è collegata a dei nodi.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1600,7 +1600,7 @@ Namespace ProGeo
             lvi.LegVin(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1614,11 +1614,11 @@ Namespace ProGeo
             msso = lst.m3d_s8_SSori
             cmp = 0.0                   'accelerazione di progetto amplificata con B so e mod_ST
             If lst.m3d_srel_ag_ProgettoOri > 0.0 Then
-                cmp = ConvertiAccelerazione(lst.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.G, UnitaAccelerazione.MetroAlQuadrato)
+                cmp = ConvertiAccelerazione(lst.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
             apc = 0.0                   'accelerazione allo SLE amplificata con B so e mod_ST
             If lst.m3d_srel_ag_EsercizioOri > 0.0 Then
-                apc = ConvertiAccelerazione(lst.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.G, UnitaAccelerazione.MetroAlQuadrato)
+                apc = ConvertiAccelerazione(lst.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
             cts = CategoriaSottosuolo.A
             If msso <> 1.0 Then
@@ -1629,8 +1629,8 @@ Namespace ProGeo
             'sottrae l'eventuale amplificazione msso
             cmp *= msso * mst
             apc *= msso * mst
-            bb = ConvertiAccelerazione(cmp, UnitaAccelerazione.MetroAlQuadrato, UnitaAccelerazione.G)
-            ab = ConvertiAccelerazione(apc, UnitaAccelerazione.MetroAlQuadrato, UnitaAccelerazione.G)
+            bb = ConvertiAccelerazione(cmp, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.Gn)
+            ab = ConvertiAccelerazione(apc, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.Gn)
             'accelerazione al sistema delle masse
             su = Math.Max(dk * bb, 0.0)
             sx = Math.Max(dm * ab, 0.0)
@@ -1642,7 +1642,7 @@ Namespace ProGeo
             lcs.legcas(dp.DirLavoro, "", i3d)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file casi di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file casi di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1667,7 +1667,7 @@ Namespace ProGeo
 
             If icscmp Is Nothing OrElse icscmp.Length <= 0 Then
                 '*** Se non trova casi di tipo slu o slu_fon, esce!
-                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU o SLU FON).", LivelloErrore.Errore)
+                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU o SLU FON).", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1691,7 +1691,7 @@ Namespace ProGeo
                 rea.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(ucas(nrc)), i3d)
 
                 If i3d = 0 Then
-                    eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (ucas(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                    eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (ucas(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                     Return False
                 End If
 
@@ -1774,7 +1774,7 @@ Namespace ProGeo
             ' With an empty ucas the loops above did nothing; this is where that outcome is
             ' rejected.
             If ucas.Count <= 0 Then
-                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU).", LivelloErrore.Errore)
+                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU).", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -1784,7 +1784,7 @@ Namespace ProGeo
 
                 If icscmp Is Nothing OrElse icscmp.Length <= 0 Then
                     '*** Se non trova casi di tipo slu_geo, esce!
-                    eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU GEO).", LivelloErrore.Errore)
+                    eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU GEO).", LivelloErrore.Normale)
                     Return False
                 End If
 
@@ -1803,7 +1803,7 @@ Namespace ProGeo
                     rea.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(gcas(nrc)), i3d)
 
                     If i3d = 0 Then
-                        eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (gcas(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                        eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (gcas(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                         Return False
                     End If
 
@@ -1838,7 +1838,7 @@ Namespace ProGeo
                 ' AltelinPressioneMassimaTravata may succeed without appending any entry. A count
                 ' not above nto means no slu_geo case was imported.
                 If gcas.Count <= nto Then
-                    eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU GEO).", LivelloErrore.Errore)
+                    eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU GEO).", LivelloErrore.Normale)
                     Return False
                 End If
             End If
@@ -1849,7 +1849,7 @@ Namespace ProGeo
 
                 If icscmp Is Nothing OrElse icscmp.Length <= 0 Then
                     '*** Se non trova casi di tipo slu_equ, esce con una warning
-                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLU EQU).", LivelloErrore.Avvertimento)
+                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLU EQU).", LivelloErrore.Lieve)
                 Else
                     nto = ecas.Count
 
@@ -1862,7 +1862,7 @@ Namespace ProGeo
                         rea.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(ecas(nrc)), i3d)
 
                         If i3d = 0 Then
-                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (ecas(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (ecas(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                             Return False
                         End If
 
@@ -1901,7 +1901,7 @@ Namespace ProGeo
 
                 If icscmp Is Nothing OrElse icscmp.Length <= 0 Then
                     '*** Se non trova casi di tipo sld, esce con una warning
-                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLD).", LivelloErrore.Avvertimento)
+                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLD).", LivelloErrore.Lieve)
                 Else
                     nto = dcas.Count
 
@@ -1914,7 +1914,7 @@ Namespace ProGeo
                         rea.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(dcas(nrc)), i3d)
 
                         If i3d = 0 Then
-                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (dcas(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (dcas(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                             Return False
                         End If
 
@@ -2118,7 +2118,7 @@ Namespace ProGeo
             Dim i3d As Integer = 0
 
             If idmg < 0 Then
-                eer.Errore("L'ID del macroguscio non è valido.", LivelloErrore.Errore)
+                eer.Errore("L'ID del macroguscio non è valido.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2127,7 +2127,7 @@ Namespace ProGeo
             lst.legstr(dp.DirLavoro, "struttur.str", i3d, 1, 0)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2135,7 +2135,7 @@ Namespace ProGeo
             ima = EstPLeggi3D.AltelinCercaMacroguscioDaId(idmg, lst)
 
             If ima < 0 Then
-                eer.Errore("Nessun macroguscio ha l'ID specificato.", LivelloErrore.Errore)
+                eer.Errore("Nessun macroguscio ha l'ID specificato.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2143,7 +2143,7 @@ Namespace ProGeo
             ing = EstPLeggi3D.AltelinListaGusciDaMacroguscio(ima, lst)
 
             If ing.Length <= 0 Then
-                eer.Errore("Il macroguscio specificato è vuoto.", LivelloErrore.Errore)
+                eer.Errore("Il macroguscio specificato è vuoto.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2165,7 +2165,7 @@ Namespace ProGeo
             Dim i3d As Integer = 0
 
             If idmg < 0 Then
-                eer.Errore("L'ID del macroguscio non è valido.", LivelloErrore.Errore)
+                eer.Errore("L'ID del macroguscio non è valido.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2174,7 +2174,7 @@ Namespace ProGeo
             lst.legstr(dp.DirLavoro, "struttur.str", i3d, 1, 0)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2182,7 +2182,7 @@ Namespace ProGeo
             ima = EstPLeggi3D.AltelinCercaMacroguscioDaId(idmg, lst)
 
             If ima < 0 Then
-                eer.Errore("Nessun macroguscio ha l'ID specificato.", LivelloErrore.Errore)
+                eer.Errore("Nessun macroguscio ha l'ID specificato.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2190,7 +2190,7 @@ Namespace ProGeo
             ing = EstPLeggi3D.AltelinListaGusciDaMacroguscio(ima, lst)
 
             If ing.Length <= 0 Then
-                eer.Errore("Il macroguscio specificato è vuoto.", LivelloErrore.Errore)
+                eer.Errore("Il macroguscio specificato è vuoto.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2210,7 +2210,7 @@ Namespace ProGeo
             Dim i3d As Integer = 0
 
             If indgus.Count <= 0 Then
-                eer.Errore("L'insieme di gusci è vuoto.", LivelloErrore.Errore)
+                eer.Errore("L'insieme di gusci è vuoto.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2219,7 +2219,7 @@ Namespace ProGeo
             lsp.legspe(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file spessori di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file spessori di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2242,7 +2242,7 @@ Namespace ProGeo
             If fst <= 0.0 Then
                 ' Only the larger thickness is tested, so a zero smaller thickness passes and
                 ' halves the mean.
-                eer.Errore("I gusci hanno spessore negativo o nullo.", LivelloErrore.Errore)
+                eer.Errore("I gusci hanno spessore negativo o nullo.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2253,7 +2253,7 @@ Namespace ProGeo
             ' The sides are the lengths of edges 0-1 and 1-2 of the quadrilateral. The rectangle
             ' keeps zero rotation, so loads are rotated to match in the load import.
             If lxd <= 0.0 OrElse lxd2 <= 0.0 Then
-                eer.Errore("I gusci hanno base o lunghezza negativa o nulla.", LivelloErrore.Errore)
+                eer.Errore("I gusci hanno base o lunghezza negativa o nulla.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2331,7 +2331,7 @@ Namespace ProGeo
             Dim i3d As Integer = 0
 
             If indgus.Count <= 0 Then
-                eer.Errore("L'insieme di gusci è vuoto.", LivelloErrore.Errore)
+                eer.Errore("L'insieme di gusci è vuoto.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2340,7 +2340,7 @@ Namespace ProGeo
             lsp.legspe(dp.DirLavoro, i3d)
 
             If (i3d = 0) Then
-                eer.Errore("Impossibile leggere il file spessori di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file spessori di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2380,7 +2380,7 @@ Namespace ProGeo
 
             ' At least three nodes must touch the shells.
             If ingus.Length < 3 Then
-                eer.Errore("I gusci non sono collegati a dei nodi.", LivelloErrore.Errore)
+                eer.Errore("I gusci non sono collegati a dei nodi.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2389,7 +2389,7 @@ Namespace ProGeo
             lvi.LegVin(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2403,11 +2403,11 @@ Namespace ProGeo
             msso = lst.m3d_s8_SSori
             cmp = 0.0                   'accelerazione di progetto amplificata con B so e mod_ST
             If lst.m3d_srel_ag_ProgettoOri > 0.0 Then
-                cmp = ConvertiAccelerazione(lst.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.G, UnitaAccelerazione.MetroAlQuadrato)
+                cmp = ConvertiAccelerazione(lst.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
             apc = 0.0                   'accelerazione allo SLE amplificata con B so e mod_ST
             If lst.m3d_srel_ag_EsercizioOri > 0.0 Then
-                apc = ConvertiAccelerazione(lst.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.G, UnitaAccelerazione.MetroAlQuadrato)
+                apc = ConvertiAccelerazione(lst.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
             cts = CategoriaSottosuolo.A
             If msso <> 1.0 Then
@@ -2418,8 +2418,8 @@ Namespace ProGeo
             'sottrae l'eventuale amplificazione msso
             cmp *= msso * mst
             apc *= msso * mst
-            bb = ConvertiAccelerazione(cmp, UnitaAccelerazione.MetroAlQuadrato, UnitaAccelerazione.G)
-            ab = ConvertiAccelerazione(apc, UnitaAccelerazione.MetroAlQuadrato, UnitaAccelerazione.G)
+            bb = ConvertiAccelerazione(cmp, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.Gn)
+            ab = ConvertiAccelerazione(apc, UnitaAccelerazione.MetroAlSecondo2, UnitaAccelerazione.Gn)
             'accelerazione al sistema delle masse
             su = Math.Max(dk * bb, 0.0)
             sx = Math.Max(dm * ab, 0.0)
@@ -2434,7 +2434,7 @@ Namespace ProGeo
             lcs.legcas(dp.DirLavoro, "", i3d)
 
             If i3d = 0 Then
-                eer.Errore("Impossibile leggere il file casi di PrineraWin.", LivelloErrore.Errore)
+                eer.Errore("Impossibile leggere il file casi di PrineraWin.", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2457,7 +2457,7 @@ Namespace ProGeo
 
             If icsls Is Nothing OrElse icsls.Length <= 0 Then
                 'se non trova casi di tipo slu o slu_fon, esce!
-                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU o SLU FON).", LivelloErrore.Errore)
+                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU o SLU FON).", LivelloErrore.Normale)
                 Return False
             End If
 
@@ -2476,20 +2476,20 @@ Namespace ProGeo
                 lspg.LegSpo(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                 If i3d = 0 Then
-                    eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Errore)
+                    eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Normale)
                     Return False
                 End If
 
                 ls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                 If i3d = 0 Then
-                    eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                    eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                     Return False
                 End If
 
                 ' The load-set index nn is used on both files, so their counts must match.
                 If lspg.nroses <> ls.nroses Then
-                    eer.Errore("Incongruenza nel numero di sestetti tra spostamenti nodali e reazioni vincolari.", LivelloErrore.Errore)
+                    eer.Errore("Incongruenza nel numero di sestetti tra spostamenti nodali e reazioni vincolari.", LivelloErrore.Normale)
                     Return False
                 End If
 
@@ -2569,7 +2569,7 @@ Namespace ProGeo
                     sols = EstPLeggi3D.AltelinPressioneGusci(indgus, icsls(nrc), nn, lst, lsp, lspg, bas, eer)
 
                     If sols Is Nothing Then
-                        eer.Errore("Impossibile calcolare la risultante delle pressioni dei gusci (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                        eer.Errore("Impossibile calcolare la risultante delle pressioni dei gusci (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                         Return False
                     End If
 
@@ -2653,7 +2653,7 @@ Namespace ProGeo
 
                 If icsls Is Nothing OrElse icsls.Length <= 0 Then
                     'se non trova casi di tipo slu_geo, esce!
-                    eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU GEO).", LivelloErrore.Errore)
+                    eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU GEO).", LivelloErrore.Normale)
                     Return False
                 End If
 
@@ -2662,19 +2662,19 @@ Namespace ProGeo
                     lspg.LegSpo(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                     If i3d = 0 Then
-                        eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Errore)
+                        eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Normale)
                         Return False
                     End If
 
                     ls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                     If i3d = 0 Then
-                        eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                        eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                         Return False
                     End If
 
                     If lspg.nroses <> ls.nroses Then
-                        eer.Errore("Incongruenza nel numero di sestetti tra spostamenti nodali e reazioni vincolari.", LivelloErrore.Errore)
+                        eer.Errore("Incongruenza nel numero di sestetti tra spostamenti nodali e reazioni vincolari.", LivelloErrore.Normale)
                         Return False
                     End If
 
@@ -2735,7 +2735,7 @@ Namespace ProGeo
                         sols = EstPLeggi3D.AltelinPressioneGusci(indgus, icsls(nrc), nn, lst, lsp, lspg, bas, eer)
 
                         If sols Is Nothing Then
-                            eer.Errore("Impossibile calcolare la risultante delle pressioni dei gusci (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                            eer.Errore("Impossibile calcolare la risultante delle pressioni dei gusci (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                             Return False
                         End If
 
@@ -2772,26 +2772,26 @@ Namespace ProGeo
 
                 If icsls Is Nothing OrElse icsls.Length <= 0 Then
                     'se non trova casi di tipo slu_equ, esce con un warning
-                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLU EQU).", LivelloErrore.Avvertimento)
+                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLU EQU).", LivelloErrore.Lieve)
                 Else
                     For nrc = 0 To icsls.Length - 1
                         '*** aggiunge nuovo caso
                         lspg.LegSpo(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
-                            eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Errore)
+                            eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Normale)
                             Return False
                         End If
 
                         ls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
-                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                             Return False
                         End If
 
                         If lspg.nroses <> ls.nroses Then
-                            eer.Errore("Incongruenza nel numero di sestetti tra spostamenti nodali e reazioni vincolari.", LivelloErrore.Errore)
+                            eer.Errore("Incongruenza nel numero di sestetti tra spostamenti nodali e reazioni vincolari.", LivelloErrore.Normale)
                             Return False
                         End If
 
@@ -2856,7 +2856,7 @@ Namespace ProGeo
                             sols = EstPLeggi3D.AltelinPressioneGusci(indgus, icsls(nrc), nn, lst, lsp, lspg, bas, eer)
 
                             If sols Is Nothing Then
-                                eer.Errore("Impossibile calcolare la risultante delle pressioni dei gusci (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                                eer.Errore("Impossibile calcolare la risultante delle pressioni dei gusci (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                                 Return False
                             End If
 
@@ -2894,26 +2894,26 @@ Namespace ProGeo
 
                 If icsls Is Nothing OrElse icsls.Length <= 0 Then
                     'se non trova casi di tipo sld, esce con un warning
-                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLD).", LivelloErrore.Avvertimento)
+                    eer.Errore("Attenzione: non sono stati trovati casi di carico adatti (combinazione SLD).", LivelloErrore.Lieve)
                 Else
                     For nrc = 0 To icsls.Length - 1
                         '*** aggiunge nuovo caso
                         lspg.LegSpo(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
-                            eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Errore)
+                            eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Normale)
                             Return False
                         End If
 
                         ls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
-                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                            eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                             Return False
                         End If
 
                         If lspg.nroses <> ls.nroses Then
-                            eer.Errore("Incongruenza nel numero di sestetti tra spostamenti nodali e reazioni vincolari.", LivelloErrore.Errore)
+                            eer.Errore("Incongruenza nel numero di sestetti tra spostamenti nodali e reazioni vincolari.", LivelloErrore.Normale)
                             Return False
                         End If
 
@@ -2970,7 +2970,7 @@ Namespace ProGeo
                             sols = EstPLeggi3D.AltelinPressioneGusci(indgus, icsls(nrc), nn, lst, lsp, lspg, bas, eer)
 
                             If sols Is Nothing Then
-                                eer.Errore("Impossibile calcolare la risultante delle pressioni dei gusci (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Errore)
+                                eer.Errore("Impossibile calcolare la risultante delle pressioni dei gusci (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
                                 Return False
                             End If
 
@@ -3035,7 +3035,7 @@ Namespace ProGeo
                 ' The loop stops at the first case that cannot be assigned; cases before it keep
                 ' their checks.
                 If Not mig Then
-                    eer.Errore("Impossibile assegnare le verifiche da eseguire, controllare la stratigrafia e la quota della fondazione.", LivelloErrore.Errore)
+                    eer.Errore("Impossibile assegnare le verifiche da eseguire, controllare la stratigrafia e la quota della fondazione.", LivelloErrore.Normale)
                     Return False
                 End If
             Next

@@ -359,7 +359,7 @@ Namespace ProGeo
                                               2.0 * m_mod.Dati.PalLunghezza, _
                                               5.0) Then
 
-                    eer.Errore("Impossibile calcolare lunghezza di infissione", Err.LivelloErrore.ErroreGrave)
+                    eer.Errore("Impossibile calcolare lunghezza di infissione", Err.LivelloErrore.Critico)
 
                     m_mod.Dati.ControllaOgniDatoInserito = True
 
@@ -399,7 +399,7 @@ Namespace ProGeo
 
             'Geometria importata precedentemente?
             If Me.m_du.Origine <> DatiPortaPal.OrigineDati.NodoPrinera Then
-                eer.Errore("Occorre importare i dati completi almeno una volta, prima di poter aggiornare le sollecitazioni.", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Occorre importare i dati completi almeno una volta, prima di poter aggiornare le sollecitazioni.", Err.LivelloErrore.Critico)
                 Return False
             End If
 
@@ -442,7 +442,7 @@ Namespace ProGeo
 
             'Verifica il nome del nodo
             If nnod < 0 Then
-                eer.Errore("Il nome del nodo non è valido.", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Il nome del nodo non è valido.", Err.LivelloErrore.Critico)
                 Return False
             End If
 
@@ -452,7 +452,7 @@ Namespace ProGeo
             ' For legstr a zero ierr signals failure; any non-zero value is taken as success. The
             ' same convention holds for LegVin and legcas.
             If ierr = 0 Then
-                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Critico)
                 Return False
             End If
 
@@ -460,7 +460,7 @@ Namespace ProGeo
             i_nod = MideVan.EstPLeggi3D.AltelinCercaNodoDaNome(nnod, strDW)
             ' A negative index means no node carries that name.
             If i_nod < 0 Then
-                eer.Errore("Nessun nodo ha il nome specificato.", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Nessun nodo ha il nome specificato.", Err.LivelloErrore.Critico)
                 Return False
             End If
 
@@ -471,13 +471,13 @@ Namespace ProGeo
             vnDW = New p_leggi3D.LegVin
             vnDW.LegVin(dp.DirLavoro, ierr)
             If ierr = 0 Then
-                eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", Err.LivelloErrore.Critico)
                 Return False
             End If
 
             'Nodo vincolato?
             If vnDW.tipvin(strDW.m3d_vinnod(i_nod)) = "L"c Then
-                eer.Errore("Il nodo selezionato non è vincolato.", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Il nodo selezionato non è vincolato.", Err.LivelloErrore.Critico)
                 Return False
             End If
 
@@ -534,7 +534,7 @@ Namespace ProGeo
 
             'Verifica il nome del nodo
             If nnod < 0 Then
-                eer.Errore("Il nome del nodo non è valido.", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Il nome del nodo non è valido.", Err.LivelloErrore.Critico)
                 Return False
             End If
 
@@ -545,7 +545,7 @@ Namespace ProGeo
             casDW = New p_leggi3D.LegCas
             casDW.legcas(dp.DirLavoro, "", ierr)
             If ierr = 0 Then
-                eer.Errore("Impossibile leggere il file casi di PrineraWin.", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Impossibile leggere il file casi di PrineraWin.", Err.LivelloErrore.Critico)
                 Return False
             End If
 
@@ -569,7 +569,7 @@ Namespace ProGeo
             'Combinazioni SLU
             lst_cas = MideVan.EstPLeggi3D.AltelinListaCasiDaTipo(New String() {"slu", "slu_fon"}, casDW)
             If lst_cas Is Nothing OrElse lst_cas.Length <= 0 Then
-                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU o SLU FON).", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU o SLU FON).", Err.LivelloErrore.Critico)
                 Return False
             End If
 
@@ -613,7 +613,7 @@ Namespace ProGeo
                 rea.LegRea(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
                 If ierr = 0 Then
                     ' lst_cas holds 0-based indices, so +1 reports the 1-based case number.
-                    eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.ErroreGrave)
+                    eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
                     Return False
                 End If
 
@@ -657,7 +657,7 @@ Namespace ProGeo
             If approc_geo = 1 Then
                 lst_cas = MideVan.EstPLeggi3D.AltelinListaCasiDaTipo("slu_geo", casDW)
                 If lst_cas Is Nothing OrElse lst_cas.Length <= 0 Then
-                    eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU GEO).", Err.LivelloErrore.ErroreGrave)
+                    eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLU GEO).", Err.LivelloErrore.Critico)
                     Return False
                 End If
 
@@ -681,7 +681,7 @@ Namespace ProGeo
                     rea = New p_leggi3D.LegRea
                     rea.LegRea(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
                     If ierr = 0 Then
-                        eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.ErroreGrave)
+                        eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
                         Return False
                     End If
 
@@ -703,7 +703,7 @@ Namespace ProGeo
             'Combinazioni SLE QPerm
             lst_cas = MideVan.EstPLeggi3D.AltelinListaCasiDaTipo("qperm", casDW)
             If lst_cas Is Nothing OrElse lst_cas.Length <= 0 Then
-                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione quasi permanente).", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione quasi permanente).", Err.LivelloErrore.Critico)
                 Return False
             End If
 
@@ -723,7 +723,7 @@ Namespace ProGeo
                 rea = New p_leggi3D.LegRea
                 rea.LegRea(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
                 If ierr = 0 Then
-                    eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.ErroreGrave)
+                    eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
                     Return False
                 End If
 
@@ -743,7 +743,7 @@ Namespace ProGeo
             'Combinazioni SLE SLD
             lst_cas = MideVan.EstPLeggi3D.AltelinListaCasiDaTipo("sld", casDW)
             If lst_cas Is Nothing OrElse lst_cas.Length <= 0 Then
-                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLD).", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Non sono stati trovati casi di carico adatti (combinazione SLD).", Err.LivelloErrore.Critico)
                 Return False
             End If
 
@@ -763,7 +763,7 @@ Namespace ProGeo
                 rea = New p_leggi3D.LegRea
                 rea.LegRea(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
                 If ierr = 0 Then
-                    eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.ErroreGrave)
+                    eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
                     Return False
                 End If
 
@@ -793,7 +793,7 @@ Namespace ProGeo
             'Propone il metodo di verifica (moduli elastici, statico, ecc...)
             'a seconda dei dati importati.
             If Not m_mod.ProponiMetodiCalcolo(MideVan.Util.Scala5Valori.Ottimo, True) Then
-                eer.Errore("Impossibile proporre i metodi di calcolo", Err.LivelloErrore.ErroreGrave)
+                eer.Errore("Impossibile proporre i metodi di calcolo", Err.LivelloErrore.Critico)
                 Return False
             End If
 

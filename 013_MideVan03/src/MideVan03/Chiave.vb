@@ -35,6 +35,7 @@ Namespace MideVan03
             DW16 = 23
             DW17 = 24
             DW18 = 25
+            DorriLin = 26
             ISGeoMassi = 27
         End Enum
 

@@ -17,15 +17,6 @@ Namespace Microsoft.DirectX.Direct3D
             Public Y As Single
             Public Z As Single
             Public Const Format As VertexFormats = VertexFormats.Position
-
-            Public Property Position() As Vector3
-                Get
-                    Return New Vector3(X, Y, Z)
-                End Get
-                Set(ByVal value As Vector3)
-                    X = value.X : Y = value.Y : Z = value.Z
-                End Set
-            End Property
         End Structure
 
         <StructLayout(LayoutKind.Sequential)> Public Structure PositionNormal

@@ -235,12 +235,6 @@ Namespace Microsoft.DirectX.Direct3D
             If m_disp Then Throw New ObjectDisposedException("Mesh")
         End Sub
 
-        Public ReadOnly Property Disposed() As Boolean
-            Get
-                Return m_disp
-            End Get
-        End Property
-
         Public Sub Dispose() Implements IDisposable.Dispose
             m_disp = True
         End Sub
@@ -378,7 +372,6 @@ Namespace Microsoft.DirectX.Direct3D
                     gm.CellIncX = av
                     gm.CellIncY = 0.0F
                     If Not Char.IsWhiteSpace(text(i)) Then
-                        gm.BlackBoxX = av
                         gm.BlackBoxY = asc
                         gm.GlyphOrigin = New PointF(0.0F, asc)
                         AggiungiParallelepipedo(cm, New Vector3(x, 0, -extrusion), New Vector3(x + av, asc, 0))
@@ -472,7 +465,6 @@ Namespace Microsoft.DirectX.Direct3D
 
     ''' <summary>Size and advance of one character of a text mesh, in em units.</summary>
     Public Structure GlyphMetricsFloat
-        Public BlackBoxX As Single
         Public BlackBoxY As Single
         Public GlyphOrigin As PointF
         Public CellIncX As Single

@@ -53,7 +53,6 @@ Namespace Microsoft.DirectX.Direct3D
     Public Structure SurfaceDescription
         Public Width As Integer
         Public Height As Integer
-        Public Format As Format
     End Structure
 
     Public NotInheritable Class SurfaceLoader

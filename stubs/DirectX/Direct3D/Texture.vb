@@ -13,14 +13,12 @@ Namespace Microsoft.DirectX.Direct3D
         Implements IDisposable
 
         Private ReadOnly m_dev As Device
-        Private ReadOnly m_fmt As Format
         Private m_tex(,) As Integer
         Private m_disp As Boolean
 
         Public Sub New(ByVal device As Device, ByVal width As Integer, ByVal height As Integer, ByVal numLevels As Integer, _
                        ByVal usage As Usage, ByVal format As Format, ByVal pool As Pool)
             m_dev = device
-            m_fmt = format
             ReDim m_tex(width - 1, height - 1)
         End Sub
 
@@ -31,7 +29,6 @@ Namespace Microsoft.DirectX.Direct3D
         ''' <summary>Texels from an image; with ck, texels of colour key ck become transparent black.</summary>
         Friend Sub New(ByVal device As Device, ByVal image As Bitmap, ByVal ck As Integer, ByVal usaCk As Boolean)
             m_dev = device
-            m_fmt = Format.A8R8G8B8
             Dim w As Integer = image.Width, h As Integer = image.Height
             Dim px(w * h - 1) As Integer
             Using b32 As New Bitmap(w, h, PixelFormat.Format32bppArgb)
@@ -58,7 +55,6 @@ Namespace Microsoft.DirectX.Direct3D
             Dim d As SurfaceDescription
             d.Width = Math.Max(1, (m_tex.GetUpperBound(0) + 1) >> level)
             d.Height = Math.Max(1, (m_tex.GetUpperBound(1) + 1) >> level)
-            d.Format = m_fmt
             Return d
         End Function
 

@@ -1,0 +1,457 @@
+Imports System.Xml
+
+''' <summary>
+''' Stratigrafia piana nel piano x-z: strati paralleli, inclinati di StrInclinazione (gradi, quota
+''' crescente con x) e descritti dallo spessore, a partire dal piano campagna ZCampagna misurato in
+''' XCentrale; falde orizzontali fra le quote z0 (superiore) e z1 (inferiore), con quota
+''' piezometrica zp facoltativa.
+''' </summary>
+<Serializable()> Public NotInheritable Class GeoStrPiana2d
+    Implements ICloneable, IErrAutoDiagnosi, IXmlConvertibile
+
+    ''' <summary>Strato: terreno, spessore e identificativo.</summary>
+    <Serializable()> Public NotInheritable Class DatiStrato
+        Public Property Terra As GeoTerreno = New GeoTerreno
+        Public Property Altezza As Double
+        Public Property Id As String = String.Empty
+        ''' <summary>Quota superiore in XCentrale (assegnata dalla stratigrafia).</summary>
+        Public Property z0 As Double
+        ''' <summary>Quota inferiore in XCentrale (assegnata dalla stratigrafia).</summary>
+        Public Property z1 As Double
+        Public Function Clone() As DatiStrato
+            Return New DatiStrato With {.Terra = Terra.Clone(), .Altezza = Altezza, .Id = Id, .z0 = z0, .z1 = z1}
+        End Function
+    End Class
+
+    ''' <summary>Falda: fluido, quote superiore e inferiore, quota piezometrica.</summary>
+    <Serializable()> Public NotInheritable Class DatiFalda
+        Public Property Fluido As GeoFluido = New GeoFluido
+        Public Property Attiva As Boolean = True
+        Public Property z0 As Double
+        Public Property z1 As Double
+        Public Property zp As Double
+        Public Property UsaZp As Boolean
+        Public Property Id As String = String.Empty
+        Public Function Clone() As DatiFalda
+            Return New DatiFalda With {.Fluido = Fluido.Clone(), .Attiva = Attiva, .z0 = z0, .z1 = z1, .zp = zp, .UsaZp = UsaZp, .Id = Id}
+        End Function
+    End Class
+
+    Private m_zc As Double
+    Private m_xc As Double
+    Private m_inc As Double
+    Private m_str As New List(Of DatiStrato)
+    Private m_fal As New List(Of DatiFalda)
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal o As GeoStrPiana2d)
+        m_zc = o.m_zc : m_xc = o.m_xc : m_inc = o.m_inc
+        m_str = o.m_str.Select(Function(s) s.Clone()).ToList()
+        m_fal = o.m_fal.Select(Function(f) f.Clone()).ToList()
+    End Sub
+
+#Region "Generali"
+    Public Property ZCampagna As Double
+        Get
+            Return m_zc
+        End Get
+        Set(ByVal value As Double)
+            m_zc = value
+            AggiornaQuote()
+        End Set
+    End Property
+
+    Public Property XCentrale As Double
+        Get
+            Return m_xc
+        End Get
+        Set(ByVal value As Double)
+            m_xc = value
+        End Set
+    End Property
+
+    ''' <summary>Inclinazione degli strati, in gradi.</summary>
+    Public Property StrInclinazione As Double
+        Get
+            Return m_inc
+        End Get
+        Set(ByVal value As Double)
+            m_inc = value
+        End Set
+    End Property
+
+    Public ReadOnly Property StrInclinazioneRad As Double
+        Get
+            Return m_inc * Math.PI / 180.0
+        End Get
+    End Property
+
+    ''' <summary>Variazione di quota degli strati fra XCentrale e x.</summary>
+    Private Function Dz(ByVal x As Double) As Double
+        Return (x - m_xc) * Math.Tan(StrInclinazioneRad)
+    End Function
+
+    ''' <summary>Quota del piano campagna (sommità del primo strato) in XCentrale o in x.</summary>
+    Public Function ZMax() As Double
+        Return m_zc
+    End Function
+    Public Function ZMax(ByVal x As Double) As Double
+        Return m_zc + Dz(x)
+    End Function
+
+    ''' <summary>Sondaggio verticale in XCentrale o in x.</summary>
+    Public Function SondaggioVerticale() As GeoSondStrPiana2d
+        Return New GeoSondStrPiana2d(Me)
+    End Function
+    Public Function SondaggioVerticale(ByVal x As Double) As GeoSondStrPiana2d
+        Return New GeoSondStrPiana2d(Me, x, 0, ZMax(x))
+    End Function
+
+    Private Sub AggiornaQuote()
+        Dim z As Double = m_zc
+        For Each s As DatiStrato In m_str
+            s.z0 = z
+            z -= s.Altezza
+            s.z1 = z
+        Next
+    End Sub
+#End Region
+
+#Region "Strati"
+    Public Function StrNumero() As Integer
+        Return m_str.Count
+    End Function
+
+    Default Public ReadOnly Property Strato(ByVal i As Integer) As DatiStrato
+        Get
+            Return m_str(i)
+        End Get
+    End Property
+
+    Public Function StrId(ByVal i As Integer) As String
+        Return m_str(i).Id
+    End Function
+
+    Public Sub StrAggiungi()
+        StrAggiungi(100.0)
+    End Sub
+    Public Sub StrAggiungi(ByVal altezza As Double)
+        m_str.Add(New DatiStrato With {.Altezza = altezza})
+        AggiornaQuote()
+    End Sub
+    ''' <summary>Aggiunge uno strato di terreno con nome, coesione, angolo di attrito, peso di volume e spessore.</summary>
+    Public Sub StrAggiungi(ByVal nome As String, ByVal coe As Double, ByVal fi As Double, ByVal gt As Double, ByVal altezza As Double)
+        Dim t As New GeoTerreno
+        t.Nome = nome
+        t.Coe(0) = coe
+        t.Fi(0) = fi
+        t.Gt = gt
+        t.Gd = gt
+        m_str.Add(New DatiStrato With {.Terra = t, .Altezza = altezza})
+        AggiornaQuote()
+    End Sub
+    Public Sub StrInserisci(ByVal i As Integer)
+        m_str.Insert(i, New DatiStrato With {.Altezza = 100.0})
+        AggiornaQuote()
+    End Sub
+    Public Sub StrElimina(ByVal i As Integer)
+        m_str.RemoveAt(i)
+        AggiornaQuote()
+    End Sub
+    Public Sub StrSvuota()
+        m_str.Clear()
+    End Sub
+    ''' <summary>Porta a n il numero degli strati (aggiungendo in fondo o togliendo gli ultimi).</summary>
+    Public Sub StrImposta(ByVal n As Integer)
+        Do While m_str.Count > n
+            m_str.RemoveAt(m_str.Count - 1)
+        Loop
+        Do While m_str.Count < n
+            m_str.Add(New DatiStrato With {.Altezza = 100.0})
+        Loop
+        AggiornaQuote()
+    End Sub
+
+    Public Function StrZ0(ByVal i As Integer) As Double
+        Return m_str(i).z0
+    End Function
+    Public Function StrZ0(ByVal i As Integer, ByVal x As Double) As Double
+        Return m_str(i).z0 + Dz(x)
+    End Function
+    Public Function StrZ1(ByVal i As Integer) As Double
+        Return m_str(i).z1
+    End Function
+    Public Function StrZ1(ByVal i As Integer, ByVal x As Double) As Double
+        Return m_str(i).z1 + Dz(x)
+    End Function
+    Public Sub StrZInd(ByVal i As Integer, ByRef z0 As Double, ByRef z1 As Double)
+        z0 = StrZ0(i) : z1 = StrZ1(i)
+    End Sub
+    Public Sub StrZInd(ByVal i As Integer, ByVal x As Double, ByRef z0 As Double, ByRef z1 As Double)
+        z0 = StrZ0(i, x) : z1 = StrZ1(i, x)
+    End Sub
+    Public Function StrZMax() As Double
+        Return m_zc
+    End Function
+    Public Function StrZMin() As Double
+        If m_str.Count = 0 Then Return m_zc
+        Return m_str(m_str.Count - 1).z1
+    End Function
+
+    ''' <summary>Indice dello strato che contiene la quota z (in XCentrale o in x), -1 se nessuno.</summary>
+    Public Function StrIndice(ByVal z As Double) As Integer
+        Return StrIndice(m_xc, z)
+    End Function
+    Public Function StrIndice(ByVal x As Double, ByVal z As Double) As Integer
+        For i As Integer = 0 To m_str.Count - 1
+            If z <= StrZ0(i, x) AndAlso z > StrZ1(i, x) Then Return i
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>Terreno alla quota z in XCentrale (Nothing se fuori dagli strati).</summary>
+    Public Function StratoQuota(ByVal z As Double) As GeoTerreno
+        Dim i As Integer = StrIndice(z)
+        If i < 0 Then Return Nothing
+        Return m_str(i).Terra
+    End Function
+
+    ''' <summary>Retta del tetto dello strato i: punto in XCentrale e direzione.</summary>
+    Public Sub StrOrizzonteSup(ByVal i As Integer, ByRef p As G2dPunto, ByRef v As G2dVettore)
+        p = New G2dPunto(m_xc, StrZ0(i))
+        v = New G2dVettore(Math.Cos(StrInclinazioneRad), Math.Sin(StrInclinazioneRad))
+    End Sub
+
+    ''' <summary>Intersezione della retta (p, v) con il tetto dello strato i; falso se parallele.</summary>
+    Public Function StrIntersecaSup(ByVal i As Integer, ByVal p As G2dPunto, ByVal v As G2dVettore, ByRef pt As G2dPunto) As Boolean
+        Dim p0 As G2dPunto = Nothing, v0 As G2dVettore = Nothing
+        StrOrizzonteSup(i, p0, v0)
+        Return G2d.IntersecaRette(p, v, p0, v0, pt) = 1
+    End Function
+    ''' <summary>Intersezione della retta (p, v) con il letto dello strato i; falso se parallele.</summary>
+    Public Function StrIntersecaInf(ByVal i As Integer, ByVal p As G2dPunto, ByVal v As G2dVettore, ByRef pt As G2dPunto) As Boolean
+        Dim p0 As New G2dPunto(m_xc, StrZ1(i))
+        Dim v0 As New G2dVettore(Math.Cos(StrInclinazioneRad), Math.Sin(StrInclinazioneRad))
+        Return G2d.IntersecaRette(p, v, p0, v0, pt) = 1
+    End Function
+
+    ''' <summary>Vero se gli strati (terreni e spessori) coincidono con quelli di v.</summary>
+    Public Function StrUguali(ByVal v As GeoStrPiana2d) As Boolean
+        If v Is Nothing OrElse v.m_str.Count <> m_str.Count Then Return False
+        For i As Integer = 0 To m_str.Count - 1
+            If m_str(i).Altezza <> v.m_str(i).Altezza OrElse Not Object.Equals(m_str(i).Terra, v.m_str(i).Terra) Then Return False
+        Next
+        Return m_zc = v.m_zc AndAlso m_inc = v.m_inc
+    End Function
+#End Region
+
+#Region "Falde"
+    Public Function FalNumero() As Integer
+        Return m_fal.Count
+    End Function
+
+    Public ReadOnly Property Falda(ByVal i As Integer) As DatiFalda
+        Get
+            Return m_fal(i)
+        End Get
+    End Property
+
+    Public Function FalId(ByVal i As Integer) As String
+        Return m_fal(i).Id
+    End Function
+
+    Public Sub FalAggiungi()
+        FalAggiungi(m_zc)
+    End Sub
+    ''' <summary>Aggiunge una falda con superficie alla quota z0, estesa fino al fondo degli strati.</summary>
+    Public Sub FalAggiungi(ByVal z0 As Double)
+        m_fal.Add(New DatiFalda With {.z0 = z0, .z1 = Math.Min(StrZMin(), z0), .zp = z0})
+    End Sub
+    Public Sub FalInserisci(ByVal i As Integer)
+        m_fal.Insert(i, New DatiFalda With {.z0 = m_zc, .z1 = StrZMin(), .zp = m_zc})
+    End Sub
+    Public Sub FalElimina(ByVal i As Integer)
+        m_fal.RemoveAt(i)
+    End Sub
+    Public Sub FalSvuota()
+        m_fal.Clear()
+    End Sub
+    Public Sub FalImposta(ByVal n As Integer)
+        Do While m_fal.Count > n
+            m_fal.RemoveAt(m_fal.Count - 1)
+        Loop
+        Do While m_fal.Count < n
+            FalAggiungi()
+        Loop
+    End Sub
+
+    Public Function FalZ0(ByVal i As Integer) As Double
+        Return m_fal(i).z0
+    End Function
+    Public Function FalZ1(ByVal i As Integer) As Double
+        Return m_fal(i).z1
+    End Function
+    Public Sub FalZInd(ByVal i As Integer, ByRef z0 As Double, ByRef z1 As Double)
+        z0 = m_fal(i).z0 : z1 = m_fal(i).z1
+    End Sub
+
+    ''' <summary>Vero se la quota z è immersa nella falda i.</summary>
+    Public Function FalBagna(ByVal i As Integer, ByVal z As Double) As Boolean
+        Return m_fal(i).Attiva AndAlso z <= m_fal(i).z0 AndAlso z > m_fal(i).z1
+    End Function
+
+    ''' <summary>Indice (fra tutte le falde) della falda attiva che contiene z, -1 se nessuna.</summary>
+    Public Function FalIndice(ByVal z As Double) As Integer
+        For i As Integer = 0 To m_fal.Count - 1
+            If FalBagna(i, z) Then Return i
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>Fluido alla quota z (Nothing se nessuna falda).</summary>
+    Public Function FaldaQuota(ByVal z As Double) As GeoFluido
+        Dim i As Integer = FalIndice(z)
+        If i < 0 Then Return Nothing
+        Return m_fal(i).Fluido
+    End Function
+
+    Public Function FalNumeroAttive() As Integer
+        Return m_fal.Where(Function(f) f.Attiva).Count()
+    End Function
+
+    ''' <summary>Indice (fra tutte le falde) della i-esima falda attiva.</summary>
+    Public Function FalIndiceAttiva(ByVal i As Integer) As Integer
+        Dim k As Integer = -1
+        For j As Integer = 0 To m_fal.Count - 1
+            If m_fal(j).Attiva Then
+                k += 1
+                If k = i Then Return j
+            End If
+        Next
+        Return -1
+    End Function
+
+    ''' <summary>Superficie della falda i: punto in XCentrale e direzione orizzontale.</summary>
+    Public Sub FalOrizzonteSup(ByVal i As Integer, ByRef p As G2dPunto, ByRef v As G2dVettore)
+        p = New G2dPunto(m_xc, m_fal(i).z0)
+        v = New G2dVettore(1, 0)
+    End Sub
+    Public Function FalIntersecaSup(ByVal i As Integer, ByVal p As G2dPunto, ByVal v As G2dVettore, ByRef pt As G2dPunto) As Boolean
+        Return G2d.IntersecaRette(p, v, New G2dPunto(m_xc, m_fal(i).z0), New G2dVettore(1, 0), pt) = 1
+    End Function
+    Public Function FalIntersecaInf(ByVal i As Integer, ByVal p As G2dPunto, ByVal v As G2dVettore, ByRef pt As G2dPunto) As Boolean
+        Return G2d.IntersecaRette(p, v, New G2dPunto(m_xc, m_fal(i).z1), New G2dVettore(1, 0), pt) = 1
+    End Function
+#End Region
+
+#Region "Interfacce"
+    Public Function Clone() As GeoStrPiana2d
+        Return New GeoStrPiana2d(Me)
+    End Function
+    Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
+        Return Clone()
+    End Function
+
+    Public Function Controlla() As Integer Implements IErrAutoDiagnosi.Controlla
+        Return Controlla(New ErrAscoltaEccezione(Nothing, False))
+    End Function
+    ''' <summary>Strati con spessore positivo e falde con z0 non inferiore a z1.</summary>
+    Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
+        Dim n0 As Integer = aee.NumeroErrori
+        For i As Integer = 0 To m_str.Count - 1
+            If m_str(i).Altezza <= 0 Then aee.Errore(String.Format("Strato {0}: spessore non positivo.", i + 1), Err.LivelloErrore.Normale)
+            m_str(i).Terra.Controlla(aee)
+        Next
+        For i As Integer = 0 To m_fal.Count - 1
+            If m_fal(i).z0 < m_fal(i).z1 Then aee.Errore(String.Format("Falda {0}: quota superiore minore di quella inferiore.", i + 1), Err.LivelloErrore.Normale)
+        Next
+        Return aee.NumeroErrori - n0
+    End Function
+
+    Public Sub ConvertiInXml(ByVal wrt As XmlWriter, ByVal ns_uri As String) Implements IXmlConvertibile.ConvertiInXml
+        wrt.WriteStartElement("GeoStrPiana2d", ns_uri)
+        wrt.WriteAttributeString("versione", ns_uri, "1.0")
+        wrt.WriteAttributeString("zc", ns_uri, XmlConvert.ToString(m_zc))
+        wrt.WriteAttributeString("xc", ns_uri, XmlConvert.ToString(m_xc))
+        wrt.WriteAttributeString("inc", ns_uri, XmlConvert.ToString(m_inc))
+        For Each s As DatiStrato In m_str
+            wrt.WriteStartElement("strato", ns_uri)
+            wrt.WriteAttributeString("h", ns_uri, XmlConvert.ToString(s.Altezza))
+            wrt.WriteAttributeString("id", ns_uri, s.Id)
+            s.Terra.ConvertiInXml(wrt, ns_uri)
+            wrt.WriteEndElement()
+        Next
+        For Each f As DatiFalda In m_fal
+            wrt.WriteStartElement("falda", ns_uri)
+            wrt.WriteAttributeString("z0", ns_uri, XmlConvert.ToString(f.z0))
+            wrt.WriteAttributeString("z1", ns_uri, XmlConvert.ToString(f.z1))
+            wrt.WriteAttributeString("zp", ns_uri, XmlConvert.ToString(f.zp))
+            wrt.WriteAttributeString("uzp", ns_uri, XmlConvert.ToString(f.UsaZp))
+            wrt.WriteAttributeString("att", ns_uri, XmlConvert.ToString(f.Attiva))
+            wrt.WriteAttributeString("id", ns_uri, f.Id)
+            f.Fluido.ConvertiInXml(wrt, ns_uri)
+            wrt.WriteEndElement()
+        Next
+        wrt.WriteEndElement()
+    End Sub
+
+    Public Sub ConvertiDaXml(ByVal rdr As XmlReader, ByVal ns_uri As String) Implements IXmlConvertibile.ConvertiDaXml
+        If rdr.NodeType <> XmlNodeType.Element OrElse rdr.LocalName <> "GeoStrPiana2d" Then Throw New ErrXmlConvNomeElementoException("GeoStrPiana2d", rdr.LocalName)
+        If Not rdr.MoveToFirstAttribute OrElse rdr.LocalName <> "versione" Then Throw New ErrXmlConvAttributoMancanteException("GeoStrPiana2d", "versione")
+        If rdr.Value <> "1.0" Then Throw New ErrXmlConvVersioneException("GeoStrPiana2d", rdr.Value)
+        While rdr.MoveToNextAttribute
+            Select Case rdr.LocalName
+                Case "zc" : m_zc = XmlConvert.ToDouble(rdr.Value)
+                Case "xc" : m_xc = XmlConvert.ToDouble(rdr.Value)
+                Case "inc" : m_inc = XmlConvert.ToDouble(rdr.Value)
+            End Select
+        End While
+        rdr.MoveToElement()
+        m_str.Clear()
+        m_fal.Clear()
+        Dim depth As Integer = rdr.Depth
+        If rdr.IsEmptyElement Then
+            rdr.Read()
+            Return
+        End If
+        rdr.Read()
+        While rdr.Depth > depth
+            If rdr.NodeType = XmlNodeType.Element AndAlso (rdr.LocalName = "strato" OrElse rdr.LocalName = "falda") Then
+                Dim d As Integer = rdr.Depth
+                Dim strato As Boolean = rdr.LocalName = "strato"
+                Dim s As New DatiStrato
+                Dim f As New DatiFalda
+                If strato Then
+                    s.Altezza = XmlConvert.ToDouble(rdr.GetAttribute("h", ns_uri))
+                    s.Id = rdr.GetAttribute("id", ns_uri)
+                Else
+                    f.z0 = XmlConvert.ToDouble(rdr.GetAttribute("z0", ns_uri))
+                    f.z1 = XmlConvert.ToDouble(rdr.GetAttribute("z1", ns_uri))
+                    f.zp = XmlConvert.ToDouble(rdr.GetAttribute("zp", ns_uri))
+                    f.UsaZp = XmlConvert.ToBoolean(rdr.GetAttribute("uzp", ns_uri))
+                    f.Attiva = XmlConvert.ToBoolean(rdr.GetAttribute("att", ns_uri))
+                    f.Id = rdr.GetAttribute("id", ns_uri)
+                End If
+                rdr.Read()
+                Do While rdr.Depth > d AndAlso rdr.NodeType <> XmlNodeType.Element
+                    rdr.Read()
+                Loop
+                If rdr.Depth > d Then
+                    If strato Then s.Terra.ConvertiDaXml(rdr, ns_uri) Else f.Fluido.ConvertiDaXml(rdr, ns_uri)
+                    XmlConv.XmlEsciDaElemento(rdr, d)
+                Else
+                    rdr.Read()
+                End If
+                If strato Then m_str.Add(s) Else m_fal.Add(f)
+                Continue While
+            End If
+            rdr.Read()
+        End While
+        rdr.Read()
+        AggiornaQuote()
+    End Sub
+#End Region
+
+End Class

@@ -1,0 +1,35 @@
+''' <summary>
+''' Dialog holding EstCtrRichiediCod (request of the registration code, by e-mail); it closes
+''' once the request has been sent.
+''' </summary>
+Public Class EstFrmRichiediCod
+    Inherits Form
+
+    Private WithEvents c_ctr As New EstCtrRichiediCod()
+
+    Public Sub New()
+        Text = "Richiesta codice di registrazione"
+        StartPosition = FormStartPosition.CenterParent
+        FormBorderStyle = FormBorderStyle.FixedDialog
+        MinimizeBox = False
+        MaximizeBox = False
+        ShowInTaskbar = False
+        ClientSize = c_ctr.Size
+        c_ctr.Dock = DockStyle.Fill
+        Controls.Add(c_ctr)
+    End Sub
+
+    Public Property InfoTitolo() As String
+        Get
+            Return c_ctr.InfoTitolo
+        End Get
+        Set(ByVal value As String)
+            c_ctr.InfoTitolo = value
+        End Set
+    End Property
+
+    Private Sub c_ctr_ISMailSend(ByVal sender As Object, ByVal e As EventArgs) Handles c_ctr.ISMailSend
+        DialogResult = DialogResult.OK
+    End Sub
+
+End Class
