@@ -452,6 +452,51 @@ Partial Public NotInheritable Class ModIperFond
 
     End Sub
 
+    ''' <summary>
+    ''' Partial factor of the permanent actions of case icas for an effect: 1 for an undefined
+    ''' effect or when the case uses no action factors.
+    ''' </summary>
+    Private Function FattorePermanenti(ByVal icas As Integer, ByVal eff As ModTipoEffetto) As Double
+        If eff = ModTipoEffetto.Indefinito OrElse Not m_d(icas).UsaFsAzioni Then Return 1.0
+        If eff = ModTipoEffetto.Favorevole Then Return m_d(icas).FsAzioni.GammaG1Fav
+        Return m_d(icas).FsAzioni.GammaG1Sfa
+    End Function
+
+    ''' <summary>
+    ''' Weight of the foundation, factored for the effect eff, as a downward force f applied at
+    ''' the middle of its height, p.
+    ''' </summary>
+    Private Sub SollecitazionePesoProprioFondazione(ByVal icas As Integer, ByVal eff As ModTipoEffetto, ByRef p As G3dPunto, ByRef f As G3dVettore)
+        Dim c As G3dPunto = m_d.Fondazione.Centro
+        p = c.Traslato(0, 0, 0.5 * (m_d.Fondazione.CentroBaseSuperiore().z - c.z))
+        f = New G3dVettore(0, 0, -FattorePermanenti(icas, eff) * m_d.Fondazione.PesoFondazione())
+    End Sub
+
+    ''' <summary>
+    ''' Weight of the blinding, factored for the effect eff, as a downward force f applied at its
+    ''' centroid p; zero without blinding.
+    ''' </summary>
+    Private Sub SollecitazionePesoProprioSottofondo(ByVal icas As Integer, ByVal eff As ModTipoEffetto, ByRef p As G3dPunto, ByRef f As G3dVettore)
+        p = m_d.Fondazione.BaricentroSottofondo()
+        f = New G3dVettore(0, 0, -FattorePermanenti(icas, eff) * m_d.Fondazione.PesoSottofondo())
+    End Sub
+
+    ''' <summary>
+    ''' Uplift of the water table on the bearing plane, factored for the effect eff, as an upward
+    ''' force f applied at the centre of the plane, p: unit weight of the water times its height
+    ''' above the plane times the horizontal area of the plane. Zero when the plane is not under an
+    ''' active water table.
+    ''' </summary>
+    Private Sub SollecitazioneSottospintaIdraulica(ByVal icas As Integer, ByVal eff As ModTipoEffetto, ByRef p As G3dPunto, ByRef f As G3dVettore)
+        p = m_d.Fondazione.CentroPianoPosa()
+        f = New G3dVettore(0, 0, 0)
+        Dim ifal As Integer = m_d.Stratigrafia.FalIndice(p.z)
+        If ifal < 0 OrElse Not m_d.Stratigrafia.Falda(ifal).Attiva Then Return
+        Dim h As Double = m_d.Stratigrafia.FalZ0(ifal) - p.z
+        If h <= 0 Then Return
+        f = New G3dVettore(0, 0, FattorePermanenti(icas, eff) * m_d.Stratigrafia.Falda(ifal).Fluido.Gw * h * m_d.Fondazione.AreaPianoPosaOrizzontale())
+    End Sub
+
 #End Region 'Calcolo: sollecitazioni totali
 #Region "Genera casi/opzioni calcolo"
 

@@ -206,11 +206,11 @@ Public NotInheritable Class GeoProvaDP
             ' The upper bound check stops m_z(i + 1) from reading past the last sounding.
             If i < m_z.Numero - 1 AndAlso m_z(i) <= m_z(i + 1) Then
                 aee.ErroreNumeroOltreLimiteInf(String.Format("Prova DP: sondaggi {0},{1} in ordine errato.", i + 1, i + 2), _
-                                               m_z(i), m_z(i + 1), UMisGrandezza.Lunghezza)
+                                               m_z(i), m_z(i + 1), UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
             End If
             If m_Ndp(i) < 0 Then
                 aee.ErroreNumeroOltreLimiteInf(String.Format("Prova DP: N {0} non valido.", i + 1), _
-                                                m_Ndp(i), 0, UMisGrandezza.Nessuna)
+                                                m_Ndp(i), 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             End If
         Next
 

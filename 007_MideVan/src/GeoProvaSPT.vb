@@ -26,13 +26,13 @@ Public NotInheritable Class GeoProvaSPT
         m_N2.Numero = ps.SptNumero
         m_N3.Numero = ps.SptNumero
         For i As Integer = 0 To ps.SptNumero - 1
-            m_z(i) = ps.Spt(i).z
+            m_z(i) = ps.Dato(i).z
             m_N1(i) = 0
             ' The control holds one Nspt per reading, so it is split evenly: N1 = 0, N2 = half, N3
             ' = the remainder. For example, Nspt 15 gives N2 7.5 and N3 7.5, and N2 + N3 gives 15
             ' back in CopiaDatiInCtl.
-            m_N2(i) = ps.Spt(i).Nspt * 0.5
-            m_N3(i) = ps.Spt(i).Nspt - m_N2(i)
+            m_N2(i) = ps.Dato(i).Nspt * 0.5
+            m_N3(i) = ps.Dato(i).Nspt - m_N2(i)
         Next
         ' This replaces the instance, so a reference taken earlier from DatiStrumento no longer
         ' belongs to this test.
@@ -229,7 +229,7 @@ Public NotInheritable Class GeoProvaSPT
             If i < m_z.Numero - 1 AndAlso (m_z(i) <= m_z(i + 1)) Then
                 aee.ErroreNumeroOltreLimiteInf( _
                         String.Format("Prova SPT: sondaggi {0},{1} in ordine errato.", i + 1, i + 2), _
-                        m_z(i), m_z(i + 1), UMisGrandezza.Lunghezza)
+                        m_z(i), m_z(i + 1), UMisGrandezza.Lunghezza, Err.LivelloErrore.Normale)
             End If
 
             If (m_N1(i) < 0.0) Then aee.ErroreNumeroOltreLimiteInf(String.Format("Prova SPT: N1 {0} non valido.", i + 1), m_N1(i), 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)

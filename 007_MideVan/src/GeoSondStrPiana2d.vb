@@ -15,6 +15,16 @@ Partial Public NotInheritable Class GeoSondStrPiana2d
         Me.New(s, s.XCentrale, 0, s.ZCampagna)
     End Sub
 
+    ''' <summary>Sondaggio verticale della stratigrafia s nel punto (x, y, z).</summary>
+    Public Sub New(ByVal s As GeoStrPiana2d, ByVal x As Double, ByVal y As Double, ByVal z As Double)
+        m_s = s
+        m_p = New G3dPunto(x, y, z)
+        m_qi = New SDaVetDouble
+        m_si = New SdaVetInteri
+        m_fi = New SdaVetInteri
+        CalcolaIntervalli()
+    End Sub
+
     ' Determinazione degli intervalli
 
     ' numero intervalli
@@ -174,7 +184,7 @@ Partial Public NotInheritable Class GeoSondStrPiana2d
                 Exit For
             ElseIf zsup = z.Coordinata Then
                 ' se è in basso 
-                If z.Posizione = MatCoordLim.TipoPosizione.Sotto Then
+                If z.Posizione = MatCoordLim.TipoPosizione.Inferiore Then
                     ' z lies on the top of interval i. For Sotto, the top of the profile or an
                     ' empty interval i-1 gives interval i; otherwise ind keeps interval i-1, set
                     ' on the previous pass. For Sopra, interval i is taken.
@@ -187,7 +197,7 @@ Partial Public NotInheritable Class GeoSondStrPiana2d
                         ind = i
                         Exit For
                     End If
-                ElseIf z.Posizione = MatCoordLim.TipoPosizione.Sopra Then
+                ElseIf z.Posizione = MatCoordLim.TipoPosizione.Superiore Then
                     ' controllo
                     If zsup > zinf Then
                         ind = i
@@ -204,7 +214,7 @@ Partial Public NotInheritable Class GeoSondStrPiana2d
                 cod = (zinf = z.Coordinata)
                 zinf = z.Coordinata
                 If zsup >= z.Coordinata Then
-                    If cod AndAlso z.Posizione = MatCoordLim.TipoPosizione.Sopra Then
+                    If cod AndAlso z.Posizione = MatCoordLim.TipoPosizione.Superiore Then
                         If i < m_qi.Numero - 2 Then
                             ind = i + 1
                         End If

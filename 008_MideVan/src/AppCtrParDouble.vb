@@ -173,7 +173,7 @@ Public Class AppCtrParDouble
         If c Is Nothing OrElse t = UMisConvenzioni.Tipologia.Nessuna Then
             m_ium = 0
         Else
-            m_ium = c.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
+            m_ium = c.IndiceTipologia(t)
         End If
     End Sub
     Protected Overrides Function CtrAltezzaIdeale() As Integer

@@ -953,7 +953,7 @@ Public Module WGdi
 		' MeasureString returns only a size. The origin is then moved to match how DrawString
 		' places aligned text around a point. Example: width 40 with Far alignment gives X = x0 -
 		' 40, and Center gives x0 - 20.
-		rtxt.Size = g.MeasureString(s, fo, rtxt.Location, sf)
+		rtxt.Size = MisuraTesto(g, s, fo, rtxt.Location, sf)
 		'Aggiunge informazione per delimitare il RectangleF
 		If sf.Alignment = StringAlignment.Far Then
 			rtxt.X = rtxt.X - rtxt.Width
@@ -986,9 +986,9 @@ Public Module WGdi
 			' Empty lines are measured as a space with width 0, so they still add a line height
 			' but never widen the block.
 			If s(i).Length > 0 Then
-				size = g.MeasureString(s(i), fo, rtxt.Location, sf)
+				size = MisuraTesto(g, s(i), fo, rtxt.Location, sf)
 			Else
-				size = g.MeasureString(" ", fo, rtxt.Location, sf)
+				size = MisuraTesto(g, " ", fo, rtxt.Location, sf)
 				size.Width = 0
 			End If
 			rtxt.Height = rtxt.Height + size.Height
@@ -1880,7 +1880,7 @@ Public Module WGdi
 			' Without background or frame, the text is drawn without being measured.
 			If br_sfo Is Nothing AndAlso pn_con Is Nothing Then
 				ImpostaPageTransform(g, um, up, ps)
-				g.DrawString(stringa, fo, br_txt, p0, sf)
+				DisegnaStringa(g, stringa, fo, br_txt, p0, sf)
 				RipristinaPageTransform(g, up, ps)
 			Else
 				ImpostaPageTransform(g, um, up, ps)
@@ -1890,7 +1890,7 @@ Public Module WGdi
 				' Background first, then frame, then text, so the text stays on top.
 				If (br_sfo IsNot Nothing) Then g.FillRectangle(br_sfo, prt)
 				If (pn_con IsNot Nothing) Then g.DrawRectangle(pn_con, prt.X, prt.Y, prt.Width, prt.Height)
-				g.DrawString(stringa, fo, br_txt, p0, sf)
+				DisegnaStringa(g, stringa, fo, br_txt, p0, sf)
 				RipristinaPageTransform(g, up, ps)
 			End If
 		Else
@@ -1921,7 +1921,7 @@ Public Module WGdi
 			ImpostaPageTransform(g, um, up, ps)
 			' r0 is the layout rectangle here, so the alignment and trimming of sf apply inside
 			' it.
-			g.DrawString(stringa, fo, br_txt, r0, sf)
+			DisegnaStringa(g, stringa, fo, br_txt, r0, sf)
 			RipristinaPageTransform(g, up, ps)
 		Else
 			Dim hbr As System.Drawing.Drawing2D.HatchBrush
@@ -1952,7 +1952,7 @@ Public Module WGdi
 
 		ImpostaPageTransform(g, um, up, ps)
 		' The block is measured after the page unit is switched, so prt and dy are in um units.
-		prt = RettangoloTestoGC(g, stringhe, numrig, 0, 0, fo, sf)
+		prt = RettangoloTestoGC(g, stringhe, numrig, p0.X, p0.Y, fo, sf)
 		szmin = fo.SizeInPoints
 		szmin *= 0.35277778F
 		If szmin > 0.25 Then
@@ -1966,7 +1966,7 @@ Public Module WGdi
 			' first, so the last string sits on the anchor line.
 			If sf.LineAlignment = StringAlignment.Far Then  'In basso a sx nei testi non in rottura ma se rottura implicito
 				For r = 0 To numrig - 1
-					g.DrawString(stringhe(numrig - 1 - r), fo, br_txt, ptx.X, ptx.Y - (r * dy), sf)
+					DisegnaStringa(g, stringhe(numrig - 1 - r), fo, br_txt, New PointF(ptx.X, ptx.Y - (r * dy)), sf)
 				Next
 			Else
 				' With Center the anchor is at the middle of the block. Moving up by half of all
@@ -1974,7 +1974,7 @@ Public Module WGdi
 				' dy / 2.
 				If sf.LineAlignment = StringAlignment.Center Then ptx.Y -= (0.5F * (prt.Height - dy))
 				For r = 0 To numrig - 1
-					g.DrawString(stringhe(r), fo, br_txt, ptx.X, ptx.Y + (r * dy), sf)
+					DisegnaStringa(g, stringhe(r), fo, br_txt, New PointF(ptx.X, ptx.Y + (r * dy)), sf)
 				Next
 			End If
 		Else
@@ -1988,6 +1988,62 @@ Public Module WGdi
 #End Region
 
 #Region "Funzioni di utilita´ per il testo"
+
+	'I testi sono disegnati e misurati in pixel: la GDI+ di Mono (libgdiplus) non applica l'unita´
+	'di pagina alla posizione e alle misure dei testi. Posizioni e misure restano espresse nelle
+	'unita´ di pagina correnti di g; della trasformazione globale (rotazione e traslazione) viene
+	'convertita in pixel la sola traslazione. k e´ il numero di pixel per unita´ di pagina.
+	Private Function ImpostaPixelTesto(ByVal g As System.Drawing.Graphics, ByRef opu As GraphicsUnit, ByRef ops As Single, ByRef mat As Drawing2D.Matrix) As Single
+		Dim k As Single = 1.0F / DimDaPixel(g, 1)
+		opu = g.PageUnit
+		ops = g.PageScale
+		mat = g.Transform
+		Dim e() As Single = mat.Elements
+		g.PageUnit = GraphicsUnit.Pixel
+		g.PageScale = 1
+		g.Transform = New Drawing2D.Matrix(e(0), e(1), e(2), e(3), e(4) * k, e(5) * k)
+		Return k
+	End Function
+
+	Private Sub RipristinaPixelTesto(ByVal g As System.Drawing.Graphics, ByVal opu As GraphicsUnit, ByVal ops As Single, ByVal mat As Drawing2D.Matrix)
+		g.Transform = mat
+		g.PageUnit = opu
+		g.PageScale = ops
+	End Sub
+
+	'Misura del testo nelle unita´ di pagina correnti
+	Private Function MisuraTesto(ByVal g As System.Drawing.Graphics, ByVal s As String, ByVal fo As System.Drawing.Font, ByVal p As PointF, ByVal sf As System.Drawing.StringFormat) As SizeF
+		Dim opu As GraphicsUnit, ops As Single, mat As Drawing2D.Matrix = Nothing
+		Dim k As Single = ImpostaPixelTesto(g, opu, ops, mat)
+		Dim sz As SizeF = g.MeasureString(s, fo, New PointF(p.X * k, p.Y * k), sf)
+		RipristinaPixelTesto(g, opu, ops, mat)
+		Return New SizeF(sz.Width / k, sz.Height / k)
+	End Function
+
+	'Testo nel punto p (unita´ di pagina correnti)
+	Private Sub DisegnaStringa(ByVal g As System.Drawing.Graphics, ByVal s As String, ByVal fo As System.Drawing.Font, ByVal br As System.Drawing.Brush, ByVal p As PointF, ByVal sf As System.Drawing.StringFormat)
+		Dim opu As GraphicsUnit, ops As Single, mat As Drawing2D.Matrix = Nothing
+		Dim k As Single = ImpostaPixelTesto(g, opu, ops, mat)
+		g.DrawString(s, fo, br, New PointF(p.X * k, p.Y * k), sf)
+		RipristinaPixelTesto(g, opu, ops, mat)
+	End Sub
+
+	'Testo nel rettangolo r (unita´ di pagina correnti)
+	Private Sub DisegnaStringa(ByVal g As System.Drawing.Graphics, ByVal s As String, ByVal fo As System.Drawing.Font, ByVal br As System.Drawing.Brush, ByVal r As RectangleF, ByVal sf As System.Drawing.StringFormat)
+		Dim opu As GraphicsUnit, ops As Single, mat As Drawing2D.Matrix = Nothing
+		Dim k As Single = ImpostaPixelTesto(g, opu, ops, mat)
+		g.DrawString(s, fo, br, New RectangleF(r.X * k, r.Y * k, r.Width * k, r.Height * k), sf)
+		RipristinaPixelTesto(g, opu, ops, mat)
+	End Sub
+
+	'Interlinea del font nelle unita´ di pagina correnti
+	Private Function AltezzaFont(ByVal g As System.Drawing.Graphics, ByVal fo As System.Drawing.Font) As Single
+		Dim opu As GraphicsUnit, ops As Single, mat As Drawing2D.Matrix = Nothing
+		Dim k As Single = ImpostaPixelTesto(g, opu, ops, mat)
+		Dim h As Single = fo.GetHeight(g)
+		RipristinaPixelTesto(g, opu, ops, mat)
+		Return h / k
+	End Function
 
 	'Data una stringa in base alla formattazione passata
 	'ritorna il rettangolo minimo contenente la stringa passando
@@ -2005,7 +2061,7 @@ Public Module WGdi
 		ImpostaPageTransform(g, um, up, ps)
 		' The string is measured after switching to um, so dx and dy are in that unit. An invalid
 		' font leaves both at 0.
-		siz = g.MeasureString(stringa, fo, PointF.Empty, sf)
+		siz = MisuraTesto(g, stringa, fo, PointF.Empty, sf)
 		pxm = siz.Width
 		pym = siz.Height
 		dx = pxm
@@ -2037,7 +2093,7 @@ Public Module WGdi
 		ImpostaPageTransform(g, um, up, ps)
 		' GetHeight(g) returns the line spacing in the current page unit of g, which is why um is
 		' set first.
-		tmp = fo.GetHeight(g)
+		tmp = AltezzaFont(g, fo)
 		RipristinaPageTransform(g, up, ps)
 		Return tmp
 	End Function

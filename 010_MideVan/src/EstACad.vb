@@ -91,11 +91,11 @@ Public Module EstACad
     If DXFLeggiParametro(sr, rcgc, rcsv) = False Then Return Dxf.DXFTableType.Unknown
     Select Case rcsv
       Case "LAYER"
-        Return Dxf.DXFTableType.Layers
+        Return Dxf.DXFTableType.Layer
       Case "LTYPE"
-        Return Dxf.DXFTableType.Ltypes
+        Return Dxf.DXFTableType.LType
       Case "STYLE"
-        Return Dxf.DXFTableType.Styles
+        Return Dxf.DXFTableType.Style
       Case "DIMSTYLE"
         Return Dxf.DXFTableType.Dimstyle
       Case Else

@@ -172,12 +172,12 @@ Public Class EstCtrImportaAzioniCsv
             .GriTitoloColonne(6).Titolo = "Caso"
             .GriTitoloColonne(6).Descrizione = "Combinazione che produce questo gruppo di azioni"
             .GriTitoloColonne(6).Larghezza = 400
-            .GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.Testo
+            .GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
             '
             .GriTitoloColonne(7).Titolo = "Riga"
             .GriTitoloColonne(7).Descrizione = "Indice della riga (da 1) che produce questo gruppo di azioni"
             .GriTitoloColonne(7).Larghezza = 50
-            .GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.Testo
+            .GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
             '
         End With
 

@@ -252,7 +252,7 @@ Partial Class EstFrmCtlProveCptCopia
         '
         'c_cptp_dati
         '
-        Me.c_cptp_dati.CtlModalita = MideVan.CtrCtlProvaCpt.Modalita.Normale
+        Me.c_cptp_dati.CtlModalita = MideVan.CtrCtlProvaCpt.Modalita.Modifica
         Me.c_cptp_dati.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_cptp_dati.Location = New System.Drawing.Point(0, 0)
         Me.c_cptp_dati.Name = "c_cptp_dati"
@@ -338,7 +338,7 @@ Partial Class EstFrmCtlProveCptCopia
         '
         'c_cpts_dati
         '
-        Me.c_cpts_dati.CtlModalita = MideVan.CtrCtlProvaCpt.Modalita.Normale
+        Me.c_cpts_dati.CtlModalita = MideVan.CtrCtlProvaCpt.Modalita.Modifica
         Me.c_cpts_dati.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_cpts_dati.Location = New System.Drawing.Point(0, 0)
         Me.c_cpts_dati.Name = "c_cpts_dati"

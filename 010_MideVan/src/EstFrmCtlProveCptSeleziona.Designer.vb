@@ -34,7 +34,7 @@ Partial Class EstFrmCtlProveCptSeleziona
         Me.c_cpt.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.c_cpt.CtlModalita = MideVan.CtrCtlProvaCpt.Modalita.Leggi
+        Me.c_cpt.CtlModalita = MideVan.CtrCtlProvaCpt.Modalita.Selezione
         Me.c_cpt.Location = New System.Drawing.Point(12, 12)
         Me.c_cpt.Name = "c_cpt"
         Me.c_cpt.Size = New System.Drawing.Size(810, 583)

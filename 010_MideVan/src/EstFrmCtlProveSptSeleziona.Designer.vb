@@ -37,7 +37,7 @@ Partial Class EstFrmCtlProveSptSeleziona
         Me.c_spt.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
-        Me.c_spt.CtlModalita = MideVan.CtrCtlProvaSpt.Modalita.SenzaSelezione
+        Me.c_spt.CtlModalita = MideVan.CtrCtlProvaSpt.Modalita.Selezione
         Me.c_spt.Location = New System.Drawing.Point(12, 12)
         Me.c_spt.Name = "c_spt"
         Me.c_spt.Size = New System.Drawing.Size(810, 583)

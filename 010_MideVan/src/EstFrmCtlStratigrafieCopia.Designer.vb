@@ -97,7 +97,7 @@ Partial Class EstFrmCtlStratigrafieCopia
         '
         'c_strp_dati
         '
-        Me.c_strp_dati.CtlModalita = MideVan.CtrCtlStratigrafia.Modalita.Dettaglio
+        Me.c_strp_dati.CtlModalita = MideVan.CtrCtlStratigrafia.Modalita.Modifica
         Me.c_strp_dati.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_strp_dati.Location = New System.Drawing.Point(0, 0)
         Me.c_strp_dati.Name = "c_strp_dati"
@@ -289,7 +289,7 @@ Partial Class EstFrmCtlStratigrafieCopia
         '
         'c_strs_dati
         '
-        Me.c_strs_dati.CtlModalita = MideVan.CtrCtlStratigrafia.Modalita.Dettaglio
+        Me.c_strs_dati.CtlModalita = MideVan.CtrCtlStratigrafia.Modalita.Modifica
         Me.c_strs_dati.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_strs_dati.Location = New System.Drawing.Point(0, 0)
         Me.c_strs_dati.Name = "c_strs_dati"

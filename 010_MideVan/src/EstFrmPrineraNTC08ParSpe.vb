@@ -389,7 +389,7 @@ Public Class EstFrmPrineraNTC08ParSpe
 
         ' Only the user-defined category leaves St editable. Any other category overwrites m_st on
         ' every refresh.
-        If (m_cato = NorNTC14gen08.CategoriaTopografica.Utente) Then
+        If (m_cato = NorNTC14gen08.CategoriaTopografica.Indefinita) Then
             c_st.NumReadOnly = False
         Else
             m_st = NorNTC14gen08.CoefStCap3p2pVI(m_cato)
@@ -399,7 +399,7 @@ Public Class EstFrmPrineraNTC08ParSpe
 
         ' Both Ss values depend on F0 and ag as well as the category. This is why every edit of F0
         ' or ag triggers a refresh.
-        If (m_caso = NorNTC14gen08.CategoriaSottosuolo.Utente) Then
+        If (m_caso = NorNTC14gen08.CategoriaSottosuolo.Indefinita) Then
             c_slu_ss.NumReadOnly = False
             c_sle_ss.NumReadOnly = False
         Else
@@ -610,7 +610,7 @@ Public Class EstFrmPrineraNTC08ParSpe
             Case 4
                 m_cato = NorNTC14gen08.CategoriaTopografica.T4
             Case Else
-                m_cato = NorNTC14gen08.CategoriaTopografica.Utente
+                m_cato = NorNTC14gen08.CategoriaTopografica.Indefinita
         End Select
 
         m_eventoff = True
@@ -639,7 +639,7 @@ Public Class EstFrmPrineraNTC08ParSpe
             Case 5
                 m_caso = NorNTC14gen08.CategoriaSottosuolo.E
             Case Else
-                m_caso = NorNTC14gen08.CategoriaSottosuolo.Utente
+                m_caso = NorNTC14gen08.CategoriaSottosuolo.Indefinita
         End Select
 
         m_eventoff = True

@@ -505,7 +505,7 @@ Public Class EstFrmPrineraNTC18ParSpe
 
         ' St is taken from the code table for every category except Def_dall_utente. Only in that
         ' case is the field editable and the value typed by the user kept in m_st.
-        If m_cato = NorNTC17gen18.CategoriaTopografica.Def_dall_utente Then
+        If m_cato = NorNTC17gen18.CategoriaTopografica.Indefinita Then
             c_st.NumReadOnly = False
         Else
             m_st = NorNTC17gen18.CoefStCap3p2pV(m_cato)
@@ -516,7 +516,7 @@ Public Class EstFrmPrineraNTC18ParSpe
         ' Ss depends on the soil category and on the F0 and ag of the same limit state, so it is
         ' recomputed on every refresh. This is why each F0 and ag handler ends with CtrAggiorna.
         ' With Def_dall_utente the typed values are kept instead.
-        If m_caso = NorNTC17gen18.CategoriaSottosuolo.Def_dall_utente Then
+        If m_caso = NorNTC17gen18.CategoriaSottosuolo.Indefinita Then
             c_slu_ss.NumReadOnly = False
             c_sle_ss.NumReadOnly = False
         Else
@@ -727,7 +727,7 @@ Public Class EstFrmPrineraNTC18ParSpe
                 m_cato = NorNTC17gen18.CategoriaTopografica.T4
             ' Index 0, and -1 when nothing is selected, both map to Def_dall_utente, which makes
             ' St editable on the next refresh.
-            Case Else : m_cato = NorNTC17gen18.CategoriaTopografica.Def_dall_utente
+            Case Else : m_cato = NorNTC17gen18.CategoriaTopografica.Indefinita
         End Select
 
         'impostazione campi form
@@ -755,7 +755,7 @@ Public Class EstFrmPrineraNTC18ParSpe
                 m_caso = NorNTC17gen18.CategoriaSottosuolo.E
             ' Index 0, and -1 when nothing is selected, both map to Def_dall_utente, which makes
             ' both Ss fields editable on the next refresh.
-            Case Else : m_caso = NorNTC17gen18.CategoriaSottosuolo.Def_dall_utente
+            Case Else : m_caso = NorNTC17gen18.CategoriaSottosuolo.Indefinita
         End Select
 
         'impostazione campi form

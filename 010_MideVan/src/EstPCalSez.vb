@@ -841,7 +841,7 @@ Partial Public Module EstPCalSez
             If (sttesi Is Nothing) Then
                 sttesi = ccad.CadStili.AggiungiStileTesto("PFDInfoTemporanee", m_ingo * coe_alteit, "Arial", False)
             End If
-            sttesi.DimensioniStile = Cad.DimensioniStile.Assolute
+            sttesi.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             sttesi.Testo.Altezza = m_ingo * coe_alteit
             sttesi.UsaBordo = False
             sttesi.UsaRiempimentoTesto = False
@@ -1031,7 +1031,7 @@ Partial Public Module EstPCalSez
             If (m_sttrco Is Nothing) Then
                 m_sttrco = dis.Stili.AggiungiStileTratto("PFDContorni", m_ingo * coe_sptrco, False)
             End If
-            m_sttrco.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_sttrco.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_sttrco.Tratto.Spessore = m_ingo * coe_sptrco
             m_sttrco.UsaRiempimento = False
             '
@@ -1039,27 +1039,27 @@ Partial Public Module EstPCalSez
             If (m_strepi Is Nothing) Then
                 m_strepi = dis.Stili.AggiungiStileRetino("PFDContorniPieni", False)
             End If
-            m_strepi.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_strepi.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_strepi.UsaRiempimento = True
             m_strepi.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
             m_strepi.Riempimento.MotivoColore = Color.Black
-            m_strepi.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Back
+            m_strepi.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleIndietro
             '
             m_strevu = dis.Stili.StileRetino("PFDContorniVuoti")
             If (m_strevu Is Nothing) Then
                 m_strevu = dis.Stili.AggiungiStileRetino("PFDContorniVuoti", False)
             End If
-            m_strevu.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_strevu.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_strevu.UsaRiempimento = True
             m_strevu.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
             m_strevu.Riempimento.MotivoColore = Color.Black
-            m_strevu.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Diag_15
+            m_strevu.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleAvanti
             '
             m_sttrfo = dis.Stili.StileTratto("PFDFori")
             If (m_sttrfo Is Nothing) Then
                 m_sttrfo = dis.Stili.AggiungiStileTratto("PFDFori", m_ingo * coe_sptrfo, False)
             End If
-            m_sttrfo.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_sttrfo.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_sttrfo.Tratto.Spessore = m_ingo * coe_sptrfo
             m_sttrfo.UsaRiempimento = True
             m_sttrfo.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
@@ -1069,7 +1069,7 @@ Partial Public Module EstPCalSez
             If (m_strefo Is Nothing) Then
                 m_strefo = dis.Stili.AggiungiStileRetino("PFDFori", False)
             End If
-            m_strefo.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_strefo.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_strefo.UsaRiempimento = True
             m_strefo.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
             m_strefo.Riempimento.Colore = Color.Black
@@ -1078,7 +1078,7 @@ Partial Public Module EstPCalSez
             If (m_sttrfe Is Nothing) Then
                 m_sttrfe = dis.Stili.AggiungiStileTratto("PFDFerri", m_ingo * coe_sptrfe, False)
             End If
-            m_sttrfe.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_sttrfe.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_sttrfe.Tratto.Spessore = m_ingo * coe_sptrfe
             m_sttrfe.UsaRiempimento = True
             m_sttrfe.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
@@ -1088,14 +1088,14 @@ Partial Public Module EstPCalSez
             If (m_strefe Is Nothing) Then
                 m_strefe = dis.Stili.AggiungiStileRetino("PFDFerri", False)
             End If
-            m_strefe.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_strefe.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_strefe.UsaRiempimento = False
             '
             m_sttrdg = dis.Stili.StileTratto("PFDDiagrammi")
             If (m_sttrdg Is Nothing) Then
                 m_sttrdg = dis.Stili.AggiungiStileTratto("PFDDiagrammi", m_ingo * coe_sptrdg, False)
             End If
-            m_sttrdg.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_sttrdg.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_sttrdg.Tratto.Spessore = m_ingo * coe_sptrdg
             m_sttrdg.UsaRiempimento = False
             '
@@ -1103,37 +1103,37 @@ Partial Public Module EstPCalSez
             If (m_stredgde Is Nothing) Then
                 m_stredgde = dis.Stili.AggiungiStileRetino("PFDDiagrammiDefo", False)
             End If
-            m_stredgde.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_stredgde.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_stredgde.UsaRiempimento = True
             m_stredgde.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
             m_stredgde.Riempimento.MotivoColore = Color.LightGreen
-            m_stredgde.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Diag_75
+            m_stredgde.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleAvanti
             '
             m_stredgte = dis.Stili.StileRetino("PFDDiagrammiTens")
             If (m_stredgte Is Nothing) Then
                 m_stredgte = dis.Stili.AggiungiStileRetino("PFDDiagrammiTens", False)
             End If
-            m_stredgte.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_stredgte.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_stredgte.UsaRiempimento = True
             m_stredgte.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
             m_stredgte.Riempimento.MotivoColore = Color.Orange
-            m_stredgte.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Diag_75
+            m_stredgte.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleAvanti
             '
             m_stredgfe = dis.Stili.StileRetino("PFDDiagrammiFerr")
             If (m_stredgfe Is Nothing) Then
                 m_stredgfe = dis.Stili.AggiungiStileRetino("PFDDiagrammiFerr", False)
             End If
-            m_stredgfe.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_stredgfe.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_stredgfe.UsaRiempimento = True
             m_stredgfe.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
             m_stredgfe.Riempimento.MotivoColore = Color.SlateBlue
-            m_stredgfe.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Diag_75
+            m_stredgfe.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleAvanti
             '
             m_sttedg = dis.Stili.StileTesto("PFDDiagrammi")
             If (m_sttedg Is Nothing) Then
                 m_sttedg = dis.Stili.AggiungiStileTesto("PFDDiagrammi", m_ingo * coe_altedg, "Arial", False)
             End If
-            m_sttedg.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_sttedg.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_sttedg.Testo.Altezza = m_ingo * coe_altedg
             m_sttedg.UsaBordo = False
             m_sttedg.UsaRiempimentoTesto = False
@@ -1142,7 +1142,7 @@ Partial Public Module EstPCalSez
             If (m_sttriv Is Nothing) Then
                 m_sttriv = dis.Stili.AggiungiStileTratto("PFDIndicazioniVarie", m_ingo * coe_sptriv, False)
             End If
-            m_sttriv.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_sttriv.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_sttriv.Tratto.Spessore = m_ingo * coe_sptriv
             m_sttriv.UsaRiempimento = False
             '
@@ -1150,7 +1150,7 @@ Partial Public Module EstPCalSez
             If (m_sttrpc Is Nothing) Then
                 m_sttrpc = dis.Stili.AggiungiStileTratto("PFDPuntiCardine", m_ingo * coe_sptrpc, False)
             End If
-            m_sttrpc.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_sttrpc.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_sttrpc.Tratto.Spessore = m_ingo * coe_sptrpc
             m_sttrpc.UsaRiempimento = False
             '
@@ -1158,7 +1158,7 @@ Partial Public Module EstPCalSez
             If (m_sttrac Is Nothing) Then
                 m_sttrac = dis.Stili.AggiungiStileTratto("PFDAssiCollegamento", m_ingo * coe_sptrac, False)
             End If
-            m_sttrac.DimensioniStile = Cad.DimensioniStile.Assolute
+            m_sttrac.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             m_sttrac.Tratto.Spessore = m_ingo * coe_sptrac
             ' The dash pattern is one dash of m_ingo·coe_lutrac followed by three segments a
             ' quarter of that length, with coe_dialar reused as the ratio. m_ingo = 50 gives

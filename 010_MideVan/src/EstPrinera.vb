@@ -479,25 +479,25 @@ Public Module EstPrinera
         Dim val As Double = 0.0R
         ' Reset to Altro before the lookup, so a missing key or an unlisted class name selects the
         ' custom branch below.
-        prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.Altro
+        prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.Personalizzato
         If LeggiPropMateriali("CLS_Classe", par, nfile, titprg, messaggi) Then
             Select Case par
-                Case "C8/10" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C8_10
-                Case "C12/15" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C12_15
-                Case "C16/20" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C16_20
-                Case "C20/25" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C20_25
-                Case "C25/30" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C25_30
-                Case "C28/35" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C28_35
-                Case "C32/40" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C32_40
-                Case "C35/45" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C35_45
-                Case "C40/50" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C40_50
-                Case "C45/55" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C45_55
-                Case "C50/60" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C50_60
-                Case "C55/67" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C55_67
-                Case "C60/75" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C60_75
-                Case "C70/85" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C70_85
-                Case "C80/95" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C80_95
-                Case "C90/105" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C90_105
+                Case "C8/10" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_8_10
+                Case "C12/15" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_12_15
+                Case "C16/20" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_16_20
+                Case "C20/25" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_20_25
+                Case "C25/30" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_25_30
+                Case "C28/35" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_28_35
+                Case "C32/40" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_32_40
+                Case "C35/45" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_35_45
+                Case "C40/50" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_40_50
+                Case "C45/55" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_45_55
+                Case "C50/60" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_50_60
+                Case "C55/67" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_55_67
+                Case "C60/75" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_60_75
+                Case "C70/85" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_70_85
+                Case "C80/95" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_80_95
+                Case "C90/105" : prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.C_90_105
             End Select
         End If
         ' GammaC is read for every class, listed or custom.
@@ -506,7 +506,7 @@ Public Module EstPrinera
         End If
         ' Only a custom class reads its own name, fck, AlfaCC and strains. A listed class reads
         ' only ValoreCalcolato_CLS_Alfacc.
-        If prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.Altro Then
+        If prmat.CaCls.Classe = NorNTC14gen08.ClasseCLS.Personalizzato Then
             If LeggiPropMateriali("ALTRA_CLS_Descrizione_classe", par, nfile, titprg, messaggi) Then
                 prmat.CaCls.Nome = par
             End If
@@ -530,7 +530,7 @@ Public Module EstPrinera
         End If
         ' Same scheme as for concrete: the class stays Altro unless the name is exactly "B450A" or
         ' "B450C".
-        prmat.CaAcciaio.Classe = NorNTC14gen08.ClasseBar.Altro
+        prmat.CaAcciaio.Classe = NorNTC14gen08.ClasseBar.Personalizzato
         If LeggiPropMateriali("ACC_CA_Tipo", par, nfile, titprg, messaggi) Then
             Select Case par
                 Case "B450A" : prmat.CaAcciaio.Classe = NorNTC14gen08.ClasseBar.B450A
@@ -542,7 +542,7 @@ Public Module EstPrinera
         End If
         ' A custom bar reads its name, fyk, k, strain and E. A listed bar reads only
         ' ValoreCalcolato_ACC_CA_Es.
-        If prmat.CaAcciaio.Classe = NorNTC14gen08.ClasseBar.Altro Then
+        If prmat.CaAcciaio.Classe = NorNTC14gen08.ClasseBar.Personalizzato Then
             If LeggiPropMateriali("ALTRO_ACC_CA_Descrizione", par, nfile, titprg, messaggi) Then
                 prmat.CaAcciaio.Nome = par
             End If
@@ -565,46 +565,46 @@ Public Module EstPrinera
             End If
         End If
         ' Names must match exactly, including spaces and parentheses.
-        prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.Altro
+        prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.Personalizzato
         If LeggiPropMateriali("ACC_CARP_1_Tipo", par, nfile, titprg, messaggi) Then
             Select Case par
-                Case "S 235 (Fe 360)" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S235_Fe360_t
-                Case "S 275 (Fe 430)" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S275_Fe430_t
-                Case "S 355 (Fe 510)" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S355_Fe510_t
-                Case "S 450" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S450
-                Case "S 275 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S275
-                Case "S 355 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S355
-                Case "S 420 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S420
-                Case "S 460 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S460
-                Case "S 275 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S275_M
-                Case "S 355 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S355_M
-                Case "S 420 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S420_M
-                Case "S 460 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S460_M
-                Case "S 235 W" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S235W
-                Case "S 355 W" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.S355W
+                Case "S 235 (Fe 360)" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_2_S235
+                Case "S 275 (Fe 430)" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_2_S275
+                Case "S 355 (Fe 510)" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_2_S355
+                Case "S 450" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_2_S450
+                Case "S 275 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_3_S275NNL
+                Case "S 355 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_3_S355NNL
+                Case "S 420 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_3_S420NNL
+                Case "S 460 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_3_S460NNL
+                Case "S 275 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_4_S275MML
+                Case "S 355 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_4_S355MML
+                Case "S 420 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_4_S420MML
+                Case "S 460 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_4_S460MML
+                Case "S 235 W" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_5_S235W
+                Case "S 355 W" : prmat.AcciaioSezAperta.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10025_5_S355W
             End Select
         End If
         ' Hollow sections use their own name list. An open-section name here leaves the class at
         ' Altro.
-        prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.Altro
+        prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.Personalizzato
         If LeggiPropMateriali("ACC_CARP_2_Tipo", par, nfile, titprg, messaggi) Then
             Select Case par
-                Case "S 235 H (Fe 360)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S235_Fe360_c
-                Case "S 275 H (Fe 430)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S275_Fe430_c
-                Case "S 355 H (Fe 510)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S355_Fe510_c
-                Case "S 275 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S275_NH
-                Case "S 355 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S355_NH
-                Case "S 420 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S420_NH
-                Case "S 460 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S460_NH
-                Case "S 235 H (F) (Fe 360)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S235_Fe360_c_f
-                Case "S 275 H (F) (Fe 430)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S275_Fe430_c_f
-                Case "S 355 H (F) (Fe 510)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S355_Fe510_c_f
-                Case "S 275 NH/NHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S275_NH_f
-                Case "S 355 NH/NHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S355_NH_f
-                Case "S 275 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S275_M_f
-                Case "S 355 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S355_M_f
-                Case "S 420 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S420_M_f
-                Case "S 460 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.S460_M_f
+                Case "S 235 H (Fe 360)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10210_1_S235H
+                Case "S 275 H (Fe 430)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10210_1_S275H
+                Case "S 355 H (Fe 510)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10210_1_S355H
+                Case "S 275 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10210_1_S275NHNLH
+                Case "S 355 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10210_1_S355NHNLH
+                Case "S 420 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10210_1_S420NHNLH
+                Case "S 460 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10210_1_S460NHNLH
+                Case "S 235 H (F) (Fe 360)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10219_1_S235H
+                Case "S 275 H (F) (Fe 430)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10219_1_S275H
+                Case "S 355 H (F) (Fe 510)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10219_1_S355H
+                Case "S 275 NH/NHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10219_1_S275NHNLH
+                Case "S 355 NH/NHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10219_1_S355NHNLH
+                Case "S 275 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10219_1_S275MHMLH
+                Case "S 355 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10219_1_S355MHMLH
+                Case "S 420 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10219_1_S420MHMLH
+                Case "S 460 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC14gen08.ClasseAcc.UNI_EN_10219_1_S460MHMLH
             End Select
         End If
         ' One value of E, and of each GammaM below, applies to both steels.
@@ -695,32 +695,32 @@ Public Module EstPrinera
     Public Sub LeggiPropMateriali(prmat As PropMaterialiNTC18, nfile As String, ByVal titprg As String, ByVal messaggi As IMsgAscoltatore)
         Dim par As String = String.Empty
         Dim val As Double = 0.0R
-        prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.Altro
+        prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.Personalizzato
         If LeggiPropMateriali("CLS_Classe", par, nfile, titprg, messaggi) Then
             Select Case par
-                Case "C8/10" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C8_10
-                Case "C12/15" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C12_15
-                Case "C16/20" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C16_20
-                Case "C20/25" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C20_25
-                Case "C25/30" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C25_30
-                Case "C28/35" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C28_35
-                Case "C30/37" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C30_37
-                Case "C32/40" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C32_40
-                Case "C35/45" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C35_45
-                Case "C40/50" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C40_50
-                Case "C45/55" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C45_55
-                Case "C50/60" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C50_60
-                Case "C55/67" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C55_67
-                Case "C60/75" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C60_75
-                Case "C70/85" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C70_85
-                Case "C80/95" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C80_95
-                Case "C90/105" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C90_105
+                Case "C8/10" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_8_10
+                Case "C12/15" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_12_15
+                Case "C16/20" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_16_20
+                Case "C20/25" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_20_25
+                Case "C25/30" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_25_30
+                Case "C28/35" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_28_35
+                Case "C30/37" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_30_37
+                Case "C32/40" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_32_40
+                Case "C35/45" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_35_45
+                Case "C40/50" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_40_50
+                Case "C45/55" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_45_55
+                Case "C50/60" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_50_60
+                Case "C55/67" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_55_67
+                Case "C60/75" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_60_75
+                Case "C70/85" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_70_85
+                Case "C80/95" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_80_95
+                Case "C90/105" : prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.C_90_105
             End Select
         End If
         If LeggiPropMateriali("CLS_Coefficiente_GammaC", par, nfile, titprg, messaggi) Then
             If Double.TryParse(par, val) Then prmat.CaCls.Gammac = val
         End If
-        If prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.Altro Then
+        If prmat.CaCls.Classe = NorNTC17gen18.ClasseCLS.Personalizzato Then
             If LeggiPropMateriali("ALTRA_CLS_Descrizione_classe", par, nfile, titprg, messaggi) Then
                 prmat.CaCls.Nome = par
             End If
@@ -741,7 +741,7 @@ Public Module EstPrinera
                 If Double.TryParse(par, val) Then prmat.CaCls.Alfacc = val
             End If
         End If
-        prmat.CaAcciaio.Classe = NorNTC17gen18.ClasseBar.Altro
+        prmat.CaAcciaio.Classe = NorNTC17gen18.ClasseBar.Personalizzato
         If LeggiPropMateriali("ACC_CA_Tipo", par, nfile, titprg, messaggi) Then
             Select Case par
                 Case "B450A" : prmat.CaAcciaio.Classe = NorNTC17gen18.ClasseBar.B450A
@@ -751,7 +751,7 @@ Public Module EstPrinera
         If LeggiPropMateriali("ACC_CA_Coefficiente_GammaS", par, nfile, titprg, messaggi) Then
             If Double.TryParse(par, val) Then prmat.CaAcciaio.Gammas = val
         End If
-        If prmat.CaAcciaio.Classe = NorNTC17gen18.ClasseBar.Altro Then
+        If prmat.CaAcciaio.Classe = NorNTC17gen18.ClasseBar.Personalizzato Then
             If LeggiPropMateriali("ALTRO_ACC_CA_Descrizione", par, nfile, titprg, messaggi) Then
                 prmat.CaAcciaio.Nome = par
             End If
@@ -772,44 +772,44 @@ Public Module EstPrinera
                 If Double.TryParse(par, val) Then prmat.CaAcciaio.Es = val
             End If
         End If
-        prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.Altro
+        prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.Personalizzato
         If LeggiPropMateriali("ACC_CARP_1_Tipo", par, nfile, titprg, messaggi) Then
             Select Case par
-                Case "S 235 (Fe 360)" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S235_Fe360_t
-                Case "S 275 (Fe 430)" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S275_Fe430_t
-                Case "S 355 (Fe 510)" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S355_Fe510_t
-                Case "S 450" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S450
-                Case "S 275 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S275
-                Case "S 355 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S355
-                Case "S 420 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S420
-                Case "S 460 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S460
-                Case "S 275 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S275_M
-                Case "S 355 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S355_M
-                Case "S 420 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S420_M
-                Case "S 460 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S460_M
-                Case "S 235 W" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S235W
-                Case "S 355 W" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.S355W
+                Case "S 235 (Fe 360)" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_2_S235
+                Case "S 275 (Fe 430)" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_2_S275
+                Case "S 355 (Fe 510)" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_2_S355
+                Case "S 450" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_2_S450
+                Case "S 275 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_3_S275NNL
+                Case "S 355 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_3_S355NNL
+                Case "S 420 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_3_S420NNL
+                Case "S 460 N/NL" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_3_S460NNL
+                Case "S 275 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_4_S275MML
+                Case "S 355 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_4_S355MML
+                Case "S 420 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_4_S420MML
+                Case "S 460 M/ML" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_4_S460MML
+                Case "S 235 W" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_5_S235W
+                Case "S 355 W" : prmat.AcciaioSezAperta.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10025_5_S355W
             End Select
         End If
-        prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.Altro
+        prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.Personalizzato
         If LeggiPropMateriali("ACC_CARP_2_Tipo", par, nfile, titprg, messaggi) Then
             Select Case par
-                Case "S 235 H (Fe 360)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S235_Fe360_c
-                Case "S 275 H (Fe 430)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S275_Fe430_c
-                Case "S 355 H (Fe 510)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S355_Fe510_c
-                Case "S 275 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S275_NH
-                Case "S 355 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S355_NH
-                Case "S 420 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S420_NH
-                Case "S 460 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S460_NH
-                Case "S 235 H (F) (Fe 360)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S235_Fe360_c_f
-                Case "S 275 H (F) (Fe 430)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S275_Fe430_c_f
-                Case "S 355 H (F) (Fe 510)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S355_Fe510_c_f
-                Case "S 275 NH/NHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S275_NH_f
-                Case "S 355 NH/NHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S355_NH_f
-                Case "S 275 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S275_M_f
-                Case "S 355 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S355_M_f
-                Case "S 420 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S420_M_f
-                Case "S 460 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.S460_M_f
+                Case "S 235 H (Fe 360)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10210_1_S235H
+                Case "S 275 H (Fe 430)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10210_1_S275H
+                Case "S 355 H (Fe 510)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10210_1_S355H
+                Case "S 275 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10210_1_S275NHNLH
+                Case "S 355 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10210_1_S355NHNLH
+                Case "S 420 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10210_1_S420NHNLH
+                Case "S 460 NH/NHL" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10210_1_S460NHNLH
+                Case "S 235 H (F) (Fe 360)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10219_1_S235H
+                Case "S 275 H (F) (Fe 430)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10219_1_S275H
+                Case "S 355 H (F) (Fe 510)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10219_1_S355H
+                Case "S 275 NH/NHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10219_1_S275NHNLH
+                Case "S 355 NH/NHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10219_1_S355NHNLH
+                Case "S 275 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10219_1_S275MHMLH
+                Case "S 355 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10219_1_S355MHMLH
+                Case "S 420 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10219_1_S420MHMLH
+                Case "S 460 MH/MHL (F)" : prmat.AcciaioSezCava.Classe = NorNTC17gen18.ClasseAcc.UNI_EN_10219_1_S460MHMLH
             End Select
         End If
         If LeggiPropMateriali("ACC_CARP_ModuloDiElasticita_E", par, nfile, titprg, messaggi) Then

@@ -101,7 +101,7 @@ Module Module1
 
         ' "\progra" is 7 characters, so a minimum of 9 leaves at least two characters before it.
         ' For example, "C:\progra" gives the base "C:". The comparison ignores case.
-        If Len(ris) < 9 OrElse LCase(Microsoft.VisualBasic.Right(ris, 7)) <> "\progra" Then
+        If Len(ris) < 9 OrElse LCase(Microsoft.VisualBasic.Right(ris, 7)).Replace("/", "\") <> "\progra" Then
             MsgBox("Cartella di avvio errata.", MsgBoxStyle.Critical, "Is TraveCap - Versione Internet")
             End
         End If

@@ -286,7 +286,7 @@ Public Class PLeggi3DFileRules
             Dim spo As New LegSpo
             spo.f(dir, 0, 1, ritorno)
             Assert.Equal(0, ritorno)
-            Assert.Equal(Path.Combine(dir, "") & "\defo_001.bin", spo.nombin)
+            Assert.Equal(dir & "\defo_001.bin", spo.nombin)
             ast.nombin = Path.Combine(dir, "manca.bin")
             ast.AggAst(ritorno)
             Assert.Equal(0, ritorno)
