@@ -111,7 +111,7 @@ Partial Public NotInheritable Class ModCarTer
             Next
             ' Both conditions are needed: a piezocone test must exist and the qc correction method
             ' must be other than N.
-            If (trovato AndAlso m_d.IntOpzCalcolo.OpzioniCpt.MetCorrezioneQc <> CptuCorrezioneQc.N) Then
+            If (trovato AndAlso m_d.IntOpzCalcolo.OpzioniCpt.MetCorrezioneQc <> CptuCorrezioneQc.Nessuno) Then
                 par = New RelEParagrafo(rel)
                 par.Inserisci("Prove CPT, fattori di correzione", New RelStileTes(False, True))
                 m_d.IntOpzCalcolo.OpzioniCpt.RelazioneMetodo(oprisR)

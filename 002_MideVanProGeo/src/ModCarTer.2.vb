@@ -338,23 +338,13 @@ Partial Public NotInheritable Class ModCarTer
                 Case TipoTerreno.Terreno
                     ' terreno sciolto
                     Select Case m_d.Stratigrafia.Strato(i).Terra.ClasseTerreno.Sottogruppo
-                        Case GeoClasseTerreno.SUSottoGruppo.PtA,
-                        GeoClasseTerreno.SUSottoGruppo.PtB,
-                        GeoClasseTerreno.SUSottoGruppo.PtC,
-                        GeoClasseTerreno.SUSottoGruppo.PtD
+                        Case GeoClasseTerreno.SUSottoGruppo.GW, GeoClasseTerreno.SUSottoGruppo.GP, GeoClasseTerreno.SUSottoGruppo.GM, GeoClasseTerreno.SUSottoGruppo.GC
                             idStile = m_sre_te00
-                        Case GeoClasseTerreno.SUSottoGruppo.SgrD,
-                        GeoClasseTerreno.SUSottoGruppo.SgrA,
-                        GeoClasseTerreno.SUSottoGruppo.SgrI,
-                        GeoClasseTerreno.SUSottoGruppo.SabC
+                        Case GeoClasseTerreno.SUSottoGruppo.SW, GeoClasseTerreno.SUSottoGruppo.SP, GeoClasseTerreno.SUSottoGruppo.SM, GeoClasseTerreno.SUSottoGruppo.SC
                             idStile = m_sre_te01
-                        Case GeoClasseTerreno.SUSottoGruppo.Sgr3,
-                        GeoClasseTerreno.SUSottoGruppo.Sgr2,
-                        GeoClasseTerreno.SUSottoGruppo.SgrO
+                        Case GeoClasseTerreno.SUSottoGruppo.ML, GeoClasseTerreno.SUSottoGruppo.MH, GeoClasseTerreno.SUSottoGruppo.OL
                             idStile = m_sre_te10
-                        Case GeoClasseTerreno.SUSottoGruppo.SgrF,
-                        GeoClasseTerreno.SUSottoGruppo.SgrL,
-                        GeoClasseTerreno.SUSottoGruppo.SgrH
+                        Case GeoClasseTerreno.SUSottoGruppo.CL, GeoClasseTerreno.SUSottoGruppo.CH, GeoClasseTerreno.SUSottoGruppo.OH
                             idStile = m_sre_te11
                         Case Else
                             idStile = m_sre_te3

@@ -52,15 +52,15 @@ Partial Public NotInheritable Class ModIperFond
               dis.Stili.AttivaStileRetino(m_sre_te2)
             Case Geo.TipoTerreno.Terreno
               Select Case m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno.Sottogruppo
-                Case GeoClasseTerreno.SUSottoGruppo.A1, GeoClasseTerreno.SUSottoGruppo.A2, GeoClasseTerreno.SUSottoGruppo.A3, GeoClasseTerreno.SUSottoGruppo.A4
+                Case GeoClasseTerreno.SUSottoGruppo.GW, GeoClasseTerreno.SUSottoGruppo.GP, GeoClasseTerreno.SUSottoGruppo.GM, GeoClasseTerreno.SUSottoGruppo.GC
                   dis.Stili.AttivaStileRetino(m_sre_te00)
-                Case GeoClasseTerreno.SUSottoGruppo.B1, GeoClasseTerreno.SUSottoGruppo.B2, GeoClasseTerreno.SUSottoGruppo.B3, GeoClasseTerreno.SUSottoGruppo.B4
+                Case GeoClasseTerreno.SUSottoGruppo.SW, GeoClasseTerreno.SUSottoGruppo.SP, GeoClasseTerreno.SUSottoGruppo.SM, GeoClasseTerreno.SUSottoGruppo.SC
                   dis.Stili.AttivaStileRetino(m_sre_te01)
 
-                Case GeoClasseTerreno.SUSottoGruppo.C1, GeoClasseTerreno.SUSottoGruppo.C2, GeoClasseTerreno.SUSottoGruppo.D
+                Case GeoClasseTerreno.SUSottoGruppo.ML, GeoClasseTerreno.SUSottoGruppo.MH, GeoClasseTerreno.SUSottoGruppo.OL
                   dis.Stili.AttivaStileRetino(m_sre_te10)
 
-                Case GeoClasseTerreno.SUSottoGruppo.E1, GeoClasseTerreno.SUSottoGruppo.E2, GeoClasseTerreno.SUSottoGruppo.S
+                Case GeoClasseTerreno.SUSottoGruppo.CL, GeoClasseTerreno.SUSottoGruppo.CH, GeoClasseTerreno.SUSottoGruppo.OH
                   dis.Stili.AttivaStileRetino(m_sre_te11)
 
                 Case Else
@@ -413,15 +413,15 @@ Partial Public NotInheritable Class ModIperFond
         dis.Stili.AttivaStileRetino(m_sre_te2)
       Case Geo.TipoTerreno.Terreno
         Select Case m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno.Sottogruppo
-          Case GeoClasseTerreno.SUSottoGruppo.A1, GeoClasseTerreno.SUSottoGruppo.A2, GeoClasseTerreno.SUSottoGruppo.A3, GeoClasseTerreno.SUSottoGruppo.A4
+          Case GeoClasseTerreno.SUSottoGruppo.GW, GeoClasseTerreno.SUSottoGruppo.GP, GeoClasseTerreno.SUSottoGruppo.GM, GeoClasseTerreno.SUSottoGruppo.GC
             dis.Stili.AttivaStileRetino(m_sre_te00)
-          Case GeoClasseTerreno.SUSottoGruppo.B1, GeoClasseTerreno.SUSottoGruppo.B2, GeoClasseTerreno.SUSottoGruppo.B3, GeoClasseTerreno.SUSottoGruppo.B4
+          Case GeoClasseTerreno.SUSottoGruppo.SW, GeoClasseTerreno.SUSottoGruppo.SP, GeoClasseTerreno.SUSottoGruppo.SM, GeoClasseTerreno.SUSottoGruppo.SC
             dis.Stili.AttivaStileRetino(m_sre_te01)
 
-          Case GeoClasseTerreno.SUSottoGruppo.C1, GeoClasseTerreno.SUSottoGruppo.C2, GeoClasseTerreno.SUSottoGruppo.D
+          Case GeoClasseTerreno.SUSottoGruppo.ML, GeoClasseTerreno.SUSottoGruppo.MH, GeoClasseTerreno.SUSottoGruppo.OL
             dis.Stili.AttivaStileRetino(m_sre_te10)
 
-          Case GeoClasseTerreno.SUSottoGruppo.E1, GeoClasseTerreno.SUSottoGruppo.E2, GeoClasseTerreno.SUSottoGruppo.S
+          Case GeoClasseTerreno.SUSottoGruppo.CL, GeoClasseTerreno.SUSottoGruppo.CH, GeoClasseTerreno.SUSottoGruppo.OH
             dis.Stili.AttivaStileRetino(m_sre_te11)
 
           Case Else

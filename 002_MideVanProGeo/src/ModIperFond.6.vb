@@ -289,11 +289,11 @@ Partial Public NotInheritable Class ModIperFond
         stb.AppendFormat("q lim. = {0}", ind.UMConvenzioni.TestoNumero(SolqLim, UMisConvenzioni.Tipologia.Tensioni, opzt.OpzioniNumero))
       Else
         Select Case SolMargqVer
-          Case InstabilitaFondazione.Trazione
+          Case InstabilitaFondazione.NTrazione
             stb.AppendLine("Fondazione instabile.")
             stb.AppendLine()
             stb.AppendLine("Sollecitazione di trazione.")
-          Case InstabilitaFondazione.NormaleNulMomentoNonNul
+          Case InstabilitaFondazione.NNulloEMomento
             stb.AppendLine("Fondazione instabile.")
             stb.AppendLine()
             stb.AppendLine("Sforzo normale nullo, momento non nullo.")

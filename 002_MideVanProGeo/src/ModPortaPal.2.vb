@@ -50,13 +50,13 @@ Partial Public NotInheritable Class ModPortaPal
                   dis.Stili.AttivaStileRetino(m_sre_te2)
                Case TipoTerreno.Terreno
                   Select Case .Stratigrafia.Strato(i).Terra.ClasseTerreno.Sottogruppo
-                     Case GeoClasseTerreno.SUSottoGruppo.G, GeoClasseTerreno.SUSottoGruppo.G_Sp, GeoClasseTerreno.SUSottoGruppo.Gp, GeoClasseTerreno.SUSottoGruppo.Gp_Sp
+                     Case GeoClasseTerreno.SUSottoGruppo.GW, GeoClasseTerreno.SUSottoGruppo.GP, GeoClasseTerreno.SUSottoGruppo.GM, GeoClasseTerreno.SUSottoGruppo.GC
                         dis.Stili.AttivaStileRetino(m_sre_te00)
-                     Case GeoClasseTerreno.SUSottoGruppo.GM, GeoClasseTerreno.SUSottoGruppo.GM_Sp, GeoClasseTerreno.SUSottoGruppo.GMp, GeoClasseTerreno.SUSottoGruppo.GMp_Sp
+                     Case GeoClasseTerreno.SUSottoGruppo.SW, GeoClasseTerreno.SUSottoGruppo.SP, GeoClasseTerreno.SUSottoGruppo.SM, GeoClasseTerreno.SUSottoGruppo.SC
                         dis.Stili.AttivaStileRetino(m_sre_te01)
-                     Case GeoClasseTerreno.SUSottoGruppo.GC, GeoClasseTerreno.SUSottoGruppo.GC_Sp, GeoClasseTerreno.SUSottoGruppo.GM_GC
+                     Case GeoClasseTerreno.SUSottoGruppo.ML, GeoClasseTerreno.SUSottoGruppo.MH, GeoClasseTerreno.SUSottoGruppo.OL
                         dis.Stili.AttivaStileRetino(m_sre_te10)
-                     Case GeoClasseTerreno.SUSottoGruppo.G_GC, GeoClasseTerreno.SUSottoGruppo.GC_GM, GeoClasseTerreno.SUSottoGruppo.G_GC_sp
+                     Case GeoClasseTerreno.SUSottoGruppo.CL, GeoClasseTerreno.SUSottoGruppo.CH, GeoClasseTerreno.SUSottoGruppo.OH
                         dis.Stili.AttivaStileRetino(m_sre_te11)
                      Case Else
                         dis.Stili.AttivaStileRetino(m_sre_te3)

@@ -2142,7 +2142,7 @@ Public NotInheritable Class ModPortaPalDati
                 ' used when a version 1.0 file is loaded.
                 Me.m_mtr.Add(New GeoPaloInsMetTr)
                 Me.m_mtr(Me.m_mtr.Count - 1).Attiva(Geo.MCalPaloTr.Broms) = True
-                Me.m_mtr(Me.m_mtr.Count - 1).MetBromsDati.MetPl = GeoPaloMetTrBroms.MetodoPl.Reese
+                Me.m_mtr(Me.m_mtr.Count - 1).MetBromsDati.MetPl = GeoPaloMetTrBroms.MetodoPl.DaClassificazione
             Loop
         ElseIf Me.m_str.StrNumero < Me.m_mtr.Count Then
             Do While Me.m_str.StrNumero < Me.m_mtr.Count
@@ -2414,7 +2414,7 @@ Public NotInheritable Class ModPortaPalDati
                 For i As Integer = 0 To nqs - 1
                     Me.m_mtr.Add(New GeoPaloInsMetTr)
                     Me.m_mtr(Me.m_mtr.Count - 1).Attiva(Geo.MCalPaloTr.Broms) = True
-                    Me.m_mtr(Me.m_mtr.Count - 1).MetBromsDati.MetPl = GeoPaloMetTrBroms.MetodoPl.Reese
+                    Me.m_mtr(Me.m_mtr.Count - 1).MetBromsDati.MetPl = GeoPaloMetTrBroms.MetodoPl.DaClassificazione
                 Next i
             End If
             Me.m_cas.Clear()

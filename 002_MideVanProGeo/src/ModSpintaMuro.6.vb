@@ -40,8 +40,8 @@ Partial Public NotInheritable Class ModSpintaMuro
     dis.AggiungiVettore(pt_fin, vet_fin, False, ind.UMConvenzioni.TestoNumero(m_d.Carico.PresFine, UMisConvenzioni.Tipologia.CarichiDiSuperficie, UMis.OpzTesto.Predefinito.OpzioniNumero), all, String.Empty, m_o.DisColCsm)
     ' Nine more vectors at 10% steps fill the span between the two end vectors.
     For i_vet As Integer = 1 To 9
-      pt_med = PuntoMedio(pt_ini, pt_fin, 0.1 * i_vet)
-      vet_med = VettoreMedio(vet_ini, vet_fin, 0.1 * i_vet)
+      pt_med = G2d.PuntoMedio(pt_ini, pt_fin, 0.1 * i_vet)
+      vet_med = G2d.VettoreMedio(vet_ini, vet_fin, 0.1 * i_vet)
       dis.AggiungiVettore(pt_med, vet_med, False, ind.UMConvenzioni.TestoNumero(vet_ini.Modulo, UMisConvenzioni.Tipologia.CarichiDiSuperficie, UMis.OpzTesto.Predefinito.OpzioniNumero), all, String.Empty, m_o.DisColCsm)
     Next
 

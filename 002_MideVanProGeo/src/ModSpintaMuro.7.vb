@@ -290,7 +290,7 @@ Partial Public NotInheritable Class ModSpintaMuro
                 ' This string only prints the kv/kh ratio. The kv value printed below comes from
                 ' Kv(), so the text chosen here must stay consistent with what Kv() computes for
                 ' each spectrum type.
-                If m_d.DatiEC8.Spettro = NorEC8p5v2001.TipoSpettro.Spettro2 Then
+                If m_d.DatiEC8.Spettro = NorEC8p5v2001.TipoSpettro.Tipo2 Then
                     testM = New RelTesto(" = 0.5k")
                 Else
                     testM = New RelTesto(" = 0.33k")

@@ -156,7 +156,7 @@ Partial Public NotInheritable Class ModSuperFond
     Friend Sub ImpostaTA(ByVal zn As NorDM16gen96.ZonaSismica)
       m_fsqamm = NorDM11mar88.C_4_2_FSQamm
       m_fsslit = NorDM11mar88.D_4_2_RappTrasl
-      If (zn = NorDM16gen96.ZonaSismica.N) Then
+      If (zn = NorDM16gen96.ZonaSismica.NonSismica) Then
         m_kh = 0.0
       Else
         m_kh = NorDM16gen96.CoeffIntSismica(NorDM16gen96.GradoDiSismicita(zn))

@@ -99,14 +99,14 @@ Partial Public NotInheritable Class ModSuperFond
       ''' </summary>
       Friend Sub New()
          m_dap = "NTC 18, SLU Appr. 2"
-         m_fsa_g1f = TabCap6p2pI.GammaG1(TipoEffetto.Favorevole, TipoSLU.Appr2)
-         m_fsa_g1s = TabCap6p2pI.GammaG1(TipoEffetto.Sfavorevole, TipoSLU.Appr2)
-         m_fsm_gfi = TabCap6p2pII.GammaFi(ColonnaMateriale.M1)
-         m_fsm_gcoe = TabCap6p2pII.GammaCoe(ColonnaMateriale.M1)
-         m_fsm_gsu = TabCap6p2pII.GammaSu(ColonnaMateriale.M1)
-         m_fsm_ggt = TabCap6p2pII.GammaGt(ColonnaMateriale.M1)
-         m_fsr_grv = TabCap6p4pI.GammaCapPor(ColonnaResistenza.R1)
-         m_fsr_grh = TabCap6p4pI.GammaSco(ColonnaResistenza.R1)
+         m_fsa_g1f = NorNTC17gen18.TabCap6p2pI.GammaG1(NorNTC17gen18.TipoEffetto.Favorevole, NorNTC17gen18.TipoSLU.STR)
+         m_fsa_g1s = NorNTC17gen18.TabCap6p2pI.GammaG1(NorNTC17gen18.TipoEffetto.Sfavorevole, NorNTC17gen18.TipoSLU.STR)
+         m_fsm_gfi = NorNTC17gen18.TabCap6p2pII.GammaFi(NorNTC17gen18.ColonnaMateriale.M1)
+         m_fsm_gcoe = NorNTC17gen18.TabCap6p2pII.GammaCoe(NorNTC17gen18.ColonnaMateriale.M1)
+         m_fsm_gsu = NorNTC17gen18.TabCap6p2pII.GammaSu(NorNTC17gen18.ColonnaMateriale.M1)
+         m_fsm_ggt = NorNTC17gen18.TabCap6p2pII.GammaGt(NorNTC17gen18.ColonnaMateriale.M1)
+         m_fsr_grv = NorNTC17gen18.TabCap6p4pI.GammaCapPor(NorNTC17gen18.ColonnaResistenza.R1)
+         m_fsr_grh = NorNTC17gen18.TabCap6p4pI.GammaSco(NorNTC17gen18.ColonnaResistenza.R1)
          m_kh = 0
       End Sub
 
@@ -235,18 +235,18 @@ Partial Public NotInheritable Class ModSuperFond
       ''' </summary>
       Friend Sub ImpostaSluAppr2(ByVal opsos As Boolean)
          m_dap = "NTC 18, SLU Appr. 2"
-         m_fsa_g1f = TabCap6p2pI.GammaG1(TipoEffetto.Favorevole, TipoSLU.Appr2)
-         m_fsa_g1s = TabCap6p2pI.GammaG1(TipoEffetto.Sfavorevole, TipoSLU.Appr2)
-         m_fsm_gfi = TabCap6p2pII.GammaFi(ColonnaMateriale.M1)
-         m_fsm_gcoe = TabCap6p2pII.GammaCoe(ColonnaMateriale.M1)
-         m_fsm_gsu = TabCap6p2pII.GammaSu(ColonnaMateriale.M1)
-         m_fsm_ggt = TabCap6p2pII.GammaGt(ColonnaMateriale.M1)
+         m_fsa_g1f = NorNTC17gen18.TabCap6p2pI.GammaG1(NorNTC17gen18.TipoEffetto.Favorevole, NorNTC17gen18.TipoSLU.STR)
+         m_fsa_g1s = NorNTC17gen18.TabCap6p2pI.GammaG1(NorNTC17gen18.TipoEffetto.Sfavorevole, NorNTC17gen18.TipoSLU.STR)
+         m_fsm_gfi = NorNTC17gen18.TabCap6p2pII.GammaFi(NorNTC17gen18.ColonnaMateriale.M1)
+         m_fsm_gcoe = NorNTC17gen18.TabCap6p2pII.GammaCoe(NorNTC17gen18.ColonnaMateriale.M1)
+         m_fsm_gsu = NorNTC17gen18.TabCap6p2pII.GammaSu(NorNTC17gen18.ColonnaMateriale.M1)
+         m_fsm_ggt = NorNTC17gen18.TabCap6p2pII.GammaGt(NorNTC17gen18.ColonnaMateriale.M1)
          If opsos Then
-            m_fsr_grv = TabCap6p5pI.GammaCapPor(ColonnaResistenza.R3)
-            m_fsr_grh = TabCap6p5pI.GammaSco(ColonnaResistenza.R3)
+            m_fsr_grv = NorNTC17gen18.TabCap6p5pI.GammaCapPor(NorNTC17gen18.ColonnaResistenza.R3)
+            m_fsr_grh = NorNTC17gen18.TabCap6p5pI.GammaSco(NorNTC17gen18.ColonnaResistenza.R3)
          Else
-            m_fsr_grv = TabCap6p4pI.GammaCapPor(ColonnaResistenza.R3)
-            m_fsr_grh = TabCap6p4pI.GammaSco(ColonnaResistenza.R3)
+            m_fsr_grv = NorNTC17gen18.TabCap6p4pI.GammaCapPor(NorNTC17gen18.ColonnaResistenza.R3)
+            m_fsr_grh = NorNTC17gen18.TabCap6p4pI.GammaSco(NorNTC17gen18.ColonnaResistenza.R3)
          End If
          m_kh = 0
       End Sub
@@ -255,7 +255,7 @@ Partial Public NotInheritable Class ModSuperFond
       ''' Seismic case: action and material factors are all 1.0. Only the resistance factors and kh
       ''' vary.
       ''' </summary>
-      Friend Sub ImpostaSluSisma(ByVal opsos As Boolean, ByVal ct As CategoriaTopografica, ByVal cs As CategoriaSottosuolo, ByVal fo As Double, ByVal ag As Double)
+      Friend Sub ImpostaSluSisma(ByVal opsos As Boolean, ByVal ct As NorNTC17gen18.CategoriaTopografica, ByVal cs As NorNTC17gen18.CategoriaSottosuolo, ByVal fo As Double, ByVal ag As Double)
          m_dap = "NTC 18, SLU Appr. 2, Sismico"
          m_fsa_g1f = 1.0
          m_fsa_g1s = 1.0
@@ -264,16 +264,16 @@ Partial Public NotInheritable Class ModSuperFond
          m_fsm_gsu = 1.0
          m_fsm_ggt = 1.0
          If opsos Then
-            m_fsr_grv = TabCap7p11pIII.GammaCapPor(ColonnaResistenza.R3)
-            m_fsr_grh = TabCap7p11pIII.GammaSco(ColonnaResistenza.R3)
+            m_fsr_grv = TabCap7p11pIII.GammaCapPor(NorNTC17gen18.ColonnaResistenza.R3)
+            m_fsr_grh = TabCap7p11pIII.GammaSco(NorNTC17gen18.ColonnaResistenza.R3)
          Else
             ' In this branch the bearing factor is a fixed value and not read from a table. The
             ' sliding factor still comes from TabCap7p11pII.
             m_fsr_grv = 1.8
-            m_fsr_grh = TabCap7p11pII.GammaSco(ColonnaResistenza.R3)
+            m_fsr_grh = TabCap7p11pII.GammaSco(NorNTC17gen18.ColonnaResistenza.R3)
          End If
          ' kh is recomputed from topography, subsoil class, fo and ag each time this is called.
-         m_kh = CoeffKhPendiiCap7p11p3p5p2(ct, cs, fo, ag)
+         m_kh = NorNTC17gen18.CoeffKhPendiiCap7p11p3p5p2(ct, cs, fo, ag)
       End Sub
 
       '--- Interfaccia Comune --------------------------------------------------

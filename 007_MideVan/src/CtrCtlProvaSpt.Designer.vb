@@ -194,7 +194,7 @@ Partial Class CtrCtlProvaSpt
         'c_cad
         '
         Me.c_cad.BackColor = System.Drawing.SystemColors.Window
-        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Automatico_Tutti
+        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Nessuno
         Me.c_cad.CadSoloLimitiTZ = False
         Me.c_cad.Dock = System.Windows.Forms.DockStyle.Fill
         Me.c_cad.Location = New System.Drawing.Point(0, 159)

@@ -115,8 +115,8 @@ Partial Public Class CtrCtlStratigrafia
             ' format. The same DimImgF value is used for both sizes, and e_rel is passed as the
             ' owner.
             Dim e_img As New RelEImmagine(f_img, _
-                                          RelImmagine.RelImgFormato.Jpeg, _
-                                          RelDimImmagine.Adatta, _
+                                          RelImmagine.RelImgFormato.Jpg, _
+                                          RelDimImmagine.Massime, _
                                           DimImgF, _
                                           DimImgF, _
                                           e_rel)

@@ -107,7 +107,7 @@ Partial Public Class CtrCtlStratigrafia
             Dim stq1 As CadStileTesto = dis.Stili.AggiungiStileTesto(fatgeo * 0.06!, "Arial", False)
             stq1.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stq1.UsaSfondo = True
-            stq1.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Vuoto
+            stq1.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             stq1.RiempimentoSfondo.Colore = Color.WhiteSmoke
             stq1.UsaBordo = True
             stq1.TrattoBordo.Spessore = fatgeo * 0.001!
@@ -115,7 +115,7 @@ Partial Public Class CtrCtlStratigrafia
             Dim stq3 As CadStileTesto = dis.Stili.AggiungiStileTesto(fatgeo * 0.06!, "Arial", False)
             stq3.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stq3.UsaSfondo = True
-            stq3.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Vuoto
+            stq3.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             stq3.RiempimentoSfondo.Colore = Color.WhiteSmoke
             stq3.UsaBordo = True
             stq3.TrattoBordo.Spessore = fatgeo * 0.001!
@@ -124,18 +124,18 @@ Partial Public Class CtrCtlStratigrafia
             stql.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             stql.Linea.Spessore = fatgeo * 0.001!
             stql.DimensioniPuntaFreccia = fatgeo * 0.05!
-            stql.StilePuntaFreccia = Cad.TipoPuntaFreccia.Collegamento
+            stql.StilePuntaFreccia = Cad.TipoPuntaFreccia.Nessuno
             stql.DistanzaTestoLinea = fatgeo * 0.01!
             stql.UsaSfondoTesto = False
             stql.UsaBordoTesto = False
             stql.UsaRiempimentoTesto = True
-            stql.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Vuoto
+            stql.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
             stql.RiempimentoTesto.Colore = Color.Blue
             stql.UsaRiempimentoLinea = True
-            stql.RiempimentoLinea.Tipo = CadDatiTinta.TipoRetino.Vuoto
+            stql.RiempimentoLinea.Tipo = CadDatiTinta.TipoRetino.Colore
             stql.RiempimentoLinea.Colore = Color.Blue
             stql.UsaRiempimentoEstensione = True
-            stql.RiempimentoEstensione.Tipo = CadDatiTinta.TipoRetino.Vuoto
+            stql.RiempimentoEstensione.Tipo = CadDatiTinta.TipoRetino.Colore
             stql.RiempimentoEstensione.Colore = Color.Blue
 
             'STRATI
@@ -221,7 +221,7 @@ Partial Public Class CtrCtlStratigrafia
                 pot = poli.Baricentro.Traslato(-0.5 * qx, -0.5 * qy)
                 dis.Stili.AttivaStileTesto(stq1.Indice)
                 'casella
-                dis.AggiungiCasellaTesto(pot, qx, qy, stx, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.ProporzionaleSininistra, G2d.MarginiRett.Uguali(0.1 * qy), String.Empty, Color.Black)
+                dis.AggiungiCasellaTesto(pot, qx, qy, stx, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Uguali(0.1 * qy), String.Empty, Color.Black)
 
                 'quota dimensione strato
                 Dim p1 As G2dPunto = pois.Traslato(0.2 * larst, 0)

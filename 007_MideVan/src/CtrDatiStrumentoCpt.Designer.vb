@@ -45,7 +45,7 @@ Partial Class CtrDatiStrumentoCpt
         Me.c_ac.Location = New System.Drawing.Point(200, 30)
         Me.c_ac.Name = "c_ac"
         Me.c_ac.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0R)
-        Me.c_ac.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, UMis.SimboloSeparEnum.tnsDefault)
+        Me.c_ac.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, 0)
         Me.c_ac.Size = New System.Drawing.Size(122, 20)
         Me.c_ac.TabIndex = 27
         '
@@ -94,7 +94,7 @@ Partial Class CtrDatiStrumentoCpt
         Me.c_as.Location = New System.Drawing.Point(200, 82)
         Me.c_as.Name = "c_as"
         Me.c_as.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0R)
-        Me.c_as.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, UMis.SimboloSeparEnum.tnsDefault)
+        Me.c_as.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, 0)
         Me.c_as.Size = New System.Drawing.Size(122, 20)
         Me.c_as.TabIndex = 31
         '
@@ -114,7 +114,7 @@ Partial Class CtrDatiStrumentoCpt
         Me.c_aa.Location = New System.Drawing.Point(200, 160)
         Me.c_aa.Name = "c_aa"
         Me.c_aa.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
-        Me.c_aa.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, UMis.SimboloSeparEnum.tnsDefault)
+        Me.c_aa.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, 0)
         Me.c_aa.Size = New System.Drawing.Size(122, 20)
         Me.c_aa.TabIndex = 33
         '
@@ -134,7 +134,7 @@ Partial Class CtrDatiStrumentoCpt
         Me.c_an.Location = New System.Drawing.Point(200, 56)
         Me.c_an.Name = "c_an"
         Me.c_an.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0R)
-        Me.c_an.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, UMis.SimboloSeparEnum.tnsDefault)
+        Me.c_an.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, 0)
         Me.c_an.Size = New System.Drawing.Size(122, 20)
         Me.c_an.TabIndex = 35
         '
@@ -154,7 +154,7 @@ Partial Class CtrDatiStrumentoCpt
         Me.c_asb.Location = New System.Drawing.Point(200, 108)
         Me.c_asb.Name = "c_asb"
         Me.c_asb.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0R)
-        Me.c_asb.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, UMis.SimboloSeparEnum.tnsDefault)
+        Me.c_asb.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, 0)
         Me.c_asb.Size = New System.Drawing.Size(122, 20)
         Me.c_asb.TabIndex = 37
         '
@@ -174,7 +174,7 @@ Partial Class CtrDatiStrumentoCpt
         Me.c_ast.Location = New System.Drawing.Point(200, 134)
         Me.c_ast.Name = "c_ast"
         Me.c_ast.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0R)
-        Me.c_ast.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, UMis.SimboloSeparEnum.tnsDefault)
+        Me.c_ast.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, TriState.True, 0)
         Me.c_ast.Size = New System.Drawing.Size(122, 20)
         Me.c_ast.TabIndex = 39
         '

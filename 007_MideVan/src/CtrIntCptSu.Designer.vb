@@ -71,7 +71,7 @@ Partial Class CtrIntCptSu
         Me.c_ag77_cmm.Location = New System.Drawing.Point(175, 27)
         Me.c_ag77_cmm.Name = "c_ag77_cmm"
         Me.c_ag77_cmm.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
-        Me.c_ag77_cmm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
+        Me.c_ag77_cmm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_ag77_cmm.Size = New System.Drawing.Size(72, 20)
         Me.c_ag77_cmm.TabIndex = 45
         '
@@ -112,7 +112,7 @@ Partial Class CtrIntCptSu
         Me.c_ba80_nk.Location = New System.Drawing.Point(175, 27)
         Me.c_ba80_nk.Name = "c_ba80_nk"
         Me.c_ba80_nk.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
-        Me.c_ba80_nk.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
+        Me.c_ba80_nk.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_ba80_nk.Size = New System.Drawing.Size(72, 20)
         Me.c_ba80_nk.TabIndex = 45
         '
@@ -153,7 +153,7 @@ Partial Class CtrIntCptSu
         Me.c_se82_nke.Location = New System.Drawing.Point(175, 27)
         Me.c_se82_nke.Name = "c_se82_nke"
         Me.c_se82_nke.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
-        Me.c_se82_nke.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
+        Me.c_se82_nke.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_se82_nke.Size = New System.Drawing.Size(72, 20)
         Me.c_se82_nke.TabIndex = 45
         '
@@ -194,7 +194,7 @@ Partial Class CtrIntCptSu
         Me.c_ka96_cmm.Location = New System.Drawing.Point(175, 27)
         Me.c_ka96_cmm.Name = "c_ka96_cmm"
         Me.c_ka96_cmm.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
-        Me.c_ka96_cmm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, UMis.OpzTestoNumero.TipoSeparaMigliaia.Nessuno)
+        Me.c_ka96_cmm.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_ka96_cmm.Size = New System.Drawing.Size(72, 20)
         Me.c_ka96_cmm.TabIndex = 45
         '

@@ -342,23 +342,23 @@ Partial Public Class CtrMas2Sezioni
             Else
                 c_sez.GriTitoloRighe(i).UsaColoriCelle = False
             End If
-            Dim bufnom As String = m_da.DatiSezioni.DatoSezione(i).Nome
+            Dim bufnom As String = m_da.DatiSezioni.Sezione(i).Nome
             If String.IsNullOrEmpty(bufnom) Then
                 ' X is divided by 100 for display in metres. For example, X = 12345 is shown as
                 ' x=123.45m under an English culture, because N2 follows the current culture. This
                 ' fallback label is always Italian, unlike the one in CreaRelazioneDati.
-                bufnom = String.Format("Sezione {0}; x={1:N2}m", i + 1, m_da.DatiSezioni.DatoSezione(i).X / 100)
+                bufnom = String.Format("Sezione {0}; x={1:N2}m", i + 1, m_da.DatiSezioni.Sezione(i).X / 100)
             End If
             c_sez.GriTitoloRighe(i).Titolo = (i + 1).ToString
             c_sez.GriTitoloRighe(i).Descrizione = bufnom
             c_sez.GriValoreStringa(i, 0) = bufnom
-            c_sez.GriValoreStringa(i, 1) = String.Format("{0}", m_da.DatiSezioni.DatoSezione(i).NumTr)
-            c_sez.GriValoreNumero(i, 2) = m_da.DatiSezioni.DatoSezione(i).MinHpr
-            c_sez.GriValoreNumero(i, 3) = m_da.DatiSezioni.DatoSezione(i).MaxHpr
-            c_sez.GriValoreNumero(i, 4) = m_da.DatiSezioni.DatoSezione(i).MinVtr
-            c_sez.GriValoreNumero(i, 5) = m_da.DatiSezioni.DatoSezione(i).MaxVtr
-            c_sez.GriValoreNumero(i, 6) = m_da.DatiSezioni.DatoSezione(i).MinEcin
-            c_sez.GriValoreNumero(i, 7) = m_da.DatiSezioni.DatoSezione(i).MaxEcin
+            c_sez.GriValoreStringa(i, 1) = String.Format("{0}", m_da.DatiSezioni.Sezione(i).NumTr)
+            c_sez.GriValoreNumero(i, 2) = m_da.DatiSezioni.Sezione(i).MinHpr
+            c_sez.GriValoreNumero(i, 3) = m_da.DatiSezioni.Sezione(i).MaxHpr
+            c_sez.GriValoreNumero(i, 4) = m_da.DatiSezioni.Sezione(i).MinVtr
+            c_sez.GriValoreNumero(i, 5) = m_da.DatiSezioni.Sezione(i).MaxVtr
+            c_sez.GriValoreNumero(i, 6) = m_da.DatiSezioni.Sezione(i).MinEcin
+            c_sez.GriValoreNumero(i, 7) = m_da.DatiSezioni.Sezione(i).MaxEcin
         Next
 
         ' Seleziona la riga.
@@ -575,7 +575,7 @@ Partial Public Class CtrMas2Sezioni
             mo.UMSistema.IndiceUnita(Dimensione.Lunghezza) = 1
             mo.UMSistema.IndiceUnita(Dimensione.Velocita) = 2
             mo.UMSistema.IndiceUnita(Dimensione.Energia) = 1
-            mo.UMSistema.IndiceUnita(Dimensione.Angolo) = 6
+            mo.UMSistema.IndiceUnita(Dimensione.AngoloPiano) = 6
             Dim rp As New RelEParagrafo(mr)
             If String.Compare(m_cl, "en", True) = 0 Then
                 rp.Inserisci("Summary of section analysis")
@@ -586,12 +586,12 @@ Partial Public Class CtrMas2Sezioni
             Return mr
         Else
             ' Stampa solo la sezione selezionata.
-            nsez = m_da.DatiSezioni.DatoSezione(s).Nome
+            nsez = m_da.DatiSezioni.Sezione(s).Nome
             If String.IsNullOrEmpty(nsez) Then
                 If String.Compare(m_cl, "en", True) = 0 Then
-                    nsez = String.Format("Section {0}; x={1:N2}m", s + 1, m_da.DatiSezioni.DatoSezione(s).X / 100)
+                    nsez = String.Format("Section {0}; x={1:N2}m", s + 1, m_da.DatiSezioni.Sezione(s).X / 100)
                 Else
-                    nsez = String.Format("Sezione {0}; x={1:N2}m", s + 1, m_da.DatiSezioni.DatoSezione(s).X / 100)
+                    nsez = String.Format("Sezione {0}; x={1:N2}m", s + 1, m_da.DatiSezioni.Sezione(s).X / 100)
                 End If
             End If
             Dim mr As RelRelazione = New RelRelazione
@@ -599,7 +599,7 @@ Partial Public Class CtrMas2Sezioni
             mo.UMSistema.IndiceUnita(Dimensione.Lunghezza) = 1
             mo.UMSistema.IndiceUnita(Dimensione.Velocita) = 2
             mo.UMSistema.IndiceUnita(Dimensione.Energia) = 1
-            mo.UMSistema.IndiceUnita(Dimensione.Angolo) = 6
+            mo.UMSistema.IndiceUnita(Dimensione.AngoloPiano) = 6
             Dim rp As New RelEParagrafo(mr)
             If String.Compare(m_cl, "en", True) = 0 Then
                 rp.Inserisci("Summary table of statistical analysis - ")

@@ -45,7 +45,7 @@ Partial Public Class CtrMas2Traiettorie
         ' object through MasOpzioniDisegno replaces these as well.
         m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.Lunghezza) = UMis.UnitaLunghezza.Metro
         m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.Velocita) = UMis.UnitaVelocita.MetroAlSecondo
-        m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.AngoloPiano) = UMis.UnitaAngoloPiano.radianti
+        m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.AngoloPiano) = UMis.UnitaAngoloPiano.Radiante
         CtrImposta()
         m_eventoff = False
         ' With no data yet this only clears the view and fits it.
@@ -189,7 +189,7 @@ Partial Public Class CtrMas2Traiettorie
         c_tra.GriTitoloColonne(4).Larghezza = 80
         c_tra.GriTitoloColonne(4).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Massa
-        c_tra.GriTitoloColonne(4).TipoDatoIndiceUnita = UMis.UnitaMassa.kg
+        c_tra.GriTitoloColonne(4).TipoDatoIndiceUnita = UMis.UnitaMassa.KiloGrammo
         c_tra.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_tra.GriTitoloColonne(4).TipoDatoOpzioniNumero.Decimali = 2
         '
@@ -205,7 +205,7 @@ Partial Public Class CtrMas2Traiettorie
         c_tra.GriTitoloColonne(5).Larghezza = 80
         c_tra.GriTitoloColonne(5).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Tempo
-        c_tra.GriTitoloColonne(5).TipoDatoIndiceUnita = UMis.UnitaTempo.s
+        c_tra.GriTitoloColonne(5).TipoDatoIndiceUnita = UMis.UnitaTempo.Secondo
         c_tra.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_tra.GriTitoloColonne(5).TipoDatoOpzioniNumero.Decimali = 2
         '
@@ -253,7 +253,7 @@ Partial Public Class CtrMas2Traiettorie
         c_tra.GriTitoloColonne(8).Larghezza = 80
         c_tra.GriTitoloColonne(8).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_tra.GriTitoloColonne(8).TipoDatoGrandezza = UMisGrandezza.Energia
-        c_tra.GriTitoloColonne(8).TipoDatoIndiceUnita = UMis.UnitaEnergia.kJ
+        c_tra.GriTitoloColonne(8).TipoDatoIndiceUnita = UMis.UnitaEnergia.KiloJoule
         c_tra.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_tra.GriTitoloColonne(8).TipoDatoOpzioniNumero.Decimali = 2
         '
@@ -276,7 +276,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(0).Larghezza = 80
         c_dat.GriTitoloColonne(0).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Tempo
-        c_dat.GriTitoloColonne(0).TipoDatoIndiceUnita = UMis.UnitaTempo.s
+        c_dat.GriTitoloColonne(0).TipoDatoIndiceUnita = UMis.UnitaTempo.Secondo
         c_dat.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(0).TipoDatoOpzioniNumero.Decimali = 2
         '
@@ -338,7 +338,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(4).Larghezza = 80
         c_dat.GriTitoloColonne(4).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Energia
-        c_dat.GriTitoloColonne(4).TipoDatoIndiceUnita = UMis.UnitaEnergia.kJ
+        c_dat.GriTitoloColonne(4).TipoDatoIndiceUnita = UMis.UnitaEnergia.KiloJoule
         c_dat.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(4).TipoDatoOpzioniNumero.Decimali = 2
         '
@@ -354,7 +354,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(5).Larghezza = 80
         c_dat.GriTitoloColonne(5).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Energia
-        c_dat.GriTitoloColonne(5).TipoDatoIndiceUnita = UMis.UnitaEnergia.kJ
+        c_dat.GriTitoloColonne(5).TipoDatoIndiceUnita = UMis.UnitaEnergia.KiloJoule
         c_dat.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(5).TipoDatoOpzioniNumero.Decimali = 2
         '
@@ -370,7 +370,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(6).Larghezza = 80
         c_dat.GriTitoloColonne(6).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Nessuna
-        c_dat.GriTitoloColonne(6).TipoDatoIndiceUnita = UMis.UnitaRapporto.Rapporto
+        c_dat.GriTitoloColonne(6).TipoDatoIndiceUnita = 0
         c_dat.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(6).TipoDatoOpzioniNumero.Decimali = 2
         '
@@ -386,7 +386,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(7).Larghezza = 80
         c_dat.GriTitoloColonne(7).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(7).TipoDatoGrandezza = UMisGrandezza.Nessuna
-        c_dat.GriTitoloColonne(7).TipoDatoIndiceUnita = UMis.UnitaRapporto.Rapporto
+        c_dat.GriTitoloColonne(7).TipoDatoIndiceUnita = 0
         c_dat.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(7).TipoDatoOpzioniNumero.Decimali = 2
         '
@@ -418,7 +418,7 @@ Partial Public Class CtrMas2Traiettorie
         c_dat.GriTitoloColonne(9).Larghezza = 80
         c_dat.GriTitoloColonne(9).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_dat.GriTitoloColonne(9).TipoDatoGrandezza = UMisGrandezza.AngoloPiano
-        c_dat.GriTitoloColonne(9).TipoDatoIndiceUnita = UMis.UnitaAngoloPiano.gradi
+        c_dat.GriTitoloColonne(9).TipoDatoIndiceUnita = UMis.UnitaAngoloPiano.Grado
         c_dat.GriTitoloColonne(9).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_dat.GriTitoloColonne(9).TipoDatoOpzioniNumero.Decimali = 2
         '

@@ -30,7 +30,7 @@ Public Class CtrMas3Distacco
         m_opzdi = New GeoCadutaMassi3DDisegnoCad.OpzioniZonazione
         m_opzdi.UMSistema.IndiceUnita(UMis.Dimensione.Lunghezza) = 1
         m_opzdi.UMSistema.IndiceUnita(UMis.Dimensione.Velocita) = 2
-        m_opzdi.UMSistema.IndiceUnita(UMis.Dimensione.Contabile) = 1
+        m_opzdi.UMSistema.IndiceUnita(UMis.Dimensione.Nessuna) = 1
         ' CtrImposta runs while m_eventoff is still True, so its grid and combo changes raise no
         ' redraw. The single CtrDisegna(True) after events are re-enabled then fits the view once.
         CtrImposta()
@@ -419,7 +419,7 @@ Public Class CtrMas3Distacco
         Dim opz As New GeoCadutaMassi3DRelazione.OpzRelazione(rel)
         opz.UMSistema.IndiceUnita(UMis.Dimensione.Lunghezza) = 1
         opz.UMSistema.IndiceUnita(UMis.Dimensione.Velocita) = 2
-        opz.UMSistema.IndiceUnita(UMis.Dimensione.Contabile) = 1
+        opz.UMSistema.IndiceUnita(UMis.Dimensione.Nessuna) = 1
         ' The angle unit is set only for the report. The drawing options set length, velocity and
         ' count units only.
         opz.UMSistema.IndiceUnita(UMis.Dimensione.AngoloPiano) = 6

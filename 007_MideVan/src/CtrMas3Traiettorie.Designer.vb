@@ -191,7 +191,7 @@ Partial Class CtrMas3Traiettorie
         'c_cad
         '
         Me.c_cad.BackColor = System.Drawing.SystemColors.Window
-        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.SempreCentrato
+        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Nessuno
         Me.c_cad.CadNodiDistanza = 15
         Me.c_cad.CadSoloLimitiTZ = False
         Me.c_cad.CadTrappolaDistanza = 15

@@ -36,9 +36,9 @@ Partial Public Class CtrMas3Traiettorie
         ' 1 for length, 2 for speed and 1 for energy. These are the same indices that the D, V and
         ' E columns of the path grid use.
         m_opzd = New GeoCadutaMassi3DDisegnoCad.OpzioniTraiettoria
-        m_opzd.UMSistema.IndiceUnita(UMisGrandezza.Lunghezza) = 1
-        m_opzd.UMSistema.IndiceUnita(UMisGrandezza.Velocita) = 2
-        m_opzd.UMSistema.IndiceUnita(UMisGrandezza.Energia) = 1
+        m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.Lunghezza) = 1
+        m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.Velocita) = 2
+        m_opzd.UMSistema.IndiceUnita(UMis.Dimensione.Energia) = 1
 
         ' Add any initialization after the call to InitializeComponent().
         CtrImposta()

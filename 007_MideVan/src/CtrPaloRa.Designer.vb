@@ -538,7 +538,7 @@ Partial Class CtrPaloRa
         Me.c_ghaly_gd0.Location = New System.Drawing.Point(284, 18)
         Me.c_ghaly_gd0.Name = "c_ghaly_gd0"
         Me.c_ghaly_gd0.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.PesoDiVolume, UMis.TipoDimensione.Diretta, 1.0R)
-        Me.c_ghaly_gd0.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, UMis.OpzTestoNumero.MetodoSegno.SoloNegativo)
+        Me.c_ghaly_gd0.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, 0)
         Me.c_ghaly_gd0.Size = New System.Drawing.Size(100, 20)
         Me.c_ghaly_gd0.TabIndex = 31
         '
@@ -584,7 +584,7 @@ Partial Class CtrPaloRa
         Me.c_ghaly_fi0.Location = New System.Drawing.Point(284, 18)
         Me.c_ghaly_fi0.Name = "c_ghaly_fi0"
         Me.c_ghaly_fi0.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1.0R)
-        Me.c_ghaly_fi0.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, UMis.OpzTestoNumero.MetodoSegno.SoloNegativo)
+        Me.c_ghaly_fi0.NumOpzioni = New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, 0)
         Me.c_ghaly_fi0.Size = New System.Drawing.Size(100, 20)
         Me.c_ghaly_fi0.TabIndex = 31
         '

@@ -62,7 +62,7 @@ Partial Public Module Geo
 
     If amaxs <= 0 OrElse sigv0 <= 0 OrElse sig1v0 <= 0 Then Return 0
 
-    ams = UMis.ConvertiAccelerazione(amaxs, UMis.UnitaAccelerazione.Mps2, UMis.UnitaAccelerazione.g)
+    ams = UMis.ConvertiAccelerazione(amaxs, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
     rams = sigv0 / sig1v0
     ' Example: about 2.45 m/s2 is 0.25 g. With sigv0 = 100, sig1v0 = 60, rd = 1 and msf = 1, csr =
     ' 0.65 * 0.25 * 1.667 = 0.271. msf is not checked here and must be nonzero.

@@ -484,6 +484,8 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
         Elastica = 1
         Anelastica = 2
         Terreno = 3
+        ''' <summary>Rilevato (opera in terra che trattiene i massi).</summary>
+        Rilevato = 4
     End Enum
 
     '''<summary>

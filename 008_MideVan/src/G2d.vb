@@ -317,6 +317,10 @@ Public Module G2d
     Public Function PuntoMedio(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, Optional ByVal c As Double = 0.5) As G2dPunto
         Return New G2dPunto(p0.x + (p1.x - p0.x) * c, p0.y + (p1.y - p0.y) * c)
     End Function
+    ''' <summary>Vettore v0 + r (v1 - v0): r = 0.5 da' il vettore medio</summary>
+    Public Function VettoreMedio(ByVal v0 As G2dVettore, ByVal v1 As G2dVettore, Optional ByVal r As Double = 0.5) As G2dVettore
+        Return New G2dVettore(v0.u + (v1.u - v0.u) * r, v0.v + (v1.v - v0.v) * r)
+    End Function
     ''' <summary>Punto del segmento alla frazione t (0 in p0, 1 in p1, fuori estrapola)</summary>
     Public Function PuntoSuSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal t As Double) As G2dPunto
         Return PuntoMedio(p0, p1, t)

@@ -102,10 +102,7 @@ Public Class WGdiDisegnatore
 
     'Pixel della Graphics in coordinate del disegnatore
     Private Function PuntoDaGCPix(ByVal x As Integer, ByVal y As Integer) As PointF
-        Dim p As Point = m_cs.TrasformaDaGCPix(x, y)
-        Dim s As Single = If(p.Y < 0, -1.0F, 1.0F)
-        Dim q As PointF = WGdi.PuntoInUnita(New Point(Math.Abs(p.X), Math.Abs(p.Y)), m_g, m_um.Coordinate)
-        Return New PointF(If(p.X < 0, -q.X, q.X), s * q.Y)
+        Return WGdi.PuntoInUnita(m_cs.TrasformaDaGCPix(x, y), m_g, m_um.Coordinate)
     End Function
 
     'Punti del disegnatore in coordinate della Graphics

@@ -448,15 +448,15 @@ Public Class EstFrmPrineraNTC08ParSpe
                 m_slu_ss = Math.Round(p_struttu.m3d_s8_SSori, 4)
                 ' The file gives ag in g. It is converted to cm/s² and rounded to 4 decimals, like
                 ' the other imported values.
-                m_slu_ag = Math.Round(UMis.ConvertiAccelerazione(p_struttu.m3d_srel_ag_ProgettoOri, UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.CentimetroAlSecondo2), 4)
-                m_slu_f0 = Math.Round(p_struttu.m3d_srel_F_ProgettoOri, 4)
-                m_slu_tc = Math.Round(p_struttu.m3d_srel_TcStella_ProgettoOri, 4)
+                m_slu_ag = Math.Round(UMis.ConvertiAccelerazione(p_struttu.m3d_s8_ag_progetto, UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.CentimetroAlSecondo2), 4)
+                m_slu_f0 = Math.Round(p_struttu.m3d_s8_F0_progetto, 4)
+                m_slu_tc = Math.Round(p_struttu.m3d_s8_TcStella_progetto, 4)
 
                 ' The limit states share the same file field, so SLU and SLE get the same Ss.
                 m_sle_ss = Math.Round(p_struttu.m3d_s8_SSori, 4)
-                m_sle_ag = Math.Round(UMis.ConvertiAccelerazione(p_struttu.m3d_srel_ag_EsercizioOri, UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.CentimetroAlSecondo2), 4)
-                m_sle_f0 = Math.Round(p_struttu.m3d_srel_F_EsercizioOri, 4)
-                m_sle_tc = Math.Round(p_struttu.m3d_srel_TcStella_EsercizioOri, 4)
+                m_sle_ag = Math.Round(UMis.ConvertiAccelerazione(p_struttu.m3d_s8_ag_esercizio, UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.CentimetroAlSecondo2), 4)
+                m_sle_f0 = Math.Round(p_struttu.m3d_s8_F0_esercizio, 4)
+                m_sle_tc = Math.Round(p_struttu.m3d_s8_TcStella_esercizio, 4)
 
             End If
 

@@ -567,14 +567,14 @@ Public Class EstFrmPrineraNTC18ParSpe
                 m_slu_ss = Math.Round(struttur.m3d_s8_SSori, 4)
                 ' The file holds ag in g, while the fields keep m/s². Every imported value is
                 ' rounded to 4 decimals.
-                m_slu_ag = Math.Round(ConvertiAccelerazione(struttur.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2), 4)
-                m_slu_f0 = Math.Round(struttur.m3d_srel_F_ProgettoOri, 4)
-                m_slu_tc = Math.Round(struttur.m3d_srel_TcStella_ProgettoOri, 4)
+                m_slu_ag = Math.Round(ConvertiAccelerazione(struttur.m3d_s8_ag_progetto, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2), 4)
+                m_slu_f0 = Math.Round(struttur.m3d_s8_F0_progetto, 4)
+                m_slu_tc = Math.Round(struttur.m3d_s8_TcStella_progetto, 4)
                 'sle
                 m_sle_ss = Math.Round(struttur.m3d_s8_SSori, 4)
-                m_sle_ag = Math.Round(ConvertiAccelerazione(struttur.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2), 4)
-                m_sle_f0 = Math.Round(struttur.m3d_srel_F_EsercizioOri, 4)
-                m_sle_tc = Math.Round(struttur.m3d_srel_TcStella_EsercizioOri, 4)
+                m_sle_ag = Math.Round(ConvertiAccelerazione(struttur.m3d_s8_ag_esercizio, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2), 4)
+                m_sle_f0 = Math.Round(struttur.m3d_s8_F0_esercizio, 4)
+                m_sle_tc = Math.Round(struttur.m3d_s8_TcStella_esercizio, 4)
             End If
         Catch ex As Exception
             ' Fields assigned before the exception keep their new values, and the refresh below

@@ -415,8 +415,8 @@ Partial Public Module EstPCalSez
         Private m_pminf As G2dPunto                 ' Punto min Y ROT
         Private m_pmsup As G2dPunto                 ' Punto max Y ROT
         Private m_angan As Double                   ' angolo dell'asse neutro rad
-        Private m_sdse As Sdc.StatoDefoSezione      ' Stato di deformazione della sezione
-        Private m_poan As Sdc.StatoAsseNeutro       ' Posizione asse neutro
+        Private m_sdse As p_calsez.Sdc.StatoDefoSezione      ' Stato di deformazione della sezione
+        Private m_poan As p_calsez.Sdc.StatoAsseNeutro       ' Posizione asse neutro
         Private m_ptan As G2dPunto                  ' Punto su asse neutro
         Private m_vean As G2dVettore                ' Versore asse neutro
         Private m_veno As G2dVettore                ' Versore normale
@@ -466,12 +466,12 @@ Partial Public Module EstPCalSez
                 Return (m_angan)
             End Get
         End Property
-        Public ReadOnly Property StatoDefoSezione() As Sdc.StatoDefoSezione
+        Public ReadOnly Property StatoDefoSezione() As p_calsez.Sdc.StatoDefoSezione
             Get
                 Return m_sdse
             End Get
         End Property
-        Public ReadOnly Property StatoAsseNeutro() As Sdc.StatoAsseNeutro
+        Public ReadOnly Property StatoAsseNeutro() As p_calsez.Sdc.StatoAsseNeutro
             Get
                 Return m_poan
             End Get

@@ -96,25 +96,25 @@ Partial Public Module EstPCalSez
             m_defomax = Math.Max(m_defoinf, m_defosup)
             ' strain state of the section
             If (Math.Abs(m_defomin) <= DEFO_NULLA AndAlso Math.Abs(m_defomax) <= DEFO_NULLA) Then
-                m_sdse = Sdc.StatoDefoSezione.Nulla
+                m_sdse = p_calsez.Sdc.StatoDefoSezione.Nulla
             ElseIf (m_defomin >= 0) Then
-                m_sdse = Sdc.StatoDefoSezione.Tutta_Tesa
+                m_sdse = p_calsez.Sdc.StatoDefoSezione.Tutta_Tesa
             ElseIf (m_defomax <= 0) Then
-                m_sdse = Sdc.StatoDefoSezione.Tutta_Compressa
+                m_sdse = p_calsez.Sdc.StatoDefoSezione.Tutta_Compressa
             Else
-                m_sdse = Sdc.StatoDefoSezione.Indefinito
+                m_sdse = p_calsez.Sdc.StatoDefoSezione.Indefinito
             End If
             ' neutral axis: where the strain along the normal through the middle point is nil
             Dim pend As Double = grad.ProdScal(m_veno)
             If (Math.Abs(m_defomax - m_defomin) <= DEFO_NULLA OrElse pend = 0) Then
-                m_poan = Sdc.StatoAsseNeutro.Indefinito
+                m_poan = p_calsez.Sdc.StatoAsseNeutro.Indefinito
                 m_ptan = pmed
             Else
                 m_ptan = pmed + m_veno * (-pfd.Ec2_equilibrio_(pmed.x, pmed.y) / pend)
                 If (m_defomin < 0 AndAlso m_defomax > 0) Then
-                    m_poan = Sdc.StatoAsseNeutro.Interno
+                    m_poan = p_calsez.Sdc.StatoAsseNeutro.Interno
                 Else
-                    m_poan = Sdc.StatoAsseNeutro.Esterno
+                    m_poan = p_calsez.Sdc.StatoAsseNeutro.Esterno
                 End If
             End If
             ' crack point: centroid of the bars in tension, on the normal

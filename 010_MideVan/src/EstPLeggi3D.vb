@@ -218,6 +218,26 @@ Partial Public Module EstPLeggi3D
   End Sub
 
   ' ----------------------------------------------------------------------------------------------------------------------
+  ' calcola le coordinate degli estremi della linea d'asse dell'asta indicata
+  ' past: asta coinvolta
+  ' lst: libreria strutture
+  ' pa1,pa2: punti iniziale e finale (da m3d_punco1 e m3d_punco2)
+  ' ----------------------------------------------------------------------------------------------------------------------
+  Public Sub AltelinCoordinateAsta(ByVal past As Integer, _
+                                   ByVal lst As LegStr, _
+                                   ByRef pa1 As G3dPunto, _
+                                   ByRef pa2 As G3dPunto)
+
+    pa1 = New G3dPunto(lst.m3d_x(lst.m3d_punco1(past)), _
+                       lst.m3d_y(lst.m3d_punco1(past)), _
+                       lst.m3d_z(lst.m3d_punco1(past)))
+    pa2 = New G3dPunto(lst.m3d_x(lst.m3d_punco2(past)), _
+                       lst.m3d_y(lst.m3d_punco2(past)), _
+                       lst.m3d_z(lst.m3d_punco2(past)))
+
+  End Sub
+
+  ' ----------------------------------------------------------------------------------------------------------------------
   ' calcola la lunghezza della linea d'asse dell'asta indicata
   ' past: asta coinvolta
   ' lst: libreria strutture
@@ -1154,7 +1174,7 @@ Partial Public Module EstPLeggi3D
     For ics As Integer = 0 To lca.Count - 1
 
       ' legge gli spostamenti del caso corrente
-      lsp.LegSpo(dp.DirLavoro, 1, lcs.nomcas_cas(lca(ics)), ierr)
+      lsp.f(dp.DirLavoro, 1, lcs.nomcas_cas(lca(ics)), ierr)
       ' Here ierr = 0 is taken as a failed read. Any nonzero value lets the scan go on.
       If ierr = 0 Then
         eer.Errore(String.Format("Impossibile leggere il file spostamenti di PrineraWin (caso {0}).", lcs.nomcas_cas(lca(ics))), Err.LivelloErrore.Normale)
@@ -1315,7 +1335,7 @@ Partial Public Module EstPLeggi3D
     Dim la As New LegAst
 
     ' The bar file of the case is read on every call, and isol = 0 marks a failed read.
-    la.LegAst(dp.DirLavoro, 1, lcs.nomcas_cas(icas), isol)
+    la.g(dp.DirLavoro, 1, lcs.nomcas_cas(icas), isol)
     If isol = 0 Then
       eer.Errore(String.Format("Impossibile leggere il file aste di PrineraWin (caso {0}).", lcs.nomcas_cas(icas)), Err.LivelloErrore.Normale)
       Return Nothing

@@ -432,6 +432,19 @@ Partial Friend Class DBTravPrec
       End If
    End Sub
 
+   ' Side view extent of the whole beam: p0 holds the start abscissa and the lowest y, p1 the
+   ' end abscissa and the highest y.
+   Friend Sub ln3_estremi_xy(gcom As Boolean, ByRef p0 As MideVan.G2dPunto, ByRef p1 As MideVan.G2dPunto)
+      ln3_estremi_x_intera_trave(p0.x, p1.x)
+      ln3_estremi_y(gcom, p0.y, p1.y)
+   End Sub
+
+   ' The same for segment pconc.
+   Friend Sub ln3_estremi_xy(pconc As Integer, gcom As Boolean, ByRef p0 As MideVan.G2dPunto, ByRef p1 As MideVan.G2dPunto)
+      ln3_estremi_x_intervallo(pconc, p0.x, p1.x)
+      ln3_estremi_y(pconc, gcom, p0.y, p1.y)
+   End Sub
+
    Friend Sub ln3_estremi_x_intervallo(pconc As Integer, ByRef x0 As Double, ByRef x1 As Double)
       x0 = ln2_progr(pconc)
       x1 = ln2_progr(pconc + 1)

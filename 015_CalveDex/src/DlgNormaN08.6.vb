@@ -4,7 +4,6 @@ Partial Public Class DlgNormaN08
 #Region "Dichiarazioni"
     ' Generali -------------------------------------------------------------------
     '
-    Private Const MOLEPS = 100.0         ' Mole per centimetro
     ' Il booleano che disattiva la gestione dell'evento change delle textbox.
 
 #End Region

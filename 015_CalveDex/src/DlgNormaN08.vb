@@ -61,12 +61,6 @@ Partial Class DlgNormaN08
     Friend WithEvents c_bt_reset As System.Windows.Forms.Button
 
     ''' <summary>
-    ''' A Const with no As clause takes the type of its literal, so 100.0 makes this a Double. With
-    ''' no access modifier it is Private to this class.
-    ''' </summary>
-    Const MOLEPS = 100.0
-
-    ''' <summary>
     ''' Dim at class level declares a Private field. A Boolean field starts as False until code
     ''' assigns it.
     ''' </summary>

@@ -120,7 +120,7 @@ Partial Public Class FormFerri
         g_db.ln3_estremi_x_intera_trave(xmin, xmax)
         ' The highlight width scales with the whole beam length. For example, a parameter of 0.005
         ' on a beam from 0 to 2000 gives a width of 10.
-        dfr = g_dp.get_ParGlo(0).get_ParDouble(30) * (xmax - xmin)
+        dfr = g_dp.ParGlo(0).ParDouble(30) * (xmax - xmin)
         ' The style is created on the first call and reused after that.
         If Not c_cad_trv.CadStili.ContieneStileTratto("SelezioneTemporaneaFerri") Then
             tmps = c_cad_trv.CadStili.AggiungiStileTratto(dfr, True)

@@ -471,7 +471,7 @@ Partial Module Pino
     Public Function nr3_N08_anc_fbpt_(Optional pstep As Integer = -1, Optional db1 As Integer = 0) As Double
         'Δfbpt Δ lbpt lpt0
 
-        Return g_dp.get_ParGlo(0).get_ParDouble(39) * g_dp.get_ParGlo(0).get_ParDouble(40) * nr3_N08_clT_fctd_(pstep, db1)
+        Return g_dp.ParGlo(0).ParDouble(39) * g_dp.ParGlo(0).ParDouble(40) * nr3_N08_clT_fctd_(pstep, db1)
 
 
     End Function
@@ -483,7 +483,7 @@ Partial Module Pino
         'la lunghezza di trasferimento ...
         'qua non selezioniamo il minore, impostiamo il lpt0 e poi il resto lo facciamo in proporzione o con un altro
 
-        Return g_dp.get_ParGlo(0).get_ParDouble(41) * g_dp.get_ParGlo(0).get_ParDouble(42) * diametro * spm0 / nr3_N08_anc_fbpt_(pstep, db1)
+        Return g_dp.ParGlo(0).ParDouble(41) * g_dp.ParGlo(0).ParDouble(42) * diametro * spm0 / nr3_N08_anc_fbpt_(pstep, db1)
 
     End Function
     '07
@@ -504,7 +504,7 @@ Partial Module Pino
     Public Function nr3_N08_anc_fbpd_(Optional db1 As Integer = 0) As Double
         'Δfbpd Δ lbpd lpd
         'Δfbpd Δ lbpd
-        Return g_dp.get_ParGlo(0).get_ParDouble(43) * g_dp.get_ParGlo(0).get_ParDouble(40) * nr3_N08_clT_fctd_(, db1)
+        Return g_dp.ParGlo(0).ParDouble(43) * g_dp.ParGlo(0).ParDouble(40) * nr3_N08_clT_fctd_(, db1)
 
     End Function
     '07
@@ -513,7 +513,7 @@ Partial Module Pino
 
         ' lbpd adds to lpt2 the length that carries the rise from spm_infinito to spd at bond
         ' stress fbpd.
-        Return nr3_N08_anc_lpt2_(diametro, spm_infinito) + g_dp.get_ParGlo(0).get_ParDouble(42) * diametro * (spd - spm_infinito) / nr3_N08_anc_fbpd_(db1)
+        Return nr3_N08_anc_lpt2_(diametro, spm_infinito) + g_dp.ParGlo(0).ParDouble(42) * diametro * (spd - spm_infinito) / nr3_N08_anc_fbpd_(db1)
 
     End Function
     '07 EuroCode

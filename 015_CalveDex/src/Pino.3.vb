@@ -365,7 +365,7 @@ azzera:
 
         ' PerPar 0 gives the old partialisation, which is also used whenever it is disabled
         ' globally.
-        If g_db.nr2_N08_parzializzazione(0) = VecchiaParzializzazione Or g_dp.get_ParGlo(0).get_ParBoolean(ISCAD.enumBoGlob.JeffDisabilitata) = True Then
+        If g_db.nr2_N08_parzializzazione(0) = VecchiaParzializzazione Or g_dp.ParGlo(0).ParBoolean(ISCAD.enumBoGlob.JeffDisabilitata) = True Then
             PerPar = 0
         Else
             PerPar = 1

@@ -6,8 +6,6 @@ Partial Module Pino
     Private Const NULLOLOC_progre As Double = 0.00001
     Private Const NULLOLOC_epsilon As Double = 0.0000000001
 
-    Private Const DYRALLA As Double = -10.0#
-    Private Const EINFINITO As Double = 1.0E+12
     Private Const CLSYANGESE As Double = 300000
     Private Const ECAVIPREDEFINITO As Double = 2000000
     Private Const EFERRIPREDEFINITO As Double = 2100000
@@ -147,7 +145,7 @@ Partial Module Pino
         g_db.sp2_tempo(k) = 28
 
         ' The lifting step is added only when global boolean parameter 14 is set.
-        If g_dp.get_ParGlo(0).get_ParBoolean(14) = True Then
+        If g_dp.ParGlo(0).ParBoolean(14) = True Then
             k = k + 1
             g_db.sp2_tipo(k) = TipoStep.Sollevamento
             g_db.sp2_descr(k) = "Sollevamento"
@@ -488,7 +486,7 @@ Partial Module Pino
         Dim intco As Double
         Dim il As Double
 
-        il = g_dp.get_ParGlo(0).get_ParDouble(36)
+        il = g_dp.ParGlo(0).ParDouble(36)
 
         ritorno = 1
         ' Resetting the counter makes every call rebuild the automatic loads from scratch rather

@@ -260,6 +260,58 @@ Partial Public Class Principale
         End If
     End Sub
 
+    ''' <summary>
+    ''' File jobs of the menu and the toolbar: each passes this form's dialogs and the DBTravPrec file
+    ''' routines to the g_dp routine of the same name, which checks the demo mode, then refreshes.
+    ''' </summary>
+    Private Sub ProgNuovoFile()
+        If (m_DisattivaEvento) Then Exit Sub
+        If Not g_dp.ProgNuovoFile(c_salvafile, AddressOf g_db.file_salva, True, True) Then Exit Sub
+        ' A new job starts from the same proposals as Main.
+        OFChiudiTutti()
+        g_db.reset_database_tutto()
+        ProponiStep()
+        g_db.reset_database_storia_perdite(0)
+        ProponiCondizioni()
+        ProponiCasiCarico()
+        ProgAggiornaDopoFile()
+    End Sub
+
+    Private Sub ProgApriFile()
+        If (m_DisattivaEvento) Then Exit Sub
+        OFChiudiTutti()
+        If Not g_dp.ProgApriFile(c_aprifile, c_salvafile, AddressOf g_db.file_apri, AddressOf g_db.file_salva, True, True) Then Exit Sub
+        ProgAggiornaDopoFile()
+    End Sub
+
+    Private Sub ProgSalvaFile()
+        If (m_DisattivaEvento) Then Exit Sub
+        g_dp.ProgSalvaFile(c_salvafile, AddressOf g_db.file_salva, True)
+        Me.Text = g_dp.IntestazioneProgramma
+    End Sub
+
+    Private Sub ProgSalvaFileConNome()
+        If (m_DisattivaEvento) Then Exit Sub
+        g_dp.ProgSalvaFileConNome(c_salvafile, AddressOf g_db.file_salva, True)
+        Me.Text = g_dp.IntestazioneProgramma
+    End Sub
+
+    ''' <summary>
+    ''' True means the closing must be cancelled.
+    ''' </summary>
+    Private Function ProgEsciFile() As Boolean
+        Return g_dp.ProgEsciFile(c_salvafile, AddressOf g_db.file_salva, True, True)
+    End Function
+
+    Private Sub ProgAggiornaDopoFile()
+        m_DisattivaEvento = True
+        m_pstep = 0
+        c_vis_s.Text = WinCtr.stringa_da_step(g_db, 0, g_db.sp2_numero - 1)
+        CtrAggiorna()
+        CtrDisegnaCad(True)
+        m_DisattivaEvento = False
+    End Sub
+
     Private Sub ProgOpzioni()
         If (m_DisattivaEvento) Then Exit Sub
 

@@ -614,7 +614,8 @@ Partial Public Class Principale
     End Sub
 
     Private Sub m_file_esci_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_file_esci.Click
-        ProgEsciFile()
+        ' OnClosing asks through ProgEsciFile.
+        Me.Close()
     End Sub
 
     '==========  OPZIONI
@@ -637,6 +638,9 @@ Partial Public Class Principale
         ' owner.
         s = "Calcolo di travi in C.A.P."
         g_dp.ApriInformazioni(s, Me)
+    End Sub
+    Private Sub m_info_ifas_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles m_info_ifas.Click
+        g_dp.ApriInvioEMailPerAssistenza(Me, c_salvafile, AddressOf g_db.file_salva)
     End Sub
 
     '=======================  CtrAreaGrafica

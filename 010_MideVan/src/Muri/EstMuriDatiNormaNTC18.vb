@@ -11,8 +11,8 @@ Namespace Muri
         ''' The strings start as Nothing, the enums at their zero value, and the numbers at 0.
         ''' </summary>
         Private m_SSM1_Si As Boolean
-        Private m_SSM1_CatTopo As CategoriaTopografica
-        Private m_SSM1_CatSott As CategoriaSottosuolo
+        Private m_SSM1_CatTopo As NorNTC17gen18.CategoriaTopografica
+        Private m_SSM1_CatSott As NorNTC17gen18.CategoriaSottosuolo
         Private m_SSM1_desloc As String
         Private m_SSM1_desvno As String
         Private m_SSM1_descus As String
@@ -35,19 +35,19 @@ Namespace Muri
                 m_SSM1_Si = value
             End Set
         End Property
-        Public Property SismaCategoriaTopografica() As CategoriaTopografica
+        Public Property SismaCategoriaTopografica() As NorNTC17gen18.CategoriaTopografica
             Get
                 Return m_SSM1_CatTopo
             End Get
-            Set(ByVal value As CategoriaTopografica)
+            Set(ByVal value As NorNTC17gen18.CategoriaTopografica)
                 m_SSM1_CatTopo = value
             End Set
         End Property
-        Public Property SismaCategoriaSottosuolo() As CategoriaSottosuolo
+        Public Property SismaCategoriaSottosuolo() As NorNTC17gen18.CategoriaSottosuolo
             Get
                 Return m_SSM1_CatSott
             End Get
-            Set(ByVal value As CategoriaSottosuolo)
+            Set(ByVal value As NorNTC17gen18.CategoriaSottosuolo)
                 m_SSM1_CatSott = value
             End Set
         End Property
@@ -138,7 +138,7 @@ Namespace Muri
 
             wrt.WriteAttributeString("SSM1_Si", ns_uri, Xml.XmlConvert.ToString(m_SSM1_Si))
             ' Both categories are stored as integers, so changing the values of
-            ' CategoriaTopografica or CategoriaSottosuolo changes the meaning of saved files.
+            ' NorNTC17gen18.CategoriaTopografica or NorNTC17gen18.CategoriaSottosuolo changes the meaning of saved files.
             wrt.WriteAttributeString("SSM1_CatTopo", ns_uri, Xml.XmlConvert.ToString(CInt(m_SSM1_CatTopo)))
             wrt.WriteAttributeString("SSM1_CatSott", ns_uri, Xml.XmlConvert.ToString(CInt(m_SSM1_CatSott)))
             ' A Nothing string is written as an empty attribute and reloads as an empty string.
@@ -173,8 +173,8 @@ Namespace Muri
                 Select Case rdr.LocalName
                     Case "SSM1_Si" : m_SSM1_Si = Xml.XmlConvert.ToBoolean(rdr.Value)
                     ' The integer is cast to the enum without a range check.
-                    Case "SSM1_CatTopo" : m_SSM1_CatTopo = CType(Xml.XmlConvert.ToInt32(rdr.Value), CategoriaTopografica)
-                    Case "SSM1_CatSott" : m_SSM1_CatSott = CType(Xml.XmlConvert.ToInt32(rdr.Value), CategoriaSottosuolo)
+                    Case "SSM1_CatTopo" : m_SSM1_CatTopo = CType(Xml.XmlConvert.ToInt32(rdr.Value), NorNTC17gen18.CategoriaTopografica)
+                    Case "SSM1_CatSott" : m_SSM1_CatSott = CType(Xml.XmlConvert.ToInt32(rdr.Value), NorNTC17gen18.CategoriaSottosuolo)
                     Case "SSM1_desloc" : m_SSM1_desloc = rdr.Value
                     Case "SSM1_desvno" : m_SSM1_desvno = rdr.Value
                     Case "SSM1_descus" : m_SSM1_descus = rdr.Value

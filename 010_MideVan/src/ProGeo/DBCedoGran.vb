@@ -517,7 +517,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If idgus.Length <= 0 Then
-            eer.Errore("L'insieme di gusci è vuoto.")
+            eer.Errore("L'insieme di gusci è vuoto.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -529,7 +529,7 @@ Public NotInheritable Class DBCedoGran
         ' The structure file is read once here and shared by the geometry and load steps.
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -541,7 +541,7 @@ Public NotInheritable Class DBCedoGran
             ' trova l'indice numerico del guscio
             indgus(i) = EstPLeggi3D.AltelinCercaGuscioDaNome(idgus(i), legstr)
             If indgus(i) < 0 Then
-                eer.Errore("Nessun guscio ha l'ID specificato.")
+                eer.Errore("Nessun guscio ha l'ID specificato.", Err.LivelloErrore.Normale)
                 Return False
             End If
 
@@ -638,7 +638,7 @@ Public NotInheritable Class DBCedoGran
            m_du.Origine <> DatiCedoGran.OrigineDati.GusciPrinera Then
 
             eer.Errore("Occorre importare i dati completi almeno una volta, " + _
-                       "prima di poter aggiornare le sollecitazioni.")
+                       "prima di poter aggiornare le sollecitazioni.", Err.LivelloErrore.Normale)
             Return False
 
         End If
@@ -695,7 +695,7 @@ Public NotInheritable Class DBCedoGran
                 Dim ie As Int32 = 0
                 legstr.legstr(dp.DirLavoro, "struttur.str", ie)
                 If ie = 0 Then
-                    eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
+                    eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
                     Return False
                 End If
 
@@ -704,7 +704,7 @@ Public NotInheritable Class DBCedoGran
                 For i = 0 To m_du.OriDWGusciId.Length - 1
                     indgus(i) = EstPLeggi3D.AltelinCercaGuscioDaNome(m_du.OriDWGusciId(i), legstr)
                     If indgus(i) < 0 Then
-                        eer.Errore("Nessun guscio ha l'ID specificato.")
+                        eer.Errore("Nessun guscio ha l'ID specificato.", Err.LivelloErrore.Normale)
                         m_mod.Dati.ControllaOgniDatoInserito = True
                         Return False
                     End If
@@ -754,7 +754,7 @@ Public NotInheritable Class DBCedoGran
         ' Controlla i dati generali
 
         If nnod < 0 Then
-            eer.Errore("Il nome del nodo non è valido.")
+            eer.Errore("Il nome del nodo non è valido.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -762,29 +762,29 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' Cerca il nodo col nome specificato
         Dim nind As Int32 = EstPLeggi3D.AltelinCercaNodoDaNome(nnod, legstr)
         If nind < 0 Then
-            eer.Errore("Nessun nodo ha il nome specificato.")
+            eer.Errore("Nessun nodo ha il nome specificato.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' Lettura dei vincoli
         Dim legvin As New LegVin
-        legvin.LegVin(dp.DirLavoro, ie)
+        legvin.LeggiVincoli(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file vincoli di PrineraWin.")
+            eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' Ottiene la posizione dal nodo.
         If legvin.tipvin(legstr.m3d_vinnod(nind)) = "L"c Then
             ' Nodo libero
-            eer.Errore("Il nodo selezionato non è vincolato.")
+            eer.Errore("Il nodo selezionato non è vincolato.", Err.LivelloErrore.Normale)
             Return False
         Else
             z0 = legstr.m3d_z(legstr.m3d_punnod(nind))
@@ -842,7 +842,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If nnod < 0 Then
-            eer.Errore("Il nome del nodo non è valido.")
+            eer.Errore("Il nome del nodo non è valido.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -852,22 +852,22 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' Cerca il nodo col nome specificato.
         nvin = EstPLeggi3D.AltelinCercaNodoDaNome(nnod, legstr)
         If nvin < 0 Then
-            eer.Errore("Nessun nodo ha il nome specificato.")
+            eer.Errore("Nessun nodo ha il nome specificato.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' Lettura dei vincoli
         Dim legvin As New LegVin
-        legvin.LegVin(dp.DirLavoro, ie)
+        legvin.LeggiVincoli(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file vincoli di PrineraWin.")
+            eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -876,7 +876,7 @@ Public NotInheritable Class DBCedoGran
         If legvin.tipvin(legstr.m3d_vinnod(nvin)) = "L"c Then
 
             ' Nodo libero
-            eer.Errore("Il nodo selezionato non è vincolato.")
+            eer.Errore("Il nodo selezionato non è vincolato.", Err.LivelloErrore.Normale)
             Return False
 
         Else
@@ -884,7 +884,7 @@ Public NotInheritable Class DBCedoGran
             ncas = New LegCas
             ncas.legcas(dp.DirLavoro, "", ie)
             If ie = 0 Then
-                eer.Errore("Impossibile leggere il file casi di PrineraWin.")
+                eer.Errore("Impossibile leggere il file casi di PrineraWin.", Err.LivelloErrore.Normale)
                 Return False
             End If
 
@@ -907,11 +907,11 @@ Public NotInheritable Class DBCedoGran
                     For icas = 0 To lcas.Length - 1
 
                         ' Legge i dati di un caso
-                        lrea.LegRea(dp.DirLavoro, 1, ncas.nomcas_cas(lcas(icas)), ie)
+                        lrea.e(dp.DirLavoro, 1, ncas.nomcas_cas(lcas(icas)), ie)
                         If ie = 0 Then
                             eer.Errore(String.Format("Impossibile leggere le " + _
                                        "reazioni vincolari di PrineraWin (caso {0}).", _
-                                       lcas(icas) + 1))
+                                       lcas(icas) + 1), Err.LivelloErrore.Normale)
                             Return False
                         End If
 
@@ -954,11 +954,11 @@ Public NotInheritable Class DBCedoGran
                     lrea = New LegRea
                     For icas = 0 To lcas.Length - 1
 
-                        lrea.LegRea(dp.DirLavoro, 1, ncas.nomcas_cas(lcas(icas)), ie)
+                        lrea.e(dp.DirLavoro, 1, ncas.nomcas_cas(lcas(icas)), ie)
                         If ie = 0 Then
                             eer.Errore(String.Format("Impossibile leggere le " + _
                                        "reazioni vincolari di PrineraWin (caso {0}).", _
-                                       lcas(icas) + 1))
+                                       lcas(icas) + 1), Err.LivelloErrore.Normale)
                             Return False
                         End If
 
@@ -997,11 +997,11 @@ Public NotInheritable Class DBCedoGran
                     lrea = New LegRea
                     For icas = 0 To lcas.Length - 1
 
-                        lrea.LegRea(dp.DirLavoro, 1, ncas.nomcas_cas(lcas(icas)), ie)
+                        lrea.e(dp.DirLavoro, 1, ncas.nomcas_cas(lcas(icas)), ie)
                         If ie = 0 Then
                             eer.Errore(String.Format("Impossibile leggere le " + _
                                        "reazioni vincolari di PrineraWin (caso {0}).", _
-                                       lcas(icas) + 1))
+                                       lcas(icas) + 1), Err.LivelloErrore.Normale)
                             Return False
                         End If
 
@@ -1037,7 +1037,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo finale
 
         If liscasid.Count <= 0 Then
-            eer.Errore("Non vi sono sforzi di compressione.")
+            eer.Errore("Non vi sono sforzi di compressione.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1080,7 +1080,7 @@ Public NotInheritable Class DBCedoGran
         ' Controlla i dati generali
 
         If idtr < 0 Then
-            eer.Errore("L'ID della travata non è valido.")
+            eer.Errore("L'ID della travata non è valido.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1088,14 +1088,14 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' trova l'indice numerico della travata
         iind = EstPLeggi3D.AltelinCercaTravataDaId(idtr, legstr)
         If iind < 0 Then
-            eer.Errore("Nessuna travata ha l'ID specificato.")
+            eer.Errore("Nessuna travata ha l'ID specificato.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1104,7 +1104,7 @@ Public NotInheritable Class DBCedoGran
         ' Both a beam with no members and a first entry below 0 are rejected. The section and
         ' orientation are taken from the first member only.
         If ldif.Length <= 0 Then
-            eer.Errore("La travata specificata è vuota.")
+            eer.Errore("La travata specificata è vuota.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1114,19 +1114,19 @@ Public NotInheritable Class DBCedoGran
         b = 0.0F
         h = 0.0F
         If ldif(0) < 0 Then
-            eer.Errore("La prima asta della travata non esiste.")
+            eer.Errore("La prima asta della travata non esiste.", Err.LivelloErrore.Normale)
             Return False
         End If
         Dim legsez As New LegSez
         legsez.legsez(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file sezioni di PrineraWin.")
+            eer.Errore("Impossibile leggere il file sezioni di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
         EstPLeggi3D.AltelinIngombroSezione(legstr.m3d_punsez(ldif(0)), legsez, b, h)
         ' A section with no usable bounding size cannot give a strip width.
         If b <= 0.0F OrElse h <= 0.0F Then
-            eer.Errore("La sezione della prima asta della travata non è compatibile.")
+            eer.Errore("La sezione della prima asta della travata non è compatibile.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1134,7 +1134,7 @@ Public NotInheritable Class DBCedoGran
         Dim legori As New LegOri
         legori.legori(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file orientamenti di PrineraWin.")
+            eer.Errore("Impossibile leggere il file orientamenti di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
         Dim angolo_camp As Double = legori.angolo_ori(legstr.m3d_punori(ldif(0)))
@@ -1157,7 +1157,7 @@ Public NotInheritable Class DBCedoGran
         ' Footing length is the whole beam length from AltelinLunghezzaTotaleTravata, not the
         ' largest span.
         If ltot <= 0.0F Then
-            eer.Errore("La travata ha lunghezza negativa o nulla.")
+            eer.Errore("La travata ha lunghezza negativa o nulla.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1196,7 +1196,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If idtr < 0 Then
-            eer.Errore("L'ID della travata non è valido.")
+            eer.Errore("L'ID della travata non è valido.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1204,21 +1204,21 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' trova l'indice numerico della travata
         iind = EstPLeggi3D.AltelinCercaTravataDaId(idtr, legstr)
         If iind < 0 Then
-            eer.Errore("Nessuna travata ha l'ID specificato.")
+            eer.Errore("Nessuna travata ha l'ID specificato.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' trova le aste della travata
         Dim ldif() As Int32 = EstPLeggi3D.AltelinListaAsteDaTravata(iind, legstr)
         If ldif.Length <= 0 Then
-            eer.Errore("La travata specificata è vuota.")
+            eer.Errore("La travata specificata è vuota.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1227,13 +1227,13 @@ Public NotInheritable Class DBCedoGran
         b = 0.0F
         h = 0.0F
         If ldif(0) < 0 Then
-            eer.Errore("La prima asta della travata non esiste.")
+            eer.Errore("La prima asta della travata non esiste.", Err.LivelloErrore.Normale)
             Return False
         End If
         Dim legsez As New LegSez
         legsez.legsez(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file sezioni di PrineraWin.")
+            eer.Errore("Impossibile leggere il file sezioni di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
         ' Here b is taken as read, and only its role in the load product below matters.
@@ -1243,7 +1243,7 @@ Public NotInheritable Class DBCedoGran
         Dim ltot As Double
         ltot = EstPLeggi3D.AltelinLunghezzaTotaleTravata(ldif, legstr, eer)
         If ltot <= 0.0F Then
-            eer.Errore("La travata ha lunghezza negativa o nulla.")
+            eer.Errore("La travata ha lunghezza negativa o nulla.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1260,7 +1260,7 @@ Public NotInheritable Class DBCedoGran
         Dim ncas As New LegCas
         ncas.legcas(dp.DirLavoro, "", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file casi di PrineraWin.")
+            eer.Errore("Impossibile leggere il file casi di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1311,7 +1311,7 @@ Public NotInheritable Class DBCedoGran
         ' Importazione dei dati e controllo, solo gli sforzi di compressione sono buoni
 
         If liscasid.Count <= 0 Then
-            eer.Errore("Non sono stati trovati casi di carico adatti.")
+            eer.Errore("Non sono stati trovati casi di carico adatti.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1362,7 +1362,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If idmg < 0 Then
-            eer.Errore("L'ID del macroguscio non è valido.")
+            eer.Errore("L'ID del macroguscio non è valido.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1370,21 +1370,21 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' Trova l'indice numerico del macroguscio
         iind = EstPLeggi3D.AltelinCercaMacroguscioDaId(idmg, legstr)
         If iind < 0 Then
-            eer.Errore("Nessun macroguscio ha l'ID specificato.")
+            eer.Errore("Nessun macroguscio ha l'ID specificato.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' trova i gusci del macroguscio
         ldif = EstPLeggi3D.AltelinListaGusciDaMacroguscio(iind, legstr)
         If ldif.Length <= 0 Then
-            eer.Errore("Il macroguscio specificato è vuoto.")
+            eer.Errore("Il macroguscio specificato è vuoto.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1409,7 +1409,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If idmg < 0 Then
-            eer.Errore("L'ID del macroguscio non è valido.")
+            eer.Errore("L'ID del macroguscio non è valido.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1417,21 +1417,21 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' trova l'indice numerico del macroguscio
         iind = EstPLeggi3D.AltelinCercaMacroguscioDaId(idmg, legstr)
         If iind < 0 Then
-            eer.Errore("Nessun macroguscio ha l'ID specificato.")
+            eer.Errore("Nessun macroguscio ha l'ID specificato.", Err.LivelloErrore.Normale)
             Return False
         End If
 
         ' trova i gusci del macroguscio
         ldif = EstPLeggi3D.AltelinListaGusciDaMacroguscio(iind, legstr)
         If ldif.Length <= 0 Then
-            eer.Errore("Il macroguscio specificato è vuoto.")
+            eer.Errore("Il macroguscio specificato è vuoto.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1460,7 +1460,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If indgus.Count <= 0 Then
-            eer.Errore("L'insieme di gusci è vuoto.")
+            eer.Errore("L'insieme di gusci è vuoto.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1468,7 +1468,7 @@ Public NotInheritable Class DBCedoGran
         spe = New legSpe
         spe.legspe(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file spessori di PrineraWin.")
+            eer.Errore("Impossibile leggere il file spessori di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1489,7 +1489,7 @@ Public NotInheritable Class DBCedoGran
         ' A zero or negative zmax is reported as a missing thickness, before plan sizes are
         ' checked.
         If zmax <= 0.0F Then
-            eer.Errore("L'insieme di gusci ha spessore negativo o nullo.")
+            eer.Errore("L'insieme di gusci ha spessore negativo o nullo.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1499,7 +1499,7 @@ Public NotInheritable Class DBCedoGran
         b = G2d.DistanzaPuntoPunto(qua.Vertice(0), qua.Vertice(1))
         l = G2d.DistanzaPuntoPunto(qua.Vertice(1), qua.Vertice(2))
         If b <= 0.0F OrElse l <= 0.0F Then
-            eer.Errore("L'insieme di gusci ha base o lunghezza negativa o nulla.")
+            eer.Errore("L'insieme di gusci ha base o lunghezza negativa o nulla.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1559,7 +1559,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If indgus.Count <= 0 Then
-            eer.Errore("L'insieme di gusci è vuoto.")
+            eer.Errore("L'insieme di gusci è vuoto.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1569,7 +1569,7 @@ Public NotInheritable Class DBCedoGran
         spe = New legSpe
         spe.legspe(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file spessori di PrineraWin.")
+            eer.Errore("Impossibile leggere il file spessori di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1597,7 +1597,7 @@ Public NotInheritable Class DBCedoGran
         ncas = New LegCas
         ncas.legcas(dp.DirLavoro, "", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file casi di PrineraWin.")
+            eer.Errore("Impossibile leggere il file casi di PrineraWin.", Err.LivelloErrore.Normale)
             Return False
         End If
 
@@ -1614,11 +1614,11 @@ Public NotInheritable Class DBCedoGran
             If lcsq IsNot Nothing AndAlso lcsq.Length > 0 Then
                 lsp = New legspo
                 For isol = 0 To lcsq.Length - 1
-                    lsp.LegSpo(dp.DirLavoro, 1, ncas.nomcas_cas(lcsq(isol)), ie)
+                    lsp.f(dp.DirLavoro, 1, ncas.nomcas_cas(lcsq(isol)), ie)
                     If ie = 0 Then
                         eer.Errore(String.Format("Impossibile leggere il file spostamenti " + _
                                                  "di PrineraWin (caso {0}).", _
-                                                 ncas.nomcas_cas(lcsq(isol))))
+                                                 ncas.nomcas_cas(lcsq(isol))), Err.LivelloErrore.Normale)
                         Return False
                     End If
                     Dim dir As Int32 = -1
@@ -1636,7 +1636,7 @@ Public NotInheritable Class DBCedoGran
                             eer.Errore(String.Format("Impossibile calcolare " + _
                                                      "la risultante delle pressioni " + _
                                                      "dell'insieme di gusci " + _
-                                                     "(caso {0}).", lcsq(isol) + 1))
+                                                     "(caso {0}).", lcsq(isol) + 1), Err.LivelloErrore.Normale)
                             Return False
                         End If
                         If nrx.NorZ > pmax Then
@@ -1661,11 +1661,11 @@ Public NotInheritable Class DBCedoGran
             If lcsp IsNot Nothing AndAlso lcsp.Length > 0 Then
                 lsp = New legspo
                 For isol = 0 To lcsp.Length - 1
-                    lsp.LegSpo(dp.DirLavoro, 1, ncas.nomcas_cas(lcsp(isol)), ie)
+                    lsp.f(dp.DirLavoro, 1, ncas.nomcas_cas(lcsp(isol)), ie)
                     If ie = 0 Then
                         eer.Errore(String.Format("Impossibile leggere il file spostamenti " + _
                                                  "di PrineraWin (caso {0}).", _
-                                                 ncas.nomcas_cas(lcsp(isol))))
+                                                 ncas.nomcas_cas(lcsp(isol))), Err.LivelloErrore.Normale)
                         Return False
                     End If
                     Dim dir As Int32 = -1
@@ -1680,7 +1680,7 @@ Public NotInheritable Class DBCedoGran
                             eer.Errore(String.Format("Impossibile calcolare " + _
                                                      "la risultante delle pressioni " + _
                                                      "dell'insieme di gusci " + _
-                                                     "(caso {0}).", lcsp(isol) + 1))
+                                                     "(caso {0}).", lcsp(isol) + 1), Err.LivelloErrore.Normale)
                             Return False
                         End If
                         If nrx.NorZ > pmax Then
@@ -1703,11 +1703,11 @@ Public NotInheritable Class DBCedoGran
             If lcqp IsNot Nothing AndAlso lcqp.Length > 0 Then
                 lsp = New legspo
                 For isol = 0 To lcqp.Length - 1
-                    lsp.LegSpo(dp.DirLavoro, 1, ncas.nomcas_cas(lcqp(isol)), ie)
+                    lsp.f(dp.DirLavoro, 1, ncas.nomcas_cas(lcqp(isol)), ie)
                     If ie = 0 Then
                         eer.Errore(String.Format("Impossibile leggere il file spostamenti " + _
                                                  "di PrineraWin (caso {0}).", _
-                                                 ncas.nomcas_cas(lcqp(isol))))
+                                                 ncas.nomcas_cas(lcqp(isol))), Err.LivelloErrore.Normale)
                         Return False
                     End If
                     Dim dir As Int32 = -1
@@ -1722,7 +1722,7 @@ Public NotInheritable Class DBCedoGran
                             eer.Errore(String.Format("Impossibile calcolare " + _
                                                      "la risultante delle pressioni " + _
                                                      "dell'insieme di gusci " + _
-                                                     "(caso {0}).", lcqp(isol) + 1))
+                                                     "(caso {0}).", lcqp(isol) + 1), Err.LivelloErrore.Normale)
                             Return False
                         End If
                         If nrx.NorZ > pmax Then
@@ -1743,7 +1743,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo finale
 
         If liscasid.Count <= 0 Then
-            eer.Errore("Non sono stati trovati casi di carico adatti.")
+            eer.Errore("Non sono stati trovati casi di carico adatti.", Err.LivelloErrore.Normale)
             Return False
         End If
 

@@ -664,7 +664,7 @@ Namespace ProGeo
 
             '*** Apertura del file vincoli di PrineraWin
             lvi = New p_leggi3D.LegVin()
-            lvi.LegVin(dp.DirLavoro, i3d)
+            lvi.LeggiVincoli(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
                 eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Normale)
@@ -750,7 +750,7 @@ Namespace ProGeo
         ''' </summary>
         Private Function ImportaDaPrineraNodoSollecitazioni(ByVal nnod As Integer, ByVal dp As EstDatiProgramma, ByVal opzd As OpzioniPrinera, ByVal eer As IErrAscoltatore) As Boolean
             Dim apc, bb, ab, dm, dk, cmp As Double
-            Dim cts As CategoriaSottosuolo
+            Dim cts As NorNTC17gen18.CategoriaSottosuolo
             Dim inod As Integer               'indice del nodo
             Dim tipcomb As Integer            'tipo di combinazione: 1=DM.2008 e 2=DM.2018
             Dim icsls() As Integer
@@ -783,7 +783,7 @@ Namespace ProGeo
 
             '*** Apertura del file vincoli di PrineraWin
             lvi = New p_leggi3D.LegVin()
-            lvi.LegVin(dp.DirLavoro, i3d)
+            lvi.LeggiVincoli(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
                 eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Normale)
@@ -810,26 +810,26 @@ Namespace ProGeo
             msso = lst.m3d_s8_SSori
 
             cmp = 0.0                   'accelerazione di progetto amplificata con B so e mod_ST
-            If lst.m3d_srel_ag_ProgettoOri > 0.0 Then
-                cmp = ConvertiAccelerazione(lst.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
+            If lst.m3d_s8_ag_progetto > 0.0 Then
+                cmp = ConvertiAccelerazione(lst.m3d_s8_ag_progetto, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
 
             apc = 0.0                   'accelerazione allo SLE amplificata con B so e mod_ST
-            If lst.m3d_srel_ag_EsercizioOri > 0.0 Then
-                apc = ConvertiAccelerazione(lst.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
+            If lst.m3d_s8_ag_esercizio > 0.0 Then
+                apc = ConvertiAccelerazione(lst.m3d_s8_ag_esercizio, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
 
-            cts = CategoriaSottosuolo.A
+            cts = NorNTC17gen18.CategoriaSottosuolo.A
             ' The category is A only when msso is exactly 1.0; any other value, even 1.0000001,
             ' selects C.
             If msso <> 1.0 Then
-                cts = CategoriaSottosuolo.C
+                cts = NorNTC17gen18.CategoriaSottosuolo.C
             End If
 
             ' The beta coefficients take the accelerations before the msso × mst scaling below.
             ' Moving the scaling above these calls changes dk and dm.
-            dk = CoefBetaEsseCap7p11pI(cmp, cts)        'coeff. beta SLS
-            dm = CoefBetaEsseCap7p11pI(apc, cts)        'coeff. beta SLO
+            dk = NorNTC17gen18.CoefBetaEsseCap7p11pI(cmp, cts)        'coeff. beta SLS
+            dm = NorNTC17gen18.CoefBetaEsseCap7p11pI(apc, cts)        'coeff. beta SLO
 
             'sottrae l'eventuale amplificazione msso
             cmp *= msso * mst
@@ -969,7 +969,7 @@ Namespace ProGeo
                 sls = New p_leggi3D.LegRea()
                 ' Each case has its own reactions file, found by case name. The error reports the
                 ' 1-based position of the case.
-                sls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                sls.e(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                 If i3d = 0 Then
                     eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
@@ -1103,7 +1103,7 @@ Namespace ProGeo
 
                     '*** Apre il file delle reazioni vincolari per il caso specificato
                     sls = New p_leggi3D.LegRea()
-                    sls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                    sls.e(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                     If i3d = 0 Then
                         eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
@@ -1190,7 +1190,7 @@ Namespace ProGeo
 
                         '*** Apre il file delle reazioni vincolari per il caso specificato
                         sls = New p_leggi3D.LegRea()
-                        sls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                        sls.e(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
                             eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
@@ -1271,7 +1271,7 @@ Namespace ProGeo
 
                         '*** Apre il file delle reazioni vincolari per il caso specificato
                         sls = New p_leggi3D.LegRea()
-                        sls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                        sls.e(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
                             eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
@@ -1461,7 +1461,7 @@ Namespace ProGeo
         ''' </summary>
         Private Function ImportaDaPrineraTravataSollecitazioni(ByVal idtr As Integer, ByVal dp As EstDatiProgramma, ByVal opzd As OpzioniPrinera, ByVal eer As IErrAscoltatore) As Boolean
             Dim apc, cmp, ab, bb, dm, dk, lx, lv As Double
-            Dim cts As CategoriaSottosuolo
+            Dim cts As NorNTC17gen18.CategoriaSottosuolo
             Dim itr As Integer = -1           'indice della travata
             Dim tipcomb As Integer            'tipo di combinazione: 1=DM.2008 e 2=DM.2018
             Dim icscmp() As Integer           'lista dei casi di carico selezionati
@@ -1597,7 +1597,7 @@ Namespace ProGeo
 
             '*** Apre il file vincoli di PrineraWin
             lvi = New p_leggi3D.LegVin()
-            lvi.LegVin(dp.DirLavoro, i3d)
+            lvi.LeggiVincoli(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
                 eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Normale)
@@ -1613,19 +1613,19 @@ Namespace ProGeo
             mst = lst.m3d_s8_ST
             msso = lst.m3d_s8_SSori
             cmp = 0.0                   'accelerazione di progetto amplificata con B so e mod_ST
-            If lst.m3d_srel_ag_ProgettoOri > 0.0 Then
-                cmp = ConvertiAccelerazione(lst.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
+            If lst.m3d_s8_ag_progetto > 0.0 Then
+                cmp = ConvertiAccelerazione(lst.m3d_s8_ag_progetto, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
             apc = 0.0                   'accelerazione allo SLE amplificata con B so e mod_ST
-            If lst.m3d_srel_ag_EsercizioOri > 0.0 Then
-                apc = ConvertiAccelerazione(lst.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
+            If lst.m3d_s8_ag_esercizio > 0.0 Then
+                apc = ConvertiAccelerazione(lst.m3d_s8_ag_esercizio, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
-            cts = CategoriaSottosuolo.A
+            cts = NorNTC17gen18.CategoriaSottosuolo.A
             If msso <> 1.0 Then
-                cts = CategoriaSottosuolo.C
+                cts = NorNTC17gen18.CategoriaSottosuolo.C
             End If
-            dk = CoefBetaEsseCap7p11pI(cmp, cts)           'coeff. beta SLD
-            dm = CoefBetaEsseCap7p11pI(apc, cts)           'coeff. beta SLO
+            dk = NorNTC17gen18.CoefBetaEsseCap7p11pI(cmp, cts)           'coeff. beta SLD
+            dm = NorNTC17gen18.CoefBetaEsseCap7p11pI(apc, cts)           'coeff. beta SLO
             'sottrae l'eventuale amplificazione msso
             cmp *= msso * mst
             apc *= msso * mst
@@ -1688,7 +1688,7 @@ Namespace ProGeo
 
             For nrc = 0 To ucas.Count - 1
                 rea = New p_leggi3D.LegRea()
-                rea.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(ucas(nrc)), i3d)
+                rea.e(dp.DirLavoro, 1, lcs.nomcas_cas(ucas(nrc)), i3d)
 
                 If i3d = 0 Then
                     eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (ucas(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
@@ -1800,7 +1800,7 @@ Namespace ProGeo
 
                 For nrc = nto To gcas.Count - 1
                     rea = New p_leggi3D.LegRea()
-                    rea.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(gcas(nrc)), i3d)
+                    rea.e(dp.DirLavoro, 1, lcs.nomcas_cas(gcas(nrc)), i3d)
 
                     If i3d = 0 Then
                         eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (gcas(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
@@ -1859,7 +1859,7 @@ Namespace ProGeo
 
                     For nrc = nto To ecas.Count - 1
                         rea = New p_leggi3D.LegRea()
-                        rea.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(ecas(nrc)), i3d)
+                        rea.e(dp.DirLavoro, 1, lcs.nomcas_cas(ecas(nrc)), i3d)
 
                         If i3d = 0 Then
                             eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (ecas(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
@@ -1911,7 +1911,7 @@ Namespace ProGeo
 
                     For nrc = nto To dcas.Count - 1
                         rea = New p_leggi3D.LegRea()
-                        rea.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(dcas(nrc)), i3d)
+                        rea.e(dp.DirLavoro, 1, lcs.nomcas_cas(dcas(nrc)), i3d)
 
                         If i3d = 0 Then
                             eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (dcas(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
@@ -2316,7 +2316,7 @@ Namespace ProGeo
         ''' </summary>
         Private Function ImportaDaPrineraGusciSollecitazioni(ByVal indgus As IList(Of Integer), ByVal lst As p_leggi3D.LegStr, ByVal dp As EstDatiProgramma, ByVal opzd As OpzioniPrinera, ByVal eer As IErrAscoltatore) As Boolean
             Dim apc, cmp, ab, bb, dm, dk As Double
-            Dim cts As CategoriaSottosuolo
+            Dim cts As NorNTC17gen18.CategoriaSottosuolo
             Dim tipcomb As Integer            'tipo di combinazione: 1=DM.2008 e 2=DM.2018
             Dim ingus() As Integer            'indice dei nodi collegati ai gusci
             Dim icsls() As Integer
@@ -2386,7 +2386,7 @@ Namespace ProGeo
 
             '*** Apre il file vincoli di PrineraWin
             lvi = New p_leggi3D.LegVin()
-            lvi.LegVin(dp.DirLavoro, i3d)
+            lvi.LeggiVincoli(dp.DirLavoro, i3d)
 
             If i3d = 0 Then
                 eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", LivelloErrore.Normale)
@@ -2402,19 +2402,19 @@ Namespace ProGeo
             mst = lst.m3d_s8_ST
             msso = lst.m3d_s8_SSori
             cmp = 0.0                   'accelerazione di progetto amplificata con B so e mod_ST
-            If lst.m3d_srel_ag_ProgettoOri > 0.0 Then
-                cmp = ConvertiAccelerazione(lst.m3d_srel_ag_ProgettoOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
+            If lst.m3d_s8_ag_progetto > 0.0 Then
+                cmp = ConvertiAccelerazione(lst.m3d_s8_ag_progetto, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
             apc = 0.0                   'accelerazione allo SLE amplificata con B so e mod_ST
-            If lst.m3d_srel_ag_EsercizioOri > 0.0 Then
-                apc = ConvertiAccelerazione(lst.m3d_srel_ag_EsercizioOri, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
+            If lst.m3d_s8_ag_esercizio > 0.0 Then
+                apc = ConvertiAccelerazione(lst.m3d_s8_ag_esercizio, UnitaAccelerazione.Gn, UnitaAccelerazione.MetroAlSecondo2)
             End If
-            cts = CategoriaSottosuolo.A
+            cts = NorNTC17gen18.CategoriaSottosuolo.A
             If msso <> 1.0 Then
-                cts = CategoriaSottosuolo.C
+                cts = NorNTC17gen18.CategoriaSottosuolo.C
             End If
-            dk = CoefBetaEsseCap7p11pI(cmp, cts)           'coeff. beta SLD
-            dm = CoefBetaEsseCap7p11pI(apc, cts)           'coeff. beta SLO
+            dk = NorNTC17gen18.CoefBetaEsseCap7p11pI(cmp, cts)           'coeff. beta SLD
+            dm = NorNTC17gen18.CoefBetaEsseCap7p11pI(apc, cts)           'coeff. beta SLO
             'sottrae l'eventuale amplificazione msso
             cmp *= msso * mst
             apc *= msso * mst
@@ -2473,14 +2473,14 @@ Namespace ProGeo
 
             For nrc = 0 To icsls.Length - 1
                 '*** aggiunge nuovo caso
-                lspg.LegSpo(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                lspg.f(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                 If i3d = 0 Then
                     eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Normale)
                     Return False
                 End If
 
-                ls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                ls.e(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                 If i3d = 0 Then
                     eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
@@ -2659,14 +2659,14 @@ Namespace ProGeo
 
                 For nrc = 0 To icsls.Length - 1
                     '*** aggiunge nuovo caso
-                    lspg.LegSpo(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                    lspg.f(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                     If i3d = 0 Then
                         eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Normale)
                         Return False
                     End If
 
-                    ls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                    ls.e(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                     If i3d = 0 Then
                         eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
@@ -2776,14 +2776,14 @@ Namespace ProGeo
                 Else
                     For nrc = 0 To icsls.Length - 1
                         '*** aggiunge nuovo caso
-                        lspg.LegSpo(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                        lspg.f(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
                             eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Normale)
                             Return False
                         End If
 
-                        ls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                        ls.e(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
                             eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)
@@ -2898,14 +2898,14 @@ Namespace ProGeo
                 Else
                     For nrc = 0 To icsls.Length - 1
                         '*** aggiunge nuovo caso
-                        lspg.LegSpo(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                        lspg.f(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
                             eer.Errore("Impossibile leggere il file spostamenti di PrineraWin (caso " & lcs.nomcas_cas(icsls(nrc)) & ").", LivelloErrore.Normale)
                             Return False
                         End If
 
-                        ls.LegRea(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
+                        ls.e(dp.DirLavoro, 1, lcs.nomcas_cas(icsls(nrc)), i3d)
 
                         If i3d = 0 Then
                             eer.Errore("Impossibile leggere le reazioni vincolari di PrineraWin (caso " & (icsls(nrc) + 1).ToString() & ").", LivelloErrore.Normale)

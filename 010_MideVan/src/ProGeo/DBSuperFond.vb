@@ -285,7 +285,7 @@ Public NotInheritable Class DBSuperFond
 
             For icaso As Integer = 0 To istr_caso.Length - 1
                 ' The displacement file is read again for every case of every bar.
-                Call leg_spostam.LegSpo(dp.DirLavoro, 1, leg_casi.nomcas_cas(istr_caso(icaso)), errore)
+                Call leg_spostam.f(dp.DirLavoro, 1, leg_casi.nomcas_cas(istr_caso(icaso)), errore)
                 If errore = 0 Then Return String.Format("Impossibile leggere il file spostamenti di PrineraWin (caso {0})", leg_casi.nomcas_cas(istr_caso(icaso)))
 
                 sc = EstPLeggi3D.AltelinCercaSpostamentiNodali(leg_struttur.m3d_nomnod(keni), leg_spostam)

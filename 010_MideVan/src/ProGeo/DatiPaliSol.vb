@@ -358,7 +358,7 @@ Public NotInheritable Class DBPaliSol
 
     ' The launch result becomes the function result. The module is started only after the file has
     ' been written completely.
-    Return dp.AvviaModuloProtetto("IS_Pali.exe", Chiave.IndiceModulo.IS_Pali, "is_pali_pg.tmp")
+    Return dp.AvviaModuloProtetto("IS_Pali.exe", Chiave.IndiceModulo.ISPali, "is_pali_pg.tmp")
   End Function
 
   ''' <summary>Esporta dati nel modulo di verifica delle molle.</summary>

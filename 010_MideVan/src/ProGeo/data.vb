@@ -469,7 +469,7 @@ Namespace ProGeo
             Dim vnDW As p_leggi3D.LegVin
 
             vnDW = New p_leggi3D.LegVin
-            vnDW.LegVin(dp.DirLavoro, ierr)
+            vnDW.LeggiVincoli(dp.DirLavoro, ierr)
             If ierr = 0 Then
                 eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", Err.LivelloErrore.Critico)
                 Return False
@@ -610,7 +610,7 @@ Namespace ProGeo
 
                 'Carica le reazioni vincolari
                 rea = New p_leggi3D.LegRea
-                rea.LegRea(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
+                rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
                 If ierr = 0 Then
                     ' lst_cas holds 0-based indices, so +1 reports the 1-based case number.
                     eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
@@ -679,7 +679,7 @@ Namespace ProGeo
 
                     'Carica le reazioni vincolari
                     rea = New p_leggi3D.LegRea
-                    rea.LegRea(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
+                    rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
                     If ierr = 0 Then
                         eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
                         Return False
@@ -721,7 +721,7 @@ Namespace ProGeo
 
                 'Carica le reazioni vincolari
                 rea = New p_leggi3D.LegRea
-                rea.LegRea(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
+                rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
                 If ierr = 0 Then
                     eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
                     Return False
@@ -761,7 +761,7 @@ Namespace ProGeo
 
                 'Carica le reazioni vincolari
                 rea = New p_leggi3D.LegRea
-                rea.LegRea(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
+                rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
                 If ierr = 0 Then
                     eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
                     Return False
