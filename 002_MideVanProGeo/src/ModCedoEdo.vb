@@ -144,7 +144,7 @@ Public NotInheritable Class ModCedoEdo
             ConvertiInXml(wrt, ns_uri)
         End Sub
 
-        Public Sub ConvertiDaXml(ByVal rdr As Xml.XmlReader, ByVal ns_uri As String)
+        Public Sub ConvertiDaXml(ByVal rdr As Xml.XmlReader, ByVal ns_uri As String) Implements IXmlConvertibile.ConvertiDaXml
             ' The element must be ModCedoEdo_RisCedimenti, with versione as its first
             ' attribute, and only version 1.0 is accepted.
             If rdr.NodeType <> Xml.XmlNodeType.Element OrElse rdr.LocalName <> "ModCedoEdo_RisCedimenti" Then

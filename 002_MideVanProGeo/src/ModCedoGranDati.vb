@@ -156,6 +156,26 @@ Imports System.Xml
     End Set
   End Property
 
+  ''' <summary>
+  ''' Frame beside the foundation, on its right at a quarter of the base, as wide as the base and
+  ''' spanning from z0 down to z1: p is its top-left corner, lar its width and alt its height.
+  ''' </summary>
+  Friend Sub RettLatoFond(ByVal z0 As Double, ByVal z1 As Double, ByRef p As G2dPunto, ByRef lar As Double, ByRef alt As Double)
+    lar = Me.m_fon.Base
+    alt = z0 - z1
+    p = New G2dPunto(Me.m_fon.XMax + 0.25 * lar, z0)
+  End Sub
+
+  ''' <summary>
+  ''' Frame under the foundation, as wide as its base and spanning from its base down to z: p is
+  ''' its top-left corner, w its width and h its height.
+  ''' </summary>
+  Friend Sub RettSottoFond(ByVal z As Double, ByRef p As G2dPunto, ByRef w As Double, ByRef h As Double)
+    w = Me.m_fon.Base
+    h = Me.m_fon.Zmin - z
+    p = New G2dPunto(Me.m_fon.XMin, Me.m_fon.Zmin)
+  End Sub
+
   Friend Property Sollecitazioni() As ModCedoGran.ModSollecitazioni
     Get
       Return Me.m_sol

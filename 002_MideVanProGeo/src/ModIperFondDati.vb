@@ -98,7 +98,7 @@ Public NotInheritable Class ModIperFondDati
 
         ' > dati generali
 
-        m_fon.Forma = Geo.G2d.Forma.Ret
+        m_fon.Forma = G2d.Forma.Rettangolare
         ' The constructor sets a default model: an 80-high 250 x 250 rectangle centred at the
         ' origin, sand over gravel, one active water table and one case with one load row.
         m_fon.Centro = New G3dPunto(0, 0, 0)

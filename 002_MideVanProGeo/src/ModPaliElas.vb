@@ -515,9 +515,9 @@ Public NotInheritable Class ModPaliElas
     Dim mat As MatMatrice = m_d.MatGlobale()
     ' The matrix depends only on piles and soil, not on loads. It is factorised once, and each
     ' load case then needs only a solve.
-    Dim fat As New Mat.MatFattLU(mat)
+    Dim fat As New MatFattLU(mat)
     fat.Fattorizza()
-    Dim sol As New Mat.MatVettore(3)
+    Dim sol As New MatVettore(3)
     ' Sizes the results to one entry per load case before they are filled by index below.
     m_r.Imposta(m_d.SolNumero)
     For i As Integer = 0 To m_d.SolNumero - 1

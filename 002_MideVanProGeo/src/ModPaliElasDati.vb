@@ -509,6 +509,16 @@ Imports System.Xml
 
   End Function
 
+  ''' <summary>
+  ''' The base of the foundation, at height 0, from its left end p0 to its right end p1.
+  ''' </summary>
+  Friend Sub SegmentoBaseInfFond(ByRef p0 As G2dPunto, ByRef p1 As G2dPunto)
+    Dim x0 As Double, x1 As Double
+    m_fon.Estremi(x0, x1)
+    p0 = New G2dPunto(x0, 0.0)
+    p1 = New G2dPunto(x1, 0.0)
+  End Sub
+
   Friend Function PoligonoPalo(ByVal i As Integer) As G2dPoligono
 
     ' determina le estremita' dell'asse del palo

@@ -105,7 +105,7 @@ Partial Public NotInheritable Class ModSuperFond
                 Case ModMetodo.NTC08
                     .RdqQ1 = m_d.Terreno.TensSigma1v0(m_d.Fondazione.Z0Sot, m_d.DatiNTC08.CoefQt, m_d.DatiNTC08.CoefQt)
                 Case Else
-                    .RdqQ1 = m_d.Terreno.TensSigma1v0(m_d.Fondazione.Z0Sot)
+                    .RdqQ1 = m_d.Terreno.TensSigma1v0(m_d.Fondazione.Z0Sot, 1, 1)
             End Select
             ' The overburden at the base depth is reduced by the cosine of the ground slope.
             .RdqQ1 *= Math.Cos(beta * Math.PI / 180)
@@ -119,7 +119,7 @@ Partial Public NotInheritable Class ModSuperFond
                     Case ModMetodo.NTC08
                         .RdqIrS1v0 = m_d.Terreno.TensSigma1v0(m_d.Fondazione.Z0Sot - 0.5 * .RdqZ1H, m_d.DatiNTC08.CoefQt, m_d.DatiNTC08.CoefQt)
                     Case Else
-                        .RdqIrS1v0 = m_d.Terreno.TensSigma1v0(m_d.Fondazione.Z0Sot - 0.5 * .RdqZ1H)
+                        .RdqIrS1v0 = m_d.Terreno.TensSigma1v0(m_d.Fondazione.Z0Sot - 0.5 * .RdqZ1H, 1, 1)
                 End Select
                 .RdqIr = Geo.IrVesic(.RdqCoe, .RdqFi, m_d.Terreno.ModG, .RdqIrS1v0)
                 .RdqIrCrit = Geo.IrCritVesic(.RdqFi, .RdqBrid, qql)
@@ -306,8 +306,8 @@ Partial Public NotInheritable Class ModSuperFond
             qN0 = Math.Abs(qN0)
             qN1 = Math.Abs(m_d.Terreno.TensSigma1v0(rv.RvZl1, m_d.DatiNTC08.CoefGtGf, m_d.DatiNTC08.CoefGtGf))
         Else
-            qN0 = Math.Abs(m_d.Terreno.TensSigma1v0(rv.RvZl0))
-            qN1 = Math.Abs(m_d.Terreno.TensSigma1v0(rv.RvZl1))
+            qN0 = Math.Abs(m_d.Terreno.TensSigma1v0(rv.RvZl0, 1, 1))
+            qN1 = Math.Abs(m_d.Terreno.TensSigma1v0(rv.RvZl1, 1, 1))
         End If
 
         If rv.RvXl = m_d.Fondazione.XMaxFon Then

@@ -608,7 +608,7 @@ Partial Public NotInheritable Class ModSuperFond
          Return True
       End Function
 
-      Friend Sub CopiaDatiInCtl(ByVal st As Geotecnica.CtlStratigrafia)
+      Friend Sub CopiaDatiInCtl(ByVal st As CtlStratigrafia)
          ' Replaces the whole stratigraphy with one layer of height 800 below m_z0.
          st.StrSvuota()
          st.z0 = m_z0

@@ -663,7 +663,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
             Block2:
                Dim ibr As Integer = ibar
                Dim azione As System.Action = Sub()
-                               Dim etr As IList(Of DatiTraiettoria) = Nothing
+                               Dim etr As IList(Of RifEventoTraiettoria) = Nothing
 
                                ' Caratteristiche geometriche e quantitative dei massi
                                ' In caso di barriere artificiali

@@ -145,7 +145,7 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
                 ' no soil force.
                 If i < skilen OrElse i > dssc.IndiceInizio Then
 
-                    m_fms.TerrenoSpinta(i) = G2dVettore.Zero
+                    m_fms.Aderenza(i) = G2dVettore.Zero
 
                 Else
 
@@ -183,7 +183,7 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
 
                     End Select
 
-                    m_fms.TerrenoSpinta(i) = v01
+                    m_fms.Aderenza(i) = v01
 
                 End If
 
@@ -621,7 +621,7 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
                         ' at 0 and drops both contributions.
                         If lp01 > 0 Then lp01 = G2d.DistanzaPuntoPunto(p1, p0) / lp01
 
-                        Dim Fi As G2dVettore = m_fms.TerrenoSpinta(dc_tr(i).IndiciLati(j))
+                        Dim Fi As G2dVettore = m_fms.Aderenza(dc_tr(i).IndiciLati(j))
                         adm_g += Fi * lp01
 
                         ' The reaction on the segment at IndiceInizio is the one this

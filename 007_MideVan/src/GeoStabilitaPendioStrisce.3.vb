@@ -724,7 +724,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
     ''' <summary>
     ''' Dati delle superfici
     ''' </summary>
-    Public NotInheritable Class DatiSuperfici
+    Partial Public NotInheritable Class DatiSuperfici
         Private m_mc As New DatiMagliaCentri
         Private m_sl As New DatiSuperficiLibere
         Private m_vs As New DatiVincoliSuperfici

@@ -281,12 +281,20 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
                     Next
 
                     Dim xfin As Double = Mat.ArrotondaPerDifetto(lim.MinX(), arrot)
-                    While m_str(0).X1 > xfin
-                        m_str.Insert(0, m_str(0).DuplicaSx(lmax))
+                    ' Guard: without a positive width, or when a strip cannot be copied, the
+                    ' extension stops instead of looping.
+                    Dim larg As Double = lmax
+                    If Not (larg > 0) Then larg = m_str(0).X1 - m_str(0).X0
+                    While larg > 0 AndAlso m_str(0).X1 > xfin
+                        Dim dup As DatiStriscia = m_str(0).DuplicaSx(larg)
+                        If dup Is Nothing Then Exit While
+                        m_str.Insert(0, dup)
                     End While
                     xfin = Mat.ArrotondaPerEccesso(lim.MaxX(), arrot)
-                    While m_str(m_str.Count - 1).X0 < xfin
-                        m_str.Add(m_str(m_str.Count - 1).DuplicaDx(lmax))
+                    While larg > 0 AndAlso m_str(m_str.Count - 1).X0 < xfin
+                        Dim dup As DatiStriscia = m_str(m_str.Count - 1).DuplicaDx(larg)
+                        If dup Is Nothing Then Exit While
+                        m_str.Add(dup)
                     End While
 
                 End If
@@ -567,7 +575,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
     End Class
 
 
-    Public NotInheritable Class DatiSuddivisioneTirante
+    Partial Public NotInheritable Class DatiSuddivisioneTirante
         Private m_tr() As DatiSegmento = New DatiSegmento() {} 'Dati segmento (striscia) spezzati in funzione dalla stratigrafia e falda
         Private m_tt() As TrattoTirante = New TrattoTirante() {}
         Private m_rm As Double
@@ -623,7 +631,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
         End Sub
     End Class
 
-    Public NotInheritable Class DatiSuddivisionePalo
+    Partial Public NotInheritable Class DatiSuddivisionePalo
         Private m_tr() As DatiSegmento = New DatiSegmento() {} 'Dati segmento (striscia) spezzati in funzione dalla stratigrafia e falda
         Private m_rl() As Double = New Double() {} 'Resistenza laterale attribuita a conci secondo il numero della striscia
         Private m_ea As Double

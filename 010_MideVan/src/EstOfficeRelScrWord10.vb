@@ -575,23 +575,24 @@ Public Class EstOfficeRelScrWord10
 
     ''' <summary>
     ''' Creates one Word style for each named style of the report (paragraph, table and image
-    ''' styles), so that the elements that name a style take it.
+    ''' styles), so that the elements that name a style take it. As in RelScrWordML2003, a prefix
+    ''' for each kind keeps a paragraph, a table and an image style of the same name apart.
     ''' </summary>
     Private Sub RelScriviStili(ByVal st As RelInsStili)
         Dim ind As Integer
         For ind = 0 To st.StiParNumero - 1
             Dim stp As RelStilePar = st.StiPar(ind)
-            Dim wst As Word.Style = m_doc.Styles.Add(stp.Nome, Word.WdStyleType.wdStyleTypeParagraph)
+            Dim wst As Word.Style = m_doc.Styles.Add("StiPar_" & stp.Nome, Word.WdStyleType.wdStyleTypeParagraph)
             StiParImpostaStiWord(stp, wst)
         Next
         For ind = 0 To st.StiTabNumero - 1
             Dim stt As RelStileTab = st.StiTab(ind)
-            Dim wst As Word.Style = m_doc.Styles.Add(stt.Nome, Word.WdStyleType.wdStyleTypeTable)
+            Dim wst As Word.Style = m_doc.Styles.Add("StiTab_" & stt.Nome, Word.WdStyleType.wdStyleTypeTable)
             StiTabImpostaStiWord(stt, wst)
         Next
         For ind = 0 To st.StiImgNumero - 1
             Dim sti As RelStileImg = st.StiImg(ind)
-            Dim wst As Word.Style = m_doc.Styles.Add(sti.Nome, Word.WdStyleType.wdStyleTypeParagraph)
+            Dim wst As Word.Style = m_doc.Styles.Add("StiImg_" & sti.Nome, Word.WdStyleType.wdStyleTypeParagraph)
             StiImgImpostaStiWord(sti, wst)
         Next
     End Sub
@@ -602,7 +603,7 @@ Public Class EstOfficeRelScrWord10
     ''' </summary>
     Private Sub WRanApplicaStileParGen(ByRef wran As Word.Range, ByVal p As RelEParagrafo)
         If p.TipoStile = RelEParagrafo.RelStiParTipo.Nome Then
-            wran.Style = m_doc.Styles(p.NomeStile)
+            wran.Style = m_doc.Styles("StiPar_" & p.NomeStile)
         Else
             wran.Style = Word.WdBuiltinStyle.wdStyleNormal
         End If
@@ -614,7 +615,7 @@ Public Class EstOfficeRelScrWord10
     ''' </summary>
     Private Sub WRanApplicaStileTabGen(ByVal wtab As Word.Table, ByVal t As RelETabella)
         If t.TipoStile = RelETabella.RelStiTabTipo.Nome Then
-            wtab.Style = t.NomeStile
+            wtab.Style = "StiTab_" & t.NomeStile
         End If
     End Sub
 
@@ -634,7 +635,7 @@ Public Class EstOfficeRelScrWord10
     ''' </summary>
     Private Sub WRanApplicaStileImgGen(ByRef wran As Word.Range, ByVal i As RelEImmagine)
         If i.TipoStile = RelEImmagine.RelStiImgTipo.Nome Then
-            wran.Style = m_doc.Styles(i.NomeStile)
+            wran.Style = m_doc.Styles("StiImg_" & i.NomeStile)
         Else
             wran.Style = Word.WdBuiltinStyle.wdStyleNormal
             wran.ParagraphFormat.Alignment = Word.WdParagraphAlignment.wdAlignParagraphCenter

@@ -10,21 +10,21 @@ Public Class DlgImportaAltelin
     Friend Property Origine() As DatiIperFond.OrigineDati
         Get
             ' The first checked option wins; with none checked the result is Nessuno.
-            If c_imp0.Checked Then Return DatiIperFond.OrigineDati.NodoVincolato
-            If c_imp1.Checked Then Return DatiIperFond.OrigineDati.Travata
-            If c_imp2.Checked Then Return DatiIperFond.OrigineDati.Macroguscio
-            If c_imp3.Checked Then Return DatiIperFond.OrigineDati.Gusci
-            Return DatiIperFond.OrigineDati.Nessuno
+            If c_imp0.Checked Then Return DatiIperFond.OrigineDati.NodoPrinera
+            If c_imp1.Checked Then Return DatiIperFond.OrigineDati.TravataPrinera
+            If c_imp2.Checked Then Return DatiIperFond.OrigineDati.MacroguscioPrinera
+            If c_imp3.Checked Then Return DatiIperFond.OrigineDati.GusciPrinera
+            Return DatiIperFond.OrigineDati.Nessuna
         End Get
         Set(ByVal value As DatiIperFond.OrigineDati)
             Select Case value
-                Case DatiIperFond.OrigineDati.NodoVincolato
+                Case DatiIperFond.OrigineDati.NodoPrinera
                     c_imp0.Checked = True
-                Case DatiIperFond.OrigineDati.Travata
+                Case DatiIperFond.OrigineDati.TravataPrinera
                     c_imp1.Checked = True
-                Case DatiIperFond.OrigineDati.Macroguscio
+                Case DatiIperFond.OrigineDati.MacroguscioPrinera
                     c_imp2.Checked = True
-                Case DatiIperFond.OrigineDati.Gusci
+                Case DatiIperFond.OrigineDati.GusciPrinera
                     c_imp3.Checked = True
                 Case Else
                     ' Any other value, Nessuno included, leaves no option selected, and the getter

@@ -291,7 +291,7 @@ Partial Class DlgModificaCasi
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_sol_my.Location = New System.Drawing.Point(128, 123)
         Me.c_sol_my.Name = "c_sol_my"
-        Me.c_sol_my.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza_Momento, MideVan.UMis.TipoDimensione.Peso, 1)
+        Me.c_sol_my.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Coppia, MideVan.UMis.TipoDimensione.Diretta, 1)
         Me.c_sol_my.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, Nothing)
         Me.c_sol_my.Size = New System.Drawing.Size(180, 20)
         Me.c_sol_my.TabIndex = 39
@@ -312,7 +312,7 @@ Partial Class DlgModificaCasi
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_sol_mx.Location = New System.Drawing.Point(128, 97)
         Me.c_sol_mx.Name = "c_sol_mx"
-        Me.c_sol_mx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza_Momento, MideVan.UMis.TipoDimensione.Peso, 1)
+        Me.c_sol_mx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Coppia, MideVan.UMis.TipoDimensione.Diretta, 1)
         Me.c_sol_mx.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, Nothing)
         Me.c_sol_mx.Size = New System.Drawing.Size(180, 20)
         Me.c_sol_mx.TabIndex = 37
@@ -333,7 +333,7 @@ Partial Class DlgModificaCasi
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_sol_hy.Location = New System.Drawing.Point(128, 71)
         Me.c_sol_hy.Name = "c_sol_hy"
-        Me.c_sol_hy.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Peso, 1)
+        Me.c_sol_hy.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1)
         Me.c_sol_hy.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, Nothing)
         Me.c_sol_hy.Size = New System.Drawing.Size(180, 20)
         Me.c_sol_hy.TabIndex = 35
@@ -354,7 +354,7 @@ Partial Class DlgModificaCasi
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_sol_hx.Location = New System.Drawing.Point(128, 45)
         Me.c_sol_hx.Name = "c_sol_hx"
-        Me.c_sol_hx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Peso, 1)
+        Me.c_sol_hx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1)
         Me.c_sol_hx.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, Nothing)
         Me.c_sol_hx.Size = New System.Drawing.Size(180, 20)
         Me.c_sol_hx.TabIndex = 33
@@ -375,7 +375,7 @@ Partial Class DlgModificaCasi
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_sol_v.Location = New System.Drawing.Point(128, 19)
         Me.c_sol_v.Name = "c_sol_v"
-        Me.c_sol_v.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Peso, 1)
+        Me.c_sol_v.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1)
         Me.c_sol_v.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, Nothing)
         Me.c_sol_v.Size = New System.Drawing.Size(180, 20)
         Me.c_sol_v.TabIndex = 31

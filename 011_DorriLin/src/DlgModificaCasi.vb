@@ -11,28 +11,28 @@ Public Class DlgModificaCasi
         InitializeComponent()
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
-        Me.c_sol_v.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Forza, UMis.TipoDimensione.Peso, 1)
+        Me.c_sol_v.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Forza, UMis.TipoDimensione.Diretta, 1)
         ' This must come after InitializeComponent, which creates the controls. V, Hx and Hy show
         ' values in the unit the project uses for the Peso type.
-        Me.c_sol_v.NumIndiceUnita = IperFond.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Peso)
+        Me.c_sol_v.NumIndiceUnita = IperFond.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forze)
         Me.c_sol_v.NumOpzioni.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        Me.c_sol_hx.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Forza, UMis.TipoDimensione.Peso, 1)
-        Me.c_sol_hx.NumIndiceUnita = IperFond.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Peso)
+        Me.c_sol_hx.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Forza, UMis.TipoDimensione.Diretta, 1)
+        Me.c_sol_hx.NumIndiceUnita = IperFond.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forze)
         Me.c_sol_hx.NumOpzioni.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        Me.c_sol_hy.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Forza, UMis.TipoDimensione.Peso, 1)
-        Me.c_sol_hy.NumIndiceUnita = IperFond.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Peso)
+        Me.c_sol_hy.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Forza, UMis.TipoDimensione.Diretta, 1)
+        Me.c_sol_hy.NumIndiceUnita = IperFond.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forze)
         Me.c_sol_hy.NumOpzioni.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        Me.c_sol_mx.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Forza_Momento, UMis.TipoDimensione.Peso, 1)
+        Me.c_sol_mx.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Coppia, UMis.TipoDimensione.Diretta, 1)
         ' Moments take the unit index for Momento, not Peso, to match their Forza_Momento
         ' dimension.
-        Me.c_sol_mx.NumIndiceUnita = IperFond.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Momento)
+        Me.c_sol_mx.NumIndiceUnita = IperFond.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.CoppieEMomenti)
         Me.c_sol_mx.NumOpzioni.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
-        Me.c_sol_my.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Forza_Momento, UMis.TipoDimensione.Peso, 1)
-        Me.c_sol_my.NumIndiceUnita = IperFond.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Momento)
+        Me.c_sol_my.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Coppia, UMis.TipoDimensione.Diretta, 1)
+        Me.c_sol_my.NumIndiceUnita = IperFond.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.CoppieEMomenti)
         Me.c_sol_my.NumOpzioni.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
     End Sub
 

@@ -18,32 +18,32 @@ Public Class DlgProponiCasi
         c_agg_sol_val.GriTitoloColonne(0).Larghezza = 80
         c_agg_sol_val.GriTitoloColonne(0).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_agg_sol_val.GriTitoloColonne(0).TipoDatoGrandezza = MideVan.UMisGrandezza.Forza
-        c_agg_sol_val.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.N
+        c_agg_sol_val.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_agg_sol_val.GriTitoloColonne(0).Titolo = "V"
         c_agg_sol_val.GriTitoloColonne(0).Descrizione = "Sforzo verticale (asse Z)"
         c_agg_sol_val.GriTitoloColonne(1).Larghezza = 80
         c_agg_sol_val.GriTitoloColonne(1).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_agg_sol_val.GriTitoloColonne(1).TipoDatoGrandezza = MideVan.UMisGrandezza.Forza
-        c_agg_sol_val.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.N
+        c_agg_sol_val.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_agg_sol_val.GriTitoloColonne(1).Titolo = "Hx"
         c_agg_sol_val.GriTitoloColonne(1).Descrizione = "Sforzo orizzontale (asse X)"
         c_agg_sol_val.GriTitoloColonne(2).Larghezza = 80
         c_agg_sol_val.GriTitoloColonne(2).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_agg_sol_val.GriTitoloColonne(2).TipoDatoGrandezza = MideVan.UMisGrandezza.Forza
-        c_agg_sol_val.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.N
+        c_agg_sol_val.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_agg_sol_val.GriTitoloColonne(2).Titolo = "Hy"
         c_agg_sol_val.GriTitoloColonne(2).Descrizione = "Sforzo orizzontale (asse Y)"
         c_agg_sol_val.GriTitoloColonne(3).Larghezza = 80
         c_agg_sol_val.GriTitoloColonne(3).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         ' Columns 3 and 4 are moments, so they use Coppia rather than Forza.
         c_agg_sol_val.GriTitoloColonne(3).TipoDatoGrandezza = MideVan.UMisGrandezza.Coppia
-        c_agg_sol_val.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.N
+        c_agg_sol_val.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_agg_sol_val.GriTitoloColonne(3).Titolo = "Mx"
         c_agg_sol_val.GriTitoloColonne(3).Descrizione = "Momento (asse X)"
         c_agg_sol_val.GriTitoloColonne(4).Larghezza = 80
         c_agg_sol_val.GriTitoloColonne(4).TipoDato = MideVan.CtrGriStringhe.TabTipoDato.Numero
         c_agg_sol_val.GriTitoloColonne(4).TipoDatoGrandezza = MideVan.UMisGrandezza.Coppia
-        c_agg_sol_val.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.N
+        c_agg_sol_val.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_agg_sol_val.GriTitoloColonne(4).Titolo = "My"
         c_agg_sol_val.GriTitoloColonne(4).Descrizione = "Momento (asse Y)"
         ' Titolo righe.
@@ -150,7 +150,7 @@ Public Class DlgProponiCasi
             ElseIf c_tver_1.Checked Then
                 Return Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato
             Else
-                Return Geo.Comportamento.Nulla
+                Return Geo.Comportamento.Nessuno
             End If
         End Get
         Set(value As Geo.Comportamento)

@@ -102,7 +102,7 @@ Module IperFond
             .AggiungiParIntegerConvalidaMinMax( _
                   0 _
                 , "Massima dimensione in pixel di un'immagine." _
-                , MideVan.UMis.Dimensione.NonSo _
+                , MideVan.UMis.Dimensione.Nessuna _
                 , 800 _
                 , 100 _
                 , 1600)
@@ -110,21 +110,21 @@ Module IperFond
             .AggiungiParDoubleConvalidaMinMax( _
                   0 _
                 , "Massima larghezza in cm di un'immagine." _
-                , MideVan.UMis.Dimensione.NonSo _
+                , MideVan.UMis.Dimensione.Nessuna _
                 , 16.5 _
                 , 5 _
                 , 16.5)
             .AggiungiParDoubleConvalidaMinMax( _
                   1 _
                 , "Massima altezza in cm di un'immagine." _
-                , MideVan.UMis.Dimensione.NonSo _
+                , MideVan.UMis.Dimensione.Nessuna _
                 , 10 _
                 , 5 _
                 , 24)
             .AggiungiParIntegerConvalidaMinMax( _
                   1 _
                 , "Altezza carattere per le didascalie." _
-                , MideVan.UMis.Dimensione.NonSo _
+                , MideVan.UMis.Dimensione.Nessuna _
                 , 8 _
                 , 6 _
                 , 24)
@@ -139,7 +139,7 @@ Module IperFond
             .AggiungiParIntegerConvalidaMinMax( _
                   2 _
                 , "Altezza carattere per i paragrafi." _
-                , MideVan.UMis.Dimensione.NonSo _
+                , MideVan.UMis.Dimensione.Nessuna _
                 , 12 _
                 , 6 _
                 , 24)
@@ -154,7 +154,7 @@ Module IperFond
             .AggiungiParIntegerConvalidaMinMax( _
                   3 _
                 , "Altezza carattere per le tabelle numeriche." _
-                , MideVan.UMis.Dimensione.NonSo _
+                , MideVan.UMis.Dimensione.Nessuna _
                 , 8 _
                 , 6 _
                 , 24)
@@ -197,14 +197,14 @@ Module IperFond
             .AggiungiParDoubleConvalidaMinMax( _
                   0 _
                 , "Fuoriuscita." _
-                , MideVan.UMis.Dimensione.NonSo _
+                , MideVan.UMis.Dimensione.Nessuna _
                 , 10 _
                 , 0 _
                 , 100)
             .AggiungiParDoubleConvalidaMinMax( _
                   1 _
                 , "Altezza." _
-                , MideVan.UMis.Dimensione.NonSo _
+                , MideVan.UMis.Dimensione.Nessuna _
                 , 10 _
                 , 0 _
                 , 100)
@@ -237,7 +237,7 @@ Module IperFond
             .AggiungiParDouble( _
                   2 _
                 , "Vincoli, scostamento della quota Z dell'estradosso della fondazione dal nodo del 3D, se ""Manuale""." _
-                , MideVan.UMis.Dimensione.Spessore _
+                , MideVan.UMis.Dimensione.Lunghezza _
                 , 0)
             ' Beams default to index 1, "Mezzeria", unlike supports and shells.
             .AggiungiParIndiceStringa( _
@@ -248,7 +248,7 @@ Module IperFond
             .AggiungiParDouble( _
                   3 _
                 , "Travate, scostamento della quota Z dell'estradosso della fondazione dal nodo del 3D, se ""Manuale""." _
-                , MideVan.UMis.Dimensione.Spessore _
+                , MideVan.UMis.Dimensione.Lunghezza _
                 , 0)
             .AggiungiParIndiceStringa( _
                   3 _
@@ -258,7 +258,7 @@ Module IperFond
             .AggiungiParDouble( _
                   4 _
                 , "Macrogusci, scostamento della quota Z dell'estradosso della fondazione dal nodo del 3D, se ""Manuale""." _
-                , MideVan.UMis.Dimensione.Spessore _
+                , MideVan.UMis.Dimensione.Lunghezza _
                 , 0)
         End With
 
@@ -281,7 +281,7 @@ Module IperFond
             .AggiungiParDouble( _
                   5 _
                 , "Vincoli, distanza verticale del punto di applicazione delle sollecitazioni da estradosso, se ""Manuale""." _
-                , MideVan.UMis.Dimensione.Spessore _
+                , MideVan.UMis.Dimensione.Lunghezza _
                 , 0)
             .AggiungiParIndiceStringa( _
                   5 _
@@ -291,7 +291,7 @@ Module IperFond
             .AggiungiParDouble( _
                   6 _
                 , "Travate, distanza verticale del punto di applicazione delle sollecitazioni da estradosso, se ""Manuale""." _
-                , MideVan.UMis.Dimensione.Spessore _
+                , MideVan.UMis.Dimensione.Lunghezza _
                 , 0)
             .AggiungiParIndiceStringa( _
                   6 _
@@ -301,7 +301,7 @@ Module IperFond
             .AggiungiParDouble( _
                   7 _
                 , "Macrogusci, distanza verticale del punto di applicazione delle sollecitazioni da estradosso, se ""Manuale""." _
-                , MideVan.UMis.Dimensione.Spessore _
+                , MideVan.UMis.Dimensione.Lunghezza _
                 , 0)
         End With
 
@@ -353,7 +353,7 @@ Module IperFond
         ' In LIBERA mode the import is refused with a warning, but False still lets the
         ' program start normally.
         If dp.LiberaAttiva Then
-            eer.Errore("Importazione disabilitata in modalità LIBERA.", MideVan.Err.LivelloErrore.Avviso)
+            eer.Errore("Importazione disabilitata in modalità LIBERA.", MideVan.Err.LivelloErrore.Lieve)
             Return False
         End If
 
@@ -361,7 +361,7 @@ Module IperFond
         ' directory separator.
         Dim nomefile As String = dp.DirProgra & Path.DirectorySeparatorChar & nomfileinp
         If Not File.Exists(nomefile) Then
-            eer.Errore("Parametro filinp inesistente: " & nomefile & ".", MideVan.Err.LivelloErrore.Soft)
+            eer.Errore("Parametro filinp inesistente: " & nomefile & ".", MideVan.Err.LivelloErrore.Lieve)
             ' True here ends the program after the error, without opening a window.
             Return True
         End If
@@ -386,7 +386,7 @@ Module IperFond
 
             Return True
         Catch ex As Exception
-            eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Soft)
+            eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Lieve)
             Return True
         End Try
     End Function
@@ -413,7 +413,7 @@ Module IperFond
         Try
             sr = File.OpenText(nf)
         Catch ex As Exception
-            eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Soft)
+            eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Lieve)
             ' If the file cannot be opened, the error is shown and True returned, so no window
             ' opens.
             Return True
@@ -423,13 +423,13 @@ Module IperFond
         ' record that selects the procedure.
         riga = sr.ReadLine()
         If Not MideVan03.FunzioniBanali.VersioneFileDati(riga, nomsez, uni) Then
-            eer.Errore("Riga di intestazione non corretta.", MideVan.Err.LivelloErrore.Soft)
+            eer.Errore("Riga di intestazione non corretta.", MideVan.Err.LivelloErrore.Lieve)
             Return True
         End If
 
         riga = sr.ReadLine()
         If Not MideVan03.FunzioniBanali.RecordFileDati(riga, "CosaFare", cosafare, ind) Then
-            eer.Errore("Riga di selezione procedura mancante.", MideVan.Err.LivelloErrore.Soft)
+            eer.Errore("Riga di selezione procedura mancante.", MideVan.Err.LivelloErrore.Lieve)
             Return True
         End If
 
@@ -460,7 +460,7 @@ Module IperFond
                 End If
                 Return True
             Catch ex As Exception
-                eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Soft)
+                eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Lieve)
                 sr.Close()
                 sr.Dispose()
                 Return True
@@ -492,7 +492,7 @@ Module IperFond
 
                     Return True
                 Catch ex As Exception
-                    eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Soft)
+                    eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Lieve)
                     sr.Close()
                     sr.Dispose()
                     Return True
@@ -518,7 +518,7 @@ Module IperFond
                         End If
                         Return True
                     Catch ex As Exception
-                        eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Soft)
+                        eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Lieve)
                         sr.Close()
                         sr.Dispose()
                         Return True
@@ -545,7 +545,7 @@ Module IperFond
 
                             Return True
                         Catch ex As Exception
-                            eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Soft)
+                            eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Lieve)
                             sr.Close()
                             sr.Dispose()
                             Return True
@@ -573,7 +573,7 @@ Module IperFond
                                 End If
                                 Return True
                             Catch ex As Exception
-                                eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Soft)
+                                eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Lieve)
                                 sr.Close()
                                 sr.Dispose()
                                 Return True
@@ -599,7 +599,7 @@ Module IperFond
                                     End If
                                     Return True
                                 Catch ex As Exception
-                                    eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Soft)
+                                    eer.Errore(ex.Message, MideVan.Err.LivelloErrore.Lieve)
                                     sr.Close()
                                     sr.Dispose()
                                     Return True
@@ -626,7 +626,7 @@ Module IperFond
         ' In DEMO mode the error is shown and False returned, so the caller closes the reader
         ' and ends without opening a window.
         If dp.DemoAttiva Then
-            eer.Errore("Operazione non eseguibile in modalità DEMO.", MideVan.Err.LivelloErrore.Soft)
+            eer.Errore("Operazione non eseguibile in modalità DEMO.", MideVan.Err.LivelloErrore.Lieve)
             Return False
         End If
 
@@ -669,7 +669,7 @@ Module IperFond
                                                       ByVal eer As MideVan.IErrAscoltatore) As Boolean
 
         If dp.DemoAttiva Then
-            eer.Errore("Operazione non eseguibile in modalità DEMO.", MideVan.Err.LivelloErrore.Soft)
+            eer.Errore("Operazione non eseguibile in modalità DEMO.", MideVan.Err.LivelloErrore.Lieve)
             Return False
         End If
 
@@ -708,7 +708,7 @@ Module IperFond
                                                 ByVal eer As MideVan.IErrAscoltatore) As Boolean
 
         If dp.DemoAttiva Then
-            eer.Errore("Operazione non eseguibile in modalità DEMO.", MideVan.Err.LivelloErrore.Soft)
+            eer.Errore("Operazione non eseguibile in modalità DEMO.", MideVan.Err.LivelloErrore.Lieve)
             Return False
         End If
 
@@ -748,7 +748,7 @@ Module IperFond
                                                ByVal eer As MideVan.IErrAscoltatore) As Boolean
 
         If dp.DemoAttiva Then
-            eer.Errore("Operazione non eseguibile in modalità DEMO.", MideVan.Err.LivelloErrore.Soft)
+            eer.Errore("Operazione non eseguibile in modalità DEMO.", MideVan.Err.LivelloErrore.Lieve)
             Return False
         End If
 
@@ -836,31 +836,31 @@ Module IperFond
             ' An empty selection ends before the start message, so the log shows only the
             ' error.
             If Nodi.Count <= 0 Then
-                ies.ErrAscoltatore.Errore("Non sono stati selezionati nodi.", MideVan.Err.LivelloErrore.Soft)
+                ies.ErrAscoltatore.Errore("Non sono stati selezionati nodi.", MideVan.Err.LivelloErrore.Lieve)
                 Return
             End If
 
-            ies.MsgAscoltatore.Messaggio("*** AVVIO PROCEDURA ***", MideVan.Msg.TipoMessaggio.Inizio)
+            ies.MsgAscoltatore.Messaggio("*** AVVIO PROCEDURA ***", MideVan.Msg.TipoMessaggio.Informazione)
 
             ' The DEMO check comes after the whole file has been read, so in DEMO mode the
             ' selection is still parsed and the start and end messages still appear.
             If m_dp.DemoAttiva Then
-                ies.MsgAscoltatore.Messaggio("Operazione non eseguibile in modalità DEMO.", MideVan.Msg.TipoMessaggio.Admin)
+                ies.MsgAscoltatore.Messaggio("Operazione non eseguibile in modalità DEMO.", MideVan.Msg.TipoMessaggio.Avviso)
             Else
                 Dim verificatiok As Integer = 0
                 Dim verificatiko As Integer = 0
                 Dim opzDol As MideVan.ProGeo.DBIperFond.OpzioniPrinera = CreaOpzioniImportazioniPrinera()
 
-                ies.MsgAscoltatore.Messaggio("Generazione file per ""Esplora Progetto""", MideVan.Msg.TipoMessaggio.Inizio)
+                ies.MsgAscoltatore.Messaggio("Generazione file per ""Esplora Progetto""", MideVan.Msg.TipoMessaggio.Informazione)
 
                 ' One DBIperFond instance serves every node. Each pass imports one node, then
                 ' saves it under "fondaz" whether or not verification passed, so failing
                 ' elements are written too and counted in verificatiko.
                 Dim db As New MideVan.ProGeo.DBIperFond
                 For i As Integer = 0 To Nodi.Count - 1
-                    ies.MsgAscoltatore.Messaggio("  Importazione dati", MideVan.Msg.TipoMessaggio.Inizio)
+                    ies.MsgAscoltatore.Messaggio("  Importazione dati", MideVan.Msg.TipoMessaggio.Informazione)
                     db.ImportaDaPrineraNodo(Nodi(i), True, m_dp, opzDol, ies.ErrAscoltatore)
-                    ies.MsgAscoltatore.Messaggio("  Generazione file " & db.Dati.OriDwDescFile, MideVan.Msg.TipoMessaggio.Inizio)
+                    ies.MsgAscoltatore.Messaggio("  Generazione file " & db.Dati.OriDwDescFile, MideVan.Msg.TipoMessaggio.Informazione)
 
                     If db.TuttoVerificato = False Then
                         ies.MsgAscoltatore.Messaggio("Verifica NON SUPERATA", MideVan.Msg.TipoMessaggio.Errore)
@@ -878,11 +878,11 @@ Module IperFond
                 If verificatiko > 0 Then
                     ies.MsgAscoltatore.Messaggio(String.Format("File verificati: {0} - File NON verificati: {1}", verificatiok, verificatiko), MideVan.Msg.TipoMessaggio.Errore)
                 Else
-                    ies.MsgAscoltatore.Messaggio(String.Format("File verificati: {0} - File NON verificati: {1}", verificatiok, verificatiko), MideVan.Msg.TipoMessaggio.Inizio)
+                    ies.MsgAscoltatore.Messaggio(String.Format("File verificati: {0} - File NON verificati: {1}", verificatiok, verificatiko), MideVan.Msg.TipoMessaggio.Informazione)
                 End If
             End If
 
-            ies.MsgAscoltatore.Messaggio("*** PROCEDURA CONCLUSA ***", MideVan.Msg.TipoMessaggio.Inizio)
+            ies.MsgAscoltatore.Messaggio("*** PROCEDURA CONCLUSA ***", MideVan.Msg.TipoMessaggio.Informazione)
         End Sub
 
     End Class
@@ -930,21 +930,21 @@ Module IperFond
             End While
 
             If Travate.Count <= 0 Then
-                ies.ErrAscoltatore.Errore("Non sono state selezionate travi.", MideVan.Err.LivelloErrore.Soft)
+                ies.ErrAscoltatore.Errore("Non sono state selezionate travi.", MideVan.Err.LivelloErrore.Lieve)
                 Return
             End If
 
-            ies.MsgAscoltatore.Messaggio("*** AVVIO PROCEDURA ***", MideVan.Msg.TipoMessaggio.Inizio)
+            ies.MsgAscoltatore.Messaggio("*** AVVIO PROCEDURA ***", MideVan.Msg.TipoMessaggio.Informazione)
 
             If m_dp.DemoAttiva Then
-                ies.MsgAscoltatore.Messaggio("Operazione non eseguibile in modalità DEMO.", MideVan.Msg.TipoMessaggio.Admin)
+                ies.MsgAscoltatore.Messaggio("Operazione non eseguibile in modalità DEMO.", MideVan.Msg.TipoMessaggio.Avviso)
             Else
                 Dim verificatiok As Integer = 0
                 Dim verificatiko As Integer = 0
                 Dim opzDol As MideVan.ProGeo.DBIperFond.OpzioniPrinera = CreaOpzioniImportazioniPrinera()
 
 
-                ies.MsgAscoltatore.Messaggio("Lettura file struttura", MideVan.Msg.TipoMessaggio.Inizio)
+                ies.MsgAscoltatore.Messaggio("Lettura file struttura", MideVan.Msg.TipoMessaggio.Informazione)
                 Dim nnod As Integer
                 Dim leg3d As p_leggi3D.LegStr
 
@@ -955,11 +955,11 @@ Module IperFond
                 ' processed.
                 leg3d.legstr(m_dp.DirLavoro, "struttur.str", nnod, 1, 0)
                 If nnod = 0 Then
-                    ies.MsgAscoltatore.Messaggio("Impossibile leggere il file struttura di PrineraWin.", MideVan.Msg.TipoMessaggio.Admin)
+                    ies.MsgAscoltatore.Messaggio("Impossibile leggere il file struttura di PrineraWin.", MideVan.Msg.TipoMessaggio.Avviso)
                     Return
                 End If
 
-                ies.MsgAscoltatore.Messaggio("Generazione file per ""Esplora Progetto""", MideVan.Msg.TipoMessaggio.Inizio)
+                ies.MsgAscoltatore.Messaggio("Generazione file per ""Esplora Progetto""", MideVan.Msg.TipoMessaggio.Informazione)
 
                 Dim db As New MideVan.ProGeo.DBIperFond
 
@@ -970,15 +970,15 @@ Module IperFond
                     ' The first unknown id ends the whole batch. Beams already saved stay on
                     ' disk, and neither the summary nor the closing message is shown.
                     If indice3D < 0 Then
-                        ies.MsgAscoltatore.Messaggio("Nessuna travata ha l'ID specificato.", MideVan.Msg.TipoMessaggio.Admin)
+                        ies.MsgAscoltatore.Messaggio("Nessuna travata ha l'ID specificato.", MideVan.Msg.TipoMessaggio.Avviso)
                         Return
                     End If
 
                     nomesez = leg3d.m3d_trvdes(indice3D).Replace(" "c, "_"c).Trim()
 
-                    ies.MsgAscoltatore.Messaggio("  Importazione dati", MideVan.Msg.TipoMessaggio.Inizio)
+                    ies.MsgAscoltatore.Messaggio("  Importazione dati", MideVan.Msg.TipoMessaggio.Informazione)
                     db.ImportaDaPrineraTravata(Travate(i), True, m_dp, opzDol, ies.ErrAscoltatore)
-                    ies.MsgAscoltatore.Messaggio("  Generazione file " & db.Dati.OriDwDescFile, MideVan.Msg.TipoMessaggio.Inizio)
+                    ies.MsgAscoltatore.Messaggio("  Generazione file " & db.Dati.OriDwDescFile, MideVan.Msg.TipoMessaggio.Informazione)
 
                     If db.TuttoVerificato = False Then
                         ies.MsgAscoltatore.Messaggio("Verifica NON SUPERATA", MideVan.Msg.TipoMessaggio.Errore)
@@ -993,11 +993,11 @@ Module IperFond
                 If verificatiko > 0 Then
                     ies.MsgAscoltatore.Messaggio(String.Format("File verificati: {0} - File NON verificati: {1}", verificatiok, verificatiko), MideVan.Msg.TipoMessaggio.Errore)
                 Else
-                    ies.MsgAscoltatore.Messaggio(String.Format("File verificati: {0} - File NON verificati: {1}", verificatiok, verificatiko), MideVan.Msg.TipoMessaggio.Inizio)
+                    ies.MsgAscoltatore.Messaggio(String.Format("File verificati: {0} - File NON verificati: {1}", verificatiok, verificatiko), MideVan.Msg.TipoMessaggio.Informazione)
                 End If
             End If
 
-            ies.MsgAscoltatore.Messaggio("*** PROCEDURA CONCLUSA ***", MideVan.Msg.TipoMessaggio.Inizio)
+            ies.MsgAscoltatore.Messaggio("*** PROCEDURA CONCLUSA ***", MideVan.Msg.TipoMessaggio.Informazione)
         End Sub
 
     End Class

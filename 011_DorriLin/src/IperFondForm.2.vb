@@ -134,7 +134,7 @@ Partial Public Class IperFondForm
         indrel.MaxLarghezzaImmagini = g_dp.ParGlo(1).ParDouble(0)
         indrel.MaxAltezzaImmagini = g_dp.ParGlo(1).ParDouble(1)
 
-        indrel.StiImgAllineamento = RelAllImmagine.Centrata
+        indrel.StiImgAllineamento = RelAllImmagine.Centro
         indrel.StiImgAltezzaTesto = g_dp.ParGlo(1).ParInteger(1)
         indrel.StiImgNomeFont = g_dp.ParGlo(1).ParString(0)
         indrel.StiParAltezzaTesto = g_dp.ParGlo(1).ParInteger(2)
@@ -161,7 +161,7 @@ Partial Public Class IperFondForm
         indrel.MaxLarghezzaImmagini = g_dp.ParGlo(1).ParDouble(0)
         indrel.MaxAltezzaImmagini = g_dp.ParGlo(1).ParDouble(1)
 
-        indrel.StiImgAllineamento = RelAllImmagine.Centrata
+        indrel.StiImgAllineamento = RelAllImmagine.Centro
         indrel.StiImgAltezzaTesto = g_dp.ParGlo(1).ParInteger(1)
         indrel.StiImgNomeFont = g_dp.ParGlo(1).ParString(0)
         indrel.StiParAltezzaTesto = g_dp.ParGlo(1).ParInteger(2)

@@ -46,12 +46,12 @@ Partial Public Class IperFondForm
       CtrlAttivaTrappola(False, 50.0, 50.0, 0.0, 0.0)
 
       'imposta i TextBoxUM
-      c_fon_z0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
+      c_fon_z0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
       ' Unit indexes are read from the unit settings in force at setup time.
-      c_fon_alt.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
-      c_fon_gvol.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.PesoDiVolume1)
-      c_fon_ret_lx.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
-      c_fon_ret_ly.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
+      c_fon_alt.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+      c_fon_gvol.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume)
+      c_fon_ret_lx.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+      c_fon_ret_ly.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
       ' BeginUpdate/EndUpdate keep the list from repainting on each Add. Clear comes first so that
       ' a repeated setup does not duplicate entries.
       c_fon_ret_ass.BeginUpdate()
@@ -62,10 +62,10 @@ Partial Public Class IperFondForm
       c_fon_ret_ass.Items.Add("Asse X")
       c_fon_ret_ass.Items.Add("Asse Y")
       c_fon_ret_ass.EndUpdate()
-      c_fon_cir_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
-      c_fon_sot_alt.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
-      c_fon_sot_fuo.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
-      c_fon_sot_gvol.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.PesoDiVolume1)
+      c_fon_cir_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+      c_fon_sot_alt.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+      c_fon_sot_fuo.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+      c_fon_sot_gvol.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume)
 
       'imposta strati
       c_stra.GriTitoloRigAlt = 12
@@ -76,11 +76,11 @@ Partial Public Class IperFondForm
       c_stra.GriTitoloColonne(0).Titolo = "Nome"
       c_stra.GriTitoloColonne(0).Descrizione = "Nome dello strato"
       c_stra.GriTitoloColonne(0).Larghezza = 50
-      c_stra.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Testo
+      c_stra.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
       c_stra.GriTitoloColonne(1).Titolo = "Tipo"
       c_stra.GriTitoloColonne(1).Descrizione = "Classificazione dello strato"
       c_stra.GriTitoloColonne(1).Larghezza = 100
-      c_stra.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Pulsante
+      c_stra.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.DatoUtente
       c_stra.GriTitoloColonne(1).SingoloClickAttivo = True
       c_stra.GriTitoloColonne(1).DoppioClickAttivo = True
       c_stra.GriTitoloColonne(2).Titolo = "Z ini."
@@ -88,8 +88,8 @@ Partial Public Class IperFondForm
       c_stra.GriTitoloColonne(2).Larghezza = 60
       c_stra.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_stra.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-      c_stra.GriTitoloColonne(2).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
-      c_stra.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_stra.GriTitoloColonne(2).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+      c_stra.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       ' The water table grid uses the same rounding settings for its length and unit weight
       ' columns: OrdineBase -2 for lengths and -5 for unit weights.
       c_stra.GriTitoloColonne(2).TipoDatoOpzioniNumero.OrdineBase = -2
@@ -98,32 +98,32 @@ Partial Public Class IperFondForm
       c_stra.GriTitoloColonne(3).Larghezza = 60
       c_stra.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_stra.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-      c_stra.GriTitoloColonne(3).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
-      c_stra.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_stra.GriTitoloColonne(3).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+      c_stra.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       c_stra.GriTitoloColonne(3).TipoDatoOpzioniNumero.OrdineBase = -2
       c_stra.GriTitoloColonne(4).Titolo = "gd"
       c_stra.GriTitoloColonne(4).Descrizione = "Peso di volume secco"
       c_stra.GriTitoloColonne(4).Larghezza = 70
       c_stra.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_stra.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.PesoDiVolume
-      c_stra.GriTitoloColonne(4).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.PesoDiVolume1)
-      c_stra.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_stra.GriTitoloColonne(4).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume)
+      c_stra.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       c_stra.GriTitoloColonne(4).TipoDatoOpzioniNumero.OrdineBase = -5
       c_stra.GriTitoloColonne(5).Titolo = "gt"
       c_stra.GriTitoloColonne(5).Descrizione = "Peso di volume saturo"
       c_stra.GriTitoloColonne(5).Larghezza = 70
       c_stra.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_stra.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.PesoDiVolume
-      c_stra.GriTitoloColonne(5).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.PesoDiVolume1)
-      c_stra.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_stra.GriTitoloColonne(5).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume)
+      c_stra.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       c_stra.GriTitoloColonne(5).TipoDatoOpzioniNumero.OrdineBase = -5
       c_stra.GriTitoloColonne(6).Titolo = "c'"
       c_stra.GriTitoloColonne(6).Descrizione = "Coesione efficace (terreno non coesivo)"
       c_stra.GriTitoloColonne(6).Larghezza = 70
       c_stra.GriTitoloColonne(6).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_stra.GriTitoloColonne(6).TipoDatoGrandezza = UMisGrandezza.Pressione
-      c_stra.GriTitoloColonne(6).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Pressione1)
-      c_stra.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_stra.GriTitoloColonne(6).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
+      c_stra.GriTitoloColonne(6).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       c_stra.GriTitoloColonne(6).TipoDatoOpzioniNumero.OrdineBase = -2
       ' Background colours group the parameters by soil class: columns 6 to 8 for non-cohesive
       ' soil, 9 for cohesive soil and 10 for rock.
@@ -134,7 +134,7 @@ Partial Public Class IperFondForm
       c_stra.GriTitoloColonne(7).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       ' Unlike the other numeric columns, the friction angle gets no unit index.
       c_stra.GriTitoloColonne(7).TipoDatoGrandezza = UMisGrandezza.AngoloPiano
-      c_stra.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_stra.GriTitoloColonne(7).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       c_stra.GriTitoloColonne(7).TipoDatoOpzioniNumero.OrdineBase = -1
       c_stra.GriTitoloColonne(7).ColSfondo = AppColoriStandard.ColoreTerrenoNonCoesivo
       c_stra.GriTitoloColonne(8).Titolo = "G'"
@@ -142,8 +142,8 @@ Partial Public Class IperFondForm
       c_stra.GriTitoloColonne(8).Larghezza = 70
       c_stra.GriTitoloColonne(8).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_stra.GriTitoloColonne(8).TipoDatoGrandezza = UMisGrandezza.Pressione
-      c_stra.GriTitoloColonne(8).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Pressione1)
-      c_stra.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_stra.GriTitoloColonne(8).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
+      c_stra.GriTitoloColonne(8).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       c_stra.GriTitoloColonne(8).TipoDatoOpzioniNumero.OrdineBase = -2
       c_stra.GriTitoloColonne(8).ColSfondo = AppColoriStandard.ColoreTerrenoNonCoesivo
       c_stra.GriTitoloColonne(9).Titolo = "su"
@@ -151,8 +151,8 @@ Partial Public Class IperFondForm
       c_stra.GriTitoloColonne(9).Larghezza = 70
       c_stra.GriTitoloColonne(9).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_stra.GriTitoloColonne(9).TipoDatoGrandezza = UMisGrandezza.Pressione
-      c_stra.GriTitoloColonne(9).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Pressione1)
-      c_stra.GriTitoloColonne(9).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_stra.GriTitoloColonne(9).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
+      c_stra.GriTitoloColonne(9).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       c_stra.GriTitoloColonne(9).TipoDatoOpzioniNumero.OrdineBase = -2
       c_stra.GriTitoloColonne(9).ColSfondo = AppColoriStandard.ColoreTerrenoCoesivo
       c_stra.GriTitoloColonne(10).Titolo = "RQD"
@@ -176,42 +176,42 @@ Partial Public Class IperFondForm
       c_fald.GriTitoloColonne(0).Larghezza = 70
       c_fald.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_fald.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-      c_fald.GriTitoloColonne(0).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
-      c_fald.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_fald.GriTitoloColonne(0).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+      c_fald.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       c_fald.GriTitoloColonne(0).TipoDatoOpzioniNumero.OrdineBase = -2
       c_fald.GriTitoloColonne(1).Titolo = "Z fin."
       c_fald.GriTitoloColonne(1).Descrizione = "Quota finale"
       c_fald.GriTitoloColonne(1).Larghezza = 70
       c_fald.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_fald.GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-      c_fald.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
-      c_fald.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_fald.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+      c_fald.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       c_fald.GriTitoloColonne(1).TipoDatoOpzioniNumero.OrdineBase = -2
       c_fald.GriTitoloColonne(2).Titolo = "gw"
       c_fald.GriTitoloColonne(2).Descrizione = "Peso di volume"
       c_fald.GriTitoloColonne(2).Larghezza = 50
       c_fald.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_fald.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.PesoDiVolume
-      c_fald.GriTitoloColonne(2).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.PesoDiVolume1)
-      c_fald.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_fald.GriTitoloColonne(2).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume)
+      c_fald.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       c_fald.GriTitoloColonne(2).TipoDatoOpzioniNumero.OrdineBase = -5
       c_fald.GriTitoloColonne(3).Titolo = "Attiva"
       c_fald.GriTitoloColonne(3).Descrizione = "Falda attiva"
-      c_fald.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Elenco
+      c_fald.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.ElencoStringhe
       ' Both yes/no columns map index 0 to "No" and 1 to "Si". They set no Larghezza, so their
       ' width is left to the grid.
       c_fald.GriTitoloColonne(3).TipoDatoElenco = New String() {"No", "Si"}
       c_fald.GriTitoloColonne(4).Titolo = "Usa Zp"
       c_fald.GriTitoloColonne(4).Descrizione = "Usa quota piezometrica"
-      c_fald.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Elenco
+      c_fald.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.ElencoStringhe
       c_fald.GriTitoloColonne(4).TipoDatoElenco = New String() {"No", "Si"}
       c_fald.GriTitoloColonne(5).Titolo = "Z piez."
       c_fald.GriTitoloColonne(5).Descrizione = "Quota piezometrica"
       c_fald.GriTitoloColonne(5).Larghezza = 70
       c_fald.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_fald.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-      c_fald.GriTitoloColonne(5).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza1)
-      c_fald.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Significative
+      c_fald.GriTitoloColonne(5).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+      c_fald.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
       c_fald.GriTitoloColonne(5).TipoDatoOpzioniNumero.OrdineBase = -2
 
       'imposta casi
@@ -223,7 +223,7 @@ Partial Public Class IperFondForm
       c_cas.GriTitoloColonne(0).Descrizione = "Descrizione del caso di carico"
       c_cas.GriTitoloColonne(0).Larghezza = 200
       c_cas.GriTitoloColonne(0).LarghezzaPredefinita = 200
-      c_cas.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Testo
+      c_cas.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
       c_cas_tepp.BeginUpdate()
       c_cas_tepp.Items.Clear()
       ' Index 0 is the neutral choice with coefficient 1.0. As in the lists above, the order is
@@ -248,13 +248,13 @@ Partial Public Class IperFondForm
       c_cas_sol.GriTitoloColonne(0).Titolo = "Nome"
       c_cas_sol.GriTitoloColonne(0).Descrizione = "Nome della sollecitazione"
       c_cas_sol.GriTitoloColonne(0).Larghezza = 60
-      c_cas_sol.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Testo
+      c_cas_sol.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
       c_cas_sol.GriTitoloColonne(1).Titolo = "V"
       c_cas_sol.GriTitoloColonne(1).Descrizione = "Sforzo verticale (asse Z)"
       c_cas_sol.GriTitoloColonne(1).Larghezza = 50
       c_cas_sol.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_cas_sol.GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Forza
-      c_cas_sol.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forza2)
+      c_cas_sol.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forze)
       ' Unlike the layer and water table columns, the load columns use no rounding.
       c_cas_sol.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
       c_cas_sol.GriTitoloColonne(2).Titolo = "Hx"
@@ -262,28 +262,28 @@ Partial Public Class IperFondForm
       c_cas_sol.GriTitoloColonne(2).Larghezza = 50
       c_cas_sol.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_cas_sol.GriTitoloColonne(2).TipoDatoGrandezza = UMisGrandezza.Forza
-      c_cas_sol.GriTitoloColonne(2).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forza2)
+      c_cas_sol.GriTitoloColonne(2).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forze)
       c_cas_sol.GriTitoloColonne(2).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
       c_cas_sol.GriTitoloColonne(3).Titolo = "Hy"
       c_cas_sol.GriTitoloColonne(3).Descrizione = "Sforzo orizzontale (asse Y)"
       c_cas_sol.GriTitoloColonne(3).Larghezza = 50
       c_cas_sol.GriTitoloColonne(3).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_cas_sol.GriTitoloColonne(3).TipoDatoGrandezza = UMisGrandezza.Forza
-      c_cas_sol.GriTitoloColonne(3).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forza2)
+      c_cas_sol.GriTitoloColonne(3).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forze)
       c_cas_sol.GriTitoloColonne(3).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
       c_cas_sol.GriTitoloColonne(4).Titolo = "Mx"
       c_cas_sol.GriTitoloColonne(4).Descrizione = "Momento (asse X)"
       c_cas_sol.GriTitoloColonne(4).Larghezza = 70
       c_cas_sol.GriTitoloColonne(4).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_cas_sol.GriTitoloColonne(4).TipoDatoGrandezza = UMisGrandezza.Coppia
-      c_cas_sol.GriTitoloColonne(4).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Coppia3)
+      c_cas_sol.GriTitoloColonne(4).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.CoppieEMomenti)
       c_cas_sol.GriTitoloColonne(4).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
       c_cas_sol.GriTitoloColonne(5).Titolo = "My"
       c_cas_sol.GriTitoloColonne(5).Descrizione = "Momento (asse Y)"
       c_cas_sol.GriTitoloColonne(5).Larghezza = 70
       c_cas_sol.GriTitoloColonne(5).TipoDato = CtrGriStringhe.TabTipoDato.Numero
       c_cas_sol.GriTitoloColonne(5).TipoDatoGrandezza = UMisGrandezza.Coppia
-      c_cas_sol.GriTitoloColonne(5).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Coppia3)
+      c_cas_sol.GriTitoloColonne(5).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.CoppieEMomenti)
       c_cas_sol.GriTitoloColonne(5).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
       'imposta calcoli

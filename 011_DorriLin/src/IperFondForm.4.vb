@@ -27,11 +27,11 @@ Partial Public Class IperFondForm
         ' check is set, and cases with neither add nothing.
         For i = 0 To m_db.Modello.Dati.CasNumero - 1
             For k = 0 To m_db.Modello.Dati.CasSolNumero(i) - 1
-                If m_db.Modello.Dati.CasTipoVerificaGeo(i) <> ProGeo.ModIperFond.ModTipoVerificaGeo.Nessuna Then
+                If m_db.Modello.Dati.CasTipoVerificaGeo(i) <> Geo.Comportamento.Nessuno Then
                     ' CasTipoVerificaGeo is a bit set: masking with the flag and comparing to the
                     ' flag is true only when that bit is on, whatever other bits are set.
-                    If ProGeo.ModIperFond.ModTipoVerificaGeo.Capacita_Portante_Ordinaria = (m_db.Modello.Dati.CasTipoVerificaGeo(i) And ProGeo.ModIperFond.ModTipoVerificaGeo.Capacita_Portante_Ordinaria) Then Me.c_tool_cd_cmb.Items.Add(New IperFond.IndiciCaso(i, k, False))
-                    If ProGeo.ModIperFond.ModTipoVerificaGeo.Capacita_Portante_Ridotta = (m_db.Modello.Dati.CasTipoVerificaGeo(i) And ProGeo.ModIperFond.ModTipoVerificaGeo.Capacita_Portante_Ridotta) Then Me.c_tool_cd_cmb.Items.Add(New IperFond.IndiciCaso(i, k, True))
+                    If Geo.Comportamento.Drenato = (m_db.Modello.Dati.CasTipoVerificaGeo(i) And Geo.Comportamento.Drenato) Then Me.c_tool_cd_cmb.Items.Add(New IperFond.IndiciCaso(i, k, False))
+                    If Geo.Comportamento.NonDrenato = (m_db.Modello.Dati.CasTipoVerificaGeo(i) And Geo.Comportamento.NonDrenato) Then Me.c_tool_cd_cmb.Items.Add(New IperFond.IndiciCaso(i, k, True))
                 ElseIf m_db.Modello.Dati.CasTipoVerificaEqu(i) <> ProGeo.ModIperFond.ModTipoVerificaEqu.Nessuna Then
                     Me.c_tool_cd_cmb.Items.Add(New IperFond.IndiciCaso(i, k, False))
                 End If
@@ -79,9 +79,9 @@ Partial Public Class IperFondForm
         Select Case m_db.Modello.Dati.FonRetAsseRotazione
             ' Combo positions: 1 = X axis, 2 = Y axis, 0 = any other value. The item order in
             ' c_fon_ret_ass must match.
-            Case G3d.AsseCartesiano.X
+            Case G3d.AsseCartesiano.AsseX
                 Me.c_fon_ret_ass.SelectedIndex = 1
-            Case G3d.AsseCartesiano.Y
+            Case G3d.AsseCartesiano.AsseY
                 Me.c_fon_ret_ass.SelectedIndex = 2
             Case Else
                 Me.c_fon_ret_ass.SelectedIndex = 0
@@ -183,8 +183,8 @@ Partial Public Class IperFondForm
 
             ' Each check box reflects one bit of the case's check flags, tested the same way as in
             ' the combo above.
-            Me.c_cas_sol_cappordre.Checked = ProGeo.ModIperFond.ModTipoVerificaGeo.Capacita_Portante_Ordinaria = (m_db.Modello.Dati.CasTipoVerificaGeo(i_riga) And ProGeo.ModIperFond.ModTipoVerificaGeo.Capacita_Portante_Ordinaria)
-            Me.c_cas_sol_capporndr.Checked = ProGeo.ModIperFond.ModTipoVerificaGeo.Capacita_Portante_Ridotta = (m_db.Modello.Dati.CasTipoVerificaGeo(i_riga) And ProGeo.ModIperFond.ModTipoVerificaGeo.Capacita_Portante_Ridotta)
+            Me.c_cas_sol_cappordre.Checked = Geo.Comportamento.Drenato = (m_db.Modello.Dati.CasTipoVerificaGeo(i_riga) And Geo.Comportamento.Drenato)
+            Me.c_cas_sol_capporndr.Checked = Geo.Comportamento.NonDrenato = (m_db.Modello.Dati.CasTipoVerificaGeo(i_riga) And Geo.Comportamento.NonDrenato)
             Me.c_cas_sol_equrib.Checked = ProGeo.ModIperFond.ModTipoVerificaEqu.Ribaltamento = (m_db.Modello.Dati.CasTipoVerificaEqu(i_riga) And ProGeo.ModIperFond.ModTipoVerificaEqu.Ribaltamento)
             Me.c_cas_sol_equupl.Checked = ProGeo.ModIperFond.ModTipoVerificaEqu.Sollevamento = (m_db.Modello.Dati.CasTipoVerificaEqu(i_riga) And ProGeo.ModIperFond.ModTipoVerificaEqu.Sollevamento)
             Me.c_cas_sol_pp.Checked = m_db.Modello.Dati.CasAggiungiPesoProprioFondazione(i_riga)
@@ -193,9 +193,9 @@ Partial Public Class IperFondForm
 
             ' Positions: 1 = Massimizzante, 2 = Minimizzante, 0 = any other value.
             Select Case m_db.Modello.Dati.CasEffettoPesoProprio(i_riga)
-                Case ProGeo.ModIperFond.ModTipoEffetto.Massimizzante
+                Case ProGeo.ModIperFond.ModTipoEffetto.Favorevole
                     Me.c_cas_tepp.SelectedIndex = 1
-                Case ProGeo.ModIperFond.ModTipoEffetto.Minimizzante
+                Case ProGeo.ModIperFond.ModTipoEffetto.Sfavorevole
                     Me.c_cas_tepp.SelectedIndex = 2
                 Case Else
                     Me.c_cas_tepp.SelectedIndex = 0
@@ -314,77 +314,77 @@ Partial Public Class IperFondForm
         Select Case m_db.Modello.Dati.McCapPorDrenMcNq
             ' Each method combo maps the stored value to a fixed position and uses position 0 for
             ' any other value. The Select Case order must match the item order in each combo.
-            Case Geo.MCalFondSupFattoreNq.Brinch_Hansen
+            Case Geo.MCalFondSupFattoreNq.Prandtl
                 Me.c_cal_cpd_mcnq.SelectedIndex = 1
-            Case Geo.MCalFondSupFattoreNq.Meyerhof_1951
+            Case Geo.MCalFondSupFattoreNq.Terzaghi
                 Me.c_cal_cpd_mcnq.SelectedIndex = 2
-            Case Geo.MCalFondSupFattoreNq.Prandtl_Reissner
+            Case Geo.MCalFondSupFattoreNq.Meyerhof
                 Me.c_cal_cpd_mcnq.SelectedIndex = 3
-            Case Geo.MCalFondSupFattoreNq.Vesic
+            Case Geo.MCalFondSupFattoreNq.StaggZienkiewicz
                 Me.c_cal_cpd_mcnq.SelectedIndex = 4
             Case Else
                 Me.c_cal_cpd_mcnq.SelectedIndex = 0
         End Select
         ' 9.2.2	Fattore N_c
         Select Case m_db.Modello.Dati.McCapPorDrenMcNc
-            Case Geo.MCalFondSupFattoreNc.Meyerhof_1951
+            Case Geo.MCalFondSupFattoreNc.Reissner
                 Me.c_cal_cpd_mcnc.SelectedIndex = 1
-            Case Geo.MCalFondSupFattoreNc.Prandtl_Reissner
+            Case Geo.MCalFondSupFattoreNc.Terzaghi
                 Me.c_cal_cpd_mcnc.SelectedIndex = 2
-            Case Geo.MCalFondSupFattoreNc.Vesic
+            Case Geo.MCalFondSupFattoreNc.Meyerhof
                 Me.c_cal_cpd_mcnc.SelectedIndex = 3
-            Case Geo.MCalFondSupFattoreNc.Caquot_Kerisel
+            Case Geo.MCalFondSupFattoreNc.StaggZienkiewicz
                 Me.c_cal_cpd_mcnc.SelectedIndex = 4
             Case Else
                 Me.c_cal_cpd_mcnc.SelectedIndex = 0
         End Select
         ' 9.2.3	Fattore N_gamma
         Select Case m_db.Modello.Dati.McCapPorDrenMcNg
-            Case Geo.MCalFondSupFattoreNg.Bowles
+            Case Geo.MCalFondSupFattoreNg.Terzaghi
                 Me.c_cal_cpd_mcng.SelectedIndex = 1
-            Case Geo.MCalFondSupFattoreNg.Cavallaro
+            Case Geo.MCalFondSupFattoreNg.Meyerhof
                 Me.c_cal_cpd_mcng.SelectedIndex = 2
-            Case Geo.MCalFondSupFattoreNg.Hansen_1970
-                Me.c_cal_cpd_mcng.SelectedIndex = 3
-            Case Geo.MCalFondSupFattoreNg.Meyerhof_1963
-                Me.c_cal_cpd_mcng.SelectedIndex = 4
             Case Geo.MCalFondSupFattoreNg.Vesic
+                Me.c_cal_cpd_mcng.SelectedIndex = 3
+            Case Geo.MCalFondSupFattoreNg.BrinchHansen
+                Me.c_cal_cpd_mcng.SelectedIndex = 4
+            Case Geo.MCalFondSupFattoreNg.StaggZienkiewicz
                 Me.c_cal_cpd_mcng.SelectedIndex = 5
             Case Else
                 Me.c_cal_cpd_mcng.SelectedIndex = 0
         End Select
         ' 9.2.4	Fattori di forma
         Select Case m_db.Modello.Dati.McCapPorDrenMcForma
-            Case Geo.MCalFondSupFattoriForma.De_Beer
+            Case Geo.MCalFondSupFattoriForma.Terzaghi
                 Me.c_cal_cpd_mcforma.SelectedIndex = 1
-            Case Geo.MCalFondSupFattoriForma.Hansen_1970
+            Case Geo.MCalFondSupFattoriForma.Meyerhof
                 Me.c_cal_cpd_mcforma.SelectedIndex = 2
-            Case Geo.MCalFondSupFattoriForma.Vesic
+            Case Geo.MCalFondSupFattoriForma.DeBeer
                 Me.c_cal_cpd_mcforma.SelectedIndex = 3
             Case Else
                 Me.c_cal_cpd_mcforma.SelectedIndex = 0
         End Select
         ' 9.2.5 Fattori di approfondimento
         Select Case m_db.Modello.Dati.McCapPorDrenMcApprofondimento
-            Case Geo.MCalFondSupFattoriProfondita.De_Beer
+            Case Geo.MCalFondSupFattoriProfondita.Meyerhof
                 Me.c_cal_cpd_mcapprof.SelectedIndex = 1
-            Case Geo.MCalFondSupFattoriProfondita.Hansen_1961
+            Case Geo.MCalFondSupFattoriProfondita.BrinchHansen
                 Me.c_cal_cpd_mcapprof.SelectedIndex = 2
             Case Else
                 Me.c_cal_cpd_mcapprof.SelectedIndex = 0
         End Select
         ' 9.2.6.1	Inclinazione del carico
         Select Case m_db.Modello.Dati.McCapPorDrenMcInclinazioneCarico
-            Case Geo.MCalFondSupFattoriIncliCar.Vesic
+            Case Geo.MCalFondSupFattoriIncliCar.Meyerhof
                 Me.c_cal_cpd_mcicar.SelectedIndex = 1
-            Case Geo.MCalFondSupFattoriIncliCar.Muhs_Sieffert
+            Case Geo.MCalFondSupFattoriIncliCar.Vesic
                 Me.c_cal_cpd_mcicar.SelectedIndex = 2
             Case Else
                 Me.c_cal_cpd_mcicar.SelectedIndex = 0
         End Select
         ' 9.2.6.2	Inclinazione della fondazione
         Select Case m_db.Modello.Dati.McCapPorDrenMcInclinazioneFondazione
-            Case Geo.MCalFondSupFattoriIncliFon.Brinch_Hansen
+            Case Geo.MCalFondSupFattoriIncliFon.BrinchHansen
                 Me.c_cal_cpd_mcifon.SelectedIndex = 1
             Case Geo.MCalFondSupFattoriIncliFon.Vesic
                 Me.c_cal_cpd_mcifon.SelectedIndex = 2
@@ -393,7 +393,7 @@ Partial Public Class IperFondForm
         End Select
         ' 9.2.6.3 	Inclinazione del piano di campagna
         Select Case m_db.Modello.Dati.McCapPorDrenMcInclinazioneTerreno
-            Case Geo.MCalFondSupFattoriIncliTer.Brinch_Hansen
+            Case Geo.MCalFondSupFattoriIncliTer.BrinchHansen
                 Me.c_cal_cpd_mciter.SelectedIndex = 1
             Case Geo.MCalFondSupFattoriIncliTer.Vesic
                 Me.c_cal_cpd_mciter.SelectedIndex = 2
@@ -402,9 +402,9 @@ Partial Public Class IperFondForm
         End Select
         ' 9.2.7	Sisma
         Select Case m_db.Modello.Dati.McCapPorDrenMcSisma
-            Case Geo.MCalFondSupFattoriSisma.Sieffert
+            Case Geo.MCalFondSupFattoriSisma.PaolucciPecker
                 Me.c_cal_cpd_mcsis.SelectedIndex = 1
-            Case Geo.MCalFondSupFattoriSisma.Medio
+            Case Geo.MCalFondSupFattoriSisma.MaugeriNovita
                 Me.c_cal_cpd_mcsis.SelectedIndex = 2
             Case Else
                 Me.c_cal_cpd_mcsis.SelectedIndex = 0
@@ -513,7 +513,7 @@ Partial Public Class IperFondForm
     Private Sub CtrlSalvaTutto()
 
         ' controlla stato
-        If m_db.Dati.Origine = ProGeo.DatiIperFond.OrigineDati.No_Dati Then Exit Sub
+        If m_db.Dati.Origine = ProGeo.DatiIperFond.OrigineDati.Nessuna Then Exit Sub
 
         ' salva tutto
         m_db.SalvaTutto(g_dp, "fondaz", Nothing, Nothing)

@@ -70,7 +70,7 @@ Partial Public Class IperFondForm
                 ' their settings.
                 For i = old_fin To i_fin - 1
                     m_db.Modello.Dati.CasTipoVerificaGeo(i) = new_tipo_ver_g
-                    m_db.Modello.Dati.CasTipoVerificaEqu(i) = ModTipoVerificaEqu.Equilibrio Or ModTipoVerificaEqu.Sollevamento
+                    m_db.Modello.Dati.CasTipoVerificaEqu(i) = ModTipoVerificaEqu.Ribaltamento Or ModTipoVerificaEqu.Sollevamento
                 Next
                 ' Only the first selected generator may clear existing combinations. Every later
                 ' generator appends, so choosing DM88 and NTC08 Approccio 1 with "delete all"
@@ -84,7 +84,7 @@ Partial Public Class IperFondForm
                 i_fin = m_db.Modello.Dati.CasNumero
                 For i = old_fin To i_fin - 1
                     m_db.Modello.Dati.CasTipoVerificaGeo(i) = new_tipo_ver_g
-                    m_db.Modello.Dati.CasTipoVerificaEqu(i) = ModTipoVerificaEqu.Geotecnica
+                    m_db.Modello.Dati.CasTipoVerificaEqu(i) = ModTipoVerificaEqu.Nessuna
                 Next
                 elimina_tutto = False
             End If
@@ -95,7 +95,7 @@ Partial Public Class IperFondForm
                 i_fin = m_db.Modello.Dati.CasNumero
                 For i = old_fin To i_fin - 1
                     m_db.Modello.Dati.CasTipoVerificaGeo(i) = new_tipo_ver_g
-                    m_db.Modello.Dati.CasTipoVerificaEqu(i) = ModTipoVerificaEqu.Geotecnica
+                    m_db.Modello.Dati.CasTipoVerificaEqu(i) = ModTipoVerificaEqu.Nessuna
                 Next
                 elimina_tutto = False
             End If
@@ -106,7 +106,7 @@ Partial Public Class IperFondForm
                 i_fin = m_db.Modello.Dati.CasNumero
                 For i = old_fin To i_fin - 1
                     m_db.Modello.Dati.CasTipoVerificaGeo(i) = Geo.Comportamento.Nessuno
-                    m_db.Modello.Dati.CasTipoVerificaEqu(i) = ModTipoVerificaEqu.Equilibrio
+                    m_db.Modello.Dati.CasTipoVerificaEqu(i) = ModTipoVerificaEqu.Ribaltamento
                 Next
                 elimina_tutto = False
             End If
@@ -140,7 +140,7 @@ Partial Public Class IperFondForm
                 i_fin = m_db.Modello.Dati.CasNumero
                 For i = old_fin To i_fin - 1
                     m_db.Modello.Dati.CasTipoVerificaGeo(i) = Geo.Comportamento.Nessuno
-                    m_db.Modello.Dati.CasTipoVerificaEqu(i) = ModTipoVerificaEqu.Equilibrio
+                    m_db.Modello.Dati.CasTipoVerificaEqu(i) = ModTipoVerificaEqu.Ribaltamento
                 Next
                 elimina_tutto = False
             End If
@@ -178,14 +178,14 @@ Partial Public Class IperFondForm
                             ' other combinations. For a negative NorZ the first get the favourable
                             ' factor, the others the unfavourable one.
                             If m_db.Modello.Dati.CasTipoVerificaGeo(k) = Geo.Comportamento.Nessuno AndAlso _
-                                m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Geotecnica Then
+                                m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Nessuna Then
                                 fs_g1 = m_db.Modello.Dati.CasFsAziGammaG1Fav(k)
                             Else
                                 fs_g1 = m_db.Modello.Dati.CasFsAziGammaG1Sfa(k)
                             End If
                         Else
                             If m_db.Modello.Dati.CasTipoVerificaGeo(k) = Geo.Comportamento.Nessuno AndAlso _
-                             m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Geotecnica Then
+                             m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Nessuna Then
                                 fs_g1 = m_db.Modello.Dati.CasFsAziGammaG1Sfa(k)
                             Else
                                 fs_g1 = m_db.Modello.Dati.CasFsAziGammaG1Fav(k)
@@ -205,14 +205,14 @@ Partial Public Class IperFondForm
                     If m_db.Modello.Dati.CasUsaFsAzi(k) Then
                         If az_g2.NorZ < 0 Then
                             If m_db.Modello.Dati.CasTipoVerificaGeo(k) = Geo.Comportamento.Nessuno AndAlso _
-                                m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Geotecnica Then
+                                m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Nessuna Then
                                 fs_g2 = m_db.Modello.Dati.CasFsAziGammaG2Fav(k)
                             Else
                                 fs_g2 = m_db.Modello.Dati.CasFsAziGammaG2Sfa(k)
                             End If
                         Else
                             If m_db.Modello.Dati.CasTipoVerificaGeo(k) = Geo.Comportamento.Nessuno AndAlso _
-                              m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Geotecnica Then
+                              m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Nessuna Then
                                 fs_g2 = m_db.Modello.Dati.CasFsAziGammaG2Sfa(k)
                             Else
                                 fs_g2 = m_db.Modello.Dati.CasFsAziGammaG2Fav(k)
@@ -230,14 +230,14 @@ Partial Public Class IperFondForm
                     If m_db.Modello.Dati.CasUsaFsAzi(k) Then
                         If az_qi.NorZ < 0 Then
                             If m_db.Modello.Dati.CasTipoVerificaGeo(k) = Geo.Comportamento.Nessuno AndAlso _
-                                m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Geotecnica Then
+                                m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Nessuna Then
                                 fs_qi = m_db.Modello.Dati.CasFsAziGammaQiFav(k)
                             Else
                                 fs_qi = m_db.Modello.Dati.CasFsAziGammaQiSfa(k)
                             End If
                         Else
                             If m_db.Modello.Dati.CasTipoVerificaGeo(k) = Geo.Comportamento.Nessuno AndAlso _
-                              m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Geotecnica Then
+                              m_db.Modello.Dati.CasTipoVerificaEqu(k) <> ModTipoVerificaEqu.Nessuna Then
                                 fs_qi = m_db.Modello.Dati.CasFsAziGammaQiSfa(k)
                             Else
                                 fs_qi = m_db.Modello.Dati.CasFsAziGammaQiFav(k)
@@ -283,23 +283,23 @@ Partial Public Class IperFondForm
                     If frm.CasCpScDren.Value Then
                         ' Drained and undrained flags are set or cleared individually. The other
                         ' bits of the behaviour are kept.
-                        m_db.Modello.Dati.CasTipoVerificaGeo(i) = m_db.Modello.Dati.CasTipoVerificaGeo(i) Or Geo.Comportamento.CondiDra
+                        m_db.Modello.Dati.CasTipoVerificaGeo(i) = m_db.Modello.Dati.CasTipoVerificaGeo(i) Or Geo.Comportamento.Drenato
                     Else
-                        m_db.Modello.Dati.CasTipoVerificaGeo(i) = m_db.Modello.Dati.CasTipoVerificaGeo(i) And Not Geo.Comportamento.CondiDra
+                        m_db.Modello.Dati.CasTipoVerificaGeo(i) = m_db.Modello.Dati.CasTipoVerificaGeo(i) And Not Geo.Comportamento.Drenato
                     End If
                 End If
                 If frm.CasCpScNonDren.HasValue Then
                     If frm.CasCpScNonDren.Value Then
-                        m_db.Modello.Dati.CasTipoVerificaGeo(i) = m_db.Modello.Dati.CasTipoVerificaGeo(i) Or Geo.Comportamento.CondiNonDra
+                        m_db.Modello.Dati.CasTipoVerificaGeo(i) = m_db.Modello.Dati.CasTipoVerificaGeo(i) Or Geo.Comportamento.NonDrenato
                     Else
-                        m_db.Modello.Dati.CasTipoVerificaGeo(i) = m_db.Modello.Dati.CasTipoVerificaGeo(i) And Not Geo.Comportamento.CondiNonDra
+                        m_db.Modello.Dati.CasTipoVerificaGeo(i) = m_db.Modello.Dati.CasTipoVerificaGeo(i) And Not Geo.Comportamento.NonDrenato
                     End If
                 End If
                 If frm.CasRibaltamento.HasValue Then
                     If frm.CasRibaltamento.Value Then
-                        m_db.Modello.Dati.CasTipoVerificaEqu(i) = m_db.Modello.Dati.CasTipoVerificaEqu(i) Or ModTipoVerificaEqu.Equilibrio
+                        m_db.Modello.Dati.CasTipoVerificaEqu(i) = m_db.Modello.Dati.CasTipoVerificaEqu(i) Or ModTipoVerificaEqu.Ribaltamento
                     Else
-                        m_db.Modello.Dati.CasTipoVerificaEqu(i) = m_db.Modello.Dati.CasTipoVerificaEqu(i) And Not ModTipoVerificaEqu.Equilibrio
+                        m_db.Modello.Dati.CasTipoVerificaEqu(i) = m_db.Modello.Dati.CasTipoVerificaEqu(i) And Not ModTipoVerificaEqu.Ribaltamento
                     End If
                 End If
                 If frm.CasSollevamento.HasValue Then
@@ -363,13 +363,13 @@ Partial Public Class IperFondForm
         ok = False
         err = New AppMsgMessageBox
         Select Case frm.Origine
-            Case DatiIperFond.OrigineDati.SuDWNodo
+            Case DatiIperFond.OrigineDati.NodoPrinera
                 ok = m_db.ImportaDaPrineraNodo(frm.OriDWNodoNome, False, g_dp, opz, err)
-            Case DatiIperFond.OrigineDati.SuDWTravata
+            Case DatiIperFond.OrigineDati.TravataPrinera
                 ok = m_db.ImportaDaPrineraTravata(frm.OriDWTravataId, False, g_dp, opz, err)
-            Case DatiIperFond.OrigineDati.SuDWMacroguscio
+            Case DatiIperFond.OrigineDati.MacroguscioPrinera
                 ok = m_db.ImportaDaPrineraMacroguscio(frm.OriDWMacroguscioId, False, g_dp, opz, err)
-            Case DatiIperFond.OrigineDati.SuDWGusci
+            Case DatiIperFond.OrigineDati.GusciPrinera
                 ok = m_db.ImportaDaPrineraGusci(frm.OriDWGusciId, False, g_dp, opz, err)
             ' An unhandled source returns without refreshing, because nothing was imported.
             Case Else

@@ -40,7 +40,7 @@ Partial Public Class IperFondForm
         ' CheckedChanged also fires when this button is cleared. Only the newly checked button
         ' writes the shape, so the model is set once per switch.
         If (c_fon_fo0.Checked) Then
-            m_db.Modello.Dati.FonForma = G2d.Forma.Circolare
+            m_db.Modello.Dati.FonForma = G2d.Forma.Rettangolare
             DisAggiorna(False)
         End If
     End Sub
@@ -49,7 +49,7 @@ Partial Public Class IperFondForm
         If (m_evoff) Then Return
 
         If (c_fon_fo1.Checked) Then
-            m_db.Modello.Dati.FonForma = G2d.Forma.Rettangolare
+            m_db.Modello.Dati.FonForma = G2d.Forma.Circolare
             DisAggiorna(False)
         End If
     End Sub
@@ -111,12 +111,13 @@ Partial Public Class IperFondForm
     Private Sub c_fon_ret_ass_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_fon_ret_ass.SelectedIndexChanged
         If (m_evoff) Then Return
         Try
-            ' The combo item order must be X, Y, Z. Any other index, such as -1 with nothing
-            ' selected, leaves the axis unchanged. The refresh still runs.
+            ' The combo item order is none, X, Y (as filled in CtrlImposta and read back in
+            ' CtrlAggiorna). Any other index, such as -1 with nothing selected, leaves the axis
+            ' unchanged. The refresh still runs.
             Select Case c_fon_ret_ass.SelectedIndex
-                Case 0 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.X
-                Case 1 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.Y
-                Case 2 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.Z
+                Case 0 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.Nessuno
+                Case 1 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.AsseX
+                Case 2 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.AsseY
             End Select
         Catch ex As Exception
         End Try
@@ -517,9 +518,9 @@ Partial Public Class IperFondForm
         Select Case e.ICol
             Case 1 'tipo del terreno
                 Select Case (m_db.Modello.Dati.StrTipo(e.IRig))
-                    Case Geo.TipoTerreno.TTerre
+                    Case Geo.TipoTerreno.Terreno
                         txt = GeoClasseTerreno.DescrizioneCategoria(m_db.Modello.Dati.StrClasseTerreno(e.IRig).Categoria)
-                    Case Geo.TipoTerreno.TRocce
+                    Case Geo.TipoTerreno.Roccia
                         txt = GeoClasseRoccia.DescrizioneClasseResistenza(m_db.Modello.Dati.StrClasseRoccia(e.IRig).ClasseResistenza, False)
                 End Select
         End Select

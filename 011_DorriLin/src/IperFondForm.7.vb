@@ -103,7 +103,7 @@ Partial Public Class IperFondForm
         ' stored. The count is set first, so that the rows 0 to NumRig - 1 exist before they are
         ' filled.
         m_db.Modello.Dati.ControllaOgniDatoInserito = False
-        m_db.Modello.Dati.StrNumero = e.NumRig
+        m_db.Modello.Dati.FalNumero = e.NumRig
 
         ' Double.Parse follows the current culture, so pasted numbers must use its decimal
         ' separator. Any text in columns 3 and 4 other than "Si", compared without regard to case,
@@ -169,9 +169,9 @@ Partial Public Class IperFondForm
         ' the geotechnical flags are non-zero but neither bit is set, the combo is left unchanged.
         If e.IRig >= 0 AndAlso m_db.Modello.Dati.CasSolNumero(e.IRig) > 0 Then
             If m_db.Modello.Dati.CasTipoVerificaGeo(e.IRig) <> 0 Then
-                If m_db.Modello.Dati.CasTipoVerificaGeo(e.IRig) And MideVan.Geo.Comportamento.RibaltaApp Then
+                If m_db.Modello.Dati.CasTipoVerificaGeo(e.IRig) And MideVan.Geo.Comportamento.Drenato Then
                     c_tool_cd_cmb.SelectedItem = New DorriLin.IperFond.IndiciCaso(e.IRig, 0, False)
-                ElseIf m_db.Modello.Dati.CasTipoVerificaGeo(e.IRig) And MideVan.Geo.Comportamento.ScorrimentoApp Then
+                ElseIf m_db.Modello.Dati.CasTipoVerificaGeo(e.IRig) And MideVan.Geo.Comportamento.NonDrenato Then
                     c_tool_cd_cmb.SelectedItem = New DorriLin.IperFond.IndiciCaso(e.IRig, 0, True)
                 End If
             ElseIf m_db.Modello.Dati.CasTipoVerificaEqu(e.IRig) Then
@@ -264,9 +264,9 @@ Partial Public Class IperFondForm
                 ' CasTipoVerificaGeo is a bit set. Or adds this check and And Not removes it,
                 ' leaving the other bits intact. Example: with both overturning and sliding set,
                 ' unchecking this box keeps only sliding.
-                m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) Or Geo.Comportamento.RibaltaApp
+                m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) Or Geo.Comportamento.Drenato
             Else
-                m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) And Not Geo.Comportamento.RibaltaApp
+                m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) And Not Geo.Comportamento.Drenato
             End If
         Catch ex As Exception
         End Try
@@ -283,9 +283,9 @@ Partial Public Class IperFondForm
         If c_cas.GriSelRig < 0 Then Exit Sub
         Try
             If c_cas_sol_capporndr.Checked Then
-                m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) Or Geo.Comportamento.ScorrimentoApp
+                m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) Or Geo.Comportamento.NonDrenato
             Else
-                m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) And Not Geo.Comportamento.ScorrimentoApp
+                m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaGeo(c_cas.GriSelRig) And Not Geo.Comportamento.NonDrenato
             End If
         Catch ex As Exception
         End Try
@@ -302,9 +302,9 @@ Partial Public Class IperFondForm
             If c_cas_sol_equrib.Checked Then
                 ' CasTipoVerificaEqu is a bit set like the geotechnical one. Toggling the
                 ' overturning bit leaves the uplift bit untouched.
-                m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) Or ProGeo.ModIperFond.ModTipoVerificaEqu.RibaltamentoEnergico
+                m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) Or ProGeo.ModIperFond.ModTipoVerificaEqu.Ribaltamento
             Else
-                m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) And Not ProGeo.ModIperFond.ModTipoVerificaEqu.RibaltamentoEnergico
+                m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) And Not ProGeo.ModIperFond.ModTipoVerificaEqu.Ribaltamento
             End If
         Catch ex As Exception
         End Try
@@ -321,9 +321,9 @@ Partial Public Class IperFondForm
             If c_cas_sol_equupl.Checked Then
                 ' Only the uplift bit is toggled, so an overturning bit already set stays in
                 ' place.
-                m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) Or ProGeo.ModIperFond.ModTipoVerificaEqu.SollevamentoPlinto
+                m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) Or ProGeo.ModIperFond.ModTipoVerificaEqu.Sollevamento
             Else
-                m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) And Not ProGeo.ModIperFond.ModTipoVerificaEqu.SollevamentoPlinto
+                m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) = m_db.Modello.Dati.CasTipoVerificaEqu(c_cas.GriSelRig) And Not ProGeo.ModIperFond.ModTipoVerificaEqu.Sollevamento
             End If
         Catch ex As Exception
         End Try
@@ -340,11 +340,11 @@ Partial Public Class IperFondForm
         ' selected, means the self-weight is ignored.
         Select Case c_cas_tepp.SelectedIndex
             Case 1
-                m_db.Modello.Dati.CasEffettoPesoProprio(c_cas.GriSelRig) = ProGeo.ModIperFond.ModTipoEffetto.Incrementa
+                m_db.Modello.Dati.CasEffettoPesoProprio(c_cas.GriSelRig) = ProGeo.ModIperFond.ModTipoEffetto.Favorevole
             Case 2
-                m_db.Modello.Dati.CasEffettoPesoProprio(c_cas.GriSelRig) = ProGeo.ModIperFond.ModTipoEffetto.Riduce
+                m_db.Modello.Dati.CasEffettoPesoProprio(c_cas.GriSelRig) = ProGeo.ModIperFond.ModTipoEffetto.Sfavorevole
             Case Else
-                m_db.Modello.Dati.CasEffettoPesoProprio(c_cas.GriSelRig) = ProGeo.ModIperFond.ModTipoEffetto.Ignora
+                m_db.Modello.Dati.CasEffettoPesoProprio(c_cas.GriSelRig) = ProGeo.ModIperFond.ModTipoEffetto.Indefinito
         End Select
         m_evoff = True
         DisAggiorna(False)

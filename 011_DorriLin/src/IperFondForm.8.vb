@@ -26,7 +26,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasUsaFsTer(c_cas.GriSelRig) = c_cas_ter_usa.Checked
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cas_ter_gfi_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -37,7 +37,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasFsTerGammaFi(c_cas.GriSelRig) = c_cas_ter_gfi.Value
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cas_ter_gcoe_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -48,7 +48,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasFsTerGammaCoe(c_cas.GriSelRig) = c_cas_ter_gcoe.Value
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cas_ter_gsu_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -59,7 +59,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasFsTerGammaSu(c_cas.GriSelRig) = c_cas_ter_gsu.Value
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cas_ter_gqu_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -70,7 +70,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasFsTerGammaQu(c_cas.GriSelRig) = c_cas_ter_gqu.Value
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cas_ter_ggam_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -81,7 +81,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasFsTerGammaGt(c_cas.GriSelRig) = c_cas_ter_ggam.Value
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
 #End Region
@@ -98,7 +98,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasUsaFsFondSup(c_cas.GriSelRig) = c_cas_fon_usa.Checked
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cas_fon_grv_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -109,7 +109,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasFsFondGammaRv(c_cas.GriSelRig) = c_cas_fon_grv.Value
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cas_fon_grh_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -120,7 +120,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasFsFondGammaRh(c_cas.GriSelRig) = c_cas_fon_grh.Value
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cas_fon_gre_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -131,7 +131,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasFsFondGammaRe(c_cas.GriSelRig) = c_cas_fon_gre.Value
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
 #End Region
@@ -148,7 +148,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasUsaFsEquIdr(c_cas.GriSelRig) = c_cas_equ_usa.Checked
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cas_equ_equ_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -159,7 +159,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasFsEquIdrGammaRequ(c_cas.GriSelRig) = c_cas_equ_equ.Value
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cas_equ_upl_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -170,7 +170,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasFsEquIdrGammaRupl(c_cas.GriSelRig) = c_cas_equ_upl.Value
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
 #End Region
@@ -187,7 +187,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.CasSismaAttivo(c_cas.GriSelRig) = c_cas_sis_usa.Checked
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     '-----------------------------------------------------------------------------------------------
@@ -202,8 +202,8 @@ Partial Public Class IperFondForm
             Dim frm As EstFrmPrineraNTC18ParSpe
             frm = New EstFrmPrineraNTC18ParSpe
             If frm.ShowDialog(Me) = DialogResult.OK Then
-                If frm.SpeCategoriaTopografica <> NorNTC17gen18.CategoriaTopografica.Null AndAlso _
-                   frm.SpeCategoriaSottosuolo <> NorNTC17gen18.CategoriaSottosuolo.Null Then
+                If frm.SpeCategoriaTopografica <> NorNTC17gen18.CategoriaTopografica.Indefinita AndAlso _
+                   frm.SpeCategoriaSottosuolo <> NorNTC17gen18.CategoriaSottosuolo.Indefinita Then
                     ' calcolo con il wizard prinera completo
                     If m_db.Modello.Dati.CasNome(c_cas.GriSelRig).IndexOf("sld", System.StringComparison.CurrentCultureIgnoreCase) >= 0 Then
                         ' Any case name containing "sld" in any letter case, such as "Sld1" or
@@ -244,18 +244,18 @@ Partial Public Class IperFondForm
                     End If
 
                     ' determina categoria stabilita
-                    catsot = NorNTC17gen18.CategoriaSottosuolo.Uno
+                    catsot = NorNTC17gen18.CategoriaSottosuolo.A
                     ' The comparison is exact. Only an amplification of exactly 1 keeps category
                     ' Uno, and any other value, even 1.0001, selects Tre.
                     If cste <> 1 Then
-                        catsot = NorNTC17gen18.CategoriaSottosuolo.Tre
+                        catsot = NorNTC17gen18.CategoriaSottosuolo.C
                     End If
 
                     ' calcola coefficienti e imposta sisma
                     vbb = NorNTC17gen18.CoefBetaEsseCap7p11pI(ag, catsot)
                     ' ag is taken as m/s² and converted to g, then scaled by beta. Example: ag =
                     ' 1.96 m/s² is about 0.2 g, and if beta is 0.24 then kh is about 0.048.
-                    khx = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.metripermsquadro, UMis.UnitaAccelerazione.g)
+                    khx = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
                     khx *= vbb
                     m_db.Modello.Dati.CasSismaKhX(c_cas.GriSelRig) = khx
                     ' The same coefficient goes to both X and Y, so any earlier difference between
@@ -270,7 +270,7 @@ Partial Public Class IperFondForm
         ' back into the model.
         m_evoff = True
         CtrlAggiorna()
-        DisAggiorna()
+        DisAggiorna(False)
         m_evoff = False
     End Sub
 
@@ -298,7 +298,7 @@ Partial Public Class IperFondForm
                                                                             c_cas_sis_khx.ISNumTextChanged
         ' The redraw is deferred to the confirmed change. This handler has no m_evoff or selection
         ' guard, so it redraws whenever the control raises the event.
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     '-----------------------------------------------------------------------------------------------
@@ -322,7 +322,7 @@ Partial Public Class IperFondForm
     Private Sub c_cas_sis_khy_ISNumTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
                                                                             c_cas_sis_khy.ISNumTextChanged
         ' Same as the X direction: the redraw happens only on the confirmed change, with no guard.
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
 #End Region
@@ -515,7 +515,7 @@ Partial Public Class IperFondForm
             c_tool_cd_cmb.Focus()
         End If
         CtrlAggiorna()
-        Disegna()
+        Disegna(False)
         m_evoff = False
     End Sub
 
@@ -562,19 +562,19 @@ Partial Public Class IperFondForm
         ' ok starts True and each enabled check can only turn it False. Checks that are switched
         ' off never make the dot red.
         ok = True
-        ' The geotechnical check counts only when not set to Elimina. Both bearing capacity and
+        ' The geotechnical check counts only when one is set (not Nessuno). Both bearing capacity and
         ' sliding must have passed.
-        If m_db.Modello.Dati.CasTipoVerificaGeo(ris.Caso) <> Geo.Comportamento.Elimina Then
+        If m_db.Modello.Dati.CasTipoVerificaGeo(ris.Caso) <> Geo.Comportamento.Nessuno Then
             If Not (m_db.Modello.Risultati.VerCapPorSuperata(ris.Caso, ris.Sollecitazione, ris.NonDrenato) AndAlso _
                     m_db.Modello.Risultati.VerResScoSuperata(ris.Caso, ris.Sollecitazione, ris.NonDrenato)) Then ok = False
         End If
         ' CasTipoVerificaEqu is a bit mask tested with And. The EquRib check needs both the True
         ' and the False variants to pass.
-        If (m_db.Modello.Dati.CasTipoVerificaEqu(ris.Caso) And Geo.Verifica.EquRib) = Geo.Verifica.EquRib Then
+        If (m_db.Modello.Dati.CasTipoVerificaEqu(ris.Caso) And ProGeo.ModIperFond.ModTipoVerificaEqu.Ribaltamento) = ProGeo.ModIperFond.ModTipoVerificaEqu.Ribaltamento Then
             If Not (m_db.Modello.Risultati.VerEquRibSuperata(ris.Caso, ris.Sollecitazione, True) AndAlso _
                     m_db.Modello.Risultati.VerEquRibSuperata(ris.Caso, ris.Sollecitazione, False)) Then ok = False
         End If
-        If (m_db.Modello.Dati.CasTipoVerificaEqu(ris.Caso) And Geo.Verifica.EquSol) = Geo.Verifica.EquSol Then
+        If (m_db.Modello.Dati.CasTipoVerificaEqu(ris.Caso) And ProGeo.ModIperFond.ModTipoVerificaEqu.Sollevamento) = ProGeo.ModIperFond.ModTipoVerificaEqu.Sollevamento Then
             If Not (m_db.Modello.Risultati.VerEquSolSuperata(ris.Caso, ris.Sollecitazione)) Then ok = False
         End If
         If ok Then
@@ -596,7 +596,7 @@ Partial Public Class IperFondForm
         ' "- - -" stays whenever the check is off or the result has no value.
         tsta = "- - -"
         tstd = "- - -"
-        If m_db.Modello.Dati.CasTipoVerificaGeo(ris.Caso) <> Geo.Comportamento.Elimina Then
+        If m_db.Modello.Dati.CasTipoVerificaGeo(ris.Caso) <> Geo.Comportamento.Nessuno Then
             Dim fspo As Double?
             fspo = m_db.Modello.Risultati.VerCapPorFs(ris.Caso, ris.Sollecitazione, ris.NonDrenato)
             If fspo.HasValue Then
@@ -612,7 +612,7 @@ Partial Public Class IperFondForm
         End If
 
         tstb = "- - -"
-        If (m_db.Modello.Dati.CasTipoVerificaEqu(ris.Caso) And Geo.Verifica.EquRib) = Geo.Verifica.EquRib Then
+        If (m_db.Modello.Dati.CasTipoVerificaEqu(ris.Caso) And ProGeo.ModIperFond.ModTipoVerificaEqu.Ribaltamento) = ProGeo.ModIperFond.ModTipoVerificaEqu.Ribaltamento Then
             Dim feba, febb As Double?
             feba = m_db.Modello.Risultati.VerEquRibFs(ris.Caso, ris.Sollecitazione, False)
             febb = m_db.Modello.Risultati.VerEquRibFs(ris.Caso, ris.Sollecitazione, True)
@@ -646,7 +646,7 @@ Partial Public Class IperFondForm
         End If
 
         tste = "- - -"
-        If (m_db.Modello.Dati.CasTipoVerificaEqu(ris.Caso) And Geo.Verifica.EquSol) = Geo.Verifica.EquSol Then
+        If (m_db.Modello.Dati.CasTipoVerificaEqu(ris.Caso) And ProGeo.ModIperFond.ModTipoVerificaEqu.Sollevamento) = ProGeo.ModIperFond.ModTipoVerificaEqu.Sollevamento Then
             Dim fsem As Double?
             fsem = m_db.Modello.Risultati.VerEquSolFs(ris.Caso, ris.Sollecitazione)
             If fsem.HasValue Then
@@ -699,7 +699,7 @@ Partial Public Class IperFondForm
         If m_evoff Then Exit Sub
         ' The redraw is done directly, not through the command queue used by zoom and pan.
         m_evoff = True
-        Disegna()
+        Disegna(False)
         m_evoff = False
     End Sub
     Private Sub c_cmcad_zoomin_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_zoomin.Click
@@ -765,7 +765,7 @@ Partial Public Class IperFondForm
     End Sub
     Private Sub c_cal_incterx_ISNumTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
                                                                             c_cal_incterx.ISNumTextChanged
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cal_inctery_ISNumTextChanging(ByVal sender As System.Object, ByVal e As MideVan.CtrNumero.ISNumTextChangingEventArgs) Handles _
@@ -781,7 +781,7 @@ Partial Public Class IperFondForm
     End Sub
     Private Sub c_cal_inctery_ISNumTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
                                                                             c_cal_inctery.ISNumTextChanged
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cal_cp_trsl_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -792,7 +792,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McCapPorTrascuraCaricoLaterale = c_cal_cp_trsl.Checked
         Catch ex As Exception
         End Try
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
     Private Sub c_cal_cpd_mcnq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -802,17 +802,17 @@ Partial Public Class IperFondForm
         ' Terzaghi.
         Select Case c_cal_cpd_mcnq.SelectedIndex
             Case 1
-                m_db.Modello.Dati.McCapPorDrenMcNq = Geo.MCalFondSupFattoreNq.BrinchHansenJanbu
+                m_db.Modello.Dati.McCapPorDrenMcNq = Geo.MCalFondSupFattoreNq.Prandtl
             Case 2
-                m_db.Modello.Dati.McCapPorDrenMcNq = Geo.MCalFondSupFattoreNq.HeimJohamms
+                m_db.Modello.Dati.McCapPorDrenMcNq = Geo.MCalFondSupFattoreNq.Terzaghi
             Case 3
-                m_db.Modello.Dati.McCapPorDrenMcNq = Geo.MCalFondSupFattoreNq.Caquot
+                m_db.Modello.Dati.McCapPorDrenMcNq = Geo.MCalFondSupFattoreNq.Meyerhof
             Case 4
-                m_db.Modello.Dati.McCapPorDrenMcNq = Geo.MCalFondSupFattoreNq.Vesic
+                m_db.Modello.Dati.McCapPorDrenMcNq = Geo.MCalFondSupFattoreNq.StaggZienkiewicz
             Case Else
                 m_db.Modello.Dati.McCapPorDrenMcNq = Geo.MCalFondSupFattoreNq.Terzaghi
         End Select
-        DisAggiorna()
+        DisAggiorna(False)
     End Sub
 
 #End Region

@@ -18,19 +18,19 @@ Partial Public Class IperFondForm
         ' m_evoff is set while controls are filled from the model. This return keeps that filling
         ' from being stored as a user choice.
         If m_evoff Then Exit Sub
-        ' Index 0 and any index not listed, including -1 when nothing is selected, store Nulla.
-        ' The list items must stay in the same order as NumMet1 to NumMet4.
+        ' Index 0 and any index not listed, including -1 when nothing is selected, store Nessuno.
+        ' The list items must stay in the same order as the enum values 1 to 4.
         Select Case c_cal_cpd_mcnc.SelectedIndex
             Case 1
-                m_db.Modello.Dati.McCapPorDrenMcNc = MCalFondSupFattoreNc.NumMet1
+                m_db.Modello.Dati.McCapPorDrenMcNc = MCalFondSupFattoreNc.Reissner
             Case 2
-                m_db.Modello.Dati.McCapPorDrenMcNc = MCalFondSupFattoreNc.NumMet2
+                m_db.Modello.Dati.McCapPorDrenMcNc = MCalFondSupFattoreNc.Terzaghi
             Case 3
-                m_db.Modello.Dati.McCapPorDrenMcNc = MCalFondSupFattoreNc.NumMet3
+                m_db.Modello.Dati.McCapPorDrenMcNc = MCalFondSupFattoreNc.Meyerhof
             Case 4
-                m_db.Modello.Dati.McCapPorDrenMcNc = MCalFondSupFattoreNc.NumMet4
+                m_db.Modello.Dati.McCapPorDrenMcNc = MCalFondSupFattoreNc.StaggZienkiewicz
             Case Else
-                m_db.Modello.Dati.McCapPorDrenMcNc = MCalFondSupFattoreNc.Nulla
+                m_db.Modello.Dati.McCapPorDrenMcNc = MCalFondSupFattoreNc.Nessuno
         End Select
         DisAggiorna(False)
     End Sub
@@ -42,17 +42,17 @@ Partial Public Class IperFondForm
         ' stores a method.
         Select Case c_cal_cpd_mcng.SelectedIndex
             Case 1
-                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.NumMet1
+                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.Terzaghi
             Case 2
-                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.NumMet2
+                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.Meyerhof
             Case 3
-                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.NumMet3
+                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.Vesic
             Case 4
-                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.NumMet4
+                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.BrinchHansen
             Case 5
-                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.NumMet5
+                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.StaggZienkiewicz
             Case Else
-                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.Nulla
+                m_db.Modello.Dati.McCapPorDrenMcNg = MCalFondSupFattoreNg.Nessuno
         End Select
         DisAggiorna(False)
     End Sub
@@ -60,16 +60,16 @@ Partial Public Class IperFondForm
     ' Forma fondazione
     Private Sub c_cal_cpd_mcforma_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cal_cpd_mcforma.SelectedIndexChanged
         If m_evoff Then Exit Sub
-        ' There are three methods here. Index 4 and above fall to Nulla.
+        ' There are three methods here. Index 4 and above fall to Nessuno.
         Select Case c_cal_cpd_mcforma.SelectedIndex
             Case 1
-                m_db.Modello.Dati.McCapPorDrenMcForma = MCalFondSupFattoriForma.NumMet1
+                m_db.Modello.Dati.McCapPorDrenMcForma = MCalFondSupFattoriForma.Terzaghi
             Case 2
-                m_db.Modello.Dati.McCapPorDrenMcForma = MCalFondSupFattoriForma.NumMet2
+                m_db.Modello.Dati.McCapPorDrenMcForma = MCalFondSupFattoriForma.Meyerhof
             Case 3
-                m_db.Modello.Dati.McCapPorDrenMcForma = MCalFondSupFattoriForma.NumMet3
+                m_db.Modello.Dati.McCapPorDrenMcForma = MCalFondSupFattoriForma.DeBeer
             Case Else
-                m_db.Modello.Dati.McCapPorDrenMcForma = MCalFondSupFattoriForma.Nulla
+                m_db.Modello.Dati.McCapPorDrenMcForma = MCalFondSupFattoriForma.Nessuno
         End Select
         DisAggiorna(False)
     End Sub
@@ -77,14 +77,14 @@ Partial Public Class IperFondForm
     ' Profondita fondazione
     Private Sub c_cal_cpd_mcapprof_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cal_cpd_mcapprof.SelectedIndexChanged
         If m_evoff Then Exit Sub
-        ' There are only two methods. Any index above 2 stores Nulla.
+        ' There are only two methods. Any index above 2 stores Nessuno.
         Select Case c_cal_cpd_mcapprof.SelectedIndex
             Case 1
-                m_db.Modello.Dati.McCapPorDrenMcApprofondimento = MCalFondSupFattoriProfondita.NumMet1
+                m_db.Modello.Dati.McCapPorDrenMcApprofondimento = MCalFondSupFattoriProfondita.Meyerhof
             Case 2
-                m_db.Modello.Dati.McCapPorDrenMcApprofondimento = MCalFondSupFattoriProfondita.NumMet2
+                m_db.Modello.Dati.McCapPorDrenMcApprofondimento = MCalFondSupFattoriProfondita.BrinchHansen
             Case Else
-                m_db.Modello.Dati.McCapPorDrenMcApprofondimento = MCalFondSupFattoriProfondita.Nulla
+                m_db.Modello.Dati.McCapPorDrenMcApprofondimento = MCalFondSupFattoriProfondita.Nessuno
         End Select
         DisAggiorna(False)
     End Sub
@@ -94,11 +94,11 @@ Partial Public Class IperFondForm
         If m_evoff Then Exit Sub
         Select Case c_cal_cpd_mcicar.SelectedIndex
             Case 1
-                m_db.Modello.Dati.McCapPorDrenMcInclinazioneCarico = MCalFondSupFattoriIncliCar.NumMet1
+                m_db.Modello.Dati.McCapPorDrenMcInclinazioneCarico = MCalFondSupFattoriIncliCar.Meyerhof
             Case 2
-                m_db.Modello.Dati.McCapPorDrenMcInclinazioneCarico = MCalFondSupFattoriIncliCar.NumMet2
+                m_db.Modello.Dati.McCapPorDrenMcInclinazioneCarico = MCalFondSupFattoriIncliCar.Vesic
             Case Else
-                m_db.Modello.Dati.McCapPorDrenMcInclinazioneCarico = MCalFondSupFattoriIncliCar.Nulla
+                m_db.Modello.Dati.McCapPorDrenMcInclinazioneCarico = MCalFondSupFattoriIncliCar.Nessuno
         End Select
         DisAggiorna(False)
     End Sub
@@ -108,11 +108,11 @@ Partial Public Class IperFondForm
         If m_evoff Then Exit Sub
         Select Case c_cal_cpd_mcifon.SelectedIndex
             Case 1
-                m_db.Modello.Dati.McCapPorDrenMcInclinazioneFondazione = MCalFondSupFattoriIncliFon.NumMet1
+                m_db.Modello.Dati.McCapPorDrenMcInclinazioneFondazione = MCalFondSupFattoriIncliFon.BrinchHansen
             Case 2
-                m_db.Modello.Dati.McCapPorDrenMcInclinazioneFondazione = MCalFondSupFattoriIncliFon.NumMet2
+                m_db.Modello.Dati.McCapPorDrenMcInclinazioneFondazione = MCalFondSupFattoriIncliFon.Vesic
             Case Else
-                m_db.Modello.Dati.McCapPorDrenMcInclinazioneFondazione = MCalFondSupFattoriIncliFon.Nulla
+                m_db.Modello.Dati.McCapPorDrenMcInclinazioneFondazione = MCalFondSupFattoriIncliFon.Nessuno
         End Select
         DisAggiorna(False)
     End Sub
@@ -122,11 +122,11 @@ Partial Public Class IperFondForm
         If m_evoff Then Exit Sub
         Select Case c_cal_cpd_mciter.SelectedIndex
             Case 1
-                m_db.Modello.Dati.McCapPorDrenMcInclinazioneTerreno = MCalFondSupFattoriIncliTer.NumMet1
+                m_db.Modello.Dati.McCapPorDrenMcInclinazioneTerreno = MCalFondSupFattoriIncliTer.BrinchHansen
             Case 2
-                m_db.Modello.Dati.McCapPorDrenMcInclinazioneTerreno = MCalFondSupFattoriIncliTer.NumMet2
+                m_db.Modello.Dati.McCapPorDrenMcInclinazioneTerreno = MCalFondSupFattoriIncliTer.Vesic
             Case Else
-                m_db.Modello.Dati.McCapPorDrenMcInclinazioneTerreno = MCalFondSupFattoriIncliTer.Nulla
+                m_db.Modello.Dati.McCapPorDrenMcInclinazioneTerreno = MCalFondSupFattoriIncliTer.Nessuno
         End Select
         DisAggiorna(False)
     End Sub
@@ -136,11 +136,11 @@ Partial Public Class IperFondForm
         If m_evoff Then Exit Sub
         Select Case c_cal_cpd_mcsis.SelectedIndex
             Case 1
-                m_db.Modello.Dati.McCapPorDrenMcSisma = MCalFondSupFattoriSisma.NumMet1
+                m_db.Modello.Dati.McCapPorDrenMcSisma = MCalFondSupFattoriSisma.PaolucciPecker
             Case 2
-                m_db.Modello.Dati.McCapPorDrenMcSisma = MCalFondSupFattoriSisma.NumMet2
+                m_db.Modello.Dati.McCapPorDrenMcSisma = MCalFondSupFattoriSisma.MaugeriNovita
             Case Else
-                m_db.Modello.Dati.McCapPorDrenMcSisma = MCalFondSupFattoriSisma.Nulla
+                m_db.Modello.Dati.McCapPorDrenMcSisma = MCalFondSupFattoriSisma.Nessuno
         End Select
         DisAggiorna(False)
     End Sub

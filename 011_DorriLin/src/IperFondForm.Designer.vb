@@ -589,7 +589,7 @@ Partial Class IperFondForm
         Me.c_tenfon0.Location = New System.Drawing.Point(3, 3)
         Me.c_tenfon0.Name = "c_tenfon0"
         Me.c_tenfon0.PanImmagine = Nothing
-        Me.c_tenfon0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_tenfon0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_tenfon0.PanTitolo = "Fondazione"
         Me.c_tenfon0.Size = New System.Drawing.Size(324, 283)
         Me.c_tenfon0.TabIndex = 2
@@ -626,7 +626,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_gvol.Location = New System.Drawing.Point(114, 57)
         Me.c_fon_gvol.Name = "c_fon_gvol"
-        Me.c_fon_gvol.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.PesoVolume, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_gvol.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.PesoDiVolume, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_gvol.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_gvol.Size = New System.Drawing.Size(207, 20)
         Me.c_fon_gvol.TabIndex = 38
@@ -665,7 +665,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_cir_d.Location = New System.Drawing.Point(114, 234)
         Me.c_fon_cir_d.Name = "c_fon_cir_d"
-        Me.c_fon_cir_d.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_cir_d.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_cir_d.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_cir_d.Size = New System.Drawing.Size(207, 20)
         Me.c_fon_cir_d.TabIndex = 34
@@ -707,7 +707,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_ret_ly.Location = New System.Drawing.Point(114, 132)
         Me.c_fon_ret_ly.Name = "c_fon_ret_ly"
-        Me.c_fon_ret_ly.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_ret_ly.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_ret_ly.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_ret_ly.Size = New System.Drawing.Size(207, 20)
         Me.c_fon_ret_ly.TabIndex = 29
@@ -736,7 +736,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_ret_lx.Location = New System.Drawing.Point(114, 106)
         Me.c_fon_ret_lx.Name = "c_fon_ret_lx"
-        Me.c_fon_ret_lx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_ret_lx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_ret_lx.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_ret_lx.Size = New System.Drawing.Size(207, 20)
         Me.c_fon_ret_lx.TabIndex = 28
@@ -747,7 +747,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_ret_inc.Location = New System.Drawing.Point(114, 158)
         Me.c_fon_ret_inc.Name = "c_fon_ret_inc"
-        Me.c_fon_ret_inc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Angolo, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_ret_inc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AngoloPiano, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_ret_inc.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_ret_inc.Size = New System.Drawing.Size(207, 20)
         Me.c_fon_ret_inc.TabIndex = 26
@@ -767,7 +767,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_alt.Location = New System.Drawing.Point(114, 31)
         Me.c_fon_alt.Name = "c_fon_alt"
-        Me.c_fon_alt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_alt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_alt.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_alt.Size = New System.Drawing.Size(207, 20)
         Me.c_fon_alt.TabIndex = 10
@@ -787,7 +787,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_z0.Location = New System.Drawing.Point(114, 5)
         Me.c_fon_z0.Name = "c_fon_z0"
-        Me.c_fon_z0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_z0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_z0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_z0.Size = New System.Drawing.Size(207, 20)
         Me.c_fon_z0.TabIndex = 8
@@ -807,7 +807,7 @@ Partial Class IperFondForm
         Me.c_tenfon1.Location = New System.Drawing.Point(3, 292)
         Me.c_tenfon1.Name = "c_tenfon1"
         Me.c_tenfon1.PanImmagine = Nothing
-        Me.c_tenfon1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_tenfon1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_tenfon1.PanTitolo = "Sottofondo"
         Me.c_tenfon1.Size = New System.Drawing.Size(324, 106)
         Me.c_tenfon1.TabIndex = 3
@@ -832,7 +832,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_sot_gvol.Location = New System.Drawing.Point(114, 59)
         Me.c_fon_sot_gvol.Name = "c_fon_sot_gvol"
-        Me.c_fon_sot_gvol.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.PesoVolume, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_sot_gvol.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.PesoDiVolume, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_sot_gvol.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_sot_gvol.Size = New System.Drawing.Size(207, 20)
         Me.c_fon_sot_gvol.TabIndex = 23
@@ -851,7 +851,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_sot_fuo.Location = New System.Drawing.Point(114, 33)
         Me.c_fon_sot_fuo.Name = "c_fon_sot_fuo"
-        Me.c_fon_sot_fuo.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_sot_fuo.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_sot_fuo.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_sot_fuo.Size = New System.Drawing.Size(207, 20)
         Me.c_fon_sot_fuo.TabIndex = 20
@@ -870,7 +870,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_sot_alt.Location = New System.Drawing.Point(114, 7)
         Me.c_fon_sot_alt.Name = "c_fon_sot_alt"
-        Me.c_fon_sot_alt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_sot_alt.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_sot_alt.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_sot_alt.Size = New System.Drawing.Size(207, 20)
         Me.c_fon_sot_alt.TabIndex = 19
@@ -889,7 +889,7 @@ Partial Class IperFondForm
         Me.c_panfon2.Location = New System.Drawing.Point(3, 404)
         Me.c_panfon2.Name = "c_panfon2"
         Me.c_panfon2.PanImmagine = Nothing
-        Me.c_panfon2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_panfon2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_panfon2.PanTitolo = "Punto applicazione sollecitazioni"
         Me.c_panfon2.Size = New System.Drawing.Size(324, 106)
         Me.c_panfon2.TabIndex = 4
@@ -914,7 +914,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_pso_dz.Location = New System.Drawing.Point(184, 59)
         Me.c_fon_pso_dz.Name = "c_fon_pso_dz"
-        Me.c_fon_pso_dz.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_pso_dz.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_pso_dz.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_pso_dz.Size = New System.Drawing.Size(137, 20)
         Me.c_fon_pso_dz.TabIndex = 23
@@ -933,7 +933,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_pso_dy.Location = New System.Drawing.Point(184, 33)
         Me.c_fon_pso_dy.Name = "c_fon_pso_dy"
-        Me.c_fon_pso_dy.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_pso_dy.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_pso_dy.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_pso_dy.Size = New System.Drawing.Size(137, 20)
         Me.c_fon_pso_dy.TabIndex = 20
@@ -952,7 +952,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fon_pso_dx.Location = New System.Drawing.Point(184, 7)
         Me.c_fon_pso_dx.Name = "c_fon_pso_dx"
-        Me.c_fon_pso_dx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_fon_pso_dx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fon_pso_dx.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_fon_pso_dx.Size = New System.Drawing.Size(137, 20)
         Me.c_fon_pso_dx.TabIndex = 19
@@ -996,7 +996,7 @@ Partial Class IperFondForm
         Me.c_tenstr0.Name = "c_tenstr0"
         Me.c_tenstr0.PanAttivaPassoAltezza = True
         Me.c_tenstr0.PanImmagine = Nothing
-        Me.c_tenstr0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_tenstr0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_tenstr0.PanTitolo = "Stratigrafia"
         Me.c_tenstr0.Size = New System.Drawing.Size(324, 350)
         Me.c_tenstr0.TabIndex = 2
@@ -1099,7 +1099,7 @@ Partial Class IperFondForm
         Me.c_tenstr1.Name = "c_tenstr1"
         Me.c_tenstr1.PanAttivaPassoAltezza = True
         Me.c_tenstr1.PanImmagine = Nothing
-        Me.c_tenstr1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_tenstr1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_tenstr1.PanTitolo = "Falda"
         Me.c_tenstr1.Size = New System.Drawing.Size(324, 166)
         Me.c_tenstr1.TabIndex = 3
@@ -1199,7 +1199,7 @@ Partial Class IperFondForm
         Me.c_tencas0.Name = "c_tencas0"
         Me.c_tencas0.PanAttivaPassoAltezza = True
         Me.c_tencas0.PanImmagine = Nothing
-        Me.c_tencas0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_tencas0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_tencas0.PanTitolo = "Casi"
         Me.c_tencas0.Size = New System.Drawing.Size(309, 169)
         Me.c_tencas0.TabIndex = 2
@@ -1288,7 +1288,7 @@ Partial Class IperFondForm
         Me.c_tencas1.Name = "c_tencas1"
         Me.c_tencas1.PanAttivaPassoAltezza = True
         Me.c_tencas1.PanImmagine = Nothing
-        Me.c_tencas1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_tencas1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_tencas1.PanTitolo = "Sollecitazioni e verifiche"
         Me.c_tencas1.Size = New System.Drawing.Size(309, 340)
         Me.c_tencas1.TabIndex = 3
@@ -1474,7 +1474,7 @@ Partial Class IperFondForm
         Me.c_tencas2.Location = New System.Drawing.Point(3, 524)
         Me.c_tencas2.Name = "c_tencas2"
         Me.c_tencas2.PanImmagine = Nothing
-        Me.c_tencas2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_tencas2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_tencas2.PanTitolo = "Sisma"
         Me.c_tencas2.Size = New System.Drawing.Size(309, 105)
         Me.c_tencas2.TabIndex = 5
@@ -1519,7 +1519,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_cas_sis_khx.Location = New System.Drawing.Point(143, 33)
         Me.c_cas_sis_khx.Name = "c_cas_sis_khx"
-        Me.c_cas_sis_khx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Rapporto, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_cas_sis_khx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_cas_sis_khx.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_cas_sis_khx.Size = New System.Drawing.Size(162, 20)
         Me.c_cas_sis_khx.TabIndex = 47
@@ -1538,7 +1538,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_cas_sis_khy.Location = New System.Drawing.Point(143, 59)
         Me.c_cas_sis_khy.Name = "c_cas_sis_khy"
-        Me.c_cas_sis_khy.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Rapporto, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_cas_sis_khy.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_cas_sis_khy.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_cas_sis_khy.Size = New System.Drawing.Size(162, 20)
         Me.c_cas_sis_khy.TabIndex = 45
@@ -1557,7 +1557,7 @@ Partial Class IperFondForm
         Me.c_tencas3.Location = New System.Drawing.Point(3, 635)
         Me.c_tencas3.Name = "c_tencas3"
         Me.c_tencas3.PanImmagine = Nothing
-        Me.c_tencas3.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_tencas3.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_tencas3.PanTitolo = "Coefficienti di sicurezza"
         Me.c_tencas3.Size = New System.Drawing.Size(309, 230)
         Me.c_tencas3.TabIndex = 4
@@ -2057,7 +2057,7 @@ Partial Class IperFondForm
         Me.c_tencal0.Location = New System.Drawing.Point(3, 3)
         Me.c_tencal0.Name = "c_tencal0"
         Me.c_tencal0.PanImmagine = Nothing
-        Me.c_tencal0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_tencal0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_tencal0.PanTitolo = "Opzioni di calcolo generali"
         Me.c_tencal0.Size = New System.Drawing.Size(324, 99)
         Me.c_tencal0.TabIndex = 2
@@ -2081,7 +2081,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_cal_inctery.Location = New System.Drawing.Point(242, 29)
         Me.c_cal_inctery.Name = "c_cal_inctery"
-        Me.c_cal_inctery.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Angolo, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_cal_inctery.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AngoloPiano, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_cal_inctery.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_cal_inctery.Size = New System.Drawing.Size(79, 20)
         Me.c_cal_inctery.TabIndex = 31
@@ -2111,7 +2111,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_cal_incterx.Location = New System.Drawing.Point(242, 3)
         Me.c_cal_incterx.Name = "c_cal_incterx"
-        Me.c_cal_incterx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Angolo, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_cal_incterx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.AngoloPiano, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_cal_incterx.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_cal_incterx.Size = New System.Drawing.Size(79, 20)
         Me.c_cal_incterx.TabIndex = 28
@@ -2131,7 +2131,7 @@ Partial Class IperFondForm
         Me.c_tencal1.Location = New System.Drawing.Point(3, 108)
         Me.c_tencal1.Name = "c_tencal1"
         Me.c_tencal1.PanImmagine = Nothing
-        Me.c_tencal1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_tencal1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_tencal1.PanTitolo = "Fattori di capacità portante (verifiche drenate)"
         Me.c_tencal1.Size = New System.Drawing.Size(324, 294)
         Me.c_tencal1.TabIndex = 3
@@ -2384,7 +2384,7 @@ Partial Class IperFondForm
         Me.c_tencal2.Location = New System.Drawing.Point(3, 408)
         Me.c_tencal2.Name = "c_tencal2"
         Me.c_tencal2.PanImmagine = Nothing
-        Me.c_tencal2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.TrattoNero
+        Me.c_tencal2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
         Me.c_tencal2.PanTitolo = "Resistenza a scorrimento (drenate e non drenate)"
         Me.c_tencal2.Size = New System.Drawing.Size(324, 203)
         Me.c_tencal2.TabIndex = 4
@@ -2435,7 +2435,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_cal_rs_kpdf.Location = New System.Drawing.Point(242, 159)
         Me.c_cal_rs_kpdf.Name = "c_cal_rs_kpdf"
-        Me.c_cal_rs_kpdf.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Rapporto, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_cal_rs_kpdf.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_cal_rs_kpdf.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_cal_rs_kpdf.Size = New System.Drawing.Size(79, 20)
         Me.c_cal_rs_kpdf.TabIndex = 40
@@ -2464,7 +2464,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_cal_rs_kadf.Location = New System.Drawing.Point(242, 107)
         Me.c_cal_rs_kadf.Name = "c_cal_rs_kadf"
-        Me.c_cal_rs_kadf.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Rapporto, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_cal_rs_kadf.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_cal_rs_kadf.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_cal_rs_kadf.Size = New System.Drawing.Size(79, 20)
         Me.c_cal_rs_kadf.TabIndex = 36
@@ -2493,7 +2493,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_cal_rs_baas.Location = New System.Drawing.Point(242, 55)
         Me.c_cal_rs_baas.Name = "c_cal_rs_baas"
-        Me.c_cal_rs_baas.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Rapporto, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_cal_rs_baas.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_cal_rs_baas.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_cal_rs_baas.Size = New System.Drawing.Size(79, 20)
         Me.c_cal_rs_baas.TabIndex = 32
@@ -2513,7 +2513,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_cal_rs_baac.Location = New System.Drawing.Point(242, 29)
         Me.c_cal_rs_baac.Name = "c_cal_rs_baac"
-        Me.c_cal_rs_baac.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Rapporto, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_cal_rs_baac.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_cal_rs_baac.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_cal_rs_baac.Size = New System.Drawing.Size(79, 20)
         Me.c_cal_rs_baac.TabIndex = 30
@@ -2533,7 +2533,7 @@ Partial Class IperFondForm
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_cal_rs_badf.Location = New System.Drawing.Point(242, 3)
         Me.c_cal_rs_badf.Name = "c_cal_rs_badf"
-        Me.c_cal_rs_badf.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Rapporto, MideVan.UMis.TipoDimensione.F, 1.0R)
+        Me.c_cal_rs_badf.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_cal_rs_badf.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_cal_rs_badf.Size = New System.Drawing.Size(79, 20)
         Me.c_cal_rs_badf.TabIndex = 28

@@ -69,14 +69,14 @@ Module Disegni
         distq = 10
 
         Dim csq As CadStileQuota = dis.Stili.AggiungiStileQuota(altTxtQ, "Arial", True)
-        csq.StilePuntaFreccia = Cad.TipoPuntaFreccia.Quadrata
+        csq.StilePuntaFreccia = Cad.TipoPuntaFreccia.PallinoPieno
         csq.Linea.Spessore = 0.1
         csq.Estensione.Spessore = 0.1
         csq.DistanzaEstensione = 5
         csq.DimensioniPuntaFreccia = 1
         csq.AdattaTesto = False
 
-        aq = New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Inferiore)
+        aq = New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sotto)
 
         ' v is the edge direction turned 90 degrees with length distq. It sets how far each
         ' dimension line sits from the edge it measures, and it is reused unchanged for the next
@@ -143,9 +143,9 @@ Module Disegni
         Dim v2 As G2dVettore
 
         Dim csq As CadStileTratto = dis.Stili.AggiungiStileTratto(0.1, True)
-        csq.DimensioniStile = Cad.DimensioniStile.MillimetriSuCartaDest
+        csq.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         csq.UsaRiempimento = True
-        csq.Riempimento.Tipo = CadDatiTinta.TipoRetino.RetinoTinta
+        csq.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         csq.Riempimento.Colore = Color.Blue
 
 
@@ -162,9 +162,9 @@ Module Disegni
 
         dis.Stili.AttivaStileTratto(0)
         dis.Stili.AttivaStileRetino(0)
-        Dim aRaggio As New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Inferiore)
+        Dim aRaggio As New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sotto)
         Dim csv As CadStileVettore = dis.Stili.AggiungiStileVettore(1, "Arial", True)
-        csv.DimensioniStile = Cad.DimensioniStile.MillimetriSuCartaDest
+        csv.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         csv.ScalaAstaDaModulo = 1
         If rel Then
             csv.Testo.Altezza = 5
@@ -173,7 +173,7 @@ Module Disegni
         End If
         csv.DimensioniPuntaFreccia = 2
         csv.Asta.Spessore = 0.5
-        csv.StilePuntaFreccia = Cad.TipoPuntaFreccia.Triangolo
+        csv.StilePuntaFreccia = Cad.TipoPuntaFreccia.FrecciaPiena
         If dis_forze Then
             Dim offset As Double = 30
             Dim pFreccia As Double = 5
@@ -217,9 +217,9 @@ Module Disegni
         End If
         st.UsaBordo = True
         st.UsaSfondo = True
-        st.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.RetinoTinta
+        st.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoSfondo.Colore = Color.FromArgb(150, 192, 255, 192)
-        st.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.RetinoTinta
+        st.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
         st.RiempimentoBordo.Colore = Color.LimeGreen
         If dis_forze = True Then
             If rel Then
@@ -308,9 +308,9 @@ Module Disegni
 
         Dim i As Integer
         Dim cst As CadStileTratto = dis.Stili.AggiungiStileTratto(fm1_phi, False)
-        cst.DimensioniStile = Cad.DimensioniStile.MillimetriSuCartaDest
+        cst.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         cst.UsaRiempimento = True
-        cst.Riempimento.Tipo = CadDatiTinta.TipoRetino.RetinoTinta
+        cst.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         cst.Riempimento.Colore = Color.Blue
 
         Dim polilinea As New G2dPolilinea(fm2_polVertFrPrc.Length)
@@ -341,9 +341,9 @@ Module Disegni
         dis.Stili.AttivaStileRetino(0)
         Dim j As Integer
         Dim cst As CadStileTratto = dis.Stili.AggiungiStileTratto(so1_phi, False)
-        cst.DimensioniStile = Cad.DimensioniStile.MillimetriSuCartaDest
+        cst.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         cst.UsaRiempimento = True
-        cst.Riempimento.Tipo = CadDatiTinta.TipoRetino.RetinoTinta
+        cst.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         cst.Riempimento.Colore = Color.Red
         If td = Tipo_Riempimento_ferri.Colore Then
             dis.Stili.AttivaStileTratto(cst.Indice)
@@ -379,9 +379,9 @@ Module Disegni
         dis.Stili.AttivaStileRetino(0)
         Dim k As Integer
         Dim cst As CadStileTratto = dis.Stili.AggiungiStileTratto(sv1_phi, False)
-        cst.DimensioniStile = Cad.DimensioniStile.MillimetriSuCartaDest
+        cst.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         cst.UsaRiempimento = True
-        cst.Riempimento.Tipo = CadDatiTinta.TipoRetino.RetinoTinta
+        cst.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         cst.Riempimento.Colore = Color.Orange
 
         ' Nothing is drawn for vertical stirrups unless sv1_presente is set. Columns 2 and 3 of
@@ -429,19 +429,19 @@ Module Disegni
         Dim k As Integer
 
         Dim csf As CadStileTratto = dis.Stili.AggiungiStileTratto(fm1_phi, False)
-        csf.DimensioniStile = Cad.DimensioniStile.MillimetriSuCartaDest
+        csf.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         csf.UsaRiempimento = True
-        csf.Riempimento.Tipo = CadDatiTinta.TipoRetino.RetinoTinta
+        csf.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         csf.Riempimento.Colore = Color.Blue
         Dim css As CadStileTratto = dis.Stili.AggiungiStileTratto(so1_phi, False)
-        css.DimensioniStile = Cad.DimensioniStile.MillimetriSuCartaDest
+        css.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         css.UsaRiempimento = True
-        css.Riempimento.Tipo = CadDatiTinta.TipoRetino.RetinoTinta
+        css.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         css.Riempimento.Colore = Color.Red
         Dim csv As CadStileTratto = dis.Stili.AggiungiStileTratto(sv1_phi, False)
-        csv.DimensioniStile = Cad.DimensioniStile.MillimetriSuCartaDest
+        csv.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         csv.UsaRiempimento = True
-        csv.Riempimento.Tipo = CadDatiTinta.TipoRetino.RetinoTinta
+        csv.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         csv.Riempimento.Colore = Color.Orange
         If td = Tipo_Riempimento_ferri.Colore Then
             dis.Stili.AttivaStileTratto(csf.Indice)
@@ -537,15 +537,15 @@ Module Disegni
                 sre.Riempimento.GradLinColore1 = Color.FromArgb(255, 90, 90, 90)
                 sre.Riempimento.GradLinAngolo = -35.0#
             Case Tipo_Riempimento.Cls  'piastrella
-                sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrella
+                sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
                 sre.Riempimento.Colore = Color.White
                 sre.Riempimento.Piastrella = Risorse.NomeImmagine.BB
                 sre.Riempimento.PiastrellaScala = 0.2
             Case Tipo_Riempimento.Dagonali  'diagonali
                 sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
-                sre.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.BDiagonale
+                sre.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleIndietro
             Case Tipo_Riempimento.Vuoto 'nessun riempimento
-                sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.RetinoTinta
+                sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
                 ' Vuoto sets a plain fill type but makes the hatch invisible, leaving the outline
                 ' unfilled.
                 sre.Visibile = False

@@ -9,15 +9,15 @@ Private Sub MaterialiEC_Load(ByVal sender As System.Object, ByVal e As System.Ev
     '....................................
     ' inizializza tipo unita di misura dei ctrnumeri
     ' < ======================================================== >
-    c_cls_EC_SLU_fck.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensione)
+    c_cls_EC_SLU_fck.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
     ' Unit types are set before the combo selections below, whose handlers fill these controls.
-    c_cls_EC_SLU_fcd.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensione)
+    c_cls_EC_SLU_fcd.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
     ' pag 152 =====================================================
-    c_acc_EC_SLU_E.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensione)
-    c_acc_EC_SLU_fyk.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensione)
-    c_acc_EC_SLU_f1k.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensione)
-    c_acc_EC_SLU_fyd.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensione)
-    c_acc_EC_SLU_fud.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensione)
+    c_acc_EC_SLU_E.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
+    c_acc_EC_SLU_fyk.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
+    c_acc_EC_SLU_f1k.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
+    c_acc_EC_SLU_fyd.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
+    c_acc_EC_SLU_fud.NumIndiceUnita = Modulo1_mns.g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
     ' < ======================================================== >
     '....................................
     ' combo box lista calcestruzzi
@@ -29,7 +29,9 @@ Private Sub MaterialiEC_Load(ByVal sender As System.Object, ByVal e As System.Ev
     For i As Integer = 0 To 17
         Dim tipo_cls As ClasseCLS = Modulo1_mns.ConvertiIndiceClsANTC(i)
         ' These two class groups are marked with a trailing "*" in the list.
-        If tipo_cls = ClasseCLS.NTC_50x60_Classe6e7 OrElse tipo_cls = ClasseCLS.NTC_50x60_Classe8e9 Then
+        ' The norm library has no NTC_50x60 groups: C_8_10 and C_30_37 are its two classes that the
+        ' list never holds, so, as before, no entry is starred.
+        If tipo_cls = ClasseCLS.C_8_10 OrElse tipo_cls = ClasseCLS.C_30_37 Then
             Me.cb_cls_EC_tipo.Items.Add(MideVan.NorNTC17gen18.ClsNome(tipo_cls) + "*")
         Else
             Me.cb_cls_EC_tipo.Items.Add(MideVan.NorNTC17gen18.ClsNome(tipo_cls))

@@ -1080,80 +1080,80 @@ Module Modulo1_mns
     Public Function ConvertiIndiceClsANTC(ByVal indCls As Integer) As NorNTC17gen18.ClasseCLS
         Select Case indCls
             Case 1
-                Return NorNTC17gen18.ClasseCLS.C12_15
+                Return NorNTC17gen18.ClasseCLS.C_12_15
             Case 2
-                Return NorNTC17gen18.ClasseCLS.C16_20
+                Return NorNTC17gen18.ClasseCLS.C_16_20
             Case 3
-                Return NorNTC17gen18.ClasseCLS.C20_25
+                Return NorNTC17gen18.ClasseCLS.C_20_25
             Case 4
-                Return NorNTC17gen18.ClasseCLS.C25_30
+                Return NorNTC17gen18.ClasseCLS.C_25_30
             Case 5
-                Return NorNTC17gen18.ClasseCLS.C28_35
+                Return NorNTC17gen18.ClasseCLS.C_28_35
             Case 6
-                Return NorNTC17gen18.ClasseCLS.C32_40
+                Return NorNTC17gen18.ClasseCLS.C_32_40
             Case 7
-                Return NorNTC17gen18.ClasseCLS.CLS_ALTRO
+                Return NorNTC17gen18.ClasseCLS.Personalizzato
             Case 8
-                Return NorNTC17gen18.ClasseCLS.C35_45
+                Return NorNTC17gen18.ClasseCLS.C_35_45
             Case 9
-                Return NorNTC17gen18.ClasseCLS.C40_50
+                Return NorNTC17gen18.ClasseCLS.C_40_50
             Case 10
-                Return NorNTC17gen18.ClasseCLS.C45_55
+                Return NorNTC17gen18.ClasseCLS.C_45_55
             Case 11
-                Return NorNTC17gen18.ClasseCLS.C50_60
+                Return NorNTC17gen18.ClasseCLS.C_50_60
             Case 12
-                Return NorNTC17gen18.ClasseCLS.C55_67
+                Return NorNTC17gen18.ClasseCLS.C_55_67
             Case 13
-                Return NorNTC17gen18.ClasseCLS.C60_75
+                Return NorNTC17gen18.ClasseCLS.C_60_75
             Case 14
-                Return NorNTC17gen18.ClasseCLS.C70_85
+                Return NorNTC17gen18.ClasseCLS.C_70_85
             Case 15
-                Return NorNTC17gen18.ClasseCLS.C80_95
+                Return NorNTC17gen18.ClasseCLS.C_80_95
             Case 16
-                Return NorNTC17gen18.ClasseCLS.C90_105
+                Return NorNTC17gen18.ClasseCLS.C_90_105
             Case 17
-                Return NorNTC17gen18.ClasseCLS.C100_115
+                Return NorNTC17gen18.ClasseCLS.Personalizzato
             Case Else
-                Return NorNTC17gen18.ClasseCLS.Default_Nessuna
+                Return NorNTC17gen18.ClasseCLS.Personalizzato
         End Select
 
     End Function
 
     Public Function ConvertiIndiceClsDaNTC(ByVal indCls As NorNTC17gen18.ClasseCLS) As Integer
         Select Case indCls
-            Case NorNTC17gen18.ClasseCLS.C12_15
+            Case NorNTC17gen18.ClasseCLS.C_12_15
                 Return 1
-            Case NorNTC17gen18.ClasseCLS.C16_20
+            Case NorNTC17gen18.ClasseCLS.C_16_20
                 Return 2
-            Case NorNTC17gen18.ClasseCLS.C20_25
+            Case NorNTC17gen18.ClasseCLS.C_20_25
                 Return 3
-            Case NorNTC17gen18.ClasseCLS.C25_30
+            Case NorNTC17gen18.ClasseCLS.C_25_30
                 Return 4
-            Case NorNTC17gen18.ClasseCLS.C28_35
+            Case NorNTC17gen18.ClasseCLS.C_28_35
                 Return 5
-            Case NorNTC17gen18.ClasseCLS.C32_40
+            Case NorNTC17gen18.ClasseCLS.C_32_40
                 Return 6
-            Case NorNTC17gen18.ClasseCLS.CLS_ALTRO
+            Case NorNTC17gen18.ClasseCLS.Personalizzato
                 Return 7
-            Case NorNTC17gen18.ClasseCLS.C35_45
+            Case NorNTC17gen18.ClasseCLS.C_35_45
                 Return 8
-            Case NorNTC17gen18.ClasseCLS.C40_50
+            Case NorNTC17gen18.ClasseCLS.C_40_50
                 Return 9
-            Case NorNTC17gen18.ClasseCLS.C45_55
+            Case NorNTC17gen18.ClasseCLS.C_45_55
                 Return 10
-            Case NorNTC17gen18.ClasseCLS.C50_60
+            Case NorNTC17gen18.ClasseCLS.C_50_60
                 Return 11
-            Case NorNTC17gen18.ClasseCLS.C55_67
+            Case NorNTC17gen18.ClasseCLS.C_55_67
                 Return 12
-            Case NorNTC17gen18.ClasseCLS.C60_75
+            Case NorNTC17gen18.ClasseCLS.C_60_75
                 Return 13
-            Case NorNTC17gen18.ClasseCLS.C70_85
+            Case NorNTC17gen18.ClasseCLS.C_70_85
                 Return 14
-            Case NorNTC17gen18.ClasseCLS.C80_95
+            Case NorNTC17gen18.ClasseCLS.C_80_95
                 Return 15
-            Case NorNTC17gen18.ClasseCLS.C90_105
+            Case NorNTC17gen18.ClasseCLS.C_90_105
                 Return 16
-            Case NorNTC17gen18.ClasseCLS.C100_115
+            Case NorNTC17gen18.ClasseCLS.Personalizzato
                 Return 17
             Case Else
                 Return 0
@@ -1164,20 +1164,20 @@ Module Modulo1_mns
     Public Function ConvertiIndiceBarreANTC(ByVal indBar As Integer) As NorNTC17gen18.ClasseBar
         Select Case indBar
             Case 1
-                Return NorNTC17gen18.ClasseBar.FeB38Htg
+                Return NorNTC17gen18.ClasseBar.B450A
             Case 2
-                Return NorNTC17gen18.ClasseBar.FeB44Hk
+                Return NorNTC17gen18.ClasseBar.B450C
             Case Else
-                Return NorNTC17gen18.ClasseBar.Default_Nessuna
+                Return NorNTC17gen18.ClasseBar.Personalizzato
         End Select
 
     End Function
 
     Public Function ConvertiIndiceBarreDaNTC(ByVal indBar As NorNTC17gen18.ClasseBar) As Integer
         Select Case indBar
-            Case NorNTC17gen18.ClasseBar.FeB38Htg
+            Case NorNTC17gen18.ClasseBar.B450A
                 Return 1
-            Case NorNTC17gen18.ClasseBar.FeB44Hk
+            Case NorNTC17gen18.ClasseBar.B450C
                 Return 2
             Case Else
                 Return 0
@@ -1194,7 +1194,7 @@ Module Modulo1_mns
         ' For an unmapped index (0 or above 17), the user's fck, gammac and alfacc are kept and
         ' only fcd is recomputed. Example: fck = 28 and gammac = 1.5 give fcd = 0.85 * 28 / 1.5 =
         ' 15.87.
-        If ic = NorNTC17gen18.ClasseCLS.Default_Nessuna Then
+        If ic = NorNTC17gen18.ClasseCLS.Personalizzato Then
             mt1_cls_tipoCls = 0
             mt1_cls_fcd = mt1_cls_alfacc * mt1_cls_fck / mt1_cls_gammac
         Else
@@ -1214,7 +1214,7 @@ Module Modulo1_mns
 
     Public Sub CalcolaValoriAcc(ByVal ind As Integer)
         Dim ib = ConvertiIndiceBarreANTC(ind)
-        If ib = NorNTC17gen18.ClasseBar.Default_Nessuna Then
+        If ib = NorNTC17gen18.ClasseBar.Personalizzato Then
             mt1_acc_tipoAcc = 0
             mt1_acc_fyd = mt1_acc_fyk / mt1_acc_gammaS
             mt1_acc_fud = mt1_acc_ftk / mt1_acc_gammaS

@@ -10,19 +10,19 @@ Partial Public Class Principale
 
     Private Sub Principale_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        c_B.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_d.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_F.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_fer_coprif.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_fer_stforizz_passo.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_fer_stfvert_passo.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_Hi.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_Hs.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_largPiastr.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_spessPiastr.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_S1.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_S2.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_fer_princ_l0.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
+        c_B.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_d.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_F.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_fer_coprif.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_fer_stforizz_passo.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_fer_stfvert_passo.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_Hi.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_Hs.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_largPiastr.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_spessPiastr.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_S1.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_S2.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_fer_princ_l0.NumIndiceUnita = g_dp.UnitaMisura.indiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
 
         ' Events stay muted from here to the end of the list setup, so filling the number boxes
         ' and the combo does not run the change handlers once per field.
@@ -208,9 +208,9 @@ Partial Public Class Principale
     ''' </summary>
     Private Sub c_sing_d_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_d.Enter
         If gm1_MensDoppia Then
-            CtrPanMappaImmagine2.PanAssegnaStato("d", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine2.PanAssegnaStato("d", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         Else
-            CtrPanMappaImmagine1.PanAssegnaStato("d", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine1.PanAssegnaStato("d", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         End If
     End Sub
     Private Sub c_sing_d_ISNumTextChanging(ByVal sender As Object, ByVal e As MideVan.CtrNumero.ISNumTextChangingEventArgs) Handles c_d.ISNumTextChanging
@@ -242,9 +242,9 @@ Partial Public Class Principale
     End Sub
     Private Sub c_sing_B_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_B.Enter
         If gm1_MensDoppia Then
-            CtrPanMappaImmagine2.PanAssegnaStato("B", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine2.PanAssegnaStato("B", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         Else
-            CtrPanMappaImmagine1.PanAssegnaStato("B", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine1.PanAssegnaStato("B", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         End If
     End Sub
     Private Sub c_sing_B_ISNumTextChanging(ByVal sender As Object, ByVal e As MideVan.CtrNumero.ISNumTextChangingEventArgs) Handles c_B.ISNumTextChanging
@@ -272,9 +272,9 @@ Partial Public Class Principale
     End Sub
     Private Sub c_sing_F_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_F.Enter
         If gm1_MensDoppia Then
-            CtrPanMappaImmagine2.PanAssegnaStato("F", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine2.PanAssegnaStato("F", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         Else
-            CtrPanMappaImmagine1.PanAssegnaStato("F", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine1.PanAssegnaStato("F", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         End If
     End Sub
     Private Sub c_sing_F_ISNumTextChanging(ByVal sender As Object, ByVal e As MideVan.CtrNumero.ISNumTextChangingEventArgs) Handles c_F.ISNumTextChanging
@@ -302,9 +302,9 @@ Partial Public Class Principale
     End Sub
     Private Sub c_sing_Hi_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_Hi.Enter
         If gm1_MensDoppia Then
-            CtrPanMappaImmagine2.PanAssegnaStato("Hi", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine2.PanAssegnaStato("Hi", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         Else
-            CtrPanMappaImmagine1.PanAssegnaStato("Hi", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine1.PanAssegnaStato("Hi", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         End If
     End Sub
     Private Sub c_sing_Hi_ISNumTextChanging(ByVal sender As Object, ByVal e As MideVan.CtrNumero.ISNumTextChangingEventArgs) Handles c_Hi.ISNumTextChanging
@@ -333,9 +333,9 @@ Partial Public Class Principale
     End Sub
     Private Sub c_sing_Hs_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_Hs.Enter
         If gm1_MensDoppia Then
-            CtrPanMappaImmagine2.PanAssegnaStato("Hs", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine2.PanAssegnaStato("Hs", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         Else
-            CtrPanMappaImmagine1.PanAssegnaStato("Hs", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine1.PanAssegnaStato("Hs", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         End If
     End Sub
     Private Sub c_sing_Hs_ISNumTextChanging(ByVal sender As Object, ByVal e As MideVan.CtrNumero.ISNumTextChangingEventArgs) Handles c_Hs.ISNumTextChanging
@@ -363,9 +363,9 @@ Partial Public Class Principale
     End Sub
     Private Sub c_sing_S1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_S1.Enter
         If gm1_MensDoppia Then
-            CtrPanMappaImmagine2.PanAssegnaStato("S1", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine2.PanAssegnaStato("S1", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         Else
-            CtrPanMappaImmagine1.PanAssegnaStato("S1", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine1.PanAssegnaStato("S1", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         End If
     End Sub
     Private Sub c_sing_S1_ISNumTextChanging(ByVal sender As Object, ByVal e As MideVan.CtrNumero.ISNumTextChangingEventArgs) Handles c_S1.ISNumTextChanging
@@ -393,9 +393,9 @@ Partial Public Class Principale
     End Sub
     Private Sub c_sing_S2_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_S2.Enter
         If gm1_MensDoppia Then
-            CtrPanMappaImmagine2.PanAssegnaStato("S2", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine2.PanAssegnaStato("S2", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         Else
-            CtrPanMappaImmagine1.PanAssegnaStato("S2", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine1.PanAssegnaStato("S2", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         End If
     End Sub
     Private Sub c_sing_S2_ISNumTextChanging(ByVal sender As Object, ByVal e As MideVan.CtrNumero.ISNumTextChangingEventArgs) Handles c_S2.ISNumTextChanging
@@ -587,10 +587,10 @@ Partial Public Class Principale
     ''' </summary>
     Private Sub c_Fvmax_Enter(ByVal sender As Object, ByVal e As EventArgs)
         If gm1_MensDoppia Then
-            CtrPanMappaImmagine2.PanAssegnaStato("Fvdx", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
-            CtrPanMappaImmagine2.PanAssegnaStato("Fvsx", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine2.PanAssegnaStato("Fvdx", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
+            CtrPanMappaImmagine2.PanAssegnaStato("Fvsx", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         Else
-            CtrPanMappaImmagine1.PanAssegnaStato("Fv", MideVan.CtrPanMappaImmagine.StatoArea.Selezionato)
+            CtrPanMappaImmagine1.PanAssegnaStato("Fv", MideVan.CtrPanMappaImmagine.StatoArea.Attiva)
         End If
     End Sub
 

@@ -10,17 +10,17 @@ Partial Public Class Principale
     ''' column 0 and Hc uses column 1.
     ''' </summary>
     Private Sub CtrPanMappaImmagine2_ISPanMouseClick(ByVal sender As System.Object, ByVal e As MideVan.CtrPanMappaImmagine.ISPanMouseClickEventArgs) Handles CtrPanMappaImmagine2.ISPanMouseClick
-        CtrPanMappaImmagine2.PanAssegnaStato("Hs", MideVan.CtrPanMappaImmagine.StatoArea.Nessuno)
-        CtrPanMappaImmagine2.PanAssegnaStato("F", MideVan.CtrPanMappaImmagine.StatoArea.Nessuno)
-        CtrPanMappaImmagine2.PanAssegnaStato("d", MideVan.CtrPanMappaImmagine.StatoArea.Nessuno)
-        CtrPanMappaImmagine2.PanAssegnaStato("S1", MideVan.CtrPanMappaImmagine.StatoArea.Nessuno)
-        CtrPanMappaImmagine2.PanAssegnaStato("S2", MideVan.CtrPanMappaImmagine.StatoArea.Nessuno)
-        CtrPanMappaImmagine2.PanAssegnaStato("B", MideVan.CtrPanMappaImmagine.StatoArea.Nessuno)
-        CtrPanMappaImmagine2.PanAssegnaStato("Hi", MideVan.CtrPanMappaImmagine.StatoArea.Nessuno)
-        CtrPanMappaImmagine2.PanAssegnaStato("Fvsx", MideVan.CtrPanMappaImmagine.StatoArea.Nessuno)
-        CtrPanMappaImmagine2.PanAssegnaStato("Hcsx", MideVan.CtrPanMappaImmagine.StatoArea.Nessuno)
-        CtrPanMappaImmagine2.PanAssegnaStato("Fvdx", MideVan.CtrPanMappaImmagine.StatoArea.Nessuno)
-        CtrPanMappaImmagine2.PanAssegnaStato("Hcdx", MideVan.CtrPanMappaImmagine.StatoArea.Nessuno)
+        CtrPanMappaImmagine2.PanAssegnaStato("Hs", MideVan.CtrPanMappaImmagine.StatoArea.Normale)
+        CtrPanMappaImmagine2.PanAssegnaStato("F", MideVan.CtrPanMappaImmagine.StatoArea.Normale)
+        CtrPanMappaImmagine2.PanAssegnaStato("d", MideVan.CtrPanMappaImmagine.StatoArea.Normale)
+        CtrPanMappaImmagine2.PanAssegnaStato("S1", MideVan.CtrPanMappaImmagine.StatoArea.Normale)
+        CtrPanMappaImmagine2.PanAssegnaStato("S2", MideVan.CtrPanMappaImmagine.StatoArea.Normale)
+        CtrPanMappaImmagine2.PanAssegnaStato("B", MideVan.CtrPanMappaImmagine.StatoArea.Normale)
+        CtrPanMappaImmagine2.PanAssegnaStato("Hi", MideVan.CtrPanMappaImmagine.StatoArea.Normale)
+        CtrPanMappaImmagine2.PanAssegnaStato("Fvsx", MideVan.CtrPanMappaImmagine.StatoArea.Normale)
+        CtrPanMappaImmagine2.PanAssegnaStato("Hcsx", MideVan.CtrPanMappaImmagine.StatoArea.Normale)
+        CtrPanMappaImmagine2.PanAssegnaStato("Fvdx", MideVan.CtrPanMappaImmagine.StatoArea.Normale)
+        CtrPanMappaImmagine2.PanAssegnaStato("Hcdx", MideVan.CtrPanMappaImmagine.StatoArea.Normale)
         CtrGri_carichi.GriTitoloColonne(0).ColSfondo = SystemColors.Control
         CtrGri_carichi.GriTitoloColonne(1).ColSfondo = SystemColors.Control
 
@@ -440,7 +440,7 @@ Partial Public Class Principale
                     f_d1 = p.y
                 Case Else
                     'non esiste nodo bloccato
-                    sel = c_cad.CadSelCreaUno(e.PuntoReale.x, e.PuntoReale.y, c_cad.CadLunghezzaRealeDaForm(10), MideVan.Cad.MCSelezione.Nuova)
+                    sel = c_cad.CadSelCreaUno(e.PuntoReale.x, e.PuntoReale.y, c_cad.CadLunghezzaRealeDaForm(10), MideVan.Cad.MCSelezione.Unione)
                     If sel = 0 Then c_cad.CadSelNessuno()
             End Select
             Exit Sub

@@ -108,24 +108,24 @@ Partial Public Class Principale
             CtrGri_carichi.GriImposta(cr1_NumSes, 3, False)
             CtrGri_carichi.GriTitoloColonne(0).Titolo = "Fed"
             CtrGri_carichi.GriTitoloColonne(0).Descrizione = "Fed"
-            CtrGri_carichi.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.TipNumero
+            CtrGri_carichi.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numero
             CtrGri_carichi.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Forza
-            CtrGri_carichi.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.arr_3cifre
+            CtrGri_carichi.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
             CtrGri_carichi.GriTitoloColonne(0).TipoDatoOpzioniNumero.OrdineBase = -2
             CtrGri_carichi.GriTitoloColonne(0).Larghezza = 50
-            CtrGri_carichi.GriTitoloColonne(0).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.LineareDefor)
+            CtrGri_carichi.GriTitoloColonne(0).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forze)
 
             CtrGri_carichi.GriTitoloColonne(1).Titolo = "Hed"
             CtrGri_carichi.GriTitoloColonne(1).Descrizione = "Hed"
-            CtrGri_carichi.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.TipNumero
+            CtrGri_carichi.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numero
             CtrGri_carichi.GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Forza
-            CtrGri_carichi.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.arr_3cifre
+            CtrGri_carichi.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative
             CtrGri_carichi.GriTitoloColonne(1).TipoDatoOpzioniNumero.OrdineBase = -2
             CtrGri_carichi.GriTitoloColonne(1).Larghezza = 50
-            CtrGri_carichi.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.LineareDefor)
+            CtrGri_carichi.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forze)
             CtrGri_carichi.GriTitoloColonne(2).Titolo = "desc."
             CtrGri_carichi.GriTitoloColonne(2).Descrizione = "descrizione sestetto"
-            CtrGri_carichi.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.TipStringa
+            CtrGri_carichi.GriTitoloColonne(2).TipoDato = CtrGriStringhe.TabTipoDato.Stringa
             CtrGri_carichi.GriTitoloColonne(2).Larghezza = 90
 
             For i = 0 To cr1_NumSes - 1
@@ -173,7 +173,7 @@ Partial Public Class Principale
 
     Private Sub CtrGri_carichi_ISGriMouseDoubleClick(ByVal sender As Object, ByVal e As CtrGriStringhe.ISGriMouseDoubleClickEventArgs) Handles CtrGri_carichi.ISGriMouseDoubleClick
         ' Only a double click on the row titles opens the results.
-        If e.ZonaClick <> CtrGriStringhe.ISGriMouseDoubleClickEventArgs.Zona.Titoli Then Exit Sub
+        If e.ZonaClick <> CtrGriStringhe.ISGriMouseDoubleClickEventArgs.Zona.TitoloRighe Then Exit Sub
 
         If clc_verTOT = False Then
             MessageBox.Show("Eseguire prima la verifica", g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -206,17 +206,17 @@ Partial Public Class Principale
         Select Case e.ICol
             Case 0
                 If gm1_MensDoppia = False Then
-                    CtrPanMappaImmagine1.PanAssegnaStato("Fv", CtrPanMappaImmagine.StatoArea.Sottolineato)
+                    CtrPanMappaImmagine1.PanAssegnaStato("Fv", CtrPanMappaImmagine.StatoArea.Attiva)
                 Else
-                    CtrPanMappaImmagine2.PanAssegnaStato("Fvsx", CtrPanMappaImmagine.StatoArea.Sottolineato)
-                    CtrPanMappaImmagine2.PanAssegnaStato("Fvdx", CtrPanMappaImmagine.StatoArea.Sottolineato)
+                    CtrPanMappaImmagine2.PanAssegnaStato("Fvsx", CtrPanMappaImmagine.StatoArea.Attiva)
+                    CtrPanMappaImmagine2.PanAssegnaStato("Fvdx", CtrPanMappaImmagine.StatoArea.Attiva)
                 End If
             Case 1
                 If gm1_MensDoppia = False Then
-                    CtrPanMappaImmagine1.PanAssegnaStato("Hc", CtrPanMappaImmagine.StatoArea.Sottolineato)
+                    CtrPanMappaImmagine1.PanAssegnaStato("Hc", CtrPanMappaImmagine.StatoArea.Attiva)
                 Else
-                    CtrPanMappaImmagine2.PanAssegnaStato("Hcsx", CtrPanMappaImmagine.StatoArea.Sottolineato)
-                    CtrPanMappaImmagine2.PanAssegnaStato("Hcdx", CtrPanMappaImmagine.StatoArea.Sottolineato)
+                    CtrPanMappaImmagine2.PanAssegnaStato("Hcsx", CtrPanMappaImmagine.StatoArea.Attiva)
+                    CtrPanMappaImmagine2.PanAssegnaStato("Hcdx", CtrPanMappaImmagine.StatoArea.Attiva)
                 End If
         End Select
 

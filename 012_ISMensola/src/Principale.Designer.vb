@@ -782,7 +782,7 @@ Partial Class Principale
         Me.c_largPiastr.Location = New System.Drawing.Point(263, 310)
         Me.c_largPiastr.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.c_largPiastr.Name = "c_largPiastr"
-        Me.c_largPiastr.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_largPiastr.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_largPiastr.NumValore = 15.0R
         Me.c_largPiastr.Size = New System.Drawing.Size(48, 20)
         Me.c_largPiastr.TabIndex = 31
@@ -805,7 +805,7 @@ Partial Class Principale
         Me.c_spessPiastr.Location = New System.Drawing.Point(263, 291)
         Me.c_spessPiastr.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.c_spessPiastr.Name = "c_spessPiastr"
-        Me.c_spessPiastr.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_spessPiastr.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_spessPiastr.NumValore = 2.0R
         Me.c_spessPiastr.Size = New System.Drawing.Size(48, 20)
         Me.c_spessPiastr.TabIndex = 29
@@ -828,7 +828,7 @@ Partial Class Principale
         Me.c_B.Location = New System.Drawing.Point(36, 326)
         Me.c_B.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.c_B.Name = "c_B"
-        Me.c_B.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_B.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_B.NumValore = 40.0R
         Me.c_B.Size = New System.Drawing.Size(48, 20)
         Me.c_B.TabIndex = 27
@@ -876,15 +876,15 @@ Partial Class Principale
         Me.CtrPanMappaImmagine1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.CtrPanMappaImmagine1.Location = New System.Drawing.Point(0, 0)
         Me.CtrPanMappaImmagine1.Name = "CtrPanMappaImmagine1"
-        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(40, 18), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "Hs", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(86, 18), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "F", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(168, 111), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "S1", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(168, 137), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "S2", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(117, 183), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "B", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(84, 53), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "d", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(39, 211), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "Hi", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(112, 59), 12, System.Drawing.Color.LimeGreen, System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer)), 1, "Fv", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(162, 83), 12, System.Drawing.Color.LimeGreen, System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer)), 1, "Hc", MideVan.CtrPanMappaImmagine.StatoArea.verde))
+        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(40, 18), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "Hs", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(86, 18), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "F", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(168, 111), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "S1", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(168, 137), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "S2", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(117, 183), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "B", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(84, 53), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "d", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(39, 211), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "Hi", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(112, 59), 12, System.Drawing.Color.LimeGreen, System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer)), 1, "Fv", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine1.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(162, 83), 12, System.Drawing.Color.LimeGreen, System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer)), 1, "Hc", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
         Me.CtrPanMappaImmagine1.Size = New System.Drawing.Size(318, 251)
         Me.CtrPanMappaImmagine1.TabIndex = 1
         '
@@ -920,15 +920,15 @@ Partial Class Principale
         Me.CtrPanMappaImmagine2.Dock = System.Windows.Forms.DockStyle.Fill
         Me.CtrPanMappaImmagine2.Location = New System.Drawing.Point(0, 0)
         Me.CtrPanMappaImmagine2.Name = "CtrPanMappaImmagine2"
-        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(122, 10, 25, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "Hs", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(170, 10, 20, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "F", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(252, 102, 25, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "S1", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(252, 128, 25, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "S2", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(166, 43, 20, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "d", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(120, 202, 25, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "Hi", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(194, 51, 25, 15), System.Drawing.Color.LimeGreen, System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer)), 1, "Fvdx", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(245, 74, 25, 15), System.Drawing.Color.LimeGreen, System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer)), 1, "Hcdx", MideVan.CtrPanMappaImmagine.StatoArea.verde))
-        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(202, 174, 20, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "B", MideVan.CtrPanMappaImmagine.StatoArea.verde))
+        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(122, 10, 25, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "Hs", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(170, 10, 20, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "F", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(252, 102, 25, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "S1", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(252, 128, 25, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "S2", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(166, 43, 20, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "d", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(120, 202, 25, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "Hi", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(194, 51, 25, 15), System.Drawing.Color.LimeGreen, System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer)), 1, "Fvdx", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(245, 74, 25, 15), System.Drawing.Color.LimeGreen, System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(192, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(192, Byte), Integer)), 1, "Hcdx", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.CtrPanMappaImmagine2.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(202, 174, 20, 18), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 1, "B", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
         Me.CtrPanMappaImmagine2.Size = New System.Drawing.Size(316, 249)
         Me.CtrPanMappaImmagine2.TabIndex = 1
         '
@@ -979,7 +979,7 @@ Partial Class Principale
         Me.c_Hi.Location = New System.Drawing.Point(36, 307)
         Me.c_Hi.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.c_Hi.Name = "c_Hi"
-        Me.c_Hi.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_Hi.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_Hi.NumValore = 40.0R
         Me.c_Hi.Size = New System.Drawing.Size(48, 20)
         Me.c_Hi.TabIndex = 19
@@ -991,7 +991,7 @@ Partial Class Principale
         Me.c_F.Location = New System.Drawing.Point(36, 345)
         Me.c_F.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.c_F.Name = "c_F"
-        Me.c_F.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_F.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_F.NumValore = 40.0R
         Me.c_F.Size = New System.Drawing.Size(48, 20)
         Me.c_F.TabIndex = 11
@@ -1013,7 +1013,7 @@ Partial Class Principale
         Me.c_d.Location = New System.Drawing.Point(36, 364)
         Me.c_d.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.c_d.Name = "c_d"
-        Me.c_d.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_d.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_d.NumValore = 20.0R
         Me.c_d.Size = New System.Drawing.Size(48, 20)
         Me.c_d.TabIndex = 25
@@ -1025,7 +1025,7 @@ Partial Class Principale
         Me.c_S2.Location = New System.Drawing.Point(36, 402)
         Me.c_S2.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.c_S2.Name = "c_S2"
-        Me.c_S2.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_S2.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_S2.NumValore = 25.0R
         Me.c_S2.Size = New System.Drawing.Size(48, 20)
         Me.c_S2.TabIndex = 21
@@ -1037,7 +1037,7 @@ Partial Class Principale
         Me.c_S1.Location = New System.Drawing.Point(36, 383)
         Me.c_S1.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.c_S1.Name = "c_S1"
-        Me.c_S1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_S1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_S1.NumValore = 15.0R
         Me.c_S1.Size = New System.Drawing.Size(48, 20)
         Me.c_S1.TabIndex = 17
@@ -1069,7 +1069,7 @@ Partial Class Principale
         Me.c_Hs.Location = New System.Drawing.Point(36, 288)
         Me.c_Hs.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
         Me.c_Hs.Name = "c_Hs"
-        Me.c_Hs.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_Hs.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_Hs.NumValore = 40.0R
         Me.c_Hs.Size = New System.Drawing.Size(48, 20)
         Me.c_Hs.TabIndex = 9
@@ -1163,7 +1163,7 @@ Partial Class Principale
         Me.c_fer_stfvert_passo.Location = New System.Drawing.Point(53, 11)
         Me.c_fer_stfvert_passo.Margin = New System.Windows.Forms.Padding(2, 3, 2, 3)
         Me.c_fer_stfvert_passo.Name = "c_fer_stfvert_passo"
-        Me.c_fer_stfvert_passo.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_fer_stfvert_passo.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fer_stfvert_passo.NumValore = 8.0R
         Me.c_fer_stfvert_passo.Size = New System.Drawing.Size(40, 18)
         Me.c_fer_stfvert_passo.TabIndex = 72
@@ -1174,7 +1174,7 @@ Partial Class Principale
         Me.c_fer_stfvert_phi.Location = New System.Drawing.Point(53, 28)
         Me.c_fer_stfvert_phi.Margin = New System.Windows.Forms.Padding(2, 3, 2, 3)
         Me.c_fer_stfvert_phi.Name = "c_fer_stfvert_phi"
-        Me.c_fer_stfvert_phi.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_fer_stfvert_phi.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fer_stfvert_phi.NumIndiceUnita = 2
         Me.c_fer_stfvert_phi.NumValore = 1.2R
         Me.c_fer_stfvert_phi.Size = New System.Drawing.Size(40, 18)
@@ -1256,7 +1256,7 @@ Partial Class Principale
         Me.c_fer_stforizz_numextra.Location = New System.Drawing.Point(75, 51)
         Me.c_fer_stforizz_numextra.Margin = New System.Windows.Forms.Padding(2, 3, 2, 3)
         Me.c_fer_stforizz_numextra.Name = "c_fer_stforizz_numextra"
-        Me.c_fer_stforizz_numextra.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dNessuna, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_fer_stforizz_numextra.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fer_stforizz_numextra.NumValore = 3.0R
         Me.c_fer_stforizz_numextra.Size = New System.Drawing.Size(25, 18)
         Me.c_fer_stforizz_numextra.TabIndex = 72
@@ -1287,7 +1287,7 @@ Partial Class Principale
         Me.c_fer_stforizz_passo.Location = New System.Drawing.Point(75, 10)
         Me.c_fer_stforizz_passo.Margin = New System.Windows.Forms.Padding(2, 3, 2, 3)
         Me.c_fer_stforizz_passo.Name = "c_fer_stforizz_passo"
-        Me.c_fer_stforizz_passo.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_fer_stforizz_passo.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fer_stforizz_passo.NumValore = 8.0R
         Me.c_fer_stforizz_passo.Size = New System.Drawing.Size(40, 18)
         Me.c_fer_stforizz_passo.TabIndex = 67
@@ -1298,7 +1298,7 @@ Partial Class Principale
         Me.c_fer_stforizz_phi.Location = New System.Drawing.Point(75, 27)
         Me.c_fer_stforizz_phi.Margin = New System.Windows.Forms.Padding(2, 3, 2, 3)
         Me.c_fer_stforizz_phi.Name = "c_fer_stforizz_phi"
-        Me.c_fer_stforizz_phi.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_fer_stforizz_phi.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fer_stforizz_phi.NumIndiceUnita = 2
         Me.c_fer_stforizz_phi.NumValore = 1.2R
         Me.c_fer_stforizz_phi.Size = New System.Drawing.Size(40, 18)
@@ -1352,7 +1352,7 @@ Partial Class Principale
         Me.c_fer_princ_num.Location = New System.Drawing.Point(46, 10)
         Me.c_fer_princ_num.Margin = New System.Windows.Forms.Padding(2, 3, 2, 3)
         Me.c_fer_princ_num.Name = "c_fer_princ_num"
-        Me.c_fer_princ_num.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dNessuna, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_fer_princ_num.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fer_princ_num.NumValore = 2.0R
         Me.c_fer_princ_num.Size = New System.Drawing.Size(40, 18)
         Me.c_fer_princ_num.TabIndex = 72
@@ -1363,7 +1363,7 @@ Partial Class Principale
         Me.c_fer_princ_rf.Location = New System.Drawing.Point(46, 61)
         Me.c_fer_princ_rf.Margin = New System.Windows.Forms.Padding(2, 3, 2, 3)
         Me.c_fer_princ_rf.Name = "c_fer_princ_rf"
-        Me.c_fer_princ_rf.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dNessuna, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_fer_princ_rf.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fer_princ_rf.NumValore = 50.0R
         Me.c_fer_princ_rf.Size = New System.Drawing.Size(25, 18)
         Me.c_fer_princ_rf.TabIndex = 79
@@ -1404,7 +1404,7 @@ Partial Class Principale
         Me.c_fer_princ_l0.Location = New System.Drawing.Point(46, 44)
         Me.c_fer_princ_l0.Margin = New System.Windows.Forms.Padding(2, 3, 2, 3)
         Me.c_fer_princ_l0.Name = "c_fer_princ_l0"
-        Me.c_fer_princ_l0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_fer_princ_l0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fer_princ_l0.NumValore = 80.0R
         Me.c_fer_princ_l0.Size = New System.Drawing.Size(40, 18)
         Me.c_fer_princ_l0.TabIndex = 77
@@ -1415,7 +1415,7 @@ Partial Class Principale
         Me.c_fer_princ_phi.Location = New System.Drawing.Point(46, 27)
         Me.c_fer_princ_phi.Margin = New System.Windows.Forms.Padding(2, 3, 2, 3)
         Me.c_fer_princ_phi.Name = "c_fer_princ_phi"
-        Me.c_fer_princ_phi.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_fer_princ_phi.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fer_princ_phi.NumIndiceUnita = 2
         Me.c_fer_princ_phi.NumValore = 1.6R
         Me.c_fer_princ_phi.Size = New System.Drawing.Size(40, 18)
@@ -1457,7 +1457,7 @@ Partial Class Principale
         Me.c_fer_coprif.Location = New System.Drawing.Point(274, 247)
         Me.c_fer_coprif.Margin = New System.Windows.Forms.Padding(2, 3, 2, 3)
         Me.c_fer_coprif.Name = "c_fer_coprif"
-        Me.c_fer_coprif.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.dLunghezza, MideVan.UMis.TipoDimensione.dSemplice, 1.0R)
+        Me.c_fer_coprif.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_fer_coprif.NumValore = 2.5R
         Me.c_fer_coprif.Size = New System.Drawing.Size(48, 20)
         Me.c_fer_coprif.TabIndex = 74
@@ -1935,7 +1935,7 @@ Partial Class Principale
         Me.c_cad.BackgroundImage = CType(resources.GetObject("c_cad.BackgroundImage"), System.Drawing.Image)
         Me.c_cad.CadDisegnoSpessoreMassimo = 1000.0!
         Me.c_cad.CadMarginiColoreSfondo = System.Drawing.Color.FromArgb(CType(CType(188, Byte), Integer), CType(CType(208, Byte), Integer), CType(CType(241, Byte), Integer))
-        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Pan
+        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.ColoreSfondo
         Me.c_cad.CadSoloLimitiTZ = False
         Me.c_cad.ContextMenuStrip = Me.ContextMenuStrip1
         Me.c_cad.Dock = System.Windows.Forms.DockStyle.Fill

@@ -285,13 +285,13 @@ Module Relazione
 
 
         ce.ACapo()
-        ce.Inserisci("g", omnia.RelStileTes.RelCarTipo.Greek)
+        ce.Inserisci("g", omnia.RelStileTes.RelCarTipo.Greco)
         ce.Inserisci("c", omnia.RelStileTes.RelPosTesto.Pedice)
         ce.Inserisci("= " & CStr(mt1_cls_gammac))
 
 
         ce.ACapo()
-        ce.Inserisci("a", omnia.RelStileTes.RelCarTipo.Greek)
+        ce.Inserisci("a", omnia.RelStileTes.RelCarTipo.Greco)
         ce.Inserisci("cc", omnia.RelStileTes.RelPosTesto.Pedice)
         ce.Inserisci("= " & String.Format("{0:N2}", mt1_cls_alfacc))
 
@@ -314,12 +314,12 @@ Module Relazione
         End If
 
         ce.ACapo()
-        ce.Inserisci("e", omnia.RelStileTes.RelCarTipo.Greek)
+        ce.Inserisci("e", omnia.RelStileTes.RelCarTipo.Greco)
         ce.Inserisci("c,2", omnia.RelStileTes.RelPosTesto.Pedice)
         ce.Inserisci("= " & String.Format("{0:N2}", mt1_cls_epsilonC2) & " %")
 
         ce.ACapo()
-        ce.Inserisci("e", omnia.RelStileTes.RelCarTipo.Greek)
+        ce.Inserisci("e", omnia.RelStileTes.RelCarTipo.Greco)
         ce.Inserisci("cu,2", omnia.RelStileTes.RelPosTesto.Pedice)
         ce.Inserisci("= " & String.Format("{0:N2}", mt1_cls_epsilonCu2) & " %")
 
@@ -339,17 +339,17 @@ Module Relazione
         ce.Inserisci("= " & String.Format("{0:N2}", mt1_acc_ftk) & " daN/cmq")
 
         ce.ACapo()
-        ce.Inserisci("e", omnia.RelStileTes.RelCarTipo.Greek)
+        ce.Inserisci("e", omnia.RelStileTes.RelCarTipo.Greco)
         ce.Inserisci("yd", omnia.RelStileTes.RelPosTesto.Pedice)
         ce.Inserisci("= " & String.Format("{0:N2}", mt1_acc_epsilonYD) & " %")
 
         ce.ACapo()
-        ce.Inserisci("e", omnia.RelStileTes.RelCarTipo.Greek)
+        ce.Inserisci("e", omnia.RelStileTes.RelCarTipo.Greco)
         ce.Inserisci("ud", omnia.RelStileTes.RelPosTesto.Pedice)
         ce.Inserisci("= " & String.Format("{0:N2}", mt1_acc_epsilonUD) & " %")
 
         ce.ACapo()
-        ce.Inserisci("g", omnia.RelStileTes.RelCarTipo.Greek)
+        ce.Inserisci("g", omnia.RelStileTes.RelCarTipo.Greco)
         ce.Inserisci("s", omnia.RelStileTes.RelPosTesto.Pedice)
         ce.Inserisci("= " & CStr(mt1_acc_gammaS))
 
@@ -803,7 +803,7 @@ Module Relazione
         ce.StileCrea()
         ce.Stile.RigaInf = False
         ce.Stile.RigaSup = False
-        ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greek)
+        ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greco)
         ce.Inserisci("cls", omnia.RelStileTes.RelPosTesto.Pedice)
         ce.Inserisci(" < f")
         ce.Inserisci("cd", omnia.RelStileTes.RelPosTesto.Pedice)
@@ -819,7 +819,7 @@ Module Relazione
         ce.StileCrea()
         ce.Stile.RigaInf = False
         ce.Stile.RigaSup = False
-        ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greek)
+        ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greco)
         ce.Inserisci("acc", omnia.RelStileTes.RelPosTesto.Pedice)
         ce.Inserisci(" < f")
         ce.Inserisci("yd", omnia.RelStileTes.RelPosTesto.Pedice)
@@ -836,7 +836,7 @@ Module Relazione
         ' The last row turns its bottom border back on to close the block.
         ce.Stile.RigaInf = True
         ce.Stile.RigaSup = False
-        ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greek)
+        ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greco)
         ce.Inserisci("cls-piattina", omnia.RelStileTes.RelPosTesto.Pedice)
         ce.Inserisci(" < f")
         ce.Inserisci("cd", omnia.RelStileTes.RelPosTesto.Pedice)
@@ -873,9 +873,9 @@ Module Relazione
         Dim s8 As New omnia.RelStileTes
         s8.Grassetto = True
         s8.CarAltezza = 8
-        s7_2 = New omnia.RelStileTes(omnia.RelStileTes.RelCarTipo.Greek)
+        s7_2 = New omnia.RelStileTes(omnia.RelStileTes.RelCarTipo.Greco)
         s7_2.Grassetto = True
-        s7_3 = New omnia.RelStileTes(omnia.RelStileTes.RelCarTipo.Greek)
+        s7_3 = New omnia.RelStileTes(omnia.RelStileTes.RelCarTipo.Greco)
         s7_3.Grassetto = True
         s7_3.CarAltezza = 8
 
@@ -1071,7 +1071,7 @@ Module Relazione
                 ce.Stile.RigaDes = False
                 ce.Stile.RigaSin = False
                 ce.Inserisci("- ")
-                ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greek)
+                ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greco)
                 ce.Inserisci("cls", omnia.RelStileTes.RelPosTesto.Pedice)
                 ce.Inserisci(" < fcd'")
                 If clc_clsOk(i) Then
@@ -1100,7 +1100,7 @@ Module Relazione
                 ce.Stile.RigaDes = False
                 ce.Stile.RigaSin = False
                 ce.Inserisci("- ")
-                ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greek)
+                ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greco)
                 ce.Inserisci("cls-pattina", omnia.RelStileTes.RelPosTesto.Pedice)
                 ce.Inserisci(" < fcd'")
                 If clc_clsPiattOk(i) Then
@@ -1129,7 +1129,7 @@ Module Relazione
                 ce.Stile.RigaDes = False
                 ce.Stile.RigaSin = False
                 ce.Inserisci("- ")
-                ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greek)
+                ce.Inserisci("s", omnia.RelStileTes.RelCarTipo.Greco)
                 ce.Inserisci("acc", omnia.RelStileTes.RelPosTesto.Pedice)
                 ce.Inserisci(" < fyd")
                 ' The tie stress is compared with fyd from the steel properties.

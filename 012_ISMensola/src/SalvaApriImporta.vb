@@ -386,7 +386,7 @@ Module SalvaApriImporta
             End If
             flg = 1
             ' nf is reused here as the success flag returned by legast.
-            leg_ast.legast(g_dp.DirLavoro, 1, i3d_NomCas(i), nf)
+            leg_ast.g(g_dp.DirLavoro, 1, i3d_NomCas(i), nf)
             If nf = 0 Then
                 Continue For
 
@@ -660,7 +660,7 @@ Module SalvaApriImporta
         a = (ori.angolo_ori(s3d.m3d_punori(ia2)) * Math.PI / 180)
         s3d.VersoriSistemaLocaleAsta(iap, 0, v, Nothing, Nothing)
         s3d.VersoriSistemaLocaleAsta(ia2, 2, v2, Nothing, Nothing)
-        ruota_vettore_(v2, a)
+        ruota_vettore(v2, a)
         'angolo tra vettore u sez figlio e verticale
         d = prodottoscalare_(v, v2)
         'se il modulo del prodotto scalare >1/sqrt(2)

@@ -184,7 +184,7 @@ Module Verifica
         Dim vm1 As New G2dVettore(P3, P2)
         Dim angolo As Double = vm1.Angolo
 
-        Dim align1 As New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centrato)
+        Dim align1 As New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centro)
         If dis IsNot Nothing Then
             dis.AggiungiTesto(pm, String.Format("{0:N2} daN", clc_D(ind)), angolo, align1, , System.Drawing.Color.Black)
         End If

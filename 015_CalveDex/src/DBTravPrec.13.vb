@@ -501,36 +501,36 @@ Partial Friend Class DBTravPrec
         Dim ssmax As String
         Select Case tsol
             Case Module1.TipoSollecitazione.NorX
-                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.Forza, MideVan.UMis.OpzTestoSimbolo.Predefinito)
-                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.Forza, MideVan.UMis.OpzTestoNumero.Predefinito)
-                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.Forza, MideVan.UMis.OpzTestoNumero.Predefinito)
+                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.Forze, MideVan.UMis.OpzTestoSimbolo.Predefinito)
+                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.Forze, MideVan.UMis.OpzTestoNumero.Predefinito)
+                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.Forze, MideVan.UMis.OpzTestoNumero.Predefinito)
                 If abbr Then
                     Return String.Format("Nx {0}: min={1} max={2}", sumis, ssmin, ssmax)
                 Else
                     Return String.Format("Sforzo normale {0}: min={1} max={2}", sumis, ssmin, ssmax)
                 End If
             Case Module1.TipoSollecitazione.TagY
-                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.Forza, MideVan.UMis.OpzTestoSimbolo.Predefinito)
-                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.Forza, MideVan.UMis.OpzTestoNumero.Predefinito)
-                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.Forza, MideVan.UMis.OpzTestoNumero.Predefinito)
+                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.Forze, MideVan.UMis.OpzTestoSimbolo.Predefinito)
+                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.Forze, MideVan.UMis.OpzTestoNumero.Predefinito)
+                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.Forze, MideVan.UMis.OpzTestoNumero.Predefinito)
                 If abbr Then
                     Return String.Format("Vy {0}: min={1} max={2}", sumis, ssmin, ssmax)
                 Else
                     Return String.Format("Taglio (asse Y) {0}: min={1} max={2}", sumis, ssmin, ssmax)
                 End If
             Case Module1.TipoSollecitazione.TagZ
-                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.Forza, MideVan.UMis.OpzTestoSimbolo.Predefinito)
-                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.Forza, MideVan.UMis.OpzTestoNumero.Predefinito)
-                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.Forza, MideVan.UMis.OpzTestoNumero.Predefinito)
+                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.Forze, MideVan.UMis.OpzTestoSimbolo.Predefinito)
+                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.Forze, MideVan.UMis.OpzTestoNumero.Predefinito)
+                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.Forze, MideVan.UMis.OpzTestoNumero.Predefinito)
                 If abbr Then
                     Return String.Format("Vz {0}: min={1} max={2}", sumis, ssmin, ssmax)
                 Else
                     Return String.Format("Taglio (asse Z) {0}: min={1} max={2}", sumis, ssmin, ssmax)
                 End If
             Case Module1.TipoSollecitazione.TorcX
-                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.CoppiaTorcente, MideVan.UMis.OpzTestoSimbolo.Predefinito)
-                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.CoppiaTorcente, MideVan.UMis.OpzTestoNumero.Predefinito)
-                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.CoppiaTorcente, MideVan.UMis.OpzTestoNumero.Predefinito)
+                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.CoppieEMomenti, MideVan.UMis.OpzTestoSimbolo.Predefinito)
+                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.CoppieEMomenti, MideVan.UMis.OpzTestoNumero.Predefinito)
+                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.CoppieEMomenti, MideVan.UMis.OpzTestoNumero.Predefinito)
                 If abbr Then
                     Return String.Format("Tx {0}: min={1} max={2}", sumis, ssmin, ssmax)
                 Else
@@ -538,18 +538,18 @@ Partial Friend Class DBTravPrec
                 End If
             Case Module1.TipoSollecitazione.MomY
                 ' Bending moments use the same unit type as torque.
-                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.CoppiaTorcente, MideVan.UMis.OpzTestoSimbolo.Predefinito)
-                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.CoppiaTorcente, MideVan.UMis.OpzTestoNumero.Predefinito)
-                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.CoppiaTorcente, MideVan.UMis.OpzTestoNumero.Predefinito)
+                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.CoppieEMomenti, MideVan.UMis.OpzTestoSimbolo.Predefinito)
+                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.CoppieEMomenti, MideVan.UMis.OpzTestoNumero.Predefinito)
+                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.CoppieEMomenti, MideVan.UMis.OpzTestoNumero.Predefinito)
                 If abbr Then
                     Return String.Format("My {0}: min={1} max={2}", sumis, ssmin, ssmax)
                 Else
                     Return String.Format("Momento (asse Y) {0}: min={1} max={2}", sumis, ssmin, ssmax)
                 End If
             Case Module1.TipoSollecitazione.MomZ
-                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.CoppiaTorcente, MideVan.UMis.OpzTestoSimbolo.Predefinito)
-                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.CoppiaTorcente, MideVan.UMis.OpzTestoNumero.Predefinito)
-                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.CoppiaTorcente, MideVan.UMis.OpzTestoNumero.Predefinito)
+                sumis = Module1.g_dp.UnitaMisura.TestoSimbolo(MideVan.UMisConvenzioni.Tipologia.CoppieEMomenti, MideVan.UMis.OpzTestoSimbolo.Predefinito)
+                ssmin = Module1.g_dp.UnitaMisura.TestoNumero(vmin, MideVan.UMisConvenzioni.Tipologia.CoppieEMomenti, MideVan.UMis.OpzTestoNumero.Predefinito)
+                ssmax = Module1.g_dp.UnitaMisura.TestoNumero(vmax, MideVan.UMisConvenzioni.Tipologia.CoppieEMomenti, MideVan.UMis.OpzTestoNumero.Predefinito)
                 If abbr Then
                     Return String.Format("Mz {0}: min={1} max={2}", sumis, ssmin, ssmax)
                 Else

@@ -435,8 +435,8 @@ Partial Class DBTravPrec
             smin = String.Format("{0:N2}", 10 * amin)
             smax = String.Format("{0:N2}", 10 * amax)
         Else
-            smin = g_dp.UnitaMisura.TestoNumero(amin, UMisConvenzioni.Tipologia.Tensione, UMis.OpzTestoNumero.Predefinito)
-            smax = g_dp.UnitaMisura.TestoNumero(amax, UMisConvenzioni.Tipologia.Tensione, UMis.OpzTestoNumero.Predefinito)
+            smin = g_dp.UnitaMisura.TestoNumero(amin, UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTestoNumero.Predefinito)
+            smax = g_dp.UnitaMisura.TestoNumero(amax, UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTestoNumero.Predefinito)
         End If
 
         Select Case tten
@@ -460,19 +460,19 @@ Partial Class DBTravPrec
             If tten = TipoDiagrammaTensione.FessApeClsTrave Then
                 slim1 = String.Format("{0:N1}", 10 * ve3_valore_tenslim_(tten, pstep, tcas, 0))
             Else
-                slim1 = g_dp.UnitaMisura.TestoNumero(ve3_valore_tenslim_(tten, pstep, tcas, 0), UMisConvenzioni.Tipologia.Tensione, UMis.OpzTestoNumero.Predefinito)
+                slim1 = g_dp.UnitaMisura.TestoNumero(ve3_valore_tenslim_(tten, pstep, tcas, 0), UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTestoNumero.Predefinito)
             End If
         End If
         If ve3_esiste_tenslim_(tten, tcas, 1) Then
             If tten = TipoDiagrammaTensione.FessApeClsTrave Then
                 slim2 = String.Format("{0:N1}", 10 * ve3_valore_tenslim_(tten, pstep, tcas, 1))
             Else
-                slim2 = g_dp.UnitaMisura.TestoNumero(ve3_valore_tenslim_(tten, pstep, tcas, 1), UMisConvenzioni.Tipologia.Tensione, UMis.OpzTestoNumero.Predefinito)
+                slim2 = g_dp.UnitaMisura.TestoNumero(ve3_valore_tenslim_(tten, pstep, tcas, 1), UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTestoNumero.Predefinito)
             End If
         End If
 
         Dim tsim As String
-        If tten = TipoDiagrammaTensione.FessApeClsTrave Then tsim = "[mm]" Else tsim = g_dp.UnitaMisura.TestoSimbolo(UMisConvenzioni.Tipologia.Tensione, UMis.OpzTestoSimbolo.Predefinito)
+        If tten = TipoDiagrammaTensione.FessApeClsTrave Then tsim = "[mm]" Else tsim = g_dp.UnitaMisura.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, UMis.OpzTestoSimbolo.Predefinito)
         ' An empty limit string is what marks "no limit". This relies on ve3_esiste_tenslim_
         ' having left slim1 or slim2 as String.Empty.
         If slim1.Length > 0 AndAlso slim2.Length > 0 Then

@@ -601,10 +601,10 @@ Partial Friend Class DBTravPrec
         'il parametro logico contenuto nel modello di progetto determina
         'se va considerato il colore del cavo o quello generico 
         'contenuto nel modello di progetto
-        If g_dp.ParGlo.ParBoolean(Pgl_Gialgen) Then
+        If g_dp.ParGlo(0).ParBoolean(6) Then
             Return tc2_colore(ptcav)
         Else
-            Return g_dp.ParGlo.ParColor(Pgl_Color)
+            Return g_dp.ParGlo(0).ParColor(8)
         End If
     End Function
 

@@ -277,7 +277,7 @@ Public Class DisegnaPfd
     If st Is Nothing Then
       st = ccad.CadStili.AggiungiStileTesto("PFDInfoTemporanee", m_ingo * coe_alteit, "Arial", False)
     End If
-    st.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    st.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     st.Testo.Altezza = m_ingo * coe_alteit
     st.UsaBordo = False
     st.UsaRiempimentoTesto = False
@@ -409,34 +409,34 @@ Public Class DisegnaPfd
     If m_sttrco Is Nothing Then
       m_sttrco = dis.Stili.AggiungiStileTratto("PFDContorni", m_ingo * coe_sptrco, False)
     End If
-    m_sttrco.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_sttrco.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_sttrco.Tratto.Spessore = m_ingo * coe_sptrco
     m_sttrco.UsaRiempimento = False
     m_strepi = dis.Stili.StileRetino("PFDContorniPieni")
     If m_strepi Is Nothing Then
       m_strepi = dis.Stili.AggiungiStileRetino("PFDContorniPieni", False)
     End If
-    m_strepi.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_strepi.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_strepi.UsaRiempimento = True
     m_strepi.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
     m_strepi.Riempimento.MotivoColore = Drawing.Color.Black
-    m_strepi.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Ferro
+    m_strepi.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleIndietro
     m_strevu = dis.Stili.StileRetino("PFDContorniVuoti")
     If m_strevu Is Nothing Then
       m_strevu = dis.Stili.AggiungiStileRetino("PFDContorniVuoti", False)
     End If
-    m_strevu.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_strevu.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_strevu.UsaRiempimento = True
     m_strevu.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
     m_strevu.Riempimento.MotivoColore = Drawing.Color.Black
-    m_strevu.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Cemento
+    m_strevu.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.CroceDiagonale
 
     'fori
     m_sttrfo = dis.Stili.StileTratto("PFDFori")
     If m_sttrfo Is Nothing Then
       m_sttrfo = dis.Stili.AggiungiStileTratto("PFDFori", m_ingo * coe_sptrfo, False)
     End If
-    m_sttrfo.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_sttrfo.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_sttrfo.Tratto.Spessore = m_ingo * coe_sptrfo
     m_sttrfo.UsaRiempimento = True
     m_sttrfo.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
@@ -445,7 +445,7 @@ Public Class DisegnaPfd
     If m_strefo Is Nothing Then
       m_strefo = dis.Stili.AggiungiStileRetino("PFDFori", False)
     End If
-    m_strefo.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_strefo.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_strefo.UsaRiempimento = True
     m_strefo.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
     m_strefo.Riempimento.Colore = Drawing.Color.Black
@@ -455,7 +455,7 @@ Public Class DisegnaPfd
     If m_sttrfe Is Nothing Then
       m_sttrfe = dis.Stili.AggiungiStileTratto("PFDFerri", m_ingo * coe_sptrfe, False)
     End If
-    m_sttrfe.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_sttrfe.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_sttrfe.Tratto.Spessore = m_ingo * coe_sptrfe
     m_sttrfe.UsaRiempimento = True
     m_sttrfe.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
@@ -464,7 +464,7 @@ Public Class DisegnaPfd
     If m_strefe Is Nothing Then
       m_strefe = dis.Stili.AggiungiStileRetino("PFDFerri", False)
     End If
-    m_strefe.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_strefe.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_strefe.UsaRiempimento = False
 
     'tratti diagrammi
@@ -472,41 +472,41 @@ Public Class DisegnaPfd
     If m_sttrdg Is Nothing Then
       m_sttrdg = dis.Stili.AggiungiStileTratto("PFDDiagrammi", m_ingo * coe_sptrdg, False)
     End If
-    m_sttrdg.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_sttrdg.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_sttrdg.Tratto.Spessore = m_ingo * coe_sptrdg
     m_sttrdg.UsaRiempimento = False
     m_stredgde = dis.Stili.StileRetino("PFDDiagrammiDefo")
     If m_stredgde Is Nothing Then
       m_stredgde = dis.Stili.AggiungiStileRetino("PFDDiagrammiDefo", False)
     End If
-    m_stredgde.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_stredgde.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_stredgde.UsaRiempimento = True
     m_stredgde.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
     m_stredgde.Riempimento.MotivoColore = System.Drawing.Color.LightGreen
-    m_stredgde.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.PieniOrizzontali
+    m_stredgde.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Orizzontale
     m_stredgte = dis.Stili.StileRetino("PFDDiagrammiTens")
     If m_stredgte Is Nothing Then
       m_stredgte = dis.Stili.AggiungiStileRetino("PFDDiagrammiTens", False)
     End If
-    m_stredgte.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_stredgte.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_stredgte.UsaRiempimento = True
     m_stredgte.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
     m_stredgte.Riempimento.MotivoColore = Drawing.Color.Orange
-    m_stredgte.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.PieniOrizzontali
+    m_stredgte.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Orizzontale
     m_stredgfe = dis.Stili.StileRetino("PFDDiagrammiFerr")
     If m_stredgfe Is Nothing Then
       m_stredgfe = dis.Stili.AggiungiStileRetino("PFDDiagrammiFerr", False)
     End If
-    m_stredgfe.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_stredgfe.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_stredgfe.UsaRiempimento = True
     m_stredgfe.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
     m_stredgfe.Riempimento.MotivoColore = Drawing.Color.SlateBlue
-    m_stredgfe.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.PieniOrizzontali
+    m_stredgfe.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Orizzontale
     m_sttedg = dis.Stili.StileTesto("PFDDiagrammi")
     If m_sttedg Is Nothing Then
       m_sttedg = dis.Stili.AggiungiStileTesto("PFDDiagrammi", m_ingo * coe_altedg, "Arial", False)
     End If
-    m_sttedg.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_sttedg.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_sttedg.Testo.Altezza = m_ingo * coe_altedg
     m_sttedg.UsaBordo = False
     m_sttedg.UsaRiempimentoTesto = False
@@ -516,7 +516,7 @@ Public Class DisegnaPfd
     If m_sttriv Is Nothing Then
       m_sttriv = dis.Stili.AggiungiStileTratto("PFDIndicazioniVarie", m_ingo * coe_sptriv, False)
     End If
-    m_sttriv.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_sttriv.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_sttriv.Tratto.Spessore = m_ingo * coe_sptriv
     m_sttriv.UsaRiempimento = False
 
@@ -525,7 +525,7 @@ Public Class DisegnaPfd
     If m_sttrpc Is Nothing Then
       m_sttrpc = dis.Stili.AggiungiStileTratto("PFDPuntiCardine", m_ingo * coe_sptrpc, False)
     End If
-    m_sttrpc.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_sttrpc.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_sttrpc.Tratto.Spessore = m_ingo * coe_sptrpc
     m_sttrpc.UsaRiempimento = False
 
@@ -534,7 +534,7 @@ Public Class DisegnaPfd
     If m_sttrac Is Nothing Then
       m_sttrac = dis.Stili.AggiungiStileTratto("PFDAssiCollegamento", m_ingo * coe_sptrac, False)
     End If
-    m_sttrac.DimensioniStile = Cad.DimensioniStile.CoordinateOggetto
+    m_sttrac.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     m_sttrac.Tratto.Spessore = m_ingo * coe_sptrac
     ' The first dash is m_ingo * 0.02 and the gaps and dashes after it are a quarter of that. For
     ' example, m_ingo = 1000 gives 20, 5, 5, 5.
@@ -593,7 +593,7 @@ Public Class DisegnaPfd
     m_sdef = 0
     ' Zero strain would give a division by zero, so the scale is left at 0 and the zero line is
     ' placed at mid-width.
-    If m_dan.StatoDefoSezione = Sdc.StatoDefoSezione.DeformazioneZero Then
+    If m_dan.StatoDefoSezione = Sdc.StatoDefoSezione.Nulla Then
       'situazione 2/0=infinito
       m_sdef = 0.0
       m_pc3(2) = G2d.PuntoMedio(m_pc3(0), m_pc3(4), 0.5)
@@ -601,12 +601,12 @@ Public Class DisegnaPfd
       m_tesdef0 = "0.0"
       m_tesdef1 = "0.0"
     Else
-      If m_dan.StatoDefoSezione = Sdc.StatoDefoSezione.TuttaTesaInferiore Then
+      If m_dan.StatoDefoSezione = Sdc.StatoDefoSezione.Tutta_Tesa Then
         'deformazione sup. nulla (penultimo diagramma, a sinistra)
         m_sdef = m_dialar / m_dan.DefoMaxSezione
         m_pc3(2) = m_pc3(0)
         m_pc3(3) = m_pc3(1)
-      ElseIf m_dan.StatoDefoSezione = Sdc.StatoDefoSezione.TuttoCompressoSuperiore Then
+      ElseIf m_dan.StatoDefoSezione = Sdc.StatoDefoSezione.Tutta_Compressa Then
         'deformazione infer. nulla (penultimo diagramma, a destra)
         m_sdef = -m_dialar / m_dan.DefoMinSezione
         m_pc3(2) = m_pc3(4)

@@ -228,12 +228,12 @@ Friend Module Disegni
         Dim p2d As G2dPoligono
         '
         sttr = dis.Stili.AggiungiStileTratto(0.1F, True)
-        sttr.DimensioniStile = Cad.DimensioniStile.Fisse
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         '
         stre = dis.Stili.AggiungiStileRetino(True)
-        stre.DimensioniStile = Cad.DimensioniStile.Fisse
+        stre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre.UsaRiempimento = True
-        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.NonDefinito
+        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
         stre.Riempimento.MotivoColore = Col.MoltiplicaAlpha(Color.Red, 0.5F)
         stre.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Croce
         '
@@ -401,11 +401,11 @@ Friend Module Disegni
         art = CSng(g_dp.ParGlo(0).ParDouble(33) * (xma - xmi))
         anr = CSng(g_dp.ParGlo(0).ParDouble(34) * (xma - xmi))
         stre = dis.Stili.AggiungiStileTratto(art, False)
-        stre.DimensioniStile = Cad.DimensioniStile.Fisse
+        stre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sttr = dis.Stili.AggiungiStileTratto(anr, False)
-        sttr.DimensioniStile = Cad.DimensioniStile.Fisse
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sttr.UsaRiempimento = True
-        sttr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        sttr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         sttr.Riempimento.Colore = g_dp.ParGlo(0).ParColor(9)
         For i As Integer = 0 To db.cv2_nrocav - 1
             If (db.cv2_attivo(i) <> 0) Then
@@ -479,16 +479,16 @@ Friend Module Disegni
         ' extension lines below are tied to it.
         atl = Math.Max(CSng(g_dp.ParGlo(0).ParDouble(27) * (xm1 - xm0)), 1.0F)
         stq = dis.Stili.AggiungiStileQuota(atl, "Arial", True)
-        stq.DimensioniStile = Cad.DimensioniStile.Fisse
+        stq.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stq.DisegnaSoloTesto = False
         stq.Testo.Altezza = atl
         stq.NumeroDecimali = 1
         stq.DimensioniPuntaFreccia = stq.Testo.Altezza * 0.15F
-        stq.StilePuntaFreccia = Cad.TipoPuntaFreccia.SegnoSpunta
+        stq.StilePuntaFreccia = Cad.TipoPuntaFreccia.ObliquoA
         stq.LunghezzaMaxEstensione = stq.Testo.Altezza
         '
         stt = dis.Stili.AggiungiStileTesto(atl, "Arial", True)
-        stt.DimensioniStile = Cad.DimensioniStile.Fisse
+        stt.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         'quote rettangolari e info campi staffe
         For i = 0 To db.st2_nrocam - 1
             ' From here on, xm0 and xm1 hold the extremes of each stirrup field, and the beam
@@ -497,7 +497,7 @@ Friend Module Disegni
             quo0 = New G2dPunto(xm0, 0 + dy)
             quo1 = New G2dPunto(xm1, 0 + dy)
             qmed = New G2dPunto(0.5 * (xm0 + xm1), 0 + dy - 2.5 * atl)
-            dis.AggiungiQuota(quo0, quo1, qmed, TipoQuota.Rettangolare, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+            dis.AggiungiQuota(quo0, quo1, qmed, TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
             ' The field label sits 4 text heights below dy, and htot returns that depth.
             qmed.y = 0 + dy - 4 * atl
             ' The diameter is multiplied by 10 for the label, so 1.2 shows as Ø12. N0 rounds both
@@ -528,9 +528,9 @@ Friend Module Disegni
         db.ln3_estremi_x_intera_trave(xmi, xma)
         aru = CSng(g_dp.ParGlo(0).ParDouble(29) * (xma - xmi))
         sttr = dis.Stili.AggiungiStileTratto(aru, True)
-        sttr.DimensioniStile = Cad.DimensioniStile.Fisse
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sttr.UsaRiempimento = True
-        sttr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        sttr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         sttr.Riempimento.Colore = g_dp.ParGlo(0).ParColor(11)
         ' With dapos set, the positions come from ps2_Xsta, which ps3_disponi_staffe must have
         ' filled beforehand. Otherwise they are rebuilt field by field from the spacing data.
@@ -629,12 +629,12 @@ Friend Module Disegni
         If (disq) Then
             'quote rettangolari
             stq = dis.Stili.AggiungiStileQuota(atq, "Arial", True)
-            stq.DimensioniStile = Cad.DimensioniStile.Fisse
+            stq.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stq.DisegnaSoloTesto = False
             stq.Testo.Altezza = atq
             stq.NumeroDecimali = 1
             stq.DimensioniPuntaFreccia = stq.Testo.Altezza * 0.15F
-            stq.StilePuntaFreccia = Cad.TipoPuntaFreccia.SegnoSpunta
+            stq.StilePuntaFreccia = Cad.TipoPuntaFreccia.ObliquoA
             stq.LunghezzaMaxEstensione = stq.Testo.Altezza
             For i = 0 To db.ln2_ninter - 1
                 dis_prop_concio_lato_quote(db, i, dis, dq.y - 2.5 * atq)
@@ -647,7 +647,7 @@ Friend Module Disegni
         ymiinf = 0
         If (disinfo) Then
             stt = dis.Stili.AggiungiStileTesto(atq, "Arial", True)
-            stt.DimensioniStile = Cad.DimensioniStile.Fisse
+            stt.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             'etichette concio
             For i = 0 To db.ln2_ninter - 1
                 dis_prop_concio_lato_info(db, i, dis, dq.y - 5 * atq, atq)
@@ -702,6 +702,117 @@ Friend Module Disegni
             End If
         Next i
     End Sub
+
+    '-------------------------------------------------------------------------------
+    'Procedura che disegna il concio nella vista laterale della Trave, in proprietà
+    '-------------------------------------------------------------------------------
+    Private Sub dis_prop_concio_lato(ByVal db As DBTravPrec, ByVal pconc As Integer, ByVal dis As ICadDisegno, ByVal disget As Boolean, ByVal dy As Double, ByRef ymin As Double, ByRef ymax As Double)
+        dis_prop_concio_vista(db, pconc, dis, disget, True, dy, ymin, ymax)
+    End Sub
+    '-------------------------------------------------------------------------------
+    'Procedura che disegna il concio nella vista dall'alto della Trave, in proprietà
+    '-------------------------------------------------------------------------------
+    Private Sub dis_prop_concio_sopra(ByVal db As DBTravPrec, ByVal pconc As Integer, ByVal dis As ICadDisegno, ByVal dy As Double, ByRef ymin As Double, ByRef ymax As Double)
+        dis_prop_concio_vista(db, pconc, dis, True, False, dy, ymin, ymax)
+    End Sub
+    '-------------------------------------------------------------------------------
+    'Procedura comune alle due viste del concio
+    '-------------------------------------------------------------------------------
+    Private Sub dis_prop_concio_vista(ByVal db As DBTravPrec, ByVal pconc As Integer, ByVal dis As ICadDisegno, ByVal disget As Boolean, ByVal lato As Boolean, ByVal dy As Double, ByRef ymin As Double, ByRef ymax As Double)
+        ' Draws the faces of contour 0, and of the cast-in-place contour when disget is set, that
+        ' look towards the viewer: from the side (section y drawn upwards) or from above (section
+        ' z drawn upwards). Each face gets the contour colour scaled between the minimum and
+        ' maximum intensity by how squarely it faces the viewer. Segments between incompatible
+        ' sections are drawn as the quadrilateral joining the extremes of their end sections.
+        ' ymin and ymax return the extent drawn, dy included.
+        Dim xmi, xma As Double
+        Dim psez1, psez2, kn As Integer
+        Dim xf(3) As G3dPunto
+        Dim norm(3) As G3dVettore
+        Dim pol As G2dPoligono
+        Dim sttr As CadStileTratto
+        Dim colc As Color
+        Dim cmi, cma, coe As Double
+        '
+        db.ln3_estremi_x_intera_trave(xmi, xma)
+        sttr = dis.Stili.AggiungiStileTratto(CSng((xma - xmi) * g_dp.ParGlo(0).ParDouble(26)), True)
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
+        sttr.UsaRiempimento = True
+        sttr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
+        sttr.Riempimento.Colore = g_dp.ParGlo(0).ParColor(6)
+        cmi = g_dp.ParGlo(0).ParDouble(2)
+        cma = g_dp.ParGlo(0).ParDouble(3)
+        ymin = Double.MaxValue
+        ymax = Double.MinValue
+        psez1 = db.ln2_punse1(pconc)
+        psez2 = db.ln2_punse2(pconc)
+        kn = -1
+        If disget Then kn = db.se3_cerca_ca_in_opera_(psez1)
+        For Each pcont As Integer In New Integer() {0, kn}
+            If pcont < 0 Then Continue For
+            colc = g_dp.ParGlo(0).ParColor(If(pcont = 0, 0, 7))
+            If db.se3_sezioni_compatibili_(psez1, psez2) Then
+                Dim ind() As Integer
+                If lato Then
+                    ind = dis_prop_concio_lato_indici(db, pconc, pcont)
+                Else
+                    ind = dis_prop_concio_sopra_indici(db, pconc, pcont)
+                End If
+                For Each i As Integer In ind
+                    dis_prop_concio_faccia(db, pconc, pcont, i, xf, norm)
+                    coe = 0.0
+                    If norm(0).Modulo > 0.0 Then coe = Math.Abs(If(lato, norm(0).v, norm(0).w)) / norm(0).Modulo
+                    pol = New G2dPoligono(4)
+                    For k As Integer = 0 To 3
+                        pol.Vertice(k) = New G2dPunto(xf(k).x, If(lato, xf(k).z, xf(k).y) + dy)
+                    Next k
+                    dis_prop_concio_poligono(dis, pol, sttr, Col.MoltiplicaColore(colc, CSng(cmi + (cma - cmi) * coe), False), ymin, ymax)
+                Next i
+            Else
+                Dim x0, x1 As Double
+                db.ln3_estremi_x_intervallo(pconc, x0, x1)
+                pol = New G2dPoligono(4)
+                If lato Then
+                    pol.Vertice(0) = New G2dPunto(x0, db.se2_ymin(psez1, pcont) + dy)
+                    pol.Vertice(1) = New G2dPunto(x1, db.se2_ymin(psez2, pcont) + dy)
+                    pol.Vertice(2) = New G2dPunto(x1, db.se2_ymax(psez2, pcont) + dy)
+                    pol.Vertice(3) = New G2dPunto(x0, db.se2_ymax(psez1, pcont) + dy)
+                Else
+                    pol.Vertice(0) = New G2dPunto(x0, db.se2_zmin(psez1, pcont) + dy)
+                    pol.Vertice(1) = New G2dPunto(x1, db.se2_zmin(psez2, pcont) + dy)
+                    pol.Vertice(2) = New G2dPunto(x1, db.se2_zmax(psez2, pcont) + dy)
+                    pol.Vertice(3) = New G2dPunto(x0, db.se2_zmax(psez1, pcont) + dy)
+                End If
+                dis_prop_concio_poligono(dis, pol, sttr, Col.MoltiplicaColore(colc, CSng(cma), False), ymin, ymax)
+            End If
+        Next pcont
+        ' A segment that drew nothing leaves its extent empty at zero.
+        If ymin > ymax Then
+            ymin = dy
+            ymax = dy
+        End If
+    End Sub
+
+    Private Sub dis_prop_concio_poligono(ByVal dis As ICadDisegno, ByVal pol As G2dPoligono, ByVal sttr As CadStileTratto, ByVal col As Color, ByRef ymin As Double, ByRef ymax As Double)
+        Dim stre As CadStileRetino
+        stre = dis.Stili.AggiungiStileRetino(True)
+        stre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
+        stre.UsaRiempimento = True
+        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
+        stre.Riempimento.Colore = col
+        dis.Stili.AttivaStileTratto(sttr.Indice)
+        For k As Integer = 0 To pol.NumVertici - 1
+            ymin = Math.Min(ymin, pol.Vertice(k).y)
+            ymax = Math.Max(ymax, pol.Vertice(k).y)
+        Next k
+        dis.AggiungiPoligono(pol, String.Empty, g_dp.ParGlo(0).ParColor(6))
+    End Sub
+
+    ' Side from which ln3_estremi_y_coordx_ reads the section at a breakpoint: Vert_X takes the
+    ' segment on the left, as its default does.
+    Private Enum dpv_memoria
+        Vert_X = 0
+    End Enum
 
 #Region "Procedure concio lato/sopra - subroutine"
 
@@ -781,7 +892,7 @@ Friend Module Disegni
         db.ln3_estremi_xy(pconc, False, p0, p1)
         pm = G2d.PuntoMedio(p0, p1, 0.5)
         pm.y = yt
-        dis.AggiungiQuota(p0, p1, pm, TipoQuota.Rettangolare, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+        dis.AggiungiQuota(p0, p1, pm, TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
         '
     End Sub
 
@@ -911,17 +1022,17 @@ Friend Module Disegni
         aru = CSng((xma - xmi) * g_dp.ParGlo(0).ParDouble(35))
         'stili
         sttr = dis.Stili.AggiungiStileTratto(aru, True)
-        sttr.DimensioniStile = Cad.DimensioniStile.Fisse
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         ' The dash pattern is five stroke widths on and five off, so the dashes scale with the
         ' stroke, which itself scales with the beam length.
         sttr.Tratto.Tratteggio = New Single() {aru * 5.0F, aru * 5.0F}
         sttr.UsaRiempimento = True
-        sttr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        sttr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         sttr.Riempimento.Colore = g_dp.ParGlo(0).ParColor(31)
         sttr_pt = dis.Stili.AggiungiStileTratto(0.5F * aru, True)
-        sttr_pt.DimensioniStile = Cad.DimensioniStile.Fisse
+        sttr_pt.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sttr_pt.UsaRiempimento = True
-        sttr_pt.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        sttr_pt.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         sttr_pt.Riempimento.Colore = Color.Black
         'disegno linea superiore trave notevoli e simboli notevoli
         i = 0
@@ -1132,15 +1243,15 @@ Friend Module Disegni
         Dim marg As G2d.MarginiRett
         '
         purs = dis.Stili.AggiungiStileTesto(CSng(htes), "Arial", True)
-        purs.DimensioniStile = Cad.DimensioniStile.Fisse
+        purs.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         ' With ParBoolean(1) set, the box gets a fill at half alpha and a border in full colour,
         ' both for index i1.
         If (g_dp.ParGlo(0).ParBoolean(1)) Then
             purs.UsaSfondo = True
-            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             purs.RiempimentoSfondo.Colore = db.cs3_colore_(i1, 0.5F)
             purs.UsaBordo = True
-            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
             purs.RiempimentoBordo.Colore = db.cs3_colore_(i1)
         End If
         ' The box starts one text height past the beam's right end.
@@ -1175,11 +1286,11 @@ Friend Module Disegni
         htra = (p1.x - p0.x) * g_dp.ParGlo(0).ParDouble(13)
         spt = (p1.x - p0.x) * g_dp.ParGlo(0).ParDouble(20)
         sttr = dis.Stili.AggiungiStileTratto(CSng(spt), True)
-        sttr.DimensioniStile = Cad.DimensioniStile.Fisse
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre = dis.Stili.AggiungiStileRetino(True)
-        stre.DimensioniStile = Cad.DimensioniStile.Fisse
+        stre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre.UsaRiempimento = True
-        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre.Riempimento.Colore = g_dp.ParGlo(0).ParColor(5)
         pol = New G2dPoligono(4)
         pol.Vertice(0) = p0.Traslato(0, dy)
@@ -1370,13 +1481,13 @@ Friend Module Disegni
         Dim marg As G2d.MarginiRett
         '
         purs = dis.Stili.AggiungiStileTesto(CSng(htes), "Arial", True)
-        purs.DimensioniStile = Cad.DimensioniStile.Fisse
+        purs.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         If (g_dp.ParGlo(0).ParBoolean(1)) Then
             purs.UsaSfondo = True
-            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             purs.RiempimentoSfondo.Colore = db.cs3_colore_(i1, 0.5F)
             purs.UsaBordo = True
-            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
             purs.RiempimentoBordo.Colore = db.cs3_colore_(i1)
         End If
         ptsta = p0t.Traslato(p1t.x - p0t.x + htes, dy)
@@ -1412,12 +1523,12 @@ Friend Module Disegni
         ' The text height is a fraction of the beam length, never below 1.0.
         har = Math.Max(CSng(g_dp.ParGlo(0).ParDouble(25) * (p1.x - p0.x)), 1.0F)
         ttx = dis.Stili.AggiungiStileTesto(CSng(har), "Arial", True)
-        ttx.DimensioniStile = Cad.DimensioniStile.Fisse
+        ttx.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         'trattino
         rtd = dis.Stili.AggiungiStileRetino(True)
-        rtd.DimensioniStile = Cad.DimensioniStile.Fisse
+        rtd.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         rtd.UsaRiempimento = True
-        rtd.Riempimento.Tipo = CadDatiTinta.TipoRetino.NonDefinito
+        rtd.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
         rtd.Riempimento.MotivoColore = Col.MoltiplicaAlpha(Color.Red, 0.5F)
         rtd.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Croce
         'altezza
@@ -1566,13 +1677,13 @@ Friend Module Disegni
         adisi = (p1.x - p0.x) * g_dp.ParGlo(0).ParDouble(19)
         'crea stile testo
         purs = dis.Stili.AggiungiStileTesto(CSng(adisi), "Arial", True)
-        purs.DimensioniStile = Cad.DimensioniStile.Fisse
+        purs.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         If (g_dp.ParGlo(0).ParBoolean(1)) Then
             purs.UsaSfondo = True
-            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             purs.RiempimentoSfondo.Colore = db.sp3_colore_(pstep, 0.5F)
             purs.UsaBordo = True
-            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
             purs.RiempimentoBordo.Colore = db.sp3_colore_(pstep)
         End If
         stes = String.Empty
@@ -1865,25 +1976,25 @@ Friend Module Disegni
         ads = (p1.x - p0.x) * g_dp.ParGlo(0).ParDouble(22)
         'crea stile vettore
         sttst = dis.Stili.AggiungiStileVettore(har, "Arial", False)
-        sttst.DimensioniStile = Cad.DimensioniStile.Fisse
+        sttst.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sttst.Asta.Spessore = CSng(ads)
-        sttst.StileDisposizioneTesto = Cad.TipoDisposizioneTesto.Parallelo
+        sttst.StileDisposizioneTesto = Cad.TipoDisposizioneTesto.Allineato
         sttst.Testo.Altezza = har
         sttst.DimensioniPuntaFreccia = sttst.Testo.Altezza * 0.75F
-        sttst.StilePuntaFreccia = Cad.TipoPuntaFreccia.SegnoSpunta
+        sttst.StilePuntaFreccia = Cad.TipoPuntaFreccia.ObliquoA
         sttst.LunghezzaMaxAsta = CSng(alc)
         sttst.ScalaAstaDaModulo = 1
         'crea stile testo
         stest = dis.Stili.AggiungiStileTesto(har, "Arial", False)
-        stest.DimensioniStile = Cad.DimensioniStile.Fisse
+        stest.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stest.Testo.Altezza = har
         'crea stile retino
         stret = dis.Stili.AggiungiStileRetino(False)
-        stret.DimensioniStile = Cad.DimensioniStile.Fisse
+        stret.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stret.Visibile = False
         'crea stile tratto
         sttrt = dis.Stili.AggiungiStileTratto(CSng(ads), False)
-        sttrt.DimensioniStile = Cad.DimensioniStile.Fisse
+        sttrt.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         htot = 0.0#
         'calcolo altezza complessiva del carico associato
         For i = 0 To db.cd2_livdis(pcond) - 1
@@ -1972,7 +2083,7 @@ Friend Module Disegni
         'disegna vettore e retino
         db.ln3_estremi_xy(False, pi, pf)
         fx = db.cr2_val1(pcar)
-        stfx = g_dp.UnitaMisura.TestoNumero(Math.Abs(fx), UMisConvenzioni.Tipologia.ForzeDistribuite, UMis.OpzTesto.Predefinito.OpzioniNumero)
+        stfx = g_dp.UnitaMisura.TestoNumero(Math.Abs(fx), UMisConvenzioni.Tipologia.CarichiLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
         ' A positive load gets arrows of height alc at both beam ends and a band in the bottom 5%
         ' of that height. A negative load gets downward arrows and a band in the top 5%, from
         ' 0.95·alc to alc. A zero value adds nothing.
@@ -2025,8 +2136,8 @@ Friend Module Disegni
         ' zero this is 0/0 and gives NaN, but then neither arrow nor band is added below.
         al0 = Math.Abs(fxi) * alc / Math.Max(Math.Abs(fxi), Math.Abs(fxf))
         al1 = Math.Abs(fxf) * alc / Math.Max(Math.Abs(fxi), Math.Abs(fxf))
-        sfxi = g_dp.UnitaMisura.TestoNumero(Math.Abs(fxi), UMisConvenzioni.Tipologia.ForzeDistribuite, UMis.OpzTesto.Predefinito.OpzioniNumero)
-        sfxf = g_dp.UnitaMisura.TestoNumero(Math.Abs(fxf), UMisConvenzioni.Tipologia.ForzeDistribuite, UMis.OpzTesto.Predefinito.OpzioniNumero)
+        sfxi = g_dp.UnitaMisura.TestoNumero(Math.Abs(fxi), UMisConvenzioni.Tipologia.CarichiLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
+        sfxf = g_dp.UnitaMisura.TestoNumero(Math.Abs(fxf), UMisConvenzioni.Tipologia.CarichiLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
         If (fxi > 0.0) Then
             dis.AggiungiVettore(New G2dPunto(pi.x, 0 + dy), New G2dVettore(0.0, al0), True, sfxi, G2d.Allineamento.SottoCentro, String.Empty, Color.Black)
         ElseIf (fxi < 0.0) Then
@@ -2100,11 +2211,11 @@ Friend Module Disegni
         'vincoli
         haq = (p99.x - p00.x) * g_dp.ParGlo(0).ParDouble(21)
         sttg = dis.Stili.AggiungiStileTratto(CSng(haq), True)
-        sttg.DimensioniStile = Cad.DimensioniStile.Fisse
+        sttg.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre = dis.Stili.AggiungiStileRetino(True)
-        stre.DimensioniStile = Cad.DimensioniStile.Fisse
+        stre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre.UsaRiempimento = True
-        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre.Riempimento.Colore = g_dp.ParGlo(0).ParColor(3)
         'disegno vincoli destro e sinistro (a seconda del tipo particolare)
         dis_prop_vincolo(db, db.sp2_PAppSX(pstep), dis, htra, hvin, db.sp3_xapp_sx_(pstep), p00.y + dy)
@@ -2186,12 +2297,12 @@ Friend Module Disegni
         atx = Math.Max(CSng(g_dp.ParGlo(0).ParDouble(1) * (p99.x - p00.x)), 1.0F)
         'stile quota
         qus = dis.Stili.AggiungiStileQuota(atx, "Arial", True)
-        qus.DimensioniStile = Cad.DimensioniStile.Fisse
+        qus.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         qus.DisegnaSoloTesto = False
         qus.Testo.Altezza = atx
         qus.NumeroDecimali = 1
         qus.DimensioniPuntaFreccia = qus.Testo.Altezza * 0.15F
-        qus.StilePuntaFreccia = Cad.TipoPuntaFreccia.SegnoSpunta
+        qus.StilePuntaFreccia = Cad.TipoPuntaFreccia.ObliquoA
         qus.LunghezzaMaxEstensione = qus.Testo.Altezza
         ' 2.5 text heights is both the offset of the dimension lines and the height returned.
         hquo = 2.5 * atx
@@ -2203,7 +2314,7 @@ Friend Module Disegni
             p1.y = p0.y
             dim1 = G2d.PuntoMedio(p0, p1, 0.5)
             dim1.y -= hquo
-            dis.AggiungiQuota(p0, p1, dim1, Cad.TipoQuota.Rettangolare, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+            dis.AggiungiQuota(p0, p1, dim1, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
         End If
         'seconda/terza quota: imposta quote appoggi
         If (db.sp3_xapp_sx_(pstep) < db.sp3_xapp_dx_(pstep)) Then
@@ -2214,7 +2325,7 @@ Friend Module Disegni
             p1.y = p0.y
             dim1 = G2d.PuntoMedio(p0, p1, 0.5)
             dim1.y -= hquo
-            dis.AggiungiQuota(p0, p1, dim1, Cad.TipoQuota.Rettangolare, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+            dis.AggiungiQuota(p0, p1, dim1, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
         End If
         'Quarta quota
         If (db.sp2_XAppDX(pstep) > 0.0) Then
@@ -2224,7 +2335,7 @@ Friend Module Disegni
             p1.y = p0.y
             dim1 = G2d.PuntoMedio(p0, p1, 0.5)
             dim1.y -= hquo
-            dis.AggiungiQuota(p0, p1, dim1, Cad.TipoQuota.Rettangolare, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
+            dis.AggiungiQuota(p0, p1, dim1, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
         End If
     End Sub
     '-------------------------------------------------------------------------------
@@ -2385,13 +2496,13 @@ Friend Module Disegni
         adisi = (p1.x - p0.x) * g_dp.ParGlo(0).ParDouble(19)
         'crea stile testo
         purs = dis.Stili.AggiungiStileTesto(CSng(adisi), "Arial", True)
-        purs.DimensioniStile = Cad.DimensioniStile.Fisse
+        purs.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         If (g_dp.ParGlo(0).ParBoolean(1)) Then
             purs.UsaSfondo = True
-            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             purs.RiempimentoSfondo.Colore = db.cs3_colore_(pcas, 0.5F)
             purs.UsaBordo = True
-            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
             purs.RiempimentoBordo.Colore = db.cs3_colore_(pcas)
         End If
         stes = String.Empty
@@ -2418,7 +2529,7 @@ Friend Module Disegni
         '
         htdies = g_dp.ParGlo(0).ParDouble(32) * (p1.x - p0.x)
         purs = dis.Stili.AggiungiStileTesto(CSng(adisi), "Arial", True)
-        purs.DimensioniStile = Cad.DimensioniStile.Fisse
+        purs.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         'scrittura diagrammi
         Select Case xh
             Case 0
@@ -2529,13 +2640,13 @@ Friend Module Disegni
         adisi = (p1.x - p0.x) * g_dp.ParGlo(0).ParDouble(19)
         'crea stile testo descrizioni
         purs = dis.Stili.AggiungiStileTesto(CSng(adisi), "Arial", True)
-        purs.DimensioniStile = Cad.DimensioniStile.Fisse
+        purs.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         If (g_dp.ParGlo(0).ParBoolean(1)) Then
             purs.UsaSfondo = True
-            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             purs.RiempimentoSfondo.Colore = db.cs3_colore_(pcas, 0.5F)
             purs.UsaBordo = True
-            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
             ' With the boxed style, the border shows the outcome: red for a failed check, green
             ' for a passed one, and the case colour otherwise.
             If vert = 1 Then
@@ -2563,7 +2674,7 @@ Friend Module Disegni
         pdies = p0.Traslato(p1.x - p0.x + adisi, dy + ald)
         htdies = (p1.x - p0.x) * g_dp.ParGlo(0).ParDouble(32)
         purs = dis.Stili.AggiungiStileTesto(CSng(adisi), "Arial", True)
-        purs.DimensioniStile = Cad.DimensioniStile.Fisse
+        purs.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         If db.ve2_nropro <= 0 Then
             dis.AggiungiCasellaTesto(pdies, htdies, alt, _
                                    "CALCOLO NON ESEGUITO", 0, G2d.Allineamento.SopraCentro, Cad.MCAdattamento.Nessuno, _
@@ -2704,13 +2815,13 @@ Friend Module Disegni
         adisi = (p1.x - p0.x) * g_dp.ParGlo(0).ParDouble(19)
         'crea stile testo descrizioni
         purs = dis.Stili.AggiungiStileTesto(CSng(adisi), "Arial", True)
-        purs.DimensioniStile = Cad.DimensioniStile.Fisse
+        purs.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         If (g_dp.ParGlo(0).ParBoolean(1)) Then
             purs.UsaSfondo = True
-            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             purs.RiempimentoSfondo.Colore = db.sp3_colore_(pstep, 0.5F)
             purs.UsaBordo = True
-            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Continuo
+            purs.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
             If vert = 1 Then
                 purs.RiempimentoBordo.Colore = Color.Red
             ElseIf vert = 0 Then
@@ -2736,7 +2847,7 @@ Friend Module Disegni
         pdies = p0.Traslato(p1.x - p0.x + adisi, dy + ald)
         htdies = (p1.x - p0.x) * g_dp.ParGlo(0).ParDouble(32)
         purs = dis.Stili.AggiungiStileTesto(CSng(adisi), "Arial", True)
-        purs.DimensioniStile = Cad.DimensioniStile.Fisse
+        purs.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         If db.ve2_nropro <= 0 Then
             dis.AggiungiCasellaTesto(pdies, htdies, alt, _
                                      "CALCOLO NON ESEGUITO", 0, G2d.Allineamento.SopraCentro, Cad.MCAdattamento.Nessuno, _
@@ -2884,7 +2995,7 @@ Friend Module Disegni
         plsez01 = polilinea2d_da_sezione_(db, iz1, 0)
         Dim colt As Color = g_dp.ParGlo(0).ParColor(0)
         If (trasp) Then colt = Col.MoltiplicaAlpha(colt, 0.85F)
-        sce.Elementi.AggiungiSupXYCollegateZ(plsez00, plsez01, l, 2, prsp0, colt, bord, False, Color.Gray, DirX.EleStato.SenzaStato, String.Empty)
+        sce.Elementi.AggiungiSupXYCollegateZ(plsez00, plsez01, l, 2, prsp0, colt, bord, False, Color.Gray, DirX.EleStato.Nessuno, String.Empty)
         'Piastre in opera
         kn = -1
         If gcom Then
@@ -2897,7 +3008,7 @@ Friend Module Disegni
             plsez01 = polilinea2d_da_sezione_(db, iz1, kn)
             colt = g_dp.ParGlo(0).ParColor(7)
             If (trasp) Then colt = Col.MoltiplicaAlpha(colt, 0.85F)
-            sce.Elementi.AggiungiSupXYCollegateZ(plsez00, plsez01, l, 2, prsp0, colt, bord, False, Color.Gray, DirX.EleStato.SenzaStato, String.Empty)
+            sce.Elementi.AggiungiSupXYCollegateZ(plsez00, plsez01, l, 2, prsp0, colt, bord, False, Color.Gray, DirX.EleStato.Nessuno, String.Empty)
         End If
     End Sub
     '-------------------------------------------------------------------------------
@@ -3065,10 +3176,10 @@ Friend Module Disegni
         ' band for the part cast in place is added only where both outlines exist.
         For i = 0 To xsol.Length - 2
             sce.Elementi.AggiungiSupPoli3dCollegaColori(xsol(i), xsol(i + 1), 1, colvet(i), colvet(i + 1), _
-                                                        bord, False, Color.Black, DirX.EleStato.SenzaStato, String.Empty)
+                                                        bord, False, Color.Black, DirX.EleStato.Nessuno, String.Empty)
             If Not (xcio(i) Is Nothing) AndAlso Not (xcio(i + 1) Is Nothing) Then
                 sce.Elementi.AggiungiSupPoli3dCollegaColori(xcio(i), xcio(i + 1), 1, colvet(i), colvet(i + 1), _
-                                                            bord, False, Color.Black, DirX.EleStato.SenzaStato, String.Empty)
+                                                            bord, False, Color.Black, DirX.EleStato.Nessuno, String.Empty)
             End If
         Next i
         'disegna vincoli

@@ -53,8 +53,8 @@ Partial Class DlgCaricoConcentrato
         '
         Me.c_x.Location = New System.Drawing.Point(78, 59)
         Me.c_x.Name = "c_x"
-        Me.c_x.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Generica, 1.0R)
-        Me.c_x.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Intero, 2, 6, -1, 0)
+        Me.c_x.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_x.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase, 2, 6, -1, 0)
         Me.c_x.Size = New System.Drawing.Size(196, 20)
         Me.c_x.TabIndex = 4
         '
@@ -62,8 +62,8 @@ Partial Class DlgCaricoConcentrato
         '
         Me.c_v.Location = New System.Drawing.Point(78, 33)
         Me.c_v.Name = "c_v"
-        Me.c_v.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Generica, 1.0R)
-        Me.c_v.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Intero, 2, 6, -1, 0)
+        Me.c_v.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_v.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase, 2, 6, -1, 0)
         Me.c_v.Size = New System.Drawing.Size(196, 20)
         Me.c_v.TabIndex = 3
         '

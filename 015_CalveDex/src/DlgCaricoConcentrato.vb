@@ -15,8 +15,8 @@ Public Class DlgCaricoConcentrato
 
     Private Sub CtrImposta()
         WinCtr.imposta_combo_condizioni(g_db, c_cond)
-        c_v.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Forza)
-        c_x.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Lunghezza)
+        c_v.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Forze)
+        c_x.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Lunghezze)
         c_v.NumValore = -20.0R
 
         'il carico viene posto a metà trave

@@ -58,8 +58,8 @@ Partial Class DlgCaricoTrapezio
         '
         Me.c_v1.Location = New System.Drawing.Point(111, 85)
         Me.c_v1.Name = "c_v1"
-        Me.c_v1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.ISF, MideVan.UMis.TipoDimensione.PuntoFisso, 1.0R)
-        Me.c_v1.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroCifreSignificative5, 2, 6, -1, MideVan.UMis.OpzTestoNumero.OpzValoreNominaleNumero.ISN)
+        Me.c_v1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_v1.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, 0)
         Me.c_v1.Size = New System.Drawing.Size(163, 20)
         Me.c_v1.TabIndex = 5
         '
@@ -67,8 +67,8 @@ Partial Class DlgCaricoTrapezio
         '
         Me.c_x1.Location = New System.Drawing.Point(111, 111)
         Me.c_x1.Name = "c_x1"
-        Me.c_x1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.ISL, MideVan.UMis.TipoDimensione.PuntoFisso, 1.0R)
-        Me.c_x1.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroCifreSignificative5, 2, 6, -1, MideVan.UMis.OpzTestoNumero.OpzValoreNominaleNumero.ISN)
+        Me.c_x1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_x1.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, 0)
         Me.c_x1.Size = New System.Drawing.Size(163, 20)
         Me.c_x1.TabIndex = 6
         '
@@ -94,8 +94,8 @@ Partial Class DlgCaricoTrapezio
         '
         Me.c_v0.Location = New System.Drawing.Point(111, 33)
         Me.c_v0.Name = "c_v0"
-        Me.c_v0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.ISF, MideVan.UMis.TipoDimensione.PuntoFisso, 1.0R)
-        Me.c_v0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroCifreSignificative5, 2, 6, -1, MideVan.UMis.OpzTestoNumero.OpzValoreNominaleNumero.ISN)
+        Me.c_v0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_v0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, 0)
         Me.c_v0.Size = New System.Drawing.Size(163, 20)
         Me.c_v0.TabIndex = 3
         '
@@ -103,8 +103,8 @@ Partial Class DlgCaricoTrapezio
         '
         Me.c_x0.Location = New System.Drawing.Point(111, 59)
         Me.c_x0.Name = "c_x0"
-        Me.c_x0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.ISL, MideVan.UMis.TipoDimensione.PuntoFisso, 1.0R)
-        Me.c_x0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NumeroCifreSignificative5, 2, 6, -1, MideVan.UMis.OpzTestoNumero.OpzValoreNominaleNumero.ISN)
+        Me.c_x0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_x0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, 0)
         Me.c_x0.Size = New System.Drawing.Size(163, 20)
         Me.c_x0.TabIndex = 4
         '

@@ -54,8 +54,8 @@ Partial Class DlgCoppiaConcentrata
         '
         Me.c_v.Location = New System.Drawing.Point(80, 33)
         Me.c_v.Name = "c_v"
-        Me.c_v.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.cmp_forza, MideVan.UMis.TipoDimensione.denominatore, 1.0!)
-        Me.c_v.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Numero, 2, 6, -1, 0)
+        Me.c_v.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_v.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_v.Size = New System.Drawing.Size(194, 20)
         Me.c_v.TabIndex = 3
         '
@@ -63,8 +63,8 @@ Partial Class DlgCoppiaConcentrata
         '
         Me.c_x.Location = New System.Drawing.Point(80, 59)
         Me.c_x.Name = "c_x"
-        Me.c_x.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.lunghezza, MideVan.UMis.TipoDimensione.denominatore, 1.0!)
-        Me.c_x.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Numero, 2, 6, -1, 0)
+        Me.c_x.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_x.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_x.Size = New System.Drawing.Size(194, 20)
         Me.c_x.TabIndex = 4
         '

@@ -24,8 +24,8 @@ Public Class DlgCoppiaConcentrata
 
         WinCtr.imposta_combo_condizioni(g_db, c_cond)
 
-        c_v.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forza)
-        c_x.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
+        c_v.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Forze)
+        c_x.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Lunghezze)
 
         c_v.NumValore = -500000
 

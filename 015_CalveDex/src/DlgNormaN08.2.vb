@@ -45,7 +45,7 @@ Partial Public Class DlgNormaN08
         ' The upper bound must stay equal to the column count given to GriImposta.
         For i As Int32 = 0 To 4
             c_CtrGriPerdite.GriTitoloColonne.Item(i).TipoDatoGrandezza = UMisGrandezza.Nessuna
-            c_CtrGriPerdite.GriTitoloColonne.Item(i).TipoDato = CtrGriStringhe.TabTipoDato.Numerico
+            c_CtrGriPerdite.GriTitoloColonne.Item(i).TipoDato = CtrGriStringhe.TabTipoDato.Numero
             c_CtrGriPerdite.GriTitoloColonne.Item(i).Larghezza = 25
         Next
         For i As Int32 = 0 To g_db.sp2_numero - 1

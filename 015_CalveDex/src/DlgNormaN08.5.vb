@@ -90,7 +90,7 @@ Partial Public Class DlgNormaN08
              Handles c_clstra_SpeMin5cm.CheckedChanged
         If Me.m_DisattivaEvento Then Exit Sub
         ' Check boxes are stored as integers through vb1_interoDaBooleano_, not as Boolean.
-        g_db.nr2_N08_SpeMin5cm(1) = Dalritec.vb1_interoDaBooleano_(Me.c_clstra_SpeMin5cm.Checked)
+        g_db.nr2_N08_SpeMin5cm(1) = Pino.vb1_interoDaBooleano_(Me.c_clstra_SpeMin5cm.Checked)
         Me.PannelloDipendenzeFisse()
     End Sub
 
@@ -103,14 +103,14 @@ Partial Public Class DlgNormaN08
     Private Sub c_cav_incl_CheckedChanged(sender As System.Object, e As System.EventArgs) _
             Handles c_cav_incl.CheckedChanged
         If Me.m_DisattivaEvento Then Exit Sub
-        g_db.nr2_N08_Cav_DiaIncl(1) = Dalritec.vb1_interoDaBooleano_(Me.c_cav_incl.Checked)
+        g_db.nr2_N08_Cav_DiaIncl(1) = Pino.vb1_interoDaBooleano_(Me.c_cav_incl.Checked)
         Me.PannelloDipendenzeFisse()
     End Sub
 
     Private Sub c_anc_automatico_CheckedChanged(sender As System.Object, e As System.EventArgs) _
             Handles c_anc_automatico.CheckedChanged
         If Me.m_DisattivaEvento Then Exit Sub
-        g_db.nr2_N08_Anc_automatico(1) = Dalritec.vb1_interoDaBooleano_(Me.c_anc_automatico.Checked)
+        g_db.nr2_N08_Anc_automatico(1) = Pino.vb1_interoDaBooleano_(Me.c_anc_automatico.Checked)
         Me.PannelloDipendenzeFisse()
     End Sub
 
@@ -167,32 +167,32 @@ Partial Public Class DlgNormaN08
     Private Sub c_clstra_Ecome_CheckedChanged(sender As System.Object, e As System.EventArgs) _
                                   Handles c_clstra_Ecome.CheckedChanged
         If Me.m_DisattivaEvento Then Exit Sub
-        g_db.nr2_N08_clT_Ecome(1) = Dalritec.vb1_interoDaBooleano_(Me.c_clstra_Ecome.Checked)
+        g_db.nr2_N08_clT_Ecome(1) = Pino.vb1_interoDaBooleano_(Me.c_clstra_Ecome.Checked)
         Me.PannelloDipendenzeFisse()
     End Sub
 
     Private Sub c_rckvariabile_CheckedChanged_1(sender As Object, e As System.EventArgs) Handles c_rckvariabile.CheckedChanged
         If Me.m_DisattivaEvento Then Exit Sub
-        g_db.nr2_RckRid(1) = Dalritec.vb1_interoDaBooleano_(Me.c_rckvariabile.Checked)
+        g_db.nr2_RckRid(1) = Pino.vb1_interoDaBooleano_(Me.c_rckvariabile.Checked)
         Me.PannelloDipendenzeFisse()
     End Sub
 
     Private Sub c_clstra_EtaglioCome_CheckedChanged(sender As System.Object, e As System.EventArgs) _
                                 Handles c_clstra_EtaglioCome.CheckedChanged
         If Me.m_DisattivaEvento Then Exit Sub
-        g_db.nr2_N08_clT_EtaglioCome(1) = Dalritec.vb1_interoDaBooleano_(Me.c_clstra_EtaglioCome.Checked)
+        g_db.nr2_N08_clT_EtaglioCome(1) = Pino.vb1_interoDaBooleano_(Me.c_clstra_EtaglioCome.Checked)
         Me.PannelloDipendenzeFisse()
     End Sub
 
     Private Sub c_fer_nute_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles c_fer_nute.CheckedChanged
         If Me.m_DisattivaEvento Then Exit Sub
-        g_db.nr2_N08_Fer_UsaN(1) = Dalritec.vb1_interoDaBooleano_(Me.c_fer_nute.Checked)
+        g_db.nr2_N08_Fer_UsaN(1) = Pino.vb1_interoDaBooleano_(Me.c_fer_nute.Checked)
         Me.PannelloDipendenzeFisse()
     End Sub
 
     Private Sub c_parzializzazione_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles c_parzializzazione.CheckedChanged
         If Me.m_DisattivaEvento Then Exit Sub
-        g_db.nr2_N08_parzializzazione(1) = Dalritec.vb1_interoDaBooleano_(Me.c_parzializzazione.Checked)
+        g_db.nr2_N08_parzializzazione(1) = Pino.vb1_interoDaBooleano_(Me.c_parzializzazione.Checked)
         Me.PannelloDipendenzeFisse()
     End Sub
 
@@ -212,7 +212,7 @@ Partial Public Class DlgNormaN08
 
     Private Sub c_cav_usaSvr_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles c_cav_usaSvr.CheckedChanged
         If Me.m_DisattivaEvento Then Exit Sub
-        g_db.nr2_N08_Cav_usaSvr(1) = Dalritec.vb1_interoDaBooleano_(Me.c_cav_usaSvr.Checked)
+        g_db.nr2_N08_Cav_usaSvr(1) = Pino.vb1_interoDaBooleano_(Me.c_cav_usaSvr.Checked)
         Me.PannelloDipendenzeFisse()
     End Sub
 

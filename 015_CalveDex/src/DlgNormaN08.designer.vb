@@ -2441,7 +2441,7 @@ Partial Class DlgNormaN08
         Me.CtrNumero1.Location = New System.Drawing.Point(-526, 18)
         Me.CtrNumero1.Margin = New System.Windows.Forms.Padding(6)
         Me.CtrNumero1.Name = "CtrNumero1"
-        Me.CtrNumero1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Adimensionale, MideVan.UMis.TipoDimensione.Adimensionale, 1)
+        Me.CtrNumero1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1)
         Me.CtrNumero1.Size = New System.Drawing.Size(150, 20)
         Me.CtrNumero1.TabIndex = 5
         '

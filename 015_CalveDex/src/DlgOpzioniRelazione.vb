@@ -140,7 +140,7 @@ Public Class DlgOpzioniRelazione
         Try
             g_dp.SalvaParametriGlobali(1, Nothing)
         Catch ex As Exception
-            MessageBox.Show(ex.Message, MideVan03.Direttori.titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(ex.Message, QuasaRix.Direttori.titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     ''' <summary>

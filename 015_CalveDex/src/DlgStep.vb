@@ -21,8 +21,8 @@ Public Class DlgStep
         c_tipo.SelectedIndex = 0
         c_tipo.EndUpdate()
         ''
-        c_xv0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Lunghezza)
-        c_xv1.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Lunghezza)
+        c_xv0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Lunghezze)
+        c_xv1.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Lunghezze)
         ''
         Dim x0, x1 As Double
         g_db.ln3_estremi_x_intera_trave(x0, x1)

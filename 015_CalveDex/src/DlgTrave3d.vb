@@ -17,7 +17,7 @@ Public Class DlgTrave3d
         InitializeComponent()
 
         ' Aggiungere le eventuali istruzioni di inizializzazione dopo la chiamata a InitializeComponent().
-        If g_dp.ParGlo(0).ParBoolean(eParGlo.MaxFin) Then WindowState = FormWindowState.Maximized
+        If g_dp.ParGlo(0).ParBoolean(3) Then WindowState = FormWindowState.Maximized
 
         CtrImposta()
         CtrAggiorna()
@@ -189,7 +189,7 @@ Public Class DlgTrave3d
         c_dirx.DXSospendiDisegno = False
 
         ' Ottimizza la vista
-        If ott Then c_dirx.DXVistaOttimizza(DirX.VistaStandard.IsometricaSE)
+        If ott Then c_dirx.DXVistaOttimizza(DirX.VistaStandard.DaSudEstSopra)
 
     End Sub
 #End Region

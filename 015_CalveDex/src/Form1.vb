@@ -147,12 +147,12 @@ Friend Class PrxCavo
         End Set
     End Property
     Private Sub CadImpostaStili(ByVal er As Boolean)
-        m_sttrco.DimensioniStile = Cad.DimensioniStile.FuoriScala
+        m_sttrco.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         m_sttrco.Tratto.Spessore = 0.01
         m_sttrco.UsaRiempimento = True
-        m_sttrco.Riempimento.Tipo = CadDatiTinta.TipoRetino.Solido
+        m_sttrco.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         m_sttrco.Riempimento.Colore = Color.Black
-        m_streca.DimensioniStile = Cad.DimensioniStile.FuoriScala
+        m_streca.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         m_streca.UsaRiempimento = True
         ' Inactive tendons (cv2_attivo other than 1) always get a light-grey hatch, whatever er
         ' says. Red hatching only marks active ones.
@@ -160,31 +160,31 @@ Friend Class PrxCavo
             If er Then
                 m_streca.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
                 m_streca.Riempimento.MotivoColore = Color.Red
-                m_streca.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Diagramma
+                m_streca.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleAvanti
             Else
-                m_streca.Riempimento.Tipo = CadDatiTinta.TipoRetino.Solido
+                m_streca.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
                 m_streca.Riempimento.Colore = m_db.tc3_colore_tipocavo_(m_db.cv2_puntip(m_pcav))
             End If
         Else
             m_streca.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
             m_streca.Riempimento.MotivoColore = Color.LightGray
-            m_streca.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Diagramma
+            m_streca.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleAvanti
         End If
-        m_stregu.DimensioniStile = Cad.DimensioniStile.FuoriScala
+        m_stregu.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         m_stregu.UsaRiempimento = True
         If m_db.cv2_attivo(m_pcav) = 1 Then
             If er Then
                 m_stregu.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
                 m_stregu.Riempimento.MotivoColore = Color.Red
-                m_stregu.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Diagramma
+                m_stregu.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleAvanti
             Else
-                m_stregu.Riempimento.Tipo = CadDatiTinta.TipoRetino.Solido
-                m_stregu.Riempimento.Colore = g_dp.ParGlo(0).ParColor(EColore.CAVO_GUAINA)
+                m_stregu.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
+                m_stregu.Riempimento.Colore = g_dp.ParGlo(0).ParColor(9)
             End If
         Else
             m_stregu.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
             m_stregu.Riempimento.MotivoColore = Color.LightGray
-            m_stregu.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Diagramma
+            m_stregu.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleAvanti
         End If
     End Sub
     ''' <summary>

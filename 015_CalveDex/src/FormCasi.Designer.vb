@@ -260,7 +260,7 @@ Partial Class FormCasi
         Me.c_bar.AutoScrollMinSize = New System.Drawing.Size(669, 144)
         Me.c_bar.BackColor = System.Drawing.SystemColors.Window
         Me.c_bar.Dock = System.Windows.Forms.DockStyle.Fill
-        Me.c_bar.GriAdattamento = MideVan.CtrGriBarre.GriTipoAdattamento.PannelloAdattaColonne
+        Me.c_bar.GriAdattamento = MideVan.CtrGriBarre.GriTipoAdattamento.Ottimizzato
         Me.c_bar.GriLarghezzaIntestazione = 20
         Me.c_bar.Location = New System.Drawing.Point(0, 0)
         Me.c_bar.Name = "c_bar"
@@ -516,11 +516,11 @@ Partial Class FormCasi
         Me.c_cas.ForeColor = System.Drawing.SystemColors.WindowText
         Me.c_cas.GriBloccaIntestazione = True
         Me.c_cas.GriMostraSempreSelezione = True
-        Me.c_cas.GriSegnala = MideVan.CtrGriStringhe.TabTipoSegnalazione.PermettiSelezioneRighe
+        Me.c_cas.GriSegnala = MideVan.CtrGriStringhe.TabTipoSegnalazione.SuSingolaModifica
         Me.c_cas.GriTitoloColLar = 30
-        Me.c_cas.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Tipo", "Tipo della condizione", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 100, 100, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.DatoElenco, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.dimensione, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Tronca, 2, 6, -1, 0)))
-        Me.c_cas.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Step", "Step di applicazione", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.DatoStringa, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.dimensione, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Tronca, 2, 6, -1, 0)))
-        Me.c_cas.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Descrizione", "Descrizione della condizione", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 100, 100, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.DatoStringa, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.dimensione, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Tronca, 2, 6, -1, 0)))
+        Me.c_cas.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Tipo", "Tipo della condizione", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 100, 100, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.ElencoStringhe, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)))
+        Me.c_cas.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Step", "Step di applicazione", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Stringa, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)))
+        Me.c_cas.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Descrizione", "Descrizione della condizione", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 100, 100, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Stringa, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)))
         Me.c_cas.Location = New System.Drawing.Point(3, 3)
         Me.c_cas.Name = "c_cas"
         Me.c_cas.Size = New System.Drawing.Size(301, 152)
@@ -609,10 +609,10 @@ Partial Class FormCasi
         Me.c_cond.BackColor = System.Drawing.SystemColors.Window
         Me.c_cond.ForeColor = System.Drawing.SystemColors.WindowText
         Me.c_cond.GriBloccaIntestazione = True
-        Me.c_cond.GriSegnala = MideVan.CtrGriStringhe.TabTipoSegnalazione.PermettiSelezioneRighe
+        Me.c_cond.GriSegnala = MideVan.CtrGriStringhe.TabTipoSegnalazione.SuSingolaModifica
         Me.c_cond.GriTitoloColLar = 30
-        Me.c_cond.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Coef.", "Coefficiente della condizione", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 100, 100, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.DatoNumero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.dimensione, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NonImporre, 2, 6, -1, 0)))
-        Me.c_cond.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Condizione", "Nome della Condizione", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 150, 150, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.DatoElenco, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.dimensione, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Tronca, 2, 6, -1, 0)))
+        Me.c_cond.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Coef.", "Coefficiente della condizione", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 100, 100, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)))
+        Me.c_cond.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Condizione", "Nome della Condizione", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 150, 150, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.ElencoStringhe, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)))
         Me.c_cond.Location = New System.Drawing.Point(3, 24)
         Me.c_cond.Name = "c_cond"
         Me.c_cond.Size = New System.Drawing.Size(300, 143)

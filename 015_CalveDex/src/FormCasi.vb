@@ -250,7 +250,7 @@ Partial Public Class FormCasi
         If m_DisattivaEvento = True Then Exit Sub
         If e.Button <> Windows.Forms.MouseButtons.Left Then Exit Sub
         Select Case e.Zona
-            Case MideVan.CtrGriBarre.GriZona.IntestazioneColonne
+            Case MideVan.CtrGriBarre.GriZona.TitoloColonne
                 m_DisattivaEvento = True
                 ' The case selection is cleared, so the condition panel below shows no case.
                 c_cas.GriAttivaNulla()
@@ -271,7 +271,7 @@ Partial Public Class FormCasi
                 End If
                 CtrAggiornaCond()
                 m_DisattivaEvento = False
-            Case MideVan.CtrGriBarre.GriZona.CorpoBarra
+            Case MideVan.CtrGriBarre.GriZona.Griglia
                 ' Only the first bar found at the clicked cell is used. An empty cell clears the
                 ' case selection.
                 Dim ivet() As Integer = c_bar.GriCercaBarre(e.IRig, e.ICol)

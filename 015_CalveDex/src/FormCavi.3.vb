@@ -34,27 +34,27 @@ Partial Public Class FormCavi
         Dim tip_rep() As String = {"Trascurato", "Somma [D1]", "Coefficiente [D2]", "Assegnato [D3]"}
         c_gua.GriTitoloColonne(3).TipoDatoElenco = tip_rep
         ' ascissa sezione
-        c_x_sez.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
+        c_x_sez.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
         ' passi griglia
-        c_gri_pz.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza_Coordinate)
-        c_gri_py.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza_Coordinate)
-        c_gri_oz.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza_Coordinate)
-        c_gri_oy.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza_Coordinate)
+        c_gri_pz.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gri_py.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gri_oz.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gri_oy.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
         ' cavi
-        c_cav.GriTitoloColonne(0).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_cav.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
+        c_cav.GriTitoloColonne(0).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_cav.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
         ' tipi cavo
-        c_tca.GriTitoloColonne(0).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensione)
-        c_tca.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forza)
+        c_tca.GriTitoloColonne(0).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Tensioni)
+        c_tca.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forze)
         c_tca.GriTitoloColonne(2).TipoDatoIndiceUnita = 2
-        c_tca.GriTitoloColonne(3).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Area)
+        c_tca.GriTitoloColonne(3).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.AreeFerri)
         ' guaine
-        c_gua.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_gua.GriTitoloColonne(2).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_gua.GriTitoloColonne(4).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_gua.GriTitoloColonne(6).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_gua.GriTitoloColonne(7).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_gua.GriTitoloColonne(8).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
+        c_gua.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gua.GriTitoloColonne(2).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gua.GriTitoloColonne(4).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gua.GriTitoloColonne(6).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gua.GriTitoloColonne(7).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gua.GriTitoloColonne(8).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
     End Sub
     ' ctraggiorna
     ' aggiorna controlli impostati e basati su dati
@@ -246,9 +246,9 @@ Partial Public Class FormCavi
         ' stile retino
         If Not c_cad.CadStili.ContieneStileRetino("SelezioneTemporaneaCavi") Then
             str = c_cad.CadStili.AggiungiStileRetino("SelezioneTemporaneaCavi", True)
-            str.DimensioniStile = Cad.DimensioniStile.Ridotte
+            str.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
             str.UsaRiempimento = True
-            str.Riempimento.Tipo = CadDatiTinta.TipoRetino.Solido
+            str.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
             str.Riempimento.Colore = System.Drawing.Color.FromArgb(150, System.Drawing.Color.Lime)
         Else
             c_cad.CadStili.AttivaStileRetino("SelezioneTemporaneaCavi")

@@ -169,7 +169,7 @@ Partial Class FormConci
         Me.c_cad_trv.BackColor = System.Drawing.SystemColors.Window
         Me.c_cad_trv.CadDisegnaLimiti = True
         Me.c_cad_trv.CadMarginiColoreSfondo = System.Drawing.Color.FromArgb(CType(CType(206, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(206, Byte), Integer))
-        Me.c_cad_trv.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.TuttiConIntervallo
+        Me.c_cad_trv.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Righello
         Me.c_cad_trv.CadSoloLimitiTZ = False
         Me.c_cad_trv.ContextMenuStrip = Me.c_cmcad
         Me.c_cad_trv.Location = New System.Drawing.Point(3, 3)
@@ -256,9 +256,9 @@ Partial Class FormConci
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_x_sez.Location = New System.Drawing.Point(102, 223)
         Me.c_x_sez.Name = "c_x_sez"
-        Me.c_x_sez.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.lineare, 1.0R)
-        Me.c_x_sez.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.ArrotondamentoNaturale, 2, 6, -1, 0)
-        Me.c_x_sez.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Errore
+        Me.c_x_sez.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_x_sez.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_x_sez.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_x_sez.Size = New System.Drawing.Size(95, 20)
         Me.c_x_sez.TabIndex = 6
         Me.c_tip.SetToolTip(Me.c_x_sez, "Coordinata x della sezione trasversale, rappresentata nell'altra area di disegno")
@@ -283,7 +283,7 @@ Partial Class FormConci
         Me.c_cad_sez.BackColor = System.Drawing.SystemColors.Window
         Me.c_cad_sez.CadDisegnaLimiti = True
         Me.c_cad_sez.CadMarginiColoreSfondo = System.Drawing.Color.FromArgb(CType(CType(206, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(206, Byte), Integer))
-        Me.c_cad_sez.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.TuttiConIntervallo
+        Me.c_cad_sez.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Righello
         Me.c_cad_sez.CadSoloLimitiTZ = False
         Me.c_cad_sez.ContextMenuStrip = Me.c_cmcad
         Me.c_cad_sez.Location = New System.Drawing.Point(3, 3)
@@ -483,9 +483,9 @@ Partial Class FormConci
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_conc_lun.Location = New System.Drawing.Point(83, 98)
         Me.c_conc_lun.Name = "c_conc_lun"
-        Me.c_conc_lun.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.lineare, 1.0R)
-        Me.c_conc_lun.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.ArrotondamentoNaturale, 2, 6, -1, 0)
-        Me.c_conc_lun.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Errore
+        Me.c_conc_lun.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_conc_lun.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_conc_lun.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_conc_lun.NumToolTip = "Lunghezza del concio attualmente selezionato"
         Me.c_conc_lun.Size = New System.Drawing.Size(140, 20)
         Me.c_conc_lun.TabIndex = 9
@@ -506,9 +506,9 @@ Partial Class FormConci
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_conc_x1.Location = New System.Drawing.Point(83, 72)
         Me.c_conc_x1.Name = "c_conc_x1"
-        Me.c_conc_x1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.lineare, 1.0R)
-        Me.c_conc_x1.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.ArrotondamentoNaturale, 2, 6, -1, 0)
-        Me.c_conc_x1.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Errore
+        Me.c_conc_x1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_conc_x1.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_conc_x1.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_conc_x1.NumToolTip = "Coordinata x finale del concio attualmente selezionato"
         Me.c_conc_x1.Size = New System.Drawing.Size(140, 20)
         Me.c_conc_x1.TabIndex = 7
@@ -529,9 +529,9 @@ Partial Class FormConci
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_conc_x0.Location = New System.Drawing.Point(83, 46)
         Me.c_conc_x0.Name = "c_conc_x0"
-        Me.c_conc_x0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.lineare, 1.0R)
-        Me.c_conc_x0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.ArrotondamentoNaturale, 2, 6, -1, 0)
-        Me.c_conc_x0.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Errore
+        Me.c_conc_x0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_conc_x0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_conc_x0.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_conc_x0.NumToolTip = "Coordinata x iniziale del concio attualmente selezionato"
         Me.c_conc_x0.Size = New System.Drawing.Size(140, 20)
         Me.c_conc_x0.TabIndex = 5
@@ -617,11 +617,11 @@ Partial Class FormConci
         Me.c_pro.AutoScrollMinSize = New System.Drawing.Size(211, 21)
         Me.c_pro.BackColor = System.Drawing.SystemColors.Window
         Me.c_pro.ForeColor = System.Drawing.SystemColors.WindowText
-        Me.c_pro.GriSegnala = MideVan.CtrGriStringhe.TabTipoSegnalazione.Errore
+        Me.c_pro.GriSegnala = MideVan.CtrGriStringhe.TabTipoSegnalazione.SuSingolaModifica
         Me.c_pro.GriSelezioneMultipla = True
-        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X", "Coordinata z del vertice", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.lineare, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.ArrotondamentoNaturale, 2, 6, -2, 0)))
-        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Al.inf.", "Attiva l'allineamento inferiore?", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 60, 60, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.elenco, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.nessuna, MideVan.UMis.TipoDimensione.lineare, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NonDefinito, 2, 6, -1, 0)))
-        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Al.sup.", "Attiva l'allineamento superiore?", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 60, 60, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.elenco, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.nessuna, MideVan.UMis.TipoDimensione.lineare, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.NonDefinito, 2, 6, -1, 0)))
+        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X", "Coordinata z del vertice", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -2, 0)))
+        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Al.inf.", "Attiva l'allineamento inferiore?", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 60, 60, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.ElencoStringhe, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)))
+        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Al.sup.", "Attiva l'allineamento superiore?", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 60, 60, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.ElencoStringhe, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)))
         Me.c_pro.Location = New System.Drawing.Point(6, 19)
         Me.c_pro.Name = "c_pro"
         Me.c_pro.Size = New System.Drawing.Size(186, 116)

@@ -126,9 +126,9 @@ Partial Public Class FormFerri
             tmps = c_cad_trv.CadStili.AggiungiStileTratto(dfr, True)
             ' Sizes are in drawing units, so the highlight width follows the zoom like the
             ' geometry does.
-            tmps.DimensioniStile = Cad.DimensioniStile.UnitàDisegno
+            tmps.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             tmps.UsaRiempimento = True
-            tmps.Riempimento.Tipo = CadDatiTinta.TipoRetino.Solida
+            tmps.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
             tmps.Riempimento.Colore = Color.FromArgb(150, Color.Green)
         Else
             c_cad_sez.CadStili.AttivaStileTratto("SelezioneTemporaneaFerri")
@@ -207,9 +207,9 @@ Partial Public Class FormFerri
         c_cad_sez.CadStili.AttivaStileTratto(1)
         If Not c_cad_sez.CadStili.ContieneStileRetino("SelezioneTemporaneaFerri") Then
             Prs = c_cad_sez.CadStili.AggiungiStileRetino("SelezioneTemporaneaFerri", True)
-            Prs.DimensioniStile = Cad.DimensioniStile.UnitàDisegno
+            Prs.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             Prs.UsaRiempimento = True
-            Prs.Riempimento.Tipo = CadDatiTinta.TipoRetino.Solida
+            Prs.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
             ' The alpha of 150 out of 255 keeps the section visible under the highlight.
             Prs.Riempimento.Colore = Color.FromArgb(150, 0, 255, 0)
         Else
@@ -343,14 +343,14 @@ Partial Public Class FormFerri
             c_cad_trv.CadNodiAttivaNessuno()
         End If
 
-        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.MargineStaffa, c_costrv_att.Checked)
-        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.MargineSbalzoTrave, c_costrv_att.Checked)
-        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.MargineSbalzoCappio, c_costrv_att.Checked)
-        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.MargineSbalzoStaffa, c_costrv_att.Checked)
+        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.CosNodi, c_costrv_att.Checked)
+        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.CosVicino, c_costrv_att.Checked)
+        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.CosIntersezione, c_costrv_att.Checked)
+        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.CosPerpendicolare, c_costrv_att.Checked)
         ' The midspan point snaps only when both constructions and the grid are on.
-        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.CotaMezzeria, c_costrv_att.Checked And att)
-        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.MassimoMomento, c_costrv_att.Checked)
-        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.MinimoMomento, c_costrv_att.Checked)
+        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.GrigliaIntCos, c_costrv_att.Checked And att)
+        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.CosNodi, c_costrv_att.Checked)
+        c_cad_trv.CadTrappolaAttivaTipo(CadTipoTrappola.CosNodi, c_costrv_att.Checked)
 
         'diamensioni automatiche
         c_cad_trv.CadTrappolaCostruzioniSvuota()

@@ -277,8 +277,8 @@ Partial Class FormFerri
         Me.c_gritrv_y0.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_gritrv_y0.Location = New System.Drawing.Point(137, 290)
         Me.c_gritrv_y0.Name = "c_gritrv_y0"
-        Me.c_gritrv_y0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_gritrv_y0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
+        Me.c_gritrv_y0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_gritrv_y0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_gritrv_y0.NumToolTip = "Origine della trappola, lungo l'asse y"
         Me.c_gritrv_y0.Size = New System.Drawing.Size(50, 20)
         Me.c_gritrv_y0.TabIndex = 19
@@ -288,8 +288,8 @@ Partial Class FormFerri
         Me.c_gritrv_z0.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_gritrv_z0.Location = New System.Drawing.Point(81, 290)
         Me.c_gritrv_z0.Name = "c_gritrv_z0"
-        Me.c_gritrv_z0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_gritrv_z0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
+        Me.c_gritrv_z0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_gritrv_z0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_gritrv_z0.NumToolTip = "Origine della trappola, lungo l'asse x"
         Me.c_gritrv_z0.Size = New System.Drawing.Size(50, 20)
         Me.c_gritrv_z0.TabIndex = 18
@@ -299,8 +299,8 @@ Partial Class FormFerri
         Me.c_costrv_cop.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_costrv_cop.Location = New System.Drawing.Point(3, 290)
         Me.c_costrv_cop.Name = "c_costrv_cop"
-        Me.c_costrv_cop.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_costrv_cop.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
+        Me.c_costrv_cop.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_costrv_cop.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_costrv_cop.Size = New System.Drawing.Size(71, 20)
         Me.c_costrv_cop.TabIndex = 17
         Me.c_tip.SetToolTip(Me.c_costrv_cop, "Copriferro da bordo trave ad asse ferro")
@@ -322,8 +322,8 @@ Partial Class FormFerri
         Me.c_gritrv_py.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_gritrv_py.Location = New System.Drawing.Point(249, 290)
         Me.c_gritrv_py.Name = "c_gritrv_py"
-        Me.c_gritrv_py.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_gritrv_py.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
+        Me.c_gritrv_py.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_gritrv_py.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_gritrv_py.NumToolTip = "Passo della trappola, lungo l'asse y"
         Me.c_gritrv_py.Size = New System.Drawing.Size(50, 20)
         Me.c_gritrv_py.TabIndex = 15
@@ -333,8 +333,8 @@ Partial Class FormFerri
         Me.c_gritrv_pz.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_gritrv_pz.Location = New System.Drawing.Point(193, 290)
         Me.c_gritrv_pz.Name = "c_gritrv_pz"
-        Me.c_gritrv_pz.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_gritrv_pz.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
+        Me.c_gritrv_pz.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_gritrv_pz.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_gritrv_pz.NumToolTip = "Passo della trappola, lungo l'asse x"
         Me.c_gritrv_pz.Size = New System.Drawing.Size(50, 20)
         Me.c_gritrv_pz.TabIndex = 13
@@ -347,7 +347,7 @@ Partial Class FormFerri
         Me.c_cad_trv.BackColor = System.Drawing.SystemColors.Window
         Me.c_cad_trv.CadDisegnaLimiti = True
         Me.c_cad_trv.CadMarginiColoreSfondo = System.Drawing.Color.FromArgb(CType(CType(206, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(206, Byte), Integer))
-        Me.c_cad_trv.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.dinamicoBBox
+        Me.c_cad_trv.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Righello
         Me.c_cad_trv.CadNodiAttivi = True
         Me.c_cad_trv.CadSoloLimitiTZ = False
         Me.c_cad_trv.CadTrappolaAttiva = True
@@ -488,9 +488,9 @@ Partial Class FormFerri
         Me.c_x_sez.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_x_sez.Location = New System.Drawing.Point(90, 265)
         Me.c_x_sez.Name = "c_x_sez"
-        Me.c_x_sez.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_x_sez.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
-        Me.c_x_sez.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Modificato
+        Me.c_x_sez.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_x_sez.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
+        Me.c_x_sez.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_x_sez.NumToolTip = "Coordinata x della sezione trasversale, rappresentata nell'area di disegno"
         Me.c_x_sez.Size = New System.Drawing.Size(55, 20)
         Me.c_x_sez.TabIndex = 16
@@ -514,7 +514,7 @@ Partial Class FormFerri
         Me.c_cad_sez.BackColor = System.Drawing.SystemColors.Window
         Me.c_cad_sez.CadDisegnaLimiti = True
         Me.c_cad_sez.CadMarginiColoreSfondo = System.Drawing.Color.FromArgb(CType(CType(206, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(206, Byte), Integer))
-        Me.c_cad_sez.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.dinamicoBBox
+        Me.c_cad_sez.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Righello
         Me.c_cad_sez.CadNodiAttivi = True
         Me.c_cad_sez.CadSoloLimitiTZ = False
         Me.c_cad_sez.CadTrappolaAttiva = True
@@ -617,8 +617,8 @@ Partial Class FormFerri
         Me.c_grisez_py.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_grisez_py.Location = New System.Drawing.Point(194, 290)
         Me.c_grisez_py.Name = "c_grisez_py"
-        Me.c_grisez_py.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_grisez_py.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
+        Me.c_grisez_py.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_grisez_py.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_grisez_py.NumToolTip = "Passo della trappola, lungo l'asse y"
         Me.c_grisez_py.Size = New System.Drawing.Size(50, 20)
         Me.c_grisez_py.TabIndex = 14
@@ -652,8 +652,8 @@ Partial Class FormFerri
         Me.c_grisez_pz.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_grisez_pz.Location = New System.Drawing.Point(111, 290)
         Me.c_grisez_pz.Name = "c_grisez_pz"
-        Me.c_grisez_pz.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_grisez_pz.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
+        Me.c_grisez_pz.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_grisez_pz.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_grisez_pz.NumToolTip = "Passo della trappola, lungo l'asse z"
         Me.c_grisez_pz.Size = New System.Drawing.Size(50, 20)
         Me.c_grisez_pz.TabIndex = 12
@@ -747,9 +747,9 @@ Partial Class FormFerri
         Me.c_sta_int_pas.Enabled = False
         Me.c_sta_int_pas.Location = New System.Drawing.Point(206, 142)
         Me.c_sta_int_pas.Name = "c_sta_int_pas"
-        Me.c_sta_int_pas.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_sta_int_pas.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
-        Me.c_sta_int_pas.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Modificato
+        Me.c_sta_int_pas.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_int_pas.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
+        Me.c_sta_int_pas.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_int_pas.NumToolTip = "Passo delle staffe del campo selezionato"
         Me.c_sta_int_pas.Size = New System.Drawing.Size(81, 20)
         Me.c_sta_int_pas.TabIndex = 24
@@ -769,9 +769,9 @@ Partial Class FormFerri
         Me.c_sta_int_dia.Enabled = False
         Me.c_sta_int_dia.Location = New System.Drawing.Point(206, 119)
         Me.c_sta_int_dia.Name = "c_sta_int_dia"
-        Me.c_sta_int_dia.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_sta_int_dia.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
-        Me.c_sta_int_dia.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Modificato
+        Me.c_sta_int_dia.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_int_dia.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
+        Me.c_sta_int_dia.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_int_dia.NumToolTip = "Diametro delle staffe del campo selezionato"
         Me.c_sta_int_dia.Size = New System.Drawing.Size(81, 20)
         Me.c_sta_int_dia.TabIndex = 22
@@ -815,9 +815,9 @@ Partial Class FormFerri
         '
         Me.c_sta_lun.Location = New System.Drawing.Point(65, 91)
         Me.c_sta_lun.Name = "c_sta_lun"
-        Me.c_sta_lun.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_sta_lun.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
-        Me.c_sta_lun.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Modificato
+        Me.c_sta_lun.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_lun.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
+        Me.c_sta_lun.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_lun.NumToolTip = "Lunghezza del campo staffe selezionato"
         Me.c_sta_lun.Size = New System.Drawing.Size(81, 20)
         Me.c_sta_lun.TabIndex = 18
@@ -878,9 +878,9 @@ Partial Class FormFerri
         '
         Me.c_sta_pas.Location = New System.Drawing.Point(205, 66)
         Me.c_sta_pas.Name = "c_sta_pas"
-        Me.c_sta_pas.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_sta_pas.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
-        Me.c_sta_pas.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Modificato
+        Me.c_sta_pas.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_pas.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
+        Me.c_sta_pas.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_pas.NumToolTip = "Passo delle staffe del campo selezionato"
         Me.c_sta_pas.Size = New System.Drawing.Size(81, 20)
         Me.c_sta_pas.TabIndex = 11
@@ -899,9 +899,9 @@ Partial Class FormFerri
         '
         Me.c_sta_dia.Location = New System.Drawing.Point(205, 43)
         Me.c_sta_dia.Name = "c_sta_dia"
-        Me.c_sta_dia.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_sta_dia.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
-        Me.c_sta_dia.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Modificato
+        Me.c_sta_dia.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_dia.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
+        Me.c_sta_dia.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_dia.NumToolTip = "Diametro delle staffe del campo selezionato"
         Me.c_sta_dia.Size = New System.Drawing.Size(81, 20)
         Me.c_sta_dia.TabIndex = 9
@@ -920,9 +920,9 @@ Partial Class FormFerri
         '
         Me.c_sta_x1.Location = New System.Drawing.Point(65, 68)
         Me.c_sta_x1.Name = "c_sta_x1"
-        Me.c_sta_x1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_sta_x1.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
-        Me.c_sta_x1.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Modificato
+        Me.c_sta_x1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_x1.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
+        Me.c_sta_x1.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_x1.NumToolTip = "Coordinata x finale del campo staffe selezionato"
         Me.c_sta_x1.Size = New System.Drawing.Size(80, 20)
         Me.c_sta_x1.TabIndex = 7
@@ -941,9 +941,9 @@ Partial Class FormFerri
         '
         Me.c_sta_x0.Location = New System.Drawing.Point(65, 45)
         Me.c_sta_x0.Name = "c_sta_x0"
-        Me.c_sta_x0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!)
-        Me.c_sta_x0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale)
-        Me.c_sta_x0.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.Modificato
+        Me.c_sta_x0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_x0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
+        Me.c_sta_x0.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_x0.NumToolTip = "Coordinata x iniziale del campo staffe selezionato"
         Me.c_sta_x0.Size = New System.Drawing.Size(79, 20)
         Me.c_sta_x0.TabIndex = 5
@@ -1061,18 +1061,18 @@ Partial Class FormFerri
         Me.c_fer.BackColor = System.Drawing.SystemColors.Window
         Me.c_fer.ForeColor = System.Drawing.SystemColors.WindowText
         Me.c_fer.GriBloccaIntestazione = True
-        Me.c_fer.GriSegnala = MideVan.CtrGriStringhe.TabTipoSegnalazione.Grassetto
+        Me.c_fer.GriSegnala = MideVan.CtrGriStringhe.TabTipoSegnalazione.SuSingolaModifica
         Me.c_fer.GriSelezioneMultipla = True
         Me.c_fer.GriTitoloColLar = 30
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Z0", "Coordinata Z iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numerico, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale), 0, New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Y0", "Coordinata Y iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numerico, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale), 0, New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X0", "Coordinata X iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numerico, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale), 0, New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Z1", "Coordinata Z finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numerico, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale), 0, New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Y1", "Coordinata Y finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numerico, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale), 0, New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X1", "Coordinata X finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numerico, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale), 0, New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("D", "Diametro del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 80, 80, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numerico, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Generica, MideVan.UMis.TipoDimensione.Generica, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale), 0, New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Attivo", "Indica se il ferro è attivo ai fini del calcolo", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 80, 80, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Booleano, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Testo, MideVan.UMis.TipoDimensione.Generica, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale), 0, New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Posizione", "Indica la posizione del ferro ai fini del calcolo", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 80, 80, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Booleano, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Testo, MideVan.UMis.TipoDimensione.Generica, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, MideVan.UMis.OpzTestoNumero.ModoVisual.Usuale), 0, New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Z0", "Coordinata Z iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Y0", "Coordinata Y iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X0", "Coordinata X iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Z1", "Coordinata Z finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Y1", "Coordinata Y finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X1", "Coordinata X finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("D", "Diametro del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 80, 80, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Attivo", "Indica se il ferro è attivo ai fini del calcolo", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 80, 80, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Booleano, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Posizione", "Indica la posizione del ferro ai fini del calcolo", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 80, 80, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Booleano, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
         Me.c_fer.Location = New System.Drawing.Point(6, 19)
         Me.c_fer.Name = "c_fer"
         Me.c_fer.Size = New System.Drawing.Size(580, 212)

@@ -355,7 +355,7 @@ Partial Public Class FormModuloCalcolo
     m_DisattivaEvento = False
 
     If g_dp.ParGlo(0).ParBoolean(4) Then
-      WGui.ScalaFontDpi(Me, 96)
+      MideVan.WGui.ScalaFontDpi(Me, 96)
     End If
   End Sub
 

@@ -16,7 +16,7 @@ Partial Public Class FormModuloCalcolo
         End If
         Dim mess As String = String.Empty
         Try
-            Call visualizza_info_diagramma(g_db, DisegnoCompleto, c_cad, e.PuntoMouse.X, e.PuntoMouse.Y, 15, mess)
+            Call visualizza_info_diagramma(g_db, OpzDiagrammi.DisegnoCompleto, c_cad, e.PuntoMouse.X, e.PuntoMouse.Y, 15, mess)
         Catch ex As Exception
 
         End Try

@@ -55,102 +55,102 @@ Partial Public Class FormSezioni
         '-------------
         'Rettangolare/Trapezia
         '-------------
-        c_rett_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_rett_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_rett_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_rett_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
+        c_rett_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_rett_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_rett_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_rett_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
         '-------------
         'Ti simm
         '-------------
-        c_tsi_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tsi_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_tsi_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tsi_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_tsi_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tsi_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_tsi_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tsi_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_tsi_e.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tsi_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
+        c_tsi_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tsi_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_tsi_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tsi_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_tsi_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tsi_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_tsi_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tsi_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_tsi_e.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tsi_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
         '-------------
         'Ti rov simm
         '-------------
-        c_trosi_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_trosi_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_trosi_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_trosi_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_trosi_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_trosi_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_trosi_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_trosi_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_trosi_e.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_trosi_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
+        c_trosi_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_trosi_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_trosi_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_trosi_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_trosi_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_trosi_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_trosi_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_trosi_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_trosi_e.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_trosi_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
         '-------------
         'I simm
         '-------------
-        c_isi_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_isi_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_isi_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_isi_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_isi_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_isi_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_isi_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_isi_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_isi_e.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_isi_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_isi_f.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_isi_f.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_isi_g.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_isi_g.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_isi_h.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_isi_h.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
+        c_isi_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_isi_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_isi_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_isi_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_isi_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_isi_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_isi_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_isi_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_isi_e.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_isi_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_isi_f.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_isi_f.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_isi_g.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_isi_g.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_isi_h.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_isi_h.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
         '-------------
         'T doppia simm
         '-------------
-        c_tdosi_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tdosi_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_tdosi_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tdosi_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_tdosi_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tdosi_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_tdosi_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tdosi_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_tdosi_e.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tdosi_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_tdosi_f.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tdosi_f.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_tdosi_g.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tdosi_g.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_tdosi_h.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_tdosi_h.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
+        c_tdosi_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tdosi_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_tdosi_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tdosi_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_tdosi_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tdosi_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_tdosi_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tdosi_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_tdosi_e.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tdosi_e.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_tdosi_f.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tdosi_f.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_tdosi_g.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tdosi_g.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_tdosi_h.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_tdosi_h.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
         '-------------
         'L
         '-------------
-        c_l_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_l_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_l_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_l_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_l_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_l_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_l_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_l_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
+        c_l_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_l_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_l_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_l_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_l_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_l_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_l_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_l_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
         '-------------
         'L_ro
         '-------------
-        c_lro_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_lro_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_lro_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_lro_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_lro_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_lro_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
-        c_lro_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_lro_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
+        c_lro_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_lro_a.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_lro_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_lro_b.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_lro_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_lro_c.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
+        c_lro_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_lro_d.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
 
         '-------------
         'Poligonale
@@ -159,20 +159,20 @@ Partial Public Class FormSezioni
 
         ' Both vertex columns use the coord_png unit index, while the shape dimension fields use
         ' the Lunghezza one.
-        c_poli_ver.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numerico
+        c_poli_ver.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_poli_ver.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-        c_poli_ver.GriTitoloColonne(0).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.coord_png)
-        c_poli_ver.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
+        c_poli_ver.GriTitoloColonne(0).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_poli_ver.GriTitoloColonne(0).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_poli_ver.GriTitoloColonne(0).Titolo = "z"
         c_poli_ver.GriTitoloColonne(0).Descrizione = "Coordinata z della sezione"
-        c_poli_ver.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numerico
+        c_poli_ver.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.Numero
         c_poli_ver.GriTitoloColonne(1).TipoDatoGrandezza = UMisGrandezza.Lunghezza
-        c_poli_ver.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.coord_png)
-        c_poli_ver.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Arrotonda
+        c_poli_ver.GriTitoloColonne(1).TipoDatoIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_poli_ver.GriTitoloColonne(1).TipoDatoOpzioniNumero.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_poli_ver.GriTitoloColonne(1).Titolo = "y"
         c_poli_ver.GriTitoloColonne(1).Descrizione = "Coordinata y della sezione"
 
-        c_poli_bw.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
+        c_poli_bw.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
 
         '-------------
         'GC
@@ -190,13 +190,13 @@ Partial Public Class FormSezioni
 
 
         c_gc_tipo.EndUpdate()
-        c_gc_bas0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_gc_bi.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_gc_alt0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_gc_dz0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_gc_bas1.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_gc_alt1.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_gc_dz1.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
+        c_gc_bas0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gc_bi.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gc_alt0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gc_dz0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gc_bas1.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gc_alt1.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_gc_dz1.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
 
 
         ' --- Aggiornamenti finali ---

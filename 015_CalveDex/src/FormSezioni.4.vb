@@ -43,10 +43,10 @@ Partial Public Class FormSezioni
         ' Later calls only activate it, so the width does not follow a later section's size.
         If Not c_cad.CadStili.ContieneStileTratto("SelezioneTemporaneaContorno") Then
             Dim sttr As CadStileTratto = c_cad.CadStili.AggiungiStileTratto("SelezioneTemporaneaContorno", delta * 0.01F, True)
-            sttr.DimensioniStile = DimensioniStile.Stile
+            sttr.DimensioniStile = DimensioniStile.DimensioniReali
             sttr.UsaRiempimento = True
-            sttr.Riempimento.Tipo = CadDatiTinta.TipoRetino.RetinoPieno
-            sttr.Riempimento.Colore = g_dp.ParGlo(0).ParColor(ParameterGlobal.eParGloCol.colore_di_evidenzia_selezione)
+            sttr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
+            sttr.Riempimento.Colore = g_dp.ParGlo(0).ParColor(35)
         Else
             c_cad.CadStili.AttivaStileTratto("SelezioneTemporaneaContorno")
         End If
@@ -98,7 +98,7 @@ Partial Public Class FormSezioni
         c_cad.CadLivelli.Attiva("TemporaneoIndVertici")
         c_cad.CadSvuotaLivelloAttivo()
 
-        If Not g_dp.ParGlo(0).ParBoolean(ParameterGlobal.eParGloBol.indici_dei_vertici) Then
+        If Not g_dp.ParGlo(0).ParBoolean(8) Then
             If sd Then
                 c_cad.CadSospendiDisegno = False
             End If
@@ -108,16 +108,16 @@ Partial Public Class FormSezioni
         Dim delta As Single = 0.5F * System.Convert.ToSingle(g_db.se2_zmaG(m_psez) - g_db.se2_zmiG(m_psez) + (g_db.se2_ymaG(m_psez) - g_db.se2_ymiG(m_psez)))
         ' Text height is a configured fraction of delta, never below 1.0. With a fraction of 0.02,
         ' delta 90 gives 1.8, while delta 30 would give 0.6 and is raised to 1.0.
-        Dim altezza As Single = Math.Max(System.Convert.ToSingle(g_dp.ParGlo(0).ParDouble(ParameterGlobal.eParGloDou.frazione_dimensione_verticali_sezione) * delta), 1.0F)
+        Dim altezza As Single = Math.Max(System.Convert.ToSingle(g_dp.ParGlo(0).ParDouble(0) * delta), 1.0F)
 
         ' As with the contour style, the text height is fixed when the style is first created.
         ' Later calls reuse it unchanged.
         If Not c_cad.CadStili.ContieneStileTesto("IndiciVertici") Then
             Dim sttesto As CadStileTesto = c_cad.CadStili.AggiungiStileTesto("IndiciVertici", altezza, "Arial", True)
-            sttesto.DimensioniStile = DimensioniStile.Stile
+            sttesto.DimensioniStile = DimensioniStile.DimensioniReali
             sttesto.UsaRiempimentoTesto = True
-            sttesto.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.RetinoPieno
-            sttesto.RiempimentoTesto.Colore = g_dp.ParGlo(0).ParColor(ParameterGlobal.eParGloCol.colore_di_evidenzia_selezione)
+            sttesto.RiempimentoTesto.Tipo = CadDatiTinta.TipoRetino.Colore
+            sttesto.RiempimentoTesto.Colore = g_dp.ParGlo(0).ParColor(35)
         Else
             c_cad.CadStili.AttivaStileTesto("IndiciVertici")
         End If
@@ -312,7 +312,7 @@ Partial Public Class FormSezioni
             ' active.
             c_cad.CadTrappolaAttivaTutti(False)
             c_cad.CadTrappolaAttivaTipo(CadTipoTrappola.Griglia, True)
-            c_cad.CadTrappolaAttivaTipo(CadTipoTrappola.Vertice, True)
+            c_cad.CadTrappolaAttivaTipo(CadTipoTrappola.EleNodi, True)
             c_cad.CadTrappolaAttiva = True
             c_cad.CadNodiAttivaTutti()
         Else

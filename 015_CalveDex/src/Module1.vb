@@ -324,39 +324,39 @@ Module Module1
         c = r.AggiungiCartella("Sezioni")
         c.AggiungiParColor(0, "Colore sezioni e trave.", System.Drawing.Color.AliceBlue)
         c.AggiungiParColor(7, "Colore getto in opera.", System.Drawing.Color.Bisque)
-        c.AggiungiParDoubleConvalidaMin(0, "Coefficiente per dimensione testi quote.", MideVan.UMis.Dimensione.NessunaDimensione, 0.04, 0.001)
+        c.AggiungiParDoubleConvalidaMin(0, "Coefficiente per dimensione testi quote.", MideVan.UMis.Dimensione.Nessuna, 0.04, 0.001)
         c.AggiungiParBoolean(0, "Adatta testi quote.", True)
-        c.AggiungiParDoubleConvalidaMin(28, "Coefficiente per dimensione testi ingombro.", MideVan.UMis.Dimensione.NessunaDimensione, 0.06, 0.001)
-        c.AggiungiParDoubleConvalidaMin(37, "Coefficiente per dimensione testi proprietà.", MideVan.UMis.Dimensione.NessunaDimensione, 0.06, 0.002)
+        c.AggiungiParDoubleConvalidaMin(28, "Coefficiente per dimensione testi ingombro.", MideVan.UMis.Dimensione.Nessuna, 0.06, 0.001)
+        c.AggiungiParDoubleConvalidaMin(37, "Coefficiente per dimensione testi proprietà.", MideVan.UMis.Dimensione.Nessuna, 0.06, 0.002)
         c.AggiungiParColor(32, "Colore testi proprietà.", System.Drawing.Color.FromArgb(255, &HCE, &HFF, &HCE))
         c.AggiungiParColor(35, "Colore per indicazioni e infomazioni aggiuntive.", System.Drawing.Color.Red)
         c.AggiungiParBoolean(8, "Disegna la numerazione dei vertici.", False)
         '
         c = r.AggiungiCartella("Conci")
-        c.AggiungiParDoubleConvalidaMin(1, "Coefficiente per dimensione testi quote.", MideVan.UMis.Dimensione.NessunaDimensione, 0.015, 0.001)
+        c.AggiungiParDoubleConvalidaMin(1, "Coefficiente per dimensione testi quote.", MideVan.UMis.Dimensione.Nessuna, 0.015, 0.001)
         ' Default 0.7 lies within 0.2–0.8. The maximum intensity below defaults to 0.95 within
         ' 0.5–1.0, so the defaults keep the minimum under the maximum.
-        c.AggiungiParDoubleConvalidaMinMax(2, "Coefficiente per intensità minima del colore.", MideVan.UMis.Dimensione.NessunaDimensione, 0.7, 0.2, 0.8)
-        c.AggiungiParDoubleConvalidaMinMax(3, "Coefficiente per intensità massima del colore.", MideVan.UMis.Dimensione.NessunaDimensione, 0.95, 0.5, 1.0)
-        c.AggiungiParDoubleConvalidaMin(26, "Coefficiente per spessore linea concio.", MideVan.UMis.Dimensione.NessunaDimensione, 0.001, 0.00001)
+        c.AggiungiParDoubleConvalidaMinMax(2, "Coefficiente per intensità minima del colore.", MideVan.UMis.Dimensione.Nessuna, 0.7, 0.2, 0.8)
+        c.AggiungiParDoubleConvalidaMinMax(3, "Coefficiente per intensità massima del colore.", MideVan.UMis.Dimensione.Nessuna, 0.95, 0.5, 1.0)
+        c.AggiungiParDoubleConvalidaMin(26, "Coefficiente per spessore linea concio.", MideVan.UMis.Dimensione.Nessuna, 0.001, 0.00001)
         c.AggiungiParColor(6, "Colore linee conci.", System.Drawing.Color.Blue)
-        c.AggiungiParDoubleConvalidaMin(35, "Coefficiente per spessore linea allineamento.", MideVan.UMis.Dimensione.NessunaDimensione, 0.002, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(35, "Coefficiente per spessore linea allineamento.", MideVan.UMis.Dimensione.Nessuna, 0.002, 0.00001)
         c.AggiungiParColor(31, "Colore linee allineamento.", System.Drawing.Color.Red)
         '
         c = r.AggiungiCartella("Carichi")
-        c.AggiungiParDoubleConvalidaMin(4, "Coefficiente per dimensione testi carichi.", MideVan.UMis.Dimensione.NessunaDimensione, 0.02, 0.001)
-        c.AggiungiParDoubleConvalidaMin(5, "Coefficiente per altezza carichi.", MideVan.UMis.Dimensione.NessunaDimensione, 0.2, 0.01)
-        c.AggiungiParDoubleConvalidaMin(22, "Coefficiente per spessore linee carichi.", MideVan.UMis.Dimensione.NessunaDimensione, 0.001, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(4, "Coefficiente per dimensione testi carichi.", MideVan.UMis.Dimensione.Nessuna, 0.02, 0.001)
+        c.AggiungiParDoubleConvalidaMin(5, "Coefficiente per altezza carichi.", MideVan.UMis.Dimensione.Nessuna, 0.2, 0.01)
+        c.AggiungiParDoubleConvalidaMin(22, "Coefficiente per spessore linee carichi.", MideVan.UMis.Dimensione.Nessuna, 0.001, 0.00001)
         '
         c = r.AggiungiCartella("Combinazioni")
-        c.AggiungiParDoubleConvalidaMin(25, "Coefficiente per dimensione testi combinazioni.", MideVan.UMis.Dimensione.NessunaDimensione, 0.03, 0.001)
+        c.AggiungiParDoubleConvalidaMin(25, "Coefficiente per dimensione testi combinazioni.", MideVan.UMis.Dimensione.Nessuna, 0.03, 0.001)
         c.AggiungiParColor(4, "Colore di sfondo.", System.Drawing.Color.FromArgb(255, &HCE, &HFF, &HCE))
         '
         c = r.AggiungiCartella("Trave")
-        c.AggiungiParDoubleConvalidaMin(13, "Coefficiente per altezza del disegno della trave.", MideVan.UMis.Dimensione.NessunaDimensione, 0.02, 0.001)
-        c.AggiungiParDoubleConvalidaMin(6, "Coefficiente per altezza del disegno dei vincoli.", MideVan.UMis.Dimensione.NessunaDimensione, 0.02, 0.001)
-        c.AggiungiParDoubleConvalidaMin(20, "Coefficiente per spessore linea trave.", MideVan.UMis.Dimensione.NessunaDimensione, 0.001, 0.00001)
-        c.AggiungiParDoubleConvalidaMin(21, "Coefficiente per spessore linea vincoli.", MideVan.UMis.Dimensione.NessunaDimensione, 0.001, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(13, "Coefficiente per altezza del disegno della trave.", MideVan.UMis.Dimensione.Nessuna, 0.02, 0.001)
+        c.AggiungiParDoubleConvalidaMin(6, "Coefficiente per altezza del disegno dei vincoli.", MideVan.UMis.Dimensione.Nessuna, 0.02, 0.001)
+        c.AggiungiParDoubleConvalidaMin(20, "Coefficiente per spessore linea trave.", MideVan.UMis.Dimensione.Nessuna, 0.001, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(21, "Coefficiente per spessore linea vincoli.", MideVan.UMis.Dimensione.Nessuna, 0.001, 0.00001)
         c.AggiungiParColor(5, "Colore riempimento trave.", System.Drawing.Color.FromArgb(255, &HCE, &HFF, &HCE))
         c.AggiungiParColor(3, "Colore riempimento vincoli.", System.Drawing.Color.FromArgb(255, &HCE, &HFF, &HCE))
         '
@@ -364,17 +364,17 @@ Module Module1
         c.AggiungiParBoolean(6, "Usa colori diversi per ciascuna tipologia di cavo.", True)
         c.AggiungiParColor(8, "Colore cavo.", System.Drawing.Color.Yellow)
         c.AggiungiParColor(9, "Colore guaina.", System.Drawing.Color.Blue)
-        c.AggiungiParDoubleConvalidaMin(33, "Coefficiente per spessore linea cavi.", MideVan.UMis.Dimensione.NessunaDimensione, 0.001, 0.00001)
-        c.AggiungiParDoubleConvalidaMin(34, "Coefficiente per spessore linea guaine.", MideVan.UMis.Dimensione.NessunaDimensione, 0.002, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(33, "Coefficiente per spessore linea cavi.", MideVan.UMis.Dimensione.Nessuna, 0.001, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(34, "Coefficiente per spessore linea guaine.", MideVan.UMis.Dimensione.Nessuna, 0.002, 0.00001)
         '
         c = r.AggiungiCartella("Ferri")
         c.AggiungiParColor(10, "Colore ferro.", System.Drawing.Color.Violet)
-        c.AggiungiParDoubleConvalidaMin(30, "Coefficiente per spessore linea ferri.", MideVan.UMis.Dimensione.NessunaDimensione, 0.001, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(30, "Coefficiente per spessore linea ferri.", MideVan.UMis.Dimensione.Nessuna, 0.001, 0.00001)
         '
         c = r.AggiungiCartella("Staffe")
         c.AggiungiParColor(11, "Colore staffe.", System.Drawing.Color.Tomato)
-        c.AggiungiParDoubleConvalidaMin(27, "Coefficiente per dimensione testi quote.", MideVan.UMis.Dimensione.NessunaDimensione, 0.02, 0.001)
-        c.AggiungiParDoubleConvalidaMin(29, "Coefficiente per spessore linea staffe.", MideVan.UMis.Dimensione.NessunaDimensione, 0.001, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(27, "Coefficiente per dimensione testi quote.", MideVan.UMis.Dimensione.Nessuna, 0.02, 0.001)
+        c.AggiungiParDoubleConvalidaMin(29, "Coefficiente per spessore linea staffe.", MideVan.UMis.Dimensione.Nessuna, 0.001, 0.00001)
 
         'Diagrammi
         '''''''''''''
@@ -383,21 +383,21 @@ Module Module1
         rr = r.AggiungiRamo("Diagrammi")
         '
         c = rr.AggiungiCartella("Generale")
-        c.AggiungiParDoubleConvalidaMin(12, "Coefficiente per distanza fra i blocchi.", MideVan.UMis.Dimensione.NessunaDimensione, 0.05, 0.001)
-        c.AggiungiParDoubleConvalidaMin(23, "Coefficiente per distanza fra i diagrammi.", MideVan.UMis.Dimensione.NessunaDimensione, 0.025, 0.001)
-        c.AggiungiParDoubleConvalidaMin(19, "Coefficiente per altezza testi esterni.", MideVan.UMis.Dimensione.NessunaDimensione, 0.02, 0.001)
-        c.AggiungiParDoubleConvalidaMin(32, "Coefficiente per larghezza area testi esterni.", MideVan.UMis.Dimensione.NessunaDimensione, 0.35, 0.1)
-        c.AggiungiParDoubleConvalidaMin(7, "Coefficiente per altezza titolo.", MideVan.UMis.Dimensione.NessunaDimensione, 0.03, 0.001)
-        c.AggiungiParDoubleConvalidaMin(8, "Coefficiente per altezza area disegno.", MideVan.UMis.Dimensione.NessunaDimensione, 0.2, 0.01)
-        c.AggiungiParDoubleConvalidaMin(11, "Coefficiente per altezza testi valori.", MideVan.UMis.Dimensione.NessunaDimensione, 0.01, 0.001)
-        c.AggiungiParDoubleConvalidaMin(18, "Coefficiente per altezza testi etichette.", MideVan.UMis.Dimensione.NessunaDimensione, 0.01, 0.001)
-        c.AggiungiParDoubleConvalidaMin(14, "Coefficiente per spessore linee diagrammi ""agenti"".", MideVan.UMis.Dimensione.NessunaDimensione, 0.001, 0.00001)
-        c.AggiungiParDoubleConvalidaMin(31, "Coefficiente per spessore linee diagrammi ""resistenti"".", MideVan.UMis.Dimensione.NessunaDimensione, 0.002, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(12, "Coefficiente per distanza fra i blocchi.", MideVan.UMis.Dimensione.Nessuna, 0.05, 0.001)
+        c.AggiungiParDoubleConvalidaMin(23, "Coefficiente per distanza fra i diagrammi.", MideVan.UMis.Dimensione.Nessuna, 0.025, 0.001)
+        c.AggiungiParDoubleConvalidaMin(19, "Coefficiente per altezza testi esterni.", MideVan.UMis.Dimensione.Nessuna, 0.02, 0.001)
+        c.AggiungiParDoubleConvalidaMin(32, "Coefficiente per larghezza area testi esterni.", MideVan.UMis.Dimensione.Nessuna, 0.35, 0.1)
+        c.AggiungiParDoubleConvalidaMin(7, "Coefficiente per altezza titolo.", MideVan.UMis.Dimensione.Nessuna, 0.03, 0.001)
+        c.AggiungiParDoubleConvalidaMin(8, "Coefficiente per altezza area disegno.", MideVan.UMis.Dimensione.Nessuna, 0.2, 0.01)
+        c.AggiungiParDoubleConvalidaMin(11, "Coefficiente per altezza testi valori.", MideVan.UMis.Dimensione.Nessuna, 0.01, 0.001)
+        c.AggiungiParDoubleConvalidaMin(18, "Coefficiente per altezza testi etichette.", MideVan.UMis.Dimensione.Nessuna, 0.01, 0.001)
+        c.AggiungiParDoubleConvalidaMin(14, "Coefficiente per spessore linee diagrammi ""agenti"".", MideVan.UMis.Dimensione.Nessuna, 0.001, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(31, "Coefficiente per spessore linee diagrammi ""resistenti"".", MideVan.UMis.Dimensione.Nessuna, 0.002, 0.00001)
         ' SE1001 and GR1001 stand for ids 15 and 16 here. The same numbers are used as colour ids
         ' in the Taglio folder.
-        c.AggiungiParDoubleConvalidaMin(SE1001, "Coefficiente per spessore linea 0.", MideVan.UMis.Dimensione.NessunaDimensione, 0.0005, 0.00001)
-        c.AggiungiParDoubleConvalidaMin(GR1001, "Coefficiente per spessore linee progressive.", MideVan.UMis.Dimensione.NessunaDimensione, 0.0005, 0.00001)
-        c.AggiungiParDoubleConvalidaMin(17, "Coefficiente per spessore bordo area disegno.", MideVan.UMis.Dimensione.NessunaDimensione, 0.002, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(SE1001, "Coefficiente per spessore linea 0.", MideVan.UMis.Dimensione.Nessuna, 0.0005, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(GR1001, "Coefficiente per spessore linee progressive.", MideVan.UMis.Dimensione.Nessuna, 0.0005, 0.00001)
+        c.AggiungiParDoubleConvalidaMin(17, "Coefficiente per spessore bordo area disegno.", MideVan.UMis.Dimensione.Nessuna, 0.002, 0.00001)
         c.AggiungiParBoolean(9, "Disegna sfondo e contorno diagrammi.", False)
         c.AggiungiParColor(2, "Colore sfondo diagrammi.", System.Drawing.Color.AliceBlue)
         c.AggiungiParColor(33, "Colore tratti non verificati.", System.Drawing.Color.Red)
@@ -455,14 +455,14 @@ Module Module1
         '
         c = r.AggiungiCartella("Progressive")
         c.AggiungiParDoubleConvalidaMinMax(9, "Distanza massima progressive di calcolo, assoluta.", MideVan.UMis.Dimensione.Lunghezza, 20.0, 5.0, 100.0)
-        c.AggiungiParDoubleConvalidaMin(10, "Distanza massima progressive di calcolo, in numero di altezze utili della sezione.", MideVan.UMis.Dimensione.NessunaDimensione, 1.0, 0.01)
+        c.AggiungiParDoubleConvalidaMin(10, "Distanza massima progressive di calcolo, in numero di altezze utili della sezione.", MideVan.UMis.Dimensione.Nessuna, 1.0, 0.01)
         '
         c = r.AggiungiCartella("Ancoraggio cavi")
-        c.AggiungiParDouble(39, "eta p1: coefficiente che tiene conto del tipo di cavi e delle condizioni di aderenza all'atto del rilascio [EC2 8.10.2.2]", MideVan.UMis.Dimensione.NessunaDimensione, 3.2)
-        c.AggiungiParDouble(40, "eta 1 : coefficiente che tiene conto delle condizioni di aderenza [EC2 8.10.2.2]", MideVan.UMis.Dimensione.NessunaDimensione, 1.0)
-        c.AggiungiParDouble(41, "alfa 1 : coefficiente che tiene del tipo di rilascio del cavo [EC2 8.10.2.2]", MideVan.UMis.Dimensione.NessunaDimensione, 1.0)
-        c.AggiungiParDouble(42, "alfa 2 : coefficiente che tiene del tipo di sezione dei cavi [EC2 8.10.2.2]", MideVan.UMis.Dimensione.NessunaDimensione, 0.19)
-        c.AggiungiParDouble(43, "eta p2: coefficiente che tiene conto del tipo di cavi e delle condizioni di aderenza a SLU [EC2 8.10.2.3]", MideVan.UMis.Dimensione.NessunaDimensione, 1.2)
+        c.AggiungiParDouble(39, "eta p1: coefficiente che tiene conto del tipo di cavi e delle condizioni di aderenza all'atto del rilascio [EC2 8.10.2.2]", MideVan.UMis.Dimensione.Nessuna, 3.2)
+        c.AggiungiParDouble(40, "eta 1 : coefficiente che tiene conto delle condizioni di aderenza [EC2 8.10.2.2]", MideVan.UMis.Dimensione.Nessuna, 1.0)
+        c.AggiungiParDouble(41, "alfa 1 : coefficiente che tiene del tipo di rilascio del cavo [EC2 8.10.2.2]", MideVan.UMis.Dimensione.Nessuna, 1.0)
+        c.AggiungiParDouble(42, "alfa 2 : coefficiente che tiene del tipo di sezione dei cavi [EC2 8.10.2.2]", MideVan.UMis.Dimensione.Nessuna, 0.19)
+        c.AggiungiParDouble(43, "eta p2: coefficiente che tiene conto del tipo di cavi e delle condizioni di aderenza a SLU [EC2 8.10.2.3]", MideVan.UMis.Dimensione.Nessuna, 1.2)
 
         Return p
 
@@ -484,15 +484,15 @@ Module Module1
         r = p.AggiungiRamo("Compilazione della Relazione")
         '
         c = r.AggiungiCartella("Generale")
-        c.AggiungiParIntegerConvalidaMinMax(0, "Tipologia di relazione.", MideVan.UMis.Dimensione.NessunaDimensione, 0, 0, 2)
-        c.AggiungiParIntegerConvalidaMinMax(4, "Massima dimensione in pixel di un'immagine.", MideVan.UMis.Dimensione.NessunaDimensione, 800, 100, 1600)
+        c.AggiungiParIntegerConvalidaMinMax(0, "Tipologia di relazione.", MideVan.UMis.Dimensione.Nessuna, 0, 0, 2)
+        c.AggiungiParIntegerConvalidaMinMax(4, "Massima dimensione in pixel di un'immagine.", MideVan.UMis.Dimensione.Nessuna, 800, 100, 1600)
         ' The default width equals the upper bound of 16.5 cm, so the width can only be lowered.
-        c.AggiungiParDoubleConvalidaMinMax(0, "Massima larghezza in cm di un'immagine.", MideVan.UMis.Dimensione.NessunaDimensione, 16.5, 5, 16.5)
-        c.AggiungiParDoubleConvalidaMinMax(1, "Massima altezza in cm di un'immagine.", MideVan.UMis.Dimensione.NessunaDimensione, 10, 5, 24)
+        c.AggiungiParDoubleConvalidaMinMax(0, "Massima larghezza in cm di un'immagine.", MideVan.UMis.Dimensione.Nessuna, 16.5, 5, 16.5)
+        c.AggiungiParDoubleConvalidaMinMax(1, "Massima altezza in cm di un'immagine.", MideVan.UMis.Dimensione.Nessuna, 10, 5, 24)
         ' Font heights are bounded from 4 to GR1001, that is 16.
-        c.AggiungiParIntegerConvalidaMinMax(1, "Altezza carattere per i paragrafi.", MideVan.UMis.Dimensione.NessunaDimensione, 12, 4, GR1001)
-        c.AggiungiParIntegerConvalidaMinMax(2, "Altezza carattere per le tabelle numeriche.", MideVan.UMis.Dimensione.NessunaDimensione, 8, 4, GR1001)
-        c.AggiungiParIntegerConvalidaMinMax(3, "Altezza carattere per le didascalie.", MideVan.UMis.Dimensione.NessunaDimensione, 8, 4, GR1001)
+        c.AggiungiParIntegerConvalidaMinMax(1, "Altezza carattere per i paragrafi.", MideVan.UMis.Dimensione.Nessuna, 12, 4, GR1001)
+        c.AggiungiParIntegerConvalidaMinMax(2, "Altezza carattere per le tabelle numeriche.", MideVan.UMis.Dimensione.Nessuna, 8, 4, GR1001)
+        c.AggiungiParIntegerConvalidaMinMax(3, "Altezza carattere per le didascalie.", MideVan.UMis.Dimensione.Nessuna, 8, 4, GR1001)
         c.AggiungiParString(0, "Nome del font da utilizzare per la relazione.", "Times New Roman")
         '
         c = r.AggiungiCartella("Normativa")
@@ -661,6 +661,8 @@ Module Module1
         L = 5
         L_Rovescia = 6
         Poligonale = 7
+        Circolare = 8
+        Anulare = 9
     End Enum
 
     Public Enum PosizioneFerro
@@ -786,6 +788,49 @@ Module Module1
         DefNegZ
         DefPosZ
 
+    End Enum
+
+    ''' <summary>
+    ''' Resistance diagrams of one step, in the pdiag order of ve3_valore_res_: bending has one pair,
+    ''' shear six, and in each pair the even index (Posi) is the negated resistance.
+    ''' </summary>
+    Public Enum TipoDiagrammaResMomZ
+        ComplPosi = 0
+        ComplNega = 1
+    End Enum
+
+    Public Enum TipoDiagrResTagY
+        VRdPosi = 0
+        VRdNega = 1
+        VRd2Posi = 2
+        VRd2Nega = 3
+        VRcPosi = 4
+        VRcNega = 5
+        VRsPosi = 6
+        VRsNega = 7
+        VS2Posi = 8
+        VS2Nega = 9
+        VBWrdPosi = 10
+        VBWrdNega = 11
+    End Enum
+
+    ''' <summary>
+    ''' Ids of the "Diagrammi" options (GeneraParametriGlobaliDefaultGenerali) that the stress
+    ''' diagrams read: colours of the acting and resistance curves, fill and highlight switches.
+    ''' </summary>
+    Friend Enum OpzioniPsStat
+        dpsstat_dv0 = 33            ' colore tratti non verificati
+        dpsstat_dm0 = 12            ' momento agente
+        dpsstat_resc = 13           ' momento resistente
+        dpsstat_kt0 = SE1001        ' taglio agente
+        dpsstat_dv1 = GR1001        ' taglio resistente Vrd SS
+        dpsstat_dv2 = 26            ' taglio resistente Vrd CS
+        dpsstat_dv3 = 18            ' taglio resistente Vrcd
+        dpsstat_dv11 = 20           ' taglio resistente Vrsd
+        dpsstat_dv12 = 45           ' taglio resistente Vrd SP
+        dpsstat_dv13 = 47           ' taglio resistente all'interfaccia Vrd I
+        dpsstat_rescont = 10        ' riempi aree resistenti (booleano)
+        dpsstat_zonenonverif = 11   ' evidenzia aree non verificate (booleano)
     End Enum
 
     Public Enum TipoSollecitazione

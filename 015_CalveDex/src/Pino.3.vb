@@ -53,11 +53,11 @@ assegna:
         For i = 0 To g_db.sp2_numero - 1
             ' Columns 0, 1 and 2 hold the shrinkage, creep and relaxation multipliers. Only
             ' setting index 0 is read.
-            If g_db.sp2_perdite(0) = EcControlloPerdite.Totali Then
+            If g_db.sp2_perdite(0) = 0 Then
                 g_db.pe2_molper(i, 0) = g_db.sp2_pertot(0, i)
                 g_db.pe2_molper(i, 1) = g_db.sp2_pertot(0, i)
                 g_db.pe2_molper(i, 2) = g_db.sp2_pertot(0, i)
-            ElseIf g_db.sp2_perdite(0) = EcControlloPerdite.ViaViaRidotti Then
+            ElseIf g_db.sp2_perdite(0) = 1 Then
                 g_db.pe2_molper(i, 0) = g_db.sp2_ritiro(0, i)
                 g_db.pe2_molper(i, 1) = g_db.sp2_fluage(0, i)
                 g_db.pe2_molper(i, 2) = g_db.sp2_rilass(0, i)
@@ -365,7 +365,7 @@ azzera:
 
         ' PerPar 0 gives the old partialisation, which is also used whenever it is disabled
         ' globally.
-        If g_db.nr2_N08_parzializzazione(0) = VecchiaParzializzazione Or g_dp.ParGlo(0).ParBoolean(ISCAD.enumBoGlob.JeffDisabilitata) = True Then
+        If g_db.nr2_N08_parzializzazione(0) = 0 Or g_dp.ParGlo(0).ParBoolean(12) = True Then
             PerPar = 0
         Else
             PerPar = 1

@@ -157,13 +157,13 @@ Partial Module Pino
             ' those numbers.
             .nromat_ec2 = 4
             If tipover = 0 Then
-                CA21_impostaMatClsGenerico_Slu(pfd, TipoMaterialeContorno.ClTrSLU, nr3_N08_clT_ec2_(0),
+                CA21_impostaMatClsGenerico_Slu(pfd, 0, nr3_N08_clT_ec2_(0),
                                                nr3_N08_clT_ecu_(0), nr3_N08_clT_fcd_(pstep, 0), 1000, "cls_trave_slu", ritorno) : If ritorno = 0 Then Exit Sub
-                CA21_impostaMatClsGenerico_Slu(pfd, TipoMaterialeContorno.ClGeSLU, nr3_N08_clG_ec2_(0), nr3_N08_clG_ecu_(0),
+                CA21_impostaMatClsGenerico_Slu(pfd, 1, nr3_N08_clG_ec2_(0), nr3_N08_clG_ecu_(0),
                                                 nr3_N08_clG_fcd_(0), 1000, "cls_getto_slu", ritorno) : If ritorno = 0 Then Exit Sub
-                CA21_impostaMatAccGenerico_Slu(pfd, TipoMaterialeContorno.CaviSLU, nr3_N08_cav_eud_(0), nr3_N08_cav_fyd_(0),
+                CA21_impostaMatAccGenerico_Slu(pfd, 2, nr3_N08_cav_eud_(0), nr3_N08_cav_fyd_(0),
                                                 nr3_N08_cav_fud_(0), nr3_N08_cav_Es_(), 10000, "cavi_slu", ritorno) : If ritorno = 0 Then Exit Sub
-                CA21_impostaMatAccGenerico_Slu(pfd, TipoMaterialeContorno.FerriSLU, nr3_N08_fer_eud_(0), nr3_N08_fer_fyd_(0),
+                CA21_impostaMatAccGenerico_Slu(pfd, 3, nr3_N08_fer_eud_(0), nr3_N08_fer_fyd_(0),
                                                 nr3_N08_fer_fud_(0), nr3_N08_fer_Es_(-1, 0, 0), 10000, "ferri_slu", ritorno) : If ritorno = 0 Then Exit Sub
             ElseIf parz = 1 Then
                 ' With parz = 1 the beam concrete is compression-only in service. Otherwise it is

@@ -26,7 +26,7 @@ Partial Public Class Principale
         ElseIf c_vis1.Checked Then
             ' The step list is parsed from free text. An empty result draws nothing and leaves the
             ' cleared drawing blank.
-            Dim chk() As Integer = Win.WinCtr.step_da_stringa(g_db, c_vis_s.Text)
+            Dim chk() As Integer = WinCtr.step_da_stringa(g_db, c_vis_s.Text)
             If (chk.Length > 0) Then
                 Disegni.dis_prop_multistep(g_db, chk, c_cad, CtrOpzDiagrammi(), c_vis_prog.Checked, True)
             End If
@@ -340,7 +340,7 @@ Partial Public Class Principale
                 f.ShowDialog(Me)
             End If
         Catch ex As Exception
-            windialog(ex.Message, Me)
+            MessageBox.Show(Me, ex.Message, g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Hand)
         End Try
 
 
@@ -606,9 +606,9 @@ Partial Public Class Principale
             Dim stringa_info As String = String.Empty
             Try
                 If (c_vis0.Checked) Then
-                    Win.WinCtr.visualizza_info_diagramma(g_db, CtrOpzDiagrammi(), c_cad, e.PuntoMouse.X, e.PuntoMouse.Y, 15, stringa_info)
+                    WinCtr.visualizza_info_diagramma(g_db, CtrOpzDiagrammi(), c_cad, e.PuntoMouse.X, e.PuntoMouse.Y, 15, stringa_info)
                 ElseIf (c_vis1.Checked) Then
-                    Win.WinCtr.visualizza_info_diagramma(g_db, CtrOpzDiagrammi(), c_cad, e.PuntoMouse.X, e.PuntoMouse.Y, 15, stringa_info)
+                    WinCtr.visualizza_info_diagramma(g_db, CtrOpzDiagrammi(), c_cad, e.PuntoMouse.X, e.PuntoMouse.Y, 15, stringa_info)
                 End If
             Catch ex As Exception
             End Try
@@ -619,7 +619,7 @@ Partial Public Class Principale
     Private Sub c_cad_ISCadMouseMove(ByVal sender As Object, ByVal e As MideVan.CtrMiniCad.ISCadMouseEventArgs) Handles c_cad.ISCadMouseMove
         If (m_DisattivaEvento) Then Exit Sub
 
-        c_status_xy.Text = Win.WinCtr.info_mouse_long_(e.TrappolaPuntoReale)
+        c_status_xy.Text = WinCtr.info_mouse_long_(e.TrappolaPuntoReale)
 
         c_cmd_coda.DatiCadMouseMove(sender, e)
     End Sub
@@ -684,7 +684,7 @@ Partial Public Class Principale
         If (c_vis1.Checked) Then
             m_DisattivaEvento = True
             ' Fills the box with every step, from 0 to sp2_numero - 1.
-            c_vis_s.Text = Win.WinCtr.stringa_da_step(g_db, 0, g_db.sp2_numero - 1)
+            c_vis_s.Text = WinCtr.stringa_da_step(g_db, 0, g_db.sp2_numero - 1)
             CtrDisegnaCad(True)
             m_DisattivaEvento = False
         End If

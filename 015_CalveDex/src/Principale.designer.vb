@@ -358,7 +358,7 @@ Partial Class Principale
         Me.c_cad.CadMarginiDisegnoPixel = 8
         Me.c_cad.CadMarginiPixel = 12
         Me.c_cad.CadMarginiTestoPixel = 10
-        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.SezioneInferiore
+        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Righello
         Me.c_cad.CadNodiAttivi = True
         Me.c_cad.CadNodiDistanza = 15
         Me.c_cad.CadSoloLimitiTZ = False
@@ -717,7 +717,7 @@ Partial Class Principale
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_app_x_lr4.Location = New System.Drawing.Point(179, 84)
         Me.c_app_x_lr4.Name = "c_app_x_lr4"
-        Me.c_app_x_lr4.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Generico, 1.0R)
+        Me.c_app_x_lr4.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_app_x_lr4.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_app_x_lr4.Size = New System.Drawing.Size(95, 20)
         Me.c_app_x_lr4.TabIndex = 10
@@ -738,7 +738,7 @@ Partial Class Principale
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_app_x_lr3.Location = New System.Drawing.Point(179, 58)
         Me.c_app_x_lr3.Name = "c_app_x_lr3"
-        Me.c_app_x_lr3.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Generico, 1.0R)
+        Me.c_app_x_lr3.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_app_x_lr3.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_app_x_lr3.Size = New System.Drawing.Size(95, 20)
         Me.c_app_x_lr3.TabIndex = 8
@@ -771,7 +771,7 @@ Partial Class Principale
         '
         Me.c_app_x_dx.Location = New System.Drawing.Point(33, 31)
         Me.c_app_x_dx.Name = "c_app_x_dx"
-        Me.c_app_x_dx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Generico, 1.0R)
+        Me.c_app_x_dx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_app_x_dx.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_app_x_dx.Size = New System.Drawing.Size(75, 20)
         Me.c_app_x_dx.TabIndex = 4
@@ -805,7 +805,7 @@ Partial Class Principale
         '
         Me.c_app_x_sx.Location = New System.Drawing.Point(33, 4)
         Me.c_app_x_sx.Name = "c_app_x_sx"
-        Me.c_app_x_sx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Generico, 1.0R)
+        Me.c_app_x_sx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_app_x_sx.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_app_x_sx.Size = New System.Drawing.Size(75, 20)
         Me.c_app_x_sx.TabIndex = 0

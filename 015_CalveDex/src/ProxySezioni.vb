@@ -15,7 +15,7 @@ Friend Class PrxSezLRovescia
         ' non è un contorno reale: costruisco l'insieme dei vertici se così si può dire
         For i As Integer = 0 To m_v.Length - 1
             ' m_v starts from the stored vertices. Edits go to m_v until PcImposta saves them.
-            m_v(i) = Me(0, i)
+            m_v(i) = Vertice(0, i)
         Next
     End Sub
 
@@ -61,47 +61,47 @@ Friend Class PrxSezLRovescia
     Private Function ControllaVertici() As Boolean
         Dim res As Boolean = True
 
-        If m_v(0).x >= Me(0, 3).x Then
+        If m_v(0).x >= Vertice(0, 3).x Then
             res = False
-        ElseIf m_v(0).y <= Me(0, 3).y Then
-            res = False
-        End If
-
-        If m_v(1).x < Me(0, 3).x Then
-            res = False
-        ElseIf m_v(1).y <= Me(0, 2).y Then
+        ElseIf m_v(0).y <= Vertice(0, 3).y Then
             res = False
         End If
 
-        If m_v(2).x < Me(0, 3).x Then
+        If m_v(1).x < Vertice(0, 3).x Then
             res = False
-        ElseIf m_v(2).y >= Me(0, 1).y Then
-            res = False
-        ElseIf m_v(2).y < Me(0, 4).y Then
+        ElseIf m_v(1).y <= Vertice(0, 2).y Then
             res = False
         End If
 
-        If m_v(3).x <= Me(0, 0).x Then
+        If m_v(2).x < Vertice(0, 3).x Then
             res = False
-        ElseIf m_v(3).x > Me(0, 2).x Then
+        ElseIf m_v(2).y >= Vertice(0, 1).y Then
             res = False
-        ElseIf m_v(3).y >= Me(0, 1).y Then
-            res = False
-        ElseIf m_v(3).y < Me(0, 4).y Then
+        ElseIf m_v(2).y < Vertice(0, 4).y Then
             res = False
         End If
 
-        If m_v(4).x <= Me(0, 5).x Then
+        If m_v(3).x <= Vertice(0, 0).x Then
             res = False
-        ElseIf m_v(4).x > Me(0, 2).x Then
+        ElseIf m_v(3).x > Vertice(0, 2).x Then
             res = False
-        ElseIf m_v(4).y > Me(0, 3).y Then
+        ElseIf m_v(3).y >= Vertice(0, 1).y Then
+            res = False
+        ElseIf m_v(3).y < Vertice(0, 4).y Then
             res = False
         End If
 
-        If m_v(5).x >= Me(0, 4).x Then
+        If m_v(4).x <= Vertice(0, 5).x Then
             res = False
-        ElseIf m_v(5).y > Me(0, 3).y Then
+        ElseIf m_v(4).x > Vertice(0, 2).x Then
+            res = False
+        ElseIf m_v(4).y > Vertice(0, 3).y Then
+            res = False
+        End If
+
+        If m_v(5).x >= Vertice(0, 4).x Then
+            res = False
+        ElseIf m_v(5).y > Vertice(0, 3).y Then
             res = False
         End If
 
@@ -119,7 +119,7 @@ Friend Class PrxSezLRovescia
     ''' ------------------------------------------------------------------------
     Default Public Overrides ReadOnly Property PcVal(ByVal i As Integer) As MideVan.G2dPunto
         Get
-            Return Me(0, i)
+            Return Vertice(0, i)
         End Get
     End Property
 
@@ -141,7 +141,7 @@ Friend Class PrxSezLRovescia
                 Me.ImpostaVertici(0, m_v)
             Else
                 For j As Integer = 0 To m_v.Length - 1
-                    m_v(j) = Me(0, j)
+                    m_v(j) = Vertice(0, j)
                 Next
             End If
         End If
@@ -163,9 +163,9 @@ Friend Class PrxSezLRovescia
             ' This is the midpoint of edge i to i+1 on the stored contour. The last index
             ' wraps to vertex 0, closing the outline.
             If i + 1 <= PmNum - 1 Then
-                Return MideVan.G2d.PuntoMedio(Me(0, i), Me(0, i + 1), 0.5)
+                Return MideVan.G2d.PuntoMedio(Vertice(0, i), Vertice(0, i + 1), 0.5)
             Else
-                Return MideVan.G2d.PuntoMedio(Me(0, i), Me(0, 0), 0.5)
+                Return MideVan.G2d.PuntoMedio(Vertice(0, i), Vertice(0, 0), 0.5)
             End If
         End Get
     End Property
@@ -192,25 +192,25 @@ Friend Class PrxSezLRovescia
         ' in DisegnaElemento, so that the bounds cover what is drawn.
         If m_dquo Then
             Dim dh As Double = m_v(4).x - m_v(5).x
-            Dim ts As String = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            Dim ts As String = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             ing = MideVan.Cad.LimitiQuota(dis, m_v(5), m_v(4), m_v(4), MideVan.Cad.TipoQuota.Orizzontale, MideVan.G2d.Allineamento.SottoCentro, ts, tr_rf, stq)
             lim.Includi(ing.PMin)
             lim.Includi(ing.PMax)
 
             dh = m_v(0).y - m_v(5).y
-            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             ing = MideVan.Cad.LimitiQuota(dis, m_v(5), m_v(0), m_v(0), MideVan.Cad.TipoQuota.Verticale, MideVan.G2d.Allineamento.SopraCentro, ts, tr_rf, stq)
             lim.Includi(ing.PMin)
             lim.Includi(ing.PMax)
 
             dh = m_v(1).x - m_v(0).x
-            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             ing = MideVan.Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(1), MideVan.Cad.TipoQuota.Orizzontale, MideVan.G2d.Allineamento.SopraCentro, ts, tr_rf, stq)
             lim.Includi(ing.PMin)
             lim.Includi(ing.PMax)
 
             dh = m_v(1).y - m_v(2).y
-            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             ing = MideVan.Cad.LimitiQuota(dis, m_v(1), m_v(2), m_v(2), MideVan.Cad.TipoQuota.Verticale, MideVan.G2d.Allineamento.SottoCentro, ts, tr_rf, stq)
             lim.Includi(ing.PMin)
             lim.Includi(ing.PMax)
@@ -258,19 +258,19 @@ Friend Class PrxSezLRovescia
 
         If m_dquo Then
             Dim dh As Double = m_v(4).x - m_v(5).x
-            Dim ts As String = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            Dim ts As String = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             MideVan.Cad.DisegnaQuota(dis, m_v(5), m_v(4), m_v(4), ts, MideVan.Cad.TipoQuota.Orizzontale, MideVan.G2d.Allineamento.SottoCentro, tr_rf, tr_fd, Color.Black, stq, opzd)
 
             dh = m_v(0).y - m_v(5).y
-            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             MideVan.Cad.DisegnaQuota(dis, m_v(5), m_v(0), m_v(0), ts, MideVan.Cad.TipoQuota.Verticale, MideVan.G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stq, opzd)
 
             dh = m_v(1).x - m_v(0).x
-            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             MideVan.Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(1), ts, MideVan.Cad.TipoQuota.Orizzontale, MideVan.G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stq, opzd)
 
             dh = m_v(1).y - m_v(2).y
-            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             MideVan.Cad.DisegnaQuota(dis, m_v(1), m_v(2), m_v(2), ts, MideVan.Cad.TipoQuota.Verticale, MideVan.G2d.Allineamento.SottoCentro, tr_rf, tr_fd, Color.Black, stq, opzd)
         End If
 
@@ -330,7 +330,7 @@ Friend Class PrxSezPoligonale
 
             'assegno i valori
             For j As Integer = 0 To m_v(i).Length - 1
-                m_v(i)(j) = Me(i, j)
+                m_v(i)(j) = Vertice(i, j)
             Next
         Next
     End Sub
@@ -395,7 +395,7 @@ Friend Class PrxSezPoligonale
             Dim icon, iver As Integer
             ContornoDaVertice(i, icon, iver)
 
-            If icon >= 0 Then Return Me(icon, iver)
+            If icon >= 0 Then Return Vertice(icon, iver)
 
             ' An index that maps to no vertex yields the zero point.
             Return MideVan.G2dPunto.Zero
@@ -471,7 +471,7 @@ Friend Class PrxSezPoligonale
                     ' Edges shorter than 20 get no dimension. The same threshold is used in
                     ' DisegnaElemento, and the two must agree.
                     If dist < 20 Then Continue For
-                    ts = g_dp.UnitaMisura.TestoNumero(dist, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+                    ts = g_dp.UnitaMisura.TestoNumero(dist, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
                     ing = MideVan.Cad.LimitiQuota(dis, m_v(i)(j), m_v(i)(j + 1), m_v(i)(j), MideVan.Cad.TipoQuota.Allineata, MideVan.G2d.Allineamento.SopraCentro, ts, tr_rf, stq)
                     lim.Includi(ing.PMin)
                     lim.Includi(ing.PMax)
@@ -482,7 +482,7 @@ Friend Class PrxSezPoligonale
                 If m_v(i).Length > 1 Then
                     Dim dist As Double = Math.Sqrt(MideVan.G2d.DistanzaPuntoPunto2(m_v(i)(m_v(i).Length - 1), m_v(i)(0)))
                     If dist >= 20 Then
-                        ts = g_dp.UnitaMisura.TestoNumero(dist, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+                        ts = g_dp.UnitaMisura.TestoNumero(dist, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
                         ing = MideVan.Cad.LimitiQuota(dis, m_v(i)(m_v(i).Length - 1), m_v(i)(0), m_v(i)(m_v(i).Length - 1), MideVan.Cad.TipoQuota.Allineata, MideVan.G2d.Allineamento.SopraCentro, ts, tr_rf, stq)
                         lim.Includi(ing.PMin)
                         lim.Includi(ing.PMax)
@@ -495,7 +495,7 @@ Friend Class PrxSezPoligonale
             stq.DisegnaSoloTesto = False
 
             Dim dh As Double = p1.y - p0.y
-            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             ' The height dimension sits vs to the right of the top-right corner, and the width
             ' dimension sits vs below the bottom-left corner.
             ing = MideVan.Cad.LimitiQuota(dis, p1, New MideVan.G2dPunto(p1.x, p0.y), p1.Traslato(vs, 0), MideVan.Cad.TipoQuota.Verticale, MideVan.G2d.Allineamento.SopraCentro, ts, tr_rf, stq)
@@ -503,7 +503,7 @@ Friend Class PrxSezPoligonale
             lim.Includi(ing.PMax)
 
             dh = p1.x - p0.x
-            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             ing = MideVan.Cad.LimitiQuota(dis, p0, New MideVan.G2dPunto(p1.x, p0.y), p0.Traslato(0, -vs), MideVan.Cad.TipoQuota.Orizzontale, MideVan.G2d.Allineamento.SopraCentro, ts, tr_rf, stq)
             lim.Includi(ing.PMin)
             lim.Includi(ing.PMax)
@@ -572,14 +572,14 @@ Friend Class PrxSezPoligonale
                 For j As Integer = 0 To m_v(i).Length - 2
                     Dim dist As Double = Math.Sqrt(MideVan.G2d.DistanzaPuntoPunto2(m_v(i)(j), m_v(i)(j + 1)))
                     If dist < 20 Then Continue For
-                    ts = g_dp.UnitaMisura.TestoNumero(dist, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+                    ts = g_dp.UnitaMisura.TestoNumero(dist, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
                     MideVan.Cad.DisegnaQuota(dis, m_v(i)(j), m_v(i)(j + 1), m_v(i)(j), ts, MideVan.Cad.TipoQuota.Allineata, MideVan.G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stq, opzd)
                 Next
 
                 If m_v(i).Length > 1 Then
                     Dim dist As Double = Math.Sqrt(MideVan.G2d.DistanzaPuntoPunto2(m_v(i)(m_v(i).Length - 1), m_v(i)(0)))
                     If dist >= 20 Then
-                        ts = g_dp.UnitaMisura.TestoNumero(dist, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+                        ts = g_dp.UnitaMisura.TestoNumero(dist, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
                         MideVan.Cad.DisegnaQuota(dis, m_v(i)(m_v(i).Length - 1), m_v(i)(0), m_v(i)(m_v(i).Length - 1), ts, MideVan.Cad.TipoQuota.Allineata, MideVan.G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stq, opzd)
                     End If
                 End If
@@ -588,11 +588,11 @@ Friend Class PrxSezPoligonale
             stq.DisegnaSoloTesto = False
 
             Dim dh As Double = p1.y - p0.y
-            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             MideVan.Cad.DisegnaQuota(dis, p1, New MideVan.G2dPunto(p1.x, p0.y), p1.Traslato(vs, 0), ts, MideVan.Cad.TipoQuota.Verticale, MideVan.G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stq, opzd)
 
             dh = p1.x - p0.x
-            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Metrica, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
+            ts = g_dp.UnitaMisura.TestoNumero(dh, MideVan.UMisConvenzioni.Tipologia.Lunghezze, MideVan.UMis.OpzTesto.Predefinito.OpzioniNumero)
             MideVan.Cad.DisegnaQuota(dis, p0, New MideVan.G2dPunto(p1.x, p0.y), p0.Traslato(0, -vs), ts, MideVan.Cad.TipoQuota.Orizzontale, MideVan.G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stq, opzd)
 
             stq.DisegnaSoloTesto = True

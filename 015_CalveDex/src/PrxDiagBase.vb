@@ -604,10 +604,10 @@ Friend MustInherit Class PrxDiagBase
     Protected Sub CadImpostaStileContorno(ByVal ltr As Double, _
         ByVal sttr As CadStileTratto, ByVal stre As CadStileRetino)
         sttr.Tratto.Spessore = ltr * g_dp.ParGlo(0).ParDouble(17)
-        sttr.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
 
         stre.UsaRiempimento = True
-        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre.Riempimento.Colore = g_dp.ParGlo(0).ParColor(2)
         ' When this global flag is False, both stroke and fill are hidden, though still
         ' configured.
@@ -625,7 +625,7 @@ Friend MustInherit Class PrxDiagBase
     Protected Sub CadImpostaStileDiagSoll(ByVal ltr As Double, _
         ByVal sttr As CadStileTratto)
         sttr.Tratto.Spessore = ltr * g_dp.ParGlo(0).ParDouble(14)
-        sttr.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     End Sub
 
     ''' <summary>
@@ -636,7 +636,7 @@ Friend MustInherit Class PrxDiagBase
     Protected Sub CadImpostaStileDiagRes(ByVal ltr As Double, _
         ByVal sttr As CadStileTratto)
         sttr.Tratto.Spessore = ltr * g_dp.ParGlo(0).ParDouble(31)
-        sttr.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     End Sub
 
     ''' <summary>
@@ -648,14 +648,14 @@ Friend MustInherit Class PrxDiagBase
     Protected Sub CadImpostaStileAreaMomRes(ByVal ltr As Double, _
         ByVal sttr As CadStileTratto, ByVal stre As CadStileRetino)
         sttr.Tratto.Spessore = ltr * 0.001
-        sttr.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         ' The border is hidden, so only the filled area shows.
         sttr.Visibile = False
 
         ' Stile dell'area
-        stre.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        stre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre.UsaRiempimento = True
-        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre.Riempimento.Colore = Col.AssegnaAlpha(g_dp.ParGlo(0).ParColor(14), 60)
     End Sub
 
@@ -675,42 +675,42 @@ Friend MustInherit Class PrxDiagBase
         ByVal stre0 As CadStileRetino, ByVal stre1 As CadStileRetino, ByVal stre2 As CadStileRetino, _
         ByVal stre3 As CadStileRetino, ByVal stre4 As CadStileRetino, ByVal stre5 As CadStileRetino)
         sttr.Tratto.Spessore = ltr * 0.001
-        sttr.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         ' The border is hidden; each of the six areas shows only its fill.
         sttr.Visibile = False
 
         ' Stile della zona
         ' Compressione significativa:
-        stre0.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        stre0.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre0.UsaRiempimento = True
-        stre0.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stre0.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         ' All six areas use alpha 60 and differ only in the colour read from the global
         ' parameters.
         stre0.Riempimento.Colore = Col.AssegnaAlpha(g_dp.ParGlo(0).ParColor(17), 60)
         ' Compressione di flessione:
-        stre1.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        stre1.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre1.UsaRiempimento = True
-        stre1.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stre1.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre1.Riempimento.Colore = Col.AssegnaAlpha(g_dp.ParGlo(0).ParColor(19), 60)
         ' Limite torcente:
-        stre2.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        stre2.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre2.UsaRiempimento = True
-        stre2.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stre2.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre2.Riempimento.Colore = Col.AssegnaAlpha(g_dp.ParGlo(0).ParColor(21), 60)
         ' Limite taglio/punzonamento:
-        stre3.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        stre3.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre3.UsaRiempimento = True
-        stre3.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stre3.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre3.Riempimento.Colore = Col.AssegnaAlpha(g_dp.ParGlo(0).ParColor(27), 60)
         ' Diagramma resistente inferiore:
-        stre4.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        stre4.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre4.UsaRiempimento = True
-        stre4.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stre4.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre4.Riempimento.Colore = Col.AssegnaAlpha(g_dp.ParGlo(0).ParColor(46), 60)
         ' Diagramma resistente superiore:
-        stre5.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        stre5.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre5.UsaRiempimento = True
-        stre5.Riempimento.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stre5.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre5.Riempimento.Colore = Col.AssegnaAlpha(g_dp.ParGlo(0).ParColor(48), 60)
     End Sub
 
@@ -725,7 +725,7 @@ Friend MustInherit Class PrxDiagBase
         ' length p1t.x - p0t.x. Lines therefore keep their proportion on short and long beams.
         ' Example: ltr = 12 and the factor 0.001 give 0.012.
         sttr.Tratto.Spessore = ltr * 0.001
-        sttr.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         ' The border is hidden; unverified zones show only their pattern fill.
         sttr.Visibile = False
     End Sub
@@ -737,10 +737,10 @@ Friend MustInherit Class PrxDiagBase
     ''' <param name="stre">Stile retino</param>
     Protected Sub CadImpostaStileZoneNonVeri(ByVal ltr As Double, _
          ByVal stre As CadStileRetino)
-        stre.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        stre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre.UsaRiempimento = True
         stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
-        stre.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Punti5
+        stre.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.GrigliaFine
         ' The pattern colour uses alpha 120, against 60 for the resistance area fills.
         stre.Riempimento.MotivoColore = Col.AssegnaAlpha(g_dp.ParGlo(0).ParColor(33), 120)
     End Sub
@@ -756,15 +756,15 @@ Friend MustInherit Class PrxDiagBase
     Protected Sub CadImpostaStileAreaTensLim(ByVal tten As TipoDiagrammaTensione, ByVal ltr As Double, _
         ByVal sttr As CadStileTratto, ByVal stre As CadStileRetino)
         sttr.Tratto.Spessore = ltr * 0.001
-        sttr.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         ' The border is hidden; only the patterned area shows.
         sttr.Visibile = False
 
         ' Stile dell'area
-        stre.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        stre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stre.UsaRiempimento = True
         stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
-        stre.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Punti5
+        stre.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.GrigliaFine
         ' The pattern colour comes from the database for this tension diagram.
         stre.Riempimento.MotivoColore = m_db.ve3_colore_tenslim_(tten, True)
     End Sub
@@ -781,7 +781,7 @@ Friend MustInherit Class PrxDiagBase
         Dim sp As Single = ltr * g_dp.ParGlo(0).ParDouble(15)
         sttr.Tratto.Spessore = sp
         sttr.Tratto.Tratteggio = New Single() {sp * 5, sp * 5}
-        sttr.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     End Sub
 
     ''' <summary>
@@ -795,7 +795,7 @@ Friend MustInherit Class PrxDiagBase
         Dim sp As Single = ltr * g_dp.ParGlo(0).ParDouble(16)
         sttr.Tratto.Spessore = sp
         sttr.Tratto.Tratteggio = New Single() {sp * 5, sp * 5}
-        sttr.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        sttr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     End Sub
 
     ''' <summary>
@@ -806,7 +806,7 @@ Friend MustInherit Class PrxDiagBase
         ' Stile della stringa del titolo
         stte.Testo.Altezza = 0.75 * m_alt
         stte.Testo.NomeFont = "Arial"
-        stte.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        stte.DimensioniStile = Cad.DimensioniStile.DimensioniReali
     End Sub
 
     ''' <summary>
@@ -819,13 +819,13 @@ Friend MustInherit Class PrxDiagBase
         ' Height is proportional to the diagram length.
         stte.Testo.Altezza = stlt
         stte.Testo.NomeFont = "Arial"
-        stte.DimensioniStile = Cad.DimensioniStile.FuoriTrasformazione
+        stte.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         ' A white background with a black border keeps the label readable over the diagram lines.
         stte.UsaSfondo = True
-        stte.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stte.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         stte.RiempimentoSfondo.Colore = Color.White
         stte.UsaBordo = True
-        stte.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Continuo
+        stte.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
         stte.RiempimentoBordo.Colore = Color.Black
     End Sub
 #End Region

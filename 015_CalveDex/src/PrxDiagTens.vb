@@ -134,7 +134,7 @@ Friend Class PrxDiagTens
         If m_odia.TenRes(m_tten, m_tcas) Then
           ' Shaded limit areas need both the limit option for this diagram and the global sladis
           ' flag.
-          If g_dp.ParGlo(0).ParBoolean(PARGLOBoolean.sladis) Then
+          If g_dp.ParGlo(0).ParBoolean(10) Then
             ' Area tens soll
             If CadPoligonoDiagTensLim(pol, m_tten, m_pstep, m_tcas, 0, pt, pb, inv, rapp, yt, yb) Then
               Cad.DisegnaPoligono(dis, pol, tr_rf, tr_fd, colcnt, stal, sral, opzd)
@@ -158,7 +158,7 @@ Friend Class PrxDiagTens
             If m_odia.TenSollIndice(m_tten, m_tcas, i, j) Then
               Dim clr As System.Drawing.Color
               Dim cln As System.Drawing.Color = m_db.ve3_colore_tens_(m_tten, j)
-              clr = g_dp.ParGlo(0).ParColor(PARGLOColor.code)
+              clr = g_dp.ParGlo(0).ParColor(33)
               CadDisegnaPolilineaTen(dis, m_tten, m_pstep, m_tcas, i, j, pt, pb, inv, rapp, yt, yb, tr_rf, tr_fd, cln, clr, stsl, opzd)
             End If
           Next

@@ -56,18 +56,18 @@ Friend Class PrxFerroLon
 
     ' Line width is a fraction of the whole beam length; for smisln = 0.002 and a beam from 0 to
     ' 5000, spe = 10.
-    spe = CSng(g_dp.ParGlo(0).ParDouble(PARGLODouble.smisln) * (x1 - x0))
-    m_sttrco.DimensioniStile = DimensioniStile.Su_Uscita
+    spe = CSng(g_dp.ParGlo(0).ParDouble(30) * (x1 - x0))
+    m_sttrco.DimensioniStile = DimensioniStile.DimensioniReali
     m_sttrco.Tratto.Spessore = spe
 
     m_sttrco.UsaRiempimento = True
-    m_sttrco.Riempimento.Tipo = CadDatiTinta.TipoRetino.Solido
+    m_sttrco.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
     ' An active bar (fr2_attivo = 1) is drawn solid in the global fcop0 color. Any other value
     ' gives a light gray dash of 10 * spe on and 5 * spe off, which is 100 and 50 for spe = 10.
     If m_db.fr2_attivo(m_pfer) = 1 Then
       ' An empty pattern gives a continuous line.
       m_sttrco.Tratto.Tratteggio = New Single() {}
-      m_sttrco.Riempimento.Colore = g_dp.ParGlo(0).ParColor(PARGLOColor.fcop0)
+      m_sttrco.Riempimento.Colore = g_dp.ParGlo(0).ParColor(10)
     Else
       m_sttrco.Tratto.Tratteggio = New Single() {10 * spe, 5 * spe}
       m_sttrco.Riempimento.Colore = Color.LightGray

@@ -53,13 +53,13 @@ Friend Class PrxFerroSez
     End Property
 
     Private Sub CadImpostaStili(ByVal er As Boolean)
-        m_sttrco.DimensioniStile = DimensioniStile.Stile_Punto
+        m_sttrco.DimensioniStile = DimensioniStile.DimensioniFoglio
         m_sttrco.Tratto.Spessore = 0.01F
         m_sttrco.UsaRiempimento = True
-        m_sttrco.Riempimento.Tipo = CadDatiTinta.TipoRetino.Pieno
+        m_sttrco.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         m_sttrco.Riempimento.Colore = Color.Black
 
-        m_streca.DimensioniStile = DimensioniStile.Stile_Punto
+        m_streca.DimensioniStile = DimensioniStile.DimensioniFoglio
         m_streca.UsaRiempimento = True
         ' An active bar (fr2_attivo = 1) gets a solid fill, or a red block pattern when er is set.
         ' Any other value gets a light grey block pattern.
@@ -67,15 +67,15 @@ Friend Class PrxFerroSez
             If er Then
                 m_streca.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
                 m_streca.Riempimento.MotivoColore = Color.Red
-                m_streca.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Blocchi_90
+                m_streca.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Croce
             Else
-                m_streca.Riempimento.Tipo = CadDatiTinta.TipoRetino.Pieno
+                m_streca.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
                 m_streca.Riempimento.Colore = g_dp.ParGlo(0).ParColor(10)
             End If
         Else
             m_streca.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
             m_streca.Riempimento.MotivoColore = Color.LightGray
-            m_streca.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Blocchi_90
+            m_streca.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.Croce
         End If
     End Sub
 

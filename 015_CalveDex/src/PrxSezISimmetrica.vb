@@ -11,9 +11,9 @@ Friend Class PrxSezISimmetrica
 
     'Inizializza la sezione
     For i As Integer = 0 To m_v.Length - 1
-      ' m_v is the working copy edited while dragging. Me(0, i) holds the stored vertices it
+      ' m_v is the working copy edited while dragging. Vertice(0, i) holds the stored vertices it
       ' starts from and is reloaded from.
-      m_v(i) = Me(0, i)
+      m_v(i) = Vertice(0, i)
     Next
   End Sub
   ''' <summary>
@@ -26,7 +26,7 @@ Friend Class PrxSezISimmetrica
     ' The mirror axis comes from the stored vertices 0 and 1, not from m_v, so it stays fixed
     ' while a drag is previewed. Each mirrored x is 2*ax2 - x. With vertex 0 at x=-30 and vertex 1
     ' at x=30 the axis is 0, so moving 0 to x=-40 puts 1 at x=40.
-    Dim ax2 As Double = 0.5 * (Me(0, 0).x + Me(0, 1).x)
+    Dim ax2 As Double = 0.5 * (Vertice(0, 0).x + Vertice(0, 1).x)
 
     Select Case i
       Case 0
@@ -115,113 +115,113 @@ Friend Class PrxSezISimmetrica
   ''' </summary>
   Private Function ControllaVertici() As Boolean
     Dim Res As Boolean
-    Dim ax2 As Double = 0.5 * (Me(0, 0).x + Me(0, 1).x)
+    Dim ax2 As Double = 0.5 * (Vertice(0, 0).x + Vertice(0, 1).x)
 
     ' Any failing bound clears Res. Within one vertex the ElseIf chain stops at the first failure,
     ' which gives the same result as testing every bound.
     Res = True
     ' P0 
-    If m_v(0).x > Me(0, 10).x Then
+    If m_v(0).x > Vertice(0, 10).x Then
       Res = False
-    ElseIf m_v(0).y <= Me(0, 11).y Then
+    ElseIf m_v(0).y <= Vertice(0, 11).y Then
       Res = False
     End If
     ' P1 
-    If m_v(1).x < Me(0, 3).x Then
+    If m_v(1).x < Vertice(0, 3).x Then
       Res = False
-    ElseIf m_v(1).y <= Me(0, 2).y Then
+    ElseIf m_v(1).y <= Vertice(0, 2).y Then
       Res = False
     End If
     ' P2 
-    If m_v(2).x < Me(0, 3).x Then
+    If m_v(2).x < Vertice(0, 3).x Then
       Res = False
-    ElseIf m_v(2).y >= Me(0, 1).y Then
+    ElseIf m_v(2).y >= Vertice(0, 1).y Then
       Res = False
-    ElseIf m_v(2).y < Me(0, 3).y Then
+    ElseIf m_v(2).y < Vertice(0, 3).y Then
       Res = False
     End If
     ' P3 
-    If m_v(3).x > Me(0, 2).x Then
+    If m_v(3).x > Vertice(0, 2).x Then
       Res = False
-    ElseIf m_v(3).x > Me(0, 5).x Then
+    ElseIf m_v(3).x > Vertice(0, 5).x Then
       Res = False
     ElseIf m_v(3).x <= ax2 Then
       Res = False
-    ElseIf m_v(3).y > Me(0, 2).y Then
+    ElseIf m_v(3).y > Vertice(0, 2).y Then
       Res = False
-    ElseIf m_v(3).y <= Me(0, 4).y Then
+    ElseIf m_v(3).y <= Vertice(0, 4).y Then
       Res = False
     End If
     ' P4 
-    If m_v(4).x > Me(0, 2).x Then
+    If m_v(4).x > Vertice(0, 2).x Then
       Res = False
-    ElseIf m_v(4).x > Me(0, 5).x Then
+    ElseIf m_v(4).x > Vertice(0, 5).x Then
       Res = False
     ElseIf m_v(4).x <= ax2 Then
       Res = False
-    ElseIf m_v(4).y >= Me(0, 3).y Then
+    ElseIf m_v(4).y >= Vertice(0, 3).y Then
       Res = False
-    ElseIf m_v(4).y < Me(0, 5).y Then
+    ElseIf m_v(4).y < Vertice(0, 5).y Then
       Res = False
     End If
     ' P5 
-    If m_v(5).x < Me(0, 4).x Then
+    If m_v(5).x < Vertice(0, 4).x Then
       Res = False
-    ElseIf m_v(5).y <= Me(0, 6).y Then
+    ElseIf m_v(5).y <= Vertice(0, 6).y Then
       Res = False
-    ElseIf m_v(5).y > Me(0, 4).y Then
+    ElseIf m_v(5).y > Vertice(0, 4).y Then
       Res = False
     End If
     ' P6 
-    If m_v(6).x < Me(0, 4).x Then
+    If m_v(6).x < Vertice(0, 4).x Then
       Res = False
-    ElseIf m_v(6).y >= Me(0, 5).y Then
+    ElseIf m_v(6).y >= Vertice(0, 5).y Then
       Res = False
     End If
     ' P7 
-    If m_v(7).x > Me(0, 9).x Then
+    If m_v(7).x > Vertice(0, 9).x Then
       Res = False
-    ElseIf m_v(7).y >= Me(0, 8).y Then
+    ElseIf m_v(7).y >= Vertice(0, 8).y Then
       Res = False
     End If
     ' P8 
-    If m_v(8).x > Me(0, 9).x Then
+    If m_v(8).x > Vertice(0, 9).x Then
       Res = False
-    ElseIf m_v(8).y <= Me(0, 7).y Then
+    ElseIf m_v(8).y <= Vertice(0, 7).y Then
       Res = False
-    ElseIf m_v(8).y > Me(0, 9).y Then
+    ElseIf m_v(8).y > Vertice(0, 9).y Then
       Res = False
     End If
     ' P9 
-    If m_v(9).x < Me(0, 11).x Then
+    If m_v(9).x < Vertice(0, 11).x Then
       Res = False
-    ElseIf m_v(9).x < Me(0, 8).x Then
+    ElseIf m_v(9).x < Vertice(0, 8).x Then
       Res = False
     ElseIf m_v(9).x >= ax2 Then
       Res = False
-    ElseIf m_v(9).y >= Me(0, 10).y Then
+    ElseIf m_v(9).y >= Vertice(0, 10).y Then
       Res = False
-    ElseIf m_v(9).y < Me(0, 8).y Then
+    ElseIf m_v(9).y < Vertice(0, 8).y Then
       Res = False
     End If
     ' P10 
-    If m_v(10).x < Me(0, 11).x Then
+    If m_v(10).x < Vertice(0, 11).x Then
       Res = False
-    ElseIf m_v(10).x < Me(0, 8).x Then
+    ElseIf m_v(10).x < Vertice(0, 8).x Then
       Res = False
     ElseIf m_v(10).x >= ax2 Then
       Res = False
-    ElseIf m_v(10).y > Me(0, 11).y Then
+    ElseIf m_v(10).y > Vertice(0, 11).y Then
       Res = False
-    ElseIf m_v(10).y <= Me(0, 9).y Then
+    ElseIf m_v(10).y <= Vertice(0, 9).y Then
       Res = False
     End If
     ' P11 
-    If m_v(11).x > Me(0, 10).x Then
+    If m_v(11).x > Vertice(0, 10).x Then
       Res = False
-    ElseIf m_v(11).y >= Me(0, 0).y Then
+    ElseIf m_v(11).y >= Vertice(0, 0).y Then
       Res = False
-    ElseIf m_v(11).y < Me(0, 10).y Then
+    ElseIf m_v(11).y < Vertice(0, 10).y Then
       Res = False
     End If
 
@@ -237,7 +237,7 @@ Friend Class PrxSezISimmetrica
   End Property
   Default Public Overrides ReadOnly Property PcVal(ByVal i As Integer) As G2dPunto
     Get
-      Return Me(0, i)
+      Return Vertice(0, i)
     End Get
   End Property
   ''' <summary>
@@ -264,7 +264,7 @@ Friend Class PrxSezISimmetrica
       Else
         ' Ripristina la situazione corrente
         For j As Integer = 0 To m_v.Length - 1
-          m_v(j) = Me(0, j)
+          m_v(j) = Vertice(0, j)
         Next
       End If
     End If
@@ -282,9 +282,9 @@ Friend Class PrxSezISimmetrica
       ' Midpoint of edge i to i+1. The last edge closes the outline, so i=11 gives the midpoint
       ' between vertices 11 and 0.
       If i + 1 <= Me.PmNum - 1 Then
-        Return G2d.PuntoMedio(Me(0, i), Me(0, i + 1), 0.5)
+        Return G2d.PuntoMedio(Vertice(0, i), Vertice(0, i + 1), 0.5)
       Else
-        Return G2d.PuntoMedio(Me(0, i), Me(0, 0), 0.5)
+        Return G2d.PuntoMedio(Vertice(0, i), Vertice(0, 0), 0.5)
       End If
     End Get
   End Property
@@ -322,13 +322,13 @@ Friend Class PrxSezISimmetrica
     If m_dquo Then
       ' Quota B1
       d = m_v(1).x - m_v(0).x
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Lim = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(0), Cad.TipoQuota.Lineare, G2d.Allineamento.SopraCentro, testo, tr_rf, ls)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Lim = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, testo, tr_rf, ls)
       Limiti.Includi(Lim.PMin)
       Limiti.Includi(Lim.PMax)
       ' Quota H (spessore del flange)
       d = m_v(1).y - m_v(6).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       ' DisegnaSoloTesto is turned off for this dimension only and set back to True right after,
       ' so the following dimensions are unaffected.
       ls.DisegnaSoloTesto = False
@@ -338,19 +338,19 @@ Friend Class PrxSezISimmetrica
       Limiti.Includi(Lim.PMax)
       ' Quota B3
       d = m_v(6).x - m_v(7).x
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Lim = Cad.LimitiQuota(dis, m_v(6), m_v(7), m_v(6), Cad.TipoQuota.Lineare, G2d.Allineamento.SottoCentro, testo, tr_rf, ls)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Lim = Cad.LimitiQuota(dis, m_v(6), m_v(7), m_v(6), Cad.TipoQuota.Allineata, G2d.Allineamento.SottoCentro, testo, tr_rf, ls)
       Limiti.Includi(Lim.PMin)
       Limiti.Includi(Lim.PMax)
       ' Quota H2
       d = m_v(8).y - m_v(7).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       Lim = Cad.LimitiQuota(dis, m_v(7), m_v(8), m_v(8), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, testo, tr_rf, ls)
       Limiti.Includi(Lim.PMin)
       Limiti.Includi(Lim.PMax)
       ' Quota H (spessore della suola)
       d = m_v(9).y - m_v(8).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       ls.DisegnaSoloTesto = False
       Lim = Cad.LimitiQuota(dis, m_v(8), m_v(9), m_v(8), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, testo, tr_rf, ls)
       ls.DisegnaSoloTesto = True
@@ -358,7 +358,7 @@ Friend Class PrxSezISimmetrica
       Limiti.Includi(Lim.PMax)
       ' Quota L (lunghezza suola)
       d = m_v(11).y - m_v(10).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       ls.DisegnaSoloTesto = False
       Lim = Cad.LimitiQuota(dis, m_v(10), m_v(11), m_v(11), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, testo, tr_rf, ls)
       ls.DisegnaSoloTesto = True
@@ -366,16 +366,16 @@ Friend Class PrxSezISimmetrica
       Limiti.Includi(Lim.PMax)
       ' Quota H3
       d = m_v(0).y - m_v(11).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       Lim = Cad.LimitiQuota(dis, m_v(11), m_v(0), m_v(0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, testo, tr_rf, ls)
       Limiti.Includi(Lim.PMin)
       Limiti.Includi(Lim.PMax)
       ' Quota B2
       d = m_v(3).x - m_v(10).x
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       ls.DisegnaSoloTesto = False
       ' B2 spans the web from vertex 3 to 10 and is placed dp below vertex 3.
-      Lim = Cad.LimitiQuota(dis, m_v(3), m_v(10), m_v(3).Traslato(0, -dp), Cad.TipoQuota.Lineare, G2d.Allineamento.SopraCentro, testo, tr_rf, ls)
+      Lim = Cad.LimitiQuota(dis, m_v(3), m_v(10), m_v(3).Traslato(0, -dp), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, testo, tr_rf, ls)
       ls.DisegnaSoloTesto = True
       Limiti.Includi(Lim.PMin)
       Limiti.Includi(Lim.PMax)
@@ -428,43 +428,43 @@ Friend Class PrxSezISimmetrica
     If m_dquo Then
       ' Quota B1
       d = m_v(1).x - m_v(0).x
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(0), testo, Cad.TipoQuota.Lineare, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(0), testo, Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
       ' Quota H (spessore del flange)
       d = m_v(1).y - m_v(6).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       ls.DisegnaSoloTesto = False
       Cad.DisegnaQuota(dis, m_v(1), m_v(6), m_v(1).Traslato(dp, 0), testo, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
       ls.DisegnaSoloTesto = True
       ' Quota B3
       d = m_v(6).x - m_v(7).x
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Cad.DisegnaQuota(dis, m_v(6), m_v(7), m_v(6), testo, Cad.TipoQuota.Lineare, G2d.Allineamento.SottoCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Cad.DisegnaQuota(dis, m_v(6), m_v(7), m_v(6), testo, Cad.TipoQuota.Allineata, G2d.Allineamento.SottoCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
       ' Quota H2
       d = m_v(8).y - m_v(7).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       Cad.DisegnaQuota(dis, m_v(7), m_v(8), m_v(8), testo, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
       ' Quota H (spessore della suola)
       d = m_v(9).y - m_v(8).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       ls.DisegnaSoloTesto = False
       Cad.DisegnaQuota(dis, m_v(8), m_v(9), m_v(8), testo, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
       ls.DisegnaSoloTesto = True
       ' Quota L (lunghezza suola)
       d = m_v(11).y - m_v(10).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       ls.DisegnaSoloTesto = False
       Cad.DisegnaQuota(dis, m_v(10), m_v(11), m_v(11), testo, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
       ls.DisegnaSoloTesto = True
       ' Quota H3
       d = m_v(0).y - m_v(11).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       Cad.DisegnaQuota(dis, m_v(11), m_v(0), m_v(0), testo, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
       ' Quota B2
       d = m_v(3).x - m_v(10).x
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       ls.DisegnaSoloTesto = False
-      Cad.DisegnaQuota(dis, m_v(3), m_v(10), m_v(3).Traslato(0, -dp), testo, Cad.TipoQuota.Lineare, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
+      Cad.DisegnaQuota(dis, m_v(3), m_v(10), m_v(3).Traslato(0, -dp), testo, Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
       ls.DisegnaSoloTesto = True
     End If
 

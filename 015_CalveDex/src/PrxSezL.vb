@@ -11,7 +11,7 @@ Friend Class PrxSezL
 
     'Inizializza la sezione
     For i As Integer = 0 To m_v.Length - 1
-      m_v(i) = Me(0, i)
+      m_v(i) = Vertice(0, i)
     Next
   End Sub
   ''' <summary>
@@ -63,45 +63,45 @@ Friend Class PrxSezL
 
     Res = True
     ' P0 
-    If m_v(0).x >= Me(0, 1).x Then
+    If m_v(0).x >= Vertice(0, 1).x Then
       Res = False
-    ElseIf m_v(0).y < Me(0, 2).y Then
+    ElseIf m_v(0).y < Vertice(0, 2).y Then
       Res = False
     End If
     ' P1 
-    If m_v(1).x <= Me(0, 0).x Then
+    If m_v(1).x <= Vertice(0, 0).x Then
       Res = False
-    ElseIf m_v(1).y < Me(0, 2).y Then
+    ElseIf m_v(1).y < Vertice(0, 2).y Then
       Res = False
     End If
     ' P2 
-    If m_v(2).x <= Me(0, 0).x Then
+    If m_v(2).x <= Vertice(0, 0).x Then
       Res = False
-    ElseIf m_v(2).x > Me(0, 3).x Then
+    ElseIf m_v(2).x > Vertice(0, 3).x Then
       Res = False
-    ElseIf m_v(2).y > Me(0, 1).y Then
+    ElseIf m_v(2).y > Vertice(0, 1).y Then
       Res = False
-    ElseIf m_v(2).y <= Me(0, 4).y Then
+    ElseIf m_v(2).y <= Vertice(0, 4).y Then
       Res = False
     End If
     ' P3 
-    If m_v(3).x < Me(0, 2).x Then
+    If m_v(3).x < Vertice(0, 2).x Then
       Res = False
-    ElseIf m_v(3).y > Me(0, 1).y Then
+    ElseIf m_v(3).y > Vertice(0, 1).y Then
       Res = False
-    ElseIf m_v(3).y <= Me(0, 4).y Then
+    ElseIf m_v(3).y <= Vertice(0, 4).y Then
       Res = False
     End If
     ' P4 
-    If m_v(4).x < Me(0, 2).x Then
+    If m_v(4).x < Vertice(0, 2).x Then
       Res = False
-    ElseIf m_v(4).y >= Me(0, 2).y Then
+    ElseIf m_v(4).y >= Vertice(0, 2).y Then
       Res = False
     End If
     ' P5 
-    If m_v(5).x >= Me(0, 2).x Then
+    If m_v(5).x >= Vertice(0, 2).x Then
       Res = False
-    ElseIf m_v(5).y >= Me(0, 2).y Then
+    ElseIf m_v(5).y >= Vertice(0, 2).y Then
       Res = False
     End If
 
@@ -117,7 +117,7 @@ Friend Class PrxSezL
   End Property
   Default Public Overrides ReadOnly Property PcVal(ByVal i As Integer) As G2dPunto
     Get
-      Return Me(0, i)
+      Return Vertice(0, i)
     End Get
   End Property
   ''' <summary>
@@ -142,7 +142,7 @@ Friend Class PrxSezL
       Else
         ' Ripristina la situazione corrente
         For j As Integer = 0 To m_v.Length - 1
-          m_v(j) = Me(0, j)
+          m_v(j) = Vertice(0, j)
         Next
       End If
     End If
@@ -159,9 +159,9 @@ Friend Class PrxSezL
     Get
       ' Edge midpoint; the last edge wraps from vertex 5 back to 0.
       If i + 1 <= Me.PmNum - 1 Then
-        Return G2d.PuntoMedio(Me(0, i), Me(0, i + 1), 0.5)
+        Return G2d.PuntoMedio(Vertice(0, i), Vertice(0, i + 1), 0.5)
       Else
-        Return G2d.PuntoMedio(Me(0, i), Me(0, 0), 0.5)
+        Return G2d.PuntoMedio(Vertice(0, i), Vertice(0, 0), 0.5)
       End If
     End Get
   End Property
@@ -194,22 +194,22 @@ Friend Class PrxSezL
     If m_dquo Then
       ' Quota larghezza
       d = m_v(4).x - m_v(5).x
-      Lim = Cad.LimitiQuota(dis, m_v(5), m_v(4), m_v(4), Cad.TipoQuota.Lineare, G2d.Allineamento.SottoCentro, g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero), tr_rf, ls)
+      Lim = Cad.LimitiQuota(dis, m_v(5), m_v(4), m_v(4), Cad.TipoQuota.Allineata, G2d.Allineamento.SottoCentro, g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero), tr_rf, ls)
       Limiti.Includi(Lim.PMin)
       Limiti.Includi(Lim.PMax)
       ' Quota altezza complessiva
       d = m_v(0).y - m_v(5).y
-      Lim = Cad.LimitiQuota(dis, m_v(5), m_v(0), m_v(0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero), tr_rf, ls)
+      Lim = Cad.LimitiQuota(dis, m_v(5), m_v(0), m_v(0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero), tr_rf, ls)
       Limiti.Includi(Lim.PMin)
       Limiti.Includi(Lim.PMax)
       ' Quota altezza alla congiunzione altezza-larghezza
       d = m_v(1).x - m_v(0).x
-      Lim = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(1), Cad.TipoQuota.Lineare, G2d.Allineamento.SopraCentro, g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero), tr_rf, ls)
+      Lim = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(1), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero), tr_rf, ls)
       Limiti.Includi(Lim.PMin)
       Limiti.Includi(Lim.PMax)
       ' Quota spessore 
       d = m_v(3).y - m_v(4).y
-      Lim = Cad.LimitiQuota(dis, m_v(4), m_v(3), m_v(3), Cad.TipoQuota.Verticale, G2d.Allineamento.SottoCentro, g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero), tr_rf, ls)
+      Lim = Cad.LimitiQuota(dis, m_v(4), m_v(3), m_v(3), Cad.TipoQuota.Verticale, G2d.Allineamento.SottoCentro, g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero), tr_rf, ls)
       Limiti.Includi(Lim.PMin)
       Limiti.Includi(Lim.PMax)
     End If
@@ -261,19 +261,19 @@ Friend Class PrxSezL
     If m_dquo Then
       ' Quota larghezza
       d = m_v(4).x - m_v(5).x
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Cad.DisegnaQuota(dis, m_v(5), m_v(4), m_v(4), testo, Cad.TipoQuota.Lineare, G2d.Allineamento.SottoCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Cad.DisegnaQuota(dis, m_v(5), m_v(4), m_v(4), testo, Cad.TipoQuota.Allineata, G2d.Allineamento.SottoCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
       ' Quota altezza complessiva
       d = m_v(0).y - m_v(5).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       Cad.DisegnaQuota(dis, m_v(5), m_v(0), m_v(0), testo, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
       ' Quota altezza alla congiunzione altezza-larghezza
       d = m_v(1).x - m_v(0).x
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(1), testo, Cad.TipoQuota.Lineare, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(1), testo, Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
       ' Quota spessore 
       d = m_v(3).y - m_v(4).y
-      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      testo = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       Cad.DisegnaQuota(dis, m_v(4), m_v(3), m_v(3), testo, Cad.TipoQuota.Verticale, G2d.Allineamento.SottoCentro, tr_rf, tr_fd, Color.Black, ls, opzd)
     End If
 

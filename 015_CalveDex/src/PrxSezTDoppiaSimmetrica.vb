@@ -9,7 +9,7 @@ Friend Class PrxSezTDoppiaSimmetrica
 	Inherits PrxSezione
 
 	''' <summary>
-	''' Working copy of the sixteen vertices, indices 0 to 15. PrVal(0, i) holds the accepted shape,
+	''' Working copy of the sixteen vertices, indices 0 to 15. Vertice(0, i) holds the accepted shape,
 	''' so a rejected move can be undone by copying from it.
 	''' </summary>
 	Private m_v(15) As G2dPunto
@@ -21,7 +21,7 @@ Friend Class PrxSezTDoppiaSimmetrica
 		For i As Integer = 0 To m_v.Length - 1
 			' Starts from the stored vertices, so the working copy equals the accepted shape until
 			' the first drag.
-			m_v(i) = Me.PrVal(0, i)
+			m_v(i) = Me.Vertice(0, i)
 		Next
 	End Sub
 
@@ -33,9 +33,9 @@ Friend Class PrxSezTDoppiaSimmetrica
 		Dim dx As Double = 0
 		' The mirror axes come from the accepted shape, not from m_v, so every preview during one
 		' drag mirrors about the same fixed axis.
-		Dim xm1 As Double = 0.5 * (PrVal(0, 0).x + PrVal(0, 1).x)
-		Dim xm2 As Double = 0.5 * (PrVal(0, 11).x + PrVal(0, 12).x)
-		Dim xm3 As Double = 0.5 * (PrVal(0, 6).x + PrVal(0, 5).x)
+		Dim xm1 As Double = 0.5 * (Vertice(0, 0).x + Vertice(0, 1).x)
+		Dim xm2 As Double = 0.5 * (Vertice(0, 11).x + Vertice(0, 12).x)
+		Dim xm3 As Double = 0.5 * (Vertice(0, 6).x + Vertice(0, 5).x)
 		Select Case i
 			Case 0
 				m_v(0) = p
@@ -206,135 +206,135 @@ Friend Class PrxSezTDoppiaSimmetrica
 	''' </summary>
 	Private Function ControllaVertici() As Boolean
 		Dim esito As Boolean
-		Dim xm1 As Double = 0.5 * (Me.PrVal(0, 0).x + Me.PrVal(0, 1).x)
-		Dim xm2 As Double = 0.5 * (Me.PrVal(0, 11).x + Me.PrVal(0, 12).x)
-		Dim xm3 As Double = 0.5 * (Me.PrVal(0, 6).x + Me.PrVal(0, 5).x)
+		Dim xm1 As Double = 0.5 * (Me.Vertice(0, 0).x + Me.Vertice(0, 1).x)
+		Dim xm2 As Double = 0.5 * (Me.Vertice(0, 11).x + Me.Vertice(0, 12).x)
+		Dim xm3 As Double = 0.5 * (Me.Vertice(0, 6).x + Me.Vertice(0, 5).x)
 
 		esito = True
 
 		'OK gli spostamenti sono compatibili?
-		If m_v(0).x >= Me.PrVal(0, 14).x Then
+		If m_v(0).x >= Me.Vertice(0, 14).x Then
 			esito = False
-		ElseIf m_v(0).y <= Me.PrVal(0, 15).y Then
-			esito = False
-		End If
-		If m_v(1).x <= Me.PrVal(0, 3).x Then
-			esito = False
-		ElseIf m_v(1).y <= Me.PrVal(0, 2).y Then
+		ElseIf m_v(0).y <= Me.Vertice(0, 15).y Then
 			esito = False
 		End If
-		If m_v(2).x <= Me.PrVal(0, 3).x Then
+		If m_v(1).x <= Me.Vertice(0, 3).x Then
 			esito = False
-		ElseIf m_v(2).y >= Me.PrVal(0, 1).y Then
-			esito = False
-		ElseIf m_v(2).y < Me.PrVal(0, 4).y Then
+		ElseIf m_v(1).y <= Me.Vertice(0, 2).y Then
 			esito = False
 		End If
-		If m_v(3).x >= Me.PrVal(0, 2).x Then
+		If m_v(2).x <= Me.Vertice(0, 3).x Then
 			esito = False
-		ElseIf m_v(3).x < Me.PrVal(0, 4).x Then
+		ElseIf m_v(2).y >= Me.Vertice(0, 1).y Then
 			esito = False
-		ElseIf m_v(3).y >= Me.PrVal(0, 1).y Then
-			esito = False
-		ElseIf m_v(3).y < Me.PrVal(0, 4).y Then
+		ElseIf m_v(2).y < Me.Vertice(0, 4).y Then
 			esito = False
 		End If
-		If m_v(4).x > Me.PrVal(0, 3).x Then
+		If m_v(3).x >= Me.Vertice(0, 2).x Then
 			esito = False
-		ElseIf m_v(4).x < Me.PrVal(0, 5).x Then
+		ElseIf m_v(3).x < Me.Vertice(0, 4).x Then
 			esito = False
-		ElseIf m_v(4).y > Me.PrVal(0, 3).y Then
+		ElseIf m_v(3).y >= Me.Vertice(0, 1).y Then
 			esito = False
-		ElseIf m_v(4).y < Me.PrVal(0, 5).y Then
+		ElseIf m_v(3).y < Me.Vertice(0, 4).y Then
 			esito = False
 		End If
-		If m_v(5).x > Me.PrVal(0, 4).x Then
+		If m_v(4).x > Me.Vertice(0, 3).x Then
+			esito = False
+		ElseIf m_v(4).x < Me.Vertice(0, 5).x Then
+			esito = False
+		ElseIf m_v(4).y > Me.Vertice(0, 3).y Then
+			esito = False
+		ElseIf m_v(4).y < Me.Vertice(0, 5).y Then
+			esito = False
+		End If
+		If m_v(5).x > Me.Vertice(0, 4).x Then
 			esito = False
 		ElseIf m_v(5).x <= xm3 Then
 			esito = False
-		ElseIf m_v(5).y > Me.PrVal(0, 4).y Then
+		ElseIf m_v(5).y > Me.Vertice(0, 4).y Then
 			esito = False
 		End If
-		If m_v(6).x < Me.PrVal(0, 7).x Then
+		If m_v(6).x < Me.Vertice(0, 7).x Then
 			esito = False
 		ElseIf m_v(6).x >= xm3 Then
 			esito = False
-		ElseIf m_v(6).y > Me.PrVal(0, 7).y Then
+		ElseIf m_v(6).y > Me.Vertice(0, 7).y Then
 			esito = False
 		End If
-		If m_v(7).x < Me.PrVal(0, 8).x Then
+		If m_v(7).x < Me.Vertice(0, 8).x Then
 			esito = False
-		ElseIf m_v(7).x > Me.PrVal(0, 6).x Then
+		ElseIf m_v(7).x > Me.Vertice(0, 6).x Then
 			esito = False
-		ElseIf m_v(7).y > Me.PrVal(0, 8).y Then
+		ElseIf m_v(7).y > Me.Vertice(0, 8).y Then
 			esito = False
-		ElseIf m_v(7).y < Me.PrVal(0, 6).y Then
+		ElseIf m_v(7).y < Me.Vertice(0, 6).y Then
 			esito = False
 		End If
-		If m_v(8).x > Me.PrVal(0, 7).x Then
+		If m_v(8).x > Me.Vertice(0, 7).x Then
 			esito = False
 		ElseIf m_v(8).x <= xm1 Then
 			esito = False
-		ElseIf m_v(8).y >= Me.PrVal(0, 1).y Then
+		ElseIf m_v(8).y >= Me.Vertice(0, 1).y Then
 			esito = False
-		ElseIf m_v(8).y < Me.PrVal(0, 7).y Then
+		ElseIf m_v(8).y < Me.Vertice(0, 7).y Then
 			esito = False
 		End If
-		If m_v(9).x < Me.PrVal(0, 10).x Then
+		If m_v(9).x < Me.Vertice(0, 10).x Then
 			esito = False
 		ElseIf m_v(9).x >= xm1 Then
 			esito = False
-		ElseIf m_v(9).y >= Me.PrVal(0, 1).y Then
+		ElseIf m_v(9).y >= Me.Vertice(0, 1).y Then
 			esito = False
-		ElseIf m_v(9).y < Me.PrVal(0, 10).y Then
-			esito = False
-		End If
-		If m_v(10).x < Me.PrVal(0, 11).x Then
-			esito = False
-		ElseIf m_v(10).x > Me.PrVal(0, 9).x Then
-			esito = False
-		ElseIf m_v(10).y > Me.PrVal(0, 9).y Then
-			esito = False
-		ElseIf m_v(10).y < Me.PrVal(0, 11).y Then
+		ElseIf m_v(9).y < Me.Vertice(0, 10).y Then
 			esito = False
 		End If
-		If m_v(11).x > Me.PrVal(0, 10).x Then
+		If m_v(10).x < Me.Vertice(0, 11).x Then
+			esito = False
+		ElseIf m_v(10).x > Me.Vertice(0, 9).x Then
+			esito = False
+		ElseIf m_v(10).y > Me.Vertice(0, 9).y Then
+			esito = False
+		ElseIf m_v(10).y < Me.Vertice(0, 11).y Then
+			esito = False
+		End If
+		If m_v(11).x > Me.Vertice(0, 10).x Then
 			esito = False
 		ElseIf m_v(11).x <= xm2 Then
 			esito = False
-		ElseIf m_v(11).y > Me.PrVal(0, 10).y Then
+		ElseIf m_v(11).y > Me.Vertice(0, 10).y Then
 			esito = False
 		End If
-		If m_v(12).x < Me.PrVal(0, 13).x Then
+		If m_v(12).x < Me.Vertice(0, 13).x Then
 			esito = False
 		ElseIf m_v(12).x >= xm2 Then
 			esito = False
-		ElseIf m_v(12).y > Me.PrVal(0, 13).y Then
+		ElseIf m_v(12).y > Me.Vertice(0, 13).y Then
 			esito = False
 		End If
-		If m_v(13).x > Me.PrVal(0, 12).x Then
+		If m_v(13).x > Me.Vertice(0, 12).x Then
 			esito = False
-		ElseIf m_v(13).x < Me.PrVal(0, 14).x Then
+		ElseIf m_v(13).x < Me.Vertice(0, 14).x Then
 			esito = False
-		ElseIf m_v(13).y > Me.PrVal(0, 14).y Then
+		ElseIf m_v(13).y > Me.Vertice(0, 14).y Then
 			esito = False
-		ElseIf m_v(13).y < Me.PrVal(0, 12).y Then
-			esito = False
-		End If
-		If m_v(14).x > Me.PrVal(0, 13).x Then
-			esito = False
-		ElseIf m_v(14).x <= Me.PrVal(0, 15).x Then
-			esito = False
-		ElseIf m_v(14).y >= Me.PrVal(0, 0).y Then
-			esito = False
-		ElseIf m_v(14).y < Me.PrVal(0, 13).y Then
+		ElseIf m_v(13).y < Me.Vertice(0, 12).y Then
 			esito = False
 		End If
-		If m_v(15).x >= Me.PrVal(0, 14).x Then
+		If m_v(14).x > Me.Vertice(0, 13).x Then
 			esito = False
-		ElseIf m_v(15).y >= Me.PrVal(0, 0).y Then
+		ElseIf m_v(14).x <= Me.Vertice(0, 15).x Then
 			esito = False
-		ElseIf m_v(15).y < Me.PrVal(0, 13).y Then
+		ElseIf m_v(14).y >= Me.Vertice(0, 0).y Then
+			esito = False
+		ElseIf m_v(14).y < Me.Vertice(0, 13).y Then
+			esito = False
+		End If
+		If m_v(15).x >= Me.Vertice(0, 14).x Then
+			esito = False
+		ElseIf m_v(15).y >= Me.Vertice(0, 0).y Then
+			esito = False
+		ElseIf m_v(15).y < Me.Vertice(0, 13).y Then
 			esito = False
 		End If
 		Return esito
@@ -353,7 +353,7 @@ Friend Class PrxSezTDoppiaSimmetrica
 	''' </summary>
 	Default Public Overrides ReadOnly Property PcVal(ByVal i As Integer) As G2dPunto
 		Get
-			Return Me.PrVal(0, i)
+			Return Me.Vertice(0, i)
 		End Get
 	End Property
 
@@ -383,7 +383,7 @@ Friend Class PrxSezTDoppiaSimmetrica
 				For j As Integer = 0 To m_v.Length - 1
 					' Rollback from the accepted shape, so the next drag starts from the last
 					' valid geometry.
-					m_v(j) = Me.PrVal(0, j)
+					m_v(j) = Me.Vertice(0, j)
 				Next
 			End If
 		End If
@@ -406,9 +406,9 @@ Friend Class PrxSezTDoppiaSimmetrica
 			' Midpoint of the edge from vertex i to vertex i + 1. The last edge wraps round, so i
 			' = 15 gives the midpoint of vertices 15 and 0.
 			If i + 1 <= Me.PmNum - 1 Then
-				Return G2d.PuntoMedio(Me.PrVal(0, i), Me.PrVal(0, i + 1), 0.5)
+				Return G2d.PuntoMedio(Me.Vertice(0, i), Me.Vertice(0, i + 1), 0.5)
 			Else
-				Return G2d.PuntoMedio(Me.PrVal(0, i), Me.PrVal(0, 0), 0.5)
+				Return G2d.PuntoMedio(Me.Vertice(0, i), Me.Vertice(0, 0), 0.5)
 			End If
 		End Get
 	End Property
@@ -443,45 +443,45 @@ Friend Class PrxSezTDoppiaSimmetrica
 			Dim dist As Double
 			Dim testo As String
 			dist = m_v(1).y - m_v(5).y
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			' Dimension points come from m_v, so the bounds follow the working copy even when it
 			' differs from the accepted shape.
-			ir = Cad.LimitiQuota(dis, m_v(5), m_v(1), m_v(1).Traslato(dm, 0), Cad.TipoQuota.Ordinata, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
+			ir = Cad.LimitiQuota(dis, m_v(5), m_v(1), m_v(1).Traslato(dm, 0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(0).y - m_v(15).y
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-			ir = Cad.LimitiQuota(dis, m_v(15), m_v(0), m_v(0).Traslato(-dm, 0), Cad.TipoQuota.Ordinata, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			ir = Cad.LimitiQuota(dis, m_v(15), m_v(0), m_v(0).Traslato(-dm, 0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(14).x - m_v(15).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			ir = Cad.LimitiQuota(dis, m_v(14), m_v(15), m_v(0).Traslato(0, dm), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(9).x - m_v(14).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			ir = Cad.LimitiQuota(dis, m_v(9), m_v(14), m_v(0).Traslato(0, dm), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(2).x - m_v(3).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			ir = Cad.LimitiQuota(dis, m_v(3), m_v(2), m_v(1).Traslato(0, dm), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(3).x - m_v(8).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			ir = Cad.LimitiQuota(dis, m_v(3), m_v(8), m_v(1).Traslato(0, dm), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(1).x - m_v(0).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			' Offset 2 * dm puts the overall dimension from vertex 0 to vertex 1 above the partial
 			' dimensions placed at offset dm.
 			ir = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(1).Traslato(0, 2 * dm), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
@@ -489,43 +489,43 @@ Friend Class PrxSezTDoppiaSimmetrica
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(11).x - m_v(12).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			ir = Cad.LimitiQuota(dis, m_v(11), m_v(12), m_v(11).Traslato(0, -dm), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(5).x - m_v(6).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			ir = Cad.LimitiQuota(dis, m_v(5), m_v(6), m_v(5).Traslato(0, -dm), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(14).y - m_v(13).y
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-			ir = Cad.LimitiQuota(dis, m_v(14), m_v(13), m_v(15).Traslato(-dm, 0), Cad.TipoQuota.Ordinata, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			ir = Cad.LimitiQuota(dis, m_v(14), m_v(13), m_v(15).Traslato(-dm, 0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(13).x - m_v(14).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			ir = Cad.LimitiQuota(dis, m_v(14), m_v(13), m_v(12).Traslato(0, -dm), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(9).x - m_v(10).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			ir = Cad.LimitiQuota(dis, m_v(10), m_v(9), m_v(11).Traslato(0, -dm), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(7).x - m_v(8).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			ir = Cad.LimitiQuota(dis, m_v(8), m_v(7), m_v(6).Traslato(0, -dm), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
 
 			dist = m_v(3).x - m_v(4).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			ir = Cad.LimitiQuota(dis, m_v(4), m_v(3), m_v(5).Traslato(0, -dm), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, testo, tr_rf, st_q)
 			l_rf.Includi(ir.PMin)
 			l_rf.Includi(ir.PMax)
@@ -577,61 +577,61 @@ Friend Class PrxSezTDoppiaSimmetrica
 			'disegno delle quote nel sistema finito
 			Dim dist As Double, testo As String
 			dist = m_v(1).y - m_v(5).y
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-			Cad.DisegnaQuota(dis, m_v(5), m_v(1), m_v(1).Traslato(dm, 0), testo, Cad.TipoQuota.Ordinata, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			Cad.DisegnaQuota(dis, m_v(5), m_v(1), m_v(1).Traslato(dm, 0), testo, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(0).y - m_v(15).y
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-			Cad.DisegnaQuota(dis, m_v(15), m_v(0), m_v(0).Traslato(-dm, 0), testo, Cad.TipoQuota.Ordinata, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			Cad.DisegnaQuota(dis, m_v(15), m_v(0), m_v(0).Traslato(-dm, 0), testo, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(14).x - m_v(15).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			Cad.DisegnaQuota(dis, m_v(14), m_v(15), m_v(0).Traslato(0, dm), testo, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(9).x - m_v(14).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			Cad.DisegnaQuota(dis, m_v(9), m_v(14), m_v(0).Traslato(0, dm), testo, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(2).x - m_v(3).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			Cad.DisegnaQuota(dis, m_v(3), m_v(2), m_v(1).Traslato(0, dm), testo, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(3).x - m_v(8).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			Cad.DisegnaQuota(dis, m_v(3), m_v(8), m_v(1).Traslato(0, dm), testo, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(1).x - m_v(0).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			' Stacked at 2 * dm above the two partial dimensions between vertices 3, 2 and 8,
 			' which sit at dm.
 			Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(1).Traslato(0, 2 * dm), testo, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(11).x - m_v(12).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			Cad.DisegnaQuota(dis, m_v(11), m_v(12), m_v(11).Traslato(0, -dm), testo, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(5).x - m_v(6).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			Cad.DisegnaQuota(dis, m_v(5), m_v(6), m_v(5).Traslato(0, -dm), testo, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(14).y - m_v(13).y
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-			Cad.DisegnaQuota(dis, m_v(14), m_v(13), m_v(15).Traslato(-dm, 0), testo, Cad.TipoQuota.Ordinata, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			Cad.DisegnaQuota(dis, m_v(14), m_v(13), m_v(15).Traslato(-dm, 0), testo, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(13).x - m_v(14).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			Cad.DisegnaQuota(dis, m_v(14), m_v(13), m_v(12).Traslato(0, -dm), testo, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(9).x - m_v(10).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			Cad.DisegnaQuota(dis, m_v(10), m_v(9), m_v(11).Traslato(0, -dm), testo, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(7).x - m_v(8).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			Cad.DisegnaQuota(dis, m_v(8), m_v(7), m_v(6).Traslato(0, -dm), testo, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 
 			dist = m_v(3).x - m_v(4).x
-			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
+			testo = g_dp.UnitaMisura.TestoNumero(dist, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
 			Cad.DisegnaQuota(dis, m_v(4), m_v(3), m_v(5).Traslato(0, -dm), testo, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, st_q, opzd)
 		End If
 		If m_ddat Then Me.EseguiDisegnoDati(dis, tr_rf, tr_fd, ist, opzd, dm + 2 * st_q.Testo.Altezza)

@@ -15,14 +15,14 @@ Friend Class PrxSezTRovesciaSimmetrica
   Private m_v(7) As G2dPunto
 
   ''' <summary>
-  ''' The working copy m_v starts equal to the committed vertices Me(0, i). Moves edit only m_v, and
+  ''' The working copy m_v starts equal to the committed vertices Vertice(0, i). Moves edit only m_v, and
   ''' only PcImposta with pdef writes it back.
   ''' </summary>
   Friend Sub New(ByVal db As DBTravPrec, ByVal psez As Integer, ByVal dquo As Boolean, ByVal ddat As Boolean, ByVal dgc As Boolean)
     MyBase.New(db, psez, dquo, ddat, dgc)
     Dim i As Integer
     For i = 0 To m_v.Length - 1
-      m_v(i) = Me(0, i)
+      m_v(i) = Vertice(0, i)
     Next
   End Sub
 
@@ -37,7 +37,7 @@ Friend Class PrxSezTRovesciaSimmetrica
     ' The mirror axis is the midpoint of committed vertices 0 and 1. Every move that touches 0 or
     ' 1 sets both symmetric about it, so the axis does not shift after a commit. Example: vertices
     ' at x -30 and 30 give an axis at 0, and dragging vertex 0 to x -40 puts vertex 1 at 40.
-    Dim x As Double = 0.5 * (Me(0, 0).x + Me(0, 1).x)
+    Dim x As Double = 0.5 * (Vertice(0, 0).x + Vertice(0, 1).x)
     Select Case i
       Case 0
         ' Vertices 0 and 7 share x, as do 1 and 2, so a top corner drags the corner below it on
@@ -105,64 +105,64 @@ Friend Class PrxSezTRovesciaSimmetrica
   ''' <remarks></remarks>
   Private Function ControllaVertici() As Boolean
     ' All eight working vertices are checked, because a move also shifts its mirror and vertical
-    ' partner. Each is compared with the committed positions Me(0, j), not the working ones. Where
+    ' partner. Each is compared with the committed positions Vertice(0, j), not the working ones. Where
     ' equality passes, as with vertex 6 level with vertex 7, a zero-height segment is accepted.
     ' Strict tests forbid it.
     Dim b As Boolean
-    Dim m As Double = 0.5 * (Me(0, 0).x + Me(0, 1).x)
+    Dim m As Double = 0.5 * (Vertice(0, 0).x + Vertice(0, 1).x)
     b = True
     ' Vertices 0 and 7 must stay left of the axis and 1 and 2 right of it, so the outline cannot
     ' fold through the axis.
     If m_v(0).x >= m Then
       b = False
-    ElseIf m_v(0).y < Me(0, 7).y Then
+    ElseIf m_v(0).y < Vertice(0, 7).y Then
       b = False
     End If
     If m_v(1).x <= m Then
       b = False
-    ElseIf m_v(1).y < Me(0, 2).y Then
+    ElseIf m_v(1).y < Vertice(0, 2).y Then
       b = False
     End If
     If m_v(2).x <= m Then
       b = False
-    ElseIf m_v(2).x >= Me(0, 3).x Then
+    ElseIf m_v(2).x >= Vertice(0, 3).x Then
       b = False
-    ElseIf m_v(2).y > Me(0, 1).y Then
+    ElseIf m_v(2).y > Vertice(0, 1).y Then
       b = False
-    ElseIf m_v(2).y < Me(0, 3).y Then
-      b = False
-    End If
-    If m_v(3).x < Me(0, 2).x Then
-      b = False
-    ElseIf m_v(3).y > Me(0, 2).y Then
-      b = False
-    ElseIf m_v(3).y <= Me(0, 4).y Then
+    ElseIf m_v(2).y < Vertice(0, 3).y Then
       b = False
     End If
-    If m_v(4).x < Me(0, 2).x Then
+    If m_v(3).x < Vertice(0, 2).x Then
       b = False
-    ElseIf m_v(4).y >= Me(0, 3).y Then
+    ElseIf m_v(3).y > Vertice(0, 2).y Then
       b = False
-    End If
-    If m_v(5).x > Me(0, 7).x Then
-      b = False
-    ElseIf m_v(5).y >= Me(0, 6).y Then
+    ElseIf m_v(3).y <= Vertice(0, 4).y Then
       b = False
     End If
-    If m_v(6).x > Me(0, 7).x Then
+    If m_v(4).x < Vertice(0, 2).x Then
       b = False
-    ElseIf m_v(6).y > Me(0, 7).y Then
+    ElseIf m_v(4).y >= Vertice(0, 3).y Then
       b = False
-    ElseIf m_v(6).y <= Me(0, 5).y Then
+    End If
+    If m_v(5).x > Vertice(0, 7).x Then
+      b = False
+    ElseIf m_v(5).y >= Vertice(0, 6).y Then
+      b = False
+    End If
+    If m_v(6).x > Vertice(0, 7).x Then
+      b = False
+    ElseIf m_v(6).y > Vertice(0, 7).y Then
+      b = False
+    ElseIf m_v(6).y <= Vertice(0, 5).y Then
       b = False
     End If
     If m_v(7).x >= m Then
       b = False
-    ElseIf m_v(7).x <= Me(0, 6).x Then
+    ElseIf m_v(7).x <= Vertice(0, 6).x Then
       b = False
-    ElseIf m_v(7).y > Me(0, 0).y Then
+    ElseIf m_v(7).y > Vertice(0, 0).y Then
       b = False
-    ElseIf m_v(7).y < Me(0, 6).y Then
+    ElseIf m_v(7).y < Vertice(0, 6).y Then
       b = False
     End If
     Return b
@@ -178,7 +178,7 @@ Friend Class PrxSezTRovesciaSimmetrica
 
   Public Overloads Overrides ReadOnly Property PcVal(ByVal i As Integer) As G2dPunto
     Get
-      Return Me(0, i)
+      Return Vertice(0, i)
     End Get
   End Property
 
@@ -198,7 +198,7 @@ Friend Class PrxSezTRovesciaSimmetrica
       Else
         Dim j As Integer
         For j = 0 To m_v.Length - 1
-          m_v(j) = Me(0, j)
+          m_v(j) = Vertice(0, j)
         Next
       End If
     End If
@@ -220,9 +220,9 @@ Friend Class PrxSezTRovesciaSimmetrica
       ' Midpoint of the edge from i to i+1. The last edge closes back to vertex 0, so i = 7 gives
       ' the midpoint of vertices 7 and 0.
       If i + 1 <= PmNum - 1 Then
-        Return G2d.PuntoMedio(Me(0, i), Me(0, i + 1), 0.5)
+        Return G2d.PuntoMedio(Vertice(0, i), Vertice(0, i + 1), 0.5)
       End If
-      Return G2d.PuntoMedio(Me(0, i), Me(0, 0), 0.5)
+      Return G2d.PuntoMedio(Vertice(0, i), Vertice(0, 0), 0.5)
     End Get
   End Property
 
@@ -251,39 +251,39 @@ Friend Class PrxSezTRovesciaSimmetrica
       Dim d As Double
       Dim vl As String
       d = m_v(1).x - m_v(0).x
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       ' These dimensions and style toggles must match DisegnaElemento one for one, or the limits
       ' will not cover what is drawn.
-      e = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(0), eTQ.Lineare, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
+      e = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
       limsez.Includi(e.PMin)
       limsez.Includi(e.PMax)
       d = m_v(1).y - m_v(4).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       ' Only this dimension is built with DisegnaSoloTesto False. Setting it back to True keeps
       ' the following ones text only.
       stileq.DisegnaSoloTesto = False
       ' The overall height is placed m to the right of bottom corner 4, away from the outline.
-      e = Cad.LimitiQuota(dis, m_v(1), m_v(4), m_v(4).Traslato(m, 0), eTQ.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
+      e = Cad.LimitiQuota(dis, m_v(1), m_v(4), m_v(4).Traslato(m, 0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
       stileq.DisegnaSoloTesto = True
       limsez.Includi(e.PMin)
       limsez.Includi(e.PMax)
       d = m_v(4).x - m_v(5).x
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      e = Cad.LimitiQuota(dis, m_v(5), m_v(4), m_v(4), eTQ.Lineare, G2d.Allineamento.SottoCentro, vl, tr_rf, stileq)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      e = Cad.LimitiQuota(dis, m_v(5), m_v(4), m_v(4), Cad.TipoQuota.Allineata, G2d.Allineamento.SottoCentro, vl, tr_rf, stileq)
       limsez.Includi(e.PMin)
       limsez.Includi(e.PMax)
       ' Heights from 6 to 7 and from 5 to 6 are measured on the left only, since the right side
       ' mirrors them.
       d = m_v(7).y - m_v(6).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       stileq.DisegnaSoloTesto = False
-      e = Cad.LimitiQuota(dis, m_v(6), m_v(7), m_v(6), eTQ.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
+      e = Cad.LimitiQuota(dis, m_v(6), m_v(7), m_v(6), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
       stileq.DisegnaSoloTesto = True
       limsez.Includi(e.PMin)
       limsez.Includi(e.PMax)
       d = m_v(6).y - m_v(5).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      e = Cad.LimitiQuota(dis, m_v(5), m_v(6), m_v(6), eTQ.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      e = Cad.LimitiQuota(dis, m_v(5), m_v(6), m_v(6), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
       limsez.Includi(e.PMin)
       limsez.Includi(e.PMax)
     End If
@@ -334,24 +334,24 @@ Friend Class PrxSezTRovesciaSimmetrica
       Dim d As Double
       Dim vl As String
       d = m_v(1).x - m_v(0).x
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(0), vl, eTQ.Lineare, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(0), vl, Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
       d = m_v(1).y - m_v(4).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       stileq.DisegnaSoloTesto = False
-      Cad.DisegnaQuota(dis, m_v(1), m_v(4), m_v(4).Traslato(m, 0), vl, eTQ.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
+      Cad.DisegnaQuota(dis, m_v(1), m_v(4), m_v(4).Traslato(m, 0), vl, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
       stileq.DisegnaSoloTesto = True
       d = m_v(4).x - m_v(5).x
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Cad.DisegnaQuota(dis, m_v(5), m_v(4), m_v(4), vl, eTQ.Lineare, G2d.Allineamento.SottoCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Cad.DisegnaQuota(dis, m_v(5), m_v(4), m_v(4), vl, Cad.TipoQuota.Allineata, G2d.Allineamento.SottoCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
       d = m_v(7).y - m_v(6).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       stileq.DisegnaSoloTesto = False
-      Cad.DisegnaQuota(dis, m_v(6), m_v(7), m_v(6), vl, eTQ.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
+      Cad.DisegnaQuota(dis, m_v(6), m_v(7), m_v(6), vl, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
       stileq.DisegnaSoloTesto = True
       d = m_v(6).y - m_v(5).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Cad.DisegnaQuota(dis, m_v(5), m_v(6), m_v(6), vl, eTQ.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Cad.DisegnaQuota(dis, m_v(5), m_v(6), m_v(6), vl, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
     End If
     If Me.m_ddat Then
       Me.EseguiDisegnoDati(dis, tr_rf, tr_fd, ist, opzd, m + 2.0F * stileq.Testo.Altezza)
@@ -359,7 +359,7 @@ Friend Class PrxSezTRovesciaSimmetrica
   End Sub
 
   Public Overrides Function Clone() As CadElemento
-    ' The clone's constructor reloads its working vertices from Me(0, i), so a pending preview in
+    ' The clone's constructor reloads its working vertices from Vertice(0, i), so a pending preview in
     ' m_v is not copied.
     Return New PrxSezTRovesciaSimmetrica(m_db, m_psez, m_dquo, m_ddat, m_dgc)
   End Function

@@ -15,14 +15,14 @@ Friend Class PrxSezTSimmetrica
   Private m_v(7) As G2dPunto
 
   ''' <summary>
-  ''' m_v is the editable copy of the committed vertices Me(0, i). It reaches the section only
+  ''' m_v is the editable copy of the committed vertices Vertice(0, i). It reaches the section only
   ''' through ImpostaVertici in PcImposta.
   ''' </summary>
   Friend Sub New(ByVal db As DBTravPrec, ByVal psez As Integer, ByVal dquo As Boolean, ByVal ddat As Boolean, ByVal dgc As Boolean)
     MyBase.New(db, psez, dquo, ddat, dgc)
     Dim i As Integer
     For i = 0 To m_v.Length - 1
-      m_v(i) = Me(0, i)
+      m_v(i) = Vertice(0, i)
     Next
   End Sub
 
@@ -37,7 +37,7 @@ Friend Class PrxSezTSimmetrica
     ' The axis is the midpoint of committed vertices 0 and 1. Moves of 0, 1, 2 or 7 keep 0 and 1
     ' symmetric about it, so a commit never moves the axis. Example: -25 and 25 give 0, and vertex
     ' 1 dragged to x 35 sends vertex 0 to -35.
-    Dim x As Double = 0.5 * (Me(0, 0).x + Me(0, 1).x)
+    Dim x As Double = 0.5 * (Vertice(0, 0).x + Vertice(0, 1).x)
     Select Case i
       Case 0
         m_v(0) = p
@@ -104,67 +104,67 @@ Friend Class PrxSezTSimmetrica
   ''' <returns>true se la disposizione dei vertici è corretta</returns>
   ''' <remarks></remarks>
   Private Function ControllaVertici() As Boolean
-    ' Every working vertex is compared with committed positions Me(0, j), not with other working
+    ' Every working vertex is compared with committed positions Vertice(0, j), not with other working
     ' vertices. A move also shifts its mirror and vertical partner, so all eight must pass.
     Dim b As Boolean
-    Dim m As Double = 0.5 * (Me(0, 0).x + Me(0, 1).x)
+    Dim m As Double = 0.5 * (Vertice(0, 0).x + Vertice(0, 1).x)
     b = True
     ' The top flange must stay at least as wide as the web: vertices 0 and 7 not right of
     ' committed 6, and 1 and 2 not left of committed 3.
-    If m_v(0).x > Me(0, 6).x Then
+    If m_v(0).x > Vertice(0, 6).x Then
       b = False
-    ElseIf m_v(0).y <= Me(0, 7).y Then
-      b = False
-    End If
-    If m_v(1).x < Me(0, 3).x Then
-      b = False
-    ElseIf m_v(1).y <= Me(0, 2).y Then
+    ElseIf m_v(0).y <= Vertice(0, 7).y Then
       b = False
     End If
-    If m_v(2).x < Me(0, 3).x Then
+    If m_v(1).x < Vertice(0, 3).x Then
       b = False
-    ElseIf m_v(2).y >= Me(0, 1).y Then
-      b = False
-    ElseIf m_v(2).y < Me(0, 3).y Then
+    ElseIf m_v(1).y <= Vertice(0, 2).y Then
       b = False
     End If
-    If m_v(3).x > Me(0, 2).x Then
+    If m_v(2).x < Vertice(0, 3).x Then
+      b = False
+    ElseIf m_v(2).y >= Vertice(0, 1).y Then
+      b = False
+    ElseIf m_v(2).y < Vertice(0, 3).y Then
+      b = False
+    End If
+    If m_v(3).x > Vertice(0, 2).x Then
       b = False
     ElseIf m_v(3).x <= m Then
       b = False
-    ElseIf m_v(3).y > Me(0, 2).y Then
+    ElseIf m_v(3).y > Vertice(0, 2).y Then
       b = False
-    ElseIf m_v(3).y < Me(0, 4).y Then
+    ElseIf m_v(3).y < Vertice(0, 4).y Then
       b = False
     End If
-    If m_v(4).x > Me(0, 2).x Then
+    If m_v(4).x > Vertice(0, 2).x Then
       b = False
     ElseIf m_v(4).x <= m Then
       b = False
-    ElseIf m_v(4).y > Me(0, 3).y Then
+    ElseIf m_v(4).y > Vertice(0, 3).y Then
       b = False
     End If
-    If m_v(5).x < Me(0, 7).x Then
+    If m_v(5).x < Vertice(0, 7).x Then
       b = False
     ElseIf m_v(5).x >= m Then
       b = False
-    ElseIf m_v(5).y > Me(0, 6).y Then
+    ElseIf m_v(5).y > Vertice(0, 6).y Then
       b = False
     End If
     If m_v(6).x >= m Then
       b = False
-    ElseIf m_v(6).x < Me(0, 7).x Then
+    ElseIf m_v(6).x < Vertice(0, 7).x Then
       b = False
-    ElseIf m_v(6).y > Me(0, 7).y Then
+    ElseIf m_v(6).y > Vertice(0, 7).y Then
       b = False
-    ElseIf m_v(6).y < Me(0, 5).y Then
+    ElseIf m_v(6).y < Vertice(0, 5).y Then
       b = False
     End If
-    If m_v(7).x > Me(0, 6).x Then
+    If m_v(7).x > Vertice(0, 6).x Then
       b = False
-    ElseIf m_v(7).y >= Me(0, 0).y Then
+    ElseIf m_v(7).y >= Vertice(0, 0).y Then
       b = False
-    ElseIf m_v(7).y < Me(0, 6).y Then
+    ElseIf m_v(7).y < Vertice(0, 6).y Then
       b = False
     End If
     Return b
@@ -180,7 +180,7 @@ Friend Class PrxSezTSimmetrica
 
   Public Overloads Overrides ReadOnly Property PcVal(ByVal i As Integer) As G2dPunto
     Get
-      Return Me(0, i)
+      Return Vertice(0, i)
     End Get
   End Property
 
@@ -200,7 +200,7 @@ Friend Class PrxSezTSimmetrica
       Else
         Dim j As Integer
         For j = 0 To m_v.Length - 1
-          m_v(j) = Me(0, j)
+          m_v(j) = Vertice(0, j)
         Next
       End If
     End If
@@ -221,9 +221,9 @@ Friend Class PrxSezTSimmetrica
     Get
       ' Edge midpoint from i to i+1. For i = 7 the edge wraps to vertex 0.
       If i + 1 <= PmNum - 1 Then
-        Return G2d.PuntoMedio(Me(0, i), Me(0, i + 1), 0.5)
+        Return G2d.PuntoMedio(Vertice(0, i), Vertice(0, i + 1), 0.5)
       End If
-      Return G2d.PuntoMedio(Me(0, i), Me(0, 0), 0.5)
+      Return G2d.PuntoMedio(Vertice(0, i), Vertice(0, 0), 0.5)
     End Get
   End Property
 
@@ -251,36 +251,36 @@ Friend Class PrxSezTSimmetrica
       Dim d As Double
       Dim vl As String
       d = m_v(1).x - m_v(0).x
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       ' Must mirror DisegnaElemento dimension by dimension, including the DisegnaSoloTesto
       ' toggles, or the limits miss drawn parts.
-      e = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(0), eTQ.Lineare, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
+      e = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
       limsez.Includi(e.PMin)
       limsez.Includi(e.PMax)
       d = m_v(1).y - m_v(4).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       stileq.DisegnaSoloTesto = False
       ' The overall height goes m to the right of top corner 1, the side of the wide flange.
-      e = Cad.LimitiQuota(dis, m_v(1), m_v(4), m_v(1).Traslato(m, 0), eTQ.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
+      e = Cad.LimitiQuota(dis, m_v(1), m_v(4), m_v(1).Traslato(m, 0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
       stileq.DisegnaSoloTesto = True
       limsez.Includi(e.PMin)
       limsez.Includi(e.PMax)
       d = m_v(4).x - m_v(5).x
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      e = Cad.LimitiQuota(dis, m_v(5), m_v(4), m_v(4), eTQ.Lineare, G2d.Allineamento.SottoCentro, vl, tr_rf, stileq)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      e = Cad.LimitiQuota(dis, m_v(5), m_v(4), m_v(4), Cad.TipoQuota.Allineata, G2d.Allineamento.SottoCentro, vl, tr_rf, stileq)
       limsez.Includi(e.PMin)
       limsez.Includi(e.PMax)
       ' Flange edge height from 7 to 0 and the height from 6 to 7 are dimensioned on the left side
       ' only. The right side mirrors them.
       d = m_v(0).y - m_v(7).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      e = Cad.LimitiQuota(dis, m_v(7), m_v(0), m_v(0), eTQ.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      e = Cad.LimitiQuota(dis, m_v(7), m_v(0), m_v(0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
       limsez.Includi(e.PMin)
       limsez.Includi(e.PMax)
       d = m_v(7).y - m_v(6).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       stileq.DisegnaSoloTesto = False
-      e = Cad.LimitiQuota(dis, m_v(6), m_v(7), m_v(7), eTQ.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
+      e = Cad.LimitiQuota(dis, m_v(6), m_v(7), m_v(7), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, vl, tr_rf, stileq)
       limsez.Includi(e.PMin)
       limsez.Includi(e.PMax)
     End If
@@ -331,23 +331,23 @@ Friend Class PrxSezTSimmetrica
       Dim d As Double
       Dim vl As String
       d = m_v(1).x - m_v(0).x
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(0), vl, eTQ.Lineare, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(0), vl, Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
       d = m_v(1).y - m_v(4).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       stileq.DisegnaSoloTesto = False
-      Cad.DisegnaQuota(dis, m_v(1), m_v(4), m_v(1).Traslato(m, 0), vl, eTQ.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
+      Cad.DisegnaQuota(dis, m_v(1), m_v(4), m_v(1).Traslato(m, 0), vl, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
       stileq.DisegnaSoloTesto = True
       d = m_v(4).x - m_v(5).x
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Cad.DisegnaQuota(dis, m_v(5), m_v(4), m_v(4), vl, eTQ.Lineare, G2d.Allineamento.SottoCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Cad.DisegnaQuota(dis, m_v(5), m_v(4), m_v(4), vl, Cad.TipoQuota.Allineata, G2d.Allineamento.SottoCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
       d = m_v(0).y - m_v(7).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
-      Cad.DisegnaQuota(dis, m_v(7), m_v(0), m_v(0), vl, eTQ.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      Cad.DisegnaQuota(dis, m_v(7), m_v(0), m_v(0), vl, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
       d = m_v(7).y - m_v(6).y
-      vl = g_dp.UnitaMisura.TestoNumero(d, eTUM.EdilGrandezzeLineari, UMis.OpzTesto.Predefinito.OpzioniNumero)
+      vl = g_dp.UnitaMisura.TestoNumero(d, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
       stileq.DisegnaSoloTesto = False
-      Cad.DisegnaQuota(dis, m_v(6), m_v(7), m_v(7), vl, eTQ.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
+      Cad.DisegnaQuota(dis, m_v(6), m_v(7), m_v(7), vl, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stileq, opzd)
     End If
     If Me.m_ddat Then
       Me.EseguiDisegnoDati(dis, tr_rf, tr_fd, ist, opzd, m + 2.0F * stileq.Testo.Altezza)
@@ -355,7 +355,7 @@ Friend Class PrxSezTSimmetrica
   End Sub
 
   Public Overrides Function Clone() As CadElemento
-    ' The constructor reloads m_v from Me(0, i), so the clone holds only committed vertices.
+    ' The constructor reloads m_v from Vertice(0, i), so the clone holds only committed vertices.
     Return New PrxSezTSimmetrica(m_db, m_psez, m_dquo, m_ddat, m_dgc)
   End Function
 

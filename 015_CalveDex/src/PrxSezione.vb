@@ -100,32 +100,32 @@ Friend MustInherit Class PrxSezione
         ' 60 by 120 section gives sc = 90, and a factor of 0.02 gives a height of 1.8.
         sc = 0.5 * (b + h)
         s = Math.Max(CSng(g_dp.ParGlo(0).ParDouble(0) * sc), 1)
-        stqu.DimensioniStile = DimensioniStile.Stile_Punto
+        stqu.DimensioniStile = DimensioniStile.DimensioniFoglio
         stqu.DisegnaSoloTesto = True
         stqu.Testo.Altezza = s
         stqu.AdattaTesto = g_dp.ParGlo(0).ParBoolean(0)
         ' The arrow is a fifth of the text height, and the extension line is capped at one text
         ' height.
         stqu.DimensioniPuntaFreccia = stqu.Testo.Altezza * 0.2F
-        stqu.StilePuntaFreccia = TipoPuntaFreccia.Freccia
+        stqu.StilePuntaFreccia = TipoPuntaFreccia.FrecciaPiena
         stqu.LunghezzaMaxEstensione = stqu.Testo.Altezza
     End Sub
 
     Protected Sub CadImpostaStileTratto(ByVal sttr As CadStileTratto)
-        sttr.DimensioniStile = DimensioniStile.Stile_Punto
+        sttr.DimensioniStile = DimensioniStile.DimensioniFoglio
     End Sub
 
     Protected Sub CadImpostaStileRetinoSezione(ByVal stre As CadStileRetino)
-        stre.DimensioniStile = DimensioniStile.Stile_Punto
+        stre.DimensioniStile = DimensioniStile.DimensioniFoglio
         stre.UsaRiempimento = True
-        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Pieno
+        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre.Riempimento.Colore = g_dp.ParGlo(0).ParColor(0)
     End Sub
 
     Protected Sub CadImpostaStileRetinoGetto(ByVal stre As CadStileRetino)
-        stre.DimensioniStile = DimensioniStile.Stile_Punto
+        stre.DimensioniStile = DimensioniStile.DimensioniFoglio
         stre.UsaRiempimento = True
-        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Pieno
+        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre.Riempimento.Colore = g_dp.ParGlo(0).ParColor(7)
     End Sub
 
@@ -138,21 +138,21 @@ Friend MustInherit Class PrxSezione
         s = Math.Max(CSng(g_dp.ParGlo(0).ParDouble(37) * sc), 1)
         stte.Testo.Altezza = s
         stte.Testo.NomeFont = "Arial"
-        stte.DimensioniStile = DimensioniStile.Stile_Punto
+        stte.DimensioniStile = DimensioniStile.DimensioniFoglio
         ' The background and black border are drawn only when this option is set.
         If g_dp.ParGlo(0).ParBoolean(1) Then
             stte.UsaSfondo = True
-            stte.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Pieno
+            stte.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             stte.RiempimentoSfondo.Colore = g_dp.ParGlo(0).ParColor(32)
             stte.UsaBordo = True
-            stte.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Pieno
+            stte.RiempimentoBordo.Tipo = CadDatiTinta.TipoRetino.Colore
             stte.RiempimentoBordo.Colore = Color.Black
         End If
     End Sub
 
     Protected Sub CadImpostaStileRetinoForo(ByVal stre As CadStileRetino)
         stre.UsaRiempimento = True
-        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Pieno
+        stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre.Riempimento.Colore = Color.White
     End Sub
 
@@ -265,7 +265,7 @@ Friend MustInherit Class PrxSezione
             s.AppendFormat("Yg [cm]: {0:N1}", m_db.se2_ybaA(m_psez))
         End If
 
-        mot_cad = MCAdattamento.Adatta_Nessuno
+        mot_cad = MCAdattamento.Nessuno
         mrd = G2d.MarginiRett.Zero
         ' Equal margins of 2.5% of the box width on every side, which is 1.5 in the example above.
         mrd.Sinistro = 0.025 * lung

@@ -21,9 +21,9 @@ Partial Module Relazione
             rtab = New MideVan.RelETabella(rel)
             rtriga = New MideVan.RelTabRiga(rtab)
             rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Tiro massimo cavi effettivo")
-            rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Tensione, umcon, opzT.OpzioniSimbolo)
+            rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Tensioni, umcon, opzT.OpzioniSimbolo)
 
-            rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(Pino.cv3_SspiMax_(), MideVan.UMisConvenzioni.Tipologia.Tensione, umcon, opzT.OpzioniNumero)
+            rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(Pino.cv3_SspiMax_(), MideVan.UMisConvenzioni.Tipologia.Tensioni, umcon, opzT.OpzioniNumero)
             rtriga = New MideVan.RelTabRiga(rtab)
             rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Coef. rilassamento per tiro massimo cavi effettivo (non ridotto) ")
             ' The relaxation coefficient is evaluated at the ratio between the maximum effective
@@ -99,7 +99,7 @@ Partial Module Relazione
         rcella.IntervalloColonne = 3
         rcella = New MideVan.RelTabCella(rtriga)
         rcella.Inserisci("Condizioni di vincolo (distanze in ")
-        rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniSimbolo)
+        rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
         rcella.Inserisci(")")
         rcella.IntervalloColonne = 4
 
@@ -122,9 +122,9 @@ Partial Module Relazione
             rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(db.ap3_descr_appoggio_(db.sp2_PAppSX(i)))
             ' Distances are converted and formatted through umcon, in the length unit shown in the
             ' header.
-            rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(db.sp2_XAppSX(i), MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
+            rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(db.sp2_XAppSX(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
             rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(db.ap3_descr_appoggio_(db.sp2_PAppDX(i)))
-            rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(db.sp2_XAppDX(i), MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
+            rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(db.sp2_XAppDX(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
 
         Next
 
@@ -147,10 +147,10 @@ Partial Module Relazione
         ' Area and inertia get superscript exponents. The centroid coordinates are in plain cm, so
         ' no exponent is inserted for them.
         rpar.Inserisci("Nella tabella seguente, l'area è riportata in [cm")
-        rpar.Inserisci("2", RelPosTesto.ApicePre)
+        rpar.Inserisci("2", RelPosTesto.Apice)
         rpar.Inserisci("], le coordinate del baricentro in [cm")
         rpar.Inserisci("], ed i momenti d'inerzia in [cm")
-        rpar.Inserisci("4", RelPosTesto.ApicePre)
+        rpar.Inserisci("4", RelPosTesto.Apice)
         rpar.Inserisci("]")
 
         rpar = New MideVan.RelEParagrafo(rel)
@@ -162,10 +162,10 @@ Partial Module Relazione
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Descrizione")
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Area")
         ' Subscripts are added with PedPost after the base symbol.
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("z") : rcella.Inserisci("g", RelPosTesto.PedPost)
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("y") : rcella.Inserisci("g", RelPosTesto.PedPost)
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("J") : rcella.Inserisci("z,g", RelPosTesto.PedPost)
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("J") : rcella.Inserisci("y,g", RelPosTesto.PedPost)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("z") : rcella.Inserisci("g", RelPosTesto.Pedice)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("y") : rcella.Inserisci("g", RelPosTesto.Pedice)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("J") : rcella.Inserisci("z,g", RelPosTesto.Pedice)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("J") : rcella.Inserisci("y,g", RelPosTesto.Pedice)
 
         With db
             For k As Integer = 0 To .se2_nro - 1
@@ -204,7 +204,7 @@ Partial Module Relazione
                     file = IO.Path.GetTempFileName
                     Disegni.file_prop_sezione(file, db, k, rel_par_b6_(), rel_par_b7_(), False, rel_par_i4_(), System.Drawing.Color.White)
                     ' rel_par_d0_ and rel_par_d1_ are narrowed to Single for the image.
-                    imm = New MideVan.RelEImmagine(file, MideVan.RelImmagine.RelImgFormato.Png, MideVan.RelStileImm.RelDimImmagine.Big, CSng(rel_par_d0_), CSng(rel_par_d1_), rel)
+                    imm = New MideVan.RelEImmagine(file, MideVan.RelImmagine.RelImgFormato.Jpg, MideVan.RelStileImm.RelDimImmagine.Massime, CSng(rel_par_d0_), CSng(rel_par_d1_), rel)
                     imm.DidInserisci(db.se3_nome_sezione_(k, True, True))
                 Next
             End With
@@ -300,9 +300,9 @@ Partial Module Relazione
         Dim rtriga As New MideVan.RelTabRiga(rtab)
         Dim rcella As MideVan.RelTabCella
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Concio")
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Progressiva sx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Progressiva sx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Sezione sx")
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Progressiva dx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Progressiva dx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Sezione dx")
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Descrizione")
         With db
@@ -314,11 +314,11 @@ Partial Module Relazione
                 .ln3_estremi_x_intervallo(k, progi, progf)
                 rtriga = New MideVan.RelTabRiga(rtab)
                 rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(String.Format("{0}", k + 1))
-                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(progi, MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
+                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(progi, MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
                 ' Section indices are zero-based and printed one-based, matching the numbering in
                 ' the section table.
                 rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(String.Format("{0}", isez + 1))
-                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(progf, MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
+                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(progf, MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
                 rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(String.Format("{0}", fsez + 1))
                 rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.ln2_descr(k))
             Next
@@ -329,7 +329,7 @@ Partial Module Relazione
             Dim file As String = IO.Path.GetTempFileName
             Disegni.file_prop_trave_lato(file, db, False, True, True, rel_par_i4_(), System.Drawing.Color.White)
 
-            Dim imm As New MideVan.RelEImmagine(file, MideVan.RelImmagine.RelImgFormato.Png, MideVan.RelStileImm.RelDimImmagine.Big, CSng(rel_par_d0_), CSng(rel_par_d1_), rel)
+            Dim imm As New MideVan.RelEImmagine(file, MideVan.RelImmagine.RelImgFormato.Jpg, MideVan.RelStileImm.RelDimImmagine.Massime, CSng(rel_par_d0_), CSng(rel_par_d1_), rel)
             imm.DidInserisci("Vista laterale della trave.")
         End If
     End Sub
@@ -366,8 +366,8 @@ Partial Module Relazione
         Dim rcella As MideVan.RelTabCella
 
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Cavo")
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Coord. z ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniSimbolo)
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Coord. y ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Coord. z ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Coord. y ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Tipo cavo")
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Tipo guaina")
 
@@ -378,8 +378,8 @@ Partial Module Relazione
 
                 rtriga = New MideVan.RelTabRiga(rtab)
                 rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(String.Format("{0}", k + 1))
-                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.cv2_Zcav(k), MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
-                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.cv2_Ycav(k), MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
+                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.cv2_Zcav(k), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
+                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.cv2_Ycav(k), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
                 ' Type and sheath indices are zero-based. Printed one-based, they match the
                 ' numbers in the type and sheath tables below, which also keep their original
                 ' indices.
@@ -401,9 +401,9 @@ Partial Module Relazione
         rtab = New MideVan.RelETabella(rel)
         rtriga = New MideVan.RelTabRiga(rtab)
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Tipo cavo")
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Diametro ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniSimbolo)
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Tensione ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Tensione, umcon, opzT.OpzioniSimbolo)
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Tiro ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Forza, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Diametro ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Tensione ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Tensioni, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Tiro ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Forze, umcon, opzT.OpzioniSimbolo)
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Descrizione")
 
         With db
@@ -411,9 +411,9 @@ Partial Module Relazione
                 If .tc3_utilizzato_(k) = False Then Continue For
                 rtriga = New MideVan.RelTabRiga(rtab)
                 rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(String.Format("{0}", k + 1))
-                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.tc2_diam(k), MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
-                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.tc2_tens(k), MideVan.UMisConvenzioni.Tipologia.Tensione, umcon, opzT.OpzioniNumero)
-                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.tc3_tiro_(k), MideVan.UMisConvenzioni.Tipologia.Forza, umcon, opzT.OpzioniNumero)
+                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.tc2_diam(k), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
+                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.tc2_tens(k), MideVan.UMisConvenzioni.Tipologia.Tensioni, umcon, opzT.OpzioniNumero)
+                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.tc3_tiro_(k), MideVan.UMisConvenzioni.Tipologia.Forze, umcon, opzT.OpzioniNumero)
                 rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.tc2_descr(k))
             Next
         End With
@@ -431,12 +431,12 @@ Partial Module Relazione
         rtab = New MideVan.RelETabella(rel)
         rtriga = New MideVan.RelTabRiga(rtab)
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Tipo guaina")
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Diametro ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniSimbolo)
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("L. sx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniSimbolo)
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("L. dx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Diametro ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("L. sx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("L. dx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
 
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("D", RelCarTipo.NonDefinito) : rcella.Inserisci("x sx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniSimbolo)
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("D", RelCarTipo.NonDefinito) : rcella.Inserisci("x dx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("D", RelCarTipo.PreDef) : rcella.Inserisci("x sx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("D", RelCarTipo.PreDef) : rcella.Inserisci("x dx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Descrizione")
 
 
@@ -456,23 +456,23 @@ Partial Module Relazione
                         rcella.Inserisci(" - ")
                     Case 1
                         rcella.Inserisci("d")
-                        rcella.Inserisci("cav", RelPosTesto.PedPost)
+                        rcella.Inserisci("cav", RelPosTesto.Pedice)
                         rcella.Inserisci(" + ")
-                        rcella.Inserisci(.gu2_somdia(k), MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
+                        rcella.Inserisci(.gu2_somdia(k), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
                     Case 2
                         rcella.Inserisci("d")
-                        rcella.Inserisci("cav", RelPosTesto.PedPost)
+                        rcella.Inserisci("cav", RelPosTesto.Pedice)
                         rcella.Inserisci(" x ")
                         rcella.Inserisci(String.Format("{0:N2}", .gu2_moldia(k)))
                     Case 3
-                        rcella.Inserisci(.gu2_diamet(k), MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
+                        rcella.Inserisci(.gu2_diamet(k), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
                     Case Else
                         rcella.Inserisci(" - ")
                 End Select
-                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.gu2_LungSx(k), MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
-                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.gu2_LungDx(k), MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
-                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.gu2_VuotSx(k), MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
-                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.gu2_VuotDx(k), MideVan.UMisConvenzioni.Tipologia.Lunghezza, umcon, opzT.OpzioniNumero)
+                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.gu2_LungSx(k), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
+                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.gu2_LungDx(k), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
+                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.gu2_VuotSx(k), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
+                rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.gu2_VuotDx(k), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniNumero)
                 rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci(.gu2_descr(k))
             Next
         End With
@@ -488,7 +488,7 @@ Partial Module Relazione
 
             file = IO.Path.GetTempFileName
             Disegni.file_prop_sezione_cavi_ferri(file, db, ss, xx, True, True, False, False, rel_par_i4_(), System.Drawing.Color.White)
-            imm = New MideVan.RelEImmagine(file, MideVan.RelImmagine.RelImgFormato.Png, MideVan.RelStileImm.RelDimImmagine.Big, CSng(rel_par_d0_), CSng(rel_par_d1_), rel)
+            imm = New MideVan.RelEImmagine(file, MideVan.RelImmagine.RelImgFormato.Jpg, MideVan.RelStileImm.RelDimImmagine.Massime, CSng(rel_par_d0_), CSng(rel_par_d1_), rel)
             imm.DidInserisci("Sezione di testata sx della trave con posizione dei cavi.")
         End If
 
@@ -498,7 +498,7 @@ Partial Module Relazione
 
             file = IO.Path.GetTempFileName
             Disegni.file_prop_trave_lato_cavi_ferri(file, db, False, False, True, False, False, False, rel_par_i4_(), System.Drawing.Color.White)
-            imm = New MideVan.RelEImmagine(file, MideVan.RelImmagine.RelImgFormato.Png, MideVan.RelStileImm.RelDimImmagine.Big, CSng(rel_par_d0_), CSng(rel_par_d1_), rel)
+            imm = New MideVan.RelEImmagine(file, MideVan.RelImmagine.RelImgFormato.Jpg, MideVan.RelStileImm.RelDimImmagine.Massime, CSng(rel_par_d0_), CSng(rel_par_d1_), rel)
             imm.DidInserisci("Vista laterale della trave con tracciato dei cavi.")
 
         End If

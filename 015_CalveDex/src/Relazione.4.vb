@@ -29,13 +29,13 @@ Partial Module Relazione
 #Region "intestazione"
     rg = New MideVan.RelTabRiga(tbf)
     cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Ferro")
-    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Diam. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
-    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("X ini. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
-    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Z ini. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
-    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Y ini. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
-    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("X fin. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
-    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Z fin. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
-    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Y fin. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
+    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Diam. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
+    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("X ini. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
+    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Z ini. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
+    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Y ini. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
+    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("X fin. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
+    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Z fin. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
+    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Y fin. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
 #End Region
     For i As Integer = 0 To db.fr2_nrofer - 1
       ' Only active bars placed in the beam get a row. This matches the count printed above only
@@ -45,13 +45,13 @@ Partial Module Relazione
       ' The number is the bar's 1-based position in the whole bar list, not a row counter. Skipped
       ' bars leave gaps, e.g. active beam bars at indexes 0 and 3 show as 1 and 4.
       cl = New MideVan.RelTabCella(rg) : cl.Inserisci(String.Format("{0}", i + 1))
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Dfer(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Xfe1(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Zfe1(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Yfe1(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Xfe2(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Zfe2(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Yfe2(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Dfer(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Xfe1(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Zfe1(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Yfe1(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Xfe2(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Zfe2(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.fr2_Yfe2(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
     Next i
 
     ' The table is always written. The side drawing is added only when rel_par_b11_ returns True.
@@ -64,7 +64,7 @@ Partial Module Relazione
     ' This uses the same drawing call as rel_staffe. Only the True flag differs, and it selects
     ' bars instead of stirrup fields.
     Disegni.file_prop_trave_lato_cavi_ferri(nti, db, False, False, False, True, False, False, rel_par_i4_, Color.White)
-    Dim img As New MideVan.RelEImmagine(nti, MideVan.RelImmagine.RelImgFormato.Wmf, MideVan.RelStileImm.RelDimImmagine.Grande, rel_par_d0_, rel_par_d1_, rel)
+    Dim img As New MideVan.RelEImmagine(nti, MideVan.RelImmagine.RelImgFormato.Jpg, MideVan.RelStileImm.RelDimImmagine.Massime, rel_par_d0_, rel_par_d1_, rel)
     img.DidInserisci("Vista laterale della trave con disposizione dei ferri.")
 
 
@@ -107,21 +107,21 @@ Partial Module Relazione
 #Region "intestazione"
     rg = New MideVan.RelTabRiga(tbs)
     cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Campo")
-    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("X ini. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
-    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("X fin. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
+    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("X ini. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
+    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("X fin. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
     ' Only st2_int_ded = 1 selects the split beam/interface header. The paragraph above treats any
     ' nonzero value as dedicated stirrups.
     If db.co3_presente_ And db.st2_int_ded = 1 Then
       cl = New MideVan.RelTabCella(rg) : cl.Inserisci("n° br. trv")
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Diam. trv") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Passo trv") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Diam. trv") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Passo trv") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
       cl = New MideVan.RelTabCella(rg) : cl.Inserisci("n° br. get")
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Diam. get") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Passo get") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Diam. get") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Passo get") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
     Else
       cl = New MideVan.RelTabCella(rg) : cl.Inserisci("n° br.")
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Diam. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Passo ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Diam. ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Passo ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
     End If
 #End Region
 
@@ -129,14 +129,14 @@ Partial Module Relazione
     For i As Integer = 0 To db.st2_nrocam - 1
       rg = New MideVan.RelTabRiga(tbs)
       cl = New MideVan.RelTabCella(rg) : cl.Inserisci(String.Format("{0}", i + 1))
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_Xca1(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_Xca2(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_Xca1(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_Xca2(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
       cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_nrobrc(i).ToString)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_diamet(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_passo(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_diamet(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_passo(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
       cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_int_nrobrc(i).ToString)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_int_diamet(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_int_passo(i), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_int_diamet(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_int_passo(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
     Next i
 
     ' The table is always written. The drawing is added only when rel_par_b12_ returns True.
@@ -149,7 +149,7 @@ Partial Module Relazione
     ' The fifth flag selects stirrup fields. In rel_ferri the fourth flag selects the bars
     ' instead.
     Disegni.file_prop_trave_lato_cavi_ferri(nti, db, False, False, False, False, True, False, rel_par_i4_, Color.White)
-    Dim img As New MideVan.RelEImmagine(nti, MideVan.RelImmagine.RelImgFormato.Wmf, MideVan.RelStileImm.RelDimImmagine.Grande, rel_par_d0_, rel_par_d1_, rel)
+    Dim img As New MideVan.RelEImmagine(nti, MideVan.RelImmagine.RelImgFormato.Jpg, MideVan.RelStileImm.RelDimImmagine.Massime, rel_par_d0_, rel_par_d1_, rel)
     img.DidInserisci("Vista laterale della trave con disposizione dei campi staffe.")
 
   End Sub
@@ -181,7 +181,7 @@ Partial Module Relazione
     rg = New MideVan.RelTabRiga(tbw)
     cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Carico")
     cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Tipo")
-    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Cood. X ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, optxt.OpzioniSimbolo)
+    cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Cood. X ") : cl.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniSimbolo)
     cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Valore")
     cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Condizione")
     cl = New MideVan.RelTabCella(rg) : cl.Inserisci("Descrizione")
@@ -224,15 +224,15 @@ Partial Module Relazione
       Case TipoCarico.Concentrato, TipoCarico.CoppiaConcentrata
         ' Positions are printed with OpzioniNumero only, because the header cell already carries
         ' the unit symbol.
-        cl.Inserisci(db.cr2_xca1(pcar), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, opzt.OpzioniNumero)
+        cl.Inserisci(db.cr2_xca1(pcar), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
       Case TipoCarico.Distribuito
         ' A distributed load has no coordinate of its own, so the position cell just says "trave".
         cl.Inserisci("trave")
       Case TipoCarico.Trapezio
         cl.Inserisci("da ")
-        cl.Inserisci(db.cr2_xca1(pcar), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, opzt.OpzioniNumero)
+        cl.Inserisci(db.cr2_xca1(pcar), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         cl.Inserisci(" a ")
-        cl.Inserisci(db.cr2_xca2(pcar), MideVan.UMisConvenzioni.Tipologia.MisuraLineareStazionaria, umcon, opzt.OpzioniNumero)
+        cl.Inserisci(db.cr2_xca2(pcar), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
       Case Else : cl.Inserisci(" - ")
     End Select
 
@@ -241,18 +241,18 @@ Partial Module Relazione
       Case TipoCarico.Concentrato
         ' Each load type takes its own measure type, so concentrated loads, distributed loads and
         ' couples are each converted and labelled in their own unit.
-        cl.Inserisci(db.cr2_val1(pcar), MideVan.UMisConvenzioni.Tipologia.MisuraStazionariaSecondoStato, umcon, opzt)
+        cl.Inserisci(db.cr2_val1(pcar), MideVan.UMisConvenzioni.Tipologia.Forze, umcon, opzt)
       Case TipoCarico.Distribuito
-        cl.Inserisci(db.cr2_val1(pcar), MideVan.UMisConvenzioni.Tipologia.MisuraStazionariaDefinitivaFramePiano, umcon, opzt)
+        cl.Inserisci(db.cr2_val1(pcar), MideVan.UMisConvenzioni.Tipologia.CarichiLineari, umcon, opzt)
       Case TipoCarico.Trapezio
         cl.Inserisci("da ")
         ' The start value uses OpzioniNumero while the end value uses the full options. This way
         ' the unit is written once, after the end value.
-        cl.Inserisci(db.cr2_val1(pcar), MideVan.UMisConvenzioni.Tipologia.MisuraStazionariaDefinitivaFramePiano, umcon, opzt.OpzioniNumero)
+        cl.Inserisci(db.cr2_val1(pcar), MideVan.UMisConvenzioni.Tipologia.CarichiLineari, umcon, opzt.OpzioniNumero)
         cl.Inserisci(" a ")
-        cl.Inserisci(db.cr2_val2(pcar), MideVan.UMisConvenzioni.Tipologia.MisuraStazionariaDefinitivaFramePiano, umcon, opzt)
+        cl.Inserisci(db.cr2_val2(pcar), MideVan.UMisConvenzioni.Tipologia.CarichiLineari, umcon, opzt)
       Case TipoCarico.CoppiaConcentrata
-        cl.Inserisci(db.cr2_val1(pcar), MideVan.UMisConvenzioni.Tipologia.MisuraStazionariaDefinitivaLineare, umcon, opzt)
+        cl.Inserisci(db.cr2_val1(pcar), MideVan.UMisConvenzioni.Tipologia.CoppieEMomenti, umcon, opzt)
       Case Else : cl.Inserisci(" - ")
     End Select
 
@@ -324,7 +324,7 @@ Partial Module Relazione
 
       nti = IO.Path.GetTempFileName()
       Disegni.file_prop_condizione(nti, db, i, False, rel_par_i4_, Color.White)
-      Dim img As New MideVan.RelEImmagine(nti, MideVan.RelImmagine.RelImgFormato.Wmf, MideVan.RelStileImm.RelDimImmagine.Grande, rel_par_d0_, rel_par_d1_, rel)
+      Dim img As New MideVan.RelEImmagine(nti, MideVan.RelImmagine.RelImgFormato.Jpg, MideVan.RelStileImm.RelDimImmagine.Massime, rel_par_d0_, rel_par_d1_, rel)
       img.DidInserisci(db.cd3_etichetta_condizione_(i, True))
     Next
 
@@ -396,7 +396,7 @@ Partial Module Relazione
 
         nti = IO.Path.GetTempFileName()
         Disegni.file_prop_caso(nti, db, i, False, True, rel_par_i4_, Color.White)
-        Dim img As New MideVan.RelEImmagine(nti, MideVan.RelImmagine.RelImgFormato.Wmf, MideVan.RelStileImm.RelDimImmagine.Grande, rel_par_d0_, rel_par_d1_, rel)
+        Dim img As New MideVan.RelEImmagine(nti, MideVan.RelImmagine.RelImgFormato.Jpg, MideVan.RelStileImm.RelDimImmagine.Massime, rel_par_d0_, rel_par_d1_, rel)
         img.DidInserisci("Step " + db.sp3_etichetta_step_(pst, True) + " - Caso " + db.cs3_etichetta_caso_(i, True))
       Next
 
@@ -450,7 +450,7 @@ Partial Module Relazione
 
       nti = IO.Path.GetTempFileName()
       Disegni.file_prop_caso(nti, db, i, False, True, rel_par_i4_, Color.White)
-      Dim img As New MideVan.RelEImmagine(nti, MideVan.RelImmagine.RelImgFormato.Wmf, MideVan.RelStileImm.RelDimImmagine.Grande, rel_par_d0_, rel_par_d1_, rel)
+      Dim img As New MideVan.RelEImmagine(nti, MideVan.RelImmagine.RelImgFormato.Jpg, MideVan.RelStileImm.RelDimImmagine.Massime, rel_par_d0_, rel_par_d1_, rel)
       img.DidInserisci("Caso " + db.cs3_etichetta_caso_(i, True))
     Next
 

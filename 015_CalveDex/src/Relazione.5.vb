@@ -36,9 +36,9 @@ Partial Module Relazione
       par.Inserisci(String.Format("Per lo ""step"" {0} ({1} - {2}), la verifica a SLU a momento flettente Mz è riassunta di seguito. ",
                           ik + 1, db.sp2_descr(ik), db.sp3_testo_esteso_tipo_(db.sp2_tipo(ik))))
       par.Inserisci(" Le coordinate X sono espresse in ")
-      par.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, umcon, opzt.OpzioniSimbolo)
+      par.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniSimbolo)
       par.Inserisci(", i momenti sollecitanti e resistenti sono espressi in ")
-      par.Inserisci(UMisConvenzioni.Tipologia.Momento, umcon, opzt.OpzioniSimbolo)
+      par.Inserisci(UMisConvenzioni.Tipologia.CoppieEMomenti, umcon, opzt.OpzioniSimbolo)
       par.Inserisci(".")
 
       For icas = 0 To db.cs2_numero - 1
@@ -54,10 +54,10 @@ Partial Module Relazione
           tcel.Inserisci("X")
           tcel = New RelTabCella(trig)
           tcel.Inserisci("M")
-          tcel.Inserisci("sd", RelStileTes.RelPosTesto.Indice)
+          tcel.Inserisci("sd", RelStileTes.RelPosTesto.Pedice)
           tcel = New RelTabCella(trig)
           tcel.Inserisci("M")
-          tcel.Inserisci("rd", RelStileTes.RelPosTesto.Indice)
+          tcel.Inserisci("rd", RelStileTes.RelPosTesto.Pedice)
           tcel = New RelTabCella(trig)
           tcel.Inserisci("R/S")
           tcel = New RelTabCella(trig)
@@ -96,8 +96,8 @@ Partial Module Relazione
             file = IO.Path.GetTempFileName()
             ' tipi holds the single quantity to draw, here Mz.
             file_prop_diagveri_res_caso(file, db, icas, tipi, myopz, False, False, rel_par_i4_(), Color.White)
-            img = New RelEImmagine(file, RelImmagine.RelImgFormato.Png, _
-                                   RelStileImm.RelDimImmagine.AdattataPX, rel_par_d0_(), rel_par_d1_(), rel)
+            img = New RelEImmagine(file, RelImmagine.RelImgFormato.Jpg, _
+                                   RelStileImm.RelDimImmagine.Massime, rel_par_d0_(), rel_par_d1_(), rel)
             img.DidInserisci("Step " & db.sp3_etichetta_step_(ik, True) & " - Caso " & _
                              db.cs3_etichetta_caso_(icas, True) & " - Mz agente e resistente.")
           End If
@@ -145,11 +145,11 @@ Partial Module Relazione
     tcel.Inserisci((ppro + 1).ToString)
     tcel = New RelTabCella(trig)
     tcel.Inserisci(db.ve2_progre(ppro), _
-                   UMisConvenzioni.Tipologia.Lunghezza, umcon, opzt.OpzioniNumero)
+                   UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
     tcel = New RelTabCella(trig)
-    tcel.Inserisci(moms, UMisConvenzioni.Tipologia.Momento, umcon, opzt.OpzioniNumero)
+    tcel.Inserisci(moms, UMisConvenzioni.Tipologia.CoppieEMomenti, umcon, opzt.OpzioniNumero)
     tcel = New RelTabCella(trig)
-    tcel.Inserisci(momr, UMisConvenzioni.Tipologia.Momento, umcon, opzt.OpzioniNumero)
+    tcel.Inserisci(momr, UMisConvenzioni.Tipologia.CoppieEMomenti, umcon, opzt.OpzioniNumero)
     tcel = New RelTabCella(trig)
     ' Anything above 100, +infinity included, prints ">100". Anything negative, -infinity
     ' included, prints "0.0". Otherwise two decimals in the current culture, e.g. 1.237 prints as
@@ -207,38 +207,38 @@ Partial Module Relazione
                           ik + 1, db.sp2_descr(ik), db.sp3_testo_esteso_tipo_(db.sp2_tipo(ik))))
       par = New RelEParagrafo(rel)
       par.Inserisci(" Le coordinate X sono espresse in ")
-      par.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, umcon, opzt.OpzioniSimbolo)
+      par.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniSimbolo)
       par.Inserisci(", gli sforzi di taglio sollecitanti e resistenti sono espressi in ")
-      par.Inserisci(UMisConvenzioni.Tipologia.Taglio, umcon, opzt.OpzioniSimbolo)
+      par.Inserisci(UMisConvenzioni.Tipologia.Forze, umcon, opzt.OpzioniSimbolo)
       par.Inserisci(".")
       'combinazione
       If db.co3_presente_(ik, False) Then
         par = New RelEParagrafo(rel)
         par.Inserisci("Questo step prevede la verifica a Taglio dell'interfaccia trave-getto [EC2 6.2.5]:")
         par = New RelEParagrafo(rel)
-        par.Inserisci("b=1", RelStileTes.RelCarTipo.Simbolo)
+        par.Inserisci("b=1", RelStileTes.RelCarTipo.Greco)
           par.Inserisci(" ; bi=")
-          par.Inserisci(db.co3_bi_(), UMisConvenzioni.Tipologia.Lunghezza, umcon, opzt.OpzioniNumero)
+          par.Inserisci(db.co3_bi_(), UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
           par.Inserisci(" ")
-          par.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, umcon, opzt.OpzioniSimbolo)
+          par.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniSimbolo)
           par.Inserisci(" ; c=")
           ' Str gives a leading space for non-negative numbers and always uses a dot, so c and m
           ' print like " 0.45" in any culture. Both values come from the global g_db at index 0,
           ' not from db.
           par.Inserisci(Str(g_db.tg2_scabrezza_c(0)))
         par.Inserisci(" ; f")
-        par.Inserisci("ctd(getto)", RelStileTes.RelPosTesto.Indice)
+        par.Inserisci("ctd(getto)", RelStileTes.RelPosTesto.Pedice)
         par.Inserisci("=")
         ' Rounded to two decimals before the unit-aware insert.
-        par.Inserisci(Math.Round(nr3_N08_clG_fctd_(0), 2), UMisConvenzioni.Tipologia.TensioneCLS, umcon, opzt.OpzioniNumero)
+        par.Inserisci(Math.Round(nr3_N08_clG_fctd_(0), 2), UMisConvenzioni.Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
         par.Inserisci(" ")
-        par.Inserisci(UMisConvenzioni.Tipologia.TensioneCLS, umcon, opzt.OpzioniSimbolo)
-          par.Inserisci(" ; s", RelStileTes.RelCarTipo.Simbolo)
-          par.Inserisci("n", RelStileTes.RelPosTesto.Indice)
+        par.Inserisci(UMisConvenzioni.Tipologia.Tensioni, umcon, opzt.OpzioniSimbolo)
+          par.Inserisci(" ; s", RelStileTes.RelCarTipo.Greco)
+          par.Inserisci("n", RelStileTes.RelPosTesto.Pedice)
           par.Inserisci("=0")
-        par.Inserisci(" ; m=", RelStileTes.RelCarTipo.Simbolo)
+        par.Inserisci(" ; m=", RelStileTes.RelCarTipo.Greco)
         par.Inserisci(Str(g_db.tg2_scabrezza_mu(0)))
-          par.Inserisci(" ; n=", RelStileTes.RelCarTipo.Simbolo)
+          par.Inserisci(" ; n=", RelStileTes.RelCarTipo.Greco)
           par.Inserisci(Str(nr3_N08_EC2_Taglio_ni_(-1, 0)))
       End If
 
@@ -255,25 +255,25 @@ Partial Module Relazione
           tcel.Inserisci("X")
           tcel = New RelTabCella(trig)
           tcel.Inserisci("V")
-          tcel.Inserisci("sd", RelStileTes.RelPosTesto.Indice)
+          tcel.Inserisci("sd", RelStileTes.RelPosTesto.Pedice)
           tcel = New RelTabCella(trig)
           tcel.Inserisci("V")
-          tcel.Inserisci("rd [(4.1.13)]", RelStileTes.RelPosTesto.Indice)
+          tcel.Inserisci("rd [(4.1.13)]", RelStileTes.RelPosTesto.Pedice)
           tcel = New RelTabCella(trig)
           tcel.Inserisci("V")
-          tcel.Inserisci("rd [(4.1.24)]", RelStileTes.RelPosTesto.Indice)
+          tcel.Inserisci("rd [(4.1.24)]", RelStileTes.RelPosTesto.Pedice)
           tcel = New RelTabCella(trig)
           tcel.Inserisci("V")
-          tcel.Inserisci("rd [(4.1.20)]", RelStileTes.RelPosTesto.Indice)
+          tcel.Inserisci("rd [(4.1.20)]", RelStileTes.RelPosTesto.Pedice)
           tcel = New RelTabCella(trig)
           tcel.Inserisci("ctg")
-          tcel.Inserisci("q", RelStileTes.RelCarTipo.Simbolo)
-          tcel.Inserisci(" [(4.1.16)]", RelStileTes.RelPosTesto.Indice)
+          tcel.Inserisci("q", RelStileTes.RelCarTipo.Greco)
+          tcel.Inserisci(" [(4.1.16)]", RelStileTes.RelPosTesto.Pedice)
           ' The row writer repeats this test, so the two must change together.
           If db.co3_presente_(ik, False) Then
             tcel = New RelTabCella(trig)
             tcel.Inserisci("V")
-            tcel.Inserisci("RdI [EC2 (6.25)]", RelStileTes.RelPosTesto.Indice)
+            tcel.Inserisci("RdI [EC2 (6.25)]", RelStileTes.RelPosTesto.Pedice)
           End If
           tcel = New RelTabCella(trig)
           tcel.Inserisci("R/S")
@@ -303,8 +303,8 @@ Partial Module Relazione
           If rel_par_b14_() Then
             file = IO.Path.GetTempFileName()
             file_prop_diagveri_res_caso(file, db, icas, tipi, myopz, False, False, rel_par_i4_(), Color.White)
-            img = New RelEImmagine(file, RelImmagine.RelImgFormato.Png, _
-                                   RelStileImm.RelDimImmagine.AdattataPX, rel_par_d0_(), rel_par_d1_(), rel)
+            img = New RelEImmagine(file, RelImmagine.RelImgFormato.Jpg, _
+                                   RelStileImm.RelDimImmagine.Massime, rel_par_d0_(), rel_par_d1_(), rel)
             img.DidInserisci("Step " & db.sp3_etichetta_step_(ik, True) & " - Caso " & _
                              db.cs3_etichetta_caso_(icas, True) & " - Vy agente e resistente.")
           End If
@@ -350,17 +350,17 @@ Partial Module Relazione
     tcel.Inserisci((ppro + 1).ToString)
     tcel = New RelTabCella(trig)
     tcel.Inserisci(db.ve2_progre(ppro), _
-                   UMisConvenzioni.Tipologia.Lunghezza, umcon, opzt.OpzioniNumero)
+                   UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
     tcel = New RelTabCella(trig)
-    tcel.Inserisci(vsol, UMisConvenzioni.Tipologia.Taglio, umcon, opzt.OpzioniNumero)
+    tcel.Inserisci(vsol, UMisConvenzioni.Tipologia.Forze, umcon, opzt.OpzioniNumero)
     ' Resistances go in header order (4.1.13, 4.1.24, 4.1.20), that is vrdSS, vrdSP, vrdCS, which
     ' is not the parameter order.
     tcel = New RelTabCella(trig)
-    tcel.Inserisci(vrdSS, UMisConvenzioni.Tipologia.Taglio, umcon, opzt.OpzioniNumero)
+    tcel.Inserisci(vrdSS, UMisConvenzioni.Tipologia.Forze, umcon, opzt.OpzioniNumero)
     tcel = New RelTabCella(trig)
-    tcel.Inserisci(vrdSP, UMisConvenzioni.Tipologia.Taglio, umcon, opzt.OpzioniNumero)
+    tcel.Inserisci(vrdSP, UMisConvenzioni.Tipologia.Forze, umcon, opzt.OpzioniNumero)
     tcel = New RelTabCella(trig)
-    tcel.Inserisci(vrdCS, UMisConvenzioni.Tipologia.Taglio, umcon, opzt.OpzioniNumero)
+    tcel.Inserisci(vrdCS, UMisConvenzioni.Tipologia.Forze, umcon, opzt.OpzioniNumero)
     tcel = New RelTabCella(trig)
     ' Rounded but not padded: 2.5 shows "2.5" and 1 shows "1", with the current culture's decimal
     ' separator.
@@ -370,7 +370,7 @@ Partial Module Relazione
     ' of that step.
     If db.co3_presente_(db.cs2_pstep(pcas), False) Then
       tcel = New RelTabCella(trig)
-      tcel.Inserisci(vrdIN, UMisConvenzioni.Tipologia.Taglio, umcon, opzt.OpzioniNumero)
+      tcel.Inserisci(vrdIN, UMisConvenzioni.Tipologia.Forze, umcon, opzt.OpzioniNumero)
     End If
     tcel = New RelTabCella(trig)
     If rsus > 100.0 OrElse Double.IsPositiveInfinity(rsus) Then
@@ -432,13 +432,13 @@ Partial Module Relazione
           String.Format("Per lo ""step"" {0} ({1} - {2}), la verifica a SLE delle tensioni nel cls della trave, " & _
           "per la combinazione Rara, è riassunta di seguito.", ik + 1, db.sp2_descr(ik), db.sp3_testo_esteso_tipo_(db.sp2_tipo(ik))))
       par.Inserisci(" Le coordinate X sono espresse in ")
-      par.Inserisci(UMisConvenzioni.Tipologia.Lunghezza, umcon, opzt.OpzioniSimbolo)
+      par.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniSimbolo)
       par.Inserisci(", le tensioni agenti e limite sono espresse in ")
-      par.Inserisci(UMisConvenzioni.Tipologia.TensioneCLS, umcon, opzt.OpzioniSimbolo)
+      par.Inserisci(UMisConvenzioni.Tipologia.Tensioni, umcon, opzt.OpzioniSimbolo)
       par.Inserisci(".")
       par = New RelEParagrafo(rel)
       par.Inserisci("La tensione di compressione massima ammessa è ")
-      par.Inserisci(slim, UMisConvenzioni.Tipologia.TensioneCLS, umcon, opzt)
+      par.Inserisci(slim, UMisConvenzioni.Tipologia.Tensioni, umcon, opzt)
       par.Inserisci(".")
       par = New RelEParagrafo(rel)
       tab = New RelETabella(rel)
@@ -448,14 +448,14 @@ Partial Module Relazione
       tcel = New RelTabCella(trig)
       tcel.Inserisci("X")
       tcel = New RelTabCella(trig)
-      tcel.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
-      tcel.Inserisci("(-)", RelStileTes.RelPosTesto.ApicePedice)
-      tcel.Inserisci("cls", RelStileTes.RelPosTesto.Indice)
+      tcel.Inserisci("s", RelStileTes.RelCarTipo.Greco)
+      tcel.Inserisci("(-)", RelStileTes.RelPosTesto.Apice)
+      tcel.Inserisci("cls", RelStileTes.RelPosTesto.Pedice)
       tcel.Inserisci("inf.")
       tcel = New RelTabCella(trig)
-      tcel.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
-      tcel.Inserisci("(-)", RelStileTes.RelPosTesto.ApicePedice)
-      tcel.Inserisci("cls", RelStileTes.RelPosTesto.Indice)
+      tcel.Inserisci("s", RelStileTes.RelCarTipo.Greco)
+      tcel.Inserisci("(-)", RelStileTes.RelPosTesto.Apice)
+      tcel.Inserisci("cls", RelStileTes.RelPosTesto.Pedice)
       tcel.Inserisci("sup.")
       tcel = New RelTabCella(trig)
       tcel.Inserisci("Ver.")
@@ -485,8 +485,8 @@ Partial Module Relazione
         file = IO.Path.GetTempFileName()
         ' One diagram per step for the Rara combination, not per case.
         file_prop_diagveri_tens_step(file, db, ik, TipoCaso.Rara, TipoDiagrammaTensione.TensClsTrave, myopz, False, False, rel_par_i4_(), Color.White)
-        img = New RelEImmagine(file, RelImmagine.RelImgFormato.Png, _
-                               RelStileImm.RelDimImmagine.AdattataPX, rel_par_d0_(), rel_par_d1_(), rel)
+        img = New RelEImmagine(file, RelImmagine.RelImgFormato.Jpg, _
+                               RelStileImm.RelDimImmagine.Massime, rel_par_d0_(), rel_par_d1_(), rel)
         img.DidInserisci("Step " & db.sp3_etichetta_step_(ik, True) & " - tensioni nel cls ai lembi superiore ed inferiore.")
       End If
     Next ik
@@ -513,11 +513,11 @@ Partial Module Relazione
     tcel.Inserisci((ppro + 1).ToString)
     tcel = New RelTabCella(trig)
     tcel.Inserisci(db.ve2_progre(ppro), _
-                   UMisConvenzioni.Tipologia.Lunghezza, umcon, opzt.OpzioniNumero)
+                   UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
     tcel = New RelTabCella(trig)
-    tcel.Inserisci(sinf, UMisConvenzioni.Tipologia.TensioneCLS, umcon, opzt.OpzioniNumero)
+    tcel.Inserisci(sinf, UMisConvenzioni.Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
     tcel = New RelTabCella(trig)
-    tcel.Inserisci(ssup, UMisConvenzioni.Tipologia.TensioneCLS, umcon, opzt.OpzioniNumero)
+    tcel.Inserisci(ssup, UMisConvenzioni.Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
     tcel = New RelTabCella(trig)
     Select Case ver
       Case 1 To 3

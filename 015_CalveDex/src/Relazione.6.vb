@@ -42,14 +42,14 @@ Partial Module Relazione
                 ' Units are stated once here, which is why the table cells print bare numbers with
                 ' OpzioniNumero, while the limit below is printed with its full text options.
                 rels.Inserisci(" Le coordinate X sono espresse in ")
-                rels.Inserisci(Tipologia.Coord_1, umcon, opzt.OpzioniSimbolo)
+                rels.Inserisci(Tipologia.Lunghezze, umcon, opzt.OpzioniSimbolo)
                 rels.Inserisci(", le tensioni agenti e limite sono espresse in ")
-                rels.Inserisci(Tipologia.Tensione, umcon, opzt.OpzioniSimbolo)
+                rels.Inserisci(Tipologia.Tensioni, umcon, opzt.OpzioniSimbolo)
                 rels.Inserisci(".")
 
                 rels = New RelEParagrafo(rel)
                 rels.Inserisci("La tensione di compressione massima ammessa è ")
-                rels.Inserisci(tensmaxpr, Tipologia.Tensione, umcon, opzt)
+                rels.Inserisci(tensmaxpr, Tipologia.Tensioni, umcon, opzt)
                 rels.Inserisci(".")
 
                 rels = New RelEParagrafo(rel)
@@ -68,14 +68,14 @@ Partial Module Relazione
                 ctb = New RelTabCella(rtb)
                 ' Small-caps "s" with superscript "(-)" marks compression; the cracking tables use
                 ' "(+)" for tension.
-                ctb.Inserisci("s", RelStileTes.RelCarTipo.Maiuscoletto_)
+                ctb.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 ctb.Inserisci("(-)", RelStileTes.RelPosTesto.Apice)
-                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Indice)
+                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Pedice)
                 ctb.Inserisci("inf.")
                 ctb = New RelTabCella(rtb)
-                ctb.Inserisci("s", RelStileTes.RelCarTipo.Maiuscoletto_)
+                ctb.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 ctb.Inserisci("(-)", RelStileTes.RelPosTesto.Apice)
-                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Indice)
+                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Pedice)
                 ctb.Inserisci("sup.")
                 ctb = New RelTabCella(rtb)
                 ctb.Inserisci("Ver.")
@@ -126,7 +126,7 @@ Partial Module Relazione
                                                     False, False, _
                                                     rel_par_i4_(), Drawing.Color.White)
 
-                    Dim img As New RelEImmagine(dgs, RelImmagine.RelImgFormato.Originale, RelStileImm.RelDimImmagine.Larghezza, _
+                    Dim img As New RelEImmagine(dgs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, _
                                                 rel_par_d0_(), rel_par_d1_(), rel)
                     img.DidInserisci("Step " + db.sp3_etichetta_step_(s, True) + " - tensioni nel cls ai lembi superiore ed inferiore.")
                 End If
@@ -157,11 +157,11 @@ Partial Module Relazione
         ' Printed 1-based: section index 0 shows as "1".
         ctb.Inserisci((ppro + 1).ToString)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(db.ve2_progre(ppro), Tipologia.Coord_1, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(db.ve2_progre(ppro), Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(sicc_inf, Tipologia.Tensione, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(sicc_inf, Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(sicc_sup, Tipologia.Tensione, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(sicc_sup, Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
         ' Codes 1, 2 and 3 mean a failed check shown as a red "No"; every other value, including 0
         ' or a negative, shows "Si".
@@ -207,15 +207,15 @@ Partial Module Relazione
                 rels.Inserisci(String.Format("Per lo ""step"" {0} ({1} - {2}), la verifica a SLE delle tensioni per fessurazione nel cls della trave, per la combinazione Rara, è riassunta di seguito.", _
                                                 s + 1, db.sp2_descr(s), db.sp3_testo_esteso_tipo_(db.sp2_tipo(s))))
                 rels.Inserisci(" Le coordinate X sono espresse in ")
-                rels.Inserisci(Tipologia.Coord_1, umcon, opzt.OpzioniSimbolo)
+                rels.Inserisci(Tipologia.Lunghezze, umcon, opzt.OpzioniSimbolo)
                 rels.Inserisci(", le tensioni agenti e limite sono espresse in ")
-                rels.Inserisci(Tipologia.Tensione, umcon, opzt.OpzioniSimbolo)
+                rels.Inserisci(Tipologia.Tensioni, umcon, opzt.OpzioniSimbolo)
                 rels.Inserisci(".")
 
                 rels = New RelEParagrafo(rel)
 
                 rels.Inserisci("La tensione di trazione massima ammessa è ")
-                rels.Inserisci(tensmaxfe, Tipologia.Tensione, umcon, opzt)
+                rels.Inserisci(tensmaxfe, Tipologia.Tensioni, umcon, opzt)
                 rels.Inserisci(".")
 
                 rels = New RelEParagrafo(rel)
@@ -230,14 +230,14 @@ Partial Module Relazione
                 ctb = New RelTabCella(rtb)
                 ctb.Inserisci("X")
                 ctb = New RelTabCella(rtb)
-                ctb.Inserisci("s", RelStileTes.RelCarTipo.Maiuscoletto_)
+                ctb.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 ctb.Inserisci("(+)", RelStileTes.RelPosTesto.Apice)
-                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Indice)
+                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Pedice)
                 ctb.Inserisci("inf.")
                 ctb = New RelTabCella(rtb)
-                ctb.Inserisci("s", RelStileTes.RelCarTipo.Maiuscoletto_)
+                ctb.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 ctb.Inserisci("(+)", RelStileTes.RelPosTesto.Apice)
-                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Indice)
+                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Pedice)
                 ctb.Inserisci("sup.")
                 ctb = New RelTabCella(rtb)
                 ctb.Inserisci("Ver.")
@@ -277,7 +277,7 @@ Partial Module Relazione
                                                     False, False, _
                                                     rel_par_i4_(), Drawing.Color.White)
 
-                    Dim img As New RelEImmagine(dgs, RelImmagine.RelImgFormato.Originale, RelStileImm.RelDimImmagine.Larghezza, _
+                    Dim img As New RelEImmagine(dgs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, _
                                                 rel_par_d0_(), rel_par_d1_(), rel)
                     img.DidInserisci("Step " + db.sp3_etichetta_step_(s, True) + " - tensioni nel cls ai lembi superiore ed inferiore.")
                 End If
@@ -307,11 +307,11 @@ Partial Module Relazione
         ctb = New RelTabCella(rtb)
         ctb.Inserisci((ppro + 1).ToString)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(db.ve2_progre(ppro), Tipologia.Coord_1, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(db.ve2_progre(ppro), Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(sicc_inf, Tipologia.Tensione, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(sicc_inf, Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(sicc_sup, Tipologia.Tensione, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(sicc_sup, Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
         Select Case cver
             Case 1, 2, 3
@@ -352,14 +352,14 @@ Partial Module Relazione
                 rels.Inserisci(String.Format("Per lo ""step"" {0} ({1} - {2}), la verifica a SLE delle tensioni per fessurazione nel cls della trave, per la combinazione Frequente, è riassunta di seguito.", _
                                                 s + 1, db.sp2_descr(s), db.sp3_testo_esteso_tipo_(db.sp2_tipo(s))))
                 rels.Inserisci(" Le coordinate X sono espresse in ")
-                rels.Inserisci(Tipologia.Coord_1, umcon, opzt.OpzioniSimbolo)
+                rels.Inserisci(Tipologia.Lunghezze, umcon, opzt.OpzioniSimbolo)
                 rels.Inserisci(", le tensioni agenti e limite sono espresse in ")
-                rels.Inserisci(Tipologia.Tensione, umcon, opzt.OpzioniSimbolo)
+                rels.Inserisci(Tipologia.Tensioni, umcon, opzt.OpzioniSimbolo)
                 rels.Inserisci(".")
 
                 rels = New RelEParagrafo(rel)
                 rels.Inserisci("La tensione di trazione massima ammessa è ")
-                rels.Inserisci(tensmaxfr, Tipologia.Tensione, umcon, opzt)
+                rels.Inserisci(tensmaxfr, Tipologia.Tensioni, umcon, opzt)
                 rels.Inserisci(".")
 
                 rels = New RelEParagrafo(rel)
@@ -374,14 +374,14 @@ Partial Module Relazione
                 ctb = New RelTabCella(rtb)
                 ctb.Inserisci("X")
                 ctb = New RelTabCella(rtb)
-                ctb.Inserisci("s", RelStileTes.RelCarTipo.Maiuscoletto_)
+                ctb.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 ctb.Inserisci("(+)", RelStileTes.RelPosTesto.Apice)
-                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Indice)
+                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Pedice)
                 ctb.Inserisci("inf.")
                 ctb = New RelTabCella(rtb)
-                ctb.Inserisci("s", RelStileTes.RelCarTipo.Maiuscoletto_)
+                ctb.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 ctb.Inserisci("(+)", RelStileTes.RelPosTesto.Apice)
-                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Indice)
+                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Pedice)
                 ctb.Inserisci("sup.")
                 ctb = New RelTabCella(rtb)
                 ctb.Inserisci("Ver.")
@@ -420,7 +420,7 @@ Partial Module Relazione
                                                     False, False, _
                                                     rel_par_i4_(), Drawing.Color.White)
 
-                    Dim img As New RelEImmagine(dgs, RelImmagine.RelImgFormato.Originale, RelStileImm.RelDimImmagine.Larghezza, _
+                    Dim img As New RelEImmagine(dgs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, _
                                                 rel_par_d0_(), rel_par_d1_(), rel)
                     img.DidInserisci("Step " + db.sp3_etichetta_step_(s, True) + " - tensioni nel cls ai lembi superiore ed inferiore.")
                 End If
@@ -450,11 +450,11 @@ Partial Module Relazione
         ctb = New RelTabCella(rtb)
         ctb.Inserisci((ppro + 1).ToString)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(db.ve2_progre(ppro), Tipologia.Coord_1, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(db.ve2_progre(ppro), Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(sicc_inf, Tipologia.Tensione, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(sicc_inf, Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(sicc_sup, Tipologia.Tensione, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(sicc_sup, Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
         Select Case cver
             Case 1, 2, 3
@@ -497,14 +497,14 @@ Partial Module Relazione
                 rels.Inserisci(String.Format("Per lo ""step"" {0} ({1} - {2}), la verifica a SLE delle tensioni per fessurazione nel cls della trave, per la combinazione Quasi Permanente, è riassunta di seguito.", _
                                                 s + 1, db.sp2_descr(s), db.sp3_testo_esteso_tipo_(db.sp2_tipo(s))))
                 rels.Inserisci(" Le coordinate X sono espresse in ")
-                rels.Inserisci(Tipologia.Coord_1, umcon, opzt.OpzioniSimbolo)
+                rels.Inserisci(Tipologia.Lunghezze, umcon, opzt.OpzioniSimbolo)
                 rels.Inserisci(", le tensioni agenti e limite sono espresse in ")
-                rels.Inserisci(Tipologia.Tensione, umcon, opzt.OpzioniSimbolo)
+                rels.Inserisci(Tipologia.Tensioni, umcon, opzt.OpzioniSimbolo)
                 rels.Inserisci(".")
 
                 rels = New RelEParagrafo(rel)
                 rels.Inserisci("La tensione di trazione massima ammessa è ")
-                rels.Inserisci(tensmaxpr, Tipologia.Tensione, umcon, opzt)
+                rels.Inserisci(tensmaxpr, Tipologia.Tensioni, umcon, opzt)
                 rels.Inserisci(".")
 
                 rels = New RelEParagrafo(rel)
@@ -519,14 +519,14 @@ Partial Module Relazione
                 ctb = New RelTabCella(rtb)
                 ctb.Inserisci("X")
                 ctb = New RelTabCella(rtb)
-                ctb.Inserisci("s", RelStileTes.RelCarTipo.Maiuscoletto_)
+                ctb.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 ctb.Inserisci("(+)", RelStileTes.RelPosTesto.Apice)
-                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Indice)
+                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Pedice)
                 ctb.Inserisci("inf.")
                 ctb = New RelTabCella(rtb)
-                ctb.Inserisci("s", RelStileTes.RelCarTipo.Maiuscoletto_)
+                ctb.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
                 ctb.Inserisci("(+)", RelStileTes.RelPosTesto.Apice)
-                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Indice)
+                ctb.Inserisci("cls", RelStileTes.RelPosTesto.Pedice)
                 ctb.Inserisci("sup.")
                 ctb = New RelTabCella(rtb)
                 ctb.Inserisci("Ver.")
@@ -565,7 +565,7 @@ Partial Module Relazione
                                                     False, False, _
                                                     rel_par_i4_(), Drawing.Color.White)
 
-                    Dim img As New RelEImmagine(dgs, RelImmagine.RelImgFormato.Originale, RelStileImm.RelDimImmagine.Larghezza, _
+                    Dim img As New RelEImmagine(dgs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, _
                                                 rel_par_d0_(), rel_par_d1_(), rel)
                     img.DidInserisci("Step " + db.sp3_etichetta_step_(s, True) + " - tensioni nel cls ai lembi superiore ed inferiore.")
                 End If
@@ -595,11 +595,11 @@ Partial Module Relazione
         ctb = New RelTabCella(rtb)
         ctb.Inserisci((ppro + 1).ToString)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(db.ve2_progre(ppro), Tipologia.Coord_1, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(db.ve2_progre(ppro), Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(sicc_inf, Tipologia.Tensione, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(sicc_inf, Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
-        ctb.Inserisci(sicc_sup, Tipologia.Tensione, umcon, opzt.OpzioniNumero)
+        ctb.Inserisci(sicc_sup, Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
         ctb = New RelTabCella(rtb)
         Select Case cver
             Case 1, 2, 3

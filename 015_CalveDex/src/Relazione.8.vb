@@ -63,9 +63,9 @@ Partial Module Relazione
             ' Units are stated once here, so the table cells can carry bare numbers
             ' (OpzioniNumero).
             par.Inserisci(" Le coordinate X sono espresse in ")
-            par.Inserisci(MideVan.UMisConvenzioni.Tipologia.la__l_asc, umcon, opzt.OpzioniSimbolo)
+            par.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniSimbolo)
             par.Inserisci(", le tensioni agenti e limite sono espresse in ")
-            par.Inserisci(MideVan.UMisConvenzioni.Tipologia.a__p_asc, umcon, opzt.OpzioniSimbolo)
+            par.Inserisci(MideVan.UMisConvenzioni.Tipologia.Tensioni, umcon, opzt.OpzioniSimbolo)
             par.Inserisci(".")
 
 
@@ -73,7 +73,7 @@ Partial Module Relazione
             par.Inserisci("La tensione di trazione massima ammessa è ")
             ' This limit is printed only; the per-row verdict comes from the return code of
             ' ve3_verifica_tenscav_rara_.
-            par.Inserisci(tens_lim, MideVan.UMisConvenzioni.Tipologia.a__p_asc, umcon, opzt)
+            par.Inserisci(tens_lim, MideVan.UMisConvenzioni.Tipologia.Tensioni, umcon, opzt)
             par.Inserisci(".")
 
             ' TABELLA AVENTE PER RIGA IL SINGOLO PROFILO.
@@ -91,17 +91,17 @@ Partial Module Relazione
             cl = New MideVan.RelTabCella(rg)
             ' The three stress headers must stay in the order tcav, tinf, tsup, which is the cell
             ' order written by the row routine.
-            cl.Inserisci("s", MideVan.RelStileTes.RelCarTipo.Subscript)
+            cl.Inserisci("s", MideVan.RelStileTes.RelPosTesto.Pedice)
             cl.Inserisci("p, max", MideVan.RelStileTes.RelPosTesto.Apice)
             cl.Inserisci("tot.")
 
             cl = New MideVan.RelTabCella(rg)
-            cl.Inserisci("s", MideVan.RelStileTes.RelCarTipo.Subscript)
+            cl.Inserisci("s", MideVan.RelStileTes.RelPosTesto.Pedice)
             cl.Inserisci("p, max", MideVan.RelStileTes.RelPosTesto.Apice)
             cl.Inserisci("inf.")
 
             cl = New MideVan.RelTabCella(rg)
-            cl.Inserisci("s", MideVan.RelStileTes.RelCarTipo.Subscript)
+            cl.Inserisci("s", MideVan.RelStileTes.RelPosTesto.Pedice)
             cl.Inserisci("p, max", MideVan.RelStileTes.RelPosTesto.Apice)
             cl.Inserisci("sup.")
 
@@ -153,8 +153,8 @@ Partial Module Relazione
 
             Disegni.file_prop_diagveri_tens_step(tmpFile, db, indstep, TipoCaso.Rara, TipoDiagrammaTensione.TensFeCavi, opzDiag, False, False, rel_par_i4_(), Drawing.Color.White)
 
-            Dim imm As MideVan.RelEImmagine = New MideVan.RelEImmagine(tmpFile, MideVan.RelImmagine.RelImgFormato.Vettoriale _
-                 , MideVan.RelStileImm.RelDimImmagine.Grande, rel_par_d0_(), rel_par_d1_(), rel)
+            Dim imm As MideVan.RelEImmagine = New MideVan.RelEImmagine(tmpFile, MideVan.RelImmagine.RelImgFormato.Jpg _
+                 , MideVan.RelStileImm.RelDimImmagine.Massime, rel_par_d0_(), rel_par_d1_(), rel)
             imm.DidInserisci("Step " & db.sp3_etichetta_step_(indstep, True) & " - tensioni nei cavi più prossimi al lembo superiore ed inferiore.")
 
 ' The label sits at the end of the loop body, so each GoTo acts as Continue For.
@@ -192,19 +192,19 @@ fineciclo:
         ' x (corde).
         cl = New MideVan.RelTabCella(rg)
         ' The abscissa printed is the section's ve2_progre value.
-        cl.Inserisci(db.ve2_progre(ppro), MideVan.UMisConvenzioni.Tipologia.la__l_asc, umcon, opzt.OpzioniNumero)
+        cl.Inserisci(db.ve2_progre(ppro), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
 
         ' cavo.
         cl = New MideVan.RelTabCella(rg)
-        cl.Inserisci(tcav, MideVan.UMisConvenzioni.Tipologia.a__p_asc, umcon, opzt.OpzioniNumero)
+        cl.Inserisci(tcav, MideVan.UMisConvenzioni.Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
 
         ' inferiore.
         cl = New MideVan.RelTabCella(rg)
-        cl.Inserisci(tinf, MideVan.UMisConvenzioni.Tipologia.a__p_asc, umcon, opzt.OpzioniNumero)
+        cl.Inserisci(tinf, MideVan.UMisConvenzioni.Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
 
         ' superiore.
         cl = New MideVan.RelTabCella(rg)
-        cl.Inserisci(tsup, MideVan.UMisConvenzioni.Tipologia.a__p_asc, umcon, opzt.OpzioniNumero)
+        cl.Inserisci(tsup, MideVan.UMisConvenzioni.Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
 
         ' verifica.
         cl = New MideVan.RelTabCella(rg)

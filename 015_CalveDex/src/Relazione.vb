@@ -559,9 +559,9 @@ Partial Friend Module Relazione
         '------------Inserimento paragrafi standard----------------------------------
         Rel.AssegnaStileParagrafoStandard(rl, rel_par_i1_(), rel_par_s0_(), RelStilePar.RelAllTesto.Giustificato, "MideVan Paragrafo")  'par_i1
         '------------Inserimento tabelle standard------------------------------------
-        Rel.AssegnaStileTabellaStandard(rl, rel_par_i2_(), rel_par_s0_(), RelStileTab.RelAllTabella.Centrata, "MideVan Tabella") 'par_s0 -> "Font"
+        Rel.AssegnaStileTabellaStandard(rl, rel_par_i2_(), rel_par_s0_(), RelStileTab.RelAllTabella.Centro, "MideVan Tabella") 'par_s0 -> "Font"
         '------------Inserimento immagini standard----------------------------------
-        Rel.AssegnaStileImmagineStandard(rl, rel_par_i3_(), rel_par_s0_(), RelStileImg.RelAllImmagine.Centrata, "MideVan Immagine") 'par_s0 -> "Font" 
+        Rel.AssegnaStileImmagineStandard(rl, rel_par_i3_(), rel_par_s0_(), RelStileImg.RelAllImmagine.Centro, "MideVan Immagine") 'par_s0 -> "Font" 
 #End Region
 
         '----------------------
@@ -577,9 +577,9 @@ Partial Friend Module Relazione
         Dim txt_f_s, txt_g_s, txt_fi_s, txt_cs_s, txt_gr_s As String
         txt_f_s = umcon.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, opzsimb)
         txt_g_s = umcon.TestoSimbolo(UMisConvenzioni.Tipologia.Lunghezze, opzsimb)
-        txt_fi_s = umcon.TestoSimbolo(UMisConvenzioni.Tipologia.Momenti, opzsimb)
+        txt_fi_s = umcon.TestoSimbolo(UMisConvenzioni.Tipologia.CoppieEMomenti, opzsimb)
         txt_cs_s = umcon.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, opzsimb)
-        txt_gr_s = umcon.TestoSimbolo(UMisConvenzioni.Tipologia.Grandezze, opzsimb)
+        txt_gr_s = umcon.TestoSimbolo(UMisConvenzioni.Tipologia.DatiSezioni, opzsimb)
 
         ' If the beam description is null or empty, the cover title falls back to a fixed text.
         Dim s1(0) As String
@@ -708,7 +708,7 @@ Partial Friend Module Relazione
         cella.Inserisci("ck", RelStileTes.RelPosTesto.Pedice)
         cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, umcon, opz.OpzioniSimbolo)
         cella = New RelTabCella(riga)
-        cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
         cella.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         cella = New RelTabCella(riga)
         cella.Inserisci("f")
@@ -748,17 +748,17 @@ Partial Friend Module Relazione
         cella = New RelTabCella(riga)
         cella.Inserisci("Tipo")
         cella = New RelTabCella(riga)
-        cella.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         cella.Inserisci("(-)", RelStileTes.RelPosTesto.Apice)
         cella.Inserisci("cls, rara", RelStileTes.RelPosTesto.Pedice)
         cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, umcon, opz.OpzioniSimbolo)
         cella = New RelTabCella(riga)
-        cella.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         cella.Inserisci("(-)", RelStileTes.RelPosTesto.Apice)
         cella.Inserisci("cls, q.p.", RelStileTes.RelPosTesto.Pedice)
         cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, umcon, opz.OpzioniSimbolo)
         cella = New RelTabCella(riga)
-        cella.Inserisci("s", RelStileTes.RelCarTipo.Simbolo)
+        cella.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         cella.Inserisci("(+)", RelStileTes.RelPosTesto.Apice)
         cella.Inserisci("cls, rara", RelStileTes.RelPosTesto.Pedice)
         cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, umcon, opz.OpzioniSimbolo)
@@ -791,7 +791,7 @@ Partial Friend Module Relazione
             cella.Inserisci("ck", RelStileTes.RelPosTesto.Pedice)
             cella.Inserisci(UMisConvenzioni.Tipologia.Tensioni, umcon, opz.OpzioniSimbolo)
             cella = New RelTabCella(riga)
-            cella.Inserisci("g", RelStileTes.RelCarTipo.Simbolo)
+            cella.Inserisci("g", RelStileTes.RelCarTipo.Greco)
             cella.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             cella = New RelTabCella(riga)
             cella.Inserisci("f")

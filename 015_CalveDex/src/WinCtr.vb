@@ -495,10 +495,10 @@ Module WinCtr
                  sqrt(G2d.DistanzaPuntoPunto2(p0, p1)))
 
         te = dis.CadStili.AggiungiStileTesto(treppi, "Arial", True)
-        te.DimensioniStile = Cad.DimensioniStile.ScalaPianoInChiaro
+        te.DimensioniStile = Cad.DimensioniStile.DimensioniReali
 
         qu = dis.CadStili.AggiungiStileQuota(treppi, "Arial", True)
-        qu.DimensioniStile = Cad.DimensioniStile.ScalaPianoInChiaro
+        qu.DimensioniStile = Cad.DimensioniStile.DimensioniReali
 
         qu.DisegnaSoloTesto = False
         qu.Testo.Altezza = treppi
@@ -506,11 +506,11 @@ Module WinCtr
         ' Arrow heads are 20% of the text height. The extension lines are limited to one text
         ' height.
         qu.DimensioniPuntaFreccia = qu.Testo.Altezza * 0.2!
-        qu.StilePuntaFreccia = Cad.TipoPuntaFreccia.Slash
+        qu.StilePuntaFreccia = Cad.TipoPuntaFreccia.ObliquoA
         qu.LunghezzaMaxEstensione = qu.Testo.Altezza
 
 
-        tes = "x = " & g_dp.UnitaMisura.TestoNumero(x, UMisConvenzioni.Tipologia.LunghezzaGrande, UMis.OpzTesto.Predefinito.OpzioniNumero)
+        tes = "x = " & g_dp.UnitaMisura.TestoNumero(x, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
         ' Labels sit 1.5 text heights from the section: x below, width above, height to the right.
         pt = New G2dPunto(0.5 * (db.se2_zmiG(psez) + db.se2_zmaG(psez)), db.se2_ymiG(psez) - 1.5 * treppi)
         dis.CadAggiungiTesto(pt, tes, 0, G2d.Allineamento.SopraCentro, String.Empty, Color.LightGray)
@@ -518,13 +518,13 @@ Module WinCtr
         p0 = New G2dPunto(db.se2_zmiG(psez), db.se2_ymaG(psez))
         p1 = New G2dPunto(db.se2_zmaG(psez), db.se2_ymaG(psez))
         pt = p0.Traslato(0, 1.5 * treppi)
-        tes = "b(z)=" & g_dp.UnitaMisura.TestoNumero(p1.x - p0.x, UMisConvenzioni.Tipologia.LunghezzaGrandeRidotta, UMis.OpzTesto.Predefinito.OpzioniNumero)
-        dis.CadAggiungiQuota(p0, p1, pt, Cad.TipoQuota.Lineare, tes, G2d.Allineamento.SopraCentro, String.Empty, Color.LightGray)
+        tes = "b(z)=" & g_dp.UnitaMisura.TestoNumero(p1.x - p0.x, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+        dis.CadAggiungiQuota(p0, p1, pt, Cad.TipoQuota.Allineata, tes, G2d.Allineamento.SopraCentro, String.Empty, Color.LightGray)
 
         p0 = New G2dPunto(db.se2_zmaG(psez), db.se2_ymiG(psez))
         p1 = New G2dPunto(db.se2_zmaG(psez), db.se2_ymaG(psez))
         pt = p0.Traslato(1.5 * treppi, 0)
-        tes = "h(y)=" & g_dp.UnitaMisura.TestoNumero(p1.y - p0.y, UMisConvenzioni.Tipologia.LunghezzaGrandeRidotta, UMis.OpzTesto.Predefinito.OpzioniNumero)
+        tes = "h(y)=" & g_dp.UnitaMisura.TestoNumero(p1.y - p0.y, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
         dis.CadAggiungiQuota(p0, p1, pt, Cad.TipoQuota.Verticale, tes, G2d.Allineamento.SopraCentro, String.Empty, Color.LightGray)
 
     End Sub
@@ -784,7 +784,7 @@ Module WinCtr
                     sti = ccad.CadStili.AggiungiStileTesto("ValoriTemporaneiDiagrammi", _
                                                            altcad, _
                                                            "Arial", True)
-                    sti.DimensioniStile = MideVan.Cad.DimensioniStile.ScalaPianoInChiaro
+                    sti.DimensioniStile = MideVan.Cad.DimensioniStile.DimensioniReali
                 Else
                     ccad.CadStili.AttivaStileTesto("ValoriTemporaneiDiagrammi")
                 End If
@@ -794,7 +794,7 @@ Module WinCtr
                     sti = ccad.CadStili.AggiungiStileTratto("ValoriTemporaneiDiagrammi", _
                                                            spg, _
                                                            True)
-                    sti.DimensioniStile = MideVan.Cad.DimensioniStile.ScalaPianoInChiaro
+                    sti.DimensioniStile = MideVan.Cad.DimensioniStile.DimensioniReali
                 Else
                     ccad.CadStili.AttivaStileTratto("ValoriTemporaneiDiagrammi")
                 End If
@@ -1175,7 +1175,7 @@ Module WinCtr
         Dim sls0(), sls1(), sls2(), sls3(), sls4(), sls5() As Double
 
         'troviamo il valore della sollecitazione per cio che trattano i due formati
-        opn.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Completo
+        opn.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
         Select Case tsol
             Case TipoSollecitazione.NorX
                 ' With dbver True the value is taken at the verification progressive
@@ -1194,9 +1194,9 @@ Module WinCtr
                 ' OrdineBase 0 gives the short number drawn next to the diagram. OrdineBase -2
                 ' gives the more precise one used in the info line.
                 opn.OrdineBase = 0
-                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.ManovraSpecifica, opn)
+                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.Forze, opn)
                 opn.OrdineBase = -2
-                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.ManovraSpecifica, opn)
+                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.Forze, opn)
 
             Case TipoSollecitazione.TagY
                 If dbver Then
@@ -1207,9 +1207,9 @@ Module WinCtr
                     val = db.so2_Vy(pdia, ppro)
                 End If
                 opn.OrdineBase = 0
-                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.ManovraSpecifica, opn)
+                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.Forze, opn)
                 opn.OrdineBase = -2
-                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.ManovraSpecifica, opn)
+                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.Forze, opn)
 
             Case TipoSollecitazione.TagZ
                 If dbver Then
@@ -1220,9 +1220,9 @@ Module WinCtr
                     val = db.so2_Vz(pdia, ppro)
                 End If
                 opn.OrdineBase = 0
-                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.ManovraSpecifica, opn)
+                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.Forze, opn)
                 opn.OrdineBase = -2
-                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.ManovraSpecifica, opn)
+                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.Forze, opn)
 
             Case TipoSollecitazione.TorcX
                 If dbver Then
@@ -1233,9 +1233,9 @@ Module WinCtr
                     val = db.so2_Tx(pdia, ppro)
                 End If
                 opn.OrdineBase = 0
-                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.MomentoSpecifico, opn)
+                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.CoppieEMomenti, opn)
                 opn.OrdineBase = -2
-                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.MomentoSpecifico, opn)
+                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.CoppieEMomenti, opn)
 
             Case TipoSollecitazione.MomY
                 If dbver Then
@@ -1246,9 +1246,9 @@ Module WinCtr
                     val = db.so2_My(pdia, ppro)
                 End If
                 opn.OrdineBase = 0
-                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.MomentoSpecifico, opn)
+                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.CoppieEMomenti, opn)
                 opn.OrdineBase = -2
-                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.MomentoSpecifico, opn)
+                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.CoppieEMomenti, opn)
             Case TipoSollecitazione.MomZ
                 If dbver Then
                     ReDim sls5(5)
@@ -1258,9 +1258,9 @@ Module WinCtr
                     val = db.so2_Mz(pdia, ppro)
                 End If
                 opn.OrdineBase = 0
-                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.MomentoSpecifico, opn)
+                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.CoppieEMomenti, opn)
                 opn.OrdineBase = -2
-                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.MomentoSpecifico, opn)
+                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.CoppieEMomenti, opn)
             Case TipoSollecitazione.DefY
                 If dbver Then
                     'non implementato
@@ -1302,7 +1302,7 @@ Module WinCtr
 
         Dim opn As UMis.OpzTestoNumero = UMis.OpzTestoNumero.Predefinito
         'troviamo il valore della sollecitazione per cio che trattano i due formati
-        opn.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Completo
+        opn.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
         ' For any other tsol, val and tes are returned unchanged and the title stays empty.
         Select Case tsol
             Case TipoSollecitazione.MomZ
@@ -1315,9 +1315,9 @@ Module WinCtr
                         ttom = "Momento Mz resistente"
                 End Select
                 opn.OrdineBase = -2
-                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.MomentoSpecifico, opn)
+                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.CoppieEMomenti, opn)
                 opn.OrdineBase = 0
-                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.MomentoSpecifico, opn)
+                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.CoppieEMomenti, opn)
             Case TipoSollecitazione.TagY
                 val = 0
                 Select Case pdiag
@@ -1362,9 +1362,9 @@ Module WinCtr
                         ttom = "Taglio Vy resistente VRd - interfaccia con soletta [EC2 6.2.5 (6.25)]"
                 End Select
                 opn.OrdineBase = -2
-                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.ManovraSpecifica, opn)
+                ves = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.Forze, opn)
                 opn.OrdineBase = 0
-                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.ManovraSpecifica, opn)
+                tes = g_dp.UnitaMisura.TestoNumero(val, UMisConvenzioni.Tipologia.Forze, opn)
         End Select
 
         info = String.Format("{0}, progressiva {1} (x={2:N2} [cm]), valore={3}", _
@@ -1388,7 +1388,7 @@ Module WinCtr
         Dim str2 As String = String.Empty
         Dim opn As UMis.OpzTestoNumero = UMis.OpzTestoNumero.Predefinito
 
-        opn.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Completo
+        opn.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaBase
 
         ' Crack opening is formatted directly as ten times the value, not through the unit system
         ' used for stresses.
@@ -1417,11 +1417,11 @@ Module WinCtr
             End Select
             opn.OrdineBase = -2
             tes = g_dp.UnitaMisura.TestoNumero(val, _
-                                               UMisConvenzioni.Tipologia.Tensione, _
+                                               UMisConvenzioni.Tipologia.Tensioni, _
                                                opn)
             opn.OrdineBase = -4
             str2 = g_dp.UnitaMisura.TestoNumero(val, _
-                                                UMisConvenzioni.Tipologia.Tensione, _
+                                                UMisConvenzioni.Tipologia.Tensioni, _
                                                 opn)
         End If
 

@@ -141,9 +141,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_o.Location = New System.Drawing.Point(305, 74)
         Me.c_q_o.Name = "c_q_o"
-        Me.c_q_o.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_o.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_o.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_o.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_o.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_o.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_o.Size = New System.Drawing.Size(100, 20)
         Me.c_q_o.TabIndex = 12
         '
@@ -169,9 +169,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_n.Location = New System.Drawing.Point(170, 74)
         Me.c_q_n.Name = "c_q_n"
-        Me.c_q_n.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_n.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_n.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_n.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_n.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_n.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_n.Size = New System.Drawing.Size(100, 20)
         Me.c_q_n.TabIndex = 11
         '
@@ -188,9 +188,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_f.Location = New System.Drawing.Point(35, 48)
         Me.c_q_f.Name = "c_q_f"
-        Me.c_q_f.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_f.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_f.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_f.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_f.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_f.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_f.Size = New System.Drawing.Size(100, 20)
         Me.c_q_f.TabIndex = 5
         '
@@ -207,9 +207,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_m.Location = New System.Drawing.Point(35, 74)
         Me.c_q_m.Name = "c_q_m"
-        Me.c_q_m.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_m.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_m.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_m.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_m.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_m.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_m.Size = New System.Drawing.Size(100, 20)
         Me.c_q_m.TabIndex = 10
         '
@@ -226,9 +226,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_e.Location = New System.Drawing.Point(575, 22)
         Me.c_q_e.Name = "c_q_e"
-        Me.c_q_e.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_e.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_e.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_e.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_e.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_e.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_e.Size = New System.Drawing.Size(100, 20)
         Me.c_q_e.TabIndex = 4
         '
@@ -245,9 +245,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_l.Location = New System.Drawing.Point(574, 48)
         Me.c_q_l.Name = "c_q_l"
-        Me.c_q_l.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_l.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_l.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_l.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_l.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_l.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_l.Size = New System.Drawing.Size(100, 20)
         Me.c_q_l.TabIndex = 9
         '
@@ -264,9 +264,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_d.Location = New System.Drawing.Point(440, 22)
         Me.c_q_d.Name = "c_q_d"
-        Me.c_q_d.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_d.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_d.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_d.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_d.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_d.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_d.Size = New System.Drawing.Size(100, 20)
         Me.c_q_d.TabIndex = 3
         '
@@ -283,9 +283,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_i.Location = New System.Drawing.Point(439, 48)
         Me.c_q_i.Name = "c_q_i"
-        Me.c_q_i.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_i.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_i.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_i.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_i.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_i.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_i.Size = New System.Drawing.Size(100, 20)
         Me.c_q_i.TabIndex = 8
         '
@@ -302,9 +302,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_c.Location = New System.Drawing.Point(305, 22)
         Me.c_q_c.Name = "c_q_c"
-        Me.c_q_c.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_c.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_c.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_c.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_c.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_c.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_c.Size = New System.Drawing.Size(100, 20)
         Me.c_q_c.TabIndex = 2
         '
@@ -321,9 +321,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_h.Location = New System.Drawing.Point(304, 48)
         Me.c_q_h.Name = "c_q_h"
-        Me.c_q_h.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_h.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_h.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_h.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_h.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_h.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_h.Size = New System.Drawing.Size(100, 20)
         Me.c_q_h.TabIndex = 7
         '
@@ -340,9 +340,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_b.Location = New System.Drawing.Point(170, 22)
         Me.c_q_b.Name = "c_q_b"
-        Me.c_q_b.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_b.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_b.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_b.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_b.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_b.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_b.Size = New System.Drawing.Size(100, 20)
         Me.c_q_b.TabIndex = 1
         '
@@ -359,9 +359,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_g.Location = New System.Drawing.Point(170, 48)
         Me.c_q_g.Name = "c_q_g"
-        Me.c_q_g.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_g.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_g.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_g.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_g.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_g.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_g.Size = New System.Drawing.Size(100, 20)
         Me.c_q_g.TabIndex = 6
         '
@@ -378,9 +378,9 @@ Partial Class WizDoppiaPendenza
         '
         Me.c_q_a.Location = New System.Drawing.Point(35, 22)
         Me.c_q_a.Name = "c_q_a"
-        Me.c_q_a.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Assoluta, 1.0R)
-        Me.c_q_a.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Normal, 2, 6, -1, 0)
-        Me.c_q_a.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.OnLeave
+        Me.c_q_a.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_q_a.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
+        Me.c_q_a.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuInvioEUscita
         Me.c_q_a.Size = New System.Drawing.Size(100, 20)
         Me.c_q_a.TabIndex = 0
         '
@@ -417,21 +417,21 @@ Partial Class WizDoppiaPendenza
         Me.c_img_trave.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Stretch
         Me.c_img_trave.Location = New System.Drawing.Point(12, 12)
         Me.c_img_trave.Name = "c_img_trave"
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(6, 259), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "A", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(49, 301), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "B", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(129, 377), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "C", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(215, 377), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "D", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(518, 395), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "E", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(89, 80), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "F", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(465, 34), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "G", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(466, 134), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "H", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(521, 9), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "I", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(727, 34), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "L", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(522, 66), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "M", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(729, 144), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "N", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(522, 159), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "O", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(687, 34, 24, 14), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "P1", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
-        Me.c_img_trave.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(672, 120, 24, 14), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "P2", MideVan.CtrPanMappaImmagine.StatoArea.Nascosto))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(6, 259), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "A", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(49, 301), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "B", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(129, 377), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "C", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(215, 377), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "D", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(518, 395), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "E", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(89, 80), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "F", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(465, 34), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "G", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(466, 134), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "H", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(521, 9), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "I", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(727, 34), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "L", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(522, 66), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "M", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(729, 144), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "N", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeCircolari.Add(New MideVan.CtrPanMappaImmagine.ACerchio(New System.Drawing.Point(522, 159), 10, System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "O", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(687, 34, 24, 14), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "P1", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
+        Me.c_img_trave.PanAreeRettangolari.Add(New MideVan.CtrPanMappaImmagine.ARettangolo(New System.Drawing.Rectangle(672, 120, 24, 14), System.Drawing.Color.FromArgb(CType(CType(170, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer)), System.Drawing.Color.FromArgb(CType(CType(130, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(0, Byte), Integer)), 2, "P2", MideVan.CtrPanMappaImmagine.StatoArea.Normale))
         Me.c_img_trave.Size = New System.Drawing.Size(783, 332)
         Me.c_img_trave.TabIndex = 3
         '

@@ -17,19 +17,19 @@ Public Class WizDoppiaPendenza
     End Sub
 
     Private Sub CtrImposta()
-        c_q_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_e.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_f.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_g.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_h.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_i.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_l.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_m.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_n.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_q_o.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
+        c_q_a.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_b.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_c.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_d.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_e.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_f.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_g.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_h.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_i.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_l.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_m.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_n.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_q_o.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
 
         'versione demo
         If versionedemo Then
@@ -42,7 +42,7 @@ Public Class WizDoppiaPendenza
     ''' NumericUpDown controls, so their default is Window rather than Control.
     ''' </summary>
     Private Sub CtrImpostaColori()
-        c_img_trave.PanAssegnaStato(CtrPanMappaImmagine.StatoArea.Nascosto)
+        c_img_trave.PanAssegnaStato(CtrPanMappaImmagine.StatoArea.Normale)
         c_q_a.BackColor = SystemColors.Control
         c_q_b.BackColor = SystemColors.Control
         c_q_c.BackColor = SystemColors.Control
@@ -330,7 +330,7 @@ Public Class WizDoppiaPendenza
         ' The flag stays set while the handler runs, so any value assigned here does not trigger
         ' the other handlers.
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("A", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("A", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_a.BackColor = Color.Yellow
         m_DisattivaEvento = False
     End Sub
@@ -338,7 +338,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("B", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("B", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_b.BackColor = Color.Yellow
         m_DisattivaEvento = False
     End Sub
@@ -346,7 +346,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("C", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("C", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_c.BackColor = Color.Yellow
         m_DisattivaEvento = False
     End Sub
@@ -354,7 +354,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("D", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("D", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_d.BackColor = Color.Yellow
         m_DisattivaEvento = False
     End Sub
@@ -362,7 +362,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("E", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("E", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_e.BackColor = Color.Yellow
         m_DisattivaEvento = False
     End Sub
@@ -370,7 +370,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("F", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("F", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_f.BackColor = Color.Yellow
         m_DisattivaEvento = False
     End Sub
@@ -378,7 +378,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("G", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("G", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_g.BackColor = Color.Yellow
         m_DisattivaEvento = False
     End Sub
@@ -386,7 +386,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("H", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("H", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_h.BackColor = Color.Yellow
         m_DisattivaEvento = False
     End Sub
@@ -394,7 +394,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("I", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("I", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_i.BackColor = Color.Yellow
         c_q_p1.BackColor = Color.Yellow
         ' With the flag set, this assignment does not fire c_q_p1_ValueChanged. Without it, L
@@ -406,7 +406,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("L", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("L", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_l.BackColor = Color.Yellow
         c_q_p1.BackColor = Color.Yellow
         c_q_p1.Value = CalcolaP1()
@@ -416,7 +416,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("M", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("M", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_m.BackColor = Color.Yellow
         c_q_p1.BackColor = Color.Yellow
         c_q_p2.BackColor = Color.Yellow
@@ -429,7 +429,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("N", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("N", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_n.BackColor = Color.Yellow
         c_q_p2.BackColor = Color.Yellow
         c_q_p2.Value = CalcolaP2()
@@ -439,7 +439,7 @@ Public Class WizDoppiaPendenza
         If m_DisattivaEvento Then Exit Sub
 
         m_DisattivaEvento = True
-        c_img_trave.PanAssegnaStato("O", CtrPanMappaImmagine.StatoArea.Visibile)
+        c_img_trave.PanAssegnaStato("O", CtrPanMappaImmagine.StatoArea.Attiva)
         c_q_o.BackColor = Color.Yellow
         c_q_p2.BackColor = Color.Yellow
         c_q_p2.Value = CalcolaP2()

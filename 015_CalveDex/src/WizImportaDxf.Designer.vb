@@ -389,7 +389,7 @@ Partial Class WizImportaDxf
         Me.c_cad.CadMarginiDisegnoPixel = 8
         Me.c_cad.CadMarginiPixel = 12
         Me.c_cad.CadMarginiTestoPixel = 10
-        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Percorso
+        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Righello
         Me.c_cad.CadNodiAttivi = True
         Me.c_cad.CadSoloLimitiTZ = False
         Me.c_cad.CadTrappolaAttiva = True
@@ -717,9 +717,9 @@ Partial Class WizImportaDxf
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_trlun.Location = New System.Drawing.Point(114, 26)
         Me.c_trlun.Name = "c_trlun"
-        Me.c_trlun.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Standard, 1.0R)
+        Me.c_trlun.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_trlun.NumOpzioni = New MideVan.UMis.OpzTestoNumero(CType(0, MideVan.UMis.OpzTestoNumero.MetodoArrotondamento), 2, 6, -1, 0)
-        Me.c_trlun.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.on_numero_errato
+        Me.c_trlun.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_trlun.Size = New System.Drawing.Size(100, 20)
         Me.c_trlun.TabIndex = 16
         '
@@ -740,9 +740,9 @@ Partial Class WizImportaDxf
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_cavva.Location = New System.Drawing.Point(114, 129)
         Me.c_cavva.Name = "c_cavva"
-        Me.c_cavva.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Q, MideVan.UMis.TipoDimensione.Standard, 1.0R)
+        Me.c_cavva.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.CaricoLineare, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_cavva.NumOpzioni = New MideVan.UMis.OpzTestoNumero(CType(0, MideVan.UMis.OpzTestoNumero.MetodoArrotondamento), 2, 6, -1, 0)
-        Me.c_cavva.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.on_numero_errato
+        Me.c_cavva.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_cavva.Size = New System.Drawing.Size(100, 20)
         Me.c_cavva.TabIndex = 14
         '
@@ -763,9 +763,9 @@ Partial Class WizImportaDxf
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_cavpe.Location = New System.Drawing.Point(114, 103)
         Me.c_cavpe.Name = "c_cavpe"
-        Me.c_cavpe.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Q, MideVan.UMis.TipoDimensione.Standard, 1.0R)
+        Me.c_cavpe.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.CaricoLineare, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_cavpe.NumOpzioni = New MideVan.UMis.OpzTestoNumero(CType(0, MideVan.UMis.OpzTestoNumero.MetodoArrotondamento), 2, 6, -1, 0)
-        Me.c_cavpe.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.on_numero_errato
+        Me.c_cavpe.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_cavpe.Size = New System.Drawing.Size(100, 20)
         Me.c_cavpe.TabIndex = 12
         '
@@ -785,9 +785,9 @@ Partial Class WizImportaDxf
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_trvdx.Location = New System.Drawing.Point(114, 77)
         Me.c_trvdx.Name = "c_trvdx"
-        Me.c_trvdx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Standard, 1.0R)
+        Me.c_trvdx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_trvdx.NumOpzioni = New MideVan.UMis.OpzTestoNumero(CType(0, MideVan.UMis.OpzTestoNumero.MetodoArrotondamento), 2, 6, -1, 0)
-        Me.c_trvdx.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.on_numero_errato
+        Me.c_trvdx.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_trvdx.Size = New System.Drawing.Size(100, 20)
         Me.c_trvdx.TabIndex = 10
         '
@@ -807,9 +807,9 @@ Partial Class WizImportaDxf
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_trvsx.Location = New System.Drawing.Point(114, 51)
         Me.c_trvsx.Name = "c_trvsx"
-        Me.c_trvsx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Standard, 1.0R)
+        Me.c_trvsx.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_trvsx.NumOpzioni = New MideVan.UMis.OpzTestoNumero(CType(0, MideVan.UMis.OpzTestoNumero.MetodoArrotondamento), 2, 6, -1, 0)
-        Me.c_trvsx.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.on_numero_errato
+        Me.c_trvsx.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_trvsx.Size = New System.Drawing.Size(100, 20)
         Me.c_trvsx.TabIndex = 8
         '

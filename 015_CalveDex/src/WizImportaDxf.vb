@@ -97,11 +97,11 @@ Public Class WizImportaDxf
         CtrColoriCad(c_icvc)
 
         'Registra l'unità di misura utilizzata dai controlli numerici.
-        c_trlun.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_trvsx.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_trvdx.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezza)
-        c_cavpe.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.ForzaSuLunghezza)
-        c_cavva.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.ForzaSuLunghezza)
+        c_trlun.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_trvsx.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_trvdx.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
+        c_cavpe.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiLineari)
+        c_cavva.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiLineari)
 
         CtrAttivaPerDipendenze()
 
@@ -308,7 +308,7 @@ Public Class WizImportaDxf
         ist = 0
         If Not c_cad.CadStili.ContieneStileTratto("ContornoEsternoAttivo") Then
             Dim tte As CadStileTratto = c_cad.CadStili.AggiungiStileTratto("ContornoEsternoAttivo", 1.0F, False)
-            tte.DimensioniStile = Cad.DimensioniStile.InModelloX
+            tte.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             tte.Tratto.Spessore = 0.005F * dmax
             tte.UsaRiempimento = False
             ist = tte.Indice
@@ -316,7 +316,7 @@ Public Class WizImportaDxf
         istd = 0
         If Not c_cad.CadStili.ContieneStileTratto("ContornoEsternoDisattivo") Then
             Dim tte As CadStileTratto = c_cad.CadStili.AggiungiStileTratto("ContornoEsternoDisattivo", 1.0F, False)
-            tte.DimensioniStile = Cad.DimensioniStile.InModelloX
+            tte.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             tte.Tratto.Spessore = 0.001F * dmax
             tte.UsaRiempimento = False
             istd = tte.Indice
@@ -325,7 +325,7 @@ Public Class WizImportaDxf
         ici = 0
         If Not c_cad.CadStili.ContieneStileTratto("ContornoInternoAttivo") Then
             Dim tti As CadStileTratto = c_cad.CadStili.AggiungiStileTratto("ContornoInternoAttivo", 1.0F, False)
-            tti.DimensioniStile = Cad.DimensioniStile.InModelloX
+            tti.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             tti.Tratto.Spessore = 0.005F * dmax
             tti.Tratto.Tratteggio = New Single() {0.01F * dmax, 0.01F * dmax}
             tti.UsaRiempimento = False
@@ -335,7 +335,7 @@ Public Class WizImportaDxf
         icav = 0
         If Not c_cad.CadStili.ContieneStileTratto("Cavo") Then
             Dim tto As CadStileTratto = c_cad.CadStili.AggiungiStileTratto("Cavo", 1.0F, False)
-            tto.DimensioniStile = Cad.DimensioniStile.InModelloX
+            tto.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             tto.Tratto.Spessore = 0.005F * dmax
             tto.UsaRiempimento = False
             icav = tto.Indice
@@ -344,10 +344,10 @@ Public Class WizImportaDxf
         ico = 0
         If Not c_cad.CadStili.ContieneStileRetino("ContornoEsternoAttivo") Then
             Dim rre As CadStileRetino = c_cad.CadStili.AggiungiStileRetino("ContornoEsternoAttivo", False)
-            rre.DimensioniStile = Cad.DimensioniStile.InModelloX
+            rre.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             rre.UsaRiempimento = True
-            rre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Deciso
-            rre.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.ParallelaDx
+            rre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
+            rre.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleAvanti
             rre.Riempimento.MotivoColore = Color.LightBlue
             ico = rre.Indice
         End If
@@ -355,10 +355,10 @@ Public Class WizImportaDxf
         icc = 0
         If Not c_cad.CadStili.ContieneStileRetino("ContornoInternoAttivo") Then
             Dim rri As CadStileRetino = c_cad.CadStili.AggiungiStileRetino("ContornoEsternoDisattivo", False)
-            rri.DimensioniStile = Cad.DimensioniStile.InModelloX
+            rri.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             rri.UsaRiempimento = True
-            rri.Riempimento.Tipo = CadDatiTinta.TipoRetino.Deciso
-            rri.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.ParallelaSx
+            rri.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
+            rri.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.DiagonaleIndietro
             rri.Riempimento.MotivoColore = Color.LightBlue
             icc = rri.Indice
         End If
@@ -366,7 +366,7 @@ Public Class WizImportaDxf
         iva = 0
         If Not c_cad.CadStili.ContieneStileQuota("ContornoEsterno") Then
             Dim tqe As CadStileQuota = c_cad.CadStili.AggiungiStileQuota("ContornoEsterno", 1.0F, "Arial", False)
-            tqe.DimensioniStile = Cad.DimensioniStile.InModelloX
+            tqe.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             tqe.Linea.Spessore = 0.005F * dmax
             tqe.Estensione.Spessore = 0.005F * dmax
             tqe.DimensioniPuntaFreccia = 0.05F * dmax
@@ -398,8 +398,8 @@ Public Class WizImportaDxf
         c_cad.CadStili.AttivaStileQuota(iva)
         ' Width is dimensioned along the bottom edge, offset below the box. Height is dimensioned
         ' along the right edge, offset to its right.
-        c_cad.CadAggiungiQuota(rmod.PMin, New G2dPunto(rmod.PMax.x, rmod.PMin.y), rmod.PMin.Traslato(0.0, -0.15 * dmax), Cad.TipoQuota.Misurazione, G2d.Allineamento.SottoCentro, "", Color.DarkGray)
-        c_cad.CadAggiungiQuota(rmod.PMax, New G2dPunto(rmod.PMax.x, rmod.PMin.y), rmod.PMax.Traslato(0.15 * dmax, 0.0), Cad.TipoQuota.Dimensione, G2d.Allineamento.SopraCentro, "", Color.DarkGray)
+        c_cad.CadAggiungiQuota(rmod.PMin, New G2dPunto(rmod.PMax.x, rmod.PMin.y), rmod.PMin.Traslato(0.0, -0.15 * dmax), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SottoCentro, "", Color.DarkGray)
+        c_cad.CadAggiungiQuota(rmod.PMax, New G2dPunto(rmod.PMax.x, rmod.PMin.y), rmod.PMax.Traslato(0.15 * dmax, 0.0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, "", Color.DarkGray)
 
         'Aggiunge al disegno una geometria per ciascun contorno interno alla sezione attuale.
 
@@ -1154,11 +1154,11 @@ Public Class WizImportaDxf
         ' If the layers can't be read, CtrImpostaSezioni still runs, so the section list is
         ' emptied and disabled.
         If Not CtrImpostaLayer(c_nf.Text) Then
-            MessageBox.Show("Impossibile aprire il file " & c_nf.Text & ".", Direttori.titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("Impossibile aprire il file " & c_nf.Text & ".", QuasaRix.Direttori.titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
             CtrImpostaSezioni(c_nf.Text)
         Else
             If Not CtrImpostaSezioni(c_nf.Text) Then
-                MessageBox.Show("Non sono state trovate sezioni.", Direttori.titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MessageBox.Show("Non sono state trovate sezioni.", QuasaRix.Direttori.titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
             End If
         End If
         CtrDisegnaCad(True)
@@ -1170,7 +1170,7 @@ Public Class WizImportaDxf
 
         m_DisattivaEvento = True
         If Not CtrImpostaSezioni(c_nf.Text) Then
-            MessageBox.Show("Non sono state trovate sezioni.", Direttori.titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("Non sono state trovate sezioni.", QuasaRix.Direttori.titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
         CtrDisegnaCad(True)
         m_DisattivaEvento = False

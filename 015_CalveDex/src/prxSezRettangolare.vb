@@ -13,7 +13,7 @@ Friend Class PrxSezRettangolare
         ReDim m_v(3)
         For j As Integer = 0 To m_v.Length - 1
 
-            m_v(j) = Me(0, j)
+            m_v(j) = Vertice(0, j)
 
         Next
 
@@ -56,20 +56,20 @@ Friend Class PrxSezRettangolare
         ' Each working corner is checked against the opposite corner of the stored section,
         ' which SpostaVertice leaves unchanged. The tests are strict, so zero width or height
         ' is rejected, as is dragging a corner past its opposite.
-        If m_v(0).x >= Me(0, 2).x Then : valido = False
-        ElseIf m_v(0).y <= Me(0, 2).y Then : valido = False
+        If m_v(0).x >= Vertice(0, 2).x Then : valido = False
+        ElseIf m_v(0).y <= Vertice(0, 2).y Then : valido = False
         End If
 
-        If m_v(1).x <= Me(0, 3).x Then : valido = False
-        ElseIf m_v(1).y <= Me(0, 3).y Then : valido = False
+        If m_v(1).x <= Vertice(0, 3).x Then : valido = False
+        ElseIf m_v(1).y <= Vertice(0, 3).y Then : valido = False
         End If
 
-        If m_v(2).x <= Me(0, 0).x Then : valido = False
-        ElseIf m_v(2).y >= Me(0, 0).y Then : valido = False
+        If m_v(2).x <= Vertice(0, 0).x Then : valido = False
+        ElseIf m_v(2).y >= Vertice(0, 0).y Then : valido = False
         End If
 
-        If m_v(3).x >= Me(0, 1).x Then : valido = False
-        ElseIf m_v(3).y >= Me(0, 1).y Then : valido = False
+        If m_v(3).x >= Vertice(0, 1).x Then : valido = False
+        ElseIf m_v(3).y >= Vertice(0, 1).y Then : valido = False
         End If
 
 
@@ -98,7 +98,7 @@ Friend Class PrxSezRettangolare
 
         Get
 
-            Return Me(0, i)
+            Return Vertice(0, i)
 
         End Get
 
@@ -129,7 +129,7 @@ Friend Class PrxSezRettangolare
                 ' The move is invalid, so the tentative corners are discarded by reloading the
                 ' stored ones.
                 For j As Integer = 0 To m_v.Length - 1
-                    m_v(j) = Me(0, j)
+                    m_v(j) = Vertice(0, j)
                 Next
             End If
         End If
@@ -149,9 +149,9 @@ Friend Class PrxSezRettangolare
             ' Midpoint of edge i to i+1, with the last edge wrapping to vertex 0. For example,
             ' i = 3 gives the midpoint of corners 3 and 0.
             If i + 1 <= PmNum - 1 Then
-                Return G2d.PuntoMedio(Me(0, i), Me(0, i + 1), 0.5)
+                Return G2d.PuntoMedio(Vertice(0, i), Vertice(0, i + 1), 0.5)
             End If
-            Return G2d.PuntoMedio(Me(0, i), Me(0, 0), 0.5)
+            Return G2d.PuntoMedio(Vertice(0, i), Vertice(0, 0), 0.5)
         End Get
     End Property
 
@@ -186,13 +186,13 @@ Friend Class PrxSezRettangolare
             Dim ts As String
 
             ml = m_v(1).x - m_v(0).x
-            ts = g_dp.UnitaMisura.TestoNumero(ml, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-            v = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(0), Cad.TipoQuota.VerticaleSx, G2d.Allineamento.SopraCentro, ts, tr_rf, stile_quo)
+            ts = g_dp.UnitaMisura.TestoNumero(ml, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+            v = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, ts, tr_rf, stile_quo)
             vlim.Includi(v.PMin) : vlim.Includi(v.PMax)
 
             ml = m_v(0).y - m_v(3).y
-            ts = g_dp.UnitaMisura.TestoNumero(ml, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-            v = Cad.LimitiQuota(dis, m_v(3), m_v(0), m_v(0), Cad.TipoQuota.VerticaleDx, G2d.Allineamento.SopraCentro, ts, tr_rf, stile_quo)
+            ts = g_dp.UnitaMisura.TestoNumero(ml, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+            v = Cad.LimitiQuota(dis, m_v(3), m_v(0), m_v(0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, ts, tr_rf, stile_quo)
             vlim.Includi(v.PMin) : vlim.Includi(v.PMax)
 
         End If
@@ -246,12 +246,12 @@ Friend Class PrxSezRettangolare
             Dim ts As String
 
             ml = m_v(1).x - m_v(0).x
-            ts = g_dp.UnitaMisura.TestoNumero(ml, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-            Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(0), ts, Cad.TipoQuota.VerticaleSx, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stile_quo, opzd)
+            ts = g_dp.UnitaMisura.TestoNumero(ml, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+            Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(0), ts, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stile_quo, opzd)
 
             ml = m_v(0).y - m_v(3).y
-            ts = g_dp.UnitaMisura.TestoNumero(ml, UMisConvenzioni.Tipologia.Lunghezza, UMis.OpzTesto.Predefinito.OpzioniNumero)
-            Cad.DisegnaQuota(dis, m_v(3), m_v(0), m_v(0), ts, Cad.TipoQuota.VerticaleDx, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stile_quo, opzd)
+            ts = g_dp.UnitaMisura.TestoNumero(ml, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
+            Cad.DisegnaQuota(dis, m_v(3), m_v(0), m_v(0), ts, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stile_quo, opzd)
 
         End If
 

@@ -64,7 +64,7 @@ Partial Module Relazione
             par1.Inserisci(String.Format("Per lo ""step"" {0} ({1} - {2}), la verifica a SLE dell'apertura fessure nel cls della trave, per la combinazione Frequente, è riassunta di seguito.", _
                                          ist + 1, db.sp2_descr(ist), db.sp3_testo_esteso_tipo_(db.sp2_tipo(ist))))
             par1.Inserisci(" Le coordinate X sono espresse in ")
-            par1.Inserisci(UMisConvenzioni.Tipologia.Dimensioni, umcon, stiletes.OpzioniSimbolo)
+            par1.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, umcon, stiletes.OpzioniSimbolo)
             par1.Inserisci(", l'apertura delle fessure è espressa in ")
             par1.Inserisci("[mm]")
             par1.Inserisci(".")
@@ -88,13 +88,13 @@ Partial Module Relazione
             cel.Inserisci("X")
             cel = New RelTabCella(rig)
             cel.Inserisci("a")
-            cel.Inserisci("(+)", RelPosTesto.ExpSup)
-            cel.Inserisci("cls", RelPosTesto.ExpSub)
+            cel.Inserisci("(+)", RelPosTesto.Apice)
+            cel.Inserisci("cls", RelPosTesto.Pedice)
             cel.Inserisci("inf.")
             cel = New RelTabCella(rig)
             cel.Inserisci("a")
-            cel.Inserisci("(+)", RelPosTesto.ExpSup)
-            cel.Inserisci("cls", RelPosTesto.ExpSub)
+            cel.Inserisci("(+)", RelPosTesto.Apice)
+            cel.Inserisci("cls", RelPosTesto.Pedice)
             cel.Inserisci("sup.")
             cel = New RelTabCella(rig)
             cel.Inserisci("Ver.")
@@ -144,8 +144,8 @@ Partial Module Relazione
                                              TipoDiagrammaTensione.FessApeClsTrave, optd, False, False, _
                                              rel_par_i4_(), Drawing.Color.White)
                 Dim pic As New RelEImmagine(fispic, _
-                                            RelImgFormato.Emf, _
-                                            RelDimImmagine.Intero, _
+                                            RelImgFormato.Jpg, _
+                                            RelDimImmagine.Massime, _
                                             System.Convert.ToSingle(rel_par_d0_()), _
                                             System.Convert.ToSingle(rel_par_d1_()), _
                                             rel)
@@ -175,13 +175,13 @@ Partial Module Relazione
         ' Progressives are shown 1-based: ppro 0 prints "1".
         cel.Inserisci((ppro + 1).ToString())
         cel = New RelTabCella(rig)
-        cel.Inserisci(db.ve2_progre(ppro), UMisConvenzioni.Tipologia.Dimensioni, umcon, opzt.OpzioniNumero)
+        cel.Inserisci(db.ve2_progre(ppro), UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         cel = New RelTabCella(rig)
         ' Widths are scaled by 10, the same factor used for the limit in the summary paragraph.
         ' Change both together or the table and the limit will disagree.
-        cel.Inserisci(10 * fst_a, UMisConvenzioni.Tipologia.Dimensioni, umcon, opzt.OpzioniNumero)
+        cel.Inserisci(10 * fst_a, UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         cel = New RelTabCella(rig)
-        cel.Inserisci(10 * ast_a, UMisConvenzioni.Tipologia.Dimensioni, umcon, opzt.OpzioniNumero)
+        cel.Inserisci(10 * ast_a, UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         cel = New RelTabCella(rig)
         Select Case ver
             ' Only verification codes 1, 2 and 3 count as a failure and print a red "No". Every
@@ -244,7 +244,7 @@ Partial Module Relazione
             par1.Inserisci(String.Format("Per lo ""step"" {0} ({1} - {2}), la verifica a SLE dell'apertura fessure nel cls della trave, per la combinazione Quasi Permanente, è riassunta di seguito.", _
                                          ist + 1, db.sp2_descr(ist), db.sp3_testo_esteso_tipo_(db.sp2_tipo(ist))))
             par1.Inserisci(" Le coordinate X sono espresse in ")
-            par1.Inserisci(UMisConvenzioni.Tipologia.Dimensioni, umcon, stiletes.OpzioniSimbolo)
+            par1.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, umcon, stiletes.OpzioniSimbolo)
             par1.Inserisci(", l'apertura delle fessure è espressa in ")
             par1.Inserisci("[mm]")
             par1.Inserisci(".")
@@ -267,13 +267,13 @@ Partial Module Relazione
             cel.Inserisci("X")
             cel = New RelTabCella(rig)
             cel.Inserisci("a")
-            cel.Inserisci("(+)", RelPosTesto.ExpSup)
-            cel.Inserisci("cls", RelPosTesto.ExpSub)
+            cel.Inserisci("(+)", RelPosTesto.Apice)
+            cel.Inserisci("cls", RelPosTesto.Pedice)
             cel.Inserisci("inf.")
             cel = New RelTabCella(rig)
             cel.Inserisci("a")
-            cel.Inserisci("(+)", RelPosTesto.ExpSup)
-            cel.Inserisci("cls", RelPosTesto.ExpSub)
+            cel.Inserisci("(+)", RelPosTesto.Apice)
+            cel.Inserisci("cls", RelPosTesto.Pedice)
             cel.Inserisci("sup.")
             cel = New RelTabCella(rig)
             cel.Inserisci("Ver.")
@@ -314,8 +314,8 @@ Partial Module Relazione
                                              TipoDiagrammaTensione.FessApeClsTrave, optd, False, False, _
                                              rel_par_i4_(), Drawing.Color.White)
                 Dim pic As New RelEImmagine(fispic, _
-                                            RelImgFormato.Emf, _
-                                            RelDimImmagine.Intero, _
+                                            RelImgFormato.Jpg, _
+                                            RelDimImmagine.Massime, _
                                             System.Convert.ToSingle(rel_par_d0_()), _
                                             System.Convert.ToSingle(rel_par_d1_()), _
                                             rel)
@@ -344,12 +344,12 @@ Partial Module Relazione
         cel = New RelTabCella(rig)
         cel.Inserisci((ppro + 1).ToString())
         cel = New RelTabCella(rig)
-        cel.Inserisci(db.ve2_progre(ppro), UMisConvenzioni.Tipologia.Dimensioni, umcon, opzt.OpzioniNumero)
+        cel.Inserisci(db.ve2_progre(ppro), UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         cel = New RelTabCella(rig)
         ' Scaled by 10 like the limit paragraph, so the two use the same factor.
-        cel.Inserisci(10 * fst_a, UMisConvenzioni.Tipologia.Dimensioni, umcon, opzt.OpzioniNumero)
+        cel.Inserisci(10 * fst_a, UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         cel = New RelTabCella(rig)
-        cel.Inserisci(10 * ast_a, UMisConvenzioni.Tipologia.Dimensioni, umcon, opzt.OpzioniNumero)
+        cel.Inserisci(10 * ast_a, UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         cel = New RelTabCella(rig)
         Select Case ver
             ' Codes 1, 2 and 3 mean failure and give a red "No"; any other value, 0 included,
@@ -398,7 +398,7 @@ Partial Module Relazione
             par1.Inserisci(String.Format("Per lo ""step"" {0} ({1} - {2}), la verifica a SLE delle tensioni nel cls del getto in opera, per la combinazione Rara, è riassunta di seguito.", _
                                          ist + 1, db.sp2_descr(ist), db.sp3_testo_esteso_tipo_(db.sp2_tipo(ist))))
             par1.Inserisci(" Le coordinate X sono espresse in ")
-            par1.Inserisci(UMisConvenzioni.Tipologia.Dimensioni, umcon, stiletes.OpzioniSimbolo)
+            par1.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, umcon, stiletes.OpzioniSimbolo)
             par1.Inserisci(", le tensioni agenti e limite sono espresse in ")
             par1.Inserisci(UMisConvenzioni.Tipologia.Tensioni, umcon, stiletes.OpzioniSimbolo)
             par1.Inserisci(".")
@@ -422,9 +422,9 @@ Partial Module Relazione
             cel = New RelTabCella(rig)
             cel.Inserisci("X")
             cel = New RelTabCella(rig)
-            cel.Inserisci("s", RelCarTipo.Simbolo)
-            cel.Inserisci("(-)", RelPosTesto.ExpSup)
-            cel.Inserisci("cls", RelPosTesto.ExpSub)
+            cel.Inserisci("s", RelCarTipo.Greco)
+            cel.Inserisci("(-)", RelPosTesto.Apice)
+            cel.Inserisci("cls", RelPosTesto.Pedice)
             cel = New RelTabCella(rig)
             cel.Inserisci("Ver.")
             If rel_par_b1_() = False Then
@@ -466,8 +466,8 @@ Partial Module Relazione
                                              TipoDiagrammaTensione.TensClsGetto, optd, False, False, _
                                              rel_par_i4_(), Drawing.Color.White)
                 Dim pic As New RelEImmagine(fispic, _
-                                            RelImgFormato.Emf, _
-                                            RelDimImmagine.Intero, _
+                                            RelImgFormato.Jpg, _
+                                            RelDimImmagine.Massime, _
                                             System.Convert.ToSingle(rel_par_d0_()), _
                                             System.Convert.ToSingle(rel_par_d1_()), _
                                             rel)
@@ -496,7 +496,7 @@ Partial Module Relazione
         cel = New RelTabCella(rig)
         cel.Inserisci((ppro + 1).ToString())
         cel = New RelTabCella(rig)
-        cel.Inserisci(db.ve2_progre(ppro), UMisConvenzioni.Tipologia.Dimensioni, umcon, opzt.OpzioniNumero)
+        cel.Inserisci(db.ve2_progre(ppro), UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         cel = New RelTabCella(rig)
         ' Only sce_c is printed. It goes through the unit conventions like the limit, so both
         ' share a unit.
@@ -547,7 +547,7 @@ Partial Module Relazione
             par1.Inserisci(String.Format("Per lo ""step"" {0} ({1} - {2}), la verifica a SLE delle tensioni nel cls del getto in opera, per la combinazione Quasi Permanente, è riassunta di seguito.", _
                                          ist + 1, db.sp2_descr(ist), db.sp3_testo_esteso_tipo_(db.sp2_tipo(ist))))
             par1.Inserisci(" Le coordinate X sono espresse in ")
-            par1.Inserisci(UMisConvenzioni.Tipologia.Dimensioni, umcon, stiletes.OpzioniSimbolo)
+            par1.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, umcon, stiletes.OpzioniSimbolo)
             par1.Inserisci(", le tensioni agenti e limite sono espresse in ")
             par1.Inserisci(UMisConvenzioni.Tipologia.Tensioni, umcon, stiletes.OpzioniSimbolo)
             par1.Inserisci(".")
@@ -570,9 +570,9 @@ Partial Module Relazione
             cel = New RelTabCella(rig)
             cel.Inserisci("X")
             cel = New RelTabCella(rig)
-            cel.Inserisci("s", RelCarTipo.Simbolo)
-            cel.Inserisci("(-)", RelPosTesto.ExpSup)
-            cel.Inserisci("cls", RelPosTesto.ExpSub)
+            cel.Inserisci("s", RelCarTipo.Greco)
+            cel.Inserisci("(-)", RelPosTesto.Apice)
+            cel.Inserisci("cls", RelPosTesto.Pedice)
             cel = New RelTabCella(rig)
             cel.Inserisci("Ver.")
             If rel_par_b1_() = False Then
@@ -608,8 +608,8 @@ Partial Module Relazione
                                              TipoDiagrammaTensione.TensClsGetto, optd, False, False, _
                                              rel_par_i4_(), Drawing.Color.White)
                 Dim pic As New RelEImmagine(fispic, _
-                                            RelImgFormato.Emf, _
-                                            RelDimImmagine.Intero, _
+                                            RelImgFormato.Jpg, _
+                                            RelDimImmagine.Massime, _
                                             System.Convert.ToSingle(rel_par_d0_()), _
                                             System.Convert.ToSingle(rel_par_d1_()), _
                                             rel)
@@ -640,7 +640,7 @@ Partial Module Relazione
         cel = New RelTabCella(rig)
         ' X is converted as a dimension, in the unit announced in the first paragraph of the
         ' stage.
-        cel.Inserisci(db.ve2_progre(ppro), UMisConvenzioni.Tipologia.Dimensioni, umcon, opzt.OpzioniNumero)
+        cel.Inserisci(db.ve2_progre(ppro), UMisConvenzioni.Tipologia.Lunghezze, umcon, opzt.OpzioniNumero)
         cel = New RelTabCella(rig)
         cel.Inserisci(sce_c, UMisConvenzioni.Tipologia.Tensioni, umcon, opzt.OpzioniNumero)
         cel = New RelTabCella(rig)

@@ -180,9 +180,9 @@ Public NotInheritable Class DBCedoGran
         End If
 
         Dim i As Integer = m_mod.Dati.IndiceCedimentoImmCalcolo( _
-                ModCedoGranDati.ModTipoVerifica.Immediato)
+                ModCedoGranDati.ModTipoVerifica.CedimentoImmediato)
         Dim j As Integer = m_mod.Dati.IndiceCedimentoImmCalcolo( _
-                ModCedoGranDati.ModTipoVerifica.Lungo_Termine)
+                ModCedoGranDati.ModTipoVerifica.CedimentoALungoTermine)
         If Not m_mod.Risultati.VerCedImmTutteSuperate() OrElse _
            Not m_mod.Risultati.VerCedLunTerTutteSuperate() Then
             Return False
@@ -937,7 +937,7 @@ Public NotInheritable Class DBCedoGran
                             ' The four lists grow together, so position i in each describes the
                             ' same load. Duration is recorded here, not looked up again as for
                             ' beams and shells.
-                            liscastp.Add(ModCedoGran.DurataCarico.Rara)
+                            liscastp.Add(ModCedoGran.DurataCarico.Breve)
                         End If
 
                     Next
@@ -980,7 +980,7 @@ Public NotInheritable Class DBCedoGran
                             liscasid.Add(lcas(icas))
                             liscasnr.Add(irea)
                             liscasrx.Add(nrea)
-                            liscastp.Add(ModCedoGran.DurataCarico.Frequente)
+                            liscastp.Add(ModCedoGran.DurataCarico.Media)
                         End If
 
                     Next
@@ -1023,7 +1023,7 @@ Public NotInheritable Class DBCedoGran
                             liscasid.Add(lcas(icas))
                             liscasnr.Add(irea)
                             liscasrx.Add(nrea)
-                            liscastp.Add(ModCedoGran.DurataCarico.QuasiPermanente)
+                            liscastp.Add(ModCedoGran.DurataCarico.Lunga)
                         End If
 
                     Next
@@ -1329,11 +1329,11 @@ Public NotInheritable Class DBCedoGran
             ' Duration is found again from the case type. A case that is neither "rara" nor
             ' "qperm" is taken as frequent.
             If EstPLeggi3D.AltelinCasoTipo(liscasid(i), "rara", ncas) Then
-                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.Rara
+                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.Breve
             ElseIf EstPLeggi3D.AltelinCasoTipo(liscasid(i), "qperm", ncas) Then
-                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.QuasiPermanente
+                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.Lunga
             Else
-                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.Frequente
+                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.Media
             End If
             ' liscasnr holds a node index here, and liscasno the record index shown counting from
             ' 1.
@@ -1762,11 +1762,11 @@ Public NotInheritable Class DBCedoGran
             ' Duration is found again from the case type, with frequent as the fallback, as for
             ' beams.
             If EstPLeggi3D.AltelinCasoTipo(liscasid(i), "rara", ncas) Then
-                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.Rara
+                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.Breve
             ElseIf EstPLeggi3D.AltelinCasoTipo(liscasid(i), "qperm", ncas) Then
-                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.QuasiPermanente
+                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.Lunga
             Else
-                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.Frequente
+                m_mod.Dati.SolDurata(i) = ModCedoGran.DurataCarico.Media
             End If
             ' Shell loads are named only by case and record, with no node. Example: case "C2",
             ' record 0 gives "Caso C2-1".
@@ -1802,19 +1802,19 @@ Public NotInheritable Class DBCedoGran
             ' Example: one rare and one quasi-permanent load give Immediato Or Lungo_Termine. A
             ' frequent load alone sets both.
             Select Case CType(m_mod.Dati.SolDurata(i), ModCedoGran.DurataCarico)
-                Case ModCedoGran.DurataCarico.Rara
-                    m_mod.Dati.TipoVerifica = m_mod.Dati.TipoVerifica Or ModCedoGranDati.ModTipoVerifica.Immediato
-                Case ModCedoGran.DurataCarico.Frequente
-                    m_mod.Dati.TipoVerifica = m_mod.Dati.TipoVerifica Or ModCedoGranDati.ModTipoVerifica.Immediato
-                    m_mod.Dati.TipoVerifica = m_mod.Dati.TipoVerifica Or ModCedoGranDati.ModTipoVerifica.Lungo_Termine
-                Case ModCedoGran.DurataCarico.QuasiPermanente
-                    m_mod.Dati.TipoVerifica = m_mod.Dati.TipoVerifica Or ModCedoGranDati.ModTipoVerifica.Lungo_Termine
+                Case ModCedoGran.DurataCarico.Breve
+                    m_mod.Dati.TipoVerifica = m_mod.Dati.TipoVerifica Or ModCedoGranDati.ModTipoVerifica.CedimentoImmediato
+                Case ModCedoGran.DurataCarico.Media
+                    m_mod.Dati.TipoVerifica = m_mod.Dati.TipoVerifica Or ModCedoGranDati.ModTipoVerifica.CedimentoImmediato
+                    m_mod.Dati.TipoVerifica = m_mod.Dati.TipoVerifica Or ModCedoGranDati.ModTipoVerifica.CedimentoALungoTermine
+                Case ModCedoGran.DurataCarico.Lunga
+                    m_mod.Dati.TipoVerifica = m_mod.Dati.TipoVerifica Or ModCedoGranDati.ModTipoVerifica.CedimentoALungoTermine
             End Select
         Next
         ' With no loads, or no recognised durations, the immediate check is still enabled so that
         ' some check always runs.
         If m_mod.Dati.TipoVerifica = Nothing Then
-            m_mod.Dati.TipoVerifica = ModCedoGranDati.ModTipoVerifica.Immediato
+            m_mod.Dati.TipoVerifica = ModCedoGranDati.ModTipoVerifica.CedimentoImmediato
         End If
 
         ' Metodo di calcolo dei cedimenti
@@ -1823,7 +1823,7 @@ Public NotInheritable Class DBCedoGran
 
             Case OpzioniPrinera.MetodoCalcoloCedimenti.ProvaSPT
 
-                m_mod.Dati.UsaMetodoSolo(ModCedoGran.ModMetodo.MetodoSchmertmann)
+                m_mod.Dati.UsaMetodoSolo(ModCedoGran.ModMetodo.Schmertmann)
 
             Case OpzioniPrinera.MetodoCalcoloCedimenti.ProvaCPT
 
@@ -1833,8 +1833,8 @@ Public NotInheritable Class DBCedoGran
 
                 ' Un Metodo basato su Prove SPT e CPT
                 m_mod.Dati.UsaMetodo(ModCedoGran.ModMetodo.MetodoTerzaghiPeck) = True
-                m_mod.Dati.UsaMetodo(ModCedoGran.ModMetodo.MetodoSchmertmann) = True
-                m_mod.Dati.UsaMetodo(ModCedoGran.ModMetodo.MetodoBurland) = False
+                m_mod.Dati.UsaMetodo(ModCedoGran.ModMetodo.Schmertmann) = True
+                m_mod.Dati.UsaMetodo(ModCedoGran.ModMetodo.BurlandBurbidge) = False
         End Select
 
         ' Pone i valori di default per le verifiche

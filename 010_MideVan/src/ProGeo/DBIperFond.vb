@@ -126,8 +126,8 @@ Namespace ProGeo
             RelGeneraTxt(rel, ftxtRis, False)
         End Sub
         Public Function TuttoVerificato() As Boolean?
-            If Me.m_mod.Dati.CasNumeroTipoVerificaGeo(Geo.Comportamento.NonDefinito) = Me.m_mod.Dati.CasNumero AndAlso
-               Me.m_mod.Dati.CasNumeroTipoVerificaEqu(ModIperFond.ModTipoVerificaEqu.NonDefinito) = Me.m_mod.Dati.CasNumero Then
+            If Me.m_mod.Dati.CasNumeroTipoVerificaGeo(Geo.Comportamento.Nessuno) = Me.m_mod.Dati.CasNumero AndAlso
+               Me.m_mod.Dati.CasNumeroTipoVerificaEqu(ModIperFond.ModTipoVerificaEqu.Nessuna) = Me.m_mod.Dati.CasNumero Then
                 ' Nothing is returned when every case has undefined geotechnical and equilibrium
                 ' check types, so there is nothing to verify.
                 Return Nothing
@@ -202,7 +202,7 @@ Namespace ProGeo
                 ' plus 300. With centre -50 and sides 100 × 150: -50 - 200 - 300 = -550. The three
                 ' importers always set a rectangle, so these sides are the ones just imported.
                 Me.m_mod.Dati.StrZ1(0) = Me.m_mod.Dati.FonCentro.z - 2 * Math.Min(Me.m_mod.Dati.FonRetLatoX, Me.m_mod.Dati.FonRetLatoY) - 300.0
-                Me.m_mod.Dati.StrTipo(0) = TipoTerreno.Spingente
+                Me.m_mod.Dati.StrTipo(0) = TipoTerreno.Terreno
                 Me.m_mod.Dati.StrClasseTerreno(0) = GeoClasseTerreno.ClasseSabbiaMedia
                 Me.m_mod.Dati.StrCoe(0) = 0.0
                 Me.m_mod.Dati.StrFi(0) = 30.0
@@ -295,7 +295,7 @@ Namespace ProGeo
                 Me.m_mod.Dati.StrZ0(0) = Me.m_mod.Dati.FonCentro.z
                 ' This is the same default layer as in the node import.
                 Me.m_mod.Dati.StrZ1(0) = Me.m_mod.Dati.FonCentro.z - 2 * Math.Min(Me.m_mod.Dati.FonRetLatoX, Me.m_mod.Dati.FonRetLatoY) - 300.0
-                Me.m_mod.Dati.StrTipo(0) = TipoTerreno.Spingente
+                Me.m_mod.Dati.StrTipo(0) = TipoTerreno.Terreno
                 Me.m_mod.Dati.StrClasseTerreno(0) = GeoClasseTerreno.ClasseSabbiaMedia
                 Me.m_mod.Dati.StrCoe(0) = 0.0
                 Me.m_mod.Dati.StrFi(0) = 30.0
@@ -380,7 +380,7 @@ Namespace ProGeo
                 Me.m_mod.Dati.StrZ0(0) = Me.m_mod.Dati.FonCentro.z
                 ' This is the same default layer as in the node import.
                 Me.m_mod.Dati.StrZ1(0) = Me.m_mod.Dati.FonCentro.z - 2 * Math.Min(Me.m_mod.Dati.FonRetLatoX, Me.m_mod.Dati.FonRetLatoY) - 300.0
-                Me.m_mod.Dati.StrTipo(0) = TipoTerreno.Spingente
+                Me.m_mod.Dati.StrTipo(0) = TipoTerreno.Terreno
                 Me.m_mod.Dati.StrClasseTerreno(0) = GeoClasseTerreno.ClasseSabbiaMedia
                 Me.m_mod.Dati.StrCoe(0) = 0.0
                 Me.m_mod.Dati.StrFi(0) = 30.0
@@ -498,7 +498,7 @@ Namespace ProGeo
                 Me.m_mod.Dati.StrZ0(0) = Me.m_mod.Dati.FonCentro.z
                 ' This is the same default layer as in the node import.
                 Me.m_mod.Dati.StrZ1(0) = Me.m_mod.Dati.FonCentro.z - 2 * Math.Min(Me.m_mod.Dati.FonRetLatoX, Me.m_mod.Dati.FonRetLatoY) - 300.0
-                Me.m_mod.Dati.StrTipo(0) = TipoTerreno.Spingente
+                Me.m_mod.Dati.StrTipo(0) = TipoTerreno.Terreno
                 Me.m_mod.Dati.StrClasseTerreno(0) = GeoClasseTerreno.ClasseSabbiaMedia
                 Me.m_mod.Dati.StrCoe(0) = 0.0
                 Me.m_mod.Dati.StrFi(0) = 30.0
@@ -713,7 +713,7 @@ Namespace ProGeo
             Me.m_mod.Dati.FonRetLatoY = ly
             Me.m_mod.Dati.FonAltezza = lz
             Me.m_mod.Dati.FonRetAngoloRotazione = 0.0
-            Me.m_mod.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.X
+            Me.m_mod.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.AsseX
 
             Me.m_mod.Dati.FonSottofondoAltezza = opzd.SottofondoAltezza
             Me.m_mod.Dati.FonSottofondoFuoriuscita = opzd.SottofondoFuoriuscita
@@ -1429,7 +1429,7 @@ Namespace ProGeo
             Me.m_mod.Dati.FonRetLatoY = ddan
             Me.m_mod.Dati.FonAltezza = lv
             Me.m_mod.Dati.FonRetAngoloRotazione = 0.0
-            Me.m_mod.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.X
+            Me.m_mod.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.AsseX
 
             Me.m_mod.Dati.FonSottofondoAltezza = opzd.SottofondoAltezza
             Me.m_mod.Dati.FonSottofondoFuoriuscita = opzd.SottofondoFuoriuscita
@@ -2282,7 +2282,7 @@ Namespace ProGeo
             Me.m_mod.Dati.FonRetLatoY = lxd2
             Me.m_mod.Dati.FonAltezza = fz
             Me.m_mod.Dati.FonRetAngoloRotazione = 0.0
-            Me.m_mod.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.X
+            Me.m_mod.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.AsseX
 
             Me.m_mod.Dati.FonSottofondoAltezza = opzd.SottofondoAltezza
             Me.m_mod.Dati.FonSottofondoFuoriuscita = opzd.SottofondoFuoriuscita

@@ -379,10 +379,10 @@ Public NotInheritable Class DBSuperFond
         ' The comparison ignores case: "slu" uses combination 1, "slu_geo" uses combination 2, and
         ' any other type uses the plain ultimate limit state method.
         If (String.Compare(tcas, "slu", True) = 0) Then
-            m_mod.Dati.Metodo = ModSuperFond.ModMetodo.NTC08_Stati_Limite_Ultimi
+            m_mod.Dati.Metodo = ModSuperFond.ModMetodo.NTC08
             m_mod.Dati.DatiNTC08ImpostaSluAppr1Comb1()
         ElseIf (String.Compare(tcas, "slu_geo", True) = 0) Then
-            m_mod.Dati.Metodo = ModSuperFond.ModMetodo.NTC08_Stati_Limite_Ultimi
+            m_mod.Dati.Metodo = ModSuperFond.ModMetodo.NTC08
             m_mod.Dati.DatiNTC08ImpostaSluAppr1Comb2()
         Else
             m_mod.Dati.Metodo = ModSuperFond.ModMetodo.Stato_Limite_Ultimo

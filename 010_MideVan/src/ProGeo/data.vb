@@ -188,7 +188,7 @@ Namespace ProGeo
         ''' <returns>Restituisce un valore logico</returns>
         Public Function TuttoVerificato() As Boolean
             'Nessun caso studiato, nessuna verifica positiva
-            If m_mod.Dati.CasNumeroTipoVerifica(ModPortaPal.ModTipoVerifica.NonOttenuta) = m_mod.Dati.CasNumero Then Return False
+            If m_mod.Dati.CasNumeroTipoVerifica(ModPortaPal.ModTipoVerifica.Nessuna) = m_mod.Dati.CasNumero Then Return False
 
             'Ricalcola le verifiche
             If Not m_mod.Calcola Then Return False
@@ -320,7 +320,7 @@ Namespace ProGeo
                 m_mod.Dati.StrAggiungi()
                 m_mod.Dati.StrZ0(0) = m_mod.Dati.PalP0.y
                 m_mod.Dati.StrZ1(0) = m_mod.Dati.PalP0.y - m_mod.Dati.PalLunghezza - 300.0
-                m_mod.Dati.StrTipo(0) = Geo.TipoTerreno.Incoerente
+                m_mod.Dati.StrTipo(0) = Geo.TipoTerreno.Terreno
                 m_mod.Dati.StrClasseTerreno(0) = GeoClasseTerreno.ClasseSabbiaMedia
                 m_mod.Dati.StrCoe(0) = 0.0
                 m_mod.Dati.StrFi(0) = 30.0
@@ -499,11 +499,11 @@ Namespace ProGeo
             ' is ContinuaCFA_g, and from 60 it is ContinuaCFA. For example, a diameter of 40 gives
             ' ContinuaCFA_g.
             If diam < 25.0 Then
-                m_mod.Dati.PalTipologia = Geo.ModEsecPalo.PaliPiccoli
+                m_mod.Dati.PalTipologia = Geo.ModEsecPalo.Trivellato
             ElseIf diam < 60.0 Then
-                m_mod.Dati.PalTipologia = Geo.ModEsecPalo.ContinuaCFA_g
+                m_mod.Dati.PalTipologia = Geo.ModEsecPalo.ElicaContinua
             Else
-                m_mod.Dati.PalTipologia = Geo.ModEsecPalo.ContinuaCFA
+                m_mod.Dati.PalTipologia = Geo.ModEsecPalo.ElicaContinua
             End If
             ' Inclination is always reset to vertical on import.
             m_mod.Dati.PalInclinazione = 0.0
@@ -792,7 +792,7 @@ Namespace ProGeo
 
             'Propone il metodo di verifica (moduli elastici, statico, ecc...)
             'a seconda dei dati importati.
-            If Not m_mod.ProponiMetodiCalcolo(MideVan.Util.Scala5Valori.Ottimo, True) Then
+            If Not m_mod.ProponiMetodiCalcolo(MideVan.Util.Scala5Valori.LivelloMassimo, True) Then
                 eer.Errore("Impossibile proporre i metodi di calcolo", Err.LivelloErrore.Critico)
                 Return False
             End If
