@@ -9,7 +9,6 @@ Imports System.Xml
 Public MustInherit Class ModOpzioni
     Implements ICloneable, IXmlConvertibile, IErrAutoDiagnosi
 
-    Private m_nmod As Integer = 0
     Private m_nmodcal As Integer = 0
 
     ''' <summary>
@@ -49,17 +48,9 @@ Public MustInherit Class ModOpzioni
     End Property
 
     ''' <summary>
-    ''' A change of an option that affects only the drawing.
-    ''' </summary>
-    Protected Sub SegnalaModifica()
-        m_nmod += 1
-    End Sub
-
-    ''' <summary>
     ''' A change of an option used by the calculation.
     ''' </summary>
     Protected Sub SegnalaModificaOpzioniCalcolo()
-        m_nmod += 1
         m_nmodcal += 1
     End Sub
 

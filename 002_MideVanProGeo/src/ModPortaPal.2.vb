@@ -116,7 +116,7 @@ Partial Public NotInheritable Class ModPortaPal
             sb.Append(" - ")
             sb.Append(.Stratigrafia.Strato(i).Terra.Nome)
             sb.AppendLine()
-            sb.Append(DescrizioneTerreno(.Stratigrafia.Strato(i).Terra))
+            sb.Append(Geo.DescrizioneTerreno(.Stratigrafia.Strato(i).Terra))
             s0 = sb.ToString()
             sb.Length = 0
 

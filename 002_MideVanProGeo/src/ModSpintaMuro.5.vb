@@ -384,7 +384,7 @@ Partial Public NotInheritable Class ModSpintaMuro
     Private Sub DisegnaTesti(ByVal dis As ICadDisegno,
                             ByVal ind As Model.IndicazioniDisegno)
 
-        Dim all As New Allineamento(AllinOriz.Centro, AllinVert.Sopra)
+        Dim all As New G2d.Allineamento(AllinOriz.Centro, AllinVert.Sopra)
         dis.Stili.AttivaStileTesto(m_ste_ris)
         ' The box border and fill use the styles named "Nascosto".
         dis.Stili.AttivaStileTratto("Nascosto")
@@ -413,8 +413,8 @@ Partial Public NotInheritable Class ModSpintaMuro
         Dim i As Integer
 
         Dim ver As G2dVettore
-        Dim alc As Allineamento
-        Dim als As Allineamento
+        Dim alc As G2d.Allineamento
+        Dim als As G2d.Allineamento
 
         Dim tes As System.Text.StringBuilder
         Dim ssp As String = String.Empty
@@ -452,8 +452,8 @@ Partial Public NotInheritable Class ModSpintaMuro
         tes = New System.Text.StringBuilder
         ' Labels of resultants are aligned above the arrow, and labels of pressure arrows
         ' below it.
-        alc = New Allineamento(AllinOriz.Sinistra, AllinVert.Sopra)
-        als = New Allineamento(AllinOriz.Sinistra, AllinVert.Sotto)
+        alc = New G2d.Allineamento(AllinOriz.Sinistra, AllinVert.Sopra)
+        als = New G2d.Allineamento(AllinOriz.Sinistra, AllinVert.Sotto)
 
         dis.Stili.AttivaStileVettore(m_sve_ris)
 
@@ -574,10 +574,10 @@ Partial Public NotInheritable Class ModSpintaMuro
         Dim pdm As G2dPunto
         Dim rnu As Double
         Dim ver As G2dVettore
-        Dim als As Allineamento
+        Dim als As G2d.Allineamento
         Dim ssp As String
 
-        als = New Allineamento(AllinOriz.Sinistra, AllinVert.Sotto)
+        als = New G2d.Allineamento(AllinOriz.Sinistra, AllinVert.Sotto)
 
         If Not m_o.DisDisVetPre Then Exit Sub
 

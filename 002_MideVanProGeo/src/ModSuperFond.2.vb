@@ -288,7 +288,7 @@ Partial Public NotInheritable Class ModSuperFond
 
         Dim uniMis As UMis.OpzTesto = UMis.OpzTesto.Predefinito
 
-        Dim all As Allineamento
+        Dim all As G2d.Allineamento
         Dim vuno As G2dVettore
         Dim testo As String
 
@@ -319,7 +319,7 @@ Partial Public NotInheritable Class ModSuperFond
         '  quote delle azioni
         dis.Stili.AttivaStileQuota(m_squ_pre)
 
-        all = Allineamento.SopraCentro
+        all = G2d.Allineamento.SopraCentro
 
         ' This vector overwrites the one set just above. It is perpendicular to the base and
         ' 0.125·Base long, for example 0.25 for a base of 2. Every diagram below uses it as
@@ -455,7 +455,7 @@ Partial Public NotInheritable Class ModSuperFond
 
     Private Sub DisegnaTesti(ByVal dis As ICadDisegno, ByVal ind As Model.IndicazioniDisegno, ByVal ite As Integer)
 
-        Dim all As New Allineamento(AllinOriz.Sinistra, AllinVert.Sopra)
+        Dim all As New G2d.Allineamento(AllinOriz.Sinistra, AllinVert.Sopra)
 
         Dim npp As Integer
         Dim tC, tP, tR, tdC, tdR, tdT, tT As String

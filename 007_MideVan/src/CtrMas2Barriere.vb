@@ -286,7 +286,7 @@ Public Class CtrMas2Barriere
             c_bar.GriTitoloRighe(i).Descrizione = String.Format("Barriera {0}", i + 1)
             'Nome barriera
             c_bar.GriValoreStringa(i, 0) = m_da.OriBarriera(i).Nome
-            c_bar.GriValoreStringa(i, 1) = String.Format("{0}", m_da.DatiBarriere.Item(i))
+            c_bar.GriValoreStringa(i, 1) = String.Format("{0}", m_da.DatiBarriere.NumCo(i))
             'Altezza minima
             c_bar.GriValoreNumero(i, 2) = m_da.DatiBarriere.MinHim(i)
             'Altezza massima

@@ -1452,7 +1452,7 @@ Public Module EstPrinera
                     Return Msg.TipoMessaggio.Errore
                 Case MideVan03.TipoMessaggio.Informazione
                     Return Msg.TipoMessaggio.Informazione
-                ' Any type without a match becomes Ok.
+                ' Any type without a match becomes Nessuno.
                 Case Else
                     Return Msg.TipoMessaggio.Nessuno
             End Select

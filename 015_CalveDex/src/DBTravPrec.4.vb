@@ -583,6 +583,23 @@ Partial Friend Class DBTravPrec
    End Function
 
    ''' <summary>
+   ''' Top edge of contour 0: p0 and p1 are its leftmost and rightmost vertices at the height of
+   ''' se3_estradosso_sup_ (x carries z, y carries y).
+   ''' </summary>
+   Friend Sub se3_estradosso_sup(ByVal psez As Integer, ByRef p0 As G2dPunto, ByRef p1 As G2dPunto)
+      Dim ye As Double = se3_estradosso_sup_(psez)
+      ' ye is the height of at least one vertex of contour 0, so both ends get set.
+      p0 = New G2dPunto(Double.MaxValue, ye)
+      p1 = New G2dPunto(Double.MinValue, ye)
+      For i As Integer = 0 To se2_nver(psez, 0) - 1
+         If Math.Abs(Me.se2_yver(psez, 0, i) - ye) < 0.000001 Then
+            p0.x = Math.Min(p0.x, Me.se2_zver(psez, 0, i))
+            p1.x = Math.Max(p1.x, Me.se2_zver(psez, 0, i))
+         End If
+      Next
+   End Sub
+
+   ''' <summary>
    ''' Determina l'estradosso inferiore.
    ''' </summary>
    Friend Function se3_estradosso_inf_(ByVal psez As Integer) As Double
@@ -765,7 +782,7 @@ Partial Friend Class DBTravPrec
                If se2_pmat(psez, i) = TipoMaterialeContorno.CAP Then
                   Dim pol As New G2dPoligono(se2_nver(psez, i))
                   For j As Integer = 0 To se2_nver(psez, i) - 1
-                     Call pol.set_Vertice(j, New G2dPunto(se2_zver(psez, i, j), se2_yver(psez, i, j)))
+                     pol.Vertice(j) = New G2dPunto(se2_zver(psez, i, j), se2_yver(psez, i, j))
                   Next
                   ls = pol.Larghezza(ga, va)
                   ' Contours with no parent add their width, and contours inside another one

@@ -245,6 +245,106 @@ Public Class DisegnaPfd
   End Sub
 
   ''' <summary>
+  '''   disegno dei dati preparati da PreparaPfdEC2
+  ''' </summary>
+  ''' <remarks>
+  '''   Draws the section (contours, holes, bars), the neutral axis, the connection axes and, to its
+  '''   right, the strain, stress and bar-stress diagrams. The stress polygon is kept in m_polt and
+  '''   the bar points in m_punf (two per bar: on the zero line and at the value), which InfoPunto
+  '''   reads through the "pfd_tipo" tags.
+  ''' </remarks>
+  Public Sub DisegnaPfdEC2(pfd As pfd_classePrincipale.PfdEc2, dis As ICadDisegno)
+    Dim van As G2dVettore = m_dan.VersoreAsseNeutro
+    Dim vno As G2dVettore = m_dan.VersoreNormale
+    Dim ang As Double = m_dan.AngoloAsseNeutroRad
+    Dim q As G2dPunto
+
+    'contorni e fori
+    For i As Integer = 0 To m_pol.Length - 1
+      If m_pol(i).Antiorario Then
+        dis.AggiungiPoligono(m_pol(i), String.Empty, ColoreContorno(pfd, i), m_sttrfo.Indice, m_strefo.Indice)
+      ElseIf UsaContorno(pfd, i) Then
+        dis.AggiungiPoligono(m_pol(i), String.Empty, ColoreContorno(pfd, i), m_sttrco.Indice, m_strepi.Indice)
+      Else
+        dis.AggiungiPoligono(m_pol(i), String.Empty, ColoreContorno(pfd, i), m_sttrco.Indice, m_strevu.Indice)
+      End If
+    Next
+
+    'ferri: cerchi di area pari a quella del ferro
+    For i As Integer = 0 To pfd.nrofer_ec2 - 1
+      If UsaFerro(pfd, i) Then
+        dis.AggiungiCerchio(New G2dPunto(pfd.zfer_ec2(i), pfd.yfer_ec2(i)), Math.Sqrt(4.0 * pfd.afer_ec2(i) / Math.PI), String.Empty, ColoreFerro(pfd, i), m_sttrfe.Indice, m_strefe.Indice)
+      End If
+    Next
+
+    ' Nothing else is drawn when the neutral axis could not be worked out.
+    ' PreparaGeometria stops at the same test, leaving the diagram data unset.
+    If Not m_dan.Calcola(pfd) Then Exit Sub
+
+    'assi di collegamento: livelli inferiore e superiore e linea di taglio
+    dis.AggiungiSegmento(m_pc0(0), m_pc5(4), String.Empty, Drawing.Color.Gray, m_sttrac.Indice)
+    dis.AggiungiSegmento(m_pc0(1), m_pc5(5), String.Empty, Drawing.Color.Gray, m_sttrac.Indice)
+    dis.AggiungiSegmento(m_pc1(0), m_pc1(1), String.Empty, Drawing.Color.Gray, m_sttrac.Indice)
+
+    'asse neutro, solo quando taglia la sezione
+    If m_dan.StatoDefoSezione = Sdc.StatoDefoSezione.Indefinito Then
+      dis.AggiungiSegmento(m_pan(0), m_pan(1), String.Empty, Drawing.Color.Red, m_sttriv.Indice)
+    End If
+
+    'punti cardine: bordi e linee dello zero dei tre diagrammi
+    For Each pc As G2dPunto() In New G2dPunto()() {m_pc3, m_pc4, m_pc5}
+      dis.AggiungiSegmento(pc(0), pc(1), String.Empty, Drawing.Color.Gray, m_sttrpc.Indice)
+      dis.AggiungiSegmento(pc(4), pc(5), String.Empty, Drawing.Color.Gray, m_sttrpc.Indice)
+      dis.AggiungiSegmento(pc(2), pc(3), String.Empty, Drawing.Color.Black, m_sttrdg.Indice)
+    Next
+
+    'diagramma deformazioni
+    Dim pold As New G2dPoligono(4)
+    pold.Vertice(0) = m_pc3(2)
+    pold.Vertice(1) = m_pc3(2) + van * (m_dan.DefoInf * m_sdef)
+    pold.Vertice(2) = m_pc3(3) + van * (m_dan.DefoSup * m_sdef)
+    pold.Vertice(3) = m_pc3(3)
+    m_pold = pold
+    dis.AggiungiPoligono(pold, String.Empty, Drawing.Color.Green, m_sttrdg.Indice, m_stredgde.Indice)
+    DisegnaTesto(dis, pold.Vertice(1) - vno * m_sttedg.Testo.Altezza, m_tesdef0, ang)
+    DisegnaTesto(dis, pold.Vertice(2) + vno * m_sttedg.Testo.Altezza, m_tesdef1, ang)
+
+    'diagramma tensioni lungo la linea di taglio
+    m_polt = New G2dPoligono()
+    G2d.ProiettaPuntoSuRetta(m_pc4(2), vno, m_pc1(0), q)
+    m_polt.Aggiungi(q)
+    For i As Integer = 0 To m_pten.Numero - 1
+      G2d.ProiettaPuntoSuRetta(m_pc4(2), vno, m_pten.Punto(i), q)
+      m_polt.Aggiungi(q + van * (m_tens(i) * m_sten))
+    Next
+    G2d.ProiettaPuntoSuRetta(m_pc4(2), vno, m_pc1(1), q)
+    m_polt.Aggiungi(q)
+    dis.AggiungiPoligono(m_polt, "|pfd_tipo=dgtens|", Drawing.Color.Orange, m_sttrdg.Indice, m_stredgte.Indice)
+    DisegnaTesto(dis, m_pc4(0) - vno * m_sttedg.Testo.Altezza, m_testen0, ang)
+    DisegnaTesto(dis, m_pc4(2) - vno * m_sttedg.Testo.Altezza, m_testen1, ang)
+    DisegnaTesto(dis, m_pc4(4) - vno * m_sttedg.Testo.Altezza, m_testen2, ang)
+
+    'diagramma tensioni nei ferri
+    ReDim m_punf(2 * pfd.nrofer_ec2 - 1)
+    For i As Integer = 0 To pfd.nrofer_ec2 - 1
+      G2d.ProiettaPuntoSuRetta(m_pc5(2), vno, New G2dPunto(pfd.zfer_ec2(i), pfd.yfer_ec2(i)), m_punf(2 * i))
+      m_punf(2 * i + 1) = m_punf(2 * i) + van * (m_tfer(i) * m_sfer)
+      If UsaFerro(pfd, i) Then
+        dis.AggiungiSegmento(m_punf(2 * i), m_punf(2 * i + 1), String.Format("|pfd_tipo=dgferr|pfd_pfer={0}|", i), ColoreFerro(pfd, i), m_sttrfe.Indice)
+        dis.AggiungiSegmento(m_punf(2 * i + 1) - vno * (0.5 * m_ingo * coe_labafe), m_punf(2 * i + 1) + vno * (0.5 * m_ingo * coe_labafe), String.Format("|pfd_tipo=dgferr|pfd_pfer={0}|", i), ColoreFerro(pfd, i), m_sttrfe.Indice)
+      End If
+    Next
+    DisegnaTesto(dis, m_pc5(0) - vno * m_sttedg.Testo.Altezza, m_tesfer0, ang)
+    DisegnaTesto(dis, m_pc5(2) - vno * m_sttedg.Testo.Altezza, m_tesfer1, ang)
+    DisegnaTesto(dis, m_pc5(4) - vno * m_sttedg.Testo.Altezza, m_tesfer2, ang)
+  End Sub
+
+  Private Sub DisegnaTesto(dis As ICadDisegno, p As G2dPunto, tes As String, ang As Double)
+    If String.IsNullOrEmpty(tes) Then Exit Sub
+    dis.AggiungiTesto(p, tes, ang, G2d.Allineamento.Centrato, String.Empty, Drawing.Color.Black, m_sttedg.Indice)
+  End Sub
+
+  ''' <summary>
   '''   info sulle informazioni per il punto selezionato
   ''' </summary>
   Public Sub InfoPunto(ccad As CtrMiniCad, x As Int32, y As Int32, dpix As Int32)

@@ -46,13 +46,13 @@ Partial Public Class DlgNormaN08
         For iRig As Integer = 0 To g_db.sp2_numero - 1
             ' Fills rows 0 to sp2_numero - 1 only. When sp2_numero is 0, the grid keeps whatever
             ' it already held. Columns 0 to 3 come from record db1, scaled by MOLEPS.
-            Call c_CtrGriPerdite.set_GriValoreNumero(iRig, 0, g_db.sp2_ritiro(db1, iRig) * MOLEPS)
-            Call c_CtrGriPerdite.set_GriValoreNumero(iRig, 1, g_db.sp2_fluage(db1, iRig) * MOLEPS)
-            Call c_CtrGriPerdite.set_GriValoreNumero(iRig, 2, g_db.sp2_rilass(db1, iRig) * MOLEPS)
-            Call c_CtrGriPerdite.set_GriValoreNumero(iRig, 3, g_db.sp2_pertot(db1, iRig) * MOLEPS)
+            c_CtrGriPerdite.GriValoreNumero(iRig, 0) = g_db.sp2_ritiro(db1, iRig) * MOLEPS
+            c_CtrGriPerdite.GriValoreNumero(iRig, 1) = g_db.sp2_fluage(db1, iRig) * MOLEPS
+            c_CtrGriPerdite.GriValoreNumero(iRig, 2) = g_db.sp2_rilass(db1, iRig) * MOLEPS
+            c_CtrGriPerdite.GriValoreNumero(iRig, 3) = g_db.sp2_pertot(db1, iRig) * MOLEPS
             ' Column 4 is the only column not read from record db1, so it shows the same values
             ' whichever record is loaded.
-            Call c_CtrGriPerdite.set_GriValoreNumero(iRig, 4, pe3_MoltiplPerditeAutomatico_(iRig) * MOLEPS)
+            c_CtrGriPerdite.GriValoreNumero(iRig, 4) = pe3_MoltiplPerditeAutomatico_(iRig) * MOLEPS
         Next
         ' TRAVE GOBBA 2
         If g_db.tg2_tetavariabile(db1) = 1 Then

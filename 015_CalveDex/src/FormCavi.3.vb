@@ -327,7 +327,7 @@ Partial Public Class FormCavi
         If att Then
             ' All snap types are turned off first, so the grid is the only active type.
             c_cad.CadTrappolaAttivaTutti(False)
-            c_cad.CadTrappolaAttivaTipo(CadTipoTrappola.Griglia) = True
+            c_cad.CadTrappolaAttivaTipo(CadTipoTrappola.Griglia, True)
             c_cad.CadTrappolaAttiva = True
             c_cad.CadNodiAttivaTutti()
         Else

@@ -146,7 +146,7 @@ Partial Public Class FormModuloCalcolo
                     MessageBox.Show("Può esistere una sola condizione di questo tipo.", g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     ' The grid cell already shows the refused type, so it is put back to the index
                     ' of the type still stored in the model.
-                    c_cond.set_GriValoreIndice(e.IRig, 0, g_db.cd3_indice_da_tipo_(g_db.cd2_tipo(e.IRig)))
+                    c_cond.GriValoreIndice(e.IRig, 0) = g_db.cd3_indice_da_tipo_(g_db.cd2_tipo(e.IRig))
                     Exit Sub
                 Else
                     g_db.cd2_tipo(e.IRig) = tipo

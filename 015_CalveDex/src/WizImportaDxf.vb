@@ -72,22 +72,22 @@ Public Class WizImportaDxf
         'ContorniInterni
         'Cavi
 
-        c_cad.CadLivelli.Crea("ContorniEsterni")
+        c_cad.CadLivelli.Crea("ContorniEsterni", False)
         ' None of the three layers can be picked or selected. Only ContorniEsterni is not made
         ' unreadable, and the click handler relies on the "|pes=n|" tags that only its polygons
         ' carry.
-        c_cad.CadLivelli.set_StatoIntrappolabile("ContorniEsterni", False)
-        c_cad.CadLivelli.set_StatoSelezionabile("ContorniEsterni", False)
+        c_cad.CadLivelli.StatoIntrappolabile("ContorniEsterni") = False
+        c_cad.CadLivelli.StatoSelezionabile("ContorniEsterni") = False
 
-        c_cad.CadLivelli.Crea("ContorniInterni")
-        c_cad.CadLivelli.set_StatoIntrappolabile("ContorniInterni", False)
-        c_cad.CadLivelli.set_StatoSelezionabile("ContorniInterni", False)
-        c_cad.CadLivelli.set_StatoLeggibile("ContorniInterni", False)
+        c_cad.CadLivelli.Crea("ContorniInterni", False)
+        c_cad.CadLivelli.StatoIntrappolabile("ContorniInterni") = False
+        c_cad.CadLivelli.StatoSelezionabile("ContorniInterni") = False
+        c_cad.CadLivelli.StatoLeggibile("ContorniInterni") = False
 
-        c_cad.CadLivelli.Crea("Cavi")
-        c_cad.CadLivelli.set_StatoIntrappolabile("Cavi", False)
-        c_cad.CadLivelli.set_StatoSelezionabile("Cavi", False)
-        c_cad.CadLivelli.set_StatoLeggibile("Cavi", False)
+        c_cad.CadLivelli.Crea("Cavi", False)
+        c_cad.CadLivelli.StatoIntrappolabile("Cavi") = False
+        c_cad.CadLivelli.StatoSelezionabile("Cavi") = False
+        c_cad.CadLivelli.StatoLeggibile("Cavi") = False
 
         c_cad.CadSospendiDisegno = False
 
@@ -398,8 +398,8 @@ Public Class WizImportaDxf
         c_cad.CadStili.AttivaStileQuota(iva)
         ' Width is dimensioned along the bottom edge, offset below the box. Height is dimensioned
         ' along the right edge, offset to its right.
-        c_cad.CadAggiungiQuota(rmod.PMin, New G2dPunto(rmod.PMax.x, rmod.PMin.y), rmod.PMin.Traslato(0.0, -0.15 * dmax), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SottoCentro, "", Color.DarkGray)
-        c_cad.CadAggiungiQuota(rmod.PMax, New G2dPunto(rmod.PMax.x, rmod.PMin.y), rmod.PMax.Traslato(0.15 * dmax, 0.0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, "", Color.DarkGray)
+        c_cad.CadAggiungiQuota(rmod.PMin, New G2dPunto(rmod.PMax.x, rmod.PMin.y), rmod.PMin.Traslato(0.0, -0.15 * dmax), Cad.TipoQuota.Orizzontale, "", G2d.Allineamento.SottoCentro, "", Color.DarkGray)
+        c_cad.CadAggiungiQuota(rmod.PMax, New G2dPunto(rmod.PMax.x, rmod.PMin.y), rmod.PMax.Traslato(0.15 * dmax, 0.0), Cad.TipoQuota.Verticale, "", G2d.Allineamento.SopraCentro, "", Color.DarkGray)
 
         'Aggiunge al disegno una geometria per ciascun contorno interno alla sezione attuale.
 
