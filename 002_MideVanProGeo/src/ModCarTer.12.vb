@@ -139,7 +139,7 @@ Partial Public NotInheritable Class ModCarTer
                 For Each m As SptCorrelazioneDr In [Enum].GetValues(GetType(SptCorrelazioneDr))
                     If (m <> SptCorrelazioneDr.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(SptDrNome(m), New RelStileTes(True))
+                        par.Inserisci(SptDrNome(m), New RelStileTes(True, False))
                         par.ACapo()
                         SptDrDescrizione(m, par)
                     End If
@@ -155,7 +155,7 @@ Partial Public NotInheritable Class ModCarTer
                 For Each m As SptCorrelazioneFi In [Enum].GetValues(GetType(SptCorrelazioneFi))
                     If (m <> SptCorrelazioneFi.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(SptFiNome(m), New RelStileTes(True))
+                        par.Inserisci(SptFiNome(m), New RelStileTes(True, False))
                         par.ACapo()
                         SptFiDescrizione(m, par)
                     End If
@@ -169,7 +169,7 @@ Partial Public NotInheritable Class ModCarTer
                 For Each m As SptCorrelazioneSu In [Enum].GetValues(GetType(SptCorrelazioneSu))
                     If (m <> SptCorrelazioneSu.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(SptSuNome(m), New RelStileTes(True))
+                        par.Inserisci(SptSuNome(m), New RelStileTes(True, False))
                         par.ACapo()
                         SptSuDescrizione(m, par)
                     End If
@@ -183,7 +183,7 @@ Partial Public NotInheritable Class ModCarTer
                 For Each m As SptCorrelazioneVs In [Enum].GetValues(GetType(SptCorrelazioneVs))
                     If (m <> SptCorrelazioneVs.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(SptVsNome(m), New RelStileTes(True))
+                        par.Inserisci(SptVsNome(m), New RelStileTes(True, False))
                         par.ACapo()
                         SptVsDescrizione(m, par)
                     End If
@@ -205,7 +205,7 @@ Partial Public NotInheritable Class ModCarTer
                 For Each m As CptCorrelazioneDr In [Enum].GetValues(GetType(CptCorrelazioneDr))
                     If (m <> CptCorrelazioneDr.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(CptDrNome(m), New RelStileTes(True))
+                        par.Inserisci(CptDrNome(m), New RelStileTes(True, False))
                         par.ACapo()
                         CptDrDescrizione(m, par)
                     End If
@@ -221,7 +221,7 @@ Partial Public NotInheritable Class ModCarTer
                 For Each m As CptCorrelazioneFi In [Enum].GetValues(GetType(CptCorrelazioneFi))
                     If (m <> CptCorrelazioneFi.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(CptFiNome(m), New RelStileTes(True))
+                        par.Inserisci(CptFiNome(m), New RelStileTes(True, False))
                         par.ACapo()
                         CptFiDescrizione(m, par)
                     End If
@@ -237,7 +237,7 @@ Partial Public NotInheritable Class ModCarTer
                 For Each m As CptCorrelazioneSu In [Enum].GetValues(GetType(CptCorrelazioneSu))
                     If (m <> CptCorrelazioneSu.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(CptSuNome(m), New RelStileTes(True))
+                        par.Inserisci(CptSuNome(m), New RelStileTes(True, False))
                         par.ACapo()
                         CptSuDescrizione(m, par)
                     End If
@@ -253,7 +253,7 @@ Partial Public NotInheritable Class ModCarTer
                 For Each m As CptCorrelazioneVs In [Enum].GetValues(GetType(CptCorrelazioneVs))
                     If (m <> CptCorrelazioneVs.Nessuno) AndAlso (MetodoAttivo(m)) Then
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(CptVsNome(m), New RelStileTes(True))
+                        par.Inserisci(CptVsNome(m), New RelStileTes(True, False))
                         par.ACapo()
                         CptVsDescrizione(m, par)
                     End If
@@ -362,11 +362,11 @@ Partial Public NotInheritable Class ModCarTer
                     ' parameter, so the list of layers is the same in each parameter block.
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True))
+                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True, False))
                         ' Strato(ns).Terra is read without a check, so it must be set for every
                         ' layer. An empty name only drops the parenthesis.
                         If (Not String.IsNullOrEmpty(m_d.Stratigrafia.Strato(ns).Terra.Nome)) Then
-                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True))
+                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True, False))
                         End If
 
                         ' Relazione tabellare
@@ -498,9 +498,9 @@ Partial Public NotInheritable Class ModCarTer
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True))
+                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True, False))
                         If (Not String.IsNullOrEmpty(m_d.Stratigrafia.Strato(ns).Terra.Nome)) Then
-                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True))
+                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True, False))
                         End If
 
                         ' Relazione tabellare
@@ -605,9 +605,9 @@ Partial Public NotInheritable Class ModCarTer
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True))
+                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True, False))
                         If (Not String.IsNullOrEmpty(m_d.Stratigrafia.Strato(ns).Terra.Nome)) Then
-                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True))
+                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True, False))
                         End If
 
                         ' Relazione tabellare
@@ -712,9 +712,9 @@ Partial Public NotInheritable Class ModCarTer
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True))
+                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True, False))
                         If (Not String.IsNullOrEmpty(m_d.Stratigrafia.Strato(ns).Terra.Nome)) Then
-                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True))
+                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True, False))
                         End If
 
                         ' Relazione tabellare
@@ -849,9 +849,9 @@ Partial Public NotInheritable Class ModCarTer
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True))
+                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True, False))
                         If (Not String.IsNullOrEmpty(m_d.Stratigrafia.Strato(ns).Terra.Nome)) Then
-                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True))
+                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True, False))
                         End If
 
                         ' Relazione tabellare
@@ -964,9 +964,9 @@ Partial Public NotInheritable Class ModCarTer
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True))
+                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True, False))
                         If (Not String.IsNullOrEmpty(m_d.Stratigrafia.Strato(ns).Terra.Nome)) Then
-                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True))
+                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True, False))
                         End If
 
                         ' Relazione tabellare
@@ -1075,9 +1075,9 @@ Partial Public NotInheritable Class ModCarTer
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True))
+                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True, False))
                         If (Not String.IsNullOrEmpty(m_d.Stratigrafia.Strato(ns).Terra.Nome)) Then
-                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True))
+                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True, False))
                         End If
 
                         ' Relazione tabellare
@@ -1186,9 +1186,9 @@ Partial Public NotInheritable Class ModCarTer
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
                         par = New RelEParagrafo(rel)
-                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True))
+                        par.Inserisci(String.Format("Strato {0}", ns + 1), New RelStileTes(True, False))
                         If (Not String.IsNullOrEmpty(m_d.Stratigrafia.Strato(ns).Terra.Nome)) Then
-                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True))
+                            par.Inserisci(String.Format(" ({0})", m_d.Stratigrafia.Strato(ns).Terra.Nome), New RelStileTes(True, False))
                         End If
 
                         ' Relazione tabellare

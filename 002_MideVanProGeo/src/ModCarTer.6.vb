@@ -60,10 +60,13 @@ Partial Public NotInheritable Class ModCarTer
         zpmin = 0
         zpmax = 0
         ' A failed pass returns before any scale lines are drawn, leaving only the frame.
+        ' The limits and the bars come from the SPT bar chart helper.
+        Dim gsb As New GraficoSptBarre With {.dis = dis, .ddi = ind, .i_spt = ispt, .opz_tes = ozt, .p_ori = p0, .par = par, .md_ct = Me}
         If Not Me.OperazioneSptPar(m_ddi_zmax, m_ddi_zmin, ispt, par, _
-                                   AddressOf CalcolaPmin) Then
+                                   AddressOf gsb.CalcolaLimiti) Then
             Return
         End If
+        zpmin = gsb.v_min : zpmax = gsb.v_max
         ' gestione caso valori nulli
         If zpmin <= 0.0# AndAlso zpmax <= 0.0# Then
             Return
@@ -193,8 +196,9 @@ Partial Public NotInheritable Class ModCarTer
         ' diagramma
         ' sviluppa da zmax verso zmin cosi'
         ' sovrapposizione e' gestita in altro modo
+        gsb.scala = scapa : gsb.v_min = zpmin : gsb.v_max = zpmax
         Me.OperazioneSptPar(m_ddi_zmax, m_ddi_zmin, ispt, par, _
-                            AddressOf DisegnaPar)
+                            AddressOf gsb.DisegnaBarra)
     End Sub
     ' CPT
     Private Sub DisegnaCptParTitolo(ByVal dis As ICadDisegno, ByVal icpt As Integer, ByVal par As Parametro, ByVal p0 As G2dPunto, ByVal lar As Double, ByVal ind As Model.IndicazioniDisegno)
@@ -280,10 +284,13 @@ Partial Public NotInheritable Class ModCarTer
         ' calcolo intervallo valori in profondita'
         zpmin = 0
         zpmax = 0
+        ' The limits and the lines come from the CPT line chart helper.
+        Dim gcl As New GraficoCptLinee With {.i_cpt = icpt, .p_ori = p0, .par = par, .md_ct = Me}
         If Not Me.OperazioneCptPar(m_ddi_zmax, m_ddi_zmin, icpt, par, _
-                                   AddressOf CalcolaPmin) Then
+                                   AddressOf gcl.CalcolaLimiti) Then
             Return
         End If
+        zpmin = gcl.v_min : zpmax = gcl.v_max
         ' gestione caso valori nulli
         If zpmin <= 0.0# AndAlso zpmax <= 0.0# Then
             Return
@@ -390,8 +397,9 @@ Partial Public NotInheritable Class ModCarTer
         ' sviluppa da zmax verso zmin cosi'
         ' sovrapposizione e' gestita in altro modo
         Dim pvo As New Dictionary(Of Integer, System.Tuple(Of G2dPolilinea, String)())
+        gcl.scala = scapa : gcl.v_min = zpmin : gcl.v_max = zpmax : gcl.linee = pvo
         Me.OperazioneCptPar(m_ddi_zmax, m_ddi_zmin, icpt, par, _
-                            AddressOf DisegnaPar)
+                            AddressOf gcl.AggiungiPunto)
         ' Each entry holds an array of polyline and label pairs. Colour comes from the array
         ' position j, so the same position gets the same Col.Serie5 colour in every entry.
         For Each pl As System.Tuple(Of G2dPolilinea, String)() In pvo.Values

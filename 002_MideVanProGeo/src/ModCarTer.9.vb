@@ -495,6 +495,15 @@ Partial Public NotInheritable Class ModCarTer
     End Function
 
     ''' <summary>
+    ''' Adds to the table a first row holding its title.
+    ''' </summary>
+    Private Sub ca_QuoteTitolo(ByVal tab As RelETabella, ByVal titolo As String)
+        Dim rig As New RelTabRiga(tab)
+        Dim cel As New RelTabCella(rig)
+        cel.Inserisci(titolo)
+    End Sub
+
+    ''' <summary>
     ''' Merges the SPT and CPT results of stratum istr into one 5% value, one 95% value and one
     ''' mean. Returns False, with all three at zero, when neither kind of test gives a value.
     ''' </summary>

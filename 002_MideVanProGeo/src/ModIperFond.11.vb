@@ -780,7 +780,7 @@ Partial Public NotInheritable Class ModIperFond
     End Function
 #Region "IGeoFondSupInclinata Members"
 
-    Private ReadOnly Property Centro() As G3dPunto Implements IGeoFondSup.Centro
+    Private ReadOnly Property IGeoFondSup_Centro() As G3dPunto Implements IGeoFondSup.Centro
       Get
 
         Return CentroPianoPosa()

@@ -52,7 +52,7 @@ Public Class VM1_vis_immagini_cond
 
         ' Any load error, not only a missing file, leads to the not-found message.
         On Error GoTo L0
-        PB_immagine_c.Load(nomfil)
+        PB_immagine_c.Image = New Bitmap(Image.FromStream(New System.IO.MemoryStream(System.IO.File.ReadAllBytes(nomfil))))
         On Error GoTo 0
         Call VM4_interna(titoloform, pos_X, pos_y)
         Exit Sub

@@ -165,9 +165,9 @@ Partial Public Class CtrCtlStratigrafia
     c_stra_kidter.NumValore = m_str(riga).Kid
     c_stra_vester_def.Checked = m_str(riga).VsDef
     c_stra_vester.Enabled = c_stra_vester_def.Checked
-    ' Vs is converted from MillimetriAlSecondo to MetriAlSecondo for display, so the control's
-    ' unit differs from the stored one, e.g. 250000 becomes 250.
-    c_stra_vester.NumValore = UMis.ConvertiVelocita(m_str(riga).Vs, UMis.UnitaVelocita.MillimetriAlSecondo, UMis.UnitaVelocita.MetroAlSecondo)
+    ' CtlStrato.Vs is in m/s; the field (Grandezza Velocita) takes the internal unit cm/s and
+    ' shows it in m/s, e.g. 250 m/s is passed as 25000.
+    c_stra_vester.NumValore = UMis.ConvertiVelocita(m_str(riga).Vs, UMis.UnitaVelocita.MetroAlSecondo, UMis.UnitaVelocita.CentimetroAlSecondo)
     c_stra_drter_def.Checked = m_str(riga).DrDef
     c_stra_drter.Enabled = c_stra_drter_def.Checked
     c_stra_drter.NumValore = m_str(riga).Dr

@@ -740,11 +740,11 @@ Partial Public Class CtrCtlStratigrafia
         If m_str Is Nothing Then Exit Sub
         If c_str.GriSelRig < 0 Then Exit Sub
 
-        ' The field shows Vs in m/s and the layer stores it in km/s: 250 m/s is stored as 0.25.
-        ' The comparison is made in stored units, so both conversions must use the same units.
+        ' The field holds Vs in the internal unit cm/s (shown in m/s) and the layer stores it in
+        ' m/s: 25000 cm/s is stored as 250. The comparison is made in stored units, so both conversions must use the same units.
         ' Otherwise every edit would look like a change.
-        If (m_str(c_str.GriSelRig).Vs <> UMis.ConvertiVelocita(c_stra_vester.NumValore, UMis.UnitaVelocita.MetroAlSecondo, UMis.UnitaVelocita.km_s)) Then
-            m_str(c_str.GriSelRig).Vs = UMis.ConvertiVelocita(c_stra_vester.NumValore, UMis.UnitaVelocita.MetroAlSecondo, UMis.UnitaVelocita.km_s)
+        If (m_str(c_str.GriSelRig).Vs <> UMis.ConvertiVelocita(c_stra_vester.NumValore, UMis.UnitaVelocita.CentimetroAlSecondo, UMis.UnitaVelocita.MetroAlSecondo)) Then
+            m_str(c_str.GriSelRig).Vs = UMis.ConvertiVelocita(c_stra_vester.NumValore, UMis.UnitaVelocita.CentimetroAlSecondo, UMis.UnitaVelocita.MetroAlSecondo)
             CtrDisegna(False)
             CtrCreaRelazioneWebCtr()
             SegnalaDatoCambiato()

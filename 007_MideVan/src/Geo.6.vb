@@ -114,7 +114,8 @@ Partial Public Module Geo
   Public Function LiqCRRSptTokimatsuYoshimi83(n78 As Double, sig1v0 As Double, fc As Double) As Double
     Dim fineq, nq, dm, stmdn As Double
 
-    sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.tsf)
+    ' tsf (short ton-force per square foot) = 2000 psf
+    sig1v0 = UMis.ConvertiPressione(sig1v0, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.PoundForceAlFoot2) / 2000.0
     ' fattore di correzione contenuto di fine
     fineq = 0.0
     ' No correction is added below 5% fines; fc = 10 adds 5 to the sum under the root.

@@ -612,7 +612,9 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
 			Dim njb As Integer = Me.m_sec.Length - 1
 			Dim vaz(0 To njb) As System.Action
 			For j As Integer = 0 To njb
-				vaz(j) = Sub() Me.m_sec(j).Calcola(dtr, dpr, bar, opz)
+				' Copy of the loop index, so each action keeps its own section.
+				Dim js As Integer = j
+				vaz(j) = Sub() Me.m_sec(js).Calcola(dtr, dpr, bar, opz)
 			Next
 			Dim ris As Boolean = UtilPar.Esegui(vaz, opz.CalcoloParallelo, opz.TimeoutParallelo, erras)
 			Return ris

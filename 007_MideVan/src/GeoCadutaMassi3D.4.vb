@@ -797,15 +797,20 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
             ' opz.CalcoloParallelo, within opz.TimeoutParallelo. Failures are reported to erras.
             Dim dpv As New List(Of Action)(dpr.NumTriangoli)
             For i As Integer = 0 To dpr.NumTriangoli - 1
-                Dim ac As Action = Sub() m_vntv(i) = dpr.VersoreTriangolo(i)
+                ' Copy of the loop index: the For variable is shared by all iterations, so the
+                ' actions (possibly run later, in parallel) must not capture it.
+                Dim it As Integer = i
+                Dim ac As Action = Sub() m_vntv(it) = dpr.VersoreTriangolo(it)
                 dpv.Add(ac)
             Next
             rs1 = UtilPar.Esegui(dpv, opz.CalcoloParallelo, opz.TimeoutParallelo, erras)
 
-            ReDim m_btpi(dpr.NumTriangoli - 1)
+            ' One entry per barrier (NumTriVersanteBarriera(ibar) reads m_btpi(ibar)).
+            ReDim m_btpi(bar.Count - 1)
             dpv = New List(Of Action)(bar.Count)
             For i As Integer = 0 To bar.Count - 1
-                Dim ac As Action = Sub() m_btpi(i) = IntersecaVersanteBarriera(bar(i), dpr, opz)
+                Dim ib As Integer = i
+                Dim ac As Action = Sub() m_btpi(ib) = IntersecaVersanteBarriera(bar(ib), dpr, opz)
                 dpv.Add(ac)
             Next
             rs2 = UtilPar.Esegui(dpv, opz.CalcoloParallelo, opz.TimeoutParallelo, erras)

@@ -87,4 +87,12 @@ Partial Public Module GeoCadutaMassi3DDisegnoCad
     If ter IsNot Nothing AndAlso ter.Count > 0 Then DisegnaLegendaTerreno(ter, da, dis, lim, opz)
   End Sub
 
+  ''' <summary>
+  ''' Same map drawn from the data kept in an analysis: its profile, terrains and release points.
+  ''' </summary>
+  Public Sub DisegnaMappaVersante(ByVal da As DatiAnalisi, ByVal dis As ICadDisegno, ByVal lim As G2dRett, ByVal opz As OpzioniProfilo)
+    If da Is Nothing Then Return
+    DisegnaMappaVersante(da.OriProfilo, da.OriTerreni, da.OriDisgaggi, da, dis, lim, opz)
+  End Sub
+
 End Module

@@ -3,7 +3,7 @@ Imports MideVan.UMis
 ''' <summary>
 ''' Inserimento dei risultati delle analisi in una relazione
 ''' </summary>
-Public Module GeoCadutaMassi3DRelazione
+Partial Public Module GeoCadutaMassi3DRelazione
 
   ''' <summary>
   ''' Opzioni di generazione delle relazioni.

@@ -62,10 +62,11 @@ Partial Public NotInheritable Class GeoClaSchmertmann78
     Public Function Identifica(qc As Double, _
                                fs As Double) As Litologia
         ' Valori in tsf
-        qc = UMis.ConvertiPressione(qc, UMis.UnitaPressione.KiloNewtonAlMetro2, UMis.UnitaPressione.tonSforzoPerPiePiaQuadro)
+        ' tsf (short ton-force per square foot) = 2000 psf
+        qc = UMis.ConvertiPressione(qc, UMis.UnitaPressione.KiloNewtonAlMetro2, UMis.UnitaPressione.PoundForceAlFoot2) / 2000.0
         ' Rf is a ratio, so this conversion matters only for the qc thresholds and the polygon y
         ' values, which are in tons per square foot.
-        fs = UMis.ConvertiPressione(fs, UMis.UnitaPressione.KiloNewtonAlMetro2, UMis.UnitaPressione.tonSforzoPerPiePiaQuadro)
+        fs = UMis.ConvertiPressione(fs, UMis.UnitaPressione.KiloNewtonAlMetro2, UMis.UnitaPressione.PoundForceAlFoot2) / 2000.0
         ' The lower bound of 2 also keeps the division below away from zero.
         If qc < 2 OrElse qc > 1000 Then Return Litologia.NonIdentificata
         ' Friction ratio in percent. Example: qc = 50 tsf and fs = 0.5 tsf give Rf = 1. With 20 <=

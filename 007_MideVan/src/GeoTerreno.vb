@@ -1795,9 +1795,9 @@ Partial Public NotInheritable Class GeoTerreno
         ' Velocita' delle onde di tagliao
         If m_ves_def Then
             If (m_ves < 0.0) Then
-                ' Vs is held in m/s and reported in mm/s. For example, -2 m/s appears as -2000
-                ' mm/s.
-                aee.ErroreNumeroOltreLimiteInf("Velocità delle onde di talio non valido.", ConvertiVelocita(m_ves, UnitaVelocita.MetroAlSecondo, UnitaVelocita.mmPerS), 0.0, UMisGrandezza.Velocita, LivelloErrore.Lieve)
+                ' Vs is held in m/s and reported in the internal unit cm/s (as CtlStrato does).
+                ' For example, -2 m/s is passed as -200 cm/s.
+                aee.ErroreNumeroOltreLimiteInf("Velocità delle onde di talio non valido.", ConvertiVelocita(m_ves, UnitaVelocita.MetroAlSecondo, UnitaVelocita.CentimetroAlSecondo), 0.0, UMisGrandezza.Velocita, LivelloErrore.Lieve)
             End If
         End If
 

@@ -80,6 +80,21 @@ Partial Public Class CtrMiniCad
     ''' </summary>
     Private m_ptnr As Integer                   ' numero di riquadri in tilt prima del conteggio dei punti di proiezione
 
+    ' The control holds its own drawing (the programs add elements to it directly); its defaults
+    ' are those of the DefaultValue attributes and Reset methods below.
+    Public Sub New()
+        InitializeComponent()
+        m_cad = New CadDisegno
+        m_cad_vis = New CadVista(m_cad)
+        m_cad_ts = m_cad.Stili
+        m_cad_liv = m_cad.Livelli
+        m_dtra = 10 : m_dnel = 10 : m_dsltz = True : m_marp = 10 : m_mpdp = 5 : m_marat = 8
+        m_marcs = Color.LemonChiffon : m_marct = Color.Black
+        m_trap = New CadTrappola(m_dtra, m_dtra)
+        m_ndel = New CadNodi(m_dnel)
+        CreaBuffer()
+    End Sub
+
 #Region "Proprieta'"
 
     <System.ComponentModel.Description("Modalità di reazione ai click del mouse.")> _

@@ -1074,7 +1074,7 @@ Public Module G3d
 		Dim mu As Double, mv As Double, mw As Double, d0 As Double, d1 As Double, kb As Integer, v As G3dVettore
 
 		'Calcolo di direzione della retta (vettore del fascio)
-		rv = p0n.ProdVett(p1n)
+		rv = p1n.ProdVett(p0n)
 		mu = Abs(rv.u) : mv = Abs(rv.v) : mw = Abs(rv.w)
 
 		'Normali parallele

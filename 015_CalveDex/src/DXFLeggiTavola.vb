@@ -364,7 +364,7 @@ Friend NotInheritable Class DXFLeggiTavola
         If (m_w.c_isici.Checked = True) Then
             ' A clone is stored so that the outer and inner lists never share one polygon
             ' instance.
-            If (Me.TestSezione(e, True, ins) = True) Then m_polgi.Add(poly.Clona)
+            If (Me.TestSezione(e, True, ins) = True) Then m_polgi.Add(poly.Clone)
         End If
     End Sub
     ''' <summary>
@@ -406,7 +406,7 @@ Friend NotInheritable Class DXFLeggiTavola
         If (m_w.c_isici.Checked = True) Then
             ' A clone is stored so that the outer and inner lists never share one polygon
             ' instance.
-            If (Me.TestSezione(e, True, ins) = True) Then m_polgi.Add(poly.Clona)
+            If (Me.TestSezione(e, True, ins) = True) Then m_polgi.Add(poly.Clone)
         End If
     End Sub
     ''' <summary>

@@ -23,15 +23,15 @@ Partial Public Class FormSezioni
         c_cad.CadSospendiDisegno = True
         ' Only "Disegno" is made snappable and selectable. The two temporary layers are created
         ' with StatoLeggibile False, unlike "Disegno".
-        c_cad.CadLivelli.Crea("Disegno")
+        c_cad.CadLivelli.Crea("Disegno", False)
         c_cad.CadLivelli.StatoIntrappolabile("Disegno") = True
         c_cad.CadLivelli.StatoSelezionabile("Disegno") = True
         c_cad.CadLivelli.StatoLeggibile("Disegno") = True
 
-        c_cad.CadLivelli.Crea("TemporaneoConVer")
+        c_cad.CadLivelli.Crea("TemporaneoConVer", False)
         c_cad.CadLivelli.StatoLeggibile("TemporaneoConVer") = False
 
-        c_cad.CadLivelli.Crea("TemporaneoIndVertici")
+        c_cad.CadLivelli.Crea("TemporaneoIndVertici", False)
         c_cad.CadLivelli.StatoLeggibile("TemporaneoIndVertici") = False
 
         c_cad.CadSospendiDisegno = False

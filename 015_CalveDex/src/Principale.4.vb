@@ -279,8 +279,8 @@ Partial Public Class Principale
 
     Private Sub ProgApriFile()
         If (m_DisattivaEvento) Then Exit Sub
-        OFChiudiTutti()
         If Not g_dp.ProgApriFile(c_aprifile, c_salvafile, AddressOf g_db.file_apri, AddressOf g_db.file_salva, True, True) Then Exit Sub
+        OFChiudiTutti()
         ProgAggiornaDopoFile()
     End Sub
 

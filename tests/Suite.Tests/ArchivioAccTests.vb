@@ -9,16 +9,32 @@ Imports ArchivioAcc
 ''' process), so <see cref="Avviata"/> runs the same start steps with the CalveDex line in its place.
 ''' </summary>
 Public Class ArchivioAccTests
+    Implements IDisposable
 
     Private Const INI As String = "prova"
+    Private Shared ReadOnly ClasseProva As String() = {"B", "1", "200000", "450", "540", "0.075", "0.01", "15", "255"}
+
+    ''' <summary>A form that a failed test left open would close the next test's message boxes.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Avviata In Application.OpenForms.OfType(Of Avviata)().ToList()
+            f.Dispose()
+        Next
+    End Sub
 
     ''' <summary>A00_principale with Load's steps fed by the CalveDex line instead of Command().</summary>
     Private Class Avviata
         Inherits A00_principale
         Private ReadOnly riga As String
+        ''' <summary>The message boxes and dialogs the form opened, closed for the test.</summary>
+        Public ReadOnly Messaggi As New Dialogs()
 
         Public Sub New(root As String)
             riga = "|diroot=" & root & "|dachi=calvedex|inifile=" & INI & "|"
+        End Sub
+
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            Messaggi.Dispose()
+            MyBase.Dispose(disposing)
         End Sub
 
         Protected Overrides Sub OnLoad(e As EventArgs)
@@ -71,12 +87,12 @@ Public Class ArchivioAccTests
         Return Valore(Cartella(root, "acc_mat_conferma.tmp "), "mat_accettato")
     End Function
 
-    ''' <summary>One class padded as the readers expect: value to column 40, then [tag index].</summary>
-    Private Shared Function ArchivioProva(root As String, nome As String, descrizione As String, kunitario As Integer, ParamArray classi As String()()) As String
+    ''' <summary>An archive file of the given classes, each line padded as the readers expect: value to column 40, then [tag index].</summary>
+    Private Shared Function ArchivioProva(root As String, nome As String, descrizione As String, ParamArray classi As String()()) As String
         Dim righe As New List(Of String)
         Dim riga = Sub(v As String, t As String) righe.Add(v.PadRight(40) & "[" & t & "]")
         riga(descrizione, "mat_descriz_norma") : riga("", "mat_url_titolo_norma") : riga("", "mat_url_link_norma")
-        riga("PROVA", "mat_norma") : riga("1.15", "mat_gammaS") : riga(CStr(kunitario), "mat_Kunitario")
+        riga("PROVA", "mat_norma") : riga("1.15", "mat_gammaS") : riga("1", "mat_Kunitario")
         riga(CStr(classi.Length), "mat_nroclassi")
         Dim tag As String() = {"cla_denominazione", "cla_tipoferro", "cla_Es", "cla_fyk", "cla_ftk", "cla_euk", "cla_eudlim", "cla_coefomog", "cla_SammTA"}
         For i As Integer = 0 To classi.Length - 1
@@ -90,7 +106,7 @@ Public Class ArchivioAccTests
 
     <Fact>
     Public Sub ListsTheArchiveFilesAndTheClassesOfTheChosenOne()
-        Dim root As String = ArchivioProva(RootConArchivio(), "acc_mat_vecchio.dbs", "Acciai vecchi", 1,
+        Dim root As String = ArchivioProva(RootConArchivio(), "acc_mat_vecchio.dbs", "Acciai vecchi",
                                            {"FeB44k", "1", "2060000", "4400", "5500", "0.1", "0.01", "15", "2600"})
         Using f As New Avviata(root)
             f.Show()
@@ -109,6 +125,7 @@ Public Class ArchivioAccTests
             Assert.Contains("FeB44k", CStr(classi.Items(0)))
             Assert.Equal("Acciai vecchi", f.Controls("descrizNorma_c").Text)
             Assert.Equal("non_presente", f.Controls("urlnorma_c").Text)
+            Assert.Empty(f.Messaggi.Seen)
         End Using
     End Sub
 
@@ -122,15 +139,18 @@ Public Class ArchivioAccTests
         f.Premi("carica_c")
 
         Assert.True(f.IsDisposed)
-        Assert.Equal("1", Conferma(root))
-        Dim passaggio As String = Cartella(root, "acc_mat_" & INI & ".tmp")
-        Assert.Equal("acc_mat_ntc18.dbs", Valore(passaggio, "mat_nomefile"))
-        Assert.Equal("1", Valore(passaggio, "mat_puncla"))
-        Assert.Equal("B450A", Valore(passaggio, "cla_denominazione"))
-        Assert.Equal(2000000, CDbl(Valore(passaggio, "cla_Es")))
-        Assert.Equal(4500, CDbl(Valore(passaggio, "cla_fyk")))
-        Assert.Equal(1, CDbl(Valore(passaggio, "cal_kappa")))
-        Assert.Equal(0.025, CDbl(Valore(passaggio, "cal_euklim")))
+        ' Read back as CalveDex reads it (the same module stands in 015).
+        Dim cond As Type = Modulo("A02_ArchivAcc_cond")
+        Dim accettato As Object() = {0}
+        cond.GetMethod("ArA56_letturafiledipassaggio").Invoke(Nothing, accettato)
+        Assert.Equal(1, accettato(0))
+        Dim letto = Function(campo As String) cond.GetField("ArA54_" & campo).GetValue(Nothing)
+        Assert.Equal("acc_mat_ntc18.dbs", letto("mat_nomefile"))
+        Assert.Equal("B450A", letto("cla_denominazione"))
+        Assert.Equal(2000000.0, letto("cla_Es"))
+        Assert.Equal(4500.0, letto("cla_fyk"))
+        Assert.Equal(1.0, letto("cal_kappa"))
+        Assert.Equal(0.025, letto("cal_euklim"))
     End Sub
 
     <Fact>
@@ -158,11 +178,11 @@ Public Class ArchivioAccTests
     <Fact>
     Public Sub TheArrowShowsTheReferencePicture()
         Dim root As String = RootConArchivio()
-        Using f As New Avviata(root), d As New Dialogs()
+        Using f As New Avviata(root)
             f.Show()
             f.Lista("LB_nomiFile_c").SelectedIndex = f.Lista("LB_nomiFile_c").Items.IndexOf("acc_mat_ntc18.dbs")
             f.Premi("immagine_c")
-            Assert.Equal({"NTC 2018 - Acciai per c.a. - NTC 2018, 11.3.2: "}, d.Seen)
+            Assert.Equal({"NTC 2018 - Acciai per c.a. - NTC 2018, 11.3.2: "}, f.Messaggi.Seen)
         End Using
     End Sub
 
@@ -172,14 +192,14 @@ Public Class ArchivioAccTests
     ''' writes 1 and keeps the strain limit.
     ''' </summary>
     <Theory>
-    <InlineData(0, 1.0244)>
-    <InlineData(1, 1.0)>
-    Public Sub KappaFollowsTheHardeningBranchUnlessKUnitario(kunitario As Integer, kappa As Double)
-        Dim root As String = ArchivioProva(TestRoot.Make(), "acc_mat_a.dbs", "A", 1,
-                                           {"B", "1", "200000", "450", "540", "0.075", "0.01", "15", "255"})
+    <InlineData(False, 1.0244)>
+    <InlineData(True, 1.0)>
+    Public Sub KappaFollowsTheHardeningBranchUnlessKUnitario(kunitario As Boolean, kappa As Double)
+        Dim root As String = ArchivioProva(TestRoot.Make(), "acc_mat_a.dbs", "A",
+                                           ClasseProva)
         Dim f As New Avviata(root)
         f.Show()
-        DirectCast(f.Controls("CK_Kunitario_c"), CheckBox).Checked = (kunitario = 1)
+        DirectCast(f.Controls("CK_Kunitario_c"), CheckBox).Checked = kunitario
         f.Premi("carica_c")
         Dim passaggio As String = Cartella(root, "acc_mat_" & INI & ".tmp")
         Assert.Equal(kappa, CDbl(Valore(passaggio, "cal_kappa")))
@@ -188,8 +208,8 @@ Public Class ArchivioAccTests
 
     <Fact>
     Public Sub TheLastAcceptedChoiceIsShownAtTheNextStart()
-        Dim root As String = ArchivioProva(RootConArchivio(), "acc_mat_a.dbs", "A", 1,
-                                           {"B", "1", "200000", "450", "540", "0.075", "0.01", "15", "255"})
+        Dim root As String = ArchivioProva(RootConArchivio(), "acc_mat_a.dbs", "A",
+                                           ClasseProva)
         Dim f As New Avviata(root)
         f.Show()
         Dim ntc As Integer = f.Lista("LB_nomiFile_c").Items.IndexOf("acc_mat_ntc18.dbs")
@@ -212,7 +232,7 @@ Public Class ArchivioAccTests
     Public Sub OnlyArchiveFilesAreListedByName()
         Dim root As String = TestRoot.Make()
         For Each nome As String In {"acc_mat_b.dbs", "altro.dbs", "acc_mat_c.txt", "acc_mat_d.dbs.bak"}
-            ArchivioProva(root, nome, nome, 1, {"B", "1", "200000", "450", "540", "0.075", "0.01", "15", "255"})
+            ArchivioProva(root, nome, nome, ClasseProva)
         Next
         Using f As New Avviata(root)
             f.Show()
@@ -223,9 +243,9 @@ Public Class ArchivioAccTests
     <Fact>
     Public Sub WithoutArchiveFilesItSaysSoAndListsNothing()
         Dim root As String = TestRoot.Make()
-        Using f As New Avviata(root), d As New Dialogs()
+        Using f As New Avviata(root)
             f.Show()
-            Assert.Contains(d.Seen, Function(s) s.Contains("Non sono presenti file dati."))
+            Assert.Contains(f.Messaggi.Seen, Function(s) s.Contains("Non sono presenti file dati."))
             Assert.Equal(0, f.Lista("LB_nomiFile_c").Items.Count)
         End Using
     End Sub
@@ -234,12 +254,10 @@ Public Class ArchivioAccTests
     Public Sub AGammaSThatIsNoNumberIsReportedAndStillAccepted()
         Dim root As String = RootConArchivio()
         Dim f As New Avviata(root)
-        Using d As New Dialogs()
-            f.Show()
-            f.Controls("gammaS_c").Text = "x"
-            f.Premi("carica_c")
-            Assert.Contains(d.Seen, Function(s) s.Contains("Errore in scrittura del file"))
-        End Using
+        f.Show()
+        f.Controls("gammaS_c").Text = "x"
+        f.Premi("carica_c")
+        Assert.Contains(f.Messaggi.Seen, Function(s) s.Contains("Errore in scrittura del file"))
         Assert.Equal("1", Conferma(root))
     End Sub
 

@@ -17,57 +17,80 @@ Public Class PCalSezTests
 
     <Fact>
     Public Sub RcSectionCapacityStrainsAndShear()
-        Dim pmat As New materiali08_dati
-        Dim mrd As Double
-        Dim pfd As PfdEc2 = SezioneRettangolare(pmat, mrd)
-        Assert.Equal(1814797, mrd, 1.0)
-        Assert.Equal(0, pfd.solrea_ec2(3), 0.5)
+        Using d As New Dialogs()
+            Dim pmat As New materiali08_dati
+            Dim mrd As Double
+            Dim pfd As PfdEc2 = SezioneRettangolare(pmat, mrd)
+            Assert.Equal(1814797, mrd, 1.0)
+            Assert.Equal(0, pfd.solrea_ec2(3), 0.5)
 
-        ' The same section drawn as a polygon, vertex by vertex, with its bars.
-        Dim pol As New PfdEc2(100, 400, 10, 4, 10)
-        Dim ritorno As Integer
-        For Each v As Double() In {New Double() {-15, 0}, New Double() {-15, 50}, New Double() {15, 50}, New Double() {15, 0}}
-            calcoliFacilitatiCA.CA2_InserisciVertice(pol, v(0), v(1), 0, ritorno)
-        Next
-        calcoliFacilitatiCA.CA2_inserDatiFissiSezione(pol)
-        calcoliFacilitatiCA.CA2_ControllaSezione(pol, ritorno)
-        Assert.Equal(1, ritorno)
-        calcoliFacilitatiCA.CA2_InseriscsiFerro(pol, 0, 47, 4)
-        calcoliFacilitatiCA.CA2_InseriscsiFerro(pol, 0, 3, 10)
-        Assert.Equal(mrd, calcoliFacilitatiCA.CA3_pfRettaMomRotSezQualunqueSLU_(pol, pmat, 1, ritorno), 1.0)
-        Assert.Equal(1, ritorno)
+            ' The same section drawn as a polygon, vertex by vertex, with its bars.
+            Dim pol As New PfdEc2(100, 400, 10, 4, 10)
+            Dim ritorno As Integer
+            For Each v As Double() In {New Double() {-15, 0}, New Double() {-15, 50}, New Double() {15, 50}, New Double() {15, 0}}
+                calcoliFacilitatiCA.CA2_InserisciVertice(pol, v(0), v(1), 0, ritorno)
+            Next
+            calcoliFacilitatiCA.CA2_inserDatiFissiSezione(pol)
+            calcoliFacilitatiCA.CA2_ControllaSezione(pol, ritorno)
+            Assert.Equal(1, ritorno)
+            calcoliFacilitatiCA.CA2_InseriscsiFerro(pol, 0, 47, 4)
+            calcoliFacilitatiCA.CA2_InseriscsiFerro(pol, 0, 3, 10)
+            Assert.Equal(mrd, calcoliFacilitatiCA.CA3_pfRettaMomRotSezQualunqueSLU_(pol, pmat, 1, ritorno), 1.0)
+            Assert.Equal(1, ritorno)
 
-        ' Strain plane for given N, My, Mz, then back to the actions it balances.
-        calcoliFacilitatiCA.CA2_impostaTolleranze(pol, 0.1, ritorno)
-        pol.tipoflex_ec2 = 0          ' biaxial bending
-        calcoliFacilitatiCA.CA2_impostaSollecAgenti(pol, 900000, 150000, -20000)
-        pol.Ec2_calcolodeformazioni(1)
-        Assert.Equal(0, pol.errore_ec2)
-        ' N acts at the concrete centroid; the moments that come back are taken about the origin.
-        Assert.Equal(25, pol.ybcls_ec2, 9)
-        Assert.Equal(900000 + 20000 * 25, pol.solrea_ec2(1), pol.tolsol_ec2(1))
-        Assert.Equal(150000, pol.solrea_ec2(2), pol.tolsol_ec2(2))
-        Assert.Equal(-20000, pol.solrea_ec2(3), pol.tolsol_ec2(3))
-        Assert.True(pol.Ec2_equilibrio_(0, 50) < 0 And pol.Ec2_equilibrio_(0, 0) > 0)
+            ' A T section with an 80 x 15 flange: the compressed depth stays in the flange, so it
+            ' resists like an 80 x 50 rectangle with the same bars.
+            Dim tee As New PfdEc2(100, 400, 10, 4, 10)
+            For Each v As Double() In {New Double() {-15, 0}, New Double() {-15, 35}, New Double() {-40, 35}, New Double() {-40, 50},
+                                       New Double() {40, 50}, New Double() {40, 35}, New Double() {15, 35}, New Double() {15, 0}}
+                calcoliFacilitatiCA.CA2_InserisciVertice(tee, v(0), v(1), 0, ritorno)
+            Next
+            calcoliFacilitatiCA.CA2_inserDatiFissiSezione(tee)
+            calcoliFacilitatiCA.CA2_InseriscsiFerro(tee, 0, 47, 4)
+            calcoliFacilitatiCA.CA2_InseriscsiFerro(tee, 0, 3, 10)
+            Dim mrdTee As Double = calcoliFacilitatiCA.CA3_pfRettaMomRotSezQualunqueSLU_(tee, pmat, 1, ritorno)
+            Assert.Equal(1, ritorno)
+            Assert.True(mrdTee > mrd)
+            Assert.Equal(80, calcoliFacilitatiCA.CA7_taglioSezioneY_(tee, 40), 9)
+            Assert.Equal(30, calcoliFacilitatiCA.CA7_taglioSezioneY_(tee, 20), 9)
+            Assert.Equal(calcoliFacilitatiCA.CA3_pfRettaMomRotSezRettSLU_(New PfdEc2(100, 400, 10, 4, 10), pmat, 1, 80, 50, 3, 10, 3, 4, ritorno), mrdTee, 1.0)
 
-        ' Decompression: under N = -100000 the bottom face is brought to zero strain.
-        pol.tipoflex_ec2 = 1
-        Dim xd As Double
-        Dim mdec As Double = calcoliFacilitatiCA.CA4_pfRettaMomDecomprSezQualunque(pol, -100000, pmat.m82_ecu_, 0, 1, ritorno, xd, 1)
-        Assert.Equal(1, ritorno)
-        Assert.True(mdec > 0)
-        Assert.Equal(1, xd, 6)
-        Assert.Equal(-100000, pol.solrea_ec2(3), 1.0)
-        Assert.Equal(0, pol.Ec2_equilibrio_(0, 0), 6)
+            ' Strain plane for given N, My, Mz, then back to the actions it balances.
+            calcoliFacilitatiCA.CA2_impostaTolleranze(pol, 0.1, ritorno)
+            pol.tipoflex_ec2 = 0          ' biaxial bending
+            calcoliFacilitatiCA.CA2_impostaSollecAgenti(pol, 900000, 150000, -20000)
+            pol.Ec2_calcolodeformazioni(1)
+            Assert.Equal(0, pol.errore_ec2)
+            ' N acts at the concrete centroid; the moments that come back are taken about the origin.
+            Assert.Equal(25, pol.ybcls_ec2, 9)
+            Assert.Equal(900000 + 20000 * 25, pol.solrea_ec2(1), pol.tolsol_ec2(1))
+            Assert.Equal(150000, pol.solrea_ec2(2), pol.tolsol_ec2(2))
+            Assert.Equal(-20000, pol.solrea_ec2(3), pol.tolsol_ec2(3))
+            Assert.True(pol.Ec2_equilibrio_(0, 50) < 0 And pol.Ec2_equilibrio_(0, 0) > 0)
 
-        ' Shear: d = 47, bw = 30, no axial force.
-        calcoliFacilitatiCA.CA2_impostaSollecAgenti(pol, 0, 0, 0)
-        Dim cTeta, vrcd, vrsd As Double
-        Assert.Equal(20690.2174, calcoliFacilitatiCA.CA3_taglio_VRd_conStaffe_(pol, pmat, 1, 20, ritorno, cTeta:=cTeta, VRcd:=vrcd, VRsd:=vrsd), 3)
-        Assert.Equal(2.5, cTeta, 6)
-        Assert.True(vrcd > vrsd)
-        Assert.Equal(5808.6002, calcoliFacilitatiCA.CA3_taglio_VRd_senzaStaffe_(pol, pmat, ritorno), 3)
-        Assert.Equal(1, ritorno)
+            ' Decompression: under N = -100000 the bottom face is brought to zero strain.
+            pol.tipoflex_ec2 = 1
+            Dim xd As Double
+            Dim mdec As Double = calcoliFacilitatiCA.CA4_pfRettaMomDecomprSezQualunque(pol, -100000, pmat.m82_ecu_, 0, 1, ritorno, xd, 1)
+            Assert.Equal(1, ritorno)
+            Assert.True(mdec > 0)
+            Assert.Equal(1, xd, 6)
+            Assert.Equal(-100000, pol.solrea_ec2(3), 1.0)
+            Assert.Equal(0, pol.Ec2_equilibrio_(0, 0), 6)
+
+            ' Shear: d = 47, bw = 30, no axial force.
+            calcoliFacilitatiCA.CA2_impostaSollecAgenti(pol, 0, 0, 0)
+            Dim cTeta, vrcd, vrsd As Double
+            Assert.Equal(20690.2174, calcoliFacilitatiCA.CA3_taglio_VRd_conStaffe_(pol, pmat, 1, 20, ritorno, cTeta:=cTeta, VRcd:=vrcd, VRsd:=vrsd), 3)
+            Assert.Equal(2.5, cTeta, 6)
+            Assert.True(vrcd > vrsd)
+            Assert.Equal(5808.6002, calcoliFacilitatiCA.CA3_taglio_VRd_senzaStaffe_(pol, pmat, ritorno), 3)
+            ' A compression of 3 MPa on the concrete adds 0.15 * 3 MPa over bw * d.
+            calcoliFacilitatiCA.CA2_impostaSollecAgenti(pol, 0, 0, -45000)
+            Assert.Equal(12153.6002, calcoliFacilitatiCA.CA3_taglio_VRd_senzaStaffe_(pol, pmat, ritorno), 3)
+            Assert.Equal(1, ritorno)
+            Assert.Empty(d.Seen)
+        End Using
     End Sub
 
     <Fact>

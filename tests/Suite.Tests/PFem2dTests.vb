@@ -24,42 +24,45 @@ Public Class PFem2dTests
 
     <Fact>
     Public Sub SimplySupportedBeamUnderUniformLoad()
-        Dim ritorno As Integer
-        Dim f As fem2d = TraveAppoggiata(ritorno)
-        Utili.AggiungiCaricoAstaVerticaleGlobale(f, 1, 0.1, 0.1)
-        f.fem_risolvo_sistema_str(ritorno)
-        Assert.Equal(1, ritorno)
-        f.fem_risolvo_sistema_car(ritorno)
-        Assert.Equal(1, ritorno)
+        Using d As New Dialogs()
+            Dim ritorno As Integer
+            Dim f As fem2d = TraveAppoggiata(ritorno)
+            Utili.AggiungiCaricoAstaVerticaleGlobale(f, 1, 0.1, 0.1)
+            f.fem_risolvo_sistema_str(ritorno)
+            Assert.Equal(1, ritorno)
+            f.fem_risolvo_sistema_car(ritorno)
+            Assert.Equal(1, ritorno)
 
-        Assert.Equal(4500, f.fem_mom_(1, 300), 6)
-        Assert.Equal(30, Math.Abs(f.fem_tag_(1, 0)), 6)
-        Assert.Equal(0, f.fem_nor_(1, 300), 6)
-        Dim sx, sy As Double
-        f.fem_spostam(1, 300, 1, sx, sy)
-        Assert.Equal(-5 * 0.1 * 600.0 ^ 4 / (384 * E * J), sy, 9)
-        Assert.Equal(-f.fem_deform_(1, 300), sy, 9)
-        Dim rv(3) As Double
-        f.fem_reazioni(rv, 1)
-        Assert.Equal(30, Math.Abs(rv(2)), 6)
+            Assert.Equal(4500, f.fem_mom_(1, 300), 6)
+            Assert.Equal(30, Math.Abs(f.fem_tag_(1, 0)), 6)
+            Assert.Equal(0, f.fem_nor_(1, 300), 6)
+            Dim sx, sy As Double
+            f.fem_spostam(1, 300, 1, sx, sy)
+            Assert.Equal(-5 * 0.1 * 600.0 ^ 4 / (384 * E * J), sy, 9)
+            Assert.Equal(-f.fem_deform_(1, 300), sy, 9)
+            Dim rv(3) As Double
+            f.fem_reazioni(rv, 1)
+            Assert.Equal(30, Math.Abs(rv(2)), 6)
 
-        ' New loads only: a couple of 1200 on the left end's rotation, on the same factorised stiffness.
-        Utili.ResettaCarichiAgenti(f)
-        Utili.AggiungiCaricoConcentratoSuIncognita(f, 1, 1200)
-        f.fem_risolvo_sistema_car(ritorno)
-        Assert.Equal(1, ritorno)
-        Assert.Equal(600, Math.Abs(f.fem_mom_(1, 300)), 6)
-        Assert.Equal(1200, Math.Abs(f.fem_mom_(1, 0)), 6)
-        Assert.Equal(0, f.fem_mom_(1, 600), 6)
-        Assert.Equal(2, Math.Abs(f.fem_tag_(1, 450)), 6)
+            ' New loads only: a couple of 1200 on the left end's rotation, on the same factorised stiffness.
+            Utili.ResettaCarichiAgenti(f)
+            Utili.AggiungiCaricoConcentratoSuIncognita(f, 1, 1200)
+            f.fem_risolvo_sistema_car(ritorno)
+            Assert.Equal(1, ritorno)
+            Assert.Equal(600, Math.Abs(f.fem_mom_(1, 300)), 6)
+            Assert.Equal(1200, Math.Abs(f.fem_mom_(1, 0)), 6)
+            Assert.Equal(0, f.fem_mom_(1, 600), 6)
+            Assert.Equal(2, Math.Abs(f.fem_tag_(1, 450)), 6)
 
-        Dim dump As String = Path.Combine(TestRoot.Make(), "temp/fem.txt")
-        Utili.StampaDataBase(f, dump)
-        Dim righe As String() = File.ReadAllLines(dump)
-        Assert.Contains("Numero nodi=2", righe)
-        Assert.Contains("Numero aste=1", righe)
-        Assert.Contains("Numero incognite=3", righe)
-        Assert.Equal("1      |1       |2       |1    |0    |0    |2    |0    |3    |", righe(Array.IndexOf(righe, "Numero aste=1") + 2))
+            Dim dump As String = Path.Combine(TestRoot.Make(), "temp/fem.txt")
+            Utili.StampaDataBase(f, dump)
+            Dim righe As String() = File.ReadAllLines(dump)
+            Assert.Contains("Numero nodi=2", righe)
+            Assert.Contains("Numero aste=1", righe)
+            Assert.Contains("Numero incognite=3", righe)
+            Assert.Equal("1      |1       |2       |1    |0    |0    |2    |0    |3    |", righe(Array.IndexOf(righe, "Numero aste=1") + 2))
+            Assert.Empty(d.Seen)
+        End Using
     End Sub
 
     <Fact>
@@ -131,6 +134,26 @@ Public Class PFem2dTests
         Dim sx, sy As Double
         g.fem_spostam(1, 300, 1, sx, sy)
         Assert.Equal(0.00001 * 600 ^ 2 / 8, Math.Abs(sy), 9)
+    End Sub
+
+    <Fact>
+    Public Sub LinearlyVaryingTransverseAndAxialLoads()
+        ' Triangular transverse load from 0 to 0.1 and a uniform axial load of 0.05 towards the hinge.
+        Dim ritorno As Integer
+        Dim f As fem2d = TraveAppoggiata(ritorno)
+        Utili.AggiungiCaricoAstaOrtogonaleLocale(f, 1, 0, 0.1)
+        Utili.AggiungiCaricoAstaParalleloLocale(f, 1, -0.05, -0.05)
+        f.fem_risolvo_sistema_str(ritorno)
+        f.fem_risolvo_sistema_car(ritorno)
+        Assert.Equal(1, ritorno)
+        Dim xm As Double = 600 / Math.Sqrt(3)
+        Assert.Equal(0.1 * 600 ^ 2 / (9 * Math.Sqrt(3)), f.fem_mom_(1, xm), 6)
+        Assert.Equal(0, f.fem_tag_(1, xm), 6)
+        Assert.Equal(10, Math.Abs(f.fem_tag_(1, 0)), 6)
+        Assert.Equal(20, Math.Abs(f.fem_tag_(1, 600)), 6)
+        Assert.Equal(30, Math.Abs(f.fem_nor_(1, 0)), 6)
+        Assert.Equal(15, Math.Abs(f.fem_nor_(1, 300)), 6)
+        Assert.Equal(0, f.fem_nor_(1, 600), 6)
     End Sub
 
     <Fact>

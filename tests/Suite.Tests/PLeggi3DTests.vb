@@ -26,6 +26,9 @@ Friend Module Lavoro3D
             "1 [cso]", "1 0 0",
             "1 [travi]", "1 trave 0", "1", "12", "-", "-", "-", "-", "-",
             "1 [pilastri]", "2 pilastro 0", "1", "11", "-", "-",
+            "1 [macrogusci]", "5 platea", "1 0 0", "0 1 0", "0 0 1", "1", "21",
+            "B 1.2 [NTC2008_dati_sismica]", "Milano", "45.46 9.19", "50 1 0.1 5 0.63", "475 475 1.0",
+            "1 0 1 1 1", "1.5 3.9 1.3 1", "1 1", "1", "0.05 2.6 0.3", "0.85", "1 0", "0.12 0.5", "0.075 1200",
             "1 [condizioni]", "1", "PP_ peso proprio"})
         File.WriteAllLines(Path.Combine(dir, "Ingombri"), {"-15 -15 0", "15 15 300", "0 -15 285", "500 15 315"})
         File.WriteAllLines(Path.Combine(dir, "c3_datisismici.tmp"), {"0.062 |ag esercizio|", "2.5 |fo esercizio|"})
@@ -67,110 +70,121 @@ Public Class PLeggi3DTests
 
     <Fact>
     Public Sub FrameJobIsReadAndMemberResultsWrittenBack()
-        Dim dir As String = Lavoro3D.Scrivi()
-        Dim ritorno As Integer
+        Using d As New Dialogs()
+            Dim dir As String = Lavoro3D.Scrivi()
+            Dim ritorno As Integer
 
-        Dim st As New LegStr
-        st.legstr(dir, "struttur.str", ritorno, 1, 0)
-        Assert.Equal(1, ritorno)
-        Assert.Equal("4.01", st.m3d_release)
-        Assert.Equal(4, st.m3d_nco)
-        Assert.Equal(500, st.m3d_xmax)                     ' the far point is out of the extents
-        Assert.Equal(1, st.coordnataLineaCostruzione_(3))
-        Assert.Equal(3, st.m3d_nomnod(2))
-        Assert.Equal(2, st.nomeNodoDaPunCor_(1))
-        Assert.Equal(12, st.m3d_nomast(1))
-        Assert.Equal(1, st.punAstaDaNome_(12))
-        Assert.Equal(1, st.m3d_posast(1))
-        Assert.Equal(1, st.AstaVerticale_(0))
-        Assert.Equal(500, st.AstaLunghezza_(1))
-        Dim v(2) As Double
-        st.VersoreSistemaLocaleAsta(0, 2, v)
-        Assert.Equal({0.0, -1.0, 0.0}, v)
-        st.versoreguscioZ(0, v)
-        Assert.Equal({0.0, 1.0, 0.0}, v)
-        Assert.Equal(21, st.m3d_nomgus(0))
-        Assert.Equal(0, st.pungusDaLatoSuAsta_(1))
-        Assert.Equal("SLU fondamentale", st.m3d_descon(0))
-        Assert.Equal(1.3, st.m3d_coecon(0))
-        Assert.Equal("SLU", st.m3d_tipcon(0))
-        Assert.Equal("peso proprio", st.m3d_dessol(0))
-        Assert.Equal(1, st.m3d_nrocso)
-        Assert.Equal("trave", st.m3d_trvdes(0))
-        Assert.Equal(1, st.m3d_pilppa(0))
-        Assert.Equal(0, st.pilastrataasta_(11))
-        Assert.Equal(-1, st.pilastrataasta_(12))
-        Assert.Equal(315, st.m3d_z2_ing(1))
-        Assert.Equal(0.062, st.m3d_s8_ag_esercizio)
-        Assert.Equal(2.5, st.m3d_s8_F0_esercizio)
+            Dim st As New LegStr
+            st.legstr(dir, "struttur.str", ritorno, 1, 0)
+            Assert.Equal(1, ritorno)
+            Assert.Equal("4.01", st.m3d_release)
+            Assert.Equal(4, st.m3d_nco)
+            Assert.Equal(500, st.m3d_xmax)                     ' the far point is out of the extents
+            Assert.Equal(1, st.coordnataLineaCostruzione_(3))
+            Assert.Equal(3, st.m3d_nomnod(2))
+            Assert.Equal(2, st.nomeNodoDaPunCor_(1))
+            Assert.Equal(12, st.m3d_nomast(1))
+            Assert.Equal(1, st.punAstaDaNome_(12))
+            Assert.Equal(1, st.m3d_posast(1))
+            Assert.Equal(1, st.AstaVerticale_(0))
+            Assert.Equal(500, st.AstaLunghezza_(1))
+            Dim v(2) As Double
+            st.VersoreSistemaLocaleAsta(0, 2, v)
+            Assert.Equal({0.0, -1.0, 0.0}, v)
+            st.versoreguscioZ(0, v)
+            Assert.Equal({0.0, 1.0, 0.0}, v)
+            Assert.Equal(21, st.m3d_nomgus(0))
+            Assert.Equal(0, st.pungusDaLatoSuAsta_(1))
+            Assert.Equal("SLU fondamentale", st.m3d_descon(0))
+            Assert.Equal(1.3, st.m3d_coecon(0))
+            Assert.Equal("SLU", st.m3d_tipcon(0))
+            Assert.Equal("peso proprio", st.m3d_dessol(0))
+            Assert.Equal(1, st.m3d_nrocso)
+            Assert.Equal("trave", st.m3d_trvdes(0))
+            Assert.Equal(1, st.m3d_pilppa(0))
+            Assert.Equal(0, st.pilastrataasta_(11))
+            Assert.Equal(-1, st.pilastrataasta_(12))
+            Assert.Equal("platea", st.m3d_mgudes(0))
+            Assert.Equal(21, st.m3d_gumnom(st.m3d_mguppg(0)))
+            Assert.Equal(1, st.m3d_mguSUt(0, 1, 1))
+            Assert.Equal("B"c, st.m3d_s8_suolo)
+            Assert.Equal("Milano", st.m3d_s8_localita)
+            Assert.Equal(0.05, st.m3d_s8_ag_progetto)
+            Assert.Equal(0.12, st.m3d_s8_statica_Sd)
+            Assert.Equal(1200, st.m3d_s8_H_statica)
+            Assert.Equal(315, st.m3d_z2_ing(1))
+            Assert.Equal(0.062, st.m3d_s8_ag_esercizio)
+            Assert.Equal(2.5, st.m3d_s8_F0_esercizio)
 
-        Dim vi As New LegVin
-        vi.LeggiVincoli(dir, ritorno)
-        Assert.Equal(1, ritorno)
-        Assert.Equal("I"c, vi.tipvin(0))
-        Assert.Equal("incastro", vi.desvin(0))
-        Assert.Equal(1, vi.datvin(0, 7))
+            Dim vi As New LegVin
+            vi.LeggiVincoli(dir, ritorno)
+            Assert.Equal(1, ritorno)
+            Assert.Equal("I"c, vi.tipvin(0))
+            Assert.Equal("incastro", vi.desvin(0))
+            Assert.Equal(1, vi.datvin(0, 7))
 
-        Dim cs As New LegCas
-        cs.legcas(dir, "", ritorno)
-        Assert.Equal(1, ritorno)
-        Assert.Equal(1, cs.nomcas_cas(0))
-        Assert.Equal("SLU sisma", cs.descas_cas(0))
-        Assert.Equal(1, cs.nroses_cas(0))
-        Assert.Equal(1.0, cs.mol_pp_cas(0))
-        Assert.Equal(1, cs.approccio_cas)
-        Assert.Equal(1, cs.casoSluSismico_(0))
+            Dim cs As New LegCas
+            cs.legcas(dir, "", ritorno)
+            Assert.Equal(1, ritorno)
+            Assert.Equal(1, cs.nomcas_cas(0))
+            Assert.Equal("SLU sisma", cs.descas_cas(0))
+            Assert.Equal(1, cs.nroses_cas(0))
+            Assert.Equal(1.0, cs.mol_pp_cas(0))
+            Assert.Equal(1, cs.approccio_cas)
+            Assert.Equal(1, cs.casoSluSismico_(0))
 
-        Dim ori As New LegOri
-        ori.legori(dir, ritorno)
-        Assert.Equal(90, ori.angolo_ori(1))
-        Dim sz As New LegSez
-        sz.legsez(dir, ritorno)
-        Assert.Equal("R", sz.tipo_sez(0))
-        Assert.Equal(50, sz.dimens_sez(0, 1))
-        Assert.Equal(112500, sz.inerzi_sez(0, 1))
-        Dim sp As New legSpe
-        sp.legspe(dir, ritorno)
-        Assert.Equal(1, ritorno)
-        Assert.Equal(2, sp.winkler(0))
+            Dim ori As New LegOri
+            ori.legori(dir, ritorno)
+            Assert.Equal(90, ori.angolo_ori(1))
+            Dim sz As New LegSez
+            sz.legsez(dir, ritorno)
+            Assert.Equal("R", sz.tipo_sez(0))
+            Assert.Equal(50, sz.dimens_sez(0, 1))
+            Assert.Equal(112500, sz.inerzi_sez(0, 1))
+            Dim sp As New legSpe
+            sp.legspe(dir, ritorno)
+            Assert.Equal(1, ritorno)
+            Assert.Equal(2, sp.winkler(0))
 
-        Dim rea As New LegRea
-        rea.e(dir, 1, cs.nomcas_cas(0), ritorno)
-        Assert.Equal(1, ritorno)
-        Assert.Equal(2, rea.nronod)
-        Assert.Equal(4, rea.nroele)
-        Assert.Equal(2, rea.nomnod(2))
-        Assert.Equal(41, rea.forx(2))
-        Assert.Equal(56, rea.momz(3))
-        Dim spo As New LegSpo
-        spo.f(dir, 1, 1, ritorno)
-        Assert.Equal(4, spo.nroele)
-        Assert.Equal(31, spo.spox(3))
-        Assert.Equal(1, spo.punses(3))
-        Dim sol As New LegSol
-        sol.d(dir, 1, 1, ritorno)
-        Assert.Equal(2, sol.nronod)
-        Assert.Equal(1, sol.nomele(1))
-        Assert.Equal(16, sol.mxy(1))
+            Dim rea As New LegRea
+            rea.e(dir, 1, cs.nomcas_cas(0), ritorno)
+            Assert.Equal(1, ritorno)
+            Assert.Equal(2, rea.nronod)
+            Assert.Equal(4, rea.nroele)
+            Assert.Equal(2, rea.nomnod(2))
+            Assert.Equal(41, rea.forx(2))
+            Assert.Equal(56, rea.momz(3))
+            Dim spo As New LegSpo
+            spo.f(dir, 1, 1, ritorno)
+            Assert.Equal(4, spo.nroele)
+            Assert.Equal(31, spo.spox(3))
+            Assert.Equal(1, spo.punses(3))
+            Dim sol As New LegSol
+            sol.d(dir, 1, 1, ritorno)
+            Assert.Equal(2, sol.nronod)
+            Assert.Equal(1, sol.nomele(1))
+            Assert.Equal(16, sol.mxy(1))
 
-        Dim ast As New LegAst
-        ast.g(dir, 1, 1, ritorno)
-        Assert.Equal(1, ritorno)
-        Assert.Equal(4, ast.nroele)
-        Assert.Equal({11, 12}, ast.nomas1.Take(2))
-        Dim k As Integer = ast.punPosSol_(12, 0, 1)
-        Assert.Equal(3, k)
-        Assert.Equal(31, ast.forx(k))
-        ast.forx(k) = -5
-        ast.momz(0) = 99
-        ast.AggAst(ritorno)
-        Assert.Equal(1, ritorno)
-        Dim riletta As New LegAst
-        riletta.g(dir, 1, 1, ritorno)
-        Assert.Equal(-5, riletta.forx(3))
-        Assert.Equal(99, riletta.momz(0))
-        Assert.Equal(32, riletta.fory(3))
-        Assert.Equal(12, riletta.nomast(3))
+            Dim ast As New LegAst
+            ast.g(dir, 1, 1, ritorno)
+            Assert.Equal(1, ritorno)
+            Assert.Equal(4, ast.nroele)
+            Assert.Equal({11, 12}, ast.nomas1.Take(2))
+            Dim k As Integer = ast.punPosSol_(12, 0, 1)
+            Assert.Equal(3, k)
+            Assert.Equal(31, ast.forx(k))
+            ast.forx(k) = -5
+            ast.momz(0) = 99
+            ast.AggAst(ritorno)
+            Assert.Equal(1, ritorno)
+            Dim riletta As New LegAst
+            riletta.g(dir, 1, 1, ritorno)
+            Assert.Equal(-5, riletta.forx(3))
+            Assert.Equal(99, riletta.momz(0))
+            Assert.Equal(32, riletta.fory(3))
+            Assert.Equal(12, riletta.nomast(3))
+            Assert.Empty(d.Seen)
+        End Using
     End Sub
 
 End Class

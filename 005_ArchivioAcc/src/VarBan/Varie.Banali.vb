@@ -652,14 +652,14 @@ Module VarieBanali
         End If
     End Function
     ''' <summary>
-    ''' Strips everything through each "\" in turn: "C:\a\b.txt" gives "b.txt".
+    ''' Strips everything through each "\" (or "/") in turn: "C:\a\b.txt" gives "b.txt".
     ''' </summary>
     Public Function nomefilesenzapath_(ByVal nomtot As String) As String
         'separa il path dal nome del file
         Dim isl As Integer
         isl = 1
         Do While isl <> 0
-            isl = InStr(1, nomtot, "\")
+            isl = InStr(1, Replace(nomtot, "/", "\"), "\")
             nomtot = Right(nomtot, Len(nomtot) - isl)
         Loop
         nomefilesenzapath_ = nomtot

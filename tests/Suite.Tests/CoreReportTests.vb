@@ -1,0 +1,108 @@
+Imports System.IO
+Imports System.Globalization
+Imports System.Threading
+Imports Xunit
+Imports MideVan
+
+''' <summary>
+''' Reports (008 Rel*). RelRelazione is behind the expiry check, so the tests begin behind it: they
+''' build the parts it owns (styles, options, cover, elements) and hand them to each writer in the
+''' order of RelRelazione.Esegui.
+''' </summary>
+Public Class CoreReportTests
+
+    Public Sub New()
+        Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
+    End Sub
+
+    ''' <summary>The elements of a short report, as 012 Relazione builds them.</summary>
+    Private Shared Function Elementi() As List(Of IRelElemento)
+        Dim ele As New RelEInsElementi
+        ele.Aggiungi(New RelETitolo("Verifica della mensola", 1))
+        Dim par As New RelEParagrafo(ele)
+        par.Inserisci("Luce di calcolo ")
+        par.Inserisci(250.0, UMisGrandezza.Lunghezza, UMisSistema.SistemaSI, New UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, 0))
+        par.Inserisci(" ok", New RelStileTes(False, True))
+        Dim tab As New RelETabella(ele)
+        Dim rg As New RelTabRiga(tab)
+        Dim ce As New RelTabCella(rg)
+        ce.Inserisci("Classe = C25/30")
+        ce = New RelTabCella(rg)
+        ce.Inserisci("fck = 25")
+        Dim l As New List(Of IRelElemento)
+        For i As Integer = 0 To ele.Numero - 1
+            l.Add(ele.Leggi(i))
+        Next
+        Return l
+    End Function
+
+    ''' <summary>What RelRelazione.Esegui does with its parts.</summary>
+    Private Shared Sub Esegui(s As IRelScrittore)
+        Dim ops As New RelOpzScrittore
+        s.PreparaStili(New RelInsStili, ops)
+        s.ApriCorpo(ops)
+        For Each e As IRelElemento In Elementi()
+            e.Esegui(s, New RelOpzRelazione, ops)
+        Next
+        s.ChiudiCorpo(ops)
+    End Sub
+
+    <Fact>
+    Public Sub ReportIsWrittenInEachFormat()
+        Dim dir As String = Path.Combine(TestRoot.Make(), "temp")
+
+        Dim rtf As New RelScrRTF1p8
+        rtf.AvviaNuovo(Path.Combine(dir, "rel"))
+        Esegui(rtf)
+        Dim t As String = File.ReadAllText(rtf.FileNomeCompleto)
+        Assert.StartsWith("{\rtf\ansi", t)
+        Assert.Contains("Verifica della mensola", t)
+        Assert.Contains("Luce di calcolo 2.50", t)
+        Assert.Contains("Classe = C25/30", t)
+        Assert.EndsWith("}", t.TrimEnd())
+
+        Dim htm As New RelScrHTML4
+        htm.AvviaNuovo(Path.Combine(dir, "relh.htm"))
+        Esegui(htm)
+        t = File.ReadAllText(htm.FileNomeCompletoHTML)
+        Assert.Contains("Verifica della mensola", t)
+        Assert.Contains("fck = 25", t)
+        Assert.EndsWith("</BODY>", t.TrimEnd())
+        Assert.True(Directory.Exists(htm.FileNomeCompletoCartellaAllegati))
+
+        Dim wml As New RelScrWordML2003
+        wml.AvviaNuovo(Path.Combine(dir, "relw"))
+        Esegui(wml)
+        wml.FileSalvaEChiudi()
+        Dim x As New Xml.XmlDocument
+        x.Load(wml.FileNomeCompleto)
+        Assert.Contains("Verifica della mensola", x.InnerText)
+        Assert.Contains("Classe = C25/30", x.InnerText)
+
+        Dim txt As New RelScrTxtFile
+        txt.AvviaNuovo(Path.Combine(dir, "relt"))
+        Esegui(txt)
+        t = File.ReadAllText(txt.FileNomeCompleto)
+        Assert.Contains("Verifica della mensola", t)
+        Assert.Contains("Luce di calcolo 2.50 [m] ok", t)
+        Assert.Contains("fck = 25", t)
+    End Sub
+
+    <Fact>
+    Public Sub ReportAndDrawingClassesAreRefusedByTheExpiryCheck()
+        ' The test host was linked long after 2020: every gated class refuses to be built.
+        Assert.Throws(Of System.ComponentModel.LicenseException)(Function() New RelRelazione)
+        Assert.Throws(Of System.ComponentModel.LicenseException)(Function() New CadDisegno)
+        Assert.Throws(Of System.ComponentModel.LicenseException)(Function() New DXFLettoreLivelli)
+        Assert.Throws(Of System.ComponentModel.LicenseException)(Function() New CtrMiniCad)
+        ' Writing a DXF goes through the gated writer; the reader's file entry swallows the refusal
+        ' and leaves the data empty.
+        Dim dati As New DXFDati
+        Dim f As String = Path.Combine(TestRoot.Make(), "temp", "d.dxf")
+        Assert.Throws(Of System.ComponentModel.LicenseException)(Sub() dati.ScriviFile(f))
+        dati.AggiungiLayer(New Dxf.DXFLayer With {.Name = "A"})
+        dati.LeggiFile(f, False)
+        Assert.Equal(1, dati.NumeroLayer)
+    End Sub
+
+End Class
