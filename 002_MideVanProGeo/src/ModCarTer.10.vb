@@ -347,7 +347,7 @@ Partial Public NotInheritable Class ModCarTer
         'Inizializzazioni
         '----------------------------------------------------
         m_r.Imposta(m_d.Stratigrafia.StrNumero, m_d.SptNumero, m_d.CptNumero)
-        Dim vr As GeoSondaggioVerticale = m_d.Stratigrafia.SondaggioVerticale
+        Dim vr As IGeoSondaggioVerticale = m_d.Stratigrafia.SondaggioVerticale
         ' If the survey data cannot be computed, the method returns before any task is started and
         ' before any layer is reset.
         If (Not m_r.DatiSondaggio.Calcola(vr, m_o.CalDzMax)) Then Return False
@@ -473,7 +473,7 @@ Partial Public NotInheritable Class ModCarTer
     ''' Interpretation of SPT test ispt in stratum istr with the methods of that stratum; the
     ''' result fills the cell of the stratum and test.
     ''' </summary>
-    Private Sub MetSptDr(ByVal vr As GeoSondaggioVerticale, ByVal istr As Integer, ByVal ispt As Integer)
+    Private Sub MetSptDr(ByVal vr As IGeoSondaggioVerticale, ByVal istr As Integer, ByVal ispt As Integer)
         Dim c As New CalcoloInterpretazione.CalcoloSpt(Nothing)
         c.calc = New CalcoloInterpretazione With {.sondaggio = vr, .md_ct = Me}
         c.i_met = istr
@@ -483,7 +483,7 @@ Partial Public NotInheritable Class ModCarTer
     ''' <summary>
     ''' As MetSptDr, for CPT test icpt.
     ''' </summary>
-    Private Sub MetCptDr(ByVal vr As GeoSondaggioVerticale, ByVal istr As Integer, ByVal icpt As Integer)
+    Private Sub MetCptDr(ByVal vr As IGeoSondaggioVerticale, ByVal istr As Integer, ByVal icpt As Integer)
         Dim c As New CalcoloInterpretazione.CalcoloCpt(Nothing)
         c.calc = New CalcoloInterpretazione With {.sondaggio = vr, .md_ct = Me}
         c.i_met = istr

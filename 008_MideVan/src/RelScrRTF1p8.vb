@@ -526,11 +526,11 @@ Public NotInheritable Class RelScrRTF1p8
       End If
       'grassetto
       If stxt.UsaGrassetto Then
-         sb.Append("\b")
+         sb.Append(If(stxt.Grassetto, "\b", "\b0"))
       End If
       'corsivo
       If stxt.UsaCorsivo Then
-         sb.Append("\i")
+         sb.Append(If(stxt.Corsivo, "\i", "\i0"))
       End If
       'posizione
       If stxt.UsaPosizione Then

@@ -57,7 +57,7 @@ Public Class CoreReportTests
         Dim t As String = File.ReadAllText(rtf.FileNomeCompleto)
         Assert.StartsWith("{\rtf\ansi", t)
         Assert.Contains("Verifica della mensola", t)
-        Assert.Contains("Luce di calcolo 2.50", t)
+        Assert.Contains("{Luce di calcolo }{2.50}{\b\i0  ok}", t)
         Assert.Contains("Classe = C25/30", t)
         Assert.EndsWith("}", t.TrimEnd())
 
@@ -82,10 +82,8 @@ Public Class CoreReportTests
         Dim txt As New RelScrTxtFile
         txt.AvviaNuovo(Path.Combine(dir, "relt"))
         Esegui(txt)
-        t = File.ReadAllText(txt.FileNomeCompleto)
-        Assert.Contains("Verifica della mensola", t)
-        Assert.Contains("Luce di calcolo 2.50 [m] ok", t)
-        Assert.Contains("fck = 25", t)
+        Assert.Equal({"", "VERIFICA DELLA MENSOLA", "", "Luce di calcolo 2.50 ok", "", "|Classe = C25/30|fck = 25|"},
+                     File.ReadAllLines(txt.FileNomeCompleto))
     End Sub
 
     <Fact>

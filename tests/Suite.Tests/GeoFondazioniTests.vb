@@ -49,21 +49,130 @@ End Class
 ''' <summary>Shallow foundations (007): bearing capacity, sliding, overturning.</summary>
 Public Class GeoFondazioniTests
 
-    <Fact>
-    Public Sub DrainedChecksOfARectangularFooting()
-        ' Sand phi 30, c' 0, gamma 18 under a 2 x 3 footing laid 1 below ground, vertical load 1000.
+
+    Private Shared Function Fi(gradi As Double) As Double
+        Return gradi * Math.PI / 180.0
+    End Function
+
+    ''' <summary>Layered soil as the footing program builds it (one layer, 20 thick, ground at 0).</summary>
+    Private Shared Function Terreno(coe As Double, fi As Double, su As Double) As GeoStrPiana2d
         Dim st As New GeoStrPiana2d()
-        st.StrAggiungi("sabbia", 0, 30, 18, 20)
-        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
+        st.StrAggiungi("terreno", coe, fi, 18, 20)
+        st(0).Terra.Su(0) = su
+        Return st
+    End Function
+
+    Private Shared Function Caso(sol As SdcSestettoSol) As GeoDatiFondSupCasoCarico
         Dim cas As New GeoDatiFondSupCasoCarico()
         cas.SolNumero = 1
-        cas.SolValore(0) = New SdcSestettoSol With {.NorZ = -1000}
+        cas.SolValore(0) = sol
         cas.SolPunto = New G3dPunto(0, 0, -1)
-        Dim ver As GeoDatiFondSupVerDrenRett() = GeoFondSup.CalcolaVerificheDrenate(pl, st.SondaggioVerticale(), {cas}, New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())
+        Return cas
+    End Function
+
+    <Fact>
+    Public Sub DrainedChecksOfARectangularFooting()
+        ' Sand phi 30, c' 0, gamma 18 under a 2 x 3 footing laid 1 below ground, N = 1000, then H = 200 along B.
+        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
+        Dim ver As GeoDatiFondSupVerDrenRett() = GeoFondSup.CalcolaVerificheDrenate(pl, Terreno(0, 30, 0).SondaggioVerticale(),
+            {Caso(New SdcSestettoSol With {.NorZ = -1000}), Caso(New SdcSestettoSol With {.NorZ = -1000, .NorX = 200})},
+            New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())
+        Assert.Equal(2, ver.Length)
         Dim cp As GeoDatiFondSupCapPortDrenata = ver(0).DatiCapPort(0)
-        Console.WriteLine(String.Join(" ", cp.CalcoloEseguitoCorrettamente, cp.TerFiMedio, cp.TerG1Medio, cp.PresQ1, cp.CoefNq, cp.CoefNc, cp.CoefNg, cp.CoefSq, cp.CoefSg, cp.CoefDq, cp.PresQlim, cp.PresQapp, cp.PresArea, cp.VerFs))
-        Dim rs As GeoDatiFondSupResScorDrenata = ver(0).DatiResScor(0)
-        Console.WriteLine(String.Join(" ", rs.VerOk, rs.VerFs))
+        Assert.True(cp.CalcoloEseguitoCorrettamente)
+        ' Nq = e^(pi tan phi) tan²(45 + phi/2), Nc = (Nq - 1) cot phi, Ng = 2 (Nq + 1) tan phi.
+        Dim nq As Double = Math.Exp(Math.PI * Math.Tan(Fi(30))) * Math.Tan(Fi(60)) ^ 2
+        Assert.Equal(nq, cp.CoefNq, 9)
+        Assert.Equal((nq - 1) / Math.Tan(Fi(30)), cp.CoefNc, 9)
+        Assert.Equal(2 * (nq + 1) * Math.Tan(Fi(30)), cp.CoefNg, 9)
+        ' Shape 1 + 0.1 Kp B/L, depth 1 + 2 tan phi (1 - sin phi)² D/B, side load gamma D.
+        Dim sq As Double = 1 + 0.1 * 3.0 * 2.0 / 3.0
+        Dim dq As Double = 1 + 2 * Math.Tan(Fi(30)) * 0.25 * 0.5
+        Assert.Equal(sq, cp.CoefSq, 9)
+        Assert.Equal(dq, cp.CoefDq, 9)
+        Assert.Equal(18.0, cp.PresQ1, 9)
+        Dim qlim As Double = 18 * nq * sq * dq + 0.5 * 18 * 2 * cp.CoefNg * sq
+        Assert.Equal(qlim, cp.PresQlim, 6)
+        Assert.Equal(1000.0 / 6.0, cp.PresQapp, 9)
+        Assert.Equal(qlim / (1000.0 / 6.0), cp.VerFs, 6)
+        Assert.True(cp.VerOk)
+
+        ' The side load tilts the resultant: Vesic iq = (1 - H/N)^m, ig = (1 - H/N)^(m+1), m = (2 + B/L)/(1 + B/L).
+        Dim ci As GeoDatiFondSupCapPortDrenata = ver(1).DatiCapPort(0)
+        Dim m As Double = (2 + 2.0 / 3.0) / (1 + 2.0 / 3.0)
+        Assert.Equal(0.8 ^ m, ci.CoefIbq, 9)
+        Assert.Equal(0.8 ^ (m + 1), ci.CoefIbg, 9)
+        Assert.Equal(1.0, ci.CoefIlq, 9)
+        Assert.True(ci.PresQlim < cp.PresQlim)
+        ' Sliding: N tan(0.75 phi) against H; with no side load the factor is 1.
+        Dim rs As GeoDatiFondSupResScorDrenata = ver(1).DatiResScor(0)
+        Assert.Equal(1000 * Math.Tan(Fi(22.5)) / 200, rs.VerFs, 9)
+        Assert.True(rs.VerOk)
+        Assert.Equal(1.0, ver(0).DatiResScor(0).VerFs)
+    End Sub
+
+    <Fact>
+    Public Sub UndrainedChecksOnAnEccentricLoad()
+        ' Clay su 50 under the same footing; then a moment 200 about y moves N = 1000 by e = 0.2 along B.
+        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
+        Dim ver As GeoDatiFondSupVerNonDrenRett() = GeoFondSup.CalcolaVerificheNonDrenate(pl, Terreno(0, 0, 50).SondaggioVerticale(),
+            {Caso(New SdcSestettoSol With {.NorZ = -1000}), Caso(New SdcSestettoSol With {.NorZ = -1000, .MomY = 200})},
+            New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())
+        Dim cp As GeoDatiFondSupCapPortNonDrenata = ver(0).DatiCapPort(0)
+        ' qlim = su (pi + 2) (1 + 0.2 B/L) (1 + 0.4 D/B) + gamma D.
+        Assert.Equal(50.0, cp.TerSuMedio, 9)
+        Assert.Equal(Math.PI + 2, cp.CoefNc, 9)
+        Assert.Equal(50 * (Math.PI + 2) * (1 + 0.2 * 2 / 3) * 1.2 + 18, cp.PresQlim, 6)
+        Assert.Equal(1000.0 / 6.0, cp.PresQapp, 9)
+        ' With e = 0.2 the base counts as B' = B - 2e = 1.6.
+        Dim ce As GeoDatiFondSupCapPortNonDrenata = ver(1).DatiCapPort(0)
+        Assert.Equal(1.6 * 3, ce.PresArea, 9)
+        Assert.Equal(1000 / 4.8, ce.PresQapp, 9)
+        Assert.Equal(50 * (Math.PI + 2) * (1 + 0.2 * 1.6 / 3) * (1 + 0.4 / 1.6) + 18, ce.PresQlim, 6)
+    End Sub
+
+    <Fact>
+    Public Sub OverturningTakesTheWeakerEdge()
+        ' N = 100 down at the centre of a 2 wide base, H = 20 at height 1: about the far edge
+        ' the overturning moment is 20, the stabilising one 100 (divided by gamma_R).
+        Dim sol As New SdcSestettoSol With {.NorZ = -100, .NorX = 20}
+        Dim mrib, msta As Double
+        Geo.EquilibrioRibaltamento(sol, New G3dPunto(0, 0, 1), G3dVettore.VersoreJy, New G3dPunto(1, 0, 0), New G3dPunto(-1, 0, 0), Nothing, mrib, msta)
+        Assert.Equal(20.0, mrib, 9)
+        Assert.Equal(100.0, msta, 9)
+        Dim fs As New Geo.FsEquIdr With {.GammaRequ = 1.25}
+        Geo.EquilibrioRibaltamento(sol, New G3dPunto(0, 0, 1), G3dVettore.VersoreJy, New G3dPunto(1, 0, 0), New G3dPunto(-1, 0, 0), fs, mrib, msta)
+        Assert.Equal(20.0, mrib, 9)
+        Assert.Equal(80.0, msta, 9)
+        ' H = 20 backwards with N at x = 0.5: about the near edge 20 against 150.
+        Dim sol2 As New SdcSestettoSol With {.NorZ = -100, .NorX = -20}
+        Geo.EquilibrioRibaltamento(sol2, New G3dPunto(0.5, 0, 1), G3dVettore.VersoreJy, New G3dPunto(1, 0, 0), New G3dPunto(-1, 0, 0), Nothing, mrib, msta)
+        Assert.Equal(20.0, mrib, 9)
+        Assert.Equal(150.0, msta, 9)
+    End Sub
+
+    <Fact>
+    Public Sub WallBaseBearingCapacityAndItsLimit()
+        ' As the wall program checks its base: B 2, long wall, D 1, phi 30, c 0, gamma 18, q 18, N 500, M 100.
+        Dim qapp, qlim As Double
+        Geo.QlimBrinchHansen(2, 100, 1, 0, 0, 30, 0, 18, 18, 500, 100, 0, qapp, qlim)
+        Dim b As Double = 2 - 2 * 0.2
+        Assert.Equal(500 / (100 * b), qapp, 9)
+        Dim nq As Double = Math.Exp(Math.PI * Math.Tan(Fi(30))) * Math.Tan(Fi(60)) ^ 2
+        Dim ng As Double = 2 * (nq + 1) * Math.Tan(Fi(30))
+        Dim sq As Double = 1 + 0.1 * 3 * b / 100
+        Dim dq As Double = 1 + 2 * Math.Tan(Fi(30)) * 0.25 * (1 / b)
+        Assert.Equal(0.5 * 18 * b * ng * sq + 18 * nq * sq * dq, qlim, 6)
+        ' A resultant outside the base leaves nothing to bear.
+        Geo.QlimBrinchHansen(2, 100, 1, 0, 0, 30, 0, 18, 18, 500, 600, 0, qapp, qlim)
+        Assert.Equal(0.0, qapp)
+        Assert.Equal(0.0, qlim)
+        ' Undrained: su Nc sc dc + q; outside the base the pressure is infinite.
+        Geo.QlimNonDren(2, 100, 1, 0, 0, 50, 18, 18, 500, 0, 0, qapp, qlim)
+        Assert.Equal(50 * (Math.PI + 2) * (1 + 0.2 * 2 / 100) * 1.2 + 18, qlim, 6)
+        Geo.QlimNonDren(2, 100, 1, 0, 0, 50, 18, 18, 500, 600, 0, qapp, qlim)
+        Assert.Equal(Double.PositiveInfinity, qapp)
+        Assert.Equal(0.0, qlim)
     End Sub
 
 End Class

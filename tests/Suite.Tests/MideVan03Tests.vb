@@ -84,6 +84,14 @@ Public Class MideVan03Tests
         Assert.False(FunzioniBanali.EstraiStringaDaTesto("|mydiroot=c:\a|", "diroot", testo))
         Dim info As String = """|a|"""
         Assert.Equal("|b|a|", FunzioniBanali.AggiungiInfo(info, "b|", 0))
+
+        Dim dirimp As String = Path.Combine(TestRoot.Make(), "impostazioni")
+        File.WriteAllLines(Path.Combine(dirimp, "prinera.ini"), {"MENU.sistema" & vbTab & "4", "acrobat.exe   /usr/bin/lettore pdf  "})
+        Assert.True(FunzioniBanali.LegPrineraIni(dirimp, "acrobat.exe", testo))
+        Assert.Equal("/usr/bin/lettore pdf", testo)
+        Assert.True(FunzioniBanali.LegPrineraIni(dirimp, "MENU.sistema", testo))
+        Assert.Equal("4", testo)
+        Assert.False(FunzioniBanali.LegPrineraIni(dirimp, "menu.sistema", testo))
     End Sub
 
     <Fact>

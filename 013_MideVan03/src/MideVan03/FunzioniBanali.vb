@@ -122,7 +122,7 @@ Public Module FunzioniBanali
                         If Asc(riga.Chars(i)) = 9 Or Asc(riga.Chars(i)) = 32 Then
                             If ii = 0 Then ii = i
                         ElseIf ii <> 0 And iii = 0 Then
-                            iii = i + 1
+                            iii = i + 1 : fin = iii
                         ElseIf iii <> 0 Then
                             fin = i + 1
                         End If

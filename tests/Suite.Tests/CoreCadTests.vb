@@ -1,0 +1,100 @@
+Imports System.Drawing
+Imports System.Drawing.Drawing2D
+Imports Xunit
+Imports MideVan
+
+''' <summary>
+''' The CAD of the core (008 Cad*, WGdiDisegnatore). CadDisegno and so CtrMiniCad (which owns one)
+''' are behind the expiry check (see CoreReportTests): the tests begin behind it, with the block of
+''' elements a drawing is made of and the GDI+ drawer it paints through.
+''' </summary>
+Public Class CoreCadTests
+
+    Private Shared Function Rettangolo(x0 As Double, y0 As Double, x1 As Double, y1 As Double) As G2dPoligono
+        Return New G2dPoligono({New G2dPunto(x0, y0), New G2dPunto(x1, y0), New G2dPunto(x1, y1), New G2dPunto(x0, y1)})
+    End Function
+
+    <Fact>
+    Public Sub BlockOfElementsWithStylesBoundsAndMoves()
+        ' A beam drawn as the programs add elements: outline, hatched section, hole, text, dimension.
+        Dim blc As New CadBlocco
+        Dim ib As ICadBlocco = blc
+        ib.AggiungiSegmento(New G2dPunto(0, 0), New G2dPunto(100, 0), "asse", Color.Black, 2)
+        ib.AggiungiPoligono(Rettangolo(0, -10, 100, 40), "sezione", Color.Gray, 1, 3)
+        ib.AggiungiCerchio(New G2dPunto(50, 15), 10, "foro", Color.Red)
+        ib.AggiungiTesto(New G2dPunto(50, 45), "T1", 0, New G2d.Allineamento, "nome", Color.Black, 4)
+        ib.AggiungiQuota(New G2dPunto(0, 40), New G2dPunto(100, 40), New G2dPunto(50, 50), Cad.TipoQuota.Orizzontale, New G2d.Allineamento, "luce", Color.Blue, 6)
+        Dim nido As New CadBlocco
+        DirectCast(nido, ICadBlocco).AggiungiSegmento(New G2dPunto(-20, 0), New G2dPunto(0, 0), "sbalzo", Color.Black)
+        blc.AggiungiBlocco(nido)
+
+        Dim lim As G2dRett = blc.Limiti()
+        Assert.Equal(-20.0, lim.PMin.x, 9)
+        Assert.Equal(-10.0, lim.PMin.y, 9)
+        Assert.Equal(100.0, lim.PMax.x, 9)
+        Assert.True(lim.PMax.y >= 45.0)
+
+        ' Style use is asked of the children; a hatch moved to another style leaves the old one free.
+        Assert.True(blc.StileUsa(CadStile.TipologiaStile.Retino, 3))
+        Assert.True(blc.StileUsa(CadStile.TipologiaStile.Tratteggio, 2))
+        Assert.True(blc.StileUsa(CadStile.TipologiaStile.Quota, 6))
+        Assert.False(blc.StileUsa(CadStile.TipologiaStile.Retino, 5))
+        Dim copia As CadBlocco = DirectCast(blc.Clone(), CadBlocco)
+        blc.StileSostituisci(CadStile.TipologiaStile.Retino, 3, 5)
+        Assert.False(blc.StileUsa(CadStile.TipologiaStile.Retino, 3))
+        Assert.True(blc.StileUsa(CadStile.TipologiaStile.Retino, 5))
+        Assert.True(copia.StileUsa(CadStile.TipologiaStile.Retino, 3))
+
+        ' Moving the block moves every child, nested blocks too; the copy stays.
+        blc.Trasforma(New G2dTrasf(10.0, 5.0))
+        lim = blc.Limiti()
+        Assert.Equal(-10.0, lim.PMin.x, 9)
+        Assert.Equal(-5.0, lim.PMin.y, 9)
+        Assert.Equal(110.0, lim.PMax.x, 9)
+        Assert.Equal(-20.0, copia.Limiti().PMin.x, 9)
+
+        ' An empty block has no bounds.
+        Assert.True(New CadBlocco().Limiti() = G2dRett.Nullo)
+    End Sub
+
+    <Fact>
+    Public Sub DrawerPaintsInMillimetresWithTheYAxisUp()
+        Using bmp As New Bitmap(200, 100), g As Graphics = Graphics.FromImage(bmp)
+            g.Clear(Color.White)
+            Dim mm As Double = g.DpiX / 25.4
+            Dim dis As New WGdiDisegnatore(g, WGdi.UnitaMisura.FigureMmTestoMm, 200, 100)
+            Dim xmi, ymi, xma, yma As Double
+            dis.PixAreaLimiti(xmi, ymi, xma, yma)
+            Assert.Equal(0.0, xmi, 1)
+            Assert.Equal(0.0, ymi, 1)
+            Assert.Equal(200 / mm, xma, 1)
+            Assert.Equal(100 / mm, yma, 1)
+
+            ' A line 10 mm above the bottom edge, a hatched box and a filled circle.
+            Using pen As Pen = dis.CreaPennaColore(Color.Black, 0.5F)
+                dis.Linea(pen, 0, 10, 20, 10)
+            End Using
+            Using br As Brush = dis.CreaPennelloMotivo(HatchStyle.Cross, Color.Red, Color.Yellow)
+                dis.RettangoloPieno(br, 25, 2, 45, 8)
+            End Using
+            Using br As Brush = dis.CreaPennelloColore(Color.Blue)
+                dis.CerchioPieno(br, 40, 20, 6)
+            End Using
+
+            Dim riga As Integer = CInt(100 - 10 * mm)
+            Assert.Equal(Color.Black.ToArgb(), bmp.GetPixel(CInt(10 * mm), riga).ToArgb())
+            Assert.Equal(Color.White.ToArgb(), bmp.GetPixel(CInt(10 * mm), CInt(10 * mm)).ToArgb())
+            Assert.Equal(Color.Blue.ToArgb(), bmp.GetPixel(CInt(40 * mm), CInt(100 - 20 * mm)).ToArgb())
+            Dim colori As New HashSet(Of Integer)
+            For x As Integer = CInt(26 * mm) To CInt(44 * mm)
+                colori.Add(bmp.GetPixel(x, CInt(100 - 5 * mm)).ToArgb())
+            Next
+            Assert.Contains(Color.Red.ToArgb(), colori)
+            Assert.Contains(Color.Yellow.ToArgb(), colori)
+            ' Pixel conversions of the drawer: (0,0) is the bottom-left corner.
+            Assert.Equal(New Point(0, 100), dis.TrasformaInGCPix(0, 0))
+            Assert.Equal(New Point(5, 7), dis.TrasformaDaGCPix(5, 93))
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,176 @@
+Imports Xunit
+Imports MideVan
+
+''' <summary>
+''' Soil tests (007): SPT and CPT records, their interpretation to Dr, phi, Su, Vs, stratigraphies.
+''' Units as the programs keep them: cm, daN, stresses in daN/cm2 = bar.
+''' </summary>
+Public Class GeoProveTests
+
+    Private Const KgCm2 As Double = 0.980665   ' bar in a kgf/cm2
+
+    ''' <summary>Sand 20 m thick, gamma 0.002 daN/cm3 (20 kN/m3), ground at 0: sigma'v = 0.002 |z| bar.</summary>
+    Private Shared Function Sabbia() As GeoStrPiana2d
+        Dim st As New GeoStrPiana2d()
+        st.StrAggiungi("sabbia", 0, 32, 0.002, 2000)
+        Return st
+    End Function
+
+    Private Shared Function Spt(ParamArray zn() As Double) As GeoProvaSPT
+        Dim p As New GeoProvaSPT()
+        For i As Integer = 0 To zn.Length - 1 Step 2
+            p.AggiungiSondaggio(zn(i), 0, CInt(zn(i + 1)) \ 2, CInt(zn(i + 1)) - CInt(zn(i + 1)) \ 2)
+        Next
+        Return p
+    End Function
+
+    <Fact>
+    Public Sub SptInterpretedInALayerAsTheSoilProgramDoes()
+        ' Three readings in the sand; Meyerhof 1957 and Skempton 1986 active, no corrections chosen.
+        Dim sv As IGeoSondaggioVerticale = Sabbia().SondaggioVerticale()
+        Dim prova As GeoProvaSPT = Spt(-300, 12, -500, 20, -700, 28)
+        Dim met As New GeoIntSptDr With {.Meyerhof57Attivo = True, .Skempton86Attivo = True}
+        Dim opz As New GeoInterpretazione.OpzCalcolo()
+        Dim ris As GeoIntSptDr.Risultati = met.CalcolaDr(sv, 0, prova, opz)
+        ' Dr = 0.21 sqrt(N / (sigma'v + 0.7)), sigma'v in kgf/cm2.
+        Dim drm As Double() = {0.21 * Math.Sqrt(12 / (0.6 / KgCm2 + 0.7)), 0.21 * Math.Sqrt(20 / (1.0 / KgCm2 + 0.7)), 0.21 * Math.Sqrt(28 / (1.4 / KgCm2 + 0.7))}
+        Dim im As StatIndici = ris.IndiciStatistici(Geo.SptCorrelazioneDr.Meyerhof57)
+        Assert.Equal(3, im.Numerosita)
+        Assert.Equal(100 * drm.Average(), im.IndiciPosizione.MediaAritmetica, 9)
+        ' Skempton: Dr = sqrt(N1,60 / 60), N1,60 = N (ER/60) sqrt(1/sigma'v) with the 60 % hammer.
+        Dim drs As Double() = {Math.Sqrt(12 * Math.Sqrt(1 / 0.6) / 60), Math.Sqrt(20 / 60.0), Math.Sqrt(28 * Math.Sqrt(1 / 1.4) / 60)}
+        Assert.Equal(100 * drs.Average(), ris.IndiciStatistici(Geo.SptCorrelazioneDr.Skempton86).IndiciPosizione.MediaAritmetica, 9)
+        ' A method left off gives no values.
+        Assert.Equal(0, ris.IndiciStatistici(Geo.SptCorrelazioneDr.GibbsHoltz57).Numerosita)
+        Assert.Equal({Geo.SptCorrelazioneDr.Meyerhof57, Geo.SptCorrelazioneDr.Skempton86}, met.ElencoMetodiAttivi())
+    End Sub
+
+    <Fact>
+    Public Sub SptBlowCountCorrections()
+        ' Skempton 1986: bore 11.5-15-20 cm gives 1-1.05-1.15, rods up to 4/6/10 m 0.75/0.85/0.95,
+        ' split spoon without liner 1.1-1.3; Schmertmann 1979 ER/ERref; Liao-Whitman sqrt(1/sigma'v) <= 2.
+        Assert.Equal(1.0, GeoInterpretazione.SptCorrezioneForoSkempton86(10), 9)
+        Assert.Equal(1.025, GeoInterpretazione.SptCorrezioneForoSkempton86(13.25), 9)
+        Assert.Equal(1.1, GeoInterpretazione.SptCorrezioneForoSkempton86(17.5), 9)
+        Assert.Equal(1.15, GeoInterpretazione.SptCorrezioneForoSkempton86(30), 9)
+        Assert.Equal(0.75, GeoInterpretazione.SptCorrezioneAsteSkempton86(400), 9)
+        Assert.Equal(0.85, GeoInterpretazione.SptCorrezioneAsteSkempton86(500), 9)
+        Assert.Equal(0.95, GeoInterpretazione.SptCorrezioneAsteSkempton86(1000), 9)
+        Assert.Equal(1.0, GeoInterpretazione.SptCorrezioneAsteSkempton86(1200), 9)
+        Assert.Equal(1.2, GeoInterpretazione.SptCorrezionePortacampioneSkempton86(1), 9)
+        Assert.Equal(1.0, GeoInterpretazione.SptCorrezionePortacampioneSkempton86(0), 9)
+        Assert.Equal(Math.Sqrt(2), GeoInterpretazione.SptCorrezionePressioneLiaoWhitman86(0.5), 9)
+        Assert.Equal(2.0, GeoInterpretazione.SptCorrezionePressioneLiaoWhitman86(0.1), 9)
+        Assert.Equal(2.0 / 1.5, GeoInterpretazione.SptCorrezionePressioneSkempton86(0.5, 1), 9)
+
+        ' N1,60 of a reading at 5 m (sigma'v 1 bar) and 2.5 m, hammer 45 %, 13.25 cm bore, rods
+        ' counted from the ground, bore and rods corrected as chosen.
+        Dim sv As IGeoSondaggioVerticale = Sabbia().SondaggioVerticale()
+        Dim prova As GeoProvaSPT = Spt(-250, 20, -500, 20)
+        prova.DatiStrumento.Rendimento = 45
+        prova.DatiStrumento.DiametroForo = 13.25
+        Dim opz As New GeoInterpretazione.OpzCalcoloSpt With {.MetCoefCb = Geo.SptCorrezioneCb.Skempton86, .MetCoefCr = Geo.SptCorrezioneCr.Skempton86}
+        Assert.Equal(20 * 1.025 * 0.75 * 0.75 * Math.Sqrt(1 / 0.5), GeoInterpretazione.CalcolaN160(sv, prova, 0, opz), 9)
+        Assert.Equal(20 * 1.025 * 0.85 * 0.75 * 1.0, GeoInterpretazione.CalcolaN160(sv, prova, 1, opz), 9)
+        ' With no correction asked for, N1,60 still takes the 60 % energy and the pressure.
+        Assert.Equal(20 * 0.75 * Math.Sqrt(2), GeoInterpretazione.CalcolaN160(sv, prova, 0, New GeoInterpretazione.OpzCalcoloSpt()), 9)
+    End Sub
+
+    <Fact>
+    Public Sub SptCorrelationsAndTheirBounds()
+        ' Gibbs-Holtz 1957 (sigma in t/m2): Dr = 1.5 (N / (0.0065 s² + 1.68 s + 14))^0.222 - 0.6, within 0-100 %.
+        Dim s As Double = 10.0 / 0.980665
+        Dim mln As Double = 0.0065 * s * s + 1.68 * s + 14
+        Assert.Equal(100 * (1.5 * (20 / mln) ^ 0.222 - 0.6), GeoInterpretazione.SptDrGibbsHoltz57(20, 1.0), 6)
+        Assert.Equal(0.0, GeoInterpretazione.SptDrGibbsHoltz57(1, 1.0))
+        Assert.Equal(100.0, GeoInterpretazione.SptDrGibbsHoltz57(200, 0.1))
+        ' Skempton 1986: sqrt(N1,60/60).
+        Assert.Equal(50.0, GeoInterpretazione.SptDrSkempton86(15), 9)
+        Assert.Equal(100.0, GeoInterpretazione.SptDrSkempton86(90), 9)
+        Assert.Equal(50.0, GeoInterpretazione.SptDrSkempton86(15 / (2.0 / 1.5), 0.5, 1), 9)
+        ' Peck-Hanson-Thornburn 1974 and Terzaghi-Peck 1948 (Su = 0.067 N kgf/cm2).
+        Assert.Equal(0.067 * 15 * KgCm2, GeoInterpretazione.SptSuTerzaghiPeck48(15), 9)
+        Dim fi As Double = GeoInterpretazione.SptFiPeckHansonThornburn74(20)
+        Assert.InRange(fi, 32.0, 34.0)
+        Assert.True(GeoInterpretazione.SptFiPeckHansonThornburn74(40) > fi)
+    End Sub
+
+    <Fact>
+    Public Sub CptCorrelations()
+        ' Piezocone: qt = qc + u2 (1 - a), a held at 1 at most.
+        Assert.Equal(20.4, GeoInterpretazione.CptCalcolaQt(20, 2, 0.8), 9)
+        Assert.Equal(20.0, GeoInterpretazione.CptCalcolaQt(20, 2, 1.5), 9)
+        Assert.Equal((1.0 - 0.5) / (20.4 - 2.0), GeoInterpretazione.CptCalcolaBq(20.4, 1.0, 2.0, 0.5), 9)
+        ' Dr: Lancellotta 1983 68 (log(qc / sqrt(100 s'v)) - 1) in kPa; Jamiolkowski 1985 -98 + 66 log(qc / sqrt(s'v)) in t/m2;
+        ' Schmertmann 1978 -97.8 + 36.6 ln qc - 26.9 ln s'v in kgf/cm2.
+        Assert.Equal(68.0, GeoInterpretazione.CptDrLancellotta83(100, 1), 9)
+        Dim qt As Double = 100 / 0.0980665, st As Double = 1 / 0.0980665
+        Assert.Equal(-98 + 66 * Math.Log10(qt / Math.Sqrt(st)), GeoInterpretazione.CptDrJamiolkowski85(100, 1), 9)
+        Assert.Equal(-97.8 + 36.6 * Math.Log(100 / KgCm2) - 26.9 * Math.Log(1 / KgCm2), GeoInterpretazione.CptDrSchmertmann78(100, 1), 9)
+        Assert.Equal(0.0, GeoInterpretazione.CptDrLancellotta83(5, 1))
+        Assert.Equal(100.0, GeoInterpretazione.CptDrLancellotta83(1000, 0.1))
+        ' Su: Baligh 1980 (qc - sigma v0)/Nk, Senneset 1982 (qt - u2)/Nke.
+        Assert.Equal((10.0 - 1.0) / 15, GeoInterpretazione.CptSuBaligh80(10, 1, 15), 9)
+        Assert.Equal((10.0 - 2.0) / 9, GeoInterpretazione.CptSuSenneset82(10, 2, 9), 9)
+        ' Robertson-Campanella 1983: qc 10 MPa at 50 kPa lies between the 40° and 38° lines.
+        Dim fi As Double = GeoInterpretazione.CptFiRobertsonCampanella83(100, 0.5)
+        Assert.InRange(fi, 38.0, 40.0)
+        Assert.Equal(48.0, GeoInterpretazione.CptFiRobertsonCampanella83(500, 0.01), 9)
+        Assert.Equal(30.0, GeoInterpretazione.CptFiRobertsonCampanella83(10, 4), 9)
+    End Sub
+
+    <Fact>
+    Public Sub TestRecordsKeepTheirOrderAndReportFaults()
+        ' Readings are kept by falling depth; a reading at a depth already there replaces its counts.
+        Dim p As New GeoProvaSPT()
+        Assert.Equal(0, p.InserisciSondaggioQuota(-300, 0, 5, 5))
+        Assert.Equal(1, p.InserisciSondaggioQuota(-500, 0, 10, 10))
+        Assert.Equal(0, p.InserisciSondaggioQuota(-100, 0, 2, 2))
+        Assert.Equal(2, p.InserisciSondaggioQuota(-400, 0, 7, 8))
+        Assert.Equal(1, p.InserisciSondaggioQuota(-300, 0, 6, 6))
+        Assert.Equal({-100.0, -300.0, -400.0, -500.0}, Enumerable.Range(0, p.NumeroSondaggi).Select(Function(i) p(i)))
+        Assert.Equal(12.0, Geo.NInd(p, 1))
+        ' N between readings is interpolated; outside them it is 0.
+        Assert.Equal(13.5, Geo.NQuota(p, -350), 9)
+        Assert.Equal(0.0, Geo.NQuota(p, -600))
+        Dim i0, i1 As Integer
+        Geo.IndiciDatiQuote(p, -250, -450, i0, i1)
+        Assert.Equal(1, i0)
+        Assert.Equal(2, i1)
+        Assert.Equal(0, p.Controlla(New ErrAscoltaLista()))
+        ' Depths out of order and a negative count are each reported.
+        Dim q As GeoProvaSPT = Spt(-200, 10, -100, 10)
+        q.N3(0) = -1
+        Dim err As New ErrAscoltaLista()
+        Assert.Equal(2, q.Controlla(err))
+
+        ' CPT readings likewise.
+        Dim c As New GeoProvaCPT()
+        c.InserisciSondaggioQuota(-100, 20, 0.5, 0, 0, 0)
+        c.InserisciSondaggioQuota(-300, 40, 0.8, 0, 0, 0)
+        c.InserisciSondaggioQuota(-200, 30, 0.6, 0, 0, 0)
+        Assert.Equal({-100.0, -200.0, -300.0}, Enumerable.Range(0, c.NumeroSondaggi).Select(Function(i) c(i)))
+        Assert.Equal(30.0, c.Qc(1))
+    End Sub
+
+    <Fact>
+    Public Sub StratigraphyStressesAndLayers()
+        ' Two layers (3 m gamma 0.0018, 5 m gamma 0.002), water table 2 m down.
+        Dim st As New GeoStrPiana2d()
+        st.StrAggiungi("limo", 0, 28, 0.0018, 300)
+        st.StrAggiungi("sabbia", 0, 34, 0.002, 500)
+        st.FalAggiungi(-200)
+        Dim sv As GeoSondStrPiana2d = st.SondaggioVerticale()
+        Assert.Equal(0, Geo.IndiceStratoQuota(sv, -300))
+        Assert.Equal(1, Geo.IndiceStratoQuota(sv, -300.5))
+        Assert.Equal(1, Geo.IndiceStratoQuota(sv, -800))
+        Assert.Equal(-1, Geo.IndiceStratoQuota(sv, -801))
+        Dim sigv As Double = 300 * 0.0018 + 200 * 0.002
+        Assert.Equal(sigv, sv.TensSigmav(-500), 9)
+        Dim u As Double = sv.TensPressNeut(-500)
+        Assert.True(u > 0)
+        Assert.Equal(sigv - u, sv.TensSigma1v(-500), 9)
+        Assert.Equal(0.0, sv.TensPressNeut(-150), 9)
+    End Sub
+
+End Class
