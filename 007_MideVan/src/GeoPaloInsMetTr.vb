@@ -18,6 +18,8 @@ Public NotInheritable Class GeoPaloInsMetTr
     MediaPesata = 1
     Minima = 2
     Massima = 3
+    ''' <summary>Nessuna combinazione: con più metodi attivi la resistenza è trascurata.</summary>
+    Nessuno = 4
   End Enum
 
   Private m_mc As MetCalResistenza

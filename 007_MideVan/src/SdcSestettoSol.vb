@@ -59,6 +59,16 @@ Imports System.Xml
         Return s
     End Function
 
+    ''' <summary>
+    ''' Momento risultante del sestetto rispetto a polo, con le forze applicate in pf:
+    ''' M + (pf - polo) x F.
+    ''' </summary>
+    Public Function RisultanteMomenti(ByVal pf As G3dPunto, ByVal polo As G3dPunto) As G3dVettore
+        Dim r As New G3dVettore(polo, pf)
+        Dim mf As G3dVettore = r.ProdVett(New G3dVettore(NorX, NorY, NorZ))
+        Return New G3dVettore(MomX + mf.u, MomY + mf.v, MomZ + mf.w)
+    End Function
+
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
         Dim o As SdcSestettoSol = TryCast(obj, SdcSestettoSol)
         If o Is Nothing Then Return False

@@ -15,7 +15,7 @@ Public Class CoreDxfTests
         dati.AggiungiLayer(New Dxf.DXFLayer With {.Name = "Muri", .Color = 1})
         dati.AggiungiLayer(New Dxf.DXFLayer With {.Name = "Quote", .Color = 5})
         dati.AggiungiLType(New Dxf.DXFLType With {.Name = "DASHED"})
-        Dim riga As New Dxf.DXFEntLine With {.Layer = "Muri"}
+        Dim riga As New Dxf.DXFEntLine With {.LayerName = "Muri"}
         dati.Entities.AggiungiEntLine(riga)
         ' Entries are found whatever the case of their names.
         Assert.Same(dati.TrovaLayer("Quote"), dati.TrovaLayer("QUOTE"))

@@ -82,17 +82,15 @@ Public Class GeoProveTests
         Dim s As Double = 10.0 / 0.980665
         Dim mln As Double = 0.0065 * s * s + 1.68 * s + 14
         Assert.Equal(100 * (1.5 * (20 / mln) ^ 0.222 - 0.6), GeoInterpretazione.SptDrGibbsHoltz57(20, 1.0), 6)
-        Assert.Equal(0.0, GeoInterpretazione.SptDrGibbsHoltz57(1, 1.0))
+        Assert.Equal(0.0, GeoInterpretazione.SptDrGibbsHoltz57(0.1, 1.0))
         Assert.Equal(100.0, GeoInterpretazione.SptDrGibbsHoltz57(200, 0.1))
         ' Skempton 1986: sqrt(N1,60/60).
         Assert.Equal(50.0, GeoInterpretazione.SptDrSkempton86(15), 9)
         Assert.Equal(100.0, GeoInterpretazione.SptDrSkempton86(90), 9)
         Assert.Equal(50.0, GeoInterpretazione.SptDrSkempton86(15 / (2.0 / 1.5), 0.5, 1), 9)
-        ' Peck-Hanson-Thornburn 1974 and Terzaghi-Peck 1948 (Su = 0.067 N kgf/cm2).
+        ' Terzaghi-Peck 1948 Su = 0.067 N kgf/cm2; Peck-Hanson-Thornburn 1974 phi = 27.2 + 0.28 N1,60.
         Assert.Equal(0.067 * 15 * KgCm2, GeoInterpretazione.SptSuTerzaghiPeck48(15), 9)
-        Dim fi As Double = GeoInterpretazione.SptFiPeckHansonThornburn74(20)
-        Assert.InRange(fi, 32.0, 34.0)
-        Assert.True(GeoInterpretazione.SptFiPeckHansonThornburn74(40) > fi)
+        Assert.Equal(27.2 + 0.28 * 20, GeoInterpretazione.SptFiPeckHansonThornburn74(20), 9)
     End Sub
 
     <Fact>
@@ -112,9 +110,9 @@ Public Class GeoProveTests
         ' Su: Baligh 1980 (qc - sigma v0)/Nk, Senneset 1982 (qt - u2)/Nke.
         Assert.Equal((10.0 - 1.0) / 15, GeoInterpretazione.CptSuBaligh80(10, 1, 15), 9)
         Assert.Equal((10.0 - 2.0) / 9, GeoInterpretazione.CptSuSenneset82(10, 2, 9), 9)
-        ' Robertson-Campanella 1983: qc 10 MPa at 50 kPa lies between the 40° and 38° lines.
-        Dim fi As Double = GeoInterpretazione.CptFiRobertsonCampanella83(100, 0.5)
-        Assert.InRange(fi, 38.0, 40.0)
+        ' Robertson-Campanella 1983: qc 10 MPa at 50 kPa is on the 44° line, at 65 kPa midway to the 42° one.
+        Assert.Equal(44.0, GeoInterpretazione.CptFiRobertsonCampanella83(100, 0.5), 9)
+        Assert.Equal(43.0, GeoInterpretazione.CptFiRobertsonCampanella83(100, 0.65), 9)
         Assert.Equal(48.0, GeoInterpretazione.CptFiRobertsonCampanella83(500, 0.01), 9)
         Assert.Equal(30.0, GeoInterpretazione.CptFiRobertsonCampanella83(10, 4), 9)
     End Sub
@@ -128,7 +126,7 @@ Public Class GeoProveTests
         Assert.Equal(0, p.InserisciSondaggioQuota(-100, 0, 2, 2))
         Assert.Equal(2, p.InserisciSondaggioQuota(-400, 0, 7, 8))
         Assert.Equal(1, p.InserisciSondaggioQuota(-300, 0, 6, 6))
-        Assert.Equal({-100.0, -300.0, -400.0, -500.0}, Enumerable.Range(0, p.NumeroSondaggi).Select(Function(i) p(i)))
+        Assert.Equal({-100.0, -300.0, -400.0, -500.0}, Enumerable.Range(0, p.NumeroSondaggi).Select(Function(i) p.Z(i)))
         Assert.Equal(12.0, Geo.NInd(p, 1))
         ' N between readings is interpolated; outside them it is 0.
         Assert.Equal(13.5, Geo.NQuota(p, -350), 9)
@@ -137,11 +135,11 @@ Public Class GeoProveTests
         Geo.IndiciDatiQuote(p, -250, -450, i0, i1)
         Assert.Equal(1, i0)
         Assert.Equal(2, i1)
-        Assert.Equal(0, p.Controlla(New ErrAscoltaLista()))
+        Assert.Equal(0, p.Controlla(New ErrAscoltaElenco()))
         ' Depths out of order and a negative count are each reported.
         Dim q As GeoProvaSPT = Spt(-200, 10, -100, 10)
         q.N3(0) = -1
-        Dim err As New ErrAscoltaLista()
+        Dim err As New ErrAscoltaElenco()
         Assert.Equal(2, q.Controlla(err))
 
         ' CPT readings likewise.
@@ -149,7 +147,7 @@ Public Class GeoProveTests
         c.InserisciSondaggioQuota(-100, 20, 0.5, 0, 0, 0)
         c.InserisciSondaggioQuota(-300, 40, 0.8, 0, 0, 0)
         c.InserisciSondaggioQuota(-200, 30, 0.6, 0, 0, 0)
-        Assert.Equal({-100.0, -200.0, -300.0}, Enumerable.Range(0, c.NumeroSondaggi).Select(Function(i) c(i)))
+        Assert.Equal({-100.0, -200.0, -300.0}, Enumerable.Range(0, c.NumeroSondaggi).Select(Function(i) c.Z(i)))
         Assert.Equal(30.0, c.Qc(1))
     End Sub
 
@@ -161,14 +159,15 @@ Public Class GeoProveTests
         st.StrAggiungi("sabbia", 0, 34, 0.002, 500)
         st.FalAggiungi(-200)
         Dim sv As GeoSondStrPiana2d = st.SondaggioVerticale()
-        Assert.Equal(0, Geo.IndiceStratoQuota(sv, -300))
-        Assert.Equal(1, Geo.IndiceStratoQuota(sv, -300.5))
+        ' A shared boundary goes to the layer below; the last layer keeps its own bottom.
+        Assert.Equal(0, Geo.IndiceStratoQuota(sv, -299.5))
+        Assert.Equal(1, Geo.IndiceStratoQuota(sv, -300))
         Assert.Equal(1, Geo.IndiceStratoQuota(sv, -800))
         Assert.Equal(-1, Geo.IndiceStratoQuota(sv, -801))
         Dim sigv As Double = 300 * 0.0018 + 200 * 0.002
         Assert.Equal(sigv, sv.TensSigmav(-500), 9)
-        Dim u As Double = sv.TensPressNeut(-500)
-        Assert.True(u > 0)
+        Dim u As Double = 300 * st.Falda(0).Fluido.Gw
+        Assert.Equal(u, sv.TensPressNeut(-500), 9)
         Assert.Equal(sigv - u, sv.TensSigma1v(-500), 9)
         Assert.Equal(0.0, sv.TensPressNeut(-150), 9)
     End Sub
