@@ -48,6 +48,12 @@
         End Set
     End Property
 
+    ''' <summary>Predefinito: Jamiolkowski85 per terre a grana grossa; nessun metodo per le altre categorie.</summary>
+    Protected Overrides Function MetodiPredefiniti(ByVal cat As GeoClasseTerreno.SUCategoria) As Geo.CptCorrelazioneDr()
+        If cat = GeoClasseTerreno.SUCategoria.TerraAGranaGrossa Then Return New Geo.CptCorrelazioneDr() {Geo.CptCorrelazioneDr.Jamiolkowski85}
+        Return New Geo.CptCorrelazioneDr() {}
+    End Function
+
     Protected Overrides ReadOnly Property TuttiMetodi As Geo.CptCorrelazioneDr()
         Get
             Return New Geo.CptCorrelazioneDr() {Geo.CptCorrelazioneDr.Schmertmann78, Geo.CptCorrelazioneDr.Lancellotta83, Geo.CptCorrelazioneDr.Jamiolkowski85, Geo.CptCorrelazioneDr.Baldi86}

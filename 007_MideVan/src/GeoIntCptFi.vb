@@ -30,6 +30,12 @@
         End Set
     End Property
 
+    ''' <summary>Predefinito: RobertsonCampanella83 per terre a grana grossa; nessun metodo per le altre categorie.</summary>
+    Protected Overrides Function MetodiPredefiniti(ByVal cat As GeoClasseTerreno.SUCategoria) As Geo.CptCorrelazioneFi()
+        If cat = GeoClasseTerreno.SUCategoria.TerraAGranaGrossa Then Return New Geo.CptCorrelazioneFi() {Geo.CptCorrelazioneFi.RobertsonCampanella83}
+        Return New Geo.CptCorrelazioneFi() {}
+    End Function
+
     Protected Overrides ReadOnly Property TuttiMetodi As Geo.CptCorrelazioneFi()
         Get
             Return New Geo.CptCorrelazioneFi() {Geo.CptCorrelazioneFi.DurgunogluMitchell75, Geo.CptCorrelazioneFi.RobertsonCampanella83}

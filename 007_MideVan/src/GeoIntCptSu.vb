@@ -84,6 +84,12 @@
         End Set
     End Property
 
+    ''' <summary>Predefinito: Agi77 per terre a grana fine; nessun metodo per le altre categorie.</summary>
+    Protected Overrides Function MetodiPredefiniti(ByVal cat As GeoClasseTerreno.SUCategoria) As Geo.CptCorrelazioneSu()
+        If cat = GeoClasseTerreno.SUCategoria.TerraAGranaFine Then Return New Geo.CptCorrelazioneSu() {Geo.CptCorrelazioneSu.Agi77}
+        Return New Geo.CptCorrelazioneSu() {}
+    End Function
+
     Protected Overrides ReadOnly Property TuttiMetodi As Geo.CptCorrelazioneSu()
         Get
             Return New Geo.CptCorrelazioneSu() {Geo.CptCorrelazioneSu.Agi77, Geo.CptCorrelazioneSu.Baligh80, Geo.CptCorrelazioneSu.Senneset82, Geo.CptCorrelazioneSu.Karlsrud96}

@@ -21,6 +21,12 @@
         End Set
     End Property
 
+    ''' <summary>Predefinito: RixStokoe92 per terre a grana grossa; nessun metodo per le altre categorie.</summary>
+    Protected Overrides Function MetodiPredefiniti(ByVal cat As GeoClasseTerreno.SUCategoria) As Geo.CptCorrelazioneVs()
+        If cat = GeoClasseTerreno.SUCategoria.TerraAGranaGrossa Then Return New Geo.CptCorrelazioneVs() {Geo.CptCorrelazioneVs.RixStokoe92}
+        Return New Geo.CptCorrelazioneVs() {}
+    End Function
+
     Protected Overrides ReadOnly Property TuttiMetodi As Geo.CptCorrelazioneVs()
         Get
             Return New Geo.CptCorrelazioneVs() {Geo.CptCorrelazioneVs.RixStokoe92}

@@ -176,7 +176,8 @@ Imports System.Xml
 #End Region
 
 #Region "Metodi attivi e parametri"
-    Protected Function Attivo(ByVal m As TM) As Boolean
+    ''' <summary>Vero se il metodo m è attivo.</summary>
+    Public Function Attivo(ByVal m As TM) As Boolean
         Dim b As Boolean = False
         m_att.TryGetValue(Convert.ToInt32(m), b)
         Return b
@@ -185,6 +186,29 @@ Imports System.Xml
     Protected Sub Attiva(ByVal m As TM, ByVal at As Boolean)
         m_att(Convert.ToInt32(m)) = at
     End Sub
+
+    ''' <summary>Attiva (at vero) o disattiva tutti i metodi.</summary>
+    Public Sub AttivaTutti(ByVal at As Boolean)
+        For Each m As TM In TuttiMetodi
+            Attiva(m, at)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Attiva solo i metodi predefiniti per la classe di terreno ct (quelli adatti alla sua
+    ''' categoria, vedi MetodiPredefiniti); una categoria senza metodi adatti li lascia tutti spenti.
+    ''' </summary>
+    Public Sub ImpostaPredefinito(ByVal ct As GeoClasseTerreno)
+        AttivaTutti(False)
+        For Each m As TM In MetodiPredefiniti(ct.Categoria)
+            Attiva(m, True)
+        Next
+    End Sub
+
+    ''' <summary>Metodi attivati da ImpostaPredefinito per una categoria di terreno.</summary>
+    Protected Overridable Function MetodiPredefiniti(ByVal cat As GeoClasseTerreno.SUCategoria) As TM()
+        Return New TM() {}
+    End Function
 
     Protected Function Parametro(ByVal nome As String, ByVal predefinito As Double) As Double
         Dim v As Double

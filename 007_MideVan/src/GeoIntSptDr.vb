@@ -57,6 +57,12 @@
         End Set
     End Property
 
+    ''' <summary>Predefinito: Skempton86 per terre a grana grossa; nessun metodo per le altre categorie.</summary>
+    Protected Overrides Function MetodiPredefiniti(ByVal cat As GeoClasseTerreno.SUCategoria) As Geo.SptCorrelazioneDr()
+        If cat = GeoClasseTerreno.SUCategoria.TerraAGranaGrossa Then Return New Geo.SptCorrelazioneDr() {Geo.SptCorrelazioneDr.Skempton86}
+        Return New Geo.SptCorrelazioneDr() {}
+    End Function
+
     Protected Overrides ReadOnly Property TuttiMetodi As Geo.SptCorrelazioneDr()
         Get
             Return New Geo.SptCorrelazioneDr() {Geo.SptCorrelazioneDr.GibbsHoltz57, Geo.SptCorrelazioneDr.Meyerhof57, Geo.SptCorrelazioneDr.Bazaraa67, Geo.SptCorrelazioneDr.Skempton86, Geo.SptCorrelazioneDr.CubrinowskiIshiara98}

@@ -84,6 +84,12 @@
         End Set
     End Property
 
+    ''' <summary>Predefinito: Schmertmann75 per terre a grana grossa; nessun metodo per le altre categorie.</summary>
+    Protected Overrides Function MetodiPredefiniti(ByVal cat As GeoClasseTerreno.SUCategoria) As Geo.SptCorrelazioneFi()
+        If cat = GeoClasseTerreno.SUCategoria.TerraAGranaGrossa Then Return New Geo.SptCorrelazioneFi() {Geo.SptCorrelazioneFi.Schmertmann75}
+        Return New Geo.SptCorrelazioneFi() {}
+    End Function
+
     Protected Overrides ReadOnly Property TuttiMetodi As Geo.SptCorrelazioneFi()
         Get
             Return New Geo.SptCorrelazioneFi() {Geo.SptCorrelazioneFi.DeMello71, Geo.SptCorrelazioneFi.PeckHansonThornburn74, Geo.SptCorrelazioneFi.Schmertmann75, Geo.SptCorrelazioneFi.Mitchell78, Geo.SptCorrelazioneFi.ShioiFukuniRbs82, Geo.SptCorrelazioneFi.ShioiFukuniJnr82, Geo.SptCorrelazioneFi.HatanakaUchida96}

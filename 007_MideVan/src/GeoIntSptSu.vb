@@ -48,6 +48,12 @@
         End Set
     End Property
 
+    ''' <summary>Predefinito: Stroud74 per terre a grana fine; nessun metodo per le altre categorie.</summary>
+    Protected Overrides Function MetodiPredefiniti(ByVal cat As GeoClasseTerreno.SUCategoria) As Geo.SptCorrelazioneSu()
+        If cat = GeoClasseTerreno.SUCategoria.TerraAGranaFine Then Return New Geo.SptCorrelazioneSu() {Geo.SptCorrelazioneSu.Stroud74}
+        Return New Geo.SptCorrelazioneSu() {}
+    End Function
+
     Protected Overrides ReadOnly Property TuttiMetodi As Geo.SptCorrelazioneSu()
         Get
             Return New Geo.SptCorrelazioneSu() {Geo.SptCorrelazioneSu.TerzaghiPeck48, Geo.SptCorrelazioneSu.TerzaghiPeck67, Geo.SptCorrelazioneSu.Stroud74}

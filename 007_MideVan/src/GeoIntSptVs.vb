@@ -39,6 +39,12 @@
         End Set
     End Property
 
+    ''' <summary>Predefinito: OthaGoto78 per terre a grana grossa e terre a grana fine; nessun metodo per le altre categorie.</summary>
+    Protected Overrides Function MetodiPredefiniti(ByVal cat As GeoClasseTerreno.SUCategoria) As Geo.SptCorrelazioneVs()
+        If cat = GeoClasseTerreno.SUCategoria.TerraAGranaGrossa OrElse cat = GeoClasseTerreno.SUCategoria.TerraAGranaFine Then Return New Geo.SptCorrelazioneVs() {Geo.SptCorrelazioneVs.OthaGoto78}
+        Return New Geo.SptCorrelazioneVs() {}
+    End Function
+
     Protected Overrides ReadOnly Property TuttiMetodi As Geo.SptCorrelazioneVs()
         Get
             Return New Geo.SptCorrelazioneVs() {Geo.SptCorrelazioneVs.OthaGoto78, Geo.SptCorrelazioneVs.YoshidaMotonori88}

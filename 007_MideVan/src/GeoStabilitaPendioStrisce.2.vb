@@ -401,7 +401,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
 
             ' rag is read only as a divisor in the driving sums, and only when cenok is True.
             ' It stays 0 without a centre.
-            rag = G2d.DistanzaPuntoPunto2(cen, ppm)
+            rag = G2d.DistanzaPuntoPunto(cen, ppm)
         End If
 
         istr = fns.IndTerrenoBase(ist)
@@ -629,7 +629,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
                 ts = 0.0
                 If tf >= 0 Then
                     tg = Math.Tan(m_str_ds(tf).FiRadianti)
-                    ts = m_str_ds(tf).Coe * dx * m_prof
+                    ts = m_str_ds(tf).Coe * dx * cf * m_prof
                 End If
                 '
                 M = cf + sf * tg / CO
@@ -737,7 +737,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
                 ts = 0.0
                 If tf >= 0 Then
                     tg = Math.Tan(m_str_ds(tf).FiRadianti)
-                    ts = m_str_ds(tf).Coe * dx * m_prof
+                    ts = m_str_ds(tf).Coe * dx * cf * m_prof
                 End If
                 '
                 M = cf + sf * tg / CO

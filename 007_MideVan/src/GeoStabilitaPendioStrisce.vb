@@ -608,7 +608,7 @@ Imports Lantavia.Geo.AlgoritmiRicerca
             Case Geo.MCalPendioEquLimite.Fellenius
                 Return True
             Case Geo.MCalPendioEquLimite.BishopSemplificato
-                If osup = OrigineSuperficie.MagliaCentri OrElse osup = OrigineSuperficie.MagliaCentri Then Return True
+                If osup = OrigineSuperficie.MagliaCentri OrElse osup = OrigineSuperficie.LiberaCircolare Then Return True
         End Select
 
         Return False

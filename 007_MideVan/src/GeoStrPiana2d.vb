@@ -9,57 +9,80 @@ Imports System.Xml
 <Serializable()> Public NotInheritable Class GeoStrPiana2d
     Implements ICloneable, IErrAutoDiagnosi, IXmlConvertibile
 
-    ''' <summary>Strato: terreno, spessore e identificativo.</summary>
+    ''' <summary>
+    ''' Strato: terreno, quota superiore z0 (in XCentrale) e identificativo. Nella stratigrafia la
+    ''' quota inferiore è la quota superiore dello strato sotto, e per l'ultimo z0 - HUltimo;
+    ''' Altezza e z1 ne derivano. Fuori da una stratigrafia lo strato tiene il proprio spessore.
+    ''' </summary>
     <Serializable()> Public NotInheritable Class DatiStrato
         Public Property Terra As GeoTerreno = New GeoTerreno
-        Public Property Altezza As Double
         Public Property Id As String = String.Empty
-        ''' <summary>Quota superiore in XCentrale (assegnata dalla stratigrafia).</summary>
+        ''' <summary>Quota superiore in XCentrale.</summary>
         Public Property z0 As Double
-        ''' <summary>Quota inferiore in XCentrale (assegnata dalla stratigrafia).</summary>
+        Friend m_own As GeoStrPiana2d
+        Private m_h As Double
+        ''' <summary>
+        ''' Spessore. Assegnarlo sposta in basso (o in alto) gli strati sottostanti; per l'ultimo
+        ''' strato è HUltimo.
+        ''' </summary>
+        Public Property Altezza As Double
+            Get
+                If m_own Is Nothing Then Return m_h
+                Return m_own.AltezzaStrato(Me)
+            End Get
+            Set(ByVal value As Double)
+                If m_own Is Nothing Then m_h = value Else m_own.ImpostaAltezzaStrato(Me, value)
+            End Set
+        End Property
+        ''' <summary>Quota inferiore in XCentrale (z0 - Altezza).</summary>
         Public Property z1 As Double
+            Get
+                Return z0 - Altezza
+            End Get
+            Set(ByVal value As Double)
+                Altezza = z0 - value
+            End Set
+        End Property
         Public Function Clone() As DatiStrato
-            Return New DatiStrato With {.Terra = Terra.Clone(), .Altezza = Altezza, .Id = Id, .z0 = z0, .z1 = z1}
+            Dim c As New DatiStrato With {.Terra = Terra.Clone(), .Id = Id, .z0 = z0}
+            c.m_h = Altezza
+            Return c
         End Function
     End Class
 
-    ''' <summary>Falda: fluido, quote superiore e inferiore, quota piezometrica.</summary>
-    <Serializable()> Public NotInheritable Class DatiFalda
-        Public Property Fluido As GeoFluido = New GeoFluido
-        Public Property Attiva As Boolean = True
-        Public Property z0 As Double
-        Public Property z1 As Double
-        Public Property zp As Double
-        Public Property UsaZp As Boolean
-        Public Property Id As String = String.Empty
-        Public Function Clone() As DatiFalda
-            Return New DatiFalda With {.Fluido = Fluido.Clone(), .Attiva = Attiva, .z0 = z0, .z1 = z1, .zp = zp, .UsaZp = UsaZp, .Id = Id}
-        End Function
-    End Class
 
     Private m_zc As Double
+    Private m_hu As Double = 100.0
     Private m_xc As Double
     Private m_inc As Double
     Private m_str As New List(Of DatiStrato)
-    Private m_fal As New List(Of DatiFalda)
+    Private m_fal As New List(Of GeoFalda2d)
 
     Public Sub New()
     End Sub
 
     Public Sub New(ByVal o As GeoStrPiana2d)
-        m_zc = o.m_zc : m_xc = o.m_xc : m_inc = o.m_inc
+        m_zc = o.m_zc : m_xc = o.m_xc : m_inc = o.m_inc : m_hu = o.m_hu
         m_str = o.m_str.Select(Function(s) s.Clone()).ToList()
+        For Each s As DatiStrato In m_str
+            s.m_own = Me
+        Next
         m_fal = o.m_fal.Select(Function(f) f.Clone()).ToList()
     End Sub
 
 #Region "Generali"
+    ''' <summary>Piano campagna in XCentrale; assegnarlo trasla tutti gli strati.</summary>
     Public Property ZCampagna As Double
         Get
+            If m_str.Count > 0 Then Return m_str(0).z0
             Return m_zc
         End Get
         Set(ByVal value As Double)
+            Dim dz As Double = value - ZCampagna
             m_zc = value
-            AggiornaQuote()
+            For Each s As DatiStrato In m_str
+                s.z0 += dz
+            Next
         End Set
     End Property
 
@@ -95,10 +118,10 @@ Imports System.Xml
 
     ''' <summary>Quota del piano campagna (sommità del primo strato) in XCentrale o in x.</summary>
     Public Function ZMax() As Double
-        Return m_zc
+        Return ZCampagna
     End Function
     Public Function ZMax(ByVal x As Double) As Double
-        Return m_zc + Dz(x)
+        Return ZCampagna + Dz(x)
     End Function
 
     ''' <summary>Sondaggio verticale in XCentrale o in x.</summary>
@@ -109,20 +132,78 @@ Imports System.Xml
         Return New GeoSondStrPiana2d(Me, x, 0, ZMax(x))
     End Function
 
-    Private Sub AggiornaQuote()
-        Dim z As Double = m_zc
-        For Each s As DatiStrato In m_str
-            s.z0 = z
-            z -= s.Altezza
-            s.z1 = z
-        Next
+    '' Spessore dello strato s: fino allo strato sotto, o HUltimo per l'ultimo.
+    Friend Function AltezzaStrato(ByVal s As DatiStrato) As Double
+        Dim i As Integer = m_str.IndexOf(s)
+        If i >= 0 AndAlso i < m_str.Count - 1 Then Return s.z0 - m_str(i + 1).z0
+        Return m_hu
+    End Function
+
+    '' Nuovo spessore dello strato s: gli strati sotto traslano; per l'ultimo cambia HUltimo.
+    Friend Sub ImpostaAltezzaStrato(ByVal s As DatiStrato, ByVal h As Double)
+        Dim i As Integer = m_str.IndexOf(s)
+        If i >= 0 AndAlso i < m_str.Count - 1 Then
+            Dim dz As Double = (s.z0 - h) - m_str(i + 1).z0
+            For j As Integer = i + 1 To m_str.Count - 1
+                m_str(j).z0 += dz
+            Next
+        Else
+            m_hu = h
+        End If
+    End Sub
+
+    '' Quota da cui parte uno strato aggiunto in fondo.
+    Private Function QuotaFondo() As Double
+        If m_str.Count = 0 Then Return m_zc
+        Return m_str(m_str.Count - 1).z0 - AltezzaNuovoStrato()
+    End Function
+
+    '' Aggiunge s in fondo con spessore h (che diventa HUltimo).
+    Private Sub AggiungiInFondo(ByVal s As DatiStrato, ByVal h As Double)
+        s.z0 = QuotaFondo()
+        s.m_own = Me
+        m_str.Add(s)
+        m_hu = h
     End Sub
 #End Region
 
 #Region "Strati"
-    Public Function StrNumero() As Integer
-        Return m_str.Count
+    ''' <summary>Numero di strati; assegnarlo aggiunge (spessore HUltimo) o toglie strati in fondo.</summary>
+    Public Property StrNumero() As Integer
+        Get
+            Return m_str.Count
+        End Get
+        Set(ByVal value As Integer)
+            StrImposta(value)
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Spessore dell'ultimo strato, che non ha un limite inferiore proprio; è anche lo spessore
+    ''' dato agli strati aggiunti senza spessore. Assegnarlo cambia lo spessore dell'ultimo strato.
+    ''' </summary>
+    Public Property HUltimo() As Double
+        Get
+            Return m_hu
+        End Get
+        Set(ByVal value As Double)
+            m_hu = value
+        End Set
+    End Property
+
+    '' Spessore di uno strato aggiunto senza spessore.
+    Private Function AltezzaNuovoStrato() As Double
+        Return If(m_hu > 0 AndAlso m_hu < 1.0E+30, m_hu, 100.0)
     End Function
+
+    ''' <summary>
+    ''' Porta il riferimento della stratigrafia in (x, z): XCentrale diventa x e il piano campagna
+    ''' in x diventa z (tutti gli strati traslano con esso).
+    ''' </summary>
+    Public Sub Centra(ByVal x As Double, ByVal z As Double)
+        m_xc = x
+        ZCampagna = z
+    End Sub
 
     Default Public ReadOnly Property Strato(ByVal i As Integer) As DatiStrato
         Get
@@ -135,11 +216,11 @@ Imports System.Xml
     End Function
 
     Public Sub StrAggiungi()
-        StrAggiungi(100.0)
+        StrAggiungi(AltezzaNuovoStrato())
     End Sub
+    ''' <summary>Aggiunge in fondo uno strato di spessore altezza (che diventa HUltimo).</summary>
     Public Sub StrAggiungi(ByVal altezza As Double)
-        m_str.Add(New DatiStrato With {.Altezza = altezza})
-        AggiornaQuote()
+        AggiungiInFondo(New DatiStrato, altezza)
     End Sub
     ''' <summary>Aggiunge uno strato di terreno con nome, coesione, angolo di attrito, peso di volume e spessore.</summary>
     Public Sub StrAggiungi(ByVal nome As String, ByVal coe As Double, ByVal fi As Double, ByVal gt As Double, ByVal altezza As Double)
@@ -149,16 +230,33 @@ Imports System.Xml
         t.Fi(0) = fi
         t.Gt = gt
         t.Gd = gt
-        m_str.Add(New DatiStrato With {.Terra = t, .Altezza = altezza})
-        AggiornaQuote()
+        AggiungiInFondo(New DatiStrato With {.Terra = t}, altezza)
     End Sub
+    ''' <summary>Inserisce uno strato in posizione i; gli strati da i in giù scendono del suo spessore.</summary>
     Public Sub StrInserisci(ByVal i As Integer)
-        m_str.Insert(i, New DatiStrato With {.Altezza = 100.0})
-        AggiornaQuote()
+        If i >= m_str.Count Then
+            StrAggiungi()
+            Return
+        End If
+        Dim h As Double = AltezzaNuovoStrato()
+        Dim s As New DatiStrato With {.z0 = m_str(i).z0}
+        s.m_own = Me
+        For j As Integer = i To m_str.Count - 1
+            m_str(j).z0 -= h
+        Next
+        m_str.Insert(i, s)
     End Sub
+    ''' <summary>Elimina lo strato i; gli strati sotto salgono del suo spessore.</summary>
     Public Sub StrElimina(ByVal i As Integer)
+        Dim h As Double = m_str(i).Altezza
+        Dim ultimo As Boolean = (i = m_str.Count - 1)
+        m_str(i).m_own = Nothing
         m_str.RemoveAt(i)
-        AggiornaQuote()
+        If Not ultimo Then
+            For j As Integer = i To m_str.Count - 1
+                m_str(j).z0 += h
+            Next
+        End If
     End Sub
     Public Sub StrSvuota()
         m_str.Clear()
@@ -169,23 +267,53 @@ Imports System.Xml
             m_str.RemoveAt(m_str.Count - 1)
         Loop
         Do While m_str.Count < n
-            m_str.Add(New DatiStrato With {.Altezza = 100.0})
+            AggiungiInFondo(New DatiStrato, AltezzaNuovoStrato())
         Loop
-        AggiornaQuote()
     End Sub
 
-    Public Function StrZ0(ByVal i As Integer) As Double
-        Return m_str(i).z0
-    End Function
-    Public Function StrZ0(ByVal i As Integer, ByVal x As Double) As Double
-        Return m_str(i).z0 + Dz(x)
-    End Function
-    Public Function StrZ1(ByVal i As Integer) As Double
-        Return m_str(i).z1
-    End Function
-    Public Function StrZ1(ByVal i As Integer, ByVal x As Double) As Double
-        Return m_str(i).z1 + Dz(x)
-    End Function
+    ''' <summary>
+    ''' Quota superiore dello strato i in XCentrale (per i = 0 il piano campagna). Assegnarla sposta
+    ''' solo il limite con lo strato sopra.
+    ''' </summary>
+    Public Property StrZ0(ByVal i As Integer) As Double
+        Get
+            Return m_str(i).z0
+        End Get
+        Set(ByVal value As Double)
+            m_str(i).z0 = value
+            If i = 0 Then m_zc = value
+        End Set
+    End Property
+    ''' <summary>Quota superiore dello strato i in x; assegnarla fissa quella quota in x.</summary>
+    Public Property StrZ0(ByVal i As Integer, ByVal x As Double) As Double
+        Get
+            Return m_str(i).z0 + Dz(x)
+        End Get
+        Set(ByVal value As Double)
+            StrZ0(i) = value - Dz(x)
+        End Set
+    End Property
+    ''' <summary>
+    ''' Quota inferiore dello strato i in XCentrale. Assegnarla sposta il limite con lo strato
+    ''' sotto; per l'ultimo strato cambia HUltimo.
+    ''' </summary>
+    Public Property StrZ1(ByVal i As Integer) As Double
+        Get
+            Return m_str(i).z1
+        End Get
+        Set(ByVal value As Double)
+            If i < m_str.Count - 1 Then
+                m_str(i + 1).z0 = value
+            Else
+                m_hu = m_str(i).z0 - value
+            End If
+        End Set
+    End Property
+    Public ReadOnly Property StrZ1(ByVal i As Integer, ByVal x As Double) As Double
+        Get
+            Return m_str(i).z1 + Dz(x)
+        End Get
+    End Property
     Public Sub StrZInd(ByVal i As Integer, ByRef z0 As Double, ByRef z1 As Double)
         z0 = StrZ0(i) : z1 = StrZ1(i)
     End Sub
@@ -193,7 +321,7 @@ Imports System.Xml
         z0 = StrZ0(i, x) : z1 = StrZ1(i, x)
     End Sub
     Public Function StrZMax() As Double
-        Return m_zc
+        Return ZCampagna
     End Function
     Public Function StrZMin() As Double
         If m_str.Count = 0 Then Return m_zc
@@ -243,16 +371,21 @@ Imports System.Xml
         For i As Integer = 0 To m_str.Count - 1
             If m_str(i).Altezza <> v.m_str(i).Altezza OrElse Not Object.Equals(m_str(i).Terra, v.m_str(i).Terra) Then Return False
         Next
-        Return m_zc = v.m_zc AndAlso m_inc = v.m_inc
+        Return ZCampagna = v.ZCampagna AndAlso m_inc = v.m_inc
     End Function
 #End Region
 
 #Region "Falde"
-    Public Function FalNumero() As Integer
-        Return m_fal.Count
-    End Function
+    Public Property FalNumero() As Integer
+        Get
+            Return m_fal.Count
+        End Get
+        Set(ByVal value As Integer)
+            FalImposta(value)
+        End Set
+    End Property
 
-    Public ReadOnly Property Falda(ByVal i As Integer) As DatiFalda
+    Public ReadOnly Property Falda(ByVal i As Integer) As GeoFalda2d
         Get
             Return m_fal(i)
         End Get
@@ -263,14 +396,14 @@ Imports System.Xml
     End Function
 
     Public Sub FalAggiungi()
-        FalAggiungi(m_zc)
+        FalAggiungi(ZCampagna)
     End Sub
     ''' <summary>Aggiunge una falda con superficie alla quota z0, estesa fino al fondo degli strati.</summary>
     Public Sub FalAggiungi(ByVal z0 As Double)
-        m_fal.Add(New DatiFalda With {.z0 = z0, .z1 = Math.Min(StrZMin(), z0), .zp = z0})
+        m_fal.Add(New GeoFalda2d With {.z0 = z0, .z1 = Math.Min(StrZMin(), z0), .zp = z0})
     End Sub
     Public Sub FalInserisci(ByVal i As Integer)
-        m_fal.Insert(i, New DatiFalda With {.z0 = m_zc, .z1 = StrZMin(), .zp = m_zc})
+        m_fal.Insert(i, New GeoFalda2d With {.z0 = ZCampagna, .z1 = StrZMin(), .zp = ZCampagna})
     End Sub
     Public Sub FalElimina(ByVal i As Integer)
         m_fal.RemoveAt(i)
@@ -287,12 +420,22 @@ Imports System.Xml
         Loop
     End Sub
 
-    Public Function FalZ0(ByVal i As Integer) As Double
-        Return m_fal(i).z0
-    End Function
-    Public Function FalZ1(ByVal i As Integer) As Double
-        Return m_fal(i).z1
-    End Function
+    Public Property FalZ0(ByVal i As Integer) As Double
+        Get
+            Return m_fal(i).z0
+        End Get
+        Set(ByVal value As Double)
+            m_fal(i).z0 = value
+        End Set
+    End Property
+    Public Property FalZ1(ByVal i As Integer) As Double
+        Get
+            Return m_fal(i).z1
+        End Get
+        Set(ByVal value As Double)
+            m_fal(i).z1 = value
+        End Set
+    End Property
     Public Sub FalZInd(ByVal i As Integer, ByRef z0 As Double, ByRef z1 As Double)
         z0 = m_fal(i).z0 : z1 = m_fal(i).z1
     End Sub
@@ -347,6 +490,53 @@ Imports System.Xml
 #End Region
 
 #Region "Interfacce"
+    ''' <summary>
+    ''' Sostituisce strati e falde con quelli del controllo: il piano campagna è cst.z0, ogni
+    ''' strato prende terreno e spessore, ogni falda quote e fluido.
+    ''' </summary>
+    Public Sub CopiaDatiDaCtl(ByVal cst As CtlStratigrafia)
+        m_str.Clear()
+        m_zc = cst.z0
+        Dim z As Double = cst.z0
+        For i As Integer = 0 To cst.StrNumero - 1
+            Dim s As New DatiStrato With {.z0 = z}
+            s.Terra.CopiaDatiDaCtl(cst(i))
+            s.m_own = Me
+            m_str.Add(s)
+            z -= cst(i).Altezza
+            m_hu = cst(i).Altezza
+        Next
+        m_fal.Clear()
+        For j As Integer = 0 To cst.FalNumero - 1
+            Dim cf As CtlFalda = cst.Falda(j)
+            Dim f As New GeoFalda2d With {.z0 = cf.z0, .z1 = cf.z1, .zp = cf.zp, .UsaZp = cf.UsaZp}
+            f.Fluido.CopiaDatiDaCtl(cf)
+            m_fal.Add(f)
+        Next
+    End Sub
+
+    ''' <summary>Scrive strati e falde nel controllo, al posto dei suoi.</summary>
+    Public Sub CopiaDatiInCtl(ByVal cst As CtlStratigrafia)
+        cst.StrSvuota()
+        cst.z0 = ZCampagna
+        For i As Integer = 0 To m_str.Count - 1
+            Dim cs As New CtlStrato()
+            m_str(i).Terra.CopiaDatiInCtl(cs)
+            cs.Altezza = m_str(i).Altezza
+            cst.StrAggiungi(cs)
+        Next
+        cst.FalSvuota()
+        For j As Integer = 0 To m_fal.Count - 1
+            Dim cf As New CtlFalda()
+            m_fal(j).Fluido.CopiaDatiInCtl(cf)
+            cf.z0 = m_fal(j).z0
+            cf.z1 = m_fal(j).z1
+            cf.zp = m_fal(j).zp
+            cf.UsaZp = m_fal(j).UsaZp
+            cst.FalAggiungi(cf)
+        Next
+    End Sub
+
     Public Function Clone() As GeoStrPiana2d
         Return New GeoStrPiana2d(Me)
     End Function
@@ -373,7 +563,8 @@ Imports System.Xml
     Public Sub ConvertiInXml(ByVal wrt As XmlWriter, ByVal ns_uri As String) Implements IXmlConvertibile.ConvertiInXml
         wrt.WriteStartElement("GeoStrPiana2d", ns_uri)
         wrt.WriteAttributeString("versione", ns_uri, "1.0")
-        wrt.WriteAttributeString("zc", ns_uri, XmlConvert.ToString(m_zc))
+        wrt.WriteAttributeString("zc", ns_uri, XmlConvert.ToString(ZCampagna))
+        wrt.WriteAttributeString("hu", ns_uri, XmlConvert.ToString(m_hu))
         wrt.WriteAttributeString("xc", ns_uri, XmlConvert.ToString(m_xc))
         wrt.WriteAttributeString("inc", ns_uri, XmlConvert.ToString(m_inc))
         For Each s As DatiStrato In m_str
@@ -383,7 +574,7 @@ Imports System.Xml
             s.Terra.ConvertiInXml(wrt, ns_uri)
             wrt.WriteEndElement()
         Next
-        For Each f As DatiFalda In m_fal
+        For Each f As GeoFalda2d In m_fal
             wrt.WriteStartElement("falda", ns_uri)
             wrt.WriteAttributeString("z0", ns_uri, XmlConvert.ToString(f.z0))
             wrt.WriteAttributeString("z1", ns_uri, XmlConvert.ToString(f.z1))
@@ -404,6 +595,7 @@ Imports System.Xml
         While rdr.MoveToNextAttribute
             Select Case rdr.LocalName
                 Case "zc" : m_zc = XmlConvert.ToDouble(rdr.Value)
+                Case "hu" : m_hu = XmlConvert.ToDouble(rdr.Value)
                 Case "xc" : m_xc = XmlConvert.ToDouble(rdr.Value)
                 Case "inc" : m_inc = XmlConvert.ToDouble(rdr.Value)
             End Select
@@ -422,7 +614,7 @@ Imports System.Xml
                 Dim d As Integer = rdr.Depth
                 Dim strato As Boolean = rdr.LocalName = "strato"
                 Dim s As New DatiStrato
-                Dim f As New DatiFalda
+                Dim f As New GeoFalda2d
                 If strato Then
                     s.Altezza = XmlConvert.ToDouble(rdr.GetAttribute("h", ns_uri))
                     s.Id = rdr.GetAttribute("id", ns_uri)
@@ -450,8 +642,30 @@ Imports System.Xml
             rdr.Read()
         End While
         rdr.Read()
-        AggiornaQuote()
+        ' The layers read keep their own thickness ("h"): tops follow from the ground level.
+        Dim zt As Double = m_zc
+        For Each s As DatiStrato In m_str
+            Dim h As Double = s.Altezza
+            s.z0 = zt
+            s.m_own = Me
+            zt -= h
+            m_hu = h
+        Next
     End Sub
 #End Region
 
+End Class
+
+''' <summary>Falda di una stratigrafia piana (<see cref="GeoStrPiana2d"/>): fluido, quote superiore e inferiore, quota piezometrica.</summary>
+<Serializable()> Public NotInheritable Class GeoFalda2d
+    Public Property Fluido As GeoFluido = New GeoFluido
+    Public Property Attiva As Boolean = True
+    Public Property z0 As Double
+    Public Property z1 As Double
+    Public Property zp As Double
+    Public Property UsaZp As Boolean
+    Public Property Id As String = String.Empty
+    Public Function Clone() As GeoFalda2d
+        Return New GeoFalda2d With {.Fluido = Fluido.Clone(), .Attiva = Attiva, .z0 = z0, .z1 = z1, .zp = zp, .UsaZp = UsaZp, .Id = Id}
+    End Function
 End Class

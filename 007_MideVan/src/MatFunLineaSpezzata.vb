@@ -122,6 +122,24 @@ Imports System.Xml
         Return m_y(n - 1)
     End Function
 
+    ''' <summary>
+    ''' Funzione inversa: la prima ascissa, da sinistra, in cui la spezzata vale y (interpolata
+    ''' nel primo tratto che contiene y). NaN se nessun tratto raggiunge y.
+    ''' </summary>
+    Public Function CalcolaX(ByVal y As Double) As Double
+        Dim n As Integer = m_x.Count
+        If n = 0 Then Return Double.NaN
+        If n = 1 Then Return If(m_y(0) = y, m_x(0), Double.NaN)
+        For i As Integer = 1 To n - 1
+            Dim y0 As Double = m_y(i - 1), y1 As Double = m_y(i)
+            If (y >= Math.Min(y0, y1)) AndAlso (y <= Math.Max(y0, y1)) Then
+                If y1 = y0 Then Return m_x(i - 1)
+                Return m_x(i - 1) + (m_x(i) - m_x(i - 1)) * (y - y0) / (y1 - y0)
+            End If
+        Next
+        Return Double.NaN
+    End Function
+
     ''' <summary>Copia con le ascisse moltiplicate per kx e le ordinate per ky.</summary>
     Public Function MoltiplicataXY(ByVal kx As Double, ByVal ky As Double) As MatFunLineaSpezzata
         Dim c As MatFunLineaSpezzata = Clone()

@@ -16,6 +16,12 @@ Imports System.Xml
     Public Sub New()
     End Sub
 
+    ''' <summary>Sestetto con le forze (nx, ny, nz) e i momenti (mx, my, mz).</summary>
+    Public Sub New(ByVal nx As Double, ByVal ny As Double, ByVal nz As Double, ByVal mx As Double, ByVal my As Double, ByVal mz As Double)
+        NorX = nx : NorY = ny : NorZ = nz
+        MomX = mx : MomY = my : MomZ = mz
+    End Sub
+
     Public Function Clone() As SdcSestettoSol
         Return DirectCast(MemberwiseClone(), SdcSestettoSol)
     End Function
@@ -33,6 +39,42 @@ Imports System.Xml
         MomX += dy * f.w - dz * f.v
         MomY += dz * f.u - dx * f.w
         MomZ += dx * f.v - dy * f.u
+    End Sub
+
+    ''' <summary>Somma componente per componente il sestetto s (riferito allo stesso punto).</summary>
+    Public Sub Somma(ByVal s As SdcSestettoSol)
+        NorX += s.NorX : NorY += s.NorY : NorZ += s.NorZ
+        MomX += s.MomX : MomY += s.MomY : MomZ += s.MomZ
+    End Sub
+
+    ''' <summary>
+    ''' Trasporta il sestetto dal punto pa al punto pb: le forze restano, ai momenti si aggiunge
+    ''' il momento delle forze applicate in pa rispetto a pb, (pa - pb) x F.
+    ''' </summary>
+    Public Sub Trasporta(ByVal pa As G3dPunto, ByVal pb As G3dPunto)
+        Dim dx As Double = pa.x - pb.x, dy As Double = pa.y - pb.y, dz As Double = pa.z - pb.z
+        MomX += dy * NorZ - dz * NorY
+        MomY += dz * NorX - dx * NorZ
+        MomZ += dx * NorY - dy * NorX
+    End Sub
+
+    ''' <summary>Componente della forza lungo la direzione v (v reso unitario).</summary>
+    Public Function ComponenteForze(ByVal v As G3dVettore) As Double
+        Dim u As G3dVettore = v
+        u.Versore()
+        Return NorX * u.u + NorY * u.v + NorZ * u.w
+    End Function
+
+    ''' <summary>
+    ''' Esprime il sestetto negli assi ruotati dell'angolo ang (radianti, antiorario) attorno
+    ''' all'asse K (z): le componenti x e y di forze e momenti diventano quelle lungo i nuovi assi;
+    ''' le componenti z restano.
+    ''' </summary>
+    Public Sub RuotaK(ByVal ang As Double)
+        Dim c As Double = Math.Cos(ang), s As Double = Math.Sin(ang)
+        Dim fx As Double = NorX * c + NorY * s, fy As Double = -NorX * s + NorY * c
+        Dim mx As Double = MomX * c + MomY * s, my As Double = -MomX * s + MomY * c
+        NorX = fx : NorY = fy : MomX = mx : MomY = my
     End Sub
 
     ''' <summary>

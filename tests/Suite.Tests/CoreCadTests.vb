@@ -6,7 +6,7 @@ Imports MideVan
 ''' <summary>
 ''' The CAD of the core (008 Cad*, WGdiDisegnatore). CadDisegno and so CtrMiniCad (which owns one)
 ''' are behind the expiry check (see CoreReportTests): the tests begin behind it, with the block of
-''' elements a drawing is made of and the GDI+ drawer it paints through.
+''' elements a drawing is made of, the view that zooms it and the GDI+ drawer it paints through.
 ''' </summary>
 Public Class CoreCadTests
 
@@ -55,6 +55,33 @@ Public Class CoreCadTests
 
         ' An empty block has no bounds.
         Assert.True(New CadBlocco().Limiti() = G2dRett.Nullo)
+    End Sub
+
+    <Fact>
+    Public Sub ViewFitsPansAndZoomsAboutAPoint()
+        ' The view of CtrMiniCad maps sheet units to the drawer; its drawing is not needed to place it.
+        Dim v As New CadVista(Nothing)
+        ' Fit: a 100 x 50 sheet window into a 200 x 200 area, with the same scale on both axes.
+        v.Rettangolo(New G2dPunto(0, 0), New G2dPunto(100, 50), New G2dPunto(0, 0), New G2dPunto(200, 200))
+        Assert.Equal(2.0, v.Scala, 12)
+        Assert.Equal(New G2dPunto(100, 50), v.PuntoFoglio(New G2dPunto(200, 150)))
+        Assert.Equal(New G2dPunto(0, 0), v.PuntoFoglio(New G2dPunto(0, 50)))
+        ' Pan by 10 drawer units.
+        v.TraslazioneX += 10
+        Assert.Equal(New G2dPunto(0, 0), v.PuntoFoglio(New G2dPunto(10, 50)))
+        Assert.Equal(2.0, v.Scala, 12)
+        ' Zoom about a point: the sheet point stays under the drawer point at the new scale.
+        v.Punto(New G2dPunto(50, 25), New G2dPunto(100, 100), 4)
+        Assert.Equal(4.0, v.Scala, 12)
+        Assert.Equal(New G2dPunto(50, 25), v.PuntoFoglio(New G2dPunto(100, 100)))
+        Assert.Equal(New G2dPunto(51, 25), v.PuntoFoglio(New G2dPunto(104, 100)))
+
+        ' A window given top-down, as the control gives its pixels, mirrors y; zooming keeps it.
+        v.Rettangolo(New G2dPunto(0, 0), New G2dPunto(100, 100), New G2dPunto(0, 200), New G2dPunto(200, 0))
+        Assert.Equal(New G2dPunto(0, 100), v.PuntoFoglio(New G2dPunto(0, 0)))
+        v.Punto(New G2dPunto(50, 50), New G2dPunto(100, 100), 4)
+        Assert.Equal(4.0, v.Scala, 12)
+        Assert.Equal(New G2dPunto(50, 49), v.PuntoFoglio(New G2dPunto(100, 104)))
     End Sub
 
     <Fact>

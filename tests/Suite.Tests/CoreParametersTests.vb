@@ -61,10 +61,13 @@ Public Class CoreParametersTests
             txt.Text = "mezzo"
             Assert.Equal(Color.Red, txt.ForeColor)
             Assert.Equal(0.05, par.ParDouble(0), 12)
-            ' The folder without children takes no parameters panel away from the tree.
+            ' A branch shows no parameters; the other folder shows its own.
+            albero.SelectedNode = albero.Nodes(0)
+            Application.DoEvents()
+            Assert.Null(Trova(Of AppCtrParametro)(ctr, Nothing))
             albero.SelectedNode = albero.Nodes(1)
             Application.DoEvents()
-            Assert.NotNull(Trova(Of AppCtrParDouble)(ctr, "c_pardouble_0"))
+            Assert.Equal("0.001", Trova(Of TextBox)(Trova(Of AppCtrParDouble)(ctr, "c_pardouble_0"), "c_txt").Text)
             frm.Close()
         End Using
 

@@ -15,19 +15,47 @@ Public Class GeoMuriTests
         Return m
     End Function
 
+    Private Shared Function Spinta(m As GeoMuroSpintaCuneo, ts As GeoMuroSpintaCuneo.TipoSpinta) As G2dVettore
+        Return m.CalcolaSpintaMinMax(0, ts).Forze.MuroSpinte.ForzaRisultante
+    End Function
+
     <Fact>
-    Public Sub Prova()
-        For Each xs As Double In {-5000, 5000}
-            Dim m As GeoMuroSpintaCuneo = Muro(xs, 0)
-            Dim r As GeoMuroSpintaCuneo.DatiSpinta = m.CalcolaSpintaMinMax(0, GeoMuroSpintaCuneo.TipoSpinta.Attiva)
-            If r.Forze Is Nothing Then
-                Console.WriteLine(xs & " nessuna forza")
-            Else
-                Console.WriteLine(xs & " " & r.Forze.MuroSpinte.ForzaRisultante.u & " " & r.Forze.MuroSpinte.ForzaRisultante.v)
-            End If
-            Dim r0 As GeoMuroSpintaCuneo.DatiSpinta = m.CalcolaSpinta(0, GeoMuroSpintaCuneo.TipoSpinta.Attiva)
-            If r0.Forze IsNot Nothing Then Console.WriteLine(" 0: " & r0.Forze.MuroSpinte.ForzaRisultante.u & " " & r0.Forze.MuroSpinte.ForzaRisultante.v)
-        Next
+    Public Sub ActiveThrustOnAWallMatchesCoulomb()
+        ' Vertical back 5 m (cm units), level sand phi 30, gamma 0.002 daN/cm3, wall friction 20, unit depth.
+        ' Coulomb: Ka = cos²phi / (cos delta (1 + sqrt(sin(phi+delta) sin phi / cos delta))²), Pa = Ka gamma H² / 2 at delta to the normal.
+        Dim fi As Double = Math.PI / 6, de As Double = Math.PI / 9
+        Dim ka As Double = Math.Cos(fi) ^ 2 / Math.Cos(de) / (1 + Math.Sqrt(Math.Sin(fi + de) * Math.Sin(fi) / Math.Cos(de))) ^ 2
+        Dim pa As Double = 0.5 * ka * 0.002 * 500 ^ 2
+        Dim f As G2dVettore = Spinta(Muro(5000, 20), GeoMuroSpintaCuneo.TipoSpinta.Attiva)
+        Assert.Equal(pa * Math.Cos(de), f.u, 2)
+        Assert.Equal(pa * Math.Sin(de), f.v, 2)
+        ' The search over the wedge inclinations keeps the largest: the first trial gives less.
+        Dim f0 As G2dVettore = Muro(5000, 20).CalcolaSpinta(0, GeoMuroSpintaCuneo.TipoSpinta.Attiva).Forze.MuroSpinte.ForzaRisultante
+        Assert.True(f0.u < f.u)
+    End Sub
+
+    <Fact>
+    Public Sub ThrustWithSurchargeWaterCohesionAndPassive()
+        Const ka As Double = 1.0 / 3.0
+        ' Smooth wall: Rankine 0.5 Ka gamma H².
+        Assert.Equal(0.5 * ka * 0.002 * 500 ^ 2, Spinta(Muro(5000, 0), GeoMuroSpintaCuneo.TipoSpinta.Attiva).u, 6)
+        ' Passive: 0.5 Kp gamma H², Kp = 3.
+        Assert.Equal(0.5 * 3 * 0.002 * 500 ^ 2, Spinta(Muro(5000, 0), GeoMuroSpintaCuneo.TipoSpinta.Passiva).u, 6)
+        ' A surcharge q on the fill adds q Ka H (the wedge search steps by half a degree).
+        Dim m As GeoMuroSpintaCuneo = Muro(5000, 0)
+        Assert.Equal(1, m.AggiungiCaricoDistribuito(0, New G2dVettore(0, -0.1), 5000, New G2dVettore(0, -0.1)))
+        Assert.Equal(0.5 * ka * 0.002 * 500 ^ 2 + 0.1 * ka * 500, Spinta(m, GeoMuroSpintaCuneo.TipoSpinta.Attiva).u, 1)
+        ' A load starting left of the fill is refused.
+        Assert.Equal(0, m.AggiungiCaricoDistribuito(-100, New G2dVettore(0, -0.1), 50, New G2dVettore(0, -0.1)))
+        ' Water 2 m down: effective weight below it, plus the water's own thrust 0.5 gw hw².
+        m = Muro(5000, 0)
+        m.Falda = New GeoMuroSpintaCuneo.DatiFalda(True, New G2dPunto(0, 300), 0.001)
+        Dim sv As Double = 0.5 * 0.002 * 200 ^ 2 + 0.002 * 200 * 300 + 0.5 * 0.001 * 300 ^ 2
+        Assert.Equal(ka * sv + 0.5 * 0.001 * 300 ^ 2, Spinta(m, GeoMuroSpintaCuneo.TipoSpinta.Attiva).u, 6)
+        ' Cohesion along the slip plane: 0.5 Ka gamma H² - 2 c H sqrt(Ka).
+        m = Muro(5000, 0)
+        m(0).Coe = 0.05
+        Assert.Equal(0.5 * ka * 0.002 * 500 ^ 2 - 2 * 0.05 * 500 * Math.Sqrt(ka), Spinta(m, GeoMuroSpintaCuneo.TipoSpinta.Attiva).u, 6)
     End Sub
 
 End Class
