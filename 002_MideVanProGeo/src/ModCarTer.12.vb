@@ -17,7 +17,7 @@ Partial Public NotInheritable Class ModCarTer
     ''' description of each active correlation method. Then, for every SPT test and then every CPT
     ''' test, there is one block per analysed parameter (D_R, fi, su, vs). Each block holds an
     ''' overall chart and, for each layer, a result table and a grid of per-method charts. Titles,
-    ''' paragraphs and tables created with rel are never passed to EleInserisci afterwards, so the
+    ''' paragraphs and tables created with rel are never passed to Aggiungi afterwards, so the
     ''' order of these constructor calls is the order of the report.
     ''' </summary>
     Protected Overrides Sub EseguiRelazioneCompleta(ByVal rel As RelRelazione, ByVal ind As IndicazioniRelazione)
@@ -78,7 +78,7 @@ Partial Public NotInheritable Class ModCarTer
         tab = CreaTabellaRiassuntiva(ind)
         ' CreaTabellaRiassuntiva does not receive rel, so its table has to be inserted explicitly.
         ' Inserting it here keeps it right after the introductory paragraph.
-        rel.EleInserisci(tab)
+        rel.Aggiungi(tab)
 
         '' Approccio di calcolo
         If (m_d.SptNumero > 0) OrElse (m_d.CptNumero > 0) Then

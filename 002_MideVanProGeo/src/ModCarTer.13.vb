@@ -19,7 +19,7 @@ Partial Public NotInheritable Class ModCarTer
 
     ' Tabella riassuntiva
     rel_tbr = Me.CreaTabellaRiassuntiva(ind)
-    rel.EleInserisci(rel_tbr)
+    rel.Aggiungi(rel_tbr)
 
   End Sub
 

@@ -609,7 +609,7 @@ Partial Public NotInheritable Class ModIperFond
           GeoFondSup.RelazioneVerificheDrenate(fond, Sondaggio, casONoDren, optCalc,
                                                DatiVerDrenRett, optRel)
           'Reimposta la relazione come originale
-          rel.EleInserisci(rel2)
+          rel.Aggiungi(rel2)
           ' Restoring rel is required, or later sections and the next block would keep writing
           ' into a container that is already inserted.
           optRel.Relazione = rel
@@ -628,7 +628,7 @@ Partial Public NotInheritable Class ModIperFond
           GeoFondSup.RelazioneVerificheDrenate(fond, Sondaggio, casONoDren, optCalc,
                                                DatiVerDrenCirc, optRel)
           'Reimposta la relazione come originale
-          rel.EleInserisci(rel2)
+          rel.Aggiungi(rel2)
           optRel.Relazione = rel
       End Select
     End If
@@ -653,7 +653,7 @@ Partial Public NotInheritable Class ModIperFond
           GeoFondSup.RelazioneVerificheNonDrenate(fond, Sondaggio, casODren,
                                                   optCalc, DatiVerNonDrenRett, optRel)
           'Reimposta la relazione come originale
-          rel.EleInserisci(rel2)
+          rel.Aggiungi(rel2)
           optRel.Relazione = rel
         Case Forma.Circolare
           Dim fond As IGeoFondSupCircolare = m_d.Fondazione
@@ -670,7 +670,7 @@ Partial Public NotInheritable Class ModIperFond
           GeoFondSup.RelazioneVerificheNonDrenate(fond, Sondaggio, casODren,
                                                   optCalc, DatiVerNonDrenCirc, optRel)
           'Reimposta la relazione come originale
-          rel.EleInserisci(rel2)
+          rel.Aggiungi(rel2)
           optRel.Relazione = rel
       End Select
     End If

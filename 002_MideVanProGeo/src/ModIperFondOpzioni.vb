@@ -30,16 +30,16 @@ Public NotInheritable Class ModIperFondOpzioni
     cr.AggiungiParColor(7, "Colore 2 gradiente falda.", Color.FromArgb(0, 255, 255))
     ' Double index 0 is never created or read here. The defaults must match those set in
     ' ReimpostaValori.
-    cr.AggiungiParDoubleConvalidaMin(1, "Coefficiente per spessore tratto strati.", 0, 0.01, 0)
+    cr.AggiungiParDoubleConvalidaMin(1, "Coefficiente per spessore tratto strati.", UMis.Dimensione.Nessuna, 0.01, 0)
 
     cr = rm.AggiungiCartella("Fondazione")
     cr.AggiungiParColor(0, "Colore 1 gradiente fondazione.", Color.FromArgb(200, 200, 200))
     cr.AggiungiParColor(1, "Colore 2 gradiente fondazione.", Color.FromArgb(100, 100, 100))
     cr.AggiungiParColor(8, "Colore sottofondo fondazione.", Color.FromArgb(230, 230, 230))
-    cr.AggiungiParDoubleConvalidaMin(2, "Coefficiente per spessore tratto fondazione.", 0, 0.01, 0)
+    cr.AggiungiParDoubleConvalidaMin(2, "Coefficiente per spessore tratto fondazione.", UMis.Dimensione.Nessuna, 0.01, 0)
 
     cr = rm.AggiungiCartella("Pressioni")
-    cr.AggiungiParDoubleConvalidaMin(3, "Coefficiente per spessore tratto area carico e cuneo di rottura.", 0, 0.005, 0)
+    cr.AggiungiParDoubleConvalidaMin(3, "Coefficiente per spessore tratto area carico e cuneo di rottura.", UMis.Dimensione.Nessuna, 0.005, 0)
     ' Index 9 is read into the load-area colour and index 10 into the failure-wedge colour.
     cr.AggiungiParColor(9, "Colore area carico e cuneo di rottura.", Color.BlueViolet)
     cr.AggiungiParColor(10, "Colore area carico e cuneo di rottura.", Color.LimeGreen)
@@ -48,14 +48,14 @@ Public NotInheritable Class ModIperFondOpzioni
     cr.AggiungiParBoolean(0, "Disegna le sollecitazioni totali.", False)
 
     cr = rm.AggiungiCartella("Testi e quote")
-    cr.AggiungiParDoubleConvalidaMin(4, "Coefficiente per altezza testi quote principali.", 0, 0.1, 0)
-    cr.AggiungiParDoubleConvalidaMin(5, "Coefficiente per altezza testi quote secondarie.", 0, 0.04, 0)
-    cr.AggiungiParDoubleConvalidaMin(6, "Coefficiente per spessore tratto quote.", 0, 0.005, 0)
+    cr.AggiungiParDoubleConvalidaMin(4, "Coefficiente per altezza testi quote principali.", UMis.Dimensione.Nessuna, 0.1, 0)
+    cr.AggiungiParDoubleConvalidaMin(5, "Coefficiente per altezza testi quote secondarie.", UMis.Dimensione.Nessuna, 0.04, 0)
+    cr.AggiungiParDoubleConvalidaMin(6, "Coefficiente per spessore tratto quote.", UMis.Dimensione.Nessuna, 0.005, 0)
     cr.AggiungiParColor(11, "Colore testi quote.", Color.LemonChiffon)
-    cr.AggiungiParDoubleConvalidaMin(7, "Coefficiente per altezza testi sollecitazioni.", 0, 0.08, 0)
-    cr.AggiungiParDoubleConvalidaMin(8, "Coefficiente per spessore tratto sollecitazioni.", 0, 0.01, 0)
+    cr.AggiungiParDoubleConvalidaMin(7, "Coefficiente per altezza testi sollecitazioni.", UMis.Dimensione.Nessuna, 0.08, 0)
+    cr.AggiungiParDoubleConvalidaMin(8, "Coefficiente per spessore tratto sollecitazioni.", UMis.Dimensione.Nessuna, 0.01, 0)
     cr.AggiungiParColor(12, "Colore testi sollecitazioni.", Color.LemonChiffon)
-    cr.AggiungiParDoubleConvalidaMin(9, "Coefficiente per altezza testi risultati.", 0, 0.2, 0)
+    cr.AggiungiParDoubleConvalidaMin(9, "Coefficiente per altezza testi risultati.", UMis.Dimensione.Nessuna, 0.2, 0)
     cr.AggiungiParColor(13, "Colore titoli risultati.", Color.Green)
     cr.AggiungiParColor(14, "Colore testi risultati.", Color.Lavender)
 

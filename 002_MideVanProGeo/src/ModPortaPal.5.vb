@@ -174,13 +174,13 @@ Partial Public NotInheritable Class ModPortaPal
             Dim tmpi As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.Modifica, 2)
             opzR.Relazione = tmpi
             GeoPalo.DescrizioneMetodiQb(mdQb, opzR)
-            rel.EleInserisci(tmpi)
+            rel.Aggiungi(tmpi)
             'Qs
             Dim mdQs() As Geo.MCalPaloQs = GeoPalo.ElencoMetodiAttivi(dp, m_d.MetodiQs)
             tmpi = New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.Modifica, 2)
             opzR.Relazione = tmpi
             GeoPalo.DescrizioneMetodiQs(mdQs, opzR)
-            rel.EleInserisci(tmpi)
+            rel.Aggiungi(tmpi)
             'Reimposta
             opzR.Relazione = rel
         End If
@@ -236,7 +236,7 @@ Partial Public NotInheritable Class ModPortaPal
                 Dim ti As New RelEInsElementi(RelEInsElementi.OpzioneLivTitoli.Modifica, 3)
                 opzR.Relazione = ti
                 GeoPalo.DescrizioneCoeffSicurezza(opzC, opzR, False)
-                If Not riass Then rel.EleInserisci(ti)
+                If Not riass Then rel.Aggiungi(ti)
                 opzR.Relazione = rel
 
                 'Peso proprio
@@ -279,7 +279,7 @@ Partial Public NotInheritable Class ModPortaPal
                     GeoPalo.CalcolaCurvaDiMobilitazione(dp, m_d.MetodiQb, m_d.MetodiQs, Nothing, _
                                                         opzC, Nothing, eer)
                 End If
-                If Not riass Then rel.EleInserisci(ti)
+                If Not riass Then rel.Aggiungi(ti)
                 opzR.Relazione = rel
             Else
                 ' Without a report the same computations run with opzR Nothing.

@@ -137,10 +137,10 @@ Partial Public NotInheritable Class ModSpintaMuro
       ' The loop includes both ends, which is why nz + 1 is returned.
       For i As Integer = 0 To nz
         Dim dp As Double = ((ym - ys) * i) / nz
-        quad.SetVertice(2, New G2dPunto( _
-          m_v.Vertice(1).x - dp * Math.Tan(m_betav * Math.PI / 180D), ym - dp))
-        quad.SetVertice(3, New G2dPunto( _
-          m_v.Vertice(0).x + dp * Math.Tan(m_betam * Math.PI / 180D), ym - dp))
+        quad.Vertice(2) = New G2dPunto( _
+          m_v.Vertice(1).x - dp * Math.Tan(m_betav * Math.PI / 180D), ym - dp)
+        quad.Vertice(3) = New G2dPunto( _
+          m_v.Vertice(0).x + dp * Math.Tan(m_betam * Math.PI / 180D), ym - dp)
         mep0.Aggiungi(quad.Vertice(2))
         mep1.Aggiungi(quad.Vertice(3))
         ' Punto(i) counts from the start of the list, so mep0 and mep1 must be empty on entry
@@ -175,8 +175,8 @@ Partial Public NotInheritable Class ModSpintaMuro
         m_v.Vertice(6), m_v.Vertice(6), m_v.Vertice(5), m_v.Vertice(5))
       For i As Integer = 0 To nz
         Dim dp As Double = (m_sm * i) / nz
-        quad.SetVertice(1, New G2dPunto(m_v.Vertice(6).x - dp, m_v.Vertice(6).y))
-        quad.SetVertice(2, New G2dPunto(m_v.Vertice(5).x - dp, m_v.Vertice(5).y))
+        quad.Vertice(1) = New G2dPunto(m_v.Vertice(6).x - dp, m_v.Vertice(6).y)
+        quad.Vertice(2) = New G2dPunto(m_v.Vertice(5).x - dp, m_v.Vertice(5).y)
         mep0.Aggiungi(quad.Vertice(1))
         mep1.Aggiungi(quad.Vertice(2))
         ' As in the stem, mep0 and mep1 must start empty for Punto(i) to match this iteration.
@@ -209,8 +209,8 @@ Partial Public NotInheritable Class ModSpintaMuro
         m_v.Vertice(3), m_v.Vertice(4), m_v.Vertice(4), m_v.Vertice(3))
       For i As Integer = 0 To nz
         Dim dp As Double = (m_sv * i) / nz
-        quad.SetVertice(2, New G2dPunto(m_v.Vertice(4).x + dp, m_v.Vertice(4).y))
-        quad.SetVertice(3, New G2dPunto(m_v.Vertice(3).x + dp, m_v.Vertice(3).y))
+        quad.Vertice(2) = New G2dPunto(m_v.Vertice(4).x + dp, m_v.Vertice(4).y)
+        quad.Vertice(3) = New G2dPunto(m_v.Vertice(3).x + dp, m_v.Vertice(3).y)
         mep0.Aggiungi(quad.Vertice(3))
         mep1.Aggiungi(quad.Vertice(2))
         meat.Aggiungi((mep0.Punto(i).y - mep1.Punto(i).y) * lsp)

@@ -7,7 +7,7 @@ Imports System.Xml
 ''' piezometrica zp facoltativa.
 ''' </summary>
 <Serializable()> Public NotInheritable Class GeoStrPiana2d
-    Implements ICloneable, IErrAutoDiagnosi, IXmlConvertibile
+    Implements ICloneable, IErrAutoDiagnosi, IXmlConvertibile, IGeoStratigrafia
 
     ''' <summary>
     ''' Strato: terreno, quota superiore z0 (in XCentrale) e identificativo. Nella stratigrafia la
@@ -490,6 +490,48 @@ Imports System.Xml
 #End Region
 
 #Region "Interfacce"
+    ''' <summary>IGeoStratigrafia (GeoDatiPalo): le quote in (x, y) sono quelle del sondaggio verticale in x.</summary>
+    Private Function SondaggioXY(ByVal x As Double, ByVal y As Double) As IGeoSondaggioVerticale Implements IGeoStratigrafia.SondaggioVerticale
+        Return SondaggioVerticale(x)
+    End Function
+    Private Function PressNeutXYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double) As Double Implements IGeoStratigrafia.TensPressNeut
+        Return SondaggioVerticale(x).TensPressNeut(z)
+    End Function
+    Private Function PressNeutXYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal cgt As Double, ByVal cgf As Double) As Double Implements IGeoStratigrafia.TensPressNeut
+        Return SondaggioVerticale(x).TensPressNeut(z, cgt, cgf)
+    End Function
+    Private Function Sigmah0XYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double) As Double Implements IGeoStratigrafia.TensSigmah0
+        Return SondaggioVerticale(x).TensSigmah(z)
+    End Function
+    Private Function Sigmah0XYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal cgt As Double, ByVal cgf As Double) As Double Implements IGeoStratigrafia.TensSigmah0
+        Return SondaggioVerticale(x).TensSigmah(z, cgt, cgf)
+    End Function
+    Private Function Sigma1h0XYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double) As Double Implements IGeoStratigrafia.TensSigma1h0
+        Return SondaggioVerticale(x).TensSigma1h(z)
+    End Function
+    Private Function Sigma1h0XYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal cgt As Double, ByVal cgf As Double) As Double Implements IGeoStratigrafia.TensSigma1h0
+        Return SondaggioVerticale(x).TensSigma1h(z, cgt, cgf)
+    End Function
+    Private Function Sigmav0XYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double) As Double Implements IGeoStratigrafia.TensSigmav0
+        Return SondaggioVerticale(x).TensSigmav(z)
+    End Function
+    Private Function Sigmav0XYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal cgt As Double, ByVal cgf As Double) As Double Implements IGeoStratigrafia.TensSigmav0
+        Return SondaggioVerticale(x).TensSigmav(z, cgt, cgf)
+    End Function
+    Private Function Sigma1v0XYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double) As Double Implements IGeoStratigrafia.TensSigma1v0
+        Return SondaggioVerticale(x).TensSigma1v(z)
+    End Function
+    Private Function Sigma1v0XYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double, ByVal cgt As Double, ByVal cgf As Double) As Double Implements IGeoStratigrafia.TensSigma1v0
+        Return SondaggioVerticale(x).TensSigma1v(z, cgt, cgf)
+    End Function
+    Private Function TerrenoXYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double) As GeoTerreno Implements IGeoStratigrafia.TerrenoPunto
+        Dim i As Integer = StrIndice(x, z)
+        Return If(i < 0, Nothing, m_str(i).Terra)
+    End Function
+    Private Function FluidoXYZ(ByVal x As Double, ByVal y As Double, ByVal z As Double) As GeoFluido Implements IGeoStratigrafia.FluidoPunto
+        Return FaldaQuota(z)
+    End Function
+
     ''' <summary>
     ''' Sostituisce strati e falde con quelli del controllo: il piano campagna è cst.z0, ogni
     ''' strato prende terreno e spessore, ogni falda quote e fluido.

@@ -185,7 +185,7 @@ Public Class AppMsgMessageBox
     m_ner = 0
   End Sub
 
-  Private Sub Errore(ByVal testo As String, ByVal liv As MideVan.Err.LivelloErrore) Implements MideVan.IErrAscoltatore.Errore
+  Private Sub Errore(ByVal testo As String, Optional ByVal liv As MideVan.Err.LivelloErrore = MideVan.Err.LivelloErrore.Normale) Implements MideVan.IErrAscoltatore.Errore
     ' The counter is raised before the box is shown, so it already includes this error even if
     ' showing the box fails. Every error method below follows the same order.
     m_ner += 1
@@ -231,7 +231,7 @@ Public Class AppMsgMessageBox
     InviaErrore(Err.StringaErrNumeroOltreLimiteInf(v, vmin, g), titolo, liv)
   End Sub
 
-  Private Sub ErroreNumeroOltreLimiteInf(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal g As MideVan.UMisGrandezza, ByVal liv As MideVan.Err.LivelloErrore) Implements MideVan.IErrAscoltatoreEsteso.ErroreNumeroOltreLimiteInf
+  Private Sub ErroreNumeroOltreLimiteInf(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal g As MideVan.UMisGrandezza, Optional ByVal liv As MideVan.Err.LivelloErrore = MideVan.Err.LivelloErrore.Normale) Implements MideVan.IErrAscoltatoreEsteso.ErroreNumeroOltreLimiteInf
     m_ner += 1
     ' The caller's msg is handed to Err along with the value and limit. It becomes part of the
     ' text that Err builds.
@@ -273,7 +273,7 @@ Public Class AppMsgMessageBox
     InviaErrore(Err.StringaErrNumeroOltreLimiti(v, vmin, vmax, g), titolo, liv)
   End Sub
 
-  Private Sub ErroreNumeroOltreLimiti(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal vmax As Double, ByVal g As MideVan.UMisGrandezza, ByVal liv As MideVan.Err.LivelloErrore) Implements MideVan.IErrAscoltatoreEsteso.ErroreNumeroOltreLimiti
+  Private Sub ErroreNumeroOltreLimiti(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal vmax As Double, ByVal g As MideVan.UMisGrandezza, Optional ByVal liv As MideVan.Err.LivelloErrore = MideVan.Err.LivelloErrore.Normale) Implements MideVan.IErrAscoltatoreEsteso.ErroreNumeroOltreLimiti
     m_ner += 1
     InviaErrore(Err.StringaErrNumeroOltreLimiti(v, vmin, vmax, g, msg), liv)
   End Sub

@@ -216,7 +216,7 @@ Public Class AppMsgRichTextBox
     m_ner = 0
   End Sub
 
-  Private Sub Errore(ByVal testo As String, ByVal liv As MideVan.Err.LivelloErrore) Implements MideVan.IErrAscoltatore.Errore
+  Private Sub Errore(ByVal testo As String, Optional ByVal liv As MideVan.Err.LivelloErrore = MideVan.Err.LivelloErrore.Normale) Implements MideVan.IErrAscoltatore.Errore
     ' The counter is raised before writing. The count therefore includes errors dropped because
     ' no box was assigned.
     m_ner += 1
@@ -262,7 +262,7 @@ Public Class AppMsgRichTextBox
     InviaErrore(Err.StringaErrNumeroOltreLimiteInf(v, vmin, g), titolo, liv)
   End Sub
 
-  Private Sub ErroreNumeroOltreLimiteInf(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal g As MideVan.UMisGrandezza, ByVal liv As MideVan.Err.LivelloErrore) Implements MideVan.IErrAscoltatoreEsteso.ErroreNumeroOltreLimiteInf
+  Private Sub ErroreNumeroOltreLimiteInf(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal g As MideVan.UMisGrandezza, Optional ByVal liv As MideVan.Err.LivelloErrore = MideVan.Err.LivelloErrore.Normale) Implements MideVan.IErrAscoltatoreEsteso.ErroreNumeroOltreLimiteInf
     m_ner += 1
     InviaErrore(Err.StringaErrNumeroOltreLimiteInf(v, vmin, g, msg), liv)
   End Sub
@@ -302,7 +302,7 @@ Public Class AppMsgRichTextBox
     InviaErrore(Err.StringaErrNumeroOltreLimiti(v, vmin, vmax, g), titolo, liv)
   End Sub
 
-  Private Sub ErroreNumeroOltreLimiti(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal vmax As Double, ByVal g As MideVan.UMisGrandezza, ByVal liv As MideVan.Err.LivelloErrore) Implements MideVan.IErrAscoltatoreEsteso.ErroreNumeroOltreLimiti
+  Private Sub ErroreNumeroOltreLimiti(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal vmax As Double, ByVal g As MideVan.UMisGrandezza, Optional ByVal liv As MideVan.Err.LivelloErrore = MideVan.Err.LivelloErrore.Normale) Implements MideVan.IErrAscoltatoreEsteso.ErroreNumeroOltreLimiti
     m_ner += 1
     InviaErrore(Err.StringaErrNumeroOltreLimiti(v, vmin, vmax, g, msg), liv)
   End Sub

@@ -99,7 +99,7 @@ Public Interface IErrAscoltatore
     ''' <param name="testo">Testo del messaggio</param>
     ''' <param name="liv">Livello di gravità</param>
     ''' <remarks>testo e liv sono gli stessi dei restanti campi della classe Err</remarks>
-    Sub Errore(ByVal testo As String, ByVal liv As Err.LivelloErrore)
+    Sub Errore(ByVal testo As String, Optional ByVal liv As Err.LivelloErrore = Err.LivelloErrore.Normale)
 
     ''' <summary>
     ''' Riporta un errore presente nel programma con indicazione del livello di gravità e del titolo
@@ -298,7 +298,7 @@ Public Interface IErrAscoltatoreEsteso
     Sub ErroreNumeroOltreLimiteInf(ByVal v As Double, ByVal vmin As Double, ByVal g As UMisGrandezza, ByVal liv As Err.LivelloErrore)
     Sub ErroreNumeroOltreLimiteInf(ByVal v As Double, ByVal vmin As Double, ByVal g As UMisGrandezza, ByVal titolo As String, ByVal liv As Err.LivelloErrore)
 
-    Sub ErroreNumeroOltreLimiteInf(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal g As UMisGrandezza, ByVal liv As Err.LivelloErrore)
+    Sub ErroreNumeroOltreLimiteInf(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal g As UMisGrandezza, Optional ByVal liv As Err.LivelloErrore = Err.LivelloErrore.Normale)
     Sub ErroreNumeroOltreLimiteInf(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal g As UMisGrandezza, ByVal titolo As String, ByVal liv As Err.LivelloErrore)
 
     ''' <summary>
@@ -307,7 +307,7 @@ Public Interface IErrAscoltatoreEsteso
     Sub ErroreNumeroOltreLimiti(ByVal v As Double, ByVal vmin As Double, ByVal vmax As Double, ByVal g As UMisGrandezza, ByVal liv As Err.LivelloErrore)
     Sub ErroreNumeroOltreLimiti(ByVal v As Double, ByVal vmin As Double, ByVal vmax As Double, ByVal g As UMisGrandezza, ByVal titolo As String, ByVal liv As Err.LivelloErrore)
 
-    Sub ErroreNumeroOltreLimiti(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal vmax As Double, ByVal g As UMisGrandezza, ByVal liv As Err.LivelloErrore)
+    Sub ErroreNumeroOltreLimiti(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal vmax As Double, ByVal g As UMisGrandezza, Optional ByVal liv As Err.LivelloErrore = Err.LivelloErrore.Normale)
     Sub ErroreNumeroOltreLimiti(ByVal msg As String, ByVal v As Double, ByVal vmin As Double, ByVal vmax As Double, ByVal g As UMisGrandezza, ByVal titolo As String, ByVal liv As Err.LivelloErrore)
 
 End Interface
@@ -643,7 +643,7 @@ Public Interface ICadBlocco
     ''' di dettaglio vertice per stile del tratto; il tipo di tratto degli 
     ''' arco risultante è a linea continua (su disegno in carta e su disegno in "realtà)</remarks>
     Sub AggiungiArco(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal p2 As G2dPunto,
-                     ByVal info As String, ByVal col As Color)
+                     Optional ByVal info As String = "", Optional ByVal col As Color = Nothing)
 
     ''' <summary>
     ''' Aggiunge un arco di cerchio al disegno (serie di segmenti) con stile di tratto definito
@@ -670,7 +670,7 @@ Public Interface ICadBlocco
     ''' è a linea continua; nulla è ancora detto sul retino che deve riempire il
     ''' cerchio</remarks>
     Sub AggiungiCerchio(ByVal c As G2dPunto, ByVal d As Double,
-                        ByVal info As String, ByVal col As Color)
+                        Optional ByVal info As String = "", Optional ByVal col As Color = Nothing)
 
     ''' <summary>
     ''' Aggiunge un cerchio al disegno (serie di segmenti) con stili definiti
@@ -695,7 +695,7 @@ Public Interface ICadBlocco
     ''' <param name="col">Colore</param>
     ''' <remarks>(VEDI NOTE SU CADBLOCCO.AGGIUNGIARCO)</remarks>
     Sub AggiungiPoligono(ByVal pol As G2dPoligono,
-                         ByVal info As String, ByVal col As Color)
+                         Optional ByVal info As String = "", Optional ByVal col As Color = Nothing)
 
     ''' <summary>
     ''' As in AggiungiCerchio, the overload with trailing Integer arguments takes style indices:
@@ -707,7 +707,7 @@ Public Interface ICadBlocco
                          ByVal isttr As Integer, ByVal istre As Integer)
 
     Sub AggiungiPolilinea(ByVal pol As G2dPolilinea,
-                          ByVal info As String, ByVal col As Color)
+                          Optional ByVal info As String = "", Optional ByVal col As Color = Nothing)
 
     ''' <summary>
     ''' Polylines are not closed areas, so only the stroke index isttr is accepted here, with no
@@ -718,7 +718,7 @@ Public Interface ICadBlocco
                           ByVal isttr As Integer)
 
     Sub AggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto,
-                         ByVal info As String, ByVal col As Color)
+                         Optional ByVal info As String = "", Optional ByVal col As Color = Nothing)
 
     Sub AggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto,
                          ByVal info As String, ByVal col As Color,
@@ -733,7 +733,7 @@ Public Interface ICadBlocco
 
     Sub AggiungiTesto(ByVal p0 As G2dPunto, ByVal s As String,
                       ByVal ang As Double, ByVal all As G2d.Allineamento,
-                      ByVal info As String, ByVal col As Color)
+                      Optional ByVal info As String = "", Optional ByVal col As Color = Nothing)
 
     Sub AggiungiTesto(ByVal p0 As G2dPunto, ByVal s As String,
                       ByVal ang As Double, ByVal all As G2d.Allineamento,
@@ -755,7 +755,7 @@ Public Interface ICadBlocco
 
     Sub AggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto,
                       ByVal taq As Cad.TipoQuota, ByVal all As G2d.Allineamento,
-                      ByVal info As String, ByVal col As Color)
+                      Optional ByVal info As String = "", Optional ByVal col As Color = Nothing)
 
     Sub AggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto,
                       ByVal taq As Cad.TipoQuota, ByVal all As G2d.Allineamento,
@@ -764,7 +764,7 @@ Public Interface ICadBlocco
 
     Sub AggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto,
                       ByVal taq As Cad.TipoQuota, ByVal tes As String, ByVal all As G2d.Allineamento,
-                      ByVal info As String, ByVal col As Color)
+                      Optional ByVal info As String = "", Optional ByVal col As Color = Nothing)
 
     Sub AggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto,
                       ByVal taq As Cad.TipoQuota, ByVal tes As String, ByVal all As G2d.Allineamento,
@@ -790,15 +790,15 @@ Public Interface ICadBlocco
                               ByVal istqu As Integer)
 
     Sub AggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean,
-                        ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color)
+                        ByVal all As G2d.Allineamento, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing)
 
     Sub AggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean,
                         ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color,
                         ByVal istve As Integer)
 
     Sub AggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean,
-                        ByVal tes As String, ByVal all As G2d.Allineamento, ByVal info As String,
-                        ByVal col As Color)
+                        ByVal tes As String, ByVal all As G2d.Allineamento, Optional ByVal info As String = "",
+                        Optional ByVal col As Color = Nothing)
 
     Sub AggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean,
                         ByVal tes As String, ByVal all As G2d.Allineamento, ByVal info As String,

@@ -732,7 +732,7 @@ Public NotInheritable Class CadBlocco
     ''' ICadBlocco reference. The short overloads take their style index from the block's hatch
     ''' default.
     ''' </summary>
-    Private Sub AggiungiArco(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal p2 As G2dPunto, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiArco
+    Private Sub AggiungiArco(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal p2 As G2dPunto, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiArco
         AggiungiArco(p0, p1, p2, info, col, m_str)
     End Sub
 
@@ -747,7 +747,7 @@ Public NotInheritable Class CadBlocco
     ''' A circle gets two defaults, the hatch index for its outline and the fill index for its
     ''' area.
     ''' </summary>
-    Private Sub AggiungiCerchio(ByVal c As G2dPunto, ByVal d As Double, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiCerchio
+    Private Sub AggiungiCerchio(ByVal c As G2dPunto, ByVal d As Double, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiCerchio
         AggiungiCerchio(c, d, info, col, m_str, m_sre)
     End Sub
 
@@ -763,7 +763,7 @@ Public NotInheritable Class CadBlocco
     ''' A polygon gets two defaults, the hatch index for its outline and the fill index for its
     ''' area.
     ''' </summary>
-    Private Sub AggiungiPoligono(ByVal pol As G2dPoligono, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiPoligono
+    Private Sub AggiungiPoligono(ByVal pol As G2dPoligono, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiPoligono
         AggiungiPoligono(pol, info, col, m_str, m_sre)
     End Sub
 
@@ -775,7 +775,7 @@ Public NotInheritable Class CadBlocco
         m_el.Aggiungi(ele)
     End Sub
 
-    Private Sub AggiungiPolilinea(ByVal pol As G2dPolilinea, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiPolilinea
+    Private Sub AggiungiPolilinea(ByVal pol As G2dPolilinea, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiPolilinea
         AggiungiPolilinea(pol, info, col, m_str)
     End Sub
 
@@ -786,7 +786,7 @@ Public NotInheritable Class CadBlocco
         m_el.Aggiungi(ele)
     End Sub
 
-    Private Sub AggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiSegmento
+    Private Sub AggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiSegmento
         AggiungiSegmento(p0, p1, info, col, m_str)
     End Sub
 
@@ -811,7 +811,7 @@ Public NotInheritable Class CadBlocco
     ''' <summary>
     ''' Texts take the block's text default.
     ''' </summary>
-    Private Sub AggiungiTesto(ByVal p0 As G2dPunto, ByVal s As String, ByVal ang As Double, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiTesto
+    Private Sub AggiungiTesto(ByVal p0 As G2dPunto, ByVal s As String, ByVal ang As Double, ByVal all As G2d.Allineamento, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiTesto
         AggiungiTesto(p0, s, ang, all, info, col, m_ste)
     End Sub
 
@@ -839,7 +839,7 @@ Public NotInheritable Class CadBlocco
     ''' <summary>
     ''' Dimensions take the block's dimension default.
     ''' </summary>
-    Private Sub AggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto, ByVal taq As Cad.TipoQuota, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiQuota
+    Private Sub AggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto, ByVal taq As Cad.TipoQuota, ByVal all As G2d.Allineamento, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiQuota
         AggiungiQuota(p0, p1, pt, taq, all, info, col, m_squ)
     End Sub
 
@@ -850,7 +850,7 @@ Public NotInheritable Class CadBlocco
         m_el.Aggiungi(ele)
     End Sub
 
-    Private Sub AggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto, ByVal taq As Cad.TipoQuota, ByVal tes As String, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiQuota
+    Private Sub AggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto, ByVal taq As Cad.TipoQuota, ByVal tes As String, ByVal all As G2d.Allineamento, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiQuota
         AggiungiQuota(p0, p1, pt, taq, tes, all, info, col, m_squ)
     End Sub
 
@@ -891,7 +891,7 @@ Public NotInheritable Class CadBlocco
     ''' <summary>
     ''' Vectors take the block's vector default.
     ''' </summary>
-    Private Sub AggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiVettore
+    Private Sub AggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean, ByVal all As G2d.Allineamento, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiVettore
         AggiungiVettore(p, v, daco, all, info, col, m_sve)
     End Sub
 
@@ -902,7 +902,7 @@ Public NotInheritable Class CadBlocco
         m_el.Aggiungi(ele)
     End Sub
 
-    Private Sub AggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean, ByVal tes As String, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiVettore
+    Private Sub AggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean, ByVal tes As String, ByVal all As G2d.Allineamento, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiVettore
         AggiungiVettore(p, v, daco, tes, all, info, col, m_sve)
     End Sub
 

@@ -1426,7 +1426,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
     ''' <param name="p2">Terzo punto.</param>
     ''' <param name="info">Informazione attaccata all'elemento.</param>
     ''' <param name="col">Colore dell'elemento.</param>
-    Public Sub AggiungiArco(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal p2 As G2dPunto, ByVal info As String, ByVal col As Color) _
+    Public Sub AggiungiArco(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal p2 As G2dPunto, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) _
         Implements ICadBlocco.AggiungiArco
         'LivAttAggiungiArco
         m_liv.LivAttAggiungiArco(p0, p1, p2, m_ts(CadStile.TipologiaStile.Tratteggio), info, col)
@@ -1451,7 +1451,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
     ''' Without index arguments, the tratto and retino styles come from the style table's default
     ''' property for each type. The overload below takes explicit indices.
     ''' </summary>
-    Public Sub AggiungiCerchio(ByVal c As G2dPunto, ByVal d As Double, ByVal info As String, ByVal col As Color) _
+    Public Sub AggiungiCerchio(ByVal c As G2dPunto, ByVal d As Double, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) _
         Implements ICadBlocco.AggiungiCerchio
         'LivAttAggiungiCerchio
         m_liv.LivAttAggiungiCerchio(c, d, _
@@ -1469,7 +1469,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
     ''' Without index arguments, both styles come from the style table's default property. The
     ''' overload below takes explicit indices.
     ''' </summary>
-    Public Sub AggiungiPoligono(ByVal pol As G2dPoligono, ByVal info As String, ByVal col As Color) _
+    Public Sub AggiungiPoligono(ByVal pol As G2dPoligono, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) _
         Implements ICadBlocco.AggiungiPoligono
 
         'LivAttAggiungiPoligono
@@ -1490,7 +1490,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
     ''' <summary>
     ''' Without an index, the tratto style comes from the style table's default property.
     ''' </summary>
-    Public Sub AggiungiPolilinea(ByVal pol As G2dPolilinea, ByVal info As String, ByVal col As Color) _
+    Public Sub AggiungiPolilinea(ByVal pol As G2dPolilinea, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) _
         Implements ICadBlocco.AggiungiPolilinea
 
         'LivAttAggiungiPolilinea
@@ -1509,7 +1509,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
     ''' <summary>
     ''' Without an index, the tratto style comes from the style table's default property.
     ''' </summary>
-    Public Sub AggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal info As String, ByVal col As Color) _
+    Public Sub AggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) _
         Implements ICadBlocco.AggiungiSegmento
 
         'LivAttAggiungiSegmento
@@ -1546,7 +1546,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
     ''' </summary>
     Public Sub AggiungiTesto(ByVal p0 As G2dPunto, ByVal s As String, _
                              ByVal ang As Double, ByVal all As G2d.Allineamento, _
-                             ByVal info As String, ByVal col As Color) _
+                             Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) _
         Implements ICadBlocco.AggiungiTesto
 
         'LivAttAggiungiTesto
@@ -1609,7 +1609,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
     ''' </summary>
     Public Sub AggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto, _
                              ByVal taq As Cad.TipoQuota, ByVal all As G2d.Allineamento, _
-                             ByVal info As String, ByVal col As Color) _
+                             Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) _
         Implements ICadBlocco.AggiungiQuota
 
         'LivAttAggiungiQuota
@@ -1650,7 +1650,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
     ''' </remarks>
     Private Sub aggiuntoQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto, _
                                ByVal taq As Cad.TipoQuota, ByVal tes As String, ByVal all As G2d.Allineamento, _
-                               ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiQuota
+                               Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiQuota
         ' This private method implements the ICadBlocco.AggiungiQuota overload with text, so it is
         ' reached only through the interface. It forwards to the public LivAttAggiungiQuota.
         Me.LivAttAggiungiQuota(p0, p1, pt, taq, tes, all, info, col)
@@ -1731,7 +1731,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
 
     Public Sub AggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean, _
                                ByVal all As G2d.Allineamento, _
-                               ByVal info As String, ByVal col As Color) _
+                               Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) _
         Implements ICadBlocco.AggiungiVettore
 
         'LivAttAggiungiVettore
@@ -1772,7 +1772,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
     ''' </remarks>
     Private Sub aggiuntoVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean, _
                                 ByVal tes As String, ByVal all As G2d.Allineamento, _
-                                ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiVettore
+                                Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiVettore
         ' This private method implements the interface overload with text and forwards to
         ' LivAttAggiungiVettore.
         Me.LivAttAggiungiVettore(p, v, daco, tes, all, info, col)

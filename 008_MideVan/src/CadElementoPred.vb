@@ -84,6 +84,9 @@ Friend MustInherit Class CadElementoPred
             Return m_col
         End Get
         Set(ByVal value As System.Drawing.Color)
+            ' A color left out of an ICadBlocco.Aggiungi* call arrives as Color.Empty (the Optional
+            ' default); such an element stays black, as one built without a color.
+            If value.IsEmpty Then value = Color.Black
             m_col = value
         End Set
     End Property

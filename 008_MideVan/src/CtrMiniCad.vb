@@ -599,7 +599,7 @@ Partial Public Class CtrMiniCad
     End Sub
 
     ' Aggiunta di elementi
-    Public Sub AggiungiArco(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal p2 As G2dPunto, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiArco
+    Public Sub AggiungiArco(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal p2 As G2dPunto, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiArco
         ' Every addition refills the whole buffer. When adding many elements, setting
         ' CadSospendiDisegno first avoids one full redraw per element.
         m_cad.AggiungiArco(p0, p1, p2, info, col)
@@ -609,7 +609,7 @@ Partial Public Class CtrMiniCad
         m_cad.AggiungiArco(p0, p1, p2, info, col, isttr)
         Ridisegna(True, False)
     End Sub
-    Public Sub CadAggiungiCerchio(ByVal c As G2dPunto, ByVal d As Double, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiCerchio
+    Public Sub CadAggiungiCerchio(ByVal c As G2dPunto, ByVal d As Double, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiCerchio
         m_cad.AggiungiCerchio(c, d, info, col)
         Ridisegna(True, False)
     End Sub
@@ -617,7 +617,7 @@ Partial Public Class CtrMiniCad
         m_cad.AggiungiCerchio(c, d, info, col, isttr, istre)
         Ridisegna(True, False)
     End Sub
-    Public Sub CadAggiungiPoligono(ByVal pol As G2dPoligono, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiPoligono
+    Public Sub CadAggiungiPoligono(ByVal pol As G2dPoligono, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiPoligono
         m_cad.AggiungiPoligono(pol, info, col)
         Ridisegna(True, False)
     End Sub
@@ -625,7 +625,7 @@ Partial Public Class CtrMiniCad
         m_cad.AggiungiPoligono(pol, info, col, isttr, istre)
         Ridisegna(True, False)
     End Sub
-    Public Sub CadAggiungiPolilinea(ByVal pol As G2dPolilinea, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiPolilinea
+    Public Sub CadAggiungiPolilinea(ByVal pol As G2dPolilinea, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiPolilinea
         m_cad.AggiungiPolilinea(pol, info, col)
         Ridisegna(True, False)
     End Sub
@@ -633,7 +633,7 @@ Partial Public Class CtrMiniCad
         m_cad.AggiungiPolilinea(pol, info, col, isttr)
         Ridisegna(True, False)
     End Sub
-    Public Sub CadAggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiSegmento
+    Public Sub CadAggiungiSegmento(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiSegmento
         m_cad.AggiungiSegmento(p0, p1, info, col)
         Ridisegna(True, False)
     End Sub
@@ -649,7 +649,7 @@ Partial Public Class CtrMiniCad
         m_cad.AggiungiRetta(pr, vr, info, col, isttr)
         Ridisegna(True, False)
     End Sub
-    Public Sub CadAggiungiTesto(ByVal p0 As G2dPunto, ByVal s As String, ByVal ang As Double, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiTesto
+    Public Sub CadAggiungiTesto(ByVal p0 As G2dPunto, ByVal s As String, ByVal ang As Double, ByVal all As G2d.Allineamento, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiTesto
         m_cad.AggiungiTesto(p0, s, ang, all, info, col)
         Ridisegna(True, False)
     End Sub
@@ -667,7 +667,7 @@ Partial Public Class CtrMiniCad
         m_cad.AggiungiCasellaTesto(p0, bas, alt, txt, ang, all, ada, marg, info, col, istte)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto, ByVal taq As Cad.TipoQuota, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiQuota
+    Public Sub AggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto, ByVal taq As Cad.TipoQuota, ByVal all As G2d.Allineamento, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiQuota
         m_cad.AggiungiQuota(p0, p1, pt, taq, all, info, col)
         Ridisegna(True, False)
     End Sub
@@ -675,7 +675,7 @@ Partial Public Class CtrMiniCad
         m_cad.AggiungiQuota(p0, p1, pt, taq, all, info, col, istqu)
         Ridisegna(True, False)
     End Sub
-    Public Sub CadAggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto, ByVal taq As Cad.TipoQuota, ByVal tes As String, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiQuota
+    Public Sub CadAggiungiQuota(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal pt As G2dPunto, ByVal taq As Cad.TipoQuota, ByVal tes As String, ByVal all As G2d.Allineamento, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiQuota
         m_cad.LivAttAggiungiQuota(p0, p1, pt, taq, tes, all, info, col)
         Ridisegna(True, False)
     End Sub
@@ -699,7 +699,7 @@ Partial Public Class CtrMiniCad
         m_cad.AggiungiQuotaConnessa(pt, pl, pq, tes, all, ang, info, col, istqu)
         Ridisegna(True, False)
     End Sub
-    Public Sub AggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiVettore
+    Public Sub AggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean, ByVal all As G2d.Allineamento, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiVettore
         m_cad.AggiungiVettore(p, v, daco, all, info, col)
         Ridisegna(True, False)
     End Sub
@@ -707,7 +707,7 @@ Partial Public Class CtrMiniCad
         m_cad.AggiungiVettore(p, v, daco, all, info, col, istve)
         Ridisegna(True, False)
     End Sub
-    Public Sub CadAggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean, ByVal tes As String, ByVal all As G2d.Allineamento, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiVettore
+    Public Sub CadAggiungiVettore(ByVal p As G2dPunto, ByVal v As G2dVettore, ByVal daco As Boolean, ByVal tes As String, ByVal all As G2d.Allineamento, Optional ByVal info As String = "", Optional ByVal col As Color = Nothing) Implements ICadBlocco.AggiungiVettore
         m_cad.LivAttAggiungiVettore(p, v, daco, tes, all, info, col)
         Ridisegna(True, False)
     End Sub

@@ -66,7 +66,7 @@ Public NotInheritable Class ErrAscoltaEccezione
     ''' <summary>
     ''' These members are private and reachable only through the interfaces.
     ''' </summary>
-    Private Sub Errore(ByVal testo As String, ByVal liv As LivelloErrore) _
+    Private Sub Errore(ByVal testo As String, Optional ByVal liv As LivelloErrore = LivelloErrore.Normale) _
         Implements IErrAscoltatore.Errore
         If m_aee Is Nothing Then
             ' The throw comes before the increment, so in throwing mode NumeroErrori stays at
@@ -221,7 +221,7 @@ Public NotInheritable Class ErrAscoltaEccezione
     End Sub
 
     Private Sub ErroreNumeroOltreLimiteInf(ByVal msg As String, ByVal v As Double, _
-        ByVal vmin As Double, ByVal g As UMisGrandezza, ByVal liv As LivelloErrore) _
+        ByVal vmin As Double, ByVal g As UMisGrandezza, Optional ByVal liv As LivelloErrore = LivelloErrore.Normale) _
         Implements IErrAscoltatoreEsteso.ErroreNumeroOltreLimiteInf
         If m_aee Is Nothing Then
             If m_sean Then Throw New ErrNumeroOltreLimiteInfException(v, vmin, g, msg)
@@ -266,7 +266,7 @@ Public NotInheritable Class ErrAscoltaEccezione
 
     Private Sub ErroreNumeroOltreLimiti(ByVal msg As String, ByVal v As Double, _
         ByVal vmin As Double, ByVal vmax As Double, ByVal g As UMisGrandezza, _
-        ByVal liv As LivelloErrore) Implements IErrAscoltatoreEsteso.ErroreNumeroOltreLimiti
+        Optional ByVal liv As LivelloErrore = LivelloErrore.Normale) Implements IErrAscoltatoreEsteso.ErroreNumeroOltreLimiti
         If m_aee Is Nothing Then
             If m_sean Then Throw New ErrNumeroOltreLimitiException(v, vmin, vmax, g, msg)
             m_nerr += 1

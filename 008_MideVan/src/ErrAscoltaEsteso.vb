@@ -31,7 +31,7 @@ Public MustInherit Class ErrAscoltaEsteso
     End Sub
 
     Public Sub Errore(ByVal testo As String, _
-        ByVal liv As LivelloErrore) Implements IErrAscoltatore.Errore
+        Optional ByVal liv As LivelloErrore = LivelloErrore.Normale) Implements IErrAscoltatore.Errore
         ' The count goes up before SegnalaErrore runs, so an error is still counted if the
         ' derived class throws.
         m_ner += 1
@@ -149,7 +149,7 @@ Public MustInherit Class ErrAscoltaEsteso
     ''' Reached through the interface as the msg-first ErroreNumeroOltreLimiteInf overload.
     ''' </summary>
     Public Sub SegnalaErrNumeroOltreLimiteInf(ByVal msg As String, ByVal v As Double, _
-        ByVal vmin As Double, ByVal g As UMisGrandezza, ByVal liv As LivelloErrore) _
+        ByVal vmin As Double, ByVal g As UMisGrandezza, Optional ByVal liv As LivelloErrore = LivelloErrore.Normale) _
         Implements IErrAscoltatoreEsteso.ErroreNumeroOltreLimiteInf
         m_ner += 1
         Dim testo As String = StringaErrNumeroOltreLimiteInf(v, vmin, g, msg)
@@ -186,7 +186,7 @@ Public MustInherit Class ErrAscoltaEsteso
     ''' </summary>
     Public Sub SegnalaErrNumeroOltreLimiti(ByVal msg As String, _
         ByVal v As Double, ByVal vmin As Double, ByVal vmax As Double, _
-        ByVal g As UMisGrandezza, ByVal liv As LivelloErrore) _
+        ByVal g As UMisGrandezza, Optional ByVal liv As LivelloErrore = LivelloErrore.Normale) _
         Implements IErrAscoltatoreEsteso.ErroreNumeroOltreLimiti
         m_ner += 1
         Dim testo As String = StringaErrNumeroOltreLimiti(v, vmin, vmax, g, msg)

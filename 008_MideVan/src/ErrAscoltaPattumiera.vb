@@ -11,7 +11,7 @@ Public NotInheritable Class ErrAscoltaPattumiera
     Private Sub azzeraerrori() Implements IErrAscoltatore.AzzeraErrori
     End Sub
 
-    Private Sub errore(ByVal testo As String, ByVal liv As LivelloErrore) _
+    Private Sub errore(ByVal testo As String, Optional ByVal liv As LivelloErrore = LivelloErrore.Normale) _
         Implements IErrAscoltatore.Errore
     End Sub
 
@@ -43,7 +43,7 @@ Public NotInheritable Class ErrAscoltaEstesoPattumiera
     Private Sub azzeraerrori() Implements IErrAscoltatore.AzzeraErrori
     End Sub
 
-    Private Sub errore(ByVal testo As String, ByVal liv As LivelloErrore) _
+    Private Sub errore(ByVal testo As String, Optional ByVal liv As LivelloErrore = LivelloErrore.Normale) _
         Implements IErrAscoltatore.Errore
     End Sub
 
@@ -125,7 +125,7 @@ Public NotInheritable Class ErrAscoltaEstesoPattumiera
     End Sub
 
     Private Sub errnumerooltrelimiteinf(ByVal msg As String, ByVal v As Double, _
-        ByVal vmin As Double, ByVal g As UMisGrandezza, ByVal liv As LivelloErrore) _
+        ByVal vmin As Double, ByVal g As UMisGrandezza, Optional ByVal liv As LivelloErrore = LivelloErrore.Normale) _
         Implements IErrAscoltatoreEsteso.ErroreNumeroOltreLimiteInf
     End Sub
 
@@ -146,7 +146,7 @@ Public NotInheritable Class ErrAscoltaEstesoPattumiera
 
     Private Sub errnumerooltrelimiti(ByVal msg As String, ByVal v As Double, _
         ByVal vmin As Double, ByVal vmax As Double, ByVal g As UMisGrandezza, _
-        ByVal liv As LivelloErrore) Implements IErrAscoltatoreEsteso.ErroreNumeroOltreLimiti
+        Optional ByVal liv As LivelloErrore = LivelloErrore.Normale) Implements IErrAscoltatoreEsteso.ErroreNumeroOltreLimiti
     End Sub
 
     Private Sub errnumerooltrelimiti1(ByVal msg As String, ByVal v As Double, _

@@ -653,7 +653,7 @@ Public NotInheritable Class RelEImmagine
     ''' La stringa sarà convertita in caratteri ammessi.</summary>
     ''' <param name="testo">La stringa da inserire.</param>
     ''' <param name="sti">Lo stile da utilizzare.</param>
-    Public Sub Inserisci(ByVal testo As String, ByVal sti As RelStileTes) Implements IRelInsTesti.Inserisci
+    Public Sub DidInserisci(ByVal testo As String, ByVal sti As RelStileTes) Implements IRelInsTesti.Inserisci
         m_inl.Aggiungi(testo, sti)
     End Sub
     ''' <summary>Inserisce il testo stringa indicato associando ad esso lo stile richiesto.</summary>

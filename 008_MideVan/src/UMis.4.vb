@@ -257,9 +257,9 @@ Partial Public Module UMis
             Case UnitaPressione.DecaNewtonAlMetro2
                 Select Case a
                     Case UnitaPressione.TonnellataForzaAlMetro2
-                        Return 0.00010197162129779284
+                        Return 0.0010197162129779282
                     Case UnitaPressione.KiloGrammoForzaAlCentimetro2
-                        Return 1.0197162129779284E-05
+                        Return 0.00010197162129779283
                     Case UnitaPressione.KiloGrammoForzaAlMetro2
                         Return 1.0197162129779282
                     Case UnitaPressione.KiloNewtonAlMetro2

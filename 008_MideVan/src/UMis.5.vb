@@ -92,11 +92,11 @@ Partial Public Module UMis
             Case UnitaPesoDiVolume.KiloNewtonAlMetro3
                 Select Case a
                     Case UnitaPesoDiVolume.TonnellataForzaAlMetro3
-                        Return 1 / AccGravita * 10
+                        Return 1 / AccGravita
                     Case UnitaPesoDiVolume.KiloGrammoForzaAlMetro3
-                        Return 1 / AccGravita * 10 * 1000
+                        Return 1 / AccGravita * 1000
                     Case UnitaPesoDiVolume.KiloGrammoForzaAlCentimetro3
-                        Return 1 / AccGravita / 100.0#
+                        Return 1 / AccGravita / 1000.0#
                     Case UnitaPesoDiVolume.KiloNewtonAlMetro3
                         Return 1
                     Case UnitaPesoDiVolume.NewtonAlMetro3
@@ -116,11 +116,11 @@ Partial Public Module UMis
             Case UnitaPesoDiVolume.NewtonAlMetro3
                 Select Case a
                     Case UnitaPesoDiVolume.TonnellataForzaAlMetro3
-                        Return 1 / 100.0# / AccGravita
+                        Return 1 / 1000.0# / AccGravita
                     Case UnitaPesoDiVolume.KiloGrammoForzaAlMetro3
-                        Return 1 / 100.0# / AccGravita * 1000
+                        Return 1 / AccGravita
                     Case UnitaPesoDiVolume.KiloGrammoForzaAlCentimetro3
-                        Return 1 / AccGravita / 100000.0#
+                        Return 1 / AccGravita / 1000000.0#
                     Case UnitaPesoDiVolume.KiloNewtonAlMetro3
                         Return 1 / 1000.0#
                     Case UnitaPesoDiVolume.NewtonAlMetro3
@@ -140,11 +140,11 @@ Partial Public Module UMis
             Case UnitaPesoDiVolume.DecaNewtonAlMetro3
                 Select Case a
                     Case UnitaPesoDiVolume.TonnellataForzaAlMetro3
-                        Return 1 / 10.0# / AccGravita
+                        Return 1 / 100.0# / AccGravita
                     Case UnitaPesoDiVolume.KiloGrammoForzaAlMetro3
-                        Return 1 / 10.0# / AccGravita * 1000
+                        Return 1 / 100.0# / AccGravita * 1000
                     Case UnitaPesoDiVolume.KiloGrammoForzaAlCentimetro3
-                        Return 1 / 10.0# / AccGravita / 1000.0#
+                        Return 1 / 100.0# / AccGravita / 1000.0#
                     Case UnitaPesoDiVolume.KiloNewtonAlMetro3
                         Return 1 / 100.0#
                     Case UnitaPesoDiVolume.NewtonAlMetro3

@@ -106,6 +106,52 @@ Public Class CoreGeometryTests
     End Sub
 
     <Fact>
+    Public Sub CirclesArcsAndClipping()
+        Dim p, q As G2dPunto
+        ' A rounded corner as CalveDex draws it: the centre on the chosen side of the chord, then
+        ' points along the arc, the last one on the end.
+        Dim c As G2dPunto
+        Assert.True(G2d.CentroArco2PtR(New G2dPunto(0, 0), New G2dPunto(6, 0), 5, c))
+        Uguale(New G2dPunto(3, 4), c)
+        Assert.True(G2d.CentroArco2PtR(New G2dPunto(0, 0), New G2dPunto(6, 0), -5, c))
+        Uguale(New G2dPunto(3, -4), c)
+        Assert.False(G2d.CentroArco2PtR(New G2dPunto(0, 0), New G2dPunto(12, 0), 5, c))
+        ' Steps of at most acos(0.985), about 9.9 degrees: a quarter takes ten, or the most allowed.
+        Dim arco() As G2dPunto = G2d.PuntiSuArco(G2dPunto.Zero, New G2dPunto(10, 0), New G2dPunto(0, 10), 0.985, 1000)
+        Assert.Equal(11, arco.Length)
+        Uguale(New G2dPunto(10, 0), arco(0))
+        Uguale(New G2dPunto(0, 10), arco(10))
+        Assert.All(arco, Sub(a) Assert.Equal(10.0, G2d.DistanzaPuntoPunto(G2dPunto.Zero, a), 9))
+        Uguale(New G2dPunto(10 * Math.Cos(Math.PI / 4), 10 * Math.Sin(Math.PI / 4)), arco(5))
+        Assert.Equal(4, G2d.PuntiSuArco(G2dPunto.Zero, New G2dPunto(10, 0), New G2dPunto(0, 10), 0.985, 4).Length)
+
+        ' A segment through, tangent to, and short of a circle of diameter 10.
+        Assert.Equal(2, G2d.IntersecaSegmentoCerchio(New G2dPunto(-10, 3), New G2dPunto(10, 3), G2dPunto.Zero, 10, p, q))
+        Uguale(New G2dPunto(-4, 3), p)
+        Uguale(New G2dPunto(4, 3), q)
+        Assert.Equal(1, G2d.IntersecaSegmentoCerchio(New G2dPunto(-10, 5), New G2dPunto(10, 5), G2dPunto.Zero, 10, p, q))
+        Uguale(New G2dPunto(0, 5), p)
+        Assert.Equal(1, G2d.IntersecaSegmentoCerchio(New G2dPunto(0, 3), New G2dPunto(10, 3), G2dPunto.Zero, 10, p, q))
+        Uguale(New G2dPunto(4, 3), p)
+        ' Only the crossings on the counter-clockwise arc from (5,0) to (0,5) count.
+        Assert.Equal(1, G2d.IntersecaRettaArco(New G2dPunto(-10, 3), New G2dVettore(1, 0), G2dPunto.Zero, New G2dPunto(5, 0), New G2dPunto(0, 5), p, q))
+        Uguale(New G2dPunto(4, 3), p)
+        Assert.Equal(2, G2d.IntersecaArcoCerchio(G2dPunto.Zero, New G2dPunto(5, 0), New G2dPunto(-5, 0), New G2dPunto(0, 5), 10, p, q))
+        Assert.Equal(0, G2d.IntersecaArchi(G2dPunto.Zero, New G2dPunto(5, 0), New G2dPunto(0, 5), New G2dPunto(20, 0), New G2dPunto(25, 0), New G2dPunto(20, 5), p, q))
+
+        ' Clipping to the window (0,0)-(10,10).
+        Assert.Equal(2, G2d.TagliaSegmentoRett(New G2dPunto(-5, 5), New G2dPunto(15, 5), G2dPunto.Zero, New G2dPunto(10, 10), p, q))
+        Uguale(New G2dPunto(0, 5), p)
+        Uguale(New G2dPunto(10, 5), q)
+        Assert.Equal(0, G2d.TagliaSegmentoRett(New G2dPunto(-5, 15), New G2dPunto(15, 15), G2dPunto.Zero, New G2dPunto(10, 10), p, q))
+        Assert.Equal(2, G2d.TagliaRettaRett(New G2dPunto(5, 5), New G2dVettore(1, 1), G2dPunto.Zero, New G2dPunto(10, 10), p, q, False))
+        Uguale(G2dPunto.Zero, p)
+        Assert.Equal(2, G2d.TagliaRettaRett(New G2dPunto(5, 5), New G2dVettore(1, 1), G2dPunto.Zero, New G2dPunto(10, 10), p, q, True))
+        Uguale(New G2dPunto(5, 5), p)
+        Uguale(New G2dPunto(10, 10), q)
+    End Sub
+
+    <Fact>
     Public Sub PolylineCutAndSplit()
         Dim pl As New G2dPolilinea({New G2dPunto(0, 0), New G2dPunto(4, 0), New G2dPunto(4, 4), New G2dPunto(0, 4)})
         ' A vertical cut at x = 2 crosses the first and the last side: three pieces.

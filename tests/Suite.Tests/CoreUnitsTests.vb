@@ -82,6 +82,38 @@ Public Class CoreUnitsTests
     End Sub
 
     <Fact>
+    Public Sub ConversionTablesAgreeBothWaysAndInChains()
+        ' Every table: a to b and back is 1, a to b to c is a to c (to the rounding of the published
+        ' constants; a slip of a power of ten is far beyond it).
+        Dim tabelle = GetType(UMis).GetMethods().Where(Function(m) m.Name.StartsWith("FattoreConversione")).ToList()
+        Assert.Equal(15, tabelle.Count)
+        Dim errori As New List(Of String)
+        For Each m As Reflection.MethodInfo In tabelle
+            Dim unita As Array = [Enum].GetValues(m.GetParameters()(0).ParameterType)
+            Dim f = Function(a As Object, b As Object) CDbl(m.Invoke(Nothing, {a, b}))
+            For Each a As Object In unita
+                For Each b As Object In unita
+                    If Math.Abs(f(a, b) * f(b, a) - 1) > 0.001 Then errori.Add(m.Name & " " & a.ToString() & "<>" & b.ToString() & " " & (f(a, b) * f(b, a) - 1).ToString("E2"))
+                    For Each c As Object In unita
+                        If Math.Abs(f(a, b) * f(b, c) / f(a, c) - 1) > 0.001 Then errori.Add(m.Name & " " & a.ToString() & ">" & b.ToString() & ">" & c.ToString() & " " & (f(a, b) * f(b, c) / f(a, c) - 1).ToString("E2"))
+                    Next
+                Next
+            Next
+        Next
+        Assert.True(errori.Count = 0, String.Join(vbLf, errori))
+        ' Areas and volumes follow the lengths; a pressure is a force over an area.
+        Dim circa = Sub(atteso As Double, valore As Double) Assert.InRange(valore / atteso, 0.99999, 1.00001)
+        circa(FattoreConversioneLunghezza(UnitaLunghezza.Foot, UnitaLunghezza.Millimetro) ^ 2, FattoreConversioneSuperficie(UnitaSuperficie.Foot2, UnitaSuperficie.Millimetro2))
+        circa(FattoreConversioneLunghezza(UnitaLunghezza.Inch, UnitaLunghezza.Centimetro) ^ 3, FattoreConversioneVolume(UnitaVolume.Inch3, UnitaVolume.Centimetro3))
+        circa(FattoreConversioneForza(UnitaForza.PoundForce, UnitaForza.Newton) / 0.0254 ^ 2, FattoreConversionePressione(UnitaPressione.PoundForceAlInch2, UnitaPressione.Pascal))
+        circa(FattoreConversioneForza(UnitaForza.KiloNewton, UnitaForza.DecaNewton) * 100, FattoreConversioneCoppia(UnitaCoppia.KiloNewtonPerMetro, UnitaCoppia.DecaNewtonPerCentimetro))
+        Assert.Equal(1 / 980.665, FattoreConversioneAccelerazione(UnitaAccelerazione.CentimetroAlSecondo2, UnitaAccelerazione.Gn), 12)
+        ' Unit weights and pressures between SI and technical units.
+        Assert.Equal(1 / 9.80665, ConvertiPesoDiVolume(1.0, UnitaPesoDiVolume.KiloNewtonAlMetro3, UnitaPesoDiVolume.TonnellataForzaAlMetro3), 12)
+        Assert.Equal(10 / 98066.5, ConvertiPressione(1.0, UnitaPressione.DecaNewtonAlMetro2, UnitaPressione.KiloGrammoForzaAlCentimetro2), 12)
+    End Sub
+
+    <Fact>
     Public Sub NumberTextRoundingMethods()
         Dim cm As Integer = UnitaLunghezza.Centimetro
         Dim cifre As New OpzTestoNumero(OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, 0)

@@ -74,7 +74,22 @@ Public Class GeoMassiTests
         Assert.Equal(eb.Punto.z, db.MaxHim(0), 6)
         Assert.Equal(Math.Sqrt(500 ^ 2 + (G * 0.6) ^ 2), db.MaxVtr(0), 6)
         Assert.Equal(eb.EnergiaTr0, db.MaxEcin(0), 6)
+
+        ' The barrier's report: sample size, then minimum and maximum impact height and speed (cm, cm/s).
+        Dim rel As New RelEInsElementi()
+        GeoCadutaMassi3DRelazione.RelazioneStatisticaBarriera(New GeoCadutaMassi3DRelazione.OpzRelazione(rel), an, 0)
+        Dim tab As RelETabella = DirectCast(rel(0), RelETabella)
+        Assert.Equal("Analisi statistica - Numerosità campione = 1", Testo(tab.Cella(0, 0)))
+        Assert.Equal("Minimo", Testo(tab.Cella(2, 0)))
+        Assert.Equal("Massimo", Testo(tab.Cella(3, 0)))
+        Assert.StartsWith("823", Testo(tab.Cella(2, 1)))
+        Assert.StartsWith("772", Testo(tab.Cella(2, 2)))
+        Assert.Equal(Testo(tab.Cella(2, 1)), Testo(tab.Cella(3, 1)))
     End Sub
+
+    Private Shared Function Testo(c As RelTabCella) As String
+        Return String.Concat(Enumerable.Range(0, c.NumeroInlinea).Select(Function(i) TryCast(c.Leggi(i), RelTesto)).Where(Function(t) t IsNot Nothing).Select(Function(t) t.Stringa))
+    End Function
 
     <Fact>
     Public Sub BlocksLeavingTheSurfaceOrPassingOverABarrier()

@@ -1,0 +1,177 @@
+Imports Xunit
+Imports MideVan
+
+''' <summary>A bored pile as the pile program hands it to the core (vertical, from its top point down).</summary>
+Friend Class PaloProva
+    Implements Geo.IGeoPalo
+    Public Property D As Double = 60
+    Public Property L As Double = 1000
+    Public Property Tipologia As Geo.ModEsecPalo = Geo.ModEsecPalo.Trivellato
+    Public ReadOnly Property P0 As G3dPunto Implements Geo.IGeoPalo.P0
+        Get
+            Return New G3dPunto(0, 0, 0)
+        End Get
+    End Property
+    Public ReadOnly Property P1 As G3dPunto Implements Geo.IGeoPalo.P1
+        Get
+            Return New G3dPunto(0, 0, -L)
+        End Get
+    End Property
+    Public ReadOnly Property QnNum As Integer Implements Geo.IGeoPalo.QnNum
+        Get
+            Return 0
+        End Get
+    End Property
+    Public ReadOnly Property Qn(i As Integer) As Double Implements Geo.IGeoPalo.Qn
+        Get
+            Return 0
+        End Get
+    End Property
+    Public ReadOnly Property Lunghezza As Double Implements Geo.IGeoPalo.Lunghezza
+        Get
+            Return L
+        End Get
+    End Property
+    Public ReadOnly Property Tipo As Geo.ModEsecPalo Implements Geo.IGeoPalo.Tipo
+        Get
+            Return Tipologia
+        End Get
+    End Property
+    Public Function Diametro() As Double Implements Geo.IGeoPalo.Diametro
+        Return D
+    End Function
+    Public Function QbDiametro() As Double Implements Geo.IGeoPalo.QbDiametro
+        Return D
+    End Function
+    Public Function QsMatAttrito(s As MatCoordLim) As Geo.TipoMatAttrito Implements Geo.IGeoPalo.QsMatAttrito
+        Return Geo.TipoMatAttrito.ClsInOpera
+    End Function
+    Public Function QscDiametro(s As MatCoordLim) As Double Implements Geo.IGeoPalo.QscDiametro
+        Return D
+    End Function
+    Public Function QstDiametro(s As MatCoordLim) As Double Implements Geo.IGeoPalo.QstDiametro
+        Return D
+    End Function
+    Public Function PlDiametro(s As MatCoordLim) As Double Implements Geo.IGeoPalo.PlDiametro
+        Return D
+    End Function
+    Public ReadOnly Property QaacNum As Integer Implements Geo.IGeoPalo.QaacNum
+        Get
+            Return 0
+        End Get
+    End Property
+    Public Function QaacZ(i As Integer) As Double Implements Geo.IGeoPalo.QaacZ
+        Return 0
+    End Function
+    Public Function QaacDi(i As Integer) As Double Implements Geo.IGeoPalo.QaacDi
+        Return 0
+    End Function
+    Public Function QaacDe(i As Integer) As Double Implements Geo.IGeoPalo.QaacDe
+        Return 0
+    End Function
+    Public ReadOnly Property QaatNum As Integer Implements Geo.IGeoPalo.QaatNum
+        Get
+            Return 0
+        End Get
+    End Property
+    Public Function QaatZ(i As Integer) As Double Implements Geo.IGeoPalo.QaatZ
+        Return 0
+    End Function
+    Public Function QaatDi(i As Integer) As Double Implements Geo.IGeoPalo.QaatDi
+        Return 0
+    End Function
+    Public Function QaatDe(i As Integer) As Double Implements Geo.IGeoPalo.QaatDe
+        Return 0
+    End Function
+    Public Function Peso() As Double Implements Geo.IGeoPalo.Peso
+        Return Math.PI * D * D / 4 * L * 0.0025
+    End Function
+End Class
+
+''' <summary>Piles (007): base and shaft capacity, mobilisation curve. Units cm, daN.</summary>
+Public Class GeoPaliTests
+
+    ''' <summary>The pile program's data: 10 m bored pile, D 60, in 20 m of clay su 0.5 daN/cm2 (50 kPa), gamma 0.002.</summary>
+    Private Shared Function Dati(palo As PaloProva) As GeoDatiPalo
+        Dim st As New GeoStrPiana2d()
+        st.StrAggiungi("argilla", 0, 0, 0.002, 2000)
+        st(0).Terra.Su(0) = 0.5
+        st(0).Terra.ClasseTerreno = New GeoClasseTerreno(GeoClasseTerreno.SUSottoGruppo.CL)
+        Return New GeoDatiPalo(palo, st)
+    End Function
+
+    <Fact>
+    Public Sub BaseAndShaftCapacityOfABoredPileInClay()
+        Dim dp As GeoDatiPalo = Dati(New PaloProva())
+        Dim opz As New GeoPalo.OpzCalcolo()
+        Dim err As New ErrAscoltaEccezione()
+        Assert.True(dp.Calcola(opz, err))
+        Dim qb As New GeoPaloInsMetQb() With {.MetCoesivoAttivo = True}
+        Dim qs As New GeoPaloInsMetQs() With {.MetAlfaAttivo = True}
+        Assert.True(GeoPalo.CalcolaPortate(dp, {qb}, {qs}, Nothing, Nothing, New GeoPaloInsMetTr() {}, opz, Nothing, err))
+        ' Base: qb = Rc 9 su + sigma_v, Rc = (D + 1)/(2D + 1) for bored piles (D in m), on the base area.
+        Dim rc As Double = (0.6 + 1) / (2 * 0.6 + 1)
+        Dim qlim As Double = rc * 9 * 0.5 + 0.002 * 1000
+        Assert.Equal(qlim, dp.Portate.QbDati(0)(0), 9)
+        Dim ab As Double = Math.PI * 30 ^ 2
+        Assert.Equal(qlim * ab, dp.Portate.Qbc, 6)
+        ' Shaft: alpha su over the whole side, alpha between 0.3 and 1 for 50 kPa; tension 0.7 of it.
+        Dim fs As Double = dp.Portate.QsDati(0, 0).QcFsc(0, 3)
+        Assert.InRange(fs / 0.5, 0.3, 1.0)
+        Assert.Equal(fs * Math.PI * 60 * 1000, dp.Portate.Qsc(), 6)
+        Assert.Equal(0.7 * dp.Portate.Qsc(), dp.Portate.Qst(), 6)
+        Assert.Equal(dp.Portate.Qbc + dp.Portate.Qsc(), dp.Portate.Qtc(), 6)
+
+        ' Mobilisation curve: the shaft is full at s = 0.005 D, the base at s = 0.3 D (settlement negative).
+        Assert.True(GeoPalo.CalcolaCurvaDiMobilitazione(dp, {qb}, {qs}, Nothing, opz, Nothing, err))
+        Dim cv As MatFunLineaSpezzata = dp.CurvaDiMobilitazione.Curva
+        Assert.Equal(0.0, cv.Valore(0), 9)
+        Assert.Equal(-(dp.Portate.Qsc() + dp.Portate.Qbc * 0.005 / 0.3), cv.Valore(-0.005 * 60), 6)
+        Assert.Equal(-dp.Portate.Qtc(), cv.Valore(-0.3 * 60), 6)
+        Assert.Equal(-dp.Portate.Qtc(), cv.Valore(-100), 6)
+        Assert.Equal(dp.Portate.Qst(), cv.Valore(0.005 * 60), 6)
+    End Sub
+
+    <Fact>
+    Public Sub CapacityRulesOfTheMethods()
+        ' Driven piles reduce the clay base by (D + 0.5)/(2D), never above 1.
+        Assert.Equal((0.6 + 0.5) / 1.2, GeoPaloMetQbCoesivo.CalcolaRc(60, Geo.ModEsecPalo.Infisso), 9)
+        Assert.Equal(1.0, GeoPaloMetQbCoesivo.CalcolaRc(40, Geo.ModEsecPalo.Infisso), 9)
+        Assert.Equal(1.0, GeoPaloMetQbCoesivo.CalcolaRc(0, Geo.ModEsecPalo.Trivellato), 9)
+        ' Nq of deep foundations: Vesic (1 + tan phi) e^(pi tan phi) tan²(45 + phi/2); Berezantzev's table.
+        Dim t As Double = Math.Tan(Math.PI / 6)
+        Assert.Equal((1 + t) * Math.Exp(Math.PI * t) * 3, Geo.NqVesic(30), 9)
+        Assert.Equal(30 + 0.6 * 10 / 1.9, Geo.NqBerezantzev(30), 9)
+        Assert.Equal(0.0, Geo.NqBerezantzev(20), 9)
+        Assert.Equal(500.0, Geo.NqBerezantzev(46), 9)
+        ' Mobilisation built from the transfer curves of the layer (clay, bored: shaft full at
+        ' s/D 0.005, base at 0.3), each scaled to its capacity.
+        Dim dc As GeoDatiPalo = Dati(New PaloProva())
+        Dim oc As New GeoPalo.OpzCalcolo() With {.CurMobUsaCTr = True}
+        Dim qb As New GeoPaloInsMetQb() With {.MetCoesivoAttivo = True}
+        Dim qs As New GeoPaloInsMetQs() With {.MetAlfaAttivo = True}
+        Assert.True(dc.Calcola(oc, New ErrAscoltaEccezione()))
+        GeoPalo.CalcolaPortate(dc, {qb}, {qs}, Nothing, Nothing, New GeoPaloInsMetTr() {}, oc, Nothing, New ErrAscoltaEccezione())
+        Dim cts As MatFunLineaSpezzata = qs.DatiCurvaTrasferimento(dc, 0).Curva
+        Dim ctb As MatFunLineaSpezzata = qb.DatiCurvaTrasferimento(dc, 0).Curva
+        Assert.True(GeoPalo.CalcolaCurvaDiMobilitazione(dc, {qb}, {qs}, Nothing, oc, Nothing, New ErrAscoltaEccezione()))
+        Dim cv As MatFunLineaSpezzata = dc.CurvaDiMobilitazione.Curva
+        For Each sd As Double In {0.005, 0.3}
+            Assert.Equal(-(dc.Portate.Qsc() * cts.Valore(sd) + dc.Portate.Qbc * ctb.Valore(sd)), cv.Valore(-sd * 60), 6)
+        Next
+        Assert.Equal(dc.Portate.Qst() * cts.Valore(0.005), cv.Valore(0.005 * 60), 6)
+
+        ' A layer with no method gives no capacity.
+        Dim dp As GeoDatiPalo = Dati(New PaloProva())
+        Dim opz As New GeoPalo.OpzCalcolo()
+        Assert.True(dp.Calcola(opz, New ErrAscoltaEccezione()))
+        GeoPalo.CalcolaPortate(dp, New GeoPaloInsMetQb() {}, New GeoPaloInsMetQs() {}, Nothing, Nothing, New GeoPaloInsMetTr() {}, opz, Nothing, New ErrAscoltaElenco())
+        Assert.Equal(0.0, dp.Portate.Qtc())
+        ' A pile without soil data is refused.
+        Dim vuoto As New GeoDatiPalo(New PaloProva(), Nothing)
+        Dim el As New ErrAscoltaElenco()
+        Assert.False(vuoto.Calcola(opz, el))
+        Assert.Equal(1, el.Numero)
+    End Sub
+
+End Class
