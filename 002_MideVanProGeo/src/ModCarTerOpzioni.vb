@@ -871,35 +871,35 @@ Imports MideVan.UMis
         ' Line widths, text heights and probability-density coefficients must be strictly
         ' positive. Zero and negatives are both reported, with 0 as the limit.
         If m_dis_stcd <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto contorno diagrammi non valido.", m_dis_stcd, 0)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto contorno diagrammi non valido.", m_dis_stcd, 0, UMisGrandezza.Nessuna)
         End If
         If m_dis_st1dv <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto stile 1 diagrammi valori non valido.", m_dis_st1dv, 0)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto stile 1 diagrammi valori non valido.", m_dis_st1dv, 0, UMisGrandezza.Nessuna)
         End If
         If m_dis_st2dv <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto stile 2 diagrammi valori non valido.", m_dis_st2dv, 0)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto stile 2 diagrammi valori non valido.", m_dis_st2dv, 0, UMisGrandezza.Nessuna)
         End If
         If m_dis_atti <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi titoli non valido.", m_dis_atti, 0)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi titoli non valido.", m_dis_atti, 0, UMisGrandezza.Nessuna)
         End If
         If m_dis_atno <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi normali non valido.", m_dis_atno, 0)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi normali non valido.", m_dis_atno, 0, UMisGrandezza.Nessuna)
         End If
         If m_dis_atpi <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi piccoli non valido.", m_dis_atpi, 0)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi piccoli non valido.", m_dis_atpi, 0, UMisGrandezza.Nessuna)
         End If
         If m_dis_atmp <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi molto piccoli non valido.", m_dis_atmp, 0)
+            aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi molto piccoli non valido.", m_dis_atmp, 0, UMisGrandezza.Nessuna)
         End If
         If m_dis_ignc <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Istogrammi: numero di classi per il raggruppamento dei dati non valido.", m_dis_ignc, 3)
+            aee.ErroreNumeroOltreLimiteInf("Istogrammi: numero di classi per il raggruppamento dei dati non valido.", m_dis_ignc, 3, UMisGrandezza.Nessuna)
         End If
         ' Column-width coefficients (m_dis_cl*) and colours are not checked in this method.
         If m_dis_dpct <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Diagrammi densità probabilità: coefficiente per altezza testi non valido.", m_dis_dpct, 0)
+            aee.ErroreNumeroOltreLimiteInf("Diagrammi densità probabilità: coefficiente per altezza testi non valido.", m_dis_dpct, 0, UMisGrandezza.Nessuna)
         End If
         If m_dis_dpcs <= 0 Then
-            aee.ErroreNumeroOltreLimiteInf("Diagrammi densità probabilità: coefficiente per spessore tratto grafici non valido.", m_dis_dpcs, 0)
+            aee.ErroreNumeroOltreLimiteInf("Diagrammi densità probabilità: coefficiente per spessore tratto grafici non valido.", m_dis_dpcs, 0, UMisGrandezza.Nessuna)
         End If
         ' The accepted range is 0.1 inclusive up to 1000 exclusive. For example, 0.1 and 999.9
         ' pass, while 0.09 and 1000 are reported.

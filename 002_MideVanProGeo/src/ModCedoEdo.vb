@@ -386,7 +386,7 @@ Public NotInheritable Class ModCedoEdo
                 'Stile tratti
                 dis.Stili.AttivaStileTratto(m_stt_str)
                 'Recupero posizione fondazione
-                m_d.FonRettSotto(m_d.Stratigrafia.ZMax(), qmin, pst, dz, zz)
+                m_d.FonRettSotto(qmin, drad, pst, dz, zz)
                 'Disegno linee
                 For i = 1 To m_d.StrNumero - 1
                     'Se la quota e' all'interno dello scavo

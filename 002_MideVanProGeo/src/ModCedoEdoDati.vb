@@ -629,6 +629,35 @@
         Return -0.5 * Me.FonBase
     End Function
     '
+    ' rettangoli del disegno: sotto la fondazione e ai suoi lati
+    '
+    ''' <summary>
+    ''' Band under the footing base m_tc_z down to zinf, widened by larg on each side like the
+    ''' soil of FonPoliCirc: p is its top-left corner, lar its width and alt its height.
+    ''' </summary>
+    Friend Sub FonRettSotto(ByVal zinf As Double, ByVal larg As Double, ByRef p As G2dPunto, ByRef lar As Double, ByRef alt As Double)
+        lar = Me.FonBase + 2.0 * larg
+        alt = Me.m_tc_z - zinf
+        p = New G2dPunto(Me.FonXMin - larg, Me.m_tc_z)
+    End Sub
+    ''' <summary>
+    ''' Frame left of the soil band of FonPoliCirc(zsup, zinf, larg), 2 * larg wide, a quarter of
+    ''' its width away, spanning zsup down to zinf: p is its top-left corner.
+    ''' </summary>
+    Friend Sub FonRettLatoSx(ByVal zsup As Double, ByVal zinf As Double, ByVal larg As Double, ByRef p As G2dPunto, ByRef lar As Double, ByRef alt As Double)
+        lar = 2.0 * larg
+        alt = zsup - zinf
+        p = New G2dPunto(Me.FonXMin - larg - 1.25 * lar, zsup)
+    End Sub
+    ''' <summary>
+    ''' Frame right of the soil band, the mirror of FonRettLatoSx.
+    ''' </summary>
+    Friend Sub FonRettLatoDx(ByVal zsup As Double, ByVal zinf As Double, ByVal larg As Double, ByRef p As G2dPunto, ByRef lar As Double, ByRef alt As Double)
+        lar = 2.0 * larg
+        alt = zsup - zinf
+        p = New G2dPunto(Me.FonXMax + larg + 0.25 * lar, zsup)
+    End Sub
+    '
     ' -----------------------------------------------------
     ' parametri specifici della scritture XML
     ' -----------------------------------------------------

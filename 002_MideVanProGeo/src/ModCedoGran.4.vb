@@ -206,7 +206,7 @@ Partial Public NotInheritable Class ModCedoGran
         End If
         For i = 0 To Stra.NumeroStrati - 1
             ' ZTerrenoInd fills zi and zf as the top and bottom of layer i.
-            Stra.ZTerrenoInd(i, zi, zf)
+            Stra.ZStratoInd(i, zi, zf)
             rig = New RelTabRiga(ris)
             cel = New RelTabCella(rig) : cel.Inserisci(String.Format("{0}", i + 1))
             cel = New RelTabCella(rig) : cel.Inserisci(Stra.StratoInd(i).Nome)

@@ -677,7 +677,7 @@ Imports System.Xml
     End Get
     Set(ByVal Value As Double)
       If NInd(Me.m_spt, i) <> Value Then
-        NInd(Me.m_spt, i) = Value
+        NInd(Me.m_spt, i, Value)
         Me.SegnalaModifica()
         Me.ControllaDatoInserito()
       End If

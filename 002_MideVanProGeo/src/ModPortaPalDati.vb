@@ -2102,11 +2102,11 @@ Public NotInheritable Class ModPortaPalDati
                 ' with no active method.
                 Select Case Me.m_str.Strato(Me.m_mqb.Count - 1).Terra.ClasseTerreno.Categoria
                     Case GeoClasseTerreno.SUCategoria.TerraAGranaFine
-                        Me.m_mqb(Me.m_mqb.Count - 1).Attiva(Geo.MCalPaloQb.Nordlund) = True
-                        Me.m_mqb(Me.m_mqb.Count - 1).MetVesicDati.MetFi = GeoPaloMetQbVesic.MetodoFi.Audibert
-                        Me.m_mqb(Me.m_mqb.Count - 1).MetVesicDati.MetZcSuD = GeoPaloMetQbVesic.MetodoZcSuD.Cband
+                        ' Not in the core's method list (no such method to compute): Me.m_mqb(Me.m_mqb.Count - 1).Attiva(Geo.MCalPaloQb.Nordlund) = True
+                        ' Not in the core's method list (no such method to compute): Me.m_mqb(Me.m_mqb.Count - 1).MetVesicDati.MetFi = GeoPaloMetQbVesic.MetodoFi.Audibert
+                        ' Not in the core's method list (no such method to compute): Me.m_mqb(Me.m_mqb.Count - 1).MetVesicDati.MetZcSuD = GeoPaloMetQbVesic.MetodoZcSuD.Cband
                     Case GeoClasseTerreno.SUCategoria.TerraAGranaGrossa
-                        Me.m_mqb(Me.m_mqb.Count - 1).Attiva(Geo.MCalPaloQb.MenardLCPC) = True
+                        ' Not in the core's method list (no such method to compute): Me.m_mqb(Me.m_mqb.Count - 1).Attiva(Geo.MCalPaloQb.MenardLCPC) = True
                 End Select
             Loop
         ElseIf Me.m_str.StrNumero < Me.m_mqb.Count Then
@@ -2121,14 +2121,14 @@ Public NotInheritable Class ModPortaPalDati
                 Me.m_mqs.Add(New GeoPaloInsMetQs)
                 Select Case Me.m_str.Strato(Me.m_mqs.Count - 1).Terra.ClasseTerreno.Categoria
                     Case GeoClasseTerreno.SUCategoria.TerraAGranaFine
-                        Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.Kulhavy) = True
-                        Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.BassetteBalon) = True
+                        Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.Kulhavy, True)
+                        ' Not in the core's method list (no such method to compute): Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.BassetteBalon) = True
                         Me.m_mqs(Me.m_mqs.Count - 1).MetKulhavyDati.KSuK0 = 0.5
                         Me.m_mqs(Me.m_mqs.Count - 1).MetKulhavyDati.DeltaSuFi = 0.5
                     Case GeoClasseTerreno.SUCategoria.TerraAGranaGrossa
-                        Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.BurlandCestari) = True
-                        Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.Flaate) = True
-                        Me.m_mqs(Me.m_mqs.Count - 1).MetBetaDati.MetBeta = GeoPaloMetQsBeta.MetodoBeta.Ave2_Viggiani
+                        ' Not in the core's method list (no such method to compute): Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.BurlandCestari) = True
+                        ' Not in the core's method list (no such method to compute): Me.m_mqs(Me.m_mqs.Count - 1).Attiva(Geo.MCalPaloQs.Flaate) = True
+                        ' Not in the core's method list (no such method to compute): Me.m_mqs(Me.m_mqs.Count - 1).MetBetaDati.MetBeta = GeoPaloMetQsBeta.MetodoBeta.Ave2_Viggiani
                 End Select
             Loop
         ElseIf Me.m_str.StrNumero < Me.m_mqs.Count Then
@@ -2141,7 +2141,7 @@ Public NotInheritable Class ModPortaPalDati
                 ' Tension defaults do not depend on the soil category. The same two settings are
                 ' used when a version 1.0 file is loaded.
                 Me.m_mtr.Add(New GeoPaloInsMetTr)
-                Me.m_mtr(Me.m_mtr.Count - 1).Attiva(Geo.MCalPaloTr.Broms) = True
+                Me.m_mtr(Me.m_mtr.Count - 1).Attiva(Geo.MCalPaloTr.Broms, True)
                 Me.m_mtr(Me.m_mtr.Count - 1).MetBromsDati.MetPl = GeoPaloMetTrBroms.MetodoPl.DaClassificazione
             Loop
         ElseIf Me.m_str.StrNumero < Me.m_mtr.Count Then
@@ -2413,7 +2413,7 @@ Public NotInheritable Class ModPortaPalDati
                 Me.m_mtr.Capacity = nqs
                 For i As Integer = 0 To nqs - 1
                     Me.m_mtr.Add(New GeoPaloInsMetTr)
-                    Me.m_mtr(Me.m_mtr.Count - 1).Attiva(Geo.MCalPaloTr.Broms) = True
+                    Me.m_mtr(Me.m_mtr.Count - 1).Attiva(Geo.MCalPaloTr.Broms, True)
                     Me.m_mtr(Me.m_mtr.Count - 1).MetBromsDati.MetPl = GeoPaloMetTrBroms.MetodoPl.DaClassificazione
                 Next i
             End If

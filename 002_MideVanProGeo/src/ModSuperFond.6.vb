@@ -105,8 +105,8 @@ Partial Public NotInheritable Class ModSuperFond
          m_fsm_gcoe = NorNTC17gen18.TabCap6p2pII.GammaCoe(NorNTC17gen18.ColonnaMateriale.M1)
          m_fsm_gsu = NorNTC17gen18.TabCap6p2pII.GammaSu(NorNTC17gen18.ColonnaMateriale.M1)
          m_fsm_ggt = NorNTC17gen18.TabCap6p2pII.GammaGt(NorNTC17gen18.ColonnaMateriale.M1)
-         m_fsr_grv = NorNTC17gen18.TabCap6p4pI.GammaCapPor(NorNTC17gen18.ColonnaResistenza.R1)
-         m_fsr_grh = NorNTC17gen18.TabCap6p4pI.GammaSco(NorNTC17gen18.ColonnaResistenza.R1)
+         m_fsr_grv = NorNTC17gen18.TabCap6p4pI.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R1)
+         m_fsr_grh = NorNTC17gen18.TabCap6p4pI.GammaSco(NorNTC14gen08.ColonnaResistenza.R1)
          m_kh = 0
       End Sub
 
@@ -245,8 +245,8 @@ Partial Public NotInheritable Class ModSuperFond
             m_fsr_grv = NorNTC17gen18.TabCap6p5pI.GammaCapPor(NorNTC17gen18.ColonnaResistenza.R3)
             m_fsr_grh = NorNTC17gen18.TabCap6p5pI.GammaSco(NorNTC17gen18.ColonnaResistenza.R3)
          Else
-            m_fsr_grv = NorNTC17gen18.TabCap6p4pI.GammaCapPor(NorNTC17gen18.ColonnaResistenza.R3)
-            m_fsr_grh = NorNTC17gen18.TabCap6p4pI.GammaSco(NorNTC17gen18.ColonnaResistenza.R3)
+            m_fsr_grv = NorNTC17gen18.TabCap6p4pI.GammaCapPor(NorNTC14gen08.ColonnaResistenza.R3)
+            m_fsr_grh = NorNTC17gen18.TabCap6p4pI.GammaSco(NorNTC14gen08.ColonnaResistenza.R3)
          End If
          m_kh = 0
       End Sub
@@ -574,25 +574,25 @@ Partial Public NotInheritable Class ModSuperFond
          m_z0 = st.z0
          ' Phi, c and su fall back to 0 when the layer does not define them.
          m_fi = 0.0#         'Angolo d'attrito efficace
-         If st.Str(s).FiDef Then
-            m_fi = st.Str(s).Fi 'Angolo d'attrito efficace
+         If st.Strato(s).FiDef Then
+            m_fi = st.Strato(s).Fi 'Angolo d'attrito efficace
          End If
          m_coe = 0.0#        'Coesione efficace
-         If st.Str(s).CoeDef Then
-            m_coe = st.Str(s).Coe        'Coesione efficace
+         If st.Strato(s).CoeDef Then
+            m_coe = st.Strato(s).Coe        'Coesione efficace
          End If
          m_su = 0.0          'Resistenza non drenata
-         If st.Str(s).SuDef Then
-            m_su = st.Str(s).Su   'Resistenza non drenata
+         If st.Strato(s).SuDef Then
+            m_su = st.Strato(s).Su   'Resistenza non drenata
          End If
 
          ' The unit weights instead keep their previous values when the layer leaves them
          ' undefined.
-         If st.Str(s).GdDef Then
-            m_gd = st.Str(s).Gd      'Peso di volume secco
+         If st.Strato(s).GdDef Then
+            m_gd = st.Strato(s).Gd      'Peso di volume secco
          End If
-         If st.Str(s).GtDef Then
-            m_gt = st.Str(s).Gt     'Peso di volume saturo
+         If st.Strato(s).GtDef Then
+            m_gt = st.Strato(s).Gt     'Peso di volume saturo
          End If
          ' If no water table is found at z, m_fa is left as it was; it is never switched off here.
          ' Inclination, modG, wall friction, uplift and passive-limit settings are never read from
@@ -600,9 +600,9 @@ Partial Public NotInheritable Class ModSuperFond
          f = st.FaldaQuota(z)
          If f >= 0 Then
             m_fa = True
-            m_fz = st.Fal(f).z0
-            If st.Fal(f).GwDef Then
-               m_fg = st.Fal(f).Gw
+            m_fz = st.Falda(f).z0
+            If st.Falda(f).GwDef Then
+               m_fg = st.Falda(f).Gw
             End If
          End If
          Return True
@@ -613,28 +613,28 @@ Partial Public NotInheritable Class ModSuperFond
          st.StrSvuota()
          st.z0 = m_z0
          st.StrAggiungi()
-         st.Str(0).Nome = "Strato 1"
-         st.Str(0).Altezza = 800.0#
-         st.Str(0).Descrizione = String.Empty
-         st.Str(0).ReimpostaDatiGeotecnici()
+         st.Strato(0).Nome = "Strato 1"
+         st.Strato(0).Altezza = 800.0#
+         st.Strato(0).Descrizione = String.Empty
+         st.Strato(0).ReimpostaDatiGeotecnici()
          ' Only positive strength values are written. Zero or negative ones leave what
          ' ReimpostaDatiGeotecnici set.
-         If m_coe > 0 Then st.Str(0).Coe = m_coe
-         If m_fi > 0 Then st.Str(0).Fi = m_fi
-         If m_su > 0 Then st.Str(0).Su = m_su
-         st.Str(0).Gd = m_gd
-         st.Str(0).Gt = m_gt
+         If m_coe > 0 Then st.Strato(0).Coe = m_coe
+         If m_fi > 0 Then st.Strato(0).Fi = m_fi
+         If m_su > 0 Then st.Strato(0).Su = m_su
+         st.Strato(0).Gd = m_gd
+         st.Strato(0).Gt = m_gt
 
          st.FalSvuota()
          If (m_fa) Then
             st.FalAggiungi()
-            st.Fal(0).z0 = m_fz
+            st.Falda(0).z0 = m_fz
             ' The water body ends at the layer bottom, e.g. z0 = 50 gives z1 = -750. If that is
             ' not below the water top, z1 is set 300 below it so that z1 < z0 always holds.
-            st.Fal(0).z1 = m_z0 - st.Str(0).Altezza
-            If st.Fal(0).z1 >= st.Fal(0).z0 Then st.Fal(0).z1 = st.Fal(0).z0 - 300
-            st.Fal(0).UsaZp = False
-            st.Fal(0).zp = st.Fal(0).z0
+            st.Falda(0).z1 = m_z0 - st.Strato(0).Altezza
+            If st.Falda(0).z1 >= st.Falda(0).z0 Then st.Falda(0).z1 = st.Falda(0).z0 - 300
+            st.Falda(0).UsaZp = False
+            st.Falda(0).zp = st.Falda(0).z0
          End If
       End Sub
 

@@ -1359,6 +1359,35 @@ Public Module G3d
 		Return v1 + v2 + v3
 	End Function
 
+	''' <summary>Individua volume e centroide del solido racchiuso tra 2 triangoli (sezione di cilindro a base triangolare)</summary>
+	''' <param name="pa0">Coordinate punto A0</param>
+	''' <param name="pa1">Coordinate punto A1</param>
+	''' <param name="pa2">Coordinate punto A2</param>
+	''' <param name="pb0">Coordinate punto B0</param>
+	''' <param name="pb1">Coordinate punto B1</param>
+	''' <param name="pb2">Coordinate punto B2</param>
+	''' <param name="c">Centroide del solido</param>
+	''' <returns>Volume individuato</returns>
+	Public Function CentroideSezioneCilindroTri(pa0 As G3dPunto, pa1 As G3dPunto, pa2 As G3dPunto, pb0 As G3dPunto, pb1 As G3dPunto, pb2 As G3dPunto, ByRef c As G3dPunto) As Double
+		' The same three tetrahedra as VolumeTraTriangoli; the centroid is their volume-weighted mean.
+		Dim t(,) As G3dPunto = {{pa0, pa1, pa2, pb0}, {pa1, pa2, pb2, pb0}, {pa1, pb1, pb2, pb0}}
+		Dim v As Double = 0.0, x As Double = 0.0, y As Double = 0.0, z As Double = 0.0
+		For i As Integer = 0 To 2
+			Dim vi As Double = G3d.VolumeTetraedro(t(i, 0), t(i, 1), t(i, 2), t(i, 3))
+			Dim ci As G3dPunto = G3d.CentroideTetraedro(t(i, 0), t(i, 1), t(i, 2), t(i, 3))
+			v += vi : x += vi * ci.x : y += vi * ci.y : z += vi * ci.z
+		Next
+		If v > 0.0 Then
+			c = New G3dPunto(x / v, y / v, z / v)
+		Else
+			' A flat solid has no volume to weight by: the mean of the six points is used.
+			c = New G3dPunto((pa0.x + pa1.x + pa2.x + pb0.x + pb1.x + pb2.x) / 6.0, _
+							 (pa0.y + pa1.y + pa2.y + pb0.y + pb1.y + pb2.y) / 6.0, _
+							 (pa0.z + pa1.z + pa2.z + pb0.z + pb1.z + pb2.z) / 6.0)
+		End If
+		Return v
+	End Function
+
 	''' <summary>Individua il volume racchiuso tra 2 quadrilateri</summary>
 	''' <param name="pa0">Coordinate punto A0</param>
 	''' <param name="pa1">Coordinate punto A1</param>

@@ -201,11 +201,11 @@ Module Disegni
         If dis_forze Then
             ' Each force arrow is skipped when its value is zero. Without dis_forze, both arrows
             ' are always drawn at a fixed 20x20 size.
-            If cr1_Hed(ind) <> 0 Then dis.AggiungiVettore(cent, v1, True, , aRaggio, , Color.Red)
-            If cr1_Fed(ind) <> 0 Then dis.AggiungiVettore(cent.Traslato(0, v2.Modulo), v2, True, , aRaggio, , Color.Red)
+            If cr1_Hed(ind) <> 0 Then dis.AggiungiVettore(cent, v1, True, aRaggio, , Color.Red)
+            If cr1_Fed(ind) <> 0 Then dis.AggiungiVettore(cent.Traslato(0, v2.Modulo), v2, True, aRaggio, , Color.Red)
         Else
-            dis.AggiungiVettore(cent, v1, True, , aRaggio, , Color.Red)
-            dis.AggiungiVettore(cent.Traslato(0, v2.Modulo), v2, True, , aRaggio, , Color.Red)
+            dis.AggiungiVettore(cent, v1, True, aRaggio, , Color.Red)
+            dis.AggiungiVettore(cent.Traslato(0, v2.Modulo), v2, True, aRaggio, , Color.Red)
         End If
 
         Dim p11 As G2dPunto = cent.Traslato(-cent.x * 2, 0)

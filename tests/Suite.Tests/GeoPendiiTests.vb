@@ -78,6 +78,14 @@ Public Class GeoPendiiTests
         Dim conH As Double = res / (res / fel + 100.0 * 500 / R)
         Assert.Equal(conH, Fs(p, Geo.MCalPendioEquLimite.Fellenius), 4)
         Assert.Equal(conH, Fs(p, Geo.MCalPendioEquLimite.BishopSemplificato), 4)
+
+        ' Earthquake kh = 0.1 outwards: kh W (yc - yG) / R more driving force, with the centroids
+        ' of the segment (on the bisector, dseg from the centre) and of the triangle.
+        Dim sis As GeoStabilitaPendioStrisce = Pendio(0, 0.5)
+        sis.SuperficiScivolamento.SuperficiLibere.AggiungiSupCircolare(New G2dPunto(-500, 500), R)
+        sis.Azioni = New GeoStabilitaPendioStrisce.DatiAzioni(True, 0.1, 0)
+        Dim ms As Double = 0.1 * 0.002 * (aseg * dseg * 2000 / Math.Sqrt(1000 ^ 2 + 2000 ^ 2) + 500000 * (500 + 1000 / 3.0))
+        Assert.Equal(res / (res / fel + ms / R), Fs(sis, Geo.MCalPendioEquLimite.Fellenius), 3)
     End Sub
 
 End Class

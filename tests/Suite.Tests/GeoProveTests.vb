@@ -45,6 +45,53 @@ Public Class GeoProveTests
         Assert.Equal({Geo.SptCorrelazioneDr.Meyerhof57, Geo.SptCorrelazioneDr.Skempton86}, met.ElencoMetodiAttivi())
     End Sub
 
+    ''' <summary>The texts of a report, one per paragraph, title or table cell.</summary>
+    Private Shared Function Testi(el As Object) As List(Of String)
+        Dim r As New List(Of String)
+        If TypeOf el Is RelEInsElementi Then
+            Dim ins As RelEInsElementi = DirectCast(el, RelEInsElementi)
+            For i As Integer = 0 To ins.Numero - 1
+                r.AddRange(Testi(ins(i)))
+            Next
+        ElseIf TypeOf el Is RelETitolo Then
+            r.Add(DirectCast(el, RelETitolo).Stringa)
+        ElseIf TypeOf el Is RelEParagrafo Then
+            Dim p As RelEParagrafo = DirectCast(el, RelEParagrafo)
+            r.Add(String.Concat(Enumerable.Range(0, p.NumeroInlinea).Select(Function(i) TryCast(p.Leggi(i), RelTesto)).Where(Function(t) t IsNot Nothing).Select(Function(t) t.Stringa)))
+        ElseIf TypeOf el Is RelETabella Then
+            Dim t As RelETabella = DirectCast(el, RelETabella)
+            For i As Integer = 0 To t.NumeroRighe - 1
+                Dim riga As RelTabRiga = t.LeggiInd(i)
+                For j As Integer = 0 To riga.NumeroCelle - 1
+                    Dim c As RelTabCella = riga.Leggi(j)
+                    r.Add(String.Concat(Enumerable.Range(0, c.NumeroInlinea).Select(Function(k) TryCast(c.Leggi(k), RelTesto)).Where(Function(x) x IsNot Nothing).Select(Function(x) x.Stringa)))
+                Next
+            Next
+        End If
+        Return r
+    End Function
+
+    <Fact>
+    Public Sub LayerInterpretationReport()
+        ' The layer window's report (EstDatiProgramma.ApriIntStrato): Dr by Meyerhof 1957 with its table.
+        Dim it As New GeoIntStrato()
+        Dim rel As New RelEInsElementi()
+        it.CreaRelazione(0, 0, -1, False, False, False, True, New GeoInterpretazione.OpzRelazione(rel))
+        Assert.Equal({"Errore: dati non definiti."}, Testi(rel))
+        it.Sondaggio = Sabbia().SondaggioVerticale()
+        it.ProveSpt.Add(Spt(-300, 12, -500, 20))
+        it.IntMetodi.IntSptDrAttivo = True
+        it.IntMetodi.IntSptDr.Meyerhof57Attivo = True
+        rel = New RelEInsElementi()
+        it.CreaRelazione(0, 0, -1, False, False, False, True, New GeoInterpretazione.OpzRelazione(rel))
+        Dim t As List(Of String) = Testi(rel)
+        Dim dr As Double = 100 * 0.21 * Math.Sqrt(20 / (1.0 / KgCm2 + 0.7))
+        Dim i As Integer = t.IndexOf("-500")
+        Assert.True(i > 0, String.Join("|", t))
+        Assert.Equal("20", t(i + 1))
+        Assert.Equal(dr.ToString("0.###"), t(i + 2))
+    End Sub
+
     <Fact>
     Public Sub SptBlowCountCorrections()
         ' Skempton 1986: bore 11.5-15-20 cm gives 1-1.05-1.15, rods up to 4/6/10 m 0.75/0.85/0.95,
@@ -149,6 +196,38 @@ Public Class GeoProveTests
         c.InserisciSondaggioQuota(-200, 30, 0.6, 0, 0, 0)
         Assert.Equal({-100.0, -200.0, -300.0}, Enumerable.Range(0, c.NumeroSondaggi).Select(Function(i) c.Z(i)))
         Assert.Equal(30.0, c.Qc(1))
+    End Sub
+
+    <Fact>
+    Public Sub StratigraphyRecordIntoTheSoilModel()
+        ' The record the programs keep (CtlStratigrafia) with a 2 m silt over 3 m of clay, ground
+        ' at 0, water from 1 m down, copied into the soil model as the pile program does.
+        Dim cst As New CtlStratigrafia()
+        cst.StrAggiungi("limo", 0, 28, 0.0018, 200)
+        cst.StrAggiungi("argilla", 0.4, 0.002, 300)
+        cst(0).Gt = 0.0018
+        cst(1).Gt = 0.002
+        cst.FalAggiungi(-100, -500)
+        ' A point on an interface belongs to the layer below; outside the soil there is none.
+        Assert.Equal(0, cst.StratoQuota(-100))
+        Assert.Equal(1, cst.StratoQuota(-200))
+        Assert.Equal(1, cst.StratoQuota(-500))
+        Assert.Equal(-1, cst.StratoQuota(-501))
+        Assert.Equal(-500.0, cst.QuotaInferioreTerreno())
+        Dim st As New GeoStrPiana2d()
+        st.CopiaDatiDaCtl(cst)
+        Assert.Equal(2, st.StrNumero())
+        Assert.Equal(0.4, st(1).Terra.Su(0), 9)
+        Assert.Equal(28.0, st(0).Terra.Fi(0), 9)
+        Dim sv As GeoSondStrPiana2d = st.SondaggioVerticale()
+        Dim sig As Double = 200 * 0.0018 + 200 * 0.002
+        Assert.Equal(sig, sv.TensSigmav(-400), 9)
+        Assert.Equal(sig - 300 * st.Falda(0).Fluido.Gw, sv.TensSigma1v(-400), 9)
+        ' Excavating to 3 m drops the silt and shortens the clay.
+        cst.Sbanca(-300)
+        Assert.Equal(1, cst.StrNumero)
+        Assert.Equal(200.0, cst(0).Altezza, 9)
+        Assert.Equal(-300.0, cst.z0, 9)
     End Sub
 
     <Fact>

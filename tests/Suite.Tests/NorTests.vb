@@ -77,6 +77,21 @@ Public Class NorTests
     End Sub
 
     <Fact>
+    Public Sub Ntc08ConcreteAndAllowableStresses()
+        ' NTC 2008 keeps its own table (no C30/37) and switches to the high-strength formulas above 50 MPa.
+        Assert.Equal(0.83 * 350, NorNTC14gen08.ClsFck(NorNTC14gen08.ClasseCLS.C_28_35), 9)
+        Assert.Equal(10 * 0.3 * 50.0 ^ (2.0 / 3.0), NorNTC14gen08.ClsFctm(500), 9)
+        Assert.Equal(10 * 2.12 * Math.Log(1 + 6.8), NorNTC14gen08.ClsFctm(600), 9)
+        Assert.Equal(0.35, NorNTC14gen08.ClsEpscu(500), 9)
+        Assert.Equal(0.26 + 3.5 * 0.2 ^ 4, NorNTC14gen08.ClsEpscu(700), 9)
+        ' Allowable stresses (DM 1996 method): sigma_c = 60 + (Rck - 150)/4, tau_c0 = 4 + (Rck - 150)/75,
+        ' tau_c1 = 14 + (Rck - 150)/35 (daN/cm2).
+        Assert.Equal(85.0, NorNTC14gen08.ClsTensAmm(250), 9)
+        Assert.Equal(4 + 100 / 75.0, NorNTC14gen08.ClsTauC0(250), 9)
+        Assert.Equal(14 + 100 / 35.0, NorNTC14gen08.ClsTauC1(250), 9)
+    End Sub
+
+    <Fact>
     Public Sub BarSteelAndPrestressingClasses()
         ' A bar of class B450C with ft/fy 1.5: the table yield strength, ftk capped at 1.35 fyk.
         Dim bar As New NorNTC17gen18.DatiBar() With {.Classe = NorNTC17gen18.ClasseBar.B450C, .FtFyk = 1.5}
@@ -193,6 +208,43 @@ Public Class NorTests
         Assert.Equal(1.0, p.GammaBTri(NorNTC14gen08.ColonnaResistenza.R1))
         ' NTC18 takes the same pile table.
         Assert.Equal(1.35, NorNTC17gen18.TabCap6p4pII.GammaBTri(NorNTC17gen18.ColonnaResistenza.R3))
+    End Sub
+
+    <Fact>
+    Public Sub SpectralParametersOfASiteFromTheGrid()
+        ' Four grid nodes 0.1° apart, as EstFrmPrineraNTC18ParSpeRet reads them; ag, F0, Tc* at
+        ' TR 475 and 975 years differ from node to node.
+        Dim ret As New NorNTC17gen18.ParSpeReticolo()
+        Dim lon As Double() = {12.0, 12.1, 12.1, 12.0}, lat As Double() = {42.0, 42.0, 42.1, 42.1}
+        For k As Integer = 0 To 3
+            Dim d As New NorNTC17gen18.ParSpeDatoPunto() With {.Id = k + 1, .Longitudine = lon(k), .Latitudine = lat(k)}
+            d.DatiTr475.Ag = 0.1 + 0.01 * k : d.DatiTr475.F0 = 2.4 + 0.1 * k : d.DatiTr475.Tc = 0.3
+            d.DatiTr975.Ag = 0.16 + 0.01 * k : d.DatiTr975.F0 = 2.5 + 0.1 * k : d.DatiTr975.Tc = 0.32
+            d.DatiTr30.Ag = 0.05
+            ret.Aggiungi(d)
+        Next
+        ' Annex A: between tabulated periods log p = log p1 + log(p2/p1) log(TR/TR1)/log(TR2/TR1);
+        ' between nodes p = sum(p_i/d_i) / sum(1/d_i).
+        Dim tr As Double = 712
+        Dim r As Double = Math.Log(tr / 475) / Math.Log(975 / 475.0)
+        Dim x As Double = 12.03, y As Double = 42.06
+        Dim i0, i1, i2, i3 As Integer
+        Assert.True(ret.TrovaPunti(x, y, i0, i1, i2, i3))
+        Assert.Equal({0, 1, 2, 3}, {i0, i1, i2, i3}.OrderBy(Function(i) i))
+        Dim num, den As Double
+        For k As Integer = 0 To 3
+            Dim ag As Double = Math.Exp(Math.Log(0.1 + 0.01 * k) + Math.Log((0.16 + 0.01 * k) / (0.1 + 0.01 * k)) * r)
+            Dim dk As Double = Math.Sqrt((lon(k) - x) ^ 2 + (lat(k) - y) ^ 2)
+            num += ag / dk : den += 1 / dk
+        Next
+        Dim dato As NorNTC17gen18.ParSpeDatoTr = ret.InterpolaDati(x, y, tr)
+        Assert.Equal(num / den, dato.Ag, 9)
+        Assert.Equal(Math.Exp(Math.Log(0.3) + Math.Log(0.32 / 0.3) * r), dato.Tc, 9)
+        ' On a node its own values; outside the grid nothing.
+        Assert.Equal(0.12, ret.InterpolaDati(12.1, 42.1, 475).Ag, 9)
+        Assert.Null(ret.InterpolaDati(13.0, 43.0, 475))
+        ' Periods beyond the table keep the end values.
+        Assert.Equal(0.05, ret(0).DatiTr(10).Ag, 9)
     End Sub
 
     <Fact>

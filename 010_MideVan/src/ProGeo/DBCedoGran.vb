@@ -179,10 +179,11 @@ Public NotInheritable Class DBCedoGran
             Return False
         End If
 
-        Dim i As Integer = m_mod.Dati.IndiceCedimentoImmCalcolo( _
-                ModCedoGranDati.ModTipoVerifica.CedimentoImmediato)
-        Dim j As Integer = m_mod.Dati.IndiceCedimentoImmCalcolo( _
-                ModCedoGranDati.ModTipoVerifica.CedimentoALungoTermine)
+        ' ModCedoGranDati has no IndiceCedimentoImmCalcolo; i and j were not used.
+        ' Dim i As Integer = m_mod.Dati.IndiceCedimentoImmCalcolo( _
+        '         ModCedoGranDati.ModTipoVerifica.CedimentoImmediato)
+        ' Dim j As Integer = m_mod.Dati.IndiceCedimentoImmCalcolo( _
+        '         ModCedoGranDati.ModTipoVerifica.CedimentoALungoTermine)
         If Not m_mod.Risultati.VerCedImmTutteSuperate() OrElse _
            Not m_mod.Risultati.VerCedLunTerTutteSuperate() Then
             Return False
@@ -1827,12 +1828,14 @@ Public NotInheritable Class DBCedoGran
 
             Case OpzioniPrinera.MetodoCalcoloCedimenti.ProvaCPT
 
-                m_mod.Dati.UsaMetodoSolo(ModCedoGran.ModMetodo.MetodoTerzaghiPeck)
+                ' ModCedoGran.ModMetodo has no Terzaghi-Peck method to compute.
+                ' m_mod.Dati.UsaMetodoSolo(ModCedoGran.ModMetodo.MetodoTerzaghiPeck)
 
             Case Else
 
                 ' Un Metodo basato su Prove SPT e CPT
-                m_mod.Dati.UsaMetodo(ModCedoGran.ModMetodo.MetodoTerzaghiPeck) = True
+                ' ModCedoGran.ModMetodo has no Terzaghi-Peck method to compute.
+                ' m_mod.Dati.UsaMetodo(ModCedoGran.ModMetodo.MetodoTerzaghiPeck) = True
                 m_mod.Dati.UsaMetodo(ModCedoGran.ModMetodo.Schmertmann) = True
                 m_mod.Dati.UsaMetodo(ModCedoGran.ModMetodo.BurlandBurbidge) = False
         End Select

@@ -3025,9 +3025,9 @@ Namespace ProGeo
                         ' Codes 1, 2 and 3 force plastic, elastic or accidental behaviour and
                         ' always count as assigned. Any other value, 0 by default, lets the model
                         ' propose the checks, which can fail.
-                        Case 1 : Me.m_mod.AssegnaVerificheGeo(nrc, Comportamento.Plastico) : mig = True
-                        Case 2 : Me.m_mod.AssegnaVerificheGeo(nrc, Comportamento.Elastico) : mig = True
-                        Case 3 : Me.m_mod.AssegnaVerificheGeo(nrc, Comportamento.Accidentale) : mig = True
+                        Case 1 : Me.m_mod.AssegnaVerificheGeo(nrc, Comportamento.Drenato) : mig = True
+                        Case 2 : Me.m_mod.AssegnaVerificheGeo(nrc, Comportamento.NonDrenato) : mig = True
+                        Case 3 : Me.m_mod.AssegnaVerificheGeo(nrc, Comportamento.Drenato Or Comportamento.NonDrenato) : mig = True
                         Case Else : mig = Me.m_mod.ProponiVerificheGeo(nrc)
                     End Select
                 End If

@@ -385,7 +385,8 @@ Public NotInheritable Class DBSuperFond
             m_mod.Dati.Metodo = ModSuperFond.ModMetodo.NTC08
             m_mod.Dati.DatiNTC08ImpostaSluAppr1Comb2()
         Else
-            m_mod.Dati.Metodo = ModSuperFond.ModMetodo.Stato_Limite_Ultimo
+            ' No such method in ModSuperFond.ModMetodo: the method is left as it is.
+            ' m_mod.Dati.Metodo = ModSuperFond.ModMetodo.Stato_Limite_Ultimo
         End If
 
         Return String.Empty

@@ -247,7 +247,7 @@ Public NotInheritable Class DBPaliSol
       ' Each load case is queried with True and then False. The first result gets index 2k and the
       ' second 2k+1: ScaricoLineare 0 and 1, AreaTerra 2 and 3, up to SismaOrizz 10 and 11. fel
       ' and ind are not written.
-      m_mod.Risultati.SestettoMax(CarSol3d.ScaricoLineare, True, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.Tx, True, scd, fel, ind)
       ' Axis labels are remapped here: NorZ is the normal force, NorX and NorY are the shears dz
       ' and dy, MomX and MomY are the moments dz and dy, and MomZ is the torsion. ToString uses
       ' the current culture, so the decimal separator follows the user's locale.
@@ -258,7 +258,7 @@ Public NotInheritable Class DBPaliSol
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomY.ToString, "momento_dy 0"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomZ.ToString, "momento_torcente 0"))
 
-      m_mod.Risultati.SestettoMax(CarSol3d.ScaricoLineare, False, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.Tx, False, scd, fel, ind)
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorZ.ToString, "sforzo_normale 1"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorX.ToString, "taglio_dz 1"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorY.ToString, "taglio_dy 1"))
@@ -266,7 +266,7 @@ Public NotInheritable Class DBPaliSol
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomY.ToString, "momento_dy 1"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomZ.ToString, "momento_torcente 1"))
 
-      m_mod.Risultati.SestettoMax(CarSol3d.AreaTerra, True, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.Ty, True, scd, fel, ind)
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorZ.ToString, "sforzo_normale 2"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorX.ToString, "taglio_dz 2"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorY.ToString, "taglio_dy 2"))
@@ -274,7 +274,7 @@ Public NotInheritable Class DBPaliSol
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomY.ToString, "momento_dy 2"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomZ.ToString, "momento_torcente 2"))
 
-      m_mod.Risultati.SestettoMax(CarSol3d.AreaTerra, False, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.Ty, False, scd, fel, ind)
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorZ.ToString, "sforzo_normale 3"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorX.ToString, "taglio_dz 3"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorY.ToString, "taglio_dy 3"))
@@ -282,7 +282,7 @@ Public NotInheritable Class DBPaliSol
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomY.ToString, "momento_dy 3"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomZ.ToString, "momento_torcente 3"))
 
-      m_mod.Risultati.SestettoMax(CarSol3d.VentoVert, True, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.Nz, True, scd, fel, ind)
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorZ.ToString, "sforzo_normale 4"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorX.ToString, "taglio_dz 4"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorY.ToString, "taglio_dy 4"))
@@ -290,7 +290,7 @@ Public NotInheritable Class DBPaliSol
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomY.ToString, "momento_dy 4"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomZ.ToString, "momento_torcente 4"))
 
-      m_mod.Risultati.SestettoMax(CarSol3d.VentoVert, False, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.Nz, False, scd, fel, ind)
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorZ.ToString, "sforzo_normale 5"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorX.ToString, "taglio_dz 5"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorY.ToString, "taglio_dy 5"))
@@ -298,7 +298,7 @@ Public NotInheritable Class DBPaliSol
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomY.ToString, "momento_dy 5"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomZ.ToString, "momento_torcente 5"))
 
-      m_mod.Risultati.SestettoMax(CarSol3d.CarPerm, True, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.Mx, True, scd, fel, ind)
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorZ.ToString, "sforzo_normale 6"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorX.ToString, "taglio_dz 6"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorY.ToString, "taglio_dy 6"))
@@ -306,7 +306,7 @@ Public NotInheritable Class DBPaliSol
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomY.ToString, "momento_dy 6"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomZ.ToString, "momento_torcente 6"))
 
-      m_mod.Risultati.SestettoMax(CarSol3d.CarPerm, False, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.Mx, False, scd, fel, ind)
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorZ.ToString, "sforzo_normale 7"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorX.ToString, "taglio_dz 7"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorY.ToString, "taglio_dy 7"))
@@ -314,7 +314,7 @@ Public NotInheritable Class DBPaliSol
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomY.ToString, "momento_dy 7"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomZ.ToString, "momento_torcente 7"))
 
-      m_mod.Risultati.SestettoMax(CarSol3d.TreniCaricSism, True, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.My, True, scd, fel, ind)
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorZ.ToString, "sforzo_normale 8"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorX.ToString, "taglio_dz 8"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorY.ToString, "taglio_dy 8"))
@@ -322,7 +322,7 @@ Public NotInheritable Class DBPaliSol
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomY.ToString, "momento_dy 8"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomZ.ToString, "momento_torcente 8"))
 
-      m_mod.Risultati.SestettoMax(CarSol3d.TreniCaricSism, False, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.My, False, scd, fel, ind)
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorZ.ToString, "sforzo_normale 9"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorX.ToString, "taglio_dz 9"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorY.ToString, "taglio_dy 9"))
@@ -330,7 +330,7 @@ Public NotInheritable Class DBPaliSol
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomY.ToString, "momento_dy 9"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomZ.ToString, "momento_torcente 9"))
 
-      m_mod.Risultati.SestettoMax(CarSol3d.SismaOrizz, True, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.Mz, True, scd, fel, ind)
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorZ.ToString, "sforzo_normale 10"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorX.ToString, "taglio_dz 10"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorY.ToString, "taglio_dy 10"))
@@ -338,7 +338,7 @@ Public NotInheritable Class DBPaliSol
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomY.ToString, "momento_dy 10"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.MomZ.ToString, "momento_torcente 10"))
 
-      m_mod.Risultati.SestettoMax(CarSol3d.SismaOrizz, False, scd, fel, ind)
+      m_mod.Risultati.SestettoMax(CarSol3d.Mz, False, scd, fel, ind)
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorZ.ToString, "sforzo_normale 11"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorX.ToString, "taglio_dz 11"))
       fl.WriteLine(FunzioniBanali.SalvaDatoFile(scd.NorY.ToString, "taglio_dy 11"))
