@@ -518,7 +518,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If idgus.Length <= 0 Then
-            eer.Errore("L'insieme di gusci è vuoto.", Err.LivelloErrore.Normale)
+            eer.Errore("L'insieme di gusci è vuoto.")
             Return False
         End If
 
@@ -530,7 +530,7 @@ Public NotInheritable Class DBCedoGran
         ' The structure file is read once here and shared by the geometry and load steps.
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
             Return False
         End If
 
@@ -542,7 +542,7 @@ Public NotInheritable Class DBCedoGran
             ' trova l'indice numerico del guscio
             indgus(i) = EstPLeggi3D.AltelinCercaGuscioDaNome(idgus(i), legstr)
             If indgus(i) < 0 Then
-                eer.Errore("Nessun guscio ha l'ID specificato.", Err.LivelloErrore.Normale)
+                eer.Errore("Nessun guscio ha l'ID specificato.")
                 Return False
             End If
 
@@ -639,7 +639,7 @@ Public NotInheritable Class DBCedoGran
            m_du.Origine <> DatiCedoGran.OrigineDati.GusciPrinera Then
 
             eer.Errore("Occorre importare i dati completi almeno una volta, " + _
-                       "prima di poter aggiornare le sollecitazioni.", Err.LivelloErrore.Normale)
+                       "prima di poter aggiornare le sollecitazioni.")
             Return False
 
         End If
@@ -696,7 +696,7 @@ Public NotInheritable Class DBCedoGran
                 Dim ie As Int32 = 0
                 legstr.legstr(dp.DirLavoro, "struttur.str", ie)
                 If ie = 0 Then
-                    eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
+                    eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
                     Return False
                 End If
 
@@ -705,7 +705,7 @@ Public NotInheritable Class DBCedoGran
                 For i = 0 To m_du.OriDWGusciId.Length - 1
                     indgus(i) = EstPLeggi3D.AltelinCercaGuscioDaNome(m_du.OriDWGusciId(i), legstr)
                     If indgus(i) < 0 Then
-                        eer.Errore("Nessun guscio ha l'ID specificato.", Err.LivelloErrore.Normale)
+                        eer.Errore("Nessun guscio ha l'ID specificato.")
                         m_mod.Dati.ControllaOgniDatoInserito = True
                         Return False
                     End If
@@ -755,7 +755,7 @@ Public NotInheritable Class DBCedoGran
         ' Controlla i dati generali
 
         If nnod < 0 Then
-            eer.Errore("Il nome del nodo non è valido.", Err.LivelloErrore.Normale)
+            eer.Errore("Il nome del nodo non è valido.")
             Return False
         End If
 
@@ -763,14 +763,14 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
             Return False
         End If
 
         ' Cerca il nodo col nome specificato
         Dim nind As Int32 = EstPLeggi3D.AltelinCercaNodoDaNome(nnod, legstr)
         If nind < 0 Then
-            eer.Errore("Nessun nodo ha il nome specificato.", Err.LivelloErrore.Normale)
+            eer.Errore("Nessun nodo ha il nome specificato.")
             Return False
         End If
 
@@ -778,14 +778,14 @@ Public NotInheritable Class DBCedoGran
         Dim legvin As New LegVin
         legvin.LeggiVincoli(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file vincoli di PrineraWin.")
             Return False
         End If
 
         ' Ottiene la posizione dal nodo.
         If legvin.tipvin(legstr.m3d_vinnod(nind)) = "L"c Then
             ' Nodo libero
-            eer.Errore("Il nodo selezionato non è vincolato.", Err.LivelloErrore.Normale)
+            eer.Errore("Il nodo selezionato non è vincolato.")
             Return False
         Else
             z0 = legstr.m3d_z(legstr.m3d_punnod(nind))
@@ -843,7 +843,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If nnod < 0 Then
-            eer.Errore("Il nome del nodo non è valido.", Err.LivelloErrore.Normale)
+            eer.Errore("Il nome del nodo non è valido.")
             Return False
         End If
 
@@ -853,14 +853,14 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
             Return False
         End If
 
         ' Cerca il nodo col nome specificato.
         nvin = EstPLeggi3D.AltelinCercaNodoDaNome(nnod, legstr)
         If nvin < 0 Then
-            eer.Errore("Nessun nodo ha il nome specificato.", Err.LivelloErrore.Normale)
+            eer.Errore("Nessun nodo ha il nome specificato.")
             Return False
         End If
 
@@ -868,7 +868,7 @@ Public NotInheritable Class DBCedoGran
         Dim legvin As New LegVin
         legvin.LeggiVincoli(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file vincoli di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file vincoli di PrineraWin.")
             Return False
         End If
 
@@ -877,7 +877,7 @@ Public NotInheritable Class DBCedoGran
         If legvin.tipvin(legstr.m3d_vinnod(nvin)) = "L"c Then
 
             ' Nodo libero
-            eer.Errore("Il nodo selezionato non è vincolato.", Err.LivelloErrore.Normale)
+            eer.Errore("Il nodo selezionato non è vincolato.")
             Return False
 
         Else
@@ -885,7 +885,7 @@ Public NotInheritable Class DBCedoGran
             ncas = New LegCas
             ncas.legcas(dp.DirLavoro, "", ie)
             If ie = 0 Then
-                eer.Errore("Impossibile leggere il file casi di PrineraWin.", Err.LivelloErrore.Normale)
+                eer.Errore("Impossibile leggere il file casi di PrineraWin.")
                 Return False
             End If
 
@@ -912,7 +912,7 @@ Public NotInheritable Class DBCedoGran
                         If ie = 0 Then
                             eer.Errore(String.Format("Impossibile leggere le " + _
                                        "reazioni vincolari di PrineraWin (caso {0}).", _
-                                       lcas(icas) + 1), Err.LivelloErrore.Normale)
+                                       lcas(icas) + 1))
                             Return False
                         End If
 
@@ -959,7 +959,7 @@ Public NotInheritable Class DBCedoGran
                         If ie = 0 Then
                             eer.Errore(String.Format("Impossibile leggere le " + _
                                        "reazioni vincolari di PrineraWin (caso {0}).", _
-                                       lcas(icas) + 1), Err.LivelloErrore.Normale)
+                                       lcas(icas) + 1))
                             Return False
                         End If
 
@@ -1002,7 +1002,7 @@ Public NotInheritable Class DBCedoGran
                         If ie = 0 Then
                             eer.Errore(String.Format("Impossibile leggere le " + _
                                        "reazioni vincolari di PrineraWin (caso {0}).", _
-                                       lcas(icas) + 1), Err.LivelloErrore.Normale)
+                                       lcas(icas) + 1))
                             Return False
                         End If
 
@@ -1038,7 +1038,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo finale
 
         If liscasid.Count <= 0 Then
-            eer.Errore("Non vi sono sforzi di compressione.", Err.LivelloErrore.Normale)
+            eer.Errore("Non vi sono sforzi di compressione.")
             Return False
         End If
 
@@ -1081,7 +1081,7 @@ Public NotInheritable Class DBCedoGran
         ' Controlla i dati generali
 
         If idtr < 0 Then
-            eer.Errore("L'ID della travata non è valido.", Err.LivelloErrore.Normale)
+            eer.Errore("L'ID della travata non è valido.")
             Return False
         End If
 
@@ -1089,14 +1089,14 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
             Return False
         End If
 
         ' trova l'indice numerico della travata
         iind = EstPLeggi3D.AltelinCercaTravataDaId(idtr, legstr)
         If iind < 0 Then
-            eer.Errore("Nessuna travata ha l'ID specificato.", Err.LivelloErrore.Normale)
+            eer.Errore("Nessuna travata ha l'ID specificato.")
             Return False
         End If
 
@@ -1105,7 +1105,7 @@ Public NotInheritable Class DBCedoGran
         ' Both a beam with no members and a first entry below 0 are rejected. The section and
         ' orientation are taken from the first member only.
         If ldif.Length <= 0 Then
-            eer.Errore("La travata specificata è vuota.", Err.LivelloErrore.Normale)
+            eer.Errore("La travata specificata è vuota.")
             Return False
         End If
 
@@ -1115,19 +1115,19 @@ Public NotInheritable Class DBCedoGran
         b = 0.0F
         h = 0.0F
         If ldif(0) < 0 Then
-            eer.Errore("La prima asta della travata non esiste.", Err.LivelloErrore.Normale)
+            eer.Errore("La prima asta della travata non esiste.")
             Return False
         End If
         Dim legsez As New LegSez
         legsez.legsez(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file sezioni di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file sezioni di PrineraWin.")
             Return False
         End If
         EstPLeggi3D.AltelinIngombroSezione(legstr.m3d_punsez(ldif(0)), legsez, b, h)
         ' A section with no usable bounding size cannot give a strip width.
         If b <= 0.0F OrElse h <= 0.0F Then
-            eer.Errore("La sezione della prima asta della travata non è compatibile.", Err.LivelloErrore.Normale)
+            eer.Errore("La sezione della prima asta della travata non è compatibile.")
             Return False
         End If
 
@@ -1135,7 +1135,7 @@ Public NotInheritable Class DBCedoGran
         Dim legori As New LegOri
         legori.legori(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file orientamenti di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file orientamenti di PrineraWin.")
             Return False
         End If
         Dim angolo_camp As Double = legori.angolo_ori(legstr.m3d_punori(ldif(0)))
@@ -1158,7 +1158,7 @@ Public NotInheritable Class DBCedoGran
         ' Footing length is the whole beam length from AltelinLunghezzaTotaleTravata, not the
         ' largest span.
         If ltot <= 0.0F Then
-            eer.Errore("La travata ha lunghezza negativa o nulla.", Err.LivelloErrore.Normale)
+            eer.Errore("La travata ha lunghezza negativa o nulla.")
             Return False
         End If
 
@@ -1197,7 +1197,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If idtr < 0 Then
-            eer.Errore("L'ID della travata non è valido.", Err.LivelloErrore.Normale)
+            eer.Errore("L'ID della travata non è valido.")
             Return False
         End If
 
@@ -1205,21 +1205,21 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
             Return False
         End If
 
         ' trova l'indice numerico della travata
         iind = EstPLeggi3D.AltelinCercaTravataDaId(idtr, legstr)
         If iind < 0 Then
-            eer.Errore("Nessuna travata ha l'ID specificato.", Err.LivelloErrore.Normale)
+            eer.Errore("Nessuna travata ha l'ID specificato.")
             Return False
         End If
 
         ' trova le aste della travata
         Dim ldif() As Int32 = EstPLeggi3D.AltelinListaAsteDaTravata(iind, legstr)
         If ldif.Length <= 0 Then
-            eer.Errore("La travata specificata è vuota.", Err.LivelloErrore.Normale)
+            eer.Errore("La travata specificata è vuota.")
             Return False
         End If
 
@@ -1228,13 +1228,13 @@ Public NotInheritable Class DBCedoGran
         b = 0.0F
         h = 0.0F
         If ldif(0) < 0 Then
-            eer.Errore("La prima asta della travata non esiste.", Err.LivelloErrore.Normale)
+            eer.Errore("La prima asta della travata non esiste.")
             Return False
         End If
         Dim legsez As New LegSez
         legsez.legsez(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file sezioni di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file sezioni di PrineraWin.")
             Return False
         End If
         ' Here b is taken as read, and only its role in the load product below matters.
@@ -1244,7 +1244,7 @@ Public NotInheritable Class DBCedoGran
         Dim ltot As Double
         ltot = EstPLeggi3D.AltelinLunghezzaTotaleTravata(ldif, legstr, eer)
         If ltot <= 0.0F Then
-            eer.Errore("La travata ha lunghezza negativa o nulla.", Err.LivelloErrore.Normale)
+            eer.Errore("La travata ha lunghezza negativa o nulla.")
             Return False
         End If
 
@@ -1261,7 +1261,7 @@ Public NotInheritable Class DBCedoGran
         Dim ncas As New LegCas
         ncas.legcas(dp.DirLavoro, "", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file casi di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file casi di PrineraWin.")
             Return False
         End If
 
@@ -1312,7 +1312,7 @@ Public NotInheritable Class DBCedoGran
         ' Importazione dei dati e controllo, solo gli sforzi di compressione sono buoni
 
         If liscasid.Count <= 0 Then
-            eer.Errore("Non sono stati trovati casi di carico adatti.", Err.LivelloErrore.Normale)
+            eer.Errore("Non sono stati trovati casi di carico adatti.")
             Return False
         End If
 
@@ -1363,7 +1363,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If idmg < 0 Then
-            eer.Errore("L'ID del macroguscio non è valido.", Err.LivelloErrore.Normale)
+            eer.Errore("L'ID del macroguscio non è valido.")
             Return False
         End If
 
@@ -1371,21 +1371,21 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
             Return False
         End If
 
         ' Trova l'indice numerico del macroguscio
         iind = EstPLeggi3D.AltelinCercaMacroguscioDaId(idmg, legstr)
         If iind < 0 Then
-            eer.Errore("Nessun macroguscio ha l'ID specificato.", Err.LivelloErrore.Normale)
+            eer.Errore("Nessun macroguscio ha l'ID specificato.")
             Return False
         End If
 
         ' trova i gusci del macroguscio
         ldif = EstPLeggi3D.AltelinListaGusciDaMacroguscio(iind, legstr)
         If ldif.Length <= 0 Then
-            eer.Errore("Il macroguscio specificato è vuoto.", Err.LivelloErrore.Normale)
+            eer.Errore("Il macroguscio specificato è vuoto.")
             Return False
         End If
 
@@ -1410,7 +1410,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If idmg < 0 Then
-            eer.Errore("L'ID del macroguscio non è valido.", Err.LivelloErrore.Normale)
+            eer.Errore("L'ID del macroguscio non è valido.")
             Return False
         End If
 
@@ -1418,21 +1418,21 @@ Public NotInheritable Class DBCedoGran
         Dim legstr As New LegStr
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file struttura di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
             Return False
         End If
 
         ' trova l'indice numerico del macroguscio
         iind = EstPLeggi3D.AltelinCercaMacroguscioDaId(idmg, legstr)
         If iind < 0 Then
-            eer.Errore("Nessun macroguscio ha l'ID specificato.", Err.LivelloErrore.Normale)
+            eer.Errore("Nessun macroguscio ha l'ID specificato.")
             Return False
         End If
 
         ' trova i gusci del macroguscio
         ldif = EstPLeggi3D.AltelinListaGusciDaMacroguscio(iind, legstr)
         If ldif.Length <= 0 Then
-            eer.Errore("Il macroguscio specificato è vuoto.", Err.LivelloErrore.Normale)
+            eer.Errore("Il macroguscio specificato è vuoto.")
             Return False
         End If
 
@@ -1461,7 +1461,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If indgus.Count <= 0 Then
-            eer.Errore("L'insieme di gusci è vuoto.", Err.LivelloErrore.Normale)
+            eer.Errore("L'insieme di gusci è vuoto.")
             Return False
         End If
 
@@ -1469,7 +1469,7 @@ Public NotInheritable Class DBCedoGran
         spe = New legSpe
         spe.legspe(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file spessori di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file spessori di PrineraWin.")
             Return False
         End If
 
@@ -1490,7 +1490,7 @@ Public NotInheritable Class DBCedoGran
         ' A zero or negative zmax is reported as a missing thickness, before plan sizes are
         ' checked.
         If zmax <= 0.0F Then
-            eer.Errore("L'insieme di gusci ha spessore negativo o nullo.", Err.LivelloErrore.Normale)
+            eer.Errore("L'insieme di gusci ha spessore negativo o nullo.")
             Return False
         End If
 
@@ -1500,7 +1500,7 @@ Public NotInheritable Class DBCedoGran
         b = G2d.DistanzaPuntoPunto(qua.Vertice(0), qua.Vertice(1))
         l = G2d.DistanzaPuntoPunto(qua.Vertice(1), qua.Vertice(2))
         If b <= 0.0F OrElse l <= 0.0F Then
-            eer.Errore("L'insieme di gusci ha base o lunghezza negativa o nulla.", Err.LivelloErrore.Normale)
+            eer.Errore("L'insieme di gusci ha base o lunghezza negativa o nulla.")
             Return False
         End If
 
@@ -1560,7 +1560,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo dati
 
         If indgus.Count <= 0 Then
-            eer.Errore("L'insieme di gusci è vuoto.", Err.LivelloErrore.Normale)
+            eer.Errore("L'insieme di gusci è vuoto.")
             Return False
         End If
 
@@ -1570,7 +1570,7 @@ Public NotInheritable Class DBCedoGran
         spe = New legSpe
         spe.legspe(dp.DirLavoro, ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file spessori di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file spessori di PrineraWin.")
             Return False
         End If
 
@@ -1598,7 +1598,7 @@ Public NotInheritable Class DBCedoGran
         ncas = New LegCas
         ncas.legcas(dp.DirLavoro, "", ie)
         If ie = 0 Then
-            eer.Errore("Impossibile leggere il file casi di PrineraWin.", Err.LivelloErrore.Normale)
+            eer.Errore("Impossibile leggere il file casi di PrineraWin.")
             Return False
         End If
 
@@ -1619,7 +1619,7 @@ Public NotInheritable Class DBCedoGran
                     If ie = 0 Then
                         eer.Errore(String.Format("Impossibile leggere il file spostamenti " + _
                                                  "di PrineraWin (caso {0}).", _
-                                                 ncas.nomcas_cas(lcsq(isol))), Err.LivelloErrore.Normale)
+                                                 ncas.nomcas_cas(lcsq(isol))))
                         Return False
                     End If
                     Dim dir As Int32 = -1
@@ -1637,7 +1637,7 @@ Public NotInheritable Class DBCedoGran
                             eer.Errore(String.Format("Impossibile calcolare " + _
                                                      "la risultante delle pressioni " + _
                                                      "dell'insieme di gusci " + _
-                                                     "(caso {0}).", lcsq(isol) + 1), Err.LivelloErrore.Normale)
+                                                     "(caso {0}).", lcsq(isol) + 1))
                             Return False
                         End If
                         If nrx.NorZ > pmax Then
@@ -1666,7 +1666,7 @@ Public NotInheritable Class DBCedoGran
                     If ie = 0 Then
                         eer.Errore(String.Format("Impossibile leggere il file spostamenti " + _
                                                  "di PrineraWin (caso {0}).", _
-                                                 ncas.nomcas_cas(lcsp(isol))), Err.LivelloErrore.Normale)
+                                                 ncas.nomcas_cas(lcsp(isol))))
                         Return False
                     End If
                     Dim dir As Int32 = -1
@@ -1681,7 +1681,7 @@ Public NotInheritable Class DBCedoGran
                             eer.Errore(String.Format("Impossibile calcolare " + _
                                                      "la risultante delle pressioni " + _
                                                      "dell'insieme di gusci " + _
-                                                     "(caso {0}).", lcsp(isol) + 1), Err.LivelloErrore.Normale)
+                                                     "(caso {0}).", lcsp(isol) + 1))
                             Return False
                         End If
                         If nrx.NorZ > pmax Then
@@ -1708,7 +1708,7 @@ Public NotInheritable Class DBCedoGran
                     If ie = 0 Then
                         eer.Errore(String.Format("Impossibile leggere il file spostamenti " + _
                                                  "di PrineraWin (caso {0}).", _
-                                                 ncas.nomcas_cas(lcqp(isol))), Err.LivelloErrore.Normale)
+                                                 ncas.nomcas_cas(lcqp(isol))))
                         Return False
                     End If
                     Dim dir As Int32 = -1
@@ -1723,7 +1723,7 @@ Public NotInheritable Class DBCedoGran
                             eer.Errore(String.Format("Impossibile calcolare " + _
                                                      "la risultante delle pressioni " + _
                                                      "dell'insieme di gusci " + _
-                                                     "(caso {0}).", lcqp(isol) + 1), Err.LivelloErrore.Normale)
+                                                     "(caso {0}).", lcqp(isol) + 1))
                             Return False
                         End If
                         If nrx.NorZ > pmax Then
@@ -1744,7 +1744,7 @@ Public NotInheritable Class DBCedoGran
         ' Controllo finale
 
         If liscasid.Count <= 0 Then
-            eer.Errore("Non sono stati trovati casi di carico adatti.", Err.LivelloErrore.Normale)
+            eer.Errore("Non sono stati trovati casi di carico adatti.")
             Return False
         End If
 
