@@ -33,6 +33,15 @@ Public Module EstXna
             End If
         End If
 
+        ' Without the registry keys (Mono, or XNA shipped beside the program) the framework counts
+        ' when its assembly can be loaded.
+        If Not TestXnaV4 Then
+            Try
+                TestXnaV4 = Reflection.Assembly.Load("Microsoft.Xna.Framework") IsNot Nothing
+            Catch ex As Exception
+            End Try
+        End If
+
         Return TestXnaV4
     End Function
 End Module
