@@ -2710,6 +2710,10 @@ Public Module App
                 ' sections, so an empty group survives the save.
                 sc.ForceDeclaration(True)
                 cfg.Save(System.Configuration.ConfigurationSaveMode.Full)
+                ' Mono writes the empty group as <sectionGroup ... /> and cannot read that back
+                ' (the next start fails on the whole file): the element is closed in full.
+                Dim testo As String = System.IO.File.ReadAllText(cfg.FilePath)
+                System.IO.File.WriteAllText(cfg.FilePath, System.Text.RegularExpressions.Regex.Replace(testo, "(<sectionGroup name=""" & nomegruppo & """[^>]*?)\s*/>", "$1></sectionGroup>"))
             End If
         Catch ex As Exception
             Return False
