@@ -272,7 +272,7 @@ Module Verifica
         Dim fck As Double = mt1_cls_fck / 10
         Dim Crdd As Double = 0.18 / mt1_cls_gammac
         Dim Kk As Double = 0.15                     'coefficiente
-        Dim VminN As Double = 0.035 * f1 ^ (1 / 3) * Math.Sqrt(fck)
+        Dim VminN As Double = 0.035 * f1 ^ (3 / 2) * Math.Sqrt(fck)
         Vrd1 = (Crdd * f1 * (100 * rslf * fck) ^ (1 / 3) + Kk * Sig) * bw * dm
         Dim Vrd2 As Double = (VminN + Kk * Sig) * bw * dm
         Dim plc_Vrdt() As Double = clc_Vrd

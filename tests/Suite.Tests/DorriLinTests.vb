@@ -1,0 +1,275 @@
+Imports System.ComponentModel
+Imports System.IO
+Imports System.Reflection
+Imports System.Text
+Imports System.Xml
+Imports Xunit
+Imports MideVan
+Imports MideVan.ProGeo
+
+''' <summary>
+''' DorriLin (IS IperFond, 011). Its window and model stop at the expiry check (the drawing control
+''' of IperFondForm, the ModIperFond constructor): the tests begin behind it, through Main's steps
+''' and the data and rules that the window drives.
+''' </summary>
+Public Class DorriLinTests
+
+    Private Const Tutti As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static Or BindingFlags.Instance
+    Private Shared ReadOnly Avvio As Type = GetType(DorriLin.IperFondForm).Assembly.GetType("DorriLin.IperFond")
+
+    Private Shared Function Chiama(o As Object, nome As String, ParamArray args() As Object) As Object
+        Dim t As Type = If(o Is Nothing, Avvio, o.GetType())
+        Return t.GetMethod(nome, Tutti).Invoke(o, args)
+    End Function
+
+    ''' <summary>Main's program data, as IperFond.Main builds it, started on a fresh root tree.</summary>
+    Private Shared Function Avviato(ByRef root As String) As EstDatiProgramma
+        root = TestRoot.Make()
+        Directory.CreateDirectory(Path.Combine(root, "help"))
+        Directory.CreateDirectory(Path.Combine(root, "manuali"))
+        Dim dp As New EstDatiProgramma("|diroot=" & root & "|", Est.LivelloProtezione.Nessuno, "IS IperFond", "pg", "ifo", String.Empty, "19",
+            {MideVan03.Chiave.IndiceModulo.DorriLin}, "0001",
+            Function(nomcat As String) CType(Chiama(Nothing, "GeneraParametriGlobaliDefault", nomcat), PrmParametri),
+            {"DorriLin", "DorriLin_Relazione", "DorriLin_Prinera"}, Nothing, Nothing)
+        Avvio.GetField("g_dp", Tutti).SetValue(Nothing, dp)
+        Using d As New Dialogs()
+            Assert.True(dp.AvvioProgramma())
+        End Using
+        Return dp
+    End Function
+
+    ''' <summary>ProcessaRigaComando on the command line that carries fileinp=nome.</summary>
+    Private Shared Function Riga(dp As EstDatiProgramma, root As String, nome As String, d As Dialogs) As Boolean
+        GetType(EstDatiProgramma).GetField("m_daticmd", Tutti).SetValue(dp, "|diroot=" & root & "|fileinp=" & nome & "|")
+        d.Seen.Clear()
+        Return CBool(Chiama(Nothing, "ProcessaRigaComando", dp))
+    End Function
+
+    Private Shared Sub Rilascia()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+    End Sub
+
+    ''' <summary>A property or WithEvents control of an object of the program, whatever its access.</summary>
+    Private Shared Function Prop(o As Object, nome As String, ParamArray indici() As Object) As Object
+        Return o.GetType().GetProperty(nome, Tutti).GetValue(o, indici)
+    End Function
+
+    Private Shared Function NuoviDati() As ModIperFondDati
+        Return CType(Activator.CreateInstance(GetType(ModIperFondDati), True), ModIperFondDati)
+    End Function
+
+    <Fact>
+    Public Sub StartReadsItsOptionsThenStopsAtTheExpiryCheck()
+        Dim root As String = Nothing
+        Dim dp As EstDatiProgramma = Avviato(root)
+        ' The three option sets of Main, the Prinera one read back as the import options.
+        Assert.NotNull(dp(0))
+        Assert.NotNull(dp(1))
+        Dim opz = CType(Chiama(Nothing, "CreaOpzioniImportazioniPrinera"), DBIperFond.OpzioniPrinera)
+        Assert.True(opz.QuotaSollecitazioniDaQuotaElemento)
+        Assert.Equal(1, opz.TravataQuotaZ)
+        Assert.Equal(2, opz.NodoSollecitazioniQuotaZ)
+        Assert.Equal(10.0, opz.SottofondoAltezza)
+        ' No fileinp: Main goes on to its window, which the expiry check refuses.
+        Using d As New Dialogs()
+            GetType(EstDatiProgramma).GetField("m_daticmd", Tutti).SetValue(dp, "|diroot=" & root & "|")
+            Assert.False(CBool(Chiama(Nothing, "ProcessaRigaComando", dp)))
+            Assert.Empty(d.Seen)
+        End Using
+        Assert.Throws(Of LicenseException)(Function() New DorriLin.IperFondForm())
+    End Sub
+
+    <Fact>
+    Public Sub CommandLineFilesAreCheckedThenStopAtTheModel()
+        Dim root As String = Nothing
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim progra As String = Path.Combine(root, "progra")
+        Dim tmp As String = Path.Combine(progra, "dorrilin_3d.tmp")
+        Using d As New Dialogs()
+            ' A missing file is reported and the program ends.
+            Assert.True(Riga(dp, root, "manca.ifo", d))
+            Assert.Equal("Errore: Parametro filinp inesistente: " & progra & "/manca.ifo.", d.Seen.Single())
+            ' A project file is opened into a new model: the expiry check refuses it, reported.
+            File.WriteAllText(Path.Combine(progra, "prova.ifo"), "<x/>")
+            Assert.True(Riga(dp, root, "prova.ifo", d))
+            Assert.Contains("ModIperFond", d.Seen.Single())
+            ' The exchange file of the 3-D frame job: header, then the CosaFare record.
+            File.WriteAllLines(tmp, {"senza intestazione"})
+            Assert.True(Riga(dp, root, "dorrilin_3d.tmp", d))
+            Assert.Equal("Errore: Riga di intestazione non corretta.", d.Seen.Single())
+            ' These two refusals end the program with the exchange file still open.
+            Rilascia()
+            File.WriteAllLines(tmp, {"Prinera - [versione=19]", "1   [nomenodo_nod]"})
+            Assert.True(Riga(dp, root, "dorrilin_3d.tmp", d))
+            Assert.Equal("Errore: Riga di selezione procedura mancante.", d.Seen.Single())
+            Rilascia()
+            ' An unknown procedure lets the empty window open.
+            File.WriteAllLines(tmp, {"Prinera - [versione=19]", "Altro   [CosaFare]"})
+            Assert.False(Riga(dp, root, "dorrilin_3d.tmp", d))
+            Assert.Empty(d.Seen)
+            ' A single footing or a set of shells is imported into a new model: refused there.
+            For Each cosa As String In {"PlintoSingolo", "gusci"}
+                File.WriteAllLines(tmp, {"Prinera - [versione=19]", cosa & "   [CosaFare]", "12   [nomenodo_nod]"})
+                Assert.True(Riga(dp, root, "dorrilin_3d.tmp", d))
+                Assert.Contains("ModIperFond", d.Seen.Single())
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NewSaveAndOpenKeepTheProject()
+        ' New: the default footing, whose case CtrlNuovoFile replaces with the NTC 18 approach 2 one.
+        Dim d As ModIperFondDati = NuoviDati()
+        d.CasAggiungiNTC18Approccio2(True, False, False)
+        Assert.Equal(1, d.CasNumero)
+        Assert.Equal("NTC 18, SLU Appr. 2", d.CasNome(0))
+        Assert.Equal(Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato, d.CasTipoVerificaGeo(0))
+        Assert.Equal(0, d.Controlla())
+        d.FonForma = G2d.Forma.Circolare
+        d.FonCerDiametro = 180
+        d.StrNome(1) = "Ghiaia densa"
+        d.FalZ0(0) = -300
+        d.CasSolNorZ(0, 0) = -90000
+        ' Save and open: the data part of the .ifo file.
+        Dim sb As New StringBuilder
+        Using w As XmlWriter = XmlWriter.Create(sb)
+            d.ConvertiInXml(w, "")
+        End Using
+        Dim letti As ModIperFondDati = NuoviDati()
+        Using r As XmlReader = XmlReader.Create(New StringReader(sb.ToString()))
+            r.MoveToContent()
+            letti.ConvertiDaXml(r, "")
+        End Using
+        Assert.True(d.Equals(letti))
+        Assert.Equal(G2d.Forma.Circolare, letti.FonForma)
+        Assert.Equal(180.0, letti.FonCerDiametro)
+        Assert.Equal("Ghiaia densa", letti.StrNome(1))
+        Assert.Equal(-300.0, letti.FalZ0(0))
+        Assert.Equal(-90000.0, letti.CasSolNorZ(0, 0))
+        ' A file of another version is refused.
+        Using r As XmlReader = XmlReader.Create(New StringReader(sb.ToString().Replace("versione=""2.0""", "versione=""3.0""")))
+            r.MoveToContent()
+            Assert.Throws(Of ErrXmlConvVersioneException)(Sub() NuoviDati().ConvertiDaXml(r, ""))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DataRulesOfFootingLayersAndCases()
+        Dim d As ModIperFondDati = NuoviDati()
+        ' Each edit is checked at once: a null side or a rotation of 80 degrees or more is refused.
+        Assert.Equal("La fondazione ha lato lungo X nullo.", Assert.Throws(Of ErrDatoInadattoException)(Sub() d.FonRetLatoX = 0).Message)
+        d.FonRetLatoX = 200
+        Assert.Equal("La fondazione ha rotazione eccessiva.", Assert.Throws(Of ErrDatoInadattoException)(Sub() d.FonRetAngoloRotazione = 85).Message)
+        d.FonRetAngoloRotazione = 10
+        d.FonRetAsseRotazione = G3d.AsseCartesiano.AsseY
+        ' A circular footing counts its diameter, no longer its sides.
+        d.ControllaOgniDatoInserito = False
+        d.FonForma = G2d.Forma.Circolare
+        d.FonCerDiametro = 0
+        d.FonRetLatoY = 0
+        Assert.Equal(1, d.Controlla())
+        d.FonCerDiametro = 150
+        Assert.Equal(0, d.Controlla())
+        ' Layers: a name and a friction angle under 90 degrees; water tables: unit weight, when active.
+        d.StrNome(0) = ""
+        d.StrFi(1) = 90
+        Assert.Equal(2, d.Controlla())
+        d.StrNome(0) = "Sabbia"
+        d.StrFi(1) = 38
+        d.FalGw(0) = 200
+        Assert.Equal(1, d.Controlla())
+        d.FalAttiva(0) = False
+        Assert.Equal(0, d.Controlla())
+        ' Cases: no negative seismic coefficient.
+        d.CasSismaKhX(0) = -0.1
+        Assert.Equal(1, d.Controlla())
+        d.StrElimina(1)
+        d.FalElimina(0)
+        d.CasDuplica(0)
+        Assert.Equal({1, 0, 2}, {d.StrNumero, d.FalNumero, d.CasNumero})
+    End Sub
+
+    <Fact>
+    Public Sub ProposedCasesAndBulkEditFollowTheDialogs()
+        Dim root As String = Nothing
+        Avviato(root)
+        ' The proposal opens on NTC 18 approach 2, drained, replacing the cases; both conditions
+        ' take the second button, undrained alone none.
+        Dim dlg As New DorriLin.DlgProponiCasi
+        Assert.True(CBool(Prop(dlg, "CasGeneraNTC18Approccio2")))
+        Assert.True(CBool(Prop(dlg, "CasEliminaEsistenti")))
+        Assert.Equal(Geo.Comportamento.Drenato, Prop(dlg, "CasTipoVerifica"))
+        Dim tver As PropertyInfo = dlg.GetType().GetProperty("CasTipoVerifica", Tutti)
+        tver.SetValue(dlg, Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato)
+        Assert.Equal(Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato, tver.GetValue(dlg))
+        tver.SetValue(dlg, Geo.Comportamento.NonDrenato)
+        Assert.Equal(Geo.Comportamento.Nessuno, tver.GetValue(dlg))
+        ' The generators it drives: each appends its cases with one load row; only the first may clear.
+        Dim d As ModIperFondDati = NuoviDati()
+        d.CasAggiungiDM88(True, False)
+        Assert.Equal("D.M.LL.PP. 11/03/88", d.CasNome(0))
+        d.CasAggiungiNTC08Approccio1(False, False, False)
+        Assert.Equal("NTC 08, SLU Appr. 1, Comb. 2", d.CasNome(2))
+        d.CasAggiungiNTC18Equilibrio(False, False, False)
+        Assert.Equal(ModIperFond.ModTipoVerificaEqu.Ribaltamento, d.CasTipoVerificaEqu(3))
+        d.CasAggiungiNTC18Sollevamento(False, True)
+        Assert.Equal(ModIperFond.ModTipoVerificaEqu.Sollevamento, d.CasTipoVerificaEqu(4))
+        Assert.True(d.CasSismaAttivo(4))
+        Assert.Equal(5, d.CasSolNumeroTotale())
+        d.CasAggiungiNTC18Approccio2(True, False, False)
+        Assert.Equal(1, d.CasNumero)
+        ' Bulk edit: nothing changes until a choice is ticked.
+        Dim dm As New DorriLin.DlgModificaCasi
+        Assert.Null(Prop(dm, "CasRibaltamento"))
+        Assert.Null(Prop(dm, "CasSolV"))
+        Prop(dm, "c_rib_dis").Checked = True
+        Prop(dm, "c_sol_v_att").Checked = True
+        Prop(dm, "c_sol_v").NumValore = -70000.0
+        Assert.Equal(False, Prop(dm, "CasRibaltamento"))
+        Assert.Equal(-70000.0, Prop(dm, "CasSolV"))
+    End Sub
+
+    <Fact>
+    Public Sub ComputeChecksTheFootingWithTheFactorsOfItsCase()
+        ' The new project loaded with N = 60000 and Hx = 8000, handed to the core as EseguiCalcolo
+        ' does: the footing, the soil column, the case with and without its resistance factors.
+        Dim d As ModIperFondDati = NuoviDati()
+        d.CasAggiungiNTC18Approccio2(True, False, False)
+        d.CasSolNorZ(0, 0) = -60000
+        d.CasSolNorX(0, 0) = 8000
+        d.StrSu(0) = 0.5
+        Dim fon As Object = Prop(d, "Fondazione")
+        Dim sdg As GeoSondStrPiana2d = CType(Prop(d, "Stratigrafia"), GeoStrPiana2d).SondaggioVerticale()
+        Dim pol As G3dPunto = CType(Chiama(fon, "PuntoSollecitazioni"), G3dPunto)
+        Dim casi As New List(Of GeoDatiFondSupCasoCarico)
+        For Each usa As Boolean In {True, False}
+            Dim c As New GeoDatiFondSupCasoCarico With {.UsaFsFondSup = usa, .FsFondSup = CType(Prop(Prop(d, "Caso", 0), "FsFondSup"), Geo.FsFondSup), .SolPunto = pol, .SolNumero = 1}
+            c.SolValore(0) = New SdcSestettoSol With {.NorZ = d.CasSolNorZ(0, 0), .NorX = d.CasSolNorX(0, 0)}
+            casi.Add(c)
+        Next
+        Dim opz As New GeoFondSup.OpzCalcolo With {.McCapPorDren = CType(Prop(d, "McCapPorDren"), Geo.McFondSupCapPorDren),
+            .BaseDeltaSuFi = d.McResScoBaseDeltaSuFi, .BaseAderenzaSuSu = d.McResScoBaseAderenzaSuSu}
+        ' Drained: gamma R = 2.3 divides the capacity above the overburden, 1.1 the sliding resistance.
+        Dim dr As GeoDatiFondSupVerDrenRett() = GeoFondSup.CalcolaVerificheDrenate(CType(fon, IGeoFondSupRettangolare), sdg, casi, opz, New ErrAscoltaEccezione())
+        Dim q1 As Double = dr(0).DatiCapPort(0).PresQ1
+        Assert.Equal(2.3, d.CasFsFondGammaRv(0))
+        Assert.Equal((dr(1).DatiCapPort(0).PresQlim - q1) / 2.3, dr(0).DatiCapPort(0).PresQlim - q1, 9)
+        Assert.Equal(60000 / 250.0 ^ 2, dr(0).DatiCapPort(0).PresQapp, 1)
+        Assert.True(dr(0).DatiCapPort(0).VerOk)
+        Assert.Equal(dr(1).DatiResScor(0).VerFs / 1.1, dr(0).DatiResScor(0).VerFs, 9)
+        ' Undrained on su = 0.5: the factored check is the tighter one.
+        Dim nd As GeoDatiFondSupVerNonDrenRett() = GeoFondSup.CalcolaVerificheNonDrenate(CType(fon, IGeoFondSupRettangolare), sdg, casi, opz, New ErrAscoltaEccezione())
+        Assert.Equal(0.5, nd(0).DatiCapPort(0).TerSuMedio)
+        Assert.True(nd(0).DatiCapPort(0).VerFs < nd(1).DatiCapPort(0).VerFs)
+        ' Overturning about the edges of the footing: Hx at the load point 80 above the base,
+        ' N with its lever of half the side.
+        Dim mrib, msta As Double
+        Geo.EquilibrioRibaltamento(casi(0).SolValore(0), pol, G3dVettore.VersoreJy,
+            CType(Chiama(Chiama(fon, "RetPareteXPos"), "PuntoMedioLatoYNeg"), G3dPunto),
+            CType(Chiama(Chiama(fon, "RetPareteXNeg"), "PuntoMedioLatoYNeg"), G3dPunto), Nothing, mrib, msta)
+        Assert.Equal(8000.0 * 80, mrib, 6)
+        Assert.Equal(60000.0 * 125, msta, 6)
+    End Sub
+
+End Class
