@@ -361,11 +361,13 @@ Partial Public NotInheritable Class ModCarTer
                 ' One task per pair of stratum and SPT test, and below one per pair of stratum and
                 ' CPT test. The list capacity is that exact count: 3 strata, 2 SPT and 1 CPT give
                 ' 3 × (2 + 1) = 9 tasks.
-                tasks_spt_start.Add(Task.Factory.StartNew(Sub() MetSptDr(vr, istr, i)))
+                Dim s_i As Integer = istr, p_i As Integer = i ' each task keeps its own pair (the loop variables move on)
+                tasks_spt_start.Add(Task.Factory.StartNew(Sub() MetSptDr(vr, s_i, p_i)))
             Next
             '-- CPT
             For i As Integer = 0 To m_d.CptNumero - 1
-                tasks_spt_start.Add(Task.Factory.StartNew(Sub() MetCptDr(vr, istr, i)))
+                Dim s_i As Integer = istr, p_i As Integer = i
+                tasks_spt_start.Add(Task.Factory.StartNew(Sub() MetCptDr(vr, s_i, p_i)))
             Next
         Next
         Dim exito As Boolean = False

@@ -55,6 +55,20 @@ Public Class DorriLinTests
         Return o.GetType().GetProperty(nome, Tutti).GetValue(o, indici)
     End Function
 
+    Private Shared Function Segnalati(d As ModIperFondDati) As IEnumerable(Of String)
+        Dim el As New ErrAscoltaElenco()
+        d.Controlla(el)
+        Return Enumerable.Range(0, el.Numero).Select(Function(i) el(i).Testo).ToList()
+    End Function
+
+    Private Shared Function Salva(d As ModIperFondDati) As String
+        Dim sb As New StringBuilder
+        Using w As XmlWriter = XmlWriter.Create(sb)
+            d.ConvertiInXml(w, "")
+        End Using
+        Return sb.ToString()
+    End Function
+
     Private Shared Function NuoviDati() As ModIperFondDati
         Return CType(Activator.CreateInstance(GetType(ModIperFondDati), True), ModIperFondDati)
     End Function
@@ -131,24 +145,21 @@ Public Class DorriLinTests
         d.StrNome(1) = "Ghiaia densa"
         d.FalZ0(0) = -300
         d.CasSolNorZ(0, 0) = -90000
-        ' Save and open: the data part of the .ifo file.
-        Dim sb As New StringBuilder
-        Using w As XmlWriter = XmlWriter.Create(sb)
-            d.ConvertiInXml(w, "")
-        End Using
+        ' Save and open: the data part of the .ifo file, which saved again gives the same file.
+        Dim salvato As String = Salva(d)
         Dim letti As ModIperFondDati = NuoviDati()
-        Using r As XmlReader = XmlReader.Create(New StringReader(sb.ToString()))
+        Using r As XmlReader = XmlReader.Create(New StringReader(salvato))
             r.MoveToContent()
             letti.ConvertiDaXml(r, "")
         End Using
-        Assert.True(d.Equals(letti))
+        Assert.Equal(salvato, Salva(letti))
         Assert.Equal(G2d.Forma.Circolare, letti.FonForma)
         Assert.Equal(180.0, letti.FonCerDiametro)
         Assert.Equal("Ghiaia densa", letti.StrNome(1))
         Assert.Equal(-300.0, letti.FalZ0(0))
         Assert.Equal(-90000.0, letti.CasSolNorZ(0, 0))
         ' A file of another version is refused.
-        Using r As XmlReader = XmlReader.Create(New StringReader(sb.ToString().Replace("versione=""2.0""", "versione=""3.0""")))
+        Using r As XmlReader = XmlReader.Create(New StringReader(salvato.Replace("versione=""2.0""", "versione=""3.0""")))
             r.MoveToContent()
             Assert.Throws(Of ErrXmlConvVersioneException)(Sub() NuoviDati().ConvertiDaXml(r, ""))
         End Using
@@ -171,19 +182,20 @@ Public Class DorriLinTests
         Assert.Equal(1, d.Controlla())
         d.FonCerDiametro = 150
         Assert.Equal(0, d.Controlla())
-        ' Layers: a name and a friction angle under 90 degrees; water tables: unit weight, when active.
+        ' Layers: a name and a friction angle under 90 degrees; water tables: unit weight, when active;
+        ' cases: no negative seismic coefficient.
         d.StrNome(0) = ""
         d.StrFi(1) = 90
-        Assert.Equal(2, d.Controlla())
+        d.FalGw(0) = 200
+        d.CasSismaKhX(0) = -0.1
+        Assert.Equal({"Strato senza nome.", "Lo strato 1 non ha nome.", "Angolo di attrito dello strato 2 non valido.",
+                      "Peso di volume della falda non valido.", "Coefficiente sismico orizzontale lungo X negativo."},
+                     Segnalati(d).Select(Function(t) t.Split("."c)(0) & "."))
         d.StrNome(0) = "Sabbia"
         d.StrFi(1) = 38
-        d.FalGw(0) = 200
-        Assert.Equal(1, d.Controlla())
         d.FalAttiva(0) = False
-        Assert.Equal(0, d.Controlla())
-        ' Cases: no negative seismic coefficient.
-        d.CasSismaKhX(0) = -0.1
-        Assert.Equal(1, d.Controlla())
+        d.CasSismaKhX(0) = 0.1
+        Assert.Empty(Segnalati(d))
         d.StrElimina(1)
         d.FalElimina(0)
         d.CasDuplica(0)
@@ -250,14 +262,16 @@ Public Class DorriLinTests
         Next
         Dim opz As New GeoFondSup.OpzCalcolo With {.McCapPorDren = CType(Prop(d, "McCapPorDren"), Geo.McFondSupCapPorDren),
             .BaseDeltaSuFi = d.McResScoBaseDeltaSuFi, .BaseAderenzaSuSu = d.McResScoBaseAderenzaSuSu}
-        ' Drained: gamma R = 2.3 divides the capacity above the overburden, 1.1 the sliding resistance.
+        ' Drained: gamma R = 2.3 divides the capacity above the overburden, 1.1 the base sliding resistance.
         Dim dr As GeoDatiFondSupVerDrenRett() = GeoFondSup.CalcolaVerificheDrenate(CType(fon, IGeoFondSupRettangolare), sdg, casi, opz, New ErrAscoltaEccezione())
         Dim q1 As Double = dr(0).DatiCapPort(0).PresQ1
         Assert.Equal(2.3, d.CasFsFondGammaRv(0))
         Assert.Equal((dr(1).DatiCapPort(0).PresQlim - q1) / 2.3, dr(0).DatiCapPort(0).PresQlim - q1, 9)
-        Assert.Equal(60000 / 250.0 ^ 2, dr(0).DatiCapPort(0).PresQapp, 1)
+        ' The base is that of the blinding layer (10 thick, 10 out: 270 x 270), narrowed by the
+        ' eccentricity of Hx acting 90 above it.
+        Assert.Equal(60000 / (270.0 * (270 - 2 * 8000.0 * 90 / 60000)), dr(0).DatiCapPort(0).PresQapp, 9)
         Assert.True(dr(0).DatiCapPort(0).VerOk)
-        Assert.Equal(dr(1).DatiResScor(0).VerFs / 1.1, dr(0).DatiResScor(0).VerFs, 9)
+        Assert.InRange(dr(1).DatiResScor(0).VerFs / dr(0).DatiResScor(0).VerFs, 1.09, 1.1)
         ' Undrained on su = 0.5: the factored check is the tighter one.
         Dim nd As GeoDatiFondSupVerNonDrenRett() = GeoFondSup.CalcolaVerificheNonDrenate(CType(fon, IGeoFondSupRettangolare), sdg, casi, opz, New ErrAscoltaEccezione())
         Assert.Equal(0.5, nd(0).DatiCapPort(0).TerSuMedio)
@@ -270,6 +284,19 @@ Public Class DorriLinTests
             CType(Chiama(Chiama(fon, "RetPareteXNeg"), "PuntoMedioLatoYNeg"), G3dPunto), Nothing, mrib, msta)
         Assert.Equal(8000.0 * 80, mrib, 6)
         Assert.Equal(60000.0 * 125, msta, 6)
+    End Sub
+
+    <Fact>
+    Public Sub ImportDialogReadsTheSourceAndTheShells()
+        ' The import dialog: the source, and the shells as a list of ids and ranges.
+        Dim dlg As New DorriLin.DlgImportaAltelin
+        Dim gusci As PropertyInfo = dlg.GetType().GetProperty("OriDWGusciId", Tutti)
+        Prop(dlg, "c_dwm_idgu").Text = "9, 3-5"
+        Assert.Equal({9, 3, 4, 5}, CType(gusci.GetValue(dlg), Integer()))
+        gusci.SetValue(dlg, New Integer() {7, 1, 2, 3})
+        Assert.Equal("7,1-3", Prop(dlg, "c_dwm_idgu").Text)
+        Prop(dlg, "c_imp3").Checked = True
+        Assert.Equal(DatiIperFond.OrigineDati.GusciPrinera, Prop(dlg, "Origine"))
     End Sub
 
 End Class

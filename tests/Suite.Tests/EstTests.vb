@@ -108,6 +108,11 @@ Public Class EstTests
         Assert.NotNull(dp(0))
         Assert.True(File.Exists(Path.Combine(root, "custom", "pv_carpe.xml")))
         Assert.Equal("pv_nuovo.prv", dp.NomeFile)
+        ' The catalogues are prepared: the job's stratigraphy is the default of the global one.
+        Dim glo As CtlStratigrafia = dp.CtlStratigrafiaPredefinita()
+        Assert.NotNull(glo)
+        Assert.Equal(glo.Nome, dp.CtlStratigrafiaPredefinitaLocale().Nome)
+        Assert.True(File.Exists(dp.CtlNomeFileLocale("stratigrafie").Replace("\", "/")))
     End Sub
 
     <Fact>
@@ -275,7 +280,8 @@ Public Class EstTests
             Assert.Throws(Of ComponentModel.LicenseException)(Function() dp.ProgApriDXF(op, New DXFDati(), True))
         End Using
 
-        ' Choosing a drawing that is not there is refused.
+        ' Choosing a drawing that is not there is refused (past the dialog's own check).
+        op.CheckFileExists = False
         Dim nf As String = ""
         Using r As New Risposte(Risposte.FileScelto(op, Path.Combine(lav, "manca.dxf")), Risposte.FileScelto(op, Path.Combine(lav, "dis.dxf")))
             Assert.False(dp.ProgApriDXF(op, nf, True))

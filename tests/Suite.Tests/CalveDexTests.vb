@@ -1,0 +1,317 @@
+Imports System.ComponentModel
+Imports System.IO
+Imports Xunit
+Imports MideVan
+Imports CalveDex
+Imports CalveDex.Module1
+
+''' <summary>
+''' CalveDex (015, IS TraveCAP). Its main window builds a CAD control whose drawing refuses any
+''' build made now (AsmStatusCheck), so the jobs are driven through the modules and the database
+''' the window calls, behind that check. Units: daN and cm.
+''' </summary>
+Public Class CalveDexTests
+
+    ''' <summary>The start as Main runs it, on a root given by "|diroot=…|".</summary>
+    Private Shared Sub Programma(root As String)
+        Dim cmd As String = "|diroot=" & root & "|"
+        VersioneInternet(cmd, Est.LivelloProtezione.Crittografia)
+        g_dp = New EstDatiProgramma(cmd, Est.LivelloProtezione.Crittografia, "IS TraveCAP", "tp", "tcp", "19",
+                                    {MideVan03.Chiave.IndiceModulo.CalveDex}, "0001", Predefiniti(),
+                                    {"CalveDex", "CalveDex_Relazione"}, Nothing, Nothing)
+        g_dp.ControllaPrimaEsecuzione = False
+        Assert.True(g_dp.AvvioProgramma())
+        g_db = New DBTravPrec
+        g_db.reset_database_tutto()
+        ProponiStep()
+        g_db.reset_database_storia_perdite(0)
+        ProponiCondizioni()
+        ProponiCasiCarico()
+    End Sub
+
+    ''' <summary>Main's own (private) callback for the default option trees.</summary>
+    Private Shared Function Predefiniti() As App.GeneraParametriDefault
+        Return CType([Delegate].CreateDelegate(GetType(App.GeneraParametriDefault),
+            GetType(Module1).GetMethod("GeneraParametriGlobaliDefault", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)), App.GeneraParametriDefault)
+    End Function
+
+    ''' <summary>A fresh root holding only progra: the start makes the rest.</summary>
+    Private Shared Function Radice() As String
+        Dim root As String = Path.Combine(Path.GetTempPath(), "calvedex_" & Guid.NewGuid().ToString("N").Substring(0, 8)).ToLower()
+        Directory.CreateDirectory(Path.Combine(root, "progra"))
+        Return root
+    End Function
+
+    <Fact>
+    Public Sub StartMakesTheFoldersProposesTheDefaultsThenStopsAtTheDrawingsExpiryCheck()
+        Using d As New Dialogs()
+            Dim root As String = Radice()
+            File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "acc_mat_ntc18.dbs"), Path.Combine(root, "progra", "acc_mat_ntc18.dbs"))
+            Programma(root)
+            ' VersioneInternet: the tree beside progra, the steel archive moved into custom/cemarmato.
+            For Each c As String In {"impostazioni", "driver", "help", "manuali", "videocorso", "temp", "macro_2d", "lavori/primo_"}
+                Assert.True(Directory.Exists(Path.Combine(root, c)), c)
+            Next
+            Assert.True(File.Exists(Path.Combine(root, "custom", "cemarmato", "acc_mat_ntc18.dbs")))
+            Assert.False(File.Exists(Path.Combine(root, "progra", "acc_mat_ntc18.dbs")))
+            Assert.Equal("primo_", File.ReadAllText(Path.Combine(root, "impostazioni", "lavoro")))
+            Assert.Equal("19", File.ReadAllText(Path.Combine(root, "impostazioni", "release.txt")))
+            ' The defaults: a 40 x 60 beam 800 long, steps without lifting or cast-in-place, the
+            ' automatic conditions and the cases of each step.
+            Assert.Equal(800, g_db.ln2_progr(2))
+            Assert.Equal({TipoStep.Taglio, TipoStep.Stoccaggio, TipoStep.Trasporto, TipoStep.InOperaStrutturaDefinitiva, TipoStep.TempoInfinito},
+                         g_db.sp2_tipo.Take(g_db.sp2_numero).ToArray())
+            Assert.Equal({TipoCondizione.Deformazioni_impresse, TipoCondizione.Peso_Proprio_Trave, TipoCondizione.Permanenti, TipoCondizione.Var_A_Abitazione},
+                         g_db.cd2_tipo.Take(g_db.cd2_numero).ToArray())
+            Assert.Equal(3, g_db.cd2_pstep1(2))
+            Assert.Equal(-1, g_db.cd2_pstep2(2))
+            Assert.Equal(14, g_db.cs2_numero)       ' SLU + rare for 3 steps, 4 each for the 2 in place
+            Assert.Equal("Q.P. OpeInf", g_db.cs2_descr(13))
+            Assert.Throws(Of LicenseException)(Function() New Principale())
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveOpenAndNewOfATcpFile()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Dim f As String = Path.Combine(g_dp.DirLavoro, "prova.tcp")
+            g_db.gr2_Descr = "Trave di prova"
+            g_db.se3_aggiungi_sezione(FormaSezione.T_Simmetrica, False)
+            g_db.ln2_punse1(1) = 1 : g_db.ln2_punse2(1) = 1
+            g_db.sp2_XAppSX(3) = 50
+            g_db.cr3_aggiungi_trapezio_ute(3, 700, 100, -2.5, -7.5, "q")
+            g_db.file_salva(f)
+            Assert.Contains("MideVanDati", File.ReadAllText(f))
+
+            ' New, as the menu does it.
+            g_db.reset_database_tutto()
+            Assert.Equal(1, g_db.se2_nro)
+            Assert.Equal(0, g_db.cr2_nroute)
+
+            g_db.file_apri(f)
+            Assert.Equal("Trave di prova", g_db.gr2_Descr)
+            Assert.Equal(2, g_db.se2_nro)
+            Assert.Equal(FormaSezione.T_Simmetrica, g_db.se2_tipo(1))
+            Assert.Equal(3950, g_db.se2_AclG(1), 6)
+            Assert.Equal(1, g_db.ln2_punse2(1))
+            Assert.Equal(50, g_db.sp2_XAppSX(3))
+            Assert.Equal(5, g_db.sp2_numero)
+            Assert.Equal(4, g_db.cd2_numero)
+            Assert.Equal(14, g_db.cs2_numero)
+            Assert.Equal(1, g_db.cr2_nroute)
+            Assert.Equal(TipoCarico.Trapezio, g_db.cr2_tipo(0))
+            Assert.Equal({100.0, 700.0, -7.5, -2.5}, {g_db.cr2_xca1(0), g_db.cr2_xca2(0), g_db.cr2_val1(0), g_db.cr2_val2(0)})
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The default symmetric T: flange 80 x 25 (y 75 to 100), haunches down to the 20 wide web at
+    ''' y 60, web 20 x 60. Area 2000 + 750 + 1200 = 3950, centroid y = (2000 * 87.5 + 750 * 69 + 1200 * 30) / 3950.
+    ''' </summary>
+    <Fact>
+    Public Sub ParametricTSectionPropertiesAndItsEditingProxy()
+        Programma(Radice())
+        ' As the sections window adds one: the shape, then its limits.
+        g_db.se3_aggiungi_sezione(FormaSezione.T_Simmetrica, True)
+        g_db.se3_sezione_limiti(g_db.se2_nro - 1, String.Empty, "", 0)
+        Assert.Equal(2, g_db.se2_nro)
+        Assert.Equal(3950, g_db.se2_AclG(1), 6)
+        Assert.Equal((2000 * 87.5 + 750 * 69 + 1200 * 30) / 3950.0, g_db.se2_ybaG(1), 6)
+        Assert.Equal(0, g_db.se2_zbaG(1), 6)
+        Assert.Equal(Inerzia(1), g_db.se2_jzgclG(1), 3)
+        ' The rectangle of the first section: b h^3 / 12.
+        Assert.Equal(40 * 60 ^ 3 / 12, g_db.se2_jzgclG(0), 3)
+
+        ' Dragging a flange corner widens both sides; a flange narrower than the web is refused.
+        Dim t As New PrxSezTSimmetrica(g_db, 1, False, False, False)
+        Assert.True(t.PcImposta(1, New G2dPunto(50, 100), True))
+        Assert.Equal(-50, g_db.se2_zver(1, 0, 0))
+        Assert.Equal(-50, g_db.se2_zver(1, 0, 7))
+        Assert.Equal(3950 + 2 * 10 * 25 + 2 * 10 * 15 / 2, g_db.se2_AclG(1), 6)
+        Assert.False(t.PcImposta(1, New G2dPunto(5, 100), True))
+        Assert.Equal(50, g_db.se2_zver(1, 0, 1))
+    End Sub
+
+    ''' <summary>Second moment about the horizontal centroidal axis of contour 0, from its vertices.</summary>
+    Private Shared Function Inerzia(ps As Integer) As Double
+        Dim n As Integer = g_db.se2_nver(ps, 0), a As Double, sy As Double, syy As Double
+        For i = 0 To n - 1
+            Dim z0 = g_db.se2_zver(ps, 0, i), y0 = g_db.se2_yver(ps, 0, i)
+            Dim z1 = g_db.se2_zver(ps, 0, (i + 1) Mod n), y1 = g_db.se2_yver(ps, 0, (i + 1) Mod n)
+            Dim c As Double = z0 * y1 - z1 * y0
+            a += c / 2 : sy += (y0 + y1) * c / 6 : syy += (y0 * y0 + y0 * y1 + y1 * y1) * c / 12
+        Next
+        Return Math.Abs(syy - sy * sy / a)
+    End Function
+
+    ''' <summary>
+    ''' Self weight of the 40 x 60 beam, 2400 cm2 * 0.0025 = 6 daN/cm, on supports 80 from each end
+    ''' (span 640): midspan M = q 640^2 / 8 - q 80^2 / 2 = 288000 daN cm. A user load of 10 daN/cm in
+    ''' the variable condition acts from the first in-place step: SLU 1.3 G + 1.5 Q, quasi-permanent
+    ''' G + 0.2 Q.
+    ''' </summary>
+    <Fact>
+    Public Sub ComputeSelfWeightAndVariableLoadCombinedPerCase()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.cr3_aggiungi_distribuito_ute(3, -10, "q")
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim km As Integer = Array.IndexOf(g_db.so2_progre, 400.0)
+            Dim mq As Double = 10 * 640 ^ 2 / 8 - 10 * 80 ^ 2 / 2
+            Assert.Equal(1.3 * 288000, g_db.so2_Mz(g_db.cs2_pundgr(0, 2), km), 3)
+            Assert.Equal(1.3 * 288000 + 1.5 * mq, g_db.so2_Mz(g_db.cs2_pundgr(10, 2), km), 3)
+            Assert.Equal(288000 + 0.2 * mq, g_db.so2_Mz(g_db.cs2_pundgr(13, 2), km), 3)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Supports per step: moved to the beam ends for the in-place steps, the self weight there gives
+    ''' q L^2 / 8 = 6 * 800^2 / 8 at midspan, while the earlier steps keep their 80 overhangs.
+    ''' </summary>
+    <Fact>
+    Public Sub SupportsMovedForTheInPlaceStepsChangeTheirMoments()
+        Using d As New Dialogs()
+            Programma(Radice())
+            For s = 3 To 4
+                g_db.sp2_XAppSX(s) = 0 : g_db.sp2_XAppDX(s) = 0
+            Next
+            Assert.Equal(800, g_db.sp3_xapp_dx_(3))
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim km As Integer = Array.IndexOf(g_db.so2_progre, 400.0)
+            Assert.Equal(288000, g_db.so2_Mz(g_db.cs2_pundgr(1, 2), km), 3)
+            Assert.Equal(480000, g_db.so2_Mz(g_db.cs2_pundgr(11, 2), km), 3)
+            Assert.Equal(6 * 400, g_db.so2_Vy(g_db.cs2_pundgr(11, 2), 0), 3)     ' end shear q L / 2
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The 40 x 60 beam with 4 bars of diameter 2 at y 5 over its whole length (C40/50, B450C with
+    ''' no hardening): As fyd = 4 pi 3913 = 49173 daN, parabola-rectangle depth x = T / (0.8095 b fcd),
+    ''' resisting moment T (55 - 0.416 x). Shear: the stirrups (2 legs of diameter 0.8) give
+    ''' 0.9 d Asw / s fyd, twice as much where the pitch is 15 as where it is 30, and the ratio to the
+    ''' strut 0.9 d bw 0.5 fcd / 2 does not depend on d. SLS with n = 15 given by the user.
+    ''' </summary>
+    <Fact>
+    Public Sub RebarsAndStirrupsGiveTheUlsResistanceAndTheSlsStresses()
+        Using d As New Dialogs()
+            Programma(Radice())
+            For i = 0 To 3
+                g_db.fr2_Xfe1(i) = 0 : g_db.fr2_Xfe2(i) = 800
+                g_db.fr2_Yfe1(i) = 5 : g_db.fr2_Yfe2(i) = 5
+                g_db.fr2_Zfe1(i) = -15 + 10 * i : g_db.fr2_Zfe2(i) = -15 + 10 * i
+                g_db.fr2_Dfer(i) = 2 : g_db.fr2_attivo(i) = 1 : g_db.fr2_posi(i) = PosizioneFerro.Trave
+            Next
+            g_db.fr2_nrofer = 4
+            g_db.nr2_N08_Fer_Kappa(0, TipoFerri_N08.B450C) = 1
+            g_db.nr2_N08_Fer_UsaN(0) = 1 : g_db.nr2_N08_Fer_Omogen(0) = 15
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim fcd As Double = 0.85 * 415 / 1.5, fyd As Double = 4500 / 1.15
+            Assert.Equal(fcd, nr3_N08_clT_fcd_(-1, 0), 9)
+            Dim t As Double = 4 * Math.PI * fyd
+            Dim x As Double = t / (0.80952 * 40 * fcd)
+            Dim km As Integer = Array.IndexOf(g_db.ve2_progre, 400.0)
+            Assert.InRange(g_db.ve2_Mz_Res(0, km, 1) / (t * (55 - 0.416 * x)), 0.998, 1.002)
+            Dim k1 As Integer = Array.IndexOf(g_db.ve2_progre, 100.0)
+            Assert.Equal(2 * g_db.ve2_Ty_Res(0, km, 1), g_db.ve2_Ty_Res(0, k1, 1), 6)
+            Dim asw As Double = 2 * Math.PI * 0.4 ^ 2
+            Assert.Equal(asw / 30 * fyd / (40 * 0.5 * fcd / 2), g_db.ve2_Ty_Res(0, km, 1) / g_db.ve2_Ty_Res(0, km, 2), 9)
+            ' SLS, rare case of the first step (self weight only, 288000 at midspan), on the uncracked
+            ' section with the bars counted (n - 1) times: A = 2400 + 14 As, then M y / I at top and bottom.
+            Dim na As Double = 14 * 4 * Math.PI, a As Double = 2400 + na
+            Dim yg As Double = (2400 * 30 + na * 5) / a
+            Dim j As Double = 40 * 60 ^ 3 / 12 + 2400 * (30 - yg) ^ 2 + na * (yg - 5) ^ 2
+            Assert.Equal(-288000 * (60 - yg) / j, g_db.ve2_Sig_ClT(0, 0, km, 0, 0, 0), 6)
+            Assert.Equal(288000 * yg / j, g_db.ve2_Sig_ClT(0, 0, km, 1, 0, 0), 6)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The strand catalogue is written with its defaults on first use; OK adds the chosen strand
+    ''' as a cable type whose diameter follows the nominal area (0.6": 1.39 cm2).
+    ''' </summary>
+    <Fact>
+    Public Sub TendonTypeFromTheStrandCatalogue()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Assert.False(File.Exists(g_dp.CtlNomeFile("cacav")))
+            Using f As New DlgCatalogoCavi()
+                Assert.True(File.Exists(g_dp.CtlNomeFile("cacav")))
+                f.Show()
+                f.c_trf.GriAttivaRiga(3)
+                f.c_bt_ok.PerformClick()
+            End Using
+            Assert.Equal(2, g_db.tc2_nrotip)
+            Assert.Equal("Trefolo 0.6"" (15.2 mm)", g_db.tc2_descr(1))
+            Assert.Equal(Math.Sqrt(4 * 1.39 / Math.PI), g_db.tc2_diam(1), 9)
+            Dim c As New CtlCaviCap()
+            g_dp.CtlLeggi("cacav", c)
+            Assert.Equal(5, c.TrfNumero)
+            Assert.Equal(1.5, c.Trefolo(4).AreaNominale)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The materials window edits a copy (slot 1): a class picked in the list shows its strengths
+    ''' (fck = 0.83 Rck, fcd = 0.85 fck / 1.5) and reaches the job (slot 0) only through OK.
+    ''' </summary>
+    <Fact>
+    Public Sub MaterialsWindowEditsACopyThatOkKeeps()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Assert.Equal(7, g_db.nr2_N08_ClT_Classe(0))
+            Using f As New DlgNormaN08()
+                f.Show()
+                Assert.Equal("C40/50", f.c_clstra_des.Text)
+                Assert.Equal(CStr(Math.Round(0.85 * 415 / 1.5, 2)), f.c_clstra_fcd.Text)
+                f.c_clstra_classe.SelectedIndex = 3
+                Assert.Equal(3, g_db.nr2_N08_ClT_Classe(1))
+                Assert.Equal(7, g_db.nr2_N08_ClT_Classe(0))
+                Dim fck As Double = nr3_N08_clT_rck_(-1, 1) * 0.83
+                Assert.Equal(CStr(Math.Round(fck, 2)), f.c_clstra_fck.Text)
+                Assert.Equal(CStr(Math.Round(0.85 * fck / 1.5, 2)), f.c_clstra_fcd.Text)
+                f.c_bt_ok.PerformClick()
+            End Using
+            Assert.Equal(3, g_db.nr2_N08_ClT_Classe(0))
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' The steel that ArchivioAcc hands back: read only when its confirmation says 1.
+    ''' </summary>
+    <Fact>
+    Public Sub SteelFromTheArchiveHandoffFile()
+        Programma(Radice())
+        Dim cartella As String = Path.Combine(g_dp.DirCustom, "cemarmato")
+        Dim riga = Function(v As String, k As String) v.PadRight(40) & "[" & k & "]"
+        File.WriteAllLines(Path.Combine(cartella, "acc_mat_" & g_dp.IniFile & ".tmp"),
+            {"ArchivioAcciai", riga("B450A", "cla_denominazione"), riga("4500", "cla_fyk"), riga("2000000", "cla_Es"),
+             riga("1.05", "cal_kappa"), riga("0.0225", "cal_euklim"), riga("1.15", "mat_gammaS")})
+        Dim com As Integer = -1
+        ArA56_impostazionibase(g_dp.IniFile)
+        ArA56_letturafiledipassaggio(com)
+        Assert.Equal(0, com)
+        File.WriteAllText(Path.Combine(cartella, "acc_mat_conferma.tmp "), riga("1", "mat_accettato"))
+        ArA56_letturafiledipassaggio(com)
+        Assert.Equal(1, com)
+        Assert.Equal("B450A", ArA54_cla_denominazione)
+        Assert.Equal(4500, ArA54_cla_fyk)
+        Assert.Equal(2000000, ArA54_cla_Es)
+        Assert.Equal(1.05, ArA54_cal_kappa)
+        Assert.Equal(0.0225, ArA54_cal_euklim)
+    End Sub
+
+End Class
