@@ -2,7 +2,7 @@
 ''' Interpretazione della prova CPT per il parametro Fi: correlazioni attive e loro parametri.
 ''' </summary>
 <Serializable()> Public NotInheritable Class GeoIntCptFi
-    Inherits GeoIntMetodi(Of Geo.CptCorrelazioneFi, IGeoProvaCPT, GeoInterpretazione.OpzCalcoloCpt)
+    Inherits GeoIntCptMetodi(Of Geo.CptCorrelazioneFi)
 
     Public Sub New()
         MyBase.New("GeoIntCptFi")
@@ -55,28 +55,6 @@
     Protected Overrides Sub DescrizioneMetodo(ByVal m As Geo.CptCorrelazioneFi, ByVal rel As IRelInsTesti)
         GeoInterpretazione.CptFiDescrizione(m, rel)
     End Sub
-
-    Protected Overrides Function OpzioniProva(ByVal opz As GeoInterpretazione.OpzCalcolo) As GeoInterpretazione.OpzCalcoloCpt
-        Return opz.OpzioniCpt
-    End Function
-
-    Protected Overrides Function ZProva(ByVal prova As IGeoProvaCPT, ByVal i As Integer) As Double
-        Return prova(i)
-    End Function
-
-    Protected Overrides Sub IntervalloProva(ByVal prova As IGeoProvaCPT, ByVal z0 As Double, ByVal z1 As Double, ByRef i0 As Integer, ByRef i1 As Integer)
-        Geo.IndiciDatiQuote(prova, z0, z1, i0, i1)
-    End Sub
-
-    Protected Overrides ReadOnly Property NomeDatoProva As String
-        Get
-            Return "qc"
-        End Get
-    End Property
-
-    Protected Overrides Function DatoProva(ByVal str As IGeoSondaggioVerticale, ByVal prova As IGeoProvaCPT, ByVal i As Integer, ByVal opz As GeoInterpretazione.OpzCalcoloCpt) As Double
-        Return Geo.QcInd(prova, i)
-    End Function
 
     Protected Overrides Function ValoreMetodo(ByVal str As IGeoSondaggioVerticale, ByVal prova As IGeoProvaCPT, ByVal i As Integer, ByVal m As Geo.CptCorrelazioneFi, ByVal opz As GeoInterpretazione.OpzCalcoloCpt) As Double
         Dim z As Double = prova(i)

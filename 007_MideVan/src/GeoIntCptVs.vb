@@ -2,7 +2,7 @@
 ''' Interpretazione della prova CPT per il parametro Vs: correlazioni attive e loro parametri.
 ''' </summary>
 <Serializable()> Public NotInheritable Class GeoIntCptVs
-    Inherits GeoIntMetodi(Of Geo.CptCorrelazioneVs, IGeoProvaCPT, GeoInterpretazione.OpzCalcoloCpt)
+    Inherits GeoIntCptMetodi(Of Geo.CptCorrelazioneVs)
 
     Public Sub New()
         MyBase.New("GeoIntCptVs")
@@ -46,28 +46,6 @@
     Protected Overrides Sub DescrizioneMetodo(ByVal m As Geo.CptCorrelazioneVs, ByVal rel As IRelInsTesti)
         GeoInterpretazione.CptVsDescrizione(m, rel)
     End Sub
-
-    Protected Overrides Function OpzioniProva(ByVal opz As GeoInterpretazione.OpzCalcolo) As GeoInterpretazione.OpzCalcoloCpt
-        Return opz.OpzioniCpt
-    End Function
-
-    Protected Overrides Function ZProva(ByVal prova As IGeoProvaCPT, ByVal i As Integer) As Double
-        Return prova(i)
-    End Function
-
-    Protected Overrides Sub IntervalloProva(ByVal prova As IGeoProvaCPT, ByVal z0 As Double, ByVal z1 As Double, ByRef i0 As Integer, ByRef i1 As Integer)
-        Geo.IndiciDatiQuote(prova, z0, z1, i0, i1)
-    End Sub
-
-    Protected Overrides ReadOnly Property NomeDatoProva As String
-        Get
-            Return "qc"
-        End Get
-    End Property
-
-    Protected Overrides Function DatoProva(ByVal str As IGeoSondaggioVerticale, ByVal prova As IGeoProvaCPT, ByVal i As Integer, ByVal opz As GeoInterpretazione.OpzCalcoloCpt) As Double
-        Return Geo.QcInd(prova, i)
-    End Function
 
     Protected Overrides Function ValoreMetodo(ByVal str As IGeoSondaggioVerticale, ByVal prova As IGeoProvaCPT, ByVal i As Integer, ByVal m As Geo.CptCorrelazioneVs, ByVal opz As GeoInterpretazione.OpzCalcoloCpt) As Double
         Dim z As Double = prova(i)

@@ -393,3 +393,75 @@ Imports System.Xml
 #End Region
 
 End Class
+
+''' <summary>Base delle interpretazioni della prova CPT: letture, quote e dato qc della prova.</summary>
+<Serializable()> Public MustInherit Class GeoIntCptMetodi(Of TM As Structure)
+    Inherits GeoIntMetodi(Of TM, IGeoProvaCPT, GeoInterpretazione.OpzCalcoloCpt)
+
+    Protected Sub New(ByVal nomeXml As String)
+        MyBase.New(nomeXml)
+    End Sub
+
+    Protected Sub New(ByVal o As GeoIntCptMetodi(Of TM))
+        MyBase.New(o)
+    End Sub
+
+    Protected Overrides Function OpzioniProva(ByVal opz As GeoInterpretazione.OpzCalcolo) As GeoInterpretazione.OpzCalcoloCpt
+        Return opz.OpzioniCpt
+    End Function
+
+    Protected Overrides Function ZProva(ByVal prova As IGeoProvaCPT, ByVal i As Integer) As Double
+        Return prova(i)
+    End Function
+
+    Protected Overrides Sub IntervalloProva(ByVal prova As IGeoProvaCPT, ByVal z0 As Double, ByVal z1 As Double, ByRef i0 As Integer, ByRef i1 As Integer)
+        Geo.IndiciDatiQuote(prova, z0, z1, i0, i1)
+    End Sub
+
+    Protected Overrides ReadOnly Property NomeDatoProva As String
+        Get
+            Return "qc"
+        End Get
+    End Property
+
+    Protected Overrides Function DatoProva(ByVal str As IGeoSondaggioVerticale, ByVal prova As IGeoProvaCPT, ByVal i As Integer, ByVal opz As GeoInterpretazione.OpzCalcoloCpt) As Double
+        Return Geo.QcInd(prova, i)
+    End Function
+
+End Class
+
+''' <summary>Base delle interpretazioni della prova SPT: letture, quote e dato N della prova.</summary>
+<Serializable()> Public MustInherit Class GeoIntSptMetodi(Of TM As Structure)
+    Inherits GeoIntMetodi(Of TM, IGeoProvaSPT, GeoInterpretazione.OpzCalcoloSpt)
+
+    Protected Sub New(ByVal nomeXml As String)
+        MyBase.New(nomeXml)
+    End Sub
+
+    Protected Sub New(ByVal o As GeoIntSptMetodi(Of TM))
+        MyBase.New(o)
+    End Sub
+
+    Protected Overrides Function OpzioniProva(ByVal opz As GeoInterpretazione.OpzCalcolo) As GeoInterpretazione.OpzCalcoloSpt
+        Return opz.OpzioniSpt
+    End Function
+
+    Protected Overrides Function ZProva(ByVal prova As IGeoProvaSPT, ByVal i As Integer) As Double
+        Return prova(i)
+    End Function
+
+    Protected Overrides Sub IntervalloProva(ByVal prova As IGeoProvaSPT, ByVal z0 As Double, ByVal z1 As Double, ByRef i0 As Integer, ByRef i1 As Integer)
+        Geo.IndiciDatiQuote(prova, z0, z1, i0, i1)
+    End Sub
+
+    Protected Overrides ReadOnly Property NomeDatoProva As String
+        Get
+            Return "N"
+        End Get
+    End Property
+
+    Protected Overrides Function DatoProva(ByVal str As IGeoSondaggioVerticale, ByVal prova As IGeoProvaSPT, ByVal i As Integer, ByVal opz As GeoInterpretazione.OpzCalcoloSpt) As Double
+        Return Geo.NInd(prova, i)
+    End Function
+
+End Class

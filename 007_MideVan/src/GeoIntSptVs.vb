@@ -2,7 +2,7 @@
 ''' Interpretazione della prova SPT per il parametro Vs: correlazioni attive e loro parametri.
 ''' </summary>
 <Serializable()> Public NotInheritable Class GeoIntSptVs
-    Inherits GeoIntMetodi(Of Geo.SptCorrelazioneVs, IGeoProvaSPT, GeoInterpretazione.OpzCalcoloSpt)
+    Inherits GeoIntSptMetodi(Of Geo.SptCorrelazioneVs)
 
     Public Sub New()
         MyBase.New("GeoIntSptVs")
@@ -64,28 +64,6 @@
     Protected Overrides Sub DescrizioneMetodo(ByVal m As Geo.SptCorrelazioneVs, ByVal rel As IRelInsTesti)
         GeoInterpretazione.SptVsDescrizione(m, rel)
     End Sub
-
-    Protected Overrides Function OpzioniProva(ByVal opz As GeoInterpretazione.OpzCalcolo) As GeoInterpretazione.OpzCalcoloSpt
-        Return opz.OpzioniSpt
-    End Function
-
-    Protected Overrides Function ZProva(ByVal prova As IGeoProvaSPT, ByVal i As Integer) As Double
-        Return prova(i)
-    End Function
-
-    Protected Overrides Sub IntervalloProva(ByVal prova As IGeoProvaSPT, ByVal z0 As Double, ByVal z1 As Double, ByRef i0 As Integer, ByRef i1 As Integer)
-        Geo.IndiciDatiQuote(prova, z0, z1, i0, i1)
-    End Sub
-
-    Protected Overrides ReadOnly Property NomeDatoProva As String
-        Get
-            Return "N"
-        End Get
-    End Property
-
-    Protected Overrides Function DatoProva(ByVal str As IGeoSondaggioVerticale, ByVal prova As IGeoProvaSPT, ByVal i As Integer, ByVal opz As GeoInterpretazione.OpzCalcoloSpt) As Double
-        Return Geo.NInd(prova, i)
-    End Function
 
     Protected Overrides Function ValoreMetodo(ByVal str As IGeoSondaggioVerticale, ByVal prova As IGeoProvaSPT, ByVal i As Integer, ByVal m As Geo.SptCorrelazioneVs, ByVal opz As GeoInterpretazione.OpzCalcoloSpt) As Double
         Dim z As Double = prova(i)

@@ -118,4 +118,117 @@ Public Class GeoMassiTests
         Assert.Equal(0, an.DatiBarriere(0))
     End Sub
 
+    ''' <summary>
+    ''' Two soil strips, x below and above 20 m (triangles 0-1 and 2-3); the block of the first test,
+    ''' 1 m across at 2600 kg/m³ (density per cm³), lands on the first strip and stops on the second.
+    ''' </summary>
+    <Fact>
+    Public Sub SectionsMapsReleasePointAndImpactsOfOneBlock()
+        Dim v As New GeoCadutaMassi3D()
+        v.AggiungiTerreno(New GeoCadutaMassi2D.DatiTerreno("roccia", 0.85, 0, 0.35, 0, 0, 30, 0))
+        v.AggiungiTerreno(New GeoCadutaMassi2D.DatiTerreno("detrito", 0.85, 0, 0.35, 0, 0, 30, 0))
+        Dim p As New GeoCadutaMassi3D.DatiProfilo()
+        p.AssegnaDati({New G3dPunto(0, 0, 0), New G3dPunto(2000, 0, 0), New G3dPunto(2000, 10000, 0), New G3dPunto(0, 10000, 0), New G3dPunto(10000, 0, 0), New G3dPunto(10000, 10000, 0)},
+                      {0, 1, 2, 0, 2, 3, 1, 4, 5, 1, 5, 2}, {0, 0, 1, 1}, New List(Of GeoCadutaMassi3D.DatiProssimita)(), New List(Of GeoCadutaMassi3D.DatiIsolinea)())
+        p.CalcolaAdiacenzePerIndici()
+        v.Profilo = p
+        Distacco(v, 1000)
+        v.PuntoDisgaggio(0).Masso.Diametro = 100
+        v.PuntoDisgaggio(0).Masso.Densita = 0.0026
+        v.OpzioniDiCalcolo.CampionamentoNome = {"s1"}
+        v.OpzioniDiCalcolo.CampionamentoPuntoPiani = {New G3dPunto(1150, 0, 0)}
+        v.OpzioniDiCalcolo.CampionamentoVersorePiani = {New G3dVettore(1, 0, 0)}
+        Dim an As GeoCadutaMassi3D.DatiAnalisi = v.CalcolaCadutaMassi(New ErrAscoltaElenco())
+
+        ' Section: the plane x = 11.5 m is crossed in flight at t = 0.3 s.
+        Assert.True(an.CalcolaSezioni(New ErrAscoltaElenco()))
+        Dim sz As GeoCadutaMassi3D.DatiSezione = an.DatiSezioni(0)
+        Assert.Equal(1, sz.NumTr)
+        Assert.Equal(1000 - G * 0.09 / 2, sz.MaxHpr, 6)
+        Assert.Equal(Math.Sqrt(500 ^ 2 + (G * 0.3) ^ 2), sz.MaxVtr, 6)
+
+        ' Maps: the landing hits triangle 0 at vi and leaves at ve (Rt, Rn); the block stops on triangle 3.
+        Assert.True(an.CalcolaTriangoli(New ErrAscoltaElenco()))
+        Dim t1 As Double = Math.Sqrt(2000 / G)
+        Dim vi As Double = Math.Sqrt(500 ^ 2 + (G * t1) ^ 2)
+        Dim ve As Double = Math.Sqrt((0.85 * 500) ^ 2 + (0.35 * G * t1) ^ 2)
+        Dim dt As GeoCadutaMassi3D.DatiAnalisiTriangoli = an.DatiTriangoli
+        Assert.Equal({1, 0, 0, 1}, Enumerable.Range(0, 4).Select(Function(i) dt(i).NumCo))
+        Assert.Equal({0, 0, 0, 1}, Enumerable.Range(0, 4).Select(Function(i) dt(i).NumFe))
+        Assert.Equal(vi, dt(0).CoMaxVtr, 6)
+        Assert.Equal(vi, dt.ProMaxVtr, 6)
+        ' The soil group takes the lower (exit) speed of its one impact as V95.
+        Assert.Equal(ve, dt.GruppoTerreno(0).CoStatVel95, 6)
+
+        ' Release point: the run-out is the plan distance to the last event.
+        Dim tr As GeoCadutaMassi3D.DatiTraiettoria = an.DatiTraiettorie(0)
+        Dim dp As GeoCadutaMassi3D.DatiAnalisiPuntiDisgaggio = an.DatiPuntiDisgaggio
+        Assert.Equal(1, dp(0))
+        Assert.Equal(tr(tr.NumeroEventi - 1).Punto.x - 1000, dp.Distanza(0, 0), 6)
+        Assert.Equal(dp.Distanza(0, 0), dp.DistanzaMax(0), 9)
+
+        ' Impact on soil 0, Berezan (normal impact, unit partial factors, gamma 12):
+        ' z = bz gamma M v / (1000 d²) m with bz = (2.8 d^(1/3) - 1.3 d^(1/2)) (0.5 + 0.4) = 1.35 for d = 1 m, v in km/s.
+        Dim rel As New RelEInsElementi()
+        GeoCadutaMassi3DRelazione.RelazioneVerificaImpatti(New GeoCadutaMassi3DRelazione.OpzRelazione(rel), an, 0, New GeoCadutaMassi3D.FsImpatti(),
+                                                           Nothing, Nothing, New GeoImpattiMassi.DatiBerezanTerreno(), Nothing, Nothing, Nothing)
+        Dim m As Double = 0.0026 * Math.PI / 6 * 100 ^ 3
+        Dim z As Double = 1.35 * 12 * m * (ve / 100000) / 1000 * 100
+        Dim tab As RelETabella = DirectCast(rel(2), RelETabella)
+        Assert.Equal("Approfondimento [cm]", Testo(tab.Cella(7, 0)))
+        Assert.Equal(z.ToString("0.00", Globalization.CultureInfo.InvariantCulture), Testo(tab.Cella(7, 2)))
+    End Sub
+
+    ''' <summary>
+    ''' 2-D: the same throw over a flat profile towards an anelastic barrier 3 m on, as a caller
+    ''' builds it and hands the analysis to the CtrMas2* controls.
+    ''' </summary>
+    <Fact>
+    Public Sub TwoDimensionalTrajectorySectionsAndBarrier()
+        Dim c As New GeoCadutaMassi2D()
+        c.AggiungiTerreno(New GeoCadutaMassi2D.DatiTerreno("roccia", 0.85, 0, 0.35, 0, 0, 30, 0))
+        c.Profilo.AggiungiVertice(New G2dPunto(0, 0), 0)
+        c.Profilo.AggiungiVertice(New G2dPunto(10000, 0), 0)
+        Dim d As New GeoCadutaMassi2D.DatiPuntoDisgaggio With {.Punto0 = New G2dPunto(1000, 1000), .Punto1 = New G2dPunto(1000, 1000)}
+        d.Masso.Velocita = New G2dVettore(500, 0)
+        c.AggiungiPuntoDisgaggio(d)
+        c.AggiungiBarriera(New GeoCadutaMassi2D.DatiBarriera("b", New G2dPunto(1300, 0), New G2dPunto(1300, 1000), GeoCadutaMassi2D.TipoBarriera.Anelastica, -1))
+        Dim an As GeoCadutaMassi2D.DatiAnalisi = c.CalcolaCadutaMassi(New ErrAscoltaElenco())
+
+        ' Free flight to the barrier at t = 0.6 s, where the anelastic barrier stops the block.
+        Dim tr As GeoCadutaMassi2D.DatiTraiettoria = an.DatiTraiettorie(0)
+        Assert.Equal(2, tr.NumeroEventi)
+        Dim eb As GeoCadutaMassi2D.DatiEvento = tr(1)
+        Assert.Equal(GeoCadutaMassi2D.TipoEvento.Barriera, eb.Tipo)
+        Assert.Equal(0.6, eb.Tempo, 9)
+        Assert.Equal(1000 - G * 0.36 / 2, eb.Punto.y, 6)
+        Assert.Equal(-G * 0.6, eb.Velocita0.v, 6)
+        Assert.Equal(0.0, eb.Velocita1.Modulo, 9)
+        Assert.Equal((500.0 ^ 2 + (G * 0.6) ^ 2) / 500 ^ 2, eb.EnergiaTr0 / tr(0).EnergiaTr0, 6)
+
+        Assert.True(an.CalcolaBarriere(New ErrAscoltaElenco()))
+        Assert.Equal(1, an.DatiBarriere(0))
+        Assert.Equal(eb.Punto.y, an.DatiBarriere.MaxHim(0), 6)
+        Assert.Equal(Math.Sqrt(500 ^ 2 + (G * 0.6) ^ 2), an.DatiBarriere.MaxVtr(0), 6)
+
+        ' Sections: every abscissa from the release to the barrier is crossed once, at the flight
+        ' height and speed of t = (x - 10 m) / v0; none beyond.
+        Assert.True(an.CalcolaSezioni(New ErrAscoltaElenco()))
+        Dim ds As GeoCadutaMassi2D.DatiAnalisiSezioni = an.DatiSezioni
+        Dim passate As Integer = 0
+        For j As Integer = 0 To ds.NumeroSezioni - 1
+            Dim s As GeoCadutaMassi2D.DatiSezione = ds(j)
+            If s.X < 1000 OrElse s.X > 1300 Then
+                Assert.Equal(0, s.NumTr)
+                Continue For
+            End If
+            Dim t As Double = (s.X - 1000) / 500
+            Assert.Equal(1, s.NumTr)
+            Assert.Equal(1000 - G * t * t / 2, s.MaxHpr, 6)
+            Assert.Equal(Math.Sqrt(500 ^ 2 + (G * t) ^ 2), s.MaxVtr, 6)
+            passate += 1
+        Next
+        Assert.True(passate > 20)
+    End Sub
+
 End Class

@@ -45,6 +45,22 @@ Public Class GeoProveTests
         Assert.Equal({Geo.SptCorrelazioneDr.Meyerhof57, Geo.SptCorrelazioneDr.Skempton86}, met.ElencoMetodiAttivi())
     End Sub
 
+    <Fact>
+    Public Sub CptInterpretedInALayer()
+        ' Three readings in the sand, Lancellotta 1983 alone: Dr = 68 (log10(qc / sqrt(100 sigma'v)) - 1), kPa.
+        Dim prova As New GeoProvaCPT()
+        prova.AggiungiSondaggio(-300, 50, 0, 0, 0, 0)
+        prova.AggiungiSondaggio(-500, 100, 0, 0, 0, 0)
+        prova.AggiungiSondaggio(-700, 150, 0, 0, 0, 0)
+        Dim met As New GeoIntCptDr With {.Lancellotta83Attivo = True}
+        Dim ris As GeoIntCptDr.Risultati = met.CalcolaDr(Sabbia().SondaggioVerticale(), 0, prova, New GeoInterpretazione.OpzCalcolo())
+        Dim dr As Double() = {68 * (Math.Log10(5000 / Math.Sqrt(6000)) - 1), 68.0, 68 * (Math.Log10(15000 / Math.Sqrt(14000)) - 1)}
+        Dim il As StatIndici = ris.IndiciStatistici(Geo.CptCorrelazioneDr.Lancellotta83)
+        Assert.Equal(3, il.Numerosita)
+        Assert.Equal(dr.Average(), il.IndiciPosizione.MediaAritmetica, 9)
+        Assert.Equal(0, ris.IndiciStatistici(Geo.CptCorrelazioneDr.Jamiolkowski85).Numerosita)
+    End Sub
+
     ''' <summary>The texts of a report, one per paragraph, title or table cell.</summary>
     Private Shared Function Testi(el As Object) As List(Of String)
         Dim r As New List(Of String)
