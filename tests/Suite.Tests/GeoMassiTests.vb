@@ -210,6 +210,12 @@ Public Class GeoMassiTests
         Assert.Equal(1, an.DatiBarriere(0))
         Assert.Equal(eb.Punto.y, an.DatiBarriere.MaxHim(0), 6)
         Assert.Equal(Math.Sqrt(500 ^ 2 + (G * 0.6) ^ 2), an.DatiBarriere.MaxVtr(0), 6)
+        Dim rel As New RelEInsElementi()
+        GeoCadutaMassi2DRelazione.RelazioneStatisticaBarriera(New GeoCadutaMassi2DRelazione.OpzRelazione(rel), an, 0)
+        Dim tab As RelETabella = DirectCast(rel(0), RelETabella)
+        Assert.Equal("Analisi statistica - Numerosità campione = 1", Testo(tab.Cella(0, 0)))
+        Assert.StartsWith("823", Testo(tab.Cella(2, 1)))
+        Assert.StartsWith("772", Testo(tab.Cella(3, 2)))
 
         ' Sections: every abscissa from the release to the barrier is crossed once, at the flight
         ' height and speed of t = (x - 10 m) / v0; none beyond.
