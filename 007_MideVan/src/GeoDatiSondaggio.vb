@@ -144,6 +144,16 @@ Imports System.Xml
         Return New GeoDatiSondaggio(Me)
     End Function
 
+    ''' <summary>Same elevations and stresses (the models' results compare their survey data so).</summary>
+    Public Overrides Function Equals(ByVal obj As Object) As Boolean
+        Dim o As GeoDatiSondaggio = TryCast(obj, GeoDatiSondaggio)
+        Return o IsNot Nothing AndAlso o.m_qc.SequenceEqual(m_qc) AndAlso o.m_sv.SequenceEqual(m_sv) AndAlso o.m_pn.SequenceEqual(m_pn)
+    End Function
+
+    Public Overrides Function GetHashCode() As Integer
+        Return m_qc.Count
+    End Function
+
     Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
         Return Clone()
     End Function

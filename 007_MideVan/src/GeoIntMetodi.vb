@@ -85,6 +85,21 @@ Imports System.Xml
             Return New Risultati(Me)
         End Function
 
+        ''' <summary>Same methods with the same values and characteristic values (as RisultatiSpt/Cpt compare them).</summary>
+        Public Overrides Function Equals(ByVal obj As Object) As Boolean
+            Dim o As Risultati = TryCast(obj, Risultati)
+            If o Is Nothing OrElse o.m_ind.Count <> m_ind.Count Then Return False
+            For Each k As Integer In m_ind.Keys
+                If Not o.m_ind.ContainsKey(k) OrElse o.m_c05(k) <> m_c05(k) OrElse o.m_c95(k) <> m_c95(k) Then Return False
+                If Not o.m_ind(k).Valori.SequenceEqual(m_ind(k).Valori) Then Return False
+            Next
+            Return True
+        End Function
+
+        Public Overrides Function GetHashCode() As Integer
+            Return m_ind.Count
+        End Function
+
         Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
             Return Clone()
         End Function

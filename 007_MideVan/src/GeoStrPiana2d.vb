@@ -586,6 +586,20 @@ Imports System.Xml
         Return Clone()
     End Function
 
+    ''' <summary>Same layers (StrUguali), centre and water tables: the models' data compare their stratigraphy so.</summary>
+    Public Overrides Function Equals(ByVal obj As Object) As Boolean
+        Dim v As GeoStrPiana2d = TryCast(obj, GeoStrPiana2d)
+        If v Is Nothing OrElse Not StrUguali(v) OrElse m_xc <> v.m_xc OrElse m_fal.Count <> v.m_fal.Count Then Return False
+        For i As Integer = 0 To m_fal.Count - 1
+            Dim a As GeoFalda2d = m_fal(i), b As GeoFalda2d = v.m_fal(i)
+            If a.z0 <> b.z0 OrElse a.z1 <> b.z1 OrElse a.zp <> b.zp OrElse a.UsaZp <> b.UsaZp OrElse a.Attiva <> b.Attiva OrElse Not Object.Equals(a.Fluido, b.Fluido) Then Return False
+        Next
+        Return True
+    End Function
+    Public Overrides Function GetHashCode() As Integer
+        Return m_str.Count
+    End Function
+
     Public Function Controlla() As Integer Implements IErrAutoDiagnosi.Controlla
         Return Controlla(New ErrAscoltaEccezione(Nothing, False))
     End Function

@@ -2045,6 +2045,8 @@ Partial Public NotInheritable Class GeoTerreno
         ' part of the file format.
         wrt.WriteAttributeString("tip", ns_uri, XmlConvert.ToString(CInt(m_tip)))
         wrt.WriteAttributeString("tip_def", ns_uri, XmlConvert.ToString(m_tip_def))
+        wrt.WriteAttributeString("cla_def", ns_uri, XmlConvert.ToString(m_cla_def))
+        wrt.WriteAttributeString("clr_def", ns_uri, XmlConvert.ToString(m_clr_def))
 
         ' For the four readings arrays only the flags are attributes. The values go out as child
         ' elements after the classes.
@@ -2214,6 +2216,10 @@ Partial Public NotInheritable Class GeoTerreno
                     m_tip = DirectCast(XmlConvert.ToInt32(rdr.Value), TipoTerreno)
                 Case "tip_def"
                     m_tip_def = XmlConvert.ToBoolean(rdr.Value)
+                Case "cla_def"
+                    m_cla_def = XmlConvert.ToBoolean(rdr.Value)
+                Case "clr_def"
+                    m_clr_def = XmlConvert.ToBoolean(rdr.Value)
                 ' From 1.3 onward the writer emits only "c_def", not "c". This case then never
                 ' fires, and the readings come from the child arrays instead.
                 Case "c"

@@ -62,4 +62,38 @@ Public Class ProGeoTests
         Assert.Equal({0.0, -100.0, -175.0, -250.0, -350.0, -450.0, -550.0}, q)
     End Sub
 
+    <Fact>
+    Public Sub CarTerSavedAndOpenedThroughItsFileWrapper()
+        ' As a program does: the model computed, saved by its DB wrapper, opened into a new one.
+        Dim dp As New EstDatiProgramma("|diroot=" & TestRoot.Make() & "|", Est.LivelloProtezione.Nessuno, "IS CarTer", "ct", "ctr", "19",
+            {MideVan03.Chiave.IndiceModulo.DorriLin}, "0001", Nothing, Nothing, Nothing, Nothing)
+        Dim db As New DBCarTer()
+        Dim m As ModCarTer = db.Modello
+        m.Descrizione = "Rilevato <A>"
+        m.Dati.ControllaOgniDatoInserito = False
+        m.Dati.SptAggiungi()
+        For i As Integer = 0 To m.Dati.StrNumero - 1
+            m.Dati.StrGt(i) = 0.002
+            m.Dati.StrGd(i) = 0.0018
+            m.Dati.StrD50(i) = 0.2 + i
+        Next
+        Assert.True(m.Calcola())
+        Dim fn As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ctr")
+        db.SalvaFile(fn, dp)
+        Dim letto As New DBCarTer()
+        letto.ApriFile(fn, dp)
+        ' Layers (their soil classes too), tests, methods, options and the results, still valid.
+        Assert.Equal("Rilevato <A>", letto.Modello.Descrizione)
+        Assert.Equal(1.2, letto.Modello.Dati.StrD50(1))
+        Assert.Equal(m.Dati.SptNumero, letto.Modello.Dati.SptNumero)
+        Assert.True(letto.Modello.Dati.Equals(m.Dati))
+        Assert.True(letto.Modello.Risultati.Validi)
+        Assert.True(letto = db)
+        ' A file of another program is not opened: the model stays as it was.
+        Dim altro As New DBCarTer()
+        AppMod.ModelSalvaXML(m, fn, "IS_Altro", "19", Nothing, db.Dati)
+        altro.ApriFile(fn, dp)
+        Assert.Equal(String.Empty, altro.Modello.Descrizione)
+    End Sub
+
 End Class
