@@ -606,7 +606,7 @@ Partial Public Module Geo
         B.u = 0
         ' The argument order switches with the sign of A.u, that is, with whether the left edge
         ' lies at negative u.
-        If A.u < 0 Then db = B.Angolo(A) Else db = A.Angolo(B)
+        If A.u < 0 Then db = -B.Angolo(A) Else db = A.Angolo(B) ' inside the base the near end lies on the other side of the vertical
         Return (q / Math.PI * (da + Math.Sin(da) * Math.Cos(2 * (0.5 * da + db))))
     End Function
 
@@ -640,7 +640,7 @@ Partial Public Module Geo
         ' As in the rectangular strip, B becomes the vertical through the point, so da must
         ' already have been computed.
         B.u = 0
-        If A.u < 0 Then db = B.Angolo(A) Else db = A.Angolo(B)
+        If A.u < 0 Then db = -B.Angolo(A) Else db = A.Angolo(B) ' inside the base the near end lies on the other side of the vertical
         ' lx divides the angle term and must not be zero.
         Return (q / (2.0F * Math.PI) * (2.0F * dx * da / lx - Math.Sin(2.0F * db)))
 

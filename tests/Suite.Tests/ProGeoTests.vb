@@ -96,4 +96,132 @@ Public Class ProGeoTests
         Assert.Equal(String.Empty, altro.Modello.Descrizione)
     End Sub
 
+    <Fact>
+    Public Sub PileGroupStiffnessAddsUpItsPiles()
+        ' ModPaliSol: the nine vertical piles of new data (3 x 3, 140 apart along x, 120 along y),
+        ' each with its head stiffnesses, give the stiffness matrix of the cap.
+        Dim d As New ModPaliSolDati()
+        Dim kTu, kMt, kNv, kTt As Double
+        Geo.PaloElasRigidezza(d.PalDiametro(0), d.PalLunghezza(0), d.PalModEl(0), d.TerModG, d.TerDeltaModG, d.TerCoeffPoisson, d.PalIncernierato(0), kTu, kMt, kNv, kTt)
+        Dim k As MatMatrice = d.MatGlobale()
+        ' Sideways and vertical: nine springs each, sway coupled with rocking.
+        Assert.Equal(1.0, k(0, 0) / (9 * kTu), 12)
+        Assert.Equal(1.0, k(1, 1) / (9 * kNv), 12)
+        Assert.Equal(1.0, k(0, 5) / (9 * kTt), 12)
+        Assert.Equal(k(0, 5), k(5, 0))
+        ' Rocking: the axial springs at their lever arms, plus nine bending springs.
+        Assert.Equal(1.0, k(3, 3) / (6 * 120.0 ^ 2 * kNv + 9 * kMt), 12)
+        Assert.Equal(1.0, k(5, 5) / (6 * 140.0 ^ 2 * kNv + 9 * kMt), 12)
+    End Sub
+
+    <Fact>
+    Public Sub UpliftTakesTheActiveWaterTableOverTheBearingPlane()
+        ' ModIperFond's uplift (private, over its foundation) is the unit weight of the water
+        ' that wets the bearing plane times its height above it times the area: the table is the
+        ' stratigraphy's. Sand 10 m, a table at 0.5 m switched off, another at 1 m.
+        Dim st As New GeoStrPiana2d()
+        st.StrAggiungi("sabbia", 0, 34, 0.002, 1000)
+        st.FalAggiungi(-50)
+        st.FalAggiungi(-100)
+        st.Falda(0).Attiva = False
+        Assert.Equal(1, st.FalIndice(-150))
+        Assert.Equal(50.0, st.FalZ0(st.FalIndice(-150)) + 150)
+        ' A plane above the active table is dry.
+        Assert.Equal(-1, st.FalIndice(-80))
+        Assert.Same(st.Falda(1).Fluido, st.FaldaQuota(-100))
+    End Sub
+
+    <Fact>
+    Public Sub BasePressuresOfAFootingWithAndWithoutLift()
+        ' ModSuperFond and the wall base of ModSpintaMuro pass their resultant on a 1 x 2 base as
+        ' N (negative downwards) and M about the middle, and draw the negative (compressive) edges.
+        Dim x0, s0, x1, s1 As Double
+        ' N 100 down 0.2 off the middle (M = -20, within the middle third): n/A -/+ 6M/(b h²).
+        Assert.True(Sdc.CalcolaSigmaSezRettaParz(1, 2, -100, -20, x0, s0, x1, s1))
+        Assert.Equal({-1.0, -50 - 30.0, 1.0, -50 + 30.0}, {x0, s0, x1, s1})
+        ' 0.5 off on the other side: the base lifts, 3 (h/2 - e) = 1.5 presses, up to 2N/(b c).
+        Assert.True(Sdc.CalcolaSigmaSezRettaParz(1, 2, -100, 50, x0, s0, x1, s1))
+        Assert.Equal({-0.5, 0.0, 1.0, -200 / 1.5}, {x0, s0, x1, s1})
+        ' A resultant off the base, or a pull, has no pressures.
+        Assert.False(Sdc.CalcolaSigmaSezRettaParz(1, 2, -100, 100, x0, s0, x1, s1))
+        Assert.False(Sdc.CalcolaSigmaSezRettaParz(1, 2, 100, 0, x0, s0, x1, s1))
+    End Sub
+
+    <Fact>
+    Public Sub OedometricStressAndSettlementSteps()
+        ' ModCedoEdo: the load's stress under the centre of its area (Boussinesq) and the
+        ' oedometric settlement of a strip (index method).
+        ' 2 x 2 square, q 100, 1 below: four corners of 1 x 1, each q/2pi (pi/6 + 1/sqrt3).
+        Dim qc As Double = 4 * 100 / (2 * Math.PI) * (Math.PI / 6 + 1 / Math.Sqrt(3))
+        Assert.Equal(qc, Geo.SigmaZAreaRettangolo(1, 1, 1, 2, 2, 100), 9)
+        ' Circle of radius 1, 1 below its centre: q (1 - (1/2)^1.5).
+        Assert.Equal(100 * (1 - 0.5 ^ 1.5), Geo.SigmaZAreaCerchio(1, 1, 100), 9)
+        ' 100 thick, sigma'0 100 raised by 200 across sigma'p 200 (OCR 2): Cr then Cc over 1 + e.
+        Dim def, ced As Double
+        Geo.CedEdoDaIndici(100, 100, 200, 0.05, 0.3, 0.8, 2, def, ced)
+        Dim d As Double = 0.05 / 1.8 * Math.Log10(2) + 0.3 / 1.8 * Math.Log10(1.5)
+        Assert.Equal(d, def, 12)
+        Assert.Equal(100 * d, ced, 10)
+    End Sub
+
+    <Fact>
+    Public Sub GranularSettlementCoefficients()
+        ' ModCedoGran, Schmertmann: the strain influence of a square footing (B 1000 mm, base at
+        ' 0) rises from 0.1 at the base to Imax at B/2 and vanishes at 2B; Imax 0.5 + 0.1 sqrt(dq/s'v).
+        Dim zimax As Double = Geo.IzSchmertmannZImax(1000, 1000), zinul As Double = Geo.IzSchmertmannZInul(1000, 1000)
+        Dim imax As Double = Geo.IzSchmertmannImax(1000, 1000, 100, 25)
+        Assert.Equal({500.0, 2000.0, 0.7}, {zimax, zinul, imax})
+        Dim ib As Double = Geo.IzSchmertmannIbase(1000, 1000)
+        Assert.Equal(0.4, Geo.IzSchmertmann(-250, 0, zinul, zimax, ib, imax), 12)
+        Assert.Equal(0.35, Geo.IzSchmertmann(-1250, 0, zinul, zimax, ib, imax), 12)
+        Assert.Equal(0.0, Geo.IzSchmertmann(-2500, 0, zinul, zimax, ib, imax))
+        ' Strip footing: peak at B, zero at 4B, 0.2 at the base.
+        Assert.Equal({10000.0, 40000.0, 0.2}, {Geo.IzSchmertmannZImax(10000, 100000), Geo.IzSchmertmannZInul(10000, 100000), Geo.IzSchmertmannIbase(10000, 100000)})
+        ' Burland and Burbidge: Ic 1.7/N^1.4, shape ((1.25 L/B)/(L/B + 0.25))², creep 1 + R3 + R log(t/3).
+        Assert.Equal(1.7 / 10 ^ 1.4, Geo.IcBurlandBurbidge(10), 12)
+        Assert.Equal((2.5 / 2.25) ^ 2, Geo.FsBurlandBurbidge(1000, 2000), 12)
+        Assert.Equal(1.5, Geo.FtBurlandBurbidge(30, False), 12)
+        Assert.Equal(2.5, Geo.FtBurlandBurbidge(30, True), 12)
+    End Sub
+
+    <Fact>
+    Public Sub WallThrustCoefficientsAndStripSurcharge()
+        ' ModSpintaMuro: Coulomb's Ka (vertical back, level fill, phi 30, delta 20), Kp on the
+        ' valley side (delta 0: Rankine), a fill slope steeper than phi refused.
+        Dim fi As Double = Math.PI / 6, de As Double = Math.PI / 9
+        Dim ka As Double = Math.Cos(fi) ^ 2 / Math.Cos(de) / (1 + Math.Sqrt(Math.Sin(fi + de) * Math.Sin(fi) / Math.Cos(de))) ^ 2
+        Assert.Equal(ka, Geo.KaCoulomb(30, 0, 20, 0), 12)
+        Assert.Equal(3.0, Geo.KpCoulomb(30, 0, 0, 0), 12)
+        Assert.ThrowsAny(Of Exception)(Function() Geo.KaCoulomb(30, 35, 0, 0))
+        ' The surcharge: a strip 2 wide, q 100, under its middle 1 deep q/pi (a + sin a), a = 2 atan(1).
+        Dim a As Double = Math.PI / 2
+        Assert.Equal(100 / Math.PI * (a + Math.Sin(a)), Geo.SigmaZCaricoNastriformeRet(0, 1, 2, 100), 9)
+        ' Under an edge: a = atan(2), the near edge vertical; 0.5 from the middle: edges at
+        ' atan(-1.5) and atan(0.5) from the vertical, a + sin a cos(sum of the two).
+        Dim b As Double = Math.Atan(2)
+        Assert.Equal(100 / Math.PI * (b + Math.Sin(b) * Math.Cos(b)), Geo.SigmaZCaricoNastriformeRet(1, 1, 2, 100), 9)
+        Dim c As Double = Math.Atan(0.5) + Math.Atan(1.5)
+        Assert.Equal(100 / Math.PI * (c + Math.Sin(c) * Math.Cos(Math.Atan(0.5) - Math.Atan(1.5))), Geo.SigmaZCaricoNastriformeRet(0.5, 1, 2, 100), 9)
+        ' A triangular load and its mirror image make up the uniform strip.
+        Assert.Equal(Geo.SigmaZCaricoNastriformeRet(0.5, 1, 2, 100), Geo.SigmaZCaricoNastriformeTri(0.5, 1, 2, 100) + Geo.SigmaZCaricoNastriformeTri(1.5, 1, 2, 100), 9)
+    End Sub
+
+    <Fact>
+    Public Sub PileHeadLengthsAndTorsionalStiffness()
+        ' ModPaliElas: Randolph's critical length dp (Ep/(G (1 + 3/4 nu)))^(2/7) and Fleming's
+        ' active length 1.5 dp sqrt(Ep/G) in uniform soil; with G growing with depth each is the
+        ' fixed point of its rule (G at half, or all, of the length).
+        Dim lc As Double = Geo.PaloRandolphLc(60, 300000, 100, 0, 0.25)
+        Assert.Equal(60 * (300000 / (100 * 1.1875)) ^ (2 / 7), lc, 9)
+        Assert.Equal(1.5 * 60 * Math.Sqrt(3000), Geo.PaloFlemingLa(60, 300000, 100, 0), 9)
+        Dim lg As Double = Geo.PaloRandolphLc(60, 300000, 100, 0.5, 0.25)
+        Assert.Equal(1.0, lg / (60 * (300000 / ((100 + 0.25 * lg) * 1.1875)) ^ (2 / 7)), 2)
+        Dim la As Double = Geo.PaloFlemingLa(60, 300000, 100, 0.5)
+        Assert.Equal(1.0, la / (90 * Math.Sqrt(300000 / (100 + 0.5 * la))), 2)
+        ' K33 of a pile longer than the active length: pi r G sqrt(Ep/2G).
+        Dim k11, k22, k33, k12 As Double
+        Geo.PaloElasRigidezza(60, 10000, 300000, 100, 0, 0.25, False, k11, k22, k33, k12)
+        Assert.Equal(Math.PI * 30 * 100 * Math.Sqrt(1500), k33, 6)
+    End Sub
+
 End Class
