@@ -737,9 +737,8 @@ Partial Public Module NorNTC14gen08
     ''' <param name="fo">Fattore F0.</param>
     ''' <param name="ag">Accellerazione massima.</param>
     Public Function CoefSsCap3p2pV(ByVal cs As CategoriaSottosuolo, ByVal fo As Double, ByVal ag As Double) As Double
-        ' ag is converted from g before it enters any formula below, so all coefficients and
-        ' bounds act on the converted value, not on ag as passed.
-        Dim agc As Double = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.MetroAlSecondo2)
+        ' ag is in g, as the formulas take ag/g (and the Kh functions of 7.11 pass it).
+        Dim agc As Double = ag
         Select Case cs
             Case CategoriaSottosuolo.A : Return 1
             Case CategoriaSottosuolo.B

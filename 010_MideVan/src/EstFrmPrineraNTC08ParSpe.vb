@@ -403,8 +403,8 @@ Public Class EstFrmPrineraNTC08ParSpe
             c_slu_ss.NumReadOnly = False
             c_sle_ss.NumReadOnly = False
         Else
-            m_slu_ss = NorNTC14gen08.CoefSsCap3p2pV(m_caso, m_slu_f0, m_slu_ag)
-            m_sle_ss = NorNTC14gen08.CoefSsCap3p2pV(m_caso, m_sle_f0, m_sle_ag)
+            m_slu_ss = NorNTC14gen08.CoefSsCap3p2pV(m_caso, m_slu_f0, SpeSLUAgInG)
+            m_sle_ss = NorNTC14gen08.CoefSsCap3p2pV(m_caso, m_sle_f0, SpeSLEAgInG)
             c_slu_ss.NumReadOnly = True
             c_sle_ss.NumReadOnly = True
         End If

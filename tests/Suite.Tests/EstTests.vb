@@ -291,6 +291,236 @@ Public Class EstTests
         Assert.Equal(Path.Combine(lav, "dis.dxf"), nf)
     End Sub
 
+    ''' <summary>A control of a form by its designer name.</summary>
+    Private Shared Function Campo(f As Control, nome As String) As Control
+        Return f.Controls.Find(nome, True).Single()
+    End Function
+
+    Private Shared Sub Clic(f As Control, nome As String)
+        DirectCast(Campo(f, nome), Button).PerformClick()
+    End Sub
+
+    ''' <summary>The call must stop at the expiry check of a drawing control the form holds.</summary>
+    Private Shared Sub DietroIlControllo(azione As Action)
+        Dim ex As Exception = Record.Exception(azione)
+        While ex IsNot Nothing AndAlso ex.InnerException IsNot Nothing
+            ex = ex.InnerException
+        End While
+        Assert.IsType(Of ComponentModel.LicenseException)(ex)
+    End Sub
+
+    ''' <summary>Answers the add form of a catalogue: a new entry under a name, or over entry k as default.</summary>
+    Private Shared Function Aggiunta(nome As String, Optional sopra As Integer = -1) As Func(Of Form, Boolean)
+        Return Function(f As Form)
+                   If Not f.GetType().Name.EndsWith("Aggiungi") Then Return False
+                   If sopra >= 0 Then
+                       DirectCast(Campo(f, "c_rb1"), RadioButton).Checked = True
+                       DirectCast(Campo(f, "c_cata"), ComboBox).SelectedIndex = sopra
+                       DirectCast(Campo(f, "c_pred"), CheckBox).Checked = True
+                   Else
+                       Campo(f, "c_nome").Text = nome
+                   End If
+                   Clic(f, "c_bt_ok")
+                   Return True
+               End Function
+    End Function
+
+    ''' <summary>The entries of a catalogue file of the custom folder, in order.</summary>
+    Private Shared Function Voci(dp As EstDatiProgramma, nc As String, cat As CtlCatalogo) As List(Of Object)
+        dp.CtlLeggi(nc, cat)
+        Return DirectCast(cat, IEnumerable).Cast(Of Object)().ToList()
+    End Function
+
+    <Fact>
+    Public Sub CataloguesTakeNewEntriesAndReadImportedFiles()
+        Dim root As String = Radice()
+        Dim dp As EstDatiProgramma = Avviato(root)
+        ' Stratigraphies, SPT and CPT tests: the same add form; select, copy and the catalogue
+        ' forms hold a drawing control and stop at the expiry check.
+        Dim fam = {("Stratigrafia", "Stratigrafie", "stratigrafie", CObj(New CtlStratigrafia()), CObj(New CtlStratigrafia()), CType(Function() New CtlStratigrafie(), Func(Of CtlCatalogo))),
+                   ("ProvaSpt", "ProveSpt", "provespt", CObj(New CtlProvaSpt()), CObj(New CtlProvaSpt()), CType(Function() New CtlProveSpt(), Func(Of CtlCatalogo))),
+                   ("ProvaCpt", "ProveCpt", "provecpt", CObj(New CtlProvaCpt()), CObj(New CtlProvaCpt()), CType(Function() New CtlProveCpt(), Func(Of CtlCatalogo)))}
+        For Each c In fam
+            Dim uno As String = c.Item1, ele As Object = c.Item4, sost As Object = c.Item5
+            Using r As New Risposte(Aggiunta("Nuova"))
+                Assert.True(CallByName(dp, "Ctl" & uno & "Aggiungi", CallType.Method, ele))
+            End Using
+            Dim cat As CtlCatalogo = c.Item6()
+            Dim prima As List(Of Object) = Voci(dp, c.Item3, cat)
+            Assert.Equal("Nuova", prima.Last().Nome)
+            Assert.Equal(0, prima.Last().CtlNumeroScelte)
+            ' Over an entry: it keeps the entry's name and place and becomes the default.
+            sost.Note = "sostituita"
+            Using r As New Risposte(Aggiunta(Nothing, prima.Count - 1))
+                Assert.True(CallByName(dp, "Ctl" & uno & "Aggiungi", CallType.Method, sost))
+            End Using
+            cat = c.Item6()
+            Dim dopo As List(Of Object) = Voci(dp, c.Item3, cat)
+            Assert.Equal(prima.Count, dopo.Count)
+            Assert.Equal("Nuova", dopo.Last().Nome)
+            Assert.Equal("sostituita", dopo.Last().Note)
+            Assert.Equal(prima.Count - 1, cat.CtlCatPredefinito(0))
+            ' Nothing is refused before any form.
+            Assert.False(CallByName(dp, "Ctl" & uno & "Aggiungi", CallType.Method, New Object() {Nothing}))
+
+            DietroIlControllo(Sub() CallByName(dp, "Ctl" & uno & "Scegli", CallType.Method))
+            DietroIlControllo(Sub() Activator.CreateInstance(GetType(EstFrmAvvio).Assembly.GetType("MideVan.EstFrmCtl" & c.Item2 & "Copia")))
+            DietroIlControllo(Sub() Activator.CreateInstance(GetType(EstFrmAvvio).Assembly.GetType("MideVan.EstFrmCtl" & c.Item2)))
+        Next
+
+        ' The import forms read the files of the other programs: an IS Pali file holds a
+        ' stratigraphy, SPT and CPT tests; a file of another program is passed over.
+        Dim pal As String = Path.Combine(root, "lavori", "lav001", "palo.pal")
+        File.WriteAllLines(pal, {"IS Pali - [ver=1.0]", "1000 [mod_PaloAltezza]", "2 [mod_StratiNumero]",
+            "Sabbia [mod_StratoNome 1]", "0 [mod_StratoOrigineZ 1]", "30 [mod_StratoAngoloAttrito 1]",
+            "Argilla [mod_StratoNome 2]", "-400 [mod_StratoOrigineZ 2]", "5 [mod_StratoCoesione 2]",
+            "P1 [mod_ProvaTerreNomeSPT 1]", "150 [mod_ProvaTerreQuotaSPT 1 1]", "12 [mod_ProvaTerreSPTNspt 1 1]",
+            "300 [mod_ProvaTerreQuotaSPT 1 2]", "20 [mod_ProvaTerreSPTNspt 1 2]",
+            "C1 [mod_ProvaTerreNomeCPT 1]", "20 [mod_ProvaTerreQuotaCPT 1 1]", "40 [mod_ProvaTerreCPTQc 1 1]", "2 [mod_ProvaTerreCPTFs 1 1]"})
+        Dim tf As Est.TipoFileSalvataggio = Est.FSlDeterminaTipoFile(pal)
+        Assert.Equal(Est.TipoFileSalvataggio.ISPali, tf)
+        Dim st As CtlStratigrafia = Est.FSlLeggiStratigrafie(pal, tf).Single()
+        Assert.Equal(2, st.StrNumero)
+        ' Each layer reaches the top of the next; the last goes 300 below the pile.
+        Assert.Equal(400, st.Strato(0).Altezza)
+        Assert.Equal(1300, st.Strato(1).Altezza)
+        Assert.Equal(30, st.Strato(0).Fi)
+        Assert.Equal(5, st.Strato(1).Coe)
+        Dim spt As CtlProvaSpt = Est.FSlLeggiProveSpt(pal, tf).Single()
+        Assert.Equal("P1", spt.Nome)
+        Assert.Equal({12.0, 20.0}, Enumerable.Range(0, spt.SptNumero).Select(Function(i) spt.Dato(i).Nspt))
+        Dim cpt As CtlProvaCpt = Est.FSlLeggiProveCpt(pal, tf).Single()
+        Assert.Equal("C1", cpt.Nome)
+        Assert.Equal(1, cpt.CptNumero)
+        Dim altro As String = Path.Combine(root, "lavori", "lav001", "altro.pal")
+        File.WriteAllLines(altro, {"IS Paratie - [ver=1.0]", "2 [mod_StratiNumero]"})
+        Assert.Null(Est.FSlLeggiStratigrafie(altro, tf))
+    End Sub
+
+    ''' <summary>A 3-D frame job whose site has the given design and service ag (g) and F0.</summary>
+    Private Shared Function LavoroSismico(agu As String, age As String) As String
+        Dim dir As String = Lavoro3D.Scrivi()
+        Dim str As String = Path.Combine(dir, "struttur.str")
+        File.WriteAllText(str, File.ReadAllText(str).Replace("0.05 2.6 0.3", agu & " 2.6 0.3"))
+        File.WriteAllLines(Path.Combine(dir, "c3_datisismici.tmp"), {age & " |ag esercizio|", "2.5 |fo esercizio|", "0.28 |tc* esercizio|"})
+        Return dir
+    End Function
+
+    <Fact>
+    Public Sub SpectrumParametersOfTheSiteOfAFrameJob()
+        Dim root As String = Radice()
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim dir As String = LavoroSismico("0.25", "0.15")
+        For Each f As Object In {New EstFrmPrineraNTC18ParSpe(), New EstFrmPrineraNTC08ParSpe()}
+            Using r As New Risposte()
+                f.SpeDirLavori = dir
+                f.Show()
+                Clic(f, "c_imp_altelin")
+                ' The site of the job; soil C and topography T1 are the defaults.
+                Assert.Equal("Milano", f.SpeLocalita)
+                Assert.Equal(9.19, f.SpeLongitudine, 6)
+                Assert.Equal(45.46, f.SpeLatitudine, 6)
+                Assert.Equal(0.25, f.SpeSLUAgInG, 4)
+                Assert.Equal(2.6, f.SpeSLUF0, 6)
+                Assert.Equal(0.3, f.SpeSLUTc, 6)
+                Assert.Equal(0.15, f.SpeSLEAgInG, 4)
+                Assert.Equal(0.28, f.SpeSLETc, 6)
+                Assert.Equal(1.0, f.SpeCoeAmplificazioneTopografica)
+                ' Ss for soil C: 1.70 - 0.60 F0 ag/g, within 1.0 and 1.5.
+                Assert.Equal(1.7 - 0.6 * 2.6 * 0.25, f.SpeSLUCoeAmplificazioneSottosuolo, 3)
+                Assert.Equal(1.7 - 0.6 * 2.5 * 0.15, f.SpeSLECoeAmplificazioneSottosuolo, 3)
+                ' The site grid form draws the grid: it stops at the expiry check, reported, and
+                ' the values stay.
+                Clic(f, "c_imp_spe")
+                Assert.Contains("license", r.Testi.Single())
+                Assert.Equal(0.25, f.SpeSLUAgInG, 4)
+                f.Close()
+            End Using
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' A loopback SMTP server for one message: answers the dialogue and keeps the DATA text.
+    ''' </summary>
+    Private Shared Function ServerSmtp(l As Net.Sockets.TcpListener, posta As List(Of String)) As Threading.Thread
+        Dim t As New Threading.Thread(
+            Sub()
+                Using c As Net.Sockets.TcpClient = l.AcceptTcpClient(), s As Net.Sockets.NetworkStream = c.GetStream()
+                    Dim rd As New StreamReader(s), wr As New StreamWriter(s) With {.AutoFlush = True, .NewLine = vbCrLf}
+                    wr.WriteLine("220 localhost")
+                    Do
+                        Dim riga As String = rd.ReadLine()
+                        If riga Is Nothing Then Exit Do
+                        Select Case riga.Split(" "c)(0).ToUpperInvariant()
+                            Case "EHLO", "HELO" : wr.WriteLine("250 localhost")
+                            Case "DATA"
+                                wr.WriteLine("354 end with .")
+                                Dim sb As New Text.StringBuilder()
+                                riga = rd.ReadLine()
+                                While riga IsNot Nothing AndAlso riga <> "."
+                                    sb.AppendLine(riga)
+                                    riga = rd.ReadLine()
+                                End While
+                                SyncLock posta
+                                    posta.Add(sb.ToString())
+                                End SyncLock
+                                wr.WriteLine("250 OK")
+                            Case "QUIT"
+                                wr.WriteLine("221 bye")
+                                Exit Do
+                            Case Else : wr.WriteLine("250 OK")
+                        End Select
+                    Loop
+                End Using
+            End Sub) With {.IsBackground = True}
+        t.Start()
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub SupportMailCarriesTheSavedProject()
+        Dim root As String = Radice()
+        Dim l As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        l.Start()
+        Dim porta As Integer = DirectCast(l.LocalEndpoint, Net.IPEndPoint).Port
+        ' The user's settings point the mail server at this machine.
+        File.WriteAllLines(Path.Combine(root, "impostazioni", "DatiUtente.ini"),
+                           {"nome_utente = Mario Rossi", "email_utente = mario@studio.example", "smtp = 127.0.0.1:" & porta})
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim lav As String = Path.Combine(root, "lavori", "lav001")
+        Dim posta As New List(Of String)
+        Dim server As Threading.Thread = ServerSmtp(l, posta)
+        Dim sv As New SaveFileDialog()
+        Dim invia As Func(Of Form, Boolean) = Function(f As Form)
+                                                  If TypeOf f IsNot FrmInvioEMailBgt Then Return False
+                                                  f.AcceptButton.PerformClick()
+                                                  Return True
+                                              End Function
+        Dim salva As Deleg.SubStr = Sub(nf) File.WriteAllText(nf, "dati del progetto")
+        Assert.True(dp.ProgNuovoFile(sv, salva, False, True))
+        ' The project is saved first (a new file through Save As), then the mail form sends it.
+        Using r As New Risposte(Risposte.Bottone(DialogResult.Yes), Risposte.FileScelto(sv, Path.Combine(lav, "primo.prv")), invia)
+            dp.ApriInvioEMailPerAssistenza(Nothing, sv, salva)
+            Assert.Equal("You need to save the current file. Proceed anyway?", r.Testi.Single())
+        End Using
+        Assert.True(server.Join(10000))
+        l.Stop()
+        Dim m As String = posta.Single()
+        Assert.Contains("Subject: Request assistance, PROVA", m)
+        Assert.Contains("mario@studio.example", m)
+        Assert.Contains("assistenza@supporto.example", m)
+        ' The attachment is the saved file, gzip-compressed, in base64.
+        Dim righe As String() = m.Split({vbCrLf, vbLf}, StringSplitOptions.None)
+        Dim i As Integer = Array.FindIndex(righe, Function(x) x.Contains("primo.prv.gz"))
+        Assert.True(i > 0)
+        i = Array.FindIndex(righe, i, Function(x) x = "")
+        Dim b64 As String = String.Concat(righe.Skip(i + 1).TakeWhile(Function(x) x <> "" AndAlso Not x.StartsWith("--")))
+        Using gz As New IO.Compression.GZipStream(New MemoryStream(Convert.FromBase64String(b64)), IO.Compression.CompressionMode.Decompress),
+              rd As New StreamReader(gz)
+            Assert.Equal("dati del progetto", rd.ReadToEnd())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub StartRefusesAWrongFolderTree()
         Dim root As String = Radice()
