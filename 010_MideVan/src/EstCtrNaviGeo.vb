@@ -1686,12 +1686,14 @@ Public Class EstCtrNaviGeo
             '
             ' Lancio tutti i task
             For index As Integer = 0 To m_fif.Count - 1
-                Dim act As Action = Sub() m_fif(index).AggiornaDati(ies)
+                Dim i_f As Integer = index ' each task keeps its own file (the loop variable moves on)
+                Dim act As Action = Sub() m_fif(i_f).AggiornaDati(ies)
                 tasklist.Add(trycol.StartNew(act))
             Next
 
             For index As Integer = 0 To m_fcg.Count - 1
-                Dim act As Action = Sub() m_fcg(index).AggiornaDati(ies)
+                Dim i_f As Integer = index
+                Dim act As Action = Sub() m_fcg(i_f).AggiornaDati(ies)
                 tasklist.Add(trycol.StartNew(act))
             Next
 
@@ -2043,12 +2045,14 @@ Public Class EstCtrNaviGeo
             For index As Integer = 0 To m_fif.Count - 1
                 ' Every listed file is imported and saved, checked or not. Files that fail the
                 ' folder or origin tests only log an error and keep their values.
-                Dim act As Action = Sub() m_fif(index).AggiornaSollecitazioni(m_dp, m_opznav, True, ies)
+                Dim i_f As Integer = index
+                Dim act As Action = Sub() m_fif(i_f).AggiornaSollecitazioni(m_dp, m_opznav, True, ies)
                 tasklist.Add(trycol.StartNew(act))
             Next
 
             For index As Integer = 0 To m_fcg.Count - 1
-                Dim act As Action = Sub() m_fcg(index).AggiornaSollecitazioni(m_dp, m_opznav, True, ies)
+                Dim i_f As Integer = index
+                Dim act As Action = Sub() m_fcg(i_f).AggiornaSollecitazioni(m_dp, m_opznav, True, ies)
                 tasklist.Add(trycol.StartNew(act))
             Next
 

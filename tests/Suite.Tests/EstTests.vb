@@ -522,6 +522,47 @@ Public Class EstTests
     End Sub
 
     <Fact>
+    Public Sub NavigatorRereadsEveryFoundationFileOnce()
+        Dim root As String = Radice()
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim car As String = Path.Combine(root, "lavori", "lav001", "fondaz")
+        Directory.CreateDirectory(car)
+        Dim nomi As String() = {"a.ifo", "b.ifo", "c.ifo", "d.cgr"}
+        For Each n As String In nomi
+            File.WriteAllText(Path.Combine(car, n), "")
+        Next
+        Dim nav As New EstCtrNaviGeo() With {.Dock = DockStyle.Fill}
+        nav.NavDatiProgramma = dp
+        nav.NavOpzioni.ImpostaPredefiniti()
+        Assert.True(nav.NavOpzioni.CalcoloParallelo)
+        Dim testi As New List(Of String)
+        ' The progress windows stay open on errors: their messages are kept once the work ends.
+        Dim chiudi As Func(Of Form, Boolean) = Function(f As Form)
+                                                   If TypeOf f IsNot FrmMsgEsecuzioneBgt OrElse f.Controls.OfType(Of Button)().Single().Text <> "Chiudi" Then Return False
+                                                   testi.Add(f.Controls.OfType(Of CtrMsgEsecuzioneBgt)().Single().Controls.OfType(Of RichTextBox)().Single().Text)
+                                                   f.Close()
+                                                   Return False
+                                               End Function
+        Using host As New Form(), r As New Risposte(chiudi)
+            host.Controls.Add(nav)
+            host.Show()
+            ' The search adds the files and rereads them, one task a file; then the loads are
+            ' taken again from the frame job, one task a file.
+            nav.NavAggiungiFile(car, False)
+            Clic(nav, "c_ele_ags")
+        End Using
+        Assert.Equal(3, nav.NavFileIperFond(False).Count)
+        Assert.Equal(1, nav.NavFileCedoGran(False).Count)
+        ' Each file is named once in each run (the files here are empty: each one is refused).
+        Dim lettura As String() = testi(testi.Count - 2).Split({vbLf}, StringSplitOptions.None)
+        Dim carichi As String() = testi.Last().Split({vbLf}, StringSplitOptions.None)
+        For Each n As String In nomi
+            Assert.Equal(1, lettura.Count(Function(x) x = " - File " & Path.Combine(car, n) & "."))
+            Assert.Equal(1, carichi.Count(Function(x) x.StartsWith(" - File " & Path.Combine(car, n))))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub StartRefusesAWrongFolderTree()
         Dim root As String = Radice()
         File.Delete(Path.Combine(root, "impostazioni", "lavoro"))
