@@ -563,6 +563,93 @@ Public Class EstTests
     End Sub
 
     <Fact>
+    Public Sub FrameJobReactionsAndBeamsForAFoundation()
+        ' The frame job of the p_leggi3D tests: three nodes, two members, one beam, load case 1
+        ' with the reactions of nodes 1 and 2 in two slots each.
+        Dim dir As String = Lavoro3D.Scrivi()
+        Dim ritorno As Integer
+        Dim st As New p_leggi3D.LegStr, vi As New p_leggi3D.LegVin, cs As New p_leggi3D.LegCas, rea As New p_leggi3D.LegRea, sz As New p_leggi3D.LegSez
+        st.legstr(dir, "struttur.str", ritorno, 1, 0)
+        vi.LeggiVincoli(dir, ritorno)
+        cs.legcas(dir, "", ritorno)
+        rea.e(dir, 1, cs.nomcas_cas(0), ritorno)
+        sz.legsez(dir, ritorno)
+        Assert.Equal(1, ritorno)
+        Dim n2 As Integer = EstPLeggi3D.AltelinCercaNodoDaNome(2, st)
+        Assert.Equal(1, n2)
+        Assert.Equal(-1, EstPLeggi3D.AltelinCercaNodoDaNome(9, st))
+        Assert.Equal(300, EstPLeggi3D.AltelinCoordinateNodo(n2, st).z)
+        Assert.Equal({0}, EstPLeggi3D.AltelinListaCasiDaTipo("SLU", cs))
+        ' The reactions of the constrained nodes summed at the origin: M + d x F for node 2 at
+        ' height 300 (slot k of a node holds 10k+1 .. 10k+6).
+        Dim tot As SdcSestettoSol() = EstPLeggi3D.AltelinReazioneNodi({0, 1, 2}, st, vi, rea, New G3dPunto(0, 0, 0))
+        Assert.Equal(2, tot.Length)
+        Assert.Equal({1 + 41.0, 2 + 42.0, 3 + 43.0}, {tot(0).NorX, tot(0).NorY, tot(0).NorZ})
+        Assert.Equal({4 + 44 - 300 * 42.0, 5 + 45 + 300 * 41.0, 6 + 46.0}, {tot(0).MomX, tot(0).MomY, tot(0).MomZ})
+        Dim s1 As SdcSestettoSol = EstPLeggi3D.AltelinReazioneNodi({0, 1, 2}, st, vi, 1, rea, New G3dPunto(0, 0, 300))
+        Assert.Equal(14 + 300 * 12.0 + 54, s1.MomX)
+        Assert.Null(EstPLeggi3D.AltelinCercaReazioniVincolari(1, 2, rea))
+        ' The beam: its member and length; the section of its member.
+        Dim trv As Integer = EstPLeggi3D.AltelinCercaTravataDaId(st.m3d_trvid(0), st)
+        Dim aste As Integer() = EstPLeggi3D.AltelinListaAsteDaTravata(trv, st)
+        Assert.Equal({1}, aste)
+        Assert.Equal(500, EstPLeggi3D.AltelinLunghezzaTotaleTravata(aste, st, Nothing))
+        Dim b, h As Double
+        Assert.True(EstPLeggi3D.AltelinIngombroSezione(0, sz, b, h))
+        Assert.Equal({50.0, 30.0}, {b, h})  ' the first dimension is the height
+    End Sub
+
+    <Fact>
+    Public Sub SectionNeutralAxisAndExtent()
+        ' The 30 x 50 section of the p_calsez tests drawn as a polygon, 10 cm² at 3 from the
+        ' bottom and 4 cm² at 3 from the top.
+        Dim pfd As New p_calsez.pfd_classePrincipale.PfdEc2(100, 400, 10, 4, 10)
+        Dim ritorno As Integer
+        For Each v As Double() In {New Double() {-15, 0}, New Double() {-15, 50}, New Double() {15, 50}, New Double() {15, 0}}
+            p_calsez.calcoli_CA.calcoliFacilitatiCA.CA2_InserisciVertice(pfd, v(0), v(1), 0, ritorno)
+        Next
+        p_calsez.calcoli_CA.calcoliFacilitatiCA.CA2_inserDatiFissiSezione(pfd)
+        p_calsez.calcoli_CA.calcoliFacilitatiCA.CA2_InseriscsiFerro(pfd, 0, 47, 4)
+        p_calsez.calcoli_CA.calcoliFacilitatiCA.CA2_InseriscsiFerro(pfd, 0, 3, 10)
+        p_calsez.calcoli_CA.calcoliFacilitatiCA.CA2_inserisciMaterialiSLU(pfd, New p_calsez.materialiCA08_funzioniedati.materiali08_dati, ritorno)
+        p_calsez.calcoli_CA.calcoliFacilitatiCA.CA2_impostaTolleranze(pfd, 0.1, ritorno)
+        pfd.tipoflex_ec2 = 1          ' uniaxial bending
+        Dim pm As G2dPunto = G2dPunto.Zero
+        Dim larg, alte As Double
+        Assert.True(EstPCalSez.CalcolaIngombro(pfd, True, pm, larg, alte))
+        Assert.Equal({0.0, 25.0, 30.0, 50.0}, {pm.x, pm.y, larg, alte})
+        Assert.False(EstPCalSez.CalcolaIngombro(New p_calsez.pfd_classePrincipale.PfdEc2(100, 400, 10, 4, 10), False, pm, larg, alte))
+
+        ' Bending that compresses the top: the axis is horizontal and crosses the section where
+        ' the strain plane is nil; the useful depth reaches the bars in tension.
+        p_calsez.calcoli_CA.calcoliFacilitatiCA.CA2_impostaSollecAgenti(pfd, 900000, 0, 0)
+        pfd.Ec2_calcolodeformazioni(1)
+        Assert.Equal(0, pfd.errore_ec2)
+        Dim dan As New EstPCalSez.DatiAsseNeutro(pfd)
+        Dim eb As Double = pfd.Ec2_equilibrio_(0, 0), et As Double = pfd.Ec2_equilibrio_(0, 50)
+        Assert.True(eb > 0 AndAlso et < 0)
+        Assert.Equal(p_calsez.Sdc.StatoAsseNeutro.Interno, dan.StatoAsseNeutro)
+        Assert.Equal(p_calsez.Sdc.StatoDefoSezione.Indefinito, dan.StatoDefoSezione)
+        Assert.Equal(0, dan.AngoloAsseNeutro, 3)
+        Assert.Equal(eb, dan.DefoInf, 9)
+        Assert.Equal(et, dan.DefoSup, 9)
+        Dim y0 As Double = 50 * eb / (eb - et)
+        Assert.Equal(y0, dan.PuntoAsseNeutro.y, 3)
+        Assert.Equal(50 - y0, dan.ProfonditaAsseNeutro(), 3)
+        Assert.Equal(47, dan.AltezzaUtile(), 3)
+        Assert.Equal(50, dan.AltezzaSezione(), 9)
+
+        ' A thrust with a small eccentricity: all compressed, the axis outside.
+        p_calsez.calcoli_CA.calcoliFacilitatiCA.CA2_impostaSollecAgenti(pfd, 300000, 0, -150000)
+        pfd.Ec2_calcolodeformazioni(1)
+        Assert.Equal(0, pfd.errore_ec2)
+        Assert.True(dan.Calcola(pfd))
+        Assert.Equal(p_calsez.Sdc.StatoDefoSezione.Tutta_Compressa, dan.StatoDefoSezione)
+        Assert.Equal(p_calsez.Sdc.StatoAsseNeutro.Esterno, dan.StatoAsseNeutro)
+        Assert.Equal(50, dan.AltezzaUtile(), 9)
+    End Sub
+
+    <Fact>
     Public Sub StartRefusesAWrongFolderTree()
         Dim root As String = Radice()
         File.Delete(Path.Combine(root, "impostazioni", "lavoro"))
