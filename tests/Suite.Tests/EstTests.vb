@@ -650,6 +650,30 @@ Public Class EstTests
     End Sub
 
     <Fact>
+    Public Sub InformationShowsTheProgramAndTheManualIsLookedFor()
+        Dim root As String = Radice()
+        File.WriteAllLines(Path.Combine(root, "impostazioni", "DatiUtente.ini"), {"email_utente = mario@studio.example", "smtp = localhost:2525"})
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim visti As New List(Of String)
+        Dim info As Func(Of Form, Boolean) = Function(f As Form)
+                                                 If TypeOf f IsNot EstFrmInfo Then Return False
+                                                 For Each n As String In {"c_labTitolo", "c_labDesc", "c_labVersione", "c_err_mitt", "c_err_smtp"}
+                                                     visti.Add(Campo(f, n).Text)
+                                                 Next
+                                                 f.DialogResult = DialogResult.OK
+                                                 Return True
+                                             End Function
+        Using r As New Risposte(info)
+            dp.ApriInformazioni("Fondazioni superficiali", Nothing)
+            ' The manual is looked for in the manuals folder, under the program's settings name.
+            dp.ApriManualePDF()
+            Assert.Equal("Can not find the manual in the folder " & QuasaRix.Direttori.ddol.dirman, r.Testi.Single())
+        End Using
+        ' The error reports go from the user's address through the user's mail server.
+        Assert.Equal({"PROVA", "Fondazioni superficiali", "Versione 19", "mario@studio.example", "localhost:2525"}, visti)
+    End Sub
+
+    <Fact>
     Public Sub StartRefusesAWrongFolderTree()
         Dim root As String = Radice()
         File.Delete(Path.Combine(root, "impostazioni", "lavoro"))
