@@ -826,8 +826,7 @@ Partial Public Module NorNTC14gen08
     ''' <param name="fo">Fattore F0.</param>
     ''' <param name="ag">Accellerazione massima.</param>
     Public Function AccelerazioneAmaxCap7p11(ByVal ct As CategoriaTopografica, ByVal cs As CategoriaSottosuolo, ByVal fo As Double, ByVal ag As Double) As Double
-        ' ag goes to CoefSsCap3p2pV unconverted, because that function does its own conversion
-        ' from g.
+        ' ag, in g, goes to CoefSsCap3p2pV as it is.
         Dim ss As Double = CoefSsCap3p2pV(cs, fo, ag)
         Dim st As Double = CoefStCap3p2pVI(ct)
         ' The product uses ag as passed, so Amax is in the same unit as ag. Example: ag 0.2 with
