@@ -24,7 +24,7 @@ Public Class DorriLinTests
 
     ''' <summary>Main's program data, as IperFond.Main builds it, started on a fresh root tree.</summary>
     Private Shared Function Avviato(ByRef root As String) As EstDatiProgramma
-        root = TestRoot.Make()
+        If root Is Nothing Then root = TestRoot.Make()
         Directory.CreateDirectory(Path.Combine(root, "help"))
         Directory.CreateDirectory(Path.Combine(root, "manuali"))
         Dim dp As New EstDatiProgramma("|diroot=" & root & "|", Est.LivelloProtezione.Nessuno, "IS IperFond", "pg", "ifo", String.Empty, "19",
@@ -43,6 +43,38 @@ Public Class DorriLinTests
         GetType(EstDatiProgramma).GetField("m_daticmd", Tutti).SetValue(dp, "|diroot=" & root & "|fileinp=" & nome & "|")
         d.Seen.Clear()
         Return CBool(Chiama(Nothing, "ProcessaRigaComando", dp))
+    End Function
+
+    ''' <summary>
+    ''' ProcessaRigaComando on an exchange file that comes through a pipe: its first two lines at
+    ''' once, the rest once the progress window is open, so that what the window shows as it
+    ''' closes (returned) is caught however soon the work ends.
+    ''' </summary>
+    Private Shared Function Finestra(dp As EstDatiProgramma, root As String, d As Dialogs, righe As String(), ByRef esito As Boolean) As String
+        Dim tubo As String = Path.Combine(root, "progra", "dorrilin_3d.tmp")
+        File.Delete(tubo)
+        Diagnostics.Process.Start("mkfifo", tubo).WaitForExit()
+        Dim cat As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("sh", "-c 'exec cat > ""$0""' " & tubo) With {.UseShellExecute = False, .RedirectStandardInput = True})
+        cat.StandardInput.Write(righe(0) & vbLf & righe(1) & vbLf)
+        cat.StandardInput.Flush()
+        Dim testo As String = Nothing
+        Dim leggi As Func(Of Control, String) = Nothing
+        leggi = Function(c) c.Text & String.Concat(c.Controls.Cast(Of Control)().Select(Function(f) "|" & leggi(f)))
+        Using t As New Timer With {.Interval = 1}
+            AddHandler t.Tick, Sub()
+                                   For Each f As FrmMsgEsecuzioneBgt In Application.OpenForms.OfType(Of FrmMsgEsecuzioneBgt)()
+                                       AddHandler f.FormClosing, Sub(o, e) testo = leggi(f)
+                                       t.Stop()
+                                       cat.StandardInput.Write(String.Join(vbLf, righe.Skip(2)) & vbLf)
+                                       cat.StandardInput.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            esito = Riga(dp, root, "dorrilin_3d.tmp", d)
+        End Using
+        cat.StandardInput.Close()
+        cat.WaitForExit()
+        Return testo
     End Function
 
     Private Shared Sub Rilascia()
@@ -297,6 +329,32 @@ Public Class DorriLinTests
         Assert.Equal("7,1-3", Prop(dlg, "c_dwm_idgu").Text)
         Prop(dlg, "c_imp3").Checked = True
         Assert.Equal(DatiIperFond.OrigineDati.GusciPrinera, Prop(dlg, "Origine"))
+    End Sub
+
+    <Fact>
+    Public Sub BatchImportsRunInTheProgressWindowWhichClosesByItself()
+        ' A 3-D frame job in the working folder; the exchange file lists the footings or beams.
+        Dim root As String = Path.GetDirectoryName(Path.GetDirectoryName(Lavoro3D.Scrivi()))
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim fatto As Boolean
+        Dim testa As String = "Prinera - [versione=19]"
+        Using d As New Dialogs()
+            ' The line after CosaFare is the count: a node written there is no selection.
+            Assert.Equal("Esecuzione||Non sono stati selezionati nodi.||Chiudi",
+                         Finestra(dp, root, d, {testa, "PlintoMultiplo   [CosaFare]", "12   [nomenodo_nod]"}, fatto))
+            Assert.True(fatto)
+            ' Nodes after the count: the work goes on to the footing model, which the expiry check
+            ' refuses; the window closes by itself all the same and the program ends.
+            Dim lic As String = "Can't find run-time license for MideVan.ProGeo.ModIperFond"
+            Assert.Equal("Esecuzione||*** AVVIO PROCEDURA ***" & vbLf & "Generazione file per ""Esplora Progetto""" & vbLf & lic & "||Chiudi",
+                         Finestra(dp, root, d, {testa, "PlintoMultiplo   [CosaFare]", "2   [numero_nodi]", "1   [nomenodo_nod]", "3   [nomenodo_nod]"}, fatto))
+            Assert.True(fatto)
+            ' Beams: the structure file of the frame job is read first.
+            Assert.Equal("Esecuzione||*** AVVIO PROCEDURA ***" & vbLf & "Lettura file struttura" & vbLf & "Generazione file per ""Esplora Progetto""" & vbLf & lic & "||Chiudi",
+                         Finestra(dp, root, d, {testa, "TraveMultipla   [CosaFare]", "1   [numero_elementi]", "1   [id_elemento]"}, fatto))
+            Assert.True(fatto)
+            Assert.Empty(d.Seen)
+        End Using
     End Sub
 
 End Class
