@@ -357,4 +357,50 @@ Public Class DorriLinTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ReportOptionsAreSavedOnOkAndRestoredOnCancel()
+        Dim root As String = Nothing
+        Dim dp As EstDatiProgramma = Avviato(root)
+        ' OK writes the dialog into the report options and saves them: the next start reads them.
+        Dim dlg As New DorriLin.DlgOpzioniRelazione
+        Assert.Equal(800D, Prop(dlg, "c_i0").Value)
+        Prop(dlg, "c_i0").Value = 1200D
+        Prop(dlg, "c_b0").Checked = False
+        Chiama(dlg, "c_bt_ok_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(1200, dp(1).ParInteger(0))
+        dp = Avviato(root)
+        Assert.Equal(1200, dp(1).ParInteger(0))
+        Assert.False(dp(1).ParBoolean(0))
+        ' Reset puts the defaults in at once; cancel brings back what was there before.
+        dlg = New DorriLin.DlgOpzioniRelazione
+        Assert.Equal(1200D, Prop(dlg, "c_i0").Value)
+        Chiama(dlg, "c_bt_re_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(800, dp(1).ParInteger(0))
+        Chiama(dlg, "c_bt_canc_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(1200, dp(1).ParInteger(0))
+    End Sub
+
+    <Fact>
+    Public Sub LayersAreExportedToTheLocalCatalogueAndImportedBack()
+        Dim root As String = Nothing
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim d As ModIperFondDati = NuoviDati()
+        d.StrNome(0) = "Limo"
+        d.StrNome(1) = "Ghiaia"
+        d.StrZ1(1) = -900
+        d.StrFi(1) = 38
+        d.FalZ0(0) = -250
+        ' The catalogue windows draw the soil column, which the expiry check refuses; behind them,
+        ' the layers go into an entry of the local catalogue file and come back from it.
+        Dim cat As New CtlStratigrafie()
+        cat.StrAggiungi(d.StrCopiaDatiCtl())
+        dp.CtlScriviLocale("stratigrafie", cat)
+        Dim letto As New CtlStratigrafie()
+        dp.CtlLeggiLocale("stratigrafie", letto)
+        Dim letti As ModIperFondDati = NuoviDati()
+        letti.StrCopiaDatiCtl(letto.Stratigrafia(0))
+        Assert.Equal({"Limo", "Ghiaia"}, {letti.StrNome(0), letti.StrNome(1)})
+        Assert.Equal({-900.0, 38.0, -250.0}, {letti.StrZ1(1), letti.StrFi(1), letti.FalZ0(0)})
+    End Sub
+
 End Class
