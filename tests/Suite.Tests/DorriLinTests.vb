@@ -403,4 +403,21 @@ Public Class DorriLinTests
         Assert.Equal({-900.0, 38.0, -250.0}, {letti.StrZ1(1), letti.StrFi(1), letti.FalZ0(0)})
     End Sub
 
+    <Fact>
+    Public Sub SaveAllNamesItsFilesAfterTheImportedElement()
+        Dim root As String = Nothing
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim lav As String = root & "/lavori/lav001"
+        ' Save all (DBIperFond.SalvaTutto, whose model is behind the expiry check) names the files
+        ' after the element the footing came from, in the folder "fondaz" of the job; the project
+        ' explorer keeps the names without the folder.
+        Dim f As String = Nothing, fx As String = Nothing, fr As String = Nothing, ft As String = Nothing
+        Dim du As New DatiIperFond With {.Origine = DatiIperFond.OrigineDati.NodoPrinera, .OriDWNodoNome = 12}
+        dp.NomiFileSalvaTutto("cpo_" & du.OriDwDescFile, Nothing, Nothing, "rtf", Nothing, False, String.Empty, f, fx, fr, ft)
+        Assert.Equal({lav, "pg_cpo_NODO_N12.ifo", "pg_cpo_NODO_N12.rtf", ""}, {f, fx, fr, ft})
+        du = New DatiIperFond With {.Origine = DatiIperFond.OrigineDati.TravataPrinera, .OriDWTravataId = 3, .OriDWTravataDesc = "trave fondazione"}
+        dp.NomiFileSalvaTutto("cpo_" & du.OriDwDescFile, Nothing, Nothing, "rtf", Nothing, True, "fondaz", f, fx, fr, ft)
+        Assert.Equal({lav & "/fondaz/pg_cpo_TRAVE_trave_fondazione_ID003.ifo", lav & "/fondaz/pg_cpo_TRAVE_trave_fondazione_ID003.rtf"}, {fx, fr})
+    End Sub
+
 End Class
