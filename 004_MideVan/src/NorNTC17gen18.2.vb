@@ -664,7 +664,7 @@ Partial Public Module NorNTC17gen18
     Public Function CoefSsCap3p2pIV(cs As CategoriaSottosuolo,
                                     fo As Double,
                                     ag As Double) As Double
-        Dim agStM2 As Double = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.MetroAlSecondo2)
+        Dim agStM2 As Double = UMis.ConvertiAccelerazione(ag, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
         Select Case cs
             Case CategoriaSottosuolo.A : Return 1
             Case CategoriaSottosuolo.B

@@ -420,4 +420,24 @@ Public Class DorriLinTests
         Assert.Equal({lav & "/fondaz/pg_cpo_TRAVE_trave_fondazione_ID003.ifo", lav & "/fondaz/pg_cpo_TRAVE_trave_fondazione_ID003.rtf"}, {fx, fr})
     End Sub
 
+    <Fact>
+    Public Sub SeismicWizardTakesTheSiteOfTheFrameJob()
+        Dim root As String = Path.GetDirectoryName(Path.GetDirectoryName(Lavoro3D.Scrivi()))
+        Avviato(root)
+        ' The wizard reads the site of the frame job: Milan, ag = 0.05 g and F0 = 2.6 at the ULS.
+        Dim frm As New EstFrmPrineraNTC18ParSpe
+        Chiama(frm, "c_imp_altelin_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("Milano", frm.SpeLocalita)
+        Assert.Equal(0.05, frm.SpeSLUAgInG, 4)
+        Assert.Equal(2.6, frm.SpeSLUF0)
+        ' Subsoil C by default: Ss = 1.70 - 0.60 * F0 * ag / g = 1.622, capped at 1.50.
+        Assert.Equal(1.5, frm.SpeSLUCoeAmplificazioneSottosuolo)
+        ' Both categories given (T1, C), the case gets kh = beta_s * Ss * St * ag / g on both axes:
+        ' 0.20 * 1.50 * 1 * 0.05.
+        Dim d As ModIperFondDati = NuoviDati()
+        d.CasImpostaNTC18SismaKh(0, frm.SpeCategoriaTopografica, frm.SpeCategoriaSottosuolo, frm.SpeSLUF0, frm.SpeSLUAg, 1, 1)
+        Assert.Equal(0.015, d.CasSismaKhX(0), 5)
+        Assert.Equal(0.015, d.CasSismaKhY(0), 5)
+    End Sub
+
 End Class
