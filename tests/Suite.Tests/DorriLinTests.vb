@@ -54,7 +54,9 @@ Public Class DorriLinTests
         Dim tubo As String = Path.Combine(root, "progra", "dorrilin_3d.tmp")
         File.Delete(tubo)
         Diagnostics.Process.Start("mkfifo", tubo).WaitForExit()
-        Dim cat As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("sh", "-c 'exec cat > ""$0""' " & tubo) With {.UseShellExecute = False, .RedirectStandardInput = True})
+        ' cat passes on to the pipe what the test writes to it.
+        Dim avvio As New Diagnostics.ProcessStartInfo("sh", "-c 'exec cat > ""$0""' " & tubo) With {.UseShellExecute = False, .RedirectStandardInput = True}
+        Dim cat As Diagnostics.Process = Diagnostics.Process.Start(avvio)
         cat.StandardInput.Write(righe(0) & vbLf & righe(1) & vbLf)
         cat.StandardInput.Flush()
         Dim testo As String = Nothing
@@ -438,6 +440,27 @@ Public Class DorriLinTests
         d.CasImpostaNTC18SismaKh(0, frm.SpeCategoriaTopografica, frm.SpeCategoriaSottosuolo, frm.SpeSLUF0, frm.SpeSLUAg, 1, 1)
         Assert.Equal(0.015, d.CasSismaKhX(0), 5)
         Assert.Equal(0.015, d.CasSismaKhY(0), 5)
+    End Sub
+
+    <Fact>
+    Public Sub SoilTypeDialogGivesTheLayerItsClass()
+        Dim d As ModIperFondDati = NuoviDati()
+        Dim dlg As New DorriLin.DlgTipoTerreno With {.TerTipo = d.StrTipo(0), .TerClasseTerreno = d.StrClasseTerreno(0), .TerClasseRoccia = d.StrClasseRoccia(0)}
+        Dim cte As Object = Prop(dlg, "c_cte")
+        ' Picking a subgroup (high-plasticity clay, CH) brings its group and category along.
+        Prop(cte, "c_ter_sot").SelectedIndex = CInt(GeoClasseTerreno.SUSottoGruppo.CH)
+        Assert.Equal(GeoClasseTerreno.SUGruppo.H, dlg.TerClasseTerreno.Gruppo)
+        Assert.Equal(CInt(GeoClasseTerreno.SUGruppo.H), Prop(cte, "c_ter_gru").SelectedIndex)
+        Assert.Equal(CInt(GeoClasseTerreno.SUCategoria.TerraAGranaFine), Prop(cte, "c_ter_cat").SelectedIndex)
+        ' The rock page (in the shown window) makes it a rock; OK hands both back to the layer grid.
+        dlg.Show()
+        Prop(cte, "c_tab").SelectedIndex = 1
+        Chiama(dlg, "c_ok_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(DialogResult.OK, dlg.DialogResult)
+        d.StrTipo(0) = dlg.TerTipo
+        d.StrClasseTerreno(0) = dlg.TerClasseTerreno
+        Assert.Equal(Geo.TipoTerreno.Roccia, d.StrTipo(0))
+        Assert.Equal(GeoClasseTerreno.SUSottoGruppo.CH, d.StrClasseTerreno(0).Sottogruppo)
     End Sub
 
 End Class
