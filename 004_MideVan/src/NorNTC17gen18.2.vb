@@ -656,7 +656,7 @@ Partial Public Module NorNTC17gen18
     End Function
 
     ''' <summary>
-    ''' Soil amplification coefficient. The conversion call reads ag as a value in g. Each formula
+    ''' Soil amplification coefficient. ag in m/s² is turned into g first. Each formula
     ''' is clamped to its own range, so the result always stays within those limits. Category D is
     ''' the only one allowed below 1, down to 0.9. Example for B: if fo * agStM2 = 0.25, then 1.4 -
     ''' 0.1 = 1.3, which is clamped to 1.2.
