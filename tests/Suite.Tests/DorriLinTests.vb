@@ -24,7 +24,7 @@ Public Class DorriLinTests
 
     ''' <summary>Main's program data, as IperFond.Main builds it, started on a fresh root tree.</summary>
     Private Shared Function Avviato(ByRef root As String) As EstDatiProgramma
-        root = TestRoot.Make()
+        If root Is Nothing Then root = TestRoot.Make()
         Directory.CreateDirectory(Path.Combine(root, "help"))
         Directory.CreateDirectory(Path.Combine(root, "manuali"))
         Dim dp As New EstDatiProgramma("|diroot=" & root & "|", Est.LivelloProtezione.Nessuno, "IS IperFond", "pg", "ifo", String.Empty, "19",
@@ -43,6 +43,40 @@ Public Class DorriLinTests
         GetType(EstDatiProgramma).GetField("m_daticmd", Tutti).SetValue(dp, "|diroot=" & root & "|fileinp=" & nome & "|")
         d.Seen.Clear()
         Return CBool(Chiama(Nothing, "ProcessaRigaComando", dp))
+    End Function
+
+    ''' <summary>
+    ''' ProcessaRigaComando on an exchange file that comes through a pipe: its first two lines at
+    ''' once, the rest once the progress window is open, so that what the window shows as it
+    ''' closes (returned) is caught however soon the work ends.
+    ''' </summary>
+    Private Shared Function Finestra(dp As EstDatiProgramma, root As String, d As Dialogs, righe As String(), ByRef esito As Boolean) As String
+        Dim tubo As String = Path.Combine(root, "progra", "dorrilin_3d.tmp")
+        File.Delete(tubo)
+        Diagnostics.Process.Start("mkfifo", tubo).WaitForExit()
+        ' cat passes on to the pipe what the test writes to it.
+        Dim avvio As New Diagnostics.ProcessStartInfo("sh", "-c 'exec cat > ""$0""' " & tubo) With {.UseShellExecute = False, .RedirectStandardInput = True}
+        Dim cat As Diagnostics.Process = Diagnostics.Process.Start(avvio)
+        cat.StandardInput.Write(righe(0) & vbLf & righe(1) & vbLf)
+        cat.StandardInput.Flush()
+        Dim testo As String = Nothing
+        Dim leggi As Func(Of Control, String) = Nothing
+        leggi = Function(c) c.Text & String.Concat(c.Controls.Cast(Of Control)().Select(Function(f) "|" & leggi(f)))
+        Using t As New Timer With {.Interval = 1}
+            AddHandler t.Tick, Sub()
+                                   For Each f As FrmMsgEsecuzioneBgt In Application.OpenForms.OfType(Of FrmMsgEsecuzioneBgt)()
+                                       AddHandler f.FormClosing, Sub(o, e) testo = leggi(f)
+                                       t.Stop()
+                                       cat.StandardInput.Write(String.Join(vbLf, righe.Skip(2)) & vbLf)
+                                       cat.StandardInput.Close()
+                                   Next
+                               End Sub
+            t.Start()
+            esito = Riga(dp, root, "dorrilin_3d.tmp", d)
+        End Using
+        cat.StandardInput.Close()
+        cat.WaitForExit()
+        Return testo
     End Function
 
     Private Shared Sub Rilascia()
@@ -297,6 +331,136 @@ Public Class DorriLinTests
         Assert.Equal("7,1-3", Prop(dlg, "c_dwm_idgu").Text)
         Prop(dlg, "c_imp3").Checked = True
         Assert.Equal(DatiIperFond.OrigineDati.GusciPrinera, Prop(dlg, "Origine"))
+    End Sub
+
+    <Fact>
+    Public Sub BatchImportsRunInTheProgressWindowWhichClosesByItself()
+        ' A 3-D frame job in the working folder; the exchange file lists the footings or beams.
+        Dim root As String = Path.GetDirectoryName(Path.GetDirectoryName(Lavoro3D.Scrivi()))
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim fatto As Boolean
+        Dim testa As String = "Prinera - [versione=19]"
+        Using d As New Dialogs()
+            ' The line after CosaFare is the count: a node written there is no selection.
+            Assert.Equal("Esecuzione||Non sono stati selezionati nodi.||Chiudi",
+                         Finestra(dp, root, d, {testa, "PlintoMultiplo   [CosaFare]", "12   [nomenodo_nod]"}, fatto))
+            Assert.True(fatto)
+            ' Nodes after the count: the work goes on to the footing model, which the expiry check
+            ' refuses; the window closes by itself all the same and the program ends.
+            Dim lic As String = "Can't find run-time license for MideVan.ProGeo.ModIperFond"
+            Assert.Equal("Esecuzione||*** AVVIO PROCEDURA ***" & vbLf & "Generazione file per ""Esplora Progetto""" & vbLf & lic & "||Chiudi",
+                         Finestra(dp, root, d, {testa, "PlintoMultiplo   [CosaFare]", "2   [numero_nodi]", "1   [nomenodo_nod]", "3   [nomenodo_nod]"}, fatto))
+            Assert.True(fatto)
+            ' Beams: the structure file of the frame job is read first.
+            Assert.Equal("Esecuzione||*** AVVIO PROCEDURA ***" & vbLf & "Lettura file struttura" & vbLf & "Generazione file per ""Esplora Progetto""" & vbLf & lic & "||Chiudi",
+                         Finestra(dp, root, d, {testa, "TraveMultipla   [CosaFare]", "1   [numero_elementi]", "1   [id_elemento]"}, fatto))
+            Assert.True(fatto)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReportOptionsAreSavedOnOkAndRestoredOnCancel()
+        Dim root As String = Nothing
+        Dim dp As EstDatiProgramma = Avviato(root)
+        ' OK writes the dialog into the report options and saves them: the next start reads them.
+        Dim dlg As New DorriLin.DlgOpzioniRelazione
+        Assert.Equal(800D, Prop(dlg, "c_i0").Value)
+        Prop(dlg, "c_i0").Value = 1200D
+        Prop(dlg, "c_b0").Checked = False
+        Chiama(dlg, "c_bt_ok_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(1200, dp(1).ParInteger(0))
+        dp = Avviato(root)
+        Assert.Equal(1200, dp(1).ParInteger(0))
+        Assert.False(dp(1).ParBoolean(0))
+        ' Reset puts the defaults in at once; cancel brings back what was there before.
+        dlg = New DorriLin.DlgOpzioniRelazione
+        Assert.Equal(1200D, Prop(dlg, "c_i0").Value)
+        Chiama(dlg, "c_bt_re_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(800, dp(1).ParInteger(0))
+        Chiama(dlg, "c_bt_canc_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(1200, dp(1).ParInteger(0))
+    End Sub
+
+    <Fact>
+    Public Sub LayersAreExportedToTheLocalCatalogueAndImportedBack()
+        Dim root As String = Nothing
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim d As ModIperFondDati = NuoviDati()
+        d.StrNome(0) = "Limo"
+        d.StrNome(1) = "Ghiaia"
+        d.StrZ1(1) = -900
+        d.StrFi(1) = 38
+        d.FalZ0(0) = -250
+        ' The catalogue windows draw the soil column, which the expiry check refuses; behind them,
+        ' the layers go into an entry of the local catalogue file and come back from it.
+        Dim cat As New CtlStratigrafie()
+        cat.StrAggiungi(d.StrCopiaDatiCtl())
+        dp.CtlScriviLocale("stratigrafie", cat)
+        Dim letto As New CtlStratigrafie()
+        dp.CtlLeggiLocale("stratigrafie", letto)
+        Dim letti As ModIperFondDati = NuoviDati()
+        letti.StrCopiaDatiCtl(letto.Stratigrafia(0))
+        Assert.Equal({"Limo", "Ghiaia"}, {letti.StrNome(0), letti.StrNome(1)})
+        Assert.Equal({-900.0, 38.0, -250.0}, {letti.StrZ1(1), letti.StrFi(1), letti.FalZ0(0)})
+    End Sub
+
+    <Fact>
+    Public Sub SaveAllNamesItsFilesAfterTheImportedElement()
+        Dim root As String = Nothing
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim lav As String = root & "/lavori/lav001"
+        ' Save all (DBIperFond.SalvaTutto, whose model is behind the expiry check) names the files
+        ' after the element the footing came from, in the folder "fondaz" of the job; the project
+        ' explorer keeps the names without the folder.
+        Dim f As String = Nothing, fx As String = Nothing, fr As String = Nothing, ft As String = Nothing
+        Dim du As New DatiIperFond With {.Origine = DatiIperFond.OrigineDati.NodoPrinera, .OriDWNodoNome = 12}
+        dp.NomiFileSalvaTutto("cpo_" & du.OriDwDescFile, Nothing, Nothing, "rtf", Nothing, False, String.Empty, f, fx, fr, ft)
+        Assert.Equal({lav, "pg_cpo_NODO_N12.ifo", "pg_cpo_NODO_N12.rtf", ""}, {f, fx, fr, ft})
+        du = New DatiIperFond With {.Origine = DatiIperFond.OrigineDati.TravataPrinera, .OriDWTravataId = 3, .OriDWTravataDesc = "trave fondazione"}
+        dp.NomiFileSalvaTutto("cpo_" & du.OriDwDescFile, Nothing, Nothing, "rtf", Nothing, True, "fondaz", f, fx, fr, ft)
+        Assert.Equal({lav & "/fondaz/pg_cpo_TRAVE_trave_fondazione_ID003.ifo", lav & "/fondaz/pg_cpo_TRAVE_trave_fondazione_ID003.rtf"}, {fx, fr})
+    End Sub
+
+    <Fact>
+    Public Sub SeismicWizardTakesTheSiteOfTheFrameJob()
+        Dim root As String = Path.GetDirectoryName(Path.GetDirectoryName(Lavoro3D.Scrivi()))
+        Avviato(root)
+        ' The wizard reads the site of the frame job: Milan, ag = 0.05 g and F0 = 2.6 at the ULS.
+        Dim frm As New EstFrmPrineraNTC18ParSpe
+        Chiama(frm, "c_imp_altelin_Click", Nothing, EventArgs.Empty)
+        Assert.Equal("Milano", frm.SpeLocalita)
+        Assert.Equal(0.05, frm.SpeSLUAgInG, 4)
+        Assert.Equal(2.6, frm.SpeSLUF0)
+        ' Subsoil C by default: Ss = 1.70 - 0.60 * F0 * ag / g = 1.622, capped at 1.50.
+        Assert.Equal(1.5, frm.SpeSLUCoeAmplificazioneSottosuolo)
+        ' Both categories given (T1, C), the case gets kh = beta_s * Ss * St * ag / g on both axes:
+        ' 0.20 * 1.50 * 1 * 0.05.
+        Dim d As ModIperFondDati = NuoviDati()
+        d.CasImpostaNTC18SismaKh(0, frm.SpeCategoriaTopografica, frm.SpeCategoriaSottosuolo, frm.SpeSLUF0, frm.SpeSLUAg, 1, 1)
+        Assert.Equal(0.015, d.CasSismaKhX(0), 5)
+        Assert.Equal(0.015, d.CasSismaKhY(0), 5)
+    End Sub
+
+    <Fact>
+    Public Sub SoilTypeDialogGivesTheLayerItsClass()
+        Dim d As ModIperFondDati = NuoviDati()
+        Dim dlg As New DorriLin.DlgTipoTerreno With {.TerTipo = d.StrTipo(0), .TerClasseTerreno = d.StrClasseTerreno(0), .TerClasseRoccia = d.StrClasseRoccia(0)}
+        Dim cte As Object = Prop(dlg, "c_cte")
+        ' Picking a subgroup (high-plasticity clay, CH) brings its group and category along.
+        Prop(cte, "c_ter_sot").SelectedIndex = CInt(GeoClasseTerreno.SUSottoGruppo.CH)
+        Assert.Equal(GeoClasseTerreno.SUGruppo.H, dlg.TerClasseTerreno.Gruppo)
+        Assert.Equal(CInt(GeoClasseTerreno.SUGruppo.H), Prop(cte, "c_ter_gru").SelectedIndex)
+        Assert.Equal(CInt(GeoClasseTerreno.SUCategoria.TerraAGranaFine), Prop(cte, "c_ter_cat").SelectedIndex)
+        ' The rock page (in the shown window) makes it a rock; OK hands both back to the layer grid.
+        dlg.Show()
+        Prop(cte, "c_tab").SelectedIndex = 1
+        Chiama(dlg, "c_ok_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(DialogResult.OK, dlg.DialogResult)
+        d.StrTipo(0) = dlg.TerTipo
+        d.StrClasseTerreno(0) = dlg.TerClasseTerreno
+        Assert.Equal(Geo.TipoTerreno.Roccia, d.StrTipo(0))
+        Assert.Equal(GeoClasseTerreno.SUSottoGruppo.CH, d.StrClasseTerreno(0).Sottogruppo)
     End Sub
 
 End Class
