@@ -471,7 +471,7 @@ Partial Module Pino
                 hc_ef = ycompresso / 3
 
                 ' copriferro nominale superiore
-                iii = g_db.nr2_N08_coprinf(1)
+                iii = g_db.nr2_N08_coprsup(0)
 
                 'ciclo di iterazione, stop quando hc_ef non diminuisce piu'
                 Do

@@ -238,6 +238,65 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
+    ''' Crack widths (EC2 7.3.4) of the rare case of the last step, with 4 bars of diameter 2 at 5 from
+    ''' the tension face. Cracks are computed only where the uncracked tension passes fctm / 1.2 (30
+    ''' daN/cm2 for C40/50), hence the heavy loads. Bottom: a variable load of 20 daN/cm at midspan,
+    ''' M = 288000 + 20 (640^2 / 8 - 80^2 / 2). Top: supports 300 from each end and a permanent
+    ''' load of 20, M = -26 (300^2 / 2 - 200^2 / 8) at midspan, with the top cover of 3 set apart.
+    ''' </summary>
+    <Fact>
+    Public Sub CrackWidthsAtTheBottomAndAtTheTopFace()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Barre(5)
+            g_db.cr3_aggiungi_distribuito_ute(3, -20, "q")
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Dim km As Integer = Array.IndexOf(g_db.ve2_progre, 400.0)
+            Assert.Equal(Fessura(288000 + 20 * (640 ^ 2 / 8 - 80 ^ 2 / 2), 4), g_db.ve2_Fes_ClT(4, 0, km, 1), 9)
+            Assert.Equal(11, g_db.ve2_FsR_ClT(4, 0, km, 1, 0))
+            Assert.Equal(0, g_db.ve2_Fes_ClT(4, 2, km, 1))       ' quasi-permanent: uncracked
+
+            Programma(Radice())
+            Barre(55)
+            g_db.nr2_N08_coprsup(0) = 3 : g_db.nr2_N08_coprsup(1) = 3
+            For s = 3 To 4
+                g_db.sp2_XAppSX(s) = 300 : g_db.sp2_XAppDX(s) = 300
+            Next
+            g_db.cr3_aggiungi_distribuito_ute(2, -20, "g2")
+            CalcolaTutto(False, r)
+            km = Array.IndexOf(g_db.ve2_progre, 400.0)
+            Assert.Equal(Fessura(26 * (300 ^ 2 / 2 - 200 ^ 2 / 8), 3), g_db.ve2_Fes_ClT(4, 0, km, 2), 9)
+            Assert.Equal(0, g_db.ve2_Fes_ClT(4, 0, km, 1))
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    Private Shared Sub Barre(y As Double)
+        For i = 0 To 3
+            g_db.fr2_Xfe1(i) = 0 : g_db.fr2_Xfe2(i) = 800
+            g_db.fr2_Yfe1(i) = y : g_db.fr2_Yfe2(i) = y
+            g_db.fr2_Zfe1(i) = -15 + 10 * i : g_db.fr2_Zfe2(i) = -15 + 10 * i
+            g_db.fr2_Dfer(i) = 2 : g_db.fr2_attivo(i) = 1 : g_db.fr2_posi(i) = PosizioneFerro.Trave
+        Next
+        g_db.fr2_nrofer = 4
+    End Sub
+
+    ''' <summary>
+    ''' wk of the 40 x 60 cracked section, 4 bars of diameter 2 with d = 55: n = Es / Ecm, depth x from
+    ''' b x^2 / 2 = n As (d - x), steel stress n M (d - x) / Icr, hc,ef = 2.5 * 5, kt = 0.4, and
+    ''' sr,max = 3.4 c + 0.34 phi / rho with c the smaller of the cover and the clear distance 4.
+    ''' </summary>
+    Private Shared Function Fessura(m As Double, c As Double) As Double
+        Dim es As Double = 2100000, n As Double = es / (220000 * 4.95 ^ 0.3), fctm As Double = 3 * 41.5 ^ (2 / 3)
+        Dim a As Double = 4 * Math.PI, x As Double = (-n * a + Math.Sqrt((n * a) ^ 2 + 80 * n * a * 55)) / 40
+        Dim ss As Double = n * m * (55 - x) / (40 * x ^ 3 / 3 + n * a * (55 - x) ^ 2)
+        Dim rho As Double = a / (40 * 12.5)
+        Dim eps As Double = Math.Max((ss - 0.4 * fctm / rho * (1 + n * rho)) / es, 0.6 * ss / es)
+        Return (3.4 * Math.Min(c, 4) + 0.34 * 2 / rho) * eps
+    End Function
+
+    ''' <summary>
     ''' The strand catalogue is written with its defaults on first use; OK adds the chosen strand
     ''' as a cable type whose diameter follows the nominal area (0.6": 1.39 cm2).
     ''' </summary>
