@@ -249,6 +249,14 @@ Partial Friend Class DBTravPrec
                 ist += 1
             End If
         End While
+        'i casi e le condizioni degli step successivi scalano di uno
+        For ist = 0 To cs2_numero - 1
+            If cs2_pstep(ist) > pstep Then cs2_pstep(ist) -= 1
+        Next
+        For ist = 0 To cd2_numero - 1
+            If cd2_pstep1(ist) > pstep Then cd2_pstep1(ist) -= 1
+            If cd2_pstep2(ist) >= pstep Then cd2_pstep2(ist) -= 1
+        Next
         'Step
         For ist = pstep To sp2_numero - 1
             sp3_copia_step(ist + 1, ist)

@@ -297,6 +297,34 @@ Public Class CalveDexTests
     End Function
 
     ''' <summary>
+    ''' Deleting the storage step (1) takes its two cases with it; the later steps move down one place,
+    ''' and so must the steps that the later cases and conditions point at: the permanent load of 10
+    ''' daN/cm still starts at the in-place step, and the quasi-permanent case of the last step gives
+    ''' (6 + 10) (640^2 / 8 - 80^2 / 2) at midspan.
+    ''' </summary>
+    <Fact>
+    Public Sub DeletingAStepKeepsTheLaterCasesAndConditionsOnTheirSteps()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.cr3_aggiungi_distribuito_ute(2, -10, "g2")
+            g_db.sp3_elimina_step(1)
+            Assert.Equal({TipoStep.Taglio, TipoStep.Trasporto, TipoStep.InOperaStrutturaDefinitiva, TipoStep.TempoInfinito},
+                         g_db.sp2_tipo.Take(g_db.sp2_numero).ToArray())
+            Assert.Equal(12, g_db.cs2_numero)
+            Assert.Equal("Q.P. OpeInf", g_db.cs2_descr(11))
+            Assert.Equal({0, 0, 1, 1, 2, 2, 2, 2, 3, 3, 3, 3}, g_db.cs2_pstep.Take(12).ToArray())
+            Assert.Equal(2, g_db.cd2_pstep1(2))
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim km As Integer = Array.IndexOf(g_db.so2_progre, 400.0)
+            Assert.Equal(16 * (640 ^ 2 / 8 - 80 ^ 2 / 2), g_db.so2_Mz(g_db.cs2_pundgr(11, 2), km), 3)
+            Assert.Equal(16 * (640 ^ 2 / 8 - 80 ^ 2 / 2), g_db.so2_Mz(g_db.cs2_pundgr(7, 2), km), 3)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The strand catalogue is written with its defaults on first use; OK adds the chosen strand
     ''' as a cable type whose diameter follows the nominal area (0.6": 1.39 cm2).
     ''' </summary>
