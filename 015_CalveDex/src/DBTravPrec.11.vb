@@ -213,8 +213,8 @@ Partial Friend Class DBTravPrec
 
         End If
 
-        sp2_XAppSX(sp2_numero) = xv0
-        sp2_XAppDX(sp2_numero) = xv1
+        sp2_XAppSX(sp2_numero) = xv0 - x0
+        sp2_XAppDX(sp2_numero) = x1 - xv1
         ' Both supports start as support 0, so ap2_apptip needs at least one entry before
         ' sp3_xappoggio_ is used on this step.
         sp2_PAppSX(sp2_numero) = 0

@@ -325,6 +325,30 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
+    ''' A new step from its dialog: supports proposed 100 in from each end of the 800 beam, kept as the
+    ''' distances from the ends that the main window and the compute read, so at 100 and 700.
+    ''' </summary>
+    <Fact>
+    Public Sub NewStepFromItsDialogKeepsTheProposedSupports()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Using f As New DlgStep()
+                f.Show()
+                f.c_tipo.SelectedIndex = TipoStep.TempoInfinito
+                f.c_tempo.Value = 3650
+                f.c_des.Text = "Fine vita"
+                f.c_bt_ok.PerformClick()
+                Assert.Equal(DialogResult.OK, f.DialogResult)
+            End Using
+            Assert.Equal(6, g_db.sp2_numero)
+            Assert.Equal({TipoStep.TempoInfinito, CObj(3650), "Fine vita"}, {g_db.sp2_tipo(5), CObj(g_db.sp2_tempo(5)), g_db.sp2_descr(5)})
+            Assert.Equal(100.0, g_db.sp3_xappoggio_(1, 5))
+            Assert.Equal(700.0, g_db.sp3_xappoggio_(3, 5))
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The strand catalogue is written with its defaults on first use; OK adds the chosen strand
     ''' as a cable type whose diameter follows the nominal area (0.6": 1.39 cm2).
     ''' </summary>
