@@ -349,6 +349,50 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
+    ''' One straight tendon (diameter 1.52, pulled to 14000 daN/cm2) at y 10 under the 40 x 60 beam,
+    ''' Ep = 2000000, Ecm = 355471 (C40/50). Section with the tendon counted (n - 1) times: P0 = Ap 14000
+    ''' at e = yg - 10. Time losses at midspan, in percent of the initial strain 0.007, with the
+    ''' default data: shrinkage 0.0003; creep 2.3 times the elastic strain at the tendon under P0 and
+    ''' the self weight 288000; relaxation of class 1 (5.39 rho1000 e^(6.7 mu) 500^(0.75 (1 - mu)) 1e-5,
+    ''' rho1000 = 8, mu = 14000 / 18600), 0.8 of it kept; all divided by the EC2 factor. They act
+    ''' only at infinite time (automatic mode). Immediate loss: the elastic shortening at transfer.
+    ''' </summary>
+    <Fact>
+    Public Sub LossesAndImposedDeformationsOfAStraightTendon()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.cv3_aggiungi_cavo(0, 10)
+            g_db.tc2_tens(0) = 14000
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim km As Integer = Array.IndexOf(g_db.ve2_progre, 400.0)
+            Dim ec As Double = 220000 * 4.95 ^ 0.3, n As Double = 2000000 / ec, ap As Double = Math.PI * 1.52 ^ 2 / 4
+            Dim a As Double = 2400 + (n - 1) * ap, yg As Double = (72000 + (n - 1) * ap * 10) / a, e As Double = yg - 10
+            Dim j As Double = 720000 + 2400 * (30 - yg) ^ 2 + (n - 1) * ap * e ^ 2
+            Dim p0 As Double = 14000 * ap, m As Double = 288000
+            Dim sc As Double = p0 / a + p0 * e ^ 2 / j - m * e / j               ' concrete at the tendon
+            Dim mu As Double = 14000 / 18600.0
+            Dim ril As Double = 5.39 * 8 * Math.Exp(6.7 * mu) * 500 ^ (0.75 * (1 - mu)) * 0.00001 * 100
+            Assert.Equal(Math.Round(0.0003 / 0.007 * 100, 2), g_db.pe2_ritiro(km))
+            Assert.Equal(Math.Round(2.3 * sc / ec / 0.007 * 100, 2), g_db.pe2_fluage(km))
+            Assert.Equal(Math.Round(ril, 2), g_db.pe2_rilass(km))
+            Dim rid As Double = 1 + n * ap / 2400 * (1 + 2400 / 720000.0 * 20 ^ 2) * (1 + 0.8 * 2.3)
+            Assert.Equal(rid, g_db.pe2_riduzioneEC2(km), 9)
+            Dim tot As Double = (g_db.pe2_ritiro(km) + g_db.pe2_fluage(km) + Math.Round(0.8 * ril, 2)) / rid
+            Assert.Equal({0.0, 0.0, 0.0, 0.0}, Enumerable.Range(0, 4).Select(Function(s) g_db.pe3_totali_(km, s)).ToArray())
+            Assert.Equal(tot, g_db.pe3_totali_(km, 4), 9)
+            ' Tendon stress, rare case: at transfer and at infinite time (P0 less the time losses).
+            Assert.Equal(14000 - n * sc, g_db.ve2_Sig_Cav(0, 0, km, 0), 3)
+            Dim f As Double = 1 - tot / 100
+            Assert.Equal(14000 * f - n * (sc - (1 - f) * (p0 / a + p0 * e ^ 2 / j)), g_db.ve2_Sig_Cav(4, 0, km, 0), 3)
+            ' Imposed deformations of the beam bars (20 ends at 400): curvature P e / (Ec J).
+            Assert.Equal(-p0 * e / (ec * j), g_db.fe2_cavi_muimp(0, 20), 12)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The strand catalogue is written with its defaults on first use; OK adds the chosen strand
     ''' as a cable type whose diameter follows the nominal area (0.6": 1.39 cm2).
     ''' </summary>
