@@ -393,6 +393,58 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
+    ''' Load dialogs: a condition of offices from the in-place step to infinity (a second beam weight is
+    ''' refused), a load of 1000 at midspan in it, and a couple at the right end in the variable
+    ''' condition. Between the supports (80 and 720) the load gives P 640 / 4 at midspan, the couple
+    ''' half its value; a null load is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub ConditionAndLoadsFromTheirDialogsActOnTheBeam()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Using f As New DlgCondizioneCarico()
+                f.Show()
+                f.c_tipo.SelectedIndex = 1
+                f.c_bt_ok.PerformClick()
+                Assert.Equal(4, g_db.cd2_numero)
+                f.c_tipo.SelectedIndex = 4
+                f.c_pstep0.SelectedIndex = 3
+                f.c_pstep1.SelectedIndex = 5
+                f.c_des.Text = "Uffici"
+                f.c_bt_ok.PerformClick()
+            End Using
+            Assert.Equal({CObj(TipoCondizione.Var_B_Uffici), 3, -1}, {CObj(g_db.cd2_tipo(4)), g_db.cd2_pstep1(4), g_db.cd2_pstep2(4)})
+            Using f As New DlgCaricoConcentrato()
+                f.ScegliCondizione(4)
+                f.Show()
+                f.c_x.NumValore = 400 : f.c_v.NumValore = -1000
+                f.c_bt_ok.PerformClick()
+            End Using
+            Using f As New DlgCoppiaConcentrata()
+                f.ScegliCondizione(3)
+                f.Show()
+                f.c_x.NumValore = 800
+                f.c_bt_ok.PerformClick()
+            End Using
+            Using f As New DlgCaricoDistribuito()
+                f.Show()
+                f.c_v.NumValore = 0
+                f.c_bt_ok.PerformClick()
+            End Using
+            Assert.Equal(2, g_db.cr2_nroute)
+            Assert.Equal({TipoCarico.Concentrato, TipoCarico.CoppiaConcentrata}, g_db.cr2_tipo.Take(2).ToArray())
+            Assert.Equal({4, 3}, g_db.cr2_pcond.Take(2).ToArray())
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Dim km As Integer = Array.IndexOf(g_db.so2_progre, 400.0)
+            Assert.Equal(1000 * 640 / 4, g_db.so2_Mz(g_db.cd2_pundgr(4, 4, 2), km), 3)
+            Assert.Equal(-1, g_db.cd2_pundgr(4, 2, 2))
+            Assert.Equal(500000 / 2, Math.Abs(g_db.so2_Mz(g_db.cd2_pundgr(3, 4, 2), km)), 3)
+            Assert.Equal({"IS TraveCAP: Esiste già una condizione di carico dedicata al peso proprio della trave.", "IS TraveCAP: Carico nullo."}, d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The strand catalogue is written with its defaults on first use; OK adds the chosen strand
     ''' as a cable type whose diameter follows the nominal area (0.6": 1.39 cm2).
     ''' </summary>
