@@ -445,6 +445,33 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
+    ''' Moment shift of the ULS cases: the Mz+ diagram takes, at each point, the largest moment within
+    ''' 0.9 d (d = 60 - 4.5) on either side in the same zone of the beam. With q = 1.3 6 + 1.5 10 on
+    ''' supports at 80 and 720, the point 80 + 0.9 d (one the shift adds) takes the moment 0.9 d further;
+    ''' midspan keeps its own.
+    ''' </summary>
+    <Fact>
+    Public Sub MomentShiftOfTheUlsCases()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.cr3_aggiungi_distribuito_ute(3, -10, "q")
+            Dim r As Integer
+            CalcolaTutto(True, r)
+            Assert.Equal(1, r)
+            Dim q As Double = 1.3 * 6 + 1.5 * 10
+            Dim m = Function(x As Double) q * (400 * (x - 80) - x ^ 2 / 2)
+            Dim dg As Integer = g_db.cs2_pundgr(10, 11)
+            Dim k As Integer = Array.FindIndex(g_db.so2_progre, Function(x) Math.Abs(x - 129.95) < 0.000001)
+            ' 0.9 d further, between the diagram's points k + 2 and k + 3, read linearly.
+            Dim x0 As Double = g_db.so2_progre(k + 2), x1 As Double = g_db.so2_progre(k + 3), xs As Double = 129.95 + 0.9 * 55.5
+            Assert.InRange(xs, x0, x1)
+            Assert.Equal(m(x0) + (m(x1) - m(x0)) * (xs - x0) / (x1 - x0), g_db.so2_Mz(dg, k), 3)
+            Assert.Equal(m(400), g_db.so2_Mz(dg, Array.IndexOf(g_db.so2_progre, 400.0)), 3)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The strand catalogue is written with its defaults on first use; OK adds the chosen strand
     ''' as a cable type whose diameter follows the nominal area (0.6": 1.39 cm2).
     ''' </summary>
