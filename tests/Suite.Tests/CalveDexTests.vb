@@ -148,6 +148,37 @@ Public Class CalveDexTests
     End Function
 
     ''' <summary>
+    ''' Polygon section: a 100 x 50 box with two 40 x 40 holes (contours turning the other way), so
+    ''' A = 5000 - 3200 and J = 100 50^3 / 12 - 2 40 40^3 / 12. The contour that the window adds (40 x 60
+    ''' on the axis) crosses the others and is reported; moved up by 60 it stands apart and adds its
+    ''' area at y 90; deleting a hole gives its area back.
+    ''' </summary>
+    <Fact>
+    Public Sub PolygonSectionContoursAddMoveAndDelete()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.se3_aggiungi_sezione(FormaSezione.Poligonale, True)
+            g_db.se3_sezione_limiti(1, String.Empty, "", 0)
+            Assert.Equal(3, g_db.se2_ncon(1))
+            Assert.Equal(1800, g_db.se2_AclG(1), 6)
+            Assert.Equal(25, g_db.se2_ybaG(1), 6)
+            Assert.Equal(100 * 50 ^ 3 / 12 - 2 * 40 * 40 ^ 3 / 12, g_db.se2_jzgclG(1), 3)
+            g_db.se3_aggiungi_contorno(1, FormaContorno.Rettangolare, TipoMaterialeContorno.CAP)
+            g_db.se3_sezione_limiti(1, String.Empty, "", 0)
+            Assert.Equal({"IS TraveCAP: Contorni intersecati: contorni  4 e 2 .", "IS TraveCAP: Contorni intersecati: contorni  4 e 3 ."}, d.Seen)
+            g_db.se3_trasla_contorno(1, 3, 0, 60)
+            g_db.se3_sezione_limiti(1, String.Empty, "", 0)
+            Assert.Equal(4200, g_db.se2_AclG(1), 6)
+            Assert.Equal((1800 * 25 + 2400 * 90) / 4200.0, g_db.se2_ybaG(1), 6)
+            Assert.Equal(120, g_db.se2_ymaG(1), 6)
+            g_db.se3_elimina_contorno(1, 1)
+            g_db.se3_sezione_limiti(1, String.Empty, "", 0)
+            Assert.Equal(5800, g_db.se2_AclG(1), 6)
+            Assert.Equal(2, d.Seen.Count)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Self weight of the 40 x 60 beam, 2400 cm2 * 0.0025 = 6 daN/cm, on supports 80 from each end
     ''' (span 640): midspan M = q 640^2 / 8 - q 80^2 / 2 = 288000 daN cm. A user load of 10 daN/cm in
     ''' the variable condition acts from the first in-place step: SLU 1.3 G + 1.5 Q, quasi-permanent
