@@ -503,6 +503,41 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
+    ''' What the support item of the "?" menu runs (Principale.m_info_ifas_Click, behind the check):
+    ''' asked to save first, "Yes" hands the save to g_db.file_salva, which the demo mode of this build
+    ''' refuses; the e-mail form opens anyway with the project file as its attachment.
+    ''' </summary>
+    <Fact>
+    Public Sub SupportMailAsksToSaveThenAttachesTheProjectFile()
+        Programma(Radice())
+        g_dp.NomeFile = "assistenza.tcp"
+        Dim visti As New List(Of String), allegato As String = Nothing
+        Using t As New Timer With {.Interval = 30}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If Not f.Modal Then Continue For
+                                       If TypeOf f Is FrmInvioEMailBgt Then
+                                           allegato = CType(f, FrmInvioEMailBgt).EMailAllegato
+                                           f.Close()
+                                       Else
+                                           visti.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                                           f.DialogResult = DialogResult.Yes
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            Using fo As New Form(), dlg As New SaveFileDialog()
+                g_dp.ApriInvioEMailPerAssistenza(fo, dlg, AddressOf g_db.file_salva)
+            End Using
+        End Using
+        Dim f0 As String = Path.Combine(g_dp.DirLavoro, "assistenza.tcp")
+        Assert.Equal(f0.Replace("\", "/"), allegato.Replace("\", "/"))
+        Assert.True(g_dp.DemoAttiva)
+        Assert.False(File.Exists(f0))
+        Assert.Equal({"You need to save the current file. Proceed anyway?", "Operation not allowed in DEMO mode"}, visti)
+    End Sub
+
+    ''' <summary>
     ''' The strand catalogue is written with its defaults on first use; OK adds the chosen strand
     ''' as a cable type whose diameter follows the nominal area (0.6": 1.39 cm2).
     ''' </summary>
