@@ -476,6 +476,32 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
+    ''' Loss times given by hand (all losses together): each step takes its share of the total at
+    ''' infinite time; a share lower than the step before is reported once.
+    ''' </summary>
+    <Fact>
+    Public Sub LossSharesGivenPerStep()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.cv3_aggiungi_cavo(0, 10)
+            g_db.tc2_tens(0) = 14000
+            g_db.sp2_perdite(0) = 0
+            Dim quota As Double() = {0, 0.5, 0.4, 0.8, 1}
+            For k = 0 To 4
+                g_db.sp2_pertot(0, k) = quota(k)
+            Next
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim km As Integer = Array.IndexOf(g_db.ve2_progre, 400.0)
+            Dim tot As Double = g_db.pe3_totali_(km, -2)
+            Assert.InRange(tot, 20, 25)
+            Assert.Equal(quota.Select(Function(q) q * tot).ToArray(), Enumerable.Range(0, 5).Select(Function(k) g_db.pe3_totali_(km, k)).ToArray())
+            Assert.Equal({"PERDITE: Sono state rilevate perdite decrescenti per step successivi, controllare le impostazioni <Perdite> nel pannello <Materiali>"}, d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Moment shift of the ULS cases: the Mz+ diagram takes, at each point, the largest moment within
     ''' 0.9 d (d = 60 - 4.5) on either side in the same zone of the beam. With q = 1.3 6 + 1.5 10 on
     ''' supports at 80 and 720, the point 80 + 0.9 d (one the shift adds) takes the moment 0.9 d further;
