@@ -106,6 +106,7 @@ Public Class DlgTrave3d
         c_cb_pses.BeginUpdate()
         c_cb_pses.Items.Clear()
         If i_cas >= 0 Then
+            i_cas = g_db.cs3_indice_step_(s_num, i_cas)
             Dim ries() As Integer = g_db.so3_lista_diag_da_caso_aut_(i_cas)
 
             For i As Integer = 0 To ries.Length - 1
@@ -272,6 +273,7 @@ Public Class DlgTrave3d
     Private Sub c_cb_pcas_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_cb_pcas.SelectedIndexChanged
         If m_DisattivaEvento Then Exit Sub
         m_DisattivaEvento = True
+        CtrAggiornaCasi()
         CtrDisegna(False)
         m_DisattivaEvento = False
     End Sub

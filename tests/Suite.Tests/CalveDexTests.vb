@@ -564,6 +564,33 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
+    ''' The 3-D view with the internal forces: the diagrams offered are those of the case picked among
+    ''' the cases of the step. With the moment shift the ULS cases hold two diagrams (the shifted Mz+
+    ''' apart), the frequent case one; every diagram offered can be drawn.
+    ''' </summary>
+    <Fact>
+    Public Sub BeamViewListsTheDiagramsOfThePickedCase()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Dim r As Integer
+            CalcolaTutto(True, r)
+            Using f As New DlgTrave3d()
+                f.Show()
+                f.c_tb_step.Value = 3
+                f.c_orisol.Checked = True
+                Assert.Equal({"7) SLU", "8) Rara", "9) Freq.", "10) QPerm"}, f.c_cb_pcas.Items.Cast(Of String)())
+                Assert.Equal(2, f.c_cb_pses.Items.Count)
+                f.c_cb_pcas.SelectedIndex = 2
+                Assert.Equal(g_db.so3_lista_diag_da_caso_aut_(8).Select(Function(x) g_db.so3_nomi_ses_da_diag_caso_aut_(x, 8)), f.c_cb_pses.Items.Cast(Of String)())
+                f.c_cb_pcas.SelectedIndex = 0
+                f.c_cb_pses.SelectedIndex = 1
+                Assert.Equal(2, f.c_cb_pses.Items.Count)
+            End Using
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' The strand catalogue is written with its defaults on first use; OK adds the chosen strand
     ''' as a cable type whose diameter follows the nominal area (0.6": 1.39 cm2).
     ''' </summary>
