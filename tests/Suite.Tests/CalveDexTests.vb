@@ -202,6 +202,33 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
+    ''' A case made as the cases window makes it (new row, then its type, step and conditions with their
+    ''' multipliers): rare, last step, self weight 1.0 and variable 0.5, so at midspan
+    ''' 288000 + 0.5 10 (640^2 / 8 - 80^2 / 2). Deleting a case moves the later ones down.
+    ''' </summary>
+    <Fact>
+    Public Sub CaseMadeInTheCasesWindowCombinesItsConditions()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.cr3_aggiungi_distribuito_ute(3, -10, "q")
+            g_db.cs3_aggiungi_caso(TipoCaso.SLU, 0, String.Empty)
+            g_db.cs2_tipo(14) = TipoCaso.Rara : g_db.cs2_pstep(14) = 4 : g_db.cs2_descr(14) = "Mia"
+            g_db.cs3_aggiungi_condizione(14, 0, 1, False)
+            g_db.cs3_aggiungi_condizione(14, 0, 1, False)
+            g_db.cs2_puncd(14, 0) = 1
+            g_db.cs2_puncd(14, 1) = 3 : g_db.cs2_molcd(14, 1) = 0.5
+            g_db.cs3_elimina_caso(0)
+            Assert.Equal({"Mia", "RARA Taglio"}, {g_db.cs2_descr(13), g_db.cs2_descr(0)})
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim km As Integer = Array.IndexOf(g_db.so2_progre, 400.0)
+            Assert.Equal(288000 + 0.5 * 10 * (640 ^ 2 / 8 - 80 ^ 2 / 2), g_db.so2_Mz(g_db.cs2_pundgr(13, 2), km), 3)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Supports per step: moved to the beam ends for the in-place steps, the self weight there gives
     ''' q L^2 / 8 = 6 * 800^2 / 8 at midspan, while the earlier steps keep their 80 overhangs.
     ''' </summary>
