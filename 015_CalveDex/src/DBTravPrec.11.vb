@@ -213,8 +213,8 @@ Partial Friend Class DBTravPrec
 
         End If
 
-        sp2_XAppSX(sp2_numero) = xv0
-        sp2_XAppDX(sp2_numero) = xv1
+        sp2_XAppSX(sp2_numero) = xv0 - x0
+        sp2_XAppDX(sp2_numero) = x1 - xv1
         ' Both supports start as support 0, so ap2_apptip needs at least one entry before
         ' sp3_xappoggio_ is used on this step.
         sp2_PAppSX(sp2_numero) = 0
@@ -249,6 +249,14 @@ Partial Friend Class DBTravPrec
                 ist += 1
             End If
         End While
+        'i casi e le condizioni degli step successivi scalano di uno
+        For ist = 0 To cs2_numero - 1
+            If cs2_pstep(ist) > pstep Then cs2_pstep(ist) -= 1
+        Next
+        For ist = 0 To cd2_numero - 1
+            If cd2_pstep1(ist) > pstep Then cd2_pstep1(ist) -= 1
+            If cd2_pstep2(ist) >= pstep Then cd2_pstep2(ist) -= 1
+        Next
         'Step
         For ist = pstep To sp2_numero - 1
             sp3_copia_step(ist + 1, ist)

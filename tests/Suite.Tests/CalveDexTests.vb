@@ -148,6 +148,37 @@ Public Class CalveDexTests
     End Function
 
     ''' <summary>
+    ''' Polygon section: a 100 x 50 box with two 40 x 40 holes (contours turning the other way), so
+    ''' A = 5000 - 3200 and J = 100 50^3 / 12 - 2 40 40^3 / 12. The contour that the window adds (40 x 60
+    ''' on the axis) crosses the others and is reported; moved up by 60 it stands apart and adds its
+    ''' area at y 90; deleting a hole gives its area back.
+    ''' </summary>
+    <Fact>
+    Public Sub PolygonSectionContoursAddMoveAndDelete()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.se3_aggiungi_sezione(FormaSezione.Poligonale, True)
+            g_db.se3_sezione_limiti(1, String.Empty, "", 0)
+            Assert.Equal(3, g_db.se2_ncon(1))
+            Assert.Equal(1800, g_db.se2_AclG(1), 6)
+            Assert.Equal(25, g_db.se2_ybaG(1), 6)
+            Assert.Equal(100 * 50 ^ 3 / 12 - 2 * 40 * 40 ^ 3 / 12, g_db.se2_jzgclG(1), 3)
+            g_db.se3_aggiungi_contorno(1, FormaContorno.Rettangolare, TipoMaterialeContorno.CAP)
+            g_db.se3_sezione_limiti(1, String.Empty, "", 0)
+            Assert.Equal({"IS TraveCAP: Contorni intersecati: contorni  4 e 2 .", "IS TraveCAP: Contorni intersecati: contorni  4 e 3 ."}, d.Seen)
+            g_db.se3_trasla_contorno(1, 3, 0, 60)
+            g_db.se3_sezione_limiti(1, String.Empty, "", 0)
+            Assert.Equal(4200, g_db.se2_AclG(1), 6)
+            Assert.Equal((1800 * 25 + 2400 * 90) / 4200.0, g_db.se2_ybaG(1), 6)
+            Assert.Equal(120, g_db.se2_ymaG(1), 6)
+            g_db.se3_elimina_contorno(1, 1)
+            g_db.se3_sezione_limiti(1, String.Empty, "", 0)
+            Assert.Equal(5800, g_db.se2_AclG(1), 6)
+            Assert.Equal(2, d.Seen.Count)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Self weight of the 40 x 60 beam, 2400 cm2 * 0.0025 = 6 daN/cm, on supports 80 from each end
     ''' (span 640): midspan M = q 640^2 / 8 - q 80^2 / 2 = 288000 daN cm. A user load of 10 daN/cm in
     ''' the variable condition acts from the first in-place step: SLU 1.3 G + 1.5 Q, quasi-permanent
@@ -166,6 +197,33 @@ Public Class CalveDexTests
             Assert.Equal(1.3 * 288000, g_db.so2_Mz(g_db.cs2_pundgr(0, 2), km), 3)
             Assert.Equal(1.3 * 288000 + 1.5 * mq, g_db.so2_Mz(g_db.cs2_pundgr(10, 2), km), 3)
             Assert.Equal(288000 + 0.2 * mq, g_db.so2_Mz(g_db.cs2_pundgr(13, 2), km), 3)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A case made as the cases window makes it (new row, then its type, step and conditions with their
+    ''' multipliers): rare, last step, self weight 1.0 and variable 0.5, so at midspan
+    ''' 288000 + 0.5 10 (640^2 / 8 - 80^2 / 2). Deleting a case moves the later ones down.
+    ''' </summary>
+    <Fact>
+    Public Sub CaseMadeInTheCasesWindowCombinesItsConditions()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.cr3_aggiungi_distribuito_ute(3, -10, "q")
+            g_db.cs3_aggiungi_caso(TipoCaso.SLU, 0, String.Empty)
+            g_db.cs2_tipo(14) = TipoCaso.Rara : g_db.cs2_pstep(14) = 4 : g_db.cs2_descr(14) = "Mia"
+            g_db.cs3_aggiungi_condizione(14, 0, 1, False)
+            g_db.cs3_aggiungi_condizione(14, 0, 1, False)
+            g_db.cs2_puncd(14, 0) = 1
+            g_db.cs2_puncd(14, 1) = 3 : g_db.cs2_molcd(14, 1) = 0.5
+            g_db.cs3_elimina_caso(0)
+            Assert.Equal({"Mia", "RARA Taglio"}, {g_db.cs2_descr(13), g_db.cs2_descr(0)})
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim km As Integer = Array.IndexOf(g_db.so2_progre, 400.0)
+            Assert.Equal(288000 + 0.5 * 10 * (640 ^ 2 / 8 - 80 ^ 2 / 2), g_db.so2_Mz(g_db.cs2_pundgr(13, 2), km), 3)
             Assert.Empty(d.Seen)
         End Using
     End Sub
@@ -233,6 +291,328 @@ Public Class CalveDexTests
             Dim j As Double = 40 * 60 ^ 3 / 12 + 2400 * (30 - yg) ^ 2 + na * (yg - 5) ^ 2
             Assert.Equal(-288000 * (60 - yg) / j, g_db.ve2_Sig_ClT(0, 0, km, 0, 0, 0), 6)
             Assert.Equal(288000 * yg / j, g_db.ve2_Sig_ClT(0, 0, km, 1, 0, 0), 6)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Crack widths (EC2 7.3.4) of the rare case of the last step, with 4 bars of diameter 2 at 5 from
+    ''' the tension face. Cracks are computed only where the uncracked tension passes fctm / 1.2 (30
+    ''' daN/cm2 for C40/50), hence the heavy loads. Bottom: a variable load of 20 daN/cm at midspan,
+    ''' M = 288000 + 20 (640^2 / 8 - 80^2 / 2). Top: supports 300 from each end and a permanent
+    ''' load of 20, M = -26 (300^2 / 2 - 200^2 / 8) at midspan, with the top cover of 3 set apart.
+    ''' </summary>
+    <Fact>
+    Public Sub CrackWidthsAtTheBottomAndAtTheTopFace()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Barre(5)
+            g_db.cr3_aggiungi_distribuito_ute(3, -20, "q")
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Dim km As Integer = Array.IndexOf(g_db.ve2_progre, 400.0)
+            Assert.Equal(Fessura(288000 + 20 * (640 ^ 2 / 8 - 80 ^ 2 / 2), 4), g_db.ve2_Fes_ClT(4, 0, km, 1), 9)
+            Assert.Equal(11, g_db.ve2_FsR_ClT(4, 0, km, 1, 0))
+            Assert.Equal(0, g_db.ve2_Fes_ClT(4, 2, km, 1))       ' quasi-permanent: uncracked
+
+            Programma(Radice())
+            Barre(55)
+            g_db.nr2_N08_coprsup(0) = 3 : g_db.nr2_N08_coprsup(1) = 3
+            For s = 3 To 4
+                g_db.sp2_XAppSX(s) = 300 : g_db.sp2_XAppDX(s) = 300
+            Next
+            g_db.cr3_aggiungi_distribuito_ute(2, -20, "g2")
+            CalcolaTutto(False, r)
+            km = Array.IndexOf(g_db.ve2_progre, 400.0)
+            Assert.Equal(Fessura(26 * (300 ^ 2 / 2 - 200 ^ 2 / 8), 3), g_db.ve2_Fes_ClT(4, 0, km, 2), 9)
+            Assert.Equal(0, g_db.ve2_Fes_ClT(4, 0, km, 1))
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    Private Shared Sub Barre(y As Double)
+        For i = 0 To 3
+            g_db.fr2_Xfe1(i) = 0 : g_db.fr2_Xfe2(i) = 800
+            g_db.fr2_Yfe1(i) = y : g_db.fr2_Yfe2(i) = y
+            g_db.fr2_Zfe1(i) = -15 + 10 * i : g_db.fr2_Zfe2(i) = -15 + 10 * i
+            g_db.fr2_Dfer(i) = 2 : g_db.fr2_attivo(i) = 1 : g_db.fr2_posi(i) = PosizioneFerro.Trave
+        Next
+        g_db.fr2_nrofer = 4
+    End Sub
+
+    ''' <summary>
+    ''' wk of the 40 x 60 cracked section, 4 bars of diameter 2 with d = 55: n = Es / Ecm, depth x from
+    ''' b x^2 / 2 = n As (d - x), steel stress n M (d - x) / Icr, hc,ef = 2.5 * 5, kt = 0.4, and
+    ''' sr,max = 3.4 c + 0.34 phi / rho with c the smaller of the cover and the clear distance 4.
+    ''' </summary>
+    Private Shared Function Fessura(m As Double, c As Double) As Double
+        Dim es As Double = 2100000, n As Double = es / (220000 * 4.95 ^ 0.3), fctm As Double = 3 * 41.5 ^ (2 / 3)
+        Dim a As Double = 4 * Math.PI, x As Double = (-n * a + Math.Sqrt((n * a) ^ 2 + 80 * n * a * 55)) / 40
+        Dim ss As Double = n * m * (55 - x) / (40 * x ^ 3 / 3 + n * a * (55 - x) ^ 2)
+        Dim rho As Double = a / (40 * 12.5)
+        Dim eps As Double = Math.Max((ss - 0.4 * fctm / rho * (1 + n * rho)) / es, 0.6 * ss / es)
+        Return (3.4 * Math.Min(c, 4) + 0.34 * 2 / rho) * eps
+    End Function
+
+    ''' <summary>
+    ''' Deleting the storage step (1) takes its two cases with it; the later steps move down one place,
+    ''' and so must the steps that the later cases and conditions point at: the permanent load of 10
+    ''' daN/cm still starts at the in-place step, and the quasi-permanent case of the last step gives
+    ''' (6 + 10) (640^2 / 8 - 80^2 / 2) at midspan.
+    ''' </summary>
+    <Fact>
+    Public Sub DeletingAStepKeepsTheLaterCasesAndConditionsOnTheirSteps()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.cr3_aggiungi_distribuito_ute(2, -10, "g2")
+            g_db.sp3_elimina_step(1)
+            Assert.Equal({TipoStep.Taglio, TipoStep.Trasporto, TipoStep.InOperaStrutturaDefinitiva, TipoStep.TempoInfinito},
+                         g_db.sp2_tipo.Take(g_db.sp2_numero).ToArray())
+            Assert.Equal(12, g_db.cs2_numero)
+            Assert.Equal("Q.P. OpeInf", g_db.cs2_descr(11))
+            Assert.Equal({0, 0, 1, 1, 2, 2, 2, 2, 3, 3, 3, 3}, g_db.cs2_pstep.Take(12).ToArray())
+            Assert.Equal(2, g_db.cd2_pstep1(2))
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim km As Integer = Array.IndexOf(g_db.so2_progre, 400.0)
+            Assert.Equal(16 * (640 ^ 2 / 8 - 80 ^ 2 / 2), g_db.so2_Mz(g_db.cs2_pundgr(11, 2), km), 3)
+            Assert.Equal(16 * (640 ^ 2 / 8 - 80 ^ 2 / 2), g_db.so2_Mz(g_db.cs2_pundgr(7, 2), km), 3)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A new step from its dialog: supports proposed 100 in from each end of the 800 beam, kept as the
+    ''' distances from the ends that the main window and the compute read, so at 100 and 700.
+    ''' </summary>
+    <Fact>
+    Public Sub NewStepFromItsDialogKeepsTheProposedSupports()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Using f As New DlgStep()
+                f.Show()
+                f.c_tipo.SelectedIndex = TipoStep.TempoInfinito
+                f.c_tempo.Value = 3650
+                f.c_des.Text = "Fine vita"
+                f.c_bt_ok.PerformClick()
+                Assert.Equal(DialogResult.OK, f.DialogResult)
+            End Using
+            Assert.Equal(6, g_db.sp2_numero)
+            Assert.Equal({TipoStep.TempoInfinito, CObj(3650), "Fine vita"}, {g_db.sp2_tipo(5), CObj(g_db.sp2_tempo(5)), g_db.sp2_descr(5)})
+            Assert.Equal(100.0, g_db.sp3_xappoggio_(1, 5))
+            Assert.Equal(700.0, g_db.sp3_xappoggio_(3, 5))
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' One straight tendon (diameter 1.52, pulled to 14000 daN/cm2) at y 10 under the 40 x 60 beam,
+    ''' Ep = 2000000, Ecm = 355471 (C40/50). Section with the tendon counted (n - 1) times: P0 = Ap 14000
+    ''' at e = yg - 10. Time losses at midspan, in percent of the initial strain 0.007, with the
+    ''' default data: shrinkage 0.0003; creep 2.3 times the elastic strain at the tendon under P0 and
+    ''' the self weight 288000; relaxation of class 1 (5.39 rho1000 e^(6.7 mu) 500^(0.75 (1 - mu)) 1e-5,
+    ''' rho1000 = 8, mu = 14000 / 18600), 0.8 of it kept; all divided by the EC2 factor. They act
+    ''' only at infinite time (automatic mode). Immediate loss: the elastic shortening at transfer.
+    ''' </summary>
+    <Fact>
+    Public Sub LossesAndImposedDeformationsOfAStraightTendon()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.cv3_aggiungi_cavo(0, 10)
+            g_db.tc2_tens(0) = 14000
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim km As Integer = Array.IndexOf(g_db.ve2_progre, 400.0)
+            Dim ec As Double = 220000 * 4.95 ^ 0.3, n As Double = 2000000 / ec, ap As Double = Math.PI * 1.52 ^ 2 / 4
+            Dim a As Double = 2400 + (n - 1) * ap, yg As Double = (72000 + (n - 1) * ap * 10) / a, e As Double = yg - 10
+            Dim j As Double = 720000 + 2400 * (30 - yg) ^ 2 + (n - 1) * ap * e ^ 2
+            Dim p0 As Double = 14000 * ap, m As Double = 288000
+            Dim sc As Double = p0 / a + p0 * e ^ 2 / j - m * e / j               ' concrete at the tendon
+            Dim mu As Double = 14000 / 18600.0
+            Dim ril As Double = 5.39 * 8 * Math.Exp(6.7 * mu) * 500 ^ (0.75 * (1 - mu)) * 0.00001 * 100
+            Assert.Equal(Math.Round(0.0003 / 0.007 * 100, 2), g_db.pe2_ritiro(km))
+            Assert.Equal(Math.Round(2.3 * sc / ec / 0.007 * 100, 2), g_db.pe2_fluage(km))
+            Assert.Equal(Math.Round(ril, 2), g_db.pe2_rilass(km))
+            Dim rid As Double = 1 + n * ap / 2400 * (1 + 2400 / 720000.0 * 20 ^ 2) * (1 + 0.8 * 2.3)
+            Assert.Equal(rid, g_db.pe2_riduzioneEC2(km), 9)
+            Dim tot As Double = (g_db.pe2_ritiro(km) + g_db.pe2_fluage(km) + Math.Round(0.8 * ril, 2)) / rid
+            Assert.Equal({0.0, 0.0, 0.0, 0.0}, Enumerable.Range(0, 4).Select(Function(s) g_db.pe3_totali_(km, s)).ToArray())
+            Assert.Equal(tot, g_db.pe3_totali_(km, 4), 9)
+            ' Tendon stress, rare case: at transfer and at infinite time (P0 less the time losses).
+            Assert.Equal(14000 - n * sc, g_db.ve2_Sig_Cav(0, 0, km, 0), 3)
+            Dim f As Double = 1 - tot / 100
+            Assert.Equal(14000 * f - n * (sc - (1 - f) * (p0 / a + p0 * e ^ 2 / j)), g_db.ve2_Sig_Cav(4, 0, km, 0), 3)
+            ' Imposed deformations of the beam bars (20 ends at 400): curvature P e / (Ec J).
+            Assert.Equal(-p0 * e / (ec * j), g_db.fe2_cavi_muimp(0, 20), 12)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Load dialogs: a condition of offices from the in-place step to infinity (a second beam weight is
+    ''' refused), a load of 1000 at midspan in it, and a couple at the right end in the variable
+    ''' condition. Between the supports (80 and 720) the load gives P 640 / 4 at midspan, the couple
+    ''' half its value; a null load is refused.
+    ''' </summary>
+    <Fact>
+    Public Sub ConditionAndLoadsFromTheirDialogsActOnTheBeam()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Using f As New DlgCondizioneCarico()
+                f.Show()
+                f.c_tipo.SelectedIndex = 1
+                f.c_bt_ok.PerformClick()
+                Assert.Equal(4, g_db.cd2_numero)
+                f.c_tipo.SelectedIndex = 4
+                f.c_pstep0.SelectedIndex = 3
+                f.c_pstep1.SelectedIndex = 5
+                f.c_des.Text = "Uffici"
+                f.c_bt_ok.PerformClick()
+            End Using
+            Assert.Equal({CObj(TipoCondizione.Var_B_Uffici), 3, -1}, {CObj(g_db.cd2_tipo(4)), g_db.cd2_pstep1(4), g_db.cd2_pstep2(4)})
+            Using f As New DlgCaricoConcentrato()
+                f.ScegliCondizione(4)
+                f.Show()
+                f.c_x.NumValore = 400 : f.c_v.NumValore = -1000
+                f.c_bt_ok.PerformClick()
+            End Using
+            Using f As New DlgCoppiaConcentrata()
+                f.ScegliCondizione(3)
+                f.Show()
+                f.c_x.NumValore = 800
+                f.c_bt_ok.PerformClick()
+            End Using
+            Using f As New DlgCaricoDistribuito()
+                f.Show()
+                f.c_v.NumValore = 0
+                f.c_bt_ok.PerformClick()
+            End Using
+            Assert.Equal(2, g_db.cr2_nroute)
+            Assert.Equal({TipoCarico.Concentrato, TipoCarico.CoppiaConcentrata}, g_db.cr2_tipo.Take(2).ToArray())
+            Assert.Equal({4, 3}, g_db.cr2_pcond.Take(2).ToArray())
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Dim km As Integer = Array.IndexOf(g_db.so2_progre, 400.0)
+            Assert.Equal(1000 * 640 / 4, g_db.so2_Mz(g_db.cd2_pundgr(4, 4, 2), km), 3)
+            Assert.Equal(-1, g_db.cd2_pundgr(4, 2, 2))
+            Assert.Equal(500000 / 2, Math.Abs(g_db.so2_Mz(g_db.cd2_pundgr(3, 4, 2), km)), 3)
+            Assert.Equal({"IS TraveCAP: Esiste già una condizione di carico dedicata al peso proprio della trave.", "IS TraveCAP: Carico nullo."}, d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Loss times given by hand (all losses together): each step takes its share of the total at
+    ''' infinite time; a share lower than the step before is reported once.
+    ''' </summary>
+    <Fact>
+    Public Sub LossSharesGivenPerStep()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.cv3_aggiungi_cavo(0, 10)
+            g_db.tc2_tens(0) = 14000
+            g_db.sp2_perdite(0) = 0
+            Dim quota As Double() = {0, 0.5, 0.4, 0.8, 1}
+            For k = 0 To 4
+                g_db.sp2_pertot(0, k) = quota(k)
+            Next
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim km As Integer = Array.IndexOf(g_db.ve2_progre, 400.0)
+            Dim tot As Double = g_db.pe3_totali_(km, -2)
+            Assert.InRange(tot, 20, 25)
+            Assert.Equal(quota.Select(Function(q) q * tot).ToArray(), Enumerable.Range(0, 5).Select(Function(k) g_db.pe3_totali_(km, k)).ToArray())
+            Assert.Equal({"PERDITE: Sono state rilevate perdite decrescenti per step successivi, controllare le impostazioni <Perdite> nel pannello <Materiali>"}, d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Moment shift of the ULS cases: the Mz+ diagram takes, at each point, the largest moment within
+    ''' 0.9 d (d = 60 - 4.5) on either side in the same zone of the beam. With q = 1.3 6 + 1.5 10 on
+    ''' supports at 80 and 720, the point 80 + 0.9 d (one the shift adds) takes the moment 0.9 d further;
+    ''' midspan keeps its own.
+    ''' </summary>
+    <Fact>
+    Public Sub MomentShiftOfTheUlsCases()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.cr3_aggiungi_distribuito_ute(3, -10, "q")
+            Dim r As Integer
+            CalcolaTutto(True, r)
+            Assert.Equal(1, r)
+            Dim q As Double = 1.3 * 6 + 1.5 * 10
+            Dim m = Function(x As Double) q * (400 * (x - 80) - x ^ 2 / 2)
+            Dim dg As Integer = g_db.cs2_pundgr(10, 11)
+            Dim k As Integer = Array.FindIndex(g_db.so2_progre, Function(x) Math.Abs(x - 129.95) < 0.000001)
+            ' 0.9 d further, between the diagram's points k + 2 and k + 3, read linearly.
+            Dim x0 As Double = g_db.so2_progre(k + 2), x1 As Double = g_db.so2_progre(k + 3), xs As Double = 129.95 + 0.9 * 55.5
+            Assert.InRange(xs, x0, x1)
+            Assert.Equal(m(x0) + (m(x1) - m(x0)) * (xs - x0) / (x1 - x0), g_db.so2_Mz(dg, k), 3)
+            Assert.Equal(m(400), g_db.so2_Mz(dg, Array.IndexOf(g_db.so2_progre, 400.0)), 3)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' What the support item of the "?" menu runs (Principale.m_info_ifas_Click, behind the check):
+    ''' asked to save first, "Yes" hands the save to g_db.file_salva, which the demo mode of this build
+    ''' refuses; the e-mail form opens anyway with the project file as its attachment.
+    ''' </summary>
+    <Fact>
+    Public Sub SupportMailAsksToSaveThenAttachesTheProjectFile()
+        Programma(Radice())
+        g_dp.NomeFile = "assistenza.tcp"
+        Dim visti As New List(Of String), allegato As String = Nothing
+        Using t As New Timer With {.Interval = 30}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If Not f.Modal Then Continue For
+                                       If TypeOf f Is FrmInvioEMailBgt Then
+                                           allegato = CType(f, FrmInvioEMailBgt).EMailAllegato
+                                           f.Close()
+                                       Else
+                                           visti.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                                           f.DialogResult = DialogResult.Yes
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            Using fo As New Form(), dlg As New SaveFileDialog()
+                g_dp.ApriInvioEMailPerAssistenza(fo, dlg, AddressOf g_db.file_salva)
+            End Using
+        End Using
+        Dim f0 As String = Path.Combine(g_dp.DirLavoro, "assistenza.tcp")
+        Assert.Equal(f0.Replace("\", "/"), allegato.Replace("\", "/"))
+        Assert.True(g_dp.DemoAttiva)
+        Assert.False(File.Exists(f0))
+        Assert.Equal({"You need to save the current file. Proceed anyway?", "Operation not allowed in DEMO mode"}, visti)
+    End Sub
+
+    ''' <summary>
+    ''' The 3-D view with the internal forces: the diagrams offered are those of the case picked among
+    ''' the cases of the step. With the moment shift the ULS cases hold two diagrams (the shifted Mz+
+    ''' apart), the frequent case one; every diagram offered can be drawn.
+    ''' </summary>
+    <Fact>
+    Public Sub BeamViewListsTheDiagramsOfThePickedCase()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Dim r As Integer
+            CalcolaTutto(True, r)
+            Using f As New DlgTrave3d()
+                f.Show()
+                f.c_tb_step.Value = 3
+                f.c_orisol.Checked = True
+                Assert.Equal({"7) SLU", "8) Rara", "9) Freq.", "10) QPerm"}, f.c_cb_pcas.Items.Cast(Of String)())
+                Assert.Equal(2, f.c_cb_pses.Items.Count)
+                f.c_cb_pcas.SelectedIndex = 2
+                Assert.Equal(g_db.so3_lista_diag_da_caso_aut_(8).Select(Function(x) g_db.so3_nomi_ses_da_diag_caso_aut_(x, 8)), f.c_cb_pses.Items.Cast(Of String)())
+                f.c_cb_pcas.SelectedIndex = 0
+                f.c_cb_pses.SelectedIndex = 1
+                Assert.Equal(2, f.c_cb_pses.Items.Count)
+            End Using
             Assert.Empty(d.Seen)
         End Using
     End Sub
