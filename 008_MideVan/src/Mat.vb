@@ -62,12 +62,12 @@ Public Module Mat
         Dim w(3) As Double, sw As Double = 0.0
         For i As Integer = 0 To 3
             Dim h As Integer = (i + 3) Mod 4, j As Integer = (i + 1) Mod 4
-            Dim ah As Double = Area2(x, y, px(h), py(h), px(i), py(i))
-            Dim aj As Double = Area2(x, y, px(i), py(i), px(j), py(j))
+            Dim ah As Double = G2d.AreaTriangolo2(x, y, px(h), py(h), px(i), py(i))
+            Dim aj As Double = G2d.AreaTriangolo2(x, y, px(i), py(i), px(j), py(j))
             'Punto sul lato: interpolazione lineare lungo quel lato
             If ah = 0 Then Return InterpolaSulLato(x, y, px(h), py(h), pv(h), px(i), py(i), pv(i))
             If aj = 0 Then Return InterpolaSulLato(x, y, px(i), py(i), pv(i), px(j), py(j), pv(j))
-            w(i) = Area2(px(h), py(h), px(i), py(i), px(j), py(j)) / (ah * aj)
+            w(i) = G2d.AreaTriangolo2(px(h), py(h), px(i), py(i), px(j), py(j)) / (ah * aj)
             sw += w(i)
         Next
         Dim r As Double = 0.0
@@ -75,11 +75,6 @@ Public Module Mat
             r += w(i) * pv(i)
         Next
         Return r / sw
-    End Function
-
-    'Doppio dell'area con segno del triangolo
-    Private Function Area2(ByVal xa As Double, ByVal ya As Double, ByVal xb As Double, ByVal yb As Double, ByVal xc As Double, ByVal yc As Double) As Double
-        Return (xb - xa) * (yc - ya) - (xc - xa) * (yb - ya)
     End Function
 
     'Interpolazione lineare lungo il segmento a-b nel punto (x, y) che vi giace
