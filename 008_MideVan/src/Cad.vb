@@ -1116,8 +1116,8 @@ Partial Public Module Cad
                                         ByVal pli() As G2dPunto, ByVal pfi() As G2dPunto, ByVal pff() As G2dPunto,
                                         ByRef pt As G2dPunto, ByRef angt As Double, ByRef allt As G2d.Allineamento, ByRef lunt As Double)
         CalcEleTestoSuLinea(depe(0), depe(1), ltl, all, True, pt, angt, allt)
-        lunt = Math.Sqrt(G2d.DistanzaPuntoPunto2(pli(0), pli(1)))
-        If lunt <= 0 Then lunt = Math.Sqrt(G2d.DistanzaPuntoPunto2(depe(0), depe(1)))
+        lunt = G2d.DistanzaPuntoPunto(pli(0), pli(1))
+        If lunt <= 0 Then lunt = G2d.DistanzaPuntoPunto(depe(0), depe(1))
     End Sub
 
     ''' <summary>
@@ -1153,7 +1153,7 @@ Partial Public Module Cad
                                           ByRef pt As G2dPunto, ByRef angt As Double, ByRef allt As G2d.Allineamento,
                                           ByVal tdt As TipoDisposizioneTesto, ByRef lunt As Double)
         CalcEleTestoSuLinea(pa(0), pa(1), dtl, all, tdt = TipoDisposizioneTesto.Allineato, pt, angt, allt)
-        lunt = Math.Sqrt(G2d.DistanzaPuntoPunto2(pa(0), pa(1)))
+        lunt = G2d.DistanzaPuntoPunto(pa(0), pa(1))
     End Sub
 
     ''' <summary>

@@ -513,7 +513,7 @@ Public NotInheritable Class G2dCerchio
     ''' distanza del punto dalla circonferenza.
     ''' </summary>
     Public Sub LatoVicino(ByVal p As G2dPunto, ByRef ind As Integer, ByRef d2 As Double) Implements IG2dLineaChiusa.LatoVicino
-        Dim d As Double = Math.Sqrt(G2d.DistanzaPuntoPunto2(m_c, p)) - 0.5 * m_d
+        Dim d As Double = G2d.DistanzaPuntoPunto(m_c, p) - 0.5 * m_d
         ind = 0
         d2 = d * d
     End Sub
