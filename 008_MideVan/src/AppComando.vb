@@ -123,9 +123,11 @@ Public MustInherit Class AppComando
         Return RichiestaPunto
     End Function
 
-    ''' <summary>Riceve il testo inserito; restituisce True se il passo corrente lo accetta.</summary>
+    ''' <summary>
+    ''' Riceve il testo inserito nel passo corrente, che attende un testo (la coda lo verifica);
+    ''' restituisce True se il testo è accettato.
+    ''' </summary>
     Friend Function DatiTesto(ByVal txt As String, ByVal info As IAppInfoComandi) As Boolean
-        If Completo OrElse PassoCorrente <> Passo.Testo Then Return False
         Dim sep As New List(Of Char)({" "c, ";"c, ControlChars.Tab})
         If Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator <> "," Then sep.Add(","c)
         Dim txtint As String = If(txt, String.Empty).Trim()
