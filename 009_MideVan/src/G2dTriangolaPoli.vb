@@ -30,7 +30,7 @@ Public MustInherit Class G2dTriangolaPoli
       Dim allineato As Integer = -1
       For k As Integer = 0 To rim.Count - 1
         Dim ia As Integer = rim((k + rim.Count - 1) Mod rim.Count), ib As Integer = rim(k), ic As Integer = rim((k + 1) Mod rim.Count)
-        Dim c As Double = Doppia(pg.Vertice(ia), pg.Vertice(ib), pg.Vertice(ic))
+        Dim c As Double = G2d.AreaTriangolo2(pg.Vertice(ia), pg.Vertice(ib), pg.Vertice(ic))
         If Math.Abs(c) <= eps Then
           If allineato < 0 Then allineato = k
           Continue For
@@ -53,17 +53,12 @@ Public MustInherit Class G2dTriangolaPoli
         rim.RemoveAt(allineato)
       End If
     End While
-    If rim.Count = 3 AndAlso Math.Abs(Doppia(pg.Vertice(rim(0)), pg.Vertice(rim(1)), pg.Vertice(rim(2)))) > eps Then
+    If rim.Count = 3 AndAlso Math.Abs(G2d.AreaTriangolo2(pg.Vertice(rim(0)), pg.Vertice(rim(1)), pg.Vertice(rim(2)))) > eps Then
       Triangolo(rim(0), rim(1), rim(2))
     End If
   End Sub
 
-  ''' <summary>Doppia area con segno: positiva se a, b, c girano in senso antiorario.</summary>
-  Private Shared Function Doppia(ByVal a As G2dPunto, ByVal b As G2dPunto, ByVal c As G2dPunto) As Double
-    Return (b.x - a.x) * (c.y - a.y) - (c.x - a.x) * (b.y - a.y)
-  End Function
-
   Private Shared Function Interno(ByVal p As G2dPunto, ByVal a As G2dPunto, ByVal b As G2dPunto, ByVal c As G2dPunto) As Boolean
-    Return Doppia(a, b, p) >= 0.0 AndAlso Doppia(b, c, p) >= 0.0 AndAlso Doppia(c, a, p) >= 0.0
+    Return G2d.AreaTriangolo2(a, b, p) >= 0.0 AndAlso G2d.AreaTriangolo2(b, c, p) >= 0.0 AndAlso G2d.AreaTriangolo2(c, a, p) >= 0.0
   End Function
 End Class
