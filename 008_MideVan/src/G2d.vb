@@ -280,7 +280,7 @@ Public Module G2d
     End Function
     ''' <summary>Quadrato della distanza di p dalla retta per pr di direzione vr</summary>
     Public Function DistanzaPuntoRetta2(ByVal p As G2dPunto, ByVal pr As G2dPunto, ByVal vr As G2dVettore) As Double
-        Dim m2 As Double = vr.u * vr.u + vr.v * vr.v
+        Dim m2 As Double = vr.Modulo2
         If m2 <= 0 Then Return DistanzaPuntoPunto2(p, pr)
         Dim c As Double = (p.x - pr.x) * vr.v - (p.y - pr.y) * vr.u
         Return c * c / m2
@@ -303,7 +303,7 @@ Public Module G2d
     End Function
     ''' <summary>Quadrato della distanza di p dal raggio (semiretta) di origine pr e direzione vr</summary>
     Public Function DistanzaPuntoRaggio2(ByVal p As G2dPunto, ByVal pr As G2dPunto, ByVal vr As G2dVettore) As Double
-        If (p.x - pr.x) * vr.u + (p.y - pr.y) * vr.v <= 0 Then Return DistanzaPuntoPunto2(p, pr)
+        If vr.ProdScal(pr, p) <= 0 Then Return DistanzaPuntoPunto2(p, pr)
         Return DistanzaPuntoRetta2(p, pr, vr)
     End Function
     ''' <summary>Distanza di p dall'arco di centro c percorso in senso antiorario da pi a pf</summary>
@@ -381,12 +381,12 @@ Public Module G2d
 #Region " Proiezioni "
     ''' <summary>Proiezione ortogonale di p sulla retta per pr di direzione vr</summary>
     Public Sub ProiettaPuntoSuRetta(ByVal pr As G2dPunto, ByVal vr As G2dVettore, ByVal p As G2dPunto, ByRef ppr As G2dPunto)
-        Dim m2 As Double = vr.u * vr.u + vr.v * vr.v
+        Dim m2 As Double = vr.Modulo2
         If m2 <= 0 Then
             ppr = pr
             Return
         End If
-        Dim t As Double = ((p.x - pr.x) * vr.u + (p.y - pr.y) * vr.v) / m2
+        Dim t As Double = vr.ProdScal(pr, p) / m2
         ppr = New G2dPunto(pr.x + t * vr.u, pr.y + t * vr.v)
     End Sub
     ''' <summary>
@@ -407,7 +407,7 @@ Public Module G2d
     End Function
     ''' <summary>Punto del raggio piu' vicino a p: falso se la proiezione cade prima dell'origine (ppr = pr)</summary>
     Public Function ProiettaPuntoSuRaggio(ByVal pr As G2dPunto, ByVal vr As G2dVettore, ByVal p As G2dPunto, ByRef ppr As G2dPunto) As Boolean
-        If (p.x - pr.x) * vr.u + (p.y - pr.y) * vr.v < 0 Then
+        If vr.ProdScal(pr, p) < 0 Then
             ppr = pr
             Return False
         End If
@@ -492,7 +492,7 @@ Public Module G2d
             Dim ll As Integer = If(l0 <= 0, lim1, lim0)
             Dim f As G2dPunto
             ProiettaPuntoSuRetta(pl, vl, pp, f)
-            Dim tf As Double = ((f.x - pl.x) * vl.u + (f.y - pl.y) * vl.v) / (vl.u * vl.u + vl.v * vl.v)
+            Dim tf As Double = vl.ProdScal(pl, f) / vl.Modulo2
             If DistanzaPuntoPunto(pp, f) <= prec AndAlso EntroLimiti(tf, ll, prec / vl.Modulo) Then q0 = pp : Return 1
             Return 0
         End If
@@ -573,7 +573,7 @@ Public Module G2d
     Private Function IntersecaLineaCerchio(ByVal p0 As G2dPunto, ByVal v0 As G2dVettore, ByVal lim As Integer,
                                            ByVal c As G2dPunto, ByVal r As Double,
                                            ByRef q0 As G2dPunto, ByRef q1 As G2dPunto) As Integer
-        Dim a As Double = v0.u * v0.u + v0.v * v0.v
+        Dim a As Double = v0.Modulo2
         If a <= 0 OrElse r < 0 Then Return 0
         Dim fx As Double = p0.x - c.x, fy As Double = p0.y - c.y
         Dim b As Double = 2 * (v0.u * fx + v0.v * fy)
