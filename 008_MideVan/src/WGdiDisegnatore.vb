@@ -47,18 +47,6 @@ Public Class WGdiDisegnatore
         End Set
     End Property
 
-    Public ReadOnly Property Unita() As WGdi.UnitaMisura
-        Get
-            Return m_um
-        End Get
-    End Property
-
-    Public ReadOnly Property SistemaRiferimento() As WGdi.CambiaSisRif
-        Get
-            Return m_cs
-        End Get
-    End Property
-
     ''' <summary>Area di disegno in pixel</summary>
     Public Property PixArea() As Rectangle
         Get
@@ -122,15 +110,6 @@ Public Class WGdiDisegnatore
     Public Function CreaPennaColore(ByVal col As Color, ByVal spe As Single, ByVal ttr As Drawing2D.DashStyle, Optional ByVal dtr() As Single = Nothing) As Pen
         Return WGdi.CreaPennaColore(col, spe, ttr, dtr)
     End Function
-    Public Function CreaPennaMotivo(ByVal col As Color, ByVal spe As Single, ByVal hs As Drawing2D.HatchStyle) As Pen
-        Return WGdi.CreaPennaMotivo(col, spe, hs)
-    End Function
-    Public Function CreaPennaMotivo(ByVal col As Color, ByVal spe As Single, ByVal hs As Drawing2D.HatchStyle, ByVal ttr As Drawing2D.DashStyle, ByVal dtr() As Single) As Pen
-        Return WGdi.CreaPennaMotivo(col, spe, hs, ttr, dtr)
-    End Function
-    Public Function CreaPennaImmagine(ByVal spe As Single, ByVal img As Image) As Pen
-        Return WGdi.CreaPennaImmagine(spe, img)
-    End Function
     Public Function CreaPennaPennello(ByVal spe As Single, ByVal br As Brush) As Pen
         Return WGdi.CreaPennaPennello(spe, br)
     End Function
@@ -189,9 +168,6 @@ Public Class WGdiDisegnatore
     Public Sub Cerchio(ByVal pn As Pen, ByVal br As Brush, ByVal xc As Double, ByVal yc As Double, ByVal dia As Double)
         WGdi.Cerchio(m_g, m_cs, pn, br, xc, yc, dia)
     End Sub
-    Public Sub RettangoloBordo(ByVal pn As Pen, ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double)
-        WGdi.RettangoloBordo(m_g, m_cs, pn, x0, y0, x1, y1)
-    End Sub
     Public Sub RettangoloPieno(ByVal br As Brush, ByVal x0 As Double, ByVal y0 As Double, ByVal x1 As Double, ByVal y1 As Double)
         WGdi.RettangoloPieno(m_g, m_cs, br, x0, y0, x1, y1)
     End Sub
@@ -216,12 +192,6 @@ Public Class WGdiDisegnatore
     Public Sub QuadrilateroSfumato(ByVal x1 As Double, ByVal y1 As Double, ByVal col1 As Color, ByVal x2 As Double, ByVal y2 As Double, ByVal col2 As Color,
                                    ByVal x3 As Double, ByVal y3 As Double, ByVal col3 As Color, ByVal x4 As Double, ByVal y4 As Double, ByVal col4 As Color)
         WGdi.QuadrilateroSfumato(m_g, m_cs, x1, y1, col1, x2, y2, col2, x3, y3, col3, x4, y4, col4)
-    End Sub
-    Public Sub QuadrilateroPieno(ByVal br As Brush, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal x4 As Double, ByVal y4 As Double)
-        WGdi.QuadrilateroPieno(m_g, m_cs, br, x1, y1, x2, y2, x3, y3, x4, y4)
-    End Sub
-    Public Sub QuadrilateroBordo(ByVal pn As Pen, ByVal x1 As Double, ByVal y1 As Double, ByVal x2 As Double, ByVal y2 As Double, ByVal x3 As Double, ByVal y3 As Double, ByVal x4 As Double, ByVal y4 As Double)
-        WGdi.QuadrilateroBordo(m_g, m_cs, pn, x1, y1, x2, y2, x3, y3, x4, y4)
     End Sub
     ''' <summary>Testo nel punto (x0,y0) ruotato di ang gradi</summary>
     Public Sub TestoPunto(ByVal fo As Font, ByVal sf As StringFormat, ByVal br_txt As Brush, ByVal br_sfo As Brush, ByVal pn_con As Pen,
