@@ -19,13 +19,13 @@ Public NotInheritable Class G2dCerchio
     Private m_d As Double
 
 
-    ''' <summary>Costruttore</summary>
-    ''' <param name="c">Centro</param>
-    ''' <param name="d">Diametro</param>
     ''' <summary>Costruttore dalle coordinate del centro (xc, yc) e dal diametro d</summary>
     Public Sub New(ByVal xc As Double, ByVal yc As Double, ByVal d As Double)
         Me.New(New G2dPunto(xc, yc), d)
     End Sub
+    ''' <summary>Costruttore</summary>
+    ''' <param name="c">Centro</param>
+    ''' <param name="d">Diametro</param>
     Public Sub New(ByVal c As G2dPunto, ByVal d As Double)
 
         ' The diameter is stored as given, with no sign check. Radius and circumference are always
