@@ -65,7 +65,7 @@ Public NotInheritable Class G2dTagliaPoligono
         For i As Integer = 0 To n - 1
             Dim pa As PuntoAnello
             pa.P = pol.Vertice(i)
-            pa.D = u.u * (pa.P.y - pr.y) - u.v * (pa.P.x - pr.x)
+            pa.D = u.ProdVett(pr, pa.P)
             If Math.Abs(pa.D) <= m_prec Then pa.D = 0.0
             If pa.D > 0 Then pos = True
             If pa.D < 0 Then neg = True
@@ -107,8 +107,8 @@ Public NotInheritable Class G2dTagliaPoligono
                 Dim sp As Integer = Math.Sign(r(i0 - 1).D)
                 Dim sd As Integer = Math.Sign(r((i1 + 1) Mod m).D)
                 If sp <> sd Then
-                    Dim ta As Double = (r(i0).P.x - pr.x) * u.u + (r(i0).P.y - pr.y) * u.v
-                    Dim tb As Double = (r(i1).P.x - pr.x) * u.u + (r(i1).P.y - pr.y) * u.v
+                    Dim ta As Double = u.ProdScal(pr, r(i0).P)
+                    Dim tb As Double = u.ProdScal(pr, r(i1).P)
                     att.Add(New Attraversamento With {.IA = i0, .IB = i1, .SPrima = sp, .SDopo = sd, .T = Math.Min(ta, tb)})
                 End If
                 i0 = i1 + 1
