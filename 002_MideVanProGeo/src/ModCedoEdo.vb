@@ -440,7 +440,7 @@ Public NotInheritable Class ModCedoEdo
         'Stile retini
         dis.Stili.AttivaStileRetino("Nascosto")
         'Disegno carico
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
+        alli = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sotto)
         ' The load label box sits in the middle half of the foundation. It is offset by a
         ' quarter of the base and height from the lower-left corner, and is half as wide and
         ' half as tall.
@@ -448,7 +448,7 @@ Public NotInheritable Class ModCedoEdo
 
         'Stile quote
         dis.Stili.AttivaStileQuota(m_squ_fon)
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centro)
+        alli = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Centro)
         ' Horizontal dimension of the top edge, with its text placed half the foundation
         ' height above it.
         dis.AggiungiQuota(m_d.FonPuntoSuperioreSinistro(), m_d.FonPuntoSuperioreDestro(), m_d.FonPuntoSuperioreSinistro().Traslato(0, 0.5 * m_d.FonAltezza), Cad.TipoQuota.Orizzontale, alli, String.Empty, Drawing.Color.Black)
@@ -531,7 +531,7 @@ Public NotInheritable Class ModCedoEdo
         mxs0 = Math.Min(cif.Tensioni.MinCol(4), mxs0)
         mgs1 = Math.Max(cif.Tensioni.MaxCol(4), mgs1)
 
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
+        alli = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sotto)
         'Stile tratti
         dis.Stili.AttivaStileTratto("Predefinito")
         'Stile retini
@@ -551,7 +551,7 @@ Public NotInheritable Class ModCedoEdo
         End If
 
         'Calcolo del paasaggio in orizzontale delle tensioni e al massimo ci vogliono 10 divisioni
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centro)
+        alli = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Centro)
         ' The scale uses the unrounded range so the curves fill the frame width exactly. It
         ' must be computed before mgs1 is rounded down below. Example: a width of 300 over a
         ' range of 4 gives 75 per unit.
@@ -583,7 +583,7 @@ Public NotInheritable Class ModCedoEdo
 
         'Stile testi
         dis.Stili.AttivaStileTesto("Predefinito")
-        alli = New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sotto)
+        alli = New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Sotto)
 
         'Considero ogni 100 cm la verticale
         mgs0 = Mat.ArrotondaPerDifetto(zmax, 100)
@@ -663,7 +663,7 @@ Public NotInheritable Class ModCedoEdo
         defmin = cif.Cedimenti.MinCol(3)
         defmax = cif.Cedimenti.MaxCol(3)
 
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
+        alli = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sotto)
         'Stile tratti
         dis.Stili.AttivaStileTratto("Predefinito")
         'Stile retini
@@ -683,7 +683,7 @@ Public NotInheritable Class ModCedoEdo
         End If
 
         'Calcolo del paasaggio in orizzontale dei cedimenti e al massimo ci vogliono 10 divisioni
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centro)
+        alli = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Centro)
         ' As for the stresses, the scale uses the unrounded range and is fixed before def0 and
         ' def1 are rounded.
         sclt = lar / (defmax - defmin)
@@ -711,7 +711,7 @@ Public NotInheritable Class ModCedoEdo
 
         'Stile testi
         dis.Stili.AttivaStileTesto("Predefinito")
-        alli = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Sotto)
+        alli = New G2d.Allineamento(G2d.AllinOriz.Destra, G2d.AllinVert.Sotto)
 
         'Considero ogni 100 cm la verticale
         def0 = Mat.ArrotondaPerDifetto(zmax, 100)
@@ -788,12 +788,12 @@ Public NotInheritable Class ModCedoEdo
         Dim dat As String = m_r.TestiRisultati(ind, isn)
         'Stile testi
         dis.Stili.AttivaStileTesto(m_ste_car)
-        Dim alli As G2d.Allineamento = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
+        Dim alli As G2d.Allineamento = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sotto)
         dis.AggiungiCasellaTesto(ptg, dlar, dapp, stl, 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, System.Drawing.Color.Black)
         'Risultati
         'Stile testi
         dis.Stili.AttivaStileTesto(m_ste_ris)
-        alli = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
+        alli = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sotto)
         dis.AggiungiCasellaTesto(pst, dlar, dalt, dat, 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, System.Drawing.Color.Black)
 
     End Sub

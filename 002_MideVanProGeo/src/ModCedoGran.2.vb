@@ -58,14 +58,14 @@ Partial NotInheritable Class ModCedoGran
         qmax = Math.Max(qmax, qima)
         '
         p0 = 0.0
-        al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sopra)
+        al = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sopra)
         dis.Stili.AttivaStileTesto("Predefinito")
         p(0) = New G2dPunto(x0 + lar / 2.0 - lar / 12.0,
                             zmax + lar / 24.0 + dzdis)
         dis.AggiungiCasellaTesto(p(0), lar / 6.0, lar / 12.0,
                                  "qc", 0.0, al, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Zero,
                                  String.Empty, Color.Red)
-        al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
+        al = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sotto)
         ' The horizontal scale uses qmax before it is rounded, so the largest qc just fits the
         ' frame width.
         p1 = lar / (qmax - p0)
@@ -88,7 +88,7 @@ Partial NotInheritable Class ModCedoGran
                               0.0#, al, String.Empty, Color.Black)
         Next i
         '
-        al = New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sopra)
+        al = New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Sopra)
         ' qmax is reused here as the lower depth bound. zmax is rounded down and zmin up to
         ' multiples of 100, so the horizontal lines stay within the frame.
         sm = Mat.ArrotondaPerDifetto(zmax, 100.0)
@@ -203,12 +203,12 @@ Partial NotInheritable Class ModCedoGran
                 tit = String.Empty
         End Select
         dis.Stili.AttivaStileTesto(m_ste_car)
-        al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sopra)
+        al = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sopra)
         dis.AggiungiCasellaTesto(c, w, ht, tit,
                                  0.0, al, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Zero,
                                  String.Empty, Color.Black)
         dis.Stili.AttivaStileTesto(m_ste_ris)
-        al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sopra)
+        al = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sopra)
         dis.AggiungiCasellaTesto(p0, w, h, s,
                                  0.0, al, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Zero,
                                  String.Empty, Color.Black)

@@ -508,7 +508,7 @@ Partial Public NotInheritable Class ModIperFond
         Private m_fo As G2d.Forma
         Private m_frlx As Double 'retta lato x
         Private m_frly As Double 'retta lato y
-        Private m_frar As G3d.AsseCartesiano
+        Private m_frar As G2d.AsseCartesiano
         Private m_frtr As Double
         Private m_fcd As Double 'circ diametro
         Private m_hz As Double 'alto
@@ -572,11 +572,11 @@ Partial Public NotInheritable Class ModIperFond
             End Set
         End Property
 
-        Friend Property RetAsseRotazione() As G3d.AsseCartesiano
+        Friend Property RetAsseRotazione() As G2d.AsseCartesiano
             Get
                 Return m_frar
             End Get
-            Set(ByVal value As G3d.AsseCartesiano)
+            Set(ByVal value As G2d.AsseCartesiano)
                 m_frar = value
             End Set
         End Property

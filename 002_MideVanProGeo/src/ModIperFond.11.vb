@@ -58,10 +58,10 @@ Partial Public NotInheritable Class ModIperFond
         Case G2d.Forma.Rettangolare
 
           ' A tilt applies only when both an axis and a non-zero angle are set.
-          If m_frar <> G3d.AsseCartesiano.Nessuno AndAlso m_frtr <> 0 Then
+          If m_frar <> G2d.AsseCartesiano.Nessuno AndAlso m_frtr <> 0 Then
             Select Case m_frar
 
-              Case G3d.AsseCartesiano.AsseX
+              Case G2d.AsseCartesiano.AsseX
                 If m_frtr < 0 Then
                   pv(0) = m_c.Traslato(-0.5 * m_frlx, -0.5 * m_frly, 0)              ' primo punto
                   pv(1) = m_c.Traslato(0.5 * m_frlx, -0.5 * m_frly, 0)             ' secondo punto
@@ -74,7 +74,7 @@ Partial Public NotInheritable Class ModIperFond
                   pv(3) = m_c.Traslato(-0.5 * m_frlx, 0.5 * m_frly, 0)        ' quarto punto
                 End If
 
-              Case G3d.AsseCartesiano.AsseY
+              Case G2d.AsseCartesiano.AsseY
                 If m_frtr < 0 Then
                   pv(0) = m_c.Traslato(-0.5 * m_frlx, -0.5 * m_frly, m_frlx * Math.Tan(m_frtr * Math.PI / 180))          ' primo punto
                   pv(1) = m_c.Traslato(0.5 * m_frlx, -0.5 * m_frly, 0)          ' secondo punto
@@ -150,11 +150,11 @@ Partial Public NotInheritable Class ModIperFond
       ' +Y corners at -0.1 - 2.1 * 0.1763 = -0.470.
       Dim pvs(3) As G3dPunto
 
-      If m_frar <> G3d.AsseCartesiano.Nessuno AndAlso m_frtr <> 0 Then
+      If m_frar <> G2d.AsseCartesiano.Nessuno AndAlso m_frtr <> 0 Then
 
         Select Case m_frar
 
-          Case G3d.AsseCartesiano.AsseX
+          Case G2d.AsseCartesiano.AsseX
             If m_frtr < 0 Then
               pvs(0) = m_c.Traslato(-0.5 * m_frlx - m_sf, -0.5 * m_frly - m_sf, -m_sa - m_sf * Math.Tan(m_frtr * Math.PI / 180))              ' primo punto
               pvs(1) = m_c.Traslato(0.5 * m_frlx + m_sf, -0.5 * m_frly - m_sf, -m_sa - m_sf * Math.Tan(m_frtr * Math.PI / 180))
@@ -167,7 +167,7 @@ Partial Public NotInheritable Class ModIperFond
               pvs(3) = m_c.Traslato(-0.5 * m_frlx - m_sf, 0.5 * m_frly + m_sf, -m_sa + m_sf * Math.Tan(m_frtr * Math.PI / 180))        ' quarto punto
             End If
 
-          Case G3d.AsseCartesiano.AsseY
+          Case G2d.AsseCartesiano.AsseY
             If m_frtr < 0 Then
               pvs(0) = m_c.Traslato(-0.5 * m_frlx - m_sf, -0.5 * m_frly - m_sf, -m_sa + (m_frlx + m_sf) * Math.Tan(m_frtr * Math.PI / 180))          ' primo punto
               pvs(1) = m_c.Traslato(0.5 * m_frlx + m_sf, -0.5 * m_frly - m_sf, -m_sa - m_sf * Math.Tan(m_frtr * Math.PI / 180))          ' secondo punto
@@ -212,7 +212,7 @@ Partial Public NotInheritable Class ModIperFond
 
       fcr.VersoreNormale = -1 * G3dVettore.VersoreIx
 
-      If m_frar = G3d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
+      If m_frar = G2d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
 
         ' The body rises m_hz above m_c, so untilted walls are centred at half that height.
         fcr.Centro = m_c.Traslato(-0.5 * m_frlx, 0, 0.5 * m_hz)
@@ -229,7 +229,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.AsseX
+        Case G2d.AsseCartesiano.AsseX
 
           ' About Ix this wall is a trapezoid whose height runs from m_hz to m_hz + dlz. It is
           ' replaced by the rectangle of equal area, height m_hz + dlz/2, centred half that
@@ -240,7 +240,7 @@ Partial Public NotInheritable Class ModIperFond
           fcr.Base = m_frly
           fcr.Altezza = m_hz + 0.5 * dlz
 
-        Case G3d.AsseCartesiano.AsseY
+        Case G2d.AsseCartesiano.AsseY
 
           ' About Iy only a negative angle lowers the -X edge, so the wall becomes a full
           ' rectangle of height m_hz + dlz hanging from the top. A positive angle leaves this
@@ -283,7 +283,7 @@ Partial Public NotInheritable Class ModIperFond
 
       fcr.VersoreNormale = G3dVettore.VersoreIx
 
-      If m_frar = G3d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
+      If m_frar = G2d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
 
         fcr.Centro = m_c.Traslato(0.5 * m_frlx, 0, 0.5 * m_hz)
         fcr.Base = m_frly
@@ -299,14 +299,14 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.AsseX
+        Case G2d.AsseCartesiano.AsseX
 
           dlz = m_frly * Math.Abs(Math.Tan(m_frtr * Math.PI / 180))
           fcr.Centro = m_c.Traslato(0.5 * m_frlx, 0, m_hz - 0.25 * (m_hz + m_hz + dlz))
           fcr.Base = m_frly
           fcr.Altezza = m_hz + 0.5 * dlz
 
-        Case G3d.AsseCartesiano.AsseY
+        Case G2d.AsseCartesiano.AsseY
 
           ' About Iy a negative angle lowers the -X edge, so this wall stays plain. A positive
           ' angle lowers the +X edge by m_frlx * tan.
@@ -348,7 +348,7 @@ Partial Public NotInheritable Class ModIperFond
 
       fcr.VersoreNormale = -1 * G3dVettore.VersoreJy
 
-      If m_frar = G3d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
+      If m_frar = G2d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
 
         fcr.Centro = m_c.Traslato(0, -0.5 * m_frly, 0.5 * m_hz)
         fcr.Base = m_frlx
@@ -362,7 +362,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.AsseX
+        Case G2d.AsseCartesiano.AsseX
 
           ' About Ix only a positive angle lowers the -Y edge, so a negative one leaves this
           ' wall plain.
@@ -382,7 +382,7 @@ Partial Public NotInheritable Class ModIperFond
 
           End If
 
-        Case G3d.AsseCartesiano.AsseY
+        Case G2d.AsseCartesiano.AsseY
 
           ' About Iy this wall is a trapezoid, reduced to the equal-area rectangle in the same
           ' way as the X walls about Ix.
@@ -414,7 +414,7 @@ Partial Public NotInheritable Class ModIperFond
 
       fcr.VersoreNormale = G3dVettore.VersoreJy
 
-      If m_frar = G3d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
+      If m_frar = G2d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
 
         fcr.Centro = m_c.Traslato(0, 0.5 * m_frly, 0.5 * m_hz)
         fcr.Base = m_frlx
@@ -428,7 +428,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.AsseX
+        Case G2d.AsseCartesiano.AsseX
 
           ' About Ix only a negative angle lowers the +Y edge. The minus sign keeps dlz
           ' positive.
@@ -448,7 +448,7 @@ Partial Public NotInheritable Class ModIperFond
 
           End If
 
-        Case G3d.AsseCartesiano.AsseY
+        Case G2d.AsseCartesiano.AsseY
 
 
           ' Equal-area rectangle for the trapezoid, as in RetPareteYNeg.
@@ -505,7 +505,7 @@ Partial Public NotInheritable Class ModIperFond
 
       fcr.VersoreNormale = -1 * G3dVettore.VersoreIx
 
-      If m_frar = G3d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
+      If m_frar = G2d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
 
         ' Untilted blinding walls span the widened side m_frly + 2 * m_sf and hang from z = 0
         ' down to -m_sa.
@@ -521,7 +521,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.AsseX
+        Case G2d.AsseCartesiano.AsseX
 
           ' The centre sits half m_sa above the blinding bottom at the midpoint of this side,
           ' where the bottom lies 0.5 * m_frly * |tan| lower than when untilted. The height
@@ -532,7 +532,7 @@ Partial Public NotInheritable Class ModIperFond
           fcr.Base = m_frly + 2 * m_sf
           fcr.Altezza = m_sa
 
-        Case G3d.AsseCartesiano.AsseY
+        Case G2d.AsseCartesiano.AsseY
 
           dlz = 0
 
@@ -574,7 +574,7 @@ Partial Public NotInheritable Class ModIperFond
 
       fcr.VersoreNormale = G3dVettore.VersoreIx
 
-      If m_frar = G3d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
+      If m_frar = G2d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
 
         fcr.Centro = m_c.Traslato(0.5 * m_frlx + m_sf, 0, -0.5 * m_sa)
         fcr.Base = m_frly + 2 * m_sf
@@ -588,7 +588,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.AsseX
+        Case G2d.AsseCartesiano.AsseX
 
           dlz = 0.5 * m_sa + 0.5 * m_frly * Math.Abs(Math.Tan(m_frtr * Math.PI / 180))
 
@@ -596,7 +596,7 @@ Partial Public NotInheritable Class ModIperFond
           fcr.Base = m_frly + 2 * m_sf
           fcr.Altezza = m_sa
 
-        Case G3d.AsseCartesiano.AsseY
+        Case G2d.AsseCartesiano.AsseY
 
 
           dlz = 0
@@ -640,7 +640,7 @@ Partial Public NotInheritable Class ModIperFond
 
       fcr.VersoreNormale = -1 * G3dVettore.VersoreJy
 
-      If m_frar = G3d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
+      If m_frar = G2d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
 
         fcr.Centro = m_c.Traslato(0, -0.5 * m_frly - m_sf, -0.5 * m_sa)
         fcr.Base = m_frlx + 2 * m_sf
@@ -654,7 +654,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.AsseX
+        Case G2d.AsseCartesiano.AsseX
 
           dlz = 0
 
@@ -675,7 +675,7 @@ Partial Public NotInheritable Class ModIperFond
           fcr.Base = m_frlx + 2 * m_sf
           fcr.Altezza = m_sa
 
-        Case G3d.AsseCartesiano.AsseY
+        Case G2d.AsseCartesiano.AsseY
 
           dlz = 0.5 * m_sa + 0.5 * m_frlx * Math.Abs(Math.Tan(m_frtr * Math.PI / 180))
 
@@ -705,7 +705,7 @@ Partial Public NotInheritable Class ModIperFond
 
       fcr.VersoreNormale = G3dVettore.VersoreJy
 
-      If m_frar = G3d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
+      If m_frar = G2d.AsseCartesiano.Nessuno OrElse m_frtr = 0 Then
 
         fcr.Centro = m_c.Traslato(0, 0.5 * m_frly + m_sf, -0.5 * m_sa)
         fcr.Base = m_frlx + 2 * m_sf
@@ -719,7 +719,7 @@ Partial Public NotInheritable Class ModIperFond
 
       Select Case m_frar
 
-        Case G3d.AsseCartesiano.AsseX
+        Case G2d.AsseCartesiano.AsseX
 
           dlz = 0
 
@@ -740,7 +740,7 @@ Partial Public NotInheritable Class ModIperFond
           fcr.Base = m_frlx + 2 * m_sf
           fcr.Altezza = m_sa
 
-        Case G3d.AsseCartesiano.AsseY
+        Case G2d.AsseCartesiano.AsseY
 
           dlz = 0.5 * m_sa + 0.5 * m_frlx * Math.Abs(Math.Tan(m_frtr * Math.PI / 180))
 
@@ -796,7 +796,7 @@ Partial Public NotInheritable Class ModIperFond
       End Get
     End Property
 
-    Private ReadOnly Property AsseRotazione() As G3d.AsseCartesiano Implements IGeoFondSupInclinata.AsseRotazione
+    Private ReadOnly Property AsseRotazione() As G2d.AsseCartesiano Implements IGeoFondSupInclinata.AsseRotazione
       Get
 
         Return m_frar
@@ -1011,7 +1011,7 @@ Partial Public NotInheritable Class ModIperFond
 
     End Function
     ''' <summary>
-    ''' Enums are written as their integer values, so renumbering G2d.Forma or G3d.AsseCartesiano
+    ''' Enums are written as their integer values, so renumbering G2d.Forma or G2d.AsseCartesiano
     ''' changes how saved files read back. XmlConvert writes culture-independent text.
     ''' </summary>
     Friend Sub ConvertiInXml(ByVal wrt As System.Xml.XmlWriter, ByVal ns_uri As String)

@@ -35,14 +35,14 @@ Partial Public NotInheritable Class ModIperFond
                 Select Case rdr.LocalName
                     Case "fo"
                         ' The shape and axis are stored as integers, so renumbering G2d.Forma or
-                        ' G3d.AsseCartesiano changes the meaning of saved files.
+                        ' G2d.AsseCartesiano changes the meaning of saved files.
                         m_fo = CType(XmlConvert.ToInt32(rdr.Value), G2d.Forma)
                     Case "frlx"
                         m_frlx = XmlConvert.ToDouble(rdr.Value)
                     Case "frly"
                         m_frly = XmlConvert.ToDouble(rdr.Value)
                     Case "frar"
-                        m_frar = CType(XmlConvert.ToInt32(rdr.Value), G3d.AsseCartesiano)
+                        m_frar = CType(XmlConvert.ToInt32(rdr.Value), G2d.AsseCartesiano)
                     Case "frtr"
                         m_frtr = XmlConvert.ToDouble(rdr.Value)
                     Case "fcd"

@@ -68,10 +68,10 @@ Partial Public NotInheritable Class ModIperFond
                         dis.AggiungiPoligono(v2dS, "", Drawing.Color.Black)
 
                         'Quotatura disegno sottofondo in pianta
-                        If m_d.Fondazione.RetAsseRotazione = G3d.AsseCartesiano.Nessuno OrElse m_d.Fondazione.RetAngoloRotazione = 0 Then
+                        If m_d.Fondazione.RetAsseRotazione = G2d.AsseCartesiano.Nessuno OrElse m_d.Fondazione.RetAngoloRotazione = 0 Then
                             dis.Stili.AttivaStileQuota(m_squ_qpr)
                             dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(3), v2dS.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
-                        ElseIf m_d.Fondazione.RetAsseRotazione = G3d.AsseCartesiano.AsseY Then
+                        ElseIf m_d.Fondazione.RetAsseRotazione = G2d.AsseCartesiano.AsseY Then
                             If m_d.Fondazione.RetAngoloRotazione > 0 Then
                                 dis.Stili.AttivaStileQuota(m_squ_qpr)
                                 dis.AggiungiQuota(v2dS.Vertice(2), v2dS.Vertice(1), v2dS.Vertice(1).Traslato(40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
@@ -117,7 +117,7 @@ Partial Public NotInheritable Class ModIperFond
 
                         ' The height is dimensioned here only for a nonzero rotation about X, the
                         ' one case the front view leaves out.
-                        If m_d.Fondazione.RetAsseRotazione = G3d.AsseCartesiano.AsseX AndAlso m_d.Fondazione.RetAngoloRotazione <> 0 Then
+                        If m_d.Fondazione.RetAsseRotazione = G2d.AsseCartesiano.AsseX AndAlso m_d.Fondazione.RetAngoloRotazione <> 0 Then
                             dis.Stili.AttivaStileQuota(m_squ_qpr)
                             dis.AggiungiQuota(v2dS.Vertice(0), v2dS.Vertice(3), v2dS.Vertice(0).Traslato(-40, 0), Cad.TipoQuota.Allineata, G2d.Allineamento.SopraCentro, "", Drawing.Color.Black)
                         End If
@@ -183,7 +183,7 @@ Partial Public NotInheritable Class ModIperFond
                     dis.Stili.AttivaStileRetino(m_sre_fon)
                     dis.AggiungiPoligono(v2d, "", Drawing.Color.Black)
 
-                    If m_d.Fondazione.RetAsseRotazione <> G3d.AsseCartesiano.AsseX OrElse m_d.Fondazione.RetAngoloRotazione = 0 Then
+                    If m_d.Fondazione.RetAsseRotazione <> G2d.AsseCartesiano.AsseX OrElse m_d.Fondazione.RetAngoloRotazione = 0 Then
                         dis.Stili.AttivaStileQuota(m_squ_qpr)
                         ' The bottom tilts along x, so the left-edge height is split into two
                         ' chained dimensions: from the lower bottom corner's level up to the
@@ -247,7 +247,7 @@ Partial Public NotInheritable Class ModIperFond
                     ' front-view footing drawn above. The sloping-face block below reassigns v2d,
                     ' so these markers must stay before it. There are none when the footing is
                     ' rotated about X by a nonzero angle.
-                    If m_d.Fondazione.RetAsseRotazione <> G3d.AsseCartesiano.AsseX OrElse m_d.Fondazione.RetAngoloRotazione = 0 Then
+                    If m_d.Fondazione.RetAsseRotazione <> G2d.AsseCartesiano.AsseX OrElse m_d.Fondazione.RetAngoloRotazione = 0 Then
                         ' The marker size is the text height scaled by m_ddi_lrif. For example,
                         ' DisAltTesQuoSec 2.5 and m_ddi_lrif 4 give a = 10: the triangle's apex is
                         ' on the corner and its base is 10 above, from -5 to +5.
@@ -308,7 +308,7 @@ Partial Public NotInheritable Class ModIperFond
                     Dim p2 As G2dPoligono
                     Dim t2 As String
 
-                    If m_d.Fondazione.RetAsseRotazione <> G3d.AsseCartesiano.AsseY OrElse m_d.Fondazione.RetAngoloRotazione = 0 Then
+                    If m_d.Fondazione.RetAsseRotazione <> G2d.AsseCartesiano.AsseY OrElse m_d.Fondazione.RetAngoloRotazione = 0 Then
                         a2 = m_o.DisAltTesQuoSec * m_ddi_lrif
                         p2 = New G2dPoligono(3)
                         p2.Vertice(0) = v2d.Vertice(0)

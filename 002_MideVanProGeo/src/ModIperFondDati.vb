@@ -105,7 +105,7 @@ Public NotInheritable Class ModIperFondDati
         m_fon.Altezza = 80
         m_fon.RetLatoX = 250
         m_fon.RetLatoY = 250
-        m_fon.RetAsseRotazione = G3d.AsseCartesiano.AsseX
+        m_fon.RetAsseRotazione = G2d.AsseCartesiano.AsseX
         m_fon.RetAngoloRotazione = 0
         m_fon.SottofondoAltezza = 10
         m_fon.SottofondoFuoriuscita = 10
@@ -328,11 +328,11 @@ Public NotInheritable Class ModIperFondDati
         End Set
     End Property
 
-    Public Property FonRetAsseRotazione() As G3d.AsseCartesiano
+    Public Property FonRetAsseRotazione() As G2d.AsseCartesiano
         Get
             Return m_fon.RetAsseRotazione
         End Get
-        Set(ByVal value As G3d.AsseCartesiano)
+        Set(ByVal value As G2d.AsseCartesiano)
             If value <> m_fon.RetAsseRotazione Then
                 m_fon.RetAsseRotazione = value
                 SegnalaModifica()

@@ -233,7 +233,7 @@ Public NotInheritable Class ModPaliElas
     Next
     ' Quote
     dis.Stili.AttivaStileQuota(m_squ_tot)
-    Dim all As New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sopra)
+    Dim all As New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sopra)
     Dim x1, x2 As Double
     m_d.EstremiFondazione(x1, x2)
     ' The dimension spans the full foundation width at height h and is offset to 2.1 h.
@@ -261,7 +261,7 @@ Public NotInheritable Class ModPaliElas
     ' of 400.
     dis.AggiungiCerchio(pun, 0.1 * m_d.AltezzaFondazione(), String.Empty, m_o.DisColVet0)
     ' vettori sistema globale
-    all = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Sopra)
+    all = New G2d.Allineamento(G2d.AllinOriz.Destra, G2d.AllinVert.Sopra)
     vet = G2dVettore.VersoreIx
     dis.AggiungiVettore(pun, vet, True, "X", all, String.Empty, m_o.DisColVet0)
     vet = G2dVettore.VersoreJy
@@ -271,7 +271,7 @@ Public NotInheritable Class ModPaliElas
     pun = New G2dPunto(m_d.SolX0, 0)
     dis.AggiungiCerchio(pun, 0.1 * m_d.AltezzaFondazione(), String.Empty, m_o.DisColVet1)
     ' Vettori sistema locale
-    all = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sotto)
+    all = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sotto)
     For i = 0 To m_d.SolNumero - 1
       ' Si rappresenta solo se non è nullo
       If Not (m_d.SolN(i) = 0 And m_d.SolT(i) = 0) Then
@@ -295,8 +295,8 @@ Public NotInheritable Class ModPaliElas
 
   Private Sub DisegnaTesti(ByVal dis As ICadDisegno, ByVal ind As Model.IndicazioniDisegno)
 
-    Dim all1 As New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sopra)
-    Dim all2 As New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Sotto)
+    Dim all1 As New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Sopra)
+    Dim all2 As New G2d.Allineamento(G2d.AllinOriz.Destra, G2d.AllinVert.Sotto)
 
     ' Stile testi principali
     dis.Stili.AttivaStileTesto(m_ste_pri)

@@ -1506,7 +1506,7 @@ Imports System.Xml
                 )
         ' A single centred alignment is shared by the "x" and "y" labels of every pile's local
         ' axes.
-        Dim al As New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Centro)
+        Dim al As New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Centro)
         For i As Integer = 0 To m_d.PalNumero - 1
             ' Only inclined piles get the plan projection of their shaft. A vertical pile
             ' shows just its head circle and axes.
@@ -1599,7 +1599,7 @@ Imports System.Xml
             ' The pile number sits 0.55 · D to the right of the head centre, just past half
             ' the diameter, so it stays clear of the head circle.
             Dim c As New G2dPunto(m_d(i).x0 + 0.55 * m_d(i).Diametro, m_d(i).y0)
-            Dim al As New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sopra)
+            Dim al As New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Sopra)
             dis.AggiungiTesto(c, (i + 1).ToString, 0, al, String.Empty, m_o.DisPalCol3)
         Next
 
@@ -1627,7 +1627,7 @@ Imports System.Xml
                 ' Title box: indented 0.15 · lx, 0.7 · lx wide and ly/4 tall, at the top of
                 ' the cell.
                 d1 = d0.Traslato(0.15 * lx, -ly / 4)
-                al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sopra)
+                al = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sopra)
                 dis.AggiungiCasellaTesto(d1, 0.7 * lx, ly / 4, "Palo " & (i + 1).ToString, _
                                          0, al, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, _
                                          String.Empty, m_o.DisRisColTes)
@@ -1635,7 +1635,7 @@ Imports System.Xml
                 ' Body box with the pile's result lines: indented 0.05 · lx, 0.9 · lx wide and
                 ' 3/4 · ly tall. It fills the cell down to its bottom edge.
                 d1 = d0.Traslato(0.05 * lx, -ly)
-                al = New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Sopra)
+                al = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sopra)
                 tsa = m_r.TestiPalo(i, ind)
                 dis.AggiungiCasellaTesto(d1, 0.9 * lx, ly * 3 / 4, _
                                          Util.StringaDaRighe(tsa), 0, _

@@ -293,7 +293,7 @@ Partial Public NotInheritable Class ModSuperFond
         dis.Stili.AttivaStileTesto(m_ste_sol)
         dis.Stili.AttivaStileTratto("Nascosto")
         dis.Stili.AttivaStileRetino("Predefinito")
-        aln = New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sopra)
+        aln = New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Sopra)
         ' ******************* Sollecitazione Resistente Terreno
         If m_r(ite).RdEse Then
             pt = m_r(ite).RdqPa
@@ -324,13 +324,13 @@ Partial Public NotInheritable Class ModSuperFond
             If m_r(ite).RdM <> 0.0 Then
                 dis.Stili.AttivaStileTratto("Nascosto")
                 dis.Stili.AttivaStileRetino("Nascosto")
-                all = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Centro)
+                all = New G2d.Allineamento(G2d.AllinOriz.Destra, G2d.AllinVert.Centro)
                 pt = m_r(ite).RdqPa()
                 ' The moment text is aligned away from the H and N arrows so it does not sit on
                 ' them. vh and vn are read here even when H or N is zero; they are then the
                 ' unrotated unit vectors.
-                If vn.v < 0.0 Then all.AllinVe = G3d.AllinVert.Sopra Else all.AllinVe = G3d.AllinVert.Sotto
-                If vh.u < 0.0 Then all.AllinOr = G3d.AllinOriz.Destra Else all.AllinOr = G3d.AllinOriz.Sinistra
+                If vn.v < 0.0 Then all.AllinVe = G2d.AllinVert.Sopra Else all.AllinVe = G2d.AllinVert.Sotto
+                If vh.u < 0.0 Then all.AllinOr = G2d.AllinOriz.Destra Else all.AllinOr = G2d.AllinOriz.Sinistra
                 tt = "M=" & ind.UMConvenzioni.TestoNumero(m_r(ite).RdM, UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniNumero)
                 tt &= Environment.NewLine
                 tt &= ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniSimbolo)
@@ -364,10 +364,10 @@ Partial Public NotInheritable Class ModSuperFond
             If m_r(ite).RndM <> 0.0 Then
                 dis.Stili.AttivaStileTratto("Nascosto")
                 dis.Stili.AttivaStileRetino("Nascosto")
-                all = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Centro)
+                all = New G2d.Allineamento(G2d.AllinOriz.Destra, G2d.AllinVert.Centro)
                 pt = m_r(ite).RndqPa()
-                If vn.v < 0.0 Then all.AllinVe = G3d.AllinVert.Sopra Else all.AllinVe = G3d.AllinVert.Sotto
-                If vh.u < 0.0 Then all.AllinOr = G3d.AllinOriz.Destra Else all.AllinOr = G3d.AllinOriz.Sinistra
+                If vn.v < 0.0 Then all.AllinVe = G2d.AllinVert.Sopra Else all.AllinVe = G2d.AllinVert.Sotto
+                If vh.u < 0.0 Then all.AllinOr = G2d.AllinOriz.Destra Else all.AllinOr = G2d.AllinOriz.Sinistra
                 tt = "M=" & ind.UMConvenzioni.TestoNumero(m_r(ite).RndM, UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniNumero)
                 tt &= Environment.NewLine
                 tt &= ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniSimbolo)
@@ -399,16 +399,16 @@ Partial Public NotInheritable Class ModSuperFond
             Else
                 vv = New G2dVettore(0.2 * m_d.Fondazione.Base, 0.2 * m_d.Fondazione.Base)
             End If
-            all = New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Centro)
+            all = New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Centro)
             If vv.u < 0.0 Then
-                all.AllinVe = G3d.AllinVert.Sotto
+                all.AllinVe = G2d.AllinVert.Sotto
             ElseIf vv.u > 0.0 Then
-                all.AllinVe = G3d.AllinVert.Sopra
+                all.AllinVe = G2d.AllinVert.Sopra
             End If
             If vv.v < 0.0 Then
-                all.AllinOr = G3d.AllinOriz.Sinistra
+                all.AllinOr = G2d.AllinOriz.Sinistra
             ElseIf vv.v > 0.0 Then
-                all.AllinOr = G3d.AllinOriz.Destra
+                all.AllinOr = G2d.AllinOriz.Destra
             End If
             tt = "M=" & ind.UMConvenzioni.TestoNumero(m_d.SolM(ite), UMisConvenzioni.Tipologia.CoppieEMomenti, opt.OpzioniNumero)
             tt &= Environment.NewLine
@@ -423,7 +423,7 @@ Partial Public NotInheritable Class ModSuperFond
     ''' </summary>
     Private Sub DisegnaAzioniFisse(ByVal dis As ICadDisegno, ByVal ind As Model.IndicazioniDisegno)
         Dim opt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
-        Dim aln As G2d.Allineamento = New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Sopra)
+        Dim aln As G2d.Allineamento = New G2d.Allineamento(G2d.AllinOriz.Destra, G2d.AllinVert.Sopra)
         Dim pt As G2dPunto
         Dim vv As G2dVettore
         dis.Stili.AttivaStileVettore(m_sve_sol)

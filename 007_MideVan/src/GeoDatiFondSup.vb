@@ -335,7 +335,7 @@ Public NotInheritable Class GeoDatiFondSupCircolare
         ' branch returns.
         m_pqc = GeoFondSup.PuntiPianoPosa(r)
         m_cpp = r.Centro
-        m_spp = GeoFondSup.SollecitazioniPianoPosa(m_cpp, G3d.AsseCartesiano.AsseX, 0, vs, ps)
+        m_spp = GeoFondSup.SollecitazioniPianoPosa(m_cpp, G2d.AsseCartesiano.AsseX, 0, vs, ps)
 
         '
         ' Se sotto sforzo normale di trazione

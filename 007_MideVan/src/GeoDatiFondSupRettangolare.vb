@@ -21,8 +21,8 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
     Private m_eccy As Double
     Private m_ppr_latox As Double
     Private m_ppr_latoy As Double
-    Private m_ppr_ab As G3d.AsseCartesiano
-    Private m_ppr_al As G3d.AsseCartesiano
+    Private m_ppr_ab As G2d.AsseCartesiano
+    Private m_ppr_al As G2d.AsseCartesiano
     Private m_ppr As GeoDatiFondSupPianoPosaRettangolare
 
     Private m_prs_x1 As GeoDatiFondSupPareteRettangolare
@@ -49,8 +49,8 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
         m_eccy = 0.0
         m_ppr_latox = 0.0
         m_ppr_latoy = 0.0
-        m_ppr_ab = G3d.AsseCartesiano.Nessuno
-        m_ppr_al = G3d.AsseCartesiano.Nessuno
+        m_ppr_ab = G2d.AsseCartesiano.Nessuno
+        m_ppr_al = G2d.AsseCartesiano.Nessuno
         m_ppr = New GeoDatiFondSupPianoPosaRettangolare()
 
         m_prs_x1 = New GeoDatiFondSupPareteRettangolare()
@@ -283,7 +283,7 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property PprAsseB As G3d.AsseCartesiano
+    Public ReadOnly Property PprAsseB As G2d.AsseCartesiano
         Get
             Return m_ppr_ab
         End Get
@@ -295,7 +295,7 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public ReadOnly Property PprAsseL As G3d.AsseCartesiano
+    Public ReadOnly Property PprAsseL As G2d.AsseCartesiano
         Get
             Return m_ppr_al
         End Get
@@ -494,15 +494,15 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
         ' compilo i dati generali per fondazioni efficaci nell'analisi di capacita portante
         If (m_ppr_latox <= m_ppr_latoy) Then
             ' il lato b e' lungo x
-            m_ppr_ab = G3d.AsseCartesiano.AsseX
-            m_ppr_al = G3d.AsseCartesiano.AsseY
+            m_ppr_ab = G2d.AsseCartesiano.AsseX
+            m_ppr_al = G2d.AsseCartesiano.AsseY
             ' Side b is always the shorter reduced side, and ties go to x. The axes (ux, uy),
             ' the sides and the shears (NorX, NorY) are passed in the same order.
             m_ppr = New GeoDatiFondSupPianoPosaRettangolare(pmy, ux, uy, m_ppr_latox, m_ppr_latoy, so.ZCampagna(), m_spp.NorZ, m_spp.NorX, m_spp.NorY)
         Else
             ' il lato b e' lungo y
-            m_ppr_ab = G3d.AsseCartesiano.AsseY
-            m_ppr_al = G3d.AsseCartesiano.AsseX
+            m_ppr_ab = G2d.AsseCartesiano.AsseY
+            m_ppr_al = G2d.AsseCartesiano.AsseX
             ' The local frame turns so that its first axis is uy and its second is -ux. The
             ' sides swap, and the shears are projected onto the new axes as (NorY, -NorX), so
             ' they stay consistent with that frame.
@@ -536,8 +536,8 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
         m_eccy = 0.0
         m_ppr_latox = 0.0
         m_ppr_latoy = 0.0
-        m_ppr_ab = G3d.AsseCartesiano.Nessuno
-        m_ppr_al = G3d.AsseCartesiano.Nessuno
+        m_ppr_ab = G2d.AsseCartesiano.Nessuno
+        m_ppr_al = G2d.AsseCartesiano.Nessuno
         m_ppr = New GeoDatiFondSupPianoPosaRettangolare()
         m_prs_x1 = New GeoDatiFondSupPareteRettangolare()
         m_prs_x0 = New GeoDatiFondSupPareteRettangolare()
@@ -724,9 +724,9 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
             ElseIf (name = "ppr_latoy") Then
                 m_ppr_latoy = XmlConvert.ToDouble(rdr.Value)
             ElseIf (name = "ppr_ab") Then
-                m_ppr_ab = CType(XmlConvert.ToInt32(rdr.Value), G3d.AsseCartesiano)
+                m_ppr_ab = CType(XmlConvert.ToInt32(rdr.Value), G2d.AsseCartesiano)
             ElseIf (name = "ppr_al") Then
-                m_ppr_al = CType(XmlConvert.ToInt32(rdr.Value), G3d.AsseCartesiano)
+                m_ppr_al = CType(XmlConvert.ToInt32(rdr.Value), G2d.AsseCartesiano)
             End If
         Loop
         rdr.MoveToElement()

@@ -321,13 +321,13 @@ Partial Public Module GeoFondSup
         prg.Inserisci(".")
         ' The inclination is described only when both an axis and a nonzero angle are set. An
         ' axis other than X or Y still closes the sentence with a period through Case Else.
-        If r.AsseRotazione <> G3d.AsseCartesiano.nessuno AndAlso r.AngoloRotazione <> 0 Then
+        If r.AsseRotazione <> G2d.AsseCartesiano.nessuno AndAlso r.AngoloRotazione <> 0 Then
             prg.Inserisci(" Il piano di posa è inclinato di ")
             prg.Inserisci(r.AngoloRotazione, UMisGrandezza.AngoloPiano, orel.UMSistema, ot)
             Select Case r.AsseRotazione
-                Case G3d.AsseCartesiano.AsseX
+                Case G2d.AsseCartesiano.AsseX
                     prg.Inserisci(" attorno all'asse X passante per il suo centro.")
-                Case G3d.AsseCartesiano.AsseY
+                Case G2d.AsseCartesiano.AsseY
                     prg.Inserisci(" attorno all'asse Y passante per il suo centro.")
                 Case Else
                     prg.Inserisci(".")

@@ -532,9 +532,9 @@ Partial Public Module GeoFondSup
                     ' PprAsseB holds a cartesian axis. Any value other than X or Y is shown as
                     ' "-".
                     Select Case dfs(i)(j).PprAsseB
-                        Case G3d.AsseCartesiano.AsseX
+                        Case G2d.AsseCartesiano.AsseX
                             rtc.Inserisci("asse X")
-                        Case G3d.AsseCartesiano.AsseY
+                        Case G2d.AsseCartesiano.AsseY
                             rtc.Inserisci("asse Y")
                         Case Else
                             rtc.Inserisci("-")
@@ -542,9 +542,9 @@ Partial Public Module GeoFondSup
 
                     rtc = New RelTabCella(rtr)
                     Select Case dfs(i)(j).PprAsseL
-                        Case G3d.AsseCartesiano.AsseX
+                        Case G2d.AsseCartesiano.AsseX
                             rtc.Inserisci("asse X")
-                        Case G3d.AsseCartesiano.AsseY
+                        Case G2d.AsseCartesiano.AsseY
                             rtc.Inserisci("asse Y")
                         Case Else
                             rtc.Inserisci("-")

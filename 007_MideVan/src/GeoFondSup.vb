@@ -31,7 +31,7 @@ Partial Public Module GeoFondSup
     ''' Ricalcola un <see cref="SdcSestettoSol"/> con un diverso
     ''' <see cref="G3dPunto"/>.
     ''' </summary>
-    Public Function SollecitazioniPianoPosa(ByVal cpp As G3dPunto, ByVal assr As G3d.AsseCartesiano, ByVal angr As Double, _
+    Public Function SollecitazioniPianoPosa(ByVal cpp As G3dPunto, ByVal assr As G2d.AsseCartesiano, ByVal angr As Double, _
                                             ByVal vs As SdcSestettoSol, ByVal ps As G3dPunto) As SdcSestettoSol
 
         ' vs is only read. A new SdcSestettoSol is built and returned, so the caller's values stay
@@ -60,7 +60,7 @@ Partial Public Module GeoFondSup
         'minimo, siano le componente lungo gli assi x e y del piano di posa.
 
         Select Case assr
-            Case G3d.AsseCartesiano.AsseY
+            Case G2d.AsseCartesiano.AsseY
                 ' An angle of exactly zero skips the trigonometry and copies the forces, the same
                 ' result as rotating by zero.
                 If angr = 0 Then
@@ -81,7 +81,7 @@ Partial Public Module GeoFondSup
                     vscpp.NorX = vs.NorX
                     vscpp.NorY = vs.NorZ * sene + vs.NorY * cose
                 End If
-            Case G3d.AsseCartesiano.AsseX
+            Case G2d.AsseCartesiano.AsseX
                 If angr = 0 Then
                     vscpp.NorZ = vs.NorZ
                     vscpp.NorX = vs.NorX
@@ -99,7 +99,7 @@ Partial Public Module GeoFondSup
                 End If
             ' Any axis other than CocY and CocX, CocZ included, leaves the forces unrotated
             ' whatever angr is.
-            Case Else 'G3d.AsseCartesiano.CocZ
+            Case Else 'G2d.AsseCartesiano.CocZ
                 vscpp.NorZ = vs.NorZ
                 vscpp.NorX = vs.NorX
                 vscpp.NorY = vs.NorY
@@ -144,7 +144,7 @@ Partial Public Module GeoFondSup
 
                 ' The load direction follows the long axis: CocX selects VersoreIx, and any other
                 ' value selects VersoreJy.
-                If FondSup(i)(j).PprAsseL = G3d.AsseCartesiano.AsseX Then
+                If FondSup(i)(j).PprAsseL = G2d.AsseCartesiano.AsseX Then
                     CapPort(i)(j).Calcola(FondSup(i)(j).PprEquivalente, _
                                           G2dVettore.VersoreIx, so, dc(i), ocal, eer)
                 Else
@@ -195,7 +195,7 @@ Partial Public Module GeoFondSup
 
                 CapPort(i)(j) = New GeoDatiFondSupCapPortNonDrenata
 
-                If FondSup(i)(j).PprAsseL = G3d.AsseCartesiano.AsseX Then
+                If FondSup(i)(j).PprAsseL = G2d.AsseCartesiano.AsseX Then
                     CapPort(i)(j).Calcola(FondSup(i)(j).PprEquivalente, _
                                           G2dVettore.VersoreIx, so, dc(i), ocal, eer)
                 Else

@@ -4,6 +4,6 @@
 Public Interface IGeoFondSupInclinata
 
     ReadOnly Property AngoloRotazione() As Double
-    ReadOnly Property AsseRotazione() As G3d.AsseCartesiano
+    ReadOnly Property AsseRotazione() As G2d.AsseCartesiano
 
 End Interface

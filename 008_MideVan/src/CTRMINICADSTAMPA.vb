@@ -415,7 +415,7 @@ Public Class CtrMiniCadStampa
         '
         ' Allineamento
         '
-        If c_ao_sin.Checked = True Then m_ao = G3d.AllinOriz.Sinistra
+        If c_ao_sin.Checked = True Then m_ao = G2d.AllinOriz.Sinistra
         '
         m_EventOff = True
         ' Switching buttons in a group fires one handler for the button being unchecked and one
@@ -443,7 +443,7 @@ Public Class CtrMiniCadStampa
         '
         ' Allineamento
         '
-        If c_ao_cen.Checked = True Then m_ao = G3d.AllinOriz.Centro
+        If c_ao_cen.Checked = True Then m_ao = G2d.AllinOriz.Centro
         '
         m_EventOff = True
         CtrAggiornaAnteprima()
@@ -468,7 +468,7 @@ Public Class CtrMiniCadStampa
         '
         ' Allineamento
         '
-        If c_ao_des.Checked = True Then m_ao = G3d.AllinOriz.Destra
+        If c_ao_des.Checked = True Then m_ao = G2d.AllinOriz.Destra
         '
         m_EventOff = True
         CtrAggiornaAnteprima()
@@ -493,7 +493,7 @@ Public Class CtrMiniCadStampa
         '
         ' Allineamento
         '
-        If c_av_sop.Checked = True Then m_av = G3d.AllinVert.Sopra
+        If c_av_sop.Checked = True Then m_av = G2d.AllinVert.Sopra
         '
         m_EventOff = True
         ' As with the horizontal group, only the handler of the newly checked button writes m_av.
@@ -519,7 +519,7 @@ Public Class CtrMiniCadStampa
         '
         ' Allineamento
         '
-        If c_av_cen.Checked = True Then m_av = G3d.AllinVert.Centro
+        If c_av_cen.Checked = True Then m_av = G2d.AllinVert.Centro
         '
         m_EventOff = True
         CtrAggiornaAnteprima()
@@ -544,7 +544,7 @@ Public Class CtrMiniCadStampa
         '
         ' Allineamento
         '
-        If c_av_sot.Checked = True Then m_av = G3d.AllinVert.Sotto
+        If c_av_sot.Checked = True Then m_av = G2d.AllinVert.Sotto
         '
         m_EventOff = True
         CtrAggiornaAnteprima()
@@ -914,8 +914,8 @@ Public Class CtrMiniCadStampa
     ''' Kept as a positive percentage rounded to one decimal, divided by 100 only when printing.
     ''' </summary>
     Private m_zpe As Single = 100.0F            ' Memorizza zoom percentuale (100.0 = 100.0 %)
-    Private m_ao As G3d.AllinOriz = G3d.AllinOriz.Centro
-    Private m_av As G3d.AllinVert = G3d.AllinVert.Centro
+    Private m_ao As G2d.AllinOriz = G2d.AllinOriz.Centro
+    Private m_av As G2d.AllinVert = G2d.AllinVert.Centro
     Private m_stm As Boolean = False            ' Memorizza visualizza margini
 
 #End Region
@@ -1456,19 +1456,19 @@ Public Class CtrMiniCadStampa
         c_zoom_val.Text = String.Format("{0:N1}%", m_zpe)
         ' Allineamento immagine in stampa
         Select Case m_ao
-            Case G3d.AllinOriz.Sinistra
+            Case G2d.AllinOriz.Sinistra
                 c_ao_sin.Checked = True
-            Case G3d.AllinOriz.Destra
+            Case G2d.AllinOriz.Destra
                 c_ao_des.Checked = True
-            Case G3d.AllinOriz.Centro
+            Case G2d.AllinOriz.Centro
                 c_ao_cen.Checked = True
         End Select
         Select Case m_av
-            Case G3d.AllinVert.Sopra
+            Case G2d.AllinVert.Sopra
                 c_av_sop.Checked = True
-            Case G3d.AllinVert.Sotto
+            Case G2d.AllinVert.Sotto
                 c_av_sot.Checked = True
-            Case G3d.AllinVert.Centro
+            Case G2d.AllinVert.Centro
                 c_av_cen.Checked = True
         End Select
         '

@@ -1936,16 +1936,16 @@ Partial Public Module Cad
     Private Function CalcEleCasellaTestoAllineamento(ByVal all As G2d.Allineamento) As G2d.Allineamento
         Dim ris As G2d.Allineamento = all
         Select Case all.AllinOr
-            Case G3d.AllinOriz.Sinistra
-                ris.AllinOr = G3d.AllinOriz.Destra
-            Case G3d.AllinOriz.Destra
-                ris.AllinOr = G3d.AllinOriz.Sinistra
+            Case G2d.AllinOriz.Sinistra
+                ris.AllinOr = G2d.AllinOriz.Destra
+            Case G2d.AllinOriz.Destra
+                ris.AllinOr = G2d.AllinOriz.Sinistra
         End Select
         Select Case all.AllinVe
-            Case G3d.AllinVert.Sopra
-                ris.AllinVe = G3d.AllinVert.Sotto
-            Case G3d.AllinVert.Sotto
-                ris.AllinVe = G3d.AllinVert.Sopra
+            Case G2d.AllinVert.Sopra
+                ris.AllinVe = G2d.AllinVert.Sotto
+            Case G2d.AllinVert.Sotto
+                ris.AllinVe = G2d.AllinVert.Sopra
         End Select
         Return ris
     End Function
@@ -1959,22 +1959,22 @@ Partial Public Module Cad
         ' and anything else uses the midpoint of pm(0)-pm(1). Vertically, Sopra adds the full edge
         ' pm(0) to pm(3), Sotto adds nothing, and centered adds half of it.
         Select Case all.AllinOr
-            Case G3d.AllinOriz.Sinistra
+            Case G2d.AllinOriz.Sinistra
                 pt = pm(0)
-                alt.AllinOr = G3d.AllinOriz.Destra
-            Case G3d.AllinOriz.Destra
+                alt.AllinOr = G2d.AllinOriz.Destra
+            Case G2d.AllinOriz.Destra
                 pt = pm(1)
-                alt.AllinOr = G3d.AllinOriz.Sinistra
+                alt.AllinOr = G2d.AllinOriz.Sinistra
             Case Else
                 pt = G2d.PuntoMedio(pm(0), pm(1), 0.5)
         End Select
         Select Case all.AllinVe
-            Case G3d.AllinVert.Sopra
+            Case G2d.AllinVert.Sopra
                 uos = New G2dVettore(pm(0), pm(3))
-                alt.AllinVe = G3d.AllinVert.Sotto
-            Case G3d.AllinVert.Sotto
+                alt.AllinVe = G2d.AllinVert.Sotto
+            Case G2d.AllinVert.Sotto
                 uos = New G2dVettore(0.0, 0.0)
-                alt.AllinVe = G3d.AllinVert.Sopra
+                alt.AllinVe = G2d.AllinVert.Sopra
             Case Else
                 uos = New G2dVettore(pm(0), pm(3))
                 uos.MoltScal(0.5)

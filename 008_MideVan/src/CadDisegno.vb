@@ -2062,42 +2062,42 @@ Imports System.Runtime.Serialization.Formatters.Soap
 
     End Sub 'EleAllineamento
 
-    Public Sub LivAttAllineamento(ByVal ao As G3d.AllinOriz)
+    Public Sub LivAttAllineamento(ByVal ao As G2d.AllinOriz)
 
         'LivAttAllineamento
         m_liv.LivAttAllineamento(ao)
 
     End Sub 'LivAttAllineamento
 
-    Public Sub EleAllineamento(ByVal ao As G3d.AllinOriz)
+    Public Sub EleAllineamento(ByVal ao As G2d.AllinOriz)
 
         'LivEleAllineamento
         m_liv.LivEleAllineamento(ao)
 
     End Sub 'EleAllineamento
 
-    Public Sub EleAllineamento(ByVal ao As G3d.AllinOriz, ByVal s As Cad.EleStato)
+    Public Sub EleAllineamento(ByVal ao As G2d.AllinOriz, ByVal s As Cad.EleStato)
 
         'LivEleAllineamento
         m_liv.LivEleAllineamento(ao, s)
 
     End Sub 'EleAllineamento
 
-    Public Sub LivAttAllineamento(ByVal av As G3d.AllinVert)
+    Public Sub LivAttAllineamento(ByVal av As G2d.AllinVert)
 
         'LivAttAllineamento
         m_liv.LivAttAllineamento(av)
 
     End Sub 'LivAttAllineamento
 
-    Public Sub EleAllineamento(ByVal av As G3d.AllinVert)
+    Public Sub EleAllineamento(ByVal av As G2d.AllinVert)
 
         'LivEleAllineamento
         m_liv.LivEleAllineamento(av)
 
     End Sub 'EleAllineamento
 
-    Public Sub EleAllineamento(ByVal av As G3d.AllinVert, ByVal s As Cad.EleStato)
+    Public Sub EleAllineamento(ByVal av As G2d.AllinVert, ByVal s As Cad.EleStato)
 
         'LivEleAllineamento
         m_liv.LivEleAllineamento(av, s)

@@ -97,7 +97,7 @@ Friend MustInherit Class CadElementoPred
     Public Overrides Property Allineamento() As G2d.Allineamento
         Get
             ' Alignment is fixed at centre/centre. The setter below discards the value.
-            Dim a As New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Centro)
+            Dim a As New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Centro)
             Return a
         End Get
         Set(ByVal value As G2d.Allineamento)

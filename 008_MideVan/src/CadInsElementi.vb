@@ -588,7 +588,7 @@ Friend NotInheritable Class CadInsElementi : Inherits SDaInsVettore(Of CadElemen
    ''' </summary>
    ''' <param name="ao">Allineamento orizzontale da assegnare</param>
    ''' <remarks>Parametro non verificato</remarks>
-   Friend Sub EleAllineamento(ByVal ao As G3d.AllinOriz)
+   Friend Sub EleAllineamento(ByVal ao As G2d.AllinOriz)
       For Each ele As CadElemento In Me
          ' The alignment is read, changed in its horizontal part only, and then written back, so
          ' each element keeps its own vertical alignment.
@@ -605,7 +605,7 @@ Friend NotInheritable Class CadInsElementi : Inherits SDaInsVettore(Of CadElemen
    ''' <param name="ao">Allineamento orizzontale da assegnare</param>
    ''' <param name="s">Stato degli elementi a cui assegnare l'allineamento</param>
    ''' <remarks>Parametro non verificato</remarks>
-   Friend Sub EleAllineamento(ByVal ao As G3d.AllinOriz, ByVal s As Cad.EleStato)
+   Friend Sub EleAllineamento(ByVal ao As G2d.AllinOriz, ByVal s As Cad.EleStato)
       For Each ele As CadElemento In Me
          If ele.StatoVerifica(s) Then
             ' This applies the same read-modify-write step, limited to elements that have state s.
@@ -622,7 +622,7 @@ Friend NotInheritable Class CadInsElementi : Inherits SDaInsVettore(Of CadElemen
    ''' </summary>
    ''' <param name="av">Allineamento verticale da assegnare</param>
    ''' <remarks>Parametro non verificato</remarks>
-   Friend Sub EleAllineamento(ByVal av As G3d.AllinVert)
+   Friend Sub EleAllineamento(ByVal av As G2d.AllinVert)
       For Each ele As CadElemento In Me
          ' Only the vertical part changes, and each element keeps its horizontal alignment.
          Dim al As G2d.Allineamento = ele.Allineamento
@@ -638,7 +638,7 @@ Friend NotInheritable Class CadInsElementi : Inherits SDaInsVettore(Of CadElemen
    ''' <param name="av">Allineamento verticale da assegnare</param>
    ''' <param name="s">Stato degli elementi a cui assegnare l'allineamento</param>
    ''' <remarks>Parametro non verificato</remarks>
-   Friend Sub EleAllineamento(ByVal av As G3d.AllinVert, ByVal s As Cad.EleStato)
+   Friend Sub EleAllineamento(ByVal av As G2d.AllinVert, ByVal s As Cad.EleStato)
       For Each ele As CadElemento In Me
          If ele.StatoVerifica(s) Then
             Dim al As G2d.Allineamento = ele.Allineamento

@@ -1977,17 +1977,17 @@ Partial Friend NotInheritable Class CadInsLivelli
   'ALLINEAMENTO_2 rispetto AllinOriz
   'Imposta l'allineamento rispetto a ao sull'intera collezione
   'Lascia intatto il resto
-  Friend Sub LivAttAllineamento(ByVal ao As G3d.AllinOriz)
+  Friend Sub LivAttAllineamento(ByVal ao As G2d.AllinOriz)
     If m_livatt.StatoModificabileAttivo Then m_livatt.EleAllineamento(ao)
   End Sub
-  Friend Sub LivEleAllineamento(ByVal ao As G3d.AllinOriz)
+  Friend Sub LivEleAllineamento(ByVal ao As G2d.AllinOriz)
     For Each l As CadLivello In m_il
       If l.StatoModificabileAttivo Then l.EleAllineamento(ao)
     Next l
   End Sub
   'Imposta l'allineamento rispetto a ao sull'insieme degli elementi
   '(solo elementi il cui stato lo consente !)
-  Friend Sub LivEleAllineamento(ByVal ao As G3d.AllinOriz, ByVal s As Cad.EleStato)
+  Friend Sub LivEleAllineamento(ByVal ao As G2d.AllinOriz, ByVal s As Cad.EleStato)
     For Each l As CadLivello In m_il
       If l.StatoModificabileAttivo Then l.EleAllineamento(ao, s)
     Next l
@@ -1998,17 +1998,17 @@ Partial Friend NotInheritable Class CadInsLivelli
   'ALLINEAMENTO_3 rispetto AllinVert
   'Imposta l'allineamento rispetto a av sull'intera collezione
   'Lascia intatto il resto
-  Friend Sub LivAttAllineamento(ByVal av As G3d.AllinVert)
+  Friend Sub LivAttAllineamento(ByVal av As G2d.AllinVert)
     If m_livatt.StatoModificabileAttivo Then m_livatt.EleAllineamento(av)
   End Sub
-  Friend Sub LivEleAllineamento(ByVal av As G3d.AllinVert)
+  Friend Sub LivEleAllineamento(ByVal av As G2d.AllinVert)
     For Each l As CadLivello In m_il
       If l.StatoModificabileAttivo Then l.EleAllineamento(av)
     Next l
   End Sub
   'Imposta l'allineamento rispetto a av sull'insieme degli elementi
   '(solo elementi il cui stato lo consente !)
-  Friend Sub LivEleAllineamento(ByVal av As G3d.AllinVert, ByVal s As Cad.EleStato)
+  Friend Sub LivEleAllineamento(ByVal av As G2d.AllinVert, ByVal s As Cad.EleStato)
     For Each l As CadLivello In m_il
       If l.StatoModificabileAttivo Then l.EleAllineamento(av, s)
     Next l

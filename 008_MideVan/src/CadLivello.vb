@@ -1230,25 +1230,25 @@ Friend NotInheritable Class CadLivello
   ''' <summary>
   ''' Assegna allineamento orizzontale
   ''' </summary>
-  Friend Sub EleAllineamento(ByVal ao As G3d.AllinOriz)
+  Friend Sub EleAllineamento(ByVal ao As G2d.AllinOriz)
     m_el.EleAllineamento(ao)
   End Sub
   ''' <summary>
   ''' Assegna allineamento orizzontale richiesto in base allo stato
   ''' </summary>
-  Friend Sub EleAllineamento(ByVal ao As G3d.AllinOriz, ByVal s As Cad.EleStato)
+  Friend Sub EleAllineamento(ByVal ao As G2d.AllinOriz, ByVal s As Cad.EleStato)
     m_el.EleAllineamento(ao, s)
   End Sub
   ''' <summary>
   ''' Assegna allineamento verticale
   ''' </summary>
-  Friend Sub EleAllineamento(ByVal av As G3d.AllinVert)
+  Friend Sub EleAllineamento(ByVal av As G2d.AllinVert)
     m_el.EleAllineamento(av)
   End Sub
   ''' <summary>
   ''' Assegna allineamento verticale richiesto in base allo stato
   ''' </summary>
-  Friend Sub EleAllineamento(ByVal av As G3d.AllinVert, ByVal s As Cad.EleStato)
+  Friend Sub EleAllineamento(ByVal av As G2d.AllinVert, ByVal s As Cad.EleStato)
     m_el.EleAllineamento(av, s)
   End Sub
   ''' <summary>

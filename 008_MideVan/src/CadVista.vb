@@ -83,7 +83,7 @@ Public NotInheritable Class CadVista
     Public Sub Allinea( _
         ByVal dis As WGdiDisegnatore, _
         ByVal p0mm As G2dPunto, ByVal p1mm As G2dPunto, _
-        ByVal aor As G3d.AllinOriz, ByVal ave As G3d.AllinVert)
+        ByVal aor As G2d.AllinOriz, ByVal ave As G2d.AllinVert)
         Dim rd As G2dRett = m_cad.Limiti(dis)
         m_tr_fd.ImpRettangoliAll(p0mm, p1mm, rd.PMin, rd.PMax, 1, aor, ave)
         m_tr_fd.Inversa(m_tr_df)
@@ -91,7 +91,7 @@ Public NotInheritable Class CadVista
     Public Sub Allinea( _
         ByVal dis As WGdiDisegnatore, _
         ByVal p0mm As G2dPunto, ByVal p1mm As G2dPunto, _
-        ByVal aor As G3d.AllinOriz, ByVal ave As G3d.AllinVert, _
+        ByVal aor As G2d.AllinOriz, ByVal ave As G2d.AllinVert, _
         ByVal s As Double)
         Dim rd As G2dRett = m_cad.Limiti(dis)
         m_tr_fd.ImpRettangoliAll(p0mm, p1mm, rd.PMin, rd.PMax, s, aor, ave)

@@ -15,8 +15,8 @@ Public Class CtrAllineamento
         m_EventOff = False
         ' The designer checks only c_ao_cen and leaves every vertical button unchecked, so these
         ' starting values show only after OnLoad.
-        m_ao = G3d.AllinOriz.Centro
-        m_av = G3d.AllinVert.Centro
+        m_ao = G2d.AllinOriz.Centro
+        m_av = G2d.AllinVert.Centro
     End Sub
 
     Public Event ISAllinOrizCambiato(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -31,17 +31,17 @@ Public Class CtrAllineamento
     ''' </summary>
     Private m_EventOff As Boolean
 
-    Private m_ao As G3d.AllinOriz
-    Private m_av As G3d.AllinVert
+    Private m_ao As G2d.AllinOriz
+    Private m_av As G2d.AllinVert
 
     <System.ComponentModel.DefaultValue(0)> _
     <System.ComponentModel.Category("MideVan")> _
     <System.ComponentModel.Description("Allineamento orizzontale.")> _
-    Public Property AllineamentoOrizzontale() As G3d.AllinOriz
+    Public Property AllineamentoOrizzontale() As G2d.AllinOriz
         Get
             AllineamentoOrizzontale = m_ao
         End Get
-        Set(ByVal value As G3d.AllinOriz)
+        Set(ByVal value As G2d.AllinOriz)
             ' Setting the stored value again does nothing. Changes made through this setter never
             ' raise ISAllinOrizCambiato.
             If value <> m_ao Then
@@ -59,11 +59,11 @@ Public Class CtrAllineamento
     <System.ComponentModel.DefaultValue(0)> _
     <System.ComponentModel.Category("MideVan")> _
     <System.ComponentModel.Description("Allineamento verticale.")> _
-    Public Property AllineamentoVerticale() As G3d.AllinVert
+    Public Property AllineamentoVerticale() As G2d.AllinVert
         Get
             AllineamentoVerticale = m_av
         End Get
-        Set(ByVal value As G3d.AllinVert)
+        Set(ByVal value As G2d.AllinVert)
             If value <> m_av Then
                 m_av = value
                 ' Same guard as in the horizontal setter.
@@ -89,19 +89,19 @@ Public Class CtrAllineamento
     ''' </summary>
     Private Sub CtrlAggiorna()
         Select Case m_ao
-            Case G3d.AllinOriz.Centro
+            Case G2d.AllinOriz.Centro
                 Me.c_ao_cen.Checked = True
-            Case G3d.AllinOriz.Destra
+            Case G2d.AllinOriz.Destra
                 Me.c_ao_des.Checked = True
-            Case G3d.AllinOriz.Sinistra
+            Case G2d.AllinOriz.Sinistra
                 Me.c_ao_sin.Checked = True
         End Select
         Select Case m_av
-            Case G3d.AllinVert.Centro
+            Case G2d.AllinVert.Centro
                 Me.c_av_cen.Checked = True
-            Case G3d.AllinVert.Sopra
+            Case G2d.AllinVert.Sopra
                 Me.c_av_sop.Checked = True
-            Case G3d.AllinVert.Sotto
+            Case G2d.AllinVert.Sotto
                 Me.c_av_sot.Checked = True
         End Select
     End Sub
@@ -113,8 +113,8 @@ Public Class CtrAllineamento
 
         ' This comparison also keeps the button being unchecked from raising an event while m_ao
         ' still holds that button's value.
-        If m_ao <> G3d.AllinOriz.Sinistra Then
-            m_ao = G3d.AllinOriz.Sinistra
+        If m_ao <> G2d.AllinOriz.Sinistra Then
+            m_ao = G2d.AllinOriz.Sinistra
             SegnalaAllinOrizCambiato()
         End If
 
@@ -126,7 +126,7 @@ Public Class CtrAllineamento
 
         ' Raised whenever this button matches the stored choice when its Click runs, so clicking
         ' the current choice again is reported even though nothing changed.
-        If m_ao = G3d.AllinOriz.Sinistra Then
+        If m_ao = G2d.AllinOriz.Sinistra Then
             SegnalaAllinOrizClick()
         End If
     End Sub
@@ -135,8 +135,8 @@ Public Class CtrAllineamento
             Return
         End If
 
-        If m_ao <> G3d.AllinOriz.Centro Then
-            m_ao = G3d.AllinOriz.Centro
+        If m_ao <> G2d.AllinOriz.Centro Then
+            m_ao = G2d.AllinOriz.Centro
             SegnalaAllinOrizCambiato()
         End If
 
@@ -146,7 +146,7 @@ Public Class CtrAllineamento
             Return
         End If
 
-        If m_ao = G3d.AllinOriz.Centro Then
+        If m_ao = G2d.AllinOriz.Centro Then
             SegnalaAllinOrizClick()
         End If
     End Sub
@@ -155,8 +155,8 @@ Public Class CtrAllineamento
             Return
         End If
 
-        If m_ao <> G3d.AllinOriz.Destra Then
-            m_ao = G3d.AllinOriz.Destra
+        If m_ao <> G2d.AllinOriz.Destra Then
+            m_ao = G2d.AllinOriz.Destra
             SegnalaAllinOrizCambiato()
         End If
 
@@ -166,7 +166,7 @@ Public Class CtrAllineamento
             Return
         End If
 
-        If m_ao = G3d.AllinOriz.Destra Then
+        If m_ao = G2d.AllinOriz.Destra Then
             SegnalaAllinOrizClick()
         End If
     End Sub
@@ -176,8 +176,8 @@ Public Class CtrAllineamento
             Return
         End If
 
-        If m_av <> G3d.AllinVert.Sopra Then
-            m_av = G3d.AllinVert.Sopra
+        If m_av <> G2d.AllinVert.Sopra Then
+            m_av = G2d.AllinVert.Sopra
             SegnalaAllinVertCambiato()
         End If
 
@@ -187,7 +187,7 @@ Public Class CtrAllineamento
             Return
         End If
 
-        If m_av = G3d.AllinVert.Sopra Then
+        If m_av = G2d.AllinVert.Sopra Then
             SegnalaAllinVertClick()
         End If
     End Sub
@@ -196,8 +196,8 @@ Public Class CtrAllineamento
             Return
         End If
 
-        If m_av <> G3d.AllinVert.Centro Then
-            m_av = G3d.AllinVert.Centro
+        If m_av <> G2d.AllinVert.Centro Then
+            m_av = G2d.AllinVert.Centro
             SegnalaAllinVertCambiato()
         End If
 
@@ -207,7 +207,7 @@ Public Class CtrAllineamento
             Return
         End If
 
-        If m_av = G3d.AllinVert.Centro Then
+        If m_av = G2d.AllinVert.Centro Then
             SegnalaAllinVertClick()
         End If
     End Sub
@@ -216,8 +216,8 @@ Public Class CtrAllineamento
             Return
         End If
 
-        If m_av <> G3d.AllinVert.Sotto Then
-            m_av = G3d.AllinVert.Sotto
+        If m_av <> G2d.AllinVert.Sotto Then
+            m_av = G2d.AllinVert.Sotto
             SegnalaAllinVertCambiato()
         End If
 
@@ -227,7 +227,7 @@ Public Class CtrAllineamento
             Return
         End If
 
-        If m_av = G3d.AllinVert.Sotto Then
+        If m_av = G2d.AllinVert.Sotto Then
             SegnalaAllinVertClick()
         End If
     End Sub

@@ -851,11 +851,11 @@ Partial Public Class CtrMiniCad
         m_cad.LivAttAllineamento(al)
         Ridisegna(True, False)
     End Sub
-    Public Sub CadAllineamento(ByVal ao As G3d.AllinOriz)
+    Public Sub CadAllineamento(ByVal ao As G2d.AllinOriz)
         m_cad.LivAttAllineamento(ao)
         Ridisegna(True, False)
     End Sub
-    Public Sub CadAllineamento(ByVal av As G3d.AllinVert)
+    Public Sub CadAllineamento(ByVal av As G2d.AllinVert)
         m_cad.LivAttAllineamento(av)
         Ridisegna(True, False)
     End Sub
@@ -1294,11 +1294,11 @@ Partial Public Class CtrMiniCad
         m_cad.EleAllineamento(al, Cad.EleStato.Selezionato Or Cad.EleStato.NodiAttivi)
         Ridisegna(True, False)
     End Sub
-    Public Sub CadSelEleAllineamento(ByVal ao As G3d.AllinOriz)
+    Public Sub CadSelEleAllineamento(ByVal ao As G2d.AllinOriz)
         m_cad.EleAllineamento(ao, Cad.EleStato.Selezionato Or Cad.EleStato.NodiAttivi)
         Ridisegna(True, False)
     End Sub
-    Public Sub CadSelEleAllineamento(ByVal av As G3d.AllinVert)
+    Public Sub CadSelEleAllineamento(ByVal av As G2d.AllinVert)
         m_cad.EleAllineamento(av, Cad.EleStato.Selezionato Or Cad.EleStato.NodiAttivi)
         Ridisegna(True, False)
     End Sub

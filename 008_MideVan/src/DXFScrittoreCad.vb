@@ -966,9 +966,9 @@ Friend NotInheritable Class DXFScrittoreCad
       ScriviParametroReal(50, 180.0# * e.RotationAngle / Math.PI)
     End If
     Select Case e.Justification.AllinOr
-      Case G3d.AllinOriz.Centro
+      Case G2d.AllinOriz.Centro
         ScriviParametroInt(72, 1)
-      Case G3d.AllinOriz.Destra
+      Case G2d.AllinOriz.Destra
         ScriviParametroInt(72, 0)
       Case Else
         ScriviParametroInt(72, 2)
@@ -980,9 +980,9 @@ Friend NotInheritable Class DXFScrittoreCad
     ScriviParametroReal(31, 0.0#)
     ScriviParametroStr(100, "AcDbText")
     Select Case e.Justification.AllinVe
-      Case G3d.AllinVert.Sopra
+      Case G2d.AllinVert.Sopra
         ScriviParametroInt(73, 1)
-      Case G3d.AllinVert.Sotto
+      Case G2d.AllinVert.Sotto
         ScriviParametroInt(73, 3)
       Case Else
         ScriviParametroInt(73, 2)
@@ -1048,31 +1048,31 @@ Friend NotInheritable Class DXFScrittoreCad
     ' Attachment point 1..9 reads row by row: top 1-3, middle 4-6, bottom 7-9, left to right. A
     ' combination not listed writes no group 71.
     Select Case e.AttachmentPoint.AllinOr
-      Case G3d.AllinOriz.Centro
+      Case G2d.AllinOriz.Centro
         Select Case e.AttachmentPoint.AllinVe
-          Case G3d.AllinVert.Centro
+          Case G2d.AllinVert.Centro
             ScriviParametroInt(71, 5)
-          Case G3d.AllinVert.Sopra
+          Case G2d.AllinVert.Sopra
             ScriviParametroInt(71, 2)
-          Case G3d.AllinVert.Sotto
+          Case G2d.AllinVert.Sotto
             ScriviParametroInt(71, 8)
         End Select
-      Case G3d.AllinOriz.Destra
+      Case G2d.AllinOriz.Destra
         Select Case e.AttachmentPoint.AllinVe
-          Case G3d.AllinVert.Centro
+          Case G2d.AllinVert.Centro
             ScriviParametroInt(71, 6)
-          Case G3d.AllinVert.Sopra
+          Case G2d.AllinVert.Sopra
             ScriviParametroInt(71, 3)
-          Case G3d.AllinVert.Sotto
+          Case G2d.AllinVert.Sotto
             ScriviParametroInt(71, 9)
         End Select
-      Case G3d.AllinOriz.Sinistra
+      Case G2d.AllinOriz.Sinistra
         Select Case e.AttachmentPoint.AllinVe
-          Case G3d.AllinVert.Centro
+          Case G2d.AllinVert.Centro
             ScriviParametroInt(71, 4)
-          Case G3d.AllinVert.Sopra
+          Case G2d.AllinVert.Sopra
             ScriviParametroInt(71, 1)
-          Case G3d.AllinVert.Sotto
+          Case G2d.AllinVert.Sotto
             ScriviParametroInt(71, 7)
         End Select
     End Select

@@ -4,12 +4,38 @@ Imports System.Xml
 
 ''' <summary>
 ''' Geometria piana: tipi e funzioni sui punti, vettori, segmenti, rette, raggi, archi, cerchi e
-''' poligoni del piano (le figure G2d* ne fanno uso). Gli enumerati degli allineamenti e degli assi
-''' sono quelli del modulo G3d.
+''' poligoni del piano (le figure G2d* ne fanno uso). Gli enumerati degli assi e degli allineamenti
+''' orizzontale e verticale sono definiti qui e li usa anche il modulo G3d.
 ''' </summary>
 Public Module G2d
 
 #Region " Tipi "
+	''' <summary>Enumera gli assi cartesiani</summary>
+	<System.Serializable()> Public Enum AsseCartesiano As Integer
+		''' <summary>
+		''' Nessuno is 0, so a default AsseCartesiano means no axis.
+		''' </summary>
+		Nessuno = 0
+		AsseX = 1
+		AsseY = 2
+		AsseZ = 3
+	End Enum
+	''' <summary>Enumera le posizioni relative ortogonali rispetto ad un centro</summary>
+	<System.Serializable()> Public Enum AllinOriz As Integer
+		''' <summary>
+		''' -1, 0 and 1 give the position on each axis relative to the centre. The same integers are
+		''' written to XML, so they must not change.
+		''' </summary>
+		Sinistra = -1
+		Centro = 0
+		Destra = 1
+	End Enum
+	''' <summary>Enumera le posizioni relative ortogonali rispetto ad un centro</summary>
+	<System.Serializable()> Public Enum AllinVert As Integer
+		Sotto = -1
+		Centro = 0
+		Sopra = 1
+	End Enum
     ''' <summary>Forma di una sezione o di un'impronta</summary>
     ''' <remarks>Rettangolo/Ret e Cerchio/Cer sono altri nomi degli stessi valori</remarks>
     <System.Serializable()> Public Enum Forma As Integer

@@ -202,7 +202,7 @@ Public NotInheritable Class G2dPoligono
     ''' <param name="h"> Fattore di scala verticale del diagramma.</param>
     ''' <param name="allv">Indicazione sull'allineamento verticale del diagramma.</param>
     Public Shared Function DiagrammaLineare(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal v0 As Double, ByVal v1 As Double, _
-                                            ByVal h As Double, ByVal allv As G3d.AllinVert) As G2dPoligono
+                                            ByVal h As Double, ByVal allv As G2d.AllinVert) As G2dPoligono
 
         Dim a0 As G2dPunto = Nothing, a1 As G2dPunto = Nothing
         Dim vd As G2dVettore
@@ -238,7 +238,7 @@ Public NotInheritable Class G2dPoligono
     Public Shared Function DiagrammaLineare(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, _
                                             ByVal x As IList(Of Double), ByVal v As IList(Of Double), _
                                             ByVal h As Double, ByVal inv As Boolean, _
-                                            ByVal allv As G3d.AllinVert) As G2dPoligono
+                                            ByVal allv As G2d.AllinVert) As G2dPoligono
 
         Dim n As Integer = Math.Min(x.Count, v.Count)
         Dim a(n - 1) As G2dPunto
@@ -280,7 +280,7 @@ Public NotInheritable Class G2dPoligono
     Public Shared Function DiagrammaLineare(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, _
                                             ByVal x As IList(Of Double), ByVal v As IList(Of Double), _
                                             ByVal cvp As Double, ByVal cvn As Double, _
-                                            ByVal allv As G3d.AllinVert) As G2dPoligono
+                                            ByVal allv As G2d.AllinVert) As G2dPoligono
 
         Dim n As Integer = Math.Min(x.Count, v.Count)
         Dim a(n - 1) As G2dPunto

@@ -31,7 +31,7 @@ Public NotInheritable Class G2dPolilinea
    ''' <param name="allv">Allineamento verticale dell'asse X rispetto al valore h</param>
    Public Shared Function DiagrammaLineare(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, _
                                            ByVal v0 As Double, ByVal v1 As Double, _
-                                           ByVal h As Double, ByVal allv As G3d.AllinVert) As G2dPolilinea
+                                           ByVal h As Double, ByVal allv As G2d.AllinVert) As G2dPolilinea
       Dim p00 As G2dPunto, p10 As G2dPunto, vx As G2dVettore
       ' Returns Nothing when PuntiSuDiagramma fails.
       If Not G2d.PuntiSuDiagramma(p0, p1, v0, v1, h, allv, vx, p00, p10) Then Return Nothing
@@ -52,7 +52,7 @@ Public NotInheritable Class G2dPolilinea
    ''' <param name="allv">Allineamento verticale dell'asse X rispetto al diagramma</param>
    Public Shared Function DiagrammaLineare(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, _
                                            ByVal x As IList(Of Double), ByVal v As IList(Of Double), _
-                                           ByVal h As Double, ByVal inv As Boolean, ByVal allv As G3d.AllinVert) As G2dPolilinea
+                                           ByVal h As Double, ByVal inv As Boolean, ByVal allv As G2d.AllinVert) As G2dPolilinea
       ' Only the first min(x.Count, v.Count) pairs are used; extra entries in the longer list
       ' are ignored.
       Dim n As Integer = Math.Min(x.Count, v.Count)
@@ -75,7 +75,7 @@ Public NotInheritable Class G2dPolilinea
    Public Shared Function DiagrammaLineare(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, _
                                            ByVal x As IList(Of Double), ByVal v As IList(Of Double), _
                                            ByVal cvp As Double, ByVal cvn As Double, _
-                                           ByVal allv As G3d.AllinVert) As G2dPolilinea
+                                           ByVal allv As G2d.AllinVert) As G2dPolilinea
       ' Same pairing rule as above: the shorter of x and v sets the vertex count.
       Dim n As Integer = Math.Min(x.Count, v.Count)
       DiagrammaLineare = New G2dPolilinea(n)

@@ -364,8 +364,8 @@ Public NotInheritable Class G2dTrasf
     '''<param name="ave">Specifica le modalità di allineamento verticale</param>
     Public Sub ImpRettangoliAll(ByVal r0min As G2dPunto, ByVal r0max As G2dPunto, _
                                 ByVal r1min As G2dPunto, ByVal r1max As G2dPunto, _
-                                ByVal s As Double, ByVal aor As G3d.AllinOriz, _
-                                ByVal ave As G3d.AllinVert)
+                                ByVal s As Double, ByVal aor As G2d.AllinOriz, _
+                                ByVal ave As G2d.AllinVert)
         ' A zero extent makes the product zero, which takes the +s branch.
         If (r0max.x - r0min.x) * (r1max.x - r1min.x) < 0 Then
             m_a(0, 0) = -s
@@ -379,24 +379,24 @@ Public NotInheritable Class G2dTrasf
         End If
         m_a(0, 1) = 0.0 : m_a(1, 0) = 0.0
         Select Case aor
-            Case G3d.AllinOriz.Destra
+            Case G2d.AllinOriz.Destra
                 ' Right alignment carries r1max.x onto r0max.x; left alignment carries r1min.x
                 ' onto r0min.x.
                 m_a(0, 2) = r0max.x - r1max.x * m_a(0, 0)
-            Case G3d.AllinOriz.Sinistra
+            Case G2d.AllinOriz.Sinistra
                 m_a(0, 2) = r0min.x - r1min.x * m_a(0, 0)
             ' Case Else also catches any value other than Destra and Sinistra, and that value is
             ' treated as centred.
-            Case Else 'G3d.AllinOriz.Centro
+            Case Else 'G2d.AllinOriz.Centro
                 m_a(0, 2) = 0.5 * (r0max.x + r0min.x - _
                                     (r1max.x + r1min.x) * m_a(0, 0))
         End Select
         Select Case ave
-            Case G3d.AllinVert.Sopra
+            Case G2d.AllinVert.Sopra
                 m_a(1, 2) = r0max.y - r1max.y * m_a(1, 1)
-            Case G3d.AllinVert.Sotto
+            Case G2d.AllinVert.Sotto
                 m_a(1, 2) = r0min.y - r1min.y * m_a(1, 1)
-            Case Else 'G3d.AllinVert.Centro
+            Case Else 'G2d.AllinVert.Centro
                 m_a(1, 2) = 0.5 * (r0max.y + r0min.y - _
                                     (r1max.y + r1min.y) * m_a(1, 1))
         End Select

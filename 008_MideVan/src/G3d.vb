@@ -4,32 +4,6 @@ Imports System.Xml
 Imports IS_Risorse
 Public Module G3d
 #Region " Enumerati "
-	''' <summary>Enumera gli assi cartesiani</summary>
-	<System.Serializable()> Public Enum AsseCartesiano As Integer
-		''' <summary>
-		''' Nessuno is 0, so a default AsseCartesiano means no axis.
-		''' </summary>
-		Nessuno = 0
-		AsseX = 1
-		AsseY = 2
-		AsseZ = 3
-	End Enum
-	''' <summary>Enumera le posizioni relative ortogonali rispetto ad un centro</summary>
-	<System.Serializable()> Public Enum AllinOriz As Integer
-		''' <summary>
-		''' -1, 0 and 1 give the position on each axis relative to the centre. The same integers are
-		''' written to XML, so they must not change.
-		''' </summary>
-		Sinistra = -1
-		Centro = 0
-		Destra = 1
-	End Enum
-	''' <summary>Enumera le posizioni relative ortogonali rispetto ad un centro</summary>
-	<System.Serializable()> Public Enum AllinVert As Integer
-		Sotto = -1
-		Centro = 0
-		Sopra = 1
-	End Enum
 	''' <summary>Enumera le posizioni relative ortogonali rispetto ad un centro</summary>
 	<System.Serializable()> Public Enum AllinProf As Integer
 		Dietro = -1

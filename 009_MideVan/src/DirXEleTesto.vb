@@ -172,10 +172,10 @@ Imports Microsoft.DirectX.Direct3D
 
     ' Traslazione relativa all'allineamento orizzontale
     Select Case m_all.AllinOr
-    Case G3d.AllinOriz.Sinistra
+    Case G2d.AllinOriz.Sinistra
       v.u = -m_mrf.X
 
-    Case G3d.AllinOriz.Destra
+    Case G2d.AllinOriz.Destra
       v.u = skq - (m_mrf.Width + m_mrf.X)
 
     Case Else
@@ -185,9 +185,9 @@ Imports Microsoft.DirectX.Direct3D
 
     ' Traslazione relativa all'allineamento verticale
     Select Case m_all.AllinVe
-    Case G3d.AllinVert.Sopra
+    Case G2d.AllinVert.Sopra
       v.w = -m_mrf.Height
-    Case G3d.AllinVert.Sotto
+    Case G2d.AllinVert.Sotto
       v.w = 0.0
     Case Else
       v.w = -0.5 * m_mrf.Height

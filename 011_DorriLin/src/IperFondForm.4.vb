@@ -79,9 +79,9 @@ Partial Public Class IperFondForm
         Select Case m_db.Modello.Dati.FonRetAsseRotazione
             ' Combo positions: 1 = X axis, 2 = Y axis, 0 = any other value. The item order in
             ' c_fon_ret_ass must match.
-            Case G3d.AsseCartesiano.AsseX
+            Case G2d.AsseCartesiano.AsseX
                 Me.c_fon_ret_ass.SelectedIndex = 1
-            Case G3d.AsseCartesiano.AsseY
+            Case G2d.AsseCartesiano.AsseY
                 Me.c_fon_ret_ass.SelectedIndex = 2
             Case Else
                 Me.c_fon_ret_ass.SelectedIndex = 0

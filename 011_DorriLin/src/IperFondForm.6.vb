@@ -115,9 +115,9 @@ Partial Public Class IperFondForm
             ' CtrlAggiorna). Any other index, such as -1 with nothing selected, leaves the axis
             ' unchanged. The refresh still runs.
             Select Case c_fon_ret_ass.SelectedIndex
-                Case 0 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.Nessuno
-                Case 1 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.AsseX
-                Case 2 : m_db.Modello.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.AsseY
+                Case 0 : m_db.Modello.Dati.FonRetAsseRotazione = G2d.AsseCartesiano.Nessuno
+                Case 1 : m_db.Modello.Dati.FonRetAsseRotazione = G2d.AsseCartesiano.AsseX
+                Case 2 : m_db.Modello.Dati.FonRetAsseRotazione = G2d.AsseCartesiano.AsseY
             End Select
         Catch ex As Exception
         End Try

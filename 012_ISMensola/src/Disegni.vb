@@ -76,7 +76,7 @@ Module Disegni
         csq.DimensioniPuntaFreccia = 1
         csq.AdattaTesto = False
 
-        aq = New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sotto)
+        aq = New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Sotto)
 
         ' v is the edge direction turned 90 degrees with length distq. It sets how far each
         ' dimension line sits from the edge it measures, and it is reused unchanged for the next
@@ -162,7 +162,7 @@ Module Disegni
 
         dis.Stili.AttivaStileTratto(0)
         dis.Stili.AttivaStileRetino(0)
-        Dim aRaggio As New G2d.Allineamento(G3d.AllinOriz.Centro, G3d.AllinVert.Sotto)
+        Dim aRaggio As New G2d.Allineamento(G2d.AllinOriz.Centro, G2d.AllinVert.Sotto)
         Dim csv As CadStileVettore = dis.Stili.AggiungiStileVettore(1, "Arial", True)
         csv.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
         csv.ScalaAstaDaModulo = 1

@@ -167,7 +167,7 @@ Module Verifica
         PP = G2d.PuntoSuArco(P2, P2.Traslato(-Raggio, 0), phi, 0.5)
         ' Label and arc are drawn only for angles below about pi/2 radians.
         If phi < 1.5707 Then
-            Dim align As New G2d.Allineamento(G3d.AllinOriz.Destra, G3d.AllinVert.Sotto)
+            Dim align As New G2d.Allineamento(G2d.AllinOriz.Destra, G2d.AllinVert.Sotto)
             If dis IsNot Nothing Then
                 dis.AggiungiTesto(PP, String.Format("Ø = {0:N1} °", phi / Math.PI * 180), 0, align, , Drawing.Color.Black)
                 dis.AggiungiArco(P2.Traslato(VM), PP, P2.Traslato(-Raggio, 0), , System.Drawing.Color.Black)
@@ -184,7 +184,7 @@ Module Verifica
         Dim vm1 As New G2dVettore(P3, P2)
         Dim angolo As Double = vm1.Angolo
 
-        Dim align1 As New G2d.Allineamento(G3d.AllinOriz.Sinistra, G3d.AllinVert.Centro)
+        Dim align1 As New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Centro)
         If dis IsNot Nothing Then
             dis.AggiungiTesto(pm, String.Format("{0:N2} daN", clc_D(ind)), angolo, align1, , System.Drawing.Color.Black)
         End If

@@ -207,7 +207,7 @@ Public Class DorriLinTests
         d.FonRetLatoX = 200
         Assert.Equal("La fondazione ha rotazione eccessiva.", Assert.Throws(Of ErrDatoInadattoException)(Sub() d.FonRetAngoloRotazione = 85).Message)
         d.FonRetAngoloRotazione = 10
-        d.FonRetAsseRotazione = G3d.AsseCartesiano.AsseY
+        d.FonRetAsseRotazione = G2d.AsseCartesiano.AsseY
         ' A circular footing counts its diameter, no longer its sides.
         d.ControllaOgniDatoInserito = False
         d.FonForma = G2d.Forma.Circolare

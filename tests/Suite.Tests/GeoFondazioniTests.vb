@@ -27,9 +27,9 @@ Friend Class PlintoProva
             Return 0
         End Get
     End Property
-    Public ReadOnly Property AsseRotazione As G3d.AsseCartesiano Implements IGeoFondSupInclinata.AsseRotazione
+    Public ReadOnly Property AsseRotazione As G2d.AsseCartesiano Implements IGeoFondSupInclinata.AsseRotazione
         Get
-            Return G3d.AsseCartesiano.AsseX
+            Return G2d.AsseCartesiano.AsseX
         End Get
     End Property
     Public Function PareteXNeg() As G3dFacciaRett() Implements IGeoFondSupRettangolare.PareteXNeg

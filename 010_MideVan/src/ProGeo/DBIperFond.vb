@@ -713,7 +713,7 @@ Namespace ProGeo
             Me.m_mod.Dati.FonRetLatoY = ly
             Me.m_mod.Dati.FonAltezza = lz
             Me.m_mod.Dati.FonRetAngoloRotazione = 0.0
-            Me.m_mod.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.AsseX
+            Me.m_mod.Dati.FonRetAsseRotazione = G2d.AsseCartesiano.AsseX
 
             Me.m_mod.Dati.FonSottofondoAltezza = opzd.SottofondoAltezza
             Me.m_mod.Dati.FonSottofondoFuoriuscita = opzd.SottofondoFuoriuscita
@@ -1429,7 +1429,7 @@ Namespace ProGeo
             Me.m_mod.Dati.FonRetLatoY = ddan
             Me.m_mod.Dati.FonAltezza = lv
             Me.m_mod.Dati.FonRetAngoloRotazione = 0.0
-            Me.m_mod.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.AsseX
+            Me.m_mod.Dati.FonRetAsseRotazione = G2d.AsseCartesiano.AsseX
 
             Me.m_mod.Dati.FonSottofondoAltezza = opzd.SottofondoAltezza
             Me.m_mod.Dati.FonSottofondoFuoriuscita = opzd.SottofondoFuoriuscita
@@ -2282,7 +2282,7 @@ Namespace ProGeo
             Me.m_mod.Dati.FonRetLatoY = lxd2
             Me.m_mod.Dati.FonAltezza = fz
             Me.m_mod.Dati.FonRetAngoloRotazione = 0.0
-            Me.m_mod.Dati.FonRetAsseRotazione = G3d.AsseCartesiano.AsseX
+            Me.m_mod.Dati.FonRetAsseRotazione = G2d.AsseCartesiano.AsseX
 
             Me.m_mod.Dati.FonSottofondoAltezza = opzd.SottofondoAltezza
             Me.m_mod.Dati.FonSottofondoFuoriuscita = opzd.SottofondoFuoriuscita
