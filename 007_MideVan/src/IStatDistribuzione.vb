@@ -9,7 +9,5 @@ Public Interface IStatDistribuzione
     ReadOnly Property ScartoQuadraticoMedio As Double
     ''' <summary>Densità di probabilità in x.</summary>
     Function DensitaProbabilita(ByVal x As Double) As Double
-    ''' <summary>Probabilità di un valore non superiore a x.</summary>
-    Function DistribuzioneCumulativa(ByVal x As Double) As Double
 
 End Interface

@@ -30,11 +30,6 @@
         Return Math.Exp(-0.5R * u * u) / (m_s * Math.Sqrt(2.0R * Math.PI))
     End Function
 
-    Public Function DistribuzioneCumulativa(ByVal x As Double) As Double Implements IStatDistribuzione.DistribuzioneCumulativa
-        If m_s <= 0.0R Then Return If(x < m_m, 0.0R, 1.0R)
-        Return DistribuzioneCumulativaStandard((x - m_m) / m_s)
-    End Function
-
     ''' <summary>Funzione di ripartizione della normale standard.</summary>
     Public Shared Function DistribuzioneCumulativaStandard(ByVal u As Double) As Double
         Return 0.5R * Erfc(-u / Math.Sqrt(2.0R))

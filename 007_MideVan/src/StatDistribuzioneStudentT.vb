@@ -28,23 +28,12 @@
         End Get
     End Property
 
-    Public ReadOnly Property GradiLiberta As Integer
-        Get
-            Return m_n
-        End Get
-    End Property
-
     Public Function DensitaProbabilita(ByVal x As Double) As Double Implements IStatDistribuzione.DensitaProbabilita
         If m_n < 1 OrElse m_s <= 0.0R Then Return 0.0R
         Dim t As Double = (x - m_m) / m_s
         Dim n As Double = m_n
         Dim lc As Double = LnGamma((n + 1.0R) / 2.0R) - LnGamma(n / 2.0R) - 0.5R * Math.Log(n * Math.PI)
         Return Math.Exp(lc - (n + 1.0R) / 2.0R * Math.Log(1.0R + t * t / n)) / m_s
-    End Function
-
-    Public Function DistribuzioneCumulativa(ByVal x As Double) As Double Implements IStatDistribuzione.DistribuzioneCumulativa
-        If m_s <= 0.0R Then Return If(x < m_m, 0.0R, 1.0R)
-        Return DistribuzioneCumulativaStandard(m_n, (x - m_m) / m_s)
     End Function
 
     ''' <summary>Funzione di ripartizione della t standard con n gradi di libertà.</summary>
