@@ -17,16 +17,4 @@
             m_v(i) = value
         End Set
     End Property
-
-    ''' <summary>Numero di elementi.</summary>
-    Public ReadOnly Property Dimensione() As Integer
-        Get
-            Return m_v.Length
-        End Get
-    End Property
-
-    ''' <summary>Azzera tutti gli elementi.</summary>
-    Public Sub VetZero()
-        Array.Clear(m_v, 0, m_v.Length)
-    End Sub
 End Class
