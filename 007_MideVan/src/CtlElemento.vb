@@ -38,12 +38,6 @@ Imports System.Xml
         End Set
     End Property
 
-    ''' <summary>Registra una scelta dell'elemento adesso.</summary>
-    Public Sub CtlScelto()
-        m_ns += 1
-        m_du = Date.Now
-    End Sub
-
     Protected Friend Shared Function ConfrontaPerNumeroScelteCres(ByVal x As CtlElemento, ByVal y As CtlElemento) As Integer
         Return x.m_ns.CompareTo(y.m_ns)
     End Function
