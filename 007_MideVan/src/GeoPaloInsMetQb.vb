@@ -860,10 +860,6 @@ Public NotInheritable Class GeoPaloInsMetQb
   Public Sub Attiva(ByVal m As Geo.MCalPaloQb, ByVal at As Boolean)
     If m <> Geo.MCalPaloQb.Disattiva Then m_att(m) = at
   End Sub
-  Public Sub Attiva(ByVal m As Geo.MCalPaloQb, ByVal at As Boolean, ByVal co As Double)
-    Attiva(m, at)
-    m_coe(m) = co
-  End Sub
   Public Sub AttivaTutti(ByVal at As Boolean)
     For Each m As Geo.MCalPaloQb In m_tutti
       m_att(m) = at
@@ -926,9 +922,6 @@ Public NotInheritable Class GeoPaloInsMetQb
     Return Calcola(dp, -1, osic, orel, eer)
   End Function
 
-  Public Function CalcolaQaac(ByVal dp As GeoDatiPalo, ByVal iaac As Integer, ByVal osic As GeoPalo.OpzCalcolo, ByVal orel As GeoPalo.OpzRelazione) As Boolean
-    Return CalcolaQaac(dp, iaac, osic, orel, Err.PattumieraErroriEsteso)
-  End Function
   ''' <summary>Come <see cref="CalcolaQb"/>, per l'allargamento anulare iaac.</summary>
   Public Function CalcolaQaac(ByVal dp As GeoDatiPalo, ByVal iaac As Integer, ByVal osic As GeoPalo.OpzCalcolo, ByVal orel As GeoPalo.OpzRelazione, ByVal eer As IErrAscoltatoreEsteso) As Boolean
     Return Calcola(dp, iaac, osic, orel, eer)
