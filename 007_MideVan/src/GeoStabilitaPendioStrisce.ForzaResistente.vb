@@ -39,7 +39,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
             Next
             If m_rm > 0 Then r = Math.Min(r, m_rm)
             Dim v As New G2dVettore(m_tr(i).P0, m_tr(i).P1)
-            Dim lv As Double = Math.Sqrt(v.u * v.u + v.v * v.v)
+            Dim lv As Double = v.Modulo
             If lv <= 0 Then Return False
             Dim s As Double = If(v.u < 0, -1.0, 1.0)
             rf = New G2dVettore(s * r * v.u / lv, s * r * v.v / lv)
