@@ -11,13 +11,9 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
     ''' segment-type origin) and the statistics of those distances.
     '''</summary>
     Public NotInheritable Class DatiAnalisiPuntiDisgaggio
-        Private m_itr()() As Integer = New Integer()() {}
         Private m_pfin()() As G3dPunto = New G3dPunto()() {}
         Private m_dist()() As Double = New Double()() {}
         Private m_ind() As StatIndici = New StatIndici() {}
-
-        Friend Sub New()
-        End Sub
 
         Friend Sub New(ByVal dtr As DatiAnalisiTraiettorie, ByVal pud As IList(Of DatiPuntoDisgaggio))
             Calcola(dtr, pud)
@@ -25,11 +21,10 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
 
         Friend Sub Calcola(ByVal dtr As DatiAnalisiTraiettorie, ByVal pud As IList(Of DatiPuntoDisgaggio))
             Dim n As Integer = If(pud Is Nothing, 0, pud.Count)
-            Dim litr(n - 1) As List(Of Integer)
             Dim lpf(n - 1) As List(Of G3dPunto)
             Dim ldi(n - 1) As List(Of Double)
             For ip As Integer = 0 To n - 1
-                litr(ip) = New List(Of Integer) : lpf(ip) = New List(Of G3dPunto) : ldi(ip) = New List(Of Double)
+                lpf(ip) = New List(Of G3dPunto) : ldi(ip) = New List(Of Double)
             Next
             If dtr IsNot Nothing Then
                 For itr As Integer = 0 To dtr.NumeroTraiettorie - 1
@@ -38,14 +33,12 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
                     Dim ip As Integer = tr.Masso.IndiceOrigine
                     If ip < 0 OrElse ip >= n Then Continue For
                     Dim pf As G3dPunto = tr(tr.NumeroEventi - 1).Punto
-                    litr(ip).Add(itr)
                     lpf(ip).Add(pf)
                     ldi(ip).Add(DistanzaOrizzontale(pud(ip), pf))
                 Next
             End If
-            ReDim m_itr(n - 1) : ReDim m_pfin(n - 1) : ReDim m_dist(n - 1) : ReDim m_ind(n - 1)
+            ReDim m_pfin(n - 1) : ReDim m_dist(n - 1) : ReDim m_ind(n - 1)
             For ip As Integer = 0 To n - 1
-                m_itr(ip) = litr(ip).ToArray()
                 m_pfin(ip) = lpf(ip).ToArray()
                 m_dist(ip) = ldi(ip).ToArray()
                 m_ind(ip) = New StatIndici()
@@ -70,20 +63,14 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
 
         Public ReadOnly Property NumeroPunti() As Integer
             Get
-                Return m_itr.Length
+                Return m_dist.Length
             End Get
         End Property
 
         '''<summary>Number of active trajectories started from release point ip.</summary>
         Default Public ReadOnly Property NumeroTraiettorie(ByVal ip As Integer) As Integer
             Get
-                Return m_itr(ip).Length
-            End Get
-        End Property
-
-        Public ReadOnly Property IndiceTraiettoria(ByVal ip As Integer, ByVal k As Integer) As Integer
-            Get
-                Return m_itr(ip)(k)
+                Return m_dist(ip).Length
             End Get
         End Property
 
