@@ -58,12 +58,8 @@
 
     Protected Overrides Function ValoreMetodo(ByVal str As IGeoSondaggioVerticale, ByVal prova As IGeoProvaCPT, ByVal i As Integer, ByVal m As Geo.CptCorrelazioneFi, ByVal opz As GeoInterpretazione.OpzCalcoloCpt) As Double
         Dim z As Double = prova(i)
-        Dim ter As GeoTerreno = TerrenoQuota(str, z)
-        Dim sv As Double = str.TensSigmav(z)
         Dim s1v As Double = str.TensSigma1v(z)
         Dim qc As Double = GeoInterpretazione.CalcolaQc(str, prova, i, opz)
-        Dim qt As Double = GeoInterpretazione.CalcolaQt(str, prova, i, opz)
-        Dim u2 As Double = Geo.U2Ind(prova, i)
         Select Case m
             Case Geo.CptCorrelazioneFi.DurgunogluMitchell75 : Return GeoInterpretazione.CptFiDurgunogluMitchell75(qc, s1v)
             Case Geo.CptCorrelazioneFi.RobertsonCampanella83 : Return GeoInterpretazione.CptFiRobertsonCampanella83(qc, s1v)

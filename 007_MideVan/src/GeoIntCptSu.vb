@@ -112,9 +112,7 @@
 
     Protected Overrides Function ValoreMetodo(ByVal str As IGeoSondaggioVerticale, ByVal prova As IGeoProvaCPT, ByVal i As Integer, ByVal m As Geo.CptCorrelazioneSu, ByVal opz As GeoInterpretazione.OpzCalcoloCpt) As Double
         Dim z As Double = prova(i)
-        Dim ter As GeoTerreno = TerrenoQuota(str, z)
         Dim sv As Double = str.TensSigmav(z)
-        Dim s1v As Double = str.TensSigma1v(z)
         Dim qc As Double = GeoInterpretazione.CalcolaQc(str, prova, i, opz)
         Dim qt As Double = GeoInterpretazione.CalcolaQt(str, prova, i, opz)
         Dim u2 As Double = Geo.U2Ind(prova, i)

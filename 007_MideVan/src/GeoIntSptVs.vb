@@ -68,7 +68,6 @@
     Protected Overrides Function ValoreMetodo(ByVal str As IGeoSondaggioVerticale, ByVal prova As IGeoProvaSPT, ByVal i As Integer, ByVal m As Geo.SptCorrelazioneVs, ByVal opz As GeoInterpretazione.OpzCalcoloSpt) As Double
         Dim z As Double = prova(i)
         Dim ter As GeoTerreno = TerrenoQuota(str, z)
-        Dim sv As Double = str.TensSigmav(z)
         Dim s1v As Double = str.TensSigma1v(z)
         Dim n As Double = GeoInterpretazione.CalcolaNspt(str, prova, i, opz)
         Select Case m
