@@ -14,29 +14,8 @@ Partial Public Module GeoCadutaMassi3DDisegnoCad
                                   ByVal pud As IList(Of DatiPuntoDisgaggio), ByVal da As DatiAnalisi,
                                   ByVal dis As ICadDisegno, ByVal lim As G2dRett, ByVal opz As OpzioniProfilo)
     If dp Is Nothing OrElse dis Is Nothing Then Return
-    Dim fattLin As Single = CSng(lim.Diagonale) / 1000.0F * CSng(opz.CoefficienteLinee)
-    fattLin = Math.Max(fattLin, 0.00001F)
-
-    Dim stTratto As CadStileTratto
-    If Not dis.Stili.ContieneStileTratto(opz.Prefisso & "_Tratto0") Then
-      stTratto = dis.Stili.AggiungiStileTratto(opz.Prefisso & "_Tratto0", 1.0F, False)
-    Else
-      stTratto = dis.Stili.StileTratto(opz.Prefisso & "_Tratto0")
-    End If
-    stTratto.Tratto.Spessore = fattLin
-    stTratto.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
-    stTratto.UsaRiempimento = True
-    stTratto.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
-    stTratto.Riempimento.Colore = Drawing.Color.Black
-
-    Dim stRetino As CadStileRetino
-    If Not dis.Stili.ContieneStileRetino(opz.Prefisso & "_Retino0") Then
-      stRetino = dis.Stili.AggiungiStileRetino(opz.Prefisso & "_Retino0", False)
-    Else
-      stRetino = dis.Stili.StileRetino(opz.Prefisso & "_Retino0")
-    End If
-    stRetino.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
-    stRetino.UsaRiempimento = False
+    Dim stTratto As CadStileTratto = Nothing, stRetino As CadStileRetino = Nothing
+    StiliMappa(dis, opz.Prefisso, lim, opz.CoefficienteLinee, stTratto, stRetino)
 
     ' Triangles of the slope, in plan.
     For itri As Integer = 0 To dp.NumTriangoli - 1
@@ -93,6 +72,31 @@ Partial Public Module GeoCadutaMassi3DDisegnoCad
   Public Sub DisegnaMappaVersante(ByVal da As DatiAnalisi, ByVal dis As ICadDisegno, ByVal lim As G2dRett, ByVal opz As OpzioniProfilo)
     If da Is Nothing Then Return
     DisegnaMappaVersante(da.OriProfilo, da.OriTerreni, da.OriDisgaggi, da, dis, lim, opz)
+  End Sub
+
+  '' Outline style (filled black, line width from lim and coefLinee) and hatch style (no fill) of
+  '' the plan maps, fetched or added under prefisso.
+  Private Sub StiliMappa(ByVal dis As ICadDisegno, ByVal prefisso As String, ByVal lim As G2dRett, ByVal coefLinee As Double,
+                         ByRef stTratto As CadStileTratto, ByRef stRetino As CadStileRetino)
+    Dim fattLin As Single = Math.Max(CSng(lim.Diagonale) / 1000.0F * CSng(coefLinee), 0.00001F)
+    If Not dis.Stili.ContieneStileTratto(prefisso & "_Tratto0") Then
+      stTratto = dis.Stili.AggiungiStileTratto(prefisso & "_Tratto0", 1.0F, False)
+    Else
+      stTratto = dis.Stili.StileTratto(prefisso & "_Tratto0")
+    End If
+    stTratto.Tratto.Spessore = fattLin
+    stTratto.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+    stTratto.UsaRiempimento = True
+    stTratto.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
+    stTratto.Riempimento.Colore = Drawing.Color.Black
+
+    If Not dis.Stili.ContieneStileRetino(prefisso & "_Retino0") Then
+      stRetino = dis.Stili.AggiungiStileRetino(prefisso & "_Retino0", False)
+    Else
+      stRetino = dis.Stili.StileRetino(prefisso & "_Retino0")
+    End If
+    stRetino.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+    stRetino.UsaRiempimento = False
   End Sub
 
 End Module

@@ -22,26 +22,8 @@ Partial Public Module GeoCadutaMassi3DDisegnoCad
     If opz.TipoGrafico <> ClasseZonazione.RaggioDistacco AndAlso opz.TipoGrafico <> ClasseZonazione.DistanzaDistacco Then Return
     Dim pud As DatiPuntoDisgaggio = da.OriDisgaggio(ip)
 
-    Dim fattLin As Single = Math.Max(CSng(lim.Diagonale) / 1000.0F * CSng(opz.CoefficienteLinee), 0.00001F)
-    Dim stTratto As CadStileTratto
-    If Not dis.Stili.ContieneStileTratto(opz.Prefisso & "_Tratto0") Then
-      stTratto = dis.Stili.AggiungiStileTratto(opz.Prefisso & "_Tratto0", 1.0F, False)
-    Else
-      stTratto = dis.Stili.StileTratto(opz.Prefisso & "_Tratto0")
-    End If
-    stTratto.Tratto.Spessore = fattLin
-    stTratto.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
-    stTratto.UsaRiempimento = True
-    stTratto.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
-    stTratto.Riempimento.Colore = Drawing.Color.Black
-    Dim stRetino As CadStileRetino
-    If Not dis.Stili.ContieneStileRetino(opz.Prefisso & "_Retino0") Then
-      stRetino = dis.Stili.AggiungiStileRetino(opz.Prefisso & "_Retino0", False)
-    Else
-      stRetino = dis.Stili.StileRetino(opz.Prefisso & "_Retino0")
-    End If
-    stRetino.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
-    stRetino.UsaRiempimento = False
+    Dim stTratto As CadStileTratto = Nothing, stRetino As CadStileRetino = Nothing
+    StiliMappa(dis, opz.Prefisso, lim, opz.CoefficienteLinee, stTratto, stRetino)
 
     Dim p0 As New G2dPunto(pud.Punto0.x, pud.Punto0.y)
     Dim p1 As G2dPunto = p0
