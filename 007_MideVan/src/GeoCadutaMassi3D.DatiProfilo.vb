@@ -25,13 +25,6 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
             End Get
         End Property
 
-        ''' <summary>Vertice i.</summary>
-        Public ReadOnly Property Vertice(ByVal i As Integer) As G3dPunto
-            Get
-                Return m_p(i)
-            End Get
-        End Property
-
         ''' <summary>Indice del tipo di terreno del triangolo itri.</summary>
         Public ReadOnly Property Terreno(ByVal itri As Integer) As Integer
             Get
