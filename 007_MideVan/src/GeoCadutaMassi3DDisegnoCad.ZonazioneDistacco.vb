@@ -89,28 +89,18 @@ Partial Public Module GeoCadutaMassi3DDisegnoCad
   '' with n points on each end cap.
   Private Function PoligonoDistanza(ByVal p0 As G2dPunto, ByVal p1 As G2dPunto, ByVal r As Double, ByVal n As Integer) As G2dPoligono
     Dim dx As Double = p1.x - p0.x, dy As Double = p1.y - p0.y
+    If dx = 0 AndAlso dy = 0 Then Return G2dPoligono.RegolareInscritto(2 * n, p0, New G2dPunto(p0.x + r, p0.y))
     Dim a0 As Double = Math.Atan2(dy, dx)
     Dim pts As New List(Of G2dPunto)
-    If dx = 0 AndAlso dy = 0 Then
-      For i As Integer = 0 To 2 * n - 1
-        Dim a As Double = 2 * Math.PI * i / (2 * n)
-        pts.Add(New G2dPunto(p0.x + r * Math.Cos(a), p0.y + r * Math.Sin(a)))
-      Next
-    Else
-      For i As Integer = 0 To n
-        Dim a As Double = a0 - Math.PI / 2 + Math.PI * i / n
-        pts.Add(New G2dPunto(p1.x + r * Math.Cos(a), p1.y + r * Math.Sin(a)))
-      Next
-      For i As Integer = 0 To n
-        Dim a As Double = a0 + Math.PI / 2 + Math.PI * i / n
-        pts.Add(New G2dPunto(p0.x + r * Math.Cos(a), p0.y + r * Math.Sin(a)))
-      Next
-    End If
-    Dim pol As New G2dPoligono(pts.Count)
-    For i As Integer = 0 To pts.Count - 1
-      pol.Vertice(i) = pts(i)
+    For i As Integer = 0 To n
+      Dim a As Double = a0 - Math.PI / 2 + Math.PI * i / n
+      pts.Add(New G2dPunto(p1.x + r * Math.Cos(a), p1.y + r * Math.Sin(a)))
     Next
-    Return pol
+    For i As Integer = 0 To n
+      Dim a As Double = a0 + Math.PI / 2 + Math.PI * i / n
+      pts.Add(New G2dPunto(p0.x + r * Math.Cos(a), p0.y + r * Math.Sin(a)))
+    Next
+    Return New G2dPoligono(pts)
   End Function
 
 End Module
