@@ -1,5 +1,5 @@
 ' Stand-in for Managed DirectX (Microsoft.DirectX.Direct3D.VertexBuffer), an outside library that is
-' not to be had here. Keeps the vertex bytes; Lock hands out a stream over them.
+' not to be had here. Keeps the vertex bytes (BufferDati).
 Option Strict On
 
 Imports System.Runtime.InteropServices
@@ -7,49 +7,16 @@ Imports System.Runtime.InteropServices
 Namespace Microsoft.DirectX.Direct3D
 
     Public NotInheritable Class VertexBuffer
-        Implements IDisposable
-
-        Friend ReadOnly Dati() As Byte
-        Private m_disp As Boolean
-
-        ''' <summary>Never raised by the stand-in: its data does not depend on a device that resets.</summary>
-        Public Event Created As EventHandler
+        Inherits BufferDati
 
         Public Sub New(ByVal typeVertexType As Type, ByVal numVerts As Integer, ByVal device As Device, _
                        ByVal usage As Usage, ByVal vertexFormat As VertexFormats, ByVal pool As Pool)
-            ReDim Dati(numVerts * Marshal.SizeOf(typeVertexType) - 1)
+            MyBase.New(New Byte(numVerts * Marshal.SizeOf(typeVertexType) - 1) {})
         End Sub
 
         ''' <summary>A view over bytes kept by a mesh; disposing the view leaves the mesh alone.</summary>
         Friend Sub New(ByVal dati() As Byte)
-            Me.Dati = dati
-        End Sub
-
-        ''' <summary>sizeToLock 0 locks from the offset to the end.</summary>
-        Public Function Lock(ByVal offsetToLock As Integer, ByVal sizeToLock As Integer, ByVal flags As LockFlags) As GraphicsStream
-            If m_disp Then Throw New ObjectDisposedException("VertexBuffer")
-            If sizeToLock = 0 Then sizeToLock = Dati.Length - offsetToLock
-            Return New GraphicsStream(Dati, offsetToLock, sizeToLock)
-        End Function
-
-        Public Sub Unlock()
-        End Sub
-
-        Public Sub SetData(ByVal data As Object, ByVal lockAtOffset As Integer, ByVal flags As LockFlags)
-            Lock(lockAtOffset, 0, flags).Write(data)
-        End Sub
-
-        Public Sub PreLoad()
-        End Sub
-
-        Public ReadOnly Property Disposed() As Boolean
-            Get
-                Return m_disp
-            End Get
-        End Property
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            m_disp = True
+            MyBase.New(dati)
         End Sub
     End Class
 
