@@ -156,7 +156,7 @@ Namespace Microsoft.Office.Interop.Word
             If m_stili.ContainsKey(Name) Then
                 Throw New ArgumentException("Il nome di stile """ & Name & """ esiste già.")
             End If
-            Dim s As New Style(Name, CType(Type, WdStyleType))
+            Dim s As New Style()
             m_stili.Add(Name, s)
             Return s
         End Function
@@ -176,14 +176,6 @@ Namespace Microsoft.Office.Interop.Word
         Private ReadOnly m_font As New Font()
         Private ReadOnly m_pf As New ParagraphFormat()
         Private ReadOnly m_tab As New TableStyle()
-
-        Friend Sub New(ByVal nome As String, ByVal tipo As WdStyleType)
-            NameLocal = nome
-            Type = tipo
-        End Sub
-
-        Public Property NameLocal() As String
-        Public ReadOnly Property Type() As WdStyleType
 
         Public ReadOnly Property Font() As Font
             Get
@@ -265,14 +257,8 @@ Namespace Microsoft.Office.Interop.Word
     End Class
 
     Public Class PageNumbers
-        Public Property Alignment() As WdPageNumberAlignment
-        Public Property ShowFirstPageNumber() As Boolean
-        Public Property Count() As Integer
-
+        ' The plain-text save has no pages: nothing is numbered.
         Public Function Add(ByVal PageNumberAlignment As Object, ByVal FirstPage As Object) As Object
-            Alignment = CType(PageNumberAlignment, WdPageNumberAlignment)
-            ShowFirstPageNumber = CBool(FirstPage)
-            Count += 1
             Return Me
         End Function
     End Class
