@@ -3,20 +3,12 @@
 ''' has been registered.
 ''' </summary>
 Public Class EstFrmInserisciCod
-    Inherits Form
+    Inherits EstFrmDialogo
 
     Private WithEvents c_ctr As New EstCtrInserisciCod()
 
     Public Sub New()
-        Text = "Registrazione"
-        StartPosition = FormStartPosition.CenterParent
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MinimizeBox = False
-        MaximizeBox = False
-        ShowInTaskbar = False
-        ClientSize = c_ctr.Size
-        c_ctr.Dock = DockStyle.Fill
-        Controls.Add(c_ctr)
+        Ospita("Registrazione", c_ctr)
     End Sub
 
     Public Property InfoTitolo() As String

@@ -3,20 +3,12 @@
 ''' once the request has been sent.
 ''' </summary>
 Public Class EstFrmRichiediCod
-    Inherits Form
+    Inherits EstFrmDialogo
 
     Private WithEvents c_ctr As New EstCtrRichiediCod()
 
     Public Sub New()
-        Text = "Richiesta codice di registrazione"
-        StartPosition = FormStartPosition.CenterParent
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MinimizeBox = False
-        MaximizeBox = False
-        ShowInTaskbar = False
-        ClientSize = c_ctr.Size
-        c_ctr.Dock = DockStyle.Fill
-        Controls.Add(c_ctr)
+        Ospita("Richiesta codice di registrazione", c_ctr)
     End Sub
 
     Public Property InfoTitolo() As String

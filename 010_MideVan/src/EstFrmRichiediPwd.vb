@@ -3,20 +3,12 @@
 ''' it closes once the request has been sent.
 ''' </summary>
 Public Class EstFrmRichiediPwd
-    Inherits Form
+    Inherits EstFrmDialogo
 
     Private WithEvents c_ctr As New EstCtrRichiediPwd()
 
     Public Sub New()
-        Text = "Richiesta password"
-        StartPosition = FormStartPosition.CenterParent
-        FormBorderStyle = FormBorderStyle.FixedDialog
-        MinimizeBox = False
-        MaximizeBox = False
-        ShowInTaskbar = False
-        ClientSize = c_ctr.Size
-        c_ctr.Dock = DockStyle.Fill
-        Controls.Add(c_ctr)
+        Ospita("Richiesta password", c_ctr)
     End Sub
 
     Public Property InfoTitolo() As String
