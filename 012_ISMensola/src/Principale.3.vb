@@ -20,6 +20,11 @@ Partial Public Class Principale
         ' scaling, so it stays true for the whole setup.
         m_DisattivaEvento = True
         InitializeComponent()
+        ' Mono's ToolStripPanel stacks its strips in TabIndex order (not by Location, as Windows
+        ' does) and its preferred size is one row: the menu is put first and the panel keeps the
+        ' height of its rows, otherwise the menu and the toolbar lie behind the drawing.
+        Me.ToolStrip1.TabIndex = Me.MenuStrip1.TabIndex + 1
+        Me.ToolStripContainer1.TopToolStripPanel.AutoSize = False
         Me.Text = g_dp.IntestazioneProgramma
         ' The column is sized from Panel2's client area, which exists only after
         ' InitializeComponent. A 300-pixel client width gives a 294-pixel column.
