@@ -592,6 +592,9 @@ Partial Public Class Principale
         SaveFileDialog1.Filter = "File Mensola (*.jpg )|*.jpg|Tutti i file (*.*)|*.*"
         SaveFileDialog1.FilterIndex = 1
         SaveFileDialog1.DefaultExt = "jpg"
+        ' As in SalvaImmagineToolStripMenuItem1_Click: not the last .mns or DXF name.
+        SaveFileDialog1.InitialDirectory = g_dp.CartellaFile
+        SaveFileDialog1.FileName = g_dp.IniFile & "_img"
 
         ' A cancelled dialog saves nothing. The bitmap is disposed after saving.
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then

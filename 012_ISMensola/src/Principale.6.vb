@@ -10,6 +10,11 @@ Partial Public Class Principale
             .Filter = "File Mensola (*.jpg )|*.jpg|Tutti i file (*.*)|*.*"
             .FilterIndex = 1
             .DefaultExt = "jpg"
+            ' The dialog is shared with the .mns and DXF files: without a name of its own it
+            ' proposes the last one, so an image would overwrite the project. Named as the
+            ' program's DXF export names its drawing (App.ImpostaSalvaJpg's convention).
+            .InitialDirectory = g_dp.CartellaFile
+            .FileName = g_dp.IniFile & "_img"
         End With
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             ' The image is rendered with the value 800 passed to CadImmagineBitmap and saved as
