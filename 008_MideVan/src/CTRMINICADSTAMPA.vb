@@ -1422,16 +1422,20 @@ Public Class CtrMiniCadStampa
             c_stampa.Enabled = True
         End If
         '
-        ' Toni di grigio
-        c_stg.Checked = Not m_prt.DefaultPageSettings.Color
-        ' Orientamento
-        If m_prt.DefaultPageSettings.Landscape = True Then
-            c_orp_ori.Checked = True
-        Else
-            c_orp_ver.Checked = True
+        ' With no valid printer the page settings cannot be read (InvalidPrinterException): the
+        ' disabled options keep what they show.
+        If PrinterSettings.InstalledPrinters.Count > 0 AndAlso m_prt.PrinterSettings.IsValid Then
+            ' Toni di grigio
+            c_stg.Checked = Not m_prt.DefaultPageSettings.Color
+            ' Orientamento
+            If m_prt.DefaultPageSettings.Landscape = True Then
+                c_orp_ori.Checked = True
+            Else
+                c_orp_ver.Checked = True
+            End If
+            ' Numero di copie
+            c_num_copie.Value = m_prt.PrinterSettings.Copies
         End If
-        ' Numero di copie
-        c_num_copie.Value = m_prt.PrinterSettings.Copies
         ' Margini
         c_stm.Checked = m_stm
         ' Tipo di zoom (reale, ottimizzato, in percentuale)

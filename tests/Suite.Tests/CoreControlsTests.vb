@@ -305,4 +305,23 @@ Public Class CoreControlsTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PrintWindowOpensWithNoPrinterAndShowsIt()
+        ' The print window refreshes its options on load; with no printer installed (as here) it
+        ' opens and shows printing switched off instead of throwing InvalidPrinterException.
+        Dim errore As Exception = Nothing
+        Dim gestore As Threading.ThreadExceptionEventHandler = Sub(s, e) errore = e.Exception
+        AddHandler Application.ThreadException, gestore
+        Try
+            Using frm As New FrmMiniCadStampa()
+                frm.Show()
+                Application.DoEvents()
+                Assert.Null(errore)
+                Assert.False(Trova(Of Button)(frm, "c_stampa").Enabled)
+            End Using
+        Finally
+            RemoveHandler Application.ThreadException, gestore
+        End Try
+    End Sub
+
 End Class
