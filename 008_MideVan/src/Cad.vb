@@ -838,8 +838,8 @@ Partial Public Module Cad
         If sz.Height > 1 Then sz.Height = sz.Height - 1
         If sz.Width <= 0 OrElse sz.Height <= 0 Then Exit Sub
 
-        rx = img.HorizontalResolution
-        ry = img.VerticalResolution
+        rx = WGdi.Risoluzione(img).Width
+        ry = WGdi.Risoluzione(img).Height
         ' Pixels become mm through the image resolution. Example: 999 px at 96 dpi is 999 * 25.4 /
         ' 96, about 264.3 mm.
         bmm = sz.Width * 25.4F / rx
@@ -870,8 +870,8 @@ Partial Public Module Cad
         If sz.Height > 1 Then sz.Height = sz.Height - 1
         If sz.Width <= 0 OrElse sz.Height <= 0 Then Exit Sub
 
-        rx = img.HorizontalResolution
-        ry = img.VerticalResolution
+        rx = WGdi.Risoluzione(img).Width
+        ry = WGdi.Risoluzione(img).Height
         bmm = sz.Width * 25.4F / rx
         amm = sz.Height * 25.4F / ry
         pmin = New G2dPunto(0.0, 0.0)

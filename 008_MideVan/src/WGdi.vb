@@ -1759,8 +1759,8 @@ Public Module WGdi
 		' This is the size the image has when DrawImage places it at its own resolution: a 600 px
 		' wide image at 300 DPI covers 192 px on a 96 DPI device. An image larger than ret gets a
 		' negative offset and is not clipped here.
-		k0 = g.DpiX / img.HorizontalResolution
-		k1 = g.DpiY / img.VerticalResolution
+		k0 = g.DpiX / Risoluzione(img).Width
+		k1 = g.DpiY / Risoluzione(img).Height
 		rw = Convert.ToInt32(img.Width * k0)
 		rh = Convert.ToInt32(img.Height * k1)
 		x0 = ret.X + (ret.Width - rw) \ 2
@@ -1785,8 +1785,8 @@ Public Module WGdi
 		Dim j As Integer
 		If (ret.Width < 1) OrElse (ret.Height < 1) Then Exit Sub
 		If (img.Width < 1) OrElse (img.Height < 1) Then Exit Sub
-		k0 = g.DpiX / img.HorizontalResolution
-		k1 = g.DpiY / img.VerticalResolution
+		k0 = g.DpiX / Risoluzione(img).Width
+		k1 = g.DpiY / Risoluzione(img).Height
 		' If a tile size rounds to 0 px, the division below gives infinity and Convert.ToInt32
 		' throws OverflowException.
 		wimg = Convert.ToInt32(img.Width * k0)
@@ -1815,8 +1815,8 @@ Public Module WGdi
 		Dim bmp As Bitmap
 		Dim gmp As Graphics
 
-		k0 = g.DpiX / img.HorizontalResolution
-		k1 = g.DpiY / img.VerticalResolution
+		k0 = g.DpiX / Risoluzione(img).Width
+		k1 = g.DpiY / Risoluzione(img).Height
 		wnew = Convert.ToInt32(img.Width * k0)
 		hnew = Convert.ToInt32(img.Height * k1)
 		' The bitmap takes the resolution of g. DrawImage at (0,0) draws img at its physical size,
@@ -1826,6 +1826,13 @@ Public Module WGdi
 		gmp.DrawImage(img, 0, 0)				'Disegnera con il suo size
 		gmp.Dispose()
 		Return bmp
+	End Function
+
+	'Risoluzione in dpi di un'immagine. Dove l'immagine non ne dichiara (una Bitmap nuova, ogni JPEG o BMP
+	'scritto da libgdiplus) Mono legge 0 dpi, GDI+ su Windows quella dello schermo: qui vale 96.
+	Public Function Risoluzione(ByVal img As System.Drawing.Image) As SizeF
+		If img.HorizontalResolution > 0 AndAlso img.VerticalResolution > 0 Then Return New SizeF(img.HorizontalResolution, img.VerticalResolution)
+		Return New SizeF(96.0F, 96.0F)
 	End Function
 
 	'Data una immagine specificata da file, restituisce l´ingombro ottimale per riconvertirla in coordinate
@@ -1847,8 +1854,8 @@ Public Module WGdi
 		szpix = img.Size
 		' Millimetres come from the pixel count and the image's own DPI: 300 px at 150 DPI is 50.8
 		' mm.
-		iwmm = (25.4F * szpix.Width) / img.HorizontalResolution
-		ihmm = (25.4F * szpix.Height) / img.VerticalResolution
+		iwmm = (25.4F * szpix.Width) / Risoluzione(img).Width
+		ihmm = (25.4F * szpix.Height) / Risoluzione(img).Height
 		' Disposing releases the lock that FromFile keeps on the file.
 		img.Dispose()
 		img = Nothing

@@ -103,4 +103,29 @@ Public Class CoreReportTests
         Assert.Equal(1, dati.NumeroLayer)
     End Sub
 
+    <Fact>
+    Public Sub PictureSavedByTheCodeAsJpegIsSizedInTheReport()
+        ' Rel.vb saves the cover logo as JPEG; libgdiplus writes JPEGs with no density, reads 0 dpi
+        ' back, and the RTF writer's size in twips overflowed. A picture stating no resolution is
+        ' taken at 96 dpi, as GDI+ on Windows reads it.
+        Dim dir As String = Path.Combine(TestRoot.Make(), "temp")
+        Dim nf As String = Path.Combine(dir, "logo.jpg")
+        App.LogoCdmQuadrato().Save(nf, Drawing.Imaging.ImageFormat.Jpeg)
+        Dim img As New RelEImmagine()
+        img.ImgAssegna(nf, RelImmagine.RelImgFormato.Jpg)
+        Dim rtf As New RelScrRTF1p8
+        rtf.AvviaNuovo(Path.Combine(dir, "relimg"))
+        Dim s As IRelScrittore = rtf
+        Dim ops As New RelOpzScrittore
+        s.PreparaStili(New RelInsStili, ops)
+        s.ApriCorpo(ops)
+        DirectCast(img, IRelElemento).Esegui(s, New RelOpzRelazione, ops)
+        s.ChiudiCorpo(ops)
+        Dim px As Integer
+        Using logo As Drawing.Image = Drawing.Image.FromFile(nf)
+            px = logo.Width
+        End Using
+        Assert.Contains("\picwgoal" & Math.Round(px * 1440 / 96.0).ToString(CultureInfo.InvariantCulture), File.ReadAllText(rtf.FileNomeCompleto))
+    End Sub
+
 End Class
