@@ -616,7 +616,7 @@ Partial Public NotInheritable Class ModCarTer
         dis.AggiungiPoligono(pol_cor, String.Empty, Drawing.Color.Black, Me.m_str_tic, Me.m_sre_tis)
 
         Dim txt As String = String.Format("C.P.T. {0}", icpt + 1) & Environment.NewLine & "qc" _
-         & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Nessuna, topz1.OpzioniSimbolo)
+         & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.NumeroGenerico, topz1.OpzioniSimbolo)
 
         Dim marg As New G2d.MarginiRett(Me.m_ddi_alti / 20)
 
@@ -728,7 +728,7 @@ Partial Public NotInheritable Class ModCarTer
 
                     ' Gridline labels go through ind's unit conventions rather than plain
                     ' rounding, consistent with the unit symbol in the title.
-                    txtq = ind.UMConvenzioni.TestoNumero(imin, UMisConvenzioni.Tipologia.Nessuna, topz1.OpzioniNumero)
+                    txtq = ind.UMConvenzioni.TestoNumero(imin, UMisConvenzioni.Tipologia.NumeroGenerico, topz1.OpzioniNumero)
 
                     'Coordinate riferite al punto in basso a sinistra
                     dis.AggiungiSegmento(p11q, p12q, String.Empty, Drawing.Color.Gray, Me.m_str_dv1)
@@ -801,7 +801,7 @@ Partial Public NotInheritable Class ModCarTer
         pol_cor.Vertice(3) = p0.Traslato(0, Me.m_ddi_alti)
         dis.AggiungiPoligono(pol_cor, String.Empty, Drawing.Color.Black, Me.m_str_tic, Me.m_sre_tis)
         Dim txt As String = String.Format("C.P.T. {0}", icpt + 1) & Environment.NewLine & "qt" _
-         & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Nessuna, topz1.OpzioniSimbolo)
+         & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.NumeroGenerico, topz1.OpzioniSimbolo)
         Dim marg As New G2d.MarginiRett(Me.m_ddi_alti / 20)
         dis.AggiungiCasellaTesto(p0, lar, Me.m_ddi_alti, txt, 0, G2d.Allineamento.Centrato, MCAdattamento.Nessuno,
                                  marg, String.Empty, Drawing.Color.Black, Me.m_ste_tit)

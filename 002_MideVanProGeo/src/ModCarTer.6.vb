@@ -151,7 +151,7 @@ Partial Public NotInheritable Class ModCarTer
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.AngoloPiano, ozt.OpzioniNumero)
                     'General 23 = "NumPercentSimbolo", Percent
                     Case Parametro.Su
-                        val = ind.UMConvenzioni.TestoNumero(zpv, UMisConvenzioni.Tipologia.Nessuna, ozt.OpzioniNumero)
+                        val = ind.UMConvenzioni.TestoNumero(zpv, UMisConvenzioni.Tipologia.Percentuale, ozt.OpzioniNumero)
                     Case Parametro.Vs
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.Velocita, ozt.OpzioniNumero)
                 End Select
@@ -230,7 +230,7 @@ Partial Public NotInheritable Class ModCarTer
                 stetxt = stetxt & Environment.NewLine & "Ø" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.AngoloPiano, oz.OpzioniSimbolo)
             'General 23 = "NumPercentSimbolo", Percent
             Case Parametro.Su
-                stetxt = stetxt & Environment.NewLine & "su" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Nessuna, oz.OpzioniSimbolo)
+                stetxt = stetxt & Environment.NewLine & "su" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Percentuale, oz.OpzioniSimbolo)
             Case Parametro.Vs
                 stetxt = stetxt & Environment.NewLine & "vs" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.Velocita, oz.OpzioniSimbolo)
         End Select
@@ -356,7 +356,7 @@ Partial Public NotInheritable Class ModCarTer
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.AngoloPiano, ozt.OpzioniNumero)
                     'General 23 = "NumPercentSimbolo", Percent
                     Case Parametro.Su
-                        val = ind.UMConvenzioni.TestoNumero(zpv, UMisConvenzioni.Tipologia.Nessuna, ozt.OpzioniNumero)
+                        val = ind.UMConvenzioni.TestoNumero(zpv, UMisConvenzioni.Tipologia.Percentuale, ozt.OpzioniNumero)
                     Case Parametro.Vs
                         val = ind.UMSistema.TestoNumero(zpv, UMisGrandezza.Velocita, ozt.OpzioniNumero)
                 End Select
@@ -452,7 +452,7 @@ Partial Public NotInheritable Class ModCarTer
                 stetxt = stetxt & Environment.NewLine & "Ø" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.AngoloPiano, oz.OpzioniSimbolo)
             'General 23 = "NumPercentSimbolo", Percent
             Case Parametro.Su
-                stetxt = stetxt & Environment.NewLine & "su" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Nessuna, oz.OpzioniSimbolo)
+                stetxt = stetxt & Environment.NewLine & "su" & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Percentuale, oz.OpzioniSimbolo)
             Case Parametro.Vs
                 stetxt = stetxt & Environment.NewLine & "vs" & Environment.NewLine & ind.UMSistema.TestoSimbolo(UMisGrandezza.Velocita, oz.OpzioniSimbolo)
         End Select

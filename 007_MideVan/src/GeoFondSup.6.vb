@@ -277,7 +277,7 @@ Partial Public Module GeoFondSup
         cella.Stile.SfoColore = Color.LightGray
         cella.Inserisci("A")
         cella.Inserisci(" ")
-        cella.Inserisci(UMisConvenzioni.Tipologia.Nessuna, orel.UMConvenzioni, ot.OpzioniSimbolo)
+        cella.Inserisci(UMisConvenzioni.Tipologia.AreaNumeroNoDimensione, orel.UMConvenzioni, ot.OpzioniSimbolo)
 
         cella = New RelTabCella(riga)
         cella.StileCrea()
@@ -325,7 +325,7 @@ Partial Public Module GeoFondSup
                     dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresQlim, UMisConvenzioni.Tipologia.Tensioni, ot.OpzioniNumero)
                     cella = New RelTabCella(riga)
                     cella.Inserisci(dg)
-                    dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresArea, UMisConvenzioni.Tipologia.Nessuna, ot.OpzioniNumero)
+                    dg = orel.UMConvenzioni.TestoNumero(dpp(i)(j).PresArea, UMisConvenzioni.Tipologia.AreaNumeroNoDimensione, ot.OpzioniNumero)
                     cella = New RelTabCella(riga)
                     cella.Inserisci(dg)
 

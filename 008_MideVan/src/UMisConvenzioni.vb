@@ -33,6 +33,14 @@ Public NotInheritable Class UMisConvenzioni
     AreeFerri
     ''' <summary>Unità di dati di sezioni.</summary>
     DatiSezioni
+    ''' <summary>Numero senza unità di misura: il valore si scrive com'è, senza simbolo.</summary>
+    AreaNumeroNoDimensione
+    ''' <summary>Unità sconosciuta: numero senza unità di misura.</summary>
+    Sconosciuta = AreaNumeroNoDimensione
+    ''' <summary>Numero generico, senza unità di misura.</summary>
+    NumeroGenerico = AreaNumeroNoDimensione
+    ''' <summary>Percentuale, numero senza unità di misura.</summary>
+    Percentuale = AreaNumeroNoDimensione
   End Enum
 
   ''' <summary>Restituisce la dimensione di una tipologia.</summary>
@@ -59,6 +67,7 @@ Public NotInheritable Class UMisConvenzioni
         Case Tipologia.Volumi : Return Dimensione.Volume
         Case Tipologia.AreeFerri : Return Dimensione.Superficie
         Case Tipologia.DatiSezioni : Return Dimensione.Lunghezza
+        Case Tipologia.AreaNumeroNoDimensione : Return Dimensione.Nessuna
         ' Nessuna has no dimension and lands here. So does any integer cast to Tipologia that is
         ' not a member.
         Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
@@ -239,6 +248,7 @@ Public NotInheritable Class UMisConvenzioni
         Case Tipologia.Volumi : Return CInt(m_um_volumi)
         Case Tipologia.AreeFerri : Return CInt(m_um_aree_ferri)
         Case Tipologia.DatiSezioni : Return CInt(m_um_dati_sezioni)
+        Case Tipologia.AreaNumeroNoDimensione : Return 0
         Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
       End Select
     End Get
@@ -347,6 +357,7 @@ Public NotInheritable Class UMisConvenzioni
       Case Tipologia.Volumi : Return ConvertiVolume(misura, m_um_volumi, BaseVolume)
       Case Tipologia.AreeFerri : Return ConvertiSuperficie(misura, m_um_aree_ferri, BaseSuperficie)
       Case Tipologia.DatiSezioni : Return ConvertiLunghezza(misura, m_um_dati_sezioni, BaseLunghezza)
+      Case Tipologia.AreaNumeroNoDimensione : Return misura
       Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
     End Select
   End Function
@@ -371,6 +382,7 @@ Public NotInheritable Class UMisConvenzioni
       Case Tipologia.Volumi : Return ConvertiVolume(misura, BaseVolume, m_um_volumi)
       Case Tipologia.AreeFerri : Return ConvertiSuperficie(misura, BaseSuperficie, m_um_aree_ferri)
       Case Tipologia.DatiSezioni : Return ConvertiLunghezza(misura, BaseLunghezza, m_um_dati_sezioni)
+      Case Tipologia.AreaNumeroNoDimensione : Return misura
       Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
     End Select
   End Function
@@ -392,6 +404,7 @@ Public NotInheritable Class UMisConvenzioni
       Case Tipologia.Volumi : Return SimboloVolume(m_um_volumi)
       Case Tipologia.AreeFerri : Return SimboloSuperficie(m_um_aree_ferri)
       Case Tipologia.DatiSezioni : Return SimboloLunghezza(m_um_dati_sezioni)
+      Case Tipologia.AreaNumeroNoDimensione : Return String.Empty
       Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
     End Select
   End Function
@@ -415,6 +428,7 @@ Public NotInheritable Class UMisConvenzioni
       Case Tipologia.Volumi : SimboloVolume(m_um_volumi, ft)
       Case Tipologia.AreeFerri : SimboloSuperficie(m_um_aree_ferri, ft)
       Case Tipologia.DatiSezioni : SimboloLunghezza(m_um_dati_sezioni, ft)
+      Case Tipologia.AreaNumeroNoDimensione : ft.TestoSemplice("")
       Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
     End Select
   End Sub

@@ -23,17 +23,17 @@ Partial Module Relazione
         cell = New RelTabCella(rig)
         cell.Inserisci(desc)
         cell = New RelTabCella(rig)
-        cell.Inserisci(nr3_N08_clT_rck_(pstep, 0), UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(nr3_N08_clT_rck_(pstep, 0), UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         cell = New RelTabCella(rig)
         ' Gamma is plain text with two decimals and no unit, using the current culture's
         ' separator, e.g. 1.5 gives "1.50".
         cell.Inserisci(String.Format("{0:N2}", db.nr2_N08_ClT_Gammac(0)))
         cell = New RelTabCella(rig)
         vfck = nr3_N08_clT_fck_(pstep, 0)
-        cell.Inserisci(vfck, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vfck, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         cell = New RelTabCella(rig)
         vfcd = nr3_N08_clT_fcd_(pstep, 0)
-        cell.Inserisci(vfcd, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vfcd, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         cell = New RelTabCella(rig)
         ' This is set only after fck and fcd are written, so it applies to the Ecm value and not
         ' to the earlier cells.
@@ -42,7 +42,7 @@ Partial Module Relazione
         ' pstep è un parametro di questa funzione
         ' se pstep negativo siamo alla tabella finale
         vecm = nr3_N08_ClT_Ecm_(pstep, 0, 0)
-        cell.Inserisci(vecm, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vecm, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
         ' OrElse must stay: a negative pstep marks the final table, and the short-circuit keeps
         ' sp2_tipo from being indexed with it. The suffix goes into the same cell as Ecm, because
@@ -82,15 +82,15 @@ Partial Module Relazione
 
             ERareMin = nr3_N08_clT_EseRaraComp_Sc_(pstep, 0, 0, 1)
             cell = New RelTabCella(rig)
-            cell.Inserisci(ERareMin, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+            cell.Inserisci(ERareMin, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
             EQPermMin = nr3_N08_clT_EseQPComp_Sc_(pstep, 0, 0)
             cell = New RelTabCella(rig)
-            cell.Inserisci(EQPermMin, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+            cell.Inserisci(EQPermMin, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
             E3600 = 999999
             cell = New RelTabCella(rig)
-            cell.Inserisci(E3600, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+            cell.Inserisci(E3600, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
         Else
             ' taglio
@@ -100,7 +100,7 @@ Partial Module Relazione
             ' pstep.
             ETagli = nr3_N08_clT_EseRaraComp_Sc_(sp3_stepDiTaglio_(), 0, 0, 1)
             cell = New RelTabCella(rig)
-            cell.Inserisci(ETagli, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+            cell.Inserisci(ETagli, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
             ' The dash fills the middle column so this branch keeps the same column count as the
             ' other one.
@@ -109,7 +109,7 @@ Partial Module Relazione
 
             ErareMax = 999999
             cell = New RelTabCella(rig)
-            cell.Inserisci(ErareMax, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+            cell.Inserisci(ErareMax, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         End If
 
 
@@ -132,22 +132,22 @@ Partial Module Relazione
         cell.Inserisci(desc)
         cell = New RelTabCella(rig)
 
-        cell.Inserisci(nr3_N08_clG_rck_(0), UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(nr3_N08_clG_rck_(0), UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         cell = New RelTabCella(rig)
 
         cell.Inserisci(String.Format("{0:N2}", nr3_N08_clG_gammac_(0)))
         cell = New RelTabCella(rig)
 
         vfck = nr3_N08_clG_fck_(0)
-        cell.Inserisci(vfck, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vfck, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         cell = New RelTabCella(rig)
 
         vfcd = nr3_N08_clG_fcd_(0)
-        cell.Inserisci(vfcd, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vfcd, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         cell = New RelTabCella(rig)
 
         vecm = nr3_N08_ClG_Ecm_(0)
-        cell.Inserisci(vecm, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vecm, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
     End Sub
 
     ''' <summary>
@@ -174,14 +174,14 @@ Partial Module Relazione
         cell = New RelTabCella(rig)
         cell.Inserisci("f")
         cell.Inserisci("yk", RelStileTes.RelPosTesto.Pedice)
-        cell.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+        cell.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
         cell = New RelTabCella(rig)
         cell.Inserisci("f")
         cell.Inserisci("yd", RelStileTes.RelPosTesto.Pedice)
-        cell.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+        cell.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
         cell = New RelTabCella(rig)
         cell.Inserisci("E")
-        cell.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+        cell.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
 
         rig = New RelTabRiga(tab)
         Dim vfyk, vfyd, vEs As Double
@@ -195,13 +195,13 @@ Partial Module Relazione
         cell.Inserisci(String.Format("{0:N2}", db.nr2_N08_Fer_AGammas(0)))
         cell = New RelTabCella(rig)
         vfyk = nr3_N08_fer_fyk_(0)
-        cell.Inserisci(vfyk, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vfyk, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         cell = New RelTabCella(rig)
         vfyd = nr3_N08_fer_fyd_(0)
-        cell.Inserisci(vfyd, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vfyd, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         cell = New RelTabCella(rig)
         vEs = nr3_N08_fer_Es_(-1, 0, 0)
-        cell.Inserisci(vEs, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vEs, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
         p = New RelEParagrafo(rel)
         p.Inserisci("Il coefficiente di omogeneizzazione, per le verifiche in esercizio, ")
@@ -245,20 +245,20 @@ Partial Module Relazione
         cell = New RelTabCella(rig)
         cell.Inserisci("f")
         cell.Inserisci("ptk", RelStileTes.RelPosTesto.Pedice)
-        cell.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+        cell.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
 
         cell = New RelTabCella(rig)
         cell.Inserisci("f")
         cell.Inserisci("p(1)d", RelStileTes.RelPosTesto.Pedice)
-        cell.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+        cell.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
         cell = New RelTabCella(rig)
         cell.Inserisci("f")
         cell.Inserisci("p(le)d", RelStileTes.RelPosTesto.Pedice)
-        cell.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+        cell.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
         cell = New RelTabCella(rig)
         cell.Inserisci("E")
         cell.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
-        cell.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+        cell.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
         cell = New RelTabCella(rig)
         cell.Inserisci("e", RelStileTes.RelCarTipo.Greco)
         cell.Inserisci("p(le)d", RelStileTes.RelPosTesto.Pedice)
@@ -268,22 +268,22 @@ Partial Module Relazione
         cell = New RelTabCella(rig)
         cell.Inserisci(String.Format("{0:N2}", db.nr2_N08_Cav_Gammas(0)))
         cell = New RelTabCella(rig)
-        cell.Inserisci(db.nr2_N08_Cav_fptk(0), UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(db.nr2_N08_Cav_fptk(0), UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         cell = New RelTabCella(rig)
 
         Dim vcav_fud As Double
         vcav_fud = nr3_N08_cav_fud_(0)
-        cell.Inserisci(vcav_fud, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vcav_fud, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
         Dim vfyd As Double
         vfyd = nr3_N08_cav_fyd_(0)
         cell = New RelTabCella(rig)
-        cell.Inserisci(vfyd, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vfyd, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
         Dim vEs As Double
         vEs = nr3_N08_cav_Es_()
         cell = New RelTabCella(rig)
-        cell.Inserisci(vEs, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vEs, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
         Dim veyd As Double
         veyd = nr3_N08_cav_eyd_(0)
@@ -298,27 +298,27 @@ Partial Module Relazione
         cell = New RelTabCella(rig)
         cell.Inserisci("f")
         cell.Inserisci("p(1)k", RelStileTes.RelPosTesto.Pedice)
-        cell.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+        cell.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
         cell = New RelTabCella(rig)
         cell.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         cell.Inserisci("spi", RelStileTes.RelPosTesto.Pedice)
-        cell.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+        cell.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
         cell = New RelTabCella(rig)
         cell.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         cell.Inserisci("sp", RelStileTes.RelPosTesto.Pedice)
-        cell.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+        cell.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
 
         rig = New RelTabRiga(tab)
         cell = New RelTabCella(rig)
-        cell.Inserisci(db.nr2_N08_Cav_fyk(0), UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(db.nr2_N08_Cav_fyk(0), UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         cell = New RelTabCella(rig)
         Dim vcassi As Double
         vcassi = nr3_N08_cav_ssi_(0, -1)
-        cell.Inserisci(vcassi, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vcassi, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         cell = New RelTabCella(rig)
         Dim vcrilass As Double
         vcrilass = nr3_N08_cav_sRa_(0)
-        cell.Inserisci(vcrilass, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        cell.Inserisci(vcrilass, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
     End Sub
 
@@ -390,9 +390,9 @@ Partial Module Relazione
             End If
             str = str & "[4.1.8.1.5]"
             cell.Inserisci(str)
-            cell.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+            cell.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
             cell = New RelTabCella(rig)
-            cell.Inserisci(nr3_N08_cav_ssi_(0, -1), UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+            cell.Inserisci(nr3_N08_cav_ssi_(0, -1), UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
             rig = New RelTabRiga(tab)
             cell = New RelTabCella(rig)
             cell.Inserisci("Coef. rilassamento per tiro massimo cavi da Norma (non ridotto) ")
@@ -483,7 +483,7 @@ Partial Module Relazione
 
         p = New RelEParagrafo(rel)
         p.Inserisci("Trasferimento della precompressione e ancoraggio della forza di trazione allo stato limite ultimo [EC2 8.10.2], tensioni in ")
-        p.Inserisci(UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniSimbolo)
+        p.Inserisci(UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniSimbolo)
         p.Inserisci(".")
 
         p = New RelEParagrafo(rel)
@@ -515,39 +515,39 @@ Partial Module Relazione
         p.Inserisci("=")
         Dim vfctd As Double
         vfctd = nr3_N08_clT_fctd_(-1, 0)
-        p.Inserisci(vfctd, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        p.Inserisci(vfctd, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
         p.Inserisci(" ; f")
         p.Inserisci("bpt", RelStileTes.RelPosTesto.Pedice)
         p.Inserisci("=")
         Dim vfbpt As Double
         vfbpt = nr3_N08_anc_fbpt_(-1, 0)
-        p.Inserisci(vfbpt, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        p.Inserisci(vfbpt, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
         p.Inserisci(" ; f")
         p.Inserisci("bpd", RelStileTes.RelPosTesto.Pedice)
         p.Inserisci("=")
         Dim vfbpd As Double
         vfbpd = nr3_N08_anc_fbpd_(0)
-        p.Inserisci(vfbpd, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        p.Inserisci(vfbpd, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
         p = New RelEParagrafo(rel)
         p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         p.Inserisci("pm0", RelStileTes.RelPosTesto.Pedice)
         p.Inserisci(vbTab & "=")
-        p.Inserisci(db.an2_Spm0, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        p.Inserisci(db.an2_Spm0, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         p.Inserisci(vbTab & "(valore medio nelle zone di testata trave)")
         p = New RelEParagrafo(rel)
         p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         p.Inserisci("pminf", RelStileTes.RelPosTesto.Pedice)
         p.Inserisci(vbTab & "=")
-        p.Inserisci(db.an2_Spminf, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        p.Inserisci(db.an2_Spminf, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         p.Inserisci(vbTab & "(valore medio nelle zone di testata trave)")
         p = New RelEParagrafo(rel)
         p.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         p.Inserisci("pd", RelStileTes.RelPosTesto.Pedice)
         p.Inserisci(vbTab & "=")
-        p.Inserisci(db.an2_Spd, UMisConvenzioni.Tipologia.Nessuna, umcon, o.OpzioniNumero)
+        p.Inserisci(db.an2_Spd, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
         p = New RelEParagrafo(rel)
 

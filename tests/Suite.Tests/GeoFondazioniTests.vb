@@ -132,6 +132,37 @@ Public Class GeoFondazioniTests
     End Sub
 
     <Fact>
+    Public Sub UndrainedReportWritesTheEffectiveAreaAsAPlainNumber()
+        ' The report of the undrained checks (DorriLin's report tab) writes the effective area of
+        ' each case as a number with no unit; it used to stop at "Unità di misura sconosciuta".
+        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
+        Dim casi As GeoDatiFondSupCasoCarico() = {Caso(New SdcSestettoSol With {.NorZ = -1000, .MomY = 200})}
+        Dim so As IGeoSondaggioVerticale = Terreno(0, 0, 50).SondaggioVerticale()
+        Dim ver As GeoDatiFondSupVerNonDrenRett() = GeoFondSup.CalcolaVerificheNonDrenate(pl, so, casi, New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())
+        Dim rel As New RelEInsElementi()
+        GeoFondSup.RelazioneVerificheNonDrenate(pl, so, casi, New GeoFondSup.OpzCalcolo(), ver, New GeoFondSup.OpzRelazione(rel))
+        Dim ele As New List(Of IRelElemento)
+        For i As Integer = 0 To rel.Numero - 1
+            ele.Add(rel.Leggi(i))
+        Next
+        Dim txt As New RelScrTxtFile
+        txt.AvviaNuovo(IO.Path.Combine(TestRoot.Make(), "temp", "fondsup"))
+        Dim s As IRelScrittore = txt
+        Dim ops As New RelOpzScrittore
+        s.PreparaStili(New RelInsStili, ops)
+        s.ApriCorpo(ops)
+        For Each e As IRelElemento In ele
+            e.Esegui(s, New RelOpzRelazione, ops)
+        Next
+        s.ChiudiCorpo(ops)
+        ' A = B' L = (2 - 2 x 0.2) x 3 = 4.8, shown rounded as the table's other numbers.
+        Dim righe As String() = IO.File.ReadAllLines(txt.FileNomeCompleto)
+        Dim k As Integer = Array.FindIndex(righe, Function(r) r.StartsWith("|Caso|gR;v|qlim [daN/cm2]|A |Rd [daN]|"))
+        Assert.True(k > 0)
+        Assert.StartsWith("|1-1 | -  |373.63        |5 |", righe(k + 1))
+    End Sub
+
+    <Fact>
     Public Sub OverturningTakesTheWeakerEdge()
         ' N = 100 down at the centre of a 2 wide base, H = 20 at height 1: about the far edge
         ' the overturning moment is 20, the stabilising one 100 (divided by gamma_R).
