@@ -110,7 +110,7 @@ Partial Class CtrNorNTC17gen18MatBar
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fyk.Location = New System.Drawing.Point(82, 83)
         Me.c_fyk.Name = "c_fyk"
-        Me.c_fyk.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_fyk.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_fyk.Size = New System.Drawing.Size(117, 20)
         Me.c_fyk.TabIndex = 12
         Me.c_tool.SetToolTip(Me.c_fyk, "Tensione caratteristica di snervamento (11.3.2)")
@@ -131,7 +131,7 @@ Partial Class CtrNorNTC17gen18MatBar
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ftk.Location = New System.Drawing.Point(82, 109)
         Me.c_ftk.Name = "c_ftk"
-        Me.c_ftk.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_ftk.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_ftk.Size = New System.Drawing.Size(117, 20)
         Me.c_ftk.TabIndex = 14
         Me.c_tool.SetToolTip(Me.c_ftk, "Tensione caratteristica di rottura (11.3.2)")
@@ -152,7 +152,7 @@ Partial Class CtrNorNTC17gen18MatBar
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_euk.Location = New System.Drawing.Point(82, 135)
         Me.c_euk.Name = "c_euk"
-        Me.c_euk.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_euk.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_euk.Size = New System.Drawing.Size(91, 20)
         Me.c_euk.TabIndex = 16
         Me.c_tool.SetToolTip(Me.c_euk, "Deformazione caratteristica di rottura (11.3.2.1)")
@@ -173,7 +173,7 @@ Partial Class CtrNorNTC17gen18MatBar
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ftfyk.Location = New System.Drawing.Point(82, 161)
         Me.c_ftfyk.Name = "c_ftfyk"
-        Me.c_ftfyk.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_ftfyk.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_ftfyk.Size = New System.Drawing.Size(117, 20)
         Me.c_ftfyk.TabIndex = 18
         Me.c_tool.SetToolTip(Me.c_ftfyk, "Rapporto tra resistenza di rottura e resistenza a snervamento (11.3.2.1)")
@@ -194,7 +194,7 @@ Partial Class CtrNorNTC17gen18MatBar
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_gs.Location = New System.Drawing.Point(82, 187)
         Me.c_gs.Name = "c_gs"
-        Me.c_gs.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_gs.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_gs.Size = New System.Drawing.Size(117, 20)
         Me.c_gs.TabIndex = 20
         Me.c_tool.SetToolTip(Me.c_gs, "Coefficiente parziale di sicurezza (4.1.2.1.1.3)")
@@ -215,7 +215,7 @@ Partial Class CtrNorNTC17gen18MatBar
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fyd.Location = New System.Drawing.Point(82, 213)
         Me.c_fyd.Name = "c_fyd"
-        Me.c_fyd.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_fyd.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_fyd.Size = New System.Drawing.Size(117, 20)
         Me.c_fyd.TabIndex = 22
         Me.c_tool.SetToolTip(Me.c_fyd, "Resistenza di calcolo dell’acciaio (4.1.2.1.1.3)")
@@ -236,7 +236,7 @@ Partial Class CtrNorNTC17gen18MatBar
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_es.Location = New System.Drawing.Point(82, 239)
         Me.c_es.Name = "c_es"
-        Me.c_es.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_es.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_es.Size = New System.Drawing.Size(117, 20)
         Me.c_es.TabIndex = 24
         Me.c_tool.SetToolTip(Me.c_es, "Modulo elastico")
@@ -257,7 +257,7 @@ Partial Class CtrNorNTC17gen18MatBar
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_eyd.Location = New System.Drawing.Point(82, 265)
         Me.c_eyd.Name = "c_eyd"
-        Me.c_eyd.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_eyd.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_eyd.Size = New System.Drawing.Size(91, 20)
         Me.c_eyd.TabIndex = 26
         Me.c_tool.SetToolTip(Me.c_eyd, "Deformazione a snervamento di calcolo (4.1.2.1.2.3)")
@@ -278,7 +278,7 @@ Partial Class CtrNorNTC17gen18MatBar
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_eud.Location = New System.Drawing.Point(82, 291)
         Me.c_eud.Name = "c_eud"
-        Me.c_eud.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_eud.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_eud.Size = New System.Drawing.Size(91, 20)
         Me.c_eud.TabIndex = 28
         Me.c_tool.SetToolTip(Me.c_eud, "Deformazione ultima di calcolo (4.1.2.1.2.3)")

@@ -91,7 +91,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_lon.Location = New System.Drawing.Point(98, 31)
         Me.c_lon.Name = "c_lon"
-        Me.c_lon.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_lon.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_lon.Size = New System.Drawing.Size(142, 20)
         Me.c_lon.TabIndex = 0
         '
@@ -101,7 +101,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_lat.Location = New System.Drawing.Point(98, 57)
         Me.c_lat.Name = "c_lat"
-        Me.c_lat.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_lat.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_lat.Size = New System.Drawing.Size(142, 20)
         Me.c_lat.TabIndex = 1
         '
@@ -111,7 +111,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_slu_ag.Location = New System.Drawing.Point(83, 72)
         Me.c_slu_ag.Name = "c_slu_ag"
-        Me.c_slu_ag.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_slu_ag.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_slu_ag.NumReadOnly = True
         Me.c_slu_ag.Size = New System.Drawing.Size(158, 20)
         Me.c_slu_ag.TabIndex = 2
@@ -122,7 +122,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_slu_f0.Location = New System.Drawing.Point(83, 98)
         Me.c_slu_f0.Name = "c_slu_f0"
-        Me.c_slu_f0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_slu_f0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_slu_f0.NumReadOnly = True
         Me.c_slu_f0.Size = New System.Drawing.Size(158, 20)
         Me.c_slu_f0.TabIndex = 3
@@ -133,7 +133,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_slu_tc.Location = New System.Drawing.Point(83, 124)
         Me.c_slu_tc.Name = "c_slu_tc"
-        Me.c_slu_tc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_slu_tc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_slu_tc.NumReadOnly = True
         Me.c_slu_tc.Size = New System.Drawing.Size(158, 20)
         Me.c_slu_tc.TabIndex = 4
@@ -341,7 +341,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_slu_tr.Location = New System.Drawing.Point(83, 46)
         Me.c_slu_tr.Name = "c_slu_tr"
-        Me.c_slu_tr.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_slu_tr.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_slu_tr.NumReadOnly = True
         Me.c_slu_tr.Size = New System.Drawing.Size(157, 20)
         Me.c_slu_tr.TabIndex = 18
@@ -395,7 +395,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_sle_tr.Location = New System.Drawing.Point(82, 46)
         Me.c_sle_tr.Name = "c_sle_tr"
-        Me.c_sle_tr.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_sle_tr.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_sle_tr.NumReadOnly = True
         Me.c_sle_tr.Size = New System.Drawing.Size(158, 20)
         Me.c_sle_tr.TabIndex = 16
@@ -417,7 +417,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_sle_ag.Location = New System.Drawing.Point(82, 72)
         Me.c_sle_ag.Name = "c_sle_ag"
-        Me.c_sle_ag.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_sle_ag.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_sle_ag.NumReadOnly = True
         Me.c_sle_ag.Size = New System.Drawing.Size(158, 20)
         Me.c_sle_ag.TabIndex = 10
@@ -428,7 +428,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_sle_f0.Location = New System.Drawing.Point(82, 98)
         Me.c_sle_f0.Name = "c_sle_f0"
-        Me.c_sle_f0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_sle_f0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_sle_f0.NumReadOnly = True
         Me.c_sle_f0.Size = New System.Drawing.Size(158, 20)
         Me.c_sle_f0.TabIndex = 11
@@ -439,7 +439,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_sle_tc.Location = New System.Drawing.Point(82, 124)
         Me.c_sle_tc.Name = "c_sle_tc"
-        Me.c_sle_tc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_sle_tc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_sle_tc.NumReadOnly = True
         Me.c_sle_tc.Size = New System.Drawing.Size(158, 20)
         Me.c_sle_tc.TabIndex = 12
@@ -450,7 +450,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_vn.Location = New System.Drawing.Point(119, 5)
         Me.c_vn.Name = "c_vn"
-        Me.c_vn.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_vn.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_vn.Size = New System.Drawing.Size(120, 20)
         Me.c_vn.TabIndex = 12
         '
@@ -561,7 +561,7 @@ Partial Class CtrNorNTC17gen18ReticoloParametriSpettrali
         '
         Me.c_vr.Location = New System.Drawing.Point(141, 57)
         Me.c_vr.Name = "c_vr"
-        Me.c_vr.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_vr.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuno, 1.0R)
         Me.c_vr.NumReadOnly = True
         Me.c_vr.Size = New System.Drawing.Size(70, 20)
         Me.c_vr.TabIndex = 21

@@ -437,21 +437,21 @@ Imports System.ComponentModel
     ''' </summary>
     Private Sub CtrImposta()
 
-        c_lon.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0)
+        c_lon.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Nessuno, 1.0)
         c_lon.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_lon.NumValore = 12.4818
 
-        c_lat.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0)
+        c_lat.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Nessuno, 1.0)
         c_lat.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_lat.NumValore = 41.9109
 
-        c_vn.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_vn.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
         c_vn.NumIndiceUnita = UMis.UnitaTempo.Anno
         c_vn.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         ' Design life defaults to 50 years, stored in seconds.
         c_vn.NumValore = UMis.ConvertiTempo(50, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
 
-        c_vr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_vr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
         c_vr.NumIndiceUnita = UMis.UnitaTempo.Anno
         c_vr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
 
@@ -473,21 +473,21 @@ Imports System.ComponentModel
         c_slu_tipo.SelectedIndex = 0
         c_slu_tipo.EndUpdate()
 
-        c_slu_tr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_tr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
         c_slu_tr.NumIndiceUnita = UMis.UnitaTempo.Anno
         c_slu_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_tr.NumReadOnly = True
 
-        c_slu_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Nessuno, 1.0)
         c_slu_ag.NumIndiceUnita = UMis.UnitaAccelerazione.MetroAlSecondo2
         c_slu_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_ag.NumReadOnly = True
 
-        c_slu_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0)
         c_slu_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_f0.NumReadOnly = True
 
-        c_slu_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_slu_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
         c_slu_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_slu_tc.NumReadOnly = True
 
@@ -499,21 +499,21 @@ Imports System.ComponentModel
         c_sle_tipo.SelectedIndex = 1
         c_sle_tipo.EndUpdate()
 
-        c_sle_tr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_tr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
         c_sle_tr.NumIndiceUnita = UMis.UnitaTempo.Anno
         c_sle_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_tr.NumReadOnly = True
 
-        c_sle_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Nessuno, 1.0)
         c_sle_ag.NumIndiceUnita = UMis.UnitaAccelerazione.MetroAlSecondo2
         c_sle_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_ag.NumReadOnly = True
 
-        c_sle_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0)
         c_sle_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_f0.NumReadOnly = True
 
-        c_sle_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
+        c_sle_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
         c_sle_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_sle_tc.NumReadOnly = True
 

@@ -474,7 +474,7 @@ Partial Public Class CtrPaloQs
     Me.c_rocci_mfm_1_fcd.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
     Me.c_rocci_mfm_1_fcd.Location = New System.Drawing.Point(283, 68)
     Me.c_rocci_mfm_1_fcd.Name = "c_rocci_mfm_1_fcd"
-    Me.c_rocci_mfm_1_fcd.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1R)
+    Me.c_rocci_mfm_1_fcd.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Nessuno, 1R)
     Me.c_rocci_mfm_1_fcd.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
     Me.c_rocci_mfm_1_fcd.Size = New System.Drawing.Size(100, 20)
     Me.c_rocci_mfm_1_fcd.TabIndex = 20
@@ -511,7 +511,7 @@ Partial Public Class CtrPaloQs
     Me.c_rocci_mrf_1_fs.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
     Me.c_rocci_mrf_1_fs.Location = New System.Drawing.Point(283, 43)
     Me.c_rocci_mrf_1_fs.Name = "c_rocci_mrf_1_fs"
-    Me.c_rocci_mrf_1_fs.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1R)
+    Me.c_rocci_mrf_1_fs.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Nessuno, 1R)
     Me.c_rocci_mrf_1_fs.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
     Me.c_rocci_mrf_1_fs.Size = New System.Drawing.Size(100, 20)
     Me.c_rocci_mrf_1_fs.TabIndex = 20

@@ -269,6 +269,8 @@ Partial Public Module UMis
         Diretta = 0
         Inversa = 1
         Potenza = 2
+        ''' <summary>Nessun tipo particolare (né inversa né potenza): la dimensione diretta.</summary>
+        Nessuno = Diretta
     End Enum
 
     ''' <summary>
