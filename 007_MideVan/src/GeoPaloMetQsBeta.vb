@@ -752,6 +752,7 @@ Public NotInheritable Class GeoPaloMetQsBeta
 
 				' Legge fino al termine dell'elemento corrente
 				XmlConv.XmlEsciDaElemento(rdr, depth)
+				Exit Do
 
 			End If
 			rdr.Read()

@@ -159,6 +159,17 @@ Imports System.Xml
         Return c
     End Function
 
+    ''' <summary>Same points and end options (GeoPaloCurvaTrasf compares its curves by value).</summary>
+    Public Overrides Function Equals(ByVal obj As Object) As Boolean
+        Dim f As MatFunLineaSpezzata = TryCast(obj, MatFunLineaSpezzata)
+        If f Is Nothing Then Return False
+        Return m_oi = f.m_oi AndAlso m_os = f.m_os AndAlso m_x.SequenceEqual(f.m_x) AndAlso m_y.SequenceEqual(f.m_y)
+    End Function
+
+    Public Overrides Function GetHashCode() As Integer
+        Return m_x.Count
+    End Function
+
     Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
         Return Clone()
     End Function

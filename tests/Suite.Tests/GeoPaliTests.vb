@@ -174,4 +174,20 @@ Public Class GeoPaliTests
         Assert.Equal(1, el.Numero)
     End Sub
 
+    <Fact>
+    Public Sub ShaftMethodsSavedAndReadBack()
+        ' As the pile model files keep them: the beta method is followed by the other methods and
+        ' the transfer curves, which must be read back into their own places.
+        Dim qs As New GeoPaloInsMetQs() With {.MetBetaAttivo = True}
+        qs.MetBetaDati.MetBeta0K = 0.5
+        qs.MetRocciaDati.RapportoFsQu = 0.07
+        Dim fn As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        XmlConv.XmlFileSalvaOggetto(fn, qs)
+        Dim letto As New GeoPaloInsMetQs()
+        XmlConv.XmlFileApriOggetto(fn, letto)
+        Assert.Equal(0.5, letto.MetBetaDati.MetBeta0K)
+        Assert.Equal(0.07, letto.MetRocciaDati.RapportoFsQu)
+        Assert.True(letto = qs)
+    End Sub
+
 End Class
