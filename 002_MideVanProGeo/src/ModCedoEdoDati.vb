@@ -48,6 +48,8 @@
         Me.m_str.Strato(1).Terra.Nome = "argilla NC grigia"
         Me.m_str.Strato(1).Terra.Gd = 0.0018
         Me.m_str.Strato(1).Terra.Gt = 0.0018
+        ' Normally consolidated: OCR 1, the lowest the check accepts (undefined it reads 0).
+        Me.m_str.Strato(1).Terra.OCR = 1.0
         Me.m_str.Strato(1).Terra.CoeNumero = 1
         Me.m_str.Strato(1).Terra.Coe(0) = 0.1
         Me.m_str.Strato(1).Terra.FiNumero = 1

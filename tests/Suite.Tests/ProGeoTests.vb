@@ -224,4 +224,13 @@ Public Class ProGeoTests
         Assert.Equal(Math.PI * 30 * 100 * Math.Sqrt(1500), k33, 6)
     End Sub
 
+    <Fact>
+    Public Sub NewOedometricDataPassTheirOwnCheck()
+        ' ModCedoEdo starts from these data: an overconsolidated clay over a normally consolidated
+        ' one, whose OCR (1) the check wants between 1 and 100.
+        Dim d As New ModCedoEdoDati()
+        Assert.Equal(1.0, d.StrOCR(1))
+        Assert.Equal(0, d.Controlla())
+    End Sub
+
 End Class
