@@ -34,9 +34,6 @@ Partial Public NotInheritable Class ModSpintaMuro
         ' Risultati receives the Dati and Opzioni built just above, so it must be constructed
         ' after them.
         Me.m_r = New ModSpintaMuroRisultati(Me.m_d, Me.m_o)
-        ' The results' point sets exist only once sized on the wall: a model not yet computed is
-        ' saved, copied and read from a file through them.
-        Me.m_r.Imposta(Me.m_d.Muro, Me.m_d.InterasseCalcolo, Me.m_d.LarghezzaRif)
         m_ste_ris = 0
         m_sve_ris = 0
         m_sve_spi = 0

@@ -132,12 +132,19 @@ Public NotInheritable Class ModSpintaMuroRisultati : Inherits ModRisultati
 #Region "Interfaccia Internal"
 
     ''' <summary>
-    ''' Only links data and options. Every point set and array stays Nothing until Imposta runs,
-    ''' and Clone, Equals and the XML methods need them set.
+    ''' Links data and options and sets the empty results of the data's wall: Clone, Equals and the
+    ''' XML methods need every point set and array set.
     ''' </summary>
     Friend Sub New(d As ModSpintaMuroDati, o As ModSpintaMuroOpzioni)
         m_d = d
         m_o = o
+        ' Results not yet computed are saved, copied, compared and read from a file like computed
+        ' ones: the point sets sized on the wall, the checks' arrays empty.
+        Imposta(d.Muro, d.InterasseCalcolo, d.LarghezzaRif)
+        m_ver_pt = New G2dVettApp() {}
+        m_ver_nmen = New Double() {} : m_ver_tmen = New Double() {} : m_ver_mmen = New Double() {}
+        m_ver_nmem = New Double() {} : m_ver_tmem = New Double() {} : m_ver_mmem = New Double() {}
+        m_ver_nmev = New Double() {} : m_ver_tmev = New Double() {} : m_ver_mmev = New Double() {}
     End Sub
 
     ''' <summary>
@@ -1593,7 +1600,7 @@ Public NotInheritable Class ModSpintaMuroRisultati : Inherits ModRisultati
         If Not Object.Equals(m_ver_ms, tobj.VerMs) Then Return False
         If Not Object.Equals(m_ver_md, tobj.VerMd) Then Return False
         If Not Object.Equals(m_ver_rt, tobj.VerRt) Then Return False
-        If Not Object.Equals(m_ver_pt, tobj.VerPt) Then Return False
+        If Not m_ver_pt.SequenceEqual(tobj.VerPt) Then Return False
         If m_ver_mm <> tobj.VerMm Then Return False
         If m_ver_msta <> tobj.VerMsta Then Return False
         If m_ver_mdes <> tobj.VerMdes Then Return False
