@@ -2464,9 +2464,9 @@ Public NotInheritable Class ModPortaPalDati
         Dim spp2 As ModPortaPalDati = obj
         If Not Object.Equals(Me.m_pal, spp2.m_pal) Then Return False
         If Not Object.Equals(Me.m_str, spp2.m_str) Then Return False
-        If Not Object.Equals(Me.m_mqb, spp2.m_mqb) Then Return False
-        If Not Object.Equals(Me.m_mqs, spp2.m_mqs) Then Return False
-        If Not Object.Equals(Me.m_mtr, spp2.m_mtr) Then Return False
+        If Not Me.m_mqb.SequenceEqual(spp2.m_mqb) Then Return False
+        If Not Me.m_mqs.SequenceEqual(spp2.m_mqs) Then Return False
+        If Not Me.m_mtr.SequenceEqual(spp2.m_mtr) Then Return False
         ' Cases, SPT tests and CPT tests are equal only if they have the same count and are equal
         ' element by element in the same order. The same data in a different order compares
         ' unequal.
