@@ -117,7 +117,7 @@ Partial Public Class IperFondForm
         End If
 
         ' Attiva il livello di interesse
-        c_cad.CadLivelli.Attiva("Disegno")
+        c_cad.CadLivelli.Attiva("Modello")
 
         ' Disegna
         AppMod.ModelDisegna(m_db.Modello, c_cad, indisegno, rv)
