@@ -216,7 +216,9 @@ Partial Public Class IperFondForm
     ''' </summary>
     Friend Sub DisAggiorna(ByVal rv As Boolean)
         ' Invalida la toolstrip per aggiornare le check dei comandi
-        c_tool_cd_cmb.Invalidate()
+        ' The hosted combo itself: Mono's ToolStripItem.Invalidate does not reach the control it
+        ' hosts (.NET invalidates the children too).
+        c_tool_cd_cmb.ComboBox.Invalidate()
 
         If c_tabcad.SelectedTab Is c_tabcad_cad Then
             Disegna(rv)

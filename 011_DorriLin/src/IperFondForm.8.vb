@@ -544,7 +544,7 @@ Partial Public Class IperFondForm
         If dii >= 0 Then ris = CType(c_tool_cd_cmb.Items(dii), IndiciCaso)
         If ris Is Nothing Then Exit Sub
         ' Mono paints the combo inside EndUpdate, before DisAggiorna has computed a new or edited
-        ' model; its DisAggiorna invalidates the combo, so the item is painted once results exist.
+        ' model; DisAggiorna invalidates the combo, so the item is painted once results exist.
         If Not m_db.Modello.Risultati.Validi Then Exit Sub
 
         ' calcola zona testo e zona icona
