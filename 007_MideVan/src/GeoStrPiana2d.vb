@@ -220,7 +220,10 @@ Imports System.Xml
     End Sub
     ''' <summary>Aggiunge in fondo uno strato di spessore altezza (che diventa HUltimo).</summary>
     Public Sub StrAggiungi(ByVal altezza As Double)
-        AggiungiInFondo(New DatiStrato, altezza)
+        ' Il nuovo strato prende i dati dell'ultimo (come dicono i modelli che lo chiamano).
+        Dim s As New DatiStrato
+        If m_str.Count > 0 Then s.Terra = m_str(m_str.Count - 1).Terra.Clone()
+        AggiungiInFondo(s, altezza)
     End Sub
     ''' <summary>Aggiunge uno strato di terreno con nome, coesione, angolo di attrito, peso di volume e spessore.</summary>
     Public Sub StrAggiungi(ByVal nome As String, ByVal coe As Double, ByVal fi As Double, ByVal gt As Double, ByVal altezza As Double)
@@ -239,7 +242,7 @@ Imports System.Xml
             Return
         End If
         Dim h As Double = AltezzaNuovoStrato()
-        Dim s As New DatiStrato With {.z0 = m_str(i).z0}
+        Dim s As New DatiStrato With {.z0 = m_str(i).z0, .Terra = m_str(i).Terra.Clone()}
         s.m_own = Me
         For j As Integer = i To m_str.Count - 1
             m_str(j).z0 -= h

@@ -237,6 +237,18 @@ Public Class DorriLinTests
     End Sub
 
     <Fact>
+    Public Sub AddedOrInsertedLayerTakesTheDataOfTheLayerItFollows()
+        ' The Stratigrafia tab's "Aggiungi": the new layer at the bottom is a copy of the last one,
+        ' and so passes the check that each edit runs; an inserted layer copies the one it displaces.
+        Dim d As ModIperFondDati = NuoviDati()
+        d.StrAggiungi()
+        d.StrInserisci(0)
+        Assert.Equal({"Sabbia", "Sabbia", "Ghiaia", "Ghiaia"}, Enumerable.Range(0, d.StrNumero).Select(Function(i) d.StrNome(i)))
+        Assert.Equal({0.0019, 0.0019, 0.0021, 0.0021}, Enumerable.Range(0, d.StrNumero).Select(Function(i) d.StrGd(i)))
+        Assert.Equal(0, d.Controlla())
+    End Sub
+
+    <Fact>
     Public Sub ProposedCasesAndBulkEditFollowTheDialogs()
         Dim root As String = Nothing
         Avviato(root)
