@@ -820,7 +820,9 @@ Public Module WGdi
 				stalavpath = StringAlignment.Near
 		End Select
 		'Crea lo stringformato
-		strfor = StringFormat.GenericTypographic
+		' A copy: under Mono GenericTypographic is the one shared format that text boxes draw with,
+		' so setting it here moved or hid their text.
+		strfor = New StringFormat(StringFormat.GenericTypographic)
 		strfor.Alignment = stalig
 		strfor.LineAlignment = stalavpath
 		' With tla True the text stays on one line and is cut to the layout area with an ellipsis.

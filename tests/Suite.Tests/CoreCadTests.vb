@@ -124,4 +124,19 @@ Public Class CoreCadTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The drawer's text format is a copy: under Mono StringFormat.GenericTypographic is one shared
+    ''' format that the text boxes draw with, and a drawing that set it centred their text away.
+    ''' </summary>
+    <Fact>
+    Public Sub TextFormatOfTheDrawerLeavesTheSharedTypographicFormatAlone()
+        Dim sf As StringFormat = WGdi.CreaStringFormat(0, 1, False)
+        Assert.Equal(StringAlignment.Center, sf.Alignment)
+        Assert.Equal(StringAlignment.Far, sf.LineAlignment)
+        Dim gt As StringFormat = StringFormat.GenericTypographic
+        Assert.Equal(StringAlignment.Near, gt.Alignment)
+        Assert.Equal(StringAlignment.Near, gt.LineAlignment)
+        Assert.False(gt.FormatFlags.HasFlag(StringFormatFlags.NoWrap))
+    End Sub
+
 End Class
