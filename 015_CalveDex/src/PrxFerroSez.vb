@@ -53,13 +53,13 @@ Friend Class PrxFerroSez
     End Property
 
     Private Sub CadImpostaStili(ByVal er As Boolean)
-        m_sttrco.DimensioniStile = DimensioniStile.DimensioniFoglio
+        m_sttrco.DimensioniStile = DimensioniStile.DimensioniReali
         m_sttrco.Tratto.Spessore = 0.01F
         m_sttrco.UsaRiempimento = True
         m_sttrco.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         m_sttrco.Riempimento.Colore = Color.Black
 
-        m_streca.DimensioniStile = DimensioniStile.DimensioniFoglio
+        m_streca.DimensioniStile = DimensioniStile.DimensioniReali
         m_streca.UsaRiempimento = True
         ' An active bar (fr2_attivo = 1) gets a solid fill, or a red block pattern when er is set.
         ' Any other value gets a light grey block pattern.

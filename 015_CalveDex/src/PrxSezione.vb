@@ -100,7 +100,7 @@ Friend MustInherit Class PrxSezione
         ' 60 by 120 section gives sc = 90, and a factor of 0.02 gives a height of 1.8.
         sc = 0.5 * (b + h)
         s = Math.Max(CSng(g_dp.ParGlo(0).ParDouble(0) * sc), 1)
-        stqu.DimensioniStile = DimensioniStile.DimensioniFoglio
+        stqu.DimensioniStile = DimensioniStile.DimensioniReali
         stqu.DisegnaSoloTesto = True
         stqu.Testo.Altezza = s
         stqu.AdattaTesto = g_dp.ParGlo(0).ParBoolean(0)
@@ -112,18 +112,18 @@ Friend MustInherit Class PrxSezione
     End Sub
 
     Protected Sub CadImpostaStileTratto(ByVal sttr As CadStileTratto)
-        sttr.DimensioniStile = DimensioniStile.DimensioniFoglio
+        sttr.DimensioniStile = DimensioniStile.DimensioniReali
     End Sub
 
     Protected Sub CadImpostaStileRetinoSezione(ByVal stre As CadStileRetino)
-        stre.DimensioniStile = DimensioniStile.DimensioniFoglio
+        stre.DimensioniStile = DimensioniStile.DimensioniReali
         stre.UsaRiempimento = True
         stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre.Riempimento.Colore = g_dp.ParGlo(0).ParColor(0)
     End Sub
 
     Protected Sub CadImpostaStileRetinoGetto(ByVal stre As CadStileRetino)
-        stre.DimensioniStile = DimensioniStile.DimensioniFoglio
+        stre.DimensioniStile = DimensioniStile.DimensioniReali
         stre.UsaRiempimento = True
         stre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         stre.Riempimento.Colore = g_dp.ParGlo(0).ParColor(7)
@@ -138,7 +138,7 @@ Friend MustInherit Class PrxSezione
         s = Math.Max(CSng(g_dp.ParGlo(0).ParDouble(37) * sc), 1)
         stte.Testo.Altezza = s
         stte.Testo.NomeFont = "Arial"
-        stte.DimensioniStile = DimensioniStile.DimensioniFoglio
+        stte.DimensioniStile = DimensioniStile.DimensioniReali
         ' The background and black border are drawn only when this option is set.
         If g_dp.ParGlo(0).ParBoolean(1) Then
             stte.UsaSfondo = True

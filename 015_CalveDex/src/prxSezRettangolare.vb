@@ -187,7 +187,7 @@ Friend Class PrxSezRettangolare
 
             ml = m_v(1).x - m_v(0).x
             ts = g_dp.UnitaMisura.TestoNumero(ml, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
-            v = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(0), Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, ts, tr_rf, stile_quo)
+            v = Cad.LimitiQuota(dis, m_v(0), m_v(1), m_v(0), Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, ts, tr_rf, stile_quo)
             vlim.Includi(v.PMin) : vlim.Includi(v.PMax)
 
             ml = m_v(0).y - m_v(3).y
@@ -247,7 +247,7 @@ Friend Class PrxSezRettangolare
 
             ml = m_v(1).x - m_v(0).x
             ts = g_dp.UnitaMisura.TestoNumero(ml, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)
-            Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(0), ts, Cad.TipoQuota.Verticale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stile_quo, opzd)
+            Cad.DisegnaQuota(dis, m_v(0), m_v(1), m_v(0), ts, Cad.TipoQuota.Orizzontale, G2d.Allineamento.SopraCentro, tr_rf, tr_fd, Color.Black, stile_quo, opzd)
 
             ml = m_v(0).y - m_v(3).y
             ts = g_dp.UnitaMisura.TestoNumero(ml, UMisConvenzioni.Tipologia.Lunghezze, UMis.OpzTesto.Predefinito.OpzioniNumero)

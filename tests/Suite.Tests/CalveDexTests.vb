@@ -694,4 +694,23 @@ Public Class CalveDexTests
         Assert.Equal(0.0225, ArA54_cal_euklim)
     End Sub
 
+    ''' <summary>
+    ''' The sections window draws the default 40 x 60 rectangle with its dimensions; their text is
+    ''' 0.04 of the mean side (2 cm) in the section's own units, whatever the sheet scale (here cm at
+    ''' 1:80, 0.125 mm a cm): the extent grows by a few centimetres, not by 16 cm a text.
+    ''' </summary>
+    <Fact>
+    Public Sub SectionDimensionTextsScaleWithTheSectionNotWithTheSheet()
+        Programma(Radice())
+        Dim tr_rf As New G2dTrasf
+        tr_rf.ImpScala(0.125, 0.125)
+        Using bmp As New Drawing.Bitmap(400, 400), g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
+            Dim dis As New WGdiDisegnatore(g, WGdi.UnitaMisura.FigureMmTestoMm, 400, 400)
+            Dim sez As New PrxSezRettangolare(g_db, 0, True, False, False)
+            Dim lim As G2dRett = sez.Limiti(dis, tr_rf, Nothing)
+            Assert.InRange(lim.Base / 0.125, 42.0, 50.0)
+            Assert.InRange(lim.Altezza / 0.125, 62.0, 70.0)
+        End Using
+    End Sub
+
 End Class
