@@ -209,7 +209,7 @@ Public Class CtrEleStringhe
     Private Function CreaFormato() As StringFormat
         'Crea e imposta un oggetto StringFormat in base alle variabili membro:
         '   m_ts
-        Dim m_formato As StringFormat = StringFormat.GenericDefault()
+        Dim m_formato As New StringFormat(StringFormat.GenericDefault)
         ' NoWrap keeps each string on one row of fixed height; NoClip lets long text run past the
         ' row rectangle.
         m_formato.FormatFlags = StringFormatFlags.NoWrap Or StringFormatFlags.NoClip

@@ -2131,7 +2131,7 @@ Partial Public Class CtrMiniCad
         fo.Dispose()
     End Sub
     Private Sub DisegnaRighelloX(ByVal g As Graphics, ByVal fo As Font, ByVal cs As Size, ByVal x0r As Double, ByVal x1r As Double, ByVal pxr As Double, ByVal y0r As Double, ByVal distac As Boolean)
-        Dim sf As StringFormat = StringFormat.GenericDefault
+        Dim sf As New StringFormat(StringFormat.GenericDefault)
         sf.Alignment = StringAlignment.Center
         sf.LineAlignment = StringAlignment.Far
         Dim ht As Integer = fo.Height
@@ -2170,7 +2170,7 @@ Partial Public Class CtrMiniCad
         br.Dispose()
     End Sub
     Private Sub DisegnaRighelloY(ByVal g As Graphics, ByVal fo As Font, ByVal cs As Size, ByVal y0r As Double, ByVal y1r As Double, ByVal pyr As Double, ByVal x0r As Double, ByVal distac As Boolean)
-        Dim sf As StringFormat = StringFormat.GenericDefault
+        Dim sf As New StringFormat(StringFormat.GenericDefault)
         sf.Alignment = StringAlignment.Center
         sf.LineAlignment = StringAlignment.Near
         Dim ht As Integer = fo.Height
