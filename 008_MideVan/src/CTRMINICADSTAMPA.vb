@@ -868,7 +868,9 @@ Public Class CtrMiniCadStampa
         If m_cad Is Nothing Then Exit Sub
 
         ' Prints with the current m_prt settings. The page content comes only from
-        ' m_prt_PrintPage.
+        ' m_prt_PrintPage. Mono's preview leaves its own preview controller on the document, so
+        ' Print would only redraw the preview: the standard controller is put back first.
+        m_prt.PrintController = New PrintControllerWithStatusDialog(New StandardPrintController())
         m_prt.Print()
 
     End Sub
@@ -925,6 +927,9 @@ Public Class CtrMiniCadStampa
     Public Sub New()
         ' Chiamata richiesta da Progettazione Windows Form.
         InitializeComponent()
+        ' The preview has AutoZoom off and relies on the default zoom of .NET (0.3); Mono's default
+        ' is 0, which gives a preview page of no size (GDI+ InvalidParameter).
+        c_pprev.Zoom = 0.3
         ' The flag is cleared before m_prt exists. From here until CadCollega runs, the handlers
         ' are held back only by their m_cad Is Nothing checks.
         m_EventOff = False
