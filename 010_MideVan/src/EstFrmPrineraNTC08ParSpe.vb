@@ -502,13 +502,12 @@ Public Class EstFrmPrineraNTC08ParSpe
                     m_loc_lon = p_frmdolsp.SpeLongitudine
                     m_loc_lat = p_frmdolsp.SpeLatitudine
 
-                    ' Stored as returned, with no unit conversion, unlike the file import, which
-                    ' converts ag from g to cm/s².
-                    m_slu_ag = Math.Round(p_frmdolsp.SpeSLUDati.Ag, 4)
+                    ' The grid gives ag in m/s²; it is kept in cm/s² as the file import keeps it.
+                    m_slu_ag = Math.Round(UMis.ConvertiAccelerazione(p_frmdolsp.SpeSLUDati.Ag, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2), 4)
                     m_slu_f0 = Math.Round(p_frmdolsp.SpeSLUDati.F0, 4)
                     m_slu_tc = Math.Round(p_frmdolsp.SpeSLUDati.Tc, 4)
 
-                    m_sle_ag = Math.Round(p_frmdolsp.SpeSLEDati.Ag, 4)
+                    m_sle_ag = Math.Round(UMis.ConvertiAccelerazione(p_frmdolsp.SpeSLEDati.Ag, UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2), 4)
                     m_sle_f0 = Math.Round(p_frmdolsp.SpeSLEDati.F0, 4)
                     m_sle_tc = Math.Round(p_frmdolsp.SpeSLEDati.Tc, 4)
                 End If
