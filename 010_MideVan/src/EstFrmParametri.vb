@@ -19,7 +19,9 @@ Public Class EstFrmParametri
         ShowInTaskbar = False
         ClientSize = New Size(560, 420)
         c_bas.Dock = DockStyle.Bottom
-        c_bas.Height = 36
+        ' The panel takes the form's width before the right-anchored buttons are placed in it:
+        ' anchoring keeps the distance from the right edge that they have when added.
+        c_bas.Size = New Size(ClientSize.Width, 36)
         c_salva.SetBounds(8, 8, 300, 22)
         c_ok.SetBounds(376, 6, 84, 26)
         c_ann.SetBounds(468, 6, 84, 26)

@@ -256,6 +256,20 @@ Public Class EstTests
         Assert.Equal(0.125, Avviato(root)(0).ParDouble(1))
     End Sub
 
+    ''' <summary>The options window (Strumenti > Opzioni) shows OK and Annulla inside itself.</summary>
+    <Fact>
+    Public Sub ParameterEditorShowsItsButtonsInsideTheWindow()
+        Using f As New EstFrmParametri()
+            f.Show()
+            Dim pan As Panel = f.Controls.OfType(Of Panel)().Single()
+            Assert.Equal(f.ClientSize.Width, pan.Width)
+            Assert.Equal(2, pan.Controls.OfType(Of Button)().Count())
+            For Each b As Button In pan.Controls.OfType(Of Button)()
+                Assert.InRange(b.Right, b.Width, pan.ClientSize.Width)
+            Next
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ReportAndDrawingFiles()
         Dim root As String = Radice()
