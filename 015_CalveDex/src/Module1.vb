@@ -450,7 +450,7 @@ Module Module1
         r = p.AggiungiRamo("Calcolo")
         '
         c = r.AggiungiCartella("Generale")
-        c.AggiungiParDoubleConvalidaMinMax(36, "CLS: peso di volume.", MideVan.UMis.Dimensione.Lunghezza, 0.0025, 0.001, 0.003)
+        c.AggiungiParDoubleConvalidaMinMax(36, "CLS: peso di volume.", MideVan.UMis.Dimensione.PesoDiVolume, 0.0025, 0.001, 0.003)
         c.AggiungiParBoolean(12, "Perdite sui cavi e deformazioni impresse per soletta di 2a fase: calcola sempre con sezione NON parzializzata.", True)
         '
         c = r.AggiungiCartella("Progressive")
