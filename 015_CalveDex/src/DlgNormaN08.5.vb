@@ -16,7 +16,9 @@ Partial Public Class DlgNormaN08
         Dim ArAcc As New System.Diagnostics.Process
 
         With ArAcc
-            .StartInfo.FileName = g_dp.DirProgra & "\ArchivioAcc.exe"
+            ' Joined by Path.Combine: the runtime takes the started program's own folder (where it
+            ' finds p_gest) from this path, and under Mono "\" is no separator there.
+            .StartInfo.FileName = IO.Path.Combine(g_dp.DirProgra, "ArchivioAcc.exe")
             .StartInfo.Arguments = riga_cmd
             .Start()
             ' This blocks the UI thread until the archive tool closes. The result is read only
