@@ -2441,6 +2441,55 @@ Partial Public Class CtrMiniCad
             Me.Capture = False
         End If
     End Sub
+    ''' <summary>
+    ''' A left press in the normal mode is signalled as a click, with the trapped point (the
+    ''' pointer's own real point when the trap is off or catches nothing). A left press in a pan or
+    ''' zoom mode, or a middle press in the normal mode, captures the mouse to drag the view;
+    ''' OnMouseUp ends the drag.
+    ''' </summary>
+    Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
+        MyBase.OnMouseDown(e)
+        m_mb0 = m_mb1
+        m_mb1 = e.Button
+        If e.Button = MouseButtons.Left And (m_mm = ModoMouse.VistaTrasla Or m_mm = ModoMouse.VistaZoom) Or
+            e.Button = MouseButtons.Middle And m_mm = ModoMouse.Normale Then
+            m_mp0 = e.Location
+            m_mp1 = e.Location
+            m_mt = True
+            Me.Capture = True
+        ElseIf e.Button = MouseButtons.Left And m_mm = ModoMouse.Normale Then
+            If m_trap.Opzioni.Attiva Then CalcolaTrappola(e.X, e.Y)
+            SegnalaMouseClick(CadPuntoFoglioDaForm(e.X, e.Y), PuntoTrappola(e.X, e.Y))
+        End If
+    End Sub
+    ''' <summary>
+    ''' During a drag the view follows the pointer (zoom mode: each pixel upward multiplies the
+    ''' zoom by 1.01 about the pressed point). Otherwise the trap follows the pointer and the move
+    ''' is signalled with the trapped point, as a click is.
+    ''' </summary>
+    Protected Overrides Sub OnMouseMove(ByVal e As MouseEventArgs)
+        MyBase.OnMouseMove(e)
+        If m_mt Then
+            If m_mm = ModoMouse.VistaZoom Then
+                CadVistaScala(m_mp0.X, m_mp0.Y, CadZoom * 1.01 ^ (m_mp1.Y - e.Y))
+            Else
+                CadVistaTrasla(e.X - m_mp1.X, e.Y - m_mp1.Y)
+            End If
+            m_mp1 = e.Location
+            Exit Sub
+        End If
+        ' The projection points wait for the pointer to rest (c_tim_Tick).
+        m_ptnr = 0
+        If m_trap.Opzioni.Attiva Then
+            CalcolaTrappola(e.X, e.Y)
+            Invalidate()
+        End If
+        SegnalaMouseMove(CadPuntoFoglioDaForm(e.X, e.Y), PuntoTrappola(e.X, e.Y))
+    End Sub
+    Private Function PuntoTrappola(ByVal x As Integer, ByVal y As Integer) As G2dPunto
+        If m_trap.Opzioni.Attiva AndAlso m_trap.Numero > 0 AndAlso m_trap.Intrappolato(0) Then Return m_trap(0)
+        Return CadPuntoRealeDaForm(x, y)
+    End Function
     Protected Overrides Sub OnMouseCaptureChanged(ByVal e As EventArgs)
         MyBase.OnMouseCaptureChanged(e)
         If m_mt Then
