@@ -2,7 +2,7 @@ Imports System.Xml
 
 ''' <summary>
 ''' Capacità portante di una fondazione superficiale rettangolare in condizioni drenate (formula
-''' generale con i fattori di Brinch Hansen e Vesic), sibling di
+''' generale con i fattori dei metodi scelti nelle opzioni di calcolo), sibling di
 ''' <see cref="GeoDatiFondSupCapPortNonDrenata"/>. I parametri del terreno sono le medie pesate
 ''' sull'area del cuneo di rottura sotto il piano di posa, di profondità B/2·tan(45°+φ/2).
 ''' </summary>
@@ -352,34 +352,85 @@ Public NotInheritable Class GeoDatiFondSupCapPortDrenata
             If omega > 0 Then q1 *= Math.Cos(omega * Math.PI / 180)
         End If
         m_v("q1") = q1
-        ' Fattori di capacità portante.
-        Dim nq As Double = NqPrandtl(fi)
-        Dim nc As Double = NcReissner(fi)
-        Dim ng As Double = NgVesic(fi)
+        ' Fattori di capacità portante, secondo i metodi scelti nelle opzioni (Nessuno: fattore
+        ' nullo per N, unitario per i coefficienti correttivi, come li descrive la relazione).
+        Dim mc As Geo.McFondSupCapPorDren = opz.McCapPorDren
+        Dim nq As Double = 0, nc As Double = 0, ng As Double = 0
+        Select Case mc.McNq
+            Case Geo.MCalFondSupFattoreNq.Prandtl : nq = NqPrandtl(fi)
+            Case Geo.MCalFondSupFattoreNq.Terzaghi : nq = NqTerzaghi(fi)
+            Case Geo.MCalFondSupFattoreNq.Meyerhof : nq = NqMeyerhof(fi)
+            Case Geo.MCalFondSupFattoreNq.StaggZienkiewicz : nq = NqStaggZienkiewicz(fi)
+        End Select
+        Select Case mc.McNc
+            Case Geo.MCalFondSupFattoreNc.Reissner : nc = NcReissner(fi)
+            Case Geo.MCalFondSupFattoreNc.Terzaghi : nc = NcTerzaghi(fi)
+            Case Geo.MCalFondSupFattoreNc.Meyerhof : nc = NcMeyerhof(fi)
+            Case Geo.MCalFondSupFattoreNc.StaggZienkiewicz : nc = NcStaggZienkiewicz(fi)
+        End Select
+        Select Case mc.McNg
+            Case Geo.MCalFondSupFattoreNg.Terzaghi : ng = NgTerzaghi(fi)
+            Case Geo.MCalFondSupFattoreNg.Meyerhof : ng = NgMeyerhof(fi)
+            Case Geo.MCalFondSupFattoreNg.Vesic : ng = NgVesic(fi)
+            Case Geo.MCalFondSupFattoreNg.BrinchHansen : ng = NgBrinchHansen(fi)
+            Case Geo.MCalFondSupFattoreNg.StaggZienkiewicz : ng = NgStaggZienkiewicz(fi)
+        End Select
         m_v("Nq") = nq : m_v("Nc") = nc : m_v("Ng") = ng
-        Dim sq, sc, sg As Double
-        SMeyerhof(fi, pp.B, pp.L, sq, sc, sg)
+        Dim sq As Double = 1, sc As Double = 1, sg As Double = 1
+        Select Case mc.McForma
+            Case Geo.MCalFondSupFattoriForma.Terzaghi : STerzaghi(pp.B, pp.L, sq, sc, sg)
+            Case Geo.MCalFondSupFattoriForma.Meyerhof : SMeyerhof(fi, pp.B, pp.L, sq, sc, sg)
+            Case Geo.MCalFondSupFattoriForma.DeBeer : SDeBeer(fi, pp.B, pp.L, nq, nc, sq, sc, sg)
+        End Select
         m_v("sq") = sq : m_v("sc") = sc : m_v("sg") = sg
         Dim dq As Double = 1, dcc As Double = 1, dg As Double = 1
-        If pp.D > 0 Then DBrinchHansen(fi, pp.B, pp.D, nc, dq, dcc, dg)
+        If pp.D > 0 Then
+            Select Case mc.McApprofondimento
+                Case Geo.MCalFondSupFattoriProfondita.Meyerhof : DMeyerhof(fi, pp.B, pp.D, dq, dcc, dg)
+                Case Geo.MCalFondSupFattoriProfondita.BrinchHansen : DBrinchHansen(fi, pp.B, pp.D, nc, dq, dcc, dg)
+            End Select
+        End If
         m_v("dq") = dq : m_v("dc") = dcc : m_v("dg") = dg
         Dim nor As Double = -pp.V
         Dim ibq As Double = 1, ibc As Double = 1, ibg As Double = 1
-        If pp.Hb <> 0 AndAlso nor > 0 Then IbVesic(fi, coe, pp.B, pp.L, nor, Math.Abs(pp.Hb), nc, ibq, ibc, ibg)
-        m_v("ibq") = ibq : m_v("ibc") = ibc : m_v("ibg") = ibg
         Dim ilq As Double = 1, ilc As Double = 1, ilg As Double = 1
-        If pp.Hl <> 0 AndAlso nor > 0 Then IlVesic(fi, coe, pp.B, pp.L, nor, Math.Abs(pp.Hl), nc, ilq, ilc, ilg)
+        If nor > 0 Then
+            Select Case mc.McInclinazioneCarico
+                Case Geo.MCalFondSupFattoriIncliCar.Meyerhof
+                    If pp.Hb <> 0 Then IMeyerhof(fi, nor, Math.Abs(pp.Hb), ibq, ibc, ibg)
+                    If pp.Hl <> 0 Then IMeyerhof(fi, nor, Math.Abs(pp.Hl), ilq, ilc, ilg)
+                Case Geo.MCalFondSupFattoriIncliCar.Vesic
+                    If pp.Hb <> 0 Then IbVesic(fi, coe, pp.B, pp.L, nor, Math.Abs(pp.Hb), nc, ibq, ibc, ibg)
+                    If pp.Hl <> 0 Then IlVesic(fi, coe, pp.B, pp.L, nor, Math.Abs(pp.Hl), nc, ilq, ilc, ilg)
+            End Select
+        End If
+        m_v("ibq") = ibq : m_v("ibc") = ibc : m_v("ibg") = ibg
         m_v("ilq") = ilq : m_v("ilc") = ilc : m_v("ilg") = ilg
         Dim bq As Double = 1, bc As Double = 1, bg As Double = 1
-        If pp.Ib > 0 Then BVesic(fi, pp.Ib, nc, bq, bc, bg)
+        If pp.Ib > 0 Then
+            Select Case mc.McInclinazioneFondazione
+                Case Geo.MCalFondSupFattoriIncliFon.BrinchHansen : BBrinchHansen(fi, pp.Ib, bq, bc, bg)
+                Case Geo.MCalFondSupFattoriIncliFon.Vesic : BVesic(fi, pp.Ib, nc, bq, bc, bg)
+            End Select
+        End If
         m_v("bq") = bq : m_v("bc") = bc : m_v("bg") = bg
         Dim gq As Double = 1, gc As Double = 1, gg As Double = 1
-        If omega > 0 Then GVesic(fi, omega, nc, gq, gc, gg)
+        If omega > 0 Then
+            Select Case mc.McInclinazioneTerreno
+                Case Geo.MCalFondSupFattoriIncliTer.BrinchHansen : GBrinchHansen(fi, omega, gq, gc, gg)
+                Case Geo.MCalFondSupFattoriIncliTer.Vesic : GVesic(fi, omega, nc, gq, gc, gg)
+            End Select
+        End If
         m_v("gq") = gq : m_v("gc") = gc : m_v("gg") = gg
         Dim hq As Double = 1, hc As Double = 1, hg As Double = 1
         If dc.Sisma Then
             Dim kh As Double = Math.Max(Math.Abs(dc.SismaKhX), Math.Abs(dc.SismaKhY))
-            If kh > 0 Then ZPaolucciPecker(fi, kh, hq, hc, hg)
+            If kh > 0 Then
+                Select Case mc.McSisma
+                    Case Geo.MCalFondSupFattoriSisma.PaolucciPecker : ZPaolucciPecker(fi, kh, hq, hc, hg)
+                    Case Geo.MCalFondSupFattoriSisma.MaugeriNovita : HfMaugeriNovita(fi, kh, hq, hc, hg)
+                End Select
+            End If
             If opz.SismaSoloNgamma Then
                 hq = 1 : hc = 1
             End If

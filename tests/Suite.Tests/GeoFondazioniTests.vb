@@ -112,6 +112,22 @@ Public Class GeoFondazioniTests
     End Sub
 
     <Fact>
+    Public Sub DrainedCapacityTakesTheMethodsOfTheOptions()
+        ' The same footing with the "Meyerhof" button of the calculation options: Ng = (Nq - 1) tan(1.4 phi),
+        ' depth 1 + 0.1 tan(45 + phi/2) D/B; no factor for Nc gives a null Nc, as the report says.
+        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
+        Dim opz As New GeoFondSup.OpzCalcolo()
+        opz.McCapPorDren.ImpostaMeyerhof()
+        opz.McCapPorDren.McNc = Geo.MCalFondSupFattoreNc.Nessuno
+        Dim cp As GeoDatiFondSupCapPortDrenata = GeoFondSup.CalcolaVerificheDrenate(pl, Terreno(0, 30, 0).SondaggioVerticale(),
+            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, opz, New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Dim nq As Double = Math.Exp(Math.PI * Math.Tan(Fi(30))) * Math.Tan(Fi(60)) ^ 2
+        Assert.Equal((nq - 1) * Math.Tan(Fi(42)), cp.CoefNg, 9)
+        Assert.Equal(0.0, cp.CoefNc)
+        Assert.Equal(1 + 0.1 * Math.Tan(Fi(60)) * 0.5, cp.CoefDq, 9)
+    End Sub
+
+    <Fact>
     Public Sub UndrainedChecksOnAnEccentricLoad()
         ' Clay su 50 under the same footing; then a moment 200 about y moves N = 1000 by e = 0.2 along B.
         Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
