@@ -94,25 +94,29 @@ Namespace Global.MideVan
         End Sub
 
         ''' <summary>
-        ''' Copies the model to the clipboard under the type tp.
+        ''' The model copied last. The programs copy the drawing to the clipboard right after the
+        ''' model (IperFondForm.AppuntiCopia), which replaces the clipboard's content, so the model
+        ''' is kept here, as a copy, for pasting.
+        ''' </summary>
+        Private m_appunti As ProGeo.ModModello
+
+        ''' <summary>
+        ''' Keeps a copy of the model, to be pasted as type tp.
         ''' </summary>
         Public Sub ModelAppuntiCopia(ByVal tp As Type, ByVal m As ProGeo.ModModello)
-            Dim dob As New DataObject()
-            dob.SetData(tp, m)
-            Clipboard.SetDataObject(dob, True)
+            m_appunti = If(tp.IsInstanceOfType(m), m.Clone(), Nothing)
         End Sub
 
         Public Function ModelAppuntiRecuperabili(ByVal tp As Type) As Boolean
-            Dim ido As IDataObject = Clipboard.GetDataObject()
-            Return ido IsNot Nothing AndAlso ido.GetDataPresent(tp)
+            Return tp.IsInstanceOfType(m_appunti)
         End Function
 
         ''' <summary>
-        ''' Returns the model of type tp on the clipboard, or Nothing.
+        ''' Returns a copy of the model of type tp copied last, or Nothing.
         ''' </summary>
         Public Function ModelAppuntiRecupera(ByVal tp As Type) As ProGeo.ModModello
             If Not ModelAppuntiRecuperabili(tp) Then Return Nothing
-            Return TryCast(Clipboard.GetDataObject().GetData(tp), ProGeo.ModModello)
+            Return m_appunti.Clone()
         End Function
 
     End Module
