@@ -19,7 +19,9 @@ Public Class EstFrmParametri
         ShowInTaskbar = False
         ClientSize = New Size(560, 420)
         c_bas.Dock = DockStyle.Bottom
-        c_bas.Height = 36
+        ' Full width before the buttons are placed: their right anchor keeps the distance to the
+        ' panel's right edge as it is now.
+        c_bas.Size = New Size(560, 36)
         c_salva.SetBounds(8, 8, 300, 22)
         c_ok.SetBounds(376, 6, 84, 26)
         c_ann.SetBounds(468, 6, 84, 26)

@@ -225,7 +225,9 @@ Public Class EstTests
                    If ed Is Nothing Then Return False
                    ed.InfoParametri.ParDouble(1) = valore
                    ed.Controls.OfType(Of Panel)().Single().Controls.OfType(Of CheckBox)().Single().Checked = salva
-                   ed.DialogResult = r
+                   ' The button is pressed as the user presses it, so it must lie inside the window.
+                   Dim bt As Button = ed.Controls.OfType(Of Panel)().Single().Controls.OfType(Of Button)().Single(Function(x) x.DialogResult = r)
+                   If ed.ClientRectangle.Contains(ed.RectangleToClient(bt.RectangleToScreen(bt.ClientRectangle))) Then bt.PerformClick() Else ed.DialogResult = DialogResult.Abort
                    Return True
                End Function
     End Function
