@@ -2770,8 +2770,14 @@ Public Class EstDatiProgramma
 
         'Carica applicazione associata
         Try
-            ' Process.Start opens the PDF with the application associated with its extension.
-            System.Diagnostics.Process.Start(pdf)
+            ' Process.Start opens the PDF with the application associated with its extension. Mono
+            ' refuses a file that is not executable ("Access denied") instead of handing it to the
+            ' desktop's opener, so on Linux the opener is started with the file.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then
+                System.Diagnostics.Process.Start("xdg-open", """" & pdf & """")
+            Else
+                System.Diagnostics.Process.Start(pdf)
+            End If
         Catch ex As Exception
             If String.Compare(m_cl, "en", True) = 0 Then
                 MessageBox.Show("Unable to open the manual: " & Environment.NewLine & ex.Message, Direttori.titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -673,6 +673,40 @@ Public Class EstTests
         Assert.Equal({"PROVA", "Fondazioni superficiali", "Versione 19", "mario@studio.example", "localhost:2525"}, visti)
     End Sub
 
+    ''' <summary>
+    ''' A manual that is there goes to the desktop's opener; an xdg-open of the test's own, first
+    ''' on the PATH, writes down what it was given.
+    ''' </summary>
+    <Fact>
+    Public Sub TheManualIsHandedToTheDesktopOpener()
+        Dim root As String = Radice()
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim man As String = QuasaRix.Direttori.ddol.dirman.Replace("\", "/")
+        ' Only the lower-case folder, so that MONO_IOMAP has one place to put the files.
+        Directory.Delete(Path.Combine(root, "Manuali"))
+        File.WriteAllText(Path.Combine(man, "pv_manuale_en.pdf"), "%PDF-1.1")
+        File.WriteAllText(Path.Combine(man, "pv_manuale.pdf"), "%PDF-1.1")
+        Dim bin As String = Path.Combine(root, "temp")
+        Dim preso As String = Path.Combine(bin, "preso.txt")
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > " & preso & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
+        Dim path0 As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & Path.PathSeparator & path0)
+        Try
+            Using r As New Risposte()
+                dp.ApriManualePDF()
+                Dim t As Date = Date.Now
+                Do Until File.Exists(preso) AndAlso File.ReadAllText(preso).Trim() <> "" OrElse (Date.Now - t).TotalSeconds > 10
+                    Application.DoEvents()
+                Loop
+                Assert.Empty(r.Testi)
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("PATH", path0)
+        End Try
+        Assert.StartsWith(man & "/pv_manuale", File.ReadAllText(preso).Trim().Replace("\", "/"))
+    End Sub
+
     <Fact>
     Public Sub StartRefusesAWrongFolderTree()
         Dim root As String = Radice()
