@@ -2771,7 +2771,8 @@ Public Class EstDatiProgramma
         'Carica applicazione associata
         Try
             ' Process.Start opens the PDF with the application associated with its extension. Mono
-            ' refuses a document there (Access denied): on Linux xdg-open opens it, as in ArchivioAcc.
+            ' refuses a file that is not executable ("Access denied") instead of handing it to the
+            ' desktop's opener, so on Linux the opener is started with the file.
             If Environment.OSVersion.Platform = PlatformID.Unix Then
                 System.Diagnostics.Process.Start("xdg-open", """" & pdf & """")
             Else
