@@ -135,6 +135,25 @@ Public Class CalveDexTests
         Assert.Equal(50, g_db.se2_zver(1, 0, 1))
     End Sub
 
+    ''' <summary>
+    ''' The sections window draws the default 40 x 60 rectangle with its dimensions; their text is
+    ''' 0.04 of the mean side (2 cm) in the section's own units, whatever the sheet scale (here cm at
+    ''' 1:80, 0.125 mm a cm): the extent grows by a few centimetres, not by 16 cm a text.
+    ''' </summary>
+    <Fact>
+    Public Sub SectionDimensionTextsScaleWithTheSectionNotWithTheSheet()
+        Programma(Radice())
+        Dim tr_rf As New G2dTrasf
+        tr_rf.ImpScala(0.125, 0.125)
+        Using bmp As New Drawing.Bitmap(400, 400), g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
+            Dim dis As New WGdiDisegnatore(g, WGdi.UnitaMisura.FigureMmTestoMm, 400, 400)
+            Dim sez As New PrxSezRettangolare(g_db, 0, True, False, False)
+            Dim lim As G2dRett = sez.Limiti(dis, tr_rf, Nothing)
+            Assert.InRange(lim.Base / 0.125, 42.0, 50.0)
+            Assert.InRange(lim.Altezza / 0.125, 62.0, 70.0)
+        End Using
+    End Sub
+
     ''' <summary>Second moment about the horizontal centroidal axis of contour 0, from its vertices.</summary>
     Private Shared Function Inerzia(ps As Integer) As Double
         Dim n As Integer = g_db.se2_nver(ps, 0), a As Double, sy As Double, syy As Double
@@ -692,25 +711,6 @@ Public Class CalveDexTests
         Assert.Equal(2000000, ArA54_cla_Es)
         Assert.Equal(1.05, ArA54_cal_kappa)
         Assert.Equal(0.0225, ArA54_cal_euklim)
-    End Sub
-
-    ''' <summary>
-    ''' The sections window draws the default 40 x 60 rectangle with its dimensions; their text is
-    ''' 0.04 of the mean side (2 cm) in the section's own units, whatever the sheet scale (here cm at
-    ''' 1:80, 0.125 mm a cm): the extent grows by a few centimetres, not by 16 cm a text.
-    ''' </summary>
-    <Fact>
-    Public Sub SectionDimensionTextsScaleWithTheSectionNotWithTheSheet()
-        Programma(Radice())
-        Dim tr_rf As New G2dTrasf
-        tr_rf.ImpScala(0.125, 0.125)
-        Using bmp As New Drawing.Bitmap(400, 400), g As Drawing.Graphics = Drawing.Graphics.FromImage(bmp)
-            Dim dis As New WGdiDisegnatore(g, WGdi.UnitaMisura.FigureMmTestoMm, 400, 400)
-            Dim sez As New PrxSezRettangolare(g_db, 0, True, False, False)
-            Dim lim As G2dRett = sez.Limiti(dis, tr_rf, Nothing)
-            Assert.InRange(lim.Base / 0.125, 42.0, 50.0)
-            Assert.InRange(lim.Altezza / 0.125, 62.0, 70.0)
-        End Using
     End Sub
 
 End Class

@@ -63,6 +63,28 @@ Public Class CoreControlsTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The string list of the unit popups measures its rows with a copy of the default format: under
+    ''' Mono StringFormat.GenericDefault is one shared format (the file dialogs draw their folder and
+    ''' file names with it), which the list had set to centred rows with tab stops.
+    ''' </summary>
+    <Fact>
+    Public Sub StringListLeavesTheSharedDefaultFormatAlone()
+        Dim lst As New CtrEleStringhe
+        Using frm As Form = Ospita(lst)
+            lst.StrNumero = 2
+            lst.StrStringa(0) = "m" & vbTab & "1.5"
+            lst.StrStringa(1) = "cm" & vbTab & "150"
+            lst.StrTabStop = 40
+            Assert.True(lst.StrDimensioniIdeali.Width > 0)
+        End Using
+        Dim gd As StringFormat = StringFormat.GenericDefault
+        Assert.Equal(StringAlignment.Near, gd.LineAlignment)
+        Assert.Equal(0, CInt(gd.FormatFlags))
+        Dim primo As Single
+        Assert.Empty(gd.GetTabStops(primo))
+    End Sub
+
     <Fact>
     Public Sub GridEditsNumbersInTheColumnUnit()
         Dim gri As New CtrGriStringhe With {.Size = New Size(400, 200)}
@@ -322,28 +344,6 @@ Public Class CoreControlsTests
         Finally
             RemoveHandler Application.ThreadException, gestore
         End Try
-    End Sub
-
-    ''' <summary>
-    ''' The string list of the unit popups measures its rows with a copy of the default format: under
-    ''' Mono StringFormat.GenericDefault is one shared format (the file dialogs draw their folder and
-    ''' file names with it), which the list had set to centred rows with tab stops.
-    ''' </summary>
-    <Fact>
-    Public Sub StringListLeavesTheSharedDefaultFormatAlone()
-        Dim lst As New CtrEleStringhe
-        Using frm As Form = Ospita(lst)
-            lst.StrNumero = 2
-            lst.StrStringa(0) = "m" & vbTab & "1.5"
-            lst.StrStringa(1) = "cm" & vbTab & "150"
-            lst.StrTabStop = 40
-            Assert.True(lst.StrDimensioniIdeali.Width > 0)
-        End Using
-        Dim gd As StringFormat = StringFormat.GenericDefault
-        Assert.Equal(StringAlignment.Near, gd.LineAlignment)
-        Assert.Equal(0, CInt(gd.FormatFlags))
-        Dim primo As Single
-        Assert.Empty(gd.GetTabStops(primo))
     End Sub
 
 End Class
