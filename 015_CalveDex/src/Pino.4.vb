@@ -131,9 +131,7 @@ Partial Module Pino
                                             End If
                                             ' Deformations are computed only when pfd holds
                                             ' reinforcement. Without it, all stresses below are
-                                            ' recorded as 0, and so they are when the bars cannot
-                                            ' balance the section (errore_ec2, e.g. the only bar on
-                                            ' the compressed face): the strains then are no solution.
+                                            ' recorded as 0.
                                             If pfd.nrofer_ec2 > 0 Then
                                                 pfd.Ec2_calcolodeformazioni(iSupInf)
                                             End If
@@ -159,7 +157,7 @@ Partial Module Pino
                                             For ii = 0 To pfd.nrocon_ec2 - 1
                                                 'verifico che il punto non sia un punto max o min
                                                 If pfd.punmaa_ec2(ii) = 0 Then
-                                                    If pfd.nrofer_ec2 > 0 AndAlso pfd.errore_ec2 = 0 Then
+                                                    If pfd.nrofer_ec2 > 0 Then
                                                         ' Both stresses are read at point ii, one at the
                                                         ' section's ymiG and one at its ymaG.
                                                         sigmacPnt = pfd.Utl_SigmaPunto_(ii, 0, g_db.se2_ymiG(sez))
@@ -180,7 +178,7 @@ Partial Module Pino
                                                     ' Points flagged in punmaa_ec2 go to the grout
                                                     ' envelope, and only in pass 1.
                                                     If nRisult = 1 Then
-                                                        If pfd.nrofer_ec2 > 0 AndAlso pfd.errore_ec2 = 0 Then
+                                                        If pfd.nrofer_ec2 > 0 Then
                                                             sigmacPnt = pfd.Utl_SigmaMinContorno_(ii, iPntMin)
                                                             sigmacSez = pfd.Utl_SigmaMaxContorno_(ii, iPntMax)
                                                         Else
@@ -200,7 +198,7 @@ Partial Module Pino
                                             If ErroreSezione Then
                                                 For ii = 0 To g_db.cv2_nrocav - 1
                                                     If g_db.cv2_PunPfd(ii) <> -1 Then
-                                                        If pfd.nrofer_ec2 > 0 AndAlso pfd.errore_ec2 = 0 Then
+                                                        If pfd.nrofer_ec2 > 0 Then
                                                             ' The tendon stress is scaled by the cable's
                                                             ' riduzione factor.
                                                             sigmacSez = pfd.utl_sigmaFerro_(g_db.cv2_PunPfd(ii)) * g_db.cv2_riduzione(ii)

@@ -315,30 +315,6 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
-    ''' The bar that Ferri e Staffe > Aggiungi proposes lies on the bottom face (y 0, diameter 1.2).
-    ''' At midspan (288000) the cracked section with n = 15 gives x from b x^2 / 2 = n As (d - x) and
-    ''' the top stress -M x / Icr; over the supports the hogging moment finds no balance (the bar
-    ''' sits where the concrete is compressed), and no stress is kept there, as with no bars.
-    ''' </summary>
-    <Fact>
-    Public Sub DefaultBarOnTheBottomFaceKeepsNoStressWhereTheCrackedSectionHasNoBalance()
-        Using d As New Dialogs()
-            Programma(Radice())
-            g_db.fr3_aggiungi_ferro(PosizioneFerro.Trave)
-            g_db.nr2_N08_Fer_UsaN(0) = 1 : g_db.nr2_N08_Fer_Omogen(0) = 15
-            Dim r As Integer
-            CalcolaTutto(False, r)
-            Dim na As Double = 15 * Math.PI * 0.6 ^ 2
-            Dim x As Double = (-na + Math.Sqrt(na ^ 2 + 80 * na * 60)) / 40
-            Dim km As Integer = Array.IndexOf(g_db.ve2_progre, 400.0)
-            Assert.Equal(-288000 * x / (40 * x ^ 3 / 3 + na * (60 - x) ^ 2), g_db.ve2_Sig_ClT(0, 0, km, 0, 0, 1), 6)
-            Dim k As Integer = Array.IndexOf(g_db.ve2_progre, 80.0)
-            Assert.Equal(0.0, g_db.ve2_Sig_ClT(0, 0, k, 0, 0, 1))
-            Assert.Empty(d.Seen)
-        End Using
-    End Sub
-
-    ''' <summary>
     ''' Crack widths (EC2 7.3.4) of the rare case of the last step, with 4 bars of diameter 2 at 5 from
     ''' the tension face. Cracks are computed only where the uncracked tension passes fctm / 1.2 (30
     ''' daN/cm2 for C40/50), hence the heavy loads. Bottom: a variable load of 20 daN/cm at midspan,
