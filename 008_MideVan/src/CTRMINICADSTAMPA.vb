@@ -1120,6 +1120,9 @@ Public Class CtrMiniCadStampa
 
         ' Stampante
         m_prt.DefaultPageSettings.PrinterSettings.PrinterName = imp.NomeStampante
+        ' With no valid printer the page settings cannot be written (InvalidPrinterException).
+        m_stm = imp.StampaMargini
+        If PrinterSettings.InstalledPrinters.Count <= 0 OrElse m_prt.PrinterSettings.IsValid = False Then Exit Sub
         ' Origine carta
         For Each c_pso As PaperSource In m_prt.PrinterSettings.PaperSources
             ' The loop does not stop at the first match, so when several sources share a Kind, the
@@ -1161,6 +1164,10 @@ Public Class CtrMiniCadStampa
         '
         ' Legge impostazioni stampante
         imp.NomeStampante = m_prt.DefaultPageSettings.PrinterSettings.PrinterName
+        ' With no valid printer the page settings cannot be read (InvalidPrinterException): they
+        ' keep the values of a new Impostazioni.
+        imp.StampaMargini = m_stm
+        If PrinterSettings.InstalledPrinters.Count <= 0 OrElse m_prt.PrinterSettings.IsValid = False Then Return imp
         ' Only the Kind is stored. On the way back, ImpScrivi matches by Kind, so two sources with
         ' the same Kind cannot be told apart.
         imp.OrigineCarta = m_prt.DefaultPageSettings.PaperSource.Kind

@@ -307,17 +307,20 @@ Public Class CoreControlsTests
 
     <Fact>
     Public Sub PrintWindowOpensWithNoPrinterAndShowsIt()
-        ' The print window refreshes its options on load; with no printer installed (as here) it
-        ' opens and shows printing switched off instead of throwing InvalidPrinterException.
+        ' The print window as EstDatiProgramma.ApriAnteprimaStampa uses it (settings in, window
+        ' shown, settings out); with no printer installed (as here) it opens and shows printing
+        ' switched off instead of throwing InvalidPrinterException.
         Dim errore As Exception = Nothing
         Dim gestore As Threading.ThreadExceptionEventHandler = Sub(s, e) errore = e.Exception
         AddHandler Application.ThreadException, gestore
         Try
             Using frm As New FrmMiniCadStampa()
+                frm.CadCollega(Nothing, New AppStampa.Impostazioni With {.StampaMargini = True}, "prova")
                 frm.Show()
                 Application.DoEvents()
                 Assert.Null(errore)
                 Assert.False(Trova(Of Button)(frm, "c_stampa").Enabled)
+                Assert.True(frm.CadImpostazioni.StampaMargini)
             End Using
         Finally
             RemoveHandler Application.ThreadException, gestore
