@@ -552,7 +552,7 @@ Public NotInheritable Class GeoPaloMetRaGhaly
           p.Inserisci(fi(ica), UMisGrandezza.AngoloPiano, orel.UMSistema, t.OpzioniNumero)
         Next ica
         p.Inserisci(" ")
-        p.Inserisci(UMisConvenzioni.Tipologia.Nessuna, orel.UMConvenzioni, t.OpzioniSimbolo)
+        p.Inserisci(UMisConvenzioni.Tipologia.Angolo, orel.UMConvenzioni, t.OpzioniSimbolo)
         p.Inserisci(".")
         'valori resistenza ancoraggio calcolati
         p = New RelEParagrafo(orel.Relazione)

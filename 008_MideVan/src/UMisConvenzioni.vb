@@ -41,6 +41,8 @@ Public NotInheritable Class UMisConvenzioni
     NumeroGenerico = AreaNumeroNoDimensione
     ''' <summary>Percentuale, numero senza unità di misura.</summary>
     Percentuale = AreaNumeroNoDimensione
+    ''' <summary>Angoli: le convenzioni non ne scelgono l'unità, che resta quella di base (gradi).</summary>
+    Angolo
   End Enum
 
   ''' <summary>Restituisce la dimensione di una tipologia.</summary>
@@ -68,6 +70,7 @@ Public NotInheritable Class UMisConvenzioni
         Case Tipologia.AreeFerri : Return Dimensione.Superficie
         Case Tipologia.DatiSezioni : Return Dimensione.Lunghezza
         Case Tipologia.AreaNumeroNoDimensione : Return Dimensione.Nessuna
+        Case Tipologia.Angolo : Return Dimensione.AngoloPiano
         ' Nessuna has no dimension and lands here. So does any integer cast to Tipologia that is
         ' not a member.
         Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
@@ -249,6 +252,7 @@ Public NotInheritable Class UMisConvenzioni
         Case Tipologia.AreeFerri : Return CInt(m_um_aree_ferri)
         Case Tipologia.DatiSezioni : Return CInt(m_um_dati_sezioni)
         Case Tipologia.AreaNumeroNoDimensione : Return 0
+        Case Tipologia.Angolo : Return CInt(BaseAngoloPiano())
         Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
       End Select
     End Get
@@ -357,7 +361,7 @@ Public NotInheritable Class UMisConvenzioni
       Case Tipologia.Volumi : Return ConvertiVolume(misura, m_um_volumi, BaseVolume)
       Case Tipologia.AreeFerri : Return ConvertiSuperficie(misura, m_um_aree_ferri, BaseSuperficie)
       Case Tipologia.DatiSezioni : Return ConvertiLunghezza(misura, m_um_dati_sezioni, BaseLunghezza)
-      Case Tipologia.AreaNumeroNoDimensione : Return misura
+      Case Tipologia.AreaNumeroNoDimensione, Tipologia.Angolo : Return misura
       Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
     End Select
   End Function
@@ -382,7 +386,7 @@ Public NotInheritable Class UMisConvenzioni
       Case Tipologia.Volumi : Return ConvertiVolume(misura, BaseVolume, m_um_volumi)
       Case Tipologia.AreeFerri : Return ConvertiSuperficie(misura, BaseSuperficie, m_um_aree_ferri)
       Case Tipologia.DatiSezioni : Return ConvertiLunghezza(misura, BaseLunghezza, m_um_dati_sezioni)
-      Case Tipologia.AreaNumeroNoDimensione : Return misura
+      Case Tipologia.AreaNumeroNoDimensione, Tipologia.Angolo : Return misura
       Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
     End Select
   End Function
@@ -405,6 +409,7 @@ Public NotInheritable Class UMisConvenzioni
       Case Tipologia.AreeFerri : Return SimboloSuperficie(m_um_aree_ferri)
       Case Tipologia.DatiSezioni : Return SimboloLunghezza(m_um_dati_sezioni)
       Case Tipologia.AreaNumeroNoDimensione : Return String.Empty
+      Case Tipologia.Angolo : Return SimboloAngoloPiano(BaseAngoloPiano())
       Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
     End Select
   End Function
@@ -429,6 +434,7 @@ Public NotInheritable Class UMisConvenzioni
       Case Tipologia.AreeFerri : SimboloSuperficie(m_um_aree_ferri, ft)
       Case Tipologia.DatiSezioni : SimboloLunghezza(m_um_dati_sezioni, ft)
       Case Tipologia.AreaNumeroNoDimensione : ft.TestoSemplice("")
+      Case Tipologia.Angolo : SimboloAngoloPiano(BaseAngoloPiano(), ft)
       Case Else : Throw New ErrDatoInadattoException("Unità di misura sconosciuta.")
     End Select
   End Sub
