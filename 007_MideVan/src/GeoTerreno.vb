@@ -54,6 +54,8 @@ Partial Public NotInheritable Class GeoTerreno
         m_gd_def = False
         m_gt_def = False
         m_ocr_def = False
+        ' Terreno normalmente consolidato: i modelli rifiutano un OCR minore di 1.
+        m_ocr = 1.0
         m_e_def = False
         m_emin_def = False
         m_emax_def = False

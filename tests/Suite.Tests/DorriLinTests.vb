@@ -249,6 +249,25 @@ Public Class DorriLinTests
     End Sub
 
     <Fact>
+    Public Sub DefaultLayerOfAnImportPassesTheCheck()
+        ' The layer that an import from a frame job makes when the catalogue has no default one
+        ' (DBIperFond): a new soil given only these values must still be computable.
+        Dim d As ModIperFondDati = NuoviDati()
+        d.ControllaOgniDatoInserito = False
+        d.FalSvuota()
+        d.StrSvuota()
+        d.StrAggiungi()
+        d.StrZ0(0) = 0
+        d.StrZ1(0) = -800
+        d.StrFi(0) = 30.0
+        d.StrSu(0) = 0.2
+        d.StrGd(0) = 0.00185
+        d.StrGt(0) = 0.00215
+        d.StrNome(0) = "Sabbia"
+        Assert.Empty(Segnalati(d))
+    End Sub
+
+    <Fact>
     Public Sub ProposedCasesAndBulkEditFollowTheDialogs()
         Dim root As String = Nothing
         Avviato(root)
