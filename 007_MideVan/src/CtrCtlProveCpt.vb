@@ -240,7 +240,8 @@ Public Class CtrCtlProveCpt
                 c_cpt_pre.Visible = False
                 ' With the buttons hidden the grid extends to the bottom of the panel. Max(..., 1)
                 ' keeps a positive height when the panel is very small.
-                c_gri.Height = Math.Max(c_spl0.Panel1.Height - c_gri.Top - 4, 1)
+                ' Size: Mono's SplitterPanel.Height reads 0 until the panel is shown.
+                c_gri.Height = Math.Max(c_spl0.Panel1.Size.Height - c_gri.Top - 4, 1)
             Case Else
                 c_bs.AllowNew = True
                 c_gri.ReadOnly = False

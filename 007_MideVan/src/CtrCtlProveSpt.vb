@@ -183,7 +183,8 @@ Public Class CtrCtlProveSpt
                 c_spt_pre.Visible = False
                 ' With the buttons hidden, the grid reaches the bottom of the panel; Math.Max
                 ' keeps the height at least 1.
-                c_gri.Height = Math.Max(c_spl0.Panel1.Height - c_gri.Top - 4, 1)
+                ' Size: Mono's SplitterPanel.Height reads 0 until the panel is shown.
+                c_gri.Height = Math.Max(c_spl0.Panel1.Size.Height - c_gri.Top - 4, 1)
 
             Case Else
                 c_bs.AllowNew = True

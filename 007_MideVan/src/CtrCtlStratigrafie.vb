@@ -197,7 +197,8 @@ Public Class CtrCtlStratigrafie
                 c_str_pre.Visible() = False
                 ' The buttons are hidden here, so the grid reaches the bottom of the panel. The
                 ' height never drops below 1.
-                c_gri.Height = Math.Max(c_spl0.Panel1.Height - c_gri.Top - 4, 1)
+                ' Size: Mono's SplitterPanel.Height reads 0 until the panel is shown.
+                c_gri.Height = Math.Max(c_spl0.Panel1.Size.Height - c_gri.Top - 4, 1)
             Case Else
                 ' Modifica
                 c_bs.AllowNew = True
