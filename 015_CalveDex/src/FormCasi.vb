@@ -27,6 +27,10 @@ Partial Public Class FormCasi
         ' IsCmdRichiesta uses.
         c_tool.Location = New Point(c_menu.Location.X, c_menu.Location.Y + c_menu.Height)
         c_tool_inp.Location = New Point(c_tool.Location.X + c_tool.Size.Width, c_tool.Location.Y)
+        ' Mono's ToolStripPanel puts its strips in rows by TabIndex, not by Location, and docks
+        ' one row high: the menu goes first and the panel keeps the height of its rows.
+        c_menu.TabIndex = 0 : c_tool.TabIndex = 1 : c_tool_inp.TabIndex = 2
+        ToolStripContainer1.TopToolStripPanel.AutoSize = False
         CtrImposta()
         CtrAggiorna()
         CtrAggiornaCond()

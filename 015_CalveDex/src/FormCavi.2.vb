@@ -27,6 +27,10 @@ Partial Public Class FormCavi
         ' This depends on c_tool having just been moved under the menu, so the second toolbar sits
         ' right of it on the same row.
         c_tool_inp.Location = New System.Drawing.Point(c_tool.Location.X + c_tool.Size.Width, c_tool.Location.Y)
+        ' Mono's ToolStripPanel puts its strips in rows by TabIndex, not by Location, and docks
+        ' one row high: the menu goes first and the panel keeps the height of its rows.
+        c_menu.TabIndex = 0 : c_tool.TabIndex = 1 : c_tool_inp.TabIndex = 2
+        ToolStripContainer1.TopToolStripPanel.AutoSize = False
 
         ' inizializza scorrevole orizzontale cad
         Dim xmi As Double

@@ -23,6 +23,10 @@ Partial Public Class FormFerri
         ' The input toolbar sits to the right of the main toolbar, so this must run after c_tool
         ' has its final position and width.
         c_tool_inp.Location = New Point(c_tool.Location.X + c_tool.Size.Width, c_tool.Location.Y)
+        ' Mono's ToolStripPanel puts its strips in rows by TabIndex, not by Location, and docks
+        ' one row high: the menu goes first and the panel keeps the height of its rows.
+        c_menu.TabIndex = 0 : c_tool.TabIndex = 1 : c_tool_inp.TabIndex = 2
+        ToolStripContainer1.TopToolStripPanel.AutoSize = False
 
         ' Must be set before CtrImposta, because CtrAggiorna zeroes and disables all the stirrup
         ' controls while this is negative.

@@ -18,6 +18,10 @@ Partial Public Class FormSezioni
         ' Depends on c_tool being placed first, because it sits immediately to its right at the
         ' same height.
         Me.c_tool_inp.Location = New Point(Me.c_tool.Location.X + Me.c_tool.Size.Width, Me.c_tool.Location.Y)
+        ' Mono's ToolStripPanel puts its strips in rows by TabIndex, not by Location, and docks
+        ' one row high: the menu goes first and the panel keeps the height of its rows.
+        Me.c_menu.TabIndex = 0 : Me.c_tool.TabIndex = 1 : Me.c_tool_inp.TabIndex = 2
+        Me.ToolStripContainer1.TopToolStripPanel.AutoSize = False
 
         ' Set before CtrImposta runs, so that call always sees 0.
         m_psez = 0
