@@ -15,7 +15,7 @@ Public Class DlgCaricoDistribuito
     Private Sub CtrImposta()
         Call WinCtr.imposta_combo_condizioni(g_db, c_cond)
         ' impostazione parametri numerici per default
-        c_v.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Forze)
+        c_v.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.CarichiLineari)
         c_v.NumValore = -20.0#
     End Sub
 

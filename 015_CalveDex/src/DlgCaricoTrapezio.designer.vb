@@ -58,7 +58,7 @@ Partial Class DlgCaricoTrapezio
         '
         Me.c_v1.Location = New System.Drawing.Point(111, 85)
         Me.c_v1.Name = "c_v1"
-        Me.c_v1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_v1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.CaricoLineare, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_v1.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, 0)
         Me.c_v1.Size = New System.Drawing.Size(163, 20)
         Me.c_v1.TabIndex = 5
@@ -94,7 +94,7 @@ Partial Class DlgCaricoTrapezio
         '
         Me.c_v0.Location = New System.Drawing.Point(111, 33)
         Me.c_v0.Name = "c_v0"
-        Me.c_v0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_v0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.CaricoLineare, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
         Me.c_v0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, 0)
         Me.c_v0.Size = New System.Drawing.Size(163, 20)
         Me.c_v0.TabIndex = 3

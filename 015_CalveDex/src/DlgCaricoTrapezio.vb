@@ -15,9 +15,9 @@ Public Class DlgCaricoTrapezio
     Private Sub CtrImposta()
         imposta_combo_condizioni(g_db, Me.c_cond)
 
-        Me.c_v0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forze)
+        Me.c_v0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiLineari)
         Me.c_x0.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
-        Me.c_v1.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Forze)
+        Me.c_v1.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.CarichiLineari)
         Me.c_x1.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.Lunghezze)
 
         ' Equal default ends give a uniform load.

@@ -24,7 +24,7 @@ Public Class DlgCoppiaConcentrata
 
         WinCtr.imposta_combo_condizioni(g_db, c_cond)
 
-        c_v.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Forze)
+        c_v.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.CoppieEMomenti)
         c_x.NumIndiceUnita = g_dp.UnitaMisura.IndiceTipologia(MideVan.UMisConvenzioni.Tipologia.Lunghezze)
 
         c_v.NumValore = -500000

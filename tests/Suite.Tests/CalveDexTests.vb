@@ -522,6 +522,40 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
+    ''' Load dialogs with kN, kN/m and kN·m chosen: a line load typed as -5 kN/m is -5 daN/cm, a
+    ''' trapezoid -2 to -4 kN/m is -2 to -4 daN/cm, a couple of -10 kN·m is -100 000 daN·cm (the
+    ''' units of the load grids and of the computation).
+    ''' </summary>
+    <Fact>
+    Public Sub LoadDialogsTakeLineLoadsAndCouplesInTheirOwnUnits()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_dp.UnitaMisura(UMisConvenzioni.Tipologia.Forze) = UMis.UnitaForza.KiloNewton
+            g_dp.UnitaMisura(UMisConvenzioni.Tipologia.CarichiLineari) = UMis.UnitaCaricoLineare.KiloNewtonAlMetro
+            g_dp.UnitaMisura(UMisConvenzioni.Tipologia.CoppieEMomenti) = UMis.UnitaCoppia.KiloNewtonPerMetro
+            Dim scrivi = Sub(n As CtrNumero, s As String) n.Controls.OfType(Of Windows.Forms.TextBox)().Single().Text = s
+            Using f As New DlgCaricoDistribuito()
+                f.ScegliCondizione(3) : f.Show()
+                scrivi(f.c_v, "-5")
+                f.c_bt_ok.PerformClick()
+            End Using
+            Using f As New DlgCaricoTrapezio()
+                f.ScegliCondizione(3) : f.Show()
+                scrivi(f.c_v0, "-2") : scrivi(f.c_v1, "-4")
+                f.c_bt_ok.PerformClick()
+            End Using
+            Using f As New DlgCoppiaConcentrata()
+                f.ScegliCondizione(3) : f.Show()
+                scrivi(f.c_v, "-10")
+                f.c_bt_ok.PerformClick()
+            End Using
+            Assert.Equal(3, g_db.cr2_nroute)
+            Assert.Equal({-5.0, -2.0, -4.0, -100000.0}, {g_db.cr2_val1(0), g_db.cr2_val1(1), g_db.cr2_val2(1), g_db.cr2_val1(2)}.Select(Function(v) Math.Round(v, 6)).ToArray())
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Loss times given by hand (all losses together): each step takes its share of the total at
     ''' infinite time; a share lower than the step before is reported once.
     ''' </summary>
