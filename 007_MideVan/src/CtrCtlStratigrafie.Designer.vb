@@ -80,7 +80,7 @@ Partial Class CtrCtlStratigrafie
         Me.c_str_sbaz.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_str_sbaz.Location = New System.Drawing.Point(165, 554)
         Me.c_str_sbaz.Name = "c_str_sbaz"
-        Me.c_str_sbaz.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_str_sbaz.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Lunghezza, UMis.TipoDimensione.Lineare, 1.0R)
         Me.c_str_sbaz.NumOpzioni = New MideVan.UMis.OpzTestoNumero(UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, 0)
         Me.c_str_sbaz.Size = New System.Drawing.Size(75, 20)
         Me.c_str_sbaz.TabIndex = 20

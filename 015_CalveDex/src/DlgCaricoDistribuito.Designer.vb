@@ -43,7 +43,7 @@ Partial Class DlgCaricoDistribuito
         '
         Me.c_v.Location = New System.Drawing.Point(80, 33)
         Me.c_v.Name = "c_v"
-        Me.c_v.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_v.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Forza, MideVan.UMis.TipoDimensione.Lineare, 1.0R)
         Me.c_v.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, -1, 0)
         Me.c_v.Size = New System.Drawing.Size(194, 20)
         Me.c_v.TabIndex = 3

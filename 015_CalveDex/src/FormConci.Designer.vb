@@ -256,7 +256,7 @@ Partial Class FormConci
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_x_sez.Location = New System.Drawing.Point(102, 223)
         Me.c_x_sez.Name = "c_x_sez"
-        Me.c_x_sez.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_x_sez.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.lineare, 1.0R)
         Me.c_x_sez.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
         Me.c_x_sez.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_x_sez.Size = New System.Drawing.Size(95, 20)
@@ -483,7 +483,7 @@ Partial Class FormConci
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_conc_lun.Location = New System.Drawing.Point(83, 98)
         Me.c_conc_lun.Name = "c_conc_lun"
-        Me.c_conc_lun.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_conc_lun.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.lineare, 1.0R)
         Me.c_conc_lun.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
         Me.c_conc_lun.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_conc_lun.NumToolTip = "Lunghezza del concio attualmente selezionato"
@@ -506,7 +506,7 @@ Partial Class FormConci
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_conc_x1.Location = New System.Drawing.Point(83, 72)
         Me.c_conc_x1.Name = "c_conc_x1"
-        Me.c_conc_x1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_conc_x1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.lineare, 1.0R)
         Me.c_conc_x1.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
         Me.c_conc_x1.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_conc_x1.NumToolTip = "Coordinata x finale del concio attualmente selezionato"
@@ -529,7 +529,7 @@ Partial Class FormConci
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_conc_x0.Location = New System.Drawing.Point(83, 46)
         Me.c_conc_x0.Name = "c_conc_x0"
-        Me.c_conc_x0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_conc_x0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.lineare, 1.0R)
         Me.c_conc_x0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)
         Me.c_conc_x0.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_conc_x0.NumToolTip = "Coordinata x iniziale del concio attualmente selezionato"
@@ -619,9 +619,9 @@ Partial Class FormConci
         Me.c_pro.ForeColor = System.Drawing.SystemColors.WindowText
         Me.c_pro.GriSegnala = MideVan.CtrGriStringhe.TabTipoSegnalazione.SuSingolaModifica
         Me.c_pro.GriSelezioneMultipla = True
-        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X", "Coordinata z del vertice", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -2, 0)))
-        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Al.inf.", "Attiva l'allineamento inferiore?", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 60, 60, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.ElencoStringhe, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)))
-        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Al.sup.", "Attiva l'allineamento superiore?", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 60, 60, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.ElencoStringhe, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)))
+        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X", "Coordinata z del vertice", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.lineare, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -2, 0)))
+        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Al.inf.", "Attiva l'allineamento inferiore?", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 60, 60, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.ElencoStringhe, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.nessuna, MideVan.UMis.TipoDimensione.lineare, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)))
+        Me.c_pro.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Al.sup.", "Attiva l'allineamento superiore?", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 60, 60, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.ElencoStringhe, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.nessuna, MideVan.UMis.TipoDimensione.lineare, 1.0R), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito, 2, 6, -1, 0)))
         Me.c_pro.Location = New System.Drawing.Point(6, 19)
         Me.c_pro.Name = "c_pro"
         Me.c_pro.Size = New System.Drawing.Size(186, 116)
