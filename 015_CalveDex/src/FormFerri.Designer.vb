@@ -277,7 +277,7 @@ Partial Class FormFerri
         Me.c_gritrv_y0.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_gritrv_y0.Location = New System.Drawing.Point(137, 290)
         Me.c_gritrv_y0.Name = "c_gritrv_y0"
-        Me.c_gritrv_y0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_gritrv_y0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_gritrv_y0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_gritrv_y0.NumToolTip = "Origine della trappola, lungo l'asse y"
         Me.c_gritrv_y0.Size = New System.Drawing.Size(50, 20)
@@ -288,7 +288,7 @@ Partial Class FormFerri
         Me.c_gritrv_z0.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_gritrv_z0.Location = New System.Drawing.Point(81, 290)
         Me.c_gritrv_z0.Name = "c_gritrv_z0"
-        Me.c_gritrv_z0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_gritrv_z0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_gritrv_z0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_gritrv_z0.NumToolTip = "Origine della trappola, lungo l'asse x"
         Me.c_gritrv_z0.Size = New System.Drawing.Size(50, 20)
@@ -299,7 +299,7 @@ Partial Class FormFerri
         Me.c_costrv_cop.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_costrv_cop.Location = New System.Drawing.Point(3, 290)
         Me.c_costrv_cop.Name = "c_costrv_cop"
-        Me.c_costrv_cop.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_costrv_cop.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_costrv_cop.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_costrv_cop.Size = New System.Drawing.Size(71, 20)
         Me.c_costrv_cop.TabIndex = 17
@@ -322,7 +322,7 @@ Partial Class FormFerri
         Me.c_gritrv_py.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_gritrv_py.Location = New System.Drawing.Point(249, 290)
         Me.c_gritrv_py.Name = "c_gritrv_py"
-        Me.c_gritrv_py.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_gritrv_py.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_gritrv_py.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_gritrv_py.NumToolTip = "Passo della trappola, lungo l'asse y"
         Me.c_gritrv_py.Size = New System.Drawing.Size(50, 20)
@@ -333,7 +333,7 @@ Partial Class FormFerri
         Me.c_gritrv_pz.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_gritrv_pz.Location = New System.Drawing.Point(193, 290)
         Me.c_gritrv_pz.Name = "c_gritrv_pz"
-        Me.c_gritrv_pz.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_gritrv_pz.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_gritrv_pz.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_gritrv_pz.NumToolTip = "Passo della trappola, lungo l'asse x"
         Me.c_gritrv_pz.Size = New System.Drawing.Size(50, 20)
@@ -488,7 +488,7 @@ Partial Class FormFerri
         Me.c_x_sez.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_x_sez.Location = New System.Drawing.Point(90, 265)
         Me.c_x_sez.Name = "c_x_sez"
-        Me.c_x_sez.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_x_sez.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_x_sez.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_x_sez.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_x_sez.NumToolTip = "Coordinata x della sezione trasversale, rappresentata nell'area di disegno"
@@ -617,7 +617,7 @@ Partial Class FormFerri
         Me.c_grisez_py.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_grisez_py.Location = New System.Drawing.Point(194, 290)
         Me.c_grisez_py.Name = "c_grisez_py"
-        Me.c_grisez_py.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_grisez_py.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_grisez_py.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_grisez_py.NumToolTip = "Passo della trappola, lungo l'asse y"
         Me.c_grisez_py.Size = New System.Drawing.Size(50, 20)
@@ -652,7 +652,7 @@ Partial Class FormFerri
         Me.c_grisez_pz.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.c_grisez_pz.Location = New System.Drawing.Point(111, 290)
         Me.c_grisez_pz.Name = "c_grisez_pz"
-        Me.c_grisez_pz.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_grisez_pz.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_grisez_pz.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -2, 0)
         Me.c_grisez_pz.NumToolTip = "Passo della trappola, lungo l'asse z"
         Me.c_grisez_pz.Size = New System.Drawing.Size(50, 20)
@@ -747,7 +747,7 @@ Partial Class FormFerri
         Me.c_sta_int_pas.Enabled = False
         Me.c_sta_int_pas.Location = New System.Drawing.Point(206, 142)
         Me.c_sta_int_pas.Name = "c_sta_int_pas"
-        Me.c_sta_int_pas.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_int_pas.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_sta_int_pas.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_sta_int_pas.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_int_pas.NumToolTip = "Passo delle staffe del campo selezionato"
@@ -769,7 +769,7 @@ Partial Class FormFerri
         Me.c_sta_int_dia.Enabled = False
         Me.c_sta_int_dia.Location = New System.Drawing.Point(206, 119)
         Me.c_sta_int_dia.Name = "c_sta_int_dia"
-        Me.c_sta_int_dia.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_int_dia.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_sta_int_dia.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_sta_int_dia.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_int_dia.NumToolTip = "Diametro delle staffe del campo selezionato"
@@ -815,7 +815,7 @@ Partial Class FormFerri
         '
         Me.c_sta_lun.Location = New System.Drawing.Point(65, 91)
         Me.c_sta_lun.Name = "c_sta_lun"
-        Me.c_sta_lun.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_lun.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_sta_lun.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_sta_lun.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_lun.NumToolTip = "Lunghezza del campo staffe selezionato"
@@ -878,7 +878,7 @@ Partial Class FormFerri
         '
         Me.c_sta_pas.Location = New System.Drawing.Point(205, 66)
         Me.c_sta_pas.Name = "c_sta_pas"
-        Me.c_sta_pas.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_pas.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_sta_pas.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_sta_pas.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_pas.NumToolTip = "Passo delle staffe del campo selezionato"
@@ -899,7 +899,7 @@ Partial Class FormFerri
         '
         Me.c_sta_dia.Location = New System.Drawing.Point(205, 43)
         Me.c_sta_dia.Name = "c_sta_dia"
-        Me.c_sta_dia.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_dia.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_sta_dia.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_sta_dia.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_dia.NumToolTip = "Diametro delle staffe del campo selezionato"
@@ -920,7 +920,7 @@ Partial Class FormFerri
         '
         Me.c_sta_x1.Location = New System.Drawing.Point(65, 68)
         Me.c_sta_x1.Name = "c_sta_x1"
-        Me.c_sta_x1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_x1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_sta_x1.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_sta_x1.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_x1.NumToolTip = "Coordinata x finale del campo staffe selezionato"
@@ -941,7 +941,7 @@ Partial Class FormFerri
         '
         Me.c_sta_x0.Location = New System.Drawing.Point(65, 45)
         Me.c_sta_x0.Name = "c_sta_x0"
-        Me.c_sta_x0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_sta_x0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
         Me.c_sta_x0.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0)
         Me.c_sta_x0.NumSegnala = MideVan.CtrNumero.NumTipoSegnalazione.SuSingolaModifica
         Me.c_sta_x0.NumToolTip = "Coordinata x iniziale del campo staffe selezionato"
@@ -1064,13 +1064,13 @@ Partial Class FormFerri
         Me.c_fer.GriSegnala = MideVan.CtrGriStringhe.TabTipoSegnalazione.SuSingolaModifica
         Me.c_fer.GriSelezioneMultipla = True
         Me.c_fer.GriTitoloColLar = 30
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Z0", "Coordinata Z iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Y0", "Coordinata Y iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X0", "Coordinata X iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Z1", "Coordinata Z finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Y1", "Coordinata Y finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X1", "Coordinata X finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
-        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("D", "Diametro del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 80, 80, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Z0", "Coordinata Z iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Y0", "Coordinata Y iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X0", "Coordinata X iniziale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Z1", "Coordinata Z finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Y1", "Coordinata Y finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("X1", "Coordinata X finale del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 50, 50, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
+        Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("D", "Diametro del ferro", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 80, 80, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.Numero, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Decimali, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
         Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Attivo", "Indica se il ferro è attivo ai fini del calcolo", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 80, 80, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.ElencoStringhe, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
         Me.c_fer.GriTitoloColonne.Add(New MideVan.CtrGriStringhe.TabColonna("Posizione", "Indica la posizione del ferro ai fini del calcolo", System.Drawing.SystemColors.ControlText, System.Drawing.SystemColors.Control, 80, 80, False, False, False, MideVan.CtrGriStringhe.TabTipoDato.ElencoStringhe, New String(-1) {}, New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!), 0, New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0), New MideVan.CtrGriStringhe.OpzDecimale(0, -2147483648D, 2147483647D, 1D)))
         Me.c_fer.Location = New System.Drawing.Point(6, 19)
