@@ -82,7 +82,7 @@ Partial Class CtrNorNTC14gen08MatPre
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_eud.Location = New System.Drawing.Point(82, 265)
         Me.c_eud.Name = "c_eud"
-        Me.c_eud.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_eud.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0!)
         Me.c_eud.Size = New System.Drawing.Size(91, 20)
         Me.c_eud.TabIndex = 51
         Me.c_tool.SetToolTip(Me.c_eud, "Deformazione ultima di calcolo (4.1.2.1.2.3)")
@@ -103,7 +103,7 @@ Partial Class CtrNorNTC14gen08MatPre
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_eyd.Location = New System.Drawing.Point(82, 239)
         Me.c_eyd.Name = "c_eyd"
-        Me.c_eyd.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_eyd.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0!)
         Me.c_eyd.Size = New System.Drawing.Size(91, 20)
         Me.c_eyd.TabIndex = 49
         Me.c_tool.SetToolTip(Me.c_eyd, "Deformazione a snervamento di calcolo (4.1.2.1.2.3)")
@@ -124,7 +124,7 @@ Partial Class CtrNorNTC14gen08MatPre
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_es.Location = New System.Drawing.Point(82, 213)
         Me.c_es.Name = "c_es"
-        Me.c_es.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_es.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0!)
         Me.c_es.Size = New System.Drawing.Size(117, 20)
         Me.c_es.TabIndex = 47
         Me.c_tool.SetToolTip(Me.c_es, "Modulo elastico")
@@ -145,7 +145,7 @@ Partial Class CtrNorNTC14gen08MatPre
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fyd.Location = New System.Drawing.Point(82, 187)
         Me.c_fyd.Name = "c_fyd"
-        Me.c_fyd.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_fyd.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0!)
         Me.c_fyd.Size = New System.Drawing.Size(117, 20)
         Me.c_fyd.TabIndex = 45
         Me.c_tool.SetToolTip(Me.c_fyd, "Resistenza di calcolo dell’acciaio (4.1.2.1.1.3)")
@@ -166,7 +166,7 @@ Partial Class CtrNorNTC14gen08MatPre
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_gs.Location = New System.Drawing.Point(82, 161)
         Me.c_gs.Name = "c_gs"
-        Me.c_gs.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_gs.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0!)
         Me.c_gs.Size = New System.Drawing.Size(117, 20)
         Me.c_gs.TabIndex = 43
         Me.c_tool.SetToolTip(Me.c_gs, "Coefficiente parziale di sicurezza (4.1.2.1.1.3)")
@@ -187,7 +187,7 @@ Partial Class CtrNorNTC14gen08MatPre
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_euk.Location = New System.Drawing.Point(82, 135)
         Me.c_euk.Name = "c_euk"
-        Me.c_euk.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_euk.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0!)
         Me.c_euk.Size = New System.Drawing.Size(91, 20)
         Me.c_euk.TabIndex = 39
         Me.c_tool.SetToolTip(Me.c_euk, "Deformazione caratteristica di rottura (11.3.3.2)")
@@ -208,7 +208,7 @@ Partial Class CtrNorNTC14gen08MatPre
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_ftk.Location = New System.Drawing.Point(82, 109)
         Me.c_ftk.Name = "c_ftk"
-        Me.c_ftk.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_ftk.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0!)
         Me.c_ftk.Size = New System.Drawing.Size(117, 20)
         Me.c_ftk.TabIndex = 37
         Me.c_tool.SetToolTip(Me.c_ftk, "Tensione caratteristica di rottura (11.3.3.2)")
@@ -228,7 +228,7 @@ Partial Class CtrNorNTC14gen08MatPre
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_fyk.Location = New System.Drawing.Point(82, 83)
         Me.c_fyk.Name = "c_fyk"
-        Me.c_fyk.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0!)
+        Me.c_fyk.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0!)
         Me.c_fyk.Size = New System.Drawing.Size(117, 20)
         Me.c_fyk.TabIndex = 35
         Me.c_tool.SetToolTip(Me.c_fyk, "Tensione caratteristica di snervamento (11.3.3.2)")

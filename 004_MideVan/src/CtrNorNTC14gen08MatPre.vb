@@ -78,41 +78,41 @@ Public Class CtrNorNTC14gen08MatPre
         Me.c_tlc.EndUpdate()
         '
         Me.c_fyk.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Pressione, _
-                                                  TipoDimensione.Diretta, 1.0!)
+                                                  TipoDimensione.Nessuna, 1.0!)
         Me.c_fyk.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         Me.c_fyk.NumOpzioni.OrdinePredefinito = -1
         '
         Me.c_ftk.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Pressione, _
-                                                  TipoDimensione.Diretta, 1.0!)
+                                                  TipoDimensione.Nessuna, 1.0!)
         Me.c_ftk.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         Me.c_ftk.NumOpzioni.OrdinePredefinito = -1
         '
         Me.c_euk.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nessuna, _
-                                                  TipoDimensione.Diretta, 1.0!)
+                                                  TipoDimensione.Nessuna, 1.0!)
         Me.c_euk.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         Me.c_euk.NumOpzioni.Decimali = 4
         '
         Me.c_gs.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nessuna, _
-                                                  TipoDimensione.Diretta, 1.0!)
+                                                  TipoDimensione.Nessuna, 1.0!)
         Me.c_gs.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Nessuno
         '
         Me.c_fyd.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Pressione, _
-                                                  TipoDimensione.Diretta, 1.0!)
+                                                  TipoDimensione.Nessuna, 1.0!)
         Me.c_fyd.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         Me.c_fyd.NumOpzioni.OrdinePredefinito = -1
         '
         Me.c_es.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Pressione, _
-                                                  TipoDimensione.Diretta, 1.0!)
+                                                  TipoDimensione.Nessuna, 1.0!)
         Me.c_es.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         Me.c_es.NumOpzioni.OrdinePredefinito = -1
         '
         Me.c_eyd.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nessuna, _
-                                                  TipoDimensione.Diretta, 1.0!)
+                                                  TipoDimensione.Nessuna, 1.0!)
         Me.c_eyd.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         Me.c_eyd.NumOpzioni.Decimali = 4
         '
         Me.c_eud.NumGrandezza = New UMisGrandezza(String.Empty, Dimensione.Nessuna, _
-                                                  TipoDimensione.Diretta, 1.0!)
+                                                  TipoDimensione.Nessuna, 1.0!)
         Me.c_eud.NumOpzioni.Arrotondamento = OpzTestoNumero.MetodoArrotondamento.Decimali
         Me.c_eud.NumOpzioni.Decimali = 4
         '

@@ -100,7 +100,7 @@ Partial Class CtrNorNTC14gen08TabCap6p4pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_cp.Location = New System.Drawing.Point(62, 31)
         Me.c_r1_cp.Name = "c_r1_cp"
-        Me.c_r1_cp.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_cp.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0R)
         Me.c_r1_cp.Size = New System.Drawing.Size(50, 20)
         Me.c_r1_cp.TabIndex = 0
         '
@@ -110,7 +110,7 @@ Partial Class CtrNorNTC14gen08TabCap6p4pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_cp.Location = New System.Drawing.Point(119, 31)
         Me.c_r2_cp.Name = "c_r2_cp"
-        Me.c_r2_cp.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_cp.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0R)
         Me.c_r2_cp.Size = New System.Drawing.Size(50, 20)
         Me.c_r2_cp.TabIndex = 1
         '
@@ -157,7 +157,7 @@ Partial Class CtrNorNTC14gen08TabCap6p4pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_cp.Location = New System.Drawing.Point(176, 31)
         Me.c_r3_cp.Name = "c_r3_cp"
-        Me.c_r3_cp.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_cp.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0R)
         Me.c_r3_cp.Size = New System.Drawing.Size(50, 20)
         Me.c_r3_cp.TabIndex = 2
         '
@@ -180,7 +180,7 @@ Partial Class CtrNorNTC14gen08TabCap6p4pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r1_sc.Location = New System.Drawing.Point(62, 57)
         Me.c_r1_sc.Name = "c_r1_sc"
-        Me.c_r1_sc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r1_sc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0R)
         Me.c_r1_sc.Size = New System.Drawing.Size(50, 20)
         Me.c_r1_sc.TabIndex = 27
         '
@@ -190,7 +190,7 @@ Partial Class CtrNorNTC14gen08TabCap6p4pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r2_sc.Location = New System.Drawing.Point(119, 57)
         Me.c_r2_sc.Name = "c_r2_sc"
-        Me.c_r2_sc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r2_sc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0R)
         Me.c_r2_sc.Size = New System.Drawing.Size(50, 20)
         Me.c_r2_sc.TabIndex = 28
         '
@@ -200,7 +200,7 @@ Partial Class CtrNorNTC14gen08TabCap6p4pI
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_r3_sc.Location = New System.Drawing.Point(176, 57)
         Me.c_r3_sc.Name = "c_r3_sc"
-        Me.c_r3_sc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_r3_sc.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1.0R)
         Me.c_r3_sc.Size = New System.Drawing.Size(50, 20)
         Me.c_r3_sc.TabIndex = 29
         '

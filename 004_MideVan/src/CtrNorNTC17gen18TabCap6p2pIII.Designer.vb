@@ -144,7 +144,7 @@ Partial Class CtrNorNTC17gen18TabCap6p2pIII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_upl_gqif.Location = New System.Drawing.Point(62, 135)
         Me.c_upl_gqif.Name = "c_upl_gqif"
-        Me.c_upl_gqif.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1)
+        Me.c_upl_gqif.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1)
         Me.c_upl_gqif.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_upl_gqif.Size = New System.Drawing.Size(51, 20)
         Me.c_upl_gqif.TabIndex = 12
@@ -155,7 +155,7 @@ Partial Class CtrNorNTC17gen18TabCap6p2pIII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_upl_gg2s.Location = New System.Drawing.Point(62, 109)
         Me.c_upl_gg2s.Name = "c_upl_gg2s"
-        Me.c_upl_gg2s.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1)
+        Me.c_upl_gg2s.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1)
         Me.c_upl_gg2s.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_upl_gg2s.Size = New System.Drawing.Size(51, 20)
         Me.c_upl_gg2s.TabIndex = 9
@@ -166,7 +166,7 @@ Partial Class CtrNorNTC17gen18TabCap6p2pIII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_upl_gg2f.Location = New System.Drawing.Point(62, 83)
         Me.c_upl_gg2f.Name = "c_upl_gg2f"
-        Me.c_upl_gg2f.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1)
+        Me.c_upl_gg2f.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1)
         Me.c_upl_gg2f.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_upl_gg2f.Size = New System.Drawing.Size(51, 20)
         Me.c_upl_gg2f.TabIndex = 6
@@ -177,7 +177,7 @@ Partial Class CtrNorNTC17gen18TabCap6p2pIII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_upl_gqis.Location = New System.Drawing.Point(62, 161)
         Me.c_upl_gqis.Name = "c_upl_gqis"
-        Me.c_upl_gqis.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1)
+        Me.c_upl_gqis.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1)
         Me.c_upl_gqis.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_upl_gqis.Size = New System.Drawing.Size(51, 20)
         Me.c_upl_gqis.TabIndex = 15
@@ -188,7 +188,7 @@ Partial Class CtrNorNTC17gen18TabCap6p2pIII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_upl_gg1s.Location = New System.Drawing.Point(62, 57)
         Me.c_upl_gg1s.Name = "c_upl_gg1s"
-        Me.c_upl_gg1s.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1)
+        Me.c_upl_gg1s.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1)
         Me.c_upl_gg1s.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_upl_gg1s.Size = New System.Drawing.Size(51, 20)
         Me.c_upl_gg1s.TabIndex = 3
@@ -199,7 +199,7 @@ Partial Class CtrNorNTC17gen18TabCap6p2pIII
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_upl_gg1f.Location = New System.Drawing.Point(62, 31)
         Me.c_upl_gg1f.Name = "c_upl_gg1f"
-        Me.c_upl_gg1f.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Diretta, 1)
+        Me.c_upl_gg1f.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Nessuna, MideVan.UMis.TipoDimensione.Nessuna, 1)
         Me.c_upl_gg1f.NumOpzioni = New MideVan.UMis.OpzTestoNumero(MideVan.UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno, 2, 6, -1, 0)
         Me.c_upl_gg1f.Size = New System.Drawing.Size(51, 20)
         Me.c_upl_gg1f.TabIndex = 0

@@ -233,7 +233,7 @@ Partial Class CtrPaloTr
         Me.c_asseg_plc.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.c_asseg_plc.Location = New System.Drawing.Point(284, 19)
         Me.c_asseg_plc.Name = "c_asseg_plc"
-        Me.c_asseg_plc.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_asseg_plc.NumGrandezza = New MideVan.UMisGrandezza("", UMis.Dimensione.Pressione, UMis.TipoDimensione.Nessuna, 1.0R)
         Me.c_asseg_plc.Size = New System.Drawing.Size(100, 20)
         Me.c_asseg_plc.TabIndex = 26
         '

@@ -271,6 +271,7 @@ Partial Public Module UMis
         Potenza = 2
         ''' <summary>Nessun tipo particolare (né inversa né potenza): la dimensione diretta.</summary>
         Nessuno = Diretta
+        Nessuna = Diretta
         ''' <summary>Dimensione alla prima potenza (una lunghezza, una forza): la dimensione diretta.</summary>
         Lineare = Diretta
     End Enum

@@ -107,7 +107,7 @@ Partial Class DlgStep
         '
         Me.c_xv1.Location = New System.Drawing.Point(92, 91)
         Me.c_xv1.Name = "c_xv1"
-        Me.c_xv1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_xv1.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Nessuna, 1.0R)
         Me.c_xv1.Size = New System.Drawing.Size(256, 20)
         Me.c_xv1.TabIndex = 5
         '
@@ -115,7 +115,7 @@ Partial Class DlgStep
         '
         Me.c_xv0.Location = New System.Drawing.Point(92, 65)
         Me.c_xv0.Name = "c_xv0"
-        Me.c_xv0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Diretta, 1.0R)
+        Me.c_xv0.NumGrandezza = New MideVan.UMisGrandezza("", MideVan.UMis.Dimensione.Lunghezza, MideVan.UMis.TipoDimensione.Nessuna, 1.0R)
         Me.c_xv0.Size = New System.Drawing.Size(256, 20)
         Me.c_xv0.TabIndex = 4
         '
