@@ -399,11 +399,15 @@ Imports System.Xml
     End Function
 
     Public Sub FalAggiungi()
-        FalAggiungi(ZCampagna)
+        FalAggiungi(ZCampagna - StrZMin())
     End Sub
-    ''' <summary>Aggiunge una falda con superficie alla quota z0, estesa fino al fondo degli strati.</summary>
-    Public Sub FalAggiungi(ByVal z0 As Double)
-        m_fal.Add(New GeoFalda2d With {.z0 = z0, .z1 = Math.Min(StrZMin(), z0), .zp = z0})
+    ''' <summary>
+    ''' Aggiunge una falda spessa altezza (come StrAggiungi lo strato): la prima dal piano campagna,
+    ''' le altre 50 sotto il fondo dell'ultima, come CtlStratigrafia.FalAggiungi.
+    ''' </summary>
+    Public Sub FalAggiungi(ByVal altezza As Double)
+        Dim z0 As Double = If(m_fal.Count = 0, ZCampagna, m_fal(m_fal.Count - 1).z1 - 50.0)
+        m_fal.Add(New GeoFalda2d With {.z0 = z0, .z1 = z0 - altezza, .zp = z0})
     End Sub
     Public Sub FalInserisci(ByVal i As Integer)
         m_fal.Insert(i, New GeoFalda2d With {.z0 = ZCampagna, .z1 = StrZMin(), .zp = ZCampagna})

@@ -249,6 +249,19 @@ Public Class DorriLinTests
     End Sub
 
     <Fact>
+    Public Sub AddedWaterTableStartsAtGroundLevelAndGoesDown()
+        ' The Falde tab's "Aggiungi": ModIperFondDati adds a table 300 thick, as it adds a layer
+        ' 300 thick: from ground level down, never above ground; the next one below the last.
+        Dim d As ModIperFondDati = NuoviDati()
+        d.FalSvuota()
+        d.FalAggiungi()
+        d.FalAggiungi()
+        Dim z0 As Double = d.StrZ0(0)
+        Assert.Equal({z0, z0 - 300, z0 - 350, z0 - 650}, {d.FalZ0(0), d.FalZ1(0), d.FalZ0(1), d.FalZ1(1)})
+        Assert.Equal(z0, d.FalZp(0))
+    End Sub
+
+    <Fact>
     Public Sub DefaultLayerOfAnImportPassesTheCheck()
         ' The layer that an import from a frame job makes when the catalogue has no default one
         ' (DBIperFond): a new soil given only these values must still be computable.

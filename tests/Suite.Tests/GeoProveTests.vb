@@ -252,7 +252,7 @@ Public Class GeoProveTests
         Dim st As New GeoStrPiana2d()
         st.StrAggiungi("limo", 0, 28, 0.0018, 300)
         st.StrAggiungi("sabbia", 0, 34, 0.002, 500)
-        st.FalAggiungi(-200)
+        st.FalAggiungi() : st.FalZ0(0) = -200
         Dim sv As GeoSondStrPiana2d = st.SondaggioVerticale()
         ' A shared boundary goes to the layer below; the last layer keeps its own bottom.
         Assert.Equal(0, Geo.IndiceStratoQuota(sv, -299.5))

@@ -121,8 +121,8 @@ Public Class ProGeoTests
         ' stratigraphy's. Sand 10 m, a table at 0.5 m switched off, another at 1 m.
         Dim st As New GeoStrPiana2d()
         st.StrAggiungi("sabbia", 0, 34, 0.002, 1000)
-        st.FalAggiungi(-50)
-        st.FalAggiungi(-100)
+        st.FalAggiungi() : st.FalZ0(0) = -50
+        st.FalAggiungi() : st.FalZ0(1) = -100
         st.Falda(0).Attiva = False
         Assert.Equal(1, st.FalIndice(-150))
         Assert.Equal(50.0, st.FalZ0(st.FalIndice(-150)) + 150)
