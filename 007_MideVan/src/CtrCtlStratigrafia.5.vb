@@ -26,7 +26,7 @@ Partial Public Class CtrCtlStratigrafia
             Const cnsfat As Single = 0.001
             ' Line thickness is 0.1% of the width, e.g. larst = 10 gives 0.01.
             Dim sttrsot As CadStileTratto = dis.Stili.AggiungiStileTratto(fatgeo * cnsfat, False)
-            sttrsot.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            sttrsot.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             sttrsot.UsaRiempimento = False
 
             'stili retino
@@ -35,7 +35,7 @@ Partial Public Class CtrCtlStratigrafia
             ' Gravel and sand hatches use a tile scale of 0.0005 * fatgeo. The later styles use
             ' half that.
             Dim stmpia1 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia1.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            stmpia1.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia1.UsaRiempimento = True
             stmpia1.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia1.Riempimento.Colore = AppColoriStandard.ColoreTerrenoNonCoesivo
@@ -43,7 +43,7 @@ Partial Public Class CtrCtlStratigrafia
             stmpia1.Riempimento.PiastrellaScala = mpiastra * fatgeo
 
             Dim stmpia2 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia2.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            stmpia2.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia2.UsaRiempimento = True
             stmpia2.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia2.Riempimento.Colore = AppColoriStandard.ColoreTerrenoNonCoesivo
@@ -55,7 +55,7 @@ Partial Public Class CtrCtlStratigrafia
             mpiastra = 0.00025
 
             Dim stmpia3 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia3.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            stmpia3.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia3.UsaRiempimento = True
             stmpia3.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia3.Riempimento.Colore = AppColoriStandard.ColoreTerrenoCoesivo
@@ -63,7 +63,7 @@ Partial Public Class CtrCtlStratigrafia
             stmpia3.Riempimento.PiastrellaScala = mpiastra * fatgeo
 
             Dim stmpia4 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia4.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            stmpia4.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia4.UsaRiempimento = True
             stmpia4.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia4.Riempimento.Colore = AppColoriStandard.ColoreTerrenoCoesivo
@@ -71,7 +71,7 @@ Partial Public Class CtrCtlStratigrafia
             stmpia4.Riempimento.PiastrellaScala = mpiastra * fatgeo
 
             Dim stmpia5 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia5.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            stmpia5.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia5.UsaRiempimento = True
             stmpia5.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia5.Riempimento.Colore = AppColoriStandard.ColoreRoccia
@@ -79,7 +79,7 @@ Partial Public Class CtrCtlStratigrafia
             stmpia5.Riempimento.PiastrellaScala = mpiastra * fatgeo
 
             Dim stmpia6 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia6.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            stmpia6.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia6.UsaRiempimento = True
             stmpia6.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
             stmpia6.Riempimento.Colore = AppColoriStandard.ColoreTerrenoOrganico
@@ -89,7 +89,7 @@ Partial Public Class CtrCtlStratigrafia
             ' The water table fill is a translucent vertical gradient, so the layer hatching under
             ' it stays visible.
             Dim stmpia7 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-            stmpia7.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            stmpia7.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia7.UsaRiempimento = True
             stmpia7.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
             stmpia7.Riempimento.GradLinColore0 = Color.FromArgb(120, 0, 0, 200)
@@ -98,14 +98,14 @@ Partial Public Class CtrCtlStratigrafia
 
             'stili testo
             Dim stq2 As CadStileTesto = dis.Stili.AggiungiStileTesto(fatgeo * 0.08!, "Arial", False)
-            stq2.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            stq2.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stq2.UsaSfondo = False
             stq2.UsaBordo = False
 
             ' stq1 frames the layer data boxes and stq3 the elevation labels. They are currently
             ' set up the same but kept as separate styles.
             Dim stq1 As CadStileTesto = dis.Stili.AggiungiStileTesto(fatgeo * 0.06!, "Arial", False)
-            stq1.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            stq1.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stq1.UsaSfondo = True
             stq1.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             stq1.RiempimentoSfondo.Colore = Color.WhiteSmoke
@@ -113,7 +113,7 @@ Partial Public Class CtrCtlStratigrafia
             stq1.TrattoBordo.Spessore = fatgeo * 0.001!
 
             Dim stq3 As CadStileTesto = dis.Stili.AggiungiStileTesto(fatgeo * 0.06!, "Arial", False)
-            stq3.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            stq3.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stq3.UsaSfondo = True
             stq3.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
             stq3.RiempimentoSfondo.Colore = Color.WhiteSmoke
@@ -121,7 +121,7 @@ Partial Public Class CtrCtlStratigrafia
             stq3.TrattoBordo.Spessore = fatgeo * 0.001!
 
             Dim stql As CadStileQuota = dis.Stili.AggiungiStileQuota(fatgeo * 0.08!, "Arial", False)
-            stql.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+            stql.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stql.Linea.Spessore = fatgeo * 0.001!
             stql.DimensioniPuntaFreccia = fatgeo * 0.05!
             stql.StilePuntaFreccia = Cad.TipoPuntaFreccia.Nessuno
@@ -239,7 +239,7 @@ Partial Public Class CtrCtlStratigrafia
                 dis.Stili.AttivaStileTesto(stq3.Indice)
                 Dim pot1 As G2dPunto = G2d.PuntoMedio(pof.Vertice(1), pof.Vertice(2), 0.5)
                 Dim tetx As String
-                Dim te As Double = UMis.ConvertiLunghezza(pois.y, UMis.UnitaLunghezza.Metro, UMis.UnitaLunghezza.Centimetro)
+                Dim te As Double = UMis.ConvertiLunghezza(pois.y, UMis.UnitaLunghezza.Centimetro, UMis.UnitaLunghezza.Metro)
                 ' G7 limits the label to 7 significant digits.
                 tetx = String.Format("{0:G7} [m]", te)
                 dis.AggiungiTesto(pot1, tetx, 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
@@ -300,7 +300,7 @@ Partial Public Class CtrCtlStratigrafia
                 dis.AggiungiPoligono(spif, String.Empty, Color.Black)
                 'testo
                 dis.Stili.AttivaStileTesto(stq3.Indice)
-                Dim tquss As Double = UMis.ConvertiLunghezza(pisgdes.y, UMis.UnitaLunghezza.Metro, UMis.UnitaLunghezza.Centimetro)
+                Dim tquss As Double = UMis.ConvertiLunghezza(pisgdes.y, UMis.UnitaLunghezza.Centimetro, UMis.UnitaLunghezza.Metro)
                 dis.AggiungiTesto(G2d.PuntoMedio(spif.Vertice(1), spif.Vertice(2), 0.5), String.Format("{0:G7} [m]", tquss), 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
 
                 'quota inferiore
@@ -315,7 +315,7 @@ Partial Public Class CtrCtlStratigrafia
                 dis.AggiungiPoligono(spif, String.Empty, Color.Black)
                 'testo
                 dis.Stili.AttivaStileTesto(stq3.Indice)
-                Dim tqssp As Double = UMis.ConvertiLunghezza(pisudes.y, UMis.UnitaLunghezza.Metro, UMis.UnitaLunghezza.Centimetro)
+                Dim tqssp As Double = UMis.ConvertiLunghezza(pisudes.y, UMis.UnitaLunghezza.Centimetro, UMis.UnitaLunghezza.Metro)
                 dis.AggiungiTesto(G2d.PuntoMedio(spif.Vertice(1), spif.Vertice(2), 0.5), String.Format("{0:G7} [m]", tqssp), 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
 
                 'poligono zp
@@ -338,7 +338,7 @@ Partial Public Class CtrCtlStratigrafia
                     dis.AggiungiPoligono(spif, String.Empty, Color.Black)
                     'testo
                     dis.Stili.AttivaStileTesto(stq3.Indice)
-                    Dim tqzp As Double = UMis.ConvertiLunghezza(polzp.Vertice(2).y, UMis.UnitaLunghezza.Metro, UMis.UnitaLunghezza.Centimetro)
+                    Dim tqzp As Double = UMis.ConvertiLunghezza(polzp.Vertice(2).y, UMis.UnitaLunghezza.Centimetro, UMis.UnitaLunghezza.Metro)
                     dis.AggiungiTesto(G2d.PuntoMedio(spif.Vertice(1), spif.Vertice(2), 0.5), String.Format("{0:G7} [m]", tqzp), 0, G2d.Allineamento.SopraCentro, String.Empty, Color.Black)
                 End If
 
@@ -372,7 +372,7 @@ Partial Public Class CtrCtlStratigrafia
             End If
 
             If (m_str.Strato(istr).CoeDef) Then
-                d = UMis.ConvertiPressione(m_str.Strato(istr).Coe, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.KiloNewtonAlMetro2)
+                d = UMis.ConvertiPressione(m_str.Strato(istr).Coe, UMis.UnitaPressione.DecaNewtonAlCentimetro2, UMis.UnitaPressione.KiloNewtonAlMetro2)
                 po.AppendFormat("c'={0:G7}[kPa]", d)
                 ' A space is added only if a later item of the same group is defined, so no group
                 ' ends with a trailing space. The same pattern repeats for every item below.
@@ -393,7 +393,7 @@ Partial Public Class CtrCtlStratigrafia
                 End If
             End If
             If (m_str.Strato(istr).SuDef) Then
-                d = UMis.ConvertiPressione(m_str.Strato(istr).Su, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.KiloNewtonAlMetro2)
+                d = UMis.ConvertiPressione(m_str.Strato(istr).Su, UMis.UnitaPressione.DecaNewtonAlCentimetro2, UMis.UnitaPressione.KiloNewtonAlMetro2)
                 po.AppendFormat("su={0:G7}[kPa]", d)
                 If (m_str.Strato(istr).QuDef OrElse _
                     m_str.Strato(istr).RQDDef) Then
@@ -402,7 +402,7 @@ Partial Public Class CtrCtlStratigrafia
             End If
             If (m_str.Strato(istr).QuDef) Then
                 'qu è in kPa lo porto a MPa
-                d = UMis.ConvertiPressione(m_str.Strato(istr).Qu, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal)
+                d = UMis.ConvertiPressione(m_str.Strato(istr).Qu, UMis.UnitaPressione.DecaNewtonAlCentimetro2, UMis.UnitaPressione.MegaPascal)
 
                 po.AppendFormat("qu={0:G7}[MPa]", d)
                 If (m_str.Strato(istr).RQDDef) Then
@@ -429,7 +429,7 @@ Partial Public Class CtrCtlStratigrafia
             End If
 
             If (m_str.Strato(istr).ModE1Def) Then
-                d = UMis.ConvertiPressione(m_str.Strato(istr).ModE1, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal)
+                d = UMis.ConvertiPressione(m_str.Strato(istr).ModE1, UMis.UnitaPressione.DecaNewtonAlCentimetro2, UMis.UnitaPressione.MegaPascal)
                 po.AppendFormat("E'={0:G7}[MPa]", d)
                 If (m_str.Strato(istr).ModG1Def OrElse _
                     m_str.Strato(istr).CoefNu1Def OrElse _
@@ -439,7 +439,7 @@ Partial Public Class CtrCtlStratigrafia
                 End If
             End If
             If (m_str.Strato(istr).ModG1Def) Then
-                d = UMis.ConvertiPressione(m_str.Strato(istr).ModG1, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal)
+                d = UMis.ConvertiPressione(m_str.Strato(istr).ModG1, UMis.UnitaPressione.DecaNewtonAlCentimetro2, UMis.UnitaPressione.MegaPascal)
                 po.AppendFormat("G'={0:G7}[MPa]", d)
                 If (m_str.Strato(istr).CoefNu1Def OrElse _
                     m_str.Strato(istr).ModEuDef OrElse _
@@ -456,14 +456,14 @@ Partial Public Class CtrCtlStratigrafia
                 End If
             End If
             If (m_str.Strato(istr).ModEuDef) Then
-                d = UMis.ConvertiPressione(m_str.Strato(istr).ModEu, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal)
+                d = UMis.ConvertiPressione(m_str.Strato(istr).ModEu, UMis.UnitaPressione.DecaNewtonAlCentimetro2, UMis.UnitaPressione.MegaPascal)
                 po.AppendFormat("Eu={0:G7}[MPa]", d)
                 If (m_str.Strato(istr).ModGuDef) Then
                     po.Append(" ")
                 End If
             End If
             If (m_str.Strato(istr).ModGuDef) Then
-                d = UMis.ConvertiPressione(m_str.Strato(istr).ModGu, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.MegaPascal)
+                d = UMis.ConvertiPressione(m_str.Strato(istr).ModGu, UMis.UnitaPressione.DecaNewtonAlCentimetro2, UMis.UnitaPressione.MegaPascal)
                 po.AppendFormat("Gu={0:G7}[MPa]", d)
             End If
         End If
@@ -479,14 +479,14 @@ Partial Public Class CtrCtlStratigrafia
             End If
 
             If (m_str.Strato(istr).GdDef) Then
-                d = UMis.ConvertiPesoDiVolume(m_str.Strato(istr).Gd, UMis.UnitaPesoDiVolume.KiloNewtonAlMetro3, UMis.UnitaPesoDiVolume.TonnellataForzaAlMetro3)
+                d = UMis.ConvertiPesoDiVolume(m_str.Strato(istr).Gd, UMis.UnitaPesoDiVolume.DecaNewtonAlCentimetro3, UMis.UnitaPesoDiVolume.KiloNewtonAlMetro3)
                 po.AppendFormat("gd={0:G7}[kN/m3]", d)
                 If (m_str.Strato(istr).GtDef) Then
                     po.Append(" ")
                 End If
             End If
             If (m_str.Strato(istr).GtDef) Then
-                d = UMis.ConvertiPesoDiVolume(m_str.Strato(istr).Gt, UMis.UnitaPesoDiVolume.KiloNewtonAlMetro3, UMis.UnitaPesoDiVolume.TonnellataForzaAlMetro3)
+                d = UMis.ConvertiPesoDiVolume(m_str.Strato(istr).Gt, UMis.UnitaPesoDiVolume.DecaNewtonAlCentimetro3, UMis.UnitaPesoDiVolume.KiloNewtonAlMetro3)
                 po.AppendFormat("gt={0:G7}[kN/m3]", d)
             End If
         End If
