@@ -290,9 +290,6 @@ Imports System.Windows.Forms
     ''' qualcosa che influisce sulla rappresentazione della grandezza.
     ''' </summary>
     Private Sub ImpostaTesto()
-        ' Under Mono a grid being disposed still raises SelectionChanged, whose handlers may set the
-        ' value of a box already disposed with its window: there is nothing left to show.
-        If IsDisposed Then Return
 
         ' Writing c_txt.Text below raises TextChanged. The flag keeps that handler from treating
         ' the program's own text as user input.

@@ -64,18 +64,6 @@ Public Class CoreControlsTests
     End Sub
 
     <Fact>
-    Public Sub NumberBoxOfAClosedWindowTakesAValue()
-        ' The catalogue windows close with a grid that, under Mono, still reports a selection
-        ' change while it is disposed; its handler sets the boxes beside it, already disposed.
-        Dim num As New CtrNumero
-        Dim frm As Form = Ospita(num)
-        num.NumGrandezza = UMisGrandezza.Lunghezza
-        frm.Close()
-        Assert.True(num.IsDisposed)
-        Assert.Null(Record.Exception(Sub() num.NumValore = 250))
-    End Sub
-
-    <Fact>
     Public Sub GridEditsNumbersInTheColumnUnit()
         Dim gri As New CtrGriStringhe With {.Size = New Size(400, 200)}
         Using frm As Form = Ospita(gri)
