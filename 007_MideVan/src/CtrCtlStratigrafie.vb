@@ -395,6 +395,9 @@ Public Class CtrCtlStratigrafie
     ' Cambiamento della stratigrafia selezionata.
     Private Sub c_gri_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_gri.SelectionChanged
         If m_eventoff Then Return
+        ' Under Mono the grid still reports a selection change while it is disposed with the
+        ' window, after the details beside it: nothing is left to update.
+        If Disposing Then Return
         ' The buttons and details are updated under the flag. The event is raised only after the
         ' flag is cleared, so selection changes made in code under m_eventoff never raise it.
         m_eventoff = True

@@ -292,6 +292,9 @@ Public Class EstFrmCtlStratigrafieCopia
         ' The flag guards against re-entry, because updating the detail can itself change
         ' selection.
         If m_eventoff Then Exit Sub
+        ' Under Mono the grids still report a selection change while they are disposed with the
+        ' window, after the details beside them: nothing is left to update.
+        If Disposing Then Exit Sub
         m_eventoff = True
         CtrAggiornaStratigrafiaPrincipale()
         m_eventoff = False
@@ -319,6 +322,7 @@ Public Class EstFrmCtlStratigrafieCopia
 
     Private Sub c_strs_SelectionChanged(sender As Object, e As System.EventArgs) Handles c_strs.SelectionChanged
         If m_eventoff Then Exit Sub
+        If Disposing Then Exit Sub
         m_eventoff = True
         CtrAggiornaStratigrafiaSecondaria()
         m_eventoff = False
