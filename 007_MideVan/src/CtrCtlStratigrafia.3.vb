@@ -22,9 +22,10 @@ Partial Public Class CtrCtlStratigrafia
             Dim s As String
             Dim z0, z1 As Double
 
-            ' With no layers the file still ends up with only this warning, because it was opened
-            ' for overwriting. Exit Sub inside Using still closes the writer.
-            If m_str.StrNumero <= 0 Then
+            ' With no layers, or no stratigraphy shown (several selected in the catalogue), the
+            ' file still ends up with only this warning, because it was opened for overwriting.
+            ' Exit Sub inside Using still closes the writer.
+            If m_str Is Nothing OrElse m_str.StrNumero <= 0 Then
                 f.WriteLine("ATTENZIONE: stratigrafia non definita.")
                 Exit Sub
             End If
