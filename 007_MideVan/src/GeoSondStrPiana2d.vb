@@ -184,7 +184,7 @@ Partial Public NotInheritable Class GeoSondStrPiana2d
                 Exit For
             ElseIf zsup = z.Coordinata Then
                 ' se è in basso 
-                If z.Posizione = MatCoordLim.TipoPosizione.Inferiore Then
+                If z.Posizione = MatCoordLim.TipoPosizione.Sotto Then
                     ' z lies on the top of interval i. For Sotto, the top of the profile or an
                     ' empty interval i-1 gives interval i; otherwise ind keeps interval i-1, set
                     ' on the previous pass. For Sopra, interval i is taken.
@@ -197,7 +197,7 @@ Partial Public NotInheritable Class GeoSondStrPiana2d
                         ind = i
                         Exit For
                     End If
-                ElseIf z.Posizione = MatCoordLim.TipoPosizione.Superiore Then
+                ElseIf z.Posizione = MatCoordLim.TipoPosizione.Sopra Then
                     ' controllo
                     If zsup > zinf Then
                         ind = i
@@ -214,7 +214,7 @@ Partial Public NotInheritable Class GeoSondStrPiana2d
                 cod = (zinf = z.Coordinata)
                 zinf = z.Coordinata
                 If zsup >= z.Coordinata Then
-                    If cod AndAlso z.Posizione = MatCoordLim.TipoPosizione.Superiore Then
+                    If cod AndAlso z.Posizione = MatCoordLim.TipoPosizione.Sopra Then
                         If i < m_qi.Numero - 2 Then
                             ind = i + 1
                         End If

@@ -14,6 +14,10 @@
         InfDentro = 3
         SupDentro = 4
         BilaDentro = 5
+        ''' <summary>Sul lato superiore dell'intervallo sotto la coordinata: appena sotto, come Inferiore.</summary>
+        Sopra = Inferiore
+        ''' <summary>Sul lato inferiore dell'intervallo sopra la coordinata: appena sopra, come Superiore.</summary>
+        Sotto = Superiore
     End Enum
 
     ''' <summary>Ordina per valore decrescente; a pari coordinata viene prima il lato superiore.</summary>

@@ -190,4 +190,18 @@ Public Class GeoPaliTests
         Assert.True(letto = qs)
     End Sub
 
+    <Fact>
+    Public Sub PileCrossesEachLayerOverItsOwnDepth()
+        ' The pile program's default ground: clay to 5 m, sand below; an 8 m pile from the
+        ' ground. The points on a layer boundary belong to the layer above or below by their side,
+        ' so each layer spans its own depth along the pile.
+        Dim st As New GeoStrPiana2d()
+        st.StrAggiungi("argilla", 0.1, 22, 0.0019, 500)
+        st.StrAggiungi("sabbia", 0, 34, 0.002, 500)
+        Dim dp As New GeoDatiPalo(New PaloProva() With {.L = 800}, st)
+        Assert.True(dp.Calcola(New GeoPalo.OpzCalcolo(), New ErrAscoltaEccezione()))
+        Assert.Equal({0.0, -500.0}, {dp.QcZ(dp.StQc0(0)).Coordinata, dp.QcZ(dp.StQc1(0)).Coordinata})
+        Assert.Equal(-500.0, dp.QcZ(dp.StQc0(1)).Coordinata)
+    End Sub
+
 End Class
