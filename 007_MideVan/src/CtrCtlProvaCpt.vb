@@ -389,23 +389,23 @@ Public Class CtrCtlProvaCpt
         Dim stzet As CadStileTratto
         Dim sttes As CadStileTesto
         sttop = dis.Stili.AggiungiStileTratto(spp * 0.001!, False)
-        sttop.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+        sttop.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sttop.UsaRiempimento = False
         ststn = dis.Stili.AggiungiStileRetino(False)
-        ststn.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+        ststn.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         ststn.UsaRiempimento = True
         ststn.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         ststn.Riempimento.Colore = Col.MoltiplicaAlpha(Color.Blue, 0.6!)
 
         ' Stile lineare per isolinee.
         stzet = dis.Stili.AggiungiStileTratto(spp * 0.001!, False)
-        stzet.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+        stzet.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         stzet.UsaRiempimento = False
         stzet.Tratto.Tratteggio = New Single() {CSng(spp * 0.004!), CSng(spp * 0.002!)}
 
         ' Stile retino da selezione.
         sttsel = dis.Stili.AggiungiStileRetino(False)
-        sttsel.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+        sttsel.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sttsel.UsaRiempimento = True
         sttsel.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
         sttsel.Riempimento.GradLinColore1 = Col.MoltiplicaAlpha(Color.Red, 0.8!)
@@ -414,7 +414,7 @@ Public Class CtrCtlProvaCpt
 
         ' Imposta lo stile testo.
         sttes = dis.Stili.AggiungiStileTesto(0.04! * spp, "Arial", False)
-        sttes.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+        sttes.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sttes.UsaSfondo = True
         sttes.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         sttes.RiempimentoSfondo.Colore = Col.MoltiplicaAlpha(Color.WhiteSmoke, 0.6!)

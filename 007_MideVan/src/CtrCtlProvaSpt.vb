@@ -412,20 +412,20 @@ Public Class CtrCtlProvaSpt
         ' Line and text sizes are fractions of the chart width in drawing units (0.1% for lines,
         ' 4% for text), so a width of 1600 gives lines of 1.6 and text 64 high.
         sfg = dis.Stili.AggiungiStileTratto(sp * 0.001!, False)
-        sfg.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+        sfg.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sfg.UsaRiempimento = False
         Dim sft As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-        sft.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+        sft.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sft.UsaRiempimento = True
         sft.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
         sft.Riempimento.Colore = Col.MoltiplicaAlpha(Drawing.Color.Blue, 0.6!)
 
         Dim sfs As CadStileTratto = dis.Stili.AggiungiStileTratto(sp * 0.001!, False)
-        sfs.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+        sfs.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sfs.UsaRiempimento = False
         sfs.Tratto.Tratteggio = New Single() {sp * 0.004!, sp * 0.002!}
         Dim sfb As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
-        sfb.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+        sfb.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         sfb.UsaRiempimento = True
         sfb.Riempimento.Tipo = CadDatiTinta.TipoRetino.GradienteLineare
         sfb.Riempimento.GradLinColore1 = Col.MoltiplicaAlpha(Drawing.Color.Red, 0.8!)
@@ -433,7 +433,7 @@ Public Class CtrCtlProvaSpt
         sfb.Riempimento.GradLinAngolo = 0
 
         Dim tgl As CadStileTesto = dis.Stili.AggiungiStileTesto(0.04! * sp, "Arial", False)
-        tgl.DimensioniStile = Cad.DimensioniStile.DimensioniFoglio
+        tgl.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         tgl.UsaSfondo = True
         tgl.RiempimentoSfondo.Tipo = CadDatiTinta.TipoRetino.Colore
         tgl.RiempimentoSfondo.Colore = Col.MoltiplicaAlpha(Drawing.Color.WhiteSmoke, 0.6!)
