@@ -63,7 +63,7 @@ Partial NotInheritable Class ModCedoGran
         p(0) = New G2dPunto(x0 + lar / 2.0 - lar / 12.0,
                             zmax + lar / 24.0 + dzdis)
         dis.AggiungiCasellaTesto(p(0), lar / 6.0, lar / 12.0,
-                                 "qc", 0.0, al, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Zero,
+                                 "qc", 0.0, al, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero,
                                  String.Empty, Color.Red)
         al = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sotto)
         ' The horizontal scale uses qmax before it is rounded, so the largest qc just fits the
@@ -205,12 +205,12 @@ Partial NotInheritable Class ModCedoGran
         dis.Stili.AttivaStileTesto(m_ste_car)
         al = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sopra)
         dis.AggiungiCasellaTesto(c, w, ht, tit,
-                                 0.0, al, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Zero,
+                                 0.0, al, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero,
                                  String.Empty, Color.Black)
         dis.Stili.AttivaStileTesto(m_ste_ris)
         al = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Sopra)
         dis.AggiungiCasellaTesto(p0, w, h, s,
-                                 0.0, al, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Zero,
+                                 0.0, al, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero,
                                  String.Empty, Color.Black)
     End Sub
 #End Region

@@ -423,7 +423,7 @@ Partial Public NotInheritable Class ModCedoGran
         alli = New G2d.Allineamento(AllinOriz.Centro, AllinVert.Centro)
         ' The load and settlement text box is centred on the foundation. It starts B/12 from the
         ' left edge and H/4 above the bottom, and spans 5B/6 by H/2.
-        dis.AggiungiCasellaTesto(m_d.Fondazione.PuntoInferioreSinistro.Traslato(m_d.Fondazione.Base / 12.0, m_d.FonAltezza / 4.0 + dzdis), 5.0 * m_d.Fondazione.Base / 6.0, m_d.FonAltezza / 2.0, str, 0.0, alli, MCAdattamento.Nessuno, G2d.MarginiRett.Zero, "", Color.Black)
+        dis.AggiungiCasellaTesto(m_d.Fondazione.PuntoInferioreSinistro.Traslato(m_d.Fondazione.Base / 12.0, m_d.FonAltezza / 4.0 + dzdis), 5.0 * m_d.Fondazione.Base / 6.0, m_d.FonAltezza / 2.0, str, 0.0, alli, MCAdattamento.Restringi, G2d.MarginiRett.Zero, "", Color.Black)
         '
         ' quota fondazione
         dis.Stili.AttivaStileQuota(m_squ_fon)

@@ -371,7 +371,7 @@ Partial Public NotInheritable Class ModSpintaMuro
         srr.DimensioniStile = Cad.DimensioniStile.DimensioniReali
         srr.UsaRiempimento = True
         srr.Riempimento.Tipo = CadDatiTinta.TipoRetino.Motivo
-        srr.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.GrigliaFine
+        srr.Riempimento.MotivoStile = CadDatiTinta.StileMotivo.GrigliaLarga
         m_sre_str = srr.Indice
 
     End Sub

@@ -517,45 +517,45 @@ Partial Public NotInheritable Class ModSuperFond
         ' block placed after it. Adding, removing or resizing one block means updating the
         ' sums of all the earlier ones.
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + htT + aT + htT + hT + htT + htT + haC + htT + haR), ctR, htT, tC, ang:=0,
-                      all:=all, ada:=MCAdattamento.Nessuno, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
+                      all:=all, ada:=MCAdattamento.Restringi, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
 
         dis.Stili.AttivaStileTesto(m_ste_ri1)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + aT + htT + hT + htT + htT + haC + htT + haR), ctR, htT, tdC, ang:=0,
-                      all:=all, ada:=MCAdattamento.Nessuno, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
+                      all:=all, ada:=MCAdattamento.Restringi, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
 
         dis.Stili.AttivaStileTesto(m_ste_ri0)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + aT + htT + hT + htT + htT + haC + htT + haR), ctR, htT, tdT, ang:=0,
-                      all:=all, ada:=MCAdattamento.Nessuno, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
+                      all:=all, ada:=MCAdattamento.Restringi, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
 
         dis.Stili.AttivaStileTesto(m_ste_ri2)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + hT + htT + htT + haC + htT + haR), ctR, aT, Util.StringaDaRighe(tR1), 0,
-                      all:=all, ada:=MCAdattamento.Nessuno, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
+                      all:=all, ada:=MCAdattamento.Restringi, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
 
         dis.Stili.AttivaStileTesto(m_ste_ri0)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + hT + htT + htT + haC + htT + haR), ctR, htT, tdR, ang:=0,
-                      all:=all, ada:=MCAdattamento.Nessuno, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
+                      all:=all, ada:=MCAdattamento.Restringi, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
         dis.Stili.AttivaStileTesto(m_ste_ri2)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + htT + haC + htT + haR), ctR, hT, Util.StringaDaRighe(tS), 0,
-                      all:=all, ada:=MCAdattamento.Nessuno, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
+                      all:=all, ada:=MCAdattamento.Restringi, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
 
         dis.Stili.AttivaStileTesto(m_ste_ri1)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + haC + htT + haR), ctR, htT, tP, ang:=0,
-                      all:=all, ada:=MCAdattamento.Nessuno, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
+                      all:=all, ada:=MCAdattamento.Restringi, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
 
         dis.Stili.AttivaStileTesto(m_ste_ri0)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + haC + htT + haR), ctR, htT, tT, ang:=0,
-                      all:=all, ada:=MCAdattamento.Nessuno, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
+                      all:=all, ada:=MCAdattamento.Restringi, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
 
         dis.Stili.AttivaStileTesto(m_ste_ri2)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + htT + haR), ctR, haC, Util.StringaDaRighe(tX), 0,
-                      all:=all, ada:=MCAdattamento.Nessuno, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
+                      all:=all, ada:=MCAdattamento.Restringi, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
 
         dis.Stili.AttivaStileTesto(m_ste_ri0)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR + haR), ctR, htT, tR, ang:=0,
-                      all:=all, ada:=MCAdattamento.Nessuno, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
+                      all:=all, ada:=MCAdattamento.Restringi, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
         dis.Stili.AttivaStileTesto(m_ste_ri2)
         dis.AggiungiCasellaTesto(New G2dPunto(Tx0, hctR), ctR, haR, Util.StringaDaRighe(tSP), 0,
-                      all:=all, ada:=MCAdattamento.Nessuno, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
+                      all:=all, ada:=MCAdattamento.Restringi, marg:=G2d.MarginiRett.Zero, info:=String.Empty, col:=System.Drawing.Color.Black)
 
     End Sub
 
