@@ -181,13 +181,13 @@ Partial Public NotInheritable Class ModPortaPal
     ' The case number is shown 1-based. The name comes from m_d at the same index, so m_d and m_r
     ' are indexed in parallel.
     flag_testo = "Caso " & (ic + 1).ToString
-    dis.AggiungiCasellaTesto(poT.Vertice(1).Traslato(0, 0.5 * m_ddi_lardg), m_ddi_lardg, 0.2 * m_ddi_lardg, flag_testo, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Uguali(0.025 * m_ddi_lardg), String.Empty, Color.Black)
+    dis.AggiungiCasellaTesto(poT.Vertice(1).Traslato(0, 0.5 * m_ddi_lardg), m_ddi_lardg, 0.2 * m_ddi_lardg, flag_testo, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Restringi, G2d.MarginiRett.Uguali(0.025 * m_ddi_lardg), String.Empty, Color.Black)
     dis.Stili.AttivaStileTesto(m_ste_str)
     flag_testo = m_d.Caso(ic).Nome
-    dis.AggiungiCasellaTesto(poT.Vertice(1).Traslato(0, 0.35 * m_ddi_lardg), m_ddi_lardg, 0.14 * m_ddi_lardg, flag_testo, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Uguali(0.025 * m_ddi_lardg), String.Empty, Color.Black)
+    dis.AggiungiCasellaTesto(poT.Vertice(1).Traslato(0, 0.35 * m_ddi_lardg), m_ddi_lardg, 0.14 * m_ddi_lardg, flag_testo, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Restringi, G2d.MarginiRett.Uguali(0.025 * m_ddi_lardg), String.Empty, Color.Black)
 
     flag_testo = "Tensioni" & Environment.NewLine & "verticali " & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, ut.OpzioniSimbolo)
-    dis.AggiungiCasellaTesto(poT.Vertice(1).Traslato(0, 0.01 * m_ddi_lardg), m_ddi_lardg, 0.33 * m_ddi_lardg, flag_testo, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Nessuno, G2d.MarginiRett.Uguali(0.05 * m_ddi_lardg), String.Empty, Color.Black)
+    dis.AggiungiCasellaTesto(poT.Vertice(1).Traslato(0, 0.01 * m_ddi_lardg), m_ddi_lardg, 0.33 * m_ddi_lardg, flag_testo, 0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Restringi, G2d.MarginiRett.Uguali(0.05 * m_ddi_lardg), String.Empty, Color.Black)
 
   End Sub
 
