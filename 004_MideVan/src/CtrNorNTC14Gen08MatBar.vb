@@ -104,7 +104,7 @@ Partial Public Class CtrNorNTC14gen08MatBar
         c_ftfyk.NumOpzioni.Decimali = 4
 
         c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
-        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
         c_fyd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Diretta, 1.0R)
         c_fyd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.CifreSignificative

@@ -304,22 +304,22 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
 
         ' Imposta coordinate
         c_lon.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1.0)
-        c_lon.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_lon.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_lon.NumValore = 12.4818
 
         c_lat.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Diretta, 1.0)
-        c_lat.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_lat.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_lat.NumValore = 41.9109
 
         ' Imposta parametri comuni
         c_vn.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
         c_vn.NumIndiceUnita = UMis.UnitaTempo.Anno
-        c_vn.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_vn.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_vn.NumValore = UMis.ConvertiTempo(50, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Giorno)
 
         c_vr.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
         c_vr.NumIndiceUnita = UMis.UnitaTempo.Anno
-        c_vr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_vr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
 
         ' Imposta combobox della classe d'uso
         c_cu.BeginUpdate()
@@ -343,17 +343,17 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
 
         c_slu_tr.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
         c_slu_tr.NumIndiceUnita = UMis.UnitaTempo.Anno
-        c_slu_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_slu_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_slu_tr.NumReadOnly = True
         c_slu_ag.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Diretta, 1.0)
         c_slu_ag.NumIndiceUnita = UMis.UnitaAccelerazione.Gn
-        c_slu_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_slu_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_slu_ag.NumReadOnly = True
         c_slu_f0.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
-        c_slu_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_slu_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_slu_f0.NumReadOnly = True
         c_slu_tc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
-        c_slu_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_slu_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_slu_tc.NumReadOnly = True
 
         ' Imposta combobox degli sle
@@ -366,17 +366,17 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
 
         c_sle_tr.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
         c_sle_tr.NumIndiceUnita = UMis.UnitaTempo.Anno
-        c_sle_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_sle_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_sle_tr.NumReadOnly = True
         c_sle_ag.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Diretta, 1.0)
         c_sle_ag.NumIndiceUnita = UMis.UnitaAccelerazione.Gn
-        c_sle_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_sle_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_sle_ag.NumReadOnly = True
         c_sle_f0.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0)
-        c_sle_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_sle_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_sle_f0.NumReadOnly = True
         c_sle_tc.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
-        c_sle_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_sle_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_sle_tc.NumReadOnly = True
 
         ' Aggiorna controllo

@@ -120,7 +120,7 @@ Partial Public Class CtrNorNTC17gen18MatBar
         c_ftfyk.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         c_ftfyk.NumOpzioni.Decimali = 4
         c_gs.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1)
-        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_gs.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
         c_fyd.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Pressione, UMis.TipoDimensione.Nessuno, 1)
         c_fyd.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
         c_fyd.NumOpzioni.OrdinePredefinito = -1

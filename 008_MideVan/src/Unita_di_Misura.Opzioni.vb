@@ -191,6 +191,11 @@ Partial Public Module UMis
             ''' Arrotonda il numero ad un dato ordine nell'unita predefinita
             ''' </summary>
             UnitaPredefinito = 4
+            ''' <summary>
+            ''' Valore mostrato com'è, senza arrotondamenti (dati già arrotondati dal codice o dati
+            ''' dall'utente): come Nessuno
+            ''' </summary>
+            Normale = Nessuno
         End Enum
     End Class
 

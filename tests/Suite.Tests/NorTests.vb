@@ -274,4 +274,16 @@ Public Class NorTests
         Assert.Equal(kab, NorEC8p5v2001.CalcolaKa(30, 90, 25, 0, 0.2), 9)
     End Sub
 
+    <Fact>
+    Public Sub SteelPanelsShowTheirPartialFactorAsGiven()
+        ' gamma_s 1.15 of the bar steel (first commit: rounding Normale) and of the NTC18 prestressing
+        ' steel (Ordine) is shown as it is, as the NTC08 prestressing panel (Nessuno) shows it; rounded
+        ' to the order of the default unit a dimensionless 1.15 showed as 1.
+        For Each p As Control In {New CtrNorNTC14Gen08MatBar(), New CtrNorNTC17gen18MatBar(), New CtrNorNTC17gen18MatPre()}
+            Using p
+                Assert.Equal("1.15", Figlio(Of TextBox)(Figlio(Of CtrNumero)(p, "c_gs"), "c_txt").Text)
+            End Using
+        Next
+    End Sub
+
 End Class
