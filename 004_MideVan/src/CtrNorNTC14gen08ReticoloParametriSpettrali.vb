@@ -176,13 +176,13 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
     Public Property SpeVitaNominale As Double
         Get
             ' Every time field in this control (c_vn, c_vr, c_slu_tr, c_sle_tr) holds its value in
-            ' days and displays years through NumIndiceUnita. Reads and writes must convert
+            ' seconds (the base unit) and displays years through NumIndiceUnita. Reads and writes must convert
             ' between the two.
-            Return UMis.ConvertiTempo(c_vn.NumValore, UMis.UnitaTempo.Giorno, UMis.UnitaTempo.Anno)
+            Return UMis.ConvertiTempo(c_vn.NumValore, UMis.UnitaTempo.Secondo, UMis.UnitaTempo.Anno)
         End Get
         Set(value As Double)
             m_eventoff = True
-            c_vn.NumValore = UMis.ConvertiTempo(value, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Giorno)
+            c_vn.NumValore = UMis.ConvertiTempo(value, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
             CtrAggiorna()
             CtrAggiornaWeb()
             m_eventoff = False
@@ -315,7 +315,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         c_vn.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
         c_vn.NumIndiceUnita = UMis.UnitaTempo.Anno
         c_vn.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Normale
-        c_vn.NumValore = UMis.ConvertiTempo(50, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Giorno)
+        c_vn.NumValore = UMis.ConvertiTempo(50, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
 
         c_vr.NumGrandezza = New UMisGrandezza("", UMis.Dimensione.Tempo, UMis.TipoDimensione.Diretta, 1.0)
         c_vr.NumIndiceUnita = UMis.UnitaTempo.Anno
@@ -436,7 +436,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
             cu = NorNTC14gen08.CoefCuCap2p4pII(cu_cu)
             c_cou.Text = String.Format("{0:N2}", cu)
             Dim Vr As Double = NorNTC14gen08.TempoRiferimentoCap2p4p3(Vn, cu)
-            c_vr.NumValore = UMis.ConvertiTempo(Vr, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Giorno)
+            c_vr.NumValore = UMis.ConvertiTempo(Vr, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
 
             ' Calcola probabilità di superamento dello slu
             Dim psuper_slu As Double
@@ -445,15 +445,15 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
             ' The return period is rounded to whole years. The rounded value is both shown and
             ' used for interpolation, so the displayed Tr is exactly the one behind Ag, F0 and Tc.
             Dim Tr_slu As Double = Math.Round(NorNTC14gen08.TempoRitornoAllA(Vr, psuper_slu), 0)
-            c_slu_tr.NumValore = UMis.ConvertiTempo(Tr_slu, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Giorno)
+            c_slu_tr.NumValore = UMis.ConvertiTempo(Tr_slu, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
 
             ' Calcola i parametri spettrali per lo SLU
             m_slu_d = m_ret.InterpolaDati(c_lon.NumValore, c_lat.NumValore, Tr_slu, idx0, idx1, idx2, idx3)
             If m_slu_d IsNot Nothing Then
-                ' Ag comes from the grid in g and is rounded to 4 decimals in g. It is then stored
-                ' in m/s², and the field shows it again in g. For example, 0.15234 g is stored as
-                ' 0.1523 g converted to m/s².
-                c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_d.Ag, 4), UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.MetroAlSecondo2)
+                ' Ag is rounded to 4 decimals in g. It is then stored in cm/s² (the base unit), and
+                ' the field shows it again in g. For example, 0.15234 g is stored as 0.1523 g
+                ' converted to cm/s².
+                c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_d.AgInG, 4), UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
                 c_slu_f0.NumValore = Math.Round(m_slu_d.F0, 4)
                 c_slu_tc.NumValore = Math.Round(m_slu_d.Tc, 4)
             Else
@@ -467,12 +467,12 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
             Dim sle_tipo As NorNTC14gen08.TipoSLESismico = SpeSLETipo
             psuper_sle = NorNTC14gen08.ProbSupCap3p2pI(sle_tipo)
             Dim Tr_sle As Double = Math.Round(NorNTC14gen08.TempoRitornoAllA(Vr, psuper_sle), 0)
-            c_sle_tr.NumValore = UMis.ConvertiTempo(Tr_sle, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Giorno)
+            c_sle_tr.NumValore = UMis.ConvertiTempo(Tr_sle, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
 
             ' Calcola i parametri spettrali per lo SLE
             m_sle_d = m_ret.InterpolaDati(c_lon.NumValore, c_lat.NumValore, Tr_sle, idx0, idx1, idx2, idx3)
             If m_sle_d IsNot Nothing Then
-                c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_d.Ag, 4), UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.MetroAlSecondo2)
+                c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_d.AgInG, 4), UMis.UnitaAccelerazione.Gn, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
                 c_sle_f0.NumValore = Math.Round(m_sle_d.F0, 4)
                 c_sle_tc.NumValore = Math.Round(m_sle_d.Tc, 4)
             Else
@@ -762,9 +762,9 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
 
     Private Sub c_vn_ISNumTextChanging(sender As Object, e As CtrNumero.ISNumTextChangingEventArgs) Handles c_vn.ISNumTextChanging
         If m_eventoff = True Then Exit Sub
-        ' The control stores time in days and shows it in years, so the limit is checked after
+        ' The control stores time in seconds and shows it in years, so the limit is checked after
         ' converting back. Nominal life must stay within 0 to 1000 years.
-        Dim anni As Double = UMis.ConvertiTempo(e.ValoreNuovo, UMis.UnitaTempo.Giorno, UMis.UnitaTempo.Anno)
+        Dim anni As Double = UMis.ConvertiTempo(e.ValoreNuovo, UMis.UnitaTempo.Secondo, UMis.UnitaTempo.Anno)
         If anni < 0 OrElse anni > 1000 Then
             e.ConsentiModifica = False
         End If

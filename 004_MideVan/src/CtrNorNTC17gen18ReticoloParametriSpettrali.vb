@@ -602,8 +602,8 @@ Imports System.ComponentModel
                 Case NorNTC17gen18.TipoSLUSismico.SLC
 
                     If m_slu_c IsNot Nothing Then
-                        ' Ag is rounded to four decimals in m/s² and then shown in g.
-                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_c.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
+                        ' Ag is rounded to four decimals in m/s², stored in cm/s² (the base unit) and shown in m/s².
+                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_c.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
                         c_slu_f0.NumValore = Math.Round(m_slu_c.F0, 4)
                         c_slu_tc.NumValore = Math.Round(m_slu_c.Tc, 4)
                     Else
@@ -614,7 +614,7 @@ Imports System.ComponentModel
                 Case NorNTC17gen18.TipoSLUSismico.SLV
 
                     If m_slu_v IsNot Nothing Then
-                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_v.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
+                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_v.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
                         c_slu_f0.NumValore = Math.Round(m_slu_v.F0, 4)
                         c_slu_tc.NumValore = Math.Round(m_slu_v.Tc, 4)
                     Else
@@ -650,7 +650,7 @@ Imports System.ComponentModel
             Select Case SpeSLETipo
                 Case NorNTC17gen18.TipoSLESismico.SLD
                     If m_sle_d IsNot Nothing Then
-                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_d.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
+                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_d.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
                         c_sle_f0.NumValore = Math.Round(m_sle_d.F0, 4)
                         c_sle_tc.NumValore = Math.Round(m_sle_d.Tc, 4)
                     Else
@@ -660,7 +660,7 @@ Imports System.ComponentModel
                     End If
                 Case NorNTC17gen18.TipoSLESismico.SLO
                     If m_sle_o IsNot Nothing Then
-                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_o.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
+                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_o.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
                         c_sle_f0.NumValore = Math.Round(m_sle_o.F0, 4)
                         c_sle_tc.NumValore = Math.Round(m_sle_o.Tc, 4)
                     Else
