@@ -438,22 +438,22 @@ Imports System.ComponentModel
     Private Sub CtrImposta()
 
         c_lon.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Nessuno, 1.0)
-        c_lon.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_lon.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_lon.NumValore = 12.4818
 
         c_lat.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.AngoloPiano, UMis.TipoDimensione.Nessuno, 1.0)
-        c_lat.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_lat.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_lat.NumValore = 41.9109
 
         c_vn.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
         c_vn.NumIndiceUnita = UMis.UnitaTempo.Anno
-        c_vn.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_vn.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         ' Design life defaults to 50 years, stored in seconds.
         c_vn.NumValore = UMis.ConvertiTempo(50, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
 
         c_vr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
         c_vr.NumIndiceUnita = UMis.UnitaTempo.Anno
-        c_vr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_vr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
 
 
         c_cu.BeginUpdate()
@@ -475,20 +475,20 @@ Imports System.ComponentModel
 
         c_slu_tr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
         c_slu_tr.NumIndiceUnita = UMis.UnitaTempo.Anno
-        c_slu_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_slu_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_slu_tr.NumReadOnly = True
 
         c_slu_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Nessuno, 1.0)
         c_slu_ag.NumIndiceUnita = UMis.UnitaAccelerazione.MetroAlSecondo2
-        c_slu_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_slu_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_slu_ag.NumReadOnly = True
 
         c_slu_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0)
-        c_slu_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_slu_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_slu_f0.NumReadOnly = True
 
         c_slu_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
-        c_slu_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_slu_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_slu_tc.NumReadOnly = True
 
 
@@ -501,20 +501,20 @@ Imports System.ComponentModel
 
         c_sle_tr.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
         c_sle_tr.NumIndiceUnita = UMis.UnitaTempo.Anno
-        c_sle_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_sle_tr.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_sle_tr.NumReadOnly = True
 
         c_sle_ag.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Accelerazione, UMis.TipoDimensione.Nessuno, 1.0)
         c_sle_ag.NumIndiceUnita = UMis.UnitaAccelerazione.MetroAlSecondo2
-        c_sle_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_sle_ag.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_sle_ag.NumReadOnly = True
 
         c_sle_f0.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Nessuno, 1.0)
-        c_sle_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_sle_f0.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_sle_f0.NumReadOnly = True
 
         c_sle_tc.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Tempo, UMis.TipoDimensione.Nessuno, 1.0)
-        c_sle_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.UnitaPredefinito
+        c_sle_tc.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         c_sle_tc.NumReadOnly = True
 
         CtrAggiorna()
@@ -602,8 +602,8 @@ Imports System.ComponentModel
                 Case NorNTC17gen18.TipoSLUSismico.SLC
 
                     If m_slu_c IsNot Nothing Then
-                        ' Ag is rounded to four decimals in m/s² and then shown in g.
-                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_c.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
+                        ' Ag is rounded to four decimals in m/s², stored in cm/s² (the base unit) and shown in m/s².
+                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_c.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
                         c_slu_f0.NumValore = Math.Round(m_slu_c.F0, 4)
                         c_slu_tc.NumValore = Math.Round(m_slu_c.Tc, 4)
                     Else
@@ -614,7 +614,7 @@ Imports System.ComponentModel
                 Case NorNTC17gen18.TipoSLUSismico.SLV
 
                     If m_slu_v IsNot Nothing Then
-                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_v.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
+                        c_slu_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_slu_v.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
                         c_slu_f0.NumValore = Math.Round(m_slu_v.F0, 4)
                         c_slu_tc.NumValore = Math.Round(m_slu_v.Tc, 4)
                     Else
@@ -650,7 +650,7 @@ Imports System.ComponentModel
             Select Case SpeSLETipo
                 Case NorNTC17gen18.TipoSLESismico.SLD
                     If m_sle_d IsNot Nothing Then
-                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_d.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
+                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_d.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
                         c_sle_f0.NumValore = Math.Round(m_sle_d.F0, 4)
                         c_sle_tc.NumValore = Math.Round(m_sle_d.Tc, 4)
                     Else
@@ -660,7 +660,7 @@ Imports System.ComponentModel
                     End If
                 Case NorNTC17gen18.TipoSLESismico.SLO
                     If m_sle_o IsNot Nothing Then
-                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_o.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.Gn)
+                        c_sle_ag.NumValore = UMis.ConvertiAccelerazione(Math.Round(m_sle_o.Ag, 4), UMis.UnitaAccelerazione.MetroAlSecondo2, UMis.UnitaAccelerazione.CentimetroAlSecondo2)
                         c_sle_f0.NumValore = Math.Round(m_sle_o.F0, 4)
                         c_sle_tc.NumValore = Math.Round(m_sle_o.Tc, 4)
                     Else
