@@ -16,7 +16,7 @@ Public NotInheritable Class ModSuperFondDati
 
   ' Oggetti dati interni
   Private m_met As ModSuperFond.ModMetodo = ModSuperFond.ModMetodo.Teorico 'versione 1.0 - Metodo
-  Private m_msi As Geo.MCalFondSupFattoriSisma = Geo.MCalFondSupFattoriSisma.Nessuno 'versione 1.0 - Modalità calcolo effetto sisma
+  Private m_msi As Geo.MCalFondSupFattoriSisma = Geo.MCalFondSupFattoriSisma.Tabelle_Versione1995 'versione 1.0 - Modalità calcolo effetto sisma
   ''' <summary>
   ''' Each code keeps its own data object, kept whatever code is in use. All of them are saved,
   ''' cloned and compared together.
@@ -1567,7 +1567,7 @@ Public NotInheritable Class ModSuperFondDati
     m_met = CType(Xml.XmlConvert.ToInt32(rdr.Value), ModSuperFond.ModMetodo)
 
     ' Valori predefiniti
-    m_msi = Geo.MCalFondSupFattoriSisma.Nessuno
+    m_msi = Geo.MCalFondSupFattoriSisma.Tabelle_Versione1995
 
     ' Altri attributi
     While rdr.MoveToNextAttribute()

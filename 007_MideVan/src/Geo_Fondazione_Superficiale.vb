@@ -188,6 +188,11 @@ Partial Public Module Geo
     ''' Maugeri-Novita.
     ''' </summary>
     MaugeriNovita = 2
+    ''' <summary>
+    ''' Tables (1995 version), the default of a new foundation model: no factor formula (h = 1),
+    ''' while the seismic coefficient and the h factors are still reported.
+    ''' </summary>
+    Tabelle_Versione1995 = 3
   End Enum
 #End Region
 
