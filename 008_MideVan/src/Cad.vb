@@ -291,6 +291,10 @@ Partial Public Module Cad
         Unione
         Intersezione
         Esclusione
+        ''' <summary>
+        ''' Nuova selezione: la selezione attuale è annullata, poi si seleziona come in Unione.
+        ''' </summary>
+        Nuova
 
     End Enum
 

@@ -2522,6 +2522,8 @@ Imports System.Runtime.Serialization.Formatters.Soap
                 'esclusione: seleziona gli elementi già selezionati, tra quelli compresi nei Livelli visibili,
                 'che non alla nuova eventuale condizione generica applicata
                 Return -m_liv.SelCreaEscludi(c, s)
+            Case Cad.MCSelezione.Nuova
+                SelNessuno(s) : Return m_liv.SelCreaUnisci(c, s)
         End Select
 
     End Function 'Seleziona 1
@@ -2552,6 +2554,8 @@ Imports System.Runtime.Serialization.Formatters.Soap
                 'esclusione: seleziona gli elementi già selezionati, tra quelli compresi nel Livello dato,
                 'che non alla nuova eventuale condizione generica applicata
                 Return -m_liv.SelCreaEscludi(iliv, c, s)
+            Case Cad.MCSelezione.Nuova
+                SelNessuno(s) : Return m_liv.SelCreaUnisci(iliv, c, s)
         End Select
 
     End Function 'Seleziona 2
@@ -2579,6 +2583,8 @@ Imports System.Runtime.Serialization.Formatters.Soap
             Case Cad.MCSelezione.Esclusione
                 'Esclusione: esclude l'Elemento dalla selezione in base alla nuova eventuale condizione generica.
                 Return -m_liv.SelUnoEscludi(r, s)
+            Case Cad.MCSelezione.Nuova
+                SelNessuno(s) : Return m_liv.SelUnoUnisci(r, s)
         End Select
 
     End Function 'SelezionaUno

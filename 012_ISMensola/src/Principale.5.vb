@@ -440,7 +440,7 @@ Partial Public Class Principale
                     f_d1 = p.y
                 Case Else
                     'non esiste nodo bloccato
-                    sel = c_cad.CadSelCreaUno(e.PuntoReale.x, e.PuntoReale.y, c_cad.CadLunghezzaRealeDaForm(10), MideVan.Cad.MCSelezione.Unione)
+                    sel = c_cad.CadSelCreaUno(e.PuntoReale.x, e.PuntoReale.y, c_cad.CadLunghezzaRealeDaForm(10), MideVan.Cad.MCSelezione.Nuova)
                     If sel = 0 Then c_cad.CadSelNessuno()
             End Select
             Exit Sub
