@@ -54,7 +54,7 @@ Partial Public Class CtrCtlStratigrafia
                 ' An undefined value prints " - " padded to the cell width, so the columns stay
                 ' aligned.
                 If m_str(i).GdDef Then
-                    s = String.Format(" {0:G9}", UMis.ConvertiPesoDiVolume(m_str(i).Gd, UMis.UnitaPesoDiVolume.KiloNewtonAlMetro3, UMis.UnitaPesoDiVolume.KiloGrammoForzaAlMetro3))
+                    s = String.Format(" {0:G9}", UMis.ConvertiPesoDiVolume(m_str(i).Gd, UMis.UnitaPesoDiVolume.DecaNewtonAlCentimetro3, UMis.UnitaPesoDiVolume.KiloNewtonAlMetro3))
                 Else
                     s = " - "
                 End If
@@ -74,7 +74,7 @@ Partial Public Class CtrCtlStratigrafia
                 f.Write(s)
                 f.Write("|")
                 If m_str(i).CoeDef Then
-                    s = String.Format(" {0:G8}", UMis.ConvertiPressione(m_str(i).Coe, UMis.UnitaPressione.Pascal, UMis.UnitaPressione.KiloGrammoForzaAlMetro2))
+                    s = String.Format(" {0:G8}", UMis.ConvertiPressione(m_str(i).Coe, UMis.UnitaPressione.DecaNewtonAlCentimetro2, UMis.UnitaPressione.KiloPascal))
                 Else
                     s = " - "
                 End If
@@ -83,7 +83,7 @@ Partial Public Class CtrCtlStratigrafia
                 f.Write(s)
                 f.Write("|")
                 If m_str(i).SuDef Then
-                    s = String.Format(" {0:G8}", UMis.ConvertiPressione(m_str(i).Su, UMis.UnitaPressione.Pascal, UMis.UnitaPressione.KiloGrammoForzaAlMetro2))
+                    s = String.Format(" {0:G8}", UMis.ConvertiPressione(m_str(i).Su, UMis.UnitaPressione.DecaNewtonAlCentimetro2, UMis.UnitaPressione.KiloPascal))
                 Else
                     s = " - "
                 End If
@@ -93,7 +93,7 @@ Partial Public Class CtrCtlStratigrafia
                 f.Write("|")
                 ' Only z0 goes into the report; z1 is read but never used.
                 m_str.QuoteStrato(i, z0, z1)
-                s = String.Format(" {0:G9}", UMis.ConvertiLunghezza(z0, UMis.UnitaLunghezza.Metro, UMis.UnitaLunghezza.Centimetro))
+                s = String.Format(" {0:G9}", UMis.ConvertiLunghezza(z0, UMis.UnitaLunghezza.Centimetro, UMis.UnitaLunghezza.Metro))
                 If s.Length > 11 Then s = s.Substring(0, 11)
                 s = s.PadRight(11, " "c)
                 f.Write(s)
