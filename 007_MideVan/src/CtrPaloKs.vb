@@ -1005,11 +1005,11 @@ Public Class CtrPaloKs
             Case 0
                 liv = Util.Scala5Valori.LivelloMinimo
             Case 1
-                liv = Util.Scala5Valori.LivelloMinimo
+                liv = Util.Scala5Valori.LivelloBasso
             Case 2
                 liv = Util.Scala5Valori.LivelloMedio
             Case 3
-                liv = Util.Scala5Valori.LivelloMassimo
+                liv = Util.Scala5Valori.LivelloAlto
             Case 4
                 liv = Util.Scala5Valori.LivelloMassimo
         End Select
@@ -1021,11 +1021,11 @@ Public Class CtrPaloKs
         Select Case liv
             Case Util.Scala5Valori.LivelloMinimo
                 pr.Inserisci(" al valore minimo (massima cautela).")
-            Case Util.Scala5Valori.LivelloMinimo
+            Case Util.Scala5Valori.LivelloBasso
                 pr.Inserisci(" ad un valore medio-basso (cautelativo).")
             Case Util.Scala5Valori.LivelloMedio
                 pr.Inserisci(" al valore medio.")
-            Case Util.Scala5Valori.LivelloMassimo
+            Case Util.Scala5Valori.LivelloAlto
                 pr.Inserisci(" ad un valore medio alto (alta confidenza).")
             Case Util.Scala5Valori.LivelloMassimo
                 pr.Inserisci(" al valore massimo (massima confidenza).")

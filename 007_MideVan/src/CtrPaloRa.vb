@@ -890,11 +890,11 @@ Partial Public Class CtrPaloRa
             Case 0
                 scl = Util.Scala5Valori.LivelloMinimo
             Case 1
-                scl = Util.Scala5Valori.LivelloMinimo
+                scl = Util.Scala5Valori.LivelloBasso
             Case 2
                 scl = Util.Scala5Valori.LivelloMedio
             Case 3
-                scl = Util.Scala5Valori.LivelloMassimo
+                scl = Util.Scala5Valori.LivelloAlto
             Case 4
                 scl = Util.Scala5Valori.LivelloMassimo
         End Select
@@ -907,11 +907,11 @@ Partial Public Class CtrPaloRa
         Select Case scl
             Case Util.Scala5Valori.LivelloMinimo
                 ep.Inserisci(" al valore minimo (massima cautela).")
-            Case Util.Scala5Valori.LivelloMinimo
+            Case Util.Scala5Valori.LivelloBasso
                 ep.Inserisci(" ad un valore medio-basso (cautelativo).")
             Case Util.Scala5Valori.LivelloMedio
                 ep.Inserisci(" al valore medio.")
-            Case Util.Scala5Valori.LivelloMassimo
+            Case Util.Scala5Valori.LivelloAlto
                 ep.Inserisci(" ad un valore medio alto (alta confidenza).")
             Case Util.Scala5Valori.LivelloMassimo
                 ep.Inserisci(" al valore massimo (massima confidenza).")
