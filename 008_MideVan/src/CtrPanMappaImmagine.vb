@@ -634,6 +634,8 @@ Partial Public Class CtrPanMappaImmagine
     Public Enum StatoArea
         Normale
         Attiva
+        ' Not drawn, except while the mouse is over it (drawn as Attiva).
+        Nascosto
     End Enum
 
     ''' <summary>
@@ -946,10 +948,11 @@ Partial Public Class CtrPanMappaImmagine
 
         ''' <summary>
         ''' Areas without a panel draw nothing. A disabled panel gets only a thin InactiveBorder
-        ''' outline and no fill, whatever the state.
+        ''' outline and no fill, whatever the state; a Nascosto area draws nothing.
         ''' </summary>
         Friend Overrides Sub Disegna(ByVal g As Graphics, ByVal s As StatoArea, ByVal dx As Int32, ByVal dy As Int32, ByVal scx As Single, ByVal scy As Single)
             If m_pan Is Nothing Then Exit Sub
+            If s = StatoArea.Nascosto Then Exit Sub
 
             Dim r As Rectangle = Limiti(dx, dy, scx, scy)
             If m_pan.Enabled Then
@@ -1052,6 +1055,7 @@ Partial Public Class CtrPanMappaImmagine
 
         Friend Overrides Sub Disegna(ByVal g As Graphics, ByVal s As StatoArea, ByVal dx As Int32, ByVal dy As Int32, ByVal scx As Single, ByVal scy As Single)
             If m_pan Is Nothing Then Exit Sub
+            If s = StatoArea.Nascosto Then Exit Sub
 
             Dim r As Rectangle = Limiti(dx, dy, scx, scy)
             If m_pan.Enabled Then

@@ -42,7 +42,7 @@ Public Class WizDoppiaPendenza
     ''' NumericUpDown controls, so their default is Window rather than Control.
     ''' </summary>
     Private Sub CtrImpostaColori()
-        c_img_trave.PanAssegnaStato(CtrPanMappaImmagine.StatoArea.Normale)
+        c_img_trave.PanAssegnaStato(CtrPanMappaImmagine.StatoArea.Nascosto)
         c_q_a.BackColor = SystemColors.Control
         c_q_b.BackColor = SystemColors.Control
         c_q_c.BackColor = SystemColors.Control

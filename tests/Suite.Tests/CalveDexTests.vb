@@ -747,4 +747,30 @@ Public Class CalveDexTests
         Assert.Equal(0.0225, ArA54_cal_euklim)
     End Sub
 
+    ''' <summary>
+    ''' The double-slope wizard opens with the markers of its sketch hidden (first commit
+    ''' StatoArea.Nascosto): none of the 15 red outlines is drawn until a value is changed.
+    ''' </summary>
+    <Fact>
+    Public Sub DoubleSlopeWizardOpensWithItsMarkersHidden()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Using w As New WizDoppiaPendenza()
+                w.Show()
+                Dim p As CtrPanMappaImmagine = w.c_img_trave
+                Using bmp As New Bitmap(p.Width, p.Height)
+                    p.DrawToBitmap(bmp, New Rectangle(0, 0, p.Width, p.Height))
+                    Dim rossi As Integer = 0
+                    For x As Integer = 0 To bmp.Width - 1
+                        For y As Integer = 0 To bmp.Height - 1
+                            Dim c As Color = bmp.GetPixel(x, y)
+                            If c.R > 200 AndAlso c.G < 120 AndAlso c.B < 120 Then rossi += 1
+                        Next
+                    Next
+                    Assert.Equal(0, rossi)
+                End Using
+            End Using
+        End Using
+    End Sub
+
 End Class
