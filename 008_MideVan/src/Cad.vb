@@ -433,6 +433,10 @@ Partial Public Module Cad
         ObliquoB
         FrecciaVuota
         FrecciaPiena
+        ''' <summary>
+        ''' Quadratino pieno: il quadrilatero della punta riempito
+        ''' </summary>
+        Quadrata
 
     End Enum
 
@@ -3516,6 +3520,11 @@ Partial Public Module Cad
                 Dim pfr() As Drawing.PointF = WGdi.CreaArrayPointF(CSng(pcent.x), CSng(pcent.y), CSng(pfi(1).x), CSng(pfi(1).y), CSng(pfi(2).x), CSng(pfi(2).y))
                 dis.PoligonoPieno(br, pfr)
 
+            Case TipoPuntaFreccia.Quadrata
+
+                Dim pfr() As Drawing.PointF = WGdi.CreaArrayPointF(CSng(pfi(0).x), CSng(pfi(0).y), CSng(pfi(1).x), CSng(pfi(1).y), CSng(pfi(2).x), CSng(pfi(2).y), CSng(pfi(3).x), CSng(pfi(3).y))
+                dis.PoligonoPieno(br, pfr)
+
         End Select
 
     End Sub
@@ -3595,6 +3604,11 @@ Partial Public Module Cad
                 Dim pfr() As Drawing.PointF = WGdi.CreaArrayPointF(CSng(pcent.x), CSng(pcent.y), CSng(pff(0).x), CSng(pff(0).y), CSng(pff(3).x), CSng(pff(3).y))
                 dis.PoligonoPieno(br, pfr)
 
+            Case TipoPuntaFreccia.Quadrata
+
+                Dim pfr() As Drawing.PointF = WGdi.CreaArrayPointF(CSng(pff(0).x), CSng(pff(0).y), CSng(pff(1).x), CSng(pff(1).y), CSng(pff(2).x), CSng(pff(2).y), CSng(pff(3).x), CSng(pff(3).y))
+                dis.PoligonoPieno(br, pfr)
+
         End Select
 
 
@@ -3660,6 +3674,11 @@ Partial Public Module Cad
 
                 pcent = G2d.PuntoMedio(pff(1), pff(2), 0.5)
                 Dim pfr() As Drawing.PointF = WGdi.CreaArrayPointF(CSng(pcent.x), CSng(pcent.y), CSng(pff(0).x), CSng(pff(0).y), CSng(pff(3).x), CSng(pff(3).y))
+                dis.PoligonoPieno(br, pfr)
+
+            Case TipoPuntaFreccia.Quadrata
+
+                Dim pfr() As Drawing.PointF = WGdi.CreaArrayPointF(CSng(pff(0).x), CSng(pff(0).y), CSng(pff(1).x), CSng(pff(1).y), CSng(pff(2).x), CSng(pff(2).y), CSng(pff(3).x), CSng(pff(3).y))
                 dis.PoligonoPieno(br, pfr)
 
         End Select

@@ -69,7 +69,7 @@ Module Disegni
         distq = 10
 
         Dim csq As CadStileQuota = dis.Stili.AggiungiStileQuota(altTxtQ, "Arial", True)
-        csq.StilePuntaFreccia = Cad.TipoPuntaFreccia.PallinoPieno
+        csq.StilePuntaFreccia = Cad.TipoPuntaFreccia.Quadrata
         csq.Linea.Spessore = 0.1
         csq.Estensione.Spessore = 0.1
         csq.DistanzaEstensione = 5
