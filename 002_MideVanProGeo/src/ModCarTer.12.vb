@@ -355,7 +355,7 @@ Partial Public NotInheritable Class ModCarTer
                         ' the per-layer loop, so the overall chart of the test comes ahead of the
                         ' layer tables. The variable is not read again; the element's place
                         ' follows only from being constructed here with rel.
-                        relImgD = New RelEImmagine(nomeImmD, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgD = New RelEImmagine(nomeImmD, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     ' Every layer gets its heading even when it has no active method for this
@@ -424,7 +424,7 @@ Partial Public NotInheritable Class ModCarTer
                                     ' it. For example, a MaxLarghezzaImmagini of 160 gives 40 per
                                     ' cell. The "/" operator yields a Double, so an odd width is
                                     ' not truncated before CSng.
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 ' Only a table that wrapped onto more than one row is padded. With
@@ -493,7 +493,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgFi = Nothing
                             End If
                         End Try
-                        relImgFi = New RelEImmagine(nomeImmFi, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgFi = New RelEImmagine(nomeImmFi, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -538,7 +538,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -600,7 +600,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgSu = Nothing
                             End If
                         End Try
-                        relImgSu = New RelEImmagine(nomeImmSu, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgSu = New RelEImmagine(nomeImmSu, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -645,7 +645,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -707,7 +707,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgVs = Nothing
                             End If
                         End Try
-                        relImgVs = New RelEImmagine(nomeImmVs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgVs = New RelEImmagine(nomeImmVs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -752,7 +752,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -844,7 +844,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgD = Nothing
                             End If
                         End Try
-                        relImgD = New RelEImmagine(nomeImmD, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgD = New RelEImmagine(nomeImmD, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -893,7 +893,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -959,7 +959,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgFi = Nothing
                             End If
                         End Try
-                        relImgFi = New RelEImmagine(nomeImmFi, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgFi = New RelEImmagine(nomeImmFi, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -1004,7 +1004,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -1070,7 +1070,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgSu = Nothing
                             End If
                         End Try
-                        relImgSu = New RelEImmagine(nomeImmSu, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgSu = New RelEImmagine(nomeImmSu, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -1115,7 +1115,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
@@ -1181,7 +1181,7 @@ Partial Public NotInheritable Class ModCarTer
                                 imgVs = Nothing
                             End If
                         End Try
-                        relImgVs = New RelEImmagine(nomeImmVs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
+                        relImgVs = New RelEImmagine(nomeImmVs, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini), CSng(ind.MaxLarghezzaImmagini), rel)
                     End If
 
                     For ns As Integer = 0 To CInt(m_d.Stratigrafia.StrNumero - 1)
@@ -1226,7 +1226,7 @@ Partial Public NotInheritable Class ModCarTer
                                             imgS = Nothing
                                         End If
                                     End Try
-                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.Massime, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
+                                    tabCel.Immagine(nomeImmS, RelImmagine.RelImgFormato.Jpg, RelStileImm.RelDimImmagine.BaseEsatta, CSng(ind.MaxLarghezzaImmagini / 4), CSng(ind.MaxLarghezzaImmagini / 4))
                                     nc += 1
                                 Next
                                 If (tab.NumeroRighe > 1) Then
