@@ -3023,41 +3023,41 @@ Public Module GeoPalo
     If osic.UsaFsAzioni Then
       rpr = New RelEParagrafo(orel.Relazione)
       rpr.Inserisci("Si applicano i seguenti coefficienti di sicurezza parziali per le azioni: ")
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpr.Inserisci("G1,f", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsAzioni.GammaG1Fav))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpr.Inserisci("G1,s", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsAzioni.GammaG1Sfa))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpr.Inserisci("G2,f", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsAzioni.GammaG2Fav))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpr.Inserisci("G2,s", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsAzioni.GammaG2Sfa))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpr.Inserisci("Qi,f", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsAzioni.GammaQiFav))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpr.Inserisci("Qi,s", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}.", osic.FsAzioni.GammaQiSfa))
     End If
     If osic.UsaFsTerreno Then
       rpr = New RelEParagrafo(orel.Relazione)
       rpr.Inserisci("Si applicano i seguenti coefficienti di sicurezza parziali alle caratteristiche meccaniche del terreno: ")
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsTerreno.GammaGt))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
-      rpr.Inserisci("j", RelStileTes.RelCarTipo.PreDef, RelStileTes.RelPosTesto.Pedice)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
+      rpr.Inserisci("j", RelStileTes.RelCarTipo.Greco, RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsTerreno.GammaFi))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpr.Inserisci("c'", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsTerreno.GammaCoe))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpr.Inserisci("su", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}, ", osic.FsTerreno.GammaSu))
-      rpr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpr.Inserisci("qu", RelStileTes.RelPosTesto.Pedice)
       rpr.Inserisci(String.Format("={0:N2}.", osic.FsTerreno.GammaQu))
     End If
@@ -3084,7 +3084,7 @@ Public Module GeoPalo
       rpc = New RelTabCella(rrg)
       rpc.StileCrea()
       rpc.Stile.SfoColore = Color.LightGray
-      rpc.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
+      rpc.Inserisci("x", RelStileTes.RelCarTipo.Greco)
       rpc.Inserisci("med", RelStileTes.RelPosTesto.Pedice)
       For i As Int32 = 0 To osic.FsProve.NumeroCoppie - 1
         rpc = New RelTabCella(rrg)
@@ -3094,7 +3094,7 @@ Public Module GeoPalo
       rpc = New RelTabCella(rrg)
       rpc.StileCrea()
       rpc.Stile.SfoColore = Color.LightGray
-      rpc.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
+      rpc.Inserisci("x", RelStileTes.RelCarTipo.Greco)
       rpc.Inserisci("min", RelStileTes.RelPosTesto.Pedice)
       For i As Int32 = 0 To osic.FsProve.NumeroCoppie - 1
         rpc = New RelTabCella(rrg)
@@ -3136,7 +3136,7 @@ Public Module GeoPalo
       rpc = New RelTabCella(rrg)
       rpc.StileCrea()
       rpc.Stile.SfoColore = Color.LightGray
-      rpc.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpc.Inserisci("b", RelStileTes.RelPosTesto.Pedice)
       rpc = New RelTabCella(rrg)
       ' The first row uses FsPalo's default indexer, and the next rows use GammaS and GammaSt. The
@@ -3155,7 +3155,7 @@ Public Module GeoPalo
       rpc = New RelTabCella(rrg)
       rpc.StileCrea()
       rpc.Stile.SfoColore = Color.LightGray
-      rpc.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpc.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
       rpc = New RelTabCella(rrg)
       rpc.Inserisci(String.Format("{0:N2}", osic.FsPalo.GammaS(Geo.ModEsecPalo.Infisso)))
@@ -3171,7 +3171,7 @@ Public Module GeoPalo
       rpc = New RelTabCella(rrg)
       rpc.StileCrea()
       rpc.Stile.SfoColore = Color.LightGray
-      rpc.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpc.Inserisci("st", RelStileTes.RelPosTesto.Pedice)
       rpc = New RelTabCella(rrg)
       rpc.Inserisci(String.Format("{0:N2}", osic.FsPalo.GammaSt(Geo.ModEsecPalo.Infisso)))
@@ -3208,7 +3208,7 @@ Public Module GeoPalo
         rpc = New RelTabCella(rrg)
         rpc.StileCrea()
         rpc.Stile.SfoColore = Color.LightGray
-        rpc.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
+        rpc.Inserisci("x", RelStileTes.RelCarTipo.Greco)
         rpc.Inserisci("med", RelStileTes.RelPosTesto.Pedice)
         For i As Int32 = 0 To osic.FsProveAncoraggio.NumeroCoppie - 1
           rpc = New RelTabCella(rrg)
@@ -3218,7 +3218,7 @@ Public Module GeoPalo
         rpc = New RelTabCella(rrg)
         rpc.StileCrea()
         rpc.Stile.SfoColore = Color.LightGray
-        rpc.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
+        rpc.Inserisci("x", RelStileTes.RelCarTipo.Greco)
         rpc.Inserisci("min", RelStileTes.RelPosTesto.Pedice)
         For i As Int32 = 0 To osic.FsProveAncoraggio.NumeroCoppie - 1
           rpc = New RelTabCella(rrg)
@@ -3246,7 +3246,7 @@ Public Module GeoPalo
         rpc.Inserisci("Permanente")
         rrg = New RelTabRiga(rtb)
         rpc = New RelTabCella(rrg)
-        rpc.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+        rpc.Inserisci("g", RelStileTes.RelCarTipo.Greco)
         rpc.Inserisci("Ra", RelStileTes.RelPosTesto.Pedice)
         rpc = New RelTabCella(rrg)
         ' GammaRat fills the Temporaneo column and GammaRap fills the Permanente column.
@@ -3366,13 +3366,13 @@ Public Module GeoPalo
             Case GeoClasseTerreno.SUCategoria.TerraAGranaGrossa
               rpct.Inserisci("non coesivo: ")
           End Select
-          rpct.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+          rpct.Inserisci("g", RelStileTes.RelCarTipo.Greco)
           rpct.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
           rpct.Inserisci("=")
           rpct.Inserisci(dp.StTerreno(i).Gd, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ous)
           ' γt is printed only when there is at least one water table.
           If dp.FalNumero > 0 Then
-            rpct.Inserisci("; g", RelStileTes.RelCarTipo.PreDef)
+            rpct.Inserisci("; g", RelStileTes.RelCarTipo.Greco)
             rpct.Inserisci("t", RelStileTes.RelPosTesto.Pedice)
             rpct.Inserisci("=")
             rpct.Inserisci(dp.StTerreno(i).Gt, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ous)
@@ -3380,7 +3380,7 @@ Public Module GeoPalo
           rpct.Inserisci("; c'=")
           rpct.Inserisci(dp.StTerreno(i).CoeMedio, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ous)
           rpct.Inserisci("; ")
-          rpct.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
+          rpct.Inserisci("j", RelStileTes.RelCarTipo.Greco)
           rpct.Inserisci("'=")
           rpct.Inserisci(dp.StTerreno(i).FiMedio, UMisGrandezza.AngoloPiano, orel.UMSistema, ous)
           ' su is printed only for fine-grained soil.
@@ -3393,12 +3393,12 @@ Public Module GeoPalo
           End Select
         Case Geo.TipoTerreno.Roccia
           rpct.Inserisci("roccia: ")
-          rpct.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+          rpct.Inserisci("g", RelStileTes.RelCarTipo.Greco)
           rpct.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
           rpct.Inserisci("=")
           rpct.Inserisci(dp.StTerreno(i).Gd, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ous)
           If dp.FalNumero > 0 Then
-            rpct.Inserisci("; g", RelStileTes.RelCarTipo.PreDef)
+            rpct.Inserisci("; g", RelStileTes.RelCarTipo.Greco)
             rpct.Inserisci("t", RelStileTes.RelPosTesto.Pedice)
             rpct.Inserisci("=")
             rpct.Inserisci(dp.StTerreno(i).Gt, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ous)
@@ -3450,7 +3450,7 @@ Public Module GeoPalo
       rpct = New RelTabCella(rprg)
       rpct.StileCrea()
       rpct.Stile.SfoColore = Color.LightGray
-      rpct.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+      rpct.Inserisci("g", RelStileTes.RelCarTipo.Greco)
       rpct.Inserisci("w", RelStileTes.RelPosTesto.Pedice)
       rpct.Inserisci(" ")
       rpct.Inserisci(UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ous.OpzioniSimbolo)

@@ -204,4 +204,43 @@ Public Class GeoPaliTests
         Assert.Equal(-500.0, dp.QcZ(dp.StQc0(1)).Coordinata)
     End Sub
 
+    ''' <summary>The texts a report writes in the Greek font (Symbol), in order.</summary>
+    Private Shared Function Greci(el As Object) As List(Of String)
+        Dim r As New List(Of String)
+        If TypeOf el Is RelEInsElementi Then
+            Dim ins As RelEInsElementi = DirectCast(el, RelEInsElementi)
+            For i As Integer = 0 To ins.Numero - 1
+                r.AddRange(Greci(ins(i)))
+            Next
+        ElseIf TypeOf el Is RelEParagrafo Then
+            Dim p As RelEParagrafo = DirectCast(el, RelEParagrafo)
+            For i As Integer = 0 To p.NumeroInlinea - 1
+                r.AddRange(Greci(p.Leggi(i)))
+            Next
+        ElseIf TypeOf el Is RelETabella Then
+            Dim t As RelETabella = DirectCast(el, RelETabella)
+            For i As Integer = 0 To t.NumeroRighe - 1
+                For j As Integer = 0 To t.LeggiInd(i).NumeroCelle - 1
+                    Dim c As RelTabCella = t.LeggiInd(i).Leggi(j)
+                    For k As Integer = 0 To c.NumeroInlinea - 1
+                        r.AddRange(Greci(c.Leggi(k)))
+                    Next
+                Next
+            Next
+        ElseIf TypeOf el Is RelTesto Then
+            Dim t As RelTesto = DirectCast(el, RelTesto)
+            If t.StileProprio AndAlso t.Stile.CarTipo = RelStileTes.RelCarTipo.Greco Then r.Add(t.Stringa)
+        End If
+        Return r
+    End Function
+
+    <Fact>
+    Public Sub SafetyFactorsAreWrittenWithGreekLetters()
+        ' gamma G1,f ... gamma Qi,s, gamma gamma, gamma phi ... of a pile case (first commit: SenzaSerif).
+        Dim rel As New RelEInsElementi()
+        Dim opz As New GeoPalo.OpzCalcolo() With {.UsaFsAzioni = True, .UsaFsTerreno = True}
+        GeoPalo.DescrizioneCoeffSicurezza(opz, New GeoPalo.OpzRelazione(rel), False)
+        Assert.Equal("g g g g g g g g g j g g g", String.Join(" ", Greci(rel)))
+    End Sub
+
 End Class
