@@ -42,9 +42,9 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
         par.Inserisci("Berezantzev (1965,1970) propone un metodo di calcolo semiempirico per pali trivellati, " & _
                       "basato su un fattore adimensionale di capacità portante M, funzione " & _
                       "dell'angolo di resistenza al taglio ")
-        par.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
+        par.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         par.Inserisci("', e sulla tensione verticale efficace ")
-        par.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
+        par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         par.Inserisci("'")
         par.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
         par.Inserisci(" agente alla profondità critica z")
@@ -57,7 +57,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
 
         par.Inserisci("Il valore di M e della profondità critica viene ricavato dalla " & _
                       "seguente tabella, con interpolazione lineare, utilizzando il valore di ")
-        par.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
+        par.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         par.Inserisci("' del terreno.")
 
         Dim tab As RelETabella = RelTabella()
@@ -94,7 +94,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
         tes = New RelTesto
         tes.Stringa = "s"
         tes.StileCrea()
-        tes.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
+        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         par.Inserisci(tes)
 
         tes = New RelTesto
@@ -135,7 +135,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
         tes = New RelTesto
         tes.Stringa = "j"
         tes.StileCrea()
-        tes.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
+        tes.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         tce.Inserisci(tes)
         tes = New RelTesto
         tes.Stringa = "' [°]"
@@ -634,7 +634,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
             par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             par.Inserisci(", vengono ricavati dalla tabella di " & _
                     "Berezantzev, con interpolazione lineare, utilizzando il valore di ")
-            par.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
+            par.Inserisci("j", RelStileTes.RelCarTipo.Greco)
             par.Inserisci("'")
             ' d when the corrected angle was used, k otherwise. This must match the choice
             ' made in the calculation loop.
@@ -666,7 +666,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 par.Inserisci("z")
                 par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(", quindi ")
-                par.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
+                par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 par.Inserisci("'")
                 par.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(" = ")
@@ -692,7 +692,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
+                cel.Inserisci("j", RelStileTes.RelCarTipo.Greco)
                 cel.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
                     cel.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
@@ -716,7 +716,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
+                cel.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 cel.Inserisci("'")
                 cel.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 cel.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, tau.OpzioniSimbolo)
@@ -954,7 +954,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
             par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
             par.Inserisci(", vengono ricavati dalla tabella di " & _
                     "Berezantzev, con interpolazione lineare, utilizzando il valore di ")
-            par.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
+            par.Inserisci("j", RelStileTes.RelCarTipo.Greco)
 
             par.Inserisci("'")
             ' d or k follows UsaFsTerreno, as in the calculation loop.
@@ -986,7 +986,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 par.Inserisci("z")
                 par.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(", quindi ")
-                par.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
+                par.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 par.Inserisci("'")
                 par.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 par.Inserisci(" = ")
@@ -1010,7 +1010,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
+                cel.Inserisci("j", RelStileTes.RelCarTipo.Greco)
                 cel.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
                     cel.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
@@ -1034,7 +1034,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
                 cel = New RelTabCella(riga)
                 cel.StileCrea()
                 cel.Stile.SfoColore = System.Drawing.Color.LightGray
-                cel.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
+                cel.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 cel.Inserisci("'")
                 cel.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 cel.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, tau.OpzioniSimbolo)

@@ -85,7 +85,7 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
     t = New RelTesto
     t.Stringa = "a"
     t.StileCrea()
-    t.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
+    t.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
     p.Inserisci(t)
     'R N 
     t = New RelTesto
@@ -401,11 +401,11 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
       p.Inserisci(String.Format("viene scelto un coefficiente di correlazione R = {0:N2} ", vR))
       If dp.Portate.QbDati(ida).CuNumero = 1 Then
         p.Inserisci("e un coefficiente correttivo ")
-        p.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
+        p.Inserisci("a", RelStileTes.RelCarTipo.Greco)
         p.Inserisci(String.Format(" = {0:N3} (Weltman e Healy, 1978). ", vAlpha(0)))
       Else
         p.Inserisci("ed i seguenti coefficienti correttivi ")
-        p.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
+        p.Inserisci("a", RelStileTes.RelCarTipo.Greco)
         p.Inserisci(" (Weltman e Healy, 1978): ")
         For j As Integer = 0 To dp.Portate.QbDati(ida).CuNumero - 1
           If j > 0 Then
@@ -601,11 +601,11 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
       p.Inserisci(String.Format("viene scelto un coefficiente di correlazione R = {0:N2} ", vR))
       If dp.Portate.QaacDati(iaac, ida).CuNumero = 1 Then
         p.Inserisci("e un coefficiente correttivo ")
-        p.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
+        p.Inserisci("a", RelStileTes.RelCarTipo.Greco)
         p.Inserisci(String.Format(" = {0:N3} (Weltman e Healy, 1978). ", vAlpha(0)))
       Else
         p.Inserisci("ed i seguenti coefficienti correttivi ")
-        p.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
+        p.Inserisci("a", RelStileTes.RelCarTipo.Greco)
         p.Inserisci(" (Weltman e Healy, 1978): ")
         For j As Integer = 0 To dp.Portate.QaacDati(iaac, ida).CuNumero - 1
           If j > 0 Then

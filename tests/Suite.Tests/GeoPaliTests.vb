@@ -243,4 +243,15 @@ Public Class GeoPaliTests
         Assert.Equal("g g g g g g g g g j g g g", String.Join(" ", Greci(rel)))
     End Sub
 
+    <Fact>
+    Public Sub BerezantzevAndSptDescriptionsWriteGreekLetters()
+        ' phi and sigma'v of Berezantzev, alpha of the SPT formula (first commit: Corsivo).
+        Dim rel As New RelEInsElementi()
+        GeoPaloMetQbBerezantzev.Descrizione(rel)
+        Assert.Equal("j s j s j", String.Join(" ", Greci(rel)))
+        rel = New RelEInsElementi()
+        GeoPaloMetQbProvaSPT.Descrizione(rel)
+        Assert.Equal("a", String.Join(" ", Greci(rel)))
+    End Sub
+
 End Class
