@@ -120,18 +120,18 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
             "tensioni efficaci, in funzione ")
         r1.Inserisci("di un coefficiente di spinta orizzontale k, dell'angolo " & _
             "di attrito palo-terreno ")
-        r1.Inserisci("d", RelStileTes.RelCarTipo.PreDef)
+        r1.Inserisci("d", RelStileTes.RelCarTipo.Greco)
         r1.Inserisci(" e della tensione verticale efficace ")
-        r1.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
+        r1.Inserisci("s", RelStileTes.RelCarTipo.Greco)
         r1.Inserisci("'")
         r1.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
         r1.Inserisci(". " & _
             "Nel tratto a spirale, usualmente si può porre k = k")
         r1.Inserisci("0", RelStileTes.RelPosTesto.Pedice)
         r1.Inserisci(", ")
-        r1.Inserisci("d", RelStileTes.RelCarTipo.PreDef)
+        r1.Inserisci("d", RelStileTes.RelCarTipo.Greco)
         r1.Inserisci(" = ")
-        r1.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
+        r1.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         r1.Inserisci("'" & _
             ", e superficie laterale valutata " & _
             "in funzione del diametro della spira. ")
@@ -139,9 +139,9 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
             "k")
         r1.Inserisci("0", RelStileTes.RelPosTesto.Pedice)
         r1.Inserisci(", ")
-        r1.Inserisci("d", RelStileTes.RelCarTipo.PreDef)
+        r1.Inserisci("d", RelStileTes.RelCarTipo.Greco)
         r1.Inserisci("=2/3")
-        r1.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
+        r1.Inserisci("j", RelStileTes.RelCarTipo.Greco)
         r1.Inserisci("'" & _
             ", e superficie laterale valutata " & _
             "in funzione del diametro dell'asta. ")
@@ -150,7 +150,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
             "taglio non drenata s")
         r1.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
         r1.Inserisci(", moltiplicata per un coefficiente di adesione ")
-        r1.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
+        r1.Inserisci("a", RelStileTes.RelCarTipo.Greco)
         r1.Inserisci(". In condizioni drenate, viene inoltre valutata la profondità critica z")
         r1.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         r1.Inserisci(" oltre cui l'attrito rimane costante, secondo il diametro del palo.")
@@ -180,7 +180,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         t = New RelTesto()
         t.Stringa = "d"
         t.StileCrea()
-        t.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
+        t.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         r1.Inserisci(t)
         t = New RelTesto()
         t.Stringa = ") "
@@ -188,7 +188,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         t = New RelTesto()
         t.Stringa = "s"
         t.StileCrea()
-        t.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
+        t.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         r1.Inserisci(t)
         t = New RelTesto()
         t.Stringa = "'"
@@ -218,7 +218,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         t = New RelTesto()
         t.Stringa = "a"
         t.StileCrea()
-        t.Stile.CarTipo = RelStileTes.RelCarTipo.PreDef
+        t.Stile.CarTipo = RelStileTes.RelCarTipo.Greco
         r1.Inserisci(t)
         t = New RelTesto()
         t.Stringa = " s"
@@ -688,7 +688,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                 If (dc <> 1.0#) Then
                     r1.Inserisci(String.Format("{0:N3}×", dc))
                 End If
-                r1.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
+                r1.Inserisci("j", RelStileTes.RelCarTipo.Greco)
                 r1.Inserisci("'")
                 If fsic.UsaFsTerreno Then
                     r1.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
@@ -717,7 +717,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                     r1.Inserisci(String.Format("{0:N3}. ", k0(0)))
                 End If
                 r1.Inserisci("La tensione verticale efficace vale ")
-                r1.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
+                r1.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 r1.Inserisci("'")
                 r1.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 r1.Inserisci(" = ")
@@ -732,7 +732,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
-                cl.Inserisci("j", RelStileTes.RelCarTipo.PreDef)
+                cl.Inserisci("j", RelStileTes.RelCarTipo.Greco)
                 cl.Inserisci("' ")
                 If fsic.UsaFsTerreno Then
                     cl.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
@@ -742,7 +742,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
-                cl.Inserisci("d", RelStileTes.RelCarTipo.PreDef)
+                cl.Inserisci("d", RelStileTes.RelCarTipo.Greco)
                 cl.Inserisci(UMisGrandezza.AngoloPiano, rel.UMSistema, opt.OpzioniSimbolo)
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
@@ -756,7 +756,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
-                cl.Inserisci("s", RelStileTes.RelCarTipo.PreDef)
+                cl.Inserisci("s", RelStileTes.RelCarTipo.Greco)
                 cl.Inserisci("'")
                 cl.Inserisci("v", RelStileTes.RelPosTesto.Pedice)
                 cl.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniSimbolo)
@@ -830,7 +830,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
             ' showing compression alfa only.
             If dp.Portate.QsDati(dp.QcStratoInd(iqc), ida).CuNumero = 1 Then
                 r1.Inserisci("Il coefficiente di adesione ")
-                r1.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
+                r1.Inserisci("a", RelStileTes.RelCarTipo.Greco)
                 r1.Inserisci(String.Format(" vale {0:N3}. ", ga(0)))
                 r1.Inserisci("La resistenza al taglio non drenata vale ")
                 r1.Inserisci("s")
@@ -852,7 +852,7 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray
-                cl.Inserisci("a", RelStileTes.RelCarTipo.PreDef)
+                cl.Inserisci("a", RelStileTes.RelCarTipo.Greco)
                 cl = New RelTabCella(rg)
                 cl.StileCrea()
                 cl.Stile.SfoColore = Color.LightGray

@@ -254,4 +254,12 @@ Public Class GeoPaliTests
         Assert.Equal("a", String.Join(" ", Greci(rel)))
     End Sub
 
+    <Fact>
+    Public Sub ScrewPileDescriptionWritesGreekLetters()
+        ' delta, sigma'v, phi' and alpha of the screw pile shaft (first commit: Interno).
+        Dim rel As New RelEInsElementi()
+        GeoPaloMetQsAvvitato.Descrizione(rel)
+        Assert.Equal("d s d j d j a d s a", String.Join(" ", Greci(rel)))
+    End Sub
+
 End Class
