@@ -367,7 +367,7 @@ Public MustInherit Class GeoPaloMetTr
                         ' otherwise.
                         If (csi1 <> 1 AndAlso csi2 <> 1) Then
                             .Inserisci(". Si applica ")
-                            .Inserisci("x", RelStileTes.RelCarTipo.PreDef)
+                            .Inserisci("x", RelStileTes.RelCarTipo.Greco)
                             If (csi1 > csi2) Then
                                 .Inserisci("min", RelStileTes.RelPosTesto.Pedice)
                                 .Inserisci(String.Format("={0:N2}", csi1))
@@ -383,18 +383,18 @@ Public MustInherit Class GeoPaloMetTr
                             .Inserisci(dp.Portate.TrDati(ist, ida).Trc(tmp), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, udms.OpzioniNumero)
                         Next
                         .Inserisci(". Si sceglie il valore minore tra la resistenza trasversale minima e la resistenza trasversale media, applicando ")
-                        .Inserisci("x", RelStileTes.RelCarTipo.PreDef)
+                        .Inserisci("x", RelStileTes.RelCarTipo.Greco)
                         .Inserisci("min", RelStileTes.RelPosTesto.Pedice)
                         .Inserisci(String.Format("={0:N2}", csi1))
                         .Inserisci(" e ")
-                        .Inserisci("x", RelStileTes.RelCarTipo.PreDef)
+                        .Inserisci("x", RelStileTes.RelCarTipo.Greco)
                         .Inserisci("med", RelStileTes.RelPosTesto.Pedice)
                         .Inserisci(String.Format("={0:N2}", csi2))
                     End If
                 End If
                 If (fsic.UsaFsPalo) Then
                     .Inserisci(". Si applica ")
-                    .Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+                    .Inserisci("g", RelStileTes.RelCarTipo.Greco)
                     .Inserisci("tr", RelStileTes.RelPosTesto.Pedice)
                     .Inserisci(String.Format("={0:N2}", fsic.FsPalo.GammaTr(dp.Palo.Tipo)))
                     .Inserisci(". ")

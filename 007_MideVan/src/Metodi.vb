@@ -552,7 +552,7 @@ Public MustInherit Class GeoPaloMetQs
 					' the two is printed.
 					If qstt <> 1 AndAlso qsct <> 1 Then
 						paragr.Inserisci(". Si applica ")
-						paragr.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
+						paragr.Inserisci("x", RelStileTes.RelCarTipo.Greco)
 						If qstt > qsct Then
 							paragr.Inserisci("min", RelStileTes.RelPosTesto.Pedice)
 							paragr.Inserisci(String.Format("={0:N2}", qstt))
@@ -571,11 +571,11 @@ Public MustInherit Class GeoPaloMetQs
 						paragr.Inserisci(")")
 					Next
 					paragr.Inserisci(". Si sceglie il valore minore tra la portata minima e la portata media, applicando ")
-					paragr.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
+					paragr.Inserisci("x", RelStileTes.RelCarTipo.Greco)
 					paragr.Inserisci("min", RelStileTes.RelPosTesto.Pedice)
 					paragr.Inserisci(String.Format("={0:N2}", qstt))
 					paragr.Inserisci(" e ")
-					paragr.Inserisci("x", RelStileTes.RelCarTipo.PreDef)
+					paragr.Inserisci("x", RelStileTes.RelCarTipo.Greco)
 					paragr.Inserisci("med", RelStileTes.RelPosTesto.Pedice)
 					paragr.Inserisci(String.Format("={0:N2}", qsct))
 				End If
@@ -583,10 +583,10 @@ Public MustInherit Class GeoPaloMetQs
 
 			If fsic.UsaFsPalo Then
 				paragr.Inserisci(". Si applicano ")
-				paragr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+				paragr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
 				paragr.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
 				paragr.Inserisci(String.Format("={0:N2} e ", fsic.FsPalo.GammaS(dp.Palo.Tipo)))
-				paragr.Inserisci("g", RelStileTes.RelCarTipo.PreDef)
+				paragr.Inserisci("g", RelStileTes.RelCarTipo.Greco)
 				paragr.Inserisci("st", RelStileTes.RelPosTesto.Pedice)
 				paragr.Inserisci(String.Format("={0:N2}", fsic.FsPalo.GammaSt(dp.Palo.Tipo)))
 				paragr.Inserisci(". ")

@@ -262,4 +262,17 @@ Public Class GeoPaliTests
         Assert.Equal("d s d j d j a d s a", String.Join(" ", Greci(rel)))
     End Sub
 
+    <Fact>
+    Public Sub TestCountFactorIsWrittenAsXi()
+        ' The xi factor of the number of tested verticals in the shaft capacity text, after the
+        ' alpha of the method (first commit: Variabile).
+        Dim dp As GeoDatiPalo = Dati(New PaloProva())
+        Dim opz As New GeoPalo.OpzCalcolo() With {.UsaFsProve = True}
+        opz.FsProve.CsiMin(0) = 1.7 : opz.FsProve.CsiMed(0) = 1.7
+        Assert.True(dp.Calcola(opz, New ErrAscoltaEccezione()))
+        Dim rel As New RelEInsElementi()
+        GeoPalo.CalcolaPortate(dp, New GeoPaloInsMetQb() {}, {New GeoPaloInsMetQs() With {.MetAlfaAttivo = True}}, Nothing, Nothing, New GeoPaloInsMetTr() {}, opz, New GeoPalo.OpzRelazione(rel), New ErrAscoltaEccezione())
+        Assert.Equal("a x", String.Join(" ", Greci(rel)))
+    End Sub
+
 End Class
