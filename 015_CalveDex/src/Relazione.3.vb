@@ -435,8 +435,8 @@ Partial Module Relazione
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("L. sx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("L. dx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
 
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("D", RelCarTipo.PreDef) : rcella.Inserisci("x sx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
-        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("D", RelCarTipo.PreDef) : rcella.Inserisci("x dx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("D", RelCarTipo.Greco) : rcella.Inserisci("x sx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
+        rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("D", RelCarTipo.Greco) : rcella.Inserisci("x dx ") : rcella.Inserisci(MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, opzT.OpzioniSimbolo)
         rcella = New MideVan.RelTabCella(rtriga) : rcella.Inserisci("Descrizione")
 
 
