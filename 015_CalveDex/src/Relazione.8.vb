@@ -91,17 +91,17 @@ Partial Module Relazione
             cl = New MideVan.RelTabCella(rg)
             ' The three stress headers must stay in the order tcav, tinf, tsup, which is the cell
             ' order written by the row routine.
-            cl.Inserisci("s", MideVan.RelStileTes.RelPosTesto.Pedice)
+            cl.Inserisci("s", MideVan.RelStileTes.RelCarTipo.Greco)
             cl.Inserisci("p, max", MideVan.RelStileTes.RelPosTesto.Apice)
             cl.Inserisci("tot.")
 
             cl = New MideVan.RelTabCella(rg)
-            cl.Inserisci("s", MideVan.RelStileTes.RelPosTesto.Pedice)
+            cl.Inserisci("s", MideVan.RelStileTes.RelCarTipo.Greco)
             cl.Inserisci("p, max", MideVan.RelStileTes.RelPosTesto.Apice)
             cl.Inserisci("inf.")
 
             cl = New MideVan.RelTabCella(rg)
-            cl.Inserisci("s", MideVan.RelStileTes.RelPosTesto.Pedice)
+            cl.Inserisci("s", MideVan.RelStileTes.RelCarTipo.Greco)
             cl.Inserisci("p, max", MideVan.RelStileTes.RelPosTesto.Apice)
             cl.Inserisci("sup.")
 
