@@ -405,7 +405,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim marg As New G2d.MarginiRett(Me.m_ddi_alti / 20)
 
         dis.AggiungiCasellaTesto(p0, lar, Me.m_ddi_alti, txt,
-         0, G2d.Allineamento.Centrato, MCAdattamento.Nessuno, marg, String.Empty, Drawing.Color.Black, Me.m_ste_tit)
+         0, G2d.Allineamento.Centrato, MCAdattamento.Restringi, marg, String.Empty, Drawing.Color.Black, Me.m_ste_tit)
 
     End Sub
 
@@ -620,7 +620,7 @@ Partial Public NotInheritable Class ModCarTer
 
         Dim marg As New G2d.MarginiRett(Me.m_ddi_alti / 20)
 
-        dis.AggiungiCasellaTesto(p0, lar, Me.m_ddi_alti, txt, 0, G2d.Allineamento.Centrato, MCAdattamento.Nessuno, marg, String.Empty, Drawing.Color.Black, Me.m_ste_tit)
+        dis.AggiungiCasellaTesto(p0, lar, Me.m_ddi_alti, txt, 0, G2d.Allineamento.Centrato, MCAdattamento.Restringi, marg, String.Empty, Drawing.Color.Black, Me.m_ste_tit)
 
 
 
@@ -803,7 +803,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim txt As String = String.Format("C.P.T. {0}", icpt + 1) & Environment.NewLine & "qt" _
          & Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.NumeroGenerico, topz1.OpzioniSimbolo)
         Dim marg As New G2d.MarginiRett(Me.m_ddi_alti / 20)
-        dis.AggiungiCasellaTesto(p0, lar, Me.m_ddi_alti, txt, 0, G2d.Allineamento.Centrato, MCAdattamento.Nessuno,
+        dis.AggiungiCasellaTesto(p0, lar, Me.m_ddi_alti, txt, 0, G2d.Allineamento.Centrato, MCAdattamento.Restringi,
                                  marg, String.Empty, Drawing.Color.Black, Me.m_ste_tit)
     End Sub
 
