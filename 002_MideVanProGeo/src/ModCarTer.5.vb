@@ -174,7 +174,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim OpzCas As New MarginiRett(m_ddi_alti / 20)
 
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, lista, _
-            0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Nessuno, OpzCas, "", Color.Black, m_ste_tit)
+            0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, OpzCas, "", Color.Black, m_ste_tit)
     End Sub
 
     ''' <summary>
@@ -307,7 +307,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim OpzCas As New MarginiRett(m_ddi_alti / 20)
 
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, lista, _
-            0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Nessuno, OpzCas, "", Color.Black, m_ste_tit)
+            0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, OpzCas, "", Color.Black, m_ste_tit)
     End Sub
 
     ''' <summary>
@@ -444,7 +444,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim OpzCas As New MarginiRett(m_ddi_alti / 20)
 
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, lista, _
-            0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Nessuno, OpzCas, "", Color.Black, m_ste_tit)
+            0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, OpzCas, "", Color.Black, m_ste_tit)
     End Sub
 
     ''' <summary>
@@ -597,7 +597,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim OpzCas As New MarginiRett(m_ddi_alti / 20)
 
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, lista, _
-            0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Nessuno, OpzCas, "", Color.Black, m_ste_tit)
+            0, G2d.Allineamento.Centrato, Cad.MCAdattamento.Adatta, OpzCas, "", Color.Black, m_ste_tit)
     End Sub
 
 #End Region
