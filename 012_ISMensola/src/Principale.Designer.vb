@@ -1935,7 +1935,7 @@ Partial Class Principale
         Me.c_cad.BackgroundImage = CType(resources.GetObject("c_cad.BackgroundImage"), System.Drawing.Image)
         Me.c_cad.CadDisegnoSpessoreMassimo = 1000.0!
         Me.c_cad.CadMarginiColoreSfondo = System.Drawing.Color.FromArgb(CType(CType(188, Byte), Integer), CType(CType(208, Byte), Integer), CType(CType(241, Byte), Integer))
-        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.ColoreSfondo
+        Me.c_cad.CadModoMargini = MideVan.CtrMiniCad.ModoMargini.Colore
         Me.c_cad.CadSoloLimitiTZ = False
         Me.c_cad.ContextMenuStrip = Me.ContextMenuStrip1
         Me.c_cad.Dock = System.Windows.Forms.DockStyle.Fill
