@@ -86,18 +86,18 @@ Module Disegni
         v.Ruota90a()
         v.Modulo = distq
         If Pianta = True Then
-            dis.AggiungiQuota(g(8), g(6), p.Traslato(v), Cad.TipoQuota.Verticale, aq, , Color.Blue)
+            dis.AggiungiQuota(g(8), g(6), p.Traslato(v), Cad.TipoQuota.Orizzontale, aq, , Color.Blue)
         End If
 
         p = G2d.PuntoMedio(g(6), g(4).Traslato(0, 40), 0.5)
         If Pianta = True Then
-            dis.AggiungiQuota(g(6), g(4).Traslato(0, 40), p.Traslato(v), Cad.TipoQuota.Verticale, aq, , Color.Blue)
+            dis.AggiungiQuota(g(6), g(4).Traslato(0, 40), p.Traslato(v), Cad.TipoQuota.Orizzontale, aq, , Color.Blue)
         End If
 
         ' Measures gm1_ac horizontally from vertex 5, raised 20 so it clears the outline. It is
         ' drawn whatever the value of Pianta.
         p = G2d.PuntoMedio(g(5), g(5).Traslato(gm1_ac, 0), 0.5)
-        dis.AggiungiQuota(g(5).Traslato(0, 20), g(5).Traslato(gm1_ac, 20), p.Traslato(v), Cad.TipoQuota.Verticale, aq, , Color.Blue)
+        dis.AggiungiQuota(g(5).Traslato(0, 20), g(5).Traslato(gm1_ac, 20), p.Traslato(v), Cad.TipoQuota.Orizzontale, aq, , Color.Blue)
 
         ' A double corbel outline has more vertices, so its closing vertex is 13 instead of 10.
         If gm1_MensDoppia = True Then
@@ -110,7 +110,7 @@ Module Disegni
         v.Ruota90a()
         v.Modulo = distq
         If Pianta = True Then
-            dis.AggiungiQuota(g(ilim2), g(1), p.Traslato(v), Cad.TipoQuota.Verticale, aq, , Color.Blue)
+            dis.AggiungiQuota(g(ilim2), g(1), p.Traslato(v), Cad.TipoQuota.Orizzontale, aq, , Color.Blue)
         End If
 
         v = New G2dVettore(g(4), g(3))
