@@ -61,7 +61,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim dspop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(rfi.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Fi)
         ' Cautious approach: the arithmetic mean is passed in the middle value slot as the only
         ' reference line. The 5% and 95% slots and the mean distribution are Nothing.
-        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.NonCompensato) Then
+        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.Indefinito) Then
             Dim vkmin As Double = rfi.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
             StatDisegnoCad.DisegnaValoriCaratteristici(rfi.IndiciStatistici(mc), Nothing, dspop, Nothing, vkmin, Nothing, dis, cgra)
         Else
@@ -99,7 +99,7 @@ Partial Public NotInheritable Class ModCarTer
         cgra.TitoloAsseY = "Densità di probabilità [%]"
         Dim ds05 As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(rsu.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
         Dim dspop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(rsu.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
-        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.NonCompensato) Then
+        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.Indefinito) Then
             Dim vkmin As Double = rsu.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
             StatDisegnoCad.DisegnaValoriCaratteristici(rsu.IndiciStatistici(mc), Nothing, dspop, Nothing, vkmin, Nothing, dis, cgra)
         Else
@@ -135,7 +135,7 @@ Partial Public NotInheritable Class ModCarTer
         cgra.TitoloAsseY = "Densità di probabilità [%]"
         Dim ds05 As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(rvs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Vs)
         Dim dspop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(rvs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Vs)
-        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.NonCompensato) Then
+        If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = MetodoStatisticoSituazione.Indefinito) Then
             Dim vkmin As Double = rvs.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
             StatDisegnoCad.DisegnaValoriCaratteristici(rvs.IndiciStatistici(mc), Nothing, dspop, Nothing, vkmin, Nothing, dis, cgra)
         Else
@@ -334,7 +334,7 @@ Partial Public NotInheritable Class ModCarTer
             rcel.Inserisci("R", RelStileTes.RelPosTesto.Pedice)
             ' The ",k,05" subscript appears only outside the cautious approach. In that case the
             ' data rows show the 5% characteristic value; otherwise they show the mean.
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                 rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(" [%]")
@@ -346,7 +346,7 @@ Partial Public NotInheritable Class ModCarTer
             ' "j" is inserted with the Simbolo character type to print the friction angle symbol.
             ' The note row uses the same form.
             rcel.Inserisci("j", RelStileTes.RelCarTipo.Greco)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                 rcel.Inserisci("k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(" ")
@@ -358,7 +358,7 @@ Partial Public NotInheritable Class ModCarTer
             rcel.Stile.SfoColore = Color.LightGray
             rcel.Inserisci("s")
             rcel.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                 rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniSimbolo)
@@ -369,7 +369,7 @@ Partial Public NotInheritable Class ModCarTer
             rcel.Stile.SfoColore = Color.LightGray
             rcel.Inserisci("V")
             rcel.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                 rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(UMisGrandezza.Velocita, ind.UMSistema, utt.OpzioniSimbolo)
@@ -401,7 +401,7 @@ Partial Public NotInheritable Class ModCarTer
                 ' Only vk05 or vmed is shown; vk95 is not used in this table. "-" marks a stratum
                 ' with no value from any test.
                 If (ValoreFinale(Parametro.Dr, istr, vk05, vk95, vmed)) Then
-                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                         ' Dr is written as a plain number with one decimal, with no unit
                         ' conversion. The header already states [%].
                         rcel.Inserisci(String.Format("{0:N1}", vk05))
@@ -416,7 +416,7 @@ Partial Public NotInheritable Class ModCarTer
                 rcel = New RelTabCella(rrig)
                 Dim vk05, vk95, vmed As Double
                 If (ValoreFinale(Parametro.Fi, istr, vk05, vk95, vmed)) Then
-                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                         rcel.Inserisci(vk05, UMisGrandezza.AngoloPiano, ind.UMSistema, utt.OpzioniNumero)
                     Else
                         rcel.Inserisci(vmed, UMisGrandezza.AngoloPiano, ind.UMSistema, utt.OpzioniNumero)
@@ -429,7 +429,7 @@ Partial Public NotInheritable Class ModCarTer
                 rcel = New RelTabCella(rrig)
                 Dim vk05, vk95, vmed As Double
                 If (ValoreFinale(Parametro.Su, istr, vk05, vk95, vmed)) Then
-                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                         rcel.Inserisci(vk05, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniNumero)
                     Else
                         rcel.Inserisci(vmed, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniNumero)
@@ -442,7 +442,7 @@ Partial Public NotInheritable Class ModCarTer
                 rcel = New RelTabCella(rrig)
                 Dim vk05, vk95, vmed As Double
                 If (ValoreFinale(Parametro.Vs, istr, vk05, vk95, vmed)) Then
-                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+                    If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                         rcel.Inserisci(vk05, UMisGrandezza.Velocita, ind.UMSistema, utt.OpzioniNumero)
                     Else
                         rcel.Inserisci(vmed, UMisGrandezza.Velocita, ind.UMSistema, utt.OpzioniNumero)
@@ -462,7 +462,7 @@ Partial Public NotInheritable Class ModCarTer
         If (AnalisiPrevista(Parametro.Dr) = True) Then
             rcel.Inserisci("; D")
             rcel.Inserisci("R", RelStileTes.RelPosTesto.Pedice)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                 rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(": densità relativa del terreno")
@@ -470,7 +470,7 @@ Partial Public NotInheritable Class ModCarTer
         If (AnalisiPrevista(Parametro.Fi) = True) Then
             rcel.Inserisci("; ")
             rcel.Inserisci("j", RelStileTes.RelCarTipo.Greco)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                 rcel.Inserisci("k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(": angolo di resistenza al taglio del terreno")
@@ -478,7 +478,7 @@ Partial Public NotInheritable Class ModCarTer
         If (AnalisiPrevista(Parametro.Su) = True) Then
             rcel.Inserisci("; s")
             rcel.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                 rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(": resistenza al taglio non drenata del terreno")
@@ -486,7 +486,7 @@ Partial Public NotInheritable Class ModCarTer
         If (AnalisiPrevista(Parametro.Vs) = True) Then
             rcel.Inserisci("; V")
             rcel.Inserisci("s", RelStileTes.RelPosTesto.Pedice)
-            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.NonCompensato) Then
+            If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                 rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
             rcel.Inserisci(": velocità delle onde di taglio")
