@@ -408,7 +408,7 @@ Partial Public NotInheritable Class ModCarTer
                 ' With the cnc approach, the mean value is used. Any other approach uses the final
                 ' statistical value. Dr is kept to one decimal, and Math.Round sends midpoints to
                 ' the even digit.
-                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
                     m_d.Stratigrafia.Strato(i0).Terra.Dr = System.Math.Round(vdfin, 1)
                 Else
                     m_d.Stratigrafia.Strato(i0).Terra.Dr = System.Math.Round(vmed, 1)
@@ -423,7 +423,7 @@ Partial Public NotInheritable Class ModCarTer
             '-- Fi
             If (AnalisiPrevista(Geo.Parametro.Fi) AndAlso _
                 ValoreFinale(Geo.Parametro.Fi, i0, vdfin, vk05, vmed)) Then
-                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
                     m_d.Stratigrafia.Strato(i0).Terra.Fi(0) = System.Math.Round(vdfin, 1)
                 Else
                     m_d.Stratigrafia.Strato(i0).Terra.Fi(0) = System.Math.Round(vmed, 1)
@@ -438,7 +438,7 @@ Partial Public NotInheritable Class ModCarTer
             '-- Su
             If (AnalisiPrevista(Geo.Parametro.Su) AndAlso _
                 ValoreFinale(Geo.Parametro.Su, i0, vdfin, vk05, vmed)) Then
-                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
                     ' Su keeps two decimals, unlike the other parameters, which keep one.
                     m_d.Stratigrafia.Strato(i0).Terra.Su(0) = Math.Round(vdfin, 2)
                 Else
@@ -454,7 +454,7 @@ Partial Public NotInheritable Class ModCarTer
             '-- Vs
             If (AnalisiPrevista(Geo.Parametro.Vs) AndAlso _
                 ValoreFinale(Geo.Parametro.Vs, i0, vdfin, vk05, vmed)) Then
-                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+                If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
                     ' Vs is stored divided by 100, for example 237 becomes 2.37, which rounds to
                     ' 2.4.
                     m_d.Stratigrafia.Strato(i0).Terra.Vs = Math.Round(vdfin / 100, 1)

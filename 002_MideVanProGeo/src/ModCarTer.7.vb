@@ -167,7 +167,7 @@ Partial Public NotInheritable Class ModCarTer
                       ' arithmetic mean are passed, and the other slots are Nothing. Otherwise the
                       ' distribution of the mean and the 5% and 95% characteristic values are
                       ' passed, and the mean slot is Nothing.
-                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 
                         'calcolo la media
                         Dim vca As Double = dr.IndiciStatistici(meti(imet)).IndiciPosizione.MediaAritmetica
@@ -252,7 +252,7 @@ Partial Public NotInheritable Class ModCarTer
                       Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(fi.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Fi)
                       Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(fi.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Fi)
 
-                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 
                         'calcolo la media
                         Dim vca As Double = fi.IndiciStatistici(meti(imet)).IndiciPosizione.MediaAritmetica
@@ -335,7 +335,7 @@ Partial Public NotInheritable Class ModCarTer
                       Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(su.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
                       Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(su.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
 
-                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 
                         'calcolo la media
                         Dim vca As Double = su.IndiciStatistici(meti(imet)).IndiciPosizione.MediaAritmetica
@@ -418,7 +418,7 @@ Partial Public NotInheritable Class ModCarTer
                       Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(vs.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Vs)
                       Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(vs.IndiciStatistici(meti(imet)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Vs)
 
-                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+                      If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 
                         'calcolo la media
                         Dim vca As Double = vs.IndiciStatistici(meti(imet)).IndiciPosizione.MediaAritmetica
@@ -512,7 +512,7 @@ Partial Public NotInheritable Class ModCarTer
     Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(dr.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Dr)
 
     ' The same choice between mean value and characteristic values as in the column drawing.
-    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 
       'calcolo la media
       Dim vca As Double = dr.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
@@ -575,7 +575,7 @@ Partial Public NotInheritable Class ModCarTer
     Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(fi.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Fi)
     Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(fi.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Fi)
 
-    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 
       'calcolo la media
       Dim vca As Double = fi.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
@@ -637,7 +637,7 @@ Partial Public NotInheritable Class ModCarTer
     Dim dsta As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(su.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
     Dim dpop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(su.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
 
-    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+    If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 
       'calcolo la media
       Dim vca As Double = su.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica

@@ -78,7 +78,7 @@ Partial Public NotInheritable Class ModCarTer
 		Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Geo.Parametro.Vs)
 		Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Geo.Parametro.Vs)
 		'Disegno
-		If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+		If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 			'Approccio statistico
 			Dim _mv As Double = _rs.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
 			' In mean-only mode, the mean replaces the characteristic values and the mean
@@ -274,7 +274,7 @@ Partial Public NotInheritable Class ModCarTer
 												Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Dr)
 												Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Dr)
 												'Disegno
-												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 													'Approccio statistico
 													Dim _mv As Double = _rs.IndiciStatistici(_mc(imc)).IndiciPosizione.MediaAritmetica
 													' With the mean-only approach, the arithmetic mean
@@ -332,7 +332,7 @@ Partial Public NotInheritable Class ModCarTer
 												Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Fi)
 												Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Fi)
 												'Disegno
-												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 													'Approccio statistico
 													Dim _mv As Double = _rs.IndiciStatistici(_mc(imc)).IndiciPosizione.MediaAritmetica
 													StatDisegnoCad.DisegnaValoriCaratteristici(_rs.IndiciStatistici(_mc(imc)), Nothing, _pop, Nothing, _mv, Nothing, dis, _grafico)
@@ -381,7 +381,7 @@ Partial Public NotInheritable Class ModCarTer
 												Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Su)
 												Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Su)
 												'Disegno
-												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 													'Approccio statistico
 													Dim _mv As Double = _rs.IndiciStatistici(_mc(imc)).IndiciPosizione.MediaAritmetica
 													StatDisegnoCad.DisegnaValoriCaratteristici(_rs.IndiciStatistici(_mc(imc)), Nothing, _pop, Nothing, _mv, Nothing, dis, _grafico)
@@ -429,7 +429,7 @@ Partial Public NotInheritable Class ModCarTer
 												Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Vs)
 												Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(_mc(imc)), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(_ist).Terra.ClasseTerreno, Geo.Parametro.Vs)
 												'Disegno
-												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+												If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 													'Approccio statistico
 													Dim _mv As Double = _rs.IndiciStatistici(_mc(imc)).IndiciPosizione.MediaAritmetica
 													StatDisegnoCad.DisegnaValoriCaratteristici(_rs.IndiciStatistici(_mc(imc)), Nothing, _pop, Nothing, _mv, Nothing, dis, _grafico)
@@ -500,7 +500,7 @@ Partial Public NotInheritable Class ModCarTer
 		Dim _med As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(_rs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Geo.Parametro.Dr)
 		Dim _pop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(_rs.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Geo.Parametro.Dr)
 		'Disegno
-		If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Compensato Then
+		If m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione = GeoInterpretazione.MetodoStatisticoSituazione.Indefinito Then
 			'Approccio statistico
 			Dim _mv As Double = _rs.IndiciStatistici(mc).IndiciPosizione.MediaAritmetica
 			' In mean-only mode, only the population distribution and the arithmetic mean are

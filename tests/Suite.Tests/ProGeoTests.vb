@@ -43,6 +43,34 @@ Public Class ProGeoTests
     End Sub
 
     <Fact>
+    Public Sub CarTerLayersTakeTheMeanWithNoStatisticsAndTheFractileWithCompensation()
+        ' Its default layers, SPT and CPT, the proposed correlations; the sand is layer 1.
+        Dim fi As New Dictionary(Of GeoInterpretazione.MetodoStatisticoSituazione, Double)
+        For Each ap In {GeoInterpretazione.MetodoStatisticoSituazione.Indefinito, GeoInterpretazione.MetodoStatisticoSituazione.Compensato}
+            Dim m As New ModCarTer()
+            m.Dati.ControllaOgniDatoInserito = False
+            For i As Integer = 0 To m.Dati.StrNumero - 1
+                m.Dati.StrGt(i) = 0.002
+                m.Dati.StrGd(i) = 0.0018
+                m.Dati.StrD50(i) = 0.2 + i
+            Next
+            m.Dati.ProponiCorrelazioniSpt()
+            m.Dati.ProponiCorrelazioniCpt()
+            Dim os As GeoInterpretazione.OpzStatistica = m.Dati.IntOpzCopiaDatiStatistica()
+            os.ApproccioStatisticoSituazione = ap
+            m.Dati.IntOpzCopiaDatiStatistica(os)
+            Assert.True(m.Calcola(New ErrAscoltaEccezione()))
+            Dim s As CtlStrato = m.Dati.StrCopiaDatiCtl()(1)
+            Assert.True(s.FiDef)
+            fi(ap) = s.Fi
+        Next
+        ' "Non indicato" (no statistical treatment) gives the mean, the characteristic value
+        ' of the compensated case lies below it.
+        Assert.InRange(fi(GeoInterpretazione.MetodoStatisticoSituazione.Indefinito), 30.0, 45.0)
+        Assert.True(fi(GeoInterpretazione.MetodoStatisticoSituazione.Compensato) < fi(GeoInterpretazione.MetodoStatisticoSituazione.Indefinito))
+    End Sub
+
+    <Fact>
     Public Sub OedometricSettlementElevationsAsTheModelBuildsThem()
         ' ModCedoEdo: foundation at 0, layers from 0, -100 and -250, the deepest point 300 under
         ' the last layer, a water table above the foundation; strips at most 100 high.
