@@ -579,7 +579,7 @@ Public NotInheritable Class ModPaliElas
       ' into it and then passed to the report by that path.
       Dim fileimm As String = IO.Path.GetTempFileName()
       Me.ImmagineModello(fileimm, Drawing.Imaging.ImageFormat.Jpeg, _
-                         New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Modello Or Model.IndicazioniDisegno.ElementiDisegno.Risultati), _
+                         New Model.IndicazioniDisegno(ind, Model.IndicazioniDisegno.ElementiDisegno.Tutti), _
                          ind.PixelImmagini)
       Dim imm As New RelEImmagine(fileimm, RelImmagine.RelImgFormato.Jpg, _
                                   RelStileImm.RelDimImmagine.Massime, _
