@@ -37,7 +37,7 @@ Partial Public Class CtrCtlStratigrafia
             Dim stmpia1 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
             stmpia1.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia1.UsaRiempimento = True
-            stmpia1.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
+            stmpia1.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
             stmpia1.Riempimento.Colore = AppColoriStandard.ColoreTerrenoNonCoesivo
             stmpia1.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoGhiaia
             stmpia1.Riempimento.PiastrellaScala = mpiastra * fatgeo
@@ -45,7 +45,7 @@ Partial Public Class CtrCtlStratigrafia
             Dim stmpia2 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
             stmpia2.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia2.UsaRiempimento = True
-            stmpia2.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
+            stmpia2.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
             stmpia2.Riempimento.Colore = AppColoriStandard.ColoreTerrenoNonCoesivo
             stmpia2.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoNonCoesivoSabbia
             stmpia2.Riempimento.PiastrellaScala = mpiastra * fatgeo
@@ -57,7 +57,7 @@ Partial Public Class CtrCtlStratigrafia
             Dim stmpia3 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
             stmpia3.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia3.UsaRiempimento = True
-            stmpia3.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
+            stmpia3.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
             stmpia3.Riempimento.Colore = AppColoriStandard.ColoreTerrenoCoesivo
             stmpia3.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoLimo
             stmpia3.Riempimento.PiastrellaScala = mpiastra * fatgeo
@@ -65,7 +65,7 @@ Partial Public Class CtrCtlStratigrafia
             Dim stmpia4 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
             stmpia4.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia4.UsaRiempimento = True
-            stmpia4.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
+            stmpia4.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
             stmpia4.Riempimento.Colore = AppColoriStandard.ColoreTerrenoCoesivo
             stmpia4.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoCoesivoArgilla
             stmpia4.Riempimento.PiastrellaScala = mpiastra * fatgeo
@@ -73,7 +73,7 @@ Partial Public Class CtrCtlStratigrafia
             Dim stmpia5 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
             stmpia5.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia5.UsaRiempimento = True
-            stmpia5.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
+            stmpia5.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
             stmpia5.Riempimento.Colore = AppColoriStandard.ColoreRoccia
             stmpia5.Riempimento.Piastrella = AppImmaginiStandard.RetinoRoccia
             stmpia5.Riempimento.PiastrellaScala = mpiastra * fatgeo
@@ -81,7 +81,7 @@ Partial Public Class CtrCtlStratigrafia
             Dim stmpia6 As CadStileRetino = dis.Stili.AggiungiStileRetino(False)
             stmpia6.DimensioniStile = Cad.DimensioniStile.DimensioniReali
             stmpia6.UsaRiempimento = True
-            stmpia6.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
+            stmpia6.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
             stmpia6.Riempimento.Colore = AppColoriStandard.ColoreTerrenoOrganico
             stmpia6.Riempimento.Piastrella = AppImmaginiStandard.RetinoTerrenoOrganico
             stmpia6.Riempimento.PiastrellaScala = mpiastra * fatgeo
