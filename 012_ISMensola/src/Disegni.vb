@@ -537,7 +537,7 @@ Module Disegni
                 sre.Riempimento.GradLinColore1 = Color.FromArgb(255, 90, 90, 90)
                 sre.Riempimento.GradLinAngolo = -35.0#
             Case Tipo_Riempimento.Cls  'piastrella
-                sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.Piastrellato
+                sre.Riempimento.Tipo = CadDatiTinta.TipoRetino.PiastrellaEColore
                 sre.Riempimento.Colore = Color.White
                 sre.Riempimento.Piastrella = Risorse.NomeImmagine.BB
                 sre.Riempimento.PiastrellaScala = 0.2
