@@ -95,7 +95,7 @@ Partial Public NotInheritable Class ModCarTer
         End With
         Dim rsu As GeoIntCptSu.Risultati = m_r.IntCpt(istr, icpt).Su
         cgra.TitoloDiagramma = String.Concat("Prova CPT - Su", Environment.NewLine, GeoInterpretazione.CptSuNome(mc))
-        cgra.TitoloAsseX = String.Concat("Su [", ind.UMConvenzioni.Simbolo(UMisConvenzioni.Tipologia.Forze), "]")
+        cgra.TitoloAsseX = String.Concat("Su [", ind.UMConvenzioni.Simbolo(UMisConvenzioni.Tipologia.Tensioni), "]")
         cgra.TitoloAsseY = "Densità di probabilità [%]"
         Dim ds05 As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzioneMedia(rsu.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
         Dim dspop As IStatDistribuzione = GeoInterpretazione.CalcolaDistribuzionePopolazione(rsu.IndiciStatistici(mc), m_d.IntOpzCalcolo.OpzioniStatistica, m_d.Stratigrafia.Strato(istr).Terra.ClasseTerreno, Parametro.Su)
@@ -361,7 +361,7 @@ Partial Public NotInheritable Class ModCarTer
             If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
                 rcel.Inserisci(",k,05", RelStileTes.RelPosTesto.Pedice)
             End If
-            rcel.Inserisci(UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniSimbolo)
+            rcel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, utt.OpzioniSimbolo)
         End If
         If (AnalisiPrevista(Parametro.Vs) = True) Then
             rcel = New RelTabCella(rrig)
@@ -430,9 +430,9 @@ Partial Public NotInheritable Class ModCarTer
                 Dim vk05, vk95, vmed As Double
                 If (ValoreFinale(Parametro.Su, istr, vk05, vk95, vmed)) Then
                     If (m_d.IntOpzCalcolo.OpzioniStatistica.ApproccioStatisticoSituazione <> MetodoStatisticoSituazione.Indefinito) Then
-                        rcel.Inserisci(vk05, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniNumero)
+                        rcel.Inserisci(vk05, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, utt.OpzioniNumero)
                     Else
-                        rcel.Inserisci(vmed, UMisConvenzioni.Tipologia.Forze, ind.UMConvenzioni, utt.OpzioniNumero)
+                        rcel.Inserisci(vmed, UMisConvenzioni.Tipologia.Tensioni, ind.UMConvenzioni, utt.OpzioniNumero)
                     End If
                 Else
                     rcel.Inserisci("-")
