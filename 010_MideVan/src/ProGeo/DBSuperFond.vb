@@ -385,8 +385,7 @@ Public NotInheritable Class DBSuperFond
             m_mod.Dati.Metodo = ModSuperFond.ModMetodo.NTC08
             m_mod.Dati.DatiNTC08ImpostaSluAppr1Comb2()
         Else
-            ' No such method in ModSuperFond.ModMetodo: the method is left as it is.
-            ' m_mod.Dati.Metodo = ModSuperFond.ModMetodo.Stato_Limite_Ultimo
+            m_mod.Dati.Metodo = ModSuperFond.ModMetodo.Teorico
         End If
 
         Return String.Empty
