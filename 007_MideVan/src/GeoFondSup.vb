@@ -60,7 +60,7 @@ Partial Public Module GeoFondSup
         'minimo, siano le componente lungo gli assi x e y del piano di posa.
 
         Select Case assr
-            Case G2d.AsseCartesiano.AsseY
+            Case G2d.AsseCartesiano.AsseX
                 ' An angle of exactly zero skips the trigonometry and copies the forces, the same
                 ' result as rotating by zero.
                 If angr = 0 Then
@@ -81,7 +81,7 @@ Partial Public Module GeoFondSup
                     vscpp.NorX = vs.NorX
                     vscpp.NorY = vs.NorZ * sene + vs.NorY * cose
                 End If
-            Case G2d.AsseCartesiano.AsseX
+            Case G2d.AsseCartesiano.AsseY
                 If angr = 0 Then
                     vscpp.NorZ = vs.NorZ
                     vscpp.NorX = vs.NorX
@@ -144,7 +144,7 @@ Partial Public Module GeoFondSup
 
                 ' The load direction follows the long axis: CocX selects VersoreIx, and any other
                 ' value selects VersoreJy.
-                If FondSup(i)(j).PprAsseL = G2d.AsseCartesiano.AsseX Then
+                If FondSup(i)(j).PprAsseL = G2d.AsseCartesiano.AsseY Then
                     CapPort(i)(j).Calcola(FondSup(i)(j).PprEquivalente, _
                                           G2dVettore.VersoreIx, so, dc(i), ocal, eer)
                 Else
@@ -195,7 +195,7 @@ Partial Public Module GeoFondSup
 
                 CapPort(i)(j) = New GeoDatiFondSupCapPortNonDrenata
 
-                If FondSup(i)(j).PprAsseL = G2d.AsseCartesiano.AsseX Then
+                If FondSup(i)(j).PprAsseL = G2d.AsseCartesiano.AsseY Then
                     CapPort(i)(j).Calcola(FondSup(i)(j).PprEquivalente, _
                                           G2dVettore.VersoreIx, so, dc(i), ocal, eer)
                 Else

@@ -1,12 +1,14 @@
 Imports Xunit
 Imports MideVan
 
-''' <summary>A rectangular footing as the footing program hands it to the core (no walls, level base).</summary>
+''' <summary>A rectangular footing as the footing program hands it to the core (no walls; base level unless Ang is set).</summary>
 Friend Class PlintoProva
     Implements IGeoFondSupRettangolare
     Public Property C As G3dPunto
     Public Property Bx As Double
     Public Property By As Double
+    Public Property Ang As Double
+    Public Property Asse As G2d.AsseCartesiano = G2d.AsseCartesiano.AsseX
     Public ReadOnly Property Centro As G3dPunto Implements IGeoFondSup.Centro
         Get
             Return C
@@ -24,12 +26,12 @@ Friend Class PlintoProva
     End Property
     Public ReadOnly Property AngoloRotazione As Double Implements IGeoFondSupInclinata.AngoloRotazione
         Get
-            Return 0
+            Return Ang
         End Get
     End Property
     Public ReadOnly Property AsseRotazione As G2d.AsseCartesiano Implements IGeoFondSupInclinata.AsseRotazione
         Get
-            Return G2d.AsseCartesiano.AsseX
+            Return Asse
         End Get
     End Property
     Public Function PareteXNeg() As G3dFacciaRett() Implements IGeoFondSupRettangolare.PareteXNeg
@@ -145,6 +147,42 @@ Public Class GeoFondazioniTests
         Assert.Equal(1.6 * 3, ce.PresArea, 9)
         Assert.Equal(1000 / 4.8, ce.PresQapp, 9)
         Assert.Equal(50 * (Math.PI + 2) * (1 + 0.2 * 1.6 / 3) * (1 + 0.4 / 1.6) + 18, ce.PresQlim, 6)
+    End Sub
+
+    <Fact>
+    Public Sub TiltedBaseTakesTheLoadInItsOwnPlane()
+        ' The 2 x 3 footing with its base tilted 10 degrees about X (DorriLin's "Asse X"): the base
+        ' rises along y, so N = 1000 splits into N cos 10 across the base and N sin 10 along its y side.
+        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3, .Ang = 10}
+        Dim sol As SdcSestettoSol = GeoFondSup.CalcolaVerificheDrenate(pl, Terreno(0, 30, 0).SondaggioVerticale(),
+            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())(0)(0).Sollecitazioni
+        Assert.Equal(-1000 * Math.Cos(Fi(10)), sol.NorZ, 9)
+        Assert.Equal(-1000 * Math.Sin(Fi(10)), sol.NorY, 9)
+        Assert.Equal(0.0, sol.NorX, 9)
+        ' About Y the base falls along x: the shear lies along x.
+        pl.Asse = G2d.AsseCartesiano.AsseY
+        sol = GeoFondSup.CalcolaVerificheDrenate(pl, Terreno(0, 30, 0).SondaggioVerticale(),
+            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())(0)(0).Sollecitazioni
+        Assert.Equal(1000 * Math.Sin(Fi(10)), sol.NorX, 9)
+        Assert.Equal(0.0, sol.NorY, 9)
+    End Sub
+
+    <Fact>
+    Public Sub GroundSlopeCountsAcrossTheBase()
+        ' Ground falling 10 degrees along x, across B (2, along x) of the 2 x 3 footing: Brinch Hansen
+        ' gq = (1 - 0.5 tan 10)^5; falling along y, along L, it leaves the capacity alone (as a circle
+        ' takes the slope along its B).
+        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
+        Dim opz As New GeoFondSup.OpzCalcolo() With {.InclinazionePianoCampagnaY = 10}
+        opz.McCapPorDren.McInclinazioneTerreno = Geo.MCalFondSupFattoriIncliTer.BrinchHansen
+        Dim cp As GeoDatiFondSupCapPortDrenata = GeoFondSup.CalcolaVerificheDrenate(pl, Terreno(0, 30, 0).SondaggioVerticale(),
+            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, opz, New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Assert.Equal((1 - 0.5 * Math.Tan(Fi(10))) ^ 5, cp.CoefGq, 9)
+        opz.InclinazionePianoCampagnaY = 0
+        opz.InclinazionePianoCampagnaX = 10
+        cp = GeoFondSup.CalcolaVerificheDrenate(pl, Terreno(0, 30, 0).SondaggioVerticale(),
+            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, opz, New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Assert.Equal(1.0, cp.CoefGq, 9)
     End Sub
 
     <Fact>
