@@ -100,7 +100,7 @@ Partial Public NotInheritable Class ModCarTer
                     Dim p01G As G2dPunto = p0.Traslato(scVerQt * (minQtG - minQt), 0)
                     Dim p02G As G2dPunto = p0.Traslato(scVerQt * (minQtG - minQt), -m_ddi_scve * (m_ddi_zmax - m_ddi_zmin))
 
-                    Dim testo As String = ind.UMConvenzioni.TestoNumero(minQtG, UMisConvenzioni.Tipologia.Forze, OpzTxt.OpzioniNumero)
+                    Dim testo As String = ind.UMConvenzioni.TestoNumero(minQtG, UMisConvenzioni.Tipologia.Tensioni, OpzTxt.OpzioniNumero)
 
                     dis.AggiungiSegmento(p01G, p02G, "", Color.Gray, m_str_dv1)
 
@@ -152,7 +152,7 @@ Partial Public NotInheritable Class ModCarTer
 
     ''' <summary>
     ''' Header box above p0: it rises by m_ddi_alti, opposite to the downward profile column. The
-    ''' text reads "C.P.T. n", then the symbol, then the force unit.
+    ''' text reads "C.P.T. n", then the symbol, then the stress unit.
     ''' </summary>
     Private Sub DisegnaCptFsTitolo(ByVal dis As ICadDisegno, ByVal icpt As Integer, ByVal p0 As G2dPunto, ByVal lar As Double, ByVal ind As Model.IndicazioniDisegno)
         Dim OpzTxt As UMis.OpzTesto = UMis.OpzTesto.Predefinito
@@ -169,7 +169,7 @@ Partial Public NotInheritable Class ModCarTer
 
         lista &= System.Environment.NewLine
         lista &= "fs"
-        lista &= System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, OpzTxt.OpzioniSimbolo)
+        lista &= System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, OpzTxt.OpzioniSimbolo)
         ' The text margin is a twentieth of the header height; with m_ddi_alti = 30 it is 1.5.
         Dim OpzCas As New MarginiRett(m_ddi_alti / 20)
 
@@ -244,7 +244,7 @@ Partial Public NotInheritable Class ModCarTer
                     Dim p01G As G2dPunto = p0.Traslato(scVerFs * (minFsG - minFs), 0)
                     Dim p02G As G2dPunto = p0.Traslato(scVerFs * (minFsG - minFs), -m_ddi_scve * (m_ddi_zmax - m_ddi_zmin))
 
-                    Dim testo As String = ind.UMConvenzioni.TestoNumero(minFsG, UMisConvenzioni.Tipologia.Forze, OpzTxt.OpzioniNumero)
+                    Dim testo As String = ind.UMConvenzioni.TestoNumero(minFsG, UMisConvenzioni.Tipologia.Tensioni, OpzTxt.OpzioniNumero)
 
                     dis.AggiungiSegmento(p01G, p02G, "", Color.Gray, m_str_dv1)
 
@@ -303,7 +303,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim lista As String = String.Format("C.P.T. {0}", icpt + 1)
 
         lista &= System.Environment.NewLine & "ft"
-        lista &= System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, OpzTxt.OpzioniSimbolo)
+        lista &= System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, OpzTxt.OpzioniSimbolo)
         Dim OpzCas As New MarginiRett(m_ddi_alti / 20)
 
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, lista, _
@@ -379,7 +379,7 @@ Partial Public NotInheritable Class ModCarTer
                     Dim p01G As G2dPunto = p0.Traslato(scVerFs * (minFsG - minFs), 0)
                     Dim p02G As G2dPunto = p0.Traslato(scVerFs * (minFsG - minFs), -m_ddi_scve * (m_ddi_zmax - m_ddi_zmin))
 
-                    Dim testo As String = ind.UMConvenzioni.TestoNumero(minFsG, UMisConvenzioni.Tipologia.Forze, OpzTxt.OpzioniNumero)
+                    Dim testo As String = ind.UMConvenzioni.TestoNumero(minFsG, UMisConvenzioni.Tipologia.Tensioni, OpzTxt.OpzioniNumero)
 
                     dis.AggiungiSegmento(p01G, p02G, "", Color.Gray, m_str_dv1)
 
@@ -440,7 +440,7 @@ Partial Public NotInheritable Class ModCarTer
         Dim lista As String = String.Format("C.P.T. {0}", icpt + 1)
 
         lista &= System.Environment.NewLine & "u2"
-        lista &= System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, OpzTxt.OpzioniSimbolo)
+        lista &= System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, OpzTxt.OpzioniSimbolo)
         Dim OpzCas As New MarginiRett(m_ddi_alti / 20)
 
         dis.AggiungiCasellaTesto(p0, lar, m_ddi_alti, lista, _
@@ -513,7 +513,7 @@ Partial Public NotInheritable Class ModCarTer
                     Dim p01G As G2dPunto = p0.Traslato(scVerU2 * (minU2G - minU2), 0)
                     Dim p02G As G2dPunto = p0.Traslato(scVerU2 * (minU2G - minU2), -m_ddi_scve * (m_ddi_zmax - m_ddi_zmin))
 
-                    Dim testo As String = ind.UMConvenzioni.TestoNumero(minU2G, UMisConvenzioni.Tipologia.Forze, OpzTxt.OpzioniNumero)
+                    Dim testo As String = ind.UMConvenzioni.TestoNumero(minU2G, UMisConvenzioni.Tipologia.Tensioni, OpzTxt.OpzioniNumero)
 
                     dis.AggiungiSegmento(p01G, p02G, "", Color.Gray, m_str_dv1)
 
@@ -579,7 +579,7 @@ Partial Public NotInheritable Class ModCarTer
                 lista &= System.Environment.NewLine & "Dr"
                 lista &= System.Environment.NewLine & "[%]"
 
-            ' The angle unit comes from the unit system, while cohesion uses the force convention,
+            ' The angle unit comes from the unit system, while cohesion uses the stress convention,
             ' as the CPT headers do.
             Case Geo.Parametro.Fi
                 lista &= System.Environment.NewLine & "Ø"
@@ -587,7 +587,7 @@ Partial Public NotInheritable Class ModCarTer
 
             Case Geo.Parametro.Su
                 lista &= System.Environment.NewLine & "su"
-                lista &= System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Forze, OpzTxt.OpzioniSimbolo)
+                lista &= System.Environment.NewLine & ind.UMConvenzioni.TestoSimbolo(UMisConvenzioni.Tipologia.Tensioni, OpzTxt.OpzioniSimbolo)
 
             Case Geo.Parametro.Vs
                 lista &= System.Environment.NewLine & "vs"
