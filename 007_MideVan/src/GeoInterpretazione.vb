@@ -2769,7 +2769,7 @@ Public Module GeoInterpretazione
         End If
     End Function
     Friend Function CalcolaFs(ByVal str As IGeoSondaggioVerticale, ByVal cpt As IGeoProvaCPT, ByVal i As Integer, ByVal opz As GeoInterpretazione.OpzCalcoloCpt) As Double
-        Return CalcolaFs(str, Geo.QcInd(cpt, i), Geo.U2Ind(cpt, i), Geo.U3Ind(cpt, i), cpt(i), cpt.DatiStrumento, opz)
+        Return CalcolaFs(str, Geo.FsInd(cpt, i), Geo.U2Ind(cpt, i), Geo.U3Ind(cpt, i), cpt(i), cpt.DatiStrumento, opz)
     End Function
     'Ft
     Friend Function CalcolaFt(ByVal str As IGeoSondaggioVerticale, ByVal fs As Double, ByVal u2 As Double, ByVal u3 As Double, ByVal z As Double, ByVal ds As GeoDatiStrumentoCpt, ByVal opz As GeoInterpretazione.OpzCalcoloCpt) As Double
@@ -2780,7 +2780,7 @@ Public Module GeoInterpretazione
         End If
     End Function
     Public Function CalcolaFt(ByVal str As IGeoSondaggioVerticale, ByVal cpt As IGeoProvaCPT, ByVal i As Integer, ByVal opz As GeoInterpretazione.OpzCalcoloCpt) As Double
-        Return CalcolaFt(str, Geo.QcInd(cpt, i), Geo.U2Ind(cpt, i), Geo.U3Ind(cpt, i), cpt(i), cpt.DatiStrumento, opz)
+        Return CalcolaFt(str, Geo.FsInd(cpt, i), Geo.U2Ind(cpt, i), Geo.U3Ind(cpt, i), cpt(i), cpt.DatiStrumento, opz)
     End Function
     Friend Sub TestoFs(ByVal fs As Double, ByVal opz As GeoInterpretazione.OpzCalcoloCpt, ByVal rel As IRelInsTesti, ByVal opr As UMisConvenzioni)
         Dim oto As UMis.OpzTesto = UMis.OpzTesto.Predefinito

@@ -61,6 +61,18 @@ Public Class GeoProveTests
         Assert.Equal(0, ris.IndiciStatistici(Geo.CptCorrelazioneDr.Jamiolkowski85).Numerosita)
     End Sub
 
+    <Fact>
+    Public Sub CptCorrectedSleeveFrictionStartsFromFs()
+        ' With no pore pressure the corrected sleeve friction ft is fs itself (0.5 .. 0.8), not qc.
+        Dim c As New GeoProvaCPT()
+        c.AggiungiSondaggio(-100, 20, 0.5, 0, 0, 0)
+        c.AggiungiSondaggio(-200, 40, 0.8, 0, 0, 0)
+        Dim fmin, fmax As Double
+        Assert.True(Geo.FtMinMax(c, Sabbia().SondaggioVerticale(), New GeoInterpretazione.OpzCalcoloCpt(), 0, -300, fmin, fmax))
+        Assert.Equal(0.5, fmin, 9)
+        Assert.Equal(0.8, fmax, 9)
+    End Sub
+
     ''' <summary>The texts of a report, one per paragraph, title or table cell.</summary>
     Private Shared Function Testi(el As Object) As List(Of String)
         Dim r As New List(Of String)
