@@ -689,13 +689,13 @@ Partial Public NotInheritable Class ModIperFond
                 Case Forma.Rettangolare
                     If m_frtr <> 0 Then
                         Select Case m_frar
-                            Case AsseCartesiano.AsseY
+                            Case AsseCartesiano.AsseX
                                 If m_frtr < 0 Then
                                     p.z = p.z + (0.5 * m_frly * Math.Tan(m_frtr * Math.PI / 180))
                                 Else
                                     p.z = p.z - (0.5 * m_frly * Math.Tan(m_frtr * Math.PI / 180))
                                 End If
-                            Case AsseCartesiano.AsseX
+                            Case AsseCartesiano.AsseY
                                 If m_frtr < 0 Then
                                     p.z = p.z + (0.5 * m_frlx * Math.Tan(m_frtr * Math.PI / 180))
                                 Else
@@ -760,8 +760,8 @@ Partial Public NotInheritable Class ModIperFond
                         Dim b As Double = 0
 
                         Select Case m_frar
-                            Case AsseCartesiano.AsseY : b = a + m_frly * Math.Tan(m_frtr * Math.PI / 180.0)
-                            Case AsseCartesiano.AsseX : b = a + m_frlx * Math.Tan(m_frtr * Math.PI / 180.0)
+                            Case AsseCartesiano.AsseX : b = a + m_frly * Math.Tan(m_frtr * Math.PI / 180.0)
+                            Case AsseCartesiano.AsseY : b = a + m_frlx * Math.Tan(m_frtr * Math.PI / 180.0)
                         End Select
                         v = 0.5 * (a + b) * m_frly * m_frlx
                     End If

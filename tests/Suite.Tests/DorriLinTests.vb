@@ -365,6 +365,24 @@ Public Class DorriLinTests
     End Sub
 
     <Fact>
+    Public Sub TiltedFootingDropsAndThickensAlongTheSideItSlopes()
+        ' 200 x 300, 80 high, base tilted 10 degrees: about X the base slopes along y (the drawing's
+        ' 300 tan 10 = 52.9), about Y along x; the bearing centre the core reads (below the 10 of
+        ' blinding) drops by half that side's rise, and the footing weighs its trapezoidal prism.
+        Dim d As ModIperFondDati = NuoviDati()
+        d.FonRetLatoX = 200
+        d.FonRetLatoY = 300
+        d.FonRetAngoloRotazione = 10
+        Dim fon As Object = Prop(d, "Fondazione")
+        Dim t As Double = Math.Tan(10 * Math.PI / 180)
+        For Each c In {(G2d.AsseCartesiano.AsseX, 300.0), (G2d.AsseCartesiano.AsseY, 200.0)}
+            d.FonRetAsseRotazione = c.Item1
+            Assert.Equal(-0.5 * c.Item2 * t - 10, CType(fon, IGeoFondSup).Centro.z, 9)
+            Assert.Equal(0.5 * (160 + c.Item2 * t) * 200 * 300 * 0.0025, CDbl(Chiama(fon, "PesoFondazione")), 6)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ImportDialogReadsTheSourceAndTheShells()
         ' The import dialog: the source, and the shells as a list of ids and ranges.
         Dim dlg As New DorriLin.DlgImportaAltelin
