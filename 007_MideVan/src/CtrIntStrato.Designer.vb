@@ -619,7 +619,7 @@ Partial Class CtrIntStrato
         Me.c_tenstr0.Name = "c_tenstr0"
         Me.c_tenstr0.PanAttivaPassoAltezza = True
         Me.c_tenstr0.PanImmagine = CType(resources.GetObject("c_tenstr0.PanImmagine"), System.Drawing.Image)
-        Me.c_tenstr0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tenstr0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tenstr0.PanTitolo = "        Strati"
         Me.c_tenstr0.Size = New System.Drawing.Size(322, 150)
         Me.c_tenstr0.TabIndex = 0
@@ -655,7 +655,7 @@ Partial Class CtrIntStrato
         Me.c_tenstr1.Name = "c_tenstr1"
         Me.c_tenstr1.PanAttivaPassoAltezza = True
         Me.c_tenstr1.PanImmagine = CType(resources.GetObject("c_tenstr1.PanImmagine"), System.Drawing.Image)
-        Me.c_tenstr1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tenstr1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tenstr1.PanTitolo = "        Falde"
         Me.c_tenstr1.Size = New System.Drawing.Size(322, 150)
         Me.c_tenstr1.TabIndex = 0
@@ -712,7 +712,7 @@ Partial Class CtrIntStrato
         Me.c_tenspt0.Location = New System.Drawing.Point(3, 3)
         Me.c_tenspt0.Name = "c_tenspt0"
         Me.c_tenspt0.PanImmagine = CType(resources.GetObject("c_tenspt0.PanImmagine"), System.Drawing.Image)
-        Me.c_tenspt0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tenspt0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tenspt0.PanTitolo = "        Elenco delle prove"
         Me.c_tenspt0.Size = New System.Drawing.Size(322, 80)
         Me.c_tenspt0.TabIndex = 4
@@ -768,7 +768,7 @@ Partial Class CtrIntStrato
         Me.c_tenspt1.Name = "c_tenspt1"
         Me.c_tenspt1.PanAttivaPassoAltezza = True
         Me.c_tenspt1.PanImmagine = CType(resources.GetObject("c_tenspt1.PanImmagine"), System.Drawing.Image)
-        Me.c_tenspt1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tenspt1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tenspt1.PanTitolo = "        Prova SPT"
         Me.c_tenspt1.Size = New System.Drawing.Size(322, 350)
         Me.c_tenspt1.TabIndex = 3
@@ -808,7 +808,7 @@ Partial Class CtrIntStrato
         Me.c_tencpt0.Location = New System.Drawing.Point(3, 3)
         Me.c_tencpt0.Name = "c_tencpt0"
         Me.c_tencpt0.PanImmagine = CType(resources.GetObject("c_tencpt0.PanImmagine"), System.Drawing.Image)
-        Me.c_tencpt0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tencpt0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tencpt0.PanTitolo = "        Elenco delle prove"
         Me.c_tencpt0.Size = New System.Drawing.Size(328, 80)
         Me.c_tencpt0.TabIndex = 7
@@ -864,7 +864,7 @@ Partial Class CtrIntStrato
         Me.c_tencpt1.Name = "c_tencpt1"
         Me.c_tencpt1.PanAttivaPassoAltezza = True
         Me.c_tencpt1.PanImmagine = CType(resources.GetObject("c_tencpt1.PanImmagine"), System.Drawing.Image)
-        Me.c_tencpt1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tencpt1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tencpt1.PanTitolo = "        Prova CPT"
         Me.c_tencpt1.Size = New System.Drawing.Size(328, 350)
         Me.c_tencpt1.TabIndex = 6

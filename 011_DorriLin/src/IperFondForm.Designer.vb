@@ -589,7 +589,7 @@ Partial Class IperFondForm
         Me.c_tenfon0.Location = New System.Drawing.Point(3, 3)
         Me.c_tenfon0.Name = "c_tenfon0"
         Me.c_tenfon0.PanImmagine = Nothing
-        Me.c_tenfon0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tenfon0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tenfon0.PanTitolo = "Fondazione"
         Me.c_tenfon0.Size = New System.Drawing.Size(324, 283)
         Me.c_tenfon0.TabIndex = 2
@@ -807,7 +807,7 @@ Partial Class IperFondForm
         Me.c_tenfon1.Location = New System.Drawing.Point(3, 292)
         Me.c_tenfon1.Name = "c_tenfon1"
         Me.c_tenfon1.PanImmagine = Nothing
-        Me.c_tenfon1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tenfon1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tenfon1.PanTitolo = "Sottofondo"
         Me.c_tenfon1.Size = New System.Drawing.Size(324, 106)
         Me.c_tenfon1.TabIndex = 3
@@ -889,7 +889,7 @@ Partial Class IperFondForm
         Me.c_panfon2.Location = New System.Drawing.Point(3, 404)
         Me.c_panfon2.Name = "c_panfon2"
         Me.c_panfon2.PanImmagine = Nothing
-        Me.c_panfon2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_panfon2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_panfon2.PanTitolo = "Punto applicazione sollecitazioni"
         Me.c_panfon2.Size = New System.Drawing.Size(324, 106)
         Me.c_panfon2.TabIndex = 4
@@ -996,7 +996,7 @@ Partial Class IperFondForm
         Me.c_tenstr0.Name = "c_tenstr0"
         Me.c_tenstr0.PanAttivaPassoAltezza = True
         Me.c_tenstr0.PanImmagine = Nothing
-        Me.c_tenstr0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tenstr0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tenstr0.PanTitolo = "Stratigrafia"
         Me.c_tenstr0.Size = New System.Drawing.Size(324, 350)
         Me.c_tenstr0.TabIndex = 2
@@ -1099,7 +1099,7 @@ Partial Class IperFondForm
         Me.c_tenstr1.Name = "c_tenstr1"
         Me.c_tenstr1.PanAttivaPassoAltezza = True
         Me.c_tenstr1.PanImmagine = Nothing
-        Me.c_tenstr1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tenstr1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tenstr1.PanTitolo = "Falda"
         Me.c_tenstr1.Size = New System.Drawing.Size(324, 166)
         Me.c_tenstr1.TabIndex = 3
@@ -1199,7 +1199,7 @@ Partial Class IperFondForm
         Me.c_tencas0.Name = "c_tencas0"
         Me.c_tencas0.PanAttivaPassoAltezza = True
         Me.c_tencas0.PanImmagine = Nothing
-        Me.c_tencas0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tencas0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tencas0.PanTitolo = "Casi"
         Me.c_tencas0.Size = New System.Drawing.Size(309, 169)
         Me.c_tencas0.TabIndex = 2
@@ -1288,7 +1288,7 @@ Partial Class IperFondForm
         Me.c_tencas1.Name = "c_tencas1"
         Me.c_tencas1.PanAttivaPassoAltezza = True
         Me.c_tencas1.PanImmagine = Nothing
-        Me.c_tencas1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tencas1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tencas1.PanTitolo = "Sollecitazioni e verifiche"
         Me.c_tencas1.Size = New System.Drawing.Size(309, 340)
         Me.c_tencas1.TabIndex = 3
@@ -1474,7 +1474,7 @@ Partial Class IperFondForm
         Me.c_tencas2.Location = New System.Drawing.Point(3, 524)
         Me.c_tencas2.Name = "c_tencas2"
         Me.c_tencas2.PanImmagine = Nothing
-        Me.c_tencas2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tencas2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tencas2.PanTitolo = "Sisma"
         Me.c_tencas2.Size = New System.Drawing.Size(309, 105)
         Me.c_tencas2.TabIndex = 5
@@ -1557,7 +1557,7 @@ Partial Class IperFondForm
         Me.c_tencas3.Location = New System.Drawing.Point(3, 635)
         Me.c_tencas3.Name = "c_tencas3"
         Me.c_tencas3.PanImmagine = Nothing
-        Me.c_tencas3.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tencas3.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tencas3.PanTitolo = "Coefficienti di sicurezza"
         Me.c_tencas3.Size = New System.Drawing.Size(309, 230)
         Me.c_tencas3.TabIndex = 4
@@ -2057,7 +2057,7 @@ Partial Class IperFondForm
         Me.c_tencal0.Location = New System.Drawing.Point(3, 3)
         Me.c_tencal0.Name = "c_tencal0"
         Me.c_tencal0.PanImmagine = Nothing
-        Me.c_tencal0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tencal0.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tencal0.PanTitolo = "Opzioni di calcolo generali"
         Me.c_tencal0.Size = New System.Drawing.Size(324, 99)
         Me.c_tencal0.TabIndex = 2
@@ -2131,7 +2131,7 @@ Partial Class IperFondForm
         Me.c_tencal1.Location = New System.Drawing.Point(3, 108)
         Me.c_tencal1.Name = "c_tencal1"
         Me.c_tencal1.PanImmagine = Nothing
-        Me.c_tencal1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tencal1.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tencal1.PanTitolo = "Fattori di capacità portante (verifiche drenate)"
         Me.c_tencal1.Size = New System.Drawing.Size(324, 294)
         Me.c_tencal1.TabIndex = 3
@@ -2384,7 +2384,7 @@ Partial Class IperFondForm
         Me.c_tencal2.Location = New System.Drawing.Point(3, 408)
         Me.c_tencal2.Name = "c_tencal2"
         Me.c_tencal2.PanImmagine = Nothing
-        Me.c_tencal2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.Gradiente
+        Me.c_tencal2.PanTipoDisegno = MideVan.CtrPanTendina.TipoDisegno.StiliVisivi
         Me.c_tencal2.PanTitolo = "Resistenza a scorrimento (drenate e non drenate)"
         Me.c_tencal2.Size = New System.Drawing.Size(324, 203)
         Me.c_tencal2.TabIndex = 4
