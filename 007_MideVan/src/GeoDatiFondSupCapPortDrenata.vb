@@ -495,6 +495,9 @@ Public NotInheritable Class GeoDatiFondSupCapPortDrenata
             Dim t As GeoTerreno = so.StratoInd(ist)
             Dim a As Double = (pp.B - 2 * h / tg) * w
             Dim fii As Double = t.FiMedio, coei As Double = t.CoeMedio, gti As Double = t.Gt
+            ' Sotto falda il peso di volume è alleggerito (γt - γw), come nel sovraccarico efficace.
+            Dim fl As GeoFluido = Geo.FaldaQuota(so, z0 - h)
+            If fl IsNot Nothing Then gti -= fl.Gw
             If dc.UsaFsTerreno Then
                 fii = dc.FsTerreno.FiCorretto(fii)
                 coei = dc.FsTerreno.CoeCorretto(coei)

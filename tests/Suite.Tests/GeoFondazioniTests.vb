@@ -130,6 +130,20 @@ Public Class GeoFondazioniTests
     End Sub
 
     <Fact>
+    Public Sub WaterTableLightensTheWedgeOfTheDrainedCapacity()
+        ' The same footing with the water table at ground level (gamma_w 10): the wedge lies under water
+        ' and its soil counts with the lightened weight 18 - 10 in the N-gamma term (it counted 18).
+        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
+        Dim st As GeoStrPiana2d = Terreno(0, 30, 0)
+        st.FalAggiungi(20)
+        st.Falda(0).Fluido.Gw = 10
+        Dim cp As GeoDatiFondSupCapPortDrenata = GeoFondSup.CalcolaVerificheDrenate(pl, st.SondaggioVerticale(),
+            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Assert.Equal(8.0, cp.TerG1Medio, 9)
+        Assert.Equal(0.5 * 8 * 2 * cp.CoefNg * cp.CoefSg, cp.PresQlimg, 9)
+    End Sub
+
+    <Fact>
     Public Sub UndrainedChecksOnAnEccentricLoad()
         ' Clay su 50 under the same footing; then a moment 200 about y moves N = 1000 by e = 0.2 along B.
         Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
