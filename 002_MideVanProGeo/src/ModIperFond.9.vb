@@ -588,11 +588,11 @@ Partial Public NotInheritable Class ModIperFond
 
 
     'Drenato
-    If numerocarichiNonDren > 0 Then
-      ' This block runs only when there are undrained cases. The case list is filtered with
-      ' TerrenoNonDren and passed with the drained result arrays to RelazioneVerificheDrenate.
+    If numeroCarichiDren > 0 Then
+      ' This block runs only when there are drained cases. The case list is filtered with
+      ' the drained flag and passed with the drained result arrays to RelazioneVerificheDrenate.
       Dim casONoDren As GeoDatiFondSupCasoCarico() =
-          GeneraCasiFondSup(Geo.Comportamento.NonDrenato)
+          GeneraCasiFondSup(Geo.Comportamento.Drenato)
       Select Case m_d.FonForma
         Case Forma.Rettangolare
           Dim fond As IGeoFondSupRettangolare = m_d.Fondazione
@@ -634,9 +634,9 @@ Partial Public NotInheritable Class ModIperFond
     End If
 
     'Non drenato
-    If numeroCarichiDren > 0 Then
+    If numerocarichiNonDren > 0 Then
       Dim casODren As GeoDatiFondSupCasoCarico()
-      casODren = GeneraCasiFondSup(Geo.Comportamento.Drenato)
+      casODren = GeneraCasiFondSup(Geo.Comportamento.NonDrenato)
       Select Case m_d.FonForma
         Case Forma.Rettangolare
           Dim fond As IGeoFondSupRettangolare = m_d.Fondazione
