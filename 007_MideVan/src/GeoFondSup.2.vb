@@ -453,7 +453,7 @@ Partial Public Module GeoFondSup
                 cel.StileCrea()
                 cel.Stile.SfoColore = Drawing.Color.LightGray
                 cel.Inserisci("c' ")
-                cel.Inserisci(UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Coesione efficace
+                cel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Coesione efficace
                 cel = New RelTabCella(rig)
                 cel.StileCrea()
                 cel.Stile.SfoColore = Drawing.Color.LightGray
@@ -466,14 +466,14 @@ Partial Public Module GeoFondSup
                 cel.StileCrea()
                 cel.Stile.SfoColore = Drawing.Color.LightGray
                 cel.Inserisci("s") : cel.Inserisci("u", RelStileTes.RelPosTesto.Pedice) : cel.Inserisci(" ")
-                cel.Inserisci(UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Cu
+                cel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Cu
             End If
             If StraBinFal Then
                 cel = New RelTabCella(rig)
                 cel.StileCrea()
                 cel.Stile.SfoColore = Drawing.Color.LightGray
                 cel.Inserisci("G' ")
-                cel.Inserisci(UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Rigidezza equivalente
+                cel.Inserisci(UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniSimbolo)  'Rigidezza equivalente
             End If
             If StraRqd Then
                 cel = New RelTabCella(rig)
@@ -499,17 +499,17 @@ Partial Public Module GeoFondSup
             cel.Inserisci(so.StratoInd(istr).Gt, UMisConvenzioni.Tipologia.PesiDiVolume, orel.UMConvenzioni, ot.OpzioniNumero)           'Gamma Umido
             If (tc And Geo.Comportamento.Drenato) = Geo.Comportamento.Drenato Then
                 cel = New RelTabCella(rig)
-                cel.Inserisci(so.StratoInd(istr).CoeMedio, UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniNumero)         'Coesione efficace
+                cel.Inserisci(so.StratoInd(istr).CoeMedio, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniNumero)         'Coesione efficace
                 cel = New RelTabCella(rig)
                 cel.Inserisci(so.StratoInd(istr).FiMedio, UMisGrandezza.AngoloPiano, orel.UMSistema, ot.OpzioniNumero)   'Angolo d'attrito interno efficace
             End If
             If (tc And Geo.Comportamento.NonDrenato) = Geo.Comportamento.NonDrenato Then
                 cel = New RelTabCella(rig)
-                cel.Inserisci(so.StratoInd(istr).SuMedio, UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniNumero)         'Cu
+                cel.Inserisci(so.StratoInd(istr).SuMedio, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniNumero)         'Cu
             End If
             If StraBinFal Then
                 cel = New RelTabCella(rig)
-                cel.Inserisci(so.StratoInd(istr).ModG1, UMisConvenzioni.Tipologia.Superfici, orel.UMConvenzioni, ot.OpzioniNumero)            'Rigidezza equivalente
+                cel.Inserisci(so.StratoInd(istr).ModG1, UMisConvenzioni.Tipologia.Tensioni, orel.UMConvenzioni, ot.OpzioniNumero)            'Rigidezza equivalente
             End If
             If StraRqd Then
                 cel = New RelTabCella(rig)

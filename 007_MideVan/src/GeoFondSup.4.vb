@@ -66,7 +66,7 @@ Partial Public Module GeoFondSup
         ' The unit is appended only in the full report, not in the summary.
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -76,7 +76,7 @@ Partial Public Module GeoFondSup
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -90,7 +90,7 @@ Partial Public Module GeoFondSup
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -100,7 +100,7 @@ Partial Public Module GeoFondSup
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -138,11 +138,11 @@ Partial Public Module GeoFondSup
                     ' The same formatted strings fill the cells and the full verdict text, so
                     ' the ratio quoted matches the table digit for digit.
                     s2 = orel.UMConvenzioni.TestoNumero( _
-                        dpd(i)(n3).PresNorApp, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
+                        dpd(i)(n3).PresNorApp, UMisConvenzioni.Tipologia.Forze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s2)
                     s3 = orel.UMConvenzioni.TestoNumero( _
-                        dpd(i)(n3).PresNorLim, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
+                        dpd(i)(n3).PresNorLim, UMisConvenzioni.Tipologia.Forze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s3)
                     rtc = New RelTabCella(rtr)
@@ -182,11 +182,11 @@ Partial Public Module GeoFondSup
                     rtc.Inserisci("Verifica non richiesta.")
                 ElseIf dpnd(i)(n3).CalcoloEseguitoCorrettamente Then
                     s4 = orel.UMConvenzioni.TestoNumero( _
-                        dpnd(i)(n3).PresNorApp, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
+                        dpnd(i)(n3).PresNorApp, UMisConvenzioni.Tipologia.Forze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s4)
                     s5 = orel.UMConvenzioni.TestoNumero( _
-                        dpnd(i)(n3).PresNorLim, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
+                        dpnd(i)(n3).PresNorLim, UMisConvenzioni.Tipologia.Forze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s5)
                     rtc = New RelTabCella(rtr)
@@ -272,7 +272,7 @@ Partial Public Module GeoFondSup
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -282,7 +282,7 @@ Partial Public Module GeoFondSup
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -296,7 +296,7 @@ Partial Public Module GeoFondSup
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -306,7 +306,7 @@ Partial Public Module GeoFondSup
                                            False, True))
         If Not riass Then
             rtc.Inserisci(" ")
-            rtc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, orel.UMConvenzioni, opsim)
+            rtc.Inserisci(UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, opsim)
         End If
         rtc = New RelTabCella(rtr)
         rtc.StileCrea()
@@ -340,11 +340,11 @@ Partial Public Module GeoFondSup
                     ' Values are formatted once and reused in the verdict text, so the quoted
                     ' ratio matches the cells.
                     s2 = orel.UMConvenzioni.TestoNumero( _
-                        dpd(i)(n3).ScorHapp, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
+                        dpd(i)(n3).ScorHapp, UMisConvenzioni.Tipologia.Forze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s2)
                     s3 = orel.UMConvenzioni.TestoNumero( _
-                        dpd(i)(n3).ScorHlim, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
+                        dpd(i)(n3).ScorHlim, UMisConvenzioni.Tipologia.Forze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s3)
                     rtc = New RelTabCella(rtr)
@@ -377,11 +377,11 @@ Partial Public Module GeoFondSup
                     rtc.Inserisci("Verifica non richiesta.")
                 ElseIf dpnd(i)(n3).CalcoloEseguitoCorrettamente Then
                     s4 = orel.UMConvenzioni.TestoNumero( _
-                        dpnd(i)(n3).ScorHapp, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
+                        dpnd(i)(n3).ScorHapp, UMisConvenzioni.Tipologia.Forze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s4)
                     s5 = orel.UMConvenzioni.TestoNumero( _
-                        dpnd(i)(n3).ScorHlim, UMisConvenzioni.Tipologia.Lunghezze, opts1.OpzioniNumero)
+                        dpnd(i)(n3).ScorHlim, UMisConvenzioni.Tipologia.Forze, opts1.OpzioniNumero)
                     rtc = New RelTabCella(rtr)
                     rtc.Inserisci(s5)
                     rtc = New RelTabCella(rtr)

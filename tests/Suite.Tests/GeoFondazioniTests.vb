@@ -231,6 +231,32 @@ Public Class GeoFondazioniTests
     End Sub
 
     <Fact>
+    Public Sub ReportHeadsStressesAndForcesWithTheirUnits()
+        ' The soil table heads c' and su with the stress unit (they read [cm2]), the bearing capacity
+        ' summary heads Ed and Rd with the force unit (they read [cm]).
+        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
+        Dim casi As GeoDatiFondSupCasoCarico() = {Caso(New SdcSestettoSol With {.NorZ = -1000})}
+        Dim so As IGeoSondaggioVerticale = Terreno(0, 30, 50).SondaggioVerticale()
+        Dim opz As New GeoFondSup.OpzCalcolo()
+        Dim cd As GeoDatiFondSupCapPortDrenata = GeoFondSup.CalcolaVerificheDrenate(pl, so, casi, opz, New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Dim cn As GeoDatiFondSupCapPortNonDrenata = GeoFondSup.CalcolaVerificheNonDrenate(pl, so, casi, opz, New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Dim rel As New RelEInsElementi()
+        GeoFondSup.DescrizioneTerreno(so, New GeoFondSup.OpzRelazione(rel), Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato)
+        Dim ter As RelETabella = DirectCast(rel(0), RelETabella)
+        Assert.Equal("c' [daN/cm2]", Testo(ter.Cella(1, 6)))
+        Assert.Equal("su [daN/cm2]", Testo(ter.Cella(1, 8)))
+        GeoFondSup.DescrizioneRisultatiRiassunti(casi, {New GeoDatiFondSupCapPortDrenata() {cd}}, {New GeoDatiFondSupCapPortNonDrenata() {cn}},
+                                                 opz, New GeoFondSup.OpzRelazione(rel), False)
+        Dim ria As RelETabella = DirectCast(rel(rel.Numero - 1), RelETabella)
+        Assert.Equal("Ed [daN]", Testo(ria.Cella(1, 1)))
+        Assert.Equal("Rd [daN]", Testo(ria.Cella(1, 5)))
+    End Sub
+
+    Private Shared Function Testo(c As RelTabCella) As String
+        Return String.Concat(Enumerable.Range(0, c.NumeroInlinea).Select(Function(i) TryCast(c.Leggi(i), RelTesto)).Where(Function(t) t IsNot Nothing).Select(Function(t) t.Stringa))
+    End Function
+
+    <Fact>
     Public Sub OverturningTakesTheWeakerEdge()
         ' N = 100 down at the centre of a 2 wide base, H = 20 at height 1: about the far edge
         ' the overturning moment is 20, the stabilising one 100 (divided by gamma_R).
