@@ -130,6 +130,20 @@ Public Class GeoFondazioniTests
     End Sub
 
     <Fact>
+    Public Sub WaterTableLightensTheWedgeOfTheDrainedCapacity()
+        ' The same footing with the water table at ground level (gamma_w 10): the wedge lies under water
+        ' and its soil counts with the lightened weight 18 - 10 in the N-gamma term (it counted 18).
+        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
+        Dim st As GeoStrPiana2d = Terreno(0, 30, 0)
+        st.FalAggiungi(20)
+        st.Falda(0).Fluido.Gw = 10
+        Dim cp As GeoDatiFondSupCapPortDrenata = GeoFondSup.CalcolaVerificheDrenate(pl, st.SondaggioVerticale(),
+            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Assert.Equal(8.0, cp.TerG1Medio, 9)
+        Assert.Equal(0.5 * 8 * 2 * cp.CoefNg * cp.CoefSg, cp.PresQlimg, 9)
+    End Sub
+
+    <Fact>
     Public Sub UndrainedChecksOnAnEccentricLoad()
         ' Clay su 50 under the same footing; then a moment 200 about y moves N = 1000 by e = 0.2 along B.
         Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
@@ -215,6 +229,32 @@ Public Class GeoFondazioniTests
         Assert.True(k > 0)
         Assert.StartsWith("|1-1 | -  |373.63        |5 |", righe(k + 1))
     End Sub
+
+    <Fact>
+    Public Sub ReportHeadsStressesAndForcesWithTheirUnits()
+        ' The soil table heads c' and su with the stress unit (they read [cm2]), the bearing capacity
+        ' summary heads Ed and Rd with the force unit (they read [cm]).
+        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
+        Dim casi As GeoDatiFondSupCasoCarico() = {Caso(New SdcSestettoSol With {.NorZ = -1000})}
+        Dim so As IGeoSondaggioVerticale = Terreno(0, 30, 50).SondaggioVerticale()
+        Dim opz As New GeoFondSup.OpzCalcolo()
+        Dim cd As GeoDatiFondSupCapPortDrenata = GeoFondSup.CalcolaVerificheDrenate(pl, so, casi, opz, New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Dim cn As GeoDatiFondSupCapPortNonDrenata = GeoFondSup.CalcolaVerificheNonDrenate(pl, so, casi, opz, New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Dim rel As New RelEInsElementi()
+        GeoFondSup.DescrizioneTerreno(so, New GeoFondSup.OpzRelazione(rel), Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato)
+        Dim ter As RelETabella = DirectCast(rel(0), RelETabella)
+        Assert.Equal("c' [daN/cm2]", Testo(ter.Cella(1, 6)))
+        Assert.Equal("su [daN/cm2]", Testo(ter.Cella(1, 8)))
+        GeoFondSup.DescrizioneRisultatiRiassunti(casi, {New GeoDatiFondSupCapPortDrenata() {cd}}, {New GeoDatiFondSupCapPortNonDrenata() {cn}},
+                                                 opz, New GeoFondSup.OpzRelazione(rel), False)
+        Dim ria As RelETabella = DirectCast(rel(rel.Numero - 1), RelETabella)
+        Assert.Equal("Ed [daN]", Testo(ria.Cella(1, 1)))
+        Assert.Equal("Rd [daN]", Testo(ria.Cella(1, 5)))
+    End Sub
+
+    Private Shared Function Testo(c As RelTabCella) As String
+        Return String.Concat(Enumerable.Range(0, c.NumeroInlinea).Select(Function(i) TryCast(c.Leggi(i), RelTesto)).Where(Function(t) t IsNot Nothing).Select(Function(t) t.Stringa))
+    End Function
 
     <Fact>
     Public Sub OverturningTakesTheWeakerEdge()
