@@ -1049,6 +1049,8 @@ Module Modulo1_mns
         i3d_AstcarAutoMaxMin = True
         i3d_OK = False
         i3d_autoPrp = False
+        ' The defaults have not been checked: the check of the data they replace no longer stands.
+        clc_verTOT = False
 
     End Sub
 

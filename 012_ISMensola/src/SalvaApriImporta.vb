@@ -114,6 +114,8 @@ Module SalvaApriImporta
         Dim tmpId As New AppApriFile.InfoDato
 
         AppApriFile.IniziaLettura(nomefile, tmpIp)
+        ' The file (or undo snapshot) replaces the data and holds no check.
+        clc_verTOT = False
 
         ' Names without a Case are skipped, so files holding extra or unknown keys still open.
         Do While AppApriFile.LeggiValore(tmpId)
