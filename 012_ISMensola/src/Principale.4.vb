@@ -224,6 +224,7 @@ Partial Public Class Principale
             ' The backup is taken before the global changes, so it holds the previous value. A
             ' rejected value changes nothing.
             BackUpCrea()
+            clc_verTOT = False
             ' The d box is stored in gm1_ac, not in a field named after d.
             gm1_ac = e.ValoreNuovo
             AggiornaValoriMensola()
@@ -255,6 +256,7 @@ Partial Public Class Principale
         If e.ValoreNuovo > 10 And e.ValoreNuovo <= 200 Then
             e.ConsentiModifica = True
             BackUpCrea()
+            clc_verTOT = False
             gm1_B = e.ValoreNuovo
             AggiornaValoriMensola()
             Ridisegna()
@@ -285,6 +287,7 @@ Partial Public Class Principale
         If e.ValoreNuovo <= 250 Then
             e.ConsentiModifica = True
             BackUpCrea()
+            clc_verTOT = False
             gm1_F = e.ValoreNuovo
             AggiornaValoriMensola()
             Ridisegna()
@@ -316,6 +319,7 @@ Partial Public Class Principale
         If e.ValoreNuovo > 10 And e.ValoreNuovo < gm1_Hs + gm1_F Then
             e.ConsentiModifica = True
             BackUpCrea()
+            clc_verTOT = False
             gm1_Hi = e.ValoreNuovo
             AggiornaValoriMensola()
             Ridisegna()
@@ -346,6 +350,7 @@ Partial Public Class Principale
         If e.ValoreNuovo > 10 And e.ValoreNuovo <= 200 Then
             e.ConsentiModifica = True
             BackUpCrea()
+            clc_verTOT = False
             gm1_Hs = e.ValoreNuovo
             AggiornaValoriMensola()
             Ridisegna()
@@ -376,6 +381,7 @@ Partial Public Class Principale
         If e.ValoreNuovo > 0 And e.ValoreNuovo < 401 Then
             e.ConsentiModifica = True
             BackUpCrea()
+            clc_verTOT = False
             gm1_S1 = e.ValoreNuovo
             AggiornaValoriMensola()
             Ridisegna()
@@ -404,6 +410,7 @@ Partial Public Class Principale
         If e.ValoreNuovo >= 0 And e.ValoreNuovo < 200 Then
             e.ConsentiModifica = True
             BackUpCrea()
+            clc_verTOT = False
             gm1_S2 = e.ValoreNuovo
             AggiornaValoriMensola()
             Ridisegna()
@@ -425,6 +432,7 @@ Partial Public Class Principale
         ' The backup is taken before the corbel type switches, so the earlier single or double
         ' state can be restored.
         BackUpCrea()
+        clc_verTOT = False
 
         ' Tab 0 is the single corbel and tab 1 is the double. These match which image map the
         ' Enter and Leave handlers use.

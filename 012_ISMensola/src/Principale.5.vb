@@ -65,6 +65,8 @@ Partial Public Class Principale
         If m_DisattivaEvento Then Exit Sub
 
         BackUpCrea()
+        ' AssegnaValori only shows the value already held (after the proposal's OK, checked).
+        If sv1_presente <> cb_stfVert.Checked Then clc_verTOT = False
 
         If cb_stfVert.Checked = True Then
             sv1_presente = True
@@ -86,6 +88,7 @@ Partial Public Class Principale
             e.ConsentiModifica = True
 
             BackUpCrea()
+            clc_verTOT = False
             mt1_cls_copriferro = e.ValoreNuovo
 
             AggiornaValoriMensola()
@@ -120,6 +123,7 @@ Partial Public Class Principale
             e.ConsentiModifica = True
 
             BackUpCrea()
+            clc_verTOT = False
             ' CInt rounds to the nearest integer with halves to even, so 2.5 becomes 2 and 3.5
             ' becomes 4.
             fm1_num = CInt(e.ValoreNuovo)
@@ -138,6 +142,7 @@ Partial Public Class Principale
             e.ConsentiModifica = True
 
             BackUpCrea()
+            clc_verTOT = False
             fm1_phi = e.ValoreNuovo
 
             AggiornaValoriMensola()
@@ -170,6 +175,7 @@ Partial Public Class Principale
             e.ConsentiModifica = True
 
             BackUpCrea()
+            clc_verTOT = False
             so1_numextra = CInt(e.ValoreNuovo)
 
             AggiornaValoriMensola()
@@ -187,6 +193,7 @@ Partial Public Class Principale
             e.ConsentiModifica = True
 
             BackUpCrea()
+            clc_verTOT = False
             so1_pas = e.ValoreNuovo
 
             AggiornaValoriMensola()
@@ -203,6 +210,7 @@ Partial Public Class Principale
             e.ConsentiModifica = True
 
             BackUpCrea()
+            clc_verTOT = False
             so1_phi = e.ValoreNuovo
 
             AggiornaValoriMensola()
@@ -219,6 +227,7 @@ Partial Public Class Principale
             e.ConsentiModifica = True
 
             BackUpCrea()
+            clc_verTOT = False
             sv1_pas = e.ValoreNuovo
 
             AggiornaValoriMensola()
@@ -235,6 +244,7 @@ Partial Public Class Principale
             e.ConsentiModifica = True
 
             BackUpCrea()
+            clc_verTOT = False
             sv1_phi = e.ValoreNuovo
 
             AggiornaValoriMensola()
@@ -313,6 +323,7 @@ Partial Public Class Principale
             e.ConsentiModifica = True
 
             BackUpCrea()
+            clc_verTOT = False
             pt1_larg = e.ValoreNuovo
 
             AggiornaValoriMensola()
@@ -329,6 +340,7 @@ Partial Public Class Principale
             e.ConsentiModifica = True
 
             BackUpCrea()
+            clc_verTOT = False
             pt1_spes = e.ValoreNuovo
 
             AggiornaValoriMensola()
