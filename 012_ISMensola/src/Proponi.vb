@@ -595,6 +595,9 @@ Public Class Proponi
 
         ' RIASSEGNO I VALORI TEMPORANEI !!!!!
         RiassegnaValoriTemp()
+        ' As after each trial: the restored bars are checked, so no result of the trials stands.
+        AggiornaValoriMensola()
+        m_prc.AvviaVerifica(False)
         Me.Close()    ' lo chiude senza salvataggio
 
     End Sub
