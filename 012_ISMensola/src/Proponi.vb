@@ -595,9 +595,12 @@ Public Class Proponi
 
         ' RIASSEGNO I VALORI TEMPORANEI !!!!!
         RiassegnaValoriTemp()
-        ' As after each trial: the restored bars are checked, so no result of the trials stands.
-        AggiornaValoriMensola()
-        m_prc.AvviaVerifica(False)
+        ' As after each trial: the restored bars are checked, so no result of the trials stands
+        ' (nothing runs when neither a trial nor an earlier check stands).
+        If clc_verTOT Then
+            AggiornaValoriMensola()
+            m_prc.AvviaVerifica(False)
+        End If
         Me.Close()    ' lo chiude senza salvataggio
 
     End Sub
