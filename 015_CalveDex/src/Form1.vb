@@ -61,6 +61,9 @@ Partial Class Principale
         ' queued, and it takes focus for typing.
         If c_cmd_coda.Numero > 0 Then
             c_tool_inp.Location = New System.Drawing.Point(c_tool.Location.X + c_tool.Size.Width, c_tool.Location.Y)
+            ' Mono's ToolStripPanel fits a strip to its items only when it lays out its row, not
+            ' when the prompt changes: the strip takes the width of its items here.
+            c_tool_inp.Width = c_tool_inp.PreferredSize.Width
             c_tool_inp.Visible = True
             c_tool_inp_txt.Focus()
         Else

@@ -31,6 +31,9 @@ Partial Public Class FormCasi
         ' one row high: the menu goes first and the panel keeps the height of its rows.
         c_menu.TabIndex = 0 : c_tool.TabIndex = 1 : c_tool_inp.TabIndex = 2
         ToolStripContainer1.TopToolStripPanel.AutoSize = False
+        ' Mono sizes a ToolStripTextBox to its text (none: 0 wide), not to its Size: the designed
+        ' width is kept as the box's minimum.
+        c_tool_inp_txt.TextBox.MinimumSize = New Size(100, 0)
         CtrImposta()
         CtrAggiorna()
         CtrAggiornaCond()
@@ -671,6 +674,9 @@ Partial Public Class FormCasi
         ' c_tool and given focus so that typed values reach the command.
         If c_cmd_coda.Numero > 0 Then
             c_tool_inp.Location = New Point(c_tool.Location.X + c_tool.Size.Width, c_tool.Location.Y)
+            ' Mono's ToolStripPanel fits a strip to its items only when it lays out its row, not
+            ' when the prompt changes: the strip takes the width of its items here.
+            c_tool_inp.Width = c_tool_inp.PreferredSize.Width
             c_tool_inp.Visible = True
             c_tool_inp_txt.Focus()
         Else

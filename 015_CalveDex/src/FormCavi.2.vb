@@ -31,6 +31,9 @@ Partial Public Class FormCavi
         ' one row high: the menu goes first and the panel keeps the height of its rows.
         c_menu.TabIndex = 0 : c_tool.TabIndex = 1 : c_tool_inp.TabIndex = 2
         ToolStripContainer1.TopToolStripPanel.AutoSize = False
+        ' Mono sizes a ToolStripTextBox to its text (none: 0 wide), not to its Size: the designed
+        ' width is kept as the box's minimum.
+        c_tool_inp_txt.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
 
         ' inizializza scorrevole orizzontale cad
         Dim xmi As Double

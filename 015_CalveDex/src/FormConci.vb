@@ -42,6 +42,9 @@ Public Class FormConci
         ' one row high: the menu goes first and the panel keeps the height of its rows.
         c_menu.TabIndex = 0 : c_tool.TabIndex = 1 : c_tool_inp.TabIndex = 2
         ToolStripContainer1.TopToolStripPanel.AutoSize = False
+        ' Mono sizes a ToolStripTextBox to its text (none: 0 wide), not to its Size: the designed
+        ' width is kept as the box's minimum.
+        c_tool_inp_txt.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
         m_pcon = 0
         Dim x0 As Double, x1 As Double
         ' The section cut starts at the left end of the first segment.
@@ -1109,6 +1112,9 @@ Public Class FormConci
             ' The input strip is repositioned after the tool strip each time, since the toolbars
             ' may have moved since the constructor.
             c_tool_inp.Location = New System.Drawing.Point(c_tool.Location.X + c_tool.Size.Width, c_tool.Location.Y)
+            ' Mono's ToolStripPanel fits a strip to its items only when it lays out its row, not
+            ' when the prompt changes: the strip takes the width of its items here.
+            c_tool_inp.Width = c_tool_inp.PreferredSize.Width
             c_tool_inp.Visible = True
             c_tool_inp_txt.Focus()
         Else

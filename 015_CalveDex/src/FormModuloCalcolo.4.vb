@@ -85,6 +85,9 @@ Partial Public Class FormModuloCalcolo
             ' Places the prompt bar just right of the main toolbar, on the same row. For example,
             ' a toolbar at X=10 that is 300 wide puts the bar at X=310.
             c_tool_inp.Location = New Point(c_tool.Location.X + c_tool.Size.Width, c_tool.Location.Y)
+            ' Mono's ToolStripPanel fits a strip to its items only when it lays out its row, not
+            ' when the prompt changes: the strip takes the width of its items here.
+            c_tool_inp.Width = c_tool_inp.PreferredSize.Width
             c_tool_inp.Visible = True
             c_tool_inp_txt.Focus()
         Else

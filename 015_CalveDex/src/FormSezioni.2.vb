@@ -22,6 +22,9 @@ Partial Public Class FormSezioni
         ' one row high: the menu goes first and the panel keeps the height of its rows.
         Me.c_menu.TabIndex = 0 : Me.c_tool.TabIndex = 1 : Me.c_tool_inp.TabIndex = 2
         Me.ToolStripContainer1.TopToolStripPanel.AutoSize = False
+        ' Mono sizes a ToolStripTextBox to its text (none: 0 wide), not to its Size: the designed
+        ' width is kept as the box's minimum.
+        Me.c_tool_inp_txt.TextBox.MinimumSize = New Size(100, 0)
 
         ' Set before CtrImposta runs, so that call always sees 0.
         m_psez = 0

@@ -43,6 +43,9 @@ Partial Public Class Principale
         ' the same row.
         c_tool.Location = New Point(c_menu.Location.X, c_menu.Location.Y + c_menu.Height)
         c_tool_inp.Location = New Point(c_tool.Location.X + c_tool.Size.Width, c_tool.Location.Y)
+        ' Mono sizes a ToolStripTextBox to its text (none: 0 wide), not to its Size: the designed
+        ' width is kept as the box's minimum.
+        c_tool_inp_txt.TextBox.MinimumSize = New Size(100, 0)
 
         ' + Crea i dati
         m_of_sez = Nothing                  ' form geometria sezione
