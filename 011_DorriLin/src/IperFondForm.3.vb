@@ -26,6 +26,9 @@ Partial Public Class IperFondForm
       'nasconde controlli non utilizzati
       c_tool_inp_lab.Visible = False
       c_tool_inp_txt.Visible = False
+      ' Mono sizes a ToolStripTextBox to its text (none: 0 wide), not to its Size: the designed
+      ' width is kept as the box's minimum.
+      c_tool_inp_txt.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
       c_tool_cd_cmb.ComboBox.DrawMode = Windows.Forms.DrawMode.OwnerDrawFixed
       ' Run this method only once per form. Each AddHandler adds one more DrawItem subscription,
       ' and with OwnerDrawFixed the combo's items are painted only by that handler.

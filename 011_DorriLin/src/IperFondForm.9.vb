@@ -321,6 +321,9 @@ Partial Public Class IperFondForm
         If c_cmd_coda.Numero > 0 Then
             c_tool_inp_lab.Visible = True
             c_tool_inp_txt.Visible = True
+            ' Mono's ToolStripPanel fits a strip to its items only when it lays out its row, not
+            ' when the prompt shows: the toolbar takes the width of its items here.
+            c_tool.Width = c_tool.PreferredSize.Width
             ' Focus moves to the input so the user can answer the prompt without clicking.
             c_tool_inp_txt.Focus()
         Else
