@@ -77,6 +77,11 @@ Partial Public Class IperFondForm
         ' DisAggiorna runs after CtrlAggiorna, so the first drawing or report reflects the
         ' controls just loaded.
         DisAggiorna(True)
+        ' Mono's ToolStripPanel docks one row high once the window is resized or opens
+        ' maximized, and the toolbar with the input prompt lies behind the drawing: the panel
+        ' keeps the height of its rows. Set after the first drawing, which is fitted to the area
+        ' the panel leaves before it.
+        c_tscont.TopToolStripPanel.AutoSize = False
 
         ' Fine Inizializzazione
         m_evoff = False

@@ -65,6 +65,11 @@ Partial Public Class Principale
         ' values are loaded and the drawing is made.
         CtrAggiorna()
         CtrDisegnaCad(True)
+        ' Mono's ToolStripPanel docks one row high once the window is resized or opens
+        ' maximized, and the toolbar with the input strip lies behind the drawing: the panel
+        ' keeps the height of its rows, as in the sub-windows. Set after the first drawing, which
+        ' is fitted to the area the panel leaves before it.
+        ToolStripContainer1.TopToolStripPanel.AutoSize = False
 
         ' + Attivazione degli eventi
         Me.m_DisattivaEvento = False
