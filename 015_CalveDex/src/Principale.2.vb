@@ -43,6 +43,9 @@ Partial Public Class Principale
         ' the same row.
         c_tool.Location = New Point(c_menu.Location.X, c_menu.Location.Y + c_menu.Height)
         c_tool_inp.Location = New Point(c_tool.Location.X + c_tool.Size.Width, c_tool.Location.Y)
+        ' Mono sizes a ToolStripTextBox to its text (none: 0 wide), not to its Size: the designed
+        ' width is kept as the box's minimum.
+        c_tool_inp_txt.TextBox.MinimumSize = New Size(100, 0)
 
         ' + Crea i dati
         m_of_sez = Nothing                  ' form geometria sezione
@@ -62,6 +65,11 @@ Partial Public Class Principale
         ' values are loaded and the drawing is made.
         CtrAggiorna()
         CtrDisegnaCad(True)
+        ' Mono's ToolStripPanel docks one row high once the window is resized or opens
+        ' maximized, and the toolbar with the input strip lies behind the drawing: the panel
+        ' keeps the height of its rows, as in the sub-windows. Set after the first drawing, which
+        ' is fitted to the area the panel leaves before it.
+        ToolStripContainer1.TopToolStripPanel.AutoSize = False
 
         ' + Attivazione degli eventi
         Me.m_DisattivaEvento = False
