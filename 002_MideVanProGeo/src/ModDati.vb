@@ -4,7 +4,8 @@ Imports System.Xml
 ''' Base of the data of every model (ModXxxDati). Each property setter of a derived class calls
 ''' SegnalaModifica and then ControllaDatoInserito: the first counts the change, so results
 ''' computed from earlier data stop being valid; the second checks the whole data set and throws
-''' the error of the first problem found, while ControllaOgniDatoInserito is True.
+''' the error of the first problem found, while ControllaOgniDatoInserito is True. A value that
+''' makes valid data invalid is refused: the data are read back as they were before it.
 ''' </summary>
 <Serializable()>
 Public MustInherit Class ModDati
@@ -12,6 +13,9 @@ Public MustInherit Class ModDati
 
     Private m_codi As Boolean = True
     Private m_nmod As Integer = 0
+    ' The data as last found valid, in XML, and their number of changes then.
+    Private m_acc As String = Nothing
+    Private m_nmod_acc As Integer = 0
 
     ''' <summary>
     ''' Fields common to all model data, written by the derived class as a child element of its
@@ -49,6 +53,7 @@ Public MustInherit Class ModDati
         End Get
         Set(ByVal value As Boolean)
             m_codi = value
+            If m_codi Then Accetta()
         End Set
     End Property
 
@@ -67,12 +72,40 @@ Public MustInherit Class ModDati
     End Sub
 
     ''' <summary>
-    ''' Checks the data after a value was entered; the first error found is thrown as the matching
-    ''' ErrXxxException.
+    ''' Checks the data after a value was entered. When they were valid just before, the value is
+    ''' refused: the data are read back as they were and the first error found is thrown as the
+    ''' matching ErrXxxException. Data already not valid (read, pasted or imported so) take the
+    ''' value with no error, as the check cannot tell which value is at fault (Calcola reports it);
+    ''' new data, before their first valid change, keep it and throw.
     ''' </summary>
     Protected Sub ControllaDatoInserito()
         If Not m_codi Then Return
-        EseguiControllo(New ErrAscoltaEccezione())
+        Dim prima As String = If(m_nmod_acc = m_nmod - 1, m_acc, Nothing)
+        Try
+            EseguiControllo(New ErrAscoltaEccezione())
+        Catch ex As ErrDatoInadattoException When prima IsNot Nothing
+            Using rdr As XmlReader = XmlReader.Create(New IO.StringReader(prima))
+                rdr.MoveToContent()
+                ConvertiDaXml(rdr, String.Empty)
+            End Using
+            Throw
+        Catch ex As ErrDatoInadattoException When m_acc IsNot Nothing
+            Return
+        End Try
+        Accetta()
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the data, when they are valid, as those a refused value goes back to.
+    ''' </summary>
+    Private Sub Accetta()
+        If Controlla() > 0 Then Return
+        Dim sb As New Text.StringBuilder()
+        Using wrt As XmlWriter = XmlWriter.Create(sb)
+            ConvertiInXml(wrt, String.Empty)
+        End Using
+        m_acc = sb.ToString()
+        m_nmod_acc = m_nmod
     End Sub
 
     ''' <summary>
@@ -112,6 +145,7 @@ Public MustInherit Class ModDati
     Public Sub ConvertiDaXml(ByVal rdr As XmlReader, ByVal ns_uri As String) Implements IXmlConvertibile.ConvertiDaXml
         ConvertiDerivataDaXml(rdr, ns_uri, New Campi())
         SegnalaModifica()
+        Accetta()
     End Sub
 
     Protected MustOverride Sub ConvertiDerivataInXml(ByVal wrt As XmlWriter, ByVal ns_uri As String, ByVal c As Campi)

@@ -522,6 +522,7 @@ Partial Public Class IperFondForm
             ' and leaves the edit rejected.
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -536,6 +537,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonAltezza = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 

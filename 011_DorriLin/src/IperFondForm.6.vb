@@ -19,10 +19,11 @@ Partial Public Class IperFondForm
         Try
             m_db.Modello.Dati.FonPesoDiVolumeFondazione = e.ValoreNuovo
             ' This is reached only when the model setter accepted the value. If the setter throws,
-            ' the exception is swallowed and the control is not told to accept the edit. The other
-            ' numeric Changing handlers follow this rule.
+            ' the model has refused it, and the control is told to refuse the edit (its arguments
+            ' start with ConsentiModifica True). The other numeric Changing handlers do the same.
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -65,6 +66,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonRetLatoX = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -83,6 +85,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonRetLatoY = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -101,6 +104,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonRetAngoloRotazione = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -137,6 +141,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonCerDiametro = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -155,6 +160,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonSottofondoAltezza = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -173,6 +179,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonSottofondoFuoriuscita = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -191,6 +198,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonPesoDiVolumeSottofondo = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -215,6 +223,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonScostamentoPuntoSollecitazioni = sost
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -232,6 +241,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonScostamentoPuntoSollecitazioni = sost
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -249,6 +259,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonScostamentoPuntoSollecitazioni = sost
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 

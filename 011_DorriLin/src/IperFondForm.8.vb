@@ -288,6 +288,7 @@ Partial Public Class IperFondForm
             ' ConsentiModifica is set only when the assignment did not throw.
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -313,6 +314,7 @@ Partial Public Class IperFondForm
             ' ConsentiModifica is set only after the model accepted the value.
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
 
@@ -764,6 +766,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McCapPorInclinazionePianoCampagnaX = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
     Private Sub c_cal_incterx_ISNumTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -780,6 +783,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McCapPorInclinazionePianoCampagnaY = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
     Private Sub c_cal_inctery_ISNumTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _

@@ -194,11 +194,12 @@ Partial Public Class IperFondForm
     Private Sub c_cal_rs_badf_ISNumTextChanging(ByVal sender As Object, ByVal e As MideVan.CtrNumero.ISNumTextChangingEventArgs) Handles c_cal_rs_badf.ISNumTextChanging
         If m_evoff Then Exit Sub
         ' ConsentiModifica is set only when the model setter returned. If the setter throws, the
-        ' flag keeps the value it had in the event arguments.
+        ' model has refused the value and the control is told to refuse it too.
         Try
             m_db.Modello.Dati.McResScoBaseDeltaSuFi = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
     ''' <summary>
@@ -216,6 +217,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McResScoBaseAderenzaSuCoe = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
     Private Sub c_cal_rs_baac_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_cal_rs_baac.ISNumTextChanged
@@ -229,6 +231,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McResScoBaseAderenzaSuSu = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
     Private Sub c_cal_rs_baas_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_cal_rs_baas.ISNumTextChanged
@@ -257,6 +260,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McResScoParetiDeltaSuFiKaScorrimento = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
     Private Sub c_cal_rs_kadf_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_cal_rs_kadf.ISNumTextChanged
@@ -280,6 +284,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McResScoParetiDeltaSuFiKpScorrimento = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
+            e.ConsentiModifica = False
         End Try
     End Sub
     Private Sub c_cal_rs_kpdf_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_cal_rs_kpdf.ISNumTextChanged

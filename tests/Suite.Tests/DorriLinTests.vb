@@ -237,6 +237,19 @@ Public Class DorriLinTests
     End Sub
 
     <Fact>
+    Public Sub RefusedValueLeavesTheDataAsTheyWere()
+        ' As the window's boxes and grids enter them: once the data have passed the check, a value
+        ' that it refuses throws the check's message and does not stay (nor is it saved).
+        Dim d As ModIperFondDati = NuoviDati()
+        d.FonRetLatoX = 200
+        Dim salvato As String = Salva(d)
+        Assert.Equal("La fondazione ha lato lungo X nullo.", Assert.Throws(Of ErrDatoInadattoException)(Sub() d.FonRetLatoX = 0).Message)
+        Assert.StartsWith("Peso di volume della falda non valido.", Assert.ThrowsAny(Of ErrDatoInadattoException)(Sub() d.FalGw(0) = -1).Message)
+        Assert.Equal(200.0, d.FonRetLatoX)
+        Assert.Equal(salvato, Salva(d))
+    End Sub
+
+    <Fact>
     Public Sub AddedOrInsertedLayerTakesTheDataOfTheLayerItFollows()
         ' The Stratigrafia tab's "Aggiungi": the new layer at the bottom is a copy of the last one,
         ' and so passes the check that each edit runs; an inserted layer copies the one it displaces.
