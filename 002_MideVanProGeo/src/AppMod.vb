@@ -87,10 +87,18 @@ Namespace Global.MideVan
         End Sub
 
         ''' <summary>
-        ''' Shows the report of the model in the browser wbc.
+        ''' Shows the report of the model in the browser wbc; a model whose data or options do not
+        ''' pass their check shows, in place of it, the first problem found.
         ''' </summary>
         Public Sub ModelCreaRelazioneWebCtr(ByVal m As ProGeo.ModModello, ByVal ind As Model.IndicazioniRelazione, ByVal wbc As WebBrowser)
-            App.RelApriWebCtr(m.CreaRelazione(ind), wbc)
+            Dim rl As RelRelazione
+            Try
+                rl = m.CreaRelazione(ind)
+            Catch ex As ErrDatoInadattoException
+                rl = New RelRelazione()
+                Call New RelEParagrafo(rl).Inserisci("Errore: " & ex.Message)
+            End Try
+            App.RelApriWebCtr(rl, wbc)
         End Sub
 
         ''' <summary>

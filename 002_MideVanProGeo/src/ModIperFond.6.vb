@@ -25,10 +25,14 @@ Partial Public NotInheritable Class ModIperFond
   Private Sub DisegnaTesti(ByVal dis As ICadDisegno, _
                            ByVal ind As IndicazioniDisegno)
     ' A negative index in either field means no load is selected. Only a red error message at the
-    ' origin is drawn, and every later lookup by index is skipped.
+    ' origin is drawn, and every later lookup by index is skipped. When data or options do not
+    ' pass their check, the message is the first problem it finds.
     If (m_ddi_icas < 0 OrElse m_ddi_isol < 0) Then
+      Dim el As New ErrAscoltaElenco()
+      Dim txt As String = "Errore: non sono definite sollecitazioni"
+      If m_d.Controlla(el) + m_o.Controlla(el) > 0 Then txt = "Errore: " & el(0).Testo
       dis.Stili.AttivaStileTesto(0)
-      dis.AggiungiTesto(G2dPunto.Zero, "Errore: non sono definite sollecitazioni",
+      dis.AggiungiTesto(G2dPunto.Zero, txt,
                                        0, G2d.Allineamento.Centrato, String.Empty, Drawing.Color.Red)
       Exit Sub
     End If

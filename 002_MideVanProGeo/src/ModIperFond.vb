@@ -269,6 +269,8 @@ Partial Public NotInheritable Class ModIperFond
     Else
       Call m_r.CondizionePeggiore(m_ddi_icas, m_ddi_isol, m_ddi_nondr)
     End If
+    ' Results not computed from these data and options draw no case (DisegnaTesti says why).
+    If (Not m_r.Validi) Then m_ddi_icas = -1
     '
     If (m_ddi_icas < 0) Then
       Exit Sub

@@ -125,12 +125,14 @@ Public MustInherit Class ModModello
 
     ''' <summary>
     ''' Computes the model and writes its report, complete or, with riassunta True, the summary.
+    ''' When the calculation fails it is run again to throw the first problem found, so that no
+    ''' report is written of results of other data.
     ''' </summary>
     Public Function CreaRelazione(ByVal ind As Model.IndicazioniRelazione, ByVal riassunta As Boolean) As RelRelazione
         If ind Is Nothing Then ind = New Model.IndicazioniRelazione()
+        If Not Calcola() Then Calcola(New ErrAscoltaEccezione())
         Dim rl As New RelRelazione()
         rl.OpzioniRelazione.InsImmagini = ind.InserisciImmagini
-        Calcola()
         If riassunta Then
             EseguiRelazioneRiassunta(rl, ind)
         Else

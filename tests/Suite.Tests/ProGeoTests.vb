@@ -43,6 +43,25 @@ Public Class ProGeoTests
     End Sub
 
     <Fact>
+    Public Sub ReportOfDataThatDoNotComputeGivesTheCheckMessage()
+        ' Computed, then given a layer with no saturated unit weight (checks off, as imports do):
+        ' the report is refused with the check's own message, not written from the old results.
+        Dim m As New ModCarTer()
+        m.Dati.ControllaOgniDatoInserito = False
+        m.Dati.SptAggiungi()
+        For i As Integer = 0 To m.Dati.StrNumero - 1
+            m.Dati.StrGt(i) = 0.002
+            m.Dati.StrGd(i) = 0.0018
+            m.Dati.StrD50(i) = 0.2 + i
+        Next
+        Assert.True(m.Calcola())
+        m.Dati.StrGt(0) = 0
+        Dim ex As Exception = Assert.ThrowsAny(Of ErrDatoInadattoException)(Function() m.CreaRelazione(New Model.IndicazioniRelazione()))
+        Assert.StartsWith("Peso di volume secco dello strato 1 non valido.", ex.Message)
+        Assert.False(m.Risultati.Validi)
+    End Sub
+
+    <Fact>
     Public Sub CarTerLayersTakeTheMeanWithNoStatisticsAndTheFractileWithCompensation()
         ' Its default layers, SPT and CPT, the proposed correlations; the sand is layer 1.
         Dim fi As New Dictionary(Of GeoInterpretazione.MetodoStatisticoSituazione, Double)
