@@ -1544,9 +1544,10 @@ Public NotInheritable Class ModIperFondDati
         End If
     End Sub
     Public Sub StrSvuota()
+        ' As StrElimina's emptying branch, no entry check: an empty stratigraphy is what this
+        ' command makes, and the check refuses it ("Non è definita una stratigrafia.").
         m_str.StrSvuota()
         SegnalaModifica()
-        ControllaDatoInserito()
     End Sub
 
     ' ============ FALDE ============

@@ -250,6 +250,19 @@ Public Class DorriLinTests
     End Sub
 
     <Fact>
+    Public Sub EmptiedStratigraphyIsLeftToTheCheck()
+        ' Stratigrafia > Svuota: the layers are emptied with no error, and the check names the
+        ' missing stratigraphy. Data not valid take what is entered: a layer added to them stays.
+        Dim d As ModIperFondDati = NuoviDati()
+        d.FonRetLatoX = 200
+        d.StrSvuota()
+        Assert.Equal(0, d.StrNumero)
+        Assert.Equal({"Non è definita una stratigrafia."}, Segnalati(d))
+        d.StrAggiungi()
+        Assert.Equal(1, d.StrNumero)
+    End Sub
+
+    <Fact>
     Public Sub AddedOrInsertedLayerTakesTheDataOfTheLayerItFollows()
         ' The Stratigrafia tab's "Aggiungi": the new layer at the bottom is a copy of the last one,
         ' and so passes the check that each edit runs; an inserted layer copies the one it displaces.
