@@ -220,6 +220,8 @@ Partial Public Class IperFondForm
     ''' The rv argument only reaches Disegna; the report path ignores it.
     ''' </summary>
     Friend Sub DisAggiorna(ByVal rv As Boolean)
+        ' A value the data check refused shows its message in the status bar until the next update.
+        c_status_info.Text = String.Empty
         ' Invalida la toolstrip per aggiornare le check dei comandi
         ' The hosted combo itself: Mono's ToolStripItem.Invalidate does not reach the control it
         ' hosts (.NET invalidates the children too).

@@ -522,7 +522,7 @@ Partial Public Class IperFondForm
             ' and leaves the edit rejected.
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -537,7 +537,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonAltezza = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 

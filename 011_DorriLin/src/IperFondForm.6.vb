@@ -23,7 +23,7 @@ Partial Public Class IperFondForm
             ' start with ConsentiModifica True). The other numeric Changing handlers do the same.
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -66,7 +66,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonRetLatoX = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -85,7 +85,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonRetLatoY = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -104,7 +104,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonRetAngoloRotazione = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -141,7 +141,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonCerDiametro = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -160,7 +160,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonSottofondoAltezza = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -179,7 +179,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonSottofondoFuoriuscita = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -198,7 +198,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonPesoDiVolumeSottofondo = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -223,7 +223,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonScostamentoPuntoSollecitazioni = sost
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -241,7 +241,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonScostamentoPuntoSollecitazioni = sost
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -259,7 +259,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.FonScostamentoPuntoSollecitazioni = sost
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 

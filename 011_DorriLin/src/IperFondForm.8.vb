@@ -288,7 +288,7 @@ Partial Public Class IperFondForm
             ' ConsentiModifica is set only when the assignment did not throw.
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -314,7 +314,7 @@ Partial Public Class IperFondForm
             ' ConsentiModifica is set only after the model accepted the value.
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
 
@@ -766,7 +766,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McCapPorInclinazionePianoCampagnaX = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
     Private Sub c_cal_incterx_ISNumTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
@@ -783,7 +783,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McCapPorInclinazionePianoCampagnaY = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
     Private Sub c_cal_inctery_ISNumTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _

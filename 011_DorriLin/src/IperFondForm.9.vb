@@ -199,7 +199,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McResScoBaseDeltaSuFi = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
     ''' <summary>
@@ -217,7 +217,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McResScoBaseAderenzaSuCoe = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
     Private Sub c_cal_rs_baac_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_cal_rs_baac.ISNumTextChanged
@@ -231,7 +231,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McResScoBaseAderenzaSuSu = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
     Private Sub c_cal_rs_baas_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_cal_rs_baas.ISNumTextChanged
@@ -260,7 +260,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McResScoParetiDeltaSuFiKaScorrimento = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
     Private Sub c_cal_rs_kadf_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_cal_rs_kadf.ISNumTextChanged
@@ -284,7 +284,7 @@ Partial Public Class IperFondForm
             m_db.Modello.Dati.McResScoParetiDeltaSuFiKpScorrimento = e.ValoreNuovo
             e.ConsentiModifica = True
         Catch ex As Exception
-            e.ConsentiModifica = False
+            e.ConsentiModifica = False : c_status_info.Text = ex.Message
         End Try
     End Sub
     Private Sub c_cal_rs_kpdf_ISNumTextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles c_cal_rs_kpdf.ISNumTextChanged
