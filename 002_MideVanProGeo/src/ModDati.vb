@@ -92,14 +92,20 @@ Public MustInherit Class ModDati
         Catch ex As ErrDatoInadattoException When m_acc IsNot Nothing
             Return
         End Try
-        Accetta()
+        Conserva()
     End Sub
 
     ''' <summary>
     ''' Keeps the data, when they are valid, as those a refused value goes back to.
     ''' </summary>
     Private Sub Accetta()
-        If Controlla() > 0 Then Return
+        If Controlla() = 0 Then Conserva()
+    End Sub
+
+    ''' <summary>
+    ''' Keeps the data, which have just passed the check, as those a refused value goes back to.
+    ''' </summary>
+    Private Sub Conserva()
         Dim sb As New Text.StringBuilder()
         Using wrt As XmlWriter = XmlWriter.Create(sb)
             ConvertiInXml(wrt, String.Empty)
