@@ -243,18 +243,14 @@ Public Class GeoFondazioniTests
         Dim rel As New RelEInsElementi()
         GeoFondSup.DescrizioneTerreno(so, New GeoFondSup.OpzRelazione(rel), Geo.Comportamento.Drenato Or Geo.Comportamento.NonDrenato)
         Dim ter As RelETabella = DirectCast(rel(0), RelETabella)
-        Assert.Equal("c' [daN/cm2]", Testo(ter.Cella(1, 6)))
-        Assert.Equal("su [daN/cm2]", Testo(ter.Cella(1, 8)))
+        Assert.Equal("c' [daN/cm2]", GeoMassiTests.Testo(ter.Cella(1, 6)))
+        Assert.Equal("su [daN/cm2]", GeoMassiTests.Testo(ter.Cella(1, 8)))
         GeoFondSup.DescrizioneRisultatiRiassunti(casi, {New GeoDatiFondSupCapPortDrenata() {cd}}, {New GeoDatiFondSupCapPortNonDrenata() {cn}},
                                                  opz, New GeoFondSup.OpzRelazione(rel), False)
         Dim ria As RelETabella = DirectCast(rel(rel.Numero - 1), RelETabella)
-        Assert.Equal("Ed [daN]", Testo(ria.Cella(1, 1)))
-        Assert.Equal("Rd [daN]", Testo(ria.Cella(1, 5)))
+        Assert.Equal("Ed [daN]", GeoMassiTests.Testo(ria.Cella(1, 1)))
+        Assert.Equal("Rd [daN]", GeoMassiTests.Testo(ria.Cella(1, 5)))
     End Sub
-
-    Private Shared Function Testo(c As RelTabCella) As String
-        Return String.Concat(Enumerable.Range(0, c.NumeroInlinea).Select(Function(i) TryCast(c.Leggi(i), RelTesto)).Where(Function(t) t IsNot Nothing).Select(Function(t) t.Stringa))
-    End Function
 
     <Fact>
     Public Sub OverturningTakesTheWeakerEdge()

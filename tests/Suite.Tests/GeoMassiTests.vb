@@ -87,7 +87,7 @@ Public Class GeoMassiTests
         Assert.Equal(Testo(tab.Cella(2, 1)), Testo(tab.Cella(3, 1)))
     End Sub
 
-    Private Shared Function Testo(c As RelTabCella) As String
+    Friend Shared Function Testo(c As RelTabCella) As String
         Return String.Concat(Enumerable.Range(0, c.NumeroInlinea).Select(Function(i) TryCast(c.Leggi(i), RelTesto)).Where(Function(t) t IsNot Nothing).Select(Function(t) t.Stringa))
     End Function
 

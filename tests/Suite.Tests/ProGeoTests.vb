@@ -33,11 +33,7 @@ Public Class ProGeoTests
         Dim ex As Exception = Record.Exception(Function() m.Calcola(New ErrAscoltaEccezione()))
         Assert.StartsWith("Diametro al 50% di passante dello strato 1", ex.Message)
         Assert.False(m.Risultati.Validi)
-        For i As Integer = 0 To m.Dati.StrNumero - 1
-            m.Dati.StrGt(i) = 0.002
-            m.Dati.StrGd(i) = 0.0018
-            m.Dati.StrD50(i) = 0.2 + i
-        Next
+        CompletaStrati(m.Dati)
         Assert.True(m.Calcola(New ErrAscoltaEccezione()))
         Assert.True(m.Risultati.Validi)
     End Sub
@@ -49,11 +45,7 @@ Public Class ProGeoTests
         Dim m As New ModCarTer()
         m.Dati.ControllaOgniDatoInserito = False
         m.Dati.SptAggiungi()
-        For i As Integer = 0 To m.Dati.StrNumero - 1
-            m.Dati.StrGt(i) = 0.002
-            m.Dati.StrGd(i) = 0.0018
-            m.Dati.StrD50(i) = 0.2 + i
-        Next
+        CompletaStrati(m.Dati)
         Assert.True(m.Calcola())
         m.Dati.StrGt(0) = 0
         Dim ex As Exception = Assert.ThrowsAny(Of ErrDatoInadattoException)(Function() m.CreaRelazione(New Model.IndicazioniRelazione()))
@@ -68,11 +60,7 @@ Public Class ProGeoTests
         For Each ap In {GeoInterpretazione.MetodoStatisticoSituazione.Indefinito, GeoInterpretazione.MetodoStatisticoSituazione.Compensato}
             Dim m As New ModCarTer()
             m.Dati.ControllaOgniDatoInserito = False
-            For i As Integer = 0 To m.Dati.StrNumero - 1
-                m.Dati.StrGt(i) = 0.002
-                m.Dati.StrGd(i) = 0.0018
-                m.Dati.StrD50(i) = 0.2 + i
-            Next
+            CompletaStrati(m.Dati)
             m.Dati.ProponiCorrelazioniSpt()
             m.Dati.ProponiCorrelazioniCpt()
             Dim os As GeoInterpretazione.OpzStatistica = m.Dati.IntOpzCopiaDatiStatistica()
@@ -119,11 +107,7 @@ Public Class ProGeoTests
         m.Descrizione = "Rilevato <A>"
         m.Dati.ControllaOgniDatoInserito = False
         m.Dati.SptAggiungi()
-        For i As Integer = 0 To m.Dati.StrNumero - 1
-            m.Dati.StrGt(i) = 0.002
-            m.Dati.StrGd(i) = 0.0018
-            m.Dati.StrD50(i) = 0.2 + i
-        Next
+        CompletaStrati(m.Dati)
         Assert.True(m.Calcola())
         Dim fn As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ctr")
         db.SalvaFile(fn, dp)
@@ -278,6 +262,15 @@ Public Class ProGeoTests
         Dim d As New ModCedoEdoDati()
         Assert.Equal(1.0, d.StrOCR(1))
         Assert.Equal(0, d.Controlla())
+    End Sub
+
+    ''' <summary>The default layers given the unit weights and the grain size they lack.</summary>
+    Private Shared Sub CompletaStrati(d As ModCarTerDati)
+        For i As Integer = 0 To d.StrNumero - 1
+            d.StrGt(i) = 0.002
+            d.StrGd(i) = 0.0018
+            d.StrD50(i) = 0.2 + i
+        Next
     End Sub
 
 End Class
