@@ -107,7 +107,8 @@ Public MustInherit Class ModDati
     ''' </summary>
     Private Sub Conserva()
         Dim sb As New Text.StringBuilder()
-        Using wrt As XmlWriter = XmlWriter.Create(sb)
+        ' The writer of the program's own files (XmlFileSalvaApri), which takes the names they hold.
+        Using wrt As New XmlTextWriter(New IO.StringWriter(sb))
             ConvertiInXml(wrt, String.Empty)
         End Using
         m_acc = sb.ToString()

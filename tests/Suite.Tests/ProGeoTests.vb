@@ -264,6 +264,19 @@ Public Class ProGeoTests
         Assert.Equal(0, d.Controlla())
     End Sub
 
+    <Fact>
+    Public Sub PileDataTakeAnAcceptedValueAndRefuseAnotherAsTheyWere()
+        ' As a program enters them through DBPortaPal: the data are kept as they last passed the check,
+        ' which its qs method's attribute names (padded with blanks) must not stop.
+        Dim d As ModPortaPalDati = CType(Activator.CreateInstance(GetType(ModPortaPalDati), True), ModPortaPalDati)
+        d.PalDiametro = 80
+        Dim prima As ModDati = d.Clone()
+        Assert.Equal("Il palo ha lunghezza nulla.", Assert.ThrowsAny(Of ErrDatoInadattoException)(Sub() d.PalLunghezza = 0).Message)
+        Assert.ThrowsAny(Of ErrDatoInadattoException)(Sub() d.StrGt(0) = -0.002)
+        Assert.Equal(80.0, d.PalDiametro)
+        Assert.True(d.Equals(prima))
+    End Sub
+
     ''' <summary>The default layers given the unit weights and the grain size they lack.</summary>
     Private Shared Sub CompletaStrati(d As ModCarTerDati)
         For i As Integer = 0 To d.StrNumero - 1
