@@ -72,6 +72,11 @@ Public Class GeoFondazioniTests
         Return cas
     End Function
 
+    ''' <summary>The drained checks of pl on so under the one case N = 1000 down.</summary>
+    Private Shared Function Drenata(pl As PlintoProva, so As IGeoSondaggioVerticale, opz As GeoFondSup.OpzCalcolo) As GeoDatiFondSupVerDrenRett
+        Return GeoFondSup.CalcolaVerificheDrenate(pl, so, {Caso(New SdcSestettoSol With {.NorZ = -1000})}, opz, New ErrAscoltaEccezione())(0)
+    End Function
+
     <Fact>
     Public Sub DrainedChecksOfARectangularFooting()
         ' Sand phi 30, c' 0, gamma 18 under a 2 x 3 footing laid 1 below ground, N = 1000, then H = 200 along B.
@@ -121,8 +126,7 @@ Public Class GeoFondazioniTests
         Dim opz As New GeoFondSup.OpzCalcolo()
         opz.McCapPorDren.ImpostaMeyerhof()
         opz.McCapPorDren.McNc = Geo.MCalFondSupFattoreNc.Nessuno
-        Dim cp As GeoDatiFondSupCapPortDrenata = GeoFondSup.CalcolaVerificheDrenate(pl, Terreno(0, 30, 0).SondaggioVerticale(),
-            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, opz, New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Dim cp As GeoDatiFondSupCapPortDrenata = Drenata(pl, Terreno(0, 30, 0).SondaggioVerticale(), opz).DatiCapPort(0)
         Dim nq As Double = Math.Exp(Math.PI * Math.Tan(Fi(30))) * Math.Tan(Fi(60)) ^ 2
         Assert.Equal((nq - 1) * Math.Tan(Fi(42)), cp.CoefNg, 9)
         Assert.Equal(0.0, cp.CoefNc)
@@ -137,8 +141,7 @@ Public Class GeoFondazioniTests
         Dim st As GeoStrPiana2d = Terreno(0, 30, 0)
         st.FalAggiungi(20)
         st.Falda(0).Fluido.Gw = 10
-        Dim cp As GeoDatiFondSupCapPortDrenata = GeoFondSup.CalcolaVerificheDrenate(pl, st.SondaggioVerticale(),
-            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Dim cp As GeoDatiFondSupCapPortDrenata = Drenata(pl, st.SondaggioVerticale(), New GeoFondSup.OpzCalcolo()).DatiCapPort(0)
         Assert.Equal(8.0, cp.TerG1Medio, 9)
         Assert.Equal(0.5 * 8 * 2 * cp.CoefNg * cp.CoefSg, cp.PresQlimg, 9)
     End Sub
@@ -168,15 +171,13 @@ Public Class GeoFondazioniTests
         ' The 2 x 3 footing with its base tilted 10 degrees about X (DorriLin's "Asse X"): the base
         ' rises along y, so N = 1000 splits into N cos 10 across the base and N sin 10 along its y side.
         Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3, .Ang = 10}
-        Dim sol As SdcSestettoSol = GeoFondSup.CalcolaVerificheDrenate(pl, Terreno(0, 30, 0).SondaggioVerticale(),
-            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())(0)(0).Sollecitazioni
+        Dim sol As SdcSestettoSol = Drenata(pl, Terreno(0, 30, 0).SondaggioVerticale(), New GeoFondSup.OpzCalcolo())(0).Sollecitazioni
         Assert.Equal(-1000 * Math.Cos(Fi(10)), sol.NorZ, 9)
         Assert.Equal(-1000 * Math.Sin(Fi(10)), sol.NorY, 9)
         Assert.Equal(0.0, sol.NorX, 9)
         ' About Y the base falls along x: the shear lies along x.
         pl.Asse = G2d.AsseCartesiano.AsseY
-        sol = GeoFondSup.CalcolaVerificheDrenate(pl, Terreno(0, 30, 0).SondaggioVerticale(),
-            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())(0)(0).Sollecitazioni
+        sol = Drenata(pl, Terreno(0, 30, 0).SondaggioVerticale(), New GeoFondSup.OpzCalcolo())(0).Sollecitazioni
         Assert.Equal(1000 * Math.Sin(Fi(10)), sol.NorX, 9)
         Assert.Equal(0.0, sol.NorY, 9)
     End Sub
@@ -189,13 +190,11 @@ Public Class GeoFondazioniTests
         Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3}
         Dim opz As New GeoFondSup.OpzCalcolo() With {.InclinazionePianoCampagnaY = 10}
         opz.McCapPorDren.McInclinazioneTerreno = Geo.MCalFondSupFattoriIncliTer.BrinchHansen
-        Dim cp As GeoDatiFondSupCapPortDrenata = GeoFondSup.CalcolaVerificheDrenate(pl, Terreno(0, 30, 0).SondaggioVerticale(),
-            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, opz, New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        Dim cp As GeoDatiFondSupCapPortDrenata = Drenata(pl, Terreno(0, 30, 0).SondaggioVerticale(), opz).DatiCapPort(0)
         Assert.Equal((1 - 0.5 * Math.Tan(Fi(10))) ^ 5, cp.CoefGq, 9)
         opz.InclinazionePianoCampagnaY = 0
         opz.InclinazionePianoCampagnaX = 10
-        cp = GeoFondSup.CalcolaVerificheDrenate(pl, Terreno(0, 30, 0).SondaggioVerticale(),
-            {Caso(New SdcSestettoSol With {.NorZ = -1000})}, opz, New ErrAscoltaEccezione())(0).DatiCapPort(0)
+        cp = Drenata(pl, Terreno(0, 30, 0).SondaggioVerticale(), opz).DatiCapPort(0)
         Assert.Equal(1.0, cp.CoefGq, 9)
     End Sub
 
