@@ -271,13 +271,13 @@ Public Class fem2d
             ' A zero-length member gives non-finite stiffness terms, since fem_kk1 divides by this
             ' length.
             fem_last(ast) = Math.Pow(xj_xi ^ 2 + yj_yi ^ 2, 0.5)
-            ' Atan of the slope keeps the angle within (−π/2, π/2). When x changes by less than
-            ' 1e-6, the division is skipped and π/2 is used whatever the sign of the rise.
+            ' Atan2 gives the direction from the first node to the second, within (−π, π]. When x
+            ' changes by less than 1e-6, x is taken as zero and the sign of the rise gives ±π/2.
             If Math.Abs(xj_xi) < NULLOLOC_generico Then
-                fem_ana(ast) = Math.Atan(1) * 2
+                fem_ana(ast) = Math.Atan2(yj_yi, 0.0)
 
             Else
-                fem_ana(ast) = Math.Atan(yj_yi / xj_xi)
+                fem_ana(ast) = Math.Atan2(yj_yi, xj_xi)
 
             End If
         Next
@@ -433,14 +433,14 @@ Public Class fem2d
         For ast = 1 To fem_nast
             ' These are fixed-end actions for transverse load varying linearly from qort1 to
             ' qort2, axial load from qpar1 to qpar2, imposed curvature muimp and imposed strain
-            ' lamimp. The total axial load is split equally between the ends. For a uniform 10 on
+            ' lamimp. The axial load goes to the ends as for a bar fixed at both. For a uniform 10 on
             ' L = 6, the end moments are −30 and +30 and both shears are 30.
             fem_S0(ast, 1) = -(3 * fem_qort1(ast) + 2 * fem_qort2(ast)) * fem_last(ast) ^ 2 / 60 - fem_E(ast) * fem_J(ast) * fem_muimp(ast)
             fem_S0(ast, 2) = (7 * fem_qort1(ast) + 3 * fem_qort2(ast)) * fem_last(ast) / 20
-            fem_S0(ast, 3) = -(fem_qpar1(ast) + fem_qpar2(ast)) * fem_last(ast) / 4 + fem_E(ast) * fem_A(ast) * fem_lamimp(ast)
+            fem_S0(ast, 3) = -(2 * fem_qpar1(ast) + fem_qpar2(ast)) * fem_last(ast) / 6 + fem_E(ast) * fem_A(ast) * fem_lamimp(ast)
             fem_S0(ast, 4) = (2 * fem_qort1(ast) + 3 * fem_qort2(ast)) * fem_last(ast) ^ 2 / 60 + fem_E(ast) * fem_J(ast) * fem_muimp(ast)
             fem_S0(ast, 5) = (3 * fem_qort1(ast) + 7 * fem_qort2(ast)) * fem_last(ast) / 20
-            fem_S0(ast, 6) = -(fem_qpar1(ast) + fem_qpar2(ast)) * fem_last(ast) / 4 - fem_E(ast) * fem_A(ast) * fem_lamimp(ast)
+            fem_S0(ast, 6) = -(fem_qpar1(ast) + 2 * fem_qpar2(ast)) * fem_last(ast) / 6 - fem_E(ast) * fem_A(ast) * fem_lamimp(ast)
         Next
 
         ' azioni di incastro perfetto sistema locale  fem_R0  '
