@@ -165,11 +165,17 @@ Module MatrSistemi
         ritorno = 1
         azzera(y, 0, 0)
         For j As Integer = pi To mf_nr + pi - 1
-            ' y becomes the inverse of L, which has a unit diagonal.
             y(j, j) = 1
+        Next
+        ' y becomes the inverse of L times the row swaps, replayed on the identity as
+        ' fattorizzLuSoluzione replays them on b: swap at step j, then eliminate with column j.
+        For j As Integer = pi To mf_nr + pi - 2
+            For k As Integer = pi To mf_nr + pi - 1
+                If mf_P(j) <> j Then scambio(y(mf_P(j), k), y(j, k))
+            Next
             For i As Integer = j + 1 To mf_nr + pi - 1
-                For k As Integer = j To i - 1
-                    y(i, j) = (y(i, j) - mf_UL(i, k) * y(k, j))
+                For k As Integer = pi To mf_nr + pi - 1
+                    y(i, k) = y(i, k) - mf_UL(i, j) * y(j, k)
                 Next
             Next
         Next
@@ -189,13 +195,8 @@ Module MatrSistemi
                 z(i, j) = (z(i, j) + kronecker_(i, j)) / mf_UL(i, i)      'y(i,j) "kronecker"
             Next
         Next
-        ' The inverse of U times the inverse of L.
+        ' The inverse of U times y; the swaps are already in y.
         prodottoQuadrate(z, y, mf_Ainv, pi, mf_nr + pi - 1)
-        For j As Integer = pi To mf_nr + pi - 2
-            For i As Integer = pi To mf_nr + pi - 1
-                scambio(mf_Ainv(mf_P(j), i), mf_Ainv(j, i))
-            Next
-        Next
 
     End Sub
 
