@@ -63,9 +63,8 @@ Public Module Utili
         f2d.fem_InfoNod(PosizioneFissa) = AggiungiInfo_(InfoNod)
 
         f2d.fem_nnod += 1
-        ' This is the new node count. It equals the new node's index only when the node was
-        ' appended at the end.
-        Return f2d.fem_nnod
+        ' This is the new node's index, whether it was appended or inserted.
+        Return PosizioneFissa
 
     End Function
 
@@ -218,7 +217,7 @@ Public Module Utili
         Dim i As Integer
         Dim stringa As String = ""
 
-        If (PunAst < 0) Or (PunAst > f2d.fem_nast - 1) Then Return ""
+        If (PunAst < 1) Or (PunAst > f2d.fem_nast) Then Return ""
         stringa = CarSep & "PunAst=" & PunAst
 
         stringa = stringa & CarSep & "n1=" & f2d.fem_ast(PunAst, 0)
@@ -378,6 +377,10 @@ Public Module Utili
             ' punnod.
             If punto_su_segmento_(f2d.fem_nod(f2d.fem_ast(Punast, 0), 0), f2d.fem_nod(f2d.fem_ast(Punast, 0), 1), f2d.fem_nod(f2d.fem_ast(Punast, 1), 0), f2d.fem_nod(f2d.fem_ast(Punast, 1), 1), f2d.fem_nod(punnod, 0), f2d.fem_nod(punnod, 1)) = 1 Then
                 If lunghezza_segmento_piano_(f2d.fem_nod(punnod, 0), f2d.fem_nod(punnod, 1), f2d.fem_nod(f2d.fem_ast(Punast, 0), 0), f2d.fem_nod(f2d.fem_ast(Punast, 0), 1)) > NULLOLOC_geom And lunghezza_segmento_piano_(f2d.fem_nod(punnod, 0), f2d.fem_nod(punnod, 1), f2d.fem_nod(f2d.fem_ast(Punast, 1), 0), f2d.fem_nod(f2d.fem_ast(Punast, 1), 1)) > NULLOLOC_geom Then
+                    If (f2d.fem_nast >= f2d.FEM002) Then
+                        MsgBox("E' stato raggiunto il numero massimo di aste.", MsgBoxStyle.Exclamation, TITOLOLOC)
+                        Exit Sub
+                    End If
                     f2d.fem_nast = f2d.fem_nast + 1
                     f2d.fem_ast(f2d.fem_nast, 0) = f2d.fem_ast(Punast, 0)
                     f2d.fem_ast(f2d.fem_nast, 1) = punnod
