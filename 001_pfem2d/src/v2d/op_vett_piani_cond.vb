@@ -293,7 +293,7 @@ Module op_vett_piani_cond
         App(0, 1) = x1
         App(1, 1) = x2
         App(2, 1) = x3
-        ap_y = -determin3_(App)
+        ap_y = determin3_(App)
 
         App(0, 0) = x1
         App(1, 0) = x2
@@ -453,7 +453,7 @@ Module op_vett_piani_cond
             ang = angolo_vettore_(v)
             ' The polar angle is in [0, 2π). It must fall within the arc span, widened by
             ' NULLOLOC_angolo at both ends.
-            If ang < (angPar + angApe + NULLOLOC_angolo) And ang > (angPar - NULLOLOC_angolo) Then
+            If (ang < (angPar + angApe + NULLOLOC_angolo) And ang > (angPar - NULLOLOC_angolo)) Or (ang + 2.0# * Math.PI < (angPar + angApe + NULLOLOC_angolo) And ang + 2.0# * Math.PI > (angPar - NULLOLOC_angolo)) Then
                 nroInt = nroInt + 1
                 ' When only the second point qualifies, it is moved to index 0, so kept points
                 ' always start there.
@@ -577,7 +577,8 @@ Module op_vett_piani_cond
 
         ElseIf Math.Abs(dist - (rc1 + rc2)) < NULLOLOC_geometria Then
             ' tangenza esterna
-            punto_medio_segmento(xc1, yc1, xc2, yc2, xint(0), yint(0))
+            vettore_da_segmento_e_fissa_lunghezza(xc1, yc1, xc2, yc2, v, rc1)
+            puntopiuvettore(xc1, yc1, xint(0), yint(0), v)
             nroInt = 1
             xint(1) = xint(0) : yint(1) = yint(0)
 
@@ -640,7 +641,7 @@ Module op_vett_piani_cond
         Dim xc, yc, angpar, angape As Double
         arco_per_due_punti_e_raggio(x1, y1, x2, y2, raggio, xc, yc, angpar, angape)
 
-        limitiArco(xc, yc, raggio, angpar, angape, xmin, xmax, ymin, ymax, aggiornaValori)
+        limitiArco(xc, yc, Math.Abs(raggio), angpar, angape, xmin, xmax, ymin, ymax, aggiornaValori)
 
     End Sub
 
@@ -689,15 +690,15 @@ Module op_vett_piani_cond
         ymax = Math.Max(ymax, y)
 
         ' Valuto i quattro punti principali
-        If angIni < (Math.PI / 2.0#) And angIni2 > (Math.PI / 2.0#) Then
+        If vettore_interno_da_angoli_(angIni, angIni2, Math.PI / 2.0#) = 1 Then
             ymax = Math.Max(ymax, yc + raggio)
         End If
 
-        If angIni < Math.PI And angIni2 > Math.PI Then
+        If vettore_interno_da_angoli_(angIni, angIni2, Math.PI) = 1 Then
             xmin = Math.Min(xmin, xc - raggio)
         End If
 
-        If angIni < (3 * Math.PI / 2.0#) And angIni2 > (3 * Math.PI / 2.0#) Then
+        If vettore_interno_da_angoli_(angIni, angIni2, 3 * Math.PI / 2.0#) = 1 Then
             ymin = Math.Min(ymin, yc - raggio)
         End If
 
@@ -895,7 +896,7 @@ Module op_vett_piani_cond
     End Sub
 
     ''' <summary>
-    ''' The folded angles are compared directly against angToll. Example: 0.1 and π + 0.05 fold to
+    ''' The gap between the folded angles, taken modulo π, is compared against angToll. Example: 0.1 and π + 0.05 fold to
     ''' 0.1 and 0.05, so the result is True.
     ''' </summary>
     Function rette_quasi_parallele_(ByVal ang1 As Double, _
@@ -904,6 +905,7 @@ Module op_vett_piani_cond
 
         Dim diff As Double
         diff = Math.Abs(normalizza_angolo_retta_(ang1) - normalizza_angolo_retta_(ang2))
+        diff = Math.Min(diff, Math.PI - diff)
         If diff <= angToll Then
             Return True
         Else
@@ -1055,20 +1057,20 @@ Module op_vett_piani_cond
 
     ''' <summary>
     ''' The arguments are ByRef, so the exchange happens in the caller's variables. Returns 1 when
-    ''' the ends are passed to scambio, 0 otherwise. A segment with rising x and falling y is still
-    ''' exchanged, through the second test.
+    ''' the ends are passed to scambio, 0 otherwise. A segment with rising x and falling y is kept,
+    ''' since y decides only when x barely changes.
     ''' </summary>
     Function orientaSegmento_(ByRef x1 As Double, _
                               ByRef y1 As Double, _
                               ByRef x2 As Double, _
                               ByRef y2 As Double) As Integer
         ' Orienta il segmento scambiando gli estremi se il finale ha x chiaramente minore
-        ' oppure, in caso contrario, se il finale ha y minore
+        ' oppure, a x quasi uguali, se il finale ha y minore
         Dim oriz As Integer
 
         If Math.Abs(x2 - x1) > NULLOLOC_generico AndAlso x2 < x1 Then
             oriz = 1
-        ElseIf y2 < y1 Then
+        ElseIf Math.Abs(x2 - x1) <= NULLOLOC_generico AndAlso y2 < y1 Then
             oriz = 1
         Else
             oriz = 0
