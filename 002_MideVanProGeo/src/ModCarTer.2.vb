@@ -241,7 +241,7 @@ Partial Public NotInheritable Class ModCarTer
         Do While zi < zf
             zi += o
             If zi < m_ddi_zmin Then Continue Do
-            If zi > m_ddi_zmax Then Exit Do
+            If zi - o >= m_ddi_zmax Then Exit Do
             poly = New G2dPoligono(4)
             ' Each band runs from the previous multiple to zi, clipped to [zmin, zmax]. With zmin
             ' = -137, the first band is -137..-100.
