@@ -235,9 +235,9 @@ Partial Public NotInheritable Class ModCarTer
                       'imposto origine del grafico
                       opz_g.Origine = New G2dPunto(pol.Vertice(0).x + 0.1 * lar, _
                                                     pol.Vertice(0).y + c1 * (pol.Vertice(3).y - pol.Vertice(0).y))
-                      ' The factor converts from the radian-sexagesimal unit to the angle unit of
+                      ' The factor converts from degrees, the unit of the values, to the angle unit of
                       ' ind.UMSistema, whose symbol appears in the axis title.
-                      opz_g.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Radiante, ind.UMSistema.UMAngoloPiano)
+                      opz_g.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Grado, ind.UMSistema.UMAngoloPiano)
                       opz_g.CoefValoriY = 100
 
                       Dim fi As GeoIntSptFi.Risultati = m_r(istr, ispt).Fi
@@ -318,9 +318,9 @@ Partial Public NotInheritable Class ModCarTer
                       'imposto origine del grafico
                       opz_g.Origine = New G2dPunto(pol.Vertice(0).x + 0.1 * lar, _
                                                     pol.Vertice(0).y + c1 * (pol.Vertice(3).y - pol.Vertice(0).y))
-                      ' The factor converts from kilopascals to the stress unit of
+                      ' The factor converts from daN/cm², the unit of the values, to the stress unit of
                       ' ind.UMConvenzioni, whose symbol appears in the axis title.
-                      opz_g.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.Kilopascal, ind.UMConvenzioni.UMTensioni)
+                      opz_g.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.DecaNewtonAlCentimetro2, ind.UMConvenzioni.UMTensioni)
                       opz_g.CoefValoriY = 100
 
                       Dim su As GeoIntSptSu.Risultati = m_r(istr, ispt).Su
@@ -558,7 +558,7 @@ Partial Public NotInheritable Class ModCarTer
       .ColoreGraficoPopolazione = m_o.DisDdpColPop
       .ColoreGraficoMedia = m_o.DisDdpColMed
       .Prefisso = String.Format("StaStr{0}", istr)
-      .CoefValoriX = 1
+      .CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Grado, ind.UMSistema.UMAngoloPiano)
       .CoefValoriY = 100
     End With
 
@@ -620,7 +620,7 @@ Partial Public NotInheritable Class ModCarTer
       .ColoreGraficoPopolazione = m_o.DisDdpColPop
       .ColoreGraficoMedia = m_o.DisDdpColMed
       .Prefisso = String.Format("StaStr{0}", istr)
-      .CoefValoriX = 1
+      .CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.DecaNewtonAlCentimetro2, ind.UMConvenzioni.UMTensioni)
       .CoefValoriY = 100
     End With
 

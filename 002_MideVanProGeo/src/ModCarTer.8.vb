@@ -316,9 +316,9 @@ Partial Public NotInheritable Class ModCarTer
 												_h2 = 1 - _sst * (imc + 1) + _sst / 10
 												_h3 = 1 - _sst * imc - _sst / 10
 												_grafico.Origine = New G2dPunto(_pol_h.Vertice(0).x + 0.1 * lar, _pol_h.Vertice(0).y + _h2 * (_pol_h.Vertice(3).y - _pol_h.Vertice(0).y))
-												' Converts from radians into the angle unit of the
+												' Converts from degrees into the angle unit of the
 												' unit system.
-												_grafico.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Radiante, ind.UMSistema.UMAngoloPiano)
+												_grafico.CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Grado, ind.UMSistema.UMAngoloPiano)
 												_grafico.CoefValoriY = 100
 												_ris = m_r
 												'Dati
@@ -364,10 +364,10 @@ Partial Public NotInheritable Class ModCarTer
 												_h2 = 1 - _sst * (imc + 1) + _sst / 10
 												_h3 = 1 - _sst * imc - _sst / 10
 												_grafico.Origine = New G2dPunto(_pol_h.Vertice(0).x + 0.1 * lar, _pol_h.Vertice(0).y + _h2 * (_pol_h.Vertice(3).y - _pol_h.Vertice(0).y))
-												' Converts from Pascal into the stress unit of the
+												' Converts from daN/cm² into the stress unit of the
 												' convention settings, which also give the axis
 												' label.
-												_grafico.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.Pascal, ind.UMConvenzioni.UMTensioni)
+												_grafico.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.DecaNewtonAlCentimetro2, ind.UMConvenzioni.UMTensioni)
 												_grafico.CoefValoriY = 100
 												_ris = m_r
 												'Dati

@@ -45,9 +45,8 @@ Partial Public NotInheritable Class ModCarTer
             .ColoreGraficoMedia = m_o.DisDdpColMed
             ' The prefix carries only the stratum index, e.g. istr 2 gives "StaStr2".
             .Prefisso = String.Format("StaStr{0}", istr)
-            .CoefValoriX = 1
-            ' The density is multiplied by 100 so the Y axis matches the "[%]" title. The X values
-            ' are left unscaled.
+            .CoefValoriX = UMis.FattoreConversioneAngoloPiano(UMis.UnitaAngoloPiano.Grado, ind.UMSistema.UMAngoloPiano)
+            ' The density is multiplied by 100 so the Y axis matches the "[%]" title.
             .CoefValoriY = 100
         End With
         Dim rfi As GeoIntCptFi.Risultati = m_r.IntCpt(istr, icpt).Fi
@@ -90,7 +89,7 @@ Partial Public NotInheritable Class ModCarTer
             .ColoreGraficoPopolazione = m_o.DisDdpColPop
             .ColoreGraficoMedia = m_o.DisDdpColMed
             .Prefisso = String.Format("StaStr{0}", istr)
-            .CoefValoriX = 1
+            .CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.DecaNewtonAlCentimetro2, ind.UMConvenzioni.UMTensioni)
             .CoefValoriY = 100
         End With
         Dim rsu As GeoIntCptSu.Risultati = m_r.IntCpt(istr, icpt).Su

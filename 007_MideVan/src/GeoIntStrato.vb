@@ -697,9 +697,9 @@ Public NotInheritable Class GeoIntStrato
             'Grafici degli Su
             popzgr.Origine = New G2dPunto(0, popzgr.Origine.y - 1.5 * popzgr.Altezza)
             If m_spt.Count > 0 AndAlso ispt >= 0 AndAlso ispt <= m_spt.Count - 1 AndAlso m_int.IntSptSuAttivo AndAlso m_int.IntSptSu.NumeroMetodiAttivi() > 0 AndAlso nspt > 0 Then
-                ' Su values are taken as kPa and converted to the stress unit of the report
+                ' Su values are taken as daN/cm² and converted to the stress unit of the report
                 ' conventions. The title symbol comes from the same conventions.
-                popzgr.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.KiloPascal, orl.UMConvenzioni.UMTensioni)
+                popzgr.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.DecaNewtonAlCentimetro2, orl.UMConvenzioni.UMTensioni)
                 popzgr.CoefValoriY = 100.0#
                 Dim ris As GeoIntSptSu.Risultati = m_int.IntSptSu.CalcolaSu(m_str, istr, m_spt(ispt), m_opz)
                 Dim metodi() As Geo.SptCorrelazioneSu = m_int.IntSptSu.ElencoMetodiAttivi()
@@ -723,7 +723,7 @@ Public NotInheritable Class GeoIntStrato
 
             popzgr.Origine = New G2dPunto(0, popzgr.Origine.y - 1.5 * popzgr.Altezza)
             If m_cpt.Count > 0 AndAlso icpt >= 0 AndAlso icpt <= m_cpt.Count - 1 AndAlso m_int.IntCptSuAttivo AndAlso m_int.IntCptSu.NumeroMetodiAttivi() > 0 AndAlso ncpt > 0 Then
-                popzgr.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.KiloPascal, orl.UMConvenzioni.UMTensioni)
+                popzgr.CoefValoriX = UMis.FattoreConversionePressione(UMis.UnitaPressione.DecaNewtonAlCentimetro2, orl.UMConvenzioni.UMTensioni)
                 popzgr.CoefValoriY = 100.0#
                 Dim ris As GeoIntCptSu.Risultati = m_int.IntCptSu.CalcolaSu(m_str, istr, m_cpt(icpt), m_opz)
                 Dim metodi() As Geo.CptCorrelazioneSu = m_int.IntCptSu.ElencoMetodiAttivi()
