@@ -401,9 +401,9 @@ Partial Public NotInheritable Class ModCarTer
                       'imposto origine del grafico
                       opz_g.Origine = New G2dPunto(pol.Vertice(0).x + 0.1 * lar, _
                                                     pol.Vertice(0).y + c1 * (pol.Vertice(3).y - pol.Vertice(0).y))
-                      ' The factor converts from metres per second to the velocity unit of
+                      ' The factor converts from centimetres per second to the velocity unit of
                       ' ind.UMSistema, whose symbol appears in the axis title.
-                      opz_g.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.MetroAlSecondo, ind.UMSistema.UMVelocita)
+                      opz_g.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.CentimetroAlSecondo, ind.UMSistema.UMVelocita)
                       opz_g.CoefValoriY = 100
 
                       Dim vs As GeoIntSptVs.Risultati = m_r(istr, ispt).Vs

@@ -68,7 +68,7 @@ Partial Public NotInheritable Class ModCarTer
 		_grafico.TitoloDiagramma = String.Concat("Prova SPT - Vs", Environment.NewLine, GeoInterpretazione.SptVsNome(mc))
 		'Unita' di misura
 		With _grafico
-			.CoefValoriX = 1
+			.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.CentimetroAlSecondo, ind.UMSistema.UMVelocita)
 			' The density is scaled to percent, matching the Y axis title.
 			.CoefValoriY = 100
 		End With
@@ -413,9 +413,9 @@ Partial Public NotInheritable Class ModCarTer
 												_h2 = 1 - _sst * (imc + 1) + _sst / 10
 												_h3 = 1 - _sst * imc - _sst / 10
 												_grafico.Origine = New G2dPunto(_pol_h.Vertice(0).x + 0.1 * lar, _pol_h.Vertice(0).y + _h2 * (_pol_h.Vertice(3).y - _pol_h.Vertice(0).y))
-												' Converts from metres per second into the velocity
+												' Converts from centimetres per second into the velocity
 												' unit of the unit system.
-												_grafico.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.MetroAlSecondo, ind.UMSistema.UMVelocita)
+												_grafico.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.CentimetroAlSecondo, ind.UMSistema.UMVelocita)
 												_grafico.CoefValoriY = 100
 												_ris = m_r
 												'Dati

@@ -125,7 +125,7 @@ Partial Public NotInheritable Class ModCarTer
             .ColoreGraficoPopolazione = m_o.DisDdpColPop
             .ColoreGraficoMedia = m_o.DisDdpColMed
             .Prefisso = String.Format("StaStr{0}", istr)
-            .CoefValoriX = 1
+            .CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.CentimetroAlSecondo, ind.UMSistema.UMVelocita)
             .CoefValoriY = 100
         End With
         Dim rvs As GeoIntCptVs.Risultati = m_r.IntCpt(istr, icpt).Vs

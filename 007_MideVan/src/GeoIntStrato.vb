@@ -749,9 +749,9 @@ Public NotInheritable Class GeoIntStrato
             'Grafici degli Vs
             popzgr.Origine = New G2dPunto(0, popzgr.Origine.y - 1.5 * popzgr.Altezza)
             If m_spt.Count > 0 AndAlso ispt >= 0 AndAlso ispt <= m_spt.Count - 1 AndAlso m_int.IntSptVsAttivo AndAlso m_int.IntSptVs.NumeroMetodiAttivi() > 0 AndAlso nspt > 0 Then
-                ' Vs values are taken as m/s and converted to the report's velocity unit,
+                ' Vs values are taken as cm/s and converted to the report's velocity unit,
                 ' matching the symbol in the axis title.
-                popzgr.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.MetroAlSecondo, orl.UMSistema.UMVelocita)
+                popzgr.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.CentimetroAlSecondo, orl.UMSistema.UMVelocita)
                 popzgr.CoefValoriY = 100.0#
                 Dim ris As GeoIntSptVs.Risultati = m_int.IntSptVs.CalcolaVs(m_str, istr, m_spt(ispt), m_opz)
                 Dim metodi() As Geo.SptCorrelazioneVs = m_int.IntSptVs.ElencoMetodiAttivi()
@@ -775,7 +775,7 @@ Public NotInheritable Class GeoIntStrato
 
             popzgr.Origine = New G2dPunto(0, popzgr.Origine.y - 1.5 * popzgr.Altezza)
             If m_cpt.Count > 0 AndAlso icpt >= 0 AndAlso icpt <= m_cpt.Count - 1 AndAlso m_int.IntCptVsAttivo AndAlso m_int.IntCptVs.NumeroMetodiAttivi() > 0 AndAlso ncpt > 0 Then
-                popzgr.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.MetroAlSecondo, orl.UMSistema.UMVelocita)
+                popzgr.CoefValoriX = UMis.FattoreConversioneVelocita(UMis.UnitaVelocita.CentimetroAlSecondo, orl.UMSistema.UMVelocita)
                 popzgr.CoefValoriY = 100.0#
                 Dim ris As GeoIntCptVs.Risultati = m_int.IntCptVs.CalcolaVs(m_str, istr, m_cpt(icpt), m_opz)
                 Dim metodi() As Geo.CptCorrelazioneVs = m_int.IntCptVs.ElencoMetodiAttivi()
