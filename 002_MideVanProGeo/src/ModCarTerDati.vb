@@ -856,6 +856,8 @@ Imports [IS].Geotecnica
             ' è rimasto un solo strato. Lo elimina, svuotando tutto.
             m_min.Clear()
             m_str.StrSvuota()
+            SegnalaModifica()
+            ControllaDatoInserito()
         Else
             ' Esiste più di uno strato.
             ' Elimina lo strato.
@@ -1208,7 +1210,7 @@ Imports [IS].Geotecnica
     ' Copia opzioni per la statistica nelle opzioni di calcolo.
     '
     Public Sub IntOpzCopiaDatiStatistica(ByVal opi As GeoInterpretazione.OpzStatistica)
-        If Object.Equals(m_opi, opi) Then Exit Sub
+        If Object.Equals(m_opi.OpzioniStatistica, opi) Then Exit Sub
         ' A clone is stored, so the caller's object stays independent of the model.
         m_opi.OpzioniStatistica = opi.Clone
         SegnalaModifica()
@@ -1224,7 +1226,7 @@ Imports [IS].Geotecnica
     ' Copia opzioni di interpretazione nelle opzioni di calcolo (SPT).
     '
     Public Sub IntOpzCopiaDatiSpt(ByVal opi As GeoInterpretazione.OpzCalcoloSpt)
-        If Object.Equals(m_opi, opi) Then Exit Sub
+        If Object.Equals(m_opi.OpzioniSpt, opi) Then Exit Sub
         m_opi.OpzioniSpt = opi.Clone
         SegnalaModifica()
         ControllaDatoInserito()
@@ -1239,7 +1241,7 @@ Imports [IS].Geotecnica
     ' Copia opzioni di interpretazione nelle opzioni di calcolo (CPT).
     '
     Public Sub IntOpzCopiaDatiCpt(ByVal opi As GeoInterpretazione.OpzCalcoloCpt)
-        If Object.Equals(m_opi, opi) Then Exit Sub
+        If Object.Equals(m_opi.OpzioniCpt, opi) Then Exit Sub
         m_opi.OpzioniCpt = opi.Clone
         SegnalaModifica()
         ControllaDatoInserito()
