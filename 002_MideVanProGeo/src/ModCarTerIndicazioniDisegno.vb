@@ -539,43 +539,43 @@ Public Class ModCarTerIndicazioniDisegno
         If m_icpt <> my_obj.m_icpt Then Return False
         If m_ispt <> my_obj.m_ispt Then Return False
 
-        If m_dquz <> my_obj.m_dquz Then Return False
+        If Not Nullable.Equals(m_dquz, my_obj.m_dquz) Then Return False
 
-        If m_dstr <> my_obj.m_dstr Then Return False
-        If m_dstp <> my_obj.m_dstp Then Return False
-        If m_dstq <> my_obj.m_dstq Then Return False
-        If m_dstl <> my_obj.m_dstl Then Return False
-        If m_dstd <> my_obj.m_dstd Then Return False
+        If Not Nullable.Equals(m_dstr, my_obj.m_dstr) Then Return False
+        If Not Nullable.Equals(m_dstp, my_obj.m_dstp) Then Return False
+        If Not Nullable.Equals(m_dstq, my_obj.m_dstq) Then Return False
+        If Not Nullable.Equals(m_dstl, my_obj.m_dstl) Then Return False
+        If Not Nullable.Equals(m_dstd, my_obj.m_dstd) Then Return False
 
-        If m_dfal <> my_obj.m_dfal Then Return False
+        If Not Nullable.Equals(m_dfal, my_obj.m_dfal) Then Return False
 
-        If m_dtev <> my_obj.m_dtev Then Return False
+        If Not Nullable.Equals(m_dtev, my_obj.m_dtev) Then Return False
 
-        If m_dpst_n <> my_obj.m_dpst_n Then Return False
-        If m_dpst_n160 <> my_obj.m_dpst_n160 Then Return False
-        If m_dpst_cdrz <> my_obj.m_dpst_cdrz Then Return False
-        If m_dpst_cdrs <> my_obj.m_dpst_cdrs Then Return False
-        If m_dpst_cfiz <> my_obj.m_dpst_cfiz Then Return False
-        If m_dpst_cfis <> my_obj.m_dpst_cfis Then Return False
-        If m_dpst_csuz <> my_obj.m_dpst_csuz Then Return False
-        If m_dpst_csus <> my_obj.m_dpst_csus Then Return False
-        If m_dpst_cvsz <> my_obj.m_dpst_cvsz Then Return False
-        If m_dpst_cvss <> my_obj.m_dpst_cvss Then Return False
+        If Not Nullable.Equals(m_dpst_n, my_obj.m_dpst_n) Then Return False
+        If Not Nullable.Equals(m_dpst_n160, my_obj.m_dpst_n160) Then Return False
+        If Not Nullable.Equals(m_dpst_cdrz, my_obj.m_dpst_cdrz) Then Return False
+        If Not Nullable.Equals(m_dpst_cdrs, my_obj.m_dpst_cdrs) Then Return False
+        If Not Nullable.Equals(m_dpst_cfiz, my_obj.m_dpst_cfiz) Then Return False
+        If Not Nullable.Equals(m_dpst_cfis, my_obj.m_dpst_cfis) Then Return False
+        If Not Nullable.Equals(m_dpst_csuz, my_obj.m_dpst_csuz) Then Return False
+        If Not Nullable.Equals(m_dpst_csus, my_obj.m_dpst_csus) Then Return False
+        If Not Nullable.Equals(m_dpst_cvsz, my_obj.m_dpst_cvsz) Then Return False
+        If Not Nullable.Equals(m_dpst_cvss, my_obj.m_dpst_cvss) Then Return False
 
-        If m_dcpt_qc <> my_obj.m_dcpt_qc Then Return False
-        If m_dcpt_qt <> my_obj.m_dcpt_qt Then Return False
-        If m_dcpt_fs <> my_obj.m_dcpt_fs Then Return False
-        If m_dcpt_ft <> my_obj.m_dcpt_ft Then Return False
-        If m_dcpt_u <> my_obj.m_dcpt_u Then Return False
+        If Not Nullable.Equals(m_dcpt_qc, my_obj.m_dcpt_qc) Then Return False
+        If Not Nullable.Equals(m_dcpt_qt, my_obj.m_dcpt_qt) Then Return False
+        If Not Nullable.Equals(m_dcpt_fs, my_obj.m_dcpt_fs) Then Return False
+        If Not Nullable.Equals(m_dcpt_ft, my_obj.m_dcpt_ft) Then Return False
+        If Not Nullable.Equals(m_dcpt_u, my_obj.m_dcpt_u) Then Return False
 
-        If m_dcpt_cdrz <> my_obj.m_dcpt_cdrz Then Return False
-        If m_dcpt_cdrs <> my_obj.m_dcpt_cdrs Then Return False
-        If m_dcpt_cfiz <> my_obj.m_dcpt_cfiz Then Return False
-        If m_dcpt_cfis <> my_obj.m_dcpt_cfis Then Return False
-        If m_dcpt_csuz <> my_obj.m_dcpt_csuz Then Return False
-        If m_dcpt_csus <> my_obj.m_dcpt_csus Then Return False
-        If m_dcpt_cvsz <> my_obj.m_dcpt_cvsz Then Return False
-        If m_dcpt_cvss <> my_obj.m_dcpt_cvss Then Return False
+        If Not Nullable.Equals(m_dcpt_cdrz, my_obj.m_dcpt_cdrz) Then Return False
+        If Not Nullable.Equals(m_dcpt_cdrs, my_obj.m_dcpt_cdrs) Then Return False
+        If Not Nullable.Equals(m_dcpt_cfiz, my_obj.m_dcpt_cfiz) Then Return False
+        If Not Nullable.Equals(m_dcpt_cfis, my_obj.m_dcpt_cfis) Then Return False
+        If Not Nullable.Equals(m_dcpt_csuz, my_obj.m_dcpt_csuz) Then Return False
+        If Not Nullable.Equals(m_dcpt_csus, my_obj.m_dcpt_csus) Then Return False
+        If Not Nullable.Equals(m_dcpt_cvsz, my_obj.m_dcpt_cvsz) Then Return False
+        If Not Nullable.Equals(m_dcpt_cvss, my_obj.m_dcpt_cvss) Then Return False
 
         ' Single values are compared exactly, so factors that differ only by rounding make the
         ' objects unequal.
@@ -592,10 +592,10 @@ Public Class ModCarTerIndicazioniDisegno
 
     ''' <summary>
     ''' The operator delegates to Equals, so both check the same fields. A left operand that is
-    ''' Nothing always gives False.
+    ''' Nothing gives True only when the right operand is also Nothing.
     ''' </summary>
     Public Shared Operator =(ByVal a As ModCarTerIndicazioniDisegno, ByVal b As ModCarTerIndicazioniDisegno) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     ''' <summary>

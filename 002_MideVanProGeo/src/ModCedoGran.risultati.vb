@@ -913,11 +913,10 @@ Public Class ModCedoGranIndicazioniDisegno
 		Return (True)
 	End Function
 	''' <summary>
-	''' A Nothing left operand always gives False, even when b is also Nothing. Use Is Nothing to
-	''' test for null.
+	''' A Nothing left operand is equal only to a Nothing right operand.
 	''' </summary>
 	Public Shared Operator =(a As ModCedoGranIndicazioniDisegno, b As ModCedoGranIndicazioniDisegno) As Boolean
-		If a Is Nothing Then Return False
+		If a Is Nothing Then Return b Is Nothing
 		Return (a.Equals(b))
 	End Operator
 	Public Shared Operator <>(a As ModCedoGranIndicazioniDisegno, b As ModCedoGranIndicazioniDisegno) As Boolean
