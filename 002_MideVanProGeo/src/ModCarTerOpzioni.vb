@@ -891,7 +891,7 @@ Imports MideVan.UMis
         If m_dis_atmp <= 0 Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi molto piccoli non valido.", m_dis_atmp, 0, UMisGrandezza.Nessuna)
         End If
-        If m_dis_ignc <= 0 Then
+        If m_dis_ignc < 3 Then
             aee.ErroreNumeroOltreLimiteInf("Istogrammi: numero di classi per il raggruppamento dei dati non valido.", m_dis_ignc, 3, UMisGrandezza.Nessuna)
         End If
         ' Column-width coefficients (m_dis_cl*) and colours are not checked in this method.
