@@ -681,6 +681,8 @@ Public NotInheritable Class ModCedoEdo
         If (defmax - defmin) / dt > 10 Then
             dt = Mat.ArrotondaPerEccesso((defmax - defmin) / 10, 1)
         End If
+        ' With no settlement anywhere the scale spans one step, so it stays finite.
+        If defmax <= defmin Then defmax = defmin + dt
 
         'Calcolo del paasaggio in orizzontale dei cedimenti e al massimo ci vogliono 10 divisioni
         alli = New G2d.Allineamento(G2d.AllinOriz.Sinistra, G2d.AllinVert.Centro)
@@ -694,8 +696,8 @@ Public NotInheritable Class ModCedoEdo
 
         For a = 0 To b
             'Calcolo punti
-            p0 = New G2dPunto(x0 + sclt * (def0 + (def1 - def0) / b * a - defmin), zmax)
-            p1 = New G2dPunto(x0 + sclt * (def0 + (def1 - def0) / b * a - defmin), zmin)
+            p0 = New G2dPunto(x0 + sclt * (def0 + dt * a - defmin), zmax)
+            p1 = New G2dPunto(x0 + sclt * (def0 + dt * a - defmin), zmin)
             'Stile tratti
             dis.Stili.AttivaStileTratto(m_stt_dgg)
             'Stile retini
@@ -706,7 +708,7 @@ Public NotInheritable Class ModCedoEdo
             dis.Stili.AttivaStileTratto("Nascosto")
             'Stile retini
             dis.Stili.AttivaStileRetino("Nascosto")
-            dis.AggiungiCasellaTesto(p1.Traslato(-0.5 * (lar / (b + 1)), -0.5 * (lar / (b + 1))), lar / (b + 1), 0.5 * (lar / (b + 1)), String.Format("{0:N1}", def0 + (def1 - def0) / b * a), 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Black)
+            dis.AggiungiCasellaTesto(p1.Traslato(-0.5 * (lar / (b + 1)), -0.5 * (lar / (b + 1))), lar / (b + 1), 0.5 * (lar / (b + 1)), String.Format("{0:N1}", def0 + dt * a), 0, alli, Cad.MCAdattamento.Adatta, G2d.MarginiRett.Zero, String.Empty, Drawing.Color.Black)
         Next
 
         'Stile testi
