@@ -75,16 +75,16 @@ Partial NotInheritable Class ModCedoGran
         qmax = Mat.ArrotondaPerDifetto(qmax, 20.0)
         npa = Convert.ToInt32((qmax - sm) / 20.0)
         For i = 0 To npa
-            p0a = New G2dPunto(x0 + p1 * (sm + (qmax - sm) / npa * i - p0),
+            p0a = New G2dPunto(x0 + p1 * (sm + 20.0 * i - p0),
                                zmax + dzdis)
-            p1a = New G2dPunto(x0 + p1 * (sm + (qmax - sm) / npa * i - p0),
+            p1a = New G2dPunto(x0 + p1 * (sm + 20.0 * i - p0),
                                zmin + dzdis)
             dis.Stili.AttivaStileTratto(m_stt_dgg)
             dis.AggiungiSegmento(p0a, p1a,
                                  String.Empty, Color.Black)
             dis.Stili.AttivaStileTesto(m_ste_dg2)
             dis.AggiungiTesto(p1a.Traslato(0.0, -0.5 * dis.Stili.StileTesto(m_ste_dg2).Testo.Altezza),
-                              String.Format("{0:N0}", sm + (qmax - sm) / npa * i),
+                              String.Format("{0:N0}", sm + 20.0 * i),
                               0.0#, al, String.Empty, Color.Black)
         Next i
         '

@@ -515,13 +515,13 @@ Partial Public NotInheritable Class ModCedoGran
             ny = CInt((nma - nmi) / 5.0)
             For i As Int32 = 0 To ny
                 ' stile tratto dimensioni generali griglia
-                q1 = New G2dPunto(x0 + alf * (nmi + (nma - nmi) / ny * i - nmp), zmax + dzdis)
-                q2 = New G2dPunto(x0 + alf * (nmi + (nma - nmi) / ny * i - nmp), zmin + dzdis)
+                q1 = New G2dPunto(x0 + alf * (nmi + 5.0 * i - nmp), zmax + dzdis)
+                q2 = New G2dPunto(x0 + alf * (nmi + 5.0 * i - nmp), zmin + dzdis)
                 dis.Stili.AttivaStileTratto(m_stt_dgg)
                 dis.AggiungiSegmento(q1, q2, "", Color.Black)
                 dis.Stili.AttivaStileTesto(m_ste_dg2)
                 ' Value labels sit half a text height below the bottom border.
-                dis.AggiungiTesto(q2.Traslato(0.0, -0.5F * dis.Stili.StileTesto(m_ste_dg2).Testo.Altezza), String.Format("{0:N0}", nmi + (nma - nmi) / ny * i), 0.0, alli, "", Color.Black)
+                dis.AggiungiTesto(q2.Traslato(0.0, -0.5F * dis.Stili.StileTesto(m_ste_dg2).Testo.Altezza), String.Format("{0:N0}", nmi + 5.0 * i), 0.0, alli, "", Color.Black)
             Next i
             ' indicazioni asse z
             alli = New G2d.Allineamento(AllinOriz.Destra, AllinVert.Centro)
