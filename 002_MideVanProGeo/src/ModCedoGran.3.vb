@@ -179,7 +179,7 @@ Partial Public NotInheritable Class ModCedoGran
                 If lb <= 1 Then
                     r.RBerIr = 0.609
                 ElseIf lb <= 2 Then
-                    r.RBerIr = 0.609 + (lb - 1) * (0.689 - 0.609) / 1
+                    r.RBerIr = 0.609 + (lb - 1) * (0.698 - 0.609) / 1
                 ElseIf lb <= 5 Then
                     r.RBerIr = 0.698 + (lb - 2) * (0.748 - 0.698) / 3
                 ElseIf lb <= 10 Then
