@@ -1335,8 +1335,8 @@ Imports System.Xml
     ' touched, so a new writer version must be added here as well.
     If rdr.Value <> "1.0" AndAlso rdr.Value <> "2.0" AndAlso rdr.Value <> "3.0" Then Throw New ErrXmlConvVersioneException("ModCedoGranDati", rdr.Value)
     ' The version is parsed as a number so the branches below can compare ranges. For example,
-    ' "2.0" gives 2, which takes the attribute loop for versions above 1 but still builds the
-    ' foundation soil instead of reading the stratigraphy.
+    ' "2.0" gives 2, which takes the attribute loop for versions above 1 and reads the
+    ' stratigraphy.
     Dim ver As Double = XmlConvert.ToDouble(rdr.Value)
 
     ' These three are reset to the defaults before the attributes are read. A version 1 file has
@@ -1405,7 +1405,7 @@ Imports System.Xml
     End While
 
     'Legge i dati.
-    If ver <= 2 Then
+    If ver <= 1 Then
       'Prima versione : i dati dello strato di fondazione non erano salvati ma erano aggiunti sul momento
       'per il calcolo.
       Dim tf As New ModCedoGran.ModTerrenoFond() : tf.CopiaDatiInStr(Me.m_str)
