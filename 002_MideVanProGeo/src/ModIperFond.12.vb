@@ -380,16 +380,17 @@ Partial Public NotInheritable Class ModIperFond
         End Function
         Public Function Clone() As ModCaso
             Dim res As ModCaso = DirectCast(Me.MemberwiseClone(), ModCaso)
+            res.m_fa = Me.m_fa.Clone
             res.m_ft = Me.m_ft.Clone
             res.m_ff = Me.m_ff.Clone
             res.m_fe = Me.m_fe.Clone
-            Me.m_sol_nome = New List(Of String)(res.m_sol_nome.Count)
-            For i As Integer = 0 To res.m_sol_nome.Count - 1
-                Me.m_sol_nome.Add(res.m_sol_nome(i))
+            res.m_sol_nome = New List(Of String)(Me.m_sol_nome.Count)
+            For i As Integer = 0 To Me.m_sol_nome.Count - 1
+                res.m_sol_nome.Add(Me.m_sol_nome(i))
             Next
-            Me.m_sol_val = New List(Of SdcSestettoSol)(res.m_sol_val.Count)
-            For i As Integer = 0 To res.m_sol_val.Count - 1
-                Me.m_sol_val.Add(res.m_sol_val(i).Clone)
+            res.m_sol_val = New List(Of SdcSestettoSol)(Me.m_sol_val.Count)
+            For i As Integer = 0 To Me.m_sol_val.Count - 1
+                res.m_sol_val.Add(Me.m_sol_val(i).Clone)
             Next
             Return res
         End Function
