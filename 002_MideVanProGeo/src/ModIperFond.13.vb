@@ -321,7 +321,7 @@ Partial Public NotInheritable Class ModIperFond
         ''' This delegates to Equals, so the same exact comparison applies.
         ''' </summary>
         Public Overloads Shared Operator =(ByVal a As RisEquilibrioRett, ByVal b As RisEquilibrioRett) As Boolean
-            If a Is Nothing Then Return False
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 
@@ -857,7 +857,7 @@ Partial Public NotInheritable Class ModIperFond
         End Function
 
         Public Overloads Shared Operator =(ByVal a As RisEquilibrioCirc, ByVal b As RisEquilibrioCirc) As Boolean
-            If a Is Nothing Then Return False
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 
@@ -1037,11 +1037,11 @@ Partial Public NotInheritable Class ModIperFond
         Public Shadows Function Clone() As RisEquilibrio
             Dim altro As RisEquilibrio = DirectCast(MemberwiseClone(), RisEquilibrio)
             '----------------------------------------------------------------------
-            m_ver = Nothing
-            If altro.m_ver IsNot Nothing Then m_ver = altro.m_ver.Clone()
+            altro.m_ver = Nothing
+            If m_ver IsNot Nothing Then altro.m_ver = m_ver.Clone()
 
-            m_vec = Nothing
-            If altro.m_vec IsNot Nothing Then m_vec = altro.m_vec.Clone()
+            altro.m_vec = Nothing
+            If m_vec IsNot Nothing Then altro.m_vec = m_vec.Clone()
 
             Return altro
             '----------------------------------------------------------------------
