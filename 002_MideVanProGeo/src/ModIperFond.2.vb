@@ -255,15 +255,16 @@ Partial Public NotInheritable Class ModIperFond
       '''''Metto le falde
       For i As Integer = 0 To m_d.Stratigrafia.FalNumero - 1
         If Not m_d.Stratigrafia.Falda(i).Attiva Then Continue For
+        If m_d.Stratigrafia.Falda(i).z0 <= m_d.Stratigrafia.Falda(i).z1 Then Continue For
         If m_d.Stratigrafia.Falda(i).z0 <= m_ddi_zmin - 28 Then Continue For
 
         If m_d.Stratigrafia.Falda(i).z1 >= m_d.Stratigrafia.ZCampagna() Then
           Dim defprimav, defprimad, defultimav, defultimad As G2dPunto
 
-          m_d.Stratigrafia.FalIntersecaInf(i, New G2dPunto(cpp.x - 0.5 * bx - 28, cpp.z), G2dVettore.VersoreJy, defprimav)
-          m_d.Stratigrafia.FalIntersecaInf(i, New G2dPunto(cpp.x + 0.5 * bx + 28, cpp.z), G2dVettore.VersoreJy, defprimad)
-          m_d.Stratigrafia.FalIntersecaSup(i, New G2dPunto(cpp.x + 0.5 * bx + 28, cpp.z), G2dVettore.VersoreJy, defultimad)
-          m_d.Stratigrafia.FalIntersecaSup(i, New G2dPunto(cpp.x - 0.5 * bx - 28, cpp.z), G2dVettore.VersoreJy, defultimav)
+          m_d.Stratigrafia.FalIntersecaInf(i, New G2dPunto(cpp.x - 0.5 * by - 28, cpp.z), G2dVettore.VersoreJy, defprimav)
+          m_d.Stratigrafia.FalIntersecaInf(i, New G2dPunto(cpp.x + 0.5 * by + 28, cpp.z), G2dVettore.VersoreJy, defprimad)
+          m_d.Stratigrafia.FalIntersecaSup(i, New G2dPunto(cpp.x + 0.5 * by + 28, cpp.z), G2dVettore.VersoreJy, defultimad)
+          m_d.Stratigrafia.FalIntersecaSup(i, New G2dPunto(cpp.x - 0.5 * by - 28, cpp.z), G2dVettore.VersoreJy, defultimav)
 
           Dim polfal As New G2dPoligono(4)
           polfal.Vertice(0) = defprimav.Traslato(m_ddi_pl_x1 + m_ddi_pl_y0, m_ddi_pl_dy)
