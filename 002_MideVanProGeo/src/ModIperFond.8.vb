@@ -172,9 +172,9 @@ Partial Public NotInheritable Class ModIperFond
                                 sest = SollecitazioniTotaliEqu(cas, i, True)
                                 Dim axrsot As G3dVettore = sest.RisultanteMomenti(pol, m_d.FonCentro)
                                 axrsot.Versore()
-                                Dim axxsot As G3dVettore = axr.Ruotato(Math.PI / 2, G3dVettore.VersoreKz)
-                                Dim pext1sot As G3dPunto = m_d.FonCentro - 0.5 * m_d.FonCerDiametro * axx
-                                Dim pext2sot As G3dPunto = m_d.FonCentro + 0.5 * m_d.FonCerDiametro * axx
+                                Dim axxsot As G3dVettore = axrsot.Ruotato(Math.PI / 2, G3dVettore.VersoreKz)
+                                Dim pext1sot As G3dPunto = m_d.FonCentro - 0.5 * m_d.FonCerDiametro * axxsot
+                                Dim pext2sot As G3dPunto = m_d.FonCentro + 0.5 * m_d.FonCerDiametro * axxsot
                                 Dim mribsot As Double
                                 Dim mstasot As Double
                                 Geo.EquilibrioRibaltamento(sest, pol, axrsot, pext1sot, pext2sot, feq, mribsot, mstasot)
