@@ -285,23 +285,23 @@ Partial Public NotInheritable Class ModIperFond
     ' Both correctness flags stay False when the case has no bearing check
     ' (Geo.Comportamento.Nessuno). Otherwise they read bearing (DatiCapPort) and sliding
     ' (DatiResScor) for the chosen load, from the drained or undrained result set that matches
-    ' m_ddi_nondr.
+    ' m_ddi_nondr, and stay False when that set is missing.
     If (Not m_d.CasTipoVerificaGeo(m_ddi_icas) = Geo.Comportamento.Nessuno) Then
       '
       Select Case m_d.Fondazione.Forma
         Case G2d.Forma.Rettangolare
-          If (Not m_ddi_nondr) Then
+          If (Not m_ddi_nondr AndAlso m_r.Portate(m_ddi_icas).DatiFondSupVerDrenRett IsNot Nothing) Then
             m_ddi_cecv = m_r.Portate(m_ddi_icas).DatiFondSupVerDrenRett.DatiCapPort(m_ddi_isol).CalcoloEseguitoCorrettamente
             m_ddi_cech = m_r.Portate(m_ddi_icas).DatiFondSupVerDrenRett.DatiResScor(m_ddi_isol).CalcoloEseguitoCorrettamente
-          Else
+          ElseIf (m_ddi_nondr AndAlso m_r.Portate(m_ddi_icas).DatiFondSupVerNonDrenRett IsNot Nothing) Then
             m_ddi_cecv = m_r.Portate(m_ddi_icas).DatiFondSupVerNonDrenRett.DatiCapPort(m_ddi_isol).CalcoloEseguitoCorrettamente
             m_ddi_cech = m_r.Portate(m_ddi_icas).DatiFondSupVerNonDrenRett.DatiResScor(m_ddi_isol).CalcoloEseguitoCorrettamente
           End If
         Case G2d.Forma.Circolare
-          If (Not m_ddi_nondr) Then
+          If (Not m_ddi_nondr AndAlso m_r.Portate(m_ddi_icas).DatiFondSupVerDrenCirc IsNot Nothing) Then
             m_ddi_cecv = m_r.Portate(m_ddi_icas).DatiFondSupVerDrenCirc.DatiCapPort(m_ddi_isol).CalcoloEseguitoCorrettamente
             m_ddi_cech = m_r.Portate(m_ddi_icas).DatiFondSupVerDrenCirc.DatiResScor(m_ddi_isol).CalcoloEseguitoCorrettamente
-          Else
+          ElseIf (m_ddi_nondr AndAlso m_r.Portate(m_ddi_icas).DatiFondSupVerNonDrenCirc IsNot Nothing) Then
             m_ddi_cecv = m_r.Portate(m_ddi_icas).DatiFondSupVerNonDrenCirc.DatiCapPort(m_ddi_isol).CalcoloEseguitoCorrettamente
             m_ddi_cech = m_r.Portate(m_ddi_icas).DatiFondSupVerNonDrenCirc.DatiResScor(m_ddi_isol).CalcoloEseguitoCorrettamente
           End If
