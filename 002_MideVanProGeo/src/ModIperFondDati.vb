@@ -1536,6 +1536,7 @@ Public NotInheritable Class ModIperFondDati
         If m_str.StrNumero <= 1 Then
             ' sotto-caso speciale
             m_str.StrSvuota()
+            SegnalaModifica()
         Else
             ' caso generale
             m_str.StrElimina(i)
@@ -2787,7 +2788,7 @@ Public NotInheritable Class ModIperFondDati
             imp.m_cas.Add(cas.Clone)
         Next
 
-        m_mccpd = m_mccpd.Clone
+        imp.m_mccpd = m_mccpd.Clone
 
         Return imp
 

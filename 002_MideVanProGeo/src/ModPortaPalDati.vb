@@ -1106,12 +1106,12 @@ Public NotInheritable Class ModPortaPalDati
         ' With one layer or none, removing any index empties the stratigraphy and all three method
         ' lists, whatever i is.
         If Me.m_str.StrNumero <= 1 Then
-            ' The method lists are cleared together with the layers so that they stay aligned. The
-            ' call signals no change.
+            ' The method lists are cleared together with the layers so that they stay aligned.
             Me.m_str.StrSvuota()
             Me.m_mqb.Clear()
             Me.m_mqs.Clear()
             Me.m_mtr.Clear()
+            SegnalaModifica()
             Exit Sub
         End If
         Me.m_str.StrElimina(i)
