@@ -265,7 +265,7 @@ Public NotInheritable Class ModIperFondRisultati
                     If Not m_por(icas).DatiFondSupVerNonDrenCirc.DatiCapPort(icond).CalcoloEseguitoCorrettamente Then Return Nothing
                     Return m_por(icas).DatiFondSupVerNonDrenCirc.DatiCapPort(icond).VerFs
                 Case Else
-                    Return 0
+                    Return Nothing
             End Select
         Else
             Select Case m_d.Fondazione.Forma
@@ -450,7 +450,7 @@ Public NotInheritable Class ModIperFondRisultati
                     If Not m_por(icas).DatiFondSupVerNonDrenCirc.DatiResScor(icond).CalcoloEseguitoCorrettamente Then Return Nothing
                     Return m_por(icas).DatiFondSupVerNonDrenCirc.DatiResScor(icond).VerFs
                 Case Else
-                    Return 0
+                    Return Nothing
             End Select
         Else
             Select Case m_d.Fondazione.Forma
