@@ -1786,9 +1786,17 @@ Public NotInheritable Class ModPaliElas
         t.ConvertiDaXml(rdr, ns_uri)
         m_ter.Add(t)
       Next
-      ' Names exist only in the 2.0 layout; with 1.0 the name list is not read.
+      ' Names exist only in the 2.0 layout; with 1.0 default names are generated instead.
+      m_ncc.Numero = n
+      If (vers <> "2.0") Then
+        For i As Integer = 0 To n - 1
+          m_ncc.Elemento(i) = String.Empty
+        Next
+        For i As Integer = 0 To n - 1
+          m_ncc.Elemento(i) = GeneraNome()
+        Next
+      End If
       If (vers = "2.0") Then
-        m_ncc.Numero = n
         For i As Integer = 0 To n - 1
           ' Leggo il nodo che mi interessa (saltando ad es. eventuali nodi di commento)
           While (rdr.NodeType <> Xml.XmlNodeType.Element)

@@ -1028,11 +1028,11 @@ Imports System.Xml
                 m_ses.Add(s)
             Next
 
+            ' The name list is resized to nt, also for 1.0 where no names are read, so that the
+            ' two lists keep the same length.
+            m_ncc.Numero = nt
             ' legge i nomi delle condizioni di carico (versione 2.0)
             If v_versione = "2.0" Then
-                ' The name list is resized to nt before it is filled. From here until the loop
-                ' ends, the two lists have the same length.
-                m_ncc.Numero = nt
                 For i = 0 To nt - 1
                     ' cerca un elemento
                     Do Until rdr.NodeType = XmlNodeType.Element
