@@ -196,7 +196,7 @@ Partial Public NotInheritable Class ModPortaPal
             Else
                ' For example, m_ddi_larstdx = 10 gives a box 7 wide spanning x1 - 8.5 to x1 - 1.5.
                larg = 0.7 * Me.m_ddi_larstdx
-               PT = New G2dPunto(P2.x, 0.5 * (P1.Y + P3.Y))
+               PT = New G2dPunto(P2.x, 0.5 * (P2.Y + P3.Y))
                PT = PT.Traslato(-0.15 * Me.m_ddi_larstdx - larg, -0.5 * h)
             End If
 
