@@ -711,18 +711,19 @@ Partial NotInheritable Class ModPortaPal
         Public Shadows Function Clone() As ModCaso
             Dim cso = DirectCast(Me.MemberwiseClone, ModCaso)
 
+            cso.m_fa = m_fa.Clone
             cso.m_ft = m_ft.Clone
             cso.m_fi = m_fi.Clone
             cso.m_fp = m_fp.Clone
 
-            m_sol_nome = New List(Of String)(cso.m_sol_nome.Count)
-            For i As Integer = 0 To cso.m_sol_nome.Count - 1
-                m_sol_nome.Add(cso.m_sol_nome(i))
+            cso.m_sol_nome = New List(Of String)(m_sol_nome.Count)
+            For i As Integer = 0 To m_sol_nome.Count - 1
+                cso.m_sol_nome.Add(m_sol_nome(i))
             Next i
 
-            m_sol_nor = New List(Of Double)(cso.m_sol_nor.Count)
-            For i As Integer = 0 To cso.m_sol_nor.Count - 1
-                m_sol_nor.Add(cso.m_sol_nor(i))
+            cso.m_sol_nor = New List(Of Double)(m_sol_nor.Count)
+            For i As Integer = 0 To m_sol_nor.Count - 1
+                cso.m_sol_nor.Add(m_sol_nor(i))
             Next i
 
             Return cso
