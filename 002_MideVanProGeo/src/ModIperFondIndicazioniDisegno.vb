@@ -86,9 +86,8 @@ Public Class ModIperFondIndicazioniDisegno
     End Function
 
     Public Overloads Shared Operator =(a As ModIperFondIndicazioniDisegno, b As ModIperFondIndicazioniDisegno) As Boolean
-        ' A Nothing left side always gives False, even when b is also Nothing. So two Nothing
-        ' references compare unequal, and <> reports them as different.
-        If a Is Nothing Then Return False
+        ' A Nothing left side is equal only to a Nothing right side, without calling Equals.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 

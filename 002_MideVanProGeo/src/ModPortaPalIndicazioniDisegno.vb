@@ -103,9 +103,9 @@ Public Class ModPortaPalIndicazioniDisegno
   ''' <param name="b">Seconda indicazione da confrontare.</param>
   ''' <returns>Vero se i due sono uguali.</returns>
   Public Shared Operator =(ByVal a As ModPortaPalIndicazioniDisegno, ByVal b As ModPortaPalIndicazioniDisegno) As Boolean
-    ' A Nothing left operand gives False without calling Equals. Otherwise the result follows
-    ' the overridden Equals.
-    If a Is Nothing Then Return False
+    ' A Nothing left operand is equal only to a Nothing right operand, without calling Equals.
+    ' Otherwise the result follows the overridden Equals.
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
 

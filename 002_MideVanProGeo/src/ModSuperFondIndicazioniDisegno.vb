@@ -81,11 +81,11 @@ Public Class ModSuperFondIndicazioniDisegno
     End Function
 
     ''' <summary>
-    ''' A null left operand gives False even when the right one is null too, so Nothing = Nothing is
-    ''' False and Nothing &lt;&gt; Nothing is True.
+    ''' A null left operand is equal only to a null right operand, so Nothing = Nothing is True
+    ''' and Nothing &lt;&gt; Nothing is False.
     ''' </summary>
     Public Shared Shadows Operator =(ByVal a As ModSuperFondIndicazioniDisegno, ByVal b As ModSuperFondIndicazioniDisegno) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
