@@ -901,9 +901,9 @@ Imports MideVan.UMis
         If m_dis_dpcs <= 0 Then
             aee.ErroreNumeroOltreLimiteInf("Diagrammi densità probabilità: coefficiente per spessore tratto grafici non valido.", m_dis_dpcs, 0, UMisGrandezza.Nessuna)
         End If
-        ' The accepted range is 0.1 inclusive up to 1000 exclusive. For example, 0.1 and 999.9
-        ' pass, while 0.09 and 1000 are reported.
-        If m_cal_dzmax < 0.1 Or m_cal_dzmax >= 1000 Then
+        ' The accepted range is 0.1 to 1000, both inclusive, as in the parameter tree. For example,
+        ' 0.1 and 1000 pass, while 0.09 and 1000.1 are reported.
+        If m_cal_dzmax < 0.1 Or m_cal_dzmax > 1000 Then
             aee.ErroreNumeroOltreLimiti("Interasse massimo di calcolo non valido.", m_cal_dzmax, 0.1, 1000, UMisGrandezza.Lunghezza)
         End If
 

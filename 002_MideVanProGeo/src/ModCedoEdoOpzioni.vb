@@ -274,9 +274,9 @@ Public NotInheritable Class ModCedoEdoOpzioni
         If m_dis_atri <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per altezza testi risultati non valida.", m_dis_atri, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         If m_dis_stst <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per spessore tratto strati non valido.", m_dis_stst, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
         If m_dis_dtst <= 0 Then aee.ErroreNumeroOltreLimiteInf("Coefficiente per dimensione tratteggi strati non valida.", m_dis_dtst, 0, UMisGrandezza.Nessuna, Err.LivelloErrore.Critico)
-        ' Both limits are exclusive here. A value of exactly 0.1 or exactly 1000 is reported,
-        ' while the default of 10 passes.
-        If m_cal_dzmin <= 0.1 Or m_cal_dzmin >= 1000 Then aee.ErroreNumeroOltreLimiti("Interasse minimo di calcolo non valido.", m_cal_dzmin, 1 / 10, 1000, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico) 'Differenza minima tra le quote.
+        ' Both limits are inclusive, as in the parameter tree. A value of exactly 0.1 or exactly
+        ' 1000 passes, as does the default of 10; 0.09 and 1000.1 are reported.
+        If m_cal_dzmin < 0.1 Or m_cal_dzmin > 1000 Then aee.ErroreNumeroOltreLimiti("Interasse minimo di calcolo non valido.", m_cal_dzmin, 1 / 10, 1000, UMisGrandezza.Lunghezza, Err.LivelloErrore.Critico) 'Differenza minima tra le quote.
     End Sub
 
     ''' <summary>

@@ -637,7 +637,7 @@ Public NotInheritable Class ModPortaPalOpzioni
     "Coefficiente per altezza testi nomi diagrammi non valida.", _
     m_dis_atnd, 0, UMisGrandezza.Nessuna, LivelloErrore.Normale)
     ' Calcolo
-    If m_cal_dzmax < 0.1 Or m_cal_dzmax >= 1000 Then aee.ErroreNumeroOltreLimiti( _
+    If m_cal_dzmax < 0.1 Or m_cal_dzmax > 1000 Then aee.ErroreNumeroOltreLimiti( _
     "Interasse massimo di calcolo non valido.", _
     m_cal_dzmax, 0.1, 1000, UMisGrandezza.Lunghezza, LivelloErrore.Normale)
     ' Allowed range is 0 < value <= 1. For example, 0 and 1.2 are reported, while 1.0 is accepted.
