@@ -135,7 +135,7 @@ Partial Public NotInheritable Class ModSpintaMuro
             'Spinta dinamica del terreno
             For k = 0 To m_r.VsTdina.Length - 1
                 If m_r.VsTdina(k).y > m_r.GmMmp1.Punto(0).y Then
-                    If m_r.VsTdina(k).y < m_r.GmMmp0.Punto(0).y Then
+                    If m_r.VsTdina(k).y < m_r.GmMmp0.Punto(1).y Then
                         If Not m_r.VsTdina(k).Nullo Then
                             If m_d.Metodo = ModSpintaMuro.ModMetodo.En1997p1 Then
                                 f1 = New G2dVettApp(m_r.VsTdina(k), m_d.DatiEC7.GammaGs)
