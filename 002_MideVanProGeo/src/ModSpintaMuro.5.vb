@@ -192,7 +192,7 @@ Partial Public NotInheritable Class ModSpintaMuro
 
         lmax = 0.0#
         If m_r.VsTstata.Length > 0 Then
-            lmin = m_r.VsTdina(0).Modulo / m_r.GmAspa.Vettore(0).Modulo
+            lmin = m_r.VsTstata(0).Modulo / m_r.GmAspa.Vettore(0).Modulo
             lmax = lmin
             For i = 1 To m_r.VsTstata.Length - 1
                 l = m_r.VsTstata(i).Modulo / m_r.GmAspa.Vettore(i).Modulo
