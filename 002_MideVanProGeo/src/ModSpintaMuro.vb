@@ -207,7 +207,6 @@ Partial Public NotInheritable Class ModSpintaMuro
                 ' doubles it.
                 beta *= Me.m_d.Stratigrafia.Strato(s).Terra.Gt / (Me.m_d.Stratigrafia.Strato(s).Terra.Gt - Me.m_d.Stratigrafia.Falda(0).Fluido.Gw)
             End If
-            beta = Tan(beta)
             Dim ka As Double
             ' This method and CalcolaSpinAttMet3 always apply wall friction, whatever
             ' Muro.RuotaPiede says.
@@ -250,7 +249,6 @@ Partial Public NotInheritable Class ModSpintaMuro
                     beta *= Me.m_d.Stratigrafia.Strato(s).Terra.Gd / (Me.m_d.Stratigrafia.Strato(s).Terra.Gt - Me.m_d.Stratigrafia.Falda(0).Fluido.Gw)
                 End If
             End If
-            beta = Tan(beta)
             incl = fid * Me.m_d.StrRappAttrito
             ka = NorEC8p5v2001.CalcolaKa(fid, 90.0! - imur, Me.m_d.Stratigrafia.StrInclinazione, incl, beta)
             std = sto.TensSigma1v(z) * ka * (1.0! + Me.m_d.DatiEC8.Kv)
