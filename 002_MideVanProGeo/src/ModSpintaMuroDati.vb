@@ -183,7 +183,11 @@ Imports System.Xml
       Return m_dzsp
     End Get
     Set(ByVal value As Double)
-      m_dzsp = value
+      If m_dzsp <> value Then
+        m_dzsp = value
+        SegnalaModifica()
+        ControllaDatoInserito()
+      End If
     End Set
   End Property
 
@@ -192,7 +196,11 @@ Imports System.Xml
       Return m_lsp
     End Get
     Set(ByVal value As Double)
-      m_lsp = value
+      If m_lsp <> value Then
+        m_lsp = value
+        SegnalaModifica()
+        ControllaDatoInserito()
+      End If
     End Set
   End Property
 
@@ -1487,8 +1495,7 @@ Imports System.Xml
       Return False
     End If
 
-    ' m_dzsp and m_lsp take part in equality even though their setters do not mark the data as
-    ' modified.
+    ' m_dzsp and m_lsp take part in equality, and their setters mark the data as modified.
     If m_dzsp <> dat.m_dzsp Then Return False
     If m_lsp <> dat.m_lsp Then Return False
 
