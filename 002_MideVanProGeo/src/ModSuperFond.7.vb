@@ -322,22 +322,27 @@ Partial Public NotInheritable Class ModSuperFond
     Friend Function SottoSpintaIdraulica(ByVal tef As ModSuperFond.ModTerrenoFond, ByVal cgf As Double) As G2dVettApp
 
       ' With no water table, or with uplift disabled, the result is a zero vector. That same zero
-      ' is returned when the water level lies below the subgrade bottom (z0 - sa).
+      ' is returned when the water level lies below the lowest point of the subgrade bottom.
       If Not tef.FaldaAttiva Or Not tef.FaldaSottoSpinta Then
         Return G2dVettApp.Zero
-      ElseIf tef.FaldaQuota < m_z0 - m_sa Then
+      ElseIf tef.FaldaQuota < ZminSot() Then
         Return G2dVettApp.Zero
       End If
 
       ' Punti e pressioni
       Dim pSIS As G2dPunto = PuntoInferioreSinistroSot()
       Dim pDES As G2dPunto = PuntoInferioreDestroSot()
-      ' Pressures are taken at the subgrade bottom corners. On an inclined base the right corner
+      ' When the water level lies between the two corners, only the submerged part of the base
+      ' is used: the left point is moved to where the water level meets the base.
+      If tef.FaldaQuota < pSIS.y Then
+        pSIS = New G2dPunto(pDES, New G2dVettore(pDES, pSIS), (tef.FaldaQuota - pDES.y) / (pSIS.y - pDES.y))
+      End If
+      ' Pressures are taken at the ends of the submerged base. On an inclined base the right corner
       ' is the deeper one, so pnDES is the larger value.
       Dim pnSIS As Double = tef.TensPressNeut(pSIS.y, cgf)
       Dim pnDES As Double = tef.TensPressNeut(pDES.y, cgf)
       Dim LL As Double = Math.Sqrt(G2d.DistanzaPuntoPunto2(pSIS, pDES))
-      ' Sx is the trapezoid of neutral pressures between the two bottom corners of the subgrade,
+      ' Sx is the trapezoid of neutral pressures between the two ends of the submerged base,
       ' times the strip length ly.
       Dim Sx As Double = m_ly * LL * 0.5 * (pnSIS + pnDES)
 
@@ -919,10 +924,10 @@ Partial Public NotInheritable Class ModSuperFond
 
       ' Lettura elementi interni: vettore dei nomi
       ' ------------------------------------------
-      If num_ver = "2.0" Then
+      ' Resize the names to match the triples read.
+      m_ncc.Numero = nt
 
-        ' Resize the names to match the triples read.
-        m_ncc.Numero = nt
+      If num_ver = "2.0" Then
 
         For i As Integer = 0 To nt - 1
 
