@@ -1124,7 +1124,7 @@ Public NotInheritable Class ModSuperFondDati
 #Region "Metodi pubblici per impostare ai valori predefiniti le norme - Normativa NTC18"
 
   Public Sub DatiNTC18ImpostaSluAppr2(opsos As Boolean)
-    m_nor_NTC18.ImpostaSluAppr2(False)
+    m_nor_NTC18.ImpostaSluAppr2(opsos)
 
     Me.SegnalaModifica()
     ControllaDatoInserito()
