@@ -69,9 +69,11 @@ Public Class LegAst
         '
         '  caricamento sollecitazioni aste
         '
+        Dim filbin As IO.FileStream = Nothing
+        Dim binlet As IO.BinaryReader = Nothing
         Try
-            Dim filbin As New IO.FileStream(nombin, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim binlet As New IO.BinaryReader(filbin)
+            filbin = New IO.FileStream(nombin, IO.FileMode.Open, IO.FileAccess.Read)
+            binlet = New IO.BinaryReader(filbin)
 
             Dim j, k, i, numele, nroval As Integer
             nroast = binlet.ReadInt32
@@ -116,6 +118,8 @@ Public Class LegAst
             binlet.Close()
             filbin.Close()
         Catch ex As Exception
+            If binlet IsNot Nothing Then binlet.Close()
+            If filbin IsNot Nothing Then filbin.Close()
             MsgBox("Errore nella lettura del file " + nombin + Chr(13) + "Try: " + ex.Message, MsgBoxStyle.Exclamation, TITOLOMSG)
             ritorno = 0
             Exit Sub
