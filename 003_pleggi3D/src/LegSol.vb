@@ -24,7 +24,7 @@ Public Class LegSol
         ' determinazione del numero di valori
         '
         Try
-            Dim filbin As New IO.FileStream(nombin, IO.FileMode.Open, IO.FileAccess.Read)
+            Using filbin As New IO.FileStream(nombin, IO.FileMode.Open, IO.FileAccess.Read)
             Dim binlet As New IO.BinaryReader(filbin)
             '
             Dim inizio, i As Integer
@@ -50,12 +50,13 @@ Public Class LegSol
                     binlet.ReadBytes(13 * 4)
                 Next i
             Next j
-            ' / yields a Double, and assigning it to an Integer rounds to nearest with halves to
-            ' even. 10 kept records over 4 slots give 2.5, stored as 2.
-            nronod = nronod / nroses
+            ' Integer division rounded up, so nronod * nroses covers every kept record.
+            ' 10 kept records over 4 slots give 3.
+            nronod = (nronod + nroses - 1) \ nroses
 
             binlet.Close()
             filbin.Close()
+            End Using
         Catch ex As Exception
             MsgBox("Errore in lettura del file " + nombin + Chr(13) + "Try: " + ex.Message, MsgBoxStyle.Exclamation, TITOLOMSG)
             ritorno = 0
@@ -65,7 +66,7 @@ Public Class LegSol
         '  caricamento sollecitazioni
         '
         Try
-            Dim filbin As New IO.FileStream(nombin, IO.FileMode.Open, IO.FileAccess.Read)
+            Using filbin As New IO.FileStream(nombin, IO.FileMode.Open, IO.FileAccess.Read)
             Dim binlet As New IO.BinaryReader(filbin)
 
             Dim i, numele As Integer
@@ -82,8 +83,9 @@ Public Class LegSol
                     nomnod(nronod + 1) = binlet.ReadInt32
                     If nomnod(nronod + 1) > 0 Then
                         nronod = nronod + 1
-                        ' nomele stores the slot index i within the group.
-                        nomele(nronod) = i
+                        ' nomele stores the group index j, punses the slot index i within the group.
+                        nomele(nronod) = j
+                        punses(nronod) = i
                         binlet.ReadBytes(4)
                         sxx(nronod) = binlet.ReadDouble
                         syy(nronod) = binlet.ReadDouble
@@ -100,6 +102,7 @@ Public Class LegSol
 
             binlet.Close()
             filbin.Close()
+            End Using
         Catch ex As Exception
             MsgBox("Errore nella lettura del file " + nombin + Chr(13) + "Try: " + ex.Message, MsgBoxStyle.Exclamation, TITOLOMSG)
             ritorno = 0
