@@ -22,12 +22,14 @@ Public Class LegSpo
         ritorno = 1
         Call utl.Utili_private.ComponiNomeFileBin(dirlav, "defo", nome, nombin, tipo)
         Dim nroreg, nroval As Integer
+        Dim filbin As IO.FileStream = Nothing
+        Dim binlet As IO.BinaryReader = Nothing
         '
         ' determinazione del numero di valori
         '
         Try
-            Dim filbin As New IO.FileStream(nombin, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim binlet As New IO.BinaryReader(filbin)
+            filbin = New IO.FileStream(nombin, IO.FileMode.Open, IO.FileAccess.Read)
+            binlet = New IO.BinaryReader(filbin)
             '
             Dim inizio, i As Integer
             ' The header is 56 bytes: group count, 4 skipped, slots per group, 4 skipped, a
@@ -53,12 +55,14 @@ Public Class LegSpo
                     binlet.ReadBytes(13 * 4)
                 Next i
             Next j
-            ' Integer division: 18 kept records over 6 slots give nronod = 3.
-            nronod = nroval \ nroses
+            ' Integer division rounded up: 18 kept records over 6 slots give nronod = 3.
+            nronod = (nroval + nroses - 1) \ nroses
 
             binlet.Close()
             filbin.Close()
         Catch ex As Exception
+            If binlet IsNot Nothing Then binlet.Close()
+            If filbin IsNot Nothing Then filbin.Close()
             MsgBox("Errore in lettura del file " + nombin + Chr(13) + "Try: " + ex.Message, MsgBoxStyle.Exclamation, TITOLOMSG)
             ritorno = 0
             Exit Sub
@@ -67,8 +71,9 @@ Public Class LegSpo
         '  caricamento spostamenti nodali
         '
         Try
-            Dim filbin As New IO.FileStream(nombin, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim binlet As New IO.BinaryReader(filbin)
+            binlet = Nothing
+            filbin = New IO.FileStream(nombin, IO.FileMode.Open, IO.FileAccess.Read)
+            binlet = New IO.BinaryReader(filbin)
 
             Dim i, numele As Integer
             binlet.ReadBytes(14 * 4)
@@ -104,6 +109,8 @@ Public Class LegSpo
             binlet.Close()
             filbin.Close()
         Catch ex As Exception
+            If binlet IsNot Nothing Then binlet.Close()
+            If filbin IsNot Nothing Then filbin.Close()
             MsgBox("Errore nella lettura del file " + nombin + Chr(13) + "Try: " + ex.Message, MsgBoxStyle.Exclamation, TITOLOMSG)
             ritorno = 0
             Exit Sub
