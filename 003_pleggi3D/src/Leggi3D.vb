@@ -68,7 +68,7 @@ Public Sub ComponiNomeFileBin(ByVal dirlav As String, ByVal base As String, ByVa
     End If
     ' Pads the case number to three digits, e.g. case 7, base "res", tipo 0 gives
     ' dirlav\res_007.bin; tipo 2 adds no suffix.
-    nomebin = dirlav + "\" + base + StrDup(3 - Len(nomebin), "0") + nomebin + ".bin"
+    nomebin = dirlav + "\" + base + StrDup(Math.Max(0, 3 - Len(nomebin)), "0") + nomebin + ".bin"
 End Sub
 End Module
 End Namespace
