@@ -327,7 +327,7 @@ Public Class LegStr
 
     ''' <summary>
     ''' ritorno returns 1 on success and 0 on failure. visualizzaerrore = 1 shows message boxes. The
-    ''' file read is struttur.str in dirlav, followed by Ingombri and c3_datisismici.tmp from the
+    ''' file read is nomfil in dirlav, followed by Ingombri and c3_datisismici.tmp from the
     ''' same folder.
     ''' </summary>
     Public Sub legstr(ByVal dirlav As String, Optional ByVal nomfil As String = "struttur.str", Optional ByRef ritorno As Integer = 1, Optional ByVal visualizzaerrore As Integer = 1, Optional ByVal peranteprima As Integer = 0)
@@ -338,7 +338,7 @@ Public Class LegStr
         ' for release 0, returns 1.
         ritorno = 1
         Try
-            Using objReader As New System.IO.StreamReader(dirlav & "\struttur.str")
+            Using objReader As New System.IO.StreamReader(dirlav & "\" & nomfil)
                 k = objReader.ReadLine
                 ' The header looks like "<release> release". With "4.01 release", ii is 6 and
                 ' Left(k, 4) gives "4.01". The one character before the word is dropped as the
@@ -359,7 +359,7 @@ Public Class LegStr
                     Else
                         ritorno = 0
                         objReader.Close()
-                        MsgBox("Rilevata release precedente alla 4.01 :" & Chr(13) & "occorre aprire e risalvare la struttura dall'AMBIENTE GRAFICO (ALTELIN).", 48, TITOLOMSG)
+                        If visualizzaerrore = 1 Then MsgBox("Rilevata release precedente alla 4.01 :" & Chr(13) & "occorre aprire e risalvare la struttura dall'AMBIENTE GRAFICO (ALTELIN).", 48, TITOLOMSG)
                         Exit Sub
                     End If
                 End If
@@ -798,7 +798,7 @@ INGOMBRI:
         Dim pun As Integer
 
         pun = -1
-        For i = 0 To m3d_pilnro
+        For i = 0 To m3d_pilnro - 1
             For j = m3d_pilppa(i) To m3d_pilnra(i) + m3d_pilppa(i) - 1
                 If nomast = m3d_conast(j) Then
                     pun = i
@@ -919,7 +919,7 @@ INGOMBRI:
 
     ''' <summary>
     ''' x runs from punco1 to punco2. A vertical member takes global -Y as z. Any other member takes
-    ''' z = (XY projection) × x, which has no Z component. asse values other than 0 and 1 return z.
+    ''' z = (XY projection) × x, or (-Z) × x when level; z has no Z component. asse values other than 0 and 1 return z.
     ''' </summary>
     Public Sub VersoreSistemaLocaleAsta(ByVal Punast As Integer, ByVal asse As Integer, ByVal vers() As Double)
         'asse: 0-x 1-y 2-z
@@ -938,7 +938,7 @@ INGOMBRI:
         Else
             versZZERO(0) = versASTA(0)
             versZZERO(1) = versASTA(1)
-            versZZERO(2) = 0
+            versZZERO(2) = If(Math.Abs(versASTA(2)) < NULLOGEO, -1, 0)
             v3d.VettoriSpazio_cond.ProdottoVettoriale(versZZERO, versASTA, versZZEROasta, 0)
         End If
         ' y = z × x, which makes x, y, z right-handed. Normalising after the cross products leaves
