@@ -46,6 +46,7 @@ Public Class LegCas
             ' divisore 0 all end with ritorno = 0 and nroses = 0.
             If nroses >= 1 Then Exit Sub
         Catch ex As Exception
+            If f IsNot Nothing Then f.Close()
         End Try
         ritorno = 0
 
@@ -325,7 +326,7 @@ Public Class LegOri
                     ' lettura angoli
 
                     nstr = s.ReadLine
-                    Me.angolo_ori(ior) = CInt(nstr)
+                    Me.angolo_ori(ior) = CDbl(nstr)
 
                 Next
                 s.Close()
