@@ -189,7 +189,7 @@ Module VettoriSpazio_cond
         '
     End Sub
 
-    Public Function IntersezioneSegmentoPiano_(ByVal x1 As Double, ByVal y1 As Double, ByVal z1 As Double, ByVal x2 As Double, ByVal Y2 As Double, ByVal z2 As Double, ByVal a As Double, ByVal b As Double, ByVal c As Double, ByVal d As Double, ByVal xInt As Double, ByVal yInt As Double, ByVal zInt As Double) As Integer
+    Public Function IntersezioneSegmentoPiano_(ByVal x1 As Double, ByVal y1 As Double, ByVal z1 As Double, ByVal x2 As Double, ByVal Y2 As Double, ByVal z2 As Double, ByVal a As Double, ByVal b As Double, ByVal c As Double, ByVal d As Double, ByRef xInt As Double, ByRef yInt As Double, ByRef zInt As Double) As Integer
         '
         '  calcola  le coordinate al punto di intersezione del segmento con il piano di
         '  coefficienti a,b,c,d

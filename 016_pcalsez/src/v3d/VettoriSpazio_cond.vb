@@ -257,7 +257,7 @@ Module VettoriSpazio_cond
         Copia(p2, pc)
     End Sub
     Public Function IntersezioneSegmentoPiano_(x1 As Double, y1 As Double, z1 As Double, x2 As Double, Y2 As Double, z2 As Double, a As Double, b As Double, c As Double, d As Double,
-ByVal xInt As Double, ByVal yInt As Double, ByVal zInt As Double) As Integer
+ByRef xInt As Double, ByRef yInt As Double, ByRef zInt As Double) As Integer
         Dim vetDir(3) As Double
         Dim vetPiano(3) As Double
         vetDir(0) = x2 - x1
