@@ -178,8 +178,7 @@ Public Class CtrNorNTC14gen08TabCap6p4pV
                 If Not Double.TryParse(e.FormattedValue.ToString, d) Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito non è un numero."
-                End If
-                If d <= 0 Then
+                ElseIf d <= 0 Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito è negativo o nullo."
                 End If
@@ -277,9 +276,9 @@ Public Class CtrNorNTC14gen08TabCap6p4pV
                 ' Column 1 gets 5 and column 2 gets 6, matching the Csi5 and Csi6 headers.
                 Select Case e.ColumnIndex
                     Case 1
-                        e.Graphics.DrawString("5", c_gri.Font, Brush, margineX, margineY)
+                        e.Graphics.DrawString("5", f1, Brush, margineX, margineY)
                     Case 2
-                        e.Graphics.DrawString("6", c_gri.Font, Brush, margineX, margineY)
+                        e.Graphics.DrawString("6", f1, Brush, margineX, margineY)
                 End Select
                 f1.Dispose()
             Catch ex As Exception
