@@ -200,9 +200,9 @@ Public Class CtrNorNTC14gen08TabCap6p6pII
             y += (0.5F * c_gri.Font.Size)
             Select Case e.ColumnIndex
                 Case 1
-                    e.Graphics.DrawString("a1", c_gri.Font, colbrush, x, y)
+                    e.Graphics.DrawString("a1", fontPedice, colbrush, x, y)
                 Case 2
-                    e.Graphics.DrawString("a2", c_gri.Font, colbrush, x, y)
+                    e.Graphics.DrawString("a2", fontPedice, colbrush, x, y)
             End Select
             fontPedice.Dispose()
         Catch ex As Exception
