@@ -122,10 +122,8 @@ Public Class CtrNorNTC14gen08TabCap6p4pIII
                 If Not Double.TryParse(e.FormattedValue.ToString, val) Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito non è un numero."
-                End If
-                ' Zero is rejected too. Text that fails to parse also reaches here as 0 and ends
-                ' with this message.
-                If val <= 0 Then
+                ' Zero is rejected too.
+                ElseIf val <= 0 Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito è negativo o nullo."
                 End If
@@ -136,8 +134,7 @@ Public Class CtrNorNTC14gen08TabCap6p4pIII
                 If Not Double.TryParse(e.FormattedValue.ToString, val) Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito non è un numero."
-                End If
-                If val <= 0 Then
+                ElseIf val <= 0 Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito è negativo o nullo."
                 End If

@@ -119,10 +119,8 @@ Public Class CtrNorNTC14gen08TabCap6p4pIV
                 If Not Double.TryParse(e.FormattedValue.ToString, val) Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito non è un numero."
-                End If
-                ' Zero is rejected as well. Unparseable text also arrives here as 0 and leaves
-                ' this message.
-                If val <= 0 Then
+                ' Zero is rejected as well.
+                ElseIf val <= 0 Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito è negativo o nullo."
                 End If
@@ -133,8 +131,7 @@ Public Class CtrNorNTC14gen08TabCap6p4pIV
                 If Not Double.TryParse(e.FormattedValue.ToString, val) Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito non è un numero."
-                End If
-                If val <= 0 Then
+                ElseIf val <= 0 Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito è negativo o nullo."
                 End If

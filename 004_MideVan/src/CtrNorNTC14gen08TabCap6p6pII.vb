@@ -127,10 +127,9 @@ Public Class CtrNorNTC14gen08TabCap6p6pII
                 If Not Double.TryParse(e.FormattedValue.ToString, value_new_Csia1) Then
                     e.Cancel = True
                     row.ErrorText = "Il valore inserito non è un numero."
-                End If
                 ' Correlation factors must be strictly positive. e.Cancel keeps the user in the
                 ' cell until the value passes.
-                If value_new_Csia1 <= 0 Then
+                ElseIf value_new_Csia1 <= 0 Then
                     e.Cancel = True
                     row.ErrorText = "Il valore inserito è negativo o nullo."
                 End If
@@ -141,8 +140,7 @@ Public Class CtrNorNTC14gen08TabCap6p6pII
                 If Not Double.TryParse(e.FormattedValue.ToString, value_new_Csia2) Then
                     e.Cancel = True
                     row.ErrorText = "Il valore inserito non è un numero."
-                End If
-                If value_new_Csia2 <= 0 Then
+                ElseIf value_new_Csia2 <= 0 Then
                     e.Cancel = True
                     row.ErrorText = "Il valore inserito è negativo o nullo."
                 End If

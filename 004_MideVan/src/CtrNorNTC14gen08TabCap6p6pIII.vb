@@ -132,7 +132,7 @@ Public Class CtrNorNTC14gen08TabCap6p6pIII
                     mydgr.ErrorText = "Il valore inserito non è un numero."
                 End If
                 ' Factors must be strictly positive. Zero is rejected.
-                If newValdbl <= 0 Then
+                If Not e.Cancel AndAlso newValdbl <= 0 Then
                     e.Cancel = True
                     mydgr.ErrorText = "Il valore inserito è negativo o nullo."
                 End If
@@ -143,7 +143,7 @@ Public Class CtrNorNTC14gen08TabCap6p6pIII
                     e.Cancel = True
                     mydgr.ErrorText = "Il valore inserito non è un numero."
                 End If
-                If newValdbl <= 0 Then
+                If Not e.Cancel AndAlso newValdbl <= 0 Then
                     e.Cancel = True
                     mydgr.ErrorText = "Il valore inserito è negativo o nullo."
                 End If
@@ -200,9 +200,9 @@ Public Class CtrNorNTC14gen08TabCap6p6pIII
                     myY += 0.5F * Me.c_gri.Font.Size
                     Select Case e.ColumnIndex
                         Case 1
-                            e.Graphics.DrawString("a3", Me.c_gri.Font, mybrush, myX, myY)
+                            e.Graphics.DrawString("a3", myFont2, mybrush, myX, myY)
                         Case 2
-                            e.Graphics.DrawString("a4", Me.c_gri.Font, mybrush, myX, myY)
+                            e.Graphics.DrawString("a4", myFont2, mybrush, myX, myY)
                     End Select
                     myFont2.Dispose()
                 Catch ex As Exception
