@@ -25,6 +25,11 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
     Private m_slu_d As NorNTC14gen08.ParSpeDatoTr
     Private m_sle_d As NorNTC14gen08.ParSpeDatoTr
 
+    ''' <summary>
+    ''' Nome del file temporaneo della mappa caricata per ultima.
+    ''' </summary>
+    Private m_web_file As String = Nothing
+
 #End Region
 
 #Region "Costruzione"
@@ -408,6 +413,9 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
             c_txt.Text = "ERRORE: DATI MANCANTI!"
             c_txt.ForeColor = Color.Red
             CtrDisegnaTXT(c_txt.Text)
+            m_slu_d = Nothing
+            m_sle_d = Nothing
+            m_err = True
             Return
         End If
 
@@ -424,6 +432,9 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
                 c_txt.Text = "ERRORE: COORDINATE NON COMPRESE NEL RETICOLO."
                 c_txt.ForeColor = Color.Red
                 CtrDisegnaTXT(c_txt.Text)
+                m_slu_d = Nothing
+                m_sle_d = Nothing
+                m_err = True
                 Return
             End If
 
@@ -676,6 +687,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         Dim iosw As IO.StreamWriter = Nothing
         Try
             Dim fileName As String = IO.Path.GetTempFileName()
+            Dim fileBase As String = fileName
             ' The .html suffix makes the browser load the file as an HTML page.
             fileName &= ".html"
             iosw = New IO.StreamWriter(fileName, False)
@@ -692,6 +704,14 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
             ' Carica pagina
             c_web.AllowWebBrowserDrop = True
             App.RelApriWebCtr(fileName, c_web)
+
+            ' Remove the files of the previously loaded map.
+            Dim filePrec As String = m_web_file
+            m_web_file = fileBase
+            If filePrec IsNot Nothing Then
+                IO.File.Delete(filePrec & ".html")
+                IO.File.Delete(filePrec)
+            End If
 
         Catch ex As Exception
             ' Any failure while writing or loading the page is swallowed, and the map stays as it

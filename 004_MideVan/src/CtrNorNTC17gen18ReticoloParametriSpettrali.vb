@@ -48,6 +48,11 @@ Imports System.ComponentModel
     ''' </summary>
     Private m_sle_o As NorNTC17gen18.ParSpeDatoTr
 
+    ''' <summary>
+    ''' Nome del file temporaneo della mappa caricata per ultima.
+    ''' </summary>
+    Private m_web_file As String = Nothing
+
 
     ''' <summary>
     ''' The guard is true from its declaration, so events fired while InitializeComponent and
@@ -544,6 +549,11 @@ Imports System.ComponentModel
             c_txt.Text = "ERRORE: DATI MANCANTI!"
             c_txt.ForeColor = Color.Red
             CtrDisegnaTXT(c_txt.Text)
+            m_slu_c = Nothing
+            m_slu_v = Nothing
+            m_sle_d = Nothing
+            m_sle_o = Nothing
+            m_err = True
             Exit Sub
         End If
 
@@ -558,6 +568,12 @@ Imports System.ComponentModel
                 c_txt.Text = "ERRORE: COORDINATE NON COMPRESE NEL RETICOLO."
                 c_txt.ForeColor = Color.Red
                 CtrDisegnaTXT(c_txt.Text)
+
+                m_slu_c = Nothing
+                m_slu_v = Nothing
+                m_sle_d = Nothing
+                m_sle_o = Nothing
+                m_err = True
 
                 Exit Sub
             End If
@@ -870,6 +886,7 @@ Imports System.ComponentModel
 
         Try
             Dim sFile As String = IO.Path.GetTempFileName
+            Dim sBase As String = sFile
             sFile = sFile & ".html"
             oWriter = New IO.StreamWriter(sFile, False)
 
@@ -887,6 +904,14 @@ Imports System.ComponentModel
             ' Left on only while the page loads. DocumentCompleted turns it off again.
             c_web.AllowWebBrowserDrop = True
             App.RelApriWebCtr(sFile, c_web)
+
+            ' Remove the files of the previously loaded map.
+            Dim sPrec As String = m_web_file
+            m_web_file = sBase
+            If sPrec IsNot Nothing Then
+                IO.File.Delete(sPrec & ".html")
+                IO.File.Delete(sPrec)
+            End If
 
         Catch ex As Exception
 
