@@ -106,8 +106,7 @@ Public Class CtrNorNTC17gen18TabCap6p4pV
                 If Not Double.TryParse(e.FormattedValue.ToString, d1) Then
                     e.Cancel = True
                     r.ErrorText = "Il valore inserito non è un numero."
-                End If
-                If d1 <= 0.0# Then
+                ElseIf d1 <= 0.0# Then
                     e.Cancel = True
                     r.ErrorText = "Il valore inserito è negativo o nullo."
                 End If
@@ -181,9 +180,9 @@ Public Class CtrNorNTC17gen18TabCap6p4pV
                     cy += 0.5F * Me.c_gri.Font.Size
                     Select Case e.ColumnIndex
                         Case 1
-                            e.Graphics.DrawString("5", Me.c_gri.Font, wb, cx, cy)
+                            e.Graphics.DrawString("5", ft2, wb, cx, cy)
                         Case 2
-                            e.Graphics.DrawString("6", Me.c_gri.Font, wb, cx, cy)
+                            e.Graphics.DrawString("6", ft2, wb, cx, cy)
                     End Select
 
                     ft2.Dispose()
