@@ -45,7 +45,7 @@ Partial Class CtrNorNTC17gen18TabCap6p5pI
         Me.c_tablay.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
         Me.c_tablay.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
         Me.c_tablay.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 25.0!))
-        Me.c_tablay.Controls.Add(Me.c_r3_ri, 0, 3)
+        Me.c_tablay.Controls.Add(Me.c_r3_ri, 1, 3)
         Me.c_tablay.Controls.Add(Me.Label2, 0, 3)
         Me.c_tablay.Controls.Add(Me.Label6, 0, 4)
         Me.c_tablay.Controls.Add(Me.Label5, 0, 2)
