@@ -150,10 +150,9 @@ Public Class CtrNorNTC17gen18TabCap6p4pIV
                 If Not Double.TryParse(e.FormattedValue.ToString(), tmpDbl) Then
                     e.Cancel = True
                     row.ErrorText = "Il valore inserito non è un numero."
-                End If
                 ' Zero is rejected as well as negative values; setting Cancel keeps the user in
                 ' the cell.
-                If tmpDbl <= 0 Then
+                ElseIf tmpDbl <= 0 Then
                     e.Cancel = True
                     row.ErrorText = "Il valore inserito è negativo o nullo."
                 End If
@@ -164,8 +163,7 @@ Public Class CtrNorNTC17gen18TabCap6p4pIV
                 If Not Double.TryParse(e.FormattedValue.ToString(), tmpDbl) Then
                     e.Cancel = True
                     row.ErrorText = "Il valore inserito non è un numero."
-                End If
-                If tmpDbl <= 0 Then
+                ElseIf tmpDbl <= 0 Then
                     e.Cancel = True
                     row.ErrorText = "Il valore inserito è negativo o nullo."
                 End If

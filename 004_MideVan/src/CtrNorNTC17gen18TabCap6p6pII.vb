@@ -158,10 +158,7 @@ Imports NorNTC17gen18
                 If Not Double.TryParse(e.FormattedValue.ToString, l_n) Then
                     e.Cancel = True
                     r.ErrorText = "Il valore inserito non è un numero."
-                End If
-                ' A failed parse leaves l_n at 0, so this check also fails and its message
-                ' replaces the one above.
-                If l_n <= 0 Then
+                ElseIf l_n <= 0 Then
                     e.Cancel = True
                     r.ErrorText = "Il valore inserito è negativo o nullo."
                 End If
@@ -174,8 +171,7 @@ Imports NorNTC17gen18
                 If Not Double.TryParse(e.FormattedValue.ToString, l_n) Then
                     e.Cancel = True
                     r.ErrorText = "Il valore inserito non è un numero."
-                End If
-                If l_n <= 0 Then
+                ElseIf l_n <= 0 Then
                     e.Cancel = True
                     r.ErrorText = "Il valore inserito è negativo o nullo."
                 End If

@@ -169,8 +169,7 @@ Public Class CtrNorNTC17gen18TabCap6p6pIII
                 If (Not Double.TryParse(e.FormattedValue.ToString, VarTemp)) Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito non è un numero."
-                End If
-                If (VarTemp <= 0) Then
+                ElseIf (VarTemp <= 0) Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito è negativo o nullo."
                 End If
@@ -180,8 +179,7 @@ Public Class CtrNorNTC17gen18TabCap6p6pIII
                 If (Not Double.TryParse(e.FormattedValue.ToString, VarTemp)) Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito non è un numero."
-                End If
-                If (VarTemp <= 0) Then
+                ElseIf (VarTemp <= 0) Then
                     e.Cancel = True
                     riga.ErrorText = "Il valore inserito è negativo o nullo."
                 End If
@@ -255,9 +253,9 @@ Public Class CtrNorNTC17gen18TabCap6p6pIII
                         y += 0.5 * Me.c_gri.Font.Size
                         Select Case e.ColumnIndex
                             Case 1
-                                e.Graphics.DrawString("a3", Me.c_gri.Font, brush, x, y)
+                                e.Graphics.DrawString("a3", susc, brush, x, y)
                             Case 2
-                                e.Graphics.DrawString("a4", Me.c_gri.Font, brush, x, y)
+                                e.Graphics.DrawString("a4", susc, brush, x, y)
                         End Select
                         susc.Dispose()
                     Catch ex As Exception
