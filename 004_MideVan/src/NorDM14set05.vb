@@ -25,7 +25,7 @@ Module NorDM14set05
         ' Zero, negative values and anything below 50 are NonDefinita.
         If Rck < 50 Then
             ClsClasseRes = ClasseResistenzaCLS.NonDefinita
-        ElseIf Rck <= 150 Then
+        ElseIf Rck < 150 Then
             ClsClasseRes = ClasseResistenzaCLS.MoltoBassa
         ElseIf Rck <= 300 Then
             ClsClasseRes = ClasseResistenzaCLS.Bassa
