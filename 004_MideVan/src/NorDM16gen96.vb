@@ -855,7 +855,7 @@ Public Module NorDM16gen96
                 ' negative Rck yields NaN.
                 Return 10D * (0.32D / gammac) * Math.Sqrt(Rck * 0.1D)
             Case ClasseBar.FeB38k, ClasseBar.FeB44k
-                Return 2.25 * ClsFct05(ClsFck(Rck)) / gammac
+                Return 2.25 * ClsFct05(Rck) / gammac
             Case Else : Return 0
         End Select
     End Function
@@ -1560,7 +1560,7 @@ Public Module NorDM16gen96
             sig0 = Fyd()
             eps0 = sig0 / E
             sig1 = Ftd()
-            eps1 = Epsu
+            eps1 = 0.001 * Epsu
             modEl = E
         End Sub
 #End Region
@@ -1911,7 +1911,7 @@ Public Module NorDM16gen96
             Else
                 sig1 = Fptk() / Gammas()
             End If
-            eps1 = Epsu()
+            eps1 = 0.001 * Epsu()
             modEl = E()
         End Sub
 #End Region
