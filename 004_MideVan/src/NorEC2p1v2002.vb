@@ -304,33 +304,33 @@ Partial Public Module NorEC2p1v2002
     Public Function ClsE(ByVal pcla As ClasseCLS) As Double
         Select Case pcla
             Case ClasseCLS.c_12_15
-                Return 27000.0
+                Return 270000.0
             Case ClasseCLS.c_16_20
-                Return 29000.0
+                Return 290000.0
             Case ClasseCLS.c_20_25
-                Return 30000.0
+                Return 300000.0
             Case ClasseCLS.c_25_30
-                Return 31000.0
+                Return 310000.0
             Case ClasseCLS.c_30_37
-                Return 32000.0
+                Return 330000.0
             Case ClasseCLS.c_35_45
-                Return 34000.0
+                Return 340000.0
             Case ClasseCLS.c_40_50
-                Return 35000.0
+                Return 350000.0
             Case ClasseCLS.c_45_55
-                Return 36000.0
+                Return 360000.0
             Case ClasseCLS.c_50_60
-                Return 37000.0
+                Return 370000.0
             Case ClasseCLS.c_55_67
-                Return 38000.0
+                Return 380000.0
             Case ClasseCLS.c_60_75
-                Return 39000.0
+                Return 390000.0
             Case ClasseCLS.c_70_85
-                Return 41000.0
+                Return 410000.0
             Case ClasseCLS.c_80_95
-                Return 42000.0
+                Return 420000.0
             Case ClasseCLS.c_90_105
-                Return 44000.0
+                Return 440000.0
             Case Else
                 Return 0
         End Select
