@@ -578,7 +578,7 @@ Public Module NorEC3p1v2009
                 End Select
             Case ClasseAcc.EN_10025_2_S355
                 Select Case s
-                    Case SpessoreProfiloAcc.Da0a40mm : rit = 1900.0R
+                    Case SpessoreProfiloAcc.Da0a40mm : rit = 5100.0R
                     Case SpessoreProfiloAcc.Da40a80mm : rit = 4700.0R
                     Case Else : rit = 0
                 End Select
