@@ -34,7 +34,7 @@ Public Module NorEC8p1v2009
 
   Public Function CoefficienteTerreno(ByVal ts As TipoSpettro, ByVal cs As CategoriaSuolo) As Double
 
-    ' Same table as FattoreSuolo in NorEC8p5v2001. D, S1, S2 and Indefinita fall to Case Else (1.4
+    ' Same table as FattoreSuolo in NorEC8p5v2001. E, S1, S2 and Indefinita fall to Case Else (1.4
     ' or 1.6), and an undefined spectrum gives 0.
     Select Case ts
       Case TipoSpettro.Tipo1
@@ -45,7 +45,7 @@ Public Module NorEC8p1v2009
             Return 1.2
           Case CategoriaSuolo.C
             Return 1.15
-          Case CategoriaSuolo.E
+          Case CategoriaSuolo.D
             Return 1.35
           Case Else
             Return 1.4
@@ -58,7 +58,7 @@ Public Module NorEC8p1v2009
             Return 1.35
           Case CategoriaSuolo.C
             Return 1.5
-          Case CategoriaSuolo.E
+          Case CategoriaSuolo.D
             Return 1.8
           Case Else
             Return 1.6

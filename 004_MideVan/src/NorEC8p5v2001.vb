@@ -89,9 +89,9 @@ Public Module NorEC8p5v2001
             Return 1.2
           Case CategoriaSuolo.C
             Return 1.15
-          Case CategoriaSuolo.E
+          Case CategoriaSuolo.D
             Return 1.35
-          ' Case Else covers D, S1, S2 and any undeclared integer value.
+          ' Case Else covers E, S1, S2 and any undeclared integer value.
           Case Else
             Return 1.4
         End Select
@@ -103,7 +103,7 @@ Public Module NorEC8p5v2001
             Return 1.35
           Case CategoriaSuolo.C
             Return 1.5
-          Case CategoriaSuolo.E
+          Case CategoriaSuolo.D
             Return 1.8
           Case Else
             Return 1.6
