@@ -391,15 +391,15 @@ Public Module NorEC8p5v2001
     End If
 
     If coe = True Then
-      ' With k1 = 1 for cohesive soil, the limit is Ns > 1 - 0.21·Fad. Beyond it, the fixed value
+      ' With k1 = 1 for cohesive soil, the limit is Ns > 1 - 0.21·Fad^1.22. Beyond it, the fixed value
       ' 2 is returned and the expression is not evaluated.
-      If Ns > (1 - m * Fad) ^ k1 Then
+      If Ns > (1 - m * Fad ^ k) ^ k1 Then
         Return 2
       End If
     Else
-      ' With Ns > 1 the bracket ((1 - m·Fad^k)^k1 - Ns) is negative or NaN, and raising it to the
+      ' With Ns > (1 - m·Fad^k)^k1 the bracket ((1 - m·Fad^k)^k1 - Ns) is negative, and raising it to the
       ' non-integer exponent bb gives NaN. The fixed value 2 is returned instead.
-      If Ns > 1 Or Vs > 1 Then
+      If Ns > (1 - m * Fad ^ k) ^ k1 Or Vs > 1 Then
         Return 2
       End If
     End If
