@@ -229,9 +229,9 @@ Partial Public Module NorNTC14gen08
         End Function
 
         Public Shared Operator =(ByVal a As DatiCls, ByVal b As DatiCls) As Boolean
-            ' A Nothing left side always gives False, so Nothing = Nothing is False and Nothing <>
-            ' Nothing is True.
-            If a Is Nothing Then Return False
+            ' A Nothing left side equals only Nothing, so Nothing = Nothing is True and Nothing <>
+            ' Nothing is False.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 
@@ -519,8 +519,8 @@ Partial Public Module NorNTC14gen08
         End Function
 
         Public Shared Operator =(ByVal a As DatiBar, ByVal b As DatiBar) As Boolean
-            ' Nothing on the left always gives False, as in DatiCls.
-            If a Is Nothing Then Return False
+            ' Nothing on the left equals only Nothing, as in DatiCls.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 
