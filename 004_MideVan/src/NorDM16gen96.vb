@@ -1235,10 +1235,9 @@ Public Module NorDM16gen96
         ''' <summary></summary>
         ''' <remarks></remarks>
         Public Shared Operator =(ByVal a As DatiCls, ByVal b As DatiCls) As Boolean
-            ' With Nothing on the left the result is False even when b is also Nothing. With
-            ' Nothing on the right, Equals returns False. So = never returns True when either
-            ' side is Nothing, and <> is then True.
-            If a Is Nothing Then Return False
+            ' Nothing on the left equals only Nothing. With Nothing on the right, Equals returns
+            ' False.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
         ''' <summary></summary>
@@ -1600,8 +1599,8 @@ Public Module NorDM16gen96
         ''' <summary></summary>
         ''' <remarks></remarks>
         Public Shared Operator =(ByVal a As DatiBarre, ByVal b As DatiBarre) As Boolean
-            ' As in DatiCls, Nothing on either side makes = False and <> True.
-            If a Is Nothing Then Return False
+            ' As in DatiCls, Nothing equals only Nothing.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
         ''' <summary></summary>
@@ -1950,7 +1949,7 @@ Public Module NorDM16gen96
         ''' <summary></summary>
         ''' <remarks></remarks>
         Public Shared Operator =(ByVal a As DatiCavi, ByVal b As DatiCavi) As Boolean
-            If a Is Nothing Then Return False
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
         ''' <summary></summary>
@@ -2561,8 +2560,8 @@ Public Module NorDM16gen96
         ''' <summary></summary>
         ''' <remarks></remarks>
         Public Shared Operator =(ByVal a As DatiAcc, ByVal b As DatiAcc) As Boolean
-            ' As in DatiCls, Nothing on either side makes = False and <> True.
-            If a Is Nothing Then Return False
+            ' As in DatiCls, Nothing equals only Nothing.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
         ''' <summary></summary>

@@ -542,10 +542,10 @@ Public Module NorEC3p1v2009
     ''' <param name="s">spessore</param>
     ''' <returns>valore di Fyk</returns>
     Public Function AccFyk(ByVal pcla As ClasseAcc, ByVal s As Double) As Double
-        ' The thickness here is in centimetres: below 4 cm is the 0-40 mm band, and up to 8 cm
-        ' inclusive is the 40-80 mm band. Exactly 4.0 counts as the thicker band. Above 8 cm
+        ' The thickness here is in centimetres: up to 4 cm inclusive is the 0-40 mm band, and up
+        ' to 8 cm inclusive is the 40-80 mm band. Exactly 4.0 counts as the thinner band. Above 8 cm
         ' the result is 0, the same value used where the catalogue has no entry.
-        If s >= 0 AndAlso s < 4 Then
+        If s >= 0 AndAlso s <= 4 Then
             Return AccFyk(pcla, SpessoreProfiloAcc.Da0a40mm)
         ElseIf s <= 8 Then
             Return AccFyk(pcla, SpessoreProfiloAcc.Da40a80mm)
@@ -768,9 +768,9 @@ Public Module NorEC3p1v2009
     ''' <param name="s">spessore</param>
     ''' <returns>valore di Ftk</returns>
     Public Function AccFtk(ByVal pcla As ClasseAcc, ByVal s As Double) As Double
-        ' This uses the same centimetre bands as the Double overload of AccFyk: below 4 is the
-        ' thin band, and up to 8 inclusive is the thick band. Beyond that the result is 0.
-        If s >= 0 AndAlso s < 4 Then
+        ' This uses the same centimetre bands as the Double overload of AccFyk: up to 4 inclusive
+        ' is the thin band, and up to 8 inclusive is the thick band. Beyond that the result is 0.
+        If s >= 0 AndAlso s <= 4 Then
             Return AccFtk(pcla, SpessoreProfiloAcc.Da0a40mm)
         ElseIf s <= 8 Then
             Return AccFtk(pcla, SpessoreProfiloAcc.Da40a80mm)
@@ -1074,10 +1074,10 @@ Public Module NorEC3p1v2009
         Default Public ReadOnly Property Fyk(ByVal spes As Double) As Double
             Get
                 ' A Double thickness is read in centimetres, so 4 and 8 are the 40 mm and 80
-                ' mm band limits. Exactly 4 cm goes to the upper band. Anything over 8 cm
-                ' gives 0. For example, 3.99 gives the Da0a40mm value, and 4.0 and 8.0 give
+                ' mm band limits. Exactly 4 cm goes to the lower band. Anything over 8 cm
+                ' gives 0. For example, 4.0 gives the Da0a40mm value, and 4.01 and 8.0 give
                 ' the Da40a80mm value.
-                If spes >= 0 AndAlso spes < 4 Then
+                If spes >= 0 AndAlso spes <= 4 Then
                     Return Fyk(SpessoreProfiloAcc.Da0a40mm)
                 ElseIf spes <= 8 Then
                     Return Fyk(SpessoreProfiloAcc.Da40a80mm)
@@ -1123,7 +1123,7 @@ Public Module NorEC3p1v2009
             Get
                 ' This uses the same centimetre bands as the Double overload of Fyk, and so
                 ' inherits the class-aware lookup of the SpessoreProfiloAcc overload.
-                If spes >= 0 AndAlso spes < 4 Then
+                If spes >= 0 AndAlso spes <= 4 Then
                     Return Ftk(SpessoreProfiloAcc.Da0a40mm)
                 ElseIf spes <= 8 Then
                     Return Ftk(SpessoreProfiloAcc.Da40a80mm)
@@ -1336,9 +1336,9 @@ Public Module NorEC3p1v2009
         ''' <param name="b">Secondo oggetto da confrontare</param>
         ''' <returns>True o False</returns>
         Public Overloads Shared Operator =(ByVal a As DatiAcc, ByVal b As DatiAcc) As Boolean
-            ' A Nothing on the left always gives False, even when the right side is also
-            ' Nothing. A Nothing on the right reaches Equals, which returns False.
-            If a Is Nothing Then Return False
+            ' A Nothing on the left equals only Nothing. A Nothing on the right reaches Equals,
+            ' which returns False.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 

@@ -209,8 +209,8 @@ Partial Public Module NorNTC14gen08
     ''' <param name="s">Spessore 't' del profilo</param>
     Public Function AccFyk(ByVal pcla As ClasseAcc, ByVal s As Double) As Double
         ' The bounds 4 and 8 line up with the 40 and 80 mm bands only if s is in centimetres. A 25
-        ' mm plate is passed as 2.5, and exactly 4 already falls in the upper band.
-        If s >= 0 AndAlso s < 4 Then
+        ' mm plate is passed as 2.5, and exactly 4 still falls in the lower band.
+        If s >= 0 AndAlso s <= 4 Then
             Return AccFyk(pcla, SpessoreProfiloAcc.Da0a40mm)
         ElseIf s <= 8 Then
             Return AccFyk(pcla, SpessoreProfiloAcc.Da40a80mm)
@@ -423,8 +423,8 @@ Partial Public Module NorNTC14gen08
     ''' <param name="s">Spessore 't' del profilo</param>
     Public Function AccFtk(ByVal pcla As ClasseAcc, ByVal s As Double) As Double
         ' Same band split as the thickness overload of AccFyk: s in centimetres, 4 goes to the
-        ' upper band, and above 8 returns 0. Keep both overloads in step if the bands change.
-        If s >= 0 AndAlso s < 4 Then
+        ' lower band, and above 8 returns 0. Keep both overloads in step if the bands change.
+        If s >= 0 AndAlso s <= 4 Then
             Return AccFtk(pcla, SpessoreProfiloAcc.Da0a40mm)
         ElseIf s <= 8 Then
             Return AccFtk(pcla, SpessoreProfiloAcc.Da40a80mm)

@@ -215,14 +215,14 @@ Partial Public Module NorNTC14gen08
             End Set
         End Property
         ''' <summary>
-        ''' From 0 up to but not including 4, the first range is used; from 4 to 8 inclusive, the
-        ''' second; above 8, the result is 0. For example, 3.9 gives the Da0a40mm value, 4 and 8
+        ''' From 0 up to 4 inclusive, the first range is used; above 4 up to 8 inclusive, the
+        ''' second; above 8, the result is 0. For example, 4 gives the Da0a40mm value, 4.1 and 8
         ''' give the Da40a80mm value, and 8.5 gives 0. Under Option Strict an Integer cannot become
         ''' the enum implicitly, so Fyk(5) calls this overload.
         ''' </summary>
         Default Public ReadOnly Property Fyk(ByVal spes As Double) As Double
             Get
-                If spes >= 0 AndAlso spes < 4 Then
+                If spes >= 0 AndAlso spes <= 4 Then
                     Return Fyk(SpessoreProfiloAcc.Da0a40mm)
                 ElseIf spes <= 8 Then
                     Return Fyk(SpessoreProfiloAcc.Da40a80mm)
@@ -260,7 +260,7 @@ Partial Public Module NorNTC14gen08
         ''' </summary>
         Public ReadOnly Property Ftk(ByVal spes As Double) As Double
             Get
-                If spes >= 0 AndAlso spes < 4 Then
+                If spes >= 0 AndAlso spes <= 4 Then
                     Return Ftk(SpessoreProfiloAcc.Da0a40mm)
                 ElseIf spes <= 8 Then
                     Return Ftk(SpessoreProfiloAcc.Da40a80mm)
@@ -399,11 +399,11 @@ Partial Public Module NorNTC14gen08
             Return True
         End Function
         ''' <summary>
-        ''' A Nothing left operand gives False even when the right one is also Nothing. So Nothing =
-        ''' Nothing is False and Nothing &lt;&gt; Nothing is True; test for Nothing with Is.
+        ''' A Nothing left operand equals only Nothing. So Nothing = Nothing is True and Nothing
+        ''' &lt;&gt; Nothing is False.
         ''' </summary>
         Public Shared Operator =(ByVal a As DatiAcc, ByVal b As DatiAcc) As Boolean
-            If a Is Nothing Then Return False
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
         Public Shared Operator <>(ByVal a As DatiAcc, ByVal b As DatiAcc) As Boolean
@@ -667,11 +667,10 @@ Partial Public Module NorNTC14gen08
             Return True
         End Function
         ''' <summary>
-        ''' A Nothing left operand gives False even when the right one is also Nothing, so test for
-        ''' Nothing with Is.
+        ''' A Nothing left operand equals only Nothing.
         ''' </summary>
         Public Shared Operator =(ByVal a As DatiPre, ByVal b As DatiPre) As Boolean
-            If a Is Nothing Then Return False
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
         Public Shared Operator <>(ByVal a As DatiPre, ByVal b As DatiPre) As Boolean

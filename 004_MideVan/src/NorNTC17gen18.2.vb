@@ -208,11 +208,11 @@ Partial Public Module NorNTC17gen18
 
     ''' <summary>
     ''' Thickness overload. The breakpoints 4 and 8 line up with the 40 mm and 80 mm bands only when
-    ''' s is given in centimetres. Exactly 4 already falls in the thick band, 8 is still inside it,
-    ''' and anything above 8 or NaN returns 0.
+    ''' s is given in centimetres. Exactly 4 still falls in the thin band, 8 is still inside the
+    ''' thick one, and anything above 8 or NaN returns 0.
     ''' </summary>
     Public Function AccFyk(pcla As ClasseAcc, s As Double) As Double
-        If s >= 0 AndAlso s < 4 Then
+        If s >= 0 AndAlso s <= 4 Then
             Return AccFyk(pcla, SpessoreProfiloAcc.Da0a40mm)
         ElseIf s <= 8 Then
             Return AccFyk(pcla, SpessoreProfiloAcc.Da40a80mm)
@@ -427,11 +427,11 @@ Partial Public Module NorNTC17gen18
     End Function
 
     ''' <summary>
-    ''' Same thickness banding as the AccFyk overload: below 4 maps to the thin band, up to and
-    ''' including 8 maps to the thick band, and anything beyond that returns 0.
+    ''' Same thickness banding as the AccFyk overload: up to and including 4 maps to the thin band,
+    ''' up to and including 8 maps to the thick band, and anything beyond that returns 0.
     ''' </summary>
     Public Function AccFtk(pcla As ClasseAcc, s As Double) As Double
-        If s >= 0 AndAlso s < 4 Then
+        If s >= 0 AndAlso s <= 4 Then
             Return AccFtk(pcla, SpessoreProfiloAcc.Da0a40mm)
         ElseIf s <= 8 Then
             Return AccFtk(pcla, SpessoreProfiloAcc.Da40a80mm)

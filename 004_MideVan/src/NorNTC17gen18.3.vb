@@ -1085,9 +1085,9 @@ Partial Public Module NorNTC17gen18
         End Function
 
         Public Shared Operator =(a As DatiCls, b As DatiCls) As Boolean
-            ' Nothing on the left yields False even when the right side is also Nothing, and <>
-            ' then yields True. A Nothing right side reaches Equals and also yields False.
-            If a Is Nothing Then Return False
+            ' Nothing on the left equals only Nothing. A Nothing right side reaches Equals and
+            ' yields False.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 
@@ -1424,8 +1424,8 @@ Partial Public Module NorNTC17gen18
         End Function
 
         Public Shared Operator =(a As DatiBar, b As DatiBar) As Boolean
-            ' Nothing on the left yields False even when the right side is also Nothing.
-            If a Is Nothing Then Return False
+            ' Nothing on the left equals only Nothing, as in DatiCls.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 

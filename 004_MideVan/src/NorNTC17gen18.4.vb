@@ -178,9 +178,9 @@ Partial Public Module NorNTC17gen18
     End Property
     Default Public ReadOnly Property Fyk(ByVal spes As Double) As Double
       Get
-        ' A thickness of exactly 4 already falls in the second band, and anything above 8 gives 0.
+        ' A thickness of exactly 4 still falls in the first band, and anything above 8 gives 0.
         ' NaN fails every comparison and also gives 0.
-        If 0 <= spes AndAlso spes < 4 Then
+        If 0 <= spes AndAlso spes <= 4 Then
           ' The enum-typed argument binds to the SpessoreProfiloAcc overload, not back to this
           ' one.
           Return Fyk(SpessoreProfiloAcc.Da0a40mm)
@@ -212,9 +212,9 @@ Partial Public Module NorNTC17gen18
     End Property
     Public ReadOnly Property Ftk(ByVal spes As Double) As Double
       Get
-        ' Same bands as the Fyk overload taking a Double: exactly 4 reads the second band, and
+        ' Same bands as the Fyk overload taking a Double: exactly 4 reads the first band, and
         ' above 8 gives 0.
-        If 0 <= spes AndAlso spes < 4 Then
+        If 0 <= spes AndAlso spes <= 4 Then
           Return Ftk(SpessoreProfiloAcc.Da0a40mm)
         ElseIf spes <= 8 Then
           Return Ftk(SpessoreProfiloAcc.Da40a80mm)
@@ -337,7 +337,7 @@ Partial Public Module NorNTC17gen18
       Return True
     End Function
     Public Overloads Shared Operator =(ByVal a As DatiAcc, ByVal b As DatiAcc) As Boolean
-      If a Is Nothing Then Return False
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
     End Operator
     Public Overloads Shared Operator <>(ByVal a As DatiAcc, ByVal b As DatiAcc) As Boolean
@@ -592,7 +592,7 @@ Partial Public Module NorNTC17gen18
       Return True
     End Function
     Public Overloads Shared Operator =(ByVal a As DatiPre, ByVal b As DatiPre) As Boolean
-      If a Is Nothing Then Return False
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
     End Operator
     Public Overloads Shared Operator <>(ByVal a As DatiPre, ByVal b As DatiPre) As Boolean
