@@ -433,10 +433,9 @@ Partial Public Module NorNTC14gen08
     ''' Modulo di elasticità tangenziale
     ''' </summary>
     Public Function ClsG(modE As Double, coeNu As Double) As Double
-        ' A Poisson ratio of zero or less, including ClsNuFes (0.0), is replaced by ClsNuInt
-        ' (0.2), so the cracked value never reaches the formula. For example, modE 314400
-        ' gives 314400 / 2.4 = 131000.
-        If (coeNu <= 0) Then coeNu = ClsNuInt
+        ' A negative Poisson ratio is replaced by ClsNuInt (0.2); ClsNuFes (0.0) gives E / 2.
+        ' For example, modE 314400 with ClsNuInt gives 314400 / 2.4 = 131000.
+        If (coeNu < 0) Then coeNu = ClsNuInt
         Return modE / (2 * (1 + coeNu))
     End Function
 

@@ -380,9 +380,9 @@ Partial Public Module NorNTC17gen18
     ''' Modulo di elasticità tagliante G
     '''</summary>
     Public Function ClsG(modE As Double, coeNu As Double) As Double
-        ' A Poisson ratio of zero or less is replaced by 0.2. Passing ClsNuFes (0.0) therefore
-        ' gives G = E / 2.4, the same as ClsNuInt, not E / 2.
-        If coeNu <= 0.0 Then coeNu = 0.2
+        ' A negative Poisson ratio is replaced by 0.2. Passing ClsNuFes (0.0) therefore
+        ' gives G = E / 2, while ClsNuInt gives G = E / 2.4.
+        If coeNu < 0.0 Then coeNu = 0.2
         Return modE / (2.0 * (1.0 + coeNu))
     End Function
 
@@ -418,7 +418,7 @@ Partial Public Module NorNTC17gen18
         Dim lim As Double = ClsFck(ClasseCLS.C_50_60)
         If fck <= lim Then Return 0.2
         fck *= 0.1
-        Return 0.2 + 0.0085 * ((fck - 50.0) ^ 0.53)
+        Return 0.2 + 0.0085 * (Math.Max(fck - 50.0, 0.0) ^ 0.53)
     End Function
 
     '''<summary>
@@ -633,8 +633,8 @@ Partial Public Module NorNTC17gen18
             Case ClasseAcc.UNI_EN_10219_1_S355MHMLH : Return "S 355 MH/MLH"
             Case ClasseAcc.UNI_EN_10219_1_S420MHMLH : Return "S 420 MH/MLH"
             Case ClasseAcc.UNI_EN_10219_1_S460MHMLH : Return "S 460 MH/MLH"
-            ' This text differs from the 10210-1 counterpart ("NH/NLH").
-            Case ClasseAcc.UNI_EN_10219_1_S460NHNLH : Return "S 460 NH/NHL"
+            ' This text matches the 10210-1 counterpart ("NH/NLH").
+            Case ClasseAcc.UNI_EN_10219_1_S460NHNLH : Return "S 460 NH/NLH"
             Case ClasseAcc.Personalizzato : Return "Personalizzato"
             Case Else : Return String.Empty
         End Select
