@@ -119,8 +119,9 @@ Partial Public Class A00_principale
             End Using
         Catch ex As Exception
             MsgBox("Errore in scrittura del file " & nomefile & Chr(13) & "Messaggio: " & ex.Message, MsgBoxStyle.Exclamation, gest.Gestionale.ge2_TITOLOPROG)
+            Exit Sub
         End Try
-        ' This is reached even after the write error message, so the dialog still closes as
+        ' This is reached only after the file was written, so the dialog closes as
         ' accepted.
         a55_accettato = 1
         Me.Close()
@@ -202,6 +203,7 @@ Partial Public Class A00_principale
         Dim ritorno As Integer
         Dim puncla As Integer
         Dim msg As String = ""
+        Dim trovato As Boolean
 
         ' Every slot from 0 to A51_NROCLASSIMAX is created here, so later reads find an object.
         For puncla = 0 To A51_NROCLASSIMAX
@@ -226,18 +228,20 @@ Partial Public Class A00_principale
             If ritorno = 0 Then Exit Sub
             recordSeccoDaFile(ArA54_dirCA & "\" & a52_fil_nome(puncla), a52_fil_norma(puncla), "mat_norma", False, ritorno)
             If ritorno = 0 Then Exit Sub
-            recordSeccoDaFile(ArA54_dirCA & "\" & a52_fil_nome(puncla), msg, "mat_gammaS", False, ritorno)
-            a52_fil_gammaS(puncla) = CDbl(msg)
+            ' A missing gamma S or K unitario record leaves the last accepted value.
+            recordSeccoDaFile(ArA54_dirCA & "\" & a52_fil_nome(puncla), msg, "mat_gammaS", trovato, ritorno)
             If ritorno = 0 Then Exit Sub
-            recordSeccoDaFile(ArA54_dirCA & "\" & a52_fil_nome(puncla), msg, "mat_Kunitario", False, ritorno)
-            a52_fil_Kunitario(puncla) = CInt(msg)
+            a52_fil_gammaS(puncla) = If(trovato, CDbl(msg), a55_ultimoGammaSAccettato)
+            recordSeccoDaFile(ArA54_dirCA & "\" & a52_fil_nome(puncla), msg, "mat_Kunitario", trovato, ritorno)
             If ritorno = 0 Then Exit Sub
+            a52_fil_Kunitario(puncla) = If(trovato, CInt(msg), a55_ultimoKunitarioAccettato)
             ' This is the placeholder shown in the link label when a file has no title.
             If a52_fil_url_titolo_norma(puncla) = "" Then a52_fil_url_titolo_norma(puncla) = "non_presente"
         Next puncla
 
         ' primavolta = 1 takes gamma S and K unitario from the last accepted run instead of the
         ' file defaults.
+        If a52_punfil > a52_fil_numero - 1 Then a52_punfil = 0
         a10_pannellomateriali(1, ritorno)
     End Sub
 
@@ -274,10 +278,10 @@ Partial Public Class A00_principale
         ' When the user later switches file, that file's own gamma S and K unitario replace what
         ' is shown.
         If primavolta = 1 Then
-            gammaS_c.Text = Str(a55_ultimoGammaSAccettato)
+            gammaS_c.Text = CStr(a55_ultimoGammaSAccettato)
             CK_Kunitario_c.Checked = BooleanoDaIntero_(a55_ultimoKunitarioAccettato)
         Else
-            gammaS_c.Text = Str(a52_fil_gammaS(a52_punfil))
+            gammaS_c.Text = CStr(a52_fil_gammaS(a52_punfil))
             CK_Kunitario_c.Checked = BooleanoDaIntero_(a52_fil_Kunitario(a52_punfil))
         End If
         a31_disattivaclick = 0
