@@ -79,10 +79,13 @@ L0:
             Exit Sub
         End If
         immx0 = New Bitmap(ris0)
-        ris0.Close()
         PB_immagine_c.Image = immx0
 
         Call VM4_interna(titoloform, pos_X, pos_y)
+
+        PB_immagine_c.Image = Nothing
+        immx0.Dispose()
+        ris0.Close()
 
     End Sub
 
