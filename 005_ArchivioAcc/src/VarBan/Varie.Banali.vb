@@ -107,15 +107,13 @@ Module VarieBanali
 
 
     ''' <summary>
-    ''' Busy-waits, blocking the calling thread and its message loop. Timer counts seconds since
-    ''' midnight, hence the division by 1000.
+    ''' Sleeps, blocking the calling thread and its message loop. The delay is given in
+    ''' milliseconds, hence the division by 1000.
     ''' </summary>
     Public Sub pausa_processo(ByVal millisecondi As Double)
-        Dim tNOW As Double, pausa As Double
-        tNOW = Timer
+        Dim pausa As Double
         pausa = millisecondi / 1000
-        If tNOW + pausa > 86400 Then tNOW = tNOW + pausa - 86400
-        Do While Timer < tNOW + pausa : Loop
+        If pausa > 0 Then System.Threading.Thread.Sleep(TimeSpan.FromSeconds(pausa))
     End Sub
 
     Public Function bln_tuttovero_(ByVal b1 As Boolean, ByVal b2 As Boolean) As Boolean
@@ -457,9 +455,9 @@ Module VarieBanali
         If ilk < 1 Then Exit Function
         recordfiledati = 1
         str1 = Trim(Left(str1, ilk - 1))
-        ' Reads at most 11 numbers. Each number present needs a slot in indici. Val turns a
+        ' Reads at most 11 numbers, and none past the last slot of indici. Val turns a
         ' non-numeric token into 0.
-        For con = 0 To 10
+        For con = 0 To Math.Min(10, UBound(indici))
             If Len(str1) > 0 Then
                 ' Valore_ removes the token from str1 through its ByRef argument.
                 indici(con) = Val(Valore_(str1))
@@ -525,7 +523,7 @@ Module VarieBanali
         ' exponent, so "e" must be at position 5. Any other layout is rejected.
         If estr1 <> 5 Then ritorno = 0 : Exit Function
         'ad considerare 100 cifre la prima (vedi "Scientific"
-        valore = Val(Left(ssd, estr1 - 1)) * 100
+        valore = CDbl(Left(ssd, estr1 - 1)) * 100
         ' Math.Round rounds halves to even, so 12.5 gives 12. With solopiugrande, the added
         ' 0.499999 rounds up, so 13.04 gives 14.
         If solopiugrande = 0 Then : moltiplica = Math.Round(valore / trecifre, 0)
@@ -535,9 +533,9 @@ Module VarieBanali
         If moltiplica = 0 Then moltiplica = 1
         valore = moltiplica * trecifre / 100
         ' The result is rebuilt as the new mantissa plus the original exponent text, then parsed
-        ' with Val.
+        ' with CDbl.
         ssd = valore & Right(ssd, Len(ssd) - (estr1 - 1))
-        arrotondaintervallo_ = Val(ssd)
+        arrotondaintervallo_ = CDbl(ssd)
     End Function
     ''' <summary>
     ''' Each search restarts one past the previous hit, so overlapping matches count: "aa" in "aaa"
@@ -1228,8 +1226,8 @@ Errgestione2:
         'estremi in testo 
         If Left(testo, 1) <> "|" Then testo = "|" & testo
         ' The value is read up to the next "|". A closing pipe is added here only when the text
-        ' has no pipe after its first character.
-        If InStr(2, testo, "|") = 0 Then testo = testo & "|"
+        ' does not already end with one.
+        If Right(testo, 1) <> "|" Then testo = testo & "|"
         sostituisci_stringa(testo, "| ", "|", , , 0, 1)
         If notrim = 0 Then sostituisci_stringa(testo, " |", "|", , , 0, 1)
         'estremi in nomvar 
@@ -1264,7 +1262,7 @@ Errgestione2:
         'nf1 vecchio nome file 
         'nf2 nuovo nome file
         CopiaFile(nf1, nf2, ritorno, MessaggioErrore)
-        If ritorno = 0 Then Exit Sub
+        If ritorno = 0 Or Trim(LCase(nf1)) = Trim(LCase(nf2)) Then Exit Sub
         eliminaFile(nf1, ritorno, MessaggioErrore)
     End Sub
     ''' <summary>

@@ -1419,7 +1419,7 @@ esci102:
         ' The leading "|" lets every key be searched as "|key=", so "ab" never matches inside
         ' "|cab=".
         If Left(testo, 1) <> "|" Then testo = "|" & testo
-        If InStr(2, testo, "|") = 0 Then testo = testo & "|"
+        If Right(testo, 1) <> "|" Then testo = testo & "|"
         ' ..... gli spazi consecutivi
         sostituisci_stringa(testo, "| ", "|", , , 0, 1)
         ' ..... gli spazi a cavallo del separatore '|'
@@ -1470,7 +1470,7 @@ esci102:
         ' Renames by copying then deleting, so it also moves between drives. If the delete fails,
         ' the copy remains and ritorno is 0.
         CopiaFile(nf1, nf2, ritorno, MessaggioErrore)
-        If ritorno = 0 Then Exit Sub
+        If ritorno = 0 Or Trim(LCase(nf1)) = Trim(LCase(nf2)) Then Exit Sub
         eliminaFile(nf1, ritorno, MessaggioErrore)
     End Sub
     Sub eliminaFile(nomfil As String, ByRef ritorno As Integer, Optional ByVal MessaggioErrore As Integer = 0)
