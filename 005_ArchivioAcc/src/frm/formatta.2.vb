@@ -11,7 +11,7 @@ Partial Module formatta
     End Function
 
     Function formatta2_(ByVal valore As Double, ByVal operazioni As String, Optional ByVal moltiplicatore As Double = 1) As String
-        Dim solospazi As String = ""
+        Dim solospazi As String = " "
         Dim n_car_fisso, crc_ As Integer
         formatta2_ = ""
         Dim spessore_testo As Integer
@@ -75,7 +75,7 @@ Partial Module formatta
             If x > 0 Then
                 numero_per_arrotondare = Val(Mid(operazioni, x + 4, 2))
                 If numero_per_arrotondare > -1 Then
-                    valore = Math.Round(valore, numero_per_arrotondare)
+                    valore = Math.Round(valore, Math.Min(numero_per_arrotondare, 15))
                     n_car_fisso = numero_per_arrotondare
                 Else
                     MsgBox("comando (cd_nn) errato.", MsgBoxStyle.Critical, TITOLOMSG)
