@@ -94,18 +94,9 @@ Module VarieBanali
     End Function
     Sub pausa_processo(millisecondi As Double)
         Dim secondi As Double
-        Dim mezzanotte As Double
-        Dim inizio As Double
-        ' Timer counts seconds since midnight, hence the midnight correction. The wait is a busy
-        ' loop on the calling thread: no window messages are handled and a CPU core stays busy.
-        inizio = DateAndTime.Timer
+        ' The calling thread sleeps: no window messages are handled, but no CPU core is kept busy.
         secondi = millisecondi / 1000
-        mezzanotte = 86400
-        If inizio + secondi > mezzanotte Then
-            inizio = inizio + secondi - mezzanotte
-        End If
-        Do While DateAndTime.Timer < inizio + secondi
-        Loop
+        If secondi > 0 Then System.Threading.Thread.Sleep(TimeSpan.FromSeconds(secondi))
     End Sub
     Function bln_tuttovero_(ByVal b1 As Boolean, ByVal b2 As Boolean) As Boolean
         bln_tuttovero_ = False
@@ -465,7 +456,7 @@ Module VarieBanali
             rigtro = Trim(Left(rigtro, pun - 1))
             '  recupera gli indici è il più gravoso, perché un eventuale indice non trovato ( quindi = 0 )
             '  vuol dire che c'è una uscita da quell'indice (generalmente maggiore di 0: array(1,1), ecc)
-            For i = 0 To 10
+            For i = 0 To Math.Min(10, UBound(indici))
                 ' No more than 11 numbers are read. Cells of indici with no number in the text
                 ' keep the caller's value, which is 0 for the arrays declared in
                 ' recordfiledatAssegna_.
@@ -553,7 +544,7 @@ Module VarieBanali
         If pun <> 5 Then ritorno = 0 : Exit Function
 
         ' calcolo la mantissa
-        VV = Val(Left(strstr, pun - 1)) * 100
+        VV = CDbl(Left(strstr, pun - 1)) * 100
 
         ' arrotondamento
         If solopiugrande = 0 Then
@@ -574,7 +565,7 @@ Module VarieBanali
         ' The original exponent text is glued back unchanged, so negative exponents such as "E-03"
         ' keep the result at the same scale.
         strstr = CStr(CDbl(mantissa * trecifre) / 100) & Right(strstr, Len(strstr) - (pun - 1))
-        arrotondaintervallo_ = Val(strstr)
+        arrotondaintervallo_ = CDbl(strstr)
 
 
     End Function
@@ -952,7 +943,7 @@ endloop201:
             End If
         Next i
 
-        If pun = -1 And (lunmaxest = 0 Or Len(stringa) - pun <= lunmaxest) Then
+        If pun = -1 Then
             out = stringa
         Else
             ' With a dot present, everything from the last dot on is removed whatever lunmaxest

@@ -309,7 +309,7 @@ Module VarieBanali
         '
         r = Trim(Left(r, p - 1))
         '
-        For i = 0 To 10
+        For i = 0 To Math.Min(10, UBound(indici))
             If Len(r) <= 0 Then Exit For
 
             indici(i) = CInt(Val(Valore_(r)))
