@@ -690,7 +690,7 @@ End Class
     Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
         Return Me.Clone
     End Function
-    Public Function Clone() As GeoCaricoNastriforme
+    Public Function Clone() As GeoCaricoNastriformeTrapezio
         Return MyBase.MemberwiseClone
     End Function
 
