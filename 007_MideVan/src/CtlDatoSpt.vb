@@ -135,10 +135,9 @@ Public Class CtlDatoSpt
 	''' Operatore di uguaglianza.
 	''' </summary>
 	Public Shared Operator =(ByVal a As CtlDatoSpt, ByVal b As CtlDatoSpt) As Boolean
-		' A Nothing left operand always gives False, even when both operands are Nothing, so
-		' Nothing <> Nothing is True.
+		' A Nothing left operand is equal only to a Nothing right operand.
 		If DirectCast(a, Object) Is Nothing Then
-			Return False
+			Return DirectCast(b, Object) Is Nothing
 		End If
 		Return a.Equals(b)
 	End Operator

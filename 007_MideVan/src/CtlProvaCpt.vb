@@ -215,8 +215,8 @@ Public NotInheritable Class CtlProvaCpt
     Return CptUguali(o)
   End Function
   Public Shared Operator =(ByVal a As CtlProvaCpt, ByVal b As CtlProvaCpt) As Boolean
-    ' A Nothing left operand gives False even when both are Nothing, so <> then gives True.
-    If a Is Nothing Then Return False
+    ' A Nothing left operand is equal only to a Nothing right operand.
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
   Public Shared Operator <>(ByVal a As CtlProvaCpt, ByVal b As CtlProvaCpt) As Boolean
@@ -450,8 +450,8 @@ Public Class CtlDatoCpt
     Return True
   End Function
   Public Shared Operator =(ByVal a As CtlDatoCpt, ByVal b As CtlDatoCpt) As Boolean
-    ' A Nothing left operand gives False even when both are Nothing, so <> then gives True.
-    If a Is Nothing Then Return False
+    ' A Nothing left operand is equal only to a Nothing right operand.
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
   Public Shared Operator <>(ByVal a As CtlDatoCpt, ByVal b As CtlDatoCpt) As Boolean
