@@ -252,7 +252,7 @@ Public Class CtlFalda
 	''' <param name="a">primo <see cref="CtlFalda">dato</see></param>
 	''' <param name="b">secondo <see cref="CtlFalda">dato</see></param>
 	Public Overloads Shared Operator =(ByVal a As CtlFalda, ByVal b As CtlFalda) As Boolean
-		If CType(a, Object) Is Nothing Then Return False
+		If CType(a, Object) Is Nothing Then Return CType(b, Object) Is Nothing
 		Return a.Equals(b)
 	End Operator
 
