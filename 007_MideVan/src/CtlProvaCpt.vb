@@ -290,6 +290,9 @@ Public NotInheritable Class CtlProvaCpt
         If vx < 2 Then
           m_ds = New GeoDatiStrumentoCpt
         Else
+          Do Until rdr.NodeType = Xml.XmlNodeType.Element
+            rdr.Read() : If rdr.Depth <= dp Then Exit While
+          Loop
           m_ds.ConvertiDaXml(rdr, ns_uri)
         End If
         XmlConv.XmlEsciDaElemento(rdr, dp)

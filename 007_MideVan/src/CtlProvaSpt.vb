@@ -539,6 +539,10 @@ Public NotInheritable Class CtlProvaSpt
             m_ds = New GeoDatiStrumentoSpt
         Else
             ' Reads into the existing instance rather than a new one.
+            Do While rdr.NodeType <> XmlNodeType.Element
+                rdr.Read()
+                If rdr.Depth <= v_d Then Exit Sub
+            Loop
             m_ds.ConvertiDaXml(rdr, ns_uri)
         End If
 
