@@ -441,6 +441,7 @@ Public NotInheritable Class CtlStratigrafia
             End If
             zi = zp
         End While
+        m_z0 = zs
     End Sub
     ''' <summary>
     ''' Moves the ground level to zpc and shifts every water table (z0, z1, zp) by the same offset.
