@@ -479,14 +479,14 @@ Public NotInheritable Class CtlStratigrafia
         End If
     End Function
     ''' <summary>
-    ''' Returns False whenever a is Nothing, even if b is also Nothing. Test for Nothing with Is.
+    ''' When a is Nothing, returns True only if b is also Nothing.
     ''' </summary>
     Public Overloads Shared Operator =(a As CtlStratigrafia, b As CtlStratigrafia) As Boolean
-        If CObj(a) Is Nothing Then Return False
+        If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
         Return a.Equals(b)
     End Operator
     ''' <summary>
-    ''' Consequently this returns True when a is Nothing.
+    ''' The negation of =.
     ''' </summary>
     Public Overloads Shared Operator <>(a As CtlStratigrafia, b As CtlStratigrafia) As Boolean
         Return Not (a = b)

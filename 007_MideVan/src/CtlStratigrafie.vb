@@ -325,9 +325,9 @@ Public NotInheritable Class CtlStratigrafie
 	''' Operatore di uguaglianza.
 	''' </summary>
 	Public Shared Operator =(ByVal a As CtlStratigrafie, ByVal b As CtlStratigrafie) As Boolean
-		' A Nothing left operand gives False even when compared with Nothing.
+		' A Nothing left operand is equal only to Nothing.
 		If DirectCast(a, Object) Is Nothing Then
-			Return False
+			Return DirectCast(b, Object) Is Nothing
 		End If
 		Return a.Equals(b)
 	End Operator
