@@ -1162,8 +1162,12 @@ Public NotInheritable Class CtlStrato
         Return True
     End Function
 
+    Public Overrides Function GetHashCode() As Integer
+        Return m_cla.GetHashCode() Xor m_liq.GetHashCode()
+    End Function
+
     Public Shared Operator =(ByVal a As CtlStrato, ByVal b As CtlStrato) As Boolean
-        If (a Is Nothing) Then Return False
+        If (a Is Nothing) Then Return (b Is Nothing)
         Return a.Equals(b)
     End Operator
 
