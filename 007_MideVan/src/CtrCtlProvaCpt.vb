@@ -170,8 +170,8 @@ Public Class CtrCtlProvaCpt
         ' kept. Lines use RTF control words such as \par and {\sub c}.
         Using wrt As New IO.StreamWriter(nf, False, System.Text.Encoding.ASCII)
             Dim s As String
-            ' With no readings only a warning line is written.
-            If m_cpt.CptNumero <= 0 Then
+            ' With no test or no readings only a warning line is written.
+            If m_cpt Is Nothing OrElse m_cpt.CptNumero <= 0 Then
                 wrt.WriteLine("ATTENZIONE: prova non definita.")
                 Return
             End If
@@ -449,6 +449,11 @@ Public Class CtrCtlProvaCpt
             pol.Vertice(1) = New G2dPunto(m_cpt(i).Qc * fasc, m_cpt(i).z - 5.0)
             pol.Vertice(2) = New G2dPunto(m_cpt(i).Qc * fasc, m_cpt(i).z + 5.0)
             pol.Vertice(3) = New G2dPunto(0.0, m_cpt(i).z + 5.0)
+            If i = idasel Then
+                dis.Stili.AttivaStileRetino(sttsel.Indice)
+            Else
+                dis.Stili.AttivaStileRetino(ststn.Indice)
+            End If
             dis.AggiungiPoligono(pol, String.Empty, Color.Black)
         Next
 
@@ -580,6 +585,7 @@ Public Class CtrCtlProvaCpt
         m_eventoff = False
 
         CtrDisegna(False)
+        SegnalaDatoCambiato()
     End Sub
 #End Region
 
@@ -598,6 +604,7 @@ Public Class CtrCtlProvaCpt
         m_eventoff = False
 
         CtrDisegna(False)
+        SegnalaDatoCambiato()
     End Sub
     ' Eliminazione riga selezionata.
     Private Sub c_cpt_eli_Click(sender As System.Object, e As System.EventArgs) Handles c_cpt_eli.Click
@@ -621,6 +628,7 @@ Public Class CtrCtlProvaCpt
         m_eventoff = False
 
         CtrDisegna(False)
+        SegnalaDatoCambiato()
     End Sub
     ' Svuotamento prova.
     Private Sub c_cpt_svu_Click(sender As System.Object, e As System.EventArgs) Handles c_cpt_svu.Click
@@ -635,6 +643,7 @@ Public Class CtrCtlProvaCpt
         m_eventoff = False
 
         CtrDisegna(False)
+        SegnalaDatoCambiato()
     End Sub
 #End Region
 
