@@ -151,11 +151,11 @@ Public Class CtrCtlProvaSpt
     ''' </summary>
     ''' <param name="nf">Percorso e nome del file in cui salvare.</param>
     Public Sub SalvaRelazioneRtf(ByVal nf As String)
-        ' CtlDati must be set before calling. Characters outside ASCII are written as '?'.
+        ' Characters outside ASCII are written as '?'.
         Using w As IO.StreamWriter = New IO.StreamWriter(nf, False, System.Text.Encoding.ASCII)
 
             ' Se non ci sono dati
-            If Me.m_spt.SptNumero <= 0 Then
+            If Me.m_spt Is Nothing OrElse Me.m_spt.SptNumero <= 0 Then
                 w.WriteLine("ATTENZIONE: prova non definita.")
                 ' Leaving the Using block still closes the writer, so the warning line is saved.
                 Exit Sub
@@ -471,6 +471,11 @@ Public Class CtrCtlProvaSpt
             pol.Vertice(1) = New G2dPunto(Me.m_spt(i).Nspt * fsc, Me.m_spt(i).z - 5)
             pol.Vertice(2) = New G2dPunto(Me.m_spt(i).Nspt * fsc, Me.m_spt(i).z + 5)
             pol.Vertice(3) = New G2dPunto(0, Me.m_spt(i).z + 5)
+            If i = idasel Then
+                dis.Stili.AttivaStileRetino(sfb.Indice)
+            Else
+                dis.Stili.AttivaStileRetino(sft.Indice)
+            End If
             dis.AggiungiPoligono(pol, String.Empty, Drawing.Color.Black)
         Next
 
@@ -617,6 +622,7 @@ Public Class CtrCtlProvaSpt
         Me.c_spt_svu.Enabled = (Me.c_spt.GriNumRig > 0)
         Me.m_eventoff = False
         Me.CtrDisegna(False)
+        Me.SegnalaDatoCambiato()
 
     End Sub
 
@@ -638,6 +644,7 @@ Public Class CtrCtlProvaSpt
         Me.c_spt_svu.Enabled = True
         Me.m_eventoff = False
         Me.CtrDisegna(False)
+        Me.SegnalaDatoCambiato()
 
     End Sub
 
@@ -667,6 +674,7 @@ Public Class CtrCtlProvaSpt
         Me.c_spt_svu.Enabled = (Me.c_spt.GriNumRig > 0)
         Me.m_eventoff = False
         Me.CtrDisegna(False)
+        Me.SegnalaDatoCambiato()
 
     End Sub
 
@@ -686,6 +694,7 @@ Public Class CtrCtlProvaSpt
         Me.c_spt_svu.Enabled = False
         Me.m_eventoff = False
         Me.CtrDisegna(False)
+        Me.SegnalaDatoCambiato()
 
     End Sub
 
