@@ -698,6 +698,7 @@ Public Class CtrCtlProveCpt
 
         ' Fine
         m_eventoff = False
+        SegnalaDatoCambiato()
 
     End Sub
 
@@ -718,9 +719,14 @@ Public Class CtrCtlProveCpt
         End If
 
         ' Elimina il campo selezionato
-        '   Le selezioni multiple non funzionano (!?)
-        For i As Integer = 0 To c_gri.SelectedRows.Count - 1
-            m_cpt.CptElimina(c_gri.SelectedRows(i).Index)
+        '   Le righe selezionate sono eliminate a partire dall'indice piu' alto
+        Dim sel As New System.Collections.Generic.List(Of Integer)
+        For Each r As DataGridViewRow In c_gri.SelectedRows
+            sel.Add(r.Index)
+        Next
+        sel.Sort()
+        For i As Integer = sel.Count - 1 To 0 Step -1
+            m_cpt.CptElimina(sel(i))
         Next
 
         ' Aggiorna lo stato del controllo suscita la selezione
@@ -729,9 +735,9 @@ Public Class CtrCtlProveCpt
         ' Aggiorna
         CtrAggiorna()
         c_gri.ClearSelection()
-        If si <= c_gri.Rows.Count - 1 Then
+        If si >= 0 AndAlso si <= c_gri.Rows.Count - 1 Then
             c_gri.Rows(si).Selected = True
-        ElseIf c_gri.Rows.Count > 0 Then
+        ElseIf si >= 0 AndAlso c_gri.Rows.Count > 0 Then
             ' When the removed row was the last one, the selection moves to the new last row.
             c_gri.Rows(c_gri.Rows.Count - 1).Selected = True
         End If
@@ -747,6 +753,7 @@ Public Class CtrCtlProveCpt
 
         ' Fine
         m_eventoff = False
+        SegnalaDatoCambiato()
 
     End Sub
 
@@ -779,6 +786,7 @@ Public Class CtrCtlProveCpt
 
         ' Fine
         m_eventoff = False
+        SegnalaDatoCambiato()
 
     End Sub
 
@@ -822,6 +830,7 @@ Public Class CtrCtlProveCpt
 
         ' Fine
         m_eventoff = False
+        SegnalaDatoCambiato()
 
     End Sub
 
@@ -841,7 +850,12 @@ Public Class CtrCtlProveCpt
         End If
         ' Unchecking the box, or having no selection, leaves no default at all (-1).
         If ipre < 0 OrElse c_cpt_pre.Checked = False Then
+            Dim ipv As Integer = m_cpt.CptPredefinita
             m_cpt.CptPredefinita = -1
+            If ipv >= 0 Then
+                c_gri.InvalidateRow(ipv)
+                c_gri.Update()
+            End If
             Exit Sub
         End If
 
