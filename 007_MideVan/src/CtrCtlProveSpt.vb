@@ -522,6 +522,7 @@ Public Class CtrCtlProveSpt
         CtrAggiornaProva()
 
         m_eventoff = False
+        SegnalaDatoCambiato()
 
     End Sub
 
@@ -536,8 +537,13 @@ Public Class CtrCtlProveSpt
         End If
         '- indice della prima riga selezionata: fine
 
+        Dim idx(c_gri.SelectedRows.Count - 1) As Integer
         For i = 0 To c_gri.SelectedRows.Count - 1
-            m_spt.SptElimina(c_gri.SelectedRows.Item(i).Index)
+            idx(i) = c_gri.SelectedRows.Item(i).Index
+        Next
+        Array.Sort(idx)
+        For i = idx.Length - 1 To 0 Step -1
+            m_spt.SptElimina(idx(i))
         Next
 
         m_eventoff = True
@@ -545,9 +551,9 @@ Public Class CtrCtlProveSpt
         CtrAggiorna()
         c_gri.ClearSelection()
 
-        If ir <= c_gri.Rows.Count - 1 Then
+        If ir >= 0 AndAlso ir <= c_gri.Rows.Count - 1 Then
             c_gri.Rows(ir).Selected = True
-        Else
+        ElseIf ir >= 0 Then
             If c_gri.Rows.Count > 0 Then
                 c_gri.Rows(c_gri.Rows.Count - 1).Selected = True
             End If
@@ -560,6 +566,7 @@ Public Class CtrCtlProveSpt
         CtrAggiornaProva()
 
         m_eventoff = False
+        SegnalaDatoCambiato()
 
     End Sub
 
@@ -580,6 +587,7 @@ Public Class CtrCtlProveSpt
         CtrAggiornaProva()
 
         m_eventoff = False
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_spt_dup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_spt_dup.Click
@@ -610,6 +618,7 @@ Public Class CtrCtlProveSpt
         CtrAggiornaProva()
 
         m_eventoff = False
+        SegnalaDatoCambiato()
 
     End Sub
 
@@ -627,7 +636,11 @@ Public Class CtrCtlProveSpt
         ' Unchecking clears the default whichever row is selected; there is at most one default
         ' test.
         If i < 0 OrElse Not c_spt_pre.Checked Then
+            Dim nr As Integer = m_spt.SptPredefinita
             m_spt.SptPredefinita = -1
+            If nr >= 0 Then
+                c_gri.InvalidateRow(nr)
+            End If
         Else
 
             Dim nr As Integer = m_spt.SptPredefinita
