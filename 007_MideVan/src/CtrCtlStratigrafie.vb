@@ -510,6 +510,7 @@ Public Class CtrCtlStratigrafie
         c_str_pre.Enabled = True
         CtrAggiornaStratigrafia()
         m_eventoff = False
+        SegnalaDatoCambiato()
     End Sub
     '
     ' c_str_eli_Click
@@ -521,8 +522,13 @@ Public Class CtrCtlStratigrafie
         ' The first selected index is kept so a row at the same position can be selected after
         ' deletion.
         If c_gri.SelectedRows.Count > 0 Then r = c_gri.SelectedRows.Item(0).Index
+        Dim idx(c_gri.SelectedRows.Count - 1) As Integer
         For i = 0 To c_gri.SelectedRows.Count - 1
-            m_str.StrElimina(c_gri.SelectedRows.Item(i).Index)
+            idx(i) = c_gri.SelectedRows.Item(i).Index
+        Next i
+        Array.Sort(idx)
+        For i = idx.Length - 1 To 0 Step -1
+            m_str.StrElimina(idx(i))
         Next i
         m_eventoff = True
         CtrAggiorna()
@@ -530,9 +536,9 @@ Public Class CtrCtlStratigrafie
         ' Selects the row that moved into the deleted position, or the last row when the deleted
         ' one was at the end. Example: 5 rows, row 4 deleted, row 3 selected. Nothing is selected
         ' when the list is empty.
-        If r <= c_gri.Rows.Count - 1 Then
+        If r >= 0 AndAlso r <= c_gri.Rows.Count - 1 Then
             c_gri.Rows.Item(r).Selected = True
-        ElseIf c_gri.Rows.Count > 0 Then
+        ElseIf r >= 0 AndAlso c_gri.Rows.Count > 0 Then
             c_gri.Rows.Item(c_gri.Rows.Count - 1).Selected = True
         End If
         c_str_eli.Enabled = (r >= 0)
@@ -543,6 +549,7 @@ Public Class CtrCtlStratigrafie
         c_str_pre.Enabled = (r >= 0)
         CtrAggiornaStratigrafia()
         m_eventoff = False
+        SegnalaDatoCambiato()
     End Sub
     '
     ' c_str_svu_Click
@@ -560,6 +567,7 @@ Public Class CtrCtlStratigrafie
         c_str_pre.Enabled = False
         CtrAggiornaStratigrafia()
         m_eventoff = False
+        SegnalaDatoCambiato()
     End Sub
     '
     ' c_str_dup_Click
@@ -584,6 +592,7 @@ Public Class CtrCtlStratigrafie
         c_str_pre.Enabled = True
         CtrAggiornaStratigrafia()
         m_eventoff = False
+        SegnalaDatoCambiato()
     End Sub
     '
     ' c_str_sba_Click
@@ -609,6 +618,7 @@ Public Class CtrCtlStratigrafie
         c_str_pre.Enabled = True
         CtrAggiornaStratigrafia()
         m_eventoff = False
+        SegnalaDatoCambiato()
     End Sub
     '
     ' c_str_pre_CheckedChanged
@@ -621,7 +631,9 @@ Public Class CtrCtlStratigrafie
         If c_gri.SelectedRows.Count > 0 Then r = c_gri.SelectedRows.Item(0).Index
         ' Unchecking, or having no selection, clears the default entirely instead of moving it.
         If r < 0 OrElse Not c_str_pre.Checked Then
+            p = m_str.StrPredefinita
             m_str.StrPredefinita = -1
+            If p >= 0 Then c_gri.InvalidateRow(p)
             Return
         End If
         p = m_str.StrPredefinita
