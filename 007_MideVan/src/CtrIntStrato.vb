@@ -726,6 +726,7 @@ System.ComponentModel.Category("MideVan")> Public Property IntProveCptEliminabil
         m_eventoff = False
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intcptdr_a_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intcptdr_a.CheckedChanged
@@ -736,6 +737,7 @@ System.ComponentModel.Category("MideVan")> Public Property IntProveCptEliminabil
         m_eventoff = False
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intsptfi_a_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intsptfi_a.CheckedChanged
@@ -746,6 +748,7 @@ System.ComponentModel.Category("MideVan")> Public Property IntProveCptEliminabil
         m_eventoff = False
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intcptfi_a_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intcptfi_a.CheckedChanged
@@ -756,6 +759,7 @@ System.ComponentModel.Category("MideVan")> Public Property IntProveCptEliminabil
         m_eventoff = False
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intsptsu_a_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intsptsu_a.CheckedChanged
@@ -766,6 +770,7 @@ System.ComponentModel.Category("MideVan")> Public Property IntProveCptEliminabil
         m_eventoff = False
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intcptsu_a_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intcptsu_a.CheckedChanged
@@ -776,6 +781,7 @@ System.ComponentModel.Category("MideVan")> Public Property IntProveCptEliminabil
         m_eventoff = False
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intsptvs_a_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intsptvs_a.CheckedChanged
@@ -786,6 +792,7 @@ System.ComponentModel.Category("MideVan")> Public Property IntProveCptEliminabil
         m_eventoff = False
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intcptvs_a_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intcptvs_a.CheckedChanged
@@ -796,54 +803,63 @@ System.ComponentModel.Category("MideVan")> Public Property IntProveCptEliminabil
         m_eventoff = False
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intsptdr_ISDatoCambiato(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intsptdr.ISDatoCambiato
         If m_eventoff Then Exit Sub
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intcptdr_ISDatoCambiato(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intcptdr.ISDatoCambiato
         If m_eventoff Then Exit Sub
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intsptfi_ISDatoCambiato(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intsptfi.ISDatoCambiato
         If m_eventoff Then Exit Sub
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intcptfi_ISDatoCambiato(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intcptfi.ISDatoCambiato
         If m_eventoff Then Exit Sub
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intsptsu_ISDatoCambiato(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intsptsu.ISDatoCambiato
         If m_eventoff Then Exit Sub
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intcptsu_ISDatoCambiato(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intcptsu.ISDatoCambiato
         If m_eventoff Then Exit Sub
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intsptvs_ISDatoCambiato(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intsptvs.ISDatoCambiato
         If m_eventoff Then Exit Sub
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_intcptvs_ISDatoCambiato(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_intcptvs.ISDatoCambiato
         If m_eventoff Then Exit Sub
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
+        SegnalaDatoCambiato()
     End Sub
 
     Private Sub c_opz_sta_ISDatoCambiato(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_opz_sta.ISDatoCambiato
@@ -929,6 +945,9 @@ System.ComponentModel.Category("MideVan")> Public Property IntProveCptEliminabil
         i = c_spt_i.SelectedIndex
         If i < 0 OrElse i >= m_gis.ProveSpt.Count Then Exit Sub
         m_gis.ProveSpt.RemoveAt(i)
+        m_eventoff = True
+        CtrAggiorna()
+        m_eventoff = False
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
         SegnalaISProvaSptEliminata(i)
@@ -975,6 +994,9 @@ System.ComponentModel.Category("MideVan")> Public Property IntProveCptEliminabil
         i = c_cpt_i.SelectedIndex
         If i < 0 OrElse i >= m_gis.ProveCpt.Count Then Exit Sub
         m_gis.ProveCpt.RemoveAt(i)
+        m_eventoff = True
+        CtrAggiorna()
+        m_eventoff = False
         CtrRidisegna(False)
         CreaRelazioneWebCtr()
         SegnalaISProvaCptEliminata(i)
