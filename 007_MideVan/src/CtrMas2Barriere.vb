@@ -628,8 +628,9 @@ Public Class CtrMas2Barriere
         If Not okfile Then Exit Sub
         Try
             'Salva immagine
-            Dim img As Bitmap = c_cad.CadImmagineBitmap(1000, True)
-            img.Save(filename, Drawing.Imaging.ImageFormat.Jpeg)
+            Using img As Bitmap = c_cad.CadImmagineBitmap(1000, True)
+                img.Save(filename, Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -643,10 +644,11 @@ Public Class CtrMas2Barriere
             Dim img As Bitmap = c_cad.CadImmagineBitmap(1000, True)
             Dim data As DataObject = New DataObject()
             ' Passing True to SetDataObject keeps the image on the clipboard after the application
-            ' exits. Any error during the copy is ignored.
+            ' exits. Any error during the copy is shown to the user.
             data.SetData(img.GetType, img)
             Clipboard.SetDataObject(data, True)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub c_cmcad_espdxf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_espdxf.Click
