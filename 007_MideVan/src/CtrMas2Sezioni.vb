@@ -763,8 +763,8 @@ Partial Public Class CtrMas2Sezioni
     ''' </summary>
     Private Sub c_cmcad_ott_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_ott.Click
         If m_eventoff Then Exit Sub
-        ' The menu actions do nothing while m_da or its DatiBarriere is Nothing.
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        ' The menu actions do nothing while m_da or its DatiSezioni is Nothing.
+        If m_da Is Nothing OrElse m_da.DatiSezioni Is Nothing Then Exit Sub
 
         ' Recupera oggetto che contiene il menù contestuale.
         Dim oo As Control = WGui.ControlloDaMenuContestuale(sender)
@@ -790,7 +790,7 @@ Partial Public Class CtrMas2Sezioni
     ''' </summary>
     Private Sub c_cmcad_espjpg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_espjpg.Click
         If m_eventoff Then Exit Sub
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da Is Nothing OrElse m_da.DatiSezioni Is Nothing Then Exit Sub
 
         ' Recupera oggetto che contiene il menù contestuale.
         Dim oo As Control = WGui.ControlloDaMenuContestuale(sender)
@@ -812,8 +812,9 @@ Partial Public Class CtrMas2Sezioni
 
         ' Esegue immagine.
         Try
-            Dim bmp As Bitmap = cad.CadImmagineBitmap(1000, True)
-            bmp.Save(nomefile, Imaging.ImageFormat.Jpeg)
+            Using bmp As Bitmap = cad.CadImmagineBitmap(1000, True)
+                bmp.Save(nomefile, Imaging.ImageFormat.Jpeg)
+            End Using
         Catch ex As Exception
             ' Rendering or saving errors are shown to the user, and the file may be missing.
             MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -825,7 +826,7 @@ Partial Public Class CtrMas2Sezioni
     ''' </summary>
     Private Sub c_cmcad_espdxf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_espdxf.Click
         If m_eventoff Then Exit Sub
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da Is Nothing OrElse m_da.DatiSezioni Is Nothing Then Exit Sub
 
         ' Recupera oggetto che contiene il menù contestuale.
         Dim oo As Control = WGui.ControlloDaMenuContestuale(sender)
@@ -860,7 +861,7 @@ Partial Public Class CtrMas2Sezioni
     ''' </summary>
     Private Sub c_cmcad_appjpg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_appjpg.Click
         If m_eventoff Then Exit Sub
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da Is Nothing OrElse m_da.DatiSezioni Is Nothing Then Exit Sub
 
         ' Recupera oggetto che contiene il menù contestuale.
         Dim oo As Control = WGui.ControlloDaMenuContestuale(sender)
