@@ -64,10 +64,13 @@ Partial Public Class CtrMas2Traiettorie
             ' Rebuilding the columns also resets the chart type to Both and reselects the first
             ' path through CtrAggiorna(0).
             m_cl = value
+            m_eventoff = True
             CtrImposta()
+            m_eventoff = False
             ' Forced so the Italian texts are written back when switching from English to any
             ' other code.
             CtrAggiornaLingua(True)
+            CtrDisegna(True)
         End Set
     End Property
     <System.ComponentModel.Browsable(False), _
@@ -787,9 +790,9 @@ Partial Public Class CtrMas2Traiettorie
         If ris = False Then Exit Sub
         Try
             '
-            Dim bm As Bitmap
-            bm = c_cad.CadImmagineBitmap(1000, True)
-            bm.Save(nomef, System.Drawing.Imaging.ImageFormat.Jpeg)
+            Using bm As Bitmap = c_cad.CadImmagineBitmap(1000, True)
+                bm.Save(nomef, System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
             '
         Catch ex As Exception
             ' Save errors are reported to the user and leave the control unchanged.
