@@ -737,8 +737,9 @@ Partial Public Class CtrMas3Barriere
         Dim res As Boolean = App.ImpostaSalvaJpg(c_sfd, Environment.GetFolderPath(Environment.SpecialFolder.Personal), "grafici", s)
         If Not res Then Exit Sub
         Try
-            Dim bmp As System.Drawing.Bitmap = c_cad.CadImmagineBitmap(1000, True)
-            bmp.Save(s, System.Drawing.Imaging.ImageFormat.Jpeg)
+            Using bmp As System.Drawing.Bitmap = c_cad.CadImmagineBitmap(1000, True)
+                bmp.Save(s, System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
         Catch ex As System.Exception
             MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
