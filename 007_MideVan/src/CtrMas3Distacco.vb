@@ -135,10 +135,11 @@ Public Class CtrMas3Distacco
         If (m_da.DatiPuntiDisgaggio Is Nothing) Then Exit Sub
         ' Imposta gli elementi
         m_eventoff = True
-        ' Only the grid selection is updated here, with the selection handler suppressed. The
-        ' report is then rebuilt directly.
+        ' The grid selection is updated here, with the selection handler suppressed. The
+        ' chart is then redrawn and the report rebuilt directly.
         CtrAggiorna(igrt)
         m_eventoff = False
+        CtrDisegna(False)
         ' Aggiunge informazioni al web
         CreaRelazioneWebCtr()
     End Sub
@@ -556,8 +557,9 @@ Public Class CtrMas3Distacco
         ' When ImpostaSalvaJpg returns False, nothing is written.
         If (Not ok) Then Exit Sub
         Try
-            Dim bmp As Bitmap = c_cad.CadImmagineBitmap(1000, True)
-            bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+            Using bmp As Bitmap = c_cad.CadImmagineBitmap(1000, True)
+                bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
