@@ -422,6 +422,10 @@ Public Class CtrMas2Barriere
             c_web.Stop()
             Application.DoEvents()
             Threading.Thread.Sleep(100)
+            Try
+                c_web.AllowNavigation = True
+            Catch ex As Exception
+            End Try
             c_web.Navigate(New Uri("about:blank"))
         Else
             Try

@@ -541,6 +541,10 @@ Partial Public Class CtrMas2Sezioni
             ' pause. Navigating to about:blank then clears the table tab when there is no data.
             Application.DoEvents()
             System.Threading.Thread.Sleep(100)
+            Try
+                c_web.AllowNavigation = True
+            Catch ex As Exception
+            End Try
             c_web.Navigate(New Uri("about:blank"))
             Exit Sub
         End If

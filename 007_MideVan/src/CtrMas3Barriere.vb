@@ -515,6 +515,10 @@ Partial Public Class CtrMas3Barriere
             c_web.Stop()
             Application.DoEvents()
             System.Threading.Thread.Sleep(100)
+            Try
+                c_web.AllowNavigation = True
+            Catch ex As Exception
+            End Try
             c_web.Navigate(New System.Uri("about:blank"))
             Exit Sub
         End If

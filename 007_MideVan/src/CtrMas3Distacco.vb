@@ -390,6 +390,10 @@ Public Class CtrMas3Distacco
             ' http://stackoverflow.com/questions/2102348/cant-load-page-to-webbrowser-control-after-using-navigate-explorer-bar-and-thi
             ' http://stackoverflow.com/questions/3765372/webbrowser-unable-to-navigate-to-about-blank
             System.Threading.Thread.Sleep(100)
+            Try
+                c_web.AllowNavigation = True
+            Catch ex As Exception
+            End Try
             c_web.Navigate(New System.Uri("about:blank"))
             Exit Sub
         End If

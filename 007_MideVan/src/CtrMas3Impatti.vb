@@ -703,6 +703,10 @@ Imports System.ComponentModel
             ' for 100 ms.
             Windows.Forms.Application.DoEvents()
             System.Threading.Thread.Sleep(100)
+            Try
+                c_web.AllowNavigation = True
+            Catch ex As Exception
+            End Try
             c_web.Navigate(New Uri("about:blank"))
             Return
         End If

@@ -590,6 +590,10 @@ Public Class CtrMas3Mappe
             c_web.Stop()
             System.Windows.Forms.Application.DoEvents()
             Threading.Thread.Sleep(100)
+            Try
+                c_web.AllowNavigation = True
+            Catch ex As Exception
+            End Try
             c_web.Navigate(New Uri("about:blank"))
         Else
             Try

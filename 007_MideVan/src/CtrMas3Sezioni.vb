@@ -511,6 +511,10 @@ Public Class CtrMas3Sezioni
             c_web.Stop()
             Application.DoEvents()
             Threading.Thread.Sleep(100)
+            Try
+                c_web.AllowNavigation = True
+            Catch ex As Exception
+            End Try
             c_web.Navigate(New Uri("about:blank"))
             Exit Sub
         End If
