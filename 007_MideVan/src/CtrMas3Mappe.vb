@@ -76,6 +76,7 @@ Public Class CtrMas3Mappe
             ' CtrImposta rebuilds the combo and selects row 0, so a language change also resets
             ' the chart type and the selected group.
             CtrImposta()
+            CreaRelazioneWebCtr()
             CtrAggiornaLingua(True)
         End Set
     End Property
@@ -194,10 +195,9 @@ Public Class CtrMas3Mappe
     ''' </summary>
     ''' <param name="igrt"></param>
     Public Sub MasAttivaTerreno(ByVal igrt As Integer)
-        ' Requires DatiSezioni, while CtrAggiorna needs DatiTriangoli. Both must be set for the
-        ' call to have any effect.
+        ' Requires DatiTriangoli, like CtrAggiorna and the report.
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiSezioni Is Nothing Then Exit Sub
+        If m_da.DatiTriangoli Is Nothing Then Exit Sub
         m_eventoff = True
         ' Only the grid and the report change here. The map is not redrawn and ISDatoCambiato is
         ' not raised.
@@ -379,7 +379,10 @@ Public Class CtrMas3Mappe
         c_tipgra.SelectedIndex = 0
         c_tipgra.EndUpdate()
 
+        Dim evoff As Boolean = m_eventoff
+        m_eventoff = True
         CtrAggiorna(0)
+        m_eventoff = evoff
 
     End Sub
     ''' <summary>
@@ -724,7 +727,7 @@ Public Class CtrMas3Mappe
         ' Programmatic selection changes are ignored here. Callers rebuild the report themselves.
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiSezioni Is Nothing Then Exit Sub
+        If m_da.DatiTriangoli Is Nothing Then Exit Sub
         ' The report is rebuilt before listeners are told, so they see it already updated.
         CreaRelazioneWebCtr()
         SegnalaDatoCambiato()
@@ -782,9 +785,10 @@ Public Class CtrMas3Mappe
         If Not ok Then Exit Sub
         '
         Try
-            Dim img As Bitmap = c_cad.CadImmagineBitmap(1000, True)
-            ' Write errors are shown to the user. The map is left unchanged.
-            img.Save(nomefile, System.Drawing.Imaging.ImageFormat.Jpeg)
+            Using img As Bitmap = c_cad.CadImmagineBitmap(1000, True)
+                ' Write errors are shown to the user. The map is left unchanged.
+                img.Save(nomefile, System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
