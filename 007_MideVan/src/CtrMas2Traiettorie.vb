@@ -774,13 +774,13 @@ Partial Public Class CtrMas2Traiettorie
     End Sub
     Private Sub c_cmcad_ott_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_ott.Click
         If m_eventoff Then Exit Sub
-        ' The menu actions do nothing until data whose DatiBarriere is set has been assigned.
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        ' The menu actions do nothing until data whose DatiTraiettorie is set has been assigned.
+        If m_da Is Nothing OrElse m_da.DatiTraiettorie Is Nothing Then Exit Sub
         c_cad.CadVistaOttimizza()
     End Sub
     Private Sub c_cmcad_espjpg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_espjpg.Click
         If m_eventoff Then Exit Sub
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da Is Nothing OrElse m_da.DatiTraiettorie Is Nothing Then Exit Sub
         Dim nomef As String
         Dim ris As Boolean
         nomef = String.Empty
@@ -802,7 +802,7 @@ Partial Public Class CtrMas2Traiettorie
     End Sub
     Private Sub c_cmcad_appjpg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_appjpg.Click
         If m_eventoff Then Exit Sub
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da Is Nothing OrElse m_da.DatiTraiettorie Is Nothing Then Exit Sub
         Try
             Dim bm As Bitmap
             Dim obj As DataObject
@@ -819,7 +819,7 @@ Partial Public Class CtrMas2Traiettorie
     End Sub
     Private Sub c_cmcad_espdxf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_espdxf.Click
         If m_eventoff Then Exit Sub
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da Is Nothing OrElse m_da.DatiTraiettorie Is Nothing Then Exit Sub
         Dim nomef As String
         Dim ris As Boolean
         nomef = String.Empty

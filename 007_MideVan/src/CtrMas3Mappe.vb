@@ -375,7 +375,7 @@ Public Class CtrMas3Mappe
         End If
 
         ' With m_eventoff False this fires SelectedIndexChanged, which redraws only if
-        ' DatiBarriere is set.
+        ' DatiTriangoli is set.
         c_tipgra.SelectedIndex = 0
         c_tipgra.EndUpdate()
 
@@ -741,28 +741,28 @@ Public Class CtrMas3Mappe
 
     End Sub
     Private Sub c_ncs_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_ncs.ValueChanged
-        ' The option handlers below redraw only when DatiBarriere is set.
+        ' The option handlers below redraw only when DatiTriangoli is set.
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiTriangoli Is Nothing Then Exit Sub
         CtrDisegna(False)
     End Sub
     Private Sub c_coetes_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_coetes.ValueChanged
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiTriangoli Is Nothing Then Exit Sub
         CtrDisegna(False)
     End Sub
     Private Sub c_coelin_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_coelin.ValueChanged
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiTriangoli Is Nothing Then Exit Sub
         CtrDisegna(False)
     End Sub
     Private Sub c_tipgra_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_tipgra.SelectedIndexChanged
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiTriangoli Is Nothing Then Exit Sub
         ' A new chart type re-fits the view, while label and line options keep it.
         CtrDisegna(True)
     End Sub
@@ -771,13 +771,13 @@ Public Class CtrMas3Mappe
     Private Sub c_cmcad_ott_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_ott.Click
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiTriangoli Is Nothing Then Exit Sub
         c_cad.CadVistaOttimizza()
     End Sub
     Private Sub c_cmcad_espjpg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_espjpg.Click
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiTriangoli Is Nothing Then Exit Sub
         '
         Dim nomefile As String = String.Empty
         ' Returns False when the user cancels. nomefile is set only on success.
@@ -796,7 +796,7 @@ Public Class CtrMas3Mappe
     Private Sub c_cmcad_appjpg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_appjpg.Click
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiTriangoli Is Nothing Then Exit Sub
         '
         Try
             Dim img As Bitmap = c_cad.CadImmagineBitmap(1000, True)
@@ -811,7 +811,7 @@ Public Class CtrMas3Mappe
     Private Sub c_cmcad_espdxf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_espdxf.Click
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiTriangoli Is Nothing Then Exit Sub
         '
         Dim nomefile As String = String.Empty
         ' Same save dialog and default folder as the JPG export, filtered for DXF.

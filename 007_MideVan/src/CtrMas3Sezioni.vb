@@ -697,7 +697,7 @@ Public Class CtrMas3Sezioni
     Private Sub c_cmcad_ott_Click(sender As Object, e As EventArgs) Handles c_cmcad_ott.Click
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiSezioni Is Nothing Then Exit Sub
 
         ' Both chart views share one context menu; the control that opened it decides which view
         ' acts. Any other source does nothing.
@@ -716,7 +716,7 @@ Public Class CtrMas3Sezioni
 
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiSezioni Is Nothing Then Exit Sub
 
         Dim ctr As Control = WGui.ControlloDaMenuContestuale(sender)
         Dim cadtemp As CtrMiniCad
@@ -733,8 +733,9 @@ Public Class CtrMas3Sezioni
         If Not esito Then Exit Sub
 
         Try
-            Dim bi As System.Drawing.Bitmap = cadtemp.CadImmagineBitmap(1000, True)
-            bi.Save(percors, Imaging.ImageFormat.Jpeg)
+            Using bi As System.Drawing.Bitmap = cadtemp.CadImmagineBitmap(1000, True)
+                bi.Save(percors, Imaging.ImageFormat.Jpeg)
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -742,7 +743,7 @@ Public Class CtrMas3Sezioni
     Private Sub c_cmcad_appjpg_Click(sender As Object, e As EventArgs) Handles c_cmcad_appjpg.Click
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiSezioni Is Nothing Then Exit Sub
 
         Dim ctr As Control = WGui.ControlloDaMenuContestuale(sender)
         Dim cadtemp As CtrMiniCad
@@ -769,7 +770,7 @@ Public Class CtrMas3Sezioni
     Private Sub c_cmcad_espdxf_Click(sender As Object, e As EventArgs) Handles c_cmcad_espdxf.Click
         If m_eventoff Then Exit Sub
         If m_da Is Nothing Then Exit Sub
-        If m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da.DatiSezioni Is Nothing Then Exit Sub
 
         Dim ctr As Control = WGui.ControlloDaMenuContestuale(sender)
         Dim cadtemp As CtrMiniCad
