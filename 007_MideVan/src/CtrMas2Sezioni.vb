@@ -886,9 +886,10 @@ Partial Public Class CtrMas2Sezioni
             Dim dati As DataObject = New DataObject
             dati.SetData(bmp.GetType(), bmp)
             ' True keeps the image on the clipboard after the application exits. Any clipboard
-            ' error is ignored without a message.
+            ' error is shown to the user.
             Clipboard.SetDataObject(dati, True)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -810,10 +810,10 @@ Partial Public Class CtrMas2Traiettorie
             obj = New DataObject
             obj.SetData(bm.GetType, bm)
             ' True keeps the image on the clipboard after the application exits. Failures in this
-            ' action are not reported.
+            ' action are shown to the user.
             Clipboard.SetDataObject(obj, True)
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub

@@ -758,9 +758,10 @@ Partial Public Class CtrMas3Barriere
             Dim dat As New Windows.Forms.DataObject
             dat.SetData(bmp.GetType, bmp)
             ' True keeps the image on the clipboard after the application exits. Failures are
-            ' ignored, with no message.
+            ' shown to the user.
             Windows.Forms.Clipboard.SetDataObject(dat, True)
         Catch ex As System.Exception
+            MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 

@@ -580,11 +580,11 @@ Public Class CtrMas3Distacco
             Dim dao As DataObject
             dao = New DataObject
             dao.SetData(bmp.GetType, bmp)
-            ' Passing True keeps the image on the clipboard after the application exits. Unlike
-            ' the JPG and DXF saves, failures here are not reported to the user.
+            ' Passing True keeps the image on the clipboard after the application exits. As for
+            ' the JPG and DXF saves, failures here are reported to the user.
             Clipboard.SetDataObject(dao, True)
         Catch ex As Exception
-            ' Non fa nulla
+            MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub c_cmcad_espdxf_Click(sender As System.Object, e As System.EventArgs) Handles c_cmcad_espdxf.Click

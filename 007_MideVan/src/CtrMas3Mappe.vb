@@ -803,9 +803,10 @@ Public Class CtrMas3Mappe
             Dim dao As New System.Windows.Forms.DataObject
             dao.SetData(img.GetType, img)
             ' True keeps the image on the clipboard after the application exits. Any failure here
-            ' is ignored silently.
+            ' is shown to the user.
             Clipboard.SetDataObject(dao, True)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     Private Sub c_cmcad_espdxf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_espdxf.Click

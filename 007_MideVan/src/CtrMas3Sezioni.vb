@@ -760,9 +760,10 @@ Public Class CtrMas3Sezioni
             Dim dataObject As New DataObject()
             dataObject.SetData(bi.GetType(), bi)
             ' Passing True keeps the bitmap on the clipboard after the application exits. Copy
-            ' errors are ignored silently, while save errors are shown in a message box.
+            ' errors are shown in a message box, as save errors are.
             Clipboard.SetDataObject(dataObject, True)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
 

@@ -742,15 +742,15 @@ Partial Public Class CtrMas3Traiettorie
 
     Private Sub c_cmcad_ott_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_ott.Click
         If m_eventoff Then Exit Sub
-        ' The menu commands act only when m_da and its DatiBarriere are both set. Otherwise the
+        ' The menu commands act only when m_da and its DatiTraiettorie are both set. Otherwise the
         ' click does nothing.
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da Is Nothing OrElse m_da.DatiTraiettorie Is Nothing Then Exit Sub
         c_cad.CadVistaOttimizza()
     End Sub
 
     Private Sub c_cmcad_espjpg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_espjpg.Click
         If m_eventoff Then Exit Sub
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da Is Nothing OrElse m_da.DatiTraiettorie Is Nothing Then Exit Sub
 
         Dim percorso As String = String.Empty
         ' A False return ends the command without writing a file. The dialog starts in the user's
@@ -758,9 +758,10 @@ Partial Public Class CtrMas3Traiettorie
         If Not ImpostaSalvaJpg(c_sfd, Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "grafici", percorso) Then Exit Sub
 
         Try
-            Dim bmp As Bitmap = c_cad.CadImmagineBitmap(1000, True)
+            Using bmp As Bitmap = c_cad.CadImmagineBitmap(1000, True)
             ' A failure while saving is shown to the user instead of being thrown.
             bmp.Save(percorso, System.Drawing.Imaging.ImageFormat.Jpeg)
+            End Using
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -768,7 +769,7 @@ Partial Public Class CtrMas3Traiettorie
 
     Private Sub c_cmcad_appjpg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_appjpg.Click
         If m_eventoff Then Exit Sub
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da Is Nothing OrElse m_da.DatiTraiettorie Is Nothing Then Exit Sub
 
         Try
             Dim bmp As Bitmap = c_cad.CadImmagineBitmap(1000, True)
@@ -778,12 +779,13 @@ Partial Public Class CtrMas3Traiettorie
             ' application closes.
             Clipboard.SetDataObject(d, True)
         Catch ex As Exception
+            MessageBox.Show(ex.Message, "Errore", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
     Private Sub c_cmcad_espdxf_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cmcad_espdxf.Click
         If m_eventoff Then Exit Sub
-        If m_da Is Nothing OrElse m_da.DatiBarriere Is Nothing Then Exit Sub
+        If m_da Is Nothing OrElse m_da.DatiTraiettorie Is Nothing Then Exit Sub
 
         Dim percorso As String = String.Empty
         If Not ImpostaSalvaDXF(c_sfd, Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "grafici", percorso) Then Exit Sub
