@@ -319,6 +319,7 @@ Public Class CtrPaloCurvaTrasf
         If m_ct Is Nothing Then Exit Sub
 
         m_ct.Nome = c_nome.Text
+        SegnalaDatoCambiato()
 
         m_eventoff = True
         m_eventoff = False
@@ -384,6 +385,7 @@ Public Class CtrPaloCurvaTrasf
         c_pt_svu.Enabled = True
         m_eventoff = False
         CtrDisegna(True)
+        SegnalaDatoCambiato()
     End Sub
     Private Sub c_pt_eli_Click(sender As Object, e As EventArgs) Handles c_pt_eli.Click
         If m_ct Is Nothing Then Exit Sub
@@ -414,6 +416,7 @@ Public Class CtrPaloCurvaTrasf
         c_pt_svu.Enabled = c_pt.GriNumRig > 0
         m_eventoff = False
         CtrDisegna(True)
+        SegnalaDatoCambiato()
     End Sub
     Private Sub c_pt_svu_Click(sender As Object, e As EventArgs) Handles c_pt_svu.Click
         If m_ct Is Nothing Then Exit Sub
@@ -427,6 +430,7 @@ Public Class CtrPaloCurvaTrasf
         c_pt_svu.Enabled = False
         m_eventoff = False
         CtrDisegna(True)
+        SegnalaDatoCambiato()
     End Sub
 
 End Class
