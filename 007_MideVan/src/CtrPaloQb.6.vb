@@ -497,6 +497,7 @@ Partial Public Class CtrPaloQb
             CreaRelazioneWebCtr()
             SegnalaDatoCambiato()
         End If
+        fc.Dispose()
     End Sub
 
     ''' <summary>

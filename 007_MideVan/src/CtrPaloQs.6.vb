@@ -696,6 +696,7 @@ Partial Public Class CtrPaloQs
             Me.CreaRelazioneWebCtr()
             Me.SegnalaDatoCambiato()
         End If
+        dlg.Dispose()
 
     End Sub
 
