@@ -1251,15 +1251,16 @@ Partial Public Class CtrPaloRa
     ''' <summary>Controllo delle curve di trasferimento.</summary>
     Private Sub c_cutr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cutr.Click
         If m_eventoff = True Then Exit Sub
-        Dim f As New FrmPaloCurveTrasfRa
-        ' The dialog edits Clone() of the curves. m_mra.CTrCurve is replaced only when the dialog
-        ' returns OK.
-        f.RaDatiCurve = m_mra.CTrCurve.Clone()
-        If f.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            m_mra.CTrCurve = f.RaDatiCurve
-            CreaRelazioneWebCtr()
-            SegnalaDatoCambiato()
-        End If
+        Using f As New FrmPaloCurveTrasfRa
+            ' The dialog edits Clone() of the curves. m_mra.CTrCurve is replaced only when the dialog
+            ' returns OK.
+            f.RaDatiCurve = m_mra.CTrCurve.Clone()
+            If f.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                m_mra.CTrCurve = f.RaDatiCurve
+                CreaRelazioneWebCtr()
+                SegnalaDatoCambiato()
+            End If
+        End Using
     End Sub
     ''' <summary>Genera la relazione.</summary>
     Private Sub c_webtab_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_webtab.SelectedIndexChanged
