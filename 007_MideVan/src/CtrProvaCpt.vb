@@ -237,8 +237,6 @@ Public Class CtrProvaCpt
         'verifiche
         m_eventoff = True
         m_eventoff = False
-        'segnalazione
-        SegnalaDatoCambiato()
     End Sub
 
     ''' <summary>
