@@ -243,8 +243,6 @@ Public Class CtrProvaSpt
         m_eventoff = True
         ' Abilita la generazione di eventi.
         m_eventoff = False
-        ' Viene generato un nuovo evento a cascata.
-        SegnalaDatoCambiato()
     End Sub
 
     ''' <summary>
