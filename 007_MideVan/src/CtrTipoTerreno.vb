@@ -413,6 +413,7 @@ Public Class CtrTipoTerreno
         c_img = Nothing
         ' Gravel and sand subgroups get the non-cohesive hatches, silt and clay subgroups the
         ' cohesive ones. Any other subgroup falls to the organic hatch.
+        If i >= 0 Then
         Select Case ts(i)
             Case GeoClasseTerreno.SUSottoGruppo.GW, GeoClasseTerreno.SUSottoGruppo.GP, GeoClasseTerreno.SUSottoGruppo.GM, GeoClasseTerreno.SUSottoGruppo.GC
                 c_img = Risorse.CaricaImmagine(AppImmaginiStandard.RetinoTerrenoNonCoesivoGhiaia)
@@ -425,6 +426,7 @@ Public Class CtrTipoTerreno
             Case Else
                 c_img = Risorse.CaricaImmagine(AppImmaginiStandard.RetinoTerrenoOrganico)
         End Select
+        End If
         If Not IsNothing(c_img) Then
             'crea il brush
             Dim c_tb As New TextureBrush(c_img)
@@ -447,6 +449,7 @@ Public Class CtrTipoTerreno
             g.DrawString(c_s, c_ft, c_brush, rs, c_sf)
             c_brush.Dispose()
         End If
+        c_sf.Dispose()
     End Sub
 
     Private Sub c_ter_cat_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles c_ter_cat.SelectedIndexChanged
@@ -555,6 +558,7 @@ Public Class CtrTipoTerreno
             g.DrawString(c_s, c_ft, c_brush, rs, c_sf)
             c_brush.Dispose()
         End If
+        c_sf.Dispose()
     End Sub
 
 #End Region
