@@ -125,7 +125,7 @@ Partial Public Module Geo
         If s_su_d <= 0 Then
             PaloAlfaE_lsud50_k10 = 0.72
         ElseIf s_su_d <= 1 Then
-            PaloAlfaE_lsud50_k10 = 0.72 + (s_su_d - 0) * (0.66 - 0.72) / (1 - 0)
+            PaloAlfaE_lsud50_k10 = 0.72 + (s_su_d - 0) * (0.6 - 0.72) / (1 - 0)
         ElseIf s_su_d <= 2 Then
             PaloAlfaE_lsud50_k10 = 0.6 + (s_su_d - 1) * (0.5 - 0.6) / (2 - 1)
         ElseIf s_su_d <= 3 Then
@@ -193,7 +193,7 @@ Partial Public Module Geo
         ElseIf s_su_d <= 20 Then
             PaloAlfaE_lsud50_k1000 = 0.075 + (s_su_d - 10) * (0.045 - 0.075) / (20.0 - 10)
         ElseIf s_su_d < ssud_inf Then
-            PaloAlfaE_lsud50_k1000 = 0.001 + (s_su_d - 20) * (0.0 - 0.045) / (ssud_inf - 20)
+            PaloAlfaE_lsud50_k1000 = 0.045 + (s_su_d - 20) * (0.0 - 0.045) / (ssud_inf - 20)
         Else
             PaloAlfaE_lsud50_k1000 = 0.0
         End If
@@ -488,10 +488,10 @@ Partial Public Module Geo
 #Region "Prove penetrometriche"
 
     Public Function SPTCorreggiTerzaghiPeck(ByVal spt As Double) As Double
-        ' Values above 15 are raised by half of their excess over 15. Worked example: spt = 25
-        ' gives 30. The two branches agree at 15, so the result is continuous there.
+        ' Values above 15 are reduced to 15 plus half of their excess over 15. Worked example:
+        ' spt = 25 gives 20. The two branches agree at 15, so the result is continuous there.
         If spt > 15 Then
-            SPTCorreggiTerzaghiPeck = spt + 0.5 * (spt - 15)
+            SPTCorreggiTerzaghiPeck = 15 + 0.5 * (spt - 15)
         Else
             SPTCorreggiTerzaghiPeck = spt
         End If
