@@ -855,12 +855,12 @@ Partial Public Module Geo
     End Function
     Private Function GhalyRaSuperficiale(ByVal h As Double, ByVal b As Double, ByVal fi As Double, ByVal gd As Double) As Double
         Dim Fss, Wss As Double
-        Wss = GhalyFWss(h, b, fi)
+        Wss = GhalyFWss(Math.Min(h, 10 * b), b, fi)
         ' Shallow case, Ra = gd·h³·(W+F). Example with gd=18, h=1, b=0.25 (h/b=4), fi=38:
         ' W=0.53 and F=0.61, so Ra=18·1.14=20.52.
         Dim Rwss As Double = gd * h * h * h * Wss
 
-        Fss = GhalyFFss(h, b, fi)
+        Fss = GhalyFFss(Math.Min(h, 10 * b), b, fi)
         Dim Rfss As Double = gd * h * h * h * Fss
 
         Return Rwss + Rfss
