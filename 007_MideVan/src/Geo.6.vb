@@ -154,8 +154,8 @@ Partial Public Module Geo
     fnq = n60 * nq
 
     ' fc is a divisor in the fines term. fc = 35 adds about 5.5 blows, fc = 5 adds almost nothing,
-    ' and fc = 0 gives NaN.
-    n160cs = fnq + Math.Exp(1.63 + 9.7 / fc - Math.Pow(15.7 / fc, 2))
+    ' and fc = 0 adds nothing.
+    n160cs = fnq + If(fc > 0, Math.Exp(1.63 + 9.7 / fc - Math.Pow(15.7 / fc, 2)), 0.0)
     cmsr = Math.Exp(n160cs / 14.1 + Math.Pow(n160cs / 126, 2) - Math.Pow(n160cs / 23.6, 3) + Math.Pow(n160cs / 25.4, 4) - 2.8)
 
     Return cmsr
@@ -233,9 +233,9 @@ Partial Public Module Geo
     ' stima del rapporto delle tensioni cicliche in condizioni di liquefazione
     fncs = 0
     ' Outside 0 < fcfs <= 160 the result is 0, a different signal from the +Infinity returned for
-    ' ic >= 2.6. Example: fcfs = 40 gives 0.085, and fcfs = 100 gives 0.173.
+    ' ic >= 2.6. Example: fcfs = 40 gives 0.083, and fcfs = 100 gives 0.173.
     If fcfs > 0 AndAlso fcfs < 50 Then
-      fncs = 0.883 * (fcfs / 1000) + 0.05
+      fncs = 0.833 * (fcfs / 1000) + 0.05
     ElseIf fcfs >= 50 AndAlso fcfs <= 160 Then
       fncs = 93 * Math.Pow(fcfs / 1000, 3) + 0.08
     End If
@@ -250,7 +250,7 @@ Partial Public Module Geo
     If qc <= 0 OrElse sig1v0 <= 0 Then Return 0
 
     fn = qc / 1
-    cq = Math.Pow((1 / sig1v0), (1.338 - 0.294 * Math.Pow(fn, 0.264)))
+    cq = Math.Pow((1 / sig1v0), (1.338 - 0.249 * Math.Pow(fn, 0.264)))
     it = 0
     ' Same fixed-point scheme as the SPT version: 0.1% relative tolerance, at most 20 passes. The
     ' division by 1 leaves qc unchanged, so qc must already be in the normalized units the
@@ -258,7 +258,7 @@ Partial Public Module Geo
     Do While (Math.Abs((fn - cq * qc / 1) / qc) > 0.001) AndAlso (it < 20)
       it += 1
       fn = cq * qc / 1
-      cq = Math.Pow((1 / sig1v0), (1.338 - 0.294 * Math.Pow(fn, 0.264)))
+      cq = Math.Pow((1 / sig1v0), (1.338 - 0.249 * Math.Pow(fn, 0.264)))
     Loop
     cq = Math.Min(cq, 1.7)
     fn = cq * qc / 1
@@ -393,7 +393,7 @@ Partial Public Module Geo
       f1del = sig1v / fbet * (p0del * p1 - d2)
       pn = f0del - f0rot + f1del
     Else
-      pn = sig1v + coe * (d1 * (3 * System.Math.Log(d1 / d2) + rbet * Math.Tan(Math.PI / 8)) - 2 * (d1 - d2))
+      pn = sig1v * (d1 - d2) + coe * (d1 * (3 * System.Math.Log(d1 / d2) + rbet * Math.Tan(Math.PI / 8)) - 2 * (d1 - d2))
     End If
 
     ' da kgf/cmq a kPa
