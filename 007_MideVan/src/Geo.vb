@@ -522,7 +522,7 @@ Partial Public Module Geo
 		i0 = -1 : i1 = -1
 		For i As Integer = 0 To cpt.NumeroSondaggi - 1
 			If i0 < 0 AndAlso cpt(i) <= z0 Then i0 = i
-			If i1 < 0 AndAlso cpt(i) < z1 Then : i1 = i - 1 : Exit For : End If
+			If i1 < 0 AndAlso cpt(i) < z1 Then : i1 = i - 1 : Exit Sub : End If
 		Next
 		If i0 >= 0 AndAlso i1 < 0 AndAlso cpt.NumeroSondaggi > 0 Then i1 = cpt.NumeroSondaggi - 1
 	End Sub
