@@ -335,7 +335,7 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
       '-------------------------------------------------
       Dim Vu As New G2dVettore(m_p0, m_p1)
       Dim L As Double = Vu.Modulo
-      If L < 0 Then Return False
+      If L <= 0 Then Return False
       Vu *= (1 / L)
       '----------------------------------
       ' Calcola l'altezza del punto di impatto
