@@ -375,6 +375,7 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
 						etr.Add(ene0)
 					ElseIf System.Math.Abs(Me.m_xs - dtr(itr)(iev + 1).Punto.x) < opz.Precisione Then
 						trovato = True
+						If iev + 1 < dtr(itr).NumeroEventi - 1 Then Continue For
 						Dim ene0 As Double = dtr(itr)(iev + 1).EnergiaTr0
 						Dim ene1 As Double = dtr(itr)(iev + 1).EnergiaTr1
 						Dim vmd0 As Double = dtr(itr)(iev + 1).Velocita0.Modulo
