@@ -130,9 +130,9 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
                     mtrList.Add(dtr(itrk).Masso.Massa)
                     vtrList.Add(eqb)
                     etrList.Add(ep_1)
-                    ' hp_1 holds the minimum barrier impact height, while the speed and energy
-                    ' samples added just above are the maxima.
-                    hprList.Add(hp_1)
+                    ' hp_0 holds the maximum barrier impact height, like the speed and energy
+                    ' samples added just above, which are the maxima.
+                    hprList.Add(hp_0)
 
                     ' A trajectory that touched both the ground and a barrier on this segment is
                     ' listed once in itrlist. It still adds two entries to each tr sample list,
