@@ -350,8 +350,13 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
                     If ri = 1 Then
                         ti = t0
                     ElseIf ri = 2 Then
-                        ' With two crossings of a barrier, the later one is used.
-                        ti = Math.Max(t0, t1)
+                        ' With two crossings, a first one within PrecisioneTempoMoto is the contact the
+                        ' arc starts from, so the second is used instead.
+                        If t0 <= opz.PrecisioneTempoMoto() Then
+                            ti = t1
+                        Else
+                            ti = t0
+                        End If
                     End If
                     ' Hits within PrecisioneTempoMoto of the arc start are ignored, so a
                     ' contact at the start of the arc is not counted again.
@@ -612,9 +617,9 @@ SEGMSUCC2:
                         'Calcola la velocità  in pv con t2
                         Fis.MotoUniAccelerato(s, s1, s2, t2, v2, vv)
                         psb = pv : vsb = vs * vv : tsb = t2
-                        ' A slope stop is returned as the negated slope index, without the
-                        ' offset used for barriers.
-                        Return -iv
+                        ' A slope stop is encoded as -iv - 1, the same offset used for
+                        ' barriers, so slope 0 gives -1.
+                        Return -iv - 1
                     End If
                 End If
             End If

@@ -512,10 +512,9 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
                      evn = New DatiEvento(ev.Tempo + v, p, cn, 0.0R)
                      evn.Tipo = TipoEvento.Profilo
                      ' A negative code from CalcolaScorrimentoSuBarriera carries the slope segment
-                     ' directly as -index, so -4 means segment 4. There is no +1 offset, unlike
-                     ' the barrier code used when sliding on the slope.
-                     evn.Indice = -tipo
-                     evn.Faccia = dpr.FacciaSegmento(-tipo, cn, opz.Precisione)
+                     ' as -(index + 1), like the barrier code used when sliding on the slope.
+                     evn.Indice = -tipo - 1
+                     evn.Faccia = dpr.FacciaSegmento(evn.Indice, cn, opz.Precisione)
                      evn.EnergiaTr0 = m_dm.EnergiaCineticaTraslazionale(evn.Velocita0)
                      m_e.Add(evn)
 
