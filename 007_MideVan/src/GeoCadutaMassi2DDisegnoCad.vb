@@ -283,7 +283,6 @@ Public Module GeoCadutaMassi2DDisegnoCad
 
         dis.AggiungiSegmento(P1, S1, String.Empty, Color.Black, stTratto0)
         dis.AggiungiSegmento(P2, S2, String.Empty, Color.Black, stTratto0)
-        dis.AggiungiPolilinea(linea, String.Empty, Color.Red, stTratto0)
 
         Dim trasfa As New G2dTrasf
 
@@ -299,6 +298,7 @@ Public Module GeoCadutaMassi2DDisegnoCad
             dis.AggiungiSegmento(trasfa.Trasforma(E1), trasfa.Trasforma(E2), String.Empty, Color.Brown, stTratto1)
         Next i
         linea.Trasforma(trasfa)
+        dis.AggiungiPolilinea(linea, String.Empty, Color.Red, stTratto0)
 
         For i As Integer = 0 To nev - 1
 
@@ -742,7 +742,11 @@ Public Module GeoCadutaMassi2DDisegnoCad
 
         If opz.TipoGrafico = GeoCadutaMassi2D.DatiMoto.Velocita Then
 
-            opzs.TitoloDiagramma = String.Concat(nomesezione, Environment.NewLine, "Velocità")
+            If String.Compare(opz.CodiceLingua, "en", True) = 0 Then
+                opzs.TitoloDiagramma = String.Concat(nomesezione, Environment.NewLine, "Speed")
+            Else
+                opzs.TitoloDiagramma = String.Concat(nomesezione, Environment.NewLine, "Velocità")
+            End If
             opzs.TitoloAsseX = "v [m/s]"
             st = da.DatiSezioni(isez).StatVel
             super = da.DatiSezioni(isez).StatVel95
@@ -750,7 +754,11 @@ Public Module GeoCadutaMassi2DDisegnoCad
 
         ElseIf opz.TipoGrafico = GeoCadutaMassi2D.DatiMoto.Energia Then
 
-            opzs.TitoloDiagramma = String.Concat(nomesezione, Environment.NewLine, "Energia cinetica")
+            If String.Compare(opz.CodiceLingua, "en", True) = 0 Then
+                opzs.TitoloDiagramma = String.Concat(nomesezione, Environment.NewLine, "Kinetic energy")
+            Else
+                opzs.TitoloDiagramma = String.Concat(nomesezione, Environment.NewLine, "Energia cinetica")
+            End If
             opzs.TitoloAsseX = "E [kJ]"
             st = da.DatiSezioni(isez).StatEtr
             super = da.DatiSezioni(isez).StatEtr95
@@ -1224,7 +1232,7 @@ Public Module GeoCadutaMassi2DDisegnoCad
                 serie(2) = New CadDisegniStandard.DatiSerie(xx.ToArray, hhetrmed.ToArray, opz.ColoreMed, opz.ColoreMed, "Hmed", opz.OpzTesto.OpzioniNumero.Decimali)
                 serie(3) = New CadDisegniStandard.DatiSerie(xx.ToArray, hhetr095.ToArray, opz.Colore095, opz.Colore095, "H0.95", opz.OpzTesto.OpzioniNumero.Decimali)
             End If
-            datig.Origine = New G2dPunto(xx.Elemento(0) * 100, P0.y)
+            datig.Origine = New G2dPunto(xx.Elemento(0), P0.y)
             datig.AsseX = sx
             datig.AsseY = sy
             datig.NumeroDecimaliX = 1
