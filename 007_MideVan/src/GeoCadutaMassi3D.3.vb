@@ -399,6 +399,8 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
                         m_di(m_di.Count - 1).Calcola(Me, vl, lv, prec)
                     End If
                 Next
+            Else
+                m_di = New List(Of DatiIsolinea)()
             End If
         End Sub
 
