@@ -790,7 +790,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
          Dim ris As StatIndici
          Dim val As New List(Of Double)
          For itr As Integer = 0 To dtr.NumeroTraiettorie - 1
-            If dtr(itr).Disattiva Then Continue For
+            If dtr(itr) Is Nothing OrElse dtr(itr).Disattiva Then Continue For
             For ie As Integer = 0 To dtr(itr).NumeroEventi - 1
                If dtr(itr)(ie).Tipo = TipoEvento.Barriera AndAlso _
                   dtr(itr)(ie).IndiceA = ibar Then
@@ -807,7 +807,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
          Dim ris As StatIndici
          Dim val As New List(Of Double)
          For itr As Integer = 0 To dtr.NumeroTraiettorie - 1
-            If dtr(itr).Disattiva Then Continue For
+            If dtr(itr) Is Nothing OrElse dtr(itr).Disattiva Then Continue For
             For ie As Integer = 0 To dtr(itr).NumeroEventi - 1
                If dtr(itr)(ie).Tipo = TipoEvento.Barriera AndAlso _
                   dtr(itr)(ie).IndiceA = ibar Then
@@ -825,7 +825,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
          Dim val As New List(Of Double)
          Dim him, vim As Double
          For itr As Integer = 0 To dtr.NumeroTraiettorie - 1
-            If dtr(itr).Disattiva Then Continue For
+            If dtr(itr) Is Nothing OrElse dtr(itr).Disattiva Then Continue For
             For ie As Integer = 0 To dtr(itr).NumeroEventi - 1
                ' As in AggiornaBarriera, a crossing counts only when AltezzaImpatto returns True,
                ' so this sample can be smaller than the speed and energy samples of the same
@@ -846,7 +846,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
          Dim ris As StatIndici
          Dim val As New List(Of Double)
          For itr As Integer = 0 To dtr.NumeroTraiettorie - 1
-            If dtr(itr).Disattiva Then Continue For
+            If dtr(itr) Is Nothing OrElse dtr(itr).Disattiva Then Continue For
             For ie As Integer = 0 To dtr(itr).NumeroEventi - 1
                If dtr(itr)(ie).Tipo = TipoEvento.Barriera AndAlso dtr(itr)(ie).IndiceA = ibar Then
                   val.Add(dtr(itr)(ie).Velocita0.Modulo)
@@ -861,7 +861,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
          Dim ris As StatIndici
          Dim val As New List(Of Double)
          For itr As Integer = 0 To dtr.NumeroTraiettorie - 1
-            If dtr(itr).Disattiva Then Continue For
+            If dtr(itr) Is Nothing OrElse dtr(itr).Disattiva Then Continue For
             For ie As Integer = 0 To dtr(itr).NumeroEventi - 1
                If dtr(itr)(ie).Tipo = TipoEvento.Barriera AndAlso dtr(itr)(ie).IndiceA = ibar Then
                   val.Add(dtr(itr)(ie).EnergiaTr0)

@@ -536,7 +536,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
             Dim lvel As New List(Of Double)
             Dim letr As New List(Of Double)
             For itr As Integer = 0 To dtr.NumeroTraiettorie - 1
-                If dtr.Traiettoria(itr).Disattiva Then Continue For
+                If dtr.Traiettoria(itr) Is Nothing OrElse dtr.Traiettoria(itr).Disattiva Then Continue For
                 Dim torn As Boolean = False
                 ' Each step takes the segment from event ie to event ie + 1, hence the upper bound
                 ' NumeroEventi - 2. A trajectory with fewer than two events adds no sample and is

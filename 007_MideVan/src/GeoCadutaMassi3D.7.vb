@@ -82,7 +82,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
 			For im As Integer = 0 To dtr.NumeroTraiettorie - 1
 
 				'controllo se traiettoria è disattivata
-				If dtr(im).Disattiva = True Then Continue For
+				If dtr(im) Is Nothing OrElse dtr(im).Disattiva = True Then Continue For
 
 				' controlla se sul triangolo ci sono eventi propri .........................
 				Dim at_co As Integer

@@ -29,7 +29,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
             If dtr IsNot Nothing Then
                 For itr As Integer = 0 To dtr.NumeroTraiettorie - 1
                     Dim tr As DatiTraiettoria = dtr(itr)
-                    If tr.Disattiva OrElse tr.NumeroEventi <= 0 Then Continue For
+                    If tr Is Nothing OrElse tr.Disattiva OrElse tr.NumeroEventi <= 0 Then Continue For
                     Dim ip As Integer = tr.Masso.IndiceOrigine
                     If ip < 0 OrElse ip >= n Then Continue For
                     Dim pf As G3dPunto = tr(tr.NumeroEventi - 1).Punto

@@ -28,7 +28,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
             Dim trs As New SortedSet(Of Integer)
             If bar(ibar).Tipologia.Tipo <> TipoBarriera.Nullo Then
                 For itr As Integer = 0 To dtr.NumeroTraiettorie - 1
-                    If dtr(itr).Disattiva Then Continue For
+                    If dtr(itr) Is Nothing OrElse dtr(itr).Disattiva Then Continue For
                     For ie As Integer = 0 To dtr(itr).NumeroEventi - 1
                         If dtr(itr)(ie).Tipo = TipoEvento.Barriera AndAlso dtr(itr)(ie).IndiceA = ibar Then
                             lst.Add(New RifEventoTraiettoria(itr, ie))
