@@ -574,6 +574,8 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
                         letr.Add(e0)
                     ElseIf G3d.DistanzaPuntoPunto(qip1, dtr.Traiettoria(itr).Evento(ie + 1).Punto) < opz.Precisione Then
                         torn = True
+                        ' An interior event on the plane is recorded by the first branch in the next step.
+                        If ie + 1 < dtr.Traiettoria(itr).NumeroEventi - 1 Then Continue For
                         Dim e0 As Double = dtr.Traiettoria(itr).Evento(ie + 1).EnergiaTr0
                         Dim e1 As Double = dtr.Traiettoria(itr).Evento(ie + 1).EnergiaTr1
                         Dim vel0 As Double = dtr.Traiettoria(itr).Evento(ie + 1).Velocita0.Modulo
