@@ -60,7 +60,12 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
 			End If
 			' Triangles outside the trajectory area skip the analysis and keep the reset
 			' statistics.
-			If Not inizio Then Exit Sub
+			If Not inizio Then
+				m_itr_tr = New Integer() {}
+				m_itr_co = New Integer() {}
+				m_itr_fe = New Integer() {}
+				Exit Sub
+			End If
 
 			itr_tr = New List(Of Integer)
 			hpr_tr = New List(Of Double)
