@@ -527,13 +527,13 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
 
                     If ir <> 0 Then
                         tibi = -1
-                        ' A negative single root is discarded. With two roots the later one is
-                        ' used here, unlike the slope test, which takes the first non-zero
-                        ' root.
+                        ' A negative single root is discarded. With two roots the first one
+                        ' above PrecisioneTempoMoto is used here, as in the slope test, which
+                        ' takes the first non-zero root.
                         If ir = 1 AndAlso t0i >= 0 Then
                             tibi = t0i
                         ElseIf ir = 2 Then
-                            tibi = Math.Max(t0i, t1i)
+                            tibi = If(t0i <= opz.PrecisioneTempoMoto, t1i, t0i)
                         End If
 
                         If tibi <= opz.PrecisioneTempoMoto Then
