@@ -501,13 +501,21 @@ Public Module GeoCadutaMassi3DDisegnoCad
     ' The comparison uses = rather than And, so only exactly Velocita or exactly Energia change
     ' the quantity. Combined flags or Nulla keep the height chart.
     If opz.TipoGrafico = DatiMoto.Velocita Then
-      diagramma.TitoloDiagramma = nomeCar & Environment.NewLine & "Velocità"
+      If String.Compare(opz.CodiceLingua, "en", True) = 0 Then
+        diagramma.TitoloDiagramma = nomeCar & Environment.NewLine & "Speed"
+      Else
+        diagramma.TitoloDiagramma = nomeCar & Environment.NewLine & "Velocità"
+      End If
       diagramma.TitoloAsseX = "v [m/s]"
       Caratteristica = da.DatiSezioni(isez).StatVel
       max95 = da.DatiSezioni(isez).StatVel95
       diagramma.CoefValoriX = 1 / 100
     ElseIf opz.TipoGrafico = DatiMoto.Energia Then
-      diagramma.TitoloDiagramma = nomeCar & Environment.NewLine & "Energia cinetica"
+      If String.Compare(opz.CodiceLingua, "en", True) = 0 Then
+        diagramma.TitoloDiagramma = nomeCar & Environment.NewLine & "Kinetic energy"
+      Else
+        diagramma.TitoloDiagramma = nomeCar & Environment.NewLine & "Energia cinetica"
+      End If
       diagramma.TitoloAsseX = "E [kJ]"
       Caratteristica = da.DatiSezioni(isez).StatEtr
       max95 = da.DatiSezioni(isez).StatEtr95
@@ -648,10 +656,11 @@ Public Module GeoCadutaMassi3DDisegnoCad
     Dim pEnd As G3dPunto = da.DatiSezioni(endMoto).Punto
     pEnd.z = 0
     Dim vr As New G3dVettore(pIni, pEnd)
+    Dim lunghVr As Double = vr.Modulo
     vr.Versore()
     Dim off0 As Double
     off0 = 0
-    Dim off1 As Double = vr.Modulo
+    Dim off1 As Double = lunghVr
     Dim fattScl As Single
     fattScl = CSng((off1 - off0))
     fattScl /= 80
@@ -1090,28 +1099,34 @@ Public Module GeoCadutaMassi3DDisegnoCad
 
     Dim ncur As Integer = 0
     Dim totliv As Double = 0
+    Dim minliv As Double = 0
     Dim valcurrele As Double
     Dim colcorr As Drawing.Color
     Select Case opz.TipoGrafico
       Case ClasseIsolinea.Energia
         ncur = da.DatiTriangoli.NumeroIsoProfiloEcin
         OttieniIso = Function(i) da.DatiTriangoli.IsoProfiloEcin(i)
+        minliv = da.DatiTriangoli.ProMinEcin
         totliv = da.DatiTriangoli.ProMaxEcin
       Case ClasseIsolinea.Velocita
         ncur = da.DatiTriangoli.NumeroIsoProfiloVtr
         OttieniIso = Function(i) da.DatiTriangoli.IsoProfiloVtr(i)
+        minliv = da.DatiTriangoli.ProMinVtr
         totliv = da.DatiTriangoli.ProMaxVtr
       Case ClasseIsolinea.Altezza
         ncur = da.DatiTriangoli.NumeroIsoProfiloHpr
         OttieniIso = Function(i) da.DatiTriangoli.IsoProfiloHpr(i)
+        minliv = da.DatiTriangoli.ProMinHpr
         totliv = da.DatiTriangoli.ProMaxHpr
       Case ClasseIsolinea.NumeroMassiTransitati
         ncur = da.DatiTriangoli.NumeroIsoProfiloNumTr
         OttieniIso = Function(i) da.DatiTriangoli.IsoProfiloNumTr(i)
+        minliv = da.DatiTriangoli.ProMinNumTr
         totliv = da.DatiTriangoli.ProMaxNumTr
       Case ClasseIsolinea.NumeroMassiFermi
         ncur = da.DatiTriangoli.NumeroIsoProfiloNumFe
         OttieniIso = Function(i) da.DatiTriangoli.IsoProfiloNumFe(i)
+        minliv = da.DatiTriangoli.ProMinNumFe
         totliv = da.DatiTriangoli.ProMaxNumFe
       ' Only a single ClasseIsolinea value is accepted. Nulla, combined flags or any other value
       ' draw nothing, not even the legend.
@@ -1120,10 +1135,10 @@ Public Module GeoCadutaMassi3DDisegnoCad
     End Select
     For i As Integer = 0 To ncur - 1
       valcurrele = OttieniIso(i).Livello
-      ' The map colour is the level divided by the maximum only. A level of half the maximum gets
-      ' the colour halfway between ColoreMin and ColoreMax.
-      valcurrele /= totliv
-      ' A zero maximum gives 0/0 = NaN or x/0 = infinity. Such levels are skipped instead of
+      ' The map colour is relative to the min-max span, as in the legend. A level halfway between
+      ' minimum and maximum gets the colour halfway between ColoreMin and ColoreMax.
+      valcurrele = (valcurrele - minliv) / (totliv - minliv)
+      ' A zero span gives 0/0 = NaN or x/0 = infinity. Such levels are skipped instead of
       ' getting an undefined colour.
       If Double.IsNaN(valcurrele) Then
         Continue For
@@ -1475,7 +1490,7 @@ Public Module GeoCadutaMassi3DDisegnoCad
     Dim ncur As Integer = 0
     Dim unilegenda As String = String.Empty
     If String.Compare(opz.CodiceLingua, "en", True) = 0 Then
-      unilegenda = "Tipi di terreno"
+      unilegenda = "Terrain types"
     Else
       unilegenda = "Tipi di terreno"
     End If
