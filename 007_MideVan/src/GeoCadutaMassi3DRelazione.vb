@@ -2161,8 +2161,6 @@ Partial Public Module GeoCadutaMassi3DRelazione
     Else
       ecel.Inserisci("Fattore di forma")
     End If
-    ecel.Inserisci(" ")
-    ecel.Inserisci(UMisGrandezza.Pressione, orel.UMSistema, uopt.OpzioniSimbolo)
     ecel = New RelTabCella(erig)
     ecel.Inserisci("n")
     ecel = New RelTabCella(erig)
@@ -2324,8 +2322,6 @@ Partial Public Module GeoCadutaMassi3DRelazione
     Else
       ecel.Inserisci("Fattore di forma")
     End If
-    ecel.Inserisci(" ")
-    ecel.Inserisci(UMisGrandezza.Pressione, orel.UMSistema, uopt.OpzioniSimbolo)
     ecel = New RelTabCella(erig)
     ecel.Inserisci("n")
     ecel = New RelTabCella(erig)
