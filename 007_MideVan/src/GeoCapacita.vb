@@ -810,7 +810,7 @@ Partial Public Module Geo
         fa1 = System.Math.Sqrt(1 + x1 * x1)
         fa2 = System.Math.Sqrt(1 + x2 * x2)
         fa3 = -A1 * System.Math.Log(A1 / (2.0 + d1)) - 2.0 * System.Math.Log(2.0 / (A1 + d1))
-        fa4 = 2.0 * System.Math.Log(2.0 * (x1 + fa1) / (A2 + d2)) + A1 * System.Math.Log(2.0 + d2 / A2) - x1 * x1 * (d2 / A2 - fa1 / x1)
+        fa4 = 2.0 * System.Math.Log(2.0 * (x1 + fa1) / (A2 + d2)) + A1 * System.Math.Log((2.0 + d2) / A2) - x1 * x1 * (d2 / A2 - fa1 / x1)
         fa5 = -2.0 * x1 * System.Math.Log(x1 / (1 + fa1)) + A2 * System.Math.Log(A2 / (2.0 + d2)) - System.Math.Log((A2 + d2) / (2.0 * (x1 + fa1))) + A2 / 4.0 * (d2 - A2) - x1 * (fa1 - x1)
         fa6 = -2.0 * System.Math.Log(2.0 * (x2 + fa2) / (A2 + d2)) + A1 * System.Math.Log((2.0 + d2) / A2) + x2 * x2 * (d2 / A2 - fa2 / x2)
         fa7 = 2.0 * x2 * System.Math.Log(x2 / (1.0 + fa2)) - A2 * System.Math.Log(A2 / (2.0 + d2)) + System.Math.Log((A2 + d2) / (2.0 * (x2 + fa2))) - A2 / 4.0 * (d2 - A2) - x2 * (x2 - fa2)
