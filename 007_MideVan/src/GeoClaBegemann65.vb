@@ -39,7 +39,7 @@ Public NotInheritable Class GeoClaBegemann65
         ElseIf Rf < 150.0 Then
             Return Litologia.SabbiaGrossaConGhiaia
         Else
-            Return Litologia.TerreniMisti
+            Return Litologia.SabbiaGrossaConGhiaia
         End If
     End Function
 
