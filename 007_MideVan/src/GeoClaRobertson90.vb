@@ -140,8 +140,8 @@ Partial Public NotInheritable Class GeoClaRobertson90
         Dim X As Double = Bq
         ' Same Y as Identifica1, with Bq on a linear x axis.
         Dim Y As Double = Math.Log10((qt - sigv0) / sig1v0)
-        ' Chart 2 accepts Bq only from -0.2 to 0.4.
-        If X < -0.2 OrElse X > 0.4 Then Return Litologia.NonIdentificata
+        ' Chart 2 accepts Bq only from -0.6 to 1.4.
+        If X < -0.6 OrElse X > 1.4 Then Return Litologia.NonIdentificata
         If Y < 0 OrElse Y > 3 Then Return Litologia.NonIdentificata
         Dim pnt As New G2dPunto(X, Y)
         If G2d.PuntoInPoli(m_g2_pol1, m_g2_pol1.Length - 1, pnt) > 0 Then Return Litologia.SensitivoAGranaFine1
