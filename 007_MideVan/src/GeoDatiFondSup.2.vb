@@ -150,7 +150,7 @@ Public NotInheritable Class GeoDatiFondSupVerNonDrenRett
     Return True
   End Function
   Public Overloads Shared Operator =(ByVal a As GeoDatiFondSupVerNonDrenRett, ByVal b As GeoDatiFondSupVerNonDrenRett) As Boolean
-    If CObj(a) Is Nothing Then Return False
+    If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
     Return a.Equals(b)
   End Operator
   Public Overloads Shared Operator <>(ByVal a As GeoDatiFondSupVerNonDrenRett, ByVal b As GeoDatiFondSupVerNonDrenRett) As Boolean
@@ -374,7 +374,7 @@ Public NotInheritable Class GeoDatiFondSupVerDrenCirc
     Return True
   End Function
   Public Overloads Shared Operator =(ByVal a As GeoDatiFondSupVerDrenCirc, ByVal b As GeoDatiFondSupVerDrenCirc) As Boolean
-    If CObj(a) Is Nothing Then Return False
+    If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
     Return a.Equals(b)
   End Operator
   Public Overloads Shared Operator <>(ByVal a As GeoDatiFondSupVerDrenCirc, ByVal b As GeoDatiFondSupVerDrenCirc) As Boolean

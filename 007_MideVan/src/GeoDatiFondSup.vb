@@ -555,9 +555,8 @@ Public NotInheritable Class GeoDatiFondSupCircolare
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Operator =(ByVal a As GeoDatiFondSupCircolare, ByVal b As GeoDatiFondSupCircolare) As Boolean
-        ' A Nothing left operand always gives False, even against Nothing, so Nothing <>
-        ' Nothing is True.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
@@ -1162,8 +1161,8 @@ Public NotInheritable Class GeoDatiFondSupPianoPosaRettangolare
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Operator =(ByVal a As GeoDatiFondSupPianoPosaRettangolare, ByVal b As GeoDatiFondSupPianoPosaRettangolare) As Boolean
-        ' A Nothing left operand always gives False, even against Nothing.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 

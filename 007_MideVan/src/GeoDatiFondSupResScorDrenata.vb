@@ -422,9 +422,9 @@ Public NotInheritable Class GeoDatiFondSupResScorDrenata
     ''' Uguaglianza.
     ''' </summary>
     Public Shared Operator =(ByVal a As GeoDatiFondSupResScorDrenata, ByVal b As GeoDatiFondSupResScorDrenata) As Boolean
-        ' A Nothing left operand always gives False, even when both sides are Nothing. The <>
-        ' operator below then gives True.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand. The <> operator below
+        ' gives the opposite.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(CObj(b))
     End Operator
     ''' <summary>

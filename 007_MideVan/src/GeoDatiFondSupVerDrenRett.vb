@@ -178,8 +178,8 @@ Imports MideVanExtra
   ''' <param name="b">Secondo oggetto.</param>
   Public Shared Operator =(ByVal a As GeoDatiFondSupVerDrenRett, _
                            ByVal b As GeoDatiFondSupVerDrenRett) As Boolean
-    ' A Nothing left operand always gives False, even when both operands are Nothing.
-    If (a Is Nothing) Then Return False
+    ' A Nothing left operand gives True only when the right operand is also Nothing.
+    If (a Is Nothing) Then Return (b Is Nothing)
     Return a.Equals(b)
   End Operator
   ''' <summary>

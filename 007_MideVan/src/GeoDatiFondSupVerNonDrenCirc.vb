@@ -196,9 +196,8 @@ Public NotInheritable Class GeoDatiFondSupVerNonDrenCirc
     Return True
   End Function
   Public Shared Operator =(ByVal a As GeoDatiFondSupVerNonDrenCirc, ByVal b As GeoDatiFondSupVerNonDrenCirc) As Boolean
-    ' A Nothing left operand always gives False, even when b is also Nothing, so use Is Nothing
-    ' for null tests. In that case <> returns True.
-    If DirectCast(a, Object) Is Nothing Then Return False
+    ' A Nothing left operand gives True only when b is also Nothing.
+    If DirectCast(a, Object) Is Nothing Then Return DirectCast(b, Object) Is Nothing
     Return a.Equals(b)
   End Operator
   Public Shared Operator <>(ByVal a As GeoDatiFondSupVerNonDrenCirc, ByVal b As GeoDatiFondSupVerNonDrenCirc) As Boolean
