@@ -455,9 +455,8 @@ Public NotInheritable Class GeoDatiFondSupCapPortNonDrenata
         Return True
     End Function
     Public Shared Operator =(ByVal a As GeoDatiFondSupCapPortNonDrenata, ByVal b As GeoDatiFondSupCapPortNonDrenata) As Boolean
-        ' This returns False whenever a is Nothing, even if b is Nothing too, so Nothing <>
-        ' Nothing is True.
-        If CObj(a) Is Nothing Then Return False
+        ' When a is Nothing, the result is True only if b is Nothing too.
+        If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
         Return a.Equals(CObj(b))
     End Operator
     Public Shared Operator <>(ByVal a As GeoDatiFondSupCapPortNonDrenata, ByVal b As GeoDatiFondSupCapPortNonDrenata) As Boolean
