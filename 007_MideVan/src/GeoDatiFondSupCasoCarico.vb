@@ -339,9 +339,9 @@ Imports System.Xml
     End Function
 
     Public Shared Operator =(ByVal a As GeoDatiFondSupCasoCarico, ByVal b As GeoDatiFondSupCasoCarico) As Boolean
-        ' A Nothing left operand gives False before Equals is called, which avoids calling a
-        ' method on Nothing.
-        If (DirectCast(a, Object) Is Nothing) Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, decided before Equals is
+        ' called, which avoids calling a method on Nothing.
+        If (DirectCast(a, Object) Is Nothing) Then Return (DirectCast(b, Object) Is Nothing)
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As GeoDatiFondSupCasoCarico, ByVal b As GeoDatiFondSupCasoCarico) As Boolean
