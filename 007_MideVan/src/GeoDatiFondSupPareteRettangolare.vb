@@ -45,9 +45,9 @@ Public NotInheritable Class GeoDatiFondSupPareteRettangolare
       Return True
    End Function
    Public Shared Operator =(ByVal a As GeoDatiFondSupPareteRettangolare, ByVal b As GeoDatiFondSupPareteRettangolare) As Boolean
-      ' When a is Nothing the result is always False, even if b is also Nothing, so <> then
-      ' returns True.
-      If CObj(a) Is Nothing Then Return False
+      ' When a is Nothing the result is True only if b is also Nothing, so <> then
+      ' returns False for two empty references.
+      If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
       Return a.Equals(b)
    End Operator
    Public Shared Operator <>(ByVal a As GeoDatiFondSupPareteRettangolare, ByVal b As GeoDatiFondSupPareteRettangolare) As Boolean
