@@ -275,10 +275,10 @@ Public NotInheritable Class GeoDatiFondSupResScorDrenata
                 agk = vn * m_dir
                 If Math.Abs(agk) > 0.00000001 Then
                     If agk < 0 Then ' la forza spinge in direzione contraria ad un'eventuale spinta attiva
-                        ' Active thrust opposes the check, so it is built with the
-                        ' unfavourable G1 factor. Passive thrust below uses the favourable
-                        ' one.
-                        ska = New GeoMuroSpintaKaKp.SpintaRettangolo(gmg1sfa, gmg1sfa, kmu, kcu, kpp)
+                        ' Active thrust opposes the check. It is built without the G1
+                        ' factor here and multiplied by the unfavourable one further on.
+                        ' Passive thrust below uses the favourable one.
+                        ska = New GeoMuroSpintaKaKp.SpintaRettangolo(1, 1, kmu, kcu, kpp)
                         ska.DeltaSuFiKa = opz.DeltaSuFiKaScorrimento
                         ' If the thrust calculation fails for a face, that face adds nothing
                         ' and the loop goes on without reporting an error.

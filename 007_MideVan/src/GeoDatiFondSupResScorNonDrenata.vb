@@ -239,11 +239,11 @@ Imports MideVanExtra
         ' skipped.
         If (System.Math.Abs(co) <= 0.00000001) Then Continue For
         ' The sign of the face normal against m_dir selects the thrust. A negative sign gives
-        ' active thrust built with gp (GammaG1Sfa); otherwise passive thrust is built with ga
-        ' (GammaG1Fav).
+        ' active thrust, built without the G1 factor and multiplied by GammaG1Sfa further on;
+        ' otherwise passive thrust is built with ga (GammaG1Fav).
         If (co < 0.0#) Then
           'Faccia verso l'esterno del terreno
-          skak = New GeoMuroSpintaKaKp.SpintaRettangolo(gp, gp, gcf, gcp, gcu)
+          skak = New GeoMuroSpintaKaKp.SpintaRettangolo(1, 1, gcf, gcp, gcu)
           ' A face whose thrust calculation fails is left out of the sum and no error is reported.
           If (skak.Calcola(so, pa(i)(j)) = True) Then
             m_rpdka -= m_dir * skak.ForzaKaNonDrenTot
