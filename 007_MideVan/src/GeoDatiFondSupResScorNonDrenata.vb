@@ -339,7 +339,7 @@ Imports MideVanExtra
       If (dr(iis).Ele2 >= 0) Then
         'Tratto di sondaggio all'interno di uno strato
         k1 = so.StratoInd(dr(iis).Ele2).FiMedio()
-        su = so.StratoInd(dr(iis).Ele2).CoeMedio()
+        su = so.StratoInd(dr(iis).Ele2).SuMedio()
         sp = dr(iis).Ele1
         ip = dr(iis + 1).Ele1
         dz = sp.z - ip.z
@@ -394,9 +394,9 @@ Imports MideVanExtra
   ''' <param name="b">Secondo oggetto.</param>
   Public Shared Operator =(ByVal a As GeoDatiFondSupResScorNonDrenata, _
                            ByVal b As GeoDatiFondSupResScorNonDrenata) As Boolean
-    ' A Nothing left operand always gives False, even when both operands are Nothing; <> then
-    ' gives True.
-    If (a Is Nothing) Then Return False
+    ' A Nothing left operand gives True only when the right operand is also Nothing; <> then
+    ' gives the opposite.
+    If (a Is Nothing) Then Return (b Is Nothing)
     Return a.Equals(b)
   End Operator
   ''' <summary>
