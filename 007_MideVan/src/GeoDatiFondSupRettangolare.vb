@@ -627,9 +627,8 @@ Public NotInheritable Class GeoDatiFondSupRettangolare
     ''' <remarks></remarks>
     Public Shared Operator =(ByVal a As GeoDatiFondSupRettangolare, ByVal b As GeoDatiFondSupRettangolare) As Boolean
 
-        ' A Nothing on the left always gives False, even when b is also Nothing, so in that
-        ' case <> gives True.
-        If (a Is Nothing) Then Return False
+        ' A Nothing on the left gives True only when b is also Nothing.
+        If (a Is Nothing) Then Return (b Is Nothing)
         Return a.Equals(b)
 
     End Operator
