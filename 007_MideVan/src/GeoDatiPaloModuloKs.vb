@@ -31,10 +31,12 @@ Implements ICloneable, IXmlConvertibile
         m_met = d.m_met
         m_nq = d.m_nq
         m_iqc0 = d.m_iqc0
-        ReDim m_cq_kso(d.m_cq_kso.Length - 1)
-        For i As Integer = 0 To m_cq_kso.Length - 1
-            m_cq_kso(i) = d.m_cq_kso(i)
-        Next
+        If d.m_cq_kso IsNot Nothing Then
+            ReDim m_cq_kso(d.m_cq_kso.Length - 1)
+            For i As Integer = 0 To m_cq_kso.Length - 1
+                m_cq_kso(i) = d.m_cq_kso(i)
+            Next
+        End If
         m_c_mrm = d.m_c_mrm
     End Sub
 
@@ -112,9 +114,11 @@ Implements ICloneable, IXmlConvertibile
     End Sub
 
     Friend Sub AzzeraRigidezze()
-        For i As Integer = 0 To m_cq_kso.Length - 1
-            m_cq_kso(i) = 0
-        Next
+        If m_cq_kso IsNot Nothing Then
+            For i As Integer = 0 To m_cq_kso.Length - 1
+                m_cq_kso(i) = 0
+            Next
+        End If
         m_c_mrm = 0
     End Sub
 
@@ -168,10 +172,13 @@ Implements ICloneable, IXmlConvertibile
         If m_iqc0 <> a.m_iqc0 Then Return False
         ' The array length is checked apart from m_nq because ConvertiDaXml reads the count
         ' attribute and the array element separately, so the two can differ.
-        If m_cq_kso.Length <> a.m_cq_kso.Length Then Return False
-        For i As Integer = 0 To m_cq_kso.Length - 1
-            If m_cq_kso(i) <> a.m_cq_kso(i) Then Return False
-        Next
+        If (m_cq_kso Is Nothing) <> (a.m_cq_kso Is Nothing) Then Return False
+        If m_cq_kso IsNot Nothing Then
+            If m_cq_kso.Length <> a.m_cq_kso.Length Then Return False
+            For i As Integer = 0 To m_cq_kso.Length - 1
+                If m_cq_kso(i) <> a.m_cq_kso(i) Then Return False
+            Next
+        End If
         If m_c_mrm <> a.m_c_mrm Then Return False
         Return True
     End Function
