@@ -48,9 +48,9 @@ Public NotInheritable Class GeoDatiPaloPortataQb
         ReDim m_c_plc(0 To m_nc + m_nd - 1)
         ReDim m_c_qbc(0 To m_nc + m_nd - 1)
         ReDim m_c_sdc(0 To m_nc + m_nd - 1)
-        ' With zero tests the index is still 0 on empty arrays, so the current-value properties
+        ' With zero tests the index is -1 on empty arrays, so the current-value properties
         ' need at least one test.
-        If ncu + ncd >= 0 Then
+        If ncu + ncd > 0 Then
             m_indc = 0
         Else
             m_indc = -1
@@ -243,7 +243,7 @@ Public NotInheritable Class GeoDatiPaloPortataQb
         If m_c_sdc.Length <> m_nc + m_nd Then
             ReDim m_c_sdc(0 To m_nc + m_nd - 1)
         End If
-        If m_nc + m_nd >= 0 Then
+        If m_nc + m_nd > 0 Then
             m_indc = 0
         Else
             m_indc = -1

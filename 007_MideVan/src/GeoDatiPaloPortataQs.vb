@@ -102,7 +102,7 @@ Public NotInheritable Class GeoDatiPaloPortataQs
         ReDim m_c_sdc(m_nc + m_nd - 1)
         ReDim m_c_sdt(m_nc + m_nd - 1)
 
-        If m_nc + m_nd >= 0 Then
+        If m_nc + m_nd > 0 Then
             m_indc = 0 : m_indt = 0
         Else
             m_indc = -1 : m_indt = -1
@@ -535,7 +535,7 @@ Public NotInheritable Class GeoDatiPaloPortataQs
             ReDim m_c_sdt(m_nc + m_nd - 1)
         End If
 
-        If m_nc + m_nd >= 0 Then
+        If m_nc + m_nd > 0 Then
             m_indc = 0 : m_indt = 0
         Else
             m_indc = -1 : m_indt = -1

@@ -67,7 +67,7 @@ Public NotInheritable Class GeoDatiPaloResistenzaTr
             m_cq_plc(i) = qc
         Next i
         ReDim m_c_trc(m_nc + m_nd - 1)
-        If m_nc + m_nd >= 0 Then
+        If m_nc + m_nd > 0 Then
             m_indc = 0
         Else
             m_indc = -1
@@ -382,7 +382,7 @@ Public NotInheritable Class GeoDatiPaloResistenzaTr
         End If
         ' Imposta also resets the significant layer to 0 and both partial coefficients to 1,
         ' so any values set earlier must be applied again afterwards.
-        If m_nc + m_nd >= 0 Then
+        If m_nc + m_nd > 0 Then
             m_indc = 0
         Else
             m_indc = -1
@@ -802,7 +802,7 @@ Public NotInheritable Class GeoDatiPaloResistenzaRa
         ' together.
         ReDim m_c_rat(m_nc + m_nd - 1)
         ReDim m_c_sdt(m_nc + m_nd - 1)
-        If ncu + ncd >= 0 Then
+        If ncu + ncd > 0 Then
             m_indt = 0
         Else
             m_indt = -1
@@ -1027,7 +1027,7 @@ Public NotInheritable Class GeoDatiPaloResistenzaRa
         If m_c_sdt.Length <> m_nc + m_nd Then
             ReDim m_c_sdt(m_nc + m_nd - 1)
         End If
-        If m_nc + m_nd >= 0 Then
+        If m_nc + m_nd > 0 Then
             m_indt = 0
         Else
             m_indt = -1
