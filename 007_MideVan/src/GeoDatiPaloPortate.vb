@@ -2628,6 +2628,21 @@ Public NotInheritable Class GeoDatiPaloPortate
         For i = 0 To m_st_sdt.Length - 1
             m_st_sdt(i) = 0.0
         Next
+        For i = 0 To m_aac_plc.Length - 1
+            m_aac_plc(i) = 0.0
+        Next
+        For i = 0 To m_aac_qbc.Length - 1
+            m_aac_qbc(i) = 0.0
+        Next
+        For i = 0 To m_aac_sdc.Length - 1
+            m_aac_sdc(i) = 0.0
+        Next
+        For i = 0 To m_aat_rat.Length - 1
+            m_aat_rat(i) = 0.0
+        Next
+        For i = 0 To m_aat_sdt.Length - 1
+            m_aat_sdt(i) = 0.0
+        Next
         ' The whole-pile values return to 0.0, so Qtc and QtSDc report no tip contribution
         ' until recomputed.
         m_plc = 0.0
@@ -2821,6 +2836,13 @@ Public NotInheritable Class GeoDatiPaloPortate
                 If Not Object.Equals(m_st_dctr(i)(j), o2.m_st_dctr(i)(j)) Then Return False
             Next
         Next
+        If m_st_dcks.Length <> o2.m_st_dcks.Length Then Return False
+        For i = 0 To m_st_dcks.Length - 1
+            If m_st_dcks(i).Count <> o2.m_st_dcks(i).Count Then Return False
+            For j = 0 To m_st_dcks(i).Count - 1
+                If Not Object.Equals(m_st_dcks(i)(j), o2.m_st_dcks(i)(j)) Then Return False
+            Next
+        Next
         ' Valori fs e ft calcolati
         If m_qc_fsc.Length <> o2.m_qc_fsc.Length Then Return False
         For i = 0 To m_qc_fsc.Length - 1
@@ -2846,6 +2868,26 @@ Public NotInheritable Class GeoDatiPaloPortate
         If m_st_sdt.Length <> o2.m_st_sdt.Length Then Return False
         For i = 0 To m_st_sdt.Length - 1
             If m_st_sdt(i) <> o2.m_st_sdt(i) Then Return False
+        Next
+        If m_aac_plc.Length <> o2.m_aac_plc.Length Then Return False
+        For i = 0 To m_aac_plc.Length - 1
+            If m_aac_plc(i) <> o2.m_aac_plc(i) Then Return False
+        Next
+        If m_aac_qbc.Length <> o2.m_aac_qbc.Length Then Return False
+        For i = 0 To m_aac_qbc.Length - 1
+            If m_aac_qbc(i) <> o2.m_aac_qbc(i) Then Return False
+        Next
+        If m_aac_sdc.Length <> o2.m_aac_sdc.Length Then Return False
+        For i = 0 To m_aac_sdc.Length - 1
+            If m_aac_sdc(i) <> o2.m_aac_sdc(i) Then Return False
+        Next
+        If m_aat_rat.Length <> o2.m_aat_rat.Length Then Return False
+        For i = 0 To m_aat_rat.Length - 1
+            If m_aat_rat(i) <> o2.m_aat_rat(i) Then Return False
+        Next
+        If m_aat_sdt.Length <> o2.m_aat_sdt.Length Then Return False
+        For i = 0 To m_aat_sdt.Length - 1
+            If m_aat_sdt(i) <> o2.m_aat_sdt(i) Then Return False
         Next
         ' Valori complessivi
         If m_plc <> o2.m_plc Then Return False
@@ -3046,11 +3088,20 @@ Public NotInheritable Class GeoDatiPaloPortate
         ' stops when the reader returns to that depth.
         rdr.MoveToElement()
         startdepth = rdr.Depth
+        ReDim m_aac_plc(m_naac - 1)
+        ReDim m_aac_qbc(m_naac - 1)
+        ReDim m_aac_sdc(m_naac - 1)
+        ReDim m_aat_rat(m_naat - 1)
+        ReDim m_aat_sdt(m_naat - 1)
+        ReDim m_st_dcks(m_nst - 1)
+        For j = 0 To m_nst - 1
+            m_st_dcks(j) = New List(Of GeoDatiPaloModuloKs)
+        Next
 
         'Trova nodo interno
         rdr.Read()
-        ' An element with no children ends here. Only the values taken from attributes have
-        ' changed.
+        ' An element with no children ends here. Only the values taken from attributes and
+        ' the arrays sized from them have changed.
         If rdr.Depth <= startdepth Then Exit Sub
 
         'Legge le coordinate
