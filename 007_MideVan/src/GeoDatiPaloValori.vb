@@ -1733,7 +1733,7 @@ Public NotInheritable Class GeoDatiPaloValori
 
     ' The lower limit is searched backwards and only after the upper limit, matching the order
     ' in which the two limits sit in the list.
-    For i As Integer = m_qc.Count - 1 To izib0 + 1 Step -1
+    For i As Integer = m_qc.Count - 1 To izib0 Step -1
       If m_qc(i).Coordinata = ziinf AndAlso m_qc(i).Posizione = MatCoordLim.TipoPosizione.Esatta Then
         izib1 = i
         Exit For
@@ -1762,7 +1762,7 @@ Public NotInheritable Class GeoDatiPaloValori
     Next i
     If izib0 < 0 Then Return False
 
-    For i As Integer = m_qc.Count - 1 To izib0 + 1 Step -1
+    For i As Integer = m_qc.Count - 1 To izib0 Step -1
       If m_qc(i).Coordinata = ziinf AndAlso m_qc(i).Posizione = MatCoordLim.TipoPosizione.Esatta Then
         izib1 = i
         Exit For
@@ -1824,14 +1824,14 @@ Public NotInheritable Class GeoDatiPaloValori
 
     ' Coefficienti
     m_cgt = 1
-    m_cgt = 1
+    m_cgf = 1
     If opzc.UsaFsAzioni Then
       m_cgt *= opzc.FsAzioni.GammaG1Fav
-      m_cgt *= opzc.FsAzioni.GammaG1Fav
+      m_cgf *= opzc.FsAzioni.GammaG1Fav
     End If
     If opzc.UsaFsTerreno Then
       m_cgt /= opzc.FsTerreno.GammaGt
-      m_cgt /= opzc.FsTerreno.GammaGt
+      m_cgf /= opzc.FsTerreno.GammaGt
     End If
 
     ' Tensioni, strati e falde per quota
@@ -1933,6 +1933,10 @@ Public NotInheritable Class GeoDatiPaloValori
         ist0 = i
       End If
     Next i
+    If ist >= 0 Then
+      m_st_i0(ist) = ist0
+      m_st_i1(ist) = m_qc.Count - 1
+    End If
     If m_st_id.Length <> m_nst Then ReDim m_st_id(m_nst - 1)
     For i As Integer = 0 To m_nst - 1
       m_st_id(i) = so.IdStratoInd(i)
@@ -1960,6 +1964,10 @@ Public NotInheritable Class GeoDatiPaloValori
         ifa0 = i
       End If
     Next i
+    If ifa >= 0 Then
+      m_fl_i0(ifa) = ifa0
+      m_fl_i1(ifa) = m_qc.Count - 1
+    End If
     If m_fl_id.Length <> m_nfl Then ReDim m_fl_id(m_nfl - 1)
     For i As Integer = 0 To m_nfl - 1
       m_fl_id(i) = so.IdFaldaInd(i)
@@ -2419,7 +2427,7 @@ Public NotInheritable Class GeoDatiPaloValori
   End Function
 
   Public Shared Operator =(ByVal a As GeoDatiPaloValori, ByVal b As GeoDatiPaloValori) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
 
@@ -2795,11 +2803,14 @@ Public NotInheritable Class GeoDatiPaloValori
       Loop
       m_aat_is = XmlConv.XmlArrayIntegerLeggi(rdr, ns_uri)
     Else
-      ' Before version 4, the liquefaction, anc and aat arrays are zero-filled, sized from m_qc
+      ' Before version 4, the liquefaction, anc and aat arrays are zero-filled (fs is +Infinity), sized from m_qc
       ' and from the naac and naat attributes.
       ReDim m_lq_crr(m_qc.Count - 1)
       ReDim m_lq_csr(m_qc.Count - 1)
       ReDim m_lq_fs(m_qc.Count - 1)
+      For i As Integer = 0 To m_lq_fs.Length - 1
+        m_lq_fs(i) = Double.PositiveInfinity
+      Next i
       ReDim m_aac_iz(m_naac - 1)
       ReDim m_aac_izib0(m_naac - 1)
       ReDim m_aac_izib1(m_naac - 1)
