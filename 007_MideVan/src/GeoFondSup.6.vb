@@ -237,7 +237,7 @@ Partial Public Module GeoFondSup
                     ' One cell spanning the value columns replaces the whole data part of the
                     ' row.
                     cella = New RelTabCella(riga)
-                    cella.IntervalloColonne = 16
+                    cella.IntervalloColonne = 15
                     cella.Inserisci("Calcolo non eseguibile.")
 
                 End If
