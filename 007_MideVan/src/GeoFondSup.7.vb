@@ -257,7 +257,7 @@ Partial Public Module GeoFondSup
           rtc.Inserisci(dsc(i)(j).ScorHlimp, Tipologia.Forze, orel.UMConvenzioni, tms.OpzioniNumero)
         Else
           rtc = New RelTabCella(rtr)
-          rtc.IntervalloColonne = 8
+          rtc.IntervalloColonne = 7
           rtc.Inserisci("Calcolo non eseguibile.")
         End If
       Next j
