@@ -1625,7 +1625,7 @@ Public Module GeoInterpretazione
         If sig1v0 <= 0.5R Then Return Mat.InterpolaLin(sig1v0, 0.0R, 19.5R, 0.5R, 40.0R)
         If sig1v0 <= 1.0R Then Return Mat.InterpolaLin(sig1v0, 0.5R, 40.0R, 1.0R, 61.0R)
         If sig1v0 <= 1.5R Then Return Mat.InterpolaLin(sig1v0, 1.0R, 61.0R, 1.5R, 82.5R)
-        If sig1v0 <= 2.0R Then Return Mat.InterpolaLin(sig1v0, 1.5R, 82.5R, 1.6R, 90.0R)
+        If sig1v0 <= 2.0R Then Return Mat.InterpolaLin(sig1v0, 1.5R, 82.5R, 2.0R, 90.0R)
         Return 90.0R
     End Function
     Public Sub TestoSptFiDeMello71(ByVal rel As IRelInsTesti)
@@ -1722,7 +1722,7 @@ Public Module GeoInterpretazione
     Private Function SptFiMitchell78_50(ByVal sig1v As Double) As Double
         sig1v = UMis.ConvertiPressione(sig1v, UMis.UnitaPressione.Bar, UMis.UnitaPressione.KiloPascal)
         If sig1v < 0.0R Then Return 0.0R
-        If sig1v <= 110.0R Then Return Mat.InterpolaLin(sig1v, 0.0R, 20.0R, 100.0R, 60.0R)
+        If sig1v <= 100.0R Then Return Mat.InterpolaLin(sig1v, 0.0R, 20.0R, 100.0R, 60.0R)
         Return 60.0R
     End Function
     Public Sub TestoSptFiMitchell78(ByVal rel As IRelInsTesti)
@@ -1778,10 +1778,10 @@ Public Module GeoInterpretazione
         Dim sab80 As Double = 4.6R + c_min_max * (7.0R - 4.6R)
         Dim mo As Double = 0.0R
         If N60 < 0.0R Then Return 0.0R
-        If N60 <= 4.0R Then Return Mat.InterpolaLin(N60, 0.0R, 0.0R, 4.0R, pas30)
-        If N60 <= 10.0R Then Return Mat.InterpolaLin(N60, 4.0R, pas30, 10.0R, min3080)
-        If N60 <= 30.0R Then Return Mat.InterpolaLin(N60, 10.0R, min3080, 30.0R, sab3080)
-        If N60 <= 60.0R Then Return Mat.InterpolaLin(N60, 30.0R, sab3080, 60.0R, sab80)
+        If N60 <= 4.0R Then Return UMis.ConvertiPressione(Mat.InterpolaLin(N60, 0.0R, 0.0R, 4.0R, pas30), UMis.UnitaPressione.MegaPascal, UMis.UnitaPressione.Bar)
+        If N60 <= 10.0R Then Return UMis.ConvertiPressione(Mat.InterpolaLin(N60, 4.0R, pas30, 10.0R, min3080), UMis.UnitaPressione.MegaPascal, UMis.UnitaPressione.Bar)
+        If N60 <= 30.0R Then Return UMis.ConvertiPressione(Mat.InterpolaLin(N60, 10.0R, min3080, 30.0R, sab3080), UMis.UnitaPressione.MegaPascal, UMis.UnitaPressione.Bar)
+        If N60 <= 60.0R Then Return UMis.ConvertiPressione(Mat.InterpolaLin(N60, 30.0R, sab3080, 60.0R, sab80), UMis.UnitaPressione.MegaPascal, UMis.UnitaPressione.Bar)
         mo = sab80
         mo = UMis.ConvertiPressione(mo, UMis.UnitaPressione.MegaPascal, UMis.UnitaPressione.Bar)
         Return mo
@@ -1817,7 +1817,7 @@ Public Module GeoInterpretazione
     'Otha e Goto (1978): G0 da peso di volume e Vs.
     Public Function SptModG0OthaGoto78(ByVal N60 As Double, ByVal z As Double, ByVal gt As Double, ByVal ed As Integer, ByVal cg As Integer) As Double
         gt = UMis.ConvertiPesoDiVolume(gt, UMis.UnitaPesoDiVolume.DecaNewtonAlCentimetro3, UMis.UnitaPesoDiVolume.KiloNewtonAlMetro3)
-        Dim vs As Double = SptVsOthaGoto78(N60, z, ed, cg)
+        Dim vs As Double = SptVsOthaGoto78(N60, z, ed, cg) / 100.0R 'da cm/s a m/s
         Dim g0 As Double = gt / 9.81R * vs * vs
         g0 = UMis.ConvertiPressione(g0, UMis.UnitaPressione.KiloPascal, UMis.UnitaPressione.Bar)
         Return g0
@@ -1996,7 +1996,7 @@ Public Module GeoInterpretazione
         'Coesione non drenata (kPa) da Nspt.
         Dim su As Double = 0.0R
         If Nspt <= 2 Then
-            su = 2.0R * c_min_max
+            su = 25.0R * c_min_max
         ElseIf Nspt <= 4 Then
             su = 25.0R + 25.0R * c_min_max
         ElseIf Nspt <= 8 Then
