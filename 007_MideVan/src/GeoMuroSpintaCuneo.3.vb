@@ -320,7 +320,7 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
           ' The vector runs from the segment's end to its start, so u < 0 means the segment runs
           ' toward greater x.
           Dim vet As New G2dVettore(prm_pol(jv + 1), prm_pol(jv))
-          If vet.Modulo2 <= prec Then
+          If vet.Modulo2 <= prec * prec Then
             prm_mat(jv) = MaterialeContatto.MuroDistacco
           ElseIf vet.u < 0 Then
             Dim vex As New G2dVettore(-1.0, 0.0)
@@ -573,12 +573,12 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
         End If
         If G2d.DistanzaPuntoPunto2(m_prflb_pol(0), p1) > prec * prec Then
           m_prflb_pol.Inserisci(p1, 0)
-          m_prflb_mat.Add(MaterialeContattoFalda.Muro)
+          m_prflb_mat.Insert(0, MaterialeContattoFalda.Muro)
           Dim v1 As New G2dVettore(m_prflb_pol(1), m_prflb_pol(0))
           If v1.u < 0 Then
             Dim vex As New G2dVettore(-1.0, 0.0)
             Dim alfa As Double = v1.Angolo(vex) 'vex - vet
-            If alfa >= 0 AndAlso alfa <= m_angmen Then
+            If alfa >= 0 AndAlso alfa <= m_angmen * Math.PI / 180.0 Then
               'Definizione della mensola
               m_prflb_mat(0) = MaterialeContattoFalda.MuroMensola
             End If
@@ -840,7 +840,7 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
             While m_ssc_pol.NumVertici > iv + 1
               m_ssc_pol.Rimuovi()
             End While
-            While m_ssc_ist.Count > iv + 2
+            While m_ssc_ist.Count > iv + 1
               m_ssc_ist.RemoveAt(m_ssc_ist.Count - 1)
             End While
             m_ssc_pol.Aggiungi(pint)
