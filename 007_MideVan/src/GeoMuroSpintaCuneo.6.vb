@@ -696,14 +696,12 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
                 Select Case osp.Spinta
 
                     Case TipoSpinta.Attiva
-                        fge_trcol_rd = str_ds(dssc_tr.StratoSuperficie(i)).FiRadianti
+                        fge_trcol_rd = str_dr.SostituisciFiRadianti(str_ds(dssc_tr.StratoSuperficie(i)).FiRadianti, dssc_tr.Superficie.Vertice(i).x)
                     Case TipoSpinta.Passiva
                         ' The friction angle has its sign reversed for passive thrust.
-                        fge_trcol_rd = -str_ds(dssc_tr.StratoSuperficie(i)).FiRadianti
+                        fge_trcol_rd = -str_dr.SostituisciFiRadianti(str_ds(dssc_tr.StratoSuperficie(i)).FiRadianti, dssc_tr.Superficie.Vertice(i).x)
 
                 End Select
-
-                fge_trcol_rd = str_dr.SostituisciFiRadianti(fge_trcol_rd, dssc_tr.Superficie.Vertice(i).x)
 
                 ' The base friction angle minus the base slope gives the angle used for the
                 ' horizontal balance.
