@@ -733,8 +733,10 @@ Public NotInheritable Class GeoMuroSpintaKaKp
                     m_d_vsat += m_d_vsa(isa)
                 Next isa
                 Dim dac As Double
-                dac = dsa / m_d_vsat.Modulo
-                m_d_psat = pcnv + m_vtalt * dac
+                If m_d_vsat.Modulo > 0 Then
+                    dac = dsa / m_d_vsat.Modulo
+                    m_d_psat = pcnv + m_vtalt * dac
+                End If
                 '
             End If
             '
@@ -775,8 +777,10 @@ Public NotInheritable Class GeoMuroSpintaKaKp
                     m_nd_vsat += m_nd_vsa(isa)
                 Next isa
                 Dim dac As Double
-                dac = dsa / m_nd_vsat.Modulo
-                m_nd_psat = pcnv + m_vtalt * dac
+                If m_nd_vsat.Modulo > 0 Then
+                    dac = dsa / m_nd_vsat.Modulo
+                    m_nd_psat = pcnv + m_vtalt * dac
+                End If
                 '
             End If
             '
@@ -835,7 +839,7 @@ centriz:
             If pr_inf <= 0 AndAlso pr_sup > 0 Then
                 Dim dst_prt As Double
                 dst_prt = dist * pr_inf / (pr_inf - pr_sup)
-                pris = pt_inf + vt_alt * (dist - dst_prt / 3)
+                pris = pt_inf + vt_alt * (dist - (dist - dst_prt) / 3)
                 ' The force comes from the triangle above the zero point, with peak pr_sup at the
                 ' top end.
                 ris = vt_spi * (pr_sup * (dist - dst_prt) * basr / 2)
