@@ -59,7 +59,9 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
         Dim i, res As Integer
         Dim p0, p1 As G2dPunto
 
-        If prf_ter.NumVertici <= 0 Then pi = G2dPunto.Zero : ii = -3 : Return
+        pi = G2dPunto.Zero
+        ii = -3
+        If prf_ter.NumVertici <= 0 Then Return
         For i = 0 To prf_ter.NumVertici - 2
             res = G2d.IntersecaSegmenti(prf_ter.Vertice(i), prf_ter.Vertice(i + 1), p0s, p1s, p0, p1, prec)
             If res = 2 Then
