@@ -1408,7 +1408,7 @@ Public NotInheritable Class GeoPaloInsMetRa
       If (rdr.Value <> "1.0") Then Throw New _
         ErrXmlConvVersioneException("GeoPaloInsMetRa_CurveTrasferimento", rdr.Value)
       '
-      vers = Double.Parse(rdr.Value)
+      vers = XmlConvert.ToDouble(rdr.Value)
       ' 
       rdr.MoveToElement()
       ' 
