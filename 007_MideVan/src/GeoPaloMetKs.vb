@@ -209,6 +209,8 @@ Public MustInherit Class GeoPaloMetKs
         ' Stiffnesses are reset only when KsAggiungi returns a non-negative index.
         If iQcKs >= 0 Then
             dp.Portate.KsDati(ist, iQcKs).AzzeraRigidezze()
+        Else
+            Return False
         End If
         If Not (orel Is Nothing) Then
             With New IG.RelEParagrafo(orel.Relazione)
@@ -568,7 +570,7 @@ Public NotInheritable Class GeoPaloMetKsDisattivo
 
     Public Overloads Overrides Function Descrizione(ByVal ino As Boolean) As String
         If ino Then
-            Return Me.Descrizione & ". " & Me.Descrizione
+            Return Me.Nome & ". " & Me.Descrizione
         Else
             Return Me.Descrizione
         End If
@@ -862,7 +864,7 @@ Public NotInheritable Class GeoPaloMetKsAssegnato
 
     Public Overloads Overrides Function Descrizione(ByVal ino As Boolean) As String
         If ino Then
-            Return Me.Descrizione & ". " & Me.Descrizione
+            Return Me.Nome & ". " & Me.Descrizione
         Else
             Return Me.Descrizione
         End If

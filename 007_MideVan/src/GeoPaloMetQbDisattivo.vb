@@ -176,7 +176,7 @@ Public NotInheritable Class GeoPaloMetQbDisattivo
   End Function
 
   Public Overrides Function Descrizione(ByVal ino As Boolean) As String
-    If ino = True Then Return Descrizione() & ". " & Descrizione()
+    If ino = True Then Return Nome() & ". " & Descrizione()
     Return Descrizione()
   End Function
 

@@ -202,7 +202,7 @@ Public NotInheritable Class GeoPaloMetQsAssegnato
     End Function
     Public Overrides Function Descrizione(ByVal ino As Boolean) As String
         If ino Then
-            Return Descrizione() & ". " & Descrizione()
+            Return Nome() & ". " & Descrizione()
         Else
             Return Descrizione()
         End If

@@ -670,7 +670,7 @@ Public NotInheritable Class GeoPaloMetTrDisattivo
     ''' <summary>Descrizione del metodo per le relazioni,</summary>
     Public Overrides Function Descrizione(ByVal ino As Boolean) As String
         If (ino) Then
-            Return Descrizione() & ". " & Descrizione()
+            Return Nome() & ". " & Descrizione()
         Else
             Return Descrizione()
         End If

@@ -883,7 +883,7 @@ Public NotInheritable Class GeoPaloMetQsDisattivo
 	''' <param name="ino">Se true visualizza anche il nome</param>
 	Public Overrides Function Descrizione(ByVal ino As Boolean) As String
 		If ino Then
-			Return Descrizione() & ". " & Descrizione()
+			Return Nome() & ". " & Descrizione()
 		Else
 			Return Descrizione()
 		End If
