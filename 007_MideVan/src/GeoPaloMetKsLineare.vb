@@ -260,10 +260,10 @@ Public NotInheritable Class GeoPaloMetKsLineare : Inherits GeoPaloMetKs
                     clr = 0.0
                     clt = 0.0
                 End If
-                ' Ki scales the sum of the two tabulated values. With Ki = 0.5 and values 10
-                ' and 30, ks = 0.5 * 40 = 20. Ki does not change with depth, and Controlla
+                ' Ki interpolates between the two tabulated values. With Ki = 0.5 and values 10
+                ' and 30, ks = 10 + 0.5 * 20 = 20. Ki does not change with depth, and Controlla
                 ' accepts it only within 0..1.
-                Dim ks As Double = Me.m_ki * (clr + clt)
+                Dim ks As Double = clr + Me.m_ki * (clt - clr)
                 ' Keeps ks at zero or above even when Ki or a tabulated value is negative.
                 ks = Math.Max(ks, 0.0)
                 dp.Portate.KsDati(dp.QcStratoInd(iqc), ida).QcKso(iqc) = ks
