@@ -645,6 +645,12 @@ Public MustInherit Class GeoPaloMetQb
       GeoPalo.SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota dell'allargamento anulare", orel, eer)
       Return -1
     End If
+    For i As Integer = izmin To izmax
+      If dp.QcStrato(i) Is Nothing Then
+        GeoPalo.SegnalaErroreRelMsg(Nome(True), "terreno non presente nella zona di influenza dell'allargamento anulare", orel, eer)
+        Return -1
+      End If
+    Next
 
     Dim nc As Integer = 0
     Select Case mnc
@@ -936,9 +942,9 @@ Public MustInherit Class GeoPaloMetQb
   End Function
 
   Public Overloads Shared Operator =(ByVal a As GeoPaloMetQb, ByVal b As GeoPaloMetQb) As Boolean
-    ' A null left operand gives False even when the right one is also null. So Nothing = Nothing
-    ' is False and Nothing <> Nothing is True.
-    If a Is Nothing Then Return False
+    ' A null left operand equals only a null right operand. So Nothing = Nothing is True and
+    ' Nothing <> Nothing is False.
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(CType(b, Object))
   End Operator
   Public Overloads Shared Operator <>(ByVal a As GeoPaloMetQb, ByVal b As GeoPaloMetQb) As Boolean
