@@ -189,7 +189,7 @@ Public Class PFem2dModelRules
         Assert.Equal("|a|b|", f.fem_InfoNod(1))
         Assert.Equal(2, f.fem_nnod)
         ' A fixed position moves the later nodes up.
-        Assert.Equal(3, Utili.AggiungiNodo_(f, 3.5, 1.5, "", 0, 2))
+        Assert.Equal(2, Utili.AggiungiNodo_(f, 3.5, 1.5, "", 0, 2))
         Assert.Equal(3.5, f.fem_nod(2, 0))
         Assert.Equal(2, f.fem_nod(3, 0))
 
