@@ -162,7 +162,8 @@ Public Class PLeggi3DTests
             Dim sol As New LegSol
             sol.d(dir, 1, 1, ritorno)
             Assert.Equal(2, sol.nronod)
-            Assert.Equal(1, sol.nomele(1))
+            Assert.Equal(0, sol.nomele(1))
+            Assert.Equal(1, sol.punses(1))
             Assert.Equal(16, sol.mxy(1))
 
             Dim ast As New LegAst
