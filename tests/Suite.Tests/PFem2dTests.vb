@@ -157,6 +157,54 @@ Public Class PFem2dTests
     End Sub
 
     <Fact>
+    Public Sub AxialLoadRisingAlongABarHeldAtBothEnds()
+        ' Axial load from 0 to 0.06 on the beam of 600, both ends held axially: N = 6 at the start, -12 at the end.
+        Dim ritorno As Integer
+        Dim f As New fem2d(10, 10, 30, 5, 5, 20)
+        Utili.AggiungiNodo_(f, 0, 0)
+        Utili.AggiungiNodo_(f, 600, 0)
+        Utili.AggiungiAsta(f, 1, 2, J, A, E, ritorno)
+        Utili.AggiungiIncognita(f, ritorno)
+        Utili.AggiungiIncognita(f, ritorno)
+        f.fem_minc(1, 1) = 1
+        f.fem_minc(1, 4) = 2
+        Utili.AggiungiCaricoAstaParalleloLocale(f, 1, 0, 0.06)
+        f.fem_risolvo_sistema_str(ritorno)
+        f.fem_risolvo_sistema_car(ritorno)
+        Assert.Equal(1, ritorno)
+        Assert.Equal(6, f.fem_nor_(1, 0), 6)
+        Assert.Equal(-12, f.fem_nor_(1, 600), 6)
+    End Sub
+
+    <Fact>
+    Public Sub CantileverWithAMemberDrawnRightToLeft()
+        ' Clamped at x = 0, free at x = 600, load 10 down at the tip; the second member runs from the tip back to x = 300.
+        Dim ritorno As Integer
+        Dim f As New fem2d(10, 10, 30, 5, 5, 20)
+        Utili.AggiungiNodo_(f, 0, 0)
+        Utili.AggiungiNodo_(f, 300, 0)
+        Utili.AggiungiNodo_(f, 600, 0)
+        Utili.AggiungiAsta(f, 1, 2, J, A, E, ritorno)
+        Utili.AggiungiAsta(f, 2, 3, J, A, E, ritorno)
+        f.fem_ast(2, 0) = 3
+        f.fem_ast(2, 1) = 2
+        For i = 1 To 6
+            Utili.AggiungiIncognita(f, ritorno)
+        Next
+        For i = 1 To 3
+            f.fem_minc(1, 3 + i) = i
+            f.fem_minc(2, 3 + i) = i
+            f.fem_minc(2, i) = 3 + i
+        Next
+        Utili.AggiungiCaricoConcentratoSuIncognita(f, 5, -10)
+        f.fem_risolvo_sistema_str(ritorno)
+        f.fem_risolvo_sistema_car(ritorno)
+        Assert.Equal(1, ritorno)
+        Assert.Equal(-10 * 600.0 ^ 3 / (3 * E * J), f.fem_X(5), 9)
+        Assert.Equal(6000, Math.Abs(f.fem_mom_(1, 0)), 6)
+    End Sub
+
+    <Fact>
     Public Sub UnrestrainedFrameIsRefusedAsSingular()
         Dim ritorno As Integer
         Dim f As New fem2d(10, 10, 30, 5, 5, 20)
@@ -229,6 +277,15 @@ Public Class PFem2dModelRules
             Utili.aggiungi_cedimp_(f, 1, 0.1, ritorno)
             Assert.Equal(0, ritorno)
             Assert.Equal(0, f.fem_cvi_nro)
+            ' Splitting a member when the members are full.
+            Dim g As New fem2d(3, 1, 1, 1, 1, 20)
+            Utili.AggiungiNodo_(g, 0, 0)
+            Utili.AggiungiNodo_(g, 2, 0)
+            Utili.AggiungiNodo_(g, 1, 0)
+            Utili.AggiungiAsta(g, 1, 2, 1, 1, 1, ritorno)
+            Utili.spezza_asta(g, 3)
+            Assert.Equal(1, g.fem_nast)
+            Assert.Equal(2, g.fem_ast(1, 1))
             For Each t As String In {"superato il numero massimo di nodi", "posizione richiesta non e' disponibile",
                                      "numero massimo di aste", "numero massimo di incognite", "numero massimo di molle"}
                 Assert.Contains(d.Seen, Function(s) s.Contains(t))
