@@ -70,8 +70,9 @@ Public Class NorTests
         Assert.Equal(0.35, NorNTC17gen18.ClsEpscu(f50), 9)
         Assert.Equal(0.07, NorNTC17gen18.ClsEpsc4(f50), 9)
         Assert.Equal(0.26, NorNTC17gen18.ClsEpscu(NorNTC17gen18.ClsFck(NorNTC17gen18.ClasseCLS.C_90_105)), 9)
-        ' G = E / 2(1 + nu), a nu of 0 or less taken as 0.2.
-        Assert.Equal(300000.0 / 2.4, NorNTC17gen18.ClsG(300000.0, 0.0), 6)
+        ' G = E / 2(1 + nu): the cracked nu of 0 gives E / 2, a negative nu is taken as 0.2.
+        Assert.Equal(300000.0 / 2.0, NorNTC17gen18.ClsG(300000.0, NorNTC17gen18.ClsNuFes), 6)
+        Assert.Equal(300000.0 / 2.4, NorNTC17gen18.ClsG(300000.0, -1.0), 6)
         ' A custom class without data has no strength.
         Assert.Equal(0.0, NorNTC17gen18.ClsFck(NorNTC17gen18.ClasseCLS.Personalizzato))
     End Sub
