@@ -249,6 +249,30 @@ Public Class NorTests
     End Sub
 
     <Fact>
+    Public Sub SoilFactorOfGroundTypesDAndE()
+        ' EN 1998-1 tables 3.2 and 3.3: S = 1.35 for D and 1.4 for E (type 1), 1.8 and 1.6 (type 2).
+        Assert.Equal(1.35, NorEC8p5v2001.FattoreSuolo(NorEC8p5v2001.TipoSpettro.Tipo1, NorEC8p5v2001.CategoriaSuolo.D))
+        Assert.Equal(1.4, NorEC8p5v2001.FattoreSuolo(NorEC8p5v2001.TipoSpettro.Tipo1, NorEC8p5v2001.CategoriaSuolo.E))
+        Assert.Equal(1.8, NorEC8p5v2001.FattoreSuolo(NorEC8p5v2001.TipoSpettro.Tipo2, NorEC8p5v2001.CategoriaSuolo.D))
+        Assert.Equal(1.6, NorEC8p5v2001.FattoreSuolo(NorEC8p5v2001.TipoSpettro.Tipo2, NorEC8p5v2001.CategoriaSuolo.E))
+        Assert.Equal(1.35, NorEC8p1v2009.CoefficienteTerreno(NorEC8p1v2009.TipoSpettro.Tipo1, NorEC8p1v2009.CategoriaSuolo.D))
+        Assert.Equal(1.4, NorEC8p1v2009.CoefficienteTerreno(NorEC8p1v2009.TipoSpettro.Tipo1, NorEC8p1v2009.CategoriaSuolo.E))
+    End Sub
+
+    <Fact>
+    Public Sub SeismicBearingCapacityBeyondTheLoadBracket()
+        ' EN 1998-5 annex F holds for 0 < Ns <= (1 - m Fad^k)^k'; beyond it the check gives the
+        ' failing value 2. Cohesionless: fi 30, gfi 1.25, ag 2.45 give Fad = 0.54 and a bound of 0.75.
+        Dim fid As Double = Math.Atan(Math.Tan(30 * Math.PI / 180) / 1.25) * 180 / Math.PI
+        Dim nmax As Double = 0.5 * 1.8 * 981 * (1 + 0.5 * 2.45 / 9.81) * 2 * 2 * Geo.NgVesic(fid)
+        Assert.Equal(2.0, NorEC8p5v2001.CalcolaQlimNonCoe(30, 1.25, 1.8, 2.45, 2, 0, 0.9 * nmax, 0, 0))
+        ' Cohesive: su 400, B 2, ag 2 give Fad = 1.8 and a bound of 1 - 0.21 * 1.8^1.22 = 0.57.
+        nmax = (Math.PI + 2) * (400 / 1.4) * 2
+        Assert.Equal(2.0, NorEC8p5v2001.CalcolaQlimCoe(400, 1.4, 1.8, 2.0, NorEC8p5v2001.TipoSpettro.Tipo1,
+                                                       NorEC8p5v2001.CategoriaSuolo.A, 2, False, 0.6 * nmax, 0, 0))
+    End Sub
+
+    <Fact>
     Public Sub EarthPressureCoefficientsOfTheEurocodes()
         ' EC7: Coulomb. phi 30, vertical back, level fill: Ka = 1/3, Kp = 3 without wall friction.
         Assert.Equal(1.0 / 3.0, NorEC7p1v2005.CalcolaKa(30, 0, 0, 0), 9)
