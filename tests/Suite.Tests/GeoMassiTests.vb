@@ -25,6 +25,18 @@ Public Class GeoMassiTests
         v.AggiungiPuntoDisgaggio(d)
     End Sub
 
+    ''' <summary>2-D: a flat 100 m profile of the same soil, with one block from p at speed v.</summary>
+    Private Shared Function Piano2D(p As G2dPunto, v As G2dVettore) As GeoCadutaMassi2D
+        Dim c As New GeoCadutaMassi2D()
+        c.AggiungiTerreno(New GeoCadutaMassi2D.DatiTerreno("roccia", 0.85, 0, 0.35, 0, 0, 30, 0))
+        c.Profilo.AggiungiVertice(New G2dPunto(0, 0), 0)
+        c.Profilo.AggiungiVertice(New G2dPunto(10000, 0), 0)
+        Dim d As New GeoCadutaMassi2D.DatiPuntoDisgaggio With {.Punto0 = p, .Punto1 = p}
+        d.Masso.Velocita = v
+        c.AggiungiPuntoDisgaggio(d)
+        Return c
+    End Function
+
     Private Shared Function Barriera(x As Double) As GeoCadutaMassi3D.DatiBarriera
         Dim b As New GeoCadutaMassi3D.DatiBarriera()
         Dim pl As New G3dPolilinea()
@@ -185,13 +197,7 @@ Public Class GeoMassiTests
     ''' </summary>
     <Fact>
     Public Sub TwoDimensionalTrajectorySectionsAndBarrier()
-        Dim c As New GeoCadutaMassi2D()
-        c.AggiungiTerreno(New GeoCadutaMassi2D.DatiTerreno("roccia", 0.85, 0, 0.35, 0, 0, 30, 0))
-        c.Profilo.AggiungiVertice(New G2dPunto(0, 0), 0)
-        c.Profilo.AggiungiVertice(New G2dPunto(10000, 0), 0)
-        Dim d As New GeoCadutaMassi2D.DatiPuntoDisgaggio With {.Punto0 = New G2dPunto(1000, 1000), .Punto1 = New G2dPunto(1000, 1000)}
-        d.Masso.Velocita = New G2dVettore(500, 0)
-        c.AggiungiPuntoDisgaggio(d)
+        Dim c As GeoCadutaMassi2D = Piano2D(New G2dPunto(1000, 1000), New G2dVettore(500, 0))
         c.AggiungiBarriera(New GeoCadutaMassi2D.DatiBarriera("b", New G2dPunto(1300, 0), New G2dPunto(1300, 1000), GeoCadutaMassi2D.TipoBarriera.Anelastica, -1))
         Dim an As GeoCadutaMassi2D.DatiAnalisi = c.CalcolaCadutaMassi(New ErrAscoltaElenco())
 
@@ -235,6 +241,66 @@ Public Class GeoMassiTests
             passate += 1
         Next
         Assert.True(passate > 20)
+    End Sub
+
+
+    ''' <summary>
+    ''' A section through a landing point that is not the last event: the landing is one passage,
+    ''' sampled once, in 2-D (sections at the event abscissae) and in 3-D (plane through the landing).
+    ''' </summary>
+    <Fact>
+    Public Sub ASectionThroughALandingSamplesItOnce()
+        Dim c As GeoCadutaMassi2D = Piano2D(New G2dPunto(1000, 1000), New G2dVettore(500, 0))
+        c.OpzioniDiCalcolo.CampionamentoIncludiEventi = True
+        Dim an As GeoCadutaMassi2D.DatiAnalisi = c.CalcolaCadutaMassi(New ErrAscoltaElenco())
+        Dim tr As GeoCadutaMassi2D.DatiTraiettoria = an.DatiTraiettorie(0)
+        Assert.True(tr.NumeroEventi > 2)
+        Assert.Equal(GeoCadutaMassi2D.TipoEvento.Profilo, tr(1).Tipo)
+        Assert.True(an.CalcolaSezioni(New ErrAscoltaElenco()))
+        Dim ds As GeoCadutaMassi2D.DatiAnalisiSezioni = an.DatiSezioni
+        Dim s As GeoCadutaMassi2D.DatiSezione = Enumerable.Range(0, ds.NumeroSezioni).Select(Function(j) ds(j)).Single(Function(x) x.X = tr(1).Punto.x)
+        Assert.Equal(1, s.NumTr)
+        Assert.Equal(1, s.StatVel.Numerosita)
+        Assert.Equal(tr(1).Velocita0.Modulo, s.StatVel.IndiciPosizione.MediaAritmetica, 6)
+
+        Dim v As GeoCadutaMassi3D = Versante()
+        Distacco(v, 1000)
+        Dim an3 As GeoCadutaMassi3D.DatiAnalisi = v.CalcolaCadutaMassi(New ErrAscoltaElenco())
+        Dim tr3 As GeoCadutaMassi3D.DatiTraiettoria = an3.DatiTraiettorie(0)
+        Assert.True(tr3.NumeroEventi > 2)
+        Assert.Equal(GeoCadutaMassi3D.TipoEvento.Profilo, tr3(1).Tipo)
+        v.OpzioniDiCalcolo.CampionamentoNome = {"s1"}
+        v.OpzioniDiCalcolo.CampionamentoPuntoPiani = {tr3(1).Punto}
+        v.OpzioniDiCalcolo.CampionamentoVersorePiani = {New G3dVettore(1, 0, 0)}
+        Assert.True(an3.CalcolaSezioni(New ErrAscoltaElenco()))
+        Dim sz As GeoCadutaMassi3D.DatiSezione = an3.DatiSezioni(0)
+        Assert.Equal(1, sz.NumTr)
+        Assert.Equal(1, sz.StatVel.Numerosita)
+        Assert.Equal(tr3(1).Velocita0.Modulo, sz.StatVel.IndiciPosizione.MediaAritmetica, 6)
+    End Sub
+
+    ''' <summary>
+    ''' 2-D: a block dropped at rest on a 45° soil barrier slides down it and reaches the ground at
+    ''' the barrier foot, on profile segment 0, then slides to a stop on the ground.
+    ''' </summary>
+    <Fact>
+    Public Sub BlockSlidingOffABarrierOntoTheFirstSegment()
+        Dim c As GeoCadutaMassi2D = Piano2D(New G2dPunto(1500, 600), New G2dVettore(0, 0))
+        c.AggiungiBarriera(New GeoCadutaMassi2D.DatiBarriera("b", New G2dPunto(2000, 0), New G2dPunto(1000, 1000), GeoCadutaMassi2D.TipoBarriera.Terreno, 0))
+        Dim an As GeoCadutaMassi2D.DatiAnalisi = c.CalcolaCadutaMassi(New ErrAscoltaElenco())
+        Dim tr As GeoCadutaMassi2D.DatiTraiettoria = an.DatiTraiettorie(0)
+        Dim k As Integer = Enumerable.Range(0, tr.NumeroEventi).First(Function(i) tr(i).Tipo = GeoCadutaMassi2D.TipoEvento.Barriera AndAlso tr(i).Moto1 = GeoCadutaMassi2D.TipoMoto.Scivolamento)
+        ' Down the barrier from speed vt along it, with acceleration a = g (sin 45° - cos 45° tan 30°).
+        Dim a As Double = G * Math.Sqrt(0.5) * (1 - Math.Tan(Math.PI / 6))
+        Dim s As Double = (2000 - tr(k).Punto.x) * Math.Sqrt(2)
+        Dim vt As Double = (tr(k).Velocita1.u - tr(k).Velocita1.v) * Math.Sqrt(0.5)
+        Dim ep As GeoCadutaMassi2D.DatiEvento = tr(k + 1)
+        Assert.Equal(GeoCadutaMassi2D.TipoEvento.Profilo, ep.Tipo)
+        Assert.Equal(0, ep.Indice)
+        Assert.Equal(2000, ep.Punto.x, 6)
+        Assert.Equal(0, ep.Punto.y, 6)
+        Assert.Equal(Math.Sqrt(vt ^ 2 + 2 * a * s), ep.Velocita0.Modulo, 6)
+        Assert.Equal(GeoCadutaMassi2D.TipoArresto.VelocitaMin, tr.Arresto)
     End Sub
 
 End Class
