@@ -133,6 +133,47 @@ Public Class GeoPaliTests
     End Sub
 
     <Fact>
+    Public Sub BaseZoneOfZeroFactorsIsTheBaseAlone()
+        ' Both base influence factors at 0 (the options accept 0): the zone is the base point
+        ' itself, and the capacity is that of the base.
+        Dim dp As GeoDatiPalo = Dati(New PaloProva())
+        Dim opz As New GeoPalo.OpzCalcolo() With {.QbNDInfluSup = 0, .QbNDInfluInf = 0}
+        Assert.True(dp.Calcola(opz, New ErrAscoltaEccezione()))
+        Dim qb As New GeoPaloInsMetQb() With {.MetCoesivoAttivo = True}
+        Assert.True(GeoPalo.CalcolaPortate(dp, {qb}, New GeoPaloInsMetQs() {}, Nothing, Nothing, New GeoPaloInsMetTr() {}, opz, Nothing, New ErrAscoltaEccezione()))
+        Dim rc As Double = (0.6 + 1) / (2 * 0.6 + 1)
+        Assert.Equal((rc * 9 * 0.5 + 0.002 * 1000) * Math.PI * 30 ^ 2, dp.Portate.Qbc, 6)
+    End Sub
+
+    <Fact>
+    Public Sub SoilUnitWeightFactorDividesTheStressOnce()
+        ' gamma gamma 1.25 on the soil: sigma_v at the base is 0.002 * 1000 / 1.25.
+        Dim dp As GeoDatiPalo = Dati(New PaloProva())
+        Dim opz As New GeoPalo.OpzCalcolo() With {.UsaFsTerreno = True}
+        opz.FsTerreno.GammaGt = 1.25
+        Assert.True(dp.Calcola(opz, New ErrAscoltaEccezione()))
+        Dim qb As New GeoPaloInsMetQb() With {.MetCoesivoAttivo = True}
+        Assert.True(GeoPalo.CalcolaPortate(dp, {qb}, New GeoPaloInsMetQs() {}, Nothing, Nothing, New GeoPaloInsMetTr() {}, opz, Nothing, New ErrAscoltaEccezione()))
+        Dim rc As Double = (0.6 + 1) / (2 * 0.6 + 1)
+        Assert.Equal(rc * 9 * 0.5 + 0.002 * 1000 / 1.25, dp.Portate.QbDati(0)(0), 9)
+    End Sub
+
+    <Fact>
+    Public Sub IndicativeKsLiesWithinTheTabulatedRange()
+        ' Lean clay (CL) gives ks between 3 and 10: Ki 0 takes the lower value, Ki 1 the upper.
+        For Each ki As Double In {0.0, 1.0}
+            Dim dp As GeoDatiPalo = Dati(New PaloProva())
+            Dim opz As New GeoPalo.OpzCalcolo()
+            Assert.True(dp.Calcola(opz, New ErrAscoltaEccezione()))
+            Dim ks As New GeoPaloInsMetKs() With {.MetLineareAttivo = True}
+            ks.MetLineareDati.MetKs = GeoPaloMetKsLineare.MetodoKs.Indicativo
+            ks.MetLineareDati.CoeffKi = ki
+            GeoPalo.CalcolaPortate(dp, New GeoPaloInsMetQb() {}, New GeoPaloInsMetQs() {}, Nothing, {ks}, New GeoPaloInsMetTr() {}, opz, Nothing, New ErrAscoltaEccezione())
+            Assert.Equal(3 + ki * 7, dp.Portate.KsDati(0, 0).QcKso(dp.PaQc1), 9)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub CapacityRulesOfTheMethods()
         ' Driven piles reduce the clay base by (D + 0.5)/(2D), never above 1.
         Assert.Equal((0.6 + 0.5) / 1.2, GeoPaloMetQbCoesivo.CalcolaRc(60, Geo.ModEsecPalo.Infisso), 9)
