@@ -391,6 +391,28 @@ Public Class DorriLinTests
     End Sub
 
     <Fact>
+    Public Sub SlidingTakesTheActionFactorOnceOnTheActiveThrust()
+        ' The new project's footing sliding under Hx = 8000, the thrusts on its sides counted in
+        ' full: the unfavourable G1 factor 1, 2, 3 multiplies the active thrust once, so the net
+        ' side resistance kp - gamma ka falls by equal steps (it fell by ka (gamma² - 1)).
+        Dim d As ModIperFondDati = NuoviDati()
+        Dim fon As Object = Prop(d, "Fondazione")
+        Dim sdg As GeoSondStrPiana2d = CType(Prop(d, "Stratigrafia"), GeoStrPiana2d).SondaggioVerticale()
+        Dim casi As New List(Of GeoDatiFondSupCasoCarico)
+        For Each g As Double In {1.0, 2.0, 3.0}
+            Dim c As New GeoDatiFondSupCasoCarico With {.UsaFsAzioni = True, .SolPunto = CType(Chiama(fon, "PuntoSollecitazioni"), G3dPunto), .SolNumero = 1}
+            c.FsAzioni.GammaG1Sfa = g
+            c.SolValore(0) = New SdcSestettoSol With {.NorZ = -60000, .NorX = 8000}
+            casi.Add(c)
+        Next
+        Dim opz As New GeoFondSup.OpzCalcolo With {.CoefKaScorrimento = 1, .CoefKpScorrimento = 1}
+        Dim rp As Double() = {0, 1, 2}.Select(Function(i) GeoFondSup.CalcolaVerificheDrenate(CType(fon, IGeoFondSupRettangolare), sdg, casi, opz, New ErrAscoltaEccezione())(i).DatiResScor(0).ScorHlimp).ToArray()
+        Assert.True(rp(2) > 0)
+        Assert.True(rp(1) < rp(0))
+        Assert.Equal(rp(0) - rp(1), rp(1) - rp(2), 6)
+    End Sub
+
+    <Fact>
     Public Sub TiltedFootingDropsAndThickensAlongTheSideItSlopes()
         ' 200 x 300, 80 high, base tilted 10 degrees: about X the base slopes along y (the drawing's
         ' 300 tan 10 = 52.9), about Y along x; the bearing centre the core reads (below the 10 of

@@ -167,6 +167,16 @@ Public Class GeoFondazioniTests
     End Sub
 
     <Fact>
+    Public Sub UndrainedSlidingOfATiltedBaseTakesTheMeanSu()
+        ' Clay c' 0, su 50 under the 2 x 3 footing with its base tilted 10 degrees: the base spans
+        ' a height, so su is averaged over it; the mean is su, not the c' of the layer.
+        Dim pl As New PlintoProva With {.C = New G3dPunto(0, 0, -1), .Bx = 2, .By = 3, .Ang = 10}
+        Dim ver As GeoDatiFondSupVerNonDrenRett() = GeoFondSup.CalcolaVerificheNonDrenate(pl, Terreno(0, 0, 50).SondaggioVerticale(),
+            {Caso(New SdcSestettoSol With {.NorZ = -1000, .NorX = 200})}, New GeoFondSup.OpzCalcolo(), New ErrAscoltaEccezione())
+        Assert.Equal(50.0, ver(0).DatiResScor(0).TerSuMedio, 9)
+    End Sub
+
+    <Fact>
     Public Sub TiltedBaseTakesTheLoadInItsOwnPlane()
         ' The 2 x 3 footing with its base tilted 10 degrees about X (DorriLin's "Asse X"): the base
         ' rises along y, so N = 1000 splits into N cos 10 across the base and N sin 10 along its y side.
