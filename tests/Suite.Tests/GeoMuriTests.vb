@@ -58,4 +58,13 @@ Public Class GeoMuriTests
         Assert.Equal(0.5 * ka * 0.002 * 500 ^ 2 - 2 * 0.05 * 500 * Math.Sqrt(ka), Spinta(m, GeoMuroSpintaCuneo.TipoSpinta.Attiva).u, 6)
     End Sub
 
+    <Fact>
+    Public Sub PassiveThrustThroughAFillOfTheSameSoil()
+        ' A fill behind the wall with the data of the layer (smooth wall) leaves the passive
+        ' thrust 0.5 Kp gamma H², Kp = 3: the slip surface in the fill takes -phi as in the layer.
+        Dim m As GeoMuroSpintaCuneo = Muro(5000, 0)
+        m.Riempimento = New GeoMuroSpintaCuneo.DatiRiempimento(True, 100000, 30, 0, 0, 0, 30, 0, 0.002, 0.002)
+        Assert.Equal(0.5 * 3 * 0.002 * 500 ^ 2, Spinta(m, GeoMuroSpintaCuneo.TipoSpinta.Passiva).u, 6)
+    End Sub
+
 End Class
