@@ -216,6 +216,15 @@ Public Class GeoPaliTests
     End Sub
 
     <Fact>
+    Public Sub GhalyAnchorInDenseSandJustBelowTenDiameters()
+        ' Dense sand: shallow up to 11 b, but the shallow charts stop at h/b = 10; past that they
+        ' hold their h/b = 10 values, so Ra keeps growing with h³.
+        Dim ra10 As Double = Geo.GhalyRa(200, 20, 40, 0.0018, Geo.DrAddensamento.Denso)
+        Assert.True(ra10 > 0)
+        Assert.Equal(1.05 ^ 3, Geo.GhalyRa(210, 20, 40, 0.0018, Geo.DrAddensamento.Denso) / ra10, 9)
+    End Sub
+
+    <Fact>
     Public Sub ShaftMethodsSavedAndReadBack()
         ' As the pile model files keep them: the beta method is followed by the other methods and
         ' the transfer curves, which must be read back into their own places.

@@ -137,6 +137,8 @@ Public Class GeoProveTests
         Assert.Equal(Math.Sqrt(2), GeoInterpretazione.SptCorrezionePressioneLiaoWhitman86(0.5), 9)
         Assert.Equal(2.0, GeoInterpretazione.SptCorrezionePressioneLiaoWhitman86(0.1), 9)
         Assert.Equal(2.0 / 1.5, GeoInterpretazione.SptCorrezionePressioneSkempton86(0.5, 1), 9)
+        ' Terzaghi-Peck (fine sand under water): above 15, N' = 15 + (N - 15) / 2.
+        Assert.Equal(20.0, Geo.SPTCorreggiTerzaghiPeck(25), 9)
 
         ' N1,60 of a reading at 5 m (sigma'v 1 bar) and 2.5 m, hammer 45 %, 13.25 cm bore, rods
         ' counted from the ground, bore and rods corrected as chosen.
@@ -166,6 +168,11 @@ Public Class GeoProveTests
         ' Terzaghi-Peck 1948 Su = 0.067 N kgf/cm2; Peck-Hanson-Thornburn 1974 phi = 27.2 + 0.28 N1,60.
         Assert.Equal(0.067 * 15 * KgCm2, GeoInterpretazione.SptSuTerzaghiPeck48(15), 9)
         Assert.Equal(27.2 + 0.28 * 20, GeoInterpretazione.SptFiPeckHansonThornburn74(20), 9)
+        ' Terzaghi-Peck 1967: N up to 2 gives Su from 0 to 25 kPa, so the top of the range meets the next one.
+        Assert.Equal(0.25, GeoInterpretazione.SptSuTerzaghiPeck67(2, 1), 9)
+        Assert.Equal(0.25, GeoInterpretazione.SptSuTerzaghiPeck67(3, 0), 9)
+        ' Idriss-Boulanger 2004 liquefaction: clean sand (FC 0) has no fines term, as FC 0.5 already.
+        Assert.Equal(Geo.LiqCRRSptIdrissBoulanger04(15, 1, 0.5), Geo.LiqCRRSptIdrissBoulanger04(15, 1, 0), 9)
     End Sub
 
     <Fact>
@@ -190,6 +197,8 @@ Public Class GeoProveTests
         Assert.Equal(43.0, GeoInterpretazione.CptFiRobertsonCampanella83(100, 0.65), 9)
         Assert.Equal(48.0, GeoInterpretazione.CptFiRobertsonCampanella83(500, 0.01), 9)
         Assert.Equal(30.0, GeoInterpretazione.CptFiRobertsonCampanella83(10, 4), 9)
+        ' Idriss-Boulanger 2004 CRR: qc1N from CN = (1/s'v)^(1.338 - 0.249 qc1N^0.264); qc 100 at 2 gives qc1N 66.75, CRR 0.096.
+        Assert.Equal(0.096, Geo.LiqCRRCptIdrissBoulanger04(100, 2), 3)
     End Sub
 
     <Fact>
@@ -210,6 +219,8 @@ Public Class GeoProveTests
         Geo.IndiciDatiQuote(p, -250, -450, i0, i1)
         Assert.Equal(1, i0)
         Assert.Equal(2, i1)
+        ' A layer above the first reading holds none.
+        Assert.Equal(0, Geo.NumeroDatiQuote(p, 0, -50))
         Assert.Equal(0, p.Controlla(New ErrAscoltaElenco()))
         ' Depths out of order and a negative count are each reported.
         Dim q As GeoProvaSPT = Spt(-200, 10, -100, 10)
