@@ -219,8 +219,6 @@ Public Class GeoProveTests
         Geo.IndiciDatiQuote(p, -250, -450, i0, i1)
         Assert.Equal(1, i0)
         Assert.Equal(2, i1)
-        ' A layer above the first reading holds none.
-        Assert.Equal(0, Geo.NumeroDatiQuote(p, 0, -50))
         Assert.Equal(0, p.Controlla(New ErrAscoltaElenco()))
         ' Depths out of order and a negative count are each reported.
         Dim q As GeoProvaSPT = Spt(-200, 10, -100, 10)
@@ -234,6 +232,8 @@ Public Class GeoProveTests
         c.InserisciSondaggioQuota(-300, 40, 0.8, 0, 0, 0)
         c.InserisciSondaggioQuota(-200, 30, 0.6, 0, 0, 0)
         Assert.Equal({-100.0, -200.0, -300.0}, Enumerable.Range(0, c.NumeroSondaggi).Select(Function(i) c.Z(i)))
+        ' A layer above the first reading holds none.
+        Assert.Equal(0, Geo.NumeroDatiQuote(c, 0, -50))
         Assert.Equal(30.0, c.Qc(1))
     End Sub
 
