@@ -237,6 +237,17 @@ Public Class DorriLinTests
     End Sub
 
     <Fact>
+    Public Sub DuplicatedCaseHasItsOwnActionFactors()
+        ' The Casi tab's "Duplica", then a factor of the copy changed: the case it was copied from
+        ' keeps its own.
+        Dim d As ModIperFondDati = NuoviDati()
+        Dim g As Double = d.CasFsAziGammaG1Sfa(0)
+        d.CasDuplica(0)
+        d.CasFsAziGammaG1Sfa(1) = g + 0.3
+        Assert.Equal({g, g + 0.3}, {d.CasFsAziGammaG1Sfa(0), d.CasFsAziGammaG1Sfa(1)})
+    End Sub
+
+    <Fact>
     Public Sub RefusedValueLeavesTheDataAsTheyWere()
         ' As the window's boxes and grids enter them: once the data have passed the check, a value
         ' that it refuses throws the check's message and does not stay (nor is it saved).

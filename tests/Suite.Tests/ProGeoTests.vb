@@ -179,6 +179,26 @@ Public Class ProGeoTests
     End Sub
 
     <Fact>
+    Public Sub UpliftOfAnInclinedBaseWithTheWaterBetweenItsCorners()
+        ' ModSuperFond's uplift (ModFondazione.SottoSpintaIdraulica, as its calculation calls it):
+        ' a base 250 wide, 1000 long, from 0 at its left edge down 10 degrees, water at -20. Only
+        ' the deeper part is wet: h = 250 tan 10 - 20 under the water, a triangle of water pressure
+        ' whose vertical resultant is the water of the wedge, gw h (h / tan 10) / 2 over the length.
+        Dim d As ModSuperFondDati = CType(Activator.CreateInstance(GetType(ModSuperFondDati), True), ModSuperFondDati)
+        d.ControllaOgniDatoInserito = False
+        d.FonInclinazione = 10
+        d.FalAttiva = True
+        d.FalSottoSpinta = True
+        d.FalZ0 = -20
+        Dim t As Double = Math.Tan(Math.PI / 18), h As Double = 250 * t - 20
+        Dim tutti As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+        Dim fon As Object = GetType(ModSuperFondDati).GetProperty("Fondazione", tutti).GetValue(d)
+        Dim ter As Object = GetType(ModSuperFondDati).GetProperty("Terreno", tutti).GetValue(d)
+        Dim sp As G2dVettApp = CType(fon.GetType().GetMethod("SottoSpintaIdraulica", tutti).Invoke(fon, {ter, 1.0}), G2dVettApp)
+        Assert.Equal(1000 * 0.000981 * h * h / t / 2, sp.v, 9)
+    End Sub
+
+    <Fact>
     Public Sub OedometricStressAndSettlementSteps()
         ' ModCedoEdo: the load's stress under the centre of its area (Boussinesq) and the
         ' oedometric settlement of a strip (index method).
