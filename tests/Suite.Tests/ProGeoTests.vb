@@ -276,6 +276,30 @@ Public Class ProGeoTests
     End Sub
 
     <Fact>
+    Public Sub PileLoadsOfAnOldFileTakeANameEach()
+        ' ModPaliElas data with two load cases, saved in the 1.0 layout of their loads (no
+        ' names) and opened again: each case gets a name, and the data compare with their copy.
+        Dim d As ModPaliElasDati = CType(Activator.CreateInstance(GetType(ModPaliElasDati), True), ModPaliElasDati)
+        d.ControllaOgniDatoInserito = False
+        d.SolAggiungi()
+        Dim sb As New Text.StringBuilder
+        Using w As Xml.XmlWriter = Xml.XmlWriter.Create(sb)
+            d.ConvertiInXml(w, "")
+        End Using
+        Dim x As XDocument = XDocument.Parse(sb.ToString())
+        Dim sol As XElement = x.Descendants("ModPaliElas_ModSollecitazioni").Single()
+        sol.SetAttributeValue("versione", "1.0")
+        sol.Elements("String").Remove()
+        Dim letti As ModPaliElasDati = CType(Activator.CreateInstance(GetType(ModPaliElasDati), True), ModPaliElasDati)
+        Using r As Xml.XmlReader = x.CreateReader()
+            r.MoveToContent()
+            letti.ConvertiDaXml(r, "")
+        End Using
+        Assert.Equal({"Cond. 1", "Cond. 2"}, {letti.SolNome(0), letti.SolNome(1)})
+        Assert.True(letti.Equals(letti.Clone()))
+    End Sub
+
+    <Fact>
     Public Sub NewOedometricDataPassTheirOwnCheck()
         ' ModCedoEdo starts from these data: an overconsolidated clay over a normally consolidated
         ' one, whose OCR (1) the check wants between 1 and 100.
