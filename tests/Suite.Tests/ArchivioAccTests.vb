@@ -251,14 +251,58 @@ Public Class ArchivioAccTests
     End Sub
 
     <Fact>
-    Public Sub AGammaSThatIsNoNumberIsReportedAndStillAccepted()
+    Public Sub AGammaSThatIsNoNumberIsReportedAndNotAccepted()
+        ' The handoff file was not written: the window stays open, and closes not accepted.
         Dim root As String = RootConArchivio()
         Dim f As New Avviata(root)
         f.Show()
         f.Controls("gammaS_c").Text = "x"
         f.Premi("carica_c")
         Assert.Contains(f.Messaggi.Seen, Function(s) s.Contains("Errore in scrittura del file"))
-        Assert.Equal("1", Conferma(root))
+        Assert.False(f.IsDisposed)
+        f.Close()
+        Assert.Equal("0", Conferma(root))
+    End Sub
+
+    <Fact>
+    Public Sub OnAnItalianMachineTheGammaSShownIsTheGammaSWritten()
+        ' Italian separators: the 1.15 shown at start is written as 1,15, not read as 115.
+        Dim root As String = RootConArchivio()
+        Dim cultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+            Dim f As New Avviata(root)
+            f.Show()
+            f.Premi("carica_c")
+            Assert.Equal("1,15", Valore(Cartella(root, "acc_mat_" & INI & ".tmp"), "mat_gammaS"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnArchiveFileWithoutGammaSOrKUnitarioStillOpens()
+        ' The missing records leave the last accepted choice (at the first start 1.15, K unitario).
+        Dim root As String = ArchivioProva(TestRoot.Make(), "acc_mat_a.dbs", "A", ClasseProva)
+        File.WriteAllLines(Cartella(root, "acc_mat_a.dbs"), File.ReadAllLines(Cartella(root, "acc_mat_a.dbs")).Where(Function(r) Not r.Contains("[mat_gammaS]") AndAlso Not r.Contains("[mat_Kunitario]")))
+        ArchivioProva(root, "acc_mat_b.dbs", "B", ClasseProva)
+        Using f As New Avviata(root)
+            f.Show()
+            Assert.Equal(2, f.Lista("LB_nomiFile_c").Items.Count)
+            f.Lista("LB_nomiFile_c").SelectedIndex = f.Lista("LB_nomiFile_c").Items.IndexOf("acc_mat_a.dbs")
+            Assert.Equal(1.15, CDbl(f.Controls("gammaS_c").Text))
+            Assert.True(DirectCast(f.Controls("CK_Kunitario_c"), CheckBox).Checked)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RenamingAFileToItsOwnNameKeepsIt()
+        Dim f As String = Path.Combine(TestRoot.Make(), "acc_mat_a.dbs")
+        File.WriteAllText(f, "1.15".PadRight(40) & "[mat_gammaS]")
+        Dim argomenti As Object() = {f, f, 0, 0}
+        Modulo("VarBan.VarieBanali").InvokeMember("RinominaFile", BindingFlags.InvokeMethod, Nothing, Nothing, argomenti)
+        Assert.Equal(1, argomenti(2))
+        Assert.True(File.Exists(f))
     End Sub
 
 End Class
