@@ -405,6 +405,10 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         c_sle_ag.NumValore = 0
         c_sle_f0.NumValore = 0
         c_sle_tc.NumValore = 0
+        ' The stored spectra too, so an early exit leaves none from the previous calculation.
+        m_slu_d = Nothing
+        m_sle_d = Nothing
+        m_err = True
 
         ' Verifica i dati
         If m_ret Is Nothing OrElse m_ret.NumeroPunti <= 4 Then
@@ -413,9 +417,6 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
             c_txt.Text = "ERRORE: DATI MANCANTI!"
             c_txt.ForeColor = Color.Red
             CtrDisegnaTXT(c_txt.Text)
-            m_slu_d = Nothing
-            m_sle_d = Nothing
-            m_err = True
             Return
         End If
 
@@ -432,9 +433,6 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
                 c_txt.Text = "ERRORE: COORDINATE NON COMPRESE NEL RETICOLO."
                 c_txt.ForeColor = Color.Red
                 CtrDisegnaTXT(c_txt.Text)
-                m_slu_d = Nothing
-                m_sle_d = Nothing
-                m_err = True
                 Return
             End If
 

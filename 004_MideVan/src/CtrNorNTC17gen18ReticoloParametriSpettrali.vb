@@ -542,6 +542,12 @@ Imports System.ComponentModel
         c_sle_ag.NumValore = 0.0
         c_sle_f0.NumValore = 0.0
         c_sle_tc.NumValore = 0.0
+        ' The stored spectra too, so an early exit leaves none from the previous calculation.
+        m_slu_c = Nothing
+        m_slu_v = Nothing
+        m_sle_d = Nothing
+        m_sle_o = Nothing
+        m_err = True
 
         ' More than four grid points are required, since TrovaPunti returns four surrounding
         ' indices.
@@ -549,11 +555,6 @@ Imports System.ComponentModel
             c_txt.Text = "ERRORE: DATI MANCANTI!"
             c_txt.ForeColor = Color.Red
             CtrDisegnaTXT(c_txt.Text)
-            m_slu_c = Nothing
-            m_slu_v = Nothing
-            m_sle_d = Nothing
-            m_sle_o = Nothing
-            m_err = True
             Exit Sub
         End If
 
@@ -568,12 +569,6 @@ Imports System.ComponentModel
                 c_txt.Text = "ERRORE: COORDINATE NON COMPRESE NEL RETICOLO."
                 c_txt.ForeColor = Color.Red
                 CtrDisegnaTXT(c_txt.Text)
-
-                m_slu_c = Nothing
-                m_slu_v = Nothing
-                m_sle_d = Nothing
-                m_sle_o = Nothing
-                m_err = True
 
                 Exit Sub
             End If
