@@ -288,6 +288,16 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
             Return trov
         End If
     End Function
+    ''' <summary>
+    ''' Time of the crossing that ends an arc, from the ri roots t0 &lt;= t1; -1 with no root. With two
+    ''' crossings, a first one within PrecisioneTempoMoto is the contact the arc starts from, so the
+    ''' second is used instead.
+    ''' </summary>
+    Private Shared Function TempoIntersezione(ri As Integer, t0 As Double, t1 As Double, opz As OpzioniCalcolo) As Double
+        If ri = 1 Then Return t0
+        If ri = 2 Then Return If(t0 <= opz.PrecisioneTempoMoto(), t1, t0)
+        Return -1
+    End Function
     Private Shared Function CalcolaIntersezioneConVersante(e As DatiEvento, dpr As DatiProfilo, isg As Integer, ByRef tiv As Double, ByRef piv As G2dPunto, ByRef viv As G2dVettore, opz As OpzioniCalcolo) As Boolean
         'Determina se il masso interseca il versante
         'Determina il tempo e il vettore velocità di intersezione
@@ -301,18 +311,7 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
         p0 = dpr(isg) : p1 = dpr(isg + 1) 'Punti estremi segmento
         ri = MotoUniAcceleratoIntersecaSegmento(p, v, a, p0, p1, t0, t1, opz.Precisione) 'Analisi matematica di intersezione
         If ri = 0 Then Return False
-        tiv = -1
-        If ri = 1 Then
-            tiv = t0
-        ElseIf ri = 2 Then
-            ' With two crossings, a first one within PrecisioneTempoMoto is the contact the
-            ' arc starts from, so the second is used instead.
-            If t0 <= opz.PrecisioneTempoMoto() Then
-                tiv = t1
-            Else
-                tiv = t0
-            End If
-        End If
+        tiv = TempoIntersezione(ri, t0, t1, opz)
         ' A hit this close to the arc start is the surface being left and is rejected,
         ' otherwise the rock would be found hitting its starting surface at once.
         If tiv <= opz.PrecisioneTempoMoto Then
@@ -346,18 +345,7 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
                 Dim t0, t1 As Double
                 ri = MotoUniAcceleratoIntersecaSegmento(p, v, a, pb0, pb1, t0, t1, opz.Precisione) 'Analisi matematica di intersezione
                 If ri <> 0 Then
-                    ti = -1
-                    If ri = 1 Then
-                        ti = t0
-                    ElseIf ri = 2 Then
-                        ' With two crossings, a first one within PrecisioneTempoMoto is the contact the
-                        ' arc starts from, so the second is used instead.
-                        If t0 <= opz.PrecisioneTempoMoto() Then
-                            ti = t1
-                        Else
-                            ti = t0
-                        End If
-                    End If
+                    ti = TempoIntersezione(ri, t0, t1, opz)
                     ' Hits within PrecisioneTempoMoto of the arc start are ignored, so a
                     ' contact at the start of the arc is not counted again.
                     If ti <= opz.PrecisioneTempoMoto Then Continue For

@@ -479,24 +479,24 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
 
         If ir = 0 Then Return False
 
-        tiv = -1
-        If ir = 1 Then
-            tiv = t0i
-        ElseIf ir = 2 Then
-            ' With two roots, a first root near zero is the starting contact itself, so the
-            ' later root is taken. Any time at or below PrecisioneTempoMoto is rejected,
-            ' including a negative single root.
-            If t0i <= opz.PrecisioneTempoMoto Then
-                tiv = t1i
-            Else
-                tiv = t0i
-            End If
-        End If
+        ' Any time at or below PrecisioneTempoMoto is rejected, including a negative single root.
+        tiv = TempoIntersezione(ir, t0i, t1i, opz)
 
         If tiv <= opz.PrecisioneTempoMoto Then Return False
 
         Fis.MotoUniAccelerato(p0, v0, a, tiv, piv, viv)
         Return True
+    End Function
+
+    ''' <summary>
+    ''' Time of the crossing that ends an arc, from the ir roots t0 &lt;= t1; -1 with no root. With two
+    ''' roots, a first root within PrecisioneTempoMoto is the starting contact itself, so the later
+    ''' root is taken.
+    ''' </summary>
+    Private Shared Function TempoIntersezione(ir As Integer, t0 As Double, t1 As Double, opz As OpzioniCalcolo) As Double
+        If ir = 1 Then Return t0
+        If ir = 2 Then Return If(t0 <= opz.PrecisioneTempoMoto, t1, t0)
+        Return -1
     End Function
 
     Private Shared Function CalcolaIntersezioneConBarriere(e As DatiEvento, _
@@ -526,15 +526,9 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
                     ir = MotoUniAcceleratoIntersecaTriangolo(p0, v0, a, t0, t1, t2, t0i, t1i, opz.Precisione)
 
                     If ir <> 0 Then
-                        tibi = -1
-                        ' A negative single root is discarded. With two roots the first one
-                        ' above PrecisioneTempoMoto is used here, as in the slope test, which
-                        ' takes the first non-zero root.
-                        If ir = 1 AndAlso t0i >= 0 Then
-                            tibi = t0i
-                        ElseIf ir = 2 Then
-                            tibi = If(t0i <= opz.PrecisioneTempoMoto, t1i, t0i)
-                        End If
+                        ' As in the slope test, except that a negative single root is discarded.
+                        tibi = TempoIntersezione(ir, t0i, t1i, opz)
+                        If ir = 1 AndAlso t0i < 0 Then tibi = -1
 
                         If tibi <= opz.PrecisioneTempoMoto Then
                             Continue For
