@@ -1154,7 +1154,7 @@ Public NotInheritable Class GeoPaloMetQbAgi
             If dp.PaQc1 < 0 OrElse dp.QcStrato(dp.PaQc1) Is Nothing Then
                 GeoPalo.SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota di base", orel, eer)
             End If
-            If dp.QcStrato(dp.PaQc1).Tipo = TipoTerreno.Terreno AndAlso (dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse (dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
+            If dp.QcStrato(dp.PaQc1).Tipo = TipoTerreno.Terreno AndAlso ((dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse (dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica)) Then
                 mqb = MetodoQb.TerrenoCoesivo
             Else
                 mqb = MetodoQb.TerrenoNonCoesivo
@@ -1209,7 +1209,7 @@ Public NotInheritable Class GeoPaloMetQbAgi
         Else
             Dim mqb As MetodoQb = m_mqb
             If mqb = MetodoQb.DaClassificazione Then
-                If dp.QcStrato(dp.PaQc1).Tipo = TipoTerreno.Terreno AndAlso (dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse (dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
+                If dp.QcStrato(dp.PaQc1).Tipo = TipoTerreno.Terreno AndAlso ((dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse (dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica)) Then
                     mqb = MetodoQb.TerrenoCoesivo
                 Else
                     mqb = MetodoQb.TerrenoNonCoesivo
@@ -1251,7 +1251,7 @@ Public NotInheritable Class GeoPaloMetQbAgi
             If dp.QaacQc(iaac) < 0 OrElse dp.QcStrato(dp.QaacQc(iaac)) Is Nothing Then
                 GeoPalo.SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota dell'allargamento anulare", orel, eer)
             End If
-            If dp.QcStrato(dp.QaacQc(iaac)).Tipo = TipoTerreno.Terreno AndAlso (dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse (dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
+            If dp.QcStrato(dp.QaacQc(iaac)).Tipo = TipoTerreno.Terreno AndAlso ((dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse (dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica)) Then
                 mqb = MetodoQb.TerrenoCoesivo
             Else
                 mqb = MetodoQb.TerrenoNonCoesivo
@@ -1313,7 +1313,7 @@ Public NotInheritable Class GeoPaloMetQbAgi
         Else
             Dim mqb As MetodoQb = m_mqb
             If mqb = MetodoQb.DaClassificazione Then
-                If dp.QcStrato(dp.QaacQc(iaac)).Tipo = TipoTerreno.Terreno AndAlso (dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse (dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
+                If dp.QcStrato(dp.QaacQc(iaac)).Tipo = TipoTerreno.Terreno AndAlso ((dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse (dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica)) Then
                     mqb = MetodoQb.TerrenoCoesivo
                 Else
                     mqb = MetodoQb.TerrenoNonCoesivo
@@ -1629,10 +1629,10 @@ Public NotInheritable Class GeoPaloMetQbAgi
     End Function
     ''' <summary>
     ''' The null test goes through Object so it does not call this operator again. A Nothing left
-    ''' operand is unequal to everything, including Nothing.
+    ''' operand equals only a Nothing right operand.
     ''' </summary>
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetQbAgi, ByVal b As GeoPaloMetQbAgi) As Boolean
-        If TryCast(a, Object) Is Nothing Then Return False
+        If TryCast(a, Object) Is Nothing Then Return TryCast(b, Object) Is Nothing
         Return a.Equals(b)
     End Operator
     ''' <summary>

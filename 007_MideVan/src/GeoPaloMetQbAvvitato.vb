@@ -501,12 +501,11 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
                 GeoPalo.SegnalaErroreRelMsg(Me.Nome(True), "terreno non presente alla quota di base del palo", orel, eer)
                 Return False
             End If
-            ' Cohesive formulas apply to fine-grained soil only when the layer type is Terreno,
-            ' but to highly organic soil whatever its type, because OrElse is applied after the
-            ' AndAlso. Every other category goes to the cohesionless CPT formula.
-            If (dp.QcStrato(dp.PaQc1).Tipo = Geo.TipoTerreno.Terreno AndAlso _
-                dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse _
-                dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica Then
+            ' Cohesive formulas apply to fine-grained and highly organic soil when the layer type
+            ' is Terreno. Every other category goes to the cohesionless CPT formula.
+            If dp.QcStrato(dp.PaQc1).Tipo = Geo.TipoTerreno.Terreno AndAlso _
+                (dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
+                dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
                 mqb = MetodoQb.TerrenoCoesivo
             Else
                 mqb = MetodoQb.TerrenoNonCoesivo
@@ -554,9 +553,9 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
             ' copies must stay identical, or the data check and the computed capacity will use
             ' different formulas for the same layer.
             If mqb = MetodoQb.DaClassificazione Then
-                If (dp.QcStrato(dp.PaQc1).Tipo = Geo.TipoTerreno.Terreno AndAlso _
-                    dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse _
-                    dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica Then
+                If dp.QcStrato(dp.PaQc1).Tipo = Geo.TipoTerreno.Terreno AndAlso _
+                    (dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
+                    dp.QcStrato(dp.PaQc1).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
                     mqb = MetodoQb.TerrenoCoesivo
                 Else
                     mqb = MetodoQb.TerrenoNonCoesivo
@@ -590,9 +589,9 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
                 GeoPalo.SegnalaErroreRelMsg(Me.Nome(True), "terreno non presente alla quota dell'allargamento anulare", orel, eer)
                 Return False
             End If
-            If (dp.QcStrato(dp.QaacQc(iaac)).Tipo = Geo.TipoTerreno.Terreno AndAlso _
-                dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse _
-                dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica Then
+            If dp.QcStrato(dp.QaacQc(iaac)).Tipo = Geo.TipoTerreno.Terreno AndAlso _
+                (dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
+                dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
                 mqb = MetodoQb.TerrenoCoesivo
             Else
                 mqb = MetodoQb.TerrenoNonCoesivo
@@ -641,9 +640,9 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
         Else
             Dim mqb As MetodoQb = m_mqb
             If mqb = MetodoQb.DaClassificazione Then
-                If (dp.QcStrato(dp.QaacQc(iaac)).Tipo = Geo.TipoTerreno.Terreno AndAlso _
-                    dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) OrElse _
-                    dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica Then
+                If dp.QcStrato(dp.QaacQc(iaac)).Tipo = Geo.TipoTerreno.Terreno AndAlso _
+                    (dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
+                    dp.QcStrato(dp.QaacQc(iaac)).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
                     mqb = MetodoQb.TerrenoCoesivo
                 Else
                     mqb = MetodoQb.TerrenoNonCoesivo

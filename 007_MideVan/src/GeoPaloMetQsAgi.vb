@@ -940,11 +940,10 @@ Public NotInheritable Class GeoPaloMetQsAgi
             If (iqc < 0) OrElse (dp.QcStrato(iqc) Is Nothing) Then
                 GeoPalo.SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota indicata", rel, eer)
                 Return False
-            ElseIf (dp.QcStrato(iqc).Tipo = Geo.TipoTerreno.Terreno AndAlso dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) _
-                OrElse (dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
-                ' Fine-grained soil of type Terreno, or highly organic soil of any type,
-                ' counts as cohesive. This test must stay aligned with CalcolaQs, Indicato and
-                ' Imposta.
+            ElseIf dp.QcStrato(iqc).Tipo = Geo.TipoTerreno.Terreno AndAlso (dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine _
+                OrElse dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
+                ' Fine-grained or highly organic soil of type Terreno counts as cohesive. This test
+                ' must stay aligned with CalcolaQs, Indicato and Imposta.
                 mqs = MetodoQs.TerrenoCoesivo
             Else
                 mqs = MetodoQs.TerrenoNonCoesivo
@@ -996,8 +995,8 @@ Public NotInheritable Class GeoPaloMetQsAgi
         ' The soil type here always comes from the layer classification. The same
         ' 2-for-total-stress rule as in CalcolaFs applies.
         If dp.StTerreno(ist) IsNot Nothing Then
-            If (dp.StTerreno(ist).Tipo = Geo.TipoTerreno.Terreno AndAlso dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) _
-                OrElse (dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
+            If dp.StTerreno(ist).Tipo = Geo.TipoTerreno.Terreno AndAlso (dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine _
+                OrElse dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
                 ' Terreno coesivo
                 If m_qsc = MetodoQsCoe.TensioniTotali Then
                     ' Resistenza in condizioni non drenate
@@ -1082,8 +1081,8 @@ Public NotInheritable Class GeoPaloMetQsAgi
         m_ckn = Util.CalcolaLivello(0.0#, 1.0#, liv)
         m_qsc = MetodoQsCoe.TensioniTotali
         If dp.StTerreno(ist) IsNot Nothing Then
-            If (dp.StTerreno(ist).Tipo = Geo.TipoTerreno.Terreno AndAlso dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine) _
-                OrElse (dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
+            If dp.StTerreno(ist).Tipo = Geo.TipoTerreno.Terreno AndAlso (dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine _
+                OrElse dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
                 ' Cohesive layers get no critical depth, so zc falls back to PaZ1. Other
                 ' layers, and missing ones, use the ratio.
                 m_mzc = MetodoZcSuD.Nessuno

@@ -988,8 +988,8 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
             If iqc < 0 OrElse dp.QcStrato(iqc) Is Nothing Then
                 GeoPalo.SegnalaErroreRelMsg(Me.Nome(True), "terreno non presente alla quota indicata", rel, eer)
                 Return False
-            ElseIf dp.QcStrato(iqc).Tipo = TipoTerreno.Terreno AndAlso dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
-                dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica Then
+            ElseIf dp.QcStrato(iqc).Tipo = TipoTerreno.Terreno AndAlso (dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
+                dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
                 mcq = GeoPaloMetQsAvvitato.MetodoQs.TerrenoCoesivo
             Else
                 mcq = GeoPaloMetQsAvvitato.MetodoQs.TerrenoNonCoesivo
@@ -1022,8 +1022,8 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         Dim ida As Integer
         ida = -1
         If dp.StTerreno(ist) IsNot Nothing Then
-            If dp.StTerreno(ist).Tipo = TipoTerreno.Terreno AndAlso dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
-                dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica Then
+            If dp.StTerreno(ist).Tipo = TipoTerreno.Terreno AndAlso (dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
+                dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
                 ' This is the same classification rule as in CalcolaFs, applied here to layer ist.
                 ' It selects the mode code for CalcolaQsConSommaFs1.
                 ida = CalcolaQsConSommaFs1(dp, ist, MCalPaloQs.Avvitato, 2, fsic, orel, eer)
@@ -1094,8 +1094,8 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
         m_maccs = MetodoAlfaCoe.Suggerito
         m_maccs1 = 1.0#
         If dp.StTerreno(ist) IsNot Nothing Then
-            If dp.StTerreno(ist).Tipo = TipoTerreno.Terreno AndAlso dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
-                dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica Then
+            If dp.StTerreno(ist).Tipo = TipoTerreno.Terreno AndAlso (dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
+                dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
                 ' Cohesive layers get no critical depth by default; other layers, or a missing
                 ' layer, get the user ratio.
                 m_mzc = MetodoZcSuD.Nessuno

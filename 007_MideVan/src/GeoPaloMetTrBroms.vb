@@ -418,11 +418,10 @@ Public NotInheritable Class GeoPaloMetTrBroms
         GeoPalo.SegnalaErroreRelMsg(Nome(True), "terreno non presente alla quota indicata", rel, eer)
         Return False
       End If
-      ' AndAlso binds tighter than OrElse, so the highly organic category is taken as cohesive
-      ' whatever Tipo is. The same test is repeated in CalcolaTr.
+      ' The same test is repeated in CalcolaTr.
       If dp.QcStrato(iqc).Tipo = Geo.TipoTerreno.Terreno AndAlso _
-         dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
-         dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica Then
+         (dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
+         dp.QcStrato(iqc).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
         mpl = MetodoPl.TerrenoCoesivo
       Else
         mpl = MetodoPl.TerrenoNonCoesivo
@@ -469,8 +468,8 @@ Public NotInheritable Class GeoPaloMetTrBroms
     ' 2 is used.
     If mpl = MetodoPl.DaClassificazione AndAlso dp.StTerreno(ist) IsNot Nothing Then
       If dp.StTerreno(ist).Tipo = Geo.TipoTerreno.Terreno AndAlso _
-         dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
-         dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica Then
+         (dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse _
+         dp.StTerreno(ist).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica) Then
         mpl = MetodoPl.TerrenoCoesivo
       Else
         mpl = MetodoPl.TerrenoNonCoesivo
