@@ -755,8 +755,8 @@ Public NotInheritable Class GeoPaloMetQbAvvitato
         Return True
     End Function
     Public Shared Operator =(ByVal a As GeoPaloMetQbAvvitato, ByVal b As GeoPaloMetQbAvvitato) As Boolean
-        ' A left operand of Nothing always gives False, even when the right one is Nothing too.
-        If a Is Nothing Then Return False
+        ' A left operand of Nothing equals only a right operand of Nothing.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As GeoPaloMetQbAvvitato, ByVal b As GeoPaloMetQbAvvitato) As Boolean
