@@ -55,6 +55,7 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
         ' Formula
         RelFormula(rl)
 
+        par = New RelEParagrafo(rl)
         par.Inserisci("Il valore di M e della profondità critica viene ricavato dalla " & _
                       "seguente tabella, con interpolazione lineare, utilizzando il valore di ")
         par.Inserisci("j", RelStileTes.RelCarTipo.Greco)
@@ -1267,9 +1268,8 @@ Public NotInheritable Class GeoPaloMetQbBerezantzev
 
     Public Shared Operator =(ByVal a As GeoPaloMetQbBerezantzev, ByVal b As GeoPaloMetQbBerezantzev) As Boolean
 
-        ' A Nothing left operand always gives False, even when b is Nothing too. As a result,
-        ' <> gives True in that case.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand gives True only when b is Nothing too.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
 
     End Operator
