@@ -419,7 +419,7 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
 
     ' controlla che nel tratto interessato dal palo non sia stata definita la liquefazione
 
-    If Not dp.QcMedLiqOk(dp.PaQcZInfQb0, dp.PaQcZInfQb1) Then
+    If Not dp.QcMedLiqOk(dp.QaacQcQb0(iaac), dp.QaacQcQb1(iaac)) Then
       ' vi è liquefazione
       If orel IsNot Nothing Then
         par = New RelEParagrafo(orel.Relazione)
@@ -679,9 +679,9 @@ Public NotInheritable Class GeoPaloMetQbCoesivo
   End Function
   Overloads Shared Operator =(ByVal a As GeoPaloMetQbCoesivo, _
                               ByVal b As GeoPaloMetQbCoesivo) As Boolean
-    ' When a is Nothing the result is False, even if b is Nothing too. Because of this, a <> b
-    ' is True when both are Nothing.
-    If CObj(a) Is Nothing Then Return False
+    ' When a is Nothing the result is True only if b is Nothing too. Because of this, a <> b
+    ' is False when both are Nothing.
+    If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
     Return a.Equals(b)
   End Operator
   Overloads Shared Operator <>(ByVal a As GeoPaloMetQbCoesivo, _
