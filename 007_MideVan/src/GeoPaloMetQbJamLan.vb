@@ -386,9 +386,9 @@ Public NotInheritable Class GeoPaloMetQbJamLan
         Return True 'Nessun dato specifico
     End Function
     Public Shared Operator =(ByVal a As GeoPaloMetQbJamLan, ByVal b As GeoPaloMetQbJamLan) As Boolean
-        ' A Nothing left operand always gives False, even when b is also Nothing, so Nothing <>
-        ' Nothing is True.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand is equal only to a Nothing right operand, so Nothing <>
+        ' Nothing is False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As GeoPaloMetQbJamLan, ByVal b As GeoPaloMetQbJamLan) As Boolean
