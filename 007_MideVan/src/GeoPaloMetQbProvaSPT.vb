@@ -826,7 +826,7 @@ Public NotInheritable Class GeoPaloMetQbProvaSPT
   Public Overloads Shared Operator =(ByVal a As GeoPaloMetQbProvaSPT, ByVal b As GeoPaloMetQbProvaSPT) As Boolean
     ' Se il primo e' nullo
     If a Is Nothing Then
-      Return False
+      Return b Is Nothing
     End If
 
     ' Equals compares base data and m_ts, not identity.
