@@ -921,9 +921,8 @@ Public NotInheritable Class GeoPaloMetQbRoccia
                                     ByVal a As GeoPaloMetQbRoccia, _
                                     ByVal b As GeoPaloMetQbRoccia _
                                 ) As Boolean
-        ' A Nothing left operand gives False even when b is also Nothing, so <> then gives
-        ' True.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand gives True only when b is also Nothing.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
