@@ -315,7 +315,7 @@ Imports System.Xml
 
     Public Shared Operator =(ByVal a As GeoPaloMetQsMeyerhof, ByVal b As GeoPaloMetQsMeyerhof) As Boolean
 
-        If (CObj(a) Is Nothing) Then Return False
+        If (CObj(a) Is Nothing) Then Return (CObj(b) Is Nothing)
         Return a.Equals(b)
 
     End Operator
@@ -636,7 +636,7 @@ End Class
 
     Public Shared Operator =(ByVal a As GeoPaloMetQsReese, ByVal b As GeoPaloMetQsReese) As Boolean
 
-        If (CObj(a) Is Nothing) Then Return False
+        If (CObj(a) Is Nothing) Then Return (CObj(b) Is Nothing)
         Return a.Equals(b)
 
     End Operator
