@@ -1161,7 +1161,7 @@ Public NotInheritable Class GeoPaloMetQsAgi
     ''' Equality is delegated to Equals, so it covers the base state and all six settings.
     ''' </summary>
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetQsAgi, ByVal b As GeoPaloMetQsAgi) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
