@@ -1030,10 +1030,10 @@ Public NotInheritable Class GeoPaloMetQsAlfa
    '''<summary>Uguaglianza.</summary>
    Public Shared Operator =(ByVal a As GeoPaloMetQsAlfa, ByVal b As GeoPaloMetQsAlfa) _
                            As Boolean
-      ' A Nothing left operand gives False even when the right operand is also Nothing. As a
-      ' result, Nothing <> Nothing is True.
+      ' A Nothing left operand equals only a Nothing right operand. As a
+      ' result, Nothing <> Nothing is False.
       If a Is Nothing Then
-         Return False
+         Return b Is Nothing
       End If
       Return a.Equals(b)
    End Operator
