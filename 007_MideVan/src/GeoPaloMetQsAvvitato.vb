@@ -769,9 +769,9 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
                     ' formula.
                     cl.Inserisci(dc * fi(icu), UMisGrandezza.AngoloPiano, rel.UMSistema, opt.OpzioniNumero)
                     cl = New RelTabCella(rg)
-                    cl.Inserisci(String.Format("{0:N3}", k0(icu)))
-                    cl = New RelTabCella(rg)
                     cl.Inserisci(String.Format("{0:N3}", kc * k0(icu)))
+                    cl = New RelTabCella(rg)
+                    cl.Inserisci(String.Format("{0:N3}", k0(icu)))
                     cl = New RelTabCella(rg)
                     cl.Inserisci(s1v(icu), UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, opt.OpzioniNumero)
                 Next
@@ -921,8 +921,9 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
             ' DatiQuota also returns a layer for zc, but it is replaced here: strength parameters
             ' always come from the layer at the point itself, and only the stress comes from zc.
             str = dp.QcStrato(iqc)
-            ' The stress taken at zc is clamped at zero, so a negative difference yields no
-            ' friction rather than a negative one.
+            ' DatiQuota returns the total stress and the pore pressure at zc (in sglefe and
+            ' sgltot), so their difference is the effective stress. It is clamped at zero, so a
+            ' negative difference yields no friction rather than a negative one.
             s1v = Math.Max(sglefe - sgltot, 0.0#)
         Else
             str = dp.QcStrato(iqc)
@@ -1205,9 +1206,9 @@ Public NotInheritable Class GeoPaloMetQsAvvitato
     ''' <param name="b">Secondo argomento</param>
     ''' <returns>Se vero sono uguali</returns>
     Public Shared Operator =(ByVal a As GeoPaloMetQsAvvitato, ByVal b As GeoPaloMetQsAvvitato) As Boolean
-        ' A Nothing left operand always gives False, so Nothing = Nothing is False and Nothing <>
-        ' Nothing is True.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing = Nothing is True
+        ' and Nothing <> Nothing is False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     ''' <summary>
