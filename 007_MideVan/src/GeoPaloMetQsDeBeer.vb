@@ -418,8 +418,8 @@ Imports Risorse
     '--------------------------------------------------------------------------------------
     Public Shared Operator =(ByVal a As GeoPaloMetQsDeBeer, ByVal b As GeoPaloMetQsDeBeer) As Boolean
 
-        ' A Nothing left operand always yields False, also when b is Nothing; <> then yields True.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand yields True only when b is also Nothing.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
 
     End Operator
