@@ -1262,7 +1262,7 @@ Public NotInheritable Class GeoPaloMetQsGenerale
                                         "metodo di calcolo di delta non valido", Nothing, aee)
         End If
 
-        If m_d <= 0 OrElse m_d >= 90 Then
+        If m_md = TipoDelta.Assegnato AndAlso (m_d <= 0 OrElse m_d >= 90) Then
             GeoPalo.SegnalaErroreRelMsg(Nome(True), _
                                         "angolo d'attrito palo-terreno non valido", Nothing, aee)
         End If
@@ -1337,7 +1337,7 @@ Public NotInheritable Class GeoPaloMetQsGenerale
                                         "metodo di calcolo di K non valido", Nothing, aee)
         End If
 
-        If m_k <= 0 Then
+        If m_mk = TipoK.Assegnato AndAlso m_k <= 0 Then
             GeoPalo.SegnalaErroreRelMsg(Nome(True), _
                                         "coefficiente di spinta nullo", Nothing, aee)
         End If
@@ -1478,7 +1478,7 @@ Public NotInheritable Class GeoPaloMetQsGenerale
     ' Uguaglianza
     '
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetQsGenerale, ByVal b As GeoPaloMetQsGenerale) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
@@ -1505,32 +1505,32 @@ Public NotInheritable Class GeoPaloMetQsGenerale
         ' change the meaning of saved files.
         wrt.WriteAttributeString("mk", ns_uri, XmlConvert.ToString(CInt(Me.m_mk)))
         wrt.WriteAttributeString("k", ns_uri, XmlConvert.ToString(Me.m_k))
-        wrt.WriteAttributeString("k1_pi  ", ns_uri, XmlConvert.ToString(Me.m_k1_pi))
-        wrt.WriteAttributeString("k1_pt  ", ns_uri, XmlConvert.ToString(Me.m_k1_pt))
+        wrt.WriteAttributeString("k1_pi", ns_uri, XmlConvert.ToString(Me.m_k1_pi))
+        wrt.WriteAttributeString("k1_pt", ns_uri, XmlConvert.ToString(Me.m_k1_pt))
         wrt.WriteAttributeString("k1cp_pi", ns_uri, XmlConvert.ToString(Me.m_k1cp_pi))
         wrt.WriteAttributeString("k1cp_pt", ns_uri, XmlConvert.ToString(Me.m_k1cp_pt))
         wrt.WriteAttributeString("k1co_pi", ns_uri, XmlConvert.ToString(Me.m_k1co_pi))
         wrt.WriteAttributeString("k1co_pt", ns_uri, XmlConvert.ToString(Me.m_k1co_pt))
-        wrt.WriteAttributeString("k1a_pi ", ns_uri, XmlConvert.ToString(Me.m_k1a_pi))
-        wrt.WriteAttributeString("k1a_pt ", ns_uri, XmlConvert.ToString(Me.m_k1a_pt))
-        wrt.WriteAttributeString("k1l_pi ", ns_uri, XmlConvert.ToString(Me.m_k1l_pi))
-        wrt.WriteAttributeString("k1l_pt ", ns_uri, XmlConvert.ToString(Me.m_k1l_pt))
+        wrt.WriteAttributeString("k1a_pi", ns_uri, XmlConvert.ToString(Me.m_k1a_pi))
+        wrt.WriteAttributeString("k1a_pt", ns_uri, XmlConvert.ToString(Me.m_k1a_pt))
+        wrt.WriteAttributeString("k1l_pi", ns_uri, XmlConvert.ToString(Me.m_k1l_pi))
+        wrt.WriteAttributeString("k1l_pt", ns_uri, XmlConvert.ToString(Me.m_k1l_pt))
         wrt.WriteAttributeString("k1sa_pi", ns_uri, XmlConvert.ToString(Me.m_k1sa_pi))
         wrt.WriteAttributeString("k1sa_pt", ns_uri, XmlConvert.ToString(Me.m_k1sa_pt))
 
         wrt.WriteAttributeString("md", ns_uri, XmlConvert.ToString(CInt(Me.m_md)))
         wrt.WriteAttributeString("d", ns_uri, XmlConvert.ToString(Me.m_d))
 
-        wrt.WriteAttributeString("d1_pi  ", ns_uri, XmlConvert.ToString(Me.m_d1_pi))
-        wrt.WriteAttributeString("d1_pt  ", ns_uri, XmlConvert.ToString(Me.m_d1_pt))
+        wrt.WriteAttributeString("d1_pi", ns_uri, XmlConvert.ToString(Me.m_d1_pi))
+        wrt.WriteAttributeString("d1_pt", ns_uri, XmlConvert.ToString(Me.m_d1_pt))
         wrt.WriteAttributeString("d1cp_pi", ns_uri, XmlConvert.ToString(Me.m_d1cp_pi))
         wrt.WriteAttributeString("d1cp_pt", ns_uri, XmlConvert.ToString(Me.m_d1cp_pt))
         wrt.WriteAttributeString("d1co_pi", ns_uri, XmlConvert.ToString(Me.m_d1co_pi))
         wrt.WriteAttributeString("d1co_pt", ns_uri, XmlConvert.ToString(Me.m_d1co_pt))
-        wrt.WriteAttributeString("d1a_pi ", ns_uri, XmlConvert.ToString(Me.m_d1a_pi))
-        wrt.WriteAttributeString("d1a_pt ", ns_uri, XmlConvert.ToString(Me.m_d1a_pt))
-        wrt.WriteAttributeString("d1l_pi ", ns_uri, XmlConvert.ToString(Me.m_d1l_pi))
-        wrt.WriteAttributeString("d1l_pt ", ns_uri, XmlConvert.ToString(Me.m_d1l_pt))
+        wrt.WriteAttributeString("d1a_pi", ns_uri, XmlConvert.ToString(Me.m_d1a_pi))
+        wrt.WriteAttributeString("d1a_pt", ns_uri, XmlConvert.ToString(Me.m_d1a_pt))
+        wrt.WriteAttributeString("d1l_pi", ns_uri, XmlConvert.ToString(Me.m_d1l_pi))
+        wrt.WriteAttributeString("d1l_pt", ns_uri, XmlConvert.ToString(Me.m_d1l_pt))
         wrt.WriteAttributeString("d1sa_pi", ns_uri, XmlConvert.ToString(Me.m_d1sa_pi))
         wrt.WriteAttributeString("d1sa_pt", ns_uri, XmlConvert.ToString(Me.m_d1sa_pt))
 
