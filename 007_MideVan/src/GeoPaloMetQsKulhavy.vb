@@ -246,7 +246,7 @@ Partial Public NotInheritable Class GeoPaloMetQsKulhavy
                     Return (0.75 + 0.5 * k_0_1)
                 End If
             Case Else
-                Return (0.66 + 0.34 * k_0_1)
+                Return (0.75 + 0.5 * k_0_1)
         End Select
         '
     End Function
@@ -865,7 +865,7 @@ Partial Public NotInheritable Class GeoPaloMetQsKulhavy
     ''' -------------------------------------------------------------------
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetQsKulhavy, ByVal b As GeoPaloMetQsKulhavy) As Boolean
         '
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         '
         Return a.Equals(b)
         '
