@@ -325,8 +325,8 @@ Public NotInheritable Class GeoPaloMetQsReeseONeill
   End Function
 
   Public Overloads Shared Operator =(ByVal a As GeoPaloMetQsReeseONeill, ByVal b As GeoPaloMetQsReeseONeill) As Boolean
-    ' A left operand of Nothing always gives False, even when both are Nothing.
-    If a Is Nothing Then Return False
+    ' A left operand of Nothing gives True only when the right operand is also Nothing.
+    If a Is Nothing Then Return b Is Nothing
 
     Return a.Equals(b)
   End Operator
