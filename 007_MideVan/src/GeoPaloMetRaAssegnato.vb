@@ -244,7 +244,7 @@ Public NotInheritable Class GeoPaloMetRaAssegnato
     id = (a Is Nothing)
 
     If id Then
-      Return (False)
+      Return (b Is Nothing)
     End If
 
     Return (a.Equals(b))
