@@ -648,9 +648,9 @@ Public NotInheritable Class GeoPaloMetRaGhaly
     n0 = aee.NumeroErrori
 
     If m_tfi = MetodoFi.Assegnato Then
-      ' An assigned angle of 30 or less is reported as an error. The default of 30 is itself
-      ' rejected once MetFi is set to Assegnato.
-      If m_fi0 <= 30 Then GeoPalo.SegnalaErroreRelMsg(Me.Nome(True), "Angolo di resistenza al taglio del terreno troppo basso", Nothing, aee)
+      ' An assigned angle below 30, where Ghaly's charts give no resistance, is reported as
+      ' an error. The default of 30 is accepted.
+      If m_fi0 < 30 Then GeoPalo.SegnalaErroreRelMsg(Me.Nome(True), "Angolo di resistenza al taglio del terreno troppo basso", Nothing, aee)
     End If
 
     If m_tgd = MetodoGd.Assegnato Then
@@ -693,11 +693,11 @@ Public NotInheritable Class GeoPaloMetRaGhaly
   End Function
 
   ''' <summary>
-  ''' A Nothing left operand always gives False, even when both are Nothing. As a result, &lt;&gt;
-  ''' gives True in that case.
+  ''' A Nothing left operand equals only a Nothing right operand, so &lt;&gt; gives False when
+  ''' both are Nothing.
   ''' </summary>
   Public Overloads Shared Operator =(ByVal a As GeoPaloMetRaGhaly, ByVal b As GeoPaloMetRaGhaly) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
 
