@@ -388,10 +388,9 @@ Imports System.Xml
   End Function
 
   Public Overloads Shared Operator =(ByVal a As GeoPaloMetRaMeyerhofAdams, ByVal b As GeoPaloMetRaMeyerhofAdams) As Boolean
-    ' A left operand of Nothing always gives False, even when b is also Nothing, so <> gives
-    ' True in that case.
+    ' A left operand of Nothing gives True only when b is also Nothing.
     If a Is Nothing Then
-      Return False
+      Return b Is Nothing
     Else
       Return a.Equals(b)
     End If
