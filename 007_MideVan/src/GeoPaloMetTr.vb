@@ -450,9 +450,8 @@ Public MustInherit Class GeoPaloMetTr
 
     ''' <summary>Controlla l'uguaglianza.</summary>
     Public Shared Operator =(ByVal a As GeoPaloMetTr, ByVal b As GeoPaloMetTr) As Boolean
-        ' Nothing on the left always gives False, even against Nothing, so <> between two Nothing
-        ' values gives True.
-        If (a Is Nothing) Then Return False
+        ' Nothing on the left equals only Nothing, so <> between two Nothing values gives False.
+        If (a Is Nothing) Then Return (b Is Nothing)
         Return a.Equals(b)
     End Operator
 
@@ -694,7 +693,7 @@ Public NotInheritable Class GeoPaloMetTrDisattivo
 
     ''' <summary>Controlla l'uguaglianza. </summary>
     Public Shared Operator =(ByVal a As GeoPaloMetTrDisattivo, ByVal b As GeoPaloMetTrDisattivo) As Boolean
-        If (a Is Nothing) Then Return False
+        If (a Is Nothing) Then Return (b Is Nothing)
         Return a.Equals(b)
     End Operator
 
