@@ -661,7 +661,7 @@ Public NotInheritable Class GeoPaloMetTrBrinchHansen
     ''' <param name="b">Secondo oggetto da confrontare</param>
     ''' <returns>Vero se i due oggetti sono uguali</returns>
     Public Shared Operator =(ByVal a As GeoPaloMetTrBrinchHansen, ByVal b As GeoPaloMetTrBrinchHansen) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
