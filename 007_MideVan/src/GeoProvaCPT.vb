@@ -447,7 +447,7 @@ Public NotInheritable Class GeoProvaCPT
 	''' </summary>
 	Public Overloads Shared Operator  = (ByVal a As GeoProvaCPT, ByVal b As GeoProvaCPT) As Boolean
 		If (a Is Nothing) Then
-			Return False
+			Return b Is Nothing
 		End If
 		Return a.Equals(b)
 	End Operator
