@@ -269,7 +269,7 @@ Public NotInheritable Class GeoProvaDP
     Public Shared Operator =(ByVal a As GeoProvaDP, ByVal b As GeoProvaDP) As Boolean
         ' CObj makes Is compare references, so this test does not call the overloaded operator
         ' again.
-        If CObj(a) Is Nothing Then Return False
+        If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
         Return a.Equals(b)
     End Operator
 
