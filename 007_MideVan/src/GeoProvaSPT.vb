@@ -275,9 +275,8 @@ Public NotInheritable Class GeoProvaSPT
         Return True
     End Function
     Public Shared Operator =(ByVal a As GeoProvaSPT, ByVal b As GeoProvaSPT) As Boolean
-        ' A Nothing on the left is always unequal, even to Nothing, so a = b and a <> b cannot be
-        ' used to test for Nothing.
-        If a Is Nothing Then Return False
+        ' A Nothing on the left is equal only to Nothing.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As GeoProvaSPT, ByVal b As GeoProvaSPT) As Boolean
