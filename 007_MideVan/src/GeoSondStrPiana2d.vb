@@ -80,7 +80,7 @@ Partial Public NotInheritable Class GeoSondStrPiana2d
         Dim z0 As Double
         Dim z1 As Double
         For i = 0 To m_s.StrNumero() - 1
-            m_s.StrZInd(i, z0, z1)
+            m_s.StrZInd(i, m_p.x, z0, z1)
             ' inserisco
             m_qi.Aggiungi(z0)
             m_qi.Aggiungi(z1)
@@ -374,7 +374,7 @@ Partial Public NotInheritable Class GeoSondStrPiana2d
         CalcolaTensioni(CType(z, MatCoordLim), cgt, cgf, sv, pn, ind)
 
         ' controllo 
-        If ind < 0 OrElse sv <= pn Then
+        If ind < 0 OrElse m_si(ind) < 0 OrElse sv <= pn Then
             Return 0.0
         End If
 
@@ -405,7 +405,7 @@ Partial Public NotInheritable Class GeoSondStrPiana2d
         CalcolaTensioni(CType(z, MatCoordLim), cgt, cgf, sv, pn, ind)
 
         ' controllo 
-        If ind < 0 OrElse sv <= pn Then
+        If ind < 0 OrElse m_si(ind) < 0 OrElse sv <= pn Then
             Return 0.0
         End If
 
