@@ -322,6 +322,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
             Set(ByVal value As G2dPunto)
                 If m_p0 <> value Then
                     m_p0 = value
+                    m_sc = Scomponi()
                 End If
             End Set
         End Property
@@ -332,6 +333,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
             Set(ByVal value As G2dVettore)
                 If m_f0 <> value Then
                     m_f0 = value
+                    m_sc = Scomponi()
                 End If
             End Set
         End Property
@@ -342,6 +344,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
             Set(ByVal value As G2dPunto)
                 If m_p1 <> value Then
                     m_p1 = value
+                    m_sc = Scomponi()
                 End If
             End Set
         End Property
@@ -352,6 +355,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
             Set(ByVal value As G2dVettore)
                 If m_f1 <> value Then
                     m_f1 = value
+                    m_sc = Scomponi()
                 End If
             End Set
         End Property
