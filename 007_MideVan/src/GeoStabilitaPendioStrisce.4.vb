@@ -151,8 +151,8 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
 
                         x7 = New G2dPoligono(3)
                         x7.Vertice(0) = m_pol.Vertice(0)
-                        x7.Vertice(1) = m_pol.Vertice(1)
-                        x7.Vertice(2) = x6.Vertice(2)
+                        x7.Vertice(1) = x6.Vertice(2)
+                        x7.Vertice(2) = m_pol.Vertice(2)
 
                         tri7 = New DatiPoligono(x7, TipoPoligono.TriSx, m_istr, ifal)
                         tri6 = New DatiPoligono(x6, TipoPoligono.TriSx, m_istr, m_ifal)
@@ -195,9 +195,9 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
                         ' The middle triangle joins the two cut points to vertex 1 and takes ifal.
                         x9.Vertice(2) = x10.Vertice(0)
 
-                        tri10 = New DatiPoligono(x10, TipoPoligono.TriSx, m_istr, m_ifal)
-                        tri9 = New DatiPoligono(x9, TipoPoligono.TriSx, m_istr, ifal)
-                        tri8 = New DatiPoligono(x8, TipoPoligono.TriSx, m_istr, m_ifal)
+                        tri10 = New DatiPoligono(x10, TipoPoligono.TriDx, m_istr, m_ifal)
+                        tri9 = New DatiPoligono(x9, TipoPoligono.TriDx, m_istr, ifal)
+                        tri8 = New DatiPoligono(x8, TipoPoligono.TriDx, m_istr, m_ifal)
 
                         Return New DatiPoligono() {tri8, tri9, tri10}
 
@@ -210,10 +210,10 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
                         x11 = New G2dPoligono(3)
                         x11.Vertice(0) = m_pol.Vertice(0)
                         x11.Vertice(1) = m_pol.Vertice(1)
-                        x11.Vertice(2) = x12.Vertice(1)
+                        x11.Vertice(2) = x12.Vertice(0)
 
-                        tri12 = New DatiPoligono(x12, TipoPoligono.TriSx, m_istr, m_ifal)
-                        tri11 = New DatiPoligono(x11, TipoPoligono.TriSx, m_istr, ifal)
+                        tri12 = New DatiPoligono(x12, TipoPoligono.TriDx, m_istr, m_ifal)
+                        tri11 = New DatiPoligono(x11, TipoPoligono.TriDx, m_istr, ifal)
 
                         Return New DatiPoligono() {tri11, tri12}
 
@@ -224,12 +224,12 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
                         x13.Vertice(2) = m_pol.Vertice(0) + t2 / Hinf_tri1 * (m_pol.Vertice(2) - m_pol.Vertice(0))
 
                         x14 = New G2dPoligono(3)
-                        x14.Vertice(0) = m_pol.Vertice(0)
+                        x14.Vertice(0) = x13.Vertice(2)
                         x14.Vertice(1) = m_pol.Vertice(1)
-                        x14.Vertice(2) = x13.Vertice(2)
+                        x14.Vertice(2) = m_pol.Vertice(2)
 
-                        tri14 = New DatiPoligono(x14, TipoPoligono.TriSx, m_istr, ifal)
-                        tri13 = New DatiPoligono(x13, TipoPoligono.TriSx, m_istr, m_ifal)
+                        tri14 = New DatiPoligono(x14, TipoPoligono.TriDx, m_istr, ifal)
+                        tri13 = New DatiPoligono(x13, TipoPoligono.TriDx, m_istr, m_ifal)
 
                         Return New DatiPoligono() {tri13, tri14}
                     Else
