@@ -64,7 +64,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
             ' at i pushes the compared polygon to i+1, so i += 2 steps past both the filler and
             ' that polygon.
             Dim i As Int32 = 1
-            While (i < m_pol.Count - 1)
+            While (i < m_pol.Count)
 
                 Dim pi0i As New G2dPunto() : Dim pi1i As New G2dPunto()
                 m_pol(i - 1).LatoSup(pi0, pi1) : m_pol(i).LatoInf(pi0i, pi1i)
