@@ -382,8 +382,8 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
                             m_fns(ist).SismaX += -hsb
                             Dim wsb As Double = dx * Aps * (gds * daz.CoefficienteTerrenoSismico + gbs * daz.CoefficienteTerrenoSismico) * prof * daz.SismaKv
                             m_fns(ist).SismaY += wsb
-                            yhi_sis_mom += hsb * yrs
-                            yhi_sis_for += hsb
+                            yhi_sis_mom += -hsb * yrs
+                            yhi_sis_for += -hsb
                         End If
                         ' Stops after the polygon clipped at yc; polygons below it are not
                         ' counted.
