@@ -366,7 +366,7 @@ Imports Lantavia.Geo.AlgoritmiRicerca
                     por = New G2dPoligono(3)
                     por.Vertice(0) = pol.Vertice(iis)
                     por.Vertice(1) = pol.Vertice(iid)
-                    por.Vertice(2) = pol.Vertice(ids)
+                    por.Vertice(2) = pol.Vertice(iss)
                     tpr = TipoPoligono.TriDx
                 Else
                     por = New G2dPoligono(4)
