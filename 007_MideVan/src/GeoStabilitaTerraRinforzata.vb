@@ -1,6 +1,7 @@
 <Serializable()>
 Public NotInheritable Class GeoStabilitaTerraRinforzata
 
+    <Serializable()>
     Public NotInheritable Class DatiTerreno
 
         Sub New()
@@ -62,6 +63,7 @@ Public NotInheritable Class GeoStabilitaTerraRinforzata
 
     End Class
 
+    <Serializable()>
     Public NotInheritable Class DatiRinforzo
 
         Sub New()
@@ -108,6 +110,7 @@ Public NotInheritable Class GeoStabilitaTerraRinforzata
 
     End Class
 
+    <Serializable()>
     Public NotInheritable Class DatiStratoCompattato
 
         Sub New()
@@ -133,6 +136,7 @@ Public NotInheritable Class GeoStabilitaTerraRinforzata
 
     End Class
 
+    <Serializable()>
     Public NotInheritable Class DatiOpera
 
         Sub New()
