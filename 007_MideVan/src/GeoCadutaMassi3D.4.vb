@@ -596,6 +596,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
             v0 = m_e(ie).Velocita1
             gr = opz.VettoreGn
 
+            tpi = 0
             ppi = p0
             vpi = v0
 

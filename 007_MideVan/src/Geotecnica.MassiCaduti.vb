@@ -850,6 +850,7 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
          ' Determina l'istante e la posizione del punto davanti la barriera
          ' in corrispondenza della ascissa xs.
 
+         tpi = 0.0R
          ppi = p0
          vpi = v0
 
