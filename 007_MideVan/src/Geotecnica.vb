@@ -768,6 +768,10 @@ Partial Public Module Geo
                     ' Point inside the loaded area: the four rectangles meeting above it make up
                     ' the whole area.
                     Return (A1 + A2 + A3 + A4)
+                ElseIf x <> a Then
+                    Return SigmaZAreaRettangolo(z, x, b, q) + SigmaZAreaRettangolo(z, a - x, b, q)
+                ElseIf y <> b Then
+                    Return SigmaZAreaRettangolo(z, a, y, q) + SigmaZAreaRettangolo(z, a, b - y, q)
                 Else
                     Return SigmaZAreaRettangolo(z, a, b, q)
                 End If
@@ -804,7 +808,7 @@ Partial Public Module Geo
         ' Verifiche
         If yM >= yP Then Return 0
         ' Calcolo
-        dx = Math.Abs(xP - yM) / h
+        dx = Math.Abs(xP - xM) / h
         ' dy is always positive here, because points at or below the load return 0 above.
         dy = (yP - yM) / h
         ' At dx = 0.4 both branches agree, since 1.27 * 0.16 = 0.2032. For dx below 0.4 the
