@@ -120,9 +120,11 @@ Public Module App
             Dim prc As Process = Process.GetCurrentProcess
             nprc = New Process()
             nprc.StartInfo.FileName = fp
-            nprc.StartInfo.Arguments = prc.StartInfo.Arguments
+            Dim cl As String = Environment.CommandLine.TrimStart()
+            Dim fine As Integer = If(cl.StartsWith(""""), cl.IndexOf(""""c, 1), cl.IndexOfAny(New Char() {" "c, ControlChars.Tab}))
+            nprc.StartInfo.Arguments = If(fine < 0, String.Empty, cl.Substring(fine + 1).TrimStart())
             nprc.StartInfo.UseShellExecute = prc.StartInfo.UseShellExecute
-            nprc.StartInfo.WorkingDirectory = prc.StartInfo.WorkingDirectory
+            nprc.StartInfo.WorkingDirectory = Environment.CurrentDirectory
             nprc.Start()
         Catch ex As Exception
             Return False
@@ -140,9 +142,9 @@ Public Module App
     ''' <remarks></remarks>
     Public Function InviaEMailShell(ByVal email As String, ByVal titolo As String, ByVal testo As String) As Boolean
         Try
-            ' Values are inserted without escaping. An &, ? or # inside the subject or body is
-            ' read by the mail program as the start of another field.
-            Dim url As String = String.Format("mailto:{0}?SUBJECT={1}&BODY={2}", email, titolo, testo)
+            ' Subject and body are escaped, so an &, ?, # or line break inside them stays part of
+            ' its field.
+            Dim url As String = String.Format("mailto:{0}?SUBJECT={1}&BODY={2}", email, Uri.EscapeDataString(If(titolo, String.Empty)), Uri.EscapeDataString(If(testo, String.Empty)))
             ' A mailto: string can only be started through the shell association, so this depends
             ' on a default mail program being registered.
             Process.Start(url)
@@ -164,9 +166,9 @@ Public Module App
     ''' <remarks></remarks>
     Public Function InviaEMailShell(ByVal email As String, ByVal cc As String, ByVal bcc As String, ByVal titolo As String, ByVal testo As String) As Boolean
         Try
-            ' The same escaping rule applies to cc and bcc. Several addresses in them must already
-            ' be joined in the form the mail program accepts.
-            Dim url As String = String.Format("mailto:{0}?CC={1}&BCC={2}&SUBJECT={3}&BODY={4}", email, cc, bcc, titolo, testo)
+            ' Subject and body are escaped as in the overload above. Several addresses in cc and bcc
+            ' must already be joined in the form the mail program accepts.
+            Dim url As String = String.Format("mailto:{0}?CC={1}&BCC={2}&SUBJECT={3}&BODY={4}", email, cc, bcc, Uri.EscapeDataString(If(titolo, String.Empty)), Uri.EscapeDataString(If(testo, String.Empty)))
             Process.Start(url)
         Catch ex As Exception
             Return False
@@ -223,8 +225,8 @@ Public Module App
                 msg.Attachments.Add(att)
             Next
         End If
+        Dim smtp As Net.Mail.SmtpClient = Nothing
         Try
-            Dim smtp As Net.Mail.SmtpClient = Nothing
             ' In Visual Basic a Nothing string compares equal to String.Empty, so Nothing also
             ' selects the parameterless client. That client takes its host from the mailSettings
             ' section of the configuration.
@@ -252,6 +254,9 @@ Public Module App
                 Return False
             End If
             Return False
+        Finally
+            msg.Dispose()
+            If smtp IsNot Nothing Then smtp.Dispose()
         End Try
         Return True
     End Function
@@ -650,42 +655,42 @@ Public Module App
         Try
             prms = prc.PrivateMemorySize64
         Catch ex As Exception
-            vims = 0
+            prms = 0
         End Try
         Try
             pams = prc.PagedMemorySize64
         Catch ex As Exception
-            vims = 0
+            pams = 0
         End Try
         Try
             psms = prc.PagedSystemMemorySize64
         Catch ex As Exception
-            vims = 0
+            psms = 0
         End Try
         Try
             npsms = prc.NonpagedSystemMemorySize64
         Catch ex As Exception
-            vims = 0
+            npsms = 0
         End Try
         Try
             pvms = prc.PeakVirtualMemorySize64
         Catch ex As Exception
-            vims = 0
+            pvms = 0
         End Try
         Try
             ppms = prc.PeakPagedMemorySize64
         Catch ex As Exception
-            vims = 0
+            ppms = 0
         End Try
         Try
             ws = prc.WorkingSet64
         Catch ex As Exception
-            vims = 0
+            ws = 0
         End Try
         Try
             pws = prc.PeakWorkingSet64
         Catch ex As Exception
-            vims = 0
+            pws = 0
         End Try
     End Sub
 
@@ -714,42 +719,42 @@ Public Module App
         Try
             prms = prc.PrivateMemorySize64.ToString
         Catch ex As Exception
-            vims = ex.Message
+            prms = ex.Message
         End Try
         Try
             pams = prc.PagedMemorySize64.ToString
         Catch ex As Exception
-            vims = ex.Message
+            pams = ex.Message
         End Try
         Try
             psms = prc.PagedSystemMemorySize64.ToString
         Catch ex As Exception
-            vims = ex.Message
+            psms = ex.Message
         End Try
         Try
             npsms = prc.NonpagedSystemMemorySize64.ToString
         Catch ex As Exception
-            vims = ex.Message
+            npsms = ex.Message
         End Try
         Try
             pvms = prc.PeakVirtualMemorySize64.ToString
         Catch ex As Exception
-            vims = ex.Message
+            pvms = ex.Message
         End Try
         Try
             ppms = prc.PeakPagedMemorySize64.ToString
         Catch ex As Exception
-            vims = ex.Message
+            ppms = ex.Message
         End Try
         Try
             ws = prc.WorkingSet64.ToString
         Catch ex As Exception
-            vims = ex.Message
+            ws = ex.Message
         End Try
         Try
             pws = prc.PeakWorkingSet64.ToString
         Catch ex As Exception
-            vims = ex.Message
+            pws = ex.Message
         End Try
     End Sub
 
@@ -809,9 +814,14 @@ Public Module App
         Dim ps As Process() = Process.GetProcessesByName(nome)
         If ps Is Nothing OrElse ps.Length <= 0 Then Return False
         For i As Integer = 0 To ps.Length - 1
-            ' MainModule can throw for processes this one cannot open. Nothing here catches that,
-            ' so the exception reaches the caller.
-            Dim fpe As String = ps(i).MainModule.FileName
+            ' MainModule can throw for processes this one cannot open. Such processes are
+            ' skipped.
+            Dim fpe As String
+            Try
+                fpe = ps(i).MainModule.FileName
+            Catch ex As Exception
+                Continue For
+            End Try
             ' The full paths are compared without regard to case.
             If String.Compare(fpe, fp, True) = 0 Then Return True
         Next
@@ -1245,6 +1255,7 @@ Public Module App
             If xtr.EOF Then
                 XmlConv.XmlFileSalvaChiudi(xtw)
                 xtr.Close()
+                IO.File.Delete(fntmp)
                 Throw New ErrXmlConvElementoMancanteException("Parametri")
             End If
 
@@ -1265,8 +1276,12 @@ Public Module App
                     If xtr.NodeType = XmlNodeType.Element AndAlso xtr.LocalName = "Categoria" Then
                         ' The name attribute must be in the XmlNsURICalrara namespace. A Categoria
                         ' without it stops the whole save with an exception.
-                        If Not xtr.MoveToAttribute("nome", XmlNsURICalrara) Then _
+                        If Not xtr.MoveToAttribute("nome", XmlNsURICalrara) Then
+                            XmlConv.XmlFileSalvaChiudi(xtw)
+                            xtr.Close()
+                            IO.File.Delete(fntmp)
                             Throw New ErrXmlConvAttributoMancanteException("Categoria", "nome")
+                        End If
 
                         ' Only the category with the same name is rewritten, in its original
                         ' position. Its old content is dropped by Skip, and all other categories
@@ -1320,6 +1335,7 @@ Public Module App
             ' The third argument allows overwriting. The original file is replaced only after both
             ' the writer and the reader are closed, so neither one still holds it open.
             IO.File.Copy(fntmp, fn, True)
+            IO.File.Delete(fntmp)
         End If
     End Sub
 
@@ -1906,22 +1922,26 @@ Public Module App
         Dim resp As Net.FtpWebResponse = FTPOttieniRisposta(serverUri, username, password, Net.WebRequestMethods.Ftp.DownloadFile)
         If resp Is Nothing Then Return False
 
-        Dim reds As IO.Stream = resp.GetResponseStream()
-        ' The local file is created or truncated only after the server has answered. A failed
-        ' request leaves an existing local file untouched.
-        Dim fs As New IO.FileStream(nomefile, IO.FileMode.Create, IO.FileAccess.Write)
-        Dim buff(2047) As Byte
-        ' Read returns 0 only at the end of the stream. Shorter reads are normal and are written
-        ' as they come.
-        Dim cl As Integer = reds.Read(buff, 0, buff.Length)
-        While cl <> 0
-            fs.Write(buff, 0, cl)
-            cl = reds.Read(buff, 0, buff.Length)
-        End While
-
-        fs.Close()
-        reds.Close()
-        resp.Close()
+        Dim reds As IO.Stream = Nothing
+        Dim fs As IO.FileStream = Nothing
+        Try
+            reds = resp.GetResponseStream()
+            ' The local file is created or truncated only after the server has answered. A failed
+            ' request leaves an existing local file untouched.
+            fs = New IO.FileStream(nomefile, IO.FileMode.Create, IO.FileAccess.Write)
+            Dim buff(2047) As Byte
+            ' Read returns 0 only at the end of the stream. Shorter reads are normal and are written
+            ' as they come.
+            Dim cl As Integer = reds.Read(buff, 0, buff.Length)
+            While cl <> 0
+                fs.Write(buff, 0, cl)
+                cl = reds.Read(buff, 0, buff.Length)
+            End While
+        Finally
+            If fs IsNot Nothing Then fs.Close()
+            If reds IsNot Nothing Then reds.Close()
+            resp.Close()
+        End Try
 
         Return True
     End Function
@@ -1959,16 +1979,23 @@ Public Module App
         ' The connection is opened here. The local file is opened only afterwards, so a missing
         ' local file throws after the server has been contacted.
         Dim rqs As IO.Stream = req.GetRequestStream()
-        Dim fs As New IO.FileStream(nomefile, IO.FileMode.Open, IO.FileAccess.Read)
-        Dim buff(2047) As Byte
-        Dim cl As Integer = fs.Read(buff, 0, buff.Length)
-        While cl <> 0
-            rqs.Write(buff, 0, cl)
-            cl = fs.Read(buff, 0, buff.Length)
-        End While
+        Dim fs As IO.FileStream = Nothing
+        Try
+            fs = New IO.FileStream(nomefile, IO.FileMode.Open, IO.FileAccess.Read)
+            Dim buff(2047) As Byte
+            Dim cl As Integer = fs.Read(buff, 0, buff.Length)
+            While cl <> 0
+                rqs.Write(buff, 0, cl)
+                cl = fs.Read(buff, 0, buff.Length)
+            End While
 
-        fs.Close()
-        rqs.Close()
+            fs.Close()
+            rqs.Close()
+        Catch
+            If fs IsNot Nothing Then fs.Close()
+            req.Abort()
+            Throw
+        End Try
 
         ' True reports that every byte was written to the request stream. The server's final reply
         ' is not read here.
