@@ -69,7 +69,7 @@ Public Module AppAppunti
         If (conv) Then
             If id.GetDataPresent(DataFormats.CommaSeparatedValue, True) Then
                 s = TryCast(id.GetData(DataFormats.CommaSeparatedValue), Stream)
-                If s IsNot Nothing Then tr = New StreamReader(s)
+                If s IsNot Nothing Then tr = CsvLettore(s)
                 ' The separator is the current culture's ListSeparator, e.g. "," or ";". The copy
                 ' methods use the same separator, so copy and paste on one machine match.
                 amap = CultureInfo.CurrentCulture.TextInfo.ListSeparator.ToCharArray
@@ -82,7 +82,7 @@ Public Module AppAppunti
         Else
             If id.GetDataPresent(DataFormats.CommaSeparatedValue, True) Then
                 s = TryCast(id.GetData(DataFormats.CommaSeparatedValue), Stream)
-                If s IsNot Nothing Then tr = New StreamReader(s)
+                If s IsNot Nothing Then tr = CsvLettore(s)
                 amap = CultureInfo.CurrentCulture.TextInfo.ListSeparator.ToCharArray
             End If
         End If
@@ -143,7 +143,7 @@ Public Module AppAppunti
             If (conv) Then
                 If id.GetDataPresent(DataFormats.CommaSeparatedValue, True) Then
                     s = TryCast(id.GetData(DataFormats.CommaSeparatedValue), Stream)
-                    If s IsNot Nothing Then tr = New StreamReader(s)
+                    If s IsNot Nothing Then tr = CsvLettore(s)
                     amap = CultureInfo.CurrentCulture.TextInfo.ListSeparator.ToCharArray
                 ElseIf id.GetDataPresent(DataFormats.Text, True) Then
                     Dim str As String = TryCast(id.GetData(DataFormats.Text), String)
@@ -153,7 +153,7 @@ Public Module AppAppunti
             Else
                 If id.GetDataPresent(DataFormats.CommaSeparatedValue, True) Then
                     s = TryCast(id.GetData(DataFormats.CommaSeparatedValue), Stream)
-                    If s IsNot Nothing Then tr = New StreamReader(s)
+                    If s IsNot Nothing Then tr = CsvLettore(s)
                     amap = CultureInfo.CurrentCulture.TextInfo.ListSeparator.ToCharArray
                 End If
             End If
@@ -260,8 +260,8 @@ Public Module AppAppunti
     ''' <param name="csv">Stringa da copiare negli appunti</param>
     ''' <remarks></remarks>
     Private Sub CSVCopia(ByVal csv As String)
-        ' Stored as a UTF-8 stream. The paste side reads it with StreamReader, whose default
-        ' encoding is UTF-8.
+        ' Stored as a UTF-8 stream. The paste side reads it as UTF-8, and uses the system ANSI
+        ' code page only for data that is not valid UTF-8.
         Dim vals As System.Text.Encoding = System.Text.Encoding.UTF8
         Dim byts() As Byte = vals.GetBytes(csv)
         Dim ms As MemoryStream = New MemoryStream(byts)
@@ -270,6 +270,21 @@ Public Module AppAppunti
         ' True keeps the data on the clipboard after the application exits.
         Clipboard.SetDataObject(dob, True)
     End Sub
+
+    ''' <summary>
+    ''' Legge un flusso CSV come UTF-8; se non valido usa la code page ANSI di sistema.
+    ''' </summary>
+    Private Function CsvLettore(ByVal s As Stream) As TextReader
+        Dim ms As MemoryStream = New MemoryStream()
+        s.CopyTo(ms)
+        Try
+            ms.Position = 0
+            Return New StringReader(New StreamReader(ms, New UTF8Encoding(False, True)).ReadToEnd())
+        Catch ex As DecoderFallbackException
+            ms.Position = 0
+            Return New StringReader(New StreamReader(ms, Encoding.Default).ReadToEnd())
+        End Try
+    End Function
 
     ''' <summary>
     ''' Copia in formato Serializable [oggetto generico] negli appunti, deve avere l'attributo Serializable
