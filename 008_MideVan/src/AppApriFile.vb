@@ -61,6 +61,8 @@ Public Module AppApriFile
             m_rdr = Nothing
             Return False
         End Try
+        m_rdr.Close()
+        m_rdr = Nothing
         Return False
     End Function
 
@@ -103,6 +105,7 @@ Public Module AppApriFile
             ' In the binary format this holds the byte offset of the name, not a line number.
             dato.NumeroRiga = m_rdrb.BaseStream.Position
             dato.Nome = m_rdrb.ReadString
+            dato.Valore = String.Empty
             Select Case ival
                 Case 0 : dato.Valore = m_rdrb.ReadString
                 Case 1 : dato.ValoreDouble = m_rdrb.ReadDouble
