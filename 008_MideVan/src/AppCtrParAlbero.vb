@@ -109,7 +109,7 @@ Public Class AppCtrParAlbero
   ''' </summary>
   Private Function CercaNodoCorrispondente(ByVal nt As TreeNode) As PrmParNodo
     Dim tnc As TreeNodeCollection = c_nodi.Nodes
-    If tnc.Count <> Me.m_rad.NumNodi Then Return Nothing
+    If Me.m_rad Is Nothing OrElse tnc.Count <> Me.m_rad.NumNodi Then Return Nothing
     Dim pn As PrmParNodo = Nothing
     For i As Integer = 0 To tnc.Count - 1
       Me.CercaNodoRicorsivo(tnc.Item(i), Me.m_rad.Nodo(i), nt, pn)
