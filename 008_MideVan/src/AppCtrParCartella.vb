@@ -83,9 +83,18 @@ Public Class AppCtrParCartella
 
         Me.SuspendLayout()
         ' rimuove tutti i controlli
+        Dim old As Control() = New Control(Me.Controls.Count - 1) {}
+        Me.Controls.CopyTo(old, 0)
         Me.Controls.Clear()
         ' rimuove tutti i tooltip
         c_inf.RemoveAll()
+        ' rilascia i controlli rimossi e il font della label di intestazione
+        For Each ctl As Control In old
+            Dim fnt As Font = Nothing
+            If ctl.Name = "c_label" Then fnt = ctl.Font
+            ctl.Dispose()
+            If fnt IsNot Nothing Then fnt.Dispose()
+        Next
 
         If Not Me.m_nod Is Nothing Then
             pos = New Point(5, 2)
