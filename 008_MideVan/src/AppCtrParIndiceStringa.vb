@@ -31,6 +31,13 @@ Public Class AppCtrParIndiceStringa
             Return ppp.InsiemeStringhe
         End If
     End Function
+    Private Function ElementiDiversi(ByVal l As String()) As Boolean
+        If c_cbx.Items.Count <> l.Length Then Return True
+        For i As Integer = 0 To l.Length - 1
+            If Not String.Equals(CStr(c_cbx.Items(i)), l(i)) Then Return True
+        Next
+        Return False
+    End Function
     Private Function RecuperaValore() As Integer
         Return Convert.ToInt32(Me.Parametro.ValoreParametro)
     End Function
@@ -83,8 +90,8 @@ Public Class AppCtrParIndiceStringa
         If Parametro IsNot Nothing Then
             c_des.Text = Parametro.Descrizione
             Dim l As String() = RecuperaStringhe()
-            ' Items are reloaded only when their count differs from the parameter's list.
-            If c_cbx.Items.Count <> l.Length Then
+            ' Items are reloaded only when their count or texts differ from the parameter's list.
+            If ElementiDiversi(l) Then
                 c_cbx.BeginUpdate()
                 c_cbx.Items.Clear()
                 c_cbx.Items.AddRange(l)
