@@ -107,6 +107,8 @@ Public Class AppMsgRichTextBox
     m_rtb.AppendText(testo)
     m_rtb.SelectionStart = m_rtb.TextLength - testo.Length
     m_rtb.SelectionLength = testo.Length
+    ' The body takes the box's font, so it does not carry over the title weight.
+    m_rtb.SelectionFont = m_rtb.Font
 
     FormattaTesto(tipo)
 
@@ -134,7 +136,7 @@ Public Class AppMsgRichTextBox
     ' SelectionFont is Nothing when the selection spans several fonts. The weight is then left
     ' as it is and only the colour is set.
     If Not m_rtb.SelectionFont Is Nothing Then
-      With m_rtb.SelectionFont
+      With m_rtb.Font
         Dim st As FontStyle
         ' The title takes the opposite weight of the current font. A font that is already bold
         ' gives a regular title, otherwise the title is bold.
