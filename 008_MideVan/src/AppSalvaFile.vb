@@ -55,9 +55,15 @@ Public Module AppSalvaFile
       ' Both headers go out as comments after the XML declaration and before the root element, so
       ' they must stay ahead of WriteStartElement. WriteComment throws if the text contains "--"
       ' or ends with "-", so file names and data lines must not.
-      SalvaInfo(iep, versione_prog, ds, m_wrt)
+      Try
+         SalvaInfo(iep, versione_prog, ds, m_wrt)
 
-      SalvaInfo(ird, m_wrt)
+         SalvaInfo(ird, m_wrt)
+      Catch
+         m_wrt.Close()
+         m_wrt = Nothing
+         Throw
+      End Try
 
       m_wrt.WriteStartElement(App.XmlNsPrefixCalrara, "MideVanDati", App.XmlNsURICalrara)
 
