@@ -22,9 +22,9 @@ Public Module AppStampa
                 ' Windows Forms margins are in hundredths of an inch, so they are turned into
                 ' millimetres here: a margin of 100 gives 100 * 25.4 / 100 = 25.4 mm.
                 m_msup = prov.DefaultPageSettings.Margins.Top * 25.4F / 100.0F
-                m_minf = prov.DefaultPageSettings.Margins.Top * 25.4F / 100.0F
-                m_msin = prov.DefaultPageSettings.Margins.Top * 25.4F / 100.0F
-                m_mdes = prov.DefaultPageSettings.Margins.Top * 25.4F / 100.0F
+                m_minf = prov.DefaultPageSettings.Margins.Bottom * 25.4F / 100.0F
+                m_msin = prov.DefaultPageSettings.Margins.Left * 25.4F / 100.0F
+                m_mdes = prov.DefaultPageSettings.Margins.Right * 25.4F / 100.0F
                 prov.Dispose()
             Catch e As Exception
                 ' Any exception while reading the default printer replaces every value, including
@@ -309,10 +309,10 @@ Public Module AppStampa
         ''':<summary>Confronta due oggetti Impostazioni</summary>
         Public Overloads Shared Operator =(ByVal a As Impostazioni, _
                                            ByVal b As Impostazioni) As Boolean
-            ' A Nothing on the left always gives False, even when the right side is Nothing as
-            ' well. A Nothing on the right is handled by Equals, which also returns False.
+            ' A Nothing on the left gives True only when the right side is Nothing as
+            ' well. A Nothing on the right is handled by Equals, which returns False.
             If (DirectCast(a, Object) Is Nothing) = True Then
-                Return False
+                Return (DirectCast(b, Object) Is Nothing)
             End If
             Return a.Equals(b)
         End Operator
@@ -320,7 +320,7 @@ Public Module AppStampa
         ''':<summary>Confronta due oggetti Impostazioni</summary>
         Public Overloads Shared Operator <>(ByVal a As Impostazioni, _
                                             ByVal b As Impostazioni) As Boolean
-            ' Defined as the negation of =, so two Nothing operands give True here.
+            ' Defined as the negation of =, so two Nothing operands give False here.
             Return (Not (a = b))
         End Operator
 
