@@ -383,7 +383,7 @@ Public Class CtrMiniCadStampa
         If m_cad Is Nothing Then Exit Sub
         ' Impostazioni
         c_pag_diag.Document = m_prt
-        c_sta_diag.ShowHelp = False
+        c_pag_diag.ShowHelp = False
         ' The page dialog can change size, source, orientation, margins and colour, so the full
         ' refresh follows in the same way as after the printer dialog.
         If c_pag_diag.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
