@@ -2677,6 +2677,7 @@ Partial Public Module Cad
         If (pnln IsNot Nothing) Then pnln.Dispose()
         If (pnes IsNot Nothing) Then pnes.Dispose()
         fotl.Dispose()
+        sf.Dispose()
         brto.Dispose()
         If (brsf IsNot Nothing) Then brsf.Dispose()
         If (pncr IsNot Nothing) Then pncr.Dispose()
@@ -2754,7 +2755,7 @@ Partial Public Module Cad
 
 #Region "Disegna il Testo"
         'Dimensioni del Testo
-        dis.InfoTestoDimensioni(fotl, sf, New Drawing.PointF(CSng(pt.x), CSng(pt.y)), s, xtx, ytx, btr, atr)
+        dis.InfoTestoDimensioni(fotl, sf, New Drawing.PointF(CSng(ptx.x), CSng(ptx.y)), s, xtx, ytx, btr, atr)
         lim = New G2dRett(xtx, ytx, xtx + btr, ytx + atr)
 
         'Calcola Dimesioni di Ingombro del Testo
@@ -2816,6 +2817,7 @@ Partial Public Module Cad
         pnes.Dispose()
         brta.Dispose()
         fotl.Dispose()
+        sf.Dispose()
         brts.Dispose()
         If (brsf IsNot Nothing) Then brsf.Dispose()
         If (pncr IsNot Nothing) Then pncr.Dispose()
@@ -3438,6 +3440,7 @@ Partial Public Module Cad
 
         'Rilascia Risorse
         pen.Dispose()
+        brta.Dispose()
         fo.Dispose()
         sf.Dispose()
         brts.Dispose()
