@@ -864,7 +864,7 @@ Public NotInheritable Class CadBlocco
 
     ''' <summary>
     ''' Connected dimensions take their default from the connected-dimension index. That value
-    ''' is then stored in the child's Quota slot.
+    ''' is then stored in the child's QuotaConnessa slot.
     ''' </summary>
     Private Sub AggiungiQuotaConnessa(ByVal pt As G2dPunto, ByVal pl As G2dPunto, ByVal pq() As G2dPunto, ByVal all As G2d.Allineamento, ByVal ang As Double, ByVal info As String, ByVal col As Color) Implements ICadBlocco.AggiungiQuotaConnessa
         AggiungiQuotaConnessa(pt, pl, pq, all, ang, info, col, m_sqc)
@@ -872,7 +872,7 @@ Public NotInheritable Class CadBlocco
 
     Private Sub AggiungiQuotaConnessa(ByVal pt As G2dPunto, ByVal pl As G2dPunto, ByVal pq() As G2dPunto, ByVal all As G2d.Allineamento, ByVal ang As Double, ByVal info As String, ByVal col As Color, ByVal istqu As Integer) Implements ICadBlocco.AggiungiQuotaConnessa
         Dim ele As New CadEleQuotaConnessa(pt, pl, pq, all, ang, info)
-        ele.Stile(CadStile.TipologiaStile.Quota) = istqu
+        ele.Stile(CadStile.TipologiaStile.QuotaConnessa) = istqu
         ele.Colore = col
         m_el.Aggiungi(ele)
     End Sub
@@ -883,7 +883,7 @@ Public NotInheritable Class CadBlocco
 
     Private Sub AggiungiQuotaConnessa(ByVal pt As G2dPunto, ByVal pl As G2dPunto, ByVal pq() As G2dPunto, ByVal tes As String, ByVal all As G2d.Allineamento, ByVal ang As Double, ByVal info As String, ByVal col As Color, ByVal istqu As Integer) Implements ICadBlocco.AggiungiQuotaConnessa
         Dim ele As New CadEleQuotaConnessa(pt, pl, pq, tes, all, ang, info)
-        ele.Stile(CadStile.TipologiaStile.Quota) = istqu
+        ele.Stile(CadStile.TipologiaStile.QuotaConnessa) = istqu
         ele.Colore = col
         m_el.Aggiungi(ele)
     End Sub
