@@ -45,13 +45,14 @@ Public Class CadCtrPropNomeFont : Inherits UITypeEditor
         For Each [of] In fontFamilies
             cb.Items.Add([of].Name)
         Next
+        installedFonts.Dispose()
         ' FindStringExact ignores case; when the current name is not installed, no item is
         ' preselected.
         Dim iSel As Integer = cb.FindStringExact(CType(value, String))
         If (iSel <> -1) Then cb.SelectedIndex = iSel
         ' This blocks until cb_Click calls CloseDropDown or the user dismisses the list.
         wfes.DropDownControl(cb)
-        EditValue = CStr(cb.SelectedItem)
+        If (cb.SelectedItem Is Nothing) Then EditValue = value Else EditValue = CStr(cb.SelectedItem)
         cb.Dispose() : cb = Nothing
     End Function
     ''' <summary>
@@ -94,7 +95,7 @@ Public Class CadCtrPropNomeFont : Inherits UITypeEditor
         sz = e.Graphics.MeasureString("Ab", f2)
         ' The leftover width and height are split evenly, so the sample is centred.
         e.Graphics.DrawString("Ab", f2, System.Drawing.SystemBrushes.WindowText, _
-                              (r1.Width - sz.Width) / 2, (r1.Height - sz.Height) / 2)
+                              r1.X + (r1.Width - sz.Width) / 2, r1.Y + (r1.Height - sz.Height) / 2)
         f1.Dispose() : f1 = Nothing
         f2.Dispose() : f2 = Nothing
     End Sub
