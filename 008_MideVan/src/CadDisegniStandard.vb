@@ -2152,7 +2152,7 @@ Public Module CadDisegniStandard
             Dim txt As String = riq(ir).Testo
 
             pol = dl.PoligonoColore(ir)
-            CType(dis, ICadBlocco).AggiungiPoligono(pol, String.Empty, colr, istte, 0)
+            CType(dis, ICadBlocco).AggiungiPoligono(pol, String.Empty, colr, isttr, 0)
 
             Dim rtes As G2dRett = dl.RiquadroTesto(riq, ir)
             Dim mrtes As G2d.MarginiRett = G2d.MarginiRett.ACoppie(0.05 * lriq, 0)
