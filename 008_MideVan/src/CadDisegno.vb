@@ -435,6 +435,19 @@ Imports System.Runtime.Serialization.Formatters.Soap
             End If
         Loop
 
+        'quote connesse
+        i = 0
+        Do While i < m_ts.StileQuotaConnessaNumero
+            If Not m_liv.LivEleStileUtilizzato(CadStile.TipologiaStile.QuotaConnessa, i) Then
+                ' Same scheme as the tratteggi loop, for connected dimension styles.
+                If Not m_ts.EliminaStileQuotaConnessa(i) Then
+                    Exit Do
+                End If
+            Else
+                i += 1
+            End If
+        Loop
+
         'vettori
         i = 0
         Do While i < m_ts.StileVettoreNumero
@@ -564,7 +577,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
                         ' The two tables number their styles independently, so a used style is
                         ' looked up here by value through IndiceStileTratto. A negative result
                         ' means no equal style exists in this drawing.
-                        If eleidos.StileUsa(CadStile.TipologiaStile.Tratteggio, ist) Then
+                        If eleius.StileUsa(CadStile.TipologiaStile.Tratteggio, ist) Then
                             itsios = m_ts.IndiceStileTratto(dis.m_ts.StileTratto(ist))
                             ' A missing style is appended, so its index is the last one, count
                             ' minus 1. Example: this drawing has 5 tratto styles and source style
@@ -587,7 +600,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
                     'Aggiunge nella Destinazione gli eventuali stili retino non ancora esistenti.
                     For ist As Integer = 0 To dis.m_ts.StileRetinoNumero - 1
                         ' Same lookup or append as for tratto styles, for retino styles.
-                        If eleidos.StileUsa(CadStile.TipologiaStile.Retino, ist) Then
+                        If eleius.StileUsa(CadStile.TipologiaStile.Retino, ist) Then
                             itsios = m_ts.IndiceStileRetino(dis.m_ts.StileRetino(ist))
                             If itsios < 0 Then
                                 'Aggiunge nella tabella stili di Destinazione lo stile di campitura.
@@ -603,7 +616,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
                     'Aggiunge nella Destinazione eventuali stili testo non ancora esistenti.
                     For ist As Integer = 0 To dis.m_ts.StileTestoNumero - 1
                         ' Same lookup or append as for tratto styles, for text styles.
-                        If eleidos.StileUsa(CadStile.TipologiaStile.Testo, ist) Then
+                        If eleius.StileUsa(CadStile.TipologiaStile.Testo, ist) Then
                             itsios = m_ts.IndiceStileTesto(dis.m_ts.StileTesto(ist))
                             If itsios < 0 Then
                                 'Aggiunge nella tabella stili di Destinazione lo stile di testo.
@@ -619,7 +632,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
                     'Aggiunge nella Destinazione gli eventuali stili quota non ancora esistenti.
                     For ist As Integer = 0 To dis.m_ts.StileQuotaNumero - 1
                         ' Same lookup or append as for tratto styles, for dimension styles.
-                        If eleidos.StileUsa(CadStile.TipologiaStile.Quota, ist) Then
+                        If eleius.StileUsa(CadStile.TipologiaStile.Quota, ist) Then
                             itsios = m_ts.IndiceStileQuota(dis.m_ts.StileQuota(ist))
                             If itsios < 0 Then
                                 'Aggiunge nella tabella stili di Destinazione lo stile di quota.
@@ -636,7 +649,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
                     For ist As Integer = 0 To dis.m_ts.StileQuotaConnessaNumero - 1
                         ' Same lookup or append as for tratto styles, for connected dimension
                         ' styles.
-                        If eleidos.StileUsa(CadStile.TipologiaStile.QuotaConnessa, ist) Then
+                        If eleius.StileUsa(CadStile.TipologiaStile.QuotaConnessa, ist) Then
                             itsios = m_ts.IndiceStileQuotaConnessa(dis.m_ts.StileQuotaConnessa(ist))
                             If itsios < 0 Then
                                 'Aggiunge nella tabella stili di Destinazione lo stile di quota Connessa.
@@ -652,7 +665,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
                     'Aggiunge nella Destinazione gli eventuali stili vettore non ancora esistenti.
                     For ist As Integer = 0 To dis.m_ts.StileVettoreNumero - 1
                         ' Same lookup or append as for tratto styles, for vector styles.
-                        If eleidos.StileUsa(CadStile.TipologiaStile.Vettore, ist) Then
+                        If eleius.StileUsa(CadStile.TipologiaStile.Vettore, ist) Then
                             itsios = m_ts.IndiceStileVettore(dis.m_ts.StileVettore(ist))
                             If itsios < 0 Then
                                 'Aggiunge nella tabella stili di Destinazione lo stile di vettore.
@@ -668,7 +681,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
                     'Aggiunge nella Destinazione gli eventuali stili scala graduata non ancora esistenti.
                     For ist As Integer = 0 To dis.m_ts.StileScalaGraduataNumero - 1
                         ' Same lookup or append as for tratto styles, for graduated scale styles.
-                        If eleidos.StileUsa(CadStile.TipologiaStile.ScalaGraduata, ist) Then
+                        If eleius.StileUsa(CadStile.TipologiaStile.ScalaGraduata, ist) Then
                             itsios = m_ts.IndiceStileScalaGraduata(dis.m_ts.StileScalaGraduata(ist))
                             If itsios < 0 Then
                                 'Aggiunge nella tabella stili di Destinazione lo stile di scala graduata.
@@ -684,7 +697,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
                     'Aggiunge nella Destinazione gli eventuali stili immagine non ancora esistenti.
                     For ist As Integer = 0 To dis.m_ts.StileImmagineNumero - 1
                         ' Same lookup or append as for tratto styles, for image styles.
-                        If eleidos.StileUsa(CadStile.TipologiaStile.Immagine, ist) Then
+                        If eleius.StileUsa(CadStile.TipologiaStile.Immagine, ist) Then
                             itsios = m_ts.IndiceStileImmagine(dis.m_ts.StileImmagine(ist))
                             If itsios < 0 Then
                                 'Aggiunge nella tabella stili di Destinazione lo stile di Immagine.
@@ -700,7 +713,7 @@ Imports System.Runtime.Serialization.Formatters.Soap
                     'Aggiunge nella Destinazione gli eventuali stili maglia non ancora esistenti.
                     For ist As Integer = 0 To dis.m_ts.StileMagliaNumero - 1
                         ' Same lookup or append as for tratto styles, for mesh styles.
-                        If eleidos.StileUsa(CadStile.TipologiaStile.Maglia, ist) Then
+                        If eleius.StileUsa(CadStile.TipologiaStile.Maglia, ist) Then
                             itsios = m_ts.IndiceStileMaglia(dis.m_ts.StileMaglia(ist))
                             If itsios < 0 Then
                                 'Aggiunge nella tabella stili di Destinazione lo stile di Maglia.
@@ -1116,6 +1129,8 @@ Imports System.Runtime.Serialization.Formatters.Soap
         Dim opz As New Cad.OpzDisegno(m_colsf, opv)
 
         'disegno della scalaGraduata
+        ' As the element does (CadEleScalaGraduata.ScalaV0/ScalaV1): AutomaticaReale runs from 0 to the length.
+        If tsg = Cad.TipoScalaGraduata.AutomaticaReale Then v0 = 0 : v1 = New G2dSegmento(p0, p1).Lunghezza()
         Cad.DisegnaScalaGraduata(dis, p0, p1, all, ang, ps, v0, v1, m_tr_rf, tr_fd, col, m_ts.StileScalaGraduataAttivo, opz)
 
     End Sub 'DisegnaScalaGraduata
@@ -2656,7 +2671,9 @@ Imports System.Runtime.Serialization.Formatters.Soap
         m_liv.LivEleStileAssegna(CadStile.TipologiaStile.Retino, 0)
         m_liv.LivEleStileAssegna(CadStile.TipologiaStile.Testo, 0)
         m_liv.LivEleStileAssegna(CadStile.TipologiaStile.Quota, 0)
+        m_liv.LivEleStileAssegna(CadStile.TipologiaStile.QuotaConnessa, 0)
         m_liv.LivEleStileAssegna(CadStile.TipologiaStile.Vettore, 0)
+        m_liv.LivEleStileAssegna(CadStile.TipologiaStile.ScalaGraduata, 0)
         m_liv.LivEleStileAssegna(CadStile.TipologiaStile.Immagine, 0)
         m_liv.LivEleStileAssegna(CadStile.TipologiaStile.Maglia, 0)
 
