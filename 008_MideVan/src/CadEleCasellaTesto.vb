@@ -252,12 +252,12 @@ Friend NotInheritable Class CadEleCasellaTesto
 		Dim pb As G2dPunto
 		quad = Me.QuadrilateroContorno
 		quad.Trasforma(tr_rf)
-		pb = tr_rf.Trasforma(quad(0))
+		pb = quad(0)
 		db = G2d.DistanzaPuntoRetta2(pb, pf, vf)
 		' Snapping only considers the four corners. The comparison is strict, so on a tie the
 		' lowest index wins.
 		For i = 1 To 3
-			p = tr_rf.Trasforma(quad(i))
+			p = quad(i)
 			d = G2d.DistanzaPuntoRetta2(p, pf, vf)
 			If d < db Then
 				db = d
@@ -285,10 +285,10 @@ Friend NotInheritable Class CadEleCasellaTesto
 		' The margins are scaled by a single averaged factor, not separately per axis.
 		Me.m_marg.Scala(tr.MatScalaMediata)
 		v = New G2dVettore(Me.m_bas, 0.0)
-		tr.Trasforma(v)
+		v = tr.Trasforma(v)
 		Me.m_bas = v.Modulo
 		v = New G2dVettore(0.0, Me.m_alt)
-		tr.Trasforma(v)
+		v = tr.Trasforma(v)
 		Me.m_alt = v.Modulo
 	End Sub
 
