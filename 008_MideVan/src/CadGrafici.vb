@@ -581,7 +581,7 @@ Public Class CadDatiTintaConverter
                 arguments(8) = lt.GradLinColore1
                 types(9) = GetType(Single)
                 arguments(9) = lt.GradLinAngolo
-                ctor = GetType(CadDatiTinta).GetConstructor(types)
+                ctor = GetType(CadDatiTinta).GetConstructor(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic, Nothing, types, Nothing)
                 Return New System.ComponentModel.Design.Serialization.InstanceDescriptor(ctor, arguments)
             End If
         End If
@@ -658,11 +658,11 @@ End Class
     ''' <summary>
     ''' Two colours with the single level from ResetLivelli keep the shape ColoreLivello accepts.
     ''' </summary>
-    Friend Sub ResetColore()
+    Friend Sub ResetColori()
         m_col = New Color() {Color.Black, Color.Black}
     End Sub
 
-    Friend Function ShouldSerializeColore() As Boolean
+    Friend Function ShouldSerializeColori() As Boolean
         ' The same Color.Equals rule applies here: black built from an ARGB value counts as
         ' non-default and is serialized.
         If m_col.Length = 2 AndAlso m_col(0).Equals(Color.Black) AndAlso m_col(1).Equals(Color.Black) Then
@@ -853,7 +853,7 @@ Public Class CadDatiScalaConverter
                 arguments(0) = lt.Colori
                 types(1) = GetType(Single())
                 arguments(1) = lt.Livelli
-                ctor = GetType(CadDatiScala).GetConstructor(types)
+                ctor = GetType(CadDatiScala).GetConstructor(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic, Nothing, types, Nothing)
                 Return New System.ComponentModel.Design.Serialization.InstanceDescriptor(ctor, arguments)
             End If
         End If

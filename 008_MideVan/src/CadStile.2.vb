@@ -572,7 +572,7 @@ Public Class CadDatiGlifoConverter
                 ob(3) = cdg.Corsivo
                 ty(4) = GetType(Boolean)
                 ob(4) = cdg.Sottolineato
-                mi = GetType(CadDatiGlifo).GetConstructor(ty)
+                mi = GetType(CadDatiGlifo).GetConstructor(System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.NonPublic, Nothing, ty, Nothing)
                 Return New InstanceDescriptor(mi, ob)
             End If
         End If
