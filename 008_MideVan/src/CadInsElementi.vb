@@ -236,7 +236,9 @@ Friend NotInheritable Class CadInsElementi : Inherits SDaInsVettore(Of CadElemen
          num += n
       Next
       'Imposta il punto
-      Return ele.PcImposta(ind - num, pt, pdef)
+      Dim ok As Boolean = ele.PcImposta(ind - num, pt, pdef)
+      If ok Then Me.m_mod = True
+      Return ok
    End Function
 
    ''' <summary>
@@ -664,6 +666,7 @@ Friend NotInheritable Class CadInsElementi : Inherits SDaInsVettore(Of CadElemen
          Dim ele As CadElemento = Me(i)
          If ele.StatoVerifica(s) Then
             Me.Elimina(i)
+            Me.m_mod = True
             numero -= 1
          Else
             i += 1
@@ -691,6 +694,8 @@ Friend NotInheritable Class CadInsElementi : Inherits SDaInsVettore(Of CadElemen
             ' Elements are appended to the destination in their original relative order, and the
             ' same object is moved, not a copy.
             iel.Aggiungi(ele)
+            Me.m_mod = True
+            iel.m_mod = True
             numero -= 1
          Else
             i += 1
