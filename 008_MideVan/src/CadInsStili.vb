@@ -976,35 +976,36 @@ Imports System.Runtime.Serialization
     End Sub
     ''' <summary>
     ''' Must run while the old styles are still in the lists; afterwards they cannot be reached for
-    ''' unsubscribing.
+    ''' unsubscribing. ori is the container whose handler is removed: Me, or for a clone the
+    ''' original, whose handler the cloned styles carry over.
     ''' </summary>
-    Private Sub ScollegaEventi()
+    Private Sub ScollegaEventi(ByVal ori As CadInsStili)
         For Each t As CadStileTratto In m_str
-            RemoveHandler t.StileCambiato, AddressOf AscoltaStileCambiato
+            RemoveHandler t.StileCambiato, AddressOf ori.AscoltaStileCambiato
         Next t
         For Each r As CadStileRetino In m_sre
-            RemoveHandler r.StileCambiato, AddressOf AscoltaStileCambiato
+            RemoveHandler r.StileCambiato, AddressOf ori.AscoltaStileCambiato
         Next r
         For Each t As CadStileTesto In m_ste
-            RemoveHandler t.StileCambiato, AddressOf AscoltaStileCambiato
+            RemoveHandler t.StileCambiato, AddressOf ori.AscoltaStileCambiato
         Next t
         For Each q As CadStileQuota In m_squ
-            RemoveHandler q.StileCambiato, AddressOf AscoltaStileCambiato
+            RemoveHandler q.StileCambiato, AddressOf ori.AscoltaStileCambiato
         Next q
         For Each qc As CadStileQuotaConnessa In m_sqc
-            RemoveHandler qc.StileCambiato, AddressOf AscoltaStileCambiato
+            RemoveHandler qc.StileCambiato, AddressOf ori.AscoltaStileCambiato
         Next qc
         For Each v As CadStileVettore In m_sve
-            RemoveHandler v.StileCambiato, AddressOf AscoltaStileCambiato
+            RemoveHandler v.StileCambiato, AddressOf ori.AscoltaStileCambiato
         Next v
         For Each sg As CadStileScalaGraduata In m_ssg
-            RemoveHandler sg.StileCambiato, AddressOf AscoltaStileCambiato
+            RemoveHandler sg.StileCambiato, AddressOf ori.AscoltaStileCambiato
         Next sg
         For Each im As CadStileImmagine In m_sim
-            RemoveHandler im.StileCambiato, AddressOf AscoltaStileCambiato
+            RemoveHandler im.StileCambiato, AddressOf ori.AscoltaStileCambiato
         Next im
         For Each ma As CadStileMaglia In m_sma
-            RemoveHandler ma.StileCambiato, AddressOf AscoltaStileCambiato
+            RemoveHandler ma.StileCambiato, AddressOf ori.AscoltaStileCambiato
         Next ma
     End Sub
 
@@ -2471,7 +2472,7 @@ Imports System.Runtime.Serialization
         m_sveatt = 0 : m_ssgatt = 0 : m_simatt = 0 : m_smaatt = 0
         ' Unsubscribe before Clear. After Clear the old styles can no longer be reached here, and
         ' any still referenced elsewhere would keep raising StileModificato into this container.
-        ScollegaEventi() ' disconnetto gli eventi
+        ScollegaEventi(Me) ' disconnetto gli eventi
         m_str.Clear() : m_sre.Clear() : m_ste.Clear() : m_squ.Clear() : m_sqc.Clear()
         m_sve.Clear() : m_ssg.Clear() : m_sim.Clear() : m_sma.Clear()
         ' Each list ends with its two predefined styles, so a reset never leaves a list empty.
@@ -2548,6 +2549,14 @@ Imports System.Runtime.Serialization
         For Each ma As CadStileMaglia In m_sma
             ns.m_sma.Add(CType(ma.Clone(), CadStileMaglia))
         Next ma
+
+        'la copia parte senza registrati, i suoi stili non avvisano l'originale e ascolta i propri stili
+        ns.StileModificatoEvent = Nothing
+        ns.StileEliminatoEvent = Nothing
+        ns.StileAggiuntoEvent = Nothing
+        ns.StiliResettatiEvent = Nothing
+        ns.ScollegaEventi(Me)
+        ns.CollegaEventi()
 
         Return ns
     End Function
