@@ -336,7 +336,7 @@ Friend NotInheritable Class CadRicVicinoPuntoFoglio
     End Get
   End Property
   Public Sub Esegui(ByVal o As ICadOperazione) Implements ICadRicerca.Esegui
-    If m_ele Is Nothing Then Exit Sub
+    If m_ele Is Nothing Or m_dmin > m_d Then Exit Sub
     o.Esegui(m_ele, m_iliv, m_iele)
   End Sub
 End Class
