@@ -300,11 +300,11 @@ Public Class CadDatiTrattoConverter
                 ' constructor and the values are passed to it in that order.
                 Dim ob(1) As Object
                 Dim ty(1) As Type
-                ty(0) = GetType(String)
+                ty(0) = GetType(Single)
                 ob(0) = cdt.Spessore
                 ty(1) = GetType(Single())
                 ob(1) = cdt.Tratteggio
-                mi = GetType(CadDatiTratto).GetConstructor(ty)
+                mi = GetType(CadDatiTratto).GetConstructor(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic, Nothing, ty, Nothing)
                 Return New InstanceDescriptor(mi, ob)
             End If
         End If
