@@ -114,7 +114,7 @@ Public MustInherit Class CadStile
   End Property
 
   Private m_ds As Cad.DimensioniStile
-  <System.ComponentModel.Category("MideVan"), System.ComponentModel.Description("Unità di misura delle grandezze definite da questo stile."), System.ComponentModel.DefaultValue(True)> _
+  <System.ComponentModel.Category("MideVan"), System.ComponentModel.Description("Unità di misura delle grandezze definite da questo stile."), System.ComponentModel.DefaultValue(Cad.DimensioniStile.DimensioniFoglio)> _
   Public Property DimensioniStile() As Cad.DimensioniStile
     Get
       Return m_ds
@@ -197,7 +197,7 @@ Public MustInherit Class CadStile
     Return True
   End Function
   Public Overloads Shared Operator =(ByVal a As CadStile, ByVal b As CadStile) As Boolean
-    If CObj(a) Is Nothing Then Return False
+    If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
 
     Return a.Equals(b)
   End Operator
