@@ -619,11 +619,11 @@ Public NotInheritable Class CadStileQuota
         End Set
     End Property
     ''' <summary>
-    ''' The property grid finds this method by name to reset StilePuntaFreccia. It writes the
-    ''' field directly, so SegnalaStileCambiato is not called.
+    ''' The property grid finds this method by name to reset StilePuntaFreccia. It goes
+    ''' through the property, so a real change calls SegnalaStileCambiato.
     ''' </summary>
     Friend Sub ResetStilePuntaFreccia()
-        Me.m_tpf = Cad.TipoPuntaFreccia.PallinoVuoto
+        Me.StilePuntaFreccia = Cad.TipoPuntaFreccia.PallinoVuoto
     End Sub
     ''' <summary>
     ''' This is found by name together with ResetStilePuntaFreccia. True means the value differs

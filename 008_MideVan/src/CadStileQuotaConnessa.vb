@@ -569,11 +569,11 @@ Public NotInheritable Class CadStileQuotaConnessa
     ''' <summary>
     ''' Together with ShouldSerializeStileTacche, this follows the Reset/ShouldSerialize naming
     ''' pattern used by the property grid and the designer in place of a DefaultValue. Verticale
-    ''' must match the constructor. This method writes the field directly, so unlike the setter
-    ''' it raises no change notice.
+    ''' must match the constructor. This method goes through the property, so a real change
+    ''' raises the change notice as the setter does.
     ''' </summary>
     Friend Sub ResetStileTacche()
-        m_tta = Cad.TipoTacca.Verticale
+        Me.StileTacche = Cad.TipoTacca.Verticale
     End Sub
     Friend Function ShouldSerializeStileTacche() As Boolean
         Return m_tta <> Cad.TipoTacca.Verticale
