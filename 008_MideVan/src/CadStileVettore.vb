@@ -434,7 +434,7 @@ End Property
 ''' here. The value must match the constructor default.
 ''' </summary>
 Friend Sub ResetStileDisposizioneTesto()
-  Me.m_tdt = Cad.TipoDisposizioneTesto.Lettura
+  Me.StileDisposizioneTesto = Cad.TipoDisposizioneTesto.Lettura
 End Sub
 ''' <summary>
 ''' Returns False at the default, so the designer skips writing it and the grid shows it as
@@ -584,7 +584,7 @@ End Property
 ''' The value must match the constructor default FrecciaPiena.
 ''' </summary>
 Friend Sub ResetStilePuntaFreccia()
-  Me.m_tpf = Cad.TipoPuntaFreccia.FrecciaPiena
+  Me.StilePuntaFreccia = Cad.TipoPuntaFreccia.FrecciaPiena
 End Sub
 ''' <summary>
 ''' Returns False at FrecciaPiena, so the designer does not write the default.
