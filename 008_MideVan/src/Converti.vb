@@ -73,7 +73,7 @@ Public Module Converti
     Public Function ByteArrayDaInt32(ByVal i As Integer) As Byte()
         Dim pin As GCHandle
         Dim ptr As IntPtr
-        ByteArrayDaInt32 = New Byte(4) {}
+        ByteArrayDaInt32 = New Byte(3) {}
         pin = GCHandle.Alloc(i, GCHandleType.Pinned)
         ptr = pin.AddrOfPinnedObject
         Marshal.Copy(ptr, ByteArrayDaInt32, 0, 4)
@@ -82,7 +82,7 @@ Public Module Converti
     Public Function ByteArrayDaInt16(ByVal i As Short) As Byte()
         Dim pin As GCHandle
         Dim ptr As IntPtr
-        ByteArrayDaInt16 = New Byte(2) {}
+        ByteArrayDaInt16 = New Byte(1) {}
         pin = GCHandle.Alloc(i, GCHandleType.Pinned)
         ptr = pin.AddrOfPinnedObject
         Marshal.Copy(ptr, ByteArrayDaInt16, 0, 2)
