@@ -564,12 +564,12 @@ Public NotInheritable Class CsvLeggiAzioni
 
         Dim res As New Dictionary(Of String, GruppoSestetti)
 
-        ' An empty or Nothing Separatore falls back to the list separator of CurrentUICulture, not
-        ' CurrentCulture. The separator is matched as a whole string. StringSplitOptions.None
+        ' An empty or Nothing Separatore falls back to the list separator of CurrentCulture, not
+        ' CurrentUICulture. The separator is matched as a whole string. StringSplitOptions.None
         ' keeps empty fields, so column indices stay aligned when a cell is blank.
         Dim seps() As String = {Separatore}
         If String.IsNullOrEmpty(Separatore) Then
-            seps = {CultureInfo.CurrentUICulture.TextInfo.ListSeparator}
+            seps = {CultureInfo.CurrentCulture.TextInfo.ListSeparator}
         End If
 
         Dim nr As Int32 = 0
