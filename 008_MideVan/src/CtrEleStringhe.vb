@@ -250,6 +250,7 @@ Public Class CtrEleStringhe
             End If
         Next
         m_pen.Dispose()
+        m_formato.Dispose()
     End Sub
 
     Private Function CalcolaDimTot(ByVal g As Graphics) As SizeF
@@ -272,6 +273,7 @@ Public Class CtrEleStringhe
             ' One pixel of margin is added to the widest string.
             If (s.Width + 1) > risp.Width Then risp.Width = (s.Width + 1)
         Next
+        m_formato.Dispose()
         Return risp
     End Function
 
@@ -388,8 +390,8 @@ Public Class CtrEleStringhe
                 imin = 0
                 ' Height of the rows that do not fit in the panel.
                 hc = (h * m_str.Numero) - Me.c_pan_str.Height
-                ' Example: row 15, 10 rows, panel 100 gives (150 - 100) / 15 = 3.33, rounded to 3.
-                imax = Convert.ToInt32(hc / h)
+                ' Example: row 15, 10 rows, panel 100 gives (150 - 100) / 15 = 3.33, rounded up to 4.
+                imax = Convert.ToInt32(Math.Ceiling(hc / h))
             End If
         End If
     End Sub
