@@ -756,7 +756,9 @@ Public Class CtrGriBarre
         End Property
         Friend Sub ResetColTesto()
             m_colfg = SystemColors.HighlightText
-            m_gri.BarraCambiata()
+            If Not m_gri Is Nothing Then
+                m_gri.BarraCambiata()
+            End If
         End Sub
         Friend Function ShouldSerializeColTesto() As Boolean
             Return Not (m_colfg.ToArgb() = SystemColors.HighlightText.ToArgb)
@@ -778,7 +780,9 @@ Public Class CtrGriBarre
         End Property
         Friend Sub ResetColSfondo()
             m_colbg = SystemColors.Highlight
-            m_gri.BarraCambiata()
+            If Not m_gri Is Nothing Then
+                m_gri.BarraCambiata()
+            End If
         End Sub
         Friend Function ShouldSerializeColSfondo() As Boolean
             Return Not (m_colbg.ToArgb() = SystemColors.Highlight.ToArgb)
