@@ -310,8 +310,8 @@ Partial Public Class CtrGriStringhe
                 If pt.X > Me.ClientSize.Width Then pt.X += Ctr.Width
                 If pt.Y > Me.ClientSize.Height Then pt.Y += Ctr.Height
                 If m_bi Then
-                    If pt.Y < Me.GriTitoloRigAlt Then pt.Y -= Me.GriTitoloColLar
-                    If pt.X < Me.GriTitoloRigAlt Then pt.X -= Me.GriTitoloColLar
+                    If pt.Y < Me.GriTitoloRigAlt Then pt.Y -= Me.GriTitoloRigAlt
+                    If pt.X < Me.GriTitoloColLar Then pt.X -= Me.GriTitoloColLar
                 End If
                 CtrRendiVisibilePunto(pt)
             End If
@@ -366,6 +366,7 @@ Partial Public Class CtrGriStringhe
                     End If
                     Invalidate()
                 End If
+                FS.Dispose()
             Case TabTipoDato.ElencoStringhe
                 If m_ron Then Exit Sub
                 If m_ccol(ic).SolaLettura Then Exit Sub
@@ -412,6 +413,7 @@ Partial Public Class CtrGriStringhe
                     Next i
                     Invalidate()
                 End If
+                FS.Dispose()
             Case TabTipoDato.Booleano
                 If m_ron Then Exit Sub
                 If m_ccol(ic).SolaLettura Then Exit Sub
@@ -453,6 +455,7 @@ Partial Public Class CtrGriStringhe
                     Next i
                     Invalidate()
                 End If
+                FS.Dispose()
         End Select
     End Sub
 
@@ -502,6 +505,7 @@ Partial Public Class CtrGriStringhe
                 ' paste event.
                 SegnalaISGriPaste(mat)
         End Select
+        FS.Dispose()
     End Sub
 
     Private Sub CtrlAttivaTastoCSVColonna(jc As Integer)
@@ -559,6 +563,7 @@ Partial Public Class CtrGriStringhe
                     SegnalaISGriRegionPasted(sel)
                 End If
         End Select
+        FS.Dispose()
     End Sub
 
     Private Sub CtrlAttivaTastoCSVRiga(ic As Integer)
@@ -612,6 +617,7 @@ Partial Public Class CtrGriStringhe
                     SegnalaISGriRegionPasted(sel)
                 End If
         End Select
+        FS.Dispose()
     End Sub
 
 End Class
