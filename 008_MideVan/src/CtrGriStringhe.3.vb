@@ -307,9 +307,9 @@ Partial Public Class CtrGriStringhe
         'Calcola lo Spostamento
         If ck = Keys.Tab Then
             If sh Then
-                ck = Keys.Right
-            Else
                 ck = Keys.Left
+            Else
+                ck = Keys.Right
             End If
         End If
         Select Case ck
@@ -453,8 +453,16 @@ Partial Public Class CtrGriStringhe
                 Try
                     vb = Double.Parse(c_txt.Text)
                     vb = m_ccol(m_csj).TipoDatoGrandezza.ValoreBase(vb, m_ccol(m_csj).TipoDatoIndiceUnita)
-                    If GriDatoCellaNumero(m_csi, m_csj).Numero = vb Then Exit Sub
+                    If GriDatoCellaNumero(m_csi, m_csj).Numero = vb Then
+                        m_eventoff = True
+                        CtrImpostaErrore(m_csi, m_csj)
+                        m_eventoff = False
+                        Exit Sub
+                    End If
                 Catch ex As Exception
+                    m_eventoff = True
+                    CtrImpostaErrore(m_csj, True)
+                    m_eventoff = False
                     Exit Sub
                 End Try
             Case Else
@@ -515,7 +523,7 @@ Partial Public Class CtrGriStringhe
         ok = False
         Select Case m_ccol(m_csj).TipoDato
             Case TabTipoDato.ElencoStringhe
-                ok = SegnalaISGriTextChangingEle(m_csi, m_csj, c_com.SelectedItem.ToString(), c_com.SelectedIndex, sa)
+                ok = SegnalaISGriTextChangingEle(m_csi, m_csj, Convert.ToString(c_com.SelectedItem), c_com.SelectedIndex, sa)
                 'Test se non ci sono cambiamenti a valle
                 If m_csi < 0 Then Exit Sub
                 If m_csj < 0 Then Exit Sub
