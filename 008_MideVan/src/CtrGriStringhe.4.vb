@@ -280,11 +280,11 @@ Partial Public Class CtrGriStringhe
         If m_ccol(m_csj).SingoloClickAttivo Then
             'gestione click su immagine
             Dim rect As Rectangle = RettangoloCella(m_csi, m_csj)
-            rect = RettangoloSimboloCella(rect)
+            Dim rsim As Rectangle = RettangoloSimboloCella(rect)
             ' Mouse coordinates here are relative to the editor, which covers the cell, so the
-            ' symbol rectangle is moved to the editor's origin before the hit test.
-            rect.Location = New Point(0, 0)
-            If rect.Contains(e.X, e.Y) Then
+            ' symbol rectangle is made relative to the cell's origin before the hit test.
+            rsim.Offset(-rect.X, -rect.Y)
+            If rsim.Contains(e.X, e.Y) Then
                 SegnalaISGriMouseClick(m_csi, m_csj)
                 Me.Invalidate(rect)
             End If
