@@ -628,6 +628,7 @@ Partial Public Class CtrGriStringhe
                 If rs2.Contains(x, y) Then
                     'è il nome della colonna
                     ics = j : jcs = j
+                    g.Dispose()
                     Return TabZona.TitoloColonne
                 End If
                 '2) area2: tasto
@@ -635,6 +636,7 @@ Partial Public Class CtrGriStringhe
                 If rs2.Contains(x, y) Then
                     'è il tasto
                     ics = j : jcs = j
+                    g.Dispose()
                     Return TabZona.TastoColonne
                 End If
                 r0.X += r0.Width
@@ -712,6 +714,7 @@ Partial Public Class CtrGriStringhe
                 If rs2.Contains(x, y) Then
                     'è il nome della colonna
                     ics = j : jcs = j
+                    g.Dispose()
                     Return TabZona.TitoloColonne
                 End If
                 '2) area2: tasto
@@ -719,6 +722,7 @@ Partial Public Class CtrGriStringhe
                 If rs2.Contains(x, y) Then
                     'è il tasto
                     ics = j : jcs = j
+                    g.Dispose()
                     Return TabZona.TastoColonne
                 End If
                 r0.X += r0.Width
