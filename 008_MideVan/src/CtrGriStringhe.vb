@@ -441,7 +441,7 @@ Partial Public Class CtrGriStringhe
             Return Me.GriDatoCellaDatoUtente(i, j).Dato
         End Get
         Set(ByVal Value As Object)
-            If Me.GriDatoCellaDatoUtente(i, j).Equals(Value) = False Then
+            If Object.Equals(Me.GriDatoCellaDatoUtente(i, j).Dato, Value) = False Then
                 'Genero gli attributi
                 Me.m_eventoff = True
                 Me.GriDatoCellaDatoUtente(i, j).Dato = Value
