@@ -775,10 +775,10 @@ Partial Public Class CtrGriStringhe
                             End If
                             SegnalaISGriTextChanged(rri, rci)
                         Case TabTipoDato.ElencoStringhe
-                            ' Only values found at an index above 0 are written; Array.IndexOf
+                            ' Only values found in the list are written; Array.IndexOf
                             ' returns -1 for a value that is not in the list.
                             Dim idvalore As Integer = Array.IndexOf(m_ccol(rci).TipoDatoElenco, cvalore)
-                            If idvalore > 0 Then
+                            If idvalore >= 0 Then
                                 Me(rri, rci).Testo = cvalore
                                 If SegnalaISGriTextChangingEle(rri, rci, cvalore, idvalore, cvalori) Then
                                     Me(rri, rci).Errore = False
