@@ -1981,7 +1981,8 @@ Partial Public Class CtrMiniCad
         End If
         ' With no projection trap type active, stored projection points are useless and are
         ' dropped.
-        If Not m_trap.Opzioni.TipoAttivo(CadTipoTrappola.ProIntersezione) AndAlso Not m_trap.Opzioni.TipoAttivo(CadTipoTrappola.ProPerpendicolare) Then
+        If Not m_trap.Opzioni.TipoAttivo(CadTipoTrappola.ProIntersezione) AndAlso Not m_trap.Opzioni.TipoAttivo(CadTipoTrappola.ProPerpendicolare) AndAlso
+            Not m_trap.Opzioni.TipoAttivo(CadTipoTrappola.GrigliaIntPro) Then
             m_trap.Proiezioni.Svuota()
             m_ptnr = 0
             Return False
