@@ -171,6 +171,8 @@ Public Class CtrMiniCadLivelli
             c_liv_eliminabile.Checked = False
             c_liv_intrappolabile.Enabled = False
             c_liv_intrappolabile.Checked = False
+            c_liv_leggibile.Enabled = False
+            c_liv_leggibile.Checked = False
             c_liv_misurabile.Enabled = False
             c_liv_misurabile.Checked = False
             c_liv_modificabile.Enabled = False
@@ -195,6 +197,9 @@ Public Class CtrMiniCadLivelli
 
             c_liv_intrappolabile_att.Enabled = False
             c_liv_intrappolabile_att.Text = ""
+
+            c_liv_leggibile_att.Enabled = False
+            c_liv_leggibile_att.Text = ""
 
             c_liv_misurabile_att.Enabled = False
             c_liv_misurabile_att.Text = ""
@@ -453,6 +458,8 @@ Public Class CtrMiniCadLivelli
             ' The LivelloAggiunto event this may raise is ignored while m_EventOff is set, so the
             ' refresh is done here.
             m_cad.Crea(liv_nome_base, True)
+            CtrAggiorna()
+            c_list_liv.SelectedIndex = m_cad.IndiceDi(liv_nome_base)
             CtrAggiorna()
             'Metto il focus sulla textbox apposita
             c_liv_nome.SelectAll()
