@@ -98,7 +98,7 @@ Imports System.Windows.Forms
         m_mis.Grandezza = UMisGrandezza.Nessuna
     End Sub
 
-    Friend Function ShouldSerializeNumDimensione() As Boolean
+    Friend Function ShouldSerializeNumGrandezza() As Boolean
         Return Not m_mis.Grandezza.Equals(UMisGrandezza.Nessuna)
     End Function
 
@@ -256,7 +256,7 @@ Imports System.Windows.Forms
                 ltesto = testo.Length
                 If ltesto > ltmax Then ltmax = ltesto
             Next
-        Catch ex As Exception : Exit Sub : End Try
+        Catch ex As Exception : pnl.Dispose() : Exit Sub : End Try
 
         ' Calcola la tabulazione
         If ltmax > 0 Then
@@ -281,6 +281,7 @@ Imports System.Windows.Forms
             m_mis.IndiceUnita = pnl.StrSelezionata
             Call ImpostaTesto()
         End If
+        pnl.Dispose()
         Exit Sub
 
     End Sub
@@ -378,7 +379,7 @@ Imports System.Windows.Forms
     End Sub
 
     ''' <summary>
-    ''' Checks typed text and commits it. Empty text counts as zero. Nothing happens if the parsed
+    ''' Checks typed text and commits it. Empty text counts as zero. No event is raised if the parsed
     ''' base value equals the stored one, so "1.0" typed over "1" raises no events.
     ''' </summary>
     Private Sub SegnalaNumTextChanging(ByVal ntxt As String)
@@ -412,7 +413,10 @@ Imports System.Windows.Forms
         End Try
 
         ' Verifica se il valore è cambiato
-        If nval = m_mis.ValoreBase Then Exit Sub
+        If cm And (nval = m_mis.ValoreBase) Then
+            c_txt.ForeColor = ForeColor
+            Exit Sub
+        End If
 
         ' Se il numero è corretto notifica la modifica
         If cm And (ISNumTextChangingEvent IsNot Nothing) Then
