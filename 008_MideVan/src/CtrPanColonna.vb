@@ -78,6 +78,7 @@ Public Class CtrPanColonna
 
     Friend Sub ResetPanTipoSfondo()
         m_ts = CtrPanColonna.TipoSfondo.Normale
+        Invalidate()
     End Sub
 
     Friend Function ShouldSerializePanTipoSfondo() As Boolean
