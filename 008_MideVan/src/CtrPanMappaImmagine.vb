@@ -500,10 +500,14 @@ Partial Public Class CtrPanMappaImmagine
     End Sub
 
     Private Sub AreaEliminata()
+        m_taa = TipoArea.Nessuno
+        m_iaa = -1
         Invalidate()
     End Sub
 
     Private Sub AreeEliminate()
+        m_taa = TipoArea.Nessuno
+        m_iaa = -1
         Invalidate()
     End Sub
 
