@@ -1170,8 +1170,8 @@ Partial Public Class CtrPanTendina
         at = Me.AltezzaTitolo()
 
         ' Riduce l'altezza del pannello.
-        If (Me.Height - m_ph <= at) Then
-            Me.Height = at
+        If (Me.ClientSize.Height - m_ph <= at) Then
+            Me.Height = at + (Me.Height - Me.ClientSize.Height)
         Else
             Me.Height -= m_ph
         End If
