@@ -268,7 +268,7 @@ Partial Public Class CtrProgressoTondo
                 If m_ip < 0 Then
                     ' Progressivo wraps over np + 1 values, 0 to np, so that np fills every slice.
                     ' With 6 steps, m_ip = 7 gives 0 and m_ip = -1 gives 6.
-                    ip = np + 1 + (m_ip Mod (np + 1))
+                    ip = (np + 1 + (m_ip Mod (np + 1))) Mod (np + 1)
                 Else
                     ip = (m_ip Mod (np + 1))
                 End If
