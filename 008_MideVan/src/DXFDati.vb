@@ -224,6 +224,7 @@ Public NotInheritable Class DXFDati
             sr.Close()
         Catch ex As Exception
             If Not (sr Is Nothing) Then sr.Close()
+            Throw
         End Try
     End Sub
 
@@ -784,11 +785,10 @@ Public NotInheritable Class DXFDati
         'altri
         For i As Integer = 0 To m_blockrecord.Count - 1
             ' The three space records were numbered above with fixed handles from the writer and
-            ' are skipped here. These name tests use the = operator, which follows Option Compare,
-            ' while the Trova lookups always ignore case.
-            If (m_blockrecord(i).Name = "*Model_Space") Then Continue For
-            If (m_blockrecord(i).Name = "*Paper_Space") Then Continue For
-            If (m_blockrecord(i).Name = "*Paper_Space0") Then Continue For
+            ' are skipped here. These name tests ignore case, like the Trova lookups.
+            If (String.Compare(m_blockrecord(i).Name, "*Model_Space", True) = 0) Then Continue For
+            If (String.Compare(m_blockrecord(i).Name, "*Paper_Space", True) = 0) Then Continue For
+            If (String.Compare(m_blockrecord(i).Name, "*Paper_Space0", True) = 0) Then Continue For
             m_blockrecord(i).Handle = String.Format("{0:X}", sc.ProssimoHandle)
             m_blockrecord(i).OwnerHandle = m_tb_blockrecord.Handle
             If (m_layer.Count > 0) Then
@@ -798,9 +798,9 @@ Public NotInheritable Class DXFDati
             End If
         Next
         For i As Integer = 0 To m_block.Count - 1
-            If (m_block(i).Name = "*Model_Space") Then Continue For
-            If (m_block(i).Name = "*Paper_Space") Then Continue For
-            If (m_block(i).Name = "*Paper_Space0") Then Continue For
+            If (String.Compare(m_block(i).Name, "*Model_Space", True) = 0) Then Continue For
+            If (String.Compare(m_block(i).Name, "*Paper_Space", True) = 0) Then Continue For
+            If (String.Compare(m_block(i).Name, "*Paper_Space0", True) = 0) Then Continue For
             m_block(i).Handle = String.Format("{0:X}", sc.ProssimoHandle)
             m_block(i).EndBlockHandle = String.Format("{0:X}", sc.ProssimoHandle)
             m_block(i).OwnerHandle = String.Format("{0:X}", sc.HandleModelSpaceBlockRecord)
