@@ -157,9 +157,9 @@ Public Class DXFLettore
     '***********************************************************************
     Private Function TrovaSection() As Dxf.DXFSectionType
         If (TrovaParametro(0, "SECTION") = False) Then Return Dxf.DXFSectionType.None
-        ' Unknown is returned both for an unrecognised name and when the stream ends right after
+        ' Unknown is returned for an unrecognised name, and None when the stream ends right after
         ' SECTION.
-        If (LeggiParametro() = False) Then Return Dxf.DXFSectionType.Unknown
+        If (LeggiParametro() = False) Then Return Dxf.DXFSectionType.None
 
         ' The name comes from the value of the pair that follows SECTION. Its group code is not
         ' checked.
@@ -318,6 +318,7 @@ Public Class DXFLettore
         ' The block's entities are read up to 0/ENDBLK. If the stream ends or an entity cannot be
         ' read, the block is returned as it stands.
         If (Me.LeggiEntities(0, "ENDBLK", bl) = False) Then Return bl
+        If (Me.LeggiParametro() = False) Then Return bl
 
         ' The pairs of the ENDBLK record itself are read up to the next group 0, which is usually
         ' the next BLOCK or ENDSEC.
