@@ -1198,6 +1198,8 @@ Friend NotInheritable Class DXFScrittoreCad
     m_circle.Clear()
     m_text.Clear()
     m_dimension.Clear()
+    m_dimblockrecord.Clear()
+    m_dimblock.Clear()
     m_hatch.Clear()
 
     m_ila = 0
@@ -1565,18 +1567,18 @@ Friend NotInheritable Class DXFScrittoreCad
         en0.Point1 = pte(1)
         enb.EntLines.Add(en0)
       End If
-      Dim en1 As New DxfLine(m_ila, ilte, iaci, 1.0#, ln)
+      Dim en1 As New DxfLine(m_ila, iltq, iaci, 1.0#, ln)
       en1.Point0 = pte(0)
       en1.Point1 = pte(1)
       enb.EntLines.Add(en1)
 
       If cstqu.StilePuntaFreccia <> Cad.TipoPuntaFreccia.Nessuno Then
-        Dim enf0 As New DxfLine(m_ila, ilte, iaci, 1.0#, ln)
+        Dim enf0 As New DxfLine(m_ila, iltq, iaci, 1.0#, ln)
         enf0.Point0 = pf0(0)
         enf0.Point1 = pf0(2)
         enb.EntLines.Add(enf0)
 
-        Dim enf1 As New DxfLine(m_ila, ilte, iaci, 1.0#, ln)
+        Dim enf1 As New DxfLine(m_ila, iltq, iaci, 1.0#, ln)
         enf1.Point0 = pf1(0)
         enf1.Point1 = pf1(2)
         enb.EntLines.Add(enf1)
