@@ -644,16 +644,16 @@ Friend NotInheritable Class DXFScrittoreDati
         'A SECONDA DELLA LUNGHEZZA DEL TESTO (BLOCCHI DA 256) VIENE UTILIZZATO 1 O 3
         If e.StrText.Length <= 256 Then
             ' Text of up to 256 characters goes out as one group 1. From 257 to 512 characters
-            ' it is cut into two group 1 values of 256 characters and the rest. Longer text
-            ' writes the first 256 as group 1, then 256-character group 3 chunks while more
+            ' it is cut into a group 3 of 256 characters and a group 1 with the rest. Longer text
+            ' writes the first 256 as group 3, then 256-character group 3 chunks while more
             ' than 256 remain, then the remainder as group 1. For example, 700 characters give
-            ' group 1 (0-255), group 3 (256-511) and group 1 (512-699, 188 characters).
+            ' group 3 (0-255), group 3 (256-511) and group 1 (512-699, 188 characters).
             ScriviParametroStr(1, e.StrText)
         ElseIf e.StrText.Length <= 512 Then
-            ScriviParametroStr(1, e.StrText.Substring(0, 256))
+            ScriviParametroStr(3, e.StrText.Substring(0, 256))
             ScriviParametroStr(1, e.StrText.Substring(256, e.StrText.Length - 256))
         Else
-            ScriviParametroStr(1, e.StrText.Substring(0, 256))
+            ScriviParametroStr(3, e.StrText.Substring(0, 256))
             Dim idx As Integer = 256
             ' The strict ">" keeps the final group 1 between 1 and 256 characters long. A
             ' remainder of exactly 256 is written as the closing group 1, not as one more
@@ -795,7 +795,7 @@ Friend NotInheritable Class DXFScrittoreDati
             ScriviEntity(e.Vertex(i), "VERTEX", "AcDbVertex")
             ' Each vertex is written as a separate VERTEX entity with its own handle, owner
             ' and layer taken from the vertex. After the last vertex, a SEQEND entity with
-            ' EndSeqHandle closes the sequence and uses the polyline's owner and layer. The
+            ' EndSeqHandle closes the sequence and uses the polyline as owner and its layer. The
             ' polyline has no vertex count group, so the vertex list ends only at SEQEND.
             ScriviParametroStr(100, "AcDb3dPolylineVertex")
             'FLAG
@@ -812,7 +812,7 @@ Friend NotInheritable Class DXFScrittoreDati
         'HANDLE
         ScriviParametroStr(5, e.EndSeqHandle)
         'OWNER HANDLE
-        ScriviParametroStr(330, e.OwnerHandle)
+        ScriviParametroStr(330, e.Handle)
         'DETTAGLI DELLA SOTTOENTITA'
         ScriviParametroStr(100, "AcDbEntity")
         'LAYER
