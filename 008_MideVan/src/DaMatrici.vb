@@ -821,6 +821,7 @@ ConvertiDaBin(ByVal rdr As System.IO.BinaryReader) Implements IBinConvertibile.C
 
     nr = rdr.ReadInt32
     nc = rdr.ReadInt32
+    Imposta(nr, nc)
 
     For i = 0 To nr - 1
       For j = 0 To nc - 1
@@ -1292,12 +1293,12 @@ ConvertiDaXml(ByVal rdr As System.Xml.XmlReader, ByVal ns_uri As String) Impleme
     'muove il cursore dentro l'elemento che contiene la lista di attributi 
     rdr.Read() 'cursore entro il primo elemento d, da creare se c'è
     ' The reader stood on the container's start tag at depth col. If the next node is not deeper,
-    ' the element has no children (it was empty or self-closing). The method then returns here
-    ' before Imposta, so the matrix keeps its current size and content.
+    ' the element has no children (it was empty or self-closing). The method then returns here,
+    ' after Imposta has already given the matrix the stored size.
+    Imposta(nr, nc)
     If rdr.Depth <= col Then Exit Sub
 
     'crea tutti gli oggetti
-    Imposta(nr, nc)
     For i = 0 To nr - 1
       For j = 0 To nc - 1
         ' Whitespace, comments and other non-element nodes between children are skipped here.
