@@ -50,6 +50,7 @@ Public NotInheritable Class ErrAscoltaEccezione
         End Get
         Set(ByVal value As IErrAscoltatoreEsteso)
             m_aee = value
+            If m_aee Is Me Then m_aee = Nothing
         End Set
     End Property
 
