@@ -204,8 +204,8 @@ Public Property StrSelezionata() As Integer
         rct = Me.Bounds
         rct.X = rct.X - dpix \ 2
         rct.Y = rct.Y - dpix \ 2
-        rct.Width = rct.Width + dpix \ 2
-        rct.Height = rct.Height + dpix \ 2
+        rct.Width = rct.Width + 2 * (dpix \ 2)
+        rct.Height = rct.Height + 2 * (dpix \ 2)
         If rct.Contains(pnt) Then Return True
         Return False
     End Function
