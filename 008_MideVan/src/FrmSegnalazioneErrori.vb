@@ -67,6 +67,7 @@ Public Class FrmSegnalazioneErrori
         Dim vFrmTextBox As New FrmTextBox
         vFrmTextBox.TxtTesto = m_ge.InfoEccezioni
         vFrmTextBox.ShowDialog()
+        vFrmTextBox.Dispose()
     End Sub
 
     Private Sub c_but_esegui_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_but_esegui.Click
