@@ -135,15 +135,20 @@ Public Class FrmToolTipLink
     Public Sub TipSvuota()
         Me.SuspendLayout()
         For i As Integer = 0 To Me.Controls.Count - 1
-            If TypeOf Me.Controls(i) Is Label Then
-                Dim c As Label = Me.Controls(i)
-                RemoveHandler c.Click, AddressOf Control_Click
-            ElseIf TypeOf Me.Controls(i) Is LinkLabel Then
+            If TypeOf Me.Controls(i) Is LinkLabel Then
                 Dim c As LinkLabel = Me.Controls(i)
                 RemoveHandler c.LinkClicked, AddressOf Control_LinkClicked
+            ElseIf TypeOf Me.Controls(i) Is Label Then
+                Dim c As Label = Me.Controls(i)
+                RemoveHandler c.Click, AddressOf Control_Click
             End If
         Next
+        Dim rimossi(Me.Controls.Count - 1) As Control
+        Me.Controls.CopyTo(rimossi, 0)
         Me.Controls.Clear()
+        For Each r As Control In rimossi
+            r.Dispose()
+        Next
         Me.ResumeLayout(True)
         m_ind = -1
         CtrRidimensiona()
