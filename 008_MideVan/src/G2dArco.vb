@@ -72,8 +72,8 @@ Public NotInheritable Class G2dArco
     ''' si generera' il corrispondente arco invertendo l'orientamento.</param>
     Public Sub New(ByVal e0 As G2dPunto, ByVal e1 As G2dPunto, ByVal e2 As G2dPunto, ByVal faor As Boolean)
 
-        ' With faor True the first branch of Imposta is always taken, so e0 becomes the start
-        ' whatever side of the chord e1 lies on.
+        ' With faor True the branch chosen by Imposta is inverted, so the orientation of the
+        ' sequence is reversed.
         Me.Imposta(e0, e1, e2, faor)
     End Sub
 
@@ -175,10 +175,9 @@ Public NotInheritable Class G2dArco
             'Massimo < 360 gradi, anche muovendo gli estremi: se viene
             'cosi il cerchio si apre non l'arco
             If Value > 6.283185307179586 Or Value < -6.283185307179586 Then
-                ' IEEERemainder rounds the quotient to the nearest integer, so the result lies in
-                ' [-π, π]. For example 7 becomes about 0.717, but 10 becomes about -2.566 and then
-                ' takes the negative branch below.
-                Value = Math.IEEERemainder(Value, 6.283185307179586)
+                ' Mod keeps the sign of Value, so the result lies in ]-2π, 2π[ with the same
+                ' orientation. For example 7 becomes about 0.717 and 10 about 3.717.
+                Value = Value Mod 6.283185307179586
             End If
 
             ' Values within [-2π, 2π], including exactly ±2π, reach this point unchanged.
@@ -217,7 +216,7 @@ Public NotInheritable Class G2dArco
     ''' <returns>radianti</returns>
     Public ReadOnly Property AngoloIniziale() As Double
         Get
-            Return G2d.Angolo(1.0, 0.0, m_pi.x, m_pi.y)
+            Return G2d.Angolo(1.0, 0.0, m_pi.x - m_c.x, m_pi.y - m_c.y)
         End Get
     End Property
 
@@ -227,7 +226,7 @@ Public NotInheritable Class G2dArco
     ''' <returns>radianti</returns>
     Public ReadOnly Property AngoloFinale() As Double
         Get
-            Return G2d.Angolo(1.0, 0.0, m_pf.x, m_pf.y)
+            Return G2d.Angolo(1.0, 0.0, m_pf.x - m_c.x, m_pf.y - m_c.y)
         End Get
     End Property
 
@@ -262,7 +261,7 @@ Public NotInheritable Class G2dArco
                             ByVal faor As Boolean) As Boolean
 
         'Arco determinato dal centro (unico punto equidistante (r) dai 3 punti dati
-        If faor OrElse G2d.PosizionePuntoRetta(e0, e2, e1) < 0 Then
+        If (G2d.PosizionePuntoRetta(e0, e2, e1) < 0) Xor faor Then
             'arco antiorario: punti disposti antiorariamente 
             Imposta = G2d.CentroArco3Pt(e0, e1, e2, m_c)
             'Se i punti sono allineati
@@ -297,8 +296,7 @@ Public NotInheritable Class G2dArco
                        ByVal p As G2dPunto, _
                        ByVal an As Double)
 
-        ' Same reduction as the Estensione setter: only values beyond ±2π are changed, and the
-        ' result lies in [-π, π].
+        ' Only values beyond ±2π are changed, and the result lies in [-π, π].
         If an > 6.283185307179586 Or an < -6.283185307179586 Then
             'In radianti
             an = Math.IEEERemainder(an, 6.283185307179586)
@@ -383,9 +381,8 @@ Public NotInheritable Class G2dArco
 
         'Angolo dell'arco 
         Dim teta As Double
-        ' Unlike Estensione, there is no degenerate check here: coincident ends yield whatever
-        ' G2d.Angolo returns for them.
-        teta = G2d.Angolo(m_pi, m_pf, m_c)
+        ' As in Estensione, coincident ends count as a full turn.
+        teta = Me.Estensione
 
         'Punto iniziale e finale
         Dim pi As G2dVettore
@@ -836,7 +833,7 @@ Public NotInheritable Class G2dArco
     ''' <returns>true se i due archi sono uguali.</returns>
     Public Shared Operator =(ByVal a As G2dArco, ByVal b As G2dArco) As Boolean
         ' A Nothing left operand returns before Equals is reached, so it never throws here.
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
