@@ -540,8 +540,8 @@ Public NotInheritable Class G2dCerchio
         ' The transport terms below use the centre coordinates, so the results refer to the origin
         ' rather than the centre.
         Area = Me.Area
-        Jx = Jx + Area * m_c.x * m_c.x
-        Jy = Jy + Area * m_c.y * m_c.y
+        Jx = Jx + Area * m_c.y * m_c.y
+        Jy = Jy + Area * m_c.x * m_c.x
         Jxy = Jxy + Area * m_c.x * m_c.y
 
     End Sub
@@ -563,9 +563,9 @@ Public NotInheritable Class G2dCerchio
         Sy = 0.0#
         Dim Area As Double
         Area = Me.Area
-        ' Each static moment is the area times a centre coordinate.
-        Sx = Sx + Area * m_c.x
-        Sy = Sy + Area * m_c.y
+        ' Each static moment is the area times a centre coordinate measured from p0.
+        Sx = Sx + Area * (m_c.y - p0.y)
+        Sy = Sy + Area * (m_c.x - p0.x)
 
     End Sub
 
@@ -614,7 +614,7 @@ Public NotInheritable Class G2dCerchio
     ''' <returns>true se i due cerchi sono uguali.</returns>
     Public Shared Operator =(ByVal a As G2dCerchio, ByVal b As G2dCerchio) As Boolean
         ' A Nothing left operand returns before Equals is reached, so it never throws here.
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
