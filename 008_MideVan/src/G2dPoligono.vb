@@ -417,11 +417,11 @@ Public NotInheritable Class G2dPoligono
             If G2d.DistanzaPuntoPunto2(lv(0), lv(lv.Count - 1)) <= prec2 Then
                 Exit Do
             End If
-            If G2d.DistanzaPuntoPunto2(ls(i).p1, lv(0)) <= prec2 Then
+            If fs(i) = &H0 AndAlso G2d.DistanzaPuntoPunto2(ls(i).p1, lv(0)) <= prec2 Then
                 fs(i) = &H1
                 lv.Insert(0, ls(i).p0)
                 i = 0
-            ElseIf G2d.DistanzaPuntoPunto2(ls(i).p1, lv(lv.Count - 1)) <= prec2 Then
+            ElseIf fs(i) = &H0 AndAlso G2d.DistanzaPuntoPunto2(ls(i).p1, lv(lv.Count - 1)) <= prec2 Then
                 fs(i) = &H1
                 lv.Add(ls(i).p0)
                 i = 0
@@ -868,7 +868,7 @@ Public NotInheritable Class G2dPoligono
             d1 = Math.Sqrt(G2d.DistanzaPuntoPunto2(m_v(i - 1), m_v(i)))
             p_prec = p_prec + d1 / p
             If p_prec >= t Then
-                Return G2d.PuntoMedio(m_v(i - 1), m_v(i), p * (p_prec - p_prec_prec) / d1)
+                Return G2d.PuntoMedio(m_v(i - 1), m_v(i), p * (t - p_prec_prec) / d1)
             End If
             p_prec_prec = p_prec
         Next i
