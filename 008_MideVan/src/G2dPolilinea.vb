@@ -452,12 +452,11 @@ Public NotInheritable Class G2dPolilinea
    ''' <summary>Elimina i vertici allineati</summary>
    ''' <param name="prec">Precisione come area dei triangoli per considerare allineati</param>
    Public Sub EliminaVerticiAllineati(ByVal prec As Double)
-      Dim i As Integer = 0
+      Dim i As Integer = 1
       ' Stops once fewer than 3 vertices remain. The last vertex is never tested, so it always
       ' stays.
       Do While i < m_v.Numero - 1 AndAlso m_v.Numero >= 3
-         ' For i = 0 the previous vertex is the last one, so the first vertex is tested as if
-         ' the polyline were closed.
+         ' Testing starts at i = 1, so the first vertex is never tested and always stays.
          Dim prv As Integer = i - 1 : If (prv < 0) Then prv = m_v.Numero + prv
          Dim pns As Integer = i + 1 : If (pns > m_v.Numero - 1) Then pns = pns - m_v.Numero
          ' The absolute value makes the test independent of the turn direction.
@@ -527,7 +526,7 @@ Public NotInheritable Class G2dPolilinea
          ' Each side covers a share of t proportional to its length. Example: sides of length 3
          ' and 1 give l = 4, so the first side covers t from 0 to 0.75.
          tpost += d / l
-         If tpost >= t Then Return G2d.PuntoMedio(m_v(i - 1), m_v(i), l * (tpost - tpre) / d)
+         If tpost >= t Then Return G2d.PuntoMedio(m_v(i - 1), m_v(i), l * (t - tpre) / d)
          tpre = tpost
       Next
    End Function
