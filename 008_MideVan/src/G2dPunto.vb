@@ -1054,7 +1054,8 @@ End Function
       Return GetHashCode(c1)
     End Function
     Public Overloads Function GetHashCode(ByVal obj As G2dPunto) As Integer Implements IEqualityComparer(Of G2dPunto).GetHashCode
-      Return obj.GetHashCode()
+      ' Points within dmax must hash alike, and closeness does not chain, so every point shares one hash.
+      Return 0
     End Function
   End Class
 
