@@ -155,6 +155,7 @@ Public NotInheritable Class G2dQuadrilatero
         ' branch, which returns vertex 0 instead of dividing by zero.
         If (area > Double.Epsilon) Then
             MomStatici(New G2dPunto(0, 0), Sx, Sy)
+            If ((m_v(2).x - m_v(0).x) * (m_v(3).y - m_v(1).y) - (m_v(3).x - m_v(1).x) * (m_v(2).y - m_v(0).y) < 0) Then area = -area
             ' Sy is the integral of x and Sx the integral of y, so they give the centroid's x and
             ' y respectively; for the unit square that is 0.5/1 and 0.5/1.
             Dim bari As New G2dPunto(Sy / area, Sx / area)
@@ -305,25 +306,25 @@ Public NotInheritable Class G2dQuadrilatero
         ' side whose end reaches t holds the point.
         tl += llato / per
         If (tl >= t) Then
-            Return G2d.PuntoMedio(m_v(0), m_v(1), per * (tl - prevt) / llato)
+            Return G2d.PuntoMedio(m_v(0), m_v(1), per * (t - prevt) / llato)
         End If
         prevt = tl
         llato = Math.Sqrt(G2d.DistanzaPuntoPunto2(m_v(1), m_v(2)))
         tl += llato / per
         If (tl >= t) Then
-            Return G2d.PuntoMedio(m_v(1), m_v(2), per * (tl - prevt) / llato)
+            Return G2d.PuntoMedio(m_v(1), m_v(2), per * (t - prevt) / llato)
         End If
         prevt = tl
         llato = Math.Sqrt(G2d.DistanzaPuntoPunto2(m_v(2), m_v(3)))
         tl += llato / per
         If (tl >= t) Then
-            Return G2d.PuntoMedio(m_v(2), m_v(3), per * (tl - prevt) / llato)
+            Return G2d.PuntoMedio(m_v(2), m_v(3), per * (t - prevt) / llato)
         End If
         prevt = tl
         llato = Math.Sqrt(G2d.DistanzaPuntoPunto2(m_v(3), m_v(0)))
         tl += llato / per
         If (tl >= t) Then
-            Return G2d.PuntoMedio(m_v(3), m_v(0), per * (tl - prevt) / llato)
+            Return G2d.PuntoMedio(m_v(3), m_v(0), per * (t - prevt) / llato)
         End If
         prevt = tl
         Return m_v(0)
@@ -699,7 +700,7 @@ Public NotInheritable Class G2dQuadrilatero
         Dim x As Double = m_v(0).x
         Dim y As Double = m_v(0).y
         For i = 1 To 3
-            If Not (m_v(i).y > y OrElse m_v(i).y <> y OrElse m_v(i).x < x) Then
+            If (m_v(i).y < y OrElse (m_v(i).y = y AndAlso m_v(i).x < x)) Then
                 tot = i
                 x = m_v(i).x
                 y = m_v(i).y
