@@ -583,9 +583,9 @@ Imports System.Xml
     End Function
 
     Public Shared Operator =(ByVal a As G2dRaggio, ByVal b As G2dRaggio) As Boolean
-        ' With a Nothing left operand the result is False even when the right operand is also
-        ' Nothing. As a result, Nothing <> Nothing yields True.
-        If a Is Nothing Then Return False
+        ' With a Nothing left operand the result is True only when the right operand is also
+        ' Nothing. As a result, Nothing <> Nothing yields False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
