@@ -276,7 +276,7 @@ Partial Public NotInheritable Class G2dRetta
     End Function
     Public Overloads Shared Operator =(ByVal a As G2dRetta, ByVal b As G2dRetta) As Boolean
         If CType(a, Object) Is Nothing Then
-            Return False
+            Return CType(b, Object) Is Nothing
         End If
         Return a.Equals(b)
     End Operator
