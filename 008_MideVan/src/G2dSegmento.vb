@@ -296,7 +296,7 @@ Partial Public NotInheritable Class G2dSegmento
     End Function
     Public Overloads Shared Operator =(ByVal a As G2dSegmento, ByVal b As G2dSegmento) As Boolean
         If CType(a, Object) Is Nothing Then
-            Return False
+            Return CType(b, Object) Is Nothing
         End If
         Return a.Equals(b)
     End Operator
