@@ -439,8 +439,8 @@ Public NotInheritable Class G2dTrasf
         ' inv must be a different instance from this, because later lines read elements of m_a
         ' that would already be overwritten.
         inv.m_a(0, 0) = m_a(1, 1) * pd
-        inv.m_a(0, 1) = -m_a(1, 0) * pd
-        inv.m_a(1, 0) = -m_a(0, 1) * pd
+        inv.m_a(0, 1) = -m_a(0, 1) * pd
+        inv.m_a(1, 0) = -m_a(1, 0) * pd
         inv.m_a(1, 1) = m_a(0, 0) * pd
         inv.m_a(0, 2) = -inv.m_a(0, 0) * m_a(0, 2) - inv.m_a(0, 1) * m_a(1, 2)
         inv.m_a(1, 2) = -inv.m_a(1, 0) * m_a(0, 2) - inv.m_a(1, 1) * m_a(1, 2)
