@@ -324,9 +324,11 @@ Public NotInheritable Class G2dTriangolo
     ' crea una copia dell'oggetto
     '---------------------------------------------------
     Public Overloads Function Clone() As G2dTriangolo
-        ' MemberwiseClone copies the reference to m_v, so the clone and the original share one
-        ' vertex array; assigning Vertice on either shows in both.
-        Return Me.MemberwiseClone()
+        ' MemberwiseClone copies the reference to m_v, so the clone gets its own copy of the
+        ' vertex array; assigning Vertice on either does not show in the other.
+        Dim t As G2dTriangolo = DirectCast(Me.MemberwiseClone(), G2dTriangolo)
+        If m_v IsNot Nothing Then t.m_v = DirectCast(m_v.Clone(), G2dPunto())
+        Return t
     End Function
     '-----------------------------------------------
     ' verifica uguaglianza
@@ -341,11 +343,11 @@ Public NotInheritable Class G2dTriangolo
         Return True
     End Function
     ''' <summary>
-    ''' A Nothing left operand always gives False, even when both are Nothing; &lt;&gt; then gives
-    ''' True for two Nothings.
+    ''' A Nothing left operand gives True only when both are Nothing; &lt;&gt; then gives
+    ''' False for two Nothings.
     ''' </summary>
     Public Shared Operator =(ByVal a As G2dTriangolo, ByVal b As G2dTriangolo) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As G2dTriangolo, ByVal b As G2dTriangolo) As Boolean
