@@ -248,10 +248,21 @@ Public Structure G2dVettApp
         Dim v As New G2dVettore(Me.m_p, va.m_p)
         Dim k As Double = v.ProdVett(vr.m_v)
         ' k of zero means the resultant is parallel to the line through the two points (also when
-        ' the sum is zero or the points coincide); no point on that line balances the moment, so
-        ' the midpoint is used.
+        ' the sum is zero or the points coincide); no point on that line balances a nonzero moment,
+        ' so the point is then moved off the line along the normal to the resultant, otherwise the
+        ' midpoint is used.
         If Abs(k) <= Double.Epsilon Then
-            vr.m_p = G2d.PuntoMedio(Me.m_p, va.m_p, 0.5)
+            Dim lp As Double = v.ProdVett(va.m_v)
+            Dim n As G2dVettore = vr.m_v
+            n.u = vr.m_v.v
+            n.v = -vr.m_v.u
+            Dim c As Double = n.ProdVett(vr.m_v)
+            If Abs(lp) <= Double.Epsilon OrElse Abs(c) <= Double.Epsilon Then
+                vr.m_p = G2d.PuntoMedio(Me.m_p, va.m_p, 0.5)
+            Else
+                vr.m_p.x = m_p.x + lp / c * n.u
+                vr.m_p.y = m_p.y + lp / c * n.v
+            End If
         Else
             ' Example: (0, 0) with (0, 1) and (2, 0) with (0, 3) give vector (0, 4), k = 8, l = 6,
             ' a = 0.75, point (1.5, 0); about the origin 4 * 1.5 = 6 = 3 * 2.
