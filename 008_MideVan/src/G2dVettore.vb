@@ -363,15 +363,15 @@ Public Structure G2dVettore
         ' non-negative branch.
         If m_v < 0 Then
             If m_u < 0 Then
-                Return -G2d.Angolo(-1, 0, m_u, m_v)
+                Return G2d.Angolo(m_u, m_v, 0, -1)
             Else
-                Return G2d.Angolo(m_u, m_v, 1, 0)
+                Return -G2d.Angolo(0, -1, m_u, m_v)
             End If
         Else
             If m_u < 0 Then
-                Return G2d.Angolo(m_u, m_v, -1, 0)
+                Return -G2d.Angolo(0, 1, m_u, m_v)
             Else
-                Return -G2d.Angolo(1, 0, m_u, m_v)
+                Return G2d.Angolo(m_u, m_v, 0, 1)
             End If
         End If
     End Function
