@@ -406,6 +406,14 @@ Public Module G3d
 			End If
 		End If
 
+		If r2 = 1 Then
+			s2 = v.ProdScal(p, pn2)
+			If s2 >= (-prec) Then
+				pi = pn2
+				Return 2
+			End If
+		End If
+
 		'All other cases
 		Return -1
 	End Function
@@ -686,7 +694,7 @@ Public Module G3d
 	''' <returns>true se sono ortogonali</returns>
 	Public Function VetOrtogonali(v0 As G3dVettore, v1 As G3dVettore, Optional ByVal toll As Double = 0) As Boolean
 		Dim s As Double = v0.ProdScal(v1)
-		If s <= toll Then Return True
+		If Abs(s) <= toll Then Return True
 		Return False
 	End Function
 
@@ -698,7 +706,7 @@ Public Module G3d
 	''' <returns>Vero se sono complanari</returns>
 	Public Function VetComplanari(v0 As G3dVettore, v1 As G3dVettore, v2 As G3dVettore, Optional ByVal toll As Double = 0.0) As Boolean
 		Dim i As Double = G3d.VetProdottoMisto(v0, v1, v2)
-		If i <= toll Then Return True
+		If Abs(i) <= toll Then Return True
 		Return False
 	End Function
 
@@ -1185,7 +1193,7 @@ Public Module G3d
 		' component must be non-zero.
 		u = Abs(np.u) : v = Abs(np.v) : w = Abs(np.w)
 		a = 3
-		If v > u Then
+		If u > v Then
 			If u > w Then a = 1
 		ElseIf v > w Then
 			a = 2
