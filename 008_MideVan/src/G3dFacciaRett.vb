@@ -339,7 +339,7 @@ Public Class G3dFacciaRett
 
         ' No zp passes both checks when ZMin equals ZMax. So the z differences of the height
         ' edges divided by below are never zero.
-        If ql - zp >= prec Then
+        If ql - zp >= -prec Then
             Return Nothing
         End If
 
