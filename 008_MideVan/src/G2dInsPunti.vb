@@ -634,7 +634,7 @@ Partial Public NotInheritable Class G2dInsPunti
     ''' <summary>Verifica l'uguaglianza strutturale (non ReferenceEquals()).
     ''' <para>Implementato (non richiesto) l'overload dell'operatore ==.</para></summary>
     Public Shared Operator =(ByVal a As G2dInsPunti, ByVal b As G2dInsPunti) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     ''' <summary>Verifica la non uguaglianza strutturale (non ReferenceEquals()).
@@ -686,17 +686,17 @@ Partial Public NotInheritable Class G2dInsPunti
         ' reads no points.
         Dim n As Integer = XmlConvert.ToInt32(rdr.Value)
         ' After moving back to the element, its depth d becomes the reference: any node at
-        ' depth d or less is past its end. An empty element returns before Svuota, so the
-        ' points already in the set are kept.
+        ' depth d or less is past its end. An empty element returns after Svuota, so the
+        ' set is left empty.
         rdr.MoveToElement()
         ' Salva la profondità del nodo
         Dim d As Integer = rdr.Depth
         ' Legge l'elemento successivo
         rdr.Read()
-        ' Termina se ha già finito di leggere l'elemento 
-        If rdr.Depth <= d Then Exit Sub
         ' Svuota
         Svuota()
+        ' Termina se ha già finito di leggere l'elemento 
+        If rdr.Depth <= d Then Exit Sub
         m_lva = False
 
         'In realtà n è ridondante, perchè lo Xml deve contenere comunque la chiusura dell'elemento
@@ -893,7 +893,7 @@ Public NotInheritable Class G2dInsVettApp
     ''' <summary>Verifica l'uguaglianza strutturale (non ReferenceEquals()).
     ''' <para>Implementato (non richiesto) l'overload dell'operatore ==.</para></summary>
     Public Shared Operator =(ByVal a As G2dInsVettApp, ByVal b As G2dInsVettApp) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     ''' <summary>Verifica la non uguaglianza strutturale (non ReferenceEquals()).
@@ -938,17 +938,17 @@ Public NotInheritable Class G2dInsVettApp
         If Not rdr.MoveToNextAttribute OrElse rdr.LocalName <> "n" Then _
             Throw New ErrXmlConvAttributoMancanteException("G2dInsVettApp", "n")
         Dim n As Integer = XmlConvert.ToInt32(rdr.Value)
-        ' Same reading rules as G2dInsPunti.ConvertiDaXml: an empty element returns before
-        ' Svuota and keeps the current vectors.
+        ' Same reading rules as G2dInsPunti.ConvertiDaXml: an empty element returns after
+        ' Svuota and leaves the set empty.
         rdr.MoveToElement()
         ' Salva la profondità del nodo
         Dim d As Integer = rdr.Depth
         ' Legge l'elemento successivo
         rdr.Read()
-        ' Termina se ha già finito di leggere l'elemento 
-        If rdr.Depth <= d Then Exit Sub
         ' Svuota
         Svuota()
+        ' Termina se ha già finito di leggere l'elemento 
+        If rdr.Depth <= d Then Exit Sub
 
         'In realtà n è ridondante, perchè lo Xml deve contenere comunque la chiusura dell'elemento
         For i As Integer = 0 To n - 1
@@ -1074,7 +1074,7 @@ Public NotInheritable Class G2dInsVettori
     ''' <summary>Verifica l'uguaglianza strutturale (non ReferenceEquals()).
     ''' <para>Implementato (non richiesto) l'overload dell'operatore ==.</para></summary>
     Public Shared Operator =(ByVal a As G2dInsVettori, ByVal b As G2dInsVettori) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     ''' <summary>Verifica la non uguaglianza strutturale (non ReferenceEquals()).
@@ -1119,17 +1119,17 @@ Public NotInheritable Class G2dInsVettori
         If Not rdr.MoveToNextAttribute OrElse rdr.LocalName <> "n" Then _
             Throw New ErrXmlConvAttributoMancanteException("G2dInsVettori", "n")
         Dim n As Integer = XmlConvert.ToInt32(rdr.Value)
-        ' Same reading rules as G2dInsPunti.ConvertiDaXml: an empty element returns before
-        ' Svuota and keeps the current vectors.
+        ' Same reading rules as G2dInsPunti.ConvertiDaXml: an empty element returns after
+        ' Svuota and leaves the set empty.
         rdr.MoveToElement()
         ' Salva la profondità del nodo
         Dim d As Integer = rdr.Depth
         ' Legge l'elemento successivo
         rdr.Read()
-        ' Termina se ha già finito di leggere l'elemento 
-        If rdr.Depth <= d Then Exit Sub
         ' Svuota
         Svuota()
+        ' Termina se ha già finito di leggere l'elemento 
+        If rdr.Depth <= d Then Exit Sub
 
         'In realtà n è ridondante, perchè lo Xml deve contenere comunque la chiusura dell'elemento
         For i As Integer = 0 To n - 1

@@ -1643,7 +1643,7 @@ Public NotInheritable Class G2dPoligono
     ''' </summary>
     Public Shared Operator =(ByVal a As G2dPoligono, ByVal b As G2dPoligono) As Boolean
         If a Is Nothing Then
-            Return False
+            Return b Is Nothing
         End If
         Return a.Equals(b)
     End Operator

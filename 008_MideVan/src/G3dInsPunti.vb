@@ -692,9 +692,9 @@ Partial Public NotInheritable Class G3dInsPunti
     End Function
 
     Public Shared Operator =(ByVal a As MideVan.G3dInsPunti, ByVal b As MideVan.G3dInsPunti) As Boolean
-        ' Nothing on the left always gives False, even when the right is Nothing too.
+        ' Nothing on the left equals only Nothing on the right.
         If a Is Nothing Then
-            Return False
+            Return b Is Nothing
         End If
         Return a.Equals(b)
     End Operator
@@ -744,10 +744,9 @@ Partial Public NotInheritable Class G3dInsPunti
         rdr.MoveToElement()
         d = rdr.Depth
         rdr.Read()
-        ' An empty element returns before Svuota, so the existing points are kept.
-        If rdr.Depth <= d Then Exit Sub
-
+        ' Svuota runs before the empty-element check, so an empty element leaves an empty set.
         Svuota()
+        If rdr.Depth <= d Then Exit Sub
         ' While m_lva is False, each Aggiungi below skips LimIncludi during loading.
         m_lva = False
         ' Reads at most n points. If the parent closes earlier, it returns with the points

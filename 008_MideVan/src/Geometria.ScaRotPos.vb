@@ -182,9 +182,9 @@ Public NotInheritable Class G3dScaRotPos
         Return True
     End Function
     Public Shared Operator =(ByVal a As G3dScaRotPos, ByVal b As G3dScaRotPos) As Boolean
-        ' Nothing on the left always gives False, so comparing two Nothing values with = gives
-        ' False and with <> gives True.
-        If a Is Nothing Then Return False
+        ' Nothing on the left equals only Nothing on the right, so comparing two Nothing values
+        ' with = gives True and with <> gives False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As G3dScaRotPos, ByVal b As G3dScaRotPos) As Boolean
