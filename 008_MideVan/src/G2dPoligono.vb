@@ -867,11 +867,12 @@ Public NotInheritable Class G2dPoligono
         For i = 1 To m_v.Numero - 1
             d1 = Math.Sqrt(G2d.DistanzaPuntoPunto2(m_v(i - 1), m_v(i)))
             p_prec = p_prec + d1 / p
-            If p_prec >= t Then
+            If p_prec >= t AndAlso d1 > 0 Then
                 Return G2d.PuntoMedio(m_v(i - 1), m_v(i), p * (t - p_prec_prec) / d1)
             End If
             p_prec_prec = p_prec
         Next i
+        If m_v.Numero > 0 Then Return m_v(0)
 
     End Function
 

@@ -526,9 +526,10 @@ Public NotInheritable Class G2dPolilinea
          ' Each side covers a share of t proportional to its length. Example: sides of length 3
          ' and 1 give l = 4, so the first side covers t from 0 to 0.75.
          tpost += d / l
-         If tpost >= t Then Return G2d.PuntoMedio(m_v(i - 1), m_v(i), l * (t - tpre) / d)
+         If tpost >= t AndAlso d > 0 Then Return G2d.PuntoMedio(m_v(i - 1), m_v(i), l * (t - tpre) / d)
          tpre = tpost
       Next
+      If m_v.Numero > 0 Then Return m_v(m_v.Numero - 1)
    End Function
 
 #End Region

@@ -155,7 +155,7 @@ Public NotInheritable Class G3dPolilinea
     For i = 1 To m_v.Numero - 1
       l = Math.Sqrt(G3d.DistanzaPuntoPunto2(m_v(i - 1), m_v(i)))
       tk = tk + l / l1
-      If tk >= t Then
+      If tk >= t AndAlso l > 0 Then
         ' The last argument is the fraction of side i-1..i to travel. Example: with sides of
         ' length 3 and 1 and t = 0.5, tk reaches 0.75 on the first side, giving 4 * 0.5 / 3 =
         ' 0.667, which is two units from its start.
@@ -163,6 +163,9 @@ Public NotInheritable Class G3dPolilinea
       End If
       tp = tk
     Next
+    If m_v.Numero > 0 Then
+      Return m_v(m_v.Numero - 1)
+    End If
   End Function
   Public Function Lunghezza() As Double Implements IG3dLinea.Lunghezza
     Lunghezza = 0
