@@ -399,7 +399,9 @@ Public Structure G3dPunto
       Return GetHashCode(p3d)
     End Function
     Public Overloads Function GetHashCode(obj As G3dPunto) As Integer Implements IEqualityComparer(Of G3dPunto).GetHashCode
-      Return obj.GetHashCode()
+      ' Equality within a tolerance is not transitive, so only a constant hash keeps equal points
+      ' in the same bucket.
+      Return 0
     End Function
   End Class
 
