@@ -214,10 +214,10 @@
     End Function
 
     Public Shared Operator =(ByVal a As G3dSegmento, ByVal b As G3dSegmento) As Boolean
-        ' A null left operand compares unequal to everything, even another null. A null right
+        ' A null left operand equals only another null. A null right
         ' operand reaches Equals, which returns False.
         If System.Object.ReferenceEquals(a, Nothing) Then
-            Return False
+            Return System.Object.ReferenceEquals(b, Nothing)
         End If
         Return a.Equals(b)
     End Operator
