@@ -111,7 +111,8 @@ Public NotInheritable Class G2dTrasf
     ''' <remarks>Il risultato può non essere uniforme se sono presenti trasformazioni anisotrope</remarks>
     Public Function Trasforma(ByVal d As Double) As Double
         Dim s As Double
-        s = MatScalaMediata
+        ' Average length of the transformed axes, so a rotation keeps the length.
+        s = 0.5 * (Math.Sqrt(m_a(0, 0) * m_a(0, 0) + m_a(1, 0) * m_a(1, 0)) + Math.Sqrt(m_a(0, 1) * m_a(0, 1) + m_a(1, 1) * m_a(1, 1)))
         ' Example: with scales 2 and 3, a length of 4 becomes 10.
         Return d * s
     End Function

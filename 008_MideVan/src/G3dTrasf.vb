@@ -101,12 +101,14 @@
     End Sub
 
     ''' <summary>
-    ''' Trasforma singolo valore (moltiplica per il coefficiente medio della matrice di scala)
+    ''' Trasforma singolo valore (moltiplica per la lunghezza media degli assi trasformati)
     ''' </summary>
     Public Function Trasforma(ByVal d As Double) As Double
-        ' Lengths such as radii are scaled by the averaged diagonal. This is exact only for a
-        ' uniform scale with no rotation.
-        Dim k As Double = MatScalaMediata
+        ' Lengths such as radii are scaled by the average length of the transformed axes. This is
+        ' exact only for a uniform scale, with or without rotation.
+        Dim k As Double = (Math.Sqrt(m_a(0, 0) * m_a(0, 0) + m_a(1, 0) * m_a(1, 0) + m_a(2, 0) * m_a(2, 0)) _
+                         + Math.Sqrt(m_a(0, 1) * m_a(0, 1) + m_a(1, 1) * m_a(1, 1) + m_a(2, 1) * m_a(2, 1)) _
+                         + Math.Sqrt(m_a(0, 2) * m_a(0, 2) + m_a(1, 2) * m_a(1, 2) + m_a(2, 2) * m_a(2, 2))) / 3.0
         Return d * k
     End Function
 
@@ -354,15 +356,15 @@
     Public Sub ImpAllineaX(ByVal u0 As Double, ByVal v0 As Double, ByVal w0 As Double, ByVal teta As Double)
         ' Caso semplice (u positivo)
         If Math.Abs(v0) < Double.Epsilon AndAlso Math.Abs(w0) < Double.Epsilon AndAlso u0 > 0 Then
-            ImpRuotaN(teta, u0, v0, w0)
+            ImpRuotaN(teta, 1.0, 0.0, 0.0)
             Return
         End If
         ' Cambia sistema di riferimento allineando il vettore all'asse x
         Dim trs As G3dTrasf
-        ' With u0 = v0 = 0, the vector lies on z and no azimuth can be computed, so no rotation
-        ' about z is set.
+        ' With u0 = v0 = 0, the vector lies on z and no azimuth can be computed, so x is turned
+        ' onto z by a rotation about y.
         If Math.Abs(u0) < Double.Epsilon AndAlso Math.Abs(v0) < Double.Epsilon Then
-            ImpIdentita()
+            ImpRuotaJ(-Math.Sign(w0) * Math.PI / 2)
         Else
             Dim dir As Double = G2d.Angolo(1, 0, u0, v0)
             ImpRuotaK(dir)
@@ -372,7 +374,9 @@
         trs.ImpRuotaAllinea(u0, v0, 0, u0, v0, w0)
         Me.ComponiPrima(trs)
         ' Ruota attorno al vettore
-        trs.ImpRuotaN(teta, u0, v0, w0)
+        Dim asse As New G3dVettore(u0, v0, w0)
+        asse.Versore()
+        trs.ImpRuotaN(teta, asse.u, asse.v, asse.w)
         Me.ComponiPrima(trs)
     End Sub
 
@@ -517,10 +521,10 @@
     End Function
 
     Public Shared Operator =(ByVal a As G3dTrasf, ByVal b As G3dTrasf) As Boolean
-        ' A null left operand compares unequal to everything, even another null. A null right
-        ' operand reaches Equals, which returns False.
+        ' A null left operand equals only another null. A null right operand reaches Equals,
+        ' which returns False.
         If System.Object.ReferenceEquals(a, Nothing) Then
-            Return False
+            Return System.Object.ReferenceEquals(b, Nothing)
         End If
         Return a.Equals(b)
     End Operator
