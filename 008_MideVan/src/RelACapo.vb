@@ -62,9 +62,9 @@ Public NotInheritable Class RelACapo
   End Function
 
   Public Shared Operator =(a As RelACapo, b As RelACapo) As Boolean
-    ' A Nothing left operand gives False even when b is also Nothing, so <> gives True for two
+    ' A Nothing left operand is equal only to a Nothing right operand, so <> gives False for two
     ' Nothings.
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
 
