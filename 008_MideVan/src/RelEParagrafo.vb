@@ -467,15 +467,15 @@ Public NotInheritable Class RelEParagrafo
     End Function
 
     Public Shared Operator =(ByVal a As RelEParagrafo, ByVal b As RelEParagrafo) As Boolean
-        ' A Nothing left operand always gives False, including when both operands are Nothing.
+        ' A Nothing left operand gives True only when the right operand is Nothing too.
         ' A Nothing right operand is handled by Equals, which returns False.
-        If IsNothing(a) Then Return False
+        If IsNothing(a) Then Return IsNothing(b)
 
         Return a.Equals(b)
     End Operator
 
     Public Shared Operator <>(ByVal a As RelEParagrafo, ByVal b As RelEParagrafo) As Boolean
-        ' This is defined as the negation of =, so the Nothing cases above give True here.
+        ' This is defined as the negation of =, so the Nothing cases above give the opposite result here.
         Return Not (a = b)
     End Operator
 #End Region

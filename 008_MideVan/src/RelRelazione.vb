@@ -276,11 +276,10 @@ Public NotInheritable Class RelInsStili
         Return True
     End Function
     ''' <summary>
-    ''' A null left operand makes = return False even when b is also null, and makes &lt;&gt; return
-    ''' True.
+    ''' A null left operand makes = return True only when b is also null.
     ''' </summary>
     Public Shared Operator =(ByVal a As RelInsStili, ByVal b As RelInsStili) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As RelInsStili, ByVal b As RelInsStili) As Boolean
@@ -402,7 +401,7 @@ Public NotInheritable Class RelOpzRelazione
         Return True
     End Function
     Public Shared Operator =(ByVal a As RelOpzRelazione, ByVal b As RelOpzRelazione) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As RelOpzRelazione, ByVal b As RelOpzRelazione) As Boolean
@@ -497,7 +496,7 @@ Public NotInheritable Class RelOpzScrittore
         Return True
     End Function
     Public Shared Operator =(ByVal a As RelOpzScrittore, ByVal b As RelOpzScrittore) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As RelOpzScrittore, ByVal b As RelOpzScrittore) As Boolean
@@ -710,7 +709,7 @@ Public NotInheritable Class RelRelazione
         Return True
     End Function
     Public Shared Operator =(ByVal a As RelRelazione, ByVal b As RelRelazione) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As RelRelazione, ByVal b As RelRelazione) As Boolean

@@ -91,11 +91,11 @@ Public NotInheritable Class RelETitolo
   End Function
 
   ''' <summary>
-  ''' A Nothing left operand always gives False, even when b is also Nothing, so use Is Nothing to
-  ''' test for a missing object. The same rule holds for the other classes here.
+  ''' A Nothing left operand gives True only when b is also Nothing. The same rule holds for the
+  ''' other classes here.
   ''' </summary>
   Public Shared Operator =(ByVal a As RelETitolo, ByVal b As RelETitolo) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
 
@@ -253,7 +253,7 @@ Friend NotInheritable Class RelInsInlinea
   End Function
 
   Public Shared Operator =(ByVal a As RelInsInlinea, ByVal b As RelInsInlinea) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
 
@@ -684,7 +684,7 @@ Public NotInheritable Class RelETabella
   End Function
 
   Public Shared Operator =(ByVal a As RelETabella, ByVal b As RelETabella) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
 
@@ -1012,7 +1012,7 @@ Public NotInheritable Class RelImmagine
   End Function
 
   Public Shared Operator =(ByVal a As RelImmagine, ByVal b As RelImmagine) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
 

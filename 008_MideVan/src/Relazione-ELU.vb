@@ -342,7 +342,7 @@ Public NotInheritable Class RelCopertina
     ''' <remarks>L'uguaglianza e' valutata con il medesimo criterio utilizzato
     ''' da Object.Equals.</remarks>
     Public Shared Operator =(ByVal a As RelCopertina, ByVal b As RelCopertina) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
 
         Return a.Equals(b)
     End Operator
@@ -1291,7 +1291,7 @@ Public NotInheritable Class RelEImmagine
     ''' da Object.Equals.</remarks>
     Public Shared Operator =(ByVal a As RelEImmagine, _
                              ByVal b As RelEImmagine) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
 
         Return a.Equals(b)
     End Operator
