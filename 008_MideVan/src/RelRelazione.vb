@@ -263,6 +263,7 @@ Public NotInheritable Class RelInsStili
         If obj Is Nothing Then Return False
         If TypeOf obj IsNot RelInsStili Then Return False
         Dim a As RelInsStili = obj
+        If m_sti_par.Numero <> a.m_sti_par.Numero OrElse m_sti_tab.Numero <> a.m_sti_tab.Numero OrElse m_sti_img.Numero <> a.m_sti_img.Numero Then Return False
         Dim i As Integer
         For i = 0 To m_sti_par.Numero - 1
             If Not Object.Equals(m_sti_par(i), a.m_sti_par(i)) Then Return False
