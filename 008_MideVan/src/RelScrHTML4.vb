@@ -64,6 +64,9 @@ Public NotInheritable Class RelScrHTML4
 
 	Public ReadOnly Property FileNomeCompletoCartellaAllegati() As String
 		Get
+			If (String.IsNullOrEmpty(m_pf)) Then
+				Return (m_ca)
+			End If
 			Return (m_pf & IO.Path.DirectorySeparatorChar & m_ca)
 		End Get
 	End Property
@@ -221,10 +224,10 @@ Public NotInheritable Class RelScrHTML4
 		If (nfi) Then
 			' Figure numbers shown to the reader start at 1, while m_is_imgn starts at 0.
 			alt = "Figura n. " & (m_is_imgn + 1)
+			m_is_imgi += 1
 			RelScriviImmagine(nfr.Replace(IO.Path.DirectorySeparatorChar, "/"c), i, alt)
 
 			m_is_imgn += 1
-			m_is_imgi += 1
 		End If
 	End Sub
 
@@ -396,7 +399,7 @@ Public NotInheritable Class RelScrHTML4
 					StiTesInserisci(r.Stile)
 					TXTTesto(""">")
 				End If
-				TXTTesto(r.Stringa)
+				TXTTesto(HTMLTesto(r.Stringa))
 				If (r.StileProprio) Then
 					TXTTesto("</SPAN>")
 				End If
@@ -499,7 +502,7 @@ Public NotInheritable Class RelScrHTML4
 							StiTesInserisci(r.Stile)
 							TXTTesto(""">")
 						End If
-						TXTTesto(r.Stringa)
+						TXTTesto(HTMLTesto(r.Stringa))
 						If (r.StileProprio) Then
 							TXTTesto("</SPAN>")
 						End If
@@ -579,7 +582,7 @@ Public NotInheritable Class RelScrHTML4
 
 		End Select
 
-		TXTRiga(t.Stringa)
+		TXTRiga(HTMLTesto(t.Stringa))
 		Select Case (t.Livello)
 
 			Case 1
@@ -678,7 +681,7 @@ Public NotInheritable Class RelScrHTML4
 							StiTesInserisci(r.Stile)
 							TXTTesto(""">")
 						End If
-						TXTTesto(r.Stringa)
+						TXTTesto(HTMLTesto(r.Stringa))
 						If (r.StileProprio) Then
 							TXTTesto("</SPAN>")
 						End If
@@ -784,7 +787,7 @@ Public NotInheritable Class RelScrHTML4
 							StiTesInserisci(r.Stile)
 							TXTTesto(""">")
 						End If
-						TXTTesto(r.Stringa)
+						TXTTesto(HTMLTesto(r.Stringa))
 						If (r.StileProprio) Then
 							TXTTesto("</SPAN>")
 						End If
@@ -1171,6 +1174,14 @@ Public NotInheritable Class RelScrHTML4
 		Next
 
 		Return (True)
+	End Function
+
+	Private Function HTMLTesto(ByVal s As String) As String
+		If (String.IsNullOrEmpty(s)) Then
+			Return (s)
+		End If
+
+		Return (s.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;"))
 	End Function
 
 #End Region
