@@ -1138,6 +1138,11 @@ Public NotInheritable Class RelScrHTML4
 			m_tout = Nothing
 			Return (True)
 
+		Catch ex As IO.IOException
+
+			' A failed flush (e.g. a full disk) leaves the file cut short, so the caller is told.
+			Throw
+
 		Catch
 
 			Return (False)

@@ -438,7 +438,9 @@ Public NotInheritable Class RelScrRTF1p8
       Dim sb As New StringBuilder(2 * txt.Length)
       Dim i As Int32 = 0, v As Int32
       For i = 0 To txt.Length - 1
-         If txt(i) = "{"c Then
+         If txt(i) = "\"c Then
+            sb.Append("\\")
+         ElseIf txt(i) = "{"c Then
             sb.Append("\{")
          ElseIf txt(i) = "}"c Then
             sb.Append("\}")
@@ -487,6 +489,7 @@ Public NotInheritable Class RelScrRTF1p8
             "\picwgoal" & img_w.ToString & "\pichgoal" & img_h.ToString & "\hex " & _
             is_img & _
             "}"
+      relimg.Dispose() : ms.Dispose()
       Return txt
    End Function
    'stili
@@ -747,7 +750,9 @@ Public NotInheritable Class RelScrRTF1p8
       m_tout.WriteLine("}")
       m_tout.WriteLine("\viewkind1")
       ' The file is closed after the header, and the body is appended once ApriCorpo reopens it.
-      TXTChiudi()
+      If Not TXTChiudi() Then
+         Throw New IOException("Scrittura non completata: " & m_nf)
+      End If
    End Sub
    Private Sub ApriCorpo(ByVal ops As RelOpzScrittore) Implements IRelScrittore.ApriCorpo
       TXTApri(m_nf)
@@ -840,6 +845,9 @@ Public NotInheritable Class RelScrRTF1p8
    Private Sub ChiudiCorpo(ByVal ops As RelOpzScrittore) Implements IRelScrittore.ChiudiCorpo
       ' This closing brace ends the group opened by "{\rtf" in PreparaStili, and it must be
       ' written exactly once.
-      m_tout.WriteLine("}") : TXTChiudi()
+      m_tout.WriteLine("}")
+      If Not TXTChiudi() Then
+         Throw New IOException("Scrittura non completata: " & m_nf)
+      End If
    End Sub
 End Class

@@ -514,6 +514,9 @@ Public NotInheritable Class RelScrTxtFile
         Try
             m_tout.Close()
             m_tout = Nothing
+        Catch ex As IOException
+            ' A failed flush (e.g. a full disk) leaves the file cut short, so the caller is told.
+            Throw
         Catch
             Return False
         End Try
