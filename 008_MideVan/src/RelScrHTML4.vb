@@ -1123,9 +1123,8 @@ Public NotInheritable Class RelScrHTML4
 
 		Catch
 
-			' On failure m_tout keeps its previous value. After a TXTChiudi that value is Nothing,
-			' so the TXT writes that follow return False and write nothing.
-			Return (False)
+			' On failure the error reaches the caller, so no block of the report is lost unnoticed.
+			Throw
 
 		End Try
 	End Function

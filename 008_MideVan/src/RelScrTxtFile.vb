@@ -434,7 +434,7 @@ Public NotInheritable Class RelScrTxtFile
                     Case "e", "E"
                         s = "eps"
                     Case "g", "G"
-                        s = "g"
+                        s = "gamma"
                     Case "h", "H"
                         s = "eta"
                     Case "l", "L"
@@ -487,7 +487,7 @@ Public NotInheritable Class RelScrTxtFile
     ''' </summary>
     Private Sub TXTCrea(nomefile As String)
         ' Creates or truncates the file and closes it at once, so later appends start from an
-        ' empty file. Unlike TXTApri, failures propagate here, which AvviaNuovo relies on.
+        ' empty file. As in TXTApri, failures propagate here, which AvviaNuovo relies on.
         m_tout = New StreamWriter(nomefile, False)
         m_tout.Close()
     End Sub
@@ -497,12 +497,12 @@ Public NotInheritable Class RelScrTxtFile
     ''' </summary>
     Private Function TXTApri(nomefile As String) As Boolean
         Try
-            ' Appends, so each writer adds to what earlier calls wrote. If opening fails the error
-            ' is swallowed and the writer stays Nothing after the last close, so the TXT write
-            ' helpers return False and that block's text is lost.
+            ' Appends, so each writer adds to what earlier calls wrote. If opening fails the writer
+            ' is set to Nothing and the error reaches the caller, so no block is lost unnoticed.
             m_tout = New StreamWriter(nomefile, True)
         Catch
-            Return False
+            m_tout = Nothing
+            Throw
         End Try
         Return True
     End Function
