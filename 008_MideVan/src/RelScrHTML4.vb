@@ -146,8 +146,10 @@ Public NotInheritable Class RelScrHTML4
 		Dim x As String
 
 		' GetTempFileName creates an empty .tmp file, and only its folder and base name are used.
-		' The report is therefore written beside it, with the .html extension.
+		' The report is therefore written beside it, with the .html extension, and the .tmp file
+		' is deleted.
 		x = IO.Path.GetTempFileName()
+		IO.File.Delete(x)
 		AvviaNuovo(x)
 	End Sub
 

@@ -81,8 +81,9 @@ Public NotInheritable Class RelScrTxtFile
     ''' aggiorna le proprietà FileNomeCompleto,FileNome e FilePercorso</remarks>
     Public Sub AvviaTemporaneo()
         ' GetTempFileName creates a .tmp file; the report goes to a file with the same base name
-        ' and the .txt extension in the same folder.
+        ' and the .txt extension in the same folder, and the empty .tmp file is deleted.
         Dim fname As String = Path.GetTempFileName()
+        File.Delete(fname)
         AvviaNuovo(fname)
     End Sub
 

@@ -91,6 +91,7 @@ Public Class RelScrWordML2003
 		' The path from GetTempFileName loses its ".tmp" extension in AvviaNuovo. The file
 		' written is the same path ending in ".xml", not the file GetTempFileName created.
 		Dim ntmp As String = IO.Path.GetTempFileName()
+		IO.File.Delete(ntmp)
 		AvviaNuovo(ntmp)
 	End Sub
 	''' <summary>
@@ -798,7 +799,7 @@ Public Class RelScrWordML2003
 		XMLFileBase64(i.FileNomeCompleto())
 		m_wrt.WriteEndElement()
 		XMLElementoVml("shape")
-		m_wrt.WriteAttributeString("style", String.Format("width:{0:N2}mm;height:{1:N2}mm", iwmm, ihmm))
+		m_wrt.WriteAttributeString("style", String.Format(Globalization.CultureInfo.InvariantCulture, "width:{0:F2}mm;height:{1:F2}mm", iwmm, ihmm))
 		XMLElementoVml("imagedata")
 		m_wrt.WriteAttributeString("src", ind)
 		' An empty alt writes no o:title at all.
