@@ -339,10 +339,10 @@ Public NotInheritable Class RelStileCel
   ''' <returns>True se gli oggetti sono uguali, False altrimenti.</returns>
   ''' ---------------------------------------------------------------------------------------
   Public Shared Operator =(ByVal a As RelStileCel, ByVal b As RelStileCel) As Boolean
-    ' When a is Nothing the result is False even if b is also Nothing. So Nothing = Nothing is
-    ' False and Nothing <> Nothing is True. When only b is Nothing, Equals returns False.
+    ' When a is Nothing the result is True only if b is also Nothing. So Nothing = Nothing is
+    ' True and Nothing <> Nothing is False. When only b is Nothing, Equals returns False.
     If a Is Nothing Then
-      Return False
+      Return b Is Nothing
     End If
     Return a.Equals(b)
   End Operator

@@ -154,9 +154,9 @@ Public NotInheritable Class RelStilePar
   End Function
 
   Public Shared Operator =(ByVal a As RelStilePar, ByVal b As RelStilePar) As Boolean
-    ' When a is Nothing the result is False even if b is also Nothing.
+    ' When a is Nothing the result is True only if b is also Nothing.
     If a Is Nothing Then
-      Return False
+      Return b Is Nothing
     End If
     Return a.Equals(b)
   End Operator

@@ -140,9 +140,9 @@ Public NotInheritable Class RelStileTab
         Return True
     End Function
     Public Overloads Shared Operator =(ByVal a As RelStileTab, ByVal b As RelStileTab) As Boolean
-        ' With Nothing on the left the result is False even when b is also Nothing, so Nothing <>
-        ' Nothing is True.
-        If a Is Nothing Then Return False
+        ' With Nothing on the left the result is True only when b is also Nothing, so Nothing <>
+        ' Nothing is False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
