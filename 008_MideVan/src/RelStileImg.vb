@@ -181,7 +181,7 @@ Public NotInheritable Class RelStileImg
   ''' ---------------------------------------------------------------------------------------
   Public Shared Operator =(ByVal a As RelStileImg, ByVal b As RelStileImg) As Boolean
     If a Is Nothing Then
-      Return False
+      Return b Is Nothing
     End If
     Return a.Equals(b)
   End Operator
