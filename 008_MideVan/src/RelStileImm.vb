@@ -182,10 +182,9 @@ Public NotInheritable Class RelStileImm
   ''' <returns>True se gli oggetti sono uguali, False altrimenti.</returns>
   ''' ---------------------------------------------------------------------------------------
   Public Shared Operator =(ByVal a As RelStileImm, ByVal b As RelStileImm) As Boolean
-    ' When a is Nothing the result is False even if b is also Nothing, so Nothing <> Nothing is
-    ' True.
+    ' When a is Nothing the result is True only if b is also Nothing.
     If a Is Nothing Then
-      Return False
+      Return b Is Nothing
     End If
     Return a.Equals(b)
   End Operator
