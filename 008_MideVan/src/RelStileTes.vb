@@ -293,7 +293,7 @@ Public NotInheritable Class RelStileTes
         Return True
     End Function
     Public Overloads Shared Operator =(ByVal a As RelStileTes, ByVal b As RelStileTes) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
