@@ -216,7 +216,7 @@ Public NotInheritable Class RelTabCella
         Return True
     End Function
     Public Overloads Shared Operator =(ByVal a As RelTabCella, ByVal b As RelTabCella) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
