@@ -298,10 +298,10 @@ Public NotInheritable Class RelTabRiga
     ''' <returns>vero se i due oggetti sono uguali, falso altrimenti</returns>
     ''' <remarks></remarks>
     Public Shared Operator =(ByVal a As RelTabRiga, ByVal b As RelTabRiga) As Boolean
-        ' A Nothing left operand always gives False, even when b is also Nothing, so <> gives
-        ' True for two Nothing rows.
+        ' A Nothing left operand is equal only to a Nothing right operand, so <> gives
+        ' False for two Nothing rows.
         If a Is Nothing Then
-            Return False
+            Return b Is Nothing
         End If
         Return a.Equals(b)
     End Operator
