@@ -210,10 +210,9 @@ Public NotInheritable Class RelTesto
     ''' <returns>vero se i due testi sono uguali, falso altrimenti</returns>
     ''' <remarks></remarks>
     Public Shared Operator =(ByVal a As RelTesto, ByVal b As RelTesto) As Boolean
-        ' A Nothing left operand always gives False, even when b is also Nothing, so <> gives
-        ' True for two Nothing texts.
+        ' A Nothing left operand equals only a Nothing right operand.
         If a Is Nothing Then
-            Return False
+            Return b Is Nothing
         End If
         Return a.Equals(b)
     End Operator
