@@ -472,7 +472,7 @@ Public NotInheritable Class RelETabella
   'Indica se si può estrarre una sottotabella
   Private Function SottoTabellaEstraibile(ByVal i As Integer, ByVal j As Integer, ByVal n As Integer, ByVal m As Integer) As Boolean
     ' Rows i to i+n-1 and columns j to j+m-1 must lie inside the table. Every one of those rows
-    ' must also give ColonnaAllineataInizio true at both j and j+m-1.
+    ' must also give ColonnaAllineataInizio true at j and ColonnaAllineataFine true at j+m-1.
     Dim ct As Integer = Me.IntervalloRighe
     Dim cr As Integer = Me.IntervalloColonne
     Dim c As Integer
@@ -499,7 +499,7 @@ Public NotInheritable Class RelETabella
         Return False
       End If
 
-      If Not r.ColonnaAllineataInizio(j + m - 1) Then
+      If Not r.ColonnaAllineataFine(j + m - 1) Then
         Return False
       End If
 
