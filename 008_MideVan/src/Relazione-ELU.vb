@@ -316,10 +316,12 @@ Public NotInheritable Class RelCopertina
 
         val = CType(obj, RelCopertina)
 
+        If m_tit.Numero <> val.m_tit.Numero Then Return False
         For i = 0 To m_tit.Numero - 1
             If Not Object.Equals(m_tit(i), val.m_tit(i)) Then Return False
         Next
 
+        If m_stit.Numero <> val.m_stit.Numero Then Return False
         For i = 0 To m_stit.Numero - 1
             If Not Object.Equals(m_stit(i), val.m_stit(i)) Then Return False
         Next
@@ -328,6 +330,7 @@ Public NotInheritable Class RelCopertina
         ' Otherwise it defers to RelEImmagine.Equals.
         If Not Object.Equals(m_img, val.m_img) Then Return False
 
+        If m_tes.Numero <> val.m_tes.Numero Then Return False
         For i = 0 To m_tes.Numero - 1
             If Not Object.Equals(m_tes(i), val.m_tes(i)) Then Return False
         Next
@@ -942,7 +945,7 @@ Public NotInheritable Class RelEImmagine
     Public Sub DidInserisci(ByVal tip As UMisConvenzioni.Tipologia, _
                             ByVal con As UMisConvenzioni, _
                             ByVal sti As RelStileTes)
-        Rel.AggiungiTestoSimbolo(tip, con, m_inl)
+        Rel.AggiungiTestoSimbolo(tip, con, m_inl, sti)
     End Sub
     ''' <summary>Inserisce un testo indicante il simbolo per l'unita' di misure
     ''' indicata secondo il sistema previsto.</summary>
