@@ -76,7 +76,7 @@ Imports System.Xml
   ''' Confronto
   ''' </summary>
   Public Overloads Shared Operator =(ByVal a As SDaMatStringhe, ByVal b As SDaMatStringhe) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
   ''' <summary>
@@ -117,7 +117,7 @@ Imports System.Xml
     wrt.Write(NumCol)
     For i As Integer = 0 To NumRig - 1
       For j As Integer = 0 To NumCol - 1
-        wrt.Write(Me(i, j))
+        wrt.Write(Me(i, j) & "")
       Next
     Next
   End Sub

@@ -114,7 +114,7 @@ Public Class SDaVetStringhe
 		wrt.Write(CType(1, Int16))									' Indicatore versione
 		wrt.Write(Numero)													' Numero di stringhe
 		For i% = 0 To Numero - 1
-			wrt.Write(Item(i))												' stringa i-esima
+			wrt.Write(Item(i) & "")											' stringa i-esima
 		Next
 	End Sub
 
