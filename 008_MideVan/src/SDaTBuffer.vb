@@ -77,22 +77,11 @@
   ''' <param name="l">enumeration da cui prendere gli oggetti</param>
   Public Sub New(ByVal l As IEnumerable(Of T))
     ReDim m_a(-1)
-    ' The sequence is walked twice: once to count it, then after Reset to copy it. Reset must be
-    ' supported, and the second pass must yield the same number of items or the copy goes out of
-    ' range.
-    Dim i As IEnumerator(Of T) = l.GetEnumerator
-    Dim n As Integer = 0
-    Do While i.MoveNext
-      n = n + 1
-    Loop
-    ReDim m_a(n - 1)
-    i.Reset()
-    n = 0
-    Do While i.MoveNext
-      m_a(n) = i.Current
-      n = n + 1
-    Loop
-    m_n = n
+    ' The sequence is walked only once, so Reset is never needed. The array is sized to the
+    ' number of items read.
+    Dim lst As New List(Of T)(l)
+    m_a = lst.ToArray()
+    m_n = m_a.Length
   End Sub
 
   ''' <summary>
