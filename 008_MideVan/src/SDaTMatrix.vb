@@ -222,8 +222,10 @@ Public Class SDaTMatrix(Of T)
     Set(ByVal Value As Integer)
       ' Setting the current value again leaves the array and its contents as they are.
       If (m_nrig <> Value) Then
+        Dim nm(,) As T = New T(Value - 1, m_ncol - 1) {}
+        Copia(m_mat, nm, 0, 0, 0, 0, Math.Min(m_nrig, Value), m_ncol)
         m_nrig = Value
-        m_mat = New T(m_nrig - 1, m_ncol - 1) {}
+        m_mat = nm
       End If
     End Set
   End Property
@@ -236,8 +238,10 @@ Public Class SDaTMatrix(Of T)
     End Get
     Set(ByVal Value As Integer)
       If (m_ncol <> Value) Then
+        Dim nm(,) As T = New T(m_nrig - 1, Value - 1) {}
+        Copia(m_mat, nm, 0, 0, 0, 0, m_nrig, Math.Min(m_ncol, Value))
         m_ncol = Value
-        m_mat = New T(m_nrig - 1, m_ncol - 1) {}
+        m_mat = nm
       End If
     End Set
   End Property
@@ -604,9 +608,8 @@ Public Class SDaTMatrix(Of T)
     sel_dest = New SDaMatSelezione(irig_dest + sel_ori.IRig - irig_ori, icol_dest + sel_ori.ICol - icol_ori, sel_ori.NumRig, sel_ori.NumCol)
     sel_dest = SDaMatSelezione.Intersezione(Intervallo(Me), sel_dest)
     ' Origin and destination must have the same size for the copy. The origin takes the
-    ' destination's clipped size and keeps its corner.
-    sel_ori.NumRig = sel_dest.NumRig
-    sel_ori.NumCol = sel_dest.NumCol
+    ' destination's clipped size, and its corner moves by as much as clipping moved the destination.
+    sel_ori = New SDaMatSelezione(irig_ori + sel_dest.IRig - irig_dest, icol_ori + sel_dest.ICol - icol_dest, sel_dest.NumRig, sel_dest.NumCol)
     ' An empty region on either side ends the call without an error.
     If sel_ori.Vuota() Then Exit Sub
     If sel_dest.Vuota() Then Exit Sub
@@ -660,8 +663,8 @@ Public Class SDaTMatrixEnumerator(Of T)
   ''' <param name="m">Matrice da associare</param>
   Friend Sub New(ByVal m As SDaTMatrix(Of T))
     m_m = m
-    m_i = -1
-    ' Both indices start at -1. Current gives Nothing while either is outside the logical range.
+    m_i = 0
+    ' The row starts at 0 and the column at -1. Current gives Nothing while either is outside the logical range.
     m_j = -1
   End Sub
 
@@ -702,8 +705,8 @@ Public Class SDaTMatrixEnumerator(Of T)
 
   ''' <summary>Reimposta l'enumeratore all'inizio della matrice.</summary>
   Private Sub Reset() Implements IEnumerator.Reset
-    m_i = -1
-    ' Both indices go back to -1, the state set by the constructor.
+    m_i = 0
+    ' The row goes back to 0 and the column to -1, the state set by the constructor.
     m_j = -1
   End Sub
 
