@@ -484,9 +484,10 @@ Public Class SDaTVector(Of T)
     sel_dest = New SDaVetSelezione(i_dest + sel_ori.Indice - i_ori, sel_ori.Numero)
     ' Clipped to the vector's bounds again, so the destination never reaches past Numero.
     sel_dest = SDaVetSelezione.Intersezione(Intervallo(Me), sel_dest)
-    ' Origin and destination must have the same length for the copy below. The origin keeps its
-    ' start and takes the destination's clipped length.
-    sel_ori.Numero = sel_dest.Numero
+    ' Origin and destination must have the same length for the copy below. The origin start
+    ' moves by as much as the destination start was moved by clipping, and the origin takes the
+    ' destination's clipped length.
+    sel_ori = New SDaVetSelezione(sel_dest.Indice - i_dest + i_ori, sel_dest.Numero)
     ' If either range is empty after clipping, the call does nothing and raises no error.
     If sel_ori.Vuota() Then Return
     If sel_dest.Vuota() Then Return
