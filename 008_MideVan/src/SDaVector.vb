@@ -326,7 +326,7 @@ Public Class SDaVetDouble
     ''' l'indice della cella contenente <paramref name="v"/> in caso di ricerca positiva, altrimenti <see cref="P:Numero"/>
     ''' </returns>
     Public Function OrdTrova(ByVal v As Double) As Integer
-        VetTrova(Of Double)(Buffer, v)
+        Return VetTrova(Of Double)(Buffer, v)
     End Function
 
     ''' <summary>
@@ -783,7 +783,7 @@ Public Class SdaVetInteri
     ''' l'indice della cella contenente <paramref name="v"/> in caso di ricerca positiva, altrimenti <see cref="P:Numero"/>
     ''' </returns>
     Public Function OrdTrova(ByVal v As Integer) As Integer
-        VetTrova(Of Integer)(Buffer, v)
+        Return VetTrova(Of Integer)(Buffer, v)
 
     End Function
 
@@ -1102,11 +1102,10 @@ Public Class SDaVetOggetti(Of T As {ICloneable, New, IXmlConvertibile})
         rdr.MoveToElement()
         posdepth = rdr.Depth
         rdr.Read()
-        ' When the element has no child nodes, Read lands on a node at the same depth or
-        ' shallower and the method returns here. Numero has not been assigned yet, so the
-        ' vector keeps its previous count whatever nv said.
-        If rdr.Depth <= posdepth Then Exit Sub
         Numero = n
+        ' When the element has no child nodes, Read lands on a node at the same depth or
+        ' shallower and the method returns here, with Numero already set from nv.
+        If rdr.Depth <= posdepth Then Exit Sub
 
         For i = 0 To n - 1
             ' Whitespace, comments and other non-element nodes between children are skipped.
@@ -1283,6 +1282,7 @@ End Class
     ''' </summary>
     Public Sub Includi(ByVal i As Integer)
         If m_i > i Then
+            m_n = m_i + m_n - i
             m_i = i
         ElseIf m_i + m_n <= i Then
             ' i becomes the last included index: (5,3) with i = 9 gives Numero 5, covering 5
