@@ -429,9 +429,9 @@ Public Class SDaVetDouble
         Return True
     End Function
     Public Shared Operator =(ByVal a As SDaVetDouble, ByVal b As SDaVetDouble) As Boolean
-        ' A Nothing left operand always gives False, so Nothing = Nothing is False and Nothing
-        ' <> Nothing is True.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand is equal only to a Nothing right operand, so Nothing = Nothing
+        ' is True and Nothing <> Nothing is False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
@@ -877,7 +877,7 @@ Public Class SdaVetInteri
     End Function
 
     Public Shared Operator =(ByVal a As SdaVetInteri, ByVal b As SdaVetInteri) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
@@ -1028,7 +1028,7 @@ Public Class SDaVetOggetti(Of T As {ICloneable, New, IXmlConvertibile})
 
 
     Public Shared Operator =(ByVal a As SDaVetOggetti(Of T), ByVal b As SDaVetOggetti(Of T)) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         ' CObj forces the Equals(Object) overload.
         Return a.Equals(CObj(b))
     End Operator

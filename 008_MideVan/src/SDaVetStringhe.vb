@@ -81,9 +81,9 @@ Public Class SDaVetStringhe
 	''' <summary> Verifica l'uguaglianza elemento per elemento
 	''' senza considerare la capacita presente </summary>
 	Public Overloads Shared Operator =(ByVal a As SDaVetStringhe, ByVal b As SDaVetStringhe) As Boolean
-		' A Nothing left operand always gives False, so Nothing = Nothing is False and Nothing <>
-		' Nothing is True.
-		If a Is Nothing Then Return False
+		' A Nothing left operand is equal only to a Nothing right operand, so Nothing = Nothing is
+		' True and Nothing <> Nothing is False.
+		If a Is Nothing Then Return b Is Nothing
 		Return a.Equals(b)
 	End Operator
 
