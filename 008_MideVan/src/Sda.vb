@@ -1062,7 +1062,7 @@ Public Module Sda
         Do While (imin <= imax)
             Dim c As Integer = v.CompareTo(ar(i))
             If (c = 0) Then Return i
-            If (c = -1) Then
+            If (c < 0) Then
                 imax = i - 1
             Else
                 imin = i + 1
@@ -1079,7 +1079,7 @@ Public Module Sda
         Do While (imin <= imax)
             Dim c As Integer = cmp.Compare(v, ar(i))
             If (c = 0) Then Return i
-            If (c = -1) Then
+            If (c < 0) Then
                 imax = i - 1
             Else
                 imin = i + 1
@@ -1095,7 +1095,7 @@ Public Module Sda
             ' the search moves left or right.
             Dim c As Integer = cmp.Compare(ar(i))
             If (c = 0) Then Return i
-            If (c = -1) Then
+            If (c < 0) Then
                 imax = i - 1
             Else
                 imin = i + 1
