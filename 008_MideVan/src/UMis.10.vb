@@ -62,9 +62,9 @@ Partial Public Module UMis
                 Case OpzTestoNumero.MetodoArrotondamento.CifreSignificative
 
                     ' Prendo l'ordine di grandezza
-                    intero = Convert.ToInt32(Math.Log10(Math.Abs(val)))
-                    ' Convert.ToInt32 rounds the logarithm to the nearest integer, not down: 500
-                    ' has Log10 2.70, so intero = 3. ordine is the power of ten of the last kept
+                    intero = Convert.ToInt32(Math.Floor(Math.Log10(Math.Abs(val))))
+                    ' Math.Floor takes the logarithm down to the integer below: 500
+                    ' has Log10 2.70, so intero = 2. ordine is the power of ten of the last kept
                     ' digit: 123456789 has intero 8, so with 6 digits ordine = 8 - 6 + 1 = 3.
                     ordine = intero - opz.CifreSignificative + 1
                     If ordine > 0 Then
