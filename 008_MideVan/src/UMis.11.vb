@@ -442,7 +442,7 @@ Public NotInheritable Class UMisGrandezza
    End Function
 
    Public Overloads Shared Operator =(ByVal a As UMisGrandezza, ByVal b As UMisGrandezza) As Boolean
-      If a Is Nothing Then Return False
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
    End Operator
 
@@ -704,20 +704,20 @@ Public NotInheritable Class UMisMisura
    Public Overrides Function ToString() As String
       Dim s As String = m_gr.Simbolo(m_ium)
       If s.Length > 0 Then
-         ' This prints the stored base value m_val, with the symbol of the selected unit in
+         ' This prints the value in the selected unit, with the symbol of that unit in
          ' brackets. When the symbol is empty, only the number is returned.
-         Return m_val.ToString() & "[" & s & "]"
+         Return ValoreUnita.ToString() & "[" & s & "]"
       Else
-         Return m_val.ToString()
+         Return ValoreUnita.ToString()
       End If
    End Function
 
    Public Overloads Function ToString(ByVal format As String, ByVal formatProvider As IFormatProvider) As String Implements IFormattable.ToString
       If (format Is Nothing) OrElse (format = "") Then Return Me.ToString()
       ' v is replaced before Y, so a "v" inside the unit symbol is left as it is. Both letters are
-      ' case-sensitive, and every occurrence is replaced. For example, "v Y" with m_val 2.5 gives
-      ' "2.5 " followed by the symbol.
-      Return Replace(Replace(format, "v", m_val.ToString()), _
+      ' case-sensitive, and every occurrence is replaced. For example, "v Y" with a value of 2.5 in
+      ' the selected unit gives "2.5 " followed by the symbol.
+      Return Replace(Replace(format, "v", ValoreUnita.ToString(formatProvider)), _
                      "Y", _
                      m_gr.Simbolo(m_ium))
 
