@@ -78,11 +78,11 @@ Partial Public Module UMis
             ' the base symbols that belong to um.
             Case Else
                 If esp < 0 Then
-                    ft.TestoSemplice("(")
+                    ft.TestoSemplice("(1/(")
                     Call SimboloBaseForza(um, ft)
                     ft.SimboloMoltiplicazione()
                     Call SimboloBaseLunghezza(um, ft)
-                    ft.TestoSemplice(")")
+                    ft.TestoSemplice("))")
                     ft.TestoApice((-esp).ToString())
                 Else
                     ' The parentheses make the superscript apply to the whole force·length product
