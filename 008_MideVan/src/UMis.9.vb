@@ -318,12 +318,12 @@ Partial Public Module UMis
                     ' rounded to no decimals gives 2.
                     Return Math.Round(v, opz.Decimali)
                 Case OpzTestoNumero.MetodoArrotondamento.CifreSignificative
-                    ' CInt rounds to the nearest integer rather than down, so ord is the
-                    ' closest power of ten, not the digit count minus one. For example, 500
-                    ' gives Log10 2.70 and ord 3, 12345 gives 4.09 and ord 4, and 0.012345
+                    ' Math.Floor rounds down, so ord is the power of ten of the leading
+                    ' digit, the digit count minus one. For example, 500
+                    ' gives Log10 2.70 and ord 2, 12345 gives 4.09 and ord 4, and 0.012345
                     ' gives -1.91 and ord -2. An infinite value makes CInt throw
                     ' OverflowException.
-                    Dim ord As Integer = CInt(Math.Log10(Math.Abs(v)))
+                    Dim ord As Integer = CInt(Math.Floor(Math.Log10(Math.Abs(v))))
                     ' diff is the power of ten of the last digit kept. With 12345 and three
                     ' significant digits, diff = 4 - 3 + 1 = 2, so the value is kept to
                     ' hundreds.
