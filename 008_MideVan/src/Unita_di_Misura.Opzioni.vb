@@ -603,8 +603,9 @@ Partial Public Module UMis
         End Function
 
         Public Overrides Function CanConvertFrom(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal sourceType As System.Type) As Boolean
+            ' No string form is defined for these options; they are edited through the subproperties.
             If sourceType Is GetType(String) Then
-                Return True
+                Return False
             End If
             Return MyBase.CanConvertFrom(context, sourceType)
         End Function
