@@ -141,8 +141,10 @@ Public Module Util
 		Try
 			m_sf.Serialize(m_fs, o)
 		Catch ex As Exception
+			Throw
+		Finally
+			m_fs.Close()
 		End Try
-		m_fs.Close()
 	End Sub
 
 	Public Function LeggiDatiSoap(ByVal path As String) As Object
@@ -167,8 +169,10 @@ Public Module Util
 		Try
 			m_bf.Serialize(m_fs, o)
 		Catch ex As Exception
+			Throw
+		Finally
+			m_fs.Close()
 		End Try
-		m_fs.Close()
 	End Sub
 
 	Public Function LeggiDatiBin(ByVal path As String) As Object
@@ -345,7 +349,7 @@ Public Module Util
 						If (vals.Length = 2) Then
 							j = Integer.Parse(vals(0))
 							k = Integer.Parse(vals(1))
-							nis += k - j + 1
+							nis += Math.Max(0, k - j + 1)
 						End If
 					Catch ex As Exception
 					End Try
@@ -437,7 +441,7 @@ Public Module Util
 		Dim i As Integer = s.IndexOf(sep)
 		If (i < 0) Then Throw New FormatException
 		Dim s1 As String = s.Substring(0, i)
-		Dim s2 As String = s.Substring(i + 1, s.Length - (i + 1))
+		Dim s2 As String = s.Substring(i + sep.Length, s.Length - (i + sep.Length))
 		If (s1.Length < 1 OrElse s2.Length < 1) Then Throw New FormatException
 		r1 = Double.Parse(s1)
 		r2 = Double.Parse(s2)
@@ -448,7 +452,7 @@ Public Module Util
 		If (s Is Nothing) Then Throw New ArgumentNullException
 		If (s.Length < 3) Then Throw New FormatException
 		Dim ci As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
-		Dim sep As String = ci.NumberFormat.NumberGroupSeparator
+		Dim sep As String = System.Globalization.NumberFormatInfo.GetInstance(fp).NumberGroupSeparator
 		Dim i As Integer = s.IndexOf(sep)
 		If (i < 0) Then Throw New FormatException
 		Dim s1 As String = s.Substring(0, i)
@@ -464,11 +468,11 @@ Public Module Util
 		If (s.Length < 5) Then Throw New FormatException
 		Dim i As Integer = s.IndexOf(sep)
 		If (i < 0) Then Throw New FormatException
-		Dim j As Integer = s.IndexOf(sep, i + 1)
+		Dim j As Integer = s.IndexOf(sep, i + sep.Length)
 		If (j < 0) Then Throw New FormatException
 		Dim s1 As String = s.Substring(0, i)
-		Dim s2 As String = s.Substring(i + 1, j - i - 1)
-		Dim s3 As String = s.Substring(j + 1, s.Length - (j + 1))
+		Dim s2 As String = s.Substring(i + sep.Length, j - i - sep.Length)
+		Dim s3 As String = s.Substring(j + sep.Length, s.Length - (j + sep.Length))
 		If (s1.Length < 1 OrElse s2.Length < 1 OrElse s3.Length < 1) Then Throw New FormatException
 		r1 = Double.Parse(s1)
 		r2 = Double.Parse(s2)
@@ -480,7 +484,7 @@ Public Module Util
 		If (s Is Nothing) Then Throw New ArgumentNullException
 		If (s.Length < 3) Then Throw New FormatException
 		Dim ci As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
-		Dim sep As String = ci.NumberFormat.NumberGroupSeparator
+		Dim sep As String = System.Globalization.NumberFormatInfo.GetInstance(fp).NumberGroupSeparator
 		Dim i As Integer = s.IndexOf(sep)
 		If (i < 0) Then Throw New FormatException
 		Dim j As Integer = s.IndexOf(sep, i + 1)
@@ -620,7 +624,7 @@ Public Module Util
 				Select Case (rdr.LocalName)
 					Case "v" : m_v = XmlConvert.ToBoolean(rdr.Value)
 					Case "id" : m_id = XmlConvert.ToGuid(rdr.Value)
-					Case "dm" : m_dm = XmlConvert.ToDateTime(rdr.Value, XmlDateTimeSerializationMode.Utc)
+					Case "dm" : m_dm = XmlConvert.ToDateTime(rdr.Value, XmlDateTimeSerializationMode.Local)
 				End Select
 			Loop
 			rdr.Skip()
@@ -648,7 +652,7 @@ Public Module Util
 			Return True
 		End Function
 		Public Overloads Shared Operator =(ByVal a As Marchio, ByVal b As Marchio) As Boolean
-			If (CObj(a) Is Nothing) Then Return False
+			If (CObj(a) Is Nothing) Then Return (CObj(b) Is Nothing)
 			Return a.Equals(b)
 		End Operator
 		Public Overloads Shared Operator <>(ByVal a As Marchio, ByVal b As Marchio) As Boolean
@@ -782,7 +786,8 @@ Public Module Util
 			Return GetHashCode(v)
 		End Function
 		Public Overloads Function GetHashCode(ByVal obj As Double) As Integer Implements Collections.Generic.IEqualityComparer(Of Double).GetHashCode
-			Return obj.GetHashCode
+			' l'uguaglianza con tolleranza non è transitiva: solo un hash costante è coerente con Equals
+			Return 0
 		End Function
 	End Class
 
