@@ -1184,6 +1184,7 @@ Public Module App
     Public Sub SalvaParametri(ByVal fn As String, ByVal nomprg As String, ByVal verprg As String, ByVal categ As String(), ByVal par As PrmParametri())
         Dim xtw As XmlTextWriter = XmlConv.XmlFileSalvaApri(fn)
 
+        Try
         xtw.WriteStartElement(XmlNsPrefixCalrara, "Parametri", XmlNsURICalrara)
         xtw.WriteAttributeString("versione", XmlNsURICalrara, verprg)
         xtw.WriteAttributeString("nome", XmlNsURICalrara, nomprg)
@@ -1202,6 +1203,10 @@ Public Module App
         Next i
 
         xtw.WriteEndElement() 'Parametri
+        Catch ex As Exception
+            xtw.BaseStream.Close()
+            Throw
+        End Try
 
         XmlConv.XmlFileSalvaChiudi(xtw)
     End Sub
@@ -1221,6 +1226,7 @@ Public Module App
         If Not IO.File.Exists(fn) Then
             Dim xtw As XmlTextWriter = XmlConv.XmlFileSalvaApri(fn)
 
+            Try
             xtw.WriteStartElement(XmlNsPrefixCalrara, "Parametri", XmlNsURICalrara)
             xtw.WriteAttributeString("versione", XmlNsURICalrara, verprg)
             xtw.WriteAttributeString("nome", XmlNsURICalrara, nomprg)
@@ -1233,6 +1239,10 @@ Public Module App
 
             xtw.WriteEndElement() 'Categoria
             xtw.WriteEndElement() 'Parametri
+            Catch ex As Exception
+                xtw.BaseStream.Close()
+                Throw
+            End Try
 
             XmlConv.XmlFileSalvaChiudi(xtw)
         Else
@@ -1261,6 +1271,7 @@ Public Module App
 
             ' XmlCercaElementoFiglio moves this reader forward, so the reader is closed and the
             ' file reopened. Copying then starts again from the root.
+            Try
             If XmlConv.XmlCercaElementoFiglio(xtr, "Categoria", XmlNsPrefixCalrara, "nome", categ) Then
                 xtr.Close()
                 xtr = XmlConv.XmlFileApriCerca(fn, "Parametri", XmlNsPrefixCalrara)
@@ -1326,6 +1337,13 @@ Public Module App
                     xtw.WriteNode(xtr, False)
                 End While
             End If
+            Catch ex As Exception
+                ' Both files are released and the temporary one removed; the original stays as it was.
+                xtw.BaseStream.Close()
+                xtr.Close()
+                IO.File.Delete(fntmp)
+                Throw
+            End Try
 
             xtw.WriteEndElement() 'Parametri
 
@@ -1630,11 +1648,17 @@ Public Module App
 
         ' The attributes are nome then versione. RelApriXML reads them by name, so their order
         ' does not matter.
+        Try
         xtw.WriteStartElement(XmlNsPrefixCalrara, "Relazione", XmlNsURICalrara)
         xtw.WriteAttributeString("nome", XmlNsURICalrara, nome)
         xtw.WriteAttributeString("versione", XmlNsURICalrara, ver)
         r.ConvertiInXml(xtw, XmlNsURICalrara)
         xtw.WriteEndElement()
+        Catch ex As Exception
+            ' As XmlConv.XmlFileSalvaOggetto: only the file is released, so no well-formed part is left.
+            xtw.BaseStream.Close()
+            Throw
+        End Try
 
         XmlConv.XmlFileSalvaChiudi(xtw)
     End Sub

@@ -25,7 +25,7 @@ Public Module XmlConv
     ''' genera definizione per un elemento con contenuti di elenco
     ''' </summary>
     Public Function XmlDtdElementoElenco(ByVal nomele As String, ByVal elenco As String, ByVal ns_prefix As String) As String
-        Return "<!ELEMENT " & ns_prefix & ":" & nomele & "(" & elenco & ")>"
+        Return "<!ELEMENT " & ns_prefix & ":" & nomele & " (" & elenco & ")>"
     End Function
     ''' <summary>
     ''' genera il testo per un attributo requisito di tipo stringa
@@ -89,12 +89,17 @@ Public Module XmlConv
                                ByVal ns_prefix As String) As XmlTextReader
         ' apre la reader e si posiziona sull'elemento di nome nomele
         Dim rdr As XmlTextReader = XmlFileApriBase(nf)
+        Try
         Do While rdr.Read()
             ' On no match the loop runs to EOF and returns the reader there, so callers test EOF.
             If rdr.NodeType = XmlNodeType.Element AndAlso rdr.LocalName = nomele AndAlso rdr.Prefix = ns_prefix Then
                 Return rdr
             End If
         Loop
+        Catch ex As Exception
+            rdr.Close()
+            Throw
+        End Try
         ' non segnala errore, il test avviene nel chiamante
         Return rdr
     End Function
@@ -107,12 +112,19 @@ Public Module XmlConv
                                    ByVal ns_uri As String, ByVal ns_pre As String)
         Dim wrt As XmlTextWriter
         wrt = XmlFileSalvaApri(fn)
+        Try
         ' The prefix is declared on the root. Descendants written with the same URI can reuse it
         ' instead of declaring it again.
         wrt.WriteStartElement(ns_pre, nelebase, ns_uri)
         wrt.WriteAttributeString("versione", ns_uri, "1.0")
         ele.ConvertiInXml(wrt, ns_uri)
         wrt.WriteEndElement()
+        Catch ex As Exception
+            ' Only the file is released: Close would end the open elements and leave a
+            ' well-formed file holding part of the object, which would then load without error.
+            wrt.BaseStream.Close()
+            Throw
+        End Try
         XmlFileSalvaChiudi(wrt)
     End Sub
     Public Sub XmlFileApriOggetto(ByVal fn As String, ByVal ele As IXmlConvertibile)
@@ -141,6 +153,7 @@ Public Module XmlConv
         End If
         rdr.MoveToElement()
         livello = rdr.Depth
+        Try
         ' The first Read after the root is used to detect an empty root. <root/> or a root with no
         ' children brings the next node to the root's depth or above.
         rdr.Read()
@@ -158,6 +171,10 @@ Public Module XmlConv
             End If
         Loop
         ele.ConvertiDaXml(rdr, ns_uri)
+        Catch ex As Exception
+            rdr.Close()
+            Throw
+        End Try
         rdr.Close()
     End Sub
     Public Function XmlCercaElementoFiglio(ByVal rdr As XmlTextReader, ByVal nomele As String,
@@ -480,6 +497,9 @@ Public Module XmlConv
                     Case XmlNodeType.Element
                         wrt.WriteStartElement(rdr.Prefix, rdr.LocalName, rdr.NamespaceURI)
                         wrt.WriteAttributes(rdr, False)
+                        If rdr.IsEmptyElement Then
+                            wrt.WriteEndElement()
+                        End If
                         rdr.Read()
                     Case XmlNodeType.EndElement
                         wrt.WriteEndElement()
@@ -529,6 +549,9 @@ Public Module XmlConv
             If wrt IsNot Nothing Then
                 wrt.Close()
             End If
+            If ft <> String.Empty Then
+                IO.File.Delete(ft)
+            End If
             Throw
         End Try
         n = 0
@@ -537,6 +560,7 @@ Public Module XmlConv
         Catch ex As Exception
             wrt.Close()
             rdr.Close()
+            IO.File.Delete(ft)
             Throw
         End Try
         ' Both files must be closed before copying. The reader still holds nf open, and the writer
@@ -545,7 +569,11 @@ Public Module XmlConv
         rdr.Close()
         wrt.Close()
         ' in caso di prima creazione potrebbe non esistere
-        IO.File.Copy(ft, nf, True)
+        Try
+            IO.File.Copy(ft, nf, True)
+        Finally
+            IO.File.Delete(ft)
+        End Try
         Return n
     End Function
     Public Function XmlEleSostituisci(Of T As IXmlConvertibile) _
@@ -562,6 +590,9 @@ Public Module XmlConv
                     Case XmlNodeType.Element
                         wrt.WriteStartElement(rdr.Prefix, rdr.LocalName, rdr.NamespaceURI)
                         wrt.WriteAttributes(rdr, False)
+                        If rdr.IsEmptyElement Then
+                            wrt.WriteEndElement()
+                        End If
                         rdr.Read()
                     Case XmlNodeType.EndElement
                         wrt.WriteEndElement()
@@ -600,6 +631,9 @@ Public Module XmlConv
             If wrt IsNot Nothing Then
                 wrt.Close()
             End If
+            If ft <> String.Empty Then
+                IO.File.Delete(ft)
+            End If
             Throw
         End Try
         n = 0
@@ -608,12 +642,17 @@ Public Module XmlConv
         Catch ex As Exception
             wrt.Close()
             rdr.Close()
+            IO.File.Delete(ft)
             Throw
         End Try
         wrt.Close()
         rdr.Close()
         ' in caso di prima creazione potrebbe non esistere
-        IO.File.Copy(ft, nf, True)
+        Try
+            IO.File.Copy(ft, nf, True)
+        Finally
+            IO.File.Delete(ft)
+        End Try
         Return n
     End Function
     ''' <summary>
@@ -642,6 +681,9 @@ Public Module XmlConv
                     Case XmlNodeType.Element
                         wrt.WriteStartElement(rdr.Prefix, rdr.LocalName, rdr.NamespaceURI)
                         wrt.WriteAttributes(rdr, False)
+                        If rdr.IsEmptyElement Then
+                            wrt.WriteEndElement()
+                        End If
                         rdr.Read()
                     Case XmlNodeType.EndElement
                         wrt.WriteEndElement()
@@ -702,6 +744,9 @@ Public Module XmlConv
             If wrt IsNot Nothing Then
                 wrt.Close()
             End If
+            If ft <> String.Empty Then
+                IO.File.Delete(ft)
+            End If
             Throw
         End Try
         n = 0
@@ -710,12 +755,17 @@ Public Module XmlConv
         Catch ex As Exception
             wrt.Close()
             rdr.Close()
+            IO.File.Delete(ft)
             Throw
         End Try
         wrt.Close()
         rdr.Close()
         ' in caso di prima creazione potrebbe non esistere
-        IO.File.Copy(ft, nf, True)
+        Try
+            IO.File.Copy(ft, nf, True)
+        Finally
+            IO.File.Delete(ft)
+        End Try
         Return n
     End Function
 
@@ -906,8 +956,13 @@ Public Module XmlConv
             Loop
             ' The instance type is taken from the "tipo" attribute of each item, so items of
             ' different concrete types can share one collection.
-            v1 = CType(XmlEleFactoryLeggi(rdr, ns_uri), T)
-            v.Add(v1)
+            Dim o As Object = XmlEleFactoryLeggi(rdr, ns_uri)
+            If o Is Nothing Then
+                rdr.Skip()
+            Else
+                v1 = CType(o, T)
+                v.Add(v1)
+            End If
         Next
         XmlEsciDaElemento(rdr, livello)
         Return n
