@@ -556,7 +556,7 @@ Public Module DirX
 
         'Esegue 
         m = New Microsoft.DirectX.Direct3D.Mesh( _
-            nv * 3, _
+            nii, _
             nv, _
             Microsoft.DirectX.Direct3D.MeshFlags.Managed, _
             Microsoft.DirectX.Direct3D.VertexFormats.Position Or Microsoft.DirectX.Direct3D.VertexFormats.Normal, _
@@ -640,7 +640,7 @@ Public Module DirX
 
         'Esegue 
         m = New Microsoft.DirectX.Direct3D.Mesh( _
-            nv * 3, _
+            nf, _
             nv, _
             Microsoft.DirectX.Direct3D.MeshFlags.Managed, _
             Microsoft.DirectX.Direct3D.VertexFormats.Position Or Microsoft.DirectX.Direct3D.VertexFormats.Normal, _
@@ -1423,7 +1423,7 @@ Public Module DirX
         ''' <remarks></remarks>
         Public Sub Azzera()
             ' The running state is kept, so a running timer carries on counting from zero.
-            m_tc = 0
+            m_tc = Environment.TickCount() And Integer.MaxValue
             m_nt = 0
             m_dt = 0
         End Sub
