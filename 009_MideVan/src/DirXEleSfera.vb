@@ -130,7 +130,7 @@ Friend NotInheritable Class DirXEleSfera
     ByRef c As Vector3, ByRef r As Single)
 
     ' The mesh is centred on the origin, so transforming the origin gives the placed centre. The
-    ' radius is scaled by the mean of the diagonal terms: a uniform scale of 2 gives r * (2 + 2
+    ' radius is scaled by the mean length of the transformed axes: a uniform scale of 2 gives r * (2 + 2
     ' + 2) / 3 = 2r, and a pure translation leaves r unchanged.
     Dim mm As Matrix
 
@@ -141,7 +141,9 @@ Friend NotInheritable Class DirXEleSfera
     c = Vector3.TransformCoordinate(New Vector3, mm)
 
     ' scala il raggio
-    r = System.Convert.ToSingle(m_r) * (mm.M11 + mm.M22 + mm.M33) / 3.0F
+    r = System.Convert.ToSingle(m_r) * (New Vector3(mm.M11, mm.M12, mm.M13).Length() + _
+                                        New Vector3(mm.M21, mm.M22, mm.M23).Length() + _
+                                        New Vector3(mm.M31, mm.M32, mm.M33).Length()) / 3.0F
 
   End Sub
 
