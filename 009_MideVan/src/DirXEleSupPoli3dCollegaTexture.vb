@@ -134,8 +134,8 @@ Imports Microsoft.DirectX.Direct3D
   End Function
 
   ''' <summary>
-  ''' U0..V1 are compared only if the base class compares them. m_it is not compared, so elements
-  ''' that differ only in texture index are equal.
+  ''' U0..V1 are compared only if the base class compares them. m_it is compared, so elements
+  ''' that differ in texture index are not equal.
   ''' </summary>
   Public Overrides Function Equals(ByVal obj As Object) As Boolean
     ' Controllo classe base
@@ -160,6 +160,9 @@ Imports Microsoft.DirectX.Direct3D
       Return False
     End If
     If m_nl <> t.m_nl Then
+      Return False
+    End If
+    If m_it <> t.m_it Then
       Return False
     End If
     If m_eb <> t.m_eb Then
