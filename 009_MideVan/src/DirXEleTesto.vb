@@ -308,7 +308,7 @@ Imports Microsoft.DirectX.Direct3D
   End Function
 
   ''' <summary>
-  ''' m_all, m_mlm and m_mrf are not compared, so a transformed text still equals its untransformed
+  ''' m_mlm and m_mrf are not compared, so a transformed text still equals its untransformed
   ''' original.
   ''' </summary>
   Public Overrides Function Equals(ByVal obj As Object) As Boolean
@@ -336,6 +336,10 @@ Imports Microsoft.DirectX.Direct3D
       Return False
     End If
     If m_ang <> t.m_ang Then
+      Return False
+    End If
+    If m_all.AllinOr <> t.m_all.AllinOr OrElse m_all.AllinVe <> t.m_all.AllinVe OrElse _
+       m_all.AllinPr <> t.m_all.AllinPr Then
       Return False
     End If
     If m_txt <> t.m_txt Then
