@@ -144,8 +144,8 @@ Imports Microsoft.DirectX.Direct3D
   End Sub
 
   ''' <summary>
-  ''' The centre is the midpoint of the axis and the radius is half the distance between the
-  ''' centres. The radius is scaled by the mean of the matrix diagonal, so a uniform scale of 2
+  ''' The centre is the midpoint of the axis and the radius reaches the rim of the larger end
+  ''' section. The radius is scaled by the longest transformed axis of the matrix, so a uniform scale of 2
   ''' doubles it and the identity leaves it unchanged.
   ''' </summary>
   Public Overrides Sub SferaCircoscritta(ByVal dis As DirXDisegnatore, _
@@ -157,7 +157,7 @@ Imports Microsoft.DirectX.Direct3D
 
     ' Calcolo centro e raggio della sfera circoscritta
     pc = G3d.PuntoMedio(m_p0, m_p1, 0.5)
-    rd = G3d.DistanzaPuntoPunto(pc, m_p0)
+    rd = Math.Sqrt(G3d.DistanzaPuntoPunto2(pc, m_p0) + Math.Max(m_r0, m_r1) ^ 2)
 
     ' Trasformo il punto centro e il raggio in base alla matrice mondo
     If opzd.TrasfApplica Then
@@ -166,7 +166,9 @@ Imports Microsoft.DirectX.Direct3D
       mtx = Matrix.Identity
     End If
     c = Vector3.TransformCoordinate(DirX.LHPunto(pc), mtx)
-    r = CSng(rd) * (mtx.M11 + mtx.M22 + mtx.M33) / 3.0!
+    r = CSng(rd) * Math.Max(New Vector3(mtx.M11, mtx.M12, mtx.M13).Length(), _
+                            Math.Max(New Vector3(mtx.M21, mtx.M22, mtx.M23).Length(), _
+                                     New Vector3(mtx.M31, mtx.M32, mtx.M33).Length()))
   End Sub
 #End Region
 
