@@ -16,4 +16,9 @@ Public NotInheritable Class DirXDisFont2d
   Public Function Clone() As DirXDisFont2d
     Return New DirXDisFont2d
   End Function
+
+  ''' <summary>Holds no data, so any two holders are equal, as a copy made by Clone.</summary>
+  Public Overrides Function Equals(ByVal obj As Object) As Boolean
+    Return TypeOf obj Is DirXDisFont2d
+  End Function
 End Class

@@ -16,4 +16,9 @@ Public NotInheritable Class DirXDisLine
   Public Function Clone() As DirXDisLine
     Return New DirXDisLine
   End Function
+
+  ''' <summary>Holds no data, so any two holders are equal, as a copy made by Clone.</summary>
+  Public Overrides Function Equals(ByVal obj As Object) As Boolean
+    Return TypeOf obj Is DirXDisLine
+  End Function
 End Class

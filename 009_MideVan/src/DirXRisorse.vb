@@ -61,7 +61,7 @@ Public NotInheritable Class DirXRisorse
   End Function
 
   Public Overrides Function Equals(ByVal obj As Object) As Boolean
-    If (MyBase.Equals(obj) = False) Then Return False
+    If (MyBase.Equals(obj) = True) Then Return True
     If (obj Is Nothing) Then Return False
     If (TypeOf (obj) Is DirXRisorse) = False Then Return False
     Dim ris As DirXRisorse = obj

@@ -1576,22 +1576,21 @@ Public NotInheritable Class DirXInsTexture
 	Overrides Function Equals(ByVal obj As Object) As Boolean
 		'stabilisce se  gli oggetti sono lo stesso riferimento anche di
 		'una classe derivata
-		If Not MyBase.Equals(obj) Then Return False
+		If MyBase.Equals(obj) Then Return True
 		'
 		'Mi assicuro che il tipo sia uguale
 		If obj Is Nothing Then Return False
-		' This type test and the Nothing test can only confirm a result that reference
-		' identity has already decided. A clone built by Clone is a different instance, so it
-		' compares unequal.
 		If Not TypeOf obj Is DirXInsTexture Then Return False
 		'
 		'Confronto le singole caratteristiche
 		Dim s As DirXInsTexture = CType(obj, DirXInsTexture)
-		' DirXInsTexture derives directly from Object, whose Equals is reference identity. The
-		' MyBase.Equals test above therefore returns True only when obj is this same instance.
-		' List(Of T) does not override Equals, so this line also compares list references and
-		' never the textures they hold.
-		If Not Object.Equals(m_tex, s.m_tex) Then Return False
+		' DirXInsTexture derives directly from Object, whose Equals is reference identity, so the
+		' test above only settles the same instance. The textures are compared one by one, in
+		' order, so a copy made by Clone is equal.
+		If m_tex.Count <> s.m_tex.Count Then Return False
+		For i As Integer = 0 To m_tex.Count - 1
+			If Not Object.Equals(m_tex(i), s.m_tex(i)) Then Return False
+		Next
 		'
 		Return True
 	End Function
