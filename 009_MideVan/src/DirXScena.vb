@@ -103,9 +103,9 @@ Public NotInheritable Class DirXScena
     m_luc.DevAggiornaIlluminazione(dis.Device, opzd)
     opzd.TrasfApplica = False
     opzd.TrasfImpostaIdentita()
+    rtp.BeginScene(sup, opzd.Superficie)
     sup.Device.Clear(Microsoft.DirectX.Direct3D.ClearFlags.Target Or Microsoft.DirectX.Direct3D.ClearFlags.ZBuffer, _
                      opzd.ColoreSfondo, 1.0, 0)
-    rtp.BeginScene(sup, opzd.Superficie)
     m_sfo.Disegna(dis, cam.DXPosizione, cam.DXZLontano)
     m_ter.Disegna(dis, opzd)
     m_ele.Disegna(dis, m_ris, opzd)
@@ -113,8 +113,12 @@ Public NotInheritable Class DirXScena
     ' The surface is written to a BMP stream and read back to build the Bitmap.
     Dim str As Microsoft.DirectX.GraphicsStream = _
       Microsoft.DirectX.Direct3D.SurfaceLoader.SaveToStream(Microsoft.DirectX.Direct3D.ImageFileFormat.Bmp, sup, New Drawing.Rectangle(0, 0, bpix, hpix))
-    bmp = Drawing.Image.FromStream(str)
+    Dim img As Drawing.Image = Drawing.Image.FromStream(str)
+    bmp = New Drawing.Bitmap(img)
+    img.Dispose()
+    str.Close()
     sup.Dispose()
+    txt.Dispose()
     rtp.Dispose()
     Return bmp
   End Function
