@@ -145,7 +145,7 @@ Public NotInheritable Class DirXSfondoAmbiente
 
     ' equals
     Public Overloads Overrides Function Equals(ByVal obj As Object) As Boolean
-        If Not MyBase.Equals(obj) Then Return False
+        If obj Is Me Then Return True
         If obj Is Nothing Then Return False
         If Not (TypeOf obj Is DirXSfondoAmbiente) Then Return False
         Dim a As DirXSfondoAmbiente = DirectCast(obj, Global.MideVan.DirXSfondoAmbiente)
