@@ -51,8 +51,7 @@ Public MustInherit Class DirXTexture
     Friend Sub TextureElimina()
         ' A second call does nothing. The next TextureOttieni creates the texture again.
         If Me.m_tex Is Nothing Then Exit Sub
-        If Me.m_tex.Disposed Then Exit Sub
-        Me.m_tex.Dispose()
+        If Not Me.m_tex.Disposed Then Me.m_tex.Dispose()
         Me.m_tex = Nothing
     End Sub
 
@@ -329,9 +328,9 @@ Public NotInheritable Class DirXTexGradiente
         If Me.m_gmm Then
             ' A mip level count of 0 with AutoGenerateMipMap asks for the full chain: 256, 128
             ' ... 1, which is nine levels.
-            tex = New Texture(dev, 256, 256, 0, Usage.AutoGenerateMipMap, Format.X8R8G8B8, Pool.Managed)
+            tex = New Texture(dev, 256, 256, 0, Usage.AutoGenerateMipMap, Format.A8R8G8B8, Pool.Managed)
         Else
-            tex = New Texture(dev, 256, 256, 1, Usage.None, Format.X8R8G8B8, Pool.Managed)
+            tex = New Texture(dev, 256, 256, 1, Usage.None, Format.A8R8G8B8, Pool.Managed)
         End If
         DirX.RiempiTextureGradiente(Me.m_c0, Me.m_c1, tex)
         Return tex
