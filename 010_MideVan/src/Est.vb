@@ -549,7 +549,7 @@ Public Module Est
         stratigrafia(0) = New CtlStratigrafia
         stratigrafia(0).Nome = "IS GeoStrati"
         stratigrafia(0).Note = "Da IS GeoStrati - file " & System.IO.Path.GetFileName(nf)
-        stratigrafia(0).z0 = strQSPazzo(0)
+        stratigrafia(0).z0 = strQSPazzo(0) * 100
 
         For li As Integer = 0 To strNumero - 1
             stratigrafia(0).StrAggiungi()
@@ -583,8 +583,8 @@ Public Module Est
                     stratigrafia(0).Strato(li).ClasseTerreno = GeoClasseTerreno.ClasseSabbiaMedia
             End Select
             ' Only Gd is filled from gs_gamma; Gt keeps its default. A value of 1.9 becomes
-            ' 0.00019.
-            stratigrafia(0).Strato(li).Gd = strGamma(li) * 0.0001 'DA t/m^3 a kg/cm^3 
+            ' 0.0019.
+            stratigrafia(0).Strato(li).Gd = strGamma(li) * 0.001 'DA t/m^3 a kg/cm^3 
             stratigrafia(0).Strato(li).OCR = strOCR(li)
         Next
 
