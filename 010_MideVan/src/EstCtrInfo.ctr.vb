@@ -23,8 +23,8 @@ Partial Public Class EstCtrInfo
     Private m_dkey As MideVan03.DatiChiave = Nothing
 
     ''' <summary>
-    ''' These start True while the designer leaves the check boxes unchecked. Field and box agree
-    ''' only once the setter has run or the user has toggled the box.
+    ''' These start True while the designer leaves the check boxes unchecked. The constructor copies
+    ''' them into the boxes, so field and box agree from the start.
     ''' </summary>
     Private m_err_sft As Boolean = True
     Private m_err_rel As Boolean = True
@@ -42,6 +42,10 @@ Partial Public Class EstCtrInfo
         ' This must run before any property setter, since the setters write into the controls it
         ' creates.
         Me.InitializeComponent()
+
+        c_err_file.Checked = m_err_sft
+        c_err_log.Checked = m_err_rel
+        c_err_email.Checked = m_err_iem
 
     End Sub
 
