@@ -2384,6 +2384,8 @@ Public Class EstCtrNaviGeo
         '
         ' Aggiornamento della grafica
         m_eventoff = True
+        c_lis_cpo.Items.Clear()
+        c_lis_ced.Items.Clear()
         CtrAggiorna()
         CtrAggiornaAttivazioneTasti()
         m_eventoff = False
@@ -2431,6 +2433,8 @@ Public Class EstCtrNaviGeo
             '
             ' Aggiornamento della grafica
             m_eventoff = True
+            c_lis_cpo.Items.Clear()
+            c_lis_ced.Items.Clear()
             CtrAggiorna()
             CtrAggiornaAttivazioneTasti()
             m_eventoff = False
