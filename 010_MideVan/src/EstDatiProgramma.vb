@@ -1478,7 +1478,7 @@ Public Class EstDatiProgramma
 
 
         'Indica in titolo ambiente di test
-        If m_daticmd.IndexOf("test=1") > 0 Then
+        If m_daticmd.IndexOf("test=1") >= 0 Then
             IntestazioneProgramma = IntestazioneProgramma & " - TEST"
         End If
 
@@ -3286,7 +3286,7 @@ Public Class EstDatiProgramma
         Dim flagesito As Boolean
 
         'Se il nome attuale è standard, sollecita l'utente a immettere un nuovo nome
-        If m_nomefile = NomeNuovoFile() Then
+        If m_nomefile = NomeNuovoFile() OrElse m_nomefile = NomeNuovoFile("nuovo") Then
 
             'Interroga nome file
             flagesito = ProgSalvaFileConNome(dlg, salvasub, cda)
@@ -3829,8 +3829,9 @@ Public Class EstDatiProgramma
         If Not flaesi Then Return
 
         Try
-            Dim bmp As Bitmap = Cad.ImmagineBitmap(dis, npixmax)
-            bmp.Save(nfjpg, ImageFormat.Jpeg)
+            Using bmp As Bitmap = Cad.ImmagineBitmap(dis, npixmax)
+                bmp.Save(nfjpg, ImageFormat.Jpeg)
+            End Using
         Catch ex As Exception
 
             MessageBox.Show(msg0 & _
@@ -3860,8 +3861,9 @@ Public Class EstDatiProgramma
         If Not flaesi Then Return
 
         Try
-            Dim bmp As Bitmap = dis.CadImmagineBitmap(npixmax, True)
-            bmp.Save(nfjpg, ImageFormat.Jpeg)
+            Using bmp As Bitmap = dis.CadImmagineBitmap(npixmax, True)
+                bmp.Save(nfjpg, ImageFormat.Jpeg)
+            End Using
         Catch ex As Exception
 
             MessageBox.Show(msg0 & _
