@@ -388,7 +388,7 @@ Public NotInheritable Class GeoPaloMetQbAssegnato
   End Function
 
   Public Overloads Shared Operator =(a As GeoPaloMetQbAssegnato, b As GeoPaloMetQbAssegnato) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
 
     Return a.Equals(b)
   End Operator

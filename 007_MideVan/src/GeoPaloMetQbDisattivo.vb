@@ -201,7 +201,7 @@ Public NotInheritable Class GeoPaloMetQbDisattivo
   End Function
 
   Public Overloads Shared Operator =(a As GeoPaloMetQbDisattivo, b As GeoPaloMetQbDisattivo) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
 
     Return a.Equals(b)
   End Operator
