@@ -246,9 +246,8 @@ Public NotInheritable Class GeoPaloMetQsAssegnato
         Return True
     End Function
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetQsAssegnato, ByVal b As GeoPaloMetQsAssegnato) As Boolean
-        ' When the left operand is Nothing, the result is always False, even if both are Nothing.
-        ' So <> gives True in that case.
-        If CObj(a) Is Nothing Then Return False
+        ' When the left operand is Nothing, the result is True only if the right one is Nothing too.
+        If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
         Return a.Equals(b)
     End Operator
     Public Overloads Shared Operator <>(ByVal a As GeoPaloMetQsAssegnato, ByVal b As GeoPaloMetQsAssegnato) As Boolean
