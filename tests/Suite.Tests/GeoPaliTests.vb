@@ -295,10 +295,11 @@ Public Class GeoPaliTests
 
     <Fact>
     Public Sub BerezantzevAndSptDescriptionsWriteGreekLetters()
-        ' phi and sigma'v of Berezantzev, alpha of the SPT formula (first commit: Corsivo).
+        ' phi and sigma'v of Berezantzev, alpha of the SPT formula (first commit: Corsivo). The
+        ' sentence on the table (its phi) comes after the formula (its sigma'v), before the table.
         Dim rel As New RelEInsElementi()
         GeoPaloMetQbBerezantzev.Descrizione(rel)
-        Assert.Equal("j s j s j", String.Join(" ", Greci(rel)))
+        Assert.Equal("j s s j j", String.Join(" ", Greci(rel)))
         rel = New RelEInsElementi()
         GeoPaloMetQbProvaSPT.Descrizione(rel)
         Assert.Equal("a", String.Join(" ", Greci(rel)))
