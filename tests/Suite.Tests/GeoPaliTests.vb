@@ -7,6 +7,10 @@ Friend Class PaloProva
     Public Property D As Double = 60
     Public Property L As Double = 1000
     Public Property Tipologia As Geo.ModEsecPalo = Geo.ModEsecPalo.Trivellato
+    ''' <summary>An annular enlargement AacZ down the pile, diameters AacDi and AacDe; none while AacDe is 0.</summary>
+    Public Property AacZ As Double
+    Public Property AacDi As Double
+    Public Property AacDe As Double
     Public ReadOnly Property P0 As G3dPunto Implements Geo.IGeoPalo.P0
         Get
             Return New G3dPunto(0, 0, 0)
@@ -57,17 +61,17 @@ Friend Class PaloProva
     End Function
     Public ReadOnly Property QaacNum As Integer Implements Geo.IGeoPalo.QaacNum
         Get
-            Return 0
+            Return If(AacDe > 0, 1, 0)
         End Get
     End Property
     Public Function QaacZ(i As Integer) As Double Implements Geo.IGeoPalo.QaacZ
-        Return 0
+        Return AacZ
     End Function
     Public Function QaacDi(i As Integer) As Double Implements Geo.IGeoPalo.QaacDi
-        Return 0
+        Return AacDi
     End Function
     Public Function QaacDe(i As Integer) As Double Implements Geo.IGeoPalo.QaacDe
-        Return 0
+        Return AacDe
     End Function
     Public ReadOnly Property QaatNum As Integer Implements Geo.IGeoPalo.QaatNum
         Get
@@ -185,6 +189,8 @@ Public Class GeoPaliTests
         Assert.Equal(30 + 0.6 * 10 / 1.9, Geo.NqBerezantzev(30), 9)
         Assert.Equal(0.0, Geo.NqBerezantzev(20), 9)
         Assert.Equal(500.0, Geo.NqBerezantzev(46), 9)
+        ' Kulhavy's K/K0 of a micropile spans the range CalcolaLimK gives for it, 0.75 to 1.25.
+        Assert.Equal(1.0, GeoPaloMetQsKulhavy.CalcolaK(Geo.ModEsecPalo.Micropalo, GeoPaloMetQsKulhavy.TipoCompattazione.Trascurabile, 0.5), 9)
         ' Mobilisation built from the transfer curves of the layer (clay, bored: shaft full at
         ' s/D 0.005, base at 0.3), each scaled to its capacity.
         Dim dc As GeoDatiPalo = Dati(New PaloProva())
@@ -252,6 +258,83 @@ Public Class GeoPaliTests
         Assert.True(dp.Calcola(New GeoPalo.OpzCalcolo(), New ErrAscoltaEccezione()))
         Assert.Equal({0.0, -500.0}, {dp.QcZ(dp.StQc0(0)).Coordinata, dp.QcZ(dp.StQc1(0)).Coordinata})
         Assert.Equal(-500.0, dp.QcZ(dp.StQc0(1)).Coordinata)
+    End Sub
+
+    <Fact>
+    Public Sub EnlargementInLiquefiedSoilCarriesNothing()
+        ' The clay of the Dati pile split at 5 m, the upper part liquefiable, water from the ground
+        ' down; an annular enlargement (De 120) 4 m down lies in it, the base at 10 m does not.
+        Dim st As New GeoStrPiana2d()
+        st.StrAggiungi("argilla liquefacibile", 0, 0, 0.002, 500)
+        st.StrAggiungi("argilla", 0, 0, 0.002, 1500)
+        For i As Integer = 0 To 1
+            st(i).Terra.Su(0) = 0.5
+            st(i).Terra.ClasseTerreno = New GeoClasseTerreno(GeoClasseTerreno.SUSottoGruppo.CL)
+        Next
+        st(0).Terra.Liquef = True
+        st.FalAggiungi()
+        Dim dp As New GeoDatiPalo(New PaloProva() With {.AacZ = 400, .AacDi = 60, .AacDe = 120}, st)
+        Dim opz As New GeoPalo.OpzCalcolo() With {.UsaOpzSisma = True}
+        opz.OpzSisma.LiquMetodo = Geo.MCalLiquefazione.TerreniLiquefacibili
+        opz.OpzSisma.Amaxs = 0.25 : opz.OpzSisma.Mw = 6.5
+        Assert.True(dp.Calcola(opz, New ErrAscoltaEccezione()))
+        Dim qb As New GeoPaloInsMetQb() With {.MetCoesivoAttivo = True}
+        Assert.True(GeoPalo.CalcolaPortate(dp, {qb, qb}, New GeoPaloInsMetQs() {}, Nothing, Nothing, New GeoPaloInsMetTr() {}, opz, Nothing, New ErrAscoltaEccezione()))
+        Assert.Equal(0.0, dp.Portate.QaacParz(0))
+        Dim rc As Double = (0.6 + 1) / (2 * 0.6 + 1)
+        Assert.Equal((rc * 9 * 0.5 + 0.002 * 1000) * Math.PI * 30 ^ 2, dp.Portate.Qbc, 6)
+    End Sub
+
+    <Fact>
+    Public Sub ChecksAcceptTheMethodsOwnSettings()
+        ' Generale set by confidence level derives K and delta (their assigned values set to 0),
+        ' and Ghaly's assigned angle keeps its default of 30 degrees: neither is an error.
+        Dim gen As New GeoPaloMetQsGenerale()
+        gen.Imposta(Dati(New PaloProva()), 0, Util.Scala5Valori.LivelloMedio)
+        Assert.Equal(0, gen.Controlla(New ErrAscoltaElenco()))
+        Dim gha As New GeoPaloMetRaGhaly() With {.MetFi = GeoPaloMetRaGhaly.MetodoFi.Assegnato}
+        Assert.Equal(30.0, gha.MetFi0Fi)
+        Assert.Equal(0, gha.Controlla(New ErrAscoltaElenco()))
+    End Sub
+
+    ''' <summary>The text of a report table's cell.</summary>
+    Private Shared Function Testo(c As RelTabCella) As String
+        Dim s As String = ""
+        For k As Integer = 0 To c.NumeroInlinea - 1
+            If TypeOf c.Leggi(k) Is RelTesto Then s &= DirectCast(c.Leggi(k), RelTesto).Stringa
+        Next
+        Return s
+    End Function
+
+    <Fact>
+    Public Sub ScrewPileShaftReportListsKAndK0InTheirColumns()
+        ' A screw pile in sand with two friction angles (30 and 34 degrees): the report's table has
+        ' a row for each, K = 0.7 K0 on the shaft under K and K0 = 1 - sin phi under K0.
+        Dim st As New GeoStrPiana2d()
+        st.StrAggiungi("sabbia", 0, 30, 0.0019, 2000)
+        st(0).Terra.ClasseTerreno = New GeoClasseTerreno(GeoClasseTerreno.SUSottoGruppo.SW)
+        st(0).Terra.CoeNumero = 2 : st(0).Terra.FiNumero = 2
+        st(0).Terra.Fi(1) = 34
+        Dim dp As New GeoDatiPalo(New PaloProva() With {.Tipologia = Geo.ModEsecPalo.Avvitato}, st)
+        Dim opz As New GeoPalo.OpzCalcolo()
+        Assert.True(dp.Calcola(opz, New ErrAscoltaEccezione()))
+        Dim rel As New RelEInsElementi()
+        GeoPalo.CalcolaPortate(dp, New GeoPaloInsMetQb() {}, {New GeoPaloInsMetQs() With {.MetAvvitatoAttivo = True}}, Nothing, Nothing, New GeoPaloInsMetTr() {}, opz, New GeoPalo.OpzRelazione(rel), New ErrAscoltaEccezione())
+        Dim n As Integer = 0
+        For i As Integer = 0 To rel.Numero - 1
+            Dim t As RelETabella = TryCast(rel(i), RelETabella)
+            If t Is Nothing OrElse t.LeggiInd(0).NumeroCelle <> 5 Then Continue For
+            Assert.Equal("K", Testo(t.LeggiInd(0).Leggi(2)))
+            Assert.Equal("K0", Testo(t.LeggiInd(0).Leggi(3)))
+            Assert.Equal(3, t.NumeroRighe)
+            For r As Integer = 1 To 2
+                Dim k0 As Double = 1 - Math.Sin(If(r = 1, 30, 34) * Math.PI / 180)
+                Assert.Equal(String.Format("{0:N3}", 0.7 * k0), Testo(t.LeggiInd(r).Leggi(2)))
+                Assert.Equal(String.Format("{0:N3}", k0), Testo(t.LeggiInd(r).Leggi(3)))
+            Next
+            n += 1
+        Next
+        Assert.True(n > 0)
     End Sub
 
     ''' <summary>The texts a report writes in the Greek font (Symbol), in order.</summary>
