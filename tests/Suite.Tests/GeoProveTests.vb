@@ -288,6 +288,27 @@ Public Class GeoProveTests
         Assert.Equal(u, sv.TensPressNeut(-500), 9)
         Assert.Equal(sigv - u, sv.TensSigma1v(-500), 9)
         Assert.Equal(0.0, sv.TensPressNeut(-150), 9)
+
+        ' Layers rising 1 in 10 with x: 10 m right of the centre the probe starts 1 m higher and
+        ' meets the same layers 1 m higher, the water table staying level.
+        st.StrInclinazione = Math.Atan(0.1) * 180 / Math.PI
+        Dim sx As GeoSondStrPiana2d = st.SondaggioVerticale(st.XCentrale + 1000)
+        Assert.Equal(sigv, sx.TensSigmav(-400), 9)
+        Assert.Equal(sigv - 200 * st.Falda(0).Fluido.Gw, sx.TensSigma1v(-400), 9)
+        ' Water 10 m deep under the 8 m of soil: in the water alone there is no effective
+        ' horizontal stress.
+        Dim sa As New GeoStrPiana2d()
+        sa.StrAggiungi("limo", 0, 28, 0.0018, 300)
+        sa.StrAggiungi("sabbia", 0, 34, 0.002, 500)
+        sa.FalAggiungi(1000)
+        Assert.Equal(0.0, sa.SondaggioVerticale().TensSigma1h(-900))
+
+        ' Boussinesq under a 2 x 4 rectangle loaded by q 100, 1 below the middle of a short side:
+        ' the two 1 x 4 rectangles with their corner there, each q/2pi (atan(4/sqrt18) + 4 (1/2 + 1/17) / sqrt18).
+        Dim r18 As Double = Math.Sqrt(18)
+        Dim q14 As Double = 100 / (2 * Math.PI) * (Math.Atan(4 / r18) + 4 * (1 / 2.0 + 1 / 17.0) / r18)
+        Assert.Equal(2 * q14, Geo.SigmaZAreaRettangolo(1, 4, 1, 2, 4, 100), 9)
+        Assert.Equal(2 * q14, Geo.SigmaZAreaRettangolo(4, 1, 1, 4, 2, 100), 9)
     End Sub
 
 End Class
