@@ -56,6 +56,12 @@ Public Class GeoMuriTests
         m = Muro(5000, 0)
         m(0).Coe = 0.05
         Assert.Equal(0.5 * ka * 0.002 * 500 ^ 2 - 2 * 0.05 * 500 * Math.Sqrt(ka), Spinta(m, GeoMuroSpintaCuneo.TipoSpinta.Attiva).u, 6)
+        ' The lateral pressure of a strip load q 1 from 2 to 4 m off a wall 5 m high (face at x = 1 m)
+        ' on the wall 2.5 m below it: Terzaghi's 1.27 (q/h) m² n / (m² + n²)² with m the distance
+        ' to the face over h, n = 0.5 the depth over h, integrated over m from 0.4 to 0.8.
+        Dim n As Double = 0.5
+        Dim fm As Func(Of Double, Double) = Function(x) Math.Atan(x / n) / (2 * n) - x / (2 * (x * x + n * n))
+        Assert.Equal(1.27 * n * (fm(0.8) - fm(0.4)), Geo.PressMuroCaricoNas(1, 300, 0, 1, 500, 0, 500, 100, -250), 5)
     End Sub
 
     <Fact>
