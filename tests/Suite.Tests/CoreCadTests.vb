@@ -16,7 +16,7 @@ Public Class CoreCadTests
 
     <Fact>
     Public Sub BlockOfElementsWithStylesBoundsAndMoves()
-        ' A beam drawn as the programs add elements: outline, hatched section, hole, text, dimension.
+        ' A beam drawn as the programs add elements: outline, hatched section, hole, text, dimensions.
         Dim blc As New CadBlocco
         Dim ib As ICadBlocco = blc
         ib.AggiungiSegmento(New G2dPunto(0, 0), New G2dPunto(100, 0), "asse", Color.Black, 2)
@@ -24,6 +24,7 @@ Public Class CoreCadTests
         ib.AggiungiCerchio(New G2dPunto(50, 15), 10, "foro", Color.Red)
         ib.AggiungiTesto(New G2dPunto(50, 45), "T1", 0, New G2d.Allineamento, "nome", Color.Black, 4)
         ib.AggiungiQuota(New G2dPunto(0, 40), New G2dPunto(100, 40), New G2dPunto(50, 50), Cad.TipoQuota.Orizzontale, New G2d.Allineamento, "luce", Color.Blue, 6)
+        ib.AggiungiQuotaConnessa(New G2dPunto(50, 20), New G2dPunto(50, 30), {New G2dPunto(0, 40), New G2dPunto(100, 40)}, New G2d.Allineamento, 0, "campate", Color.Blue, 7)
         Dim nido As New CadBlocco
         DirectCast(nido, ICadBlocco).AggiungiSegmento(New G2dPunto(-20, 0), New G2dPunto(0, 0), "sbalzo", Color.Black)
         blc.AggiungiBlocco(nido)
@@ -38,6 +39,7 @@ Public Class CoreCadTests
         Assert.True(blc.StileUsa(CadStile.TipologiaStile.Retino, 3))
         Assert.True(blc.StileUsa(CadStile.TipologiaStile.Tratteggio, 2))
         Assert.True(blc.StileUsa(CadStile.TipologiaStile.Quota, 6))
+        Assert.True(blc.StileUsa(CadStile.TipologiaStile.QuotaConnessa, 7))
         Assert.False(blc.StileUsa(CadStile.TipologiaStile.Retino, 5))
         Dim copia As CadBlocco = DirectCast(blc.Clone(), CadBlocco)
         blc.StileSostituisci(CadStile.TipologiaStile.Retino, 3, 5)
