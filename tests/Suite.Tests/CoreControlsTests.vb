@@ -60,6 +60,12 @@ Public Class CoreControlsTests
             num.NumVuoto = True
             Assert.Equal("", txt.Text)
             Assert.Equal(400.0, num.NumValore, 9)
+            ' A box at zero marks bad text as well.
+            num.NumVuoto = False
+            num.NumValore = 0
+            txt.Text = "3..2"
+            Assert.Equal(Color.Red, txt.ForeColor)
+            Assert.Equal(0.0, num.NumValore, 9)
         End Using
     End Sub
 
@@ -119,6 +125,40 @@ Public Class CoreControlsTests
             ed.Text = "Sestetto 2"
             Assert.Equal("Sestetto 2", gri.GriValoreStringa(1, 1))
             Assert.Equal({"1,0", "1,1"}, cambiate)
+            ' Text that is no number is refused and marked in the same way.
+            gri.GriAttivaCella(1, 0)
+            ed.Text = "2..5"
+            Assert.Equal(250.0, gri.GriValoreNumero(1, 0), 9)
+            Assert.Equal(Color.Red, ed.ForeColor)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GridPastesSpreadsheetRowsIntoItsColumns()
+        Dim gri As New CtrGriStringhe With {.Size = New Size(400, 200)}
+        Using frm As Form = Ospita(gri)
+            ' As CalveDex's bar table: a length in metres and the list "Attivo" of No and Si.
+            gri.GriImposta(2, 2, False)
+            gri.GriTitoloColonne(0).TipoDato = CtrGriStringhe.TabTipoDato.Numero
+            gri.GriTitoloColonne(0).TipoDatoGrandezza = UMisGrandezza.Lunghezza
+            gri.GriTitoloColonne(0).TipoDatoIndiceUnita = UMis.UnitaLunghezza.Metro
+            gri.GriTitoloColonne(1).TipoDato = CtrGriStringhe.TabTipoDato.ElencoStringhe
+            gri.GriTitoloColonne(1).TipoDatoElenco = New String() {"No", "Si"}
+            gri.GriValoreIndice(0, 1) = 1
+            gri.GriValoreIndice(1, 1) = 1
+            Dim cambiate As New List(Of String)
+            AddHandler gri.ISGriTextChanged, Sub(s, e) cambiate.Add(e.IRig & "," & e.ICol)
+            ' Ctrl+V in the cell editor pastes the copied rows from the active cell on.
+            Clipboard.SetText("0.3" & vbTab & "No" & vbCrLf & "0.45" & vbTab & "Si" & vbCrLf)
+            gri.GriAttivaCella(0, 0)
+            Dim ed As CtrTextBoxEx = Trova(Of CtrTextBoxEx)(gri)
+            GetType(CtrTextBoxEx).GetMethod("ProcessCmdKey", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(ed, {New Message(), Keys.Control Or Keys.V})
+            Assert.Equal(30.0, gri.GriValoreNumero(0, 0), 9)
+            Assert.Equal(45.0, gri.GriValoreNumero(1, 0), 9)
+            ' The first entry of a list is pasted like any other.
+            Assert.Equal({0, 1}, {gri.GriValoreIndice(0, 1), gri.GriValoreIndice(1, 1)})
+            Assert.Equal("No", gri.GriValoreStringa(0, 1))
+            Assert.Equal({"0,0", "0,1", "1,0", "1,1"}, cambiate)
         End Using
     End Sub
 
