@@ -93,13 +93,13 @@ Public Class CoreReportTests
         Assert.Throws(Of System.ComponentModel.LicenseException)(Function() New CadDisegno)
         Assert.Throws(Of System.ComponentModel.LicenseException)(Function() New DXFLettoreLivelli)
         Assert.Throws(Of System.ComponentModel.LicenseException)(Function() New CtrMiniCad)
-        ' Writing a DXF goes through the gated writer; the reader's file entry swallows the refusal
-        ' and leaves the data empty.
+        ' Writing and reading a DXF go through the gated writer and reader; the refused read leaves
+        ' the data as it was.
         Dim dati As New DXFDati
         Dim f As String = Path.Combine(TestRoot.Make(), "temp", "d.dxf")
         Assert.Throws(Of System.ComponentModel.LicenseException)(Sub() dati.ScriviFile(f))
         dati.AggiungiLayer(New Dxf.DXFLayer With {.Name = "A"})
-        dati.LeggiFile(f, False)
+        Assert.Throws(Of System.ComponentModel.LicenseException)(Sub() dati.LeggiFile(f, False))
         Assert.Equal(1, dati.NumeroLayer)
     End Sub
 
