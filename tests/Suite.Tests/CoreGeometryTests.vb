@@ -40,6 +40,10 @@ Public Class CoreGeometryTests
         Assert.False(sez.Contiene(New G2dPunto(125, 62)))
         sez.Antiorario = True
         Assert.Equal(1500.0, sez.Area(), 6)
+
+        ' The same rectangle as a quadrilateral, clockwise as well: the centroid is where it is.
+        Dim qua As New G2dQuadrilatero(New G2dPunto(10, 20), New G2dPunto(10, 70), New G2dPunto(40, 70), New G2dPunto(40, 20))
+        Uguale(New G2dPunto(25, 45), qua.Baricentro())
     End Sub
 
     <Fact>
@@ -138,6 +142,10 @@ Public Class CoreGeometryTests
         Uguale(New G2dPunto(4, 3), p)
         Assert.Equal(2, G2d.IntersecaArcoCerchio(G2dPunto.Zero, New G2dPunto(5, 0), New G2dPunto(-5, 0), New G2dPunto(0, 5), 10, p, q))
         Assert.Equal(0, G2d.IntersecaArchi(G2dPunto.Zero, New G2dPunto(5, 0), New G2dPunto(0, 5), New G2dPunto(20, 0), New G2dPunto(25, 0), New G2dPunto(20, 5), p, q))
+        ' The start and end angles that a DXF arc takes are measured at the arc's own centre.
+        Dim arc As New G2dArco(New G2dPunto(20, 0), New G2dPunto(25, 0), New G2dPunto(20, 5))
+        Assert.Equal(0.0, arc.AngoloIniziale, 12)
+        Assert.Equal(Math.PI / 2, arc.AngoloFinale, 12)
 
         ' Clipping to the window (0,0)-(10,10).
         Assert.Equal(2, G2d.TagliaSegmentoRett(New G2dPunto(-5, 5), New G2dPunto(15, 5), G2dPunto.Zero, New G2dPunto(10, 10), p, q))
@@ -176,6 +184,11 @@ Public Class CoreGeometryTests
         Dim r As New G2dTrasf(Math.PI / 2, 1, 0)
         Uguale(New G2dPunto(1, 0), r.Trasforma(New G2dPunto(1, 0)))
         Uguale(New G2dPunto(1, 1), r.Trasforma(New G2dPunto(2, 0)))
+        ' A turn keeps lengths such as a diameter, and its inverse turns back.
+        Assert.Equal(4.0, r.Trasforma(4.0), 12)
+        Dim indietro As New G2dTrasf
+        r.Inversa(indietro)
+        Uguale(New G2dPunto(2, 0), indietro.Trasforma(New G2dPunto(1, 1)))
         ' Vectors ignore the translation.
         Dim v As G2dVettore = New G2dTrasf(5.0, 7.0).Trasforma(New G2dVettore(1, 2))
         Assert.Equal(1.0, v.u) : Assert.Equal(2.0, v.v)
