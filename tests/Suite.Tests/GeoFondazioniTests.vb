@@ -234,9 +234,9 @@ Public Class GeoFondazioniTests
         s.ChiudiCorpo(ops)
         ' A = B' L = (2 - 2 x 0.2) x 3 = 4.8, shown rounded as the table's other numbers.
         Dim righe As String() = IO.File.ReadAllLines(txt.FileNomeCompleto)
-        Dim k As Integer = Array.FindIndex(righe, Function(r) r.StartsWith("|Caso|gR;v|qlim [daN/cm2]|A |Rd [daN]|"))
+        Dim k As Integer = Array.FindIndex(righe, Function(r) r.StartsWith("|Caso|gammaR;v|qlim [daN/cm2]|A |Rd [daN]|"))
         Assert.True(k > 0)
-        Assert.StartsWith("|1-1 | -  |373.63        |5 |", righe(k + 1))
+        Assert.StartsWith("|1-1 | -      |373.63        |5 |", righe(k + 1))
     End Sub
 
     <Fact>
