@@ -15,6 +15,9 @@ Public Class CoreReportTests
         Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
     End Sub
 
+    ''' <summary>A line with the characters that RTF and HTML reserve.</summary>
+    Private Const Riservati As String = "Dati in C:\lavori\lav001: qc < 10 MPa & Ed <= Rd"
+
     ''' <summary>The elements of a short report, as 012 Relazione builds them.</summary>
     Private Shared Function Elementi() As List(Of IRelElemento)
         Dim ele As New RelEInsElementi
@@ -29,6 +32,8 @@ Public Class CoreReportTests
         ce.Inserisci("Classe = C25/30")
         ce = New RelTabCella(rg)
         ce.Inserisci("fck = 25")
+        par = New RelEParagrafo(ele)
+        par.Inserisci(Riservati)
         Dim l As New List(Of IRelElemento)
         For i As Integer = 0 To ele.Numero - 1
             l.Add(ele.Leggi(i))
@@ -60,6 +65,11 @@ Public Class CoreReportTests
         Assert.Contains("{Luce di calcolo }{2.50}{\b\i0  ok}", t)
         Assert.Contains("Classe = C25/30", t)
         Assert.EndsWith("}", t.TrimEnd())
+        ' A backslash is escaped, so a reader takes the text as written, not as a control word.
+        Using rtb As New RichTextBox
+            rtb.Rtf = t
+            Assert.Contains(Riservati, rtb.Text)
+        End Using
 
         Dim htm As New RelScrHTML4
         htm.AvviaNuovo(Path.Combine(dir, "relh.htm"))
@@ -67,6 +77,7 @@ Public Class CoreReportTests
         t = File.ReadAllText(htm.FileNomeCompletoHTML)
         Assert.Contains("Verifica della mensola", t)
         Assert.Contains("fck = 25", t)
+        Assert.Contains("Dati in C:\lavori\lav001: qc &lt; 10 MPa &amp; Ed &lt;= Rd", t)
         Assert.EndsWith("</BODY>", t.TrimEnd())
         Assert.True(Directory.Exists(htm.FileNomeCompletoCartellaAllegati))
 
@@ -78,11 +89,12 @@ Public Class CoreReportTests
         x.Load(wml.FileNomeCompleto)
         Assert.Contains("Verifica della mensola", x.InnerText)
         Assert.Contains("Classe = C25/30", x.InnerText)
+        Assert.Contains(Riservati, x.InnerText)
 
         Dim txt As New RelScrTxtFile
         txt.AvviaNuovo(Path.Combine(dir, "relt"))
         Esegui(txt)
-        Assert.Equal({"", "VERIFICA DELLA MENSOLA", "", "Luce di calcolo 2.50 ok", "", "|Classe = C25/30|fck = 25|"},
+        Assert.Equal({"", "VERIFICA DELLA MENSOLA", "", "Luce di calcolo 2.50 ok", "", "|Classe = C25/30|fck = 25|", "", Riservati},
                      File.ReadAllLines(txt.FileNomeCompleto))
     End Sub
 
@@ -126,6 +138,28 @@ Public Class CoreReportTests
             px = logo.Width
         End Using
         Assert.Contains("\picwgoal" & Math.Round(px * 1440 / 96.0).ToString(CultureInfo.InvariantCulture), File.ReadAllText(rtf.FileNomeCompleto))
+
+        ' WordML states the size in mm in a VML style, which takes a decimal point whatever the
+        ' locale the program runs under (here the Italian one, with the decimal comma).
+        Dim wml As New RelScrWordML2003
+        wml.AvviaNuovo(Path.Combine(dir, "relimgw"))
+        s = wml
+        Thread.CurrentThread.CurrentCulture = New CultureInfo("it-IT")
+        Try
+            s.PreparaStili(New RelInsStili, ops)
+            s.ApriCorpo(ops)
+            DirectCast(img, IRelElemento).Esegui(s, New RelOpzRelazione, ops)
+            s.ChiudiCorpo(ops)
+            wml.FileSalvaEChiudi()
+        Finally
+            Thread.CurrentThread.CurrentCulture = CultureInfo.InvariantCulture
+        End Try
+        Dim x As New Xml.XmlDocument
+        x.Load(wml.FileNomeCompleto)
+        Dim stile As String = x.GetElementsByTagName("shape", "urn:schemas-microsoft-com:vml")(0).Attributes("style").Value
+        Dim m As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(stile, "^width:(\d+\.\d\d)mm;height:\d+\.\d\dmm$")
+        Assert.True(m.Success, stile)
+        Assert.Equal(px * 25.4 / 96.0, Double.Parse(m.Groups(1).Value, CultureInfo.InvariantCulture), 2)
     End Sub
 
 End Class
