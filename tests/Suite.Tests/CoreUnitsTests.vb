@@ -119,6 +119,8 @@ Public Class CoreUnitsTests
         Dim cifre As New OpzTestoNumero(OpzTestoNumero.MetodoArrotondamento.CifreSignificative, 2, 6, 0)
         Assert.Equal("123457000", TestoNumeroDaIndice(123456789.0, Dimensione.Lunghezza, TipoDimensione.Diretta, 1, cm, cifre))
         Assert.Equal("3.14159", TestoNumeroDaIndice(Math.PI, Dimensione.Lunghezza, TipoDimensione.Diretta, 1, cm, cifre))
+        ' A leading 9 keeps all six digits, not five.
+        Assert.Equal("987.654", TestoNumeroDaIndice(987.654, Dimensione.Lunghezza, TipoDimensione.Diretta, 1, cm, cifre))
         ' Steps of a power of ten in the base unit (here 0.1 cm), shown in the unit asked.
         Dim passo As New OpzTestoNumero(OpzTestoNumero.MetodoArrotondamento.UnitaBase, 2, 6, -1)
         Assert.Equal("12.4", TestoNumeroDaIndice(12.37, Dimensione.Lunghezza, TipoDimensione.Diretta, 1, cm, passo))
