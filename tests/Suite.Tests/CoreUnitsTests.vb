@@ -138,6 +138,26 @@ Public Class CoreUnitsTests
     End Sub
 
     <Fact>
+    Public Sub CatalogueFileThatFailsToLoadCanBeSavedAgain()
+        ' As the catalogues are kept (XmlFileSalvaOggetto, XmlFileApriOggetto): a file cut short,
+        ' or left empty, is refused, and the catalogue is then saved over it and read back.
+        Dim fn As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        Dim cat As New CtlStratigrafie()
+        cat.StrAggiungi("Sabbia")
+        XmlConv.XmlFileSalvaOggetto(fn, cat)
+        Dim testo As String = IO.File.ReadAllText(fn)
+        For Each resto As String In {testo.Substring(0, testo.Length \ 2), ""}
+            IO.File.WriteAllText(fn, resto)
+            Assert.ThrowsAny(Of Exception)(Sub() XmlConv.XmlFileApriOggetto(fn, New CtlStratigrafie()))
+            XmlConv.XmlFileSalvaOggetto(fn, cat)
+            Dim letto As New CtlStratigrafie()
+            XmlConv.XmlFileApriOggetto(fn, letto)
+            Assert.Equal("Sabbia", letto(0).Nome)
+        Next
+        IO.File.Delete(fn)
+    End Sub
+
+    <Fact>
     Public Sub UnitSystemsFormatQuantities()
         Dim si As UMisSistema = UMisSistema.SistemaSI
         Dim kgf As UMisSistema = UMisSistema.SistemaKgfCm
