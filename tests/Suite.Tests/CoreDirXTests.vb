@@ -58,9 +58,22 @@ Public Class CoreDirXTests
             sce.Elementi.Svuota()
             sce.Elementi.AggiungiParallelepipedo(New G3dPunto(0, 0, 0), 4, 1, 1, Color.Gray, False, True, Color.Black, DirX.EleStato.Intangibile, "trave")
             Assert.Equal(String.Empty, dx.DXCercaElementoPixel(150, 100))
+            ' The picture is cleared to the view's background colour.
+            dx.BackColor = Color.LightBlue
             Using img As Bitmap = dx.DXCreaBitmap(60, 40)
                 Assert.Equal(New Size(60, 40), img.Size)
+                Assert.Equal(Color.LightBlue.ToArgb(), img.GetPixel(30, 20).ToArgb())
             End Using
+
+            ' A support of CalveDex's beam view, a cone as wide as it is tall, fits the view whole.
+            sce.Elementi.Svuota()
+            sce.Elementi.AggiungiTroncoCono(New G3dPunto(0, 0, -1), 1, New G3dPunto(0, 0, 0), 0.1, Color.Gray, False, Color.Black, DirX.EleStato.Nessuno, "vincolo")
+            dx.DXVistaOttimizza(DirX.VistaStandard.DaSud)
+            Assert.Equal("vincolo", dx.DXCercaElementoPixel(150, 100))
+            For y As Integer = 0 To 199
+                Assert.Equal(String.Empty, dx.DXCercaElementoPixel(1, y))
+                Assert.Equal(String.Empty, dx.DXCercaElementoPixel(298, y))
+            Next
             frm.Close()
         End Using
     End Sub
