@@ -168,6 +168,11 @@ Public Class EstTests
                                     End Sub
         Dim apri As Deleg.SubStr = Sub(nf) letti.Add(File.ReadAllText(nf))
         Dim sv As New SaveFileDialog(), op As New OpenFileDialog()
+        ' The file the program starts with is saved through Save As too.
+        Using r As New Risposte(Risposte.FileScelto(sv, Path.Combine(lav, "avvio.prv")))
+            Assert.True(dp.ProgSalvaFile(sv, Sub(nf) File.WriteAllText(nf, ""), True))
+        End Using
+        Assert.Equal("avvio.prv", dp.NomeFile)
         ' The program starts with a new file, named in its language.
         Assert.True(dp.ProgNuovoFile(sv, salva, False, True))
         Assert.Equal("pv_new_file.prv", dp.NomeFile)
@@ -409,6 +414,22 @@ Public Class EstTests
         Dim altro As String = Path.Combine(root, "lavori", "lav001", "altro.pal")
         File.WriteAllLines(altro, {"IS Paratie - [ver=1.0]", "2 [mod_StratiNumero]"})
         Assert.Null(Est.FSlLeggiStratigrafie(altro, tf))
+
+        ' An IS GeoStrati file is in metres and t/m3: tops, heights and unit weights come in cm and kg/cm3.
+        Dim gst As String = Path.Combine(root, "lavori", "lav001", "strati.gst")
+        AppSalvaFile.IniziaSalvataggio(gst, "IS_GeoStrati", "19")
+        AppSalvaFile.SalvaValore("gs_nrostr", 2)
+        AppSalvaFile.SalvaValore("gs_quosup", 1.0, 0)
+        AppSalvaFile.SalvaValore("gs_quosup", -2.5, 1)
+        AppSalvaFile.SalvaValore("gs_hultst", 4.0)
+        AppSalvaFile.SalvaValore("gs_gamma", 1.9, 0)
+        AppSalvaFile.SalvaValore("gs_gamma", 2.0, 1)
+        AppSalvaFile.TerminaSalvataggio()
+        st = Est.FSlLeggiStratigrafie(gst, Est.FSlDeterminaTipoFile(gst)).Single()
+        Assert.Equal(100, st.z0, 6)
+        Assert.Equal({350.0, 400.0}, {st.Strato(0).Altezza, st.Strato(1).Altezza})
+        Assert.Equal(0.0019, st.Strato(0).Gd, 8)
+        Assert.Equal(0.002, st.Strato(1).Gd, 8)
     End Sub
 
     ''' <summary>A 3-D frame job whose site has the given design and service ag (g) and F0.</summary>
@@ -574,6 +595,19 @@ Public Class EstTests
             Assert.Equal(1, lettura.Count(Function(x) x = " - File " & Path.Combine(car, n) & "."))
             Assert.Equal(1, carichi.Count(Function(x) x.StartsWith(" - File " & Path.Combine(car, n))))
         Next
+        ' Removing a checked entry from the list leaves none of the others checked.
+        nav = New EstCtrNaviGeo() With {.Dock = DockStyle.Fill}
+        nav.NavDatiProgramma = dp
+        nav.NavOpzioni.ImpostaPredefiniti()
+        Using host As New Form(), r As New Risposte(chiudi)
+            host.Controls.Add(nav)
+            host.Show()
+            nav.NavAggiungiFile(car, False)
+            DirectCast(Campo(nav, "c_lis_cpo"), ListView).Items(0).Checked = True
+            Clic(nav, "c_fil_rim")
+            Assert.Equal(2, nav.NavFileIperFond(False).Count)
+            Assert.Empty(nav.NavFileIperFond(True))
+        End Using
     End Sub
 
     <Fact>
