@@ -71,10 +71,10 @@ Imports System.Xml
     End Function
 
     Public Shared Operator =(ByVal a As GeoCaricoUniforme, ByVal b As GeoCaricoUniforme) As Boolean
-        ' Nothing on the left always gives False, even when b is also Nothing, so Nothing <>
-        ' Nothing is True. When a is not Nothing, Equals returns False for a b that is Nothing or
-        ' of another type.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False. When a is not Nothing, Equals returns False for a b that is Nothing or of another
+        ' type.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
@@ -271,7 +271,7 @@ End Class
 
     Public Shared Operator =(ByVal a As GeoCaricoRettangolare, ByVal b As GeoCaricoRettangolare) As Boolean
         ' The same Nothing rule applies as for GeoCaricoUniforme.
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
@@ -469,7 +469,7 @@ End Class
 
     Public Shared Operator =(ByVal a As GeoCaricoNastriforme, ByVal b As GeoCaricoNastriforme) As Boolean
         ' The same Nothing rule applies as for GeoCaricoUniforme.
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 
@@ -708,7 +708,7 @@ End Class
 
     Public Shared Operator =(ByVal a As GeoCaricoNastriformeTrapezio, ByVal b As GeoCaricoNastriformeTrapezio) As Boolean
         ' The same Nothing rule applies as for GeoCaricoUniforme.
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 

@@ -930,11 +930,11 @@ Partial Public Module Geo
     End Function
 
     ''' <summary>
-    ''' A Nothing left operand returns False even when b is also Nothing. So Nothing = Nothing is
-    ''' False and Nothing &lt;&gt; Nothing is True.
+    ''' A Nothing left operand equals only a Nothing right operand, so Nothing &lt;&gt; Nothing is
+    ''' False.
     ''' </summary>
     Public Overloads Shared Operator =(a As Geo.McFondSupCapPorDren, b As Geo.McFondSupCapPorDren) As Boolean
-      If a Is Nothing Then Return False
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
     End Operator
 

@@ -186,7 +186,7 @@ Partial Public Module Geo
 
       Public Shared Operator =(ByVal a As FsAzioni, ByVal b As FsAzioni) As Boolean
          If a Is Nothing Then
-            Return False
+            Return b Is Nothing
          End If
          Return a.Equals(b)
       End Operator
@@ -451,7 +451,7 @@ Partial Public Module Geo
 
       Public Shared Operator =(ByVal a As FsTerreno, ByVal b As FsTerreno) As Boolean
          If a Is Nothing Then
-            Return False
+            Return b Is Nothing
          End If
          Return a.Equals(b)
       End Operator
@@ -808,7 +808,7 @@ Partial Public Module Geo
 
       Public Shared Operator =(ByVal a As FsProve, ByVal b As FsProve) As Boolean
          If a Is Nothing Then
-            Return False
+            Return b Is Nothing
          End If
          Return a.Equals(b)
       End Operator

@@ -203,9 +203,9 @@ Public NotInheritable Class GeoFluido
     End Function
 
     Public Overloads Shared Operator =(ByVal a As GeoFluido, ByVal b As GeoFluido) As Boolean
-        ' A left operand of Nothing always gives False, even when the right one is also
-        ' Nothing.
-        If a Is Nothing Then Return False Else Return a.Equals(b)
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
+        If a Is Nothing Then Return b Is Nothing Else Return a.Equals(b)
     End Operator
 
     Public Overloads Shared Operator <>(ByVal a As GeoFluido, ByVal b As GeoFluido) As Boolean

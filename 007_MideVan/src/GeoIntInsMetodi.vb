@@ -187,9 +187,9 @@ Public Class GeoIntInsMetodi
 
         Overloads Shared Operator =( _
           ByVal a As RisultatiSpt, ByVal b As RisultatiSpt) As Boolean
-            ' A Nothing left operand gives False even against Nothing, so Nothing <> Nothing
-            ' is True.
-            If a Is Nothing Then Return False
+            ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+            ' False.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 
@@ -468,8 +468,9 @@ Public Class GeoIntInsMetodi
 
         Overloads Shared Operator =( _
           ByVal a As RisultatiCpt, ByVal b As RisultatiCpt) As Boolean
-            ' A Nothing left operand gives False even against Nothing.
-            If a Is Nothing Then Return False
+            ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+            ' False.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 
@@ -1033,10 +1034,9 @@ Public Class GeoIntInsMetodi
 
     Overloads Shared Operator =( _
       ByVal a As GeoIntInsMetodi, ByVal b As GeoIntInsMetodi) As Boolean
-        ' A Nothing left operand gives False even when the right one is also Nothing. So
-        ' Nothing = Nothing is False and Nothing <> Nothing is True; test with Is Nothing
-        ' instead.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 

@@ -452,13 +452,13 @@ Public Module GeoInterpretazione
             Return True
         End Function
         Public Overloads Shared Operator =(ByVal a As OpzStatistica, ByVal b As OpzStatistica) As Boolean
-            ' A Nothing left operand always gives False, even when b is also Nothing. Use Is
-            ' Nothing for null tests, not "=".
-            If a Is Nothing Then Return False
+            ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+            ' False.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
         Public Overloads Shared Operator <>(ByVal a As OpzStatistica, ByVal b As OpzStatistica) As Boolean
-            ' This is the plain negation of "=", so Nothing <> Nothing is True.
+            ' This is the plain negation of "=", so Nothing <> Nothing is False.
             Return Not a = b
         End Operator
 
@@ -682,7 +682,7 @@ Public Module GeoInterpretazione
             Return True
         End Function
         Public Overloads Shared Operator =(ByVal a As OpzCalcoloSpt, ByVal b As OpzCalcoloSpt) As Boolean
-            If a Is Nothing Then Return False
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
         Public Overloads Shared Operator <>(ByVal a As OpzCalcoloSpt, ByVal b As OpzCalcoloSpt) As Boolean
@@ -811,7 +811,7 @@ Public Module GeoInterpretazione
             Return True
         End Function
         Public Overloads Shared Operator =(ByVal a As OpzCalcoloCpt, ByVal b As OpzCalcoloCpt) As Boolean
-            If a Is Nothing Then Return False
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
         Public Overloads Shared Operator <>(ByVal a As OpzCalcoloCpt, ByVal b As OpzCalcoloCpt) As Boolean
@@ -947,7 +947,7 @@ Public Module GeoInterpretazione
             Return True
         End Function
         Public Overloads Shared Operator =(ByVal a As OpzCalcolo, ByVal b As OpzCalcolo) As Boolean
-            If a Is Nothing Then Return False
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
         Public Overloads Shared Operator <>(ByVal a As OpzCalcolo, ByVal b As OpzCalcolo) As Boolean

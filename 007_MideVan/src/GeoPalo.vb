@@ -785,9 +785,9 @@ Public MustInherit Class GeoPaloMetRa
 
     Public Shared Operator =(ByVal a As GeoPaloMetRa, ByVal b As GeoPaloMetRa) As Boolean
 
-        ' A left operand of Nothing always gives False, so Nothing = Nothing is False and
-        ' Nothing <> Nothing is True.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
 
     End Operator
@@ -1114,9 +1114,9 @@ Public NotInheritable Class GeoPaloMetRaDisattivo
 
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetRaDisattivo, ByVal b As GeoPaloMetRaDisattivo) As Boolean
 
-        ' The same rule as the base operator applies: a Nothing left operand never compares
-        ' equal.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
 
     End Operator

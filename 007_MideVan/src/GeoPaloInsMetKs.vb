@@ -993,7 +993,7 @@ Public NotInheritable Class GeoPaloInsMetKs
 
   End Function
   Public Shared Operator =(ByVal a As GeoPaloInsMetKs, ByVal b As GeoPaloInsMetKs) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
   Public Shared Operator <>(ByVal a As GeoPaloInsMetKs, ByVal b As GeoPaloInsMetKs) As Boolean
@@ -1263,7 +1263,7 @@ Public NotInheritable Class GeoPaloInsMetKs
 
     End Function
     Public Shared Operator =(ByVal a As MetAttivi, ByVal b As MetAttivi) As Boolean
-      If a Is Nothing Then Return False
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As MetAttivi, ByVal b As MetAttivi) As Boolean
@@ -1461,7 +1461,7 @@ Public NotInheritable Class GeoPaloInsMetKs
 
     End Function
     Public Shared Operator =(ByVal a As MetCoefficienti, ByVal b As MetCoefficienti) As Boolean
-      If a Is Nothing Then Return False
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As MetCoefficienti, ByVal b As MetCoefficienti) As Boolean

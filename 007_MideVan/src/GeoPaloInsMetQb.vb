@@ -652,11 +652,11 @@ Public NotInheritable Class GeoPaloInsMetQb
       Return True
     End Function
     ''' <summary>
-    ''' A Nothing left operand always gives False, even when b is also Nothing, so &lt;&gt; gives
-    ''' True for two Nothing values.
+    ''' A Nothing left operand equals only a Nothing right operand, so Nothing &lt;&gt; Nothing is
+    ''' False.
     ''' </summary>
     Public Overloads Shared Operator =(ByVal a As GeoPaloInsMetQb.CurveTrasferimento, ByVal b As GeoPaloInsMetQb.CurveTrasferimento) As Boolean
-      If a Is Nothing Then Return False
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
     End Operator
     Public Overloads Shared Operator <>(ByVal a As GeoPaloInsMetQb.CurveTrasferimento, ByVal b As GeoPaloInsMetQb.CurveTrasferimento) As Boolean

@@ -911,11 +911,11 @@ Public NotInheritable Class GeoPaloInsMetQs
       Return True
     End Function
     ''' <summary>
-    ''' A Nothing left operand always gives False, even when b is also Nothing, so &lt;&gt; gives
-    ''' True for two Nothing values.
+    ''' A Nothing left operand equals only a Nothing right operand, so Nothing &lt;&gt; Nothing is
+    ''' False.
     ''' </summary>
     Public Overloads Shared Operator =(ByVal a As GeoPaloInsMetQs.CurveTrasferimento, ByVal b As GeoPaloInsMetQs.CurveTrasferimento) As Boolean
-      If a Is Nothing Then Return False
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
     End Operator
     Public Overloads Shared Operator <>(ByVal a As GeoPaloInsMetQs.CurveTrasferimento, ByVal b As GeoPaloInsMetQs.CurveTrasferimento) As Boolean
@@ -2032,11 +2032,11 @@ lblVaiA:
     Return True
   End Function
   ''' <summary>
-  ''' A Nothing left operand always gives False, even against Nothing, so &lt;&gt; gives True for
-  ''' two Nothing values.
+  ''' A Nothing left operand equals only a Nothing right operand, so Nothing &lt;&gt; Nothing is
+  ''' False.
   ''' </summary>
   Public Overloads Shared Operator =(ByVal a As GeoPaloInsMetQs, ByVal b As GeoPaloInsMetQs) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
   Public Overloads Shared Operator <>(ByVal a As GeoPaloInsMetQs, ByVal b As GeoPaloInsMetQs) As Boolean
@@ -2531,7 +2531,7 @@ lblVaiA:
       Return True
     End Function
     Public Overloads Shared Operator =(ByVal a As MetAttivi, ByVal b As MetAttivi) As Boolean
-      If a Is Nothing Then Return False
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
     End Operator
     Public Overloads Shared Operator <>(ByVal a As MetAttivi, ByVal b As MetAttivi) As Boolean
@@ -2872,7 +2872,7 @@ lblVaiA:
       Return True
     End Function
     Public Overloads Shared Operator =(ByVal a As MetCoefficienti, ByVal b As MetCoefficienti) As Boolean
-      If a Is Nothing Then Return False
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
     End Operator
     Public Overloads Shared Operator <>(ByVal a As MetCoefficienti, ByVal b As MetCoefficienti) As Boolean

@@ -705,7 +705,7 @@ Public NotInheritable Class GeoPaloInsMetRa
   ''' <param name="b">Secondo riferimento</param>
   Public Overloads Shared Operator =(ByVal a As GeoPaloInsMetRa, ByVal b As GeoPaloInsMetRa) As Boolean
     ' 
-    If (CObj(a) Is Nothing) Then Return False
+    If (CObj(a) Is Nothing) Then Return (CObj(b) Is Nothing)
     '
     Return a.Equals(b)
     '
@@ -1326,7 +1326,7 @@ Public NotInheritable Class GeoPaloInsMetRa
     ''' <param name="b">Secondo riferimento</param>
     Public Overloads Shared Operator =(ByVal a As CurveTrasferimento, ByVal b As CurveTrasferimento) As Boolean
       ' 
-      If (CObj(a) Is Nothing) Then Return False
+      If (CObj(a) Is Nothing) Then Return (CObj(b) Is Nothing)
       '
       Return a.Equals(b)
       '

@@ -1001,9 +1001,8 @@ Public NotInheritable Class GeoPaloInsMetTr
   End Function
 
   Public Shared Operator =(ByVal a As GeoPaloInsMetTr, ByVal b As GeoPaloInsMetTr) As Boolean
-    ' A Nothing on the left always gives False, even when both are Nothing, so Nothing <> Nothing
-    ' is True.
-    If a Is Nothing Then Return False
+    ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is False.
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
 
@@ -1270,8 +1269,8 @@ Public NotInheritable Class GeoPaloInsMetTr
     End Function
 
     Public Shared Operator =(ByVal a As MetAttivi, ByVal b As MetAttivi) As Boolean
-      ' A Nothing on the left always gives False, even when both are Nothing.
-      If a Is Nothing Then Return False
+      ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is False.
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
     End Operator
 
@@ -1461,8 +1460,8 @@ Public NotInheritable Class GeoPaloInsMetTr
     End Function
 
     Public Shared Operator =(ByVal a As MetCoefficienti, ByVal b As MetCoefficienti) As Boolean
-      ' A Nothing on the left always gives False, even when both are Nothing.
-      If a Is Nothing Then Return False
+      ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is False.
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
     End Operator
 

@@ -332,11 +332,11 @@ Public MustInherit Class GeoPaloMetKs
     End Function
 
     ''' <summary>
-    ''' A Nothing left operand gives False whatever b is. Otherwise the result is a.Equals(b),
-    ''' which dispatches to the subclass override.
+    ''' A Nothing left operand equals only a Nothing right operand, so Nothing &lt;&gt; Nothing is
+    ''' False. Otherwise the result is a.Equals(b), which dispatches to the subclass override.
     ''' </summary>
     Public Shared Operator =(ByVal a As GeoPaloMetKs, ByVal b As GeoPaloMetKs) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As GeoPaloMetKs, ByVal b As GeoPaloMetKs) As Boolean
@@ -603,7 +603,7 @@ Public NotInheritable Class GeoPaloMetKsDisattivo
     End Function
 
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetKsDisattivo, ByVal b As GeoPaloMetKsDisattivo) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Overloads Shared Operator <>(ByVal a As GeoPaloMetKsDisattivo, ByVal b As GeoPaloMetKsDisattivo) As Boolean
@@ -916,7 +916,7 @@ Public NotInheritable Class GeoPaloMetKsAssegnato
     End Function
 
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetKsAssegnato, ByVal b As GeoPaloMetKsAssegnato) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Overloads Shared Operator <>(ByVal a As GeoPaloMetKsAssegnato, ByVal b As GeoPaloMetKsAssegnato) As Boolean

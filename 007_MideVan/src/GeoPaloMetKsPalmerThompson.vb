@@ -488,9 +488,9 @@ Public NotInheritable Class GeoPaloMetKsPalmerThompson : Inherits GeoPaloMetKs
     End Function
 
     Public Shared Operator =(ByVal a As GeoPaloMetKsPalmerThompson, ByVal b As GeoPaloMetKsPalmerThompson) As Boolean
-        ' A Nothing left operand always gives False, even when the right operand is also
-        ' Nothing, so null tests need Is Nothing.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 

@@ -928,9 +928,9 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
     End Function
     ''' <summary>uguaglianza</summary>
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetQbProvaCPT, ByVal b As GeoPaloMetQbProvaCPT) As Boolean
-        ' With a as Nothing the result is False even when b is Nothing too, so <> gives True
-        ' for two Nothing values.
-        If CObj(a) Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
+        If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
         Return a.Equals(b)
     End Operator
     ''' <summary>diverso</summary>

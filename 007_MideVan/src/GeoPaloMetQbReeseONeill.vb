@@ -556,9 +556,9 @@ Public NotInheritable Class GeoPaloMetQbReeseONeill
     ''' <returns>vero se i due oggetti sono uguali</returns>
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetQbReeseONeill, ByVal b As GeoPaloMetQbReeseONeill) As Boolean
 
-        ' A Nothing left operand gives False, even when b is Nothing too. The <> operator then
-        ' gives True for two Nothing values.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
 
     End Operator

@@ -1173,8 +1173,8 @@ Public NotInheritable Class GeoPaloMetQbVesic
   ' (20/08/2010)
   Public Overloads Shared Operator =( _
                      ByVal a As GeoPaloMetQbVesic, ByVal b As GeoPaloMetQbVesic) As Boolean
-    ' A Nothing left operand yields False even when b is also Nothing, so <> then yields True.
-    If a Is Nothing Then Return False
+    ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is False.
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(CObj(b))
   End Operator
   Public Overloads Shared Operator <>( _

@@ -667,9 +667,10 @@ Public NotInheritable Class GeoPaloMetQsBeta
 	End Function
 
 	Public Shared Operator =(ByVal a As GeoPaloMetQsBeta, ByVal b As GeoPaloMetQsBeta) As Boolean
-		' A Nothing left side is never equal, so Nothing = Nothing is False and <> is True.
+		' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+		' False.
 		If a Is Nothing Then
-			Return False
+			Return b Is Nothing
 		End If
 		Return a.Equals(b)
 	End Operator

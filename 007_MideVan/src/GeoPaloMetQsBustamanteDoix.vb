@@ -989,10 +989,10 @@ Public NotInheritable Class GeoPaloMetQsBustamanteDoix
     End Function
 
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetQsBustamanteDoix, ByVal b As GeoPaloMetQsBustamanteDoix) As Boolean
-        ' A Nothing left operand always compares unequal, including Nothing = Nothing, so <> then
-        ' returns True.
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
         If a Is Nothing Then
-            Return False
+            Return b Is Nothing
         End If
 
         Return a.Equals(b)

@@ -974,10 +974,9 @@ Public Class GeoPaloMetQsBustamanteGianeselli
   End Function
 
   Public Overloads Shared Operator =(ByVal a As GeoPaloMetQsBustamanteGianeselli, ByVal b As GeoPaloMetQsBustamanteGianeselli) As Boolean
-    ' A Nothing left operand always compares as not equal, including when both operands are
-    ' Nothing.
+    ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is False.
     If a Is Nothing Then
-      Return False
+      Return b Is Nothing
     Else
       Return a.Equals(b)
     End If

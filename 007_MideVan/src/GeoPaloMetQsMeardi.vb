@@ -513,7 +513,7 @@ Public NotInheritable Class GeoPaloMetQsMeardi
 
   Public Overloads Shared Operator =(ByVal a As GeoPaloMetQsMeardi, ByVal b As GeoPaloMetQsMeardi) As Boolean
     If a Is Nothing Then
-      Return False
+      Return b Is Nothing
     End If
     Return a.Equals(b)
   End Operator

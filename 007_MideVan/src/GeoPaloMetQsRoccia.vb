@@ -904,7 +904,7 @@ Public NotInheritable Class GeoPaloMetQsRoccia
     ''' <returns>True se uguali</returns>
     ''' <remarks></remarks>
     Public Overloads Shared Operator =(ByVal a As GeoPaloMetQsRoccia, ByVal b As GeoPaloMetQsRoccia) As Boolean
-        If a Is Nothing Then Return False
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
 

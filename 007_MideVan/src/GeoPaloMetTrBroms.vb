@@ -565,11 +565,11 @@ Public NotInheritable Class GeoPaloMetTrBroms
     Return True
   End Function
   ''' <summary>
-  ''' A Nothing left operand gives False even when both are Nothing. It follows that &lt;&gt;
-  ''' gives True for two Nothing values.
+  ''' A Nothing left operand equals only a Nothing right operand, so Nothing &lt;&gt; Nothing is
+  ''' False.
   ''' </summary>
   Public Overloads Shared Operator =(ByVal a As GeoPaloMetTrBroms, ByVal b As GeoPaloMetTrBroms) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
   Public Overloads Shared Operator <>(ByVal a As GeoPaloMetTrBroms, ByVal b As GeoPaloMetTrBroms) As Boolean

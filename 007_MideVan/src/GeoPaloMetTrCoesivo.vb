@@ -349,8 +349,9 @@
         Return True
     End Function
     Public Shared Operator =(ByVal a As GeoPaloMetTrCoesivo, ByVal b As GeoPaloMetTrCoesivo) As Boolean
-        ' A Nothing left operand always gives False, even when b is also Nothing.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As GeoPaloMetTrCoesivo, ByVal b As GeoPaloMetTrCoesivo) As Boolean

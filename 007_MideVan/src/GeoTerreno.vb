@@ -2009,16 +2009,16 @@ Partial Public NotInheritable Class GeoTerreno
     ''' Determina se due oggetti sono uguali.
     ''' </summary>
     Public Overloads Shared Operator =(ByVal a As GeoTerreno, ByVal b As GeoTerreno) As Boolean
-        ' Is on CObj is a plain reference test, so it does not call this operator again. A Nothing
-        ' left operand always gives False, even when b is Nothing too.
-        If (CObj(a) Is Nothing) Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False. Is on CObj is a plain reference test, so it does not call this operator again.
+        If (CObj(a) Is Nothing) Then Return (CObj(b) Is Nothing)
         Return (a.Equals(CObj(b)))
     End Operator
     ''' <summary>
     ''' Determina se due oggetti sono diversi.
     ''' </summary>
     Public Overloads Shared Operator <>(ByVal a As GeoTerreno, ByVal b As GeoTerreno) As Boolean
-        ' Because this is Not (a = b), two Nothing operands give True here.
+        ' Because this is Not (a = b), two Nothing operands give False here.
         Return Not (a = b)
     End Operator
 

@@ -720,9 +720,9 @@ MinMax(ByRef emin As Double, ByRef emax As Double, _
   Public Shared Operator =(ByVal a As SDaMatDouble, ByVal b As SDaMatDouble) _
     As Boolean
 
-    ' A Nothing left operand gives False even when b is also Nothing, so Nothing = Nothing is
-    ' False and Nothing <> Nothing is True. A Nothing right operand is rejected by Equals.
-    If a Is Nothing Then Return False
+    ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is False. A
+    ' Nothing right operand is rejected by Equals.
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
 
   End Operator
@@ -1133,9 +1133,9 @@ Public Class SDaMatOggetti(Of T As {ICloneable, IXmlConvertibile, New }
   ''' </returns>
   Public Shared Operator =(ByVal a As SDaMatOggetti(Of T), _
                            ByVal b As SDaMatOggetti(Of T)) As Boolean
-    ' A Nothing left operand gives False even when b is also Nothing, so Nothing = Nothing is
-    ' False and Nothing <> Nothing is True. A Nothing right operand is rejected by Equals.
-    If a Is Nothing Then Return False
+    ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is False. A
+    ' Nothing right operand is rejected by Equals.
+    If a Is Nothing Then Return b Is Nothing
     Return a.Equals(b)
   End Operator
 

@@ -840,9 +840,8 @@ Public NotInheritable Class G2dPolilinea
 
    ''' <summary>Uguaglianza tra oggetti</summary>
    Public Shared Operator =(ByVal a As G2dPolilinea, ByVal b As G2dPolilinea) As Boolean
-      ' A Nothing left operand gives False even when b is also Nothing, so Nothing <> Nothing
-      ' is True.
-      If a Is Nothing Then Return False
+      ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is False.
+      If a Is Nothing Then Return b Is Nothing
       Return a.Equals(b)
    End Operator
 

@@ -768,10 +768,10 @@ Public NotInheritable Class G2dQuadrilatero
         Return True
     End Function
     Public Overloads Shared Operator =(ByVal a As G2dQuadrilatero, ByVal b As G2dQuadrilatero) As Boolean
-        ' A Nothing left operand gives False even when the right one is also Nothing, so <>
-        ' returns True for two Nothing values.
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
         If (CObj(a) Is Nothing) Then
-            Return False
+            Return (CObj(b) Is Nothing)
         End If
         Return a.Equals(b)
     End Operator

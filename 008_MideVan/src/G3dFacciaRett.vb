@@ -415,10 +415,10 @@ Public Class G3dFacciaRett
     End Function
 
     Public Shared Operator =(ByVal a As MideVan.G3dFacciaRett, ByVal b As MideVan.G3dFacciaRett) As Boolean
-        ' Nothing on the left always gives False, even when the right is Nothing too; so
-        ' Nothing <> Nothing is True.
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
         If a Is Nothing Then
-            Return False
+            Return b Is Nothing
         End If
         Return a.Equals(b)
     End Operator

@@ -223,10 +223,9 @@ Public NotInheritable Class G3dPolilinea
     Equals = True
   End Function
   Public Overloads Shared Operator =(ByVal a As G3dPolilinea, ByVal b As G3dPolilinea) As Boolean
-    ' A Nothing left operand gives False even when b is also Nothing, so Nothing <> Nothing is
-    ' True.
+    ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is False.
     If a Is Nothing Then
-      Return False
+      Return b Is Nothing
     End If
     Return a.Equals(b)
   End Operator

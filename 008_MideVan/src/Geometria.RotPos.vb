@@ -146,9 +146,9 @@ Public NotInheritable Class G3dRotPos
         Return True
     End Function
     Public Shared Operator =(ByVal a As G3dRotPos, ByVal b As G3dRotPos) As Boolean
-        ' A Nothing left operand always gives False, even when both sides are Nothing, so
-        ' Nothing <> Nothing is True.
-        If a Is Nothing Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
+        If a Is Nothing Then Return b Is Nothing
         Return a.Equals(b)
     End Operator
     Public Shared Operator <>(ByVal a As G3dRotPos, ByVal b As G3dRotPos) As Boolean

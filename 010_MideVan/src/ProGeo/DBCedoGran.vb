@@ -1916,10 +1916,10 @@ Public NotInheritable Class DBCedoGran
 
     Public Shared Operator =(ByVal a As DBCedoGran, ByVal b As DBCedoGran) As Boolean
 
-        ' A left operand of Nothing always yields False, even when b is also Nothing. <> is always
-        ' the negation of this.
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
         If a Is Nothing Then
-            Return False
+            Return b Is Nothing
         End If
 
         Return a.Equals(b)

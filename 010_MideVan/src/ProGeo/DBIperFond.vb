@@ -3074,10 +3074,10 @@ Namespace ProGeo
             Return True
         End Function
         Public Shared Operator =(ByVal a As DBIperFond, ByVal b As DBIperFond) As Boolean
-            ' A Nothing left operand gives False even when b is also Nothing. So Nothing = Nothing
-            ' is False and <> is True; otherwise the result comes from Equals.
+            ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+            ' False.
             If CObj(a) Is Nothing Then
-                Return False
+                Return CObj(b) Is Nothing
             End If
 
             Return a.Equals(b)

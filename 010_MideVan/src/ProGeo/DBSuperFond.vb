@@ -412,8 +412,9 @@ Public NotInheritable Class DBSuperFond
         Return True
     End Function
     Public Overloads Shared Operator =(ByVal a As DBSuperFond, ByVal b As DBSuperFond) As Boolean
-        ' Same rule as in DatiSuperFond: a Nothing left operand gives False, even against Nothing.
-        If (CType(a, Object) Is Nothing) Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
+        If (CType(a, Object) Is Nothing) Then Return (CType(b, Object) Is Nothing)
         Return a.Equals(b)
     End Operator
     Public Overloads Shared Operator <>(ByVal a As DBSuperFond, ByVal b As DBSuperFond) As Boolean

@@ -44,9 +44,9 @@ Namespace ProGeo
   ''' Uguaglianza
   ''' </summary>
   Public Shared Operator =(ByVal a As DatiCedoEdo, ByVal b As DatiCedoEdo) As Boolean
-    ' Nothing on the left always gives False, even when b is also Nothing. Nothing on the right
-    ' reaches Equals, which returns False.
-    If a Is Nothing Then Return False
+    ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is False.
+    ' Nothing on the right reaches Equals, which returns False.
+    If a Is Nothing Then Return b Is Nothing
     Return (a.Equals(CType(b, Object)))
   End Operator
   Public Shared Operator <>(ByVal a As DatiCedoEdo, ByVal b As DatiCedoEdo) As Boolean
@@ -233,7 +233,7 @@ End Class
   ''' Uguaglianza
   ''' </summary>
   Public Shared Operator =(ByVal a As DBCedoEdo, ByVal b As DBCedoEdo) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return (a.Equals(CType(b, Object)))
   End Operator
   Public Shared Operator <>(ByVal a As DBCedoEdo, ByVal b As DBCedoEdo) As Boolean

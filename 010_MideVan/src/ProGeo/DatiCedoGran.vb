@@ -183,7 +183,7 @@ Namespace ProGeo
   ''' Uguaglianza
   ''' </summary>
   Public Shared Operator =(ByVal a As DatiCedoGran, ByVal b As DatiCedoGran) As Boolean
-    If a Is Nothing Then Return False
+    If a Is Nothing Then Return b Is Nothing
     Return (a.Equals(CType(b, Object)))
   End Operator
   Public Shared Operator <>(ByVal a As DatiCedoGran, ByVal b As DatiCedoGran) As Boolean

@@ -178,9 +178,9 @@ Public NotInheritable Class DatiIperFond
    End Function
 
    Public Overloads Shared Operator = (ByVal a As DatiIperFond, ByVal b As DatiIperFond) As Boolean
-      ' Two Nothing operands compare as not equal, so <> returns True for them.
+      ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is False.
       If a Is Nothing Then
-         Return False
+         Return b Is Nothing
       Else
          Return a.Equals(b)
       End If

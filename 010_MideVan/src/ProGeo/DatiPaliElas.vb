@@ -50,7 +50,7 @@ Public NotInheritable Class DatiPaliElas
 
   ''' <summary>Determina se due oggetti sono uguali.</summary>
   Public Shared Operator =(ByVal a As DatiPaliElas, ByVal b As DatiPaliElas) As Boolean
-    If CObj(a) Is Nothing Then Return False
+    If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
     Return a.Equals(b)
   End Operator
 
@@ -228,7 +228,7 @@ Public NotInheritable Class DBPaliElas
 
   ''' <summary>Determina se due oggetti sono uguali.</summary>
   Public Shared Operator =(ByVal db1 As DBPaliElas, ByVal db2 As DBPaliElas) As Boolean
-    If CObj(db1) Is Nothing Then Return False
+    If CObj(db1) Is Nothing Then Return CObj(db2) Is Nothing
     Return db1.Equals(db2)
   End Operator
 

@@ -50,7 +50,7 @@ Public NotInheritable Class DatiPaliSol
 
   ''' <summary>Determina se due oggetti sono uguali.</summary>
   Public Shared Operator =(ByVal a As DatiPaliSol, ByVal b As DatiPaliSol) As Boolean
-    If CObj(a) Is Nothing Then Return False
+    If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
     Return a.Equals(b)
   End Operator
 
@@ -418,7 +418,7 @@ Public NotInheritable Class DBPaliSol
 
   ''' <summary>Determina se due oggetti sono uguali.</summary>
   Public Shared Operator =(ByVal db1 As DBPaliSol, ByVal db2 As DBPaliSol) As Boolean
-    If CObj(db1) Is Nothing Then Return False
+    If CObj(db1) Is Nothing Then Return CObj(db2) Is Nothing
     Return db1.Equals(db2)
   End Operator
 

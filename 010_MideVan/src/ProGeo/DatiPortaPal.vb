@@ -114,7 +114,7 @@ Public NotInheritable Class DatiPortaPal
 
   ''' <summary>Determina se due oggetti sono uguali.</summary>
   Public Shared Operator =(ByVal a As DatiPortaPal, ByVal b As DatiPortaPal) As Boolean
-    If CObj(a) Is Nothing Then Return False
+    If CObj(a) Is Nothing Then Return CObj(b) Is Nothing
     Return a.Equals(b)
   End Operator
 

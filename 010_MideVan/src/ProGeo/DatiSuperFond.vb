@@ -90,9 +90,9 @@ Public NotInheritable Class DatiSuperFond
         Return True
     End Function
     Public Overloads Shared Operator =(ByVal a As DatiSuperFond, ByVal b As DatiSuperFond) As Boolean
-        ' A Nothing left operand makes = return False even when b is also Nothing, so <> then
-        ' returns True.
-        If (CType(a, Object) Is Nothing) Then Return False
+        ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+        ' False.
+        If (CType(a, Object) Is Nothing) Then Return (CType(b, Object) Is Nothing)
         Return a.Equals(b)
     End Operator
     Public Overloads Shared Operator <>(ByVal a As DatiSuperFond, ByVal b As DatiSuperFond) As Boolean

@@ -832,9 +832,9 @@ Namespace ProGeo
         End Function
 
         Public Shared Operator =(ByVal a As DBPortaPal, ByVal b As DBPortaPal) As Boolean
-            ' A Nothing left operand always compares unequal, so Nothing = Nothing is False and
-            ' Nothing <> Nothing is True.
-            If a Is Nothing Then Return False
+            ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+            ' False.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 
@@ -892,7 +892,7 @@ Namespace ProGeo
         End Function
 
         Public Shared Operator =(ByVal a As DatiSpintaMuro, ByVal b As DatiSpintaMuro) As Boolean
-            If a Is Nothing Then Return False
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 
@@ -1077,8 +1077,9 @@ Namespace ProGeo
         End Function
 
         Public Shared Operator =(ByVal a As DBSpintaMuro, ByVal b As DBSpintaMuro) As Boolean
-            ' As in DBPortaPal, a Nothing left operand always compares unequal.
-            If a Is Nothing Then Return False
+            ' A Nothing left operand equals only a Nothing right operand, so Nothing <> Nothing is
+            ' False.
+            If a Is Nothing Then Return b Is Nothing
             Return a.Equals(b)
         End Operator
 
