@@ -224,6 +224,16 @@ Public Module DirX
         m.M44 = mtr.Mat(3, 3)
     End Sub
 
+    ''' <summary>
+    ''' Lunghezza media dei tre assi trasformati dalla matrice: il fattore di scala di un raggio,
+    ''' che una rotazione lascia invariato.
+    ''' </summary>
+    Public Function ScalaMediaAssi(ByVal m As Microsoft.DirectX.Matrix) As Single
+        Return (New Microsoft.DirectX.Vector3(m.M11, m.M12, m.M13).Length() + _
+                New Microsoft.DirectX.Vector3(m.M21, m.M22, m.M23).Length() + _
+                New Microsoft.DirectX.Vector3(m.M31, m.M32, m.M33).Length()) / 3.0F
+    End Function
+
 #End Region
 
 #Region "Funzioni per la manipolazione del puntatore del mouse"

@@ -229,9 +229,7 @@ Friend NotInheritable Class DirXElePolilinea
       c = Vector3.TransformCoordinate(m_scc, opzd.TrasfD3D)
       ' Radius scaled by the mean length of the transformed axes; a uniform scale of 3 gives (3 + 3 + 3)
       ' / 3 = 3, tripling it.
-      r = m_scr * (New Vector3(opzd.TrasfD3D.M11, opzd.TrasfD3D.M12, opzd.TrasfD3D.M13).Length() + _
-                   New Vector3(opzd.TrasfD3D.M21, opzd.TrasfD3D.M22, opzd.TrasfD3D.M23).Length() + _
-                   New Vector3(opzd.TrasfD3D.M31, opzd.TrasfD3D.M32, opzd.TrasfD3D.M33).Length()) / 3
+      r = m_scr * ScalaMediaAssi(opzd.TrasfD3D)
 
     Else
 

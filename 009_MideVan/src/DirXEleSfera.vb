@@ -141,9 +141,7 @@ Friend NotInheritable Class DirXEleSfera
     c = Vector3.TransformCoordinate(New Vector3, mm)
 
     ' scala il raggio
-    r = System.Convert.ToSingle(m_r) * (New Vector3(mm.M11, mm.M12, mm.M13).Length() + _
-                                        New Vector3(mm.M21, mm.M22, mm.M23).Length() + _
-                                        New Vector3(mm.M31, mm.M32, mm.M33).Length()) / 3.0F
+    r = System.Convert.ToSingle(m_r) * ScalaMediaAssi(mm)
 
   End Sub
 

@@ -368,9 +368,7 @@ Public MustInherit Class DirXElementoMesh
         ' The radius is scaled by the mean length of the three transformed axes of the world
         ' matrix. With a uniform scale of 2 the axes are 2, 2, 2 long, so a local radius of 5
         ' becomes 5·6/3 = 10; a rotation leaves it unchanged.
-        r = (m_scr * (New Vector3(mm.M11, mm.M12, mm.M13).Length() + _
-                      New Vector3(mm.M21, mm.M22, mm.M23).Length() + _
-                      New Vector3(mm.M31, mm.M32, mm.M33).Length())) / 3.0F
+        r = m_scr * ScalaMediaAssi(mm)
     End Sub
     Public Overrides Sub EliminaRisorse()
         MyBase.EliminaRisorse()
@@ -1109,9 +1107,7 @@ Friend NotInheritable Class DirXEleFileX
         ' The centre and radius are moved into world space the same way as in
         ' SferaCircoscritta below.
         scm = Vector3.TransformCoordinate(m_scc, mw)                        '  Sfera circoscritta centro
-        rm = (m_scr * (New Vector3(mw.M11, mw.M12, mw.M13).Length() + _
-                       New Vector3(mw.M21, mw.M22, mw.M23).Length() + _
-                       New Vector3(mw.M31, mw.M32, mw.M33).Length())) / 3.0F     '  Sfera circoscritta raggio
+        rm = m_scr * ScalaMediaAssi(mw)     '  Sfera circoscritta raggio
         ' Only the bounding sphere is tested here, not the triangles. On a hit the returned
         ' point is the sphere centre, not a point on the surface. The ray is used as given, in
         ' world coordinates, because the sphere centre and radius were moved into world space
@@ -1131,9 +1127,7 @@ Friend NotInheritable Class DirXEleFileX
         mm = MeshCreaMatriceMondo(opzd)
         '
         c = Vector3.TransformCoordinate(m_scc, mm)
-        r = (m_scr * (New Vector3(mm.M11, mm.M12, mm.M13).Length() + _
-                      New Vector3(mm.M21, mm.M22, mm.M23).Length() + _
-                      New Vector3(mm.M31, mm.M32, mm.M33).Length())) / 3.0F
+        r = m_scr * ScalaMediaAssi(mm)
     End Sub
     Public Overrides Sub EliminaRisorse()
         MyBase.EliminaRisorse()
