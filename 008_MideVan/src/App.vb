@@ -1287,12 +1287,8 @@ Public Module App
                     If xtr.NodeType = XmlNodeType.Element AndAlso xtr.LocalName = "Categoria" Then
                         ' The name attribute must be in the XmlNsURICalrara namespace. A Categoria
                         ' without it stops the whole save with an exception.
-                        If Not xtr.MoveToAttribute("nome", XmlNsURICalrara) Then
-                            XmlConv.XmlFileSalvaChiudi(xtw)
-                            xtr.Close()
-                            IO.File.Delete(fntmp)
+                        If Not xtr.MoveToAttribute("nome", XmlNsURICalrara) Then _
                             Throw New ErrXmlConvAttributoMancanteException("Categoria", "nome")
-                        End If
 
                         ' Only the category with the same name is rewritten, in its original
                         ' position. Its old content is dropped by Skip, and all other categories

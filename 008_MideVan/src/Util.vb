@@ -140,8 +140,6 @@ Public Module Util
 		m_sf.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
 		Try
 			m_sf.Serialize(m_fs, o)
-		Catch ex As Exception
-			Throw
 		Finally
 			m_fs.Close()
 		End Try
@@ -168,8 +166,6 @@ Public Module Util
 		m_bf.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
 		Try
 			m_bf.Serialize(m_fs, o)
-		Catch ex As Exception
-			Throw
 		Finally
 			m_fs.Close()
 		End Try
@@ -451,7 +447,6 @@ Public Module Util
 	Public Sub ParseCoppiaDouble(ByVal s As String, ByVal ns As System.Globalization.NumberStyles, ByVal fp As IFormatProvider, ByRef r1 As Double, ByRef r2 As Double)
 		If (s Is Nothing) Then Throw New ArgumentNullException
 		If (s.Length < 3) Then Throw New FormatException
-		Dim ci As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
 		Dim sep As String = System.Globalization.NumberFormatInfo.GetInstance(fp).NumberGroupSeparator
 		Dim i As Integer = s.IndexOf(sep)
 		If (i < 0) Then Throw New FormatException
@@ -483,7 +478,6 @@ Public Module Util
 	Public Sub ParseTernaDouble(ByVal s As String, ByVal ns As System.Globalization.NumberStyles, ByVal fp As IFormatProvider, ByRef r1 As Double, ByRef r2 As Double, ByRef r3 As Double)
 		If (s Is Nothing) Then Throw New ArgumentNullException
 		If (s.Length < 3) Then Throw New FormatException
-		Dim ci As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
 		Dim sep As String = System.Globalization.NumberFormatInfo.GetInstance(fp).NumberGroupSeparator
 		Dim i As Integer = s.IndexOf(sep)
 		If (i < 0) Then Throw New FormatException
