@@ -174,6 +174,7 @@ scrivi:
             ' Seleziona i nuovi elementi
             c_cpt.CtlSeleziona(m_cp.CptNumero - psl.Length, m_cp.CptNumero - 1, True)
         End If
+        fog.Dispose()
 
 
     End Sub
