@@ -59,6 +59,7 @@ Public Class EstFrmCtlProveCptAggiungi
             m_cartel = Value
             m_eventoff = True
             m_cp = CtlCarica()
+            MyClass.c_bt_ok.Enabled = Not (m_cp Is Nothing OrElse m_ps Is Nothing)
 
             CtrAggiornaElenco(True)
 
@@ -161,13 +162,14 @@ Public Class EstFrmCtlProveCptAggiungi
         End If
 
         Dim cp As CtlProveCpt = Nothing
-        ' If reading fails, the error is shown and the catalogue object is still returned, not
-        ' Nothing.
+        ' If reading fails, the error is shown and Nothing is returned, so an incomplete catalogue
+        ' is never saved.
         Try
             cp = New CtlProveCpt
             CtlLeggi(CtlProveCptNome, m_cartel, cp)
         Catch ex As Exception
             MessageBox.Show(ex.Message, m_titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            cp = Nothing
         End Try
         Return cp
     End Function
@@ -237,12 +239,18 @@ Public Class EstFrmCtlProveCptAggiungi
             CType(m_ps, CtlElemento).CtlNumeroScelte = 0
             CType(m_ps, CtlElemento).CtlDataUltimaScelta = DateTime.MinValue
 
+            Dim pd As Integer = m_cp.CptPredefinita
             m_cp.CptAggiungi(m_ps)
             ' The default becomes the last index after the add.
             If MyClass.c_pred.Checked Then m_cp.CptPredefinita = m_cp.CptNumero - 1
 
-            ' If saving fails, the dialog stays open instead of closing with OK.
-            If Not CtlSalva(m_cp) Then Return
+            ' If saving fails, the added test and the default are undone and the dialog stays
+            ' open instead of closing with OK.
+            If Not CtlSalva(m_cp) Then
+                m_cp.CptElimina(m_cp.CptNumero - 1)
+                m_cp.CptPredefinita = pd
+                Return
+            End If
         ElseIf MyClass.c_rb1.Checked AndAlso MyClass.c_cata.SelectedIndex >= 0 AndAlso MyClass.c_cata.SelectedIndex < m_cp.CptNumero Then
             ' The overwritten test's name, selection count and last-selected date carry over, so
             ' its history is kept.
@@ -258,6 +266,9 @@ Public Class EstFrmCtlProveCptAggiungi
             If MyClass.c_pred.Checked Then m_cp.CptPredefinita = MyClass.c_cata.SelectedIndex
 
             If Not CtlSalva(m_cp) Then Return
+        Else
+            MessageBox.Show("Nessuna prova CPT selezionata nel catalogo", m_titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End If
 
         MyClass.DialogResult = Windows.Forms.DialogResult.OK
