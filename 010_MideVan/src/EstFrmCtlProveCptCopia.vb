@@ -411,8 +411,13 @@ Partial Public Class EstFrmCtlProveCptCopia
             r = c_cptp.SelectedRows(0).Index
         End If
 
+        Dim idx(c_cptp.SelectedRows.Count - 1) As Integer
         For j As Integer = 0 To c_cptp.SelectedRows.Count - 1
-            m_cpp.CptElimina(c_cptp.SelectedRows(j).Index)
+            idx(j) = c_cptp.SelectedRows(j).Index
+        Next
+        Array.Sort(idx)
+        For j As Integer = idx.Length - 1 To 0 Step -1
+            m_cpp.CptElimina(idx(j))
         Next
         m_eventoff = True
         CtrAggiornaPrincipale()
@@ -541,8 +546,13 @@ Partial Public Class EstFrmCtlProveCptCopia
         If c_cpts.SelectedRows.Count > 0 Then
             r = c_cpts.SelectedRows(0).Index
         End If
+        Dim idx(c_cpts.SelectedRows.Count - 1) As Integer
         For j As Integer = 0 To c_cpts.SelectedRows.Count - 1
-            m_cps.CptElimina(c_cpts.SelectedRows(j).Index)
+            idx(j) = c_cpts.SelectedRows(j).Index
+        Next
+        Array.Sort(idx)
+        For j As Integer = idx.Length - 1 To 0 Step -1
+            m_cps.CptElimina(idx(j))
         Next
         m_eventoff = True
         CtrAggiornaSecondario()
