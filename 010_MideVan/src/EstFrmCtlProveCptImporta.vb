@@ -260,7 +260,11 @@ Public Class EstFrmCtlProveCptImporta
          dd = Directory.GetDirectories(cr)
          For Each di In dd
             If msg_dir.MsgAvanzamento.CancellazioneRichiesta Then Exit Sub
-            EseguiElencoFileCartella(di, msg_dir)
+            Try
+               EseguiElencoFileCartella(di, msg_dir)
+            Catch ex As UnauthorizedAccessException
+               msg_dir.MsgAscoltatore.Messaggio(String.Format("Cartella {0} non accessibile: {1}", di, ex.Message), Msg.TipoMessaggio.Avviso)
+            End Try
          Next
       End If
    End Sub

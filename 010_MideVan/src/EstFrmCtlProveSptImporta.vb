@@ -344,7 +344,11 @@ Public Class EstFrmCtlProveSptImporta
             Dim ds() As String = IO.Directory.GetDirectories(cr)
             For Each d As String In ds
                 If (msg_dir.MsgAvanzamento.CancellazioneRichiesta) Then Return
-                EseguiElencoFileCartella(d, msg_dir)
+                Try
+                    EseguiElencoFileCartella(d, msg_dir)
+                Catch ex As UnauthorizedAccessException
+                    msg_dir.MsgAscoltatore.Messaggio(String.Format("Cartella {0} non accessibile: {1}", d, ex.Message), Msg.TipoMessaggio.Avviso)
+                End Try
             Next
         End If
 

@@ -289,7 +289,7 @@ Friend Class EstFrmCtlStratigrafieImporta
             End If
 
         Catch ex As Exception
-            ' Any exception, for example from an unreadable subfolder, ends the whole search. The
+            ' Any exception, for example from an unreadable work folder, ends the whole search. The
             ' files read before it stay in m_ef.
             msg_dir.MsgAscoltatore.Messaggio(ex.Message, Msg.TipoMessaggio.Errore)
         End Try
@@ -318,7 +318,11 @@ Friend Class EstFrmCtlStratigrafieImporta
             cl = IO.Directory.GetDirectories(cr)
             For Each s As String In cl
                 If msg_dir.MsgAvanzamento.CancellazioneRichiesta Then Exit Sub
-                EseguiElencoFileCartella(s, msg_dir)
+                Try
+                    EseguiElencoFileCartella(s, msg_dir)
+                Catch ex As UnauthorizedAccessException
+                    msg_dir.MsgAscoltatore.Messaggio(String.Format("Cartella {0} non accessibile: {1}", s, ex.Message), Msg.TipoMessaggio.Avviso)
+                End Try
             Next
         End If
 

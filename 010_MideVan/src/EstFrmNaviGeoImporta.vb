@@ -114,7 +114,11 @@ Public Class EstFrmNaviGeoImporta
         If sotcar Then
             For Each sc As String In IO.Directory.GetDirectories(car)
                 If ies.MsgAvanzamento.CancellazioneRichiesta Then Exit Sub
-                RicercaElencoFile(sc, ies, ef, True)
+                Try
+                    RicercaElencoFile(sc, ies, ef, True)
+                Catch ex As UnauthorizedAccessException
+                    ies.MsgAscoltatore.Messaggio(String.Format("Cartella {0} non accessibile: {1}", sc, ex.Message), Msg.TipoMessaggio.Avviso)
+                End Try
             Next
         End If
     End Sub
