@@ -140,6 +140,7 @@ Public Class EstFrmCtlProveCptSeleziona
     Private Sub c_bt_ok_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_bt_ok.Click
         If m_eventoff Then Exit Sub
         Dim ind As Integer = c_cpt.CtlProvaCptSelezionata
+        If ind < 0 Then Exit Sub
         ' Counters change in memory first; if saving fails the dialog still closes with OK and the
         ' file keeps the old values.
         c_cpt.CtlDati.ProvaCpt(ind).CtlNumeroScelte += 1
