@@ -134,7 +134,7 @@ Public Class EstFrmCtlProveSpt
     End Sub
 
     Private Sub c_spt_imp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_spt_imp.Click
-        If m_eventoff Then Exit Sub
+        If m_eventoff OrElse m_cp Is Nothing Then Exit Sub
         Dim dialg As New EstFrmCtlProveSptImporta()
         dialg.CtlCartellaRicerca = m_carimp
         If dialg.ShowDialog() = Windows.Forms.DialogResult.OK Then
@@ -147,6 +147,7 @@ Public Class EstFrmCtlProveSpt
             ' rows: with 10 existing and 3 imported, rows 10 to 12 are selected.
             c_spt.CtlSeleziona(m_cp.SptNumero - prove.Length, m_cp.SptNumero - 1, True)
         End If
+        dialg.Dispose()
     End Sub
     Private Sub c_spt_spr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_spt_spr.Click
         If m_eventoff Then Exit Sub
