@@ -50,6 +50,7 @@ Public Class EstFrmCtlProveSptAggiungi
                 m_cartel = value
                 m_eventoff = True
                 m_cp = CtlCarica()
+                c_bt_ok.Enabled = ((Not m_cp Is Nothing) AndAlso (Not m_ps Is Nothing))
                 CtrAggiornaElenco(True)
                 Me.Text = "Aggiungi prova SPT - " & CtlTitolo()
                 m_eventoff = False
@@ -138,8 +139,8 @@ Public Class EstFrmCtlProveSptAggiungi
     End Function
 
     Private Function CtlCarica() As CtlProveSpt
-        ' Returns Nothing when the file is missing. On a read error the message is shown and the
-        ' instance made before the read is still returned.
+        ' Returns Nothing when the file is missing. On a read error the message is shown and
+        ' Nothing is returned.
         If String.IsNullOrEmpty(m_cartel) OrElse Not IO.Directory.Exists(m_cartel) OrElse Not IO.File.Exists(Est.CtlNomeFile(Est.CtlProveSptNome, m_cartel)) Then
             Return Nothing
         End If
@@ -149,6 +150,7 @@ Public Class EstFrmCtlProveSptAggiungi
             Est.CtlLeggi(Est.CtlProveSptNome, m_cartel, cp)
         Catch ex As Exception
             MessageBox.Show(ex.Message, m_titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            cp = Nothing
         End Try
         Return cp
     End Function
@@ -210,14 +212,18 @@ Public Class EstFrmCtlProveSptAggiungi
             ' A new entry starts with no choices and Date.MinValue as its last-choice date.
             m_ps.CtlNumeroScelte = 0
             m_ps.CtlDataUltimaScelta = Date.MinValue
+            Dim pd As Integer = m_cp.SptPredefinita
             m_cp.SptAggiungi(m_ps)
             If c_pred.Checked Then
                 ' SptAggiungi appends, so after adding, the new test is the last index. This must
                 ' follow the add.
                 m_cp.SptPredefinita = m_cp.SptNumero - 1
             End If
-            ' If the save fails, the dialog stays open without a DialogResult.
+            ' If the save fails, the added test and the default are undone and the dialog stays
+            ' open without a DialogResult.
             If Not CtlSalva(m_cp) Then
+                m_cp.SptElimina(m_cp.SptNumero - 1)
+                m_cp.SptPredefinita = pd
                 Exit Sub
             End If
         ElseIf c_rb1.Checked Then
@@ -237,6 +243,9 @@ Public Class EstFrmCtlProveSptAggiungi
                 If Not CtlSalva(m_cp) Then
                     Exit Sub
                 End If
+            Else
+                MessageBox.Show("Nessuna prova SPT selezionata nel catalogo", m_titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
             End If
         End If
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
