@@ -359,8 +359,13 @@ Public Class EstFrmCtlProveSptCopia
         ' selects index 3.
         Dim icback As Integer = -1
         If c_sptp.SelectedRows.Count > 0 Then icback = c_sptp.SelectedRows(0).Index
+        Dim ids(c_sptp.SelectedRows.Count - 1) As Integer
         For i As Integer = 0 To c_sptp.SelectedRows.Count - 1
-            m_cpp.SptElimina(c_sptp.SelectedRows(i).Index)
+            ids(i) = c_sptp.SelectedRows(i).Index
+        Next
+        Array.Sort(ids)
+        For i As Integer = ids.Length - 1 To 0 Step -1
+            m_cpp.SptElimina(ids(i))
         Next
         m_eventoff = True
         CtrAggiornaPrincipale()
@@ -446,8 +451,13 @@ Public Class EstFrmCtlProveSptCopia
         If m_cps Is Nothing Then Exit Sub
         Dim icback As Integer = -1
         If c_spts.SelectedRows.Count > 0 Then icback = c_spts.SelectedRows(0).Index
+        Dim ids(c_spts.SelectedRows.Count - 1) As Integer
         For i As Integer = 0 To c_spts.SelectedRows.Count - 1
-            m_cps.SptElimina(c_spts.SelectedRows(i).Index)
+            ids(i) = c_spts.SelectedRows(i).Index
+        Next
+        Array.Sort(ids)
+        For i As Integer = ids.Length - 1 To 0 Step -1
+            m_cps.SptElimina(ids(i))
         Next
         m_eventoff = True
         CtrAggiornaSecondario()
