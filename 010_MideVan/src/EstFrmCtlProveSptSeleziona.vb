@@ -164,6 +164,7 @@ Public Class EstFrmCtlProveSptSeleziona
 
         Dim i_prova As Integer = c_spt.CtlProvaSptSelezionata
 
+        If i_prova < 0 Then Exit Sub
         m_cp.ProvaSpt(i_prova).CtlNumeroScelte = m_cp.ProvaSpt(i_prova).CtlNumeroScelte + 1
         m_cp.ProvaSpt(i_prova).CtlDataUltimaScelta = Date.Now
         ' A save error is only shown; the dialog still closes with OK and the in-memory count and
