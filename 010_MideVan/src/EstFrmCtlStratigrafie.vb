@@ -134,6 +134,7 @@ Public Class EstFrmCtlStratigrafie
             ' to 7.
             c_str.CtlSeleziona(m_cs.StrNumero - strlis.Length, m_cs.StrNumero - 1, True)
         End If
+        strdlg.Dispose()
     End Sub
     Private Sub c_str_rel_Click(sender As System.Object, e As System.EventArgs) Handles c_str_rel.Click
         If m_eventoff Then Exit Sub
