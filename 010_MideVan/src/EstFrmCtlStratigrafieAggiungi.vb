@@ -53,6 +53,7 @@ Public Class EstFrmCtlStratigrafieAggiungi
                 m_cartel = Value
                 m_eventoff = True
                 m_cs = CtlCarica()
+                c_bt_ok.Enabled = If(m_cs Is Nothing OrElse m_st Is Nothing, False, True)
                 CtrAggiornaElenco(True)
                 Me.Text = "Aggiungi stratigrafia - " & CtlTitolo()
                 m_eventoff = False
@@ -159,6 +160,7 @@ Public Class EstFrmCtlStratigrafieAggiungi
             Call Est.CtlLeggi(Est.CtlStratigrafieNome, m_cartel, cs)
         Catch ex As Exception
             MessageBox.Show(ex.Message, m_titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            cs = Nothing
         End Try
         Return cs
     End Function
@@ -220,11 +222,17 @@ Public Class EstFrmCtlStratigrafieAggiungi
             ' A new entry starts with no selection history.
             CType(m_st, CtlElemento).CtlNumeroScelte = 0
             CType(m_st, CtlElemento).CtlDataUltimaScelta = DateTime.MinValue
+            Dim pd As Integer = m_cs.StrPredefinita
             Call m_cs.StrAggiungi(m_st)
             ' The default is set to the last index. With 4 entries after adding, that is index 3.
             If c_pred.Checked Then m_cs.StrPredefinita = m_cs.StrNumero - 1
-            ' If saving fails, the dialog stays open and no DialogResult is set.
-            If Not CtlSalva(m_cs) Then Return
+            ' If saving fails, the added entry and the default are undone, the dialog stays open
+            ' and no DialogResult is set.
+            If Not CtlSalva(m_cs) Then
+                m_cs.StrElimina(m_cs.StrNumero - 1)
+                m_cs.StrPredefinita = pd
+                Return
+            End If
         ElseIf c_rb1.Checked Then
             If c_cata.SelectedIndex >= 0 AndAlso c_cata.SelectedIndex < m_cs.StrNumero Then
                 m_st.Nome = m_cs.Stratigrafia(c_cata.SelectedIndex).Nome
@@ -238,6 +246,9 @@ Public Class EstFrmCtlStratigrafieAggiungi
                 m_cs.StrElimina(c_cata.SelectedIndex + 1)
                 If c_pred.Checked Then m_cs.StrPredefinita = c_cata.SelectedIndex
                 If Not CtlSalva(m_cs) Then Return
+            Else
+                MessageBox.Show("Nessuna stratigrafia selezionata nel catalogo", m_titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return
             End If
         End If
 
