@@ -378,8 +378,13 @@ Public Class EstFrmCtlStratigrafieCopia
         ' Remembers the first selected index so that the selection stays near the same place after
         ' deletion.
         If c_strp.SelectedRows.Count > 0 Then ir = c_strp.SelectedRows(0).Index
+        Dim idx(c_strp.SelectedRows.Count - 1) As Integer
         For i As Integer = 0 To c_strp.SelectedRows.Count - 1
-            m_csp.StrElimina(c_strp.SelectedRows(i).Index)
+            idx(i) = c_strp.SelectedRows(i).Index
+        Next
+        Array.Sort(idx)
+        For i As Integer = idx.Length - 1 To 0 Step -1
+            m_csp.StrElimina(idx(i))
         Next
         m_eventoff = True
         CtrAggiornaPrincipale()
@@ -473,8 +478,13 @@ Public Class EstFrmCtlStratigrafieCopia
         Dim ir As Integer = -1
         ' Same reselection rule as deleting from the primary list.
         If c_strs.SelectedRows.Count > 0 Then ir = c_strs.SelectedRows(0).Index
+        Dim idx(c_strs.SelectedRows.Count - 1) As Integer
         For i As Integer = 0 To c_strs.SelectedRows.Count - 1
-            m_css.StrElimina(c_strs.SelectedRows(i).Index)
+            idx(i) = c_strs.SelectedRows(i).Index
+        Next
+        Array.Sort(idx)
+        For i As Integer = idx.Length - 1 To 0 Step -1
+            m_css.StrElimina(idx(i))
         Next
         m_eventoff = True
         CtrAggiornaSecondario()
