@@ -239,6 +239,10 @@ Errore:
 
         ' Selezione corrente
         i = c_str.CtlStratigrafiaSelezionata
+        If (i < 0) Then
+            MessageBox.Show("Occorre selezionare una stratigrafia.", m_titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Exit Sub
+        End If
         cs = c_str.CtlDati.Stratigrafia(i)
 
         ' Aumenta il numero di scelte 
