@@ -512,6 +512,7 @@ Public Class EstFrmPrineraNTC08ParSpe
                     m_sle_tc = Math.Round(p_frmdolsp.SpeSLEDati.Tc, 4)
                 End If
             End If
+            p_frmdolsp.Dispose()
 
         Catch ex As Exception
             MessageBox.Show("Errore: " & ex.Message, m_titprg, MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -629,6 +629,7 @@ Public Class EstFrmPrineraNTC18ParSpe
                     m_sle_tc = Math.Round(routecommand.SpeSLEDati.Tc, 4)
                 End If
             End If
+            routecommand.Dispose()
         Catch ex As Exception
             MessageBox.Show("Errore: " & ex.Message, m_titprg, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
