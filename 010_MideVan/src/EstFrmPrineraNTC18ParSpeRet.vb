@@ -296,6 +296,9 @@ Public Class EstFrmPrineraNTC18ParSpeRet
         End If
         ln = ln.Trim()
         Dim i As Integer = ln.IndexOf(" "c)
+        If (i < 0) Then
+            Return False
+        End If
         Dim slat As String = ln.Substring(0, i)
         If (Not Double.TryParse(slat, Globalization.NumberStyles.Number, fp, lat)) Then
             Return False
@@ -303,6 +306,9 @@ Public Class EstFrmPrineraNTC18ParSpeRet
         ln = ln.Substring(i, ln.Length - i)
         ln = ln.Trim()
         i = ln.IndexOf(" "c)
+        If (i < 0) Then
+            Return False
+        End If
         Dim slon As String = ln.Substring(0, i)
         If (Not Double.TryParse(slon, Globalization.NumberStyles.Number, fp, lon)) Then
             Return False
