@@ -331,8 +331,8 @@ Public Class EstFrmPrineraVincoli
 
     Private Sub c_gen_sx_ISNumTextChanging(ByVal sender As Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_gen_sx.ISNumTextChanging
         If m_eventoff Then Return
-        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
         e.ConsentiModifica = True
+        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
     End Sub
 
 
@@ -343,8 +343,8 @@ Public Class EstFrmPrineraVincoli
 
     Private Sub c_gen_sy_ISNumTextChanging(ByVal sender As Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_gen_sy.ISNumTextChanging
         If m_eventoff Then Return
-        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
         e.ConsentiModifica = True
+        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
     End Sub
 
 
@@ -355,8 +355,8 @@ Public Class EstFrmPrineraVincoli
 
     Private Sub c_gen_sz_ISNumTextChanging(ByVal sender As Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_gen_sz.ISNumTextChanging
         If m_eventoff Then Return
-        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
         e.ConsentiModifica = True
+        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
     End Sub
 
 
@@ -367,8 +367,8 @@ Public Class EstFrmPrineraVincoli
 
     Private Sub c_gen_rx_ISNumTextChanging(ByVal sender As Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_gen_rx.ISNumTextChanging
         If m_eventoff Then Return
-        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
         e.ConsentiModifica = True
+        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
     End Sub
 
 
@@ -379,8 +379,8 @@ Public Class EstFrmPrineraVincoli
 
     Private Sub c_gen_ry_ISNumTextChanging(ByVal sender As Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_gen_ry.ISNumTextChanging
         If m_eventoff Then Return
-        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
         e.ConsentiModifica = True
+        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
     End Sub
 
 
@@ -391,8 +391,8 @@ Public Class EstFrmPrineraVincoli
 
     Private Sub c_gen_rz_ISNumTextChanging(ByVal sender As Object, ByVal e As CtrNumero.ISNumTextChangingEventArgs) Handles c_gen_rz.ISNumTextChanging
         If m_eventoff Then Return
-        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
         e.ConsentiModifica = True
+        If e.ValoreNuovo < 0 Then e.ConsentiModifica = False
     End Sub
 
 
