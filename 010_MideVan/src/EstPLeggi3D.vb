@@ -810,6 +810,7 @@ Partial Public Module EstPLeggi3D
     For ia As Integer = prprast To pruast
       Dim na As Integer = lst.m3d_conast(ia) ' nome asta
       Dim pa As Integer = EstPLeggi3D.AltelinCercaAstaDaNome(na, lst)
+      If pa < 0 Then Continue For
       Dim pn0 As Integer = -1
       Dim pn1 As Integer = -1
       AltelinCercaNodiAsta(pa, lst, pn0, pn1)
@@ -855,6 +856,7 @@ Partial Public Module EstPLeggi3D
     For ig As Integer = prprgus To pruggus
       Dim ng As Integer = lst.m3d_gumnom(ig) ' nome guscio
       Dim pg As Integer = EstPLeggi3D.AltelinCercaGuscioDaNome(ng, lst)
+      If pg < 0 Then Continue For
       Dim pn0 As Integer = -1
       Dim pn1 As Integer = -1
       Dim pn2 As Integer = -1
