@@ -11,6 +11,7 @@ Public Module EstXna
         Dim hklm As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(keypath)
         If (Not hklm Is Nothing) Then
             Dim subk As String() = hklm.GetSubKeyNames()
+            hklm.Close()
             For Each k As String In subk
                 If k = "v4.0" Then
                     Return True
@@ -24,6 +25,7 @@ Public Module EstXna
 
             If (Not hklm Is Nothing) Then
                 Dim subk As String() = hklm.GetSubKeyNames()
+                hklm.Close()
 
                 For Each k As String In subk
                     If k.Contains("v4.0") Then
