@@ -20,7 +20,7 @@ Namespace Plinti
         B = 2
         C = 3
         D = 4
-        E = 4
+        E = 5
     End Enum
 
     Private m_Sisma_NTC_Ttipo As SismaCatSuoloNTC18  'Indicatore numerico categoria sottosuolo
