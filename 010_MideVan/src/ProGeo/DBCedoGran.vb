@@ -1142,7 +1142,7 @@ Public NotInheritable Class DBCedoGran
         ' IEEERemainder against 180 folds the orientation angle, so two directions half a turn
         ' apart give the same value. At 90, b and h are swapped and b becomes the horizontal
         ' width; at 30 they are kept.
-        Dim angolo_rett As Double = Math.IEEERemainder(Math.Abs(angolo_camp), 180.0F)
+        Dim angolo_rett As Double = Math.Abs(Math.IEEERemainder(Math.Abs(angolo_camp), 180.0F))
         If angolo_rett >= 45.0F AndAlso angolo_rett <= 135.0F Then
             Scambia(b, h)
         End If

@@ -1386,7 +1386,7 @@ Namespace ProGeo
             ' The section is turned when the bar's orientation gives a remainder between 45 and
             ' 135. With ang = 60 the remainder is 60 and width and height are exchanged; with ang
             ' = 30 they are kept.
-            dori = Math.IEEERemainder(Math.Abs(ang), 180.0)
+            dori = Math.Abs(Math.IEEERemainder(Math.Abs(ang), 180.0))
 
             If (dori >= 45) AndAlso (dori <= 135) Then
                 Gen.Scambia(lx, lv)

@@ -225,7 +225,7 @@ Public NotInheritable Class DBSuperFond
 
         Dim gradi_ori As Double = leg_orientamenti.angolo_ori(leg_struttur.m3d_punori(istr_iast))
         Dim gradi As Double = Math.Abs(gradi_ori)
-        Dim der_ang As Double = Math.IEEERemainder(gradi, 180.0)
+        Dim der_ang As Double = Math.Abs(Math.IEEERemainder(gradi, 180.0))
         ' A rotation near 90 degrees about the bar axis swaps width and height; e.g. 60 degrees
         ' swaps them, 30 does not.
         If (der_ang >= 45.0) AndAlso (der_ang <= 135.0) Then
