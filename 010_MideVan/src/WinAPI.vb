@@ -126,8 +126,11 @@ Public Module WinAPI
                         Dim hWinRes As IntPtr = SetClipboardData(14, mfCopyHandle)
                         ' Counts as success only when SetClipboardData hands back the same handle.
                         res = hWinRes.Equals(mfCopyHandle)
-                        CloseClipboard()
                     End If
+                    CloseClipboard()
+                End If
+                If Not res Then
+                    DeleteEnhMetaFile(mfCopyHandle)
                 End If
             End If
             DeleteEnhMetaFile(mfDataHandle)
@@ -147,7 +150,7 @@ Public Module WinAPI
         ' Returns Nothing when the clipboard cannot be opened or holds no enhanced metafile.
         If OpenClipboard(hWnd) Then
             If IsClipboardFormatAvailable(14) <> 0 Then
-                hemf = GetClipboardData(14)
+                hemf = CopyEnhMetaFile(GetClipboardData(14), New IntPtr(0))
                 ' The Metafile is built while the clipboard is still open, because the clipboard's
                 ' handle is meant for use only until CloseClipboard.
                 mf = New System.Drawing.Imaging.Metafile(hemf, True)
