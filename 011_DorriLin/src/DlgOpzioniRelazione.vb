@@ -58,6 +58,7 @@ Public Class DlgOpzioniRelazione
         intFont = c_s2.Items.IndexOf(g_dp.ParGlo(1).ParString(2))
         If intFont >= 0 Then c_s2.SelectedIndex = intFont
         c_s2.EndUpdate()
+        InstalledFontCollection1.Dispose()
 
     End Sub
     Private Sub ParScrivi()
@@ -106,6 +107,10 @@ Public Class DlgOpzioniRelazione
         g_dp.ParGlo(1).Copia(m_p1)
         DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
+    End Sub
+
+    Private Sub DlgOpzioniRelazione_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If DialogResult <> Windows.Forms.DialogResult.OK Then g_dp.ParGlo(1).Copia(m_p1)
     End Sub
 
 End Class
