@@ -636,8 +636,9 @@ Partial Public Class IperFondForm
         Try
 
             ' mostra form
-            Dim form As New DlgOpzioniRelazione()
-            form.ShowDialog(Me)
+            Using form As New DlgOpzioniRelazione()
+                form.ShowDialog(Me)
+            End Using
 
         Catch ex As Exception
 
