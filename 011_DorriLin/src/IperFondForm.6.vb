@@ -478,7 +478,7 @@ Partial Public Class IperFondForm
         Select Case e.ICol
             Case 1 'tipo del terreno
                 Try
-                    Dim dlg As New DlgTipoTerreno
+                    Using dlg As New DlgTipoTerreno
                     ' The type, soil class and rock class are written back only on OK. Cancel
                     ' leaves the row as it was.
                     dlg.TerTipo = m_db.Modello.Dati.StrTipo(e.IRig)
@@ -489,6 +489,7 @@ Partial Public Class IperFondForm
                         m_db.Modello.Dati.StrClasseTerreno(e.IRig) = dlg.TerClasseTerreno
                         m_db.Modello.Dati.StrClasseRoccia(e.IRig) = dlg.TerClasseRoccia
                     End If
+                    End Using
                 Catch ex As Exception
                     MessageBox.Show(ex.Message, g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
@@ -501,7 +502,7 @@ Partial Public Class IperFondForm
         Select Case e.ICol
             Case 1 'tipo del terreno
                 Try
-                    Dim dlg As New DlgTipoTerreno
+                    Using dlg As New DlgTipoTerreno
                     dlg.TerTipo = m_db.Modello.Dati.StrTipo(e.IRig)
                     dlg.TerClasseTerreno = m_db.Modello.Dati.StrClasseTerreno(e.IRig)
                     dlg.TerClasseRoccia = m_db.Modello.Dati.StrClasseRoccia(e.IRig)
@@ -510,6 +511,7 @@ Partial Public Class IperFondForm
                         m_db.Modello.Dati.StrClasseTerreno(e.IRig) = dlg.TerClasseTerreno
                         m_db.Modello.Dati.StrClasseRoccia(e.IRig) = dlg.TerClasseRoccia
                     End If
+                    End Using
                 Catch ex As Exception
                     MessageBox.Show(ex.Message, g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
