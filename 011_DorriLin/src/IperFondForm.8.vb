@@ -682,6 +682,7 @@ Partial Public Class IperFondForm
         Else
             gsx.DrawString(txt, e.Font, System.Drawing.SystemBrushes.WindowText, rca, frm)
         End If
+        frm.Dispose()
     End Sub
 
 #End Region
