@@ -889,7 +889,7 @@ Module Modulo1_mns
             G2d.IntersecaSegmentoRetta(fm2_polVertFrPrc(0), fm2_polVertFrPrc(1), pc, New G2dVettore(0, 1), p2)
             ' Dividing by cos(angm) turns the clearance across the sloped bar into the vertical
             ' shift that keeps it.
-            p2 = p2.Traslato(0, (-fm1_phi / 2 - so1_phi / 2) / Math.Cos(angm))
+            p2 = p2.Traslato(0, (-fm1_phi / 2 - sv1_phi / 2) / Math.Cos(angm))
 
 
             If Not gm1_MensDoppia Then
