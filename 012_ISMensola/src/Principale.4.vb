@@ -406,6 +406,8 @@ Partial Public Class Principale
     End Sub
     Private Sub c_sing_S2_ISNumTextChanging(ByVal sender As Object, ByVal e As MideVan.CtrNumero.ISNumTextChangingEventArgs) Handles c_S2.ISNumTextChanging
 
+        If m_DisattivaEvento Then Exit Sub
+
         ' S2 may be 0 but must stay below 200.
         If e.ValoreNuovo >= 0 And e.ValoreNuovo < 200 Then
             e.ConsentiModifica = True
