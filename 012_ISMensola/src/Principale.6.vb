@@ -295,6 +295,7 @@ Partial Public Class Principale
             ' If translation returns Nothing, the load cases are left unchanged.
             If Not stringhe Is Nothing Then
                 cr1_NumSes = nrig
+                clc_verTOT = False
                 For i As Integer = 0 To cr1_NumSes - 1
                     ' Double.Parse throws on non-numeric text. The exception reaches
                     ' Button2_Click, which shows the error message.
@@ -309,6 +310,7 @@ Partial Public Class Principale
             stringhe = CtrGri_carichi.GriTraduciValoriStringhe(stringhe)
             If Not stringhe Is Nothing Then
                 cr1_NumSes = nrig
+                clc_verTOT = False
                 For i As Integer = 0 To cr1_NumSes - 1
                     cr1_Fed(i) = Double.Parse(stringhe(i, 0))
                     cr1_Hed(i) = Double.Parse(stringhe(i, 1))
