@@ -382,9 +382,11 @@ Public Class Proponi
                     If Not VerifPerMaxAfp() Then
                         pr2_fp_Afp = fp_Afp         ' forzo il risultato maggiore per non farlo ricalcolare dopo
                         lb_fp_afp.BackColor = Color.LightSalmon
-                        ' Leaves the whole routine, not just the loops: the stirrup searches, the
-                        ' problem label and AssegnaValoriVerificatiPR2 are skipped, so the pr2
-                        ' number, diameter and pitches keep whatever they held before this run.
+                        ' Leaves the whole routine, not just the loops: the stirrup searches are
+                        ' skipped, so the proposal carries the stirrup values set before the
+                        ' searches, and the problem label is shown.
+                        lb_problemi.Visible = True
+                        AssegnaValoriVerificatiPR2(pr_fm1_num, pr_fm1_phi, pr_so1_pas, pr_so1_phi, pr_sv1_presente, pr_sv1_pas, pr_sv1_phi)
                         Return
                     Else
                         If Not VerifIntfAfp() Then
@@ -513,7 +515,7 @@ Public Class Proponi
 
 
     Public Function VerificaPercMinime() As Boolean
-        If Not (VerifPerMinAfp(0) And VerifPerMinAso(0) And VerifPerMinAsv(0)) Then Return True
+        If Not (VerifPerMinAfp(0) And VerifPerMinAso(0) And VerifPerMinAsv(0)) Then Return False
         Return True
 
     End Function
