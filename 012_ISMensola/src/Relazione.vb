@@ -71,6 +71,7 @@ Module Relazione
         ' the whole image. For example, 650 px at 96 dpi gives 25.4 * 650 / 96 ≈ 172 mm, close to
         ' the 171 mm default.
         DisegnaIntestazione(gr, (25.4F * lar / gr.DpiX))
+        gr.Dispose()
         bmp.Save(nf, fmt)
         bmp.Dispose()
     End Sub
@@ -170,6 +171,7 @@ Module Relazione
         img = LogoOmniaPiccolo()
         Disegni.DisegnaImmagineCentrata(g, img, r3)
         img.Dispose()
+        pn.Dispose()
 
         pn = New Drawing.Pen(Drawing.Color.Black, 0.2F)
         g.DrawRectangle(pn, r3.Left, r3.Top, r3.Width, r3.Height)
@@ -669,6 +671,7 @@ Module Relazione
         nfDis = System.IO.Path.GetTempFileName()
         img = Img_Norma()
         img.Save(nfDis, Drawing.Imaging.ImageFormat.Jpeg)
+        img.Dispose()
         im1 = New omnia.RelEImmagine(nfDis, omnia.RelImmagine.RelImgFormato.jpg, rl)
 
         epr = New omnia.RelEParagrafo(rl)
@@ -938,7 +941,7 @@ Module Relazione
                     epr.Inserisci("  (" & Math.Round(clc_so_Aa, 1).ToString & " >= " & Math.Round(0.25 * clc_fm_Aa, 1).ToString & ")", s6c)
                     epr.Inserisci("  Verificato", s5c)
                 Else
-                    epr.Inserisci("  (" & Math.Round(clc_so_Aa, 1).ToString & " >= " & Math.Round(0.25 * clc_fm_Aa, 1).ToString & ")", s6c)
+                    epr.Inserisci("  (" & Math.Round(clc_so_Aa, 1).ToString & " >= " & Math.Round(0.25 * clc_fm_Aa, 1).ToString & ")", s6p)
                     epr.Inserisci("  Non Verificato", s5p)
                 End If
 
@@ -1512,6 +1515,7 @@ Module Relazione
         Disegni.DisegnaCarichi(xd, False, 0, False)
         Dim img As Drawing.Image = omnia.Cad.ImmagineBitmap(xd, 500)
         img.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        img.Dispose()
     End Sub
 
     ''' <summary>
@@ -1529,6 +1533,7 @@ Module Relazione
         Verifica.Forze(xd, cr1_Fed(ind), cr1_Hed(ind), ind)
         Dim img As Drawing.Image = omnia.Cad.ImmagineBitmap(xd, 300)
         img.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        img.Dispose()
     End Sub
 
     Public Sub Img_FerroPrincipale(ByVal nf As String)
@@ -1537,6 +1542,7 @@ Module Relazione
         Disegni.DIsegnaFerroPrincipale(xd, Disegni.Tipo_Riempimento_ferri.Colore)
         Dim img As Drawing.Image = omnia.Cad.ImmagineBitmap(xd, 150)
         img.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        img.Dispose()
     End Sub
 
     Public Sub Img_StaffeOrizz(ByVal nf As String)
@@ -1545,6 +1551,7 @@ Module Relazione
         Disegni.DIsegnaStaffeOrizz(xd, Disegni.Tipo_Riempimento_ferri.Colore)
         Dim img As Drawing.Image = omnia.Cad.ImmagineBitmap(xd, 150)
         img.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        img.Dispose()
     End Sub
 
     Public Sub Img_StaffeVert(ByVal nf As String)
@@ -1553,6 +1560,7 @@ Module Relazione
         Disegni.DIsegnaStaffeVert(xd, Disegni.Tipo_Riempimento_ferri.Colore)
         Dim img As Drawing.Image = omnia.Cad.ImmagineBitmap(xd, 150)
         img.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        img.Dispose()
     End Sub
 
     ''' <summary>
