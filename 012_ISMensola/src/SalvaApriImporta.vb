@@ -193,7 +193,7 @@ Module SalvaApriImporta
                 Case "mt1_cls_alfacc_ntc08" : mt1_cls_alfacc = tmpId.ValoreDouble
                 Case "mt1_cls_taurd_ntc08" : mt1_cls_taurd = tmpId.ValoreDouble
 
-                Case "mt1_cls_epsilonC2_p_ntc08" : mt1_cls_epsilonC2 = tmpId.ValoreDouble
+                Case "mt1_cls_epsilonC2_p_ntc08", "mt1_cls_epsilonC_ntc08" : mt1_cls_epsilonC2 = tmpId.ValoreDouble
                 Case "mt1_cls_epsilonCu2_ntc08" : mt1_cls_epsilonCu2 = tmpId.ValoreDouble
 
                 ' The value stored under the old steel key is not read. The steel data are set
@@ -209,8 +209,8 @@ Module SalvaApriImporta
                 Case "mt1_acc_gammaS_ntc08" : mt1_acc_gammaS = tmpId.ValoreDouble
                 Case "mt1_acc_epsilonYD_ntc08" : mt1_acc_epsilonYD = tmpId.ValoreDouble
                 Case "mt1_acc_epsilonUD_ntc08" : mt1_acc_epsilonUD = tmpId.ValoreDouble
-                Case "mt1_acc_fyd" : mt1_acc_fyd = tmpId.ValoreDouble
-                Case "mt1_acc_fud" : mt1_acc_fud = tmpId.ValoreDouble
+                Case "mt1_acc_fyd", "mt1_acc_fyd_ntc08" : mt1_acc_fyd = tmpId.ValoreDouble
+                Case "mt1_acc_fud", "mt1_acc_fud_ntc08" : mt1_acc_fud = tmpId.ValoreDouble
 
                 Case "dg1_descprg" : dg1_descprg = tmpId.Valore
                 Case "dg1_commit" : dg1_commit = tmpId.Valore
