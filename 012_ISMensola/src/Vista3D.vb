@@ -398,12 +398,13 @@ Public Class Vista3D
             Me.Button10.BackColor = f.ColColore
 
         End If
+        f.Dispose()
     End Sub
 
     Private Sub SalvaImmagineToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SalvaImmagineToolStripMenuItem.Click
         Me.SaveFileDialog1.Filter = "File Mensola (*.jpg )|*.jpg|Tutti i file (*.*)|*.*"
         Me.SaveFileDialog1.FilterIndex = 1
-        Me.SaveFileDialog1.DefaultExt = "mns"
+        Me.SaveFileDialog1.DefaultExt = "jpg"
         ' If the dialog is cancelled, no image is written.
         If Me.SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Me.c_dirX.XnaSalvaScreenshotJpg(Me.SaveFileDialog1.FileName)
