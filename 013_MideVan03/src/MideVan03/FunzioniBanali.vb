@@ -127,7 +127,7 @@ Public Module FunzioniBanali
                             fin = i + 1
                         End If
                     Next i
-                    If riga.Trim <> "" Then
+                    If riga.Trim <> "" And iii > 0 Then
                         dato = riga.Substring(iii - 1, fin - iii + 1).Trim
                     Else
                         dato = String.Empty
