@@ -489,8 +489,8 @@ Namespace QuasaRix
             If messaggi IsNot Nothing Then
                 messaggi.Messaggio(dirimp & Path.DirectorySeparatorChar &
                                    "dirlav errato o mancante.", titoloprog, TipoMessaggio.Errore)
-                Return False
             End If
+            Return False
         End Try
         dirlav = dirlav.Trim
 
@@ -500,8 +500,8 @@ Namespace QuasaRix
             If messaggi IsNot Nothing Then
                 messaggi.Messaggio(dirimp & Path.DirectorySeparatorChar &
                                    "dirlav errato o mancante.", titoloprog, TipoMessaggio.Errore)
-                Return False
             End If
+            Return False
         End If
         If Not dirlav.EndsWith(Path.DirectorySeparatorChar) Then
             dirlav = dirlav & Path.DirectorySeparatorChar
@@ -513,6 +513,7 @@ Namespace QuasaRix
                 messaggi.Messaggio("Il direttorio dei lavori deve terminare con < ..." &
                                      Path.DirectorySeparatorChar & "lavori >.", titoloprog, TipoMessaggio.Errore)
             End If
+            Return False
         End If
         Try
             mysr = File.OpenText(dirimp & Path.DirectorySeparatorChar & "lavoro")
@@ -523,8 +524,8 @@ Namespace QuasaRix
             If messaggi IsNot Nothing Then
                 messaggi.Messaggio(dirimp & Path.DirectorySeparatorChar &
                                    "lavoro errato o mancante.", titoloprog, TipoMessaggio.Errore)
-                Return False
             End If
+            Return False
         End Try
         lavoro = lavoro.Trim
 
@@ -532,8 +533,8 @@ Namespace QuasaRix
             If messaggi IsNot Nothing Then
                 messaggi.Messaggio(dirimp & Path.DirectorySeparatorChar &
                                    "lavoro errato o mancante.", titoloprog, TipoMessaggio.Errore)
-                Return False
             End If
+            Return False
         End If
         ' dirlav ends with a separator here, so the result is the full job path, for example
         ' "c:\suite\lavori\" & "primo_" gives "c:\suite\lavori\primo_".
