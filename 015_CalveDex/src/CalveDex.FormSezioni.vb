@@ -292,6 +292,23 @@ Partial Public Class FormSezioni
                 g_db.co2_t2_mba1 = c_gc_mba0.NumValore
         End Select
 
+        'reimposta i dati del cap in opera
+        g_db.se3_reimposta_ca_in_opera(False)
+
+        For N As Integer = 0 To g_db.se2_nro - 1
+
+            'aggiustamento dimensione verticale
+            g_db.se3_sezione_limiti(N, String.Empty, "", 0)
+
+        Next
+
+        'lancia un aggiornamento
+        m_DisattivaEvento = True
+        Me.CtrAggiorna()
+        Me.CtrDisegnaCad(True)
+        c_lstsez.Invalidate()
+        m_DisattivaEvento = False
+
     End Sub
 
     Private Sub c_gc_bi_ISNumTextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_gc_bi.ISNumTextChanged
