@@ -170,7 +170,7 @@ Friend Class PrxDiagSoll
         Next
 
         'se trovato il punto di distanza massima 
-        If pdsv > 0 Then
+        If pdsv >= 0 Then
             'etichetta a quella distanza
             p = CadPuntoDiagSoll(m_pdgr(ind), m_tsol, pdsv, p0t, p1t, dginv, sca, dmin, dmax, False)
             Return p
@@ -1073,7 +1073,7 @@ Friend Class PrxDiagRes
                 ' which keeps the scale free of a zero divisor.
                 diagSegmVuoto = New G2dSegmento
                 diagSegmVuoto.p0 = New G2dPunto(m_db.so2_progre(0), pmin.y + 0.5 * m_ald)
-                diagSegmVuoto.p1 = New G2dPunto(m_db.so2_progre(m_db.ve2_nropro - 1), pmin.y + 0.5 * m_ald)
+                diagSegmVuoto.p1 = New G2dPunto(m_db.so2_progre(m_db.so2_nropro - 1), pmin.y + 0.5 * m_ald)
                 Call Cad.DisegnaSegmento(dis, diagSegmVuoto,
                                          tr_rf, tr_fd,
                                          col2, sds, opzd)
