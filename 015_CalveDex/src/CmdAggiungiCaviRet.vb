@@ -58,9 +58,9 @@ Friend Class CmdAggiungiCaviRet
             Return False
         End Try
 
-        ' A zero count, or counts of opposite sign, make the product non-positive and are
+        ' A zero or negative count in either direction is
         ' rejected.
-        If Me.m_nz * Me.m_ny <= 0 Then Return False
+        If Me.m_nz <= 0 OrElse Me.m_ny <= 0 Then Return False
         '
         Return True
 

@@ -825,7 +825,7 @@ Partial Friend Class DBTravPrec
 
     Friend Function cv3_aggiungi_cavi_rettangolo_(ByVal nz As Integer, ByVal ny As Integer, ByVal z0 As Double, ByVal y0 As Double, ByVal z1 As Double, ByVal y1 As Double, ByVal ptcav As Integer, ByVal pgua As Integer) As Integer
 
-        If nz * ny <= 0 Then Return 0
+        If nz <= 0 OrElse ny <= 0 Then Return 0
 
         Dim ncavi As Integer = 0
         For iy As Integer = 0 To ny - 1
