@@ -953,7 +953,7 @@ Partial Module Pino
         a = 0
         For i1 = 0 To g_db.fr2_nrofer - 1
             If g_db.fr2_attivo(i1) = 1 Then
-                If vb1_progressivaDentroIntervallo_(xpro, prodov, g_db.fr2_Xfe1(i1), g_db.fr2_Xfe2(i1)) = 1 Then
+                If vb1_progressivaDentroIntervallo_(xpro, prodov, Math.Min(g_db.fr2_Xfe1(i1), g_db.fr2_Xfe2(i1)), Math.Max(g_db.fr2_Xfe1(i1), g_db.fr2_Xfe2(i1))) = 1 Then
                     ypunfe = fr3_Yfer_(i1, xpro)
                     If ypunfe > ymin - 0.000001 And ypunfe < ymax + 0.000001 Then
                         a = a + vb1_area_cerchio_(g_db.fr2_Dfer(i1))

@@ -57,7 +57,7 @@ Partial Module Pino
                 ' Only active bars count. Bars outside the beam are included only once the cast is
                 ' present at this step.
                 If g_db.fr2_attivo(j) = 1 And (g_db.fr2_posi(j) = PosizioneFerro.Trave Or Getto = 1) Then
-                    If vb1_progressivaDentroIntervallo_(g_db.ve2_progre(pr), g_db.ve2_prodov(pr), g_db.fr2_Xfe1(j), g_db.fr2_Xfe2(j)) = 1 Then
+                    If vb1_progressivaDentroIntervallo_(g_db.ve2_progre(pr), g_db.ve2_prodov(pr), Math.Min(g_db.fr2_Xfe1(j), g_db.fr2_Xfe2(j)), Math.Max(g_db.fr2_Xfe1(j), g_db.fr2_Xfe2(j))) = 1 Then
                         punfer = agg_indice(.nrofer_ec2, .EC2003, "PFD: numero ferri.", ritorno) : If ritorno = 0 Then Return
                         .zfer_ec2(punfer) = fr3_Zfer_(j, g_db.ve2_progre(pr))
                         .yfer_ec2(punfer) = fr3_Yfer_(j, g_db.ve2_progre(pr))
@@ -460,7 +460,7 @@ Partial Module Pino
 
         For i = 0 To g_db.fr2_nrofer - 1
             If g_db.fr2_attivo(i) = 1 And (g_db.fr2_posi(i) = PosizioneFerro.Trave Or Getto = 1) Then
-                If vb1_progressivaDentroIntervallo_(Xtra, 0, g_db.fr2_Xfe1(i), g_db.fr2_Xfe2(i)) = 1 Then
+                If vb1_progressivaDentroIntervallo_(Xtra, 0, Math.Min(g_db.fr2_Xfe1(i), g_db.fr2_Xfe2(i)), Math.Max(g_db.fr2_Xfe1(i), g_db.fr2_Xfe2(i))) = 1 Then
                     AreaFer = vb1_area_cerchio_(g_db.fr2_Dfer(i))
                     Yb = fr3_Yfer_(i, Xtra)
                     ' Bars add area·(Omog - 1) because the concrete area already covers the space
