@@ -545,10 +545,8 @@ Partial Friend Class DBTravPrec
             Me.cs2_molcd(inddes, i) = Me.cs2_molcd(indori, i)
         Next
         Me.cs2_pstep(inddes) = Me.cs2_pstep(indori)
-        For i As Integer = 0 To Me.sp2_numero - 1
-            For j As Integer = 0 To 15
-                Me.cd2_pundgr(inddes, i, j) = Me.cd2_pundgr(indori, i, j)
-            Next
+        For j As Integer = 0 To 15
+            Me.cs2_pundgr(inddes, j) = Me.cs2_pundgr(indori, j)
         Next
 
     End Sub
