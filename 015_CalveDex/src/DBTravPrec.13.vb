@@ -335,19 +335,19 @@ Partial Friend Class DBTravPrec
                     pcasmin = j
                     pcasmax = j
                     ' The first matching case seeds both extremes with its own result, including 0
-                    ' and -1 when it has no diagrams.
+                    ' and -1 when it has no diagrams; the next case with diagrams then replaces them.
                     Call so3_minmax_caso_aut(j, tsol, ppro, dmin, dmax, pdgrmin, pdgrmax)
                     primolet = True
                 Else
                     Call so3_minmax_caso_aut(j, tsol, ppro, dglmin, dglmax, pglmin, pglmax)
                     ' Strict comparisons keep the earliest case on ties, so pcasmin and pdgrmin
                     ' refer to the first case that reached the value.
-                    If dglmin < dmin Then
+                    If (pglmin >= 0) AndAlso (pdgrmin < 0 OrElse dglmin < dmin) Then
                         dmin = dglmin
                         pcasmin = j
                         pdgrmin = pglmin
                     End If
-                    If dglmax > dmax Then
+                    If (pglmax >= 0) AndAlso (pdgrmax < 0 OrElse dglmax > dmax) Then
                         dmax = dglmax
                         pcasmax = j
                         pdgrmax = pglmax
@@ -385,12 +385,12 @@ Partial Friend Class DBTravPrec
                     primolet = True
                 Else
                     Call so3_minmax_caso_aut(j, tsol, x, prodov, dglmin, dglmax, pglmin, pglmax)
-                    If dglmin < dmin Then
+                    If (pglmin >= 0) AndAlso (pdgrmin < 0 OrElse dglmin < dmin) Then
                         dmin = dglmin
                         pcasmin = j
                         pdgrmin = pglmin
                     End If
-                    If dglmax > dmax Then
+                    If (pglmax >= 0) AndAlso (pdgrmax < 0 OrElse dglmax > dmax) Then
                         dmax = dglmax
                         pcasmax = j
                         pdgrmax = pglmax
