@@ -784,9 +784,9 @@ Partial Class DBTravPrec
                                      vrdSS As Double, vrdCS As Double, vrdSP As Double, _
                                      ByRef rsus_neg As Double, ByRef rsus_pos As Double, _
                                      ByVal controllainterfaccia As Integer, ByVal vrdIN As Double) As Integer
-        ' The check for NaN does not include vrdIN.
+        ' The check for NaN includes vrdIN only when the interface is taken into account.
         If Double.IsNaN(vsmin) OrElse Double.IsNaN(vsmax) OrElse Double.IsNaN(vrdSS) OrElse Double.IsNaN(vrdCS) OrElse _
-           Double.IsNaN(vrdSP) Then Return -1
+           Double.IsNaN(vrdSP) OrElse (controllainterfaccia = 1 AndAlso Double.IsNaN(vrdIN)) Then Return -1
 
         '---
         'sol:Vy, SU
