@@ -723,6 +723,7 @@ Partial Class DBTravPrec
                 lelprog.Add(ip) : lelabbr.Add("(1)")
                 flgret = True
             End If
+            If stts < 0 Then Continue For
             'progressive estremi sp e sn
             If (idxr1 < 0) OrElse (msmin < sctr1) Then idxr1 = ip : sctr1 = msmin
             ' idxr < 0 seeds each extreme from the first section. This avoids needing an initial

@@ -108,6 +108,7 @@ Partial Friend Class DBTravPrec
             ' s2 receives the minimum and s1 the maximum acting shear. Nothing is passed for
             ' vrdTeta, so the angle result is discarded.
             esi = ve3_verific2_vy_(pcas, isez, s2, s1, vrdSS, vrdCS, vrdSP, rsus_neg, rsus_pos, Nothing, vrdIN) : If esi Then lista.Add(isez) : listd.Add("(1)") : flag1 = True
+            If esi < 0 Then Continue For
 
             ' Labels (4) and (5) rank sections by the largest of the four resistances. vrdTeta is
             ' not among them.
@@ -147,7 +148,7 @@ Partial Friend Class DBTravPrec
         Next
 
         ' Labels (2) and (3) are added only when the worst shear really has that sign. Labels (4)
-        ' to (7) are always added, even when there are no sections.
+        ' to (7) are always requested; with no section holding data they add nothing.
         If min_s2 < 0 Then Call ve3_prorel_aggiungi(lista, listd, prs_bg_neg, "(2)") : flag2 = True
         If max_s1 > 0 Then Call ve3_prorel_aggiungi(lista, listd, prs_bg_pos, "(3)") : flag3 = True
         Call ve3_prorel_aggiungi(lista, listd, prs_ba_min, "(4)") : flag4 = True
@@ -471,8 +472,9 @@ Partial Friend Class DBTravPrec
         Dim smin_li As Double, smax_li As Double, smin_ls As Double, smax_ls As Double, slmin As Double, slmax As Double, lsua As Double
         For isez = 0 To ve2_nropro - 1
             esi = ve3_verifica_tensclt_rara_(pstep, isez, smin_li, smax_li, smin_ls, smax_ls, slmin, slmax, lsua) : If esi Then lista.Add(isez) : listd.Add("(1)") : flag1 = True
-            ' The prs < 0 test seeds each extreme from the first section, so the zero starting
-            ' values never win by default.
+            If esi < 0 Then Continue For
+            ' The prs < 0 test seeds each extreme from the first section with valid values, so the
+            ' zero starting values never win by default.
             If prs_smin_li < 0 OrElse smin_li < min_smin_li Then prs_smin_li = isez : min_smin_li = smin_li
             If prs_smax_li < 0 OrElse smax_li > max_smax_li Then prs_smax_li = isez : max_smax_li = smax_li
             If prs_smin_ls < 0 OrElse smin_ls < min_smin_ls Then prs_smin_ls = isez : min_smin_ls = smin_ls
@@ -601,6 +603,7 @@ Partial Friend Class DBTravPrec
         Dim smin_li As Double, smax_li As Double, smin_ls As Double, smax_ls As Double, slmin As Double, lsua As Double
         For isez = 0 To ve2_nropro - 1
             esi = ve3_verifica_tensclt_qperm_(pstep, isez, smin_li, smax_li, smin_ls, smax_ls, slmin, lsua) : If esi Then lista.Add(isez) : listd.Add("(1)") : flag1 = True
+            If esi < 0 Then Continue For
             If prs_smin_li < 0 OrElse smin_li < min_smin_li Then prs_smin_li = isez : min_smin_li = smin_li
             If prs_smax_li < 0 OrElse smax_li > max_smax_li Then prs_smax_li = isez : max_smax_li = smax_li
             If prs_smin_ls < 0 OrElse smin_ls < min_smin_ls Then prs_smin_ls = isez : min_smin_ls = smin_ls

@@ -237,10 +237,11 @@ Partial Friend Class DBTravPrec
     ''' Keeps lprog sorted ascending, with labbr as a parallel list of tags, because BinarySearch
     ''' only works on a sorted list. A section already present gets the new tag appended. For
     ''' example, with [2, 5] and adding 5 with "(3)", the tag for 5 becomes "(1) - (3)". Adding 3
-    ''' instead inserts it at index 1.
+    ''' instead inserts it at index 1. A negative ppro (no section with data) adds nothing.
     ''' </summary>
     Private Shared Sub ve3_prorel_aggiungi(ByVal lprog As List(Of Integer), ByVal labbr As List(Of String),
                                                ByVal ppro As Integer, ByVal abbr As String)
+        If ppro < 0 Then Exit Sub
         If lprog.Count <= 0 Then
             lprog.Add(ppro) : labbr.Add(abbr)
         Else
