@@ -45,17 +45,19 @@ Partial Friend Class DBTravPrec
         nlsua_min = -1
         Dim vsmin_li_min, vsmax_li_max, vsmin_ls_min, vsmax_ls_max As Double
         Dim vlsua_min As Double
-        Dim i As Integer
+        Dim i, esito As Integer
         Dim sb As StringBuilder
 
         For i = 0 To ve2_nropro - 1
-            If ve3_verifica_festclt_rara_(pstep, i, vsmin_li, vsmax_li, _
+            esito = ve3_verifica_festclt_rara_(pstep, i, vsmin_li, vsmax_li, _
                                       vsmin_ls, vsmax_ls, vslmin, vslmax, _
-                                      vlsua) <> 0 Then
+                                      vlsua)
+            If esito <> 0 Then
                 vprg.Add(i)
                 vabb.Add("(1)")
                 fover = True
             End If
+            If esito < 0 Then Continue For
 
             If nsmin_li < 0 OrElse vsmin_li < vsmin_li_min Then
                 nsmin_li = i
@@ -170,9 +172,9 @@ Partial Friend Class DBTravPrec
         '  calcolo lsuf limite di sollecitazione d'uso flessionale
         lsua = Double.PositiveInfinity
 
-        ' The ratio uses the lower of the two fibre minima. The pass/fail flags below instead
+        ' The ratio uses the higher of the two fibre minima. The pass/fail flags below instead
         ' compare each fibre on its own against the same slmax.
-        Dim smin As Double = Math.Min(smin_li, smin_ls)
+        Dim smin As Double = Math.Max(smin_li, smin_ls)
         ' Double.Epsilon is the smallest positive Double, so only an exact zero or subnormal
         ' smin skips the division.
         If Math.Abs(smin) > Double.Epsilon Then
@@ -184,7 +186,7 @@ Partial Friend Class DBTravPrec
                 ' the ratio stays PositiveInfinity, so that section cannot displace another
                 ' one in the minimum-ratio search of the report.
                 lsua = slmax / smin
-            ElseIf smin < slmax Then
+            ElseIf smin > slmax Then
                 lsua = 0.0R
             End If
 
@@ -324,24 +326,25 @@ Partial Friend Class DBTravPrec
         nlsua_min = -1
         Dim vsmin_li_min, vsmax_li_max, vsmin_ls_min, vsmax_ls_max As Double
         Dim vlsua_min As Double
-        Dim i As Integer
+        Dim i, esito As Integer
         Dim sb As StringBuilder
 
         For i = 0 To ve2_nropro - 1
-            If ve3_verifica_festclt_freq_(pstep, i, vsmin_li, vsmax_li, _
+            esito = ve3_verifica_festclt_freq_(pstep, i, vsmin_li, vsmax_li, _
                                           vsmin_ls, vsmax_ls, vslmax, _
-                                          vlsua) <> 0 Then
+                                          vlsua)
+            If esito <> 0 Then
                 ' The index and the label are added together, keeping prog and abbr aligned
                 ' entry by entry.
                 vprg.Add(i)
                 vabb.Add("(1)")
                 fover = True
             End If
+            If esito < 0 Then Continue For
 
-            ' A negative index means no section has been seen yet, so the first section always
-            ' seeds each extreme. The comparisons are strict, so ties keep the lowest section
-            ' index. A NaN value compares false and becomes the extreme only when it belongs
-            ' to the first section.
+            ' A negative index means no section has been seen yet, so the first section with
+            ' data seeds each extreme; a section with missing data (-1) skipped the search above.
+            ' The comparisons are strict, so ties keep the lowest section index.
             If nsmin_li < 0 OrElse vsmin_li < vsmin_li_min Then
                 nsmin_li = i
                 vsmin_li_min = vsmin_li
@@ -362,8 +365,6 @@ Partial Friend Class DBTravPrec
                 vsmax_ls_max = vsmax_ls
             End If
 
-            ' When the check returns -1, vlsua is not reassigned. It carries the ratio of the
-            ' previous section, or 0 for the first one, into this comparison.
             If nlsua_min < 0 OrElse vlsua < vlsua_min Then
                 nlsua_min = i
                 vlsua_min = vlsua
@@ -453,14 +454,14 @@ Partial Friend Class DBTravPrec
         '  calcolo lsuf limite di sollecitazione d'uso flessionale
         lsua = Double.PositiveInfinity
 
-        Dim smin As Double = Math.Min(smin_li, smin_ls)
+        Dim smin As Double = Math.Max(smin_li, smin_ls)
         If Math.Abs(smin) > Double.Epsilon Then
 
             If smin * slmax > 0.0R Then
                 ' The ratio is taken only for same-sign values; for example, 3.0 / 2.0 gives
                 ' 1.5. A zero smin leaves PositiveInfinity.
                 lsua = slmax / smin
-            ElseIf smin < slmax Then
+            ElseIf smin > slmax Then
                 lsua = 0.0R
             End If
 
@@ -589,17 +590,19 @@ Partial Friend Class DBTravPrec
         nlsua_min = -1
         Dim vsmin_li_min, vsmax_li_max, vsmin_ls_min, vsmax_ls_max As Double
         Dim vlsua_min As Double
-        Dim i As Integer
+        Dim i, esito As Integer
         Dim sb As StringBuilder
 
         For i = 0 To ve2_nropro - 1
-            If ve3_verifica_festclt_qperm_(pstep, i, vsmin_li, vsmax_li, _
+            esito = ve3_verifica_festclt_qperm_(pstep, i, vsmin_li, vsmax_li, _
                                           vsmin_ls, vsmax_ls, vslmax, _
-                                          vlsua) <> 0 Then
+                                          vlsua)
+            If esito <> 0 Then
                 vprg.Add(i)
                 vabb.Add("(1)")
                 fover = True
             End If
+            If esito < 0 Then Continue For
 
             If nsmin_li < 0 OrElse vsmin_li < vsmin_li_min Then
                 nsmin_li = i
@@ -824,16 +827,18 @@ Partial Friend Class DBTravPrec
         namax_li = -1
         nlsua_min = -1
         Dim vamax_li_max, vamax_ls_max, vlsua_min As Double
-        Dim i As Integer
+        Dim i, esito As Integer
         Dim sb As StringBuilder
 
         For i = 0 To ve2_nropro - 1
-            If ve3_verifica_fesaclt_freq_(pstep, i, vamax_li, vamax_ls, _
-                                          valmax, vlsua) <> 0 Then
+            esito = ve3_verifica_fesaclt_freq_(pstep, i, vamax_li, vamax_ls, _
+                                          valmax, vlsua)
+            If esito <> 0 Then
                 vprg.Add(i)
                 vabb.Add("(1)")
                 fover = True
             End If
+            If esito < 0 Then Continue For
 
             If namax_li < 0 OrElse vamax_li > vamax_li_max Then
                 namax_li = i
@@ -846,8 +851,7 @@ Partial Friend Class DBTravPrec
             End If
 
 
-            ' An infinite ratio from a zero opening cannot displace a finite one. A -1 result
-            ' leaves vlsua as the previous section set it.
+            ' An infinite ratio from a zero opening cannot displace a finite one.
             If nlsua_min < 0 OrElse vlsua < vlsua_min Then
                 nlsua_min = i
                 vlsua_min = vlsua
@@ -1037,16 +1041,18 @@ Partial Friend Class DBTravPrec
         namax_li = -1
         nlsua_min = -1
         Dim vamax_li_max, vamax_ls_max, vlsua_min As Double
-        Dim i As Integer
+        Dim i, esito As Integer
         Dim sb As StringBuilder
 
         For i = 0 To ve2_nropro - 1
-            If ve3_verifica_fesaclt_qperm_(pstep, i, vamax_li, vamax_ls, _
-                                           valmax, vlsua) <> 0 Then
+            esito = ve3_verifica_fesaclt_qperm_(pstep, i, vamax_li, vamax_ls, _
+                                           valmax, vlsua)
+            If esito <> 0 Then
                 vprg.Add(i)
                 vabb.Add("(1)")
                 fover = True
             End If
+            If esito < 0 Then Continue For
 
             If namax_li < 0 OrElse vamax_li > vamax_li_max Then
                 namax_li = i
@@ -1240,16 +1246,18 @@ Partial Friend Class DBTravPrec
         nsmax_max = -1
         nlsua_min = -1
         Dim vsmin_min, vsmax_max, vlsua_min As Double
-        Dim i As Integer
+        Dim i, esito As Integer
         Dim sb As StringBuilder
 
         For i = 0 To ve2_nropro - 1
-            If ve3_verifica_tensclg_rara_(pstep, i, vsmin, vsmax, _
-                                          vslmin, vlsua) <> 0 Then
+            esito = ve3_verifica_tensclg_rara_(pstep, i, vsmin, vsmax, _
+                                          vslmin, vlsua)
+            If esito <> 0 Then
                 vprg.Add(i)
                 vabb.Add("(1)")
                 fover = True
             End If
+            If esito < 0 Then Continue For
 
             If nsmin_min < 0 OrElse vsmin < vsmin_min Then
                 nsmin_min = i
@@ -1261,8 +1269,7 @@ Partial Friend Class DBTravPrec
                 vsmax_max = vsmax
             End If
 
-            ' An infinite ratio from a zero smin cannot displace a finite one. A -1 result
-            ' leaves vlsua as the previous section set it.
+            ' An infinite ratio from a zero smin cannot displace a finite one.
             If nlsua_min < 0 OrElse vlsua < vlsua_min Then
                 nlsua_min = i
                 vlsua_min = vlsua
