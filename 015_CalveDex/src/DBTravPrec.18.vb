@@ -33,6 +33,7 @@ Partial Friend Class DBTravPrec
                 lista_abbr.Add("(1)")
                 verif_fall = True
             End If
+            If verif < 0 Then Continue For
             ' The pmintension < 0 test seeds the running minimum from the first section, because
             ' tensmin starts at 0 and would otherwise hide positive minima.
             If pmintension < 0 OrElse tens_locmin < tensmin Then
@@ -197,8 +198,9 @@ Partial Friend Class DBTravPrec
                 lista_abbr.Add("(1)")
                 verif_fall = True
             End If
-            ' A NaN value never wins a comparison, so a section with missing values can only be
-            ' picked when it is the first one seeding the running maximum.
+            ' A section with missing values (-1) takes no part in the search, so the first
+            ' section with values seeds each running value.
+            If verif < 0 Then Continue For
             If pmaxtension < 0 OrElse smax_tc_locmax > smax_tc_max Then
                 pmaxtension = pnp : smax_tc_max = smax_tc_locmax
             End If
