@@ -278,7 +278,7 @@ Partial Friend Class DBTravPrec
 
         sw.Close()
 
-        Return 0
+        Return True
     End Function
 
 End Class
