@@ -493,7 +493,7 @@ Partial Friend Class DBTravPrec
             If Math.Abs(se2_Acls(punsez, d)) < 0.000001 Then
                 If opt_noerrori = 0 Then
                     'errore non bloccante
-                    MsgBox("Contorno" & Str(d) & " - Area nulla.", MsgBoxStyle.Exclamation, g_dp.TitoloProg)
+                    MsgBox("Contorno" & Str(d + 1) & " - Area nulla.", MsgBoxStyle.Exclamation, g_dp.TitoloProg)
 
                 End If
                 msgout = msgout & "|areanulla=1|"
@@ -602,7 +602,10 @@ Partial Friend Class DBTravPrec
         ymax = Math.Max(ymax, y2)
         ' Bounds are updated before this exit, so the end point of a vertical edge still
         ' counts. The exit also keeps prcoef from dividing by zero.
-        If Math.Abs(z2 - z1) < 0.000001 Then Exit Sub 'segmento di lunghezza nulla
+        If Math.Abs(z2 - z1) < 0.000001 Then
+            Pr = Pr + ((y1 - y2) * (y1 - y2) + (z2 - z1) * (z2 - z1)) ^ 0.5
+            Exit Sub 'segmento di lunghezza nulla
+        End If
 
         'prove proprietà geometriche
         'Area
