@@ -812,8 +812,8 @@ Partial Friend Class DBTravPrec
         If ncavi <= 0 Then Return 0
         For icav As Integer = 0 To ncavi - 1
             ' Spacing is even and includes both ends: n = 3 from z 0 to 10 gives 0, 5, 10.
-            Dim Z As Double = z0 + icav * (z1 - z0) / (ncavi - 1)
-            Dim Y As Double = y0 + icav * (y1 - y0) / (ncavi - 1)
+            Dim Z As Double = z0 + If(ncavi > 1, icav * (z1 - z0) / (ncavi - 1), 0.0)
+            Dim Y As Double = y0 + If(ncavi > 1, icav * (y1 - y0) / (ncavi - 1), 0.0)
             Call cv3_aggiungi_cavo(Z, Y, ptcav, pgua)
         Next
         Return ncavi
@@ -832,7 +832,7 @@ Partial Friend Class DBTravPrec
             Dim z0_seg As Double = z0
             Dim z1_seg As Double = z1
             ' Rows spread evenly from y0 to y1, each running from z0 to z1 with nz cables.
-            Dim y0_seg As Double = y0 + iy * (y1 - y0) / (ny - 1)
+            Dim y0_seg As Double = y0 + If(ny > 1, iy * (y1 - y0) / (ny - 1), 0.0)
             Dim y1_seg As Double = y0_seg
             Dim ncavi_segmento As Integer = cv3_aggiungi_cavi_segmento_(nz, z0_seg, y0_seg, z1_seg, y1_seg, ptcav, pgua)
             ncavi += ncavi_segmento
