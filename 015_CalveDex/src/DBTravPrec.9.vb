@@ -810,8 +810,8 @@ Partial Friend Class DBTravPrec
         Call ln3_estremi_x_intera_trave(x0, x1)
         For h = 0 To nag - 1
             'h-esima barra in zg,yg
-            zi = z0 + h * (z1 - z0) / (nag - 1.0)
-            yi = y0 + h * (y1 - y0) / (nag - 1.0)
+            zi = z0 + h * (z1 - z0) / Math.Max(nag - 1.0, 1.0)
+            yi = y0 + h * (y1 - y0) / Math.Max(nag - 1.0, 1.0)
             ' The parameter order is x, y, z, so yi comes before zi. Every bar spans the whole
             ' beam.
             Call fr3_aggiungi_ferro(x0, yi, zi, x1, yi, zi, d, pos)
