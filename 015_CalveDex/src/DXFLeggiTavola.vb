@@ -184,14 +184,16 @@ Friend NotInheritable Class DXFLeggiTavola
         If (bl Is Nothing) OrElse (ins Is Nothing) Then Return New MideVan.G2dPunto(x, y)
 
         Dim bx, by As Double
-        ' The offset is the insertion point minus the block base point. Only the local
-        ' coordinates are scaled. Example: base (10,0), insert at (100,50), XScale 2, YScale
-        ' 1, point (15,5) gives (30+90, 5+50) = (120,55).
-        bx = ins.Point0.X - bl.BasePoint.X
-        by = ins.Point0.Y - bl.BasePoint.Y
-        ' A zero or negative scale leaves that axis unscaled.
-        If (ins.XScale > 0.0R) Then x = x * ins.XScale
-        If (ins.YScale > 0.0R) Then y = y * ins.YScale
+        ' Local coordinates are taken relative to the block base point, scaled, then moved
+        ' to the insertion point. Example: base (10,0), insert at (100,50), XScale 2, YScale
+        ' 1, point (15,5) gives (10+100, 5+50) = (110,55).
+        bx = ins.Point0.X
+        by = ins.Point0.Y
+        x = x - bl.BasePoint.X
+        y = y - bl.BasePoint.Y
+        ' A zero scale leaves that axis unscaled; a negative scale mirrors it.
+        If (ins.XScale <> 0.0R) Then x = x * ins.XScale
+        If (ins.YScale <> 0.0R) Then y = y * ins.YScale
         Return New MideVan.G2dPunto(x + bx, y + by)
     End Function
     ''' <summary>
@@ -203,8 +205,9 @@ Friend NotInheritable Class DXFLeggiTavola
     Private Function RicavaLunghezzaBlocco(ByVal l As Double, ByVal bl As MideVan.Dxf.DXFBlock, ByVal ins As MideVan.Dxf.DXFEntInsert) As Double
         If (bl Is Nothing) OrElse (ins Is Nothing) Then Return l
         ' Lengths use the mean of the two scales. Example: XScale 2 and YScale 4 turn radius 5
-        ' into 15. If either scale is not positive, the length stays as it is.
-        If (ins.XScale > 0.0R) AndAlso (ins.YScale > 0.0R) Then l = l * 0.5R * (ins.XScale + ins.YScale)
+        ' into 15; a negative (mirroring) scale counts by its size. If either scale is zero, the
+        ' length stays as it is.
+        If (ins.XScale <> 0.0R) AndAlso (ins.YScale <> 0.0R) Then l = l * 0.5R * (Math.Abs(ins.XScale) + Math.Abs(ins.YScale))
         Return l
     End Function
     ''' <summary>
