@@ -132,9 +132,12 @@ Friend Module Disegni
         '
         bmp = img_prop_sezione(db, psez, quo, dat, gcom, dimpix, colsf)
         ' The file is written as JPEG whatever the extension of nf. If Save throws (bad path, file
-        ' in use), the exception leaves before Dispose.
-        bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
-        bmp.Dispose()
+        ' in use), the bitmap is still disposed.
+        Try
+            bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        Finally
+            bmp.Dispose()
+        End Try
         '
     End Sub
     '-------------------------------------------------------------------------------
@@ -168,8 +171,11 @@ Friend Module Disegni
         Dim bmp As Bitmap
         '
         bmp = img_prop_sezione_cavi_ferri(db, psez, x, quo, cav, fer, gcom, dimpix, colsf)
-        bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
-        bmp.Dispose()
+        Try
+            bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        Finally
+            bmp.Dispose()
+        End Try
         '
     End Sub
 #End Region
@@ -211,8 +217,11 @@ Friend Module Disegni
         Dim bmp As Bitmap
         '
         bmp = igm_prop_trave_lato_cavi_ferri(db, disget, disq, cav, fer, sta, disinfo, dimpix, colsf)
-        bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
-        bmp.Dispose()
+        Try
+            bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        Finally
+            bmp.Dispose()
+        End Try
     End Sub
 #End Region
 
@@ -680,8 +689,11 @@ Friend Module Disegni
         Dim bmp As Bitmap
         '
         bmp = igm_prop_trave_lato(db, disget, disq, disinfo, dimpix, colsf)
-        bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
-        bmp.Dispose()
+        Try
+            bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        Finally
+            bmp.Dispose()
+        End Try
     End Sub
     '-------------------------------------------------------------------------------
     'Procedura che disegna la vista dall'alto della Trave, nella proprietà
@@ -1227,8 +1239,11 @@ Friend Module Disegni
         Dim bmp As Bitmap
         '
         bmp = img_prop_condizione(db, pcond, dispr, dimpix, colsf)
-        bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
-        bmp.Dispose()
+        Try
+            bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        Finally
+            bmp.Dispose()
+        End Try
     End Sub
 
     '-------------------------------------------------------------------------------
@@ -1465,8 +1480,11 @@ Friend Module Disegni
         Dim bmp As Bitmap
         '
         bmp = img_prop_caso(db, pcas, dispr, disvi, dimpix, colsf)
-        bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
-        bmp.Dispose()
+        Try
+            bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        Finally
+            bmp.Dispose()
+        End Try
     End Sub
 
     '-------------------------------------------------------------------------------
@@ -2040,7 +2058,7 @@ Friend Module Disegni
             Case TipoCarico.Concentrato : dis_prop_cond_carico_0(db, pcar, dis, stve, alc, dy)
             Case TipoCarico.Distribuito : dis_prop_cond_carico_1(db, pcar, dis, stve, stre, sttr, alc, dy)
             Case TipoCarico.Trapezio : dis_prop_cond_carico_2(db, pcar, dis, stve, stre, sttr, alc, dy)
-            Case TipoCarico.CoppiaConcentrata : dis_prop_cond_carico_3(db, pcar, dis, stre, sttr, sttr, alc, dy)
+            Case TipoCarico.CoppiaConcentrata : dis_prop_cond_carico_3(db, pcar, dis, stte, stre, sttr, alc, dy)
         End Select
     End Sub
     '-------------------------------------------------------------------------------
@@ -2757,8 +2775,11 @@ Friend Module Disegni
         Dim bmp As Bitmap
         '
         bmp = img_prop_diagveri_res_caso(db, pcas, ldgs, odia, dispr, distd, dimpix, colsf)
-        bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
-        bmp.Dispose()
+        Try
+            bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        Finally
+            bmp.Dispose()
+        End Try
     End Sub
     '-------------------------------------------------------------------------------
     'Procedura che disegna il diagramma delle tensioni 
@@ -2925,8 +2946,11 @@ Friend Module Disegni
         Dim bmp As Bitmap
         '
         bmp = img_prop_diagveri_tens_step(db, pstep, tcas, ldgt, odia, dispr, distd, dimpix, colsf)
-        bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
-        bmp.Dispose()
+        Try
+            bmp.Save(nf, System.Drawing.Imaging.ImageFormat.Jpeg)
+        Finally
+            bmp.Dispose()
+        End Try
     End Sub
     '-------------------------------------------------------------------------------
     'Procedura che disegna il diagramma delle sollecitazioni resistenti in proprietà Trave
