@@ -35,7 +35,11 @@ Public Class DlgCatalogoCavi
             ' A missing file is replaced by the default catalogue, which is written at once.
             If Not (IO.File.Exists(NomeFileCtl)) Then
                 m_cc = MideVan.CtlCaviCap.CreaPredefinito()
-                g_dp.CtlScrivi(m_nc, m_cc)
+                Try
+                    g_dp.CtlScrivi(m_nc, m_cc)
+                Catch exScrivi As Exception ' errore scrittura
+                    MessageBox.Show(exScrivi.Message, g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
             Else
                 m_cc = New MideVan.CtlCaviCap()
                 g_dp.CtlLeggi(m_nc, m_cc)
