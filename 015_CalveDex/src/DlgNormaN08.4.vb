@@ -438,7 +438,7 @@ Partial Public Class DlgNormaN08
         ' set to 17. Number 17 is the first above the standard limit of 16, so the copy becomes
         ' editable.
         g_db.nr2_N08_ClT_ADes(1) = nr3_N08_clT_des_(1)
-        g_db.nr2_N08_ClT_Afck(1) = nr3_N08_clT_fck_(1, 0)
+        g_db.nr2_N08_ClT_Afck(1) = nr3_N08_clT_fck_(-1, 1)
         g_db.nr2_N08_ClT_Aec2(1) = nr3_N08_clT_ec2_(1)
         g_db.nr2_N08_ClT_Aecu(1) = nr3_N08_clT_ecu_(1)
         g_db.nr2_N08_ClT_Alfacc(1) = nr3_N08_clT_acc_(1)
@@ -473,7 +473,7 @@ Partial Public Class DlgNormaN08
     '3.2.9.PREINI
     Private Sub copiafer_c_Click(sender As Object, e As EventArgs) Handles copiaFer_c.Click
         g_db.nr2_N08_fer_ADes(1) = nr3_N08_fer_des_(1)
-        g_db.nr2_N08_Fer_AEs(1) = nr3_N08_fer_Es_(1, 0, 0)
+        g_db.nr2_N08_Fer_AEs(1) = nr3_N08_fer_Es_(-1, 1, 1)
         g_db.nr2_N08_Fer_Kappa(1, 2) = nr3_N08_fer_k_(1)
         g_db.nr2_N08_Fer_Afyk(1) = nr3_N08_fer_fyk_(1)
         g_db.nr2_N08_Fer_AGammas(1) = nr3_N08_fer_gammas_(1)
