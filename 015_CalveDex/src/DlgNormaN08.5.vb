@@ -13,18 +13,19 @@ Partial Public Class DlgNormaN08
         Dim riga_cmd As String = "|diroot=" & g_dp.DirRoot & "|dachi=calvedex|inifile=" & g_dp.IniFile & "|"
         ' The argument string is a pipe-delimited list of key=value pairs, opened and closed by
         ' "|", carrying the root folder, the caller name and the INI file.
-        Dim ArAcc As New System.Diagnostics.Process
+        Using ArAcc As New System.Diagnostics.Process
 
-        With ArAcc
-            ' Joined by Path.Combine: the runtime takes the started program's own folder (where it
-            ' finds p_gest) from this path, and under Mono "\" is no separator there.
-            .StartInfo.FileName = IO.Path.Combine(g_dp.DirProgra, "ArchivioAcc.exe")
-            .StartInfo.Arguments = riga_cmd
-            .Start()
-            ' This blocks the UI thread until the archive tool closes. The result is read only
-            ' after the tool has exited, so it reflects the engineer's final choice there.
-            .WaitForExit()
-        End With
+            With ArAcc
+                ' Joined by Path.Combine: the runtime takes the started program's own folder (where it
+                ' finds p_gest) from this path, and under Mono "\" is no separator there.
+                .StartInfo.FileName = IO.Path.Combine(g_dp.DirProgra, "ArchivioAcc.exe")
+                .StartInfo.Arguments = riga_cmd
+                .Start()
+                ' This blocks the UI thread until the archive tool closes. The result is read only
+                ' after the tool has exited, so it reflects the engineer's final choice there.
+                .WaitForExit()
+            End With
+        End Using
 
         ' ArA56_impostazionibase must receive the same INI file passed to the tool, and it runs
         ' before the read below.
