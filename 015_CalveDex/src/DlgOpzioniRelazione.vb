@@ -258,4 +258,11 @@ Public Class DlgOpzioniRelazione
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Close()
     End Sub
+
+    Private Sub DlgOpzioniRelazione_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' Any close other than OK restores the snapshot taken in the constructor.
+        If Me.DialogResult <> Windows.Forms.DialogResult.OK Then
+            g_dp.ParGlo(1).Copia(m_p1)
+        End If
+    End Sub
 End Class
