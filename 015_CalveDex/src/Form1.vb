@@ -30,10 +30,11 @@ Partial Class Principale
     ''' </summary>
     Private Sub c_tool_3d_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_tool_3d.Click
         Try
-            Dim dlg As New DlgTrave3d
-            If dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Using dlg As New DlgTrave3d
+                If dlg.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
 
-            End If
+                End If
+            End Using
         Catch ex As Exception
             MessageBox.Show("Errore grave: " & ex.Message, g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -196,7 +197,7 @@ Friend Class PrxCavo
     ''' </summary>
     Private Function CadDistanza(ByVal p0 As G2dPunto, ByVal dis As WGdiDisegnatore, ByVal tr_rf As G2dTrasf, ByVal ist As CadInsStili) As Double
         Dim p1 As G2dPunto
-        p1 = Centro
+        p1 = m_ctmp
         p1 = tr_rf.Trasforma(p1)
         Return Sqrt(G2d.DistanzaPuntoPunto2(p1, p0))
     End Function

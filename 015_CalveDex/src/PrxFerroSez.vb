@@ -24,7 +24,7 @@ Friend Class PrxFerroSez
     Private m_x As Double
     ''' <summary>
     ''' Centre at m_x, cached at construction. Drawing, limits and the control point all use this
-    ''' cache, so a drag shows before it is committed. CadDistanza reads the stored centre instead.
+    ''' cache, so a drag shows before it is committed.
     ''' </summary>
     Private m_ctmp As G2dPunto
 
@@ -86,7 +86,7 @@ Friend Class PrxFerroSez
     Private Function CadDistanza(ByVal p0 As G2dPunto, ByVal dis As WGdiDisegnatore,
                                  ByVal tr_rf As G2dTrasf, ByVal ist As CadInsStili) As Double
         Dim c As G2dPunto
-        c = m_db.fr3_centro_(m_pfer, m_x)
+        c = m_ctmp
         c = tr_rf.Trasforma(c)
         CadDistanza = Math.Sqrt(G2d.DistanzaPuntoPunto2(c, p0))
     End Function
