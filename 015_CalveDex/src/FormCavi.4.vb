@@ -38,8 +38,9 @@ Partial Public Class FormCavi
         If (c_tca_agg_ctl.Checked = False) Then
             g_db.tc3_aggiungi_tipocavo(String.Empty)
         Else
-            Dim fm As New DlgCatalogoCavi
-            If (fm.ShowDialog(Me) = DialogResult.Cancel) Then Exit Sub
+            Using fm As New DlgCatalogoCavi
+                If (fm.ShowDialog(Me) = DialogResult.Cancel) Then Exit Sub
+            End Using
         End If
         'aggiorna la tabella e visualizza
         m_DisattivaEvento = True
