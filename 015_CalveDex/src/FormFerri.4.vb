@@ -131,7 +131,7 @@ Partial Public Class FormFerri
             tmps.Riempimento.Tipo = CadDatiTinta.TipoRetino.Colore
             tmps.Riempimento.Colore = Color.FromArgb(150, Color.Green)
         Else
-            c_cad_sez.CadStili.AttivaStileTratto("SelezioneTemporaneaFerri")
+            c_cad_trv.CadStili.AttivaStileTratto("SelezioneTemporaneaFerri")
         End If
 
         Pta.x = g_db.fr2_Xfe1(idr) : Pta.y = g_db.fr2_Yfe1(idr)
