@@ -225,6 +225,7 @@ Partial Public Class FormModuloCalcolo
             CtrEvidenziaCondizione(g_db.cd2_numero - 1, True)
             m_DisattivaEvento = False
         End If
+        dlg.Dispose()
     End Sub
 
     Private Sub c_cond_eli_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cond_eli.Click
@@ -690,6 +691,10 @@ Partial Public Class FormModuloCalcolo
     Private Sub c_tool_car_copp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_tool_car_copp.Click
         Dim dlg As DlgCoppiaConcentrata
         dlg = New DlgCoppiaConcentrata
+
+        If c_cond.GriSelRig >= 0 Then
+            dlg.ScegliCondizione(c_cond.GriSelRig)
+        End If
 
         If dlg.ShowDialog(Me) = DialogResult.OK Then
             m_DisattivaEvento = True
