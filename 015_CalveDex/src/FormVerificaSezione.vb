@@ -58,7 +58,8 @@ Public Class FormVerificaSezione
         End If
     End Sub
     ''' <summary>
-    ''' Val reads only a leading number with '.' as decimal separator, so "12.5kN" gives 12.5 and
+    ''' LeggiValore reads a number in the current culture ("12,5" with comma decimals), else as Val,
+    ''' which reads only a leading number with '.' as decimal separator, so "12.5kN" gives 12.5 and
     ''' "abc" gives 0. Read-only fields are skipped so values loaded from a case are not rewritten.
     ''' </summary>
     Public Sub TbValuta(ByVal Tb As Windows.Forms.TextBox)
@@ -66,7 +67,7 @@ Public Class FormVerificaSezione
         m_DisattivaEvento = True
         'Qui la situazione è semplice, poichè tutte le textbox contengono valori numerici, eventualmente positivi
         If Tb Is c_my Or Tb Is c_mz Or Tb Is c_n Then
-            Tb.Text = Val(Tb.Text)
+            Tb.Text = LeggiValore(Tb.Text)
             ' The evaluated text becomes the new Escape value.
             tbPre = Tb.Text
             m_DisattivaEvento = True
@@ -175,6 +176,7 @@ Public Class FormVerificaSezione
         Dim ndi() As Integer
         Dim id As Integer, ndid As String
         If pca >= 0 Then
+            pca = g_db.cs3_indice_step_(isel, pca)
             ndi = g_db.so3_lista_diag_da_caso_aut_(pca)
             For id = 0 To ndi.Length - 1
                 ndid = g_db.so3_nomi_ses_da_diag_caso_aut_(ndi(id), pca)
@@ -280,11 +282,11 @@ Public Class FormVerificaSezione
         ok = 1
 
         isel = Me.c_tb_step.Value : pro = Me.c_tb_prog.Value
-        N = Val(Me.c_n.Text) : Mz = Val(Me.c_mz.Text) : My = Val(Me.c_my.Text)
+        N = LeggiValore(Me.c_n.Text) : Mz = LeggiValore(Me.c_mz.Text) : My = LeggiValore(Me.c_my.Text)
         ' The point count is reset on every call before the section is inserted again.
         Me.m_pfd.npnt_ec2 = 0
 
-        If Me.c_pfr.Checked Then
+        If Me.c_pfr.Checked OrElse tipoCalcolo <> 0 Then
             Me.m_pfd.tipoflex_ec2 = 1
         Else
             Me.m_pfd.tipoflex_ec2 = 0
@@ -345,6 +347,11 @@ Public Class FormVerificaSezione
         If m_pfd.errore_ec2 <> 0 Then Return False
         Return True
 
+    End Function
+    Private Function LeggiValore(ByVal s As String) As Double
+        Dim v As Double
+        If Double.TryParse(s, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.CurrentCulture, v) Then Return v
+        Return Val(s)
     End Function
     ''' <summary>
     ''' With forces from a case, the fields are read-only, derived-moment buttons are off and
@@ -408,6 +415,7 @@ Public Class FormVerificaSezione
         Catch ex As Exception
             MessageBox.Show("Impossibile salvare il file " & Nf & "." & Chr(13) & Chr(10) _
                             & ex.Message, g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return
         End Try
         g_dp.AvviaModuloProtetto("IS_Fuoco.exe", MideVan03.Chiave.IndiceModulo.ISFuoco, "is_fuoco_tcp.tmp")
     End Sub
@@ -444,6 +452,8 @@ Public Class FormVerificaSezione
     Private Sub c_cb_pcas_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_cb_pcas.SelectedIndexChanged
         If m_DisattivaEvento Then Exit Sub
         m_DisattivaEvento = True
+        ' The sestetti list belongs to the case, so it is refilled before the forces are read.
+        Me.CtrAggiornaCasi()
         Me.CtrAggiornaSoll()
         Me.CtrDisegnaCad(True)
         gestioneControlliInputSollecitazioni()
