@@ -105,7 +105,7 @@ Partial Module Pino
         ' In the very aggressive class the frequent check is a stress limit. Its crack width has
         ' no limit.
         If cond = TipoAmbiente_N08.molto_aggressive Then
-            Return nr3_N08_clT_stff_(pstep, 1) 'la parz è inclusa nel tipo di ambiente
+            Return nr3_N08_clT_stff_(pstep, db1) 'la parz è inclusa nel tipo di ambiente
         End If
 
         ' 999999 acts as an unbounded limit, so the check cannot fail.
@@ -456,7 +456,7 @@ Partial Module Pino
     End Function
 
     Public Function nr3_N08_fer_ftd_(Optional db1 As Integer = 0) As Double
-        Return nr3_N08_fer_ftk_(db1) / g_db.nr2_N08_Fer_AGammas(db1)
+        Return nr3_N08_fer_ftk_(db1) / nr3_N08_fer_gammas_(db1)
     End Function
 
     Public Function nr3_N08_fer_sRa_(Optional db1 As Integer = 0) As Double

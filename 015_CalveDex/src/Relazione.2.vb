@@ -192,7 +192,7 @@ Partial Module Relazione
         ' spaces, e.g. "A_B" becomes "A B".
         cell.Inserisci(System.Enum.GetName(GetType(Module1.TipoFerri_N08), db.nr2_N08_Fer_Tipo(0)).Replace("_"c, " "c))
         cell = New RelTabCella(rig)
-        cell.Inserisci(String.Format("{0:N2}", db.nr2_N08_Fer_AGammas(0)))
+        cell.Inserisci(String.Format("{0:N2}", nr3_N08_fer_gammas_(0)))
         cell = New RelTabCella(rig)
         vfyk = nr3_N08_fer_fyk_(0)
         cell.Inserisci(vfyk, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
