@@ -374,9 +374,6 @@ Partial Module Pino
             passo = g_db.st2_passo(smFa)
             ' A zero stirrup area or pitch counts as no stirrups, so the stirrup capacity and its
             ' angle data are stored as 0.
-            If (areaStaffe < 0.000001) OrElse (passo < 0.000001) Then
-                smFa = -1
-            End If
             ' When the interface has no stirrups of its own, it uses the web stirrups.
             If (g_db.st2_int_ded = 1) Then
                 areaStaffeInt = g_db.st2_int_nrobrc(smFa) * g_db.st2_int_diamet(smFa) * g_db.st2_int_diamet(smFa) * Math.PI / 4
@@ -384,6 +381,9 @@ Partial Module Pino
             Else
                 areaStaffeInt = areaStaffe
                 passoInt = passo
+            End If
+            If (areaStaffe < 0.000001) OrElse (passo < 0.000001) Then
+                smFa = -1
             End If
         End If
 
@@ -424,7 +424,10 @@ Partial Module Pino
             ' The interface resistance is an adhesion term (c·yd) plus stirrup area per unit
             ' length and width, times fyd and μ. For example, c 0.4, yd 1.2, As 1.0, bi 30, pitch
             ' 20, fyd 391, μ 0.7 gives 0.48 + 1/600·391·0.7 ≈ 0.94.
-            ctr = g_db.tg2_scabrezza_c(0) * yd + areaStaffeInt / (g_db.co3_bi_() * passoInt) * fydi * g_db.tg2_scabrezza_mu(0)
+            ctr = g_db.tg2_scabrezza_c(0) * yd
+            If passoInt > 0.000001 Then
+                ctr = ctr + areaStaffeInt / (g_db.co3_bi_() * passoInt) * fydi * g_db.tg2_scabrezza_mu(0)
+            End If
             ' The interface resistance never exceeds half of ni·fcd. With ni 0.5 and fcd 14.2 the
             ' cap is 3.55.
             ctr = System.Math.Min(ctr, 0.5 * nr3_N08_EC2_Taglio_ni_(-1, 0) * nr3_N08_clT_fcd_(-1, 0))
