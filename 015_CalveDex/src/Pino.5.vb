@@ -421,7 +421,7 @@ Partial Module Pino
                     sommapatatine2 = 0
 
                     For ii = 0 To pfd.nrofer_ec2 - 1
-                        If pfd.yfer_ec2(ii) > ym_fondo_sez_cls + hc_ef And ferriEffettivi(ii) = 1 Then
+                        If ferriEffettivi(ii) = 0 OrElse pfd.yfer_ec2(ii) > ym_fondo_sez_cls + hc_ef Then
                             ferriEffettivi(ii) = 0
                         Else
                             Ypatatina = Math.Min(Ypatatina, pfd.yfer_ec2(ii))
@@ -487,7 +487,7 @@ Partial Module Pino
                     sommapatatine2 = 0
 
                     For ii = 0 To pfd.nrofer_ec2 - 1
-                        If pfd.yfer_ec2(ii) < Ym_capocorda_pfd_R - hc_ef And ferriEffettivi(ii) = 1 Then
+                        If ferriEffettivi(ii) = 0 OrElse pfd.yfer_ec2(ii) < Ym_capocorda_pfd_R - hc_ef Then
                             ferriEffettivi(ii) = 0
                         Else
 
