@@ -289,7 +289,7 @@ Partial Module Pino
             End If
         Next
         i = f2d.fem_nnod
-        appo = Min(g_dp.ParGlo(0).ParDouble(9), g_db.se2_ymaG(0) - g_db.se2_ymiG(0) * g_dp.ParGlo(0).ParDouble(10))
+        appo = Min(g_dp.ParGlo(0).ParDouble(9), (g_db.se2_ymaG(0) - g_db.se2_ymiG(0)) * g_dp.ParGlo(0).ParDouble(10))
         If appo > NULLOLOC_progre Then
             ' Runs downward because each insertion shifts the higher nodes up. Interval j, j+1 has
             ' not been touched when it is reached.

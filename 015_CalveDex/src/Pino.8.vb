@@ -211,7 +211,7 @@ Partial Module Pino
         Kpre = g_db.so2_nropro
         ' The spacing is the smaller of the two values. At or below 0.00001 no subdivision is
         ' done.
-        PasCav = Math.Min(g_dp.ParGlo(0).ParDouble(9), g_db.se2_ymaG(0) - g_db.se2_ymiG(0) * g_dp.ParGlo(0).ParDouble(10))
+        PasCav = Math.Min(g_dp.ParGlo(0).ParDouble(9), (g_db.se2_ymaG(0) - g_db.se2_ymiG(0)) * g_dp.ParGlo(0).ParDouble(10))
         If PasCav > NULLOLOC_progre Then
             ' Gaps are walked from the last one down to the first. Stations inserted for gap J lie
             ' above index J, so with the list kept in order the lower gaps still to be read keep
