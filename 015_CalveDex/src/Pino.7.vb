@@ -67,7 +67,7 @@ Partial Module Pino
                             ' the last node starts no element, so it is read from the right end of
                             ' element i-1. At a support node that unknown is numbered 0, so the
                             ' value is added to fem_ft(0), outside the range 1..fem_ninc.
-                            If i <> f2d.fem_nnod Then : j = f2d.fem_minc(i, 2)
+                            If i <> FemNodTra Then : j = f2d.fem_minc(i, 2)
                             Else : j = f2d.fem_minc(i - 1, 5)
                             End If
                             f2d.fem_ft(j) += g_db.cr2_val1(indTC2)
@@ -75,7 +75,7 @@ Partial Module Pino
                     ElseIf g_db.cr2_tipo(indTC2) = TipoCarico.CoppiaConcentrata Then
                         Nod = FemPuntanodo_(g_db.cr2_xca1(indTC2), 0)
                         If Nod = i Then
-                            If i <> f2d.fem_nnod Then : j = f2d.fem_minc(i, 1)
+                            If i <> FemNodTra Then : j = f2d.fem_minc(i, 1)
                             Else : j = f2d.fem_minc(i - 1, 4)
                             End If
                             f2d.fem_ft(j) += g_db.cr2_val1(indTC2)
@@ -182,7 +182,7 @@ quit_errore:
         '   app = 1 -> è l'appoggio destro che va modificato
         'la ralla dà origine a nuovi nodi ed elementi, per cui bisogna prevedere gradi di libertà aggiuntivi
 
-        If f2d.fem_ninc + 4 > f2d.FEM003 Then GoTo quit_errore
+        If f2d.fem_ninc + 4 + app > f2d.FEM003 Then GoTo quit_errore
 
         Dim n1sx, n1dx As Integer   'numeri dei nodi di trave a sin e dx della ralla
         Dim n2 As Integer           'numero del nodo di collegamento
@@ -201,6 +201,7 @@ quit_errore:
         If n1sx = 0 Or n2 = 0 Or n1dx = 0 Or na1 = 0 Or nad = 0 Then
             ritorno = 0
             MsgBox("Errore in FemMatriceIncidenza.")
+            Exit Sub
         End If
 
         f2d.fem_ninc += 1
@@ -279,6 +280,7 @@ quit_errore:
         If f2d.fem_nast >= f2d.FEM002 Then
             ritorno = 0
             MsgBox("E' stato raggiunto il numero massimo di aste.", MsgBoxStyle.Exclamation, TITOLOPROG)
+            Exit Sub
         End If
         f2d.fem_nast += 1
         f2d.fem_ast(f2d.fem_nast, 0) = PunNo1
