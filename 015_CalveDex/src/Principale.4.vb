@@ -60,7 +60,7 @@ Partial Public Class Principale
     ''' </summary>
     Sub CtrPannello()
         Dim np As Integer = 0
-        ' vp has room for 21 distinct labels, indices 0 to 20.
+        ' vp starts with room for 21 distinct labels, indices 0 to 20, and grows when more are found.
         Dim vp(0 To 20) As String
         For i As Integer = 0 To g_db.ve2_nropro - 1
             Dim sca As String = g_db.ve2_origine(i)
@@ -78,6 +78,7 @@ Partial Public Class Principale
                 Next
                 If (c = -1) Then
                     np += 1
+                    If (np > vp.Length) Then ReDim Preserve vp(np - 1)
                     vp(np - 1) = sp
                 End If
                 pos = InStr(sca, ")")
@@ -336,8 +337,9 @@ Partial Public Class Principale
             If (g_dp.ParGlo(0).ParBoolean(7) = True) Then
                 If (Not g_dp.ApriGestioneParametriGlobali("CalveDex_Relazione", Me, c_msg_box)) Then Exit Sub
             Else
-                Dim f As New DlgOpzioniRelazione
-                f.ShowDialog(Me)
+                Using f As New DlgOpzioniRelazione
+                    f.ShowDialog(Me)
+                End Using
             End If
         Catch ex As Exception
             MessageBox.Show(Me, ex.Message, g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Hand)
@@ -758,15 +760,16 @@ Partial Public Class Principale
     End Sub
 
     Private Sub c_step_agg_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_step_agg.Click
-        Dim f As New DlgStep
-        If (f.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
-            m_DisattivaEvento = True
-            ' After a confirmed dialog, the last step becomes the current one.
-            m_pstep = g_db.sp2_numero - 1
-            CtrAggiorna()
-            CtrDisegnaCad(True)
-            m_DisattivaEvento = False
-        End If
+        Using f As New DlgStep
+            If (f.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
+                m_DisattivaEvento = True
+                ' After a confirmed dialog, the last step becomes the current one.
+                m_pstep = g_db.sp2_numero - 1
+                CtrAggiorna()
+                CtrDisegnaCad(True)
+                m_DisattivaEvento = False
+            End If
+        End Using
     End Sub
 
     Private Sub c_step_eli_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_step_eli.Click
