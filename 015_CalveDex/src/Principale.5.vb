@@ -754,6 +754,7 @@ Partial Public Class Principale
         ' closes.
         Dim w As New DlgNormaN08
         w.ShowDialog(Me)
+        w.Dispose()
 
         ' The refresh and redraw run whatever the dialog returned, unlike the wizards, which
         ' refresh only on OK.
