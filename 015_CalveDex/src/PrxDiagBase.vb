@@ -377,8 +377,8 @@ Friend MustInherit Class PrxDiagBase
                 ' Controlla se zero e disegna l'ultimo segmento al minimo per formare
                 ' una figura chiusa
                 If dmin <= 0 AndAlso 0 <= dmax Then
-                    seg.p1 = New G2dPunto(seg.p0.x, qz)
-                    Cad.DisegnaSegmento(dis, seg, tr_rf, tr_fd, cl, sttr, opzd)
+                    Dim segc As New G2dSegmento(seg.p0, New G2dPunto(seg.p0.x, qz))
+                    Cad.DisegnaSegmento(dis, segc, tr_rf, tr_fd, cl, sttr, opzd)
                 End If
                 fp = False
             End If
@@ -1964,11 +1964,11 @@ Friend MustInherit Class PrxDiagBase
             If dist > dd1 Then
                 idgr = ind
                 ' ppro comes from the fraction of the segment length up to the projection, scaled
-                ' to the progressive count. Example: ve2_nropro = 10 and a projection at 0.47 of
-                ' the length give 4.7, which Convert.ToInt32 rounds to 5. Exact halves round to
+                ' to the last progressive index. Example: ve2_nropro = 10 and a projection at 0.47
+                ' of the length give 4.23, which Convert.ToInt32 rounds to 4. Exact halves round to
                 ' even, so 2.5 becomes 2.
                 Dim ds0 As Double = Math.Sqrt(G2d.DistanzaPuntoPunto2(pri, seg.p0)) / seg.Lunghezza
-                ppro = Convert.ToInt32(m_db.ve2_nropro * ds0)
+                ppro = Convert.ToInt32((m_db.ve2_nropro - 1) * ds0)
                 dist = dd1
                 pv = pri
             End If
