@@ -266,8 +266,8 @@ Partial Module Relazione
                     ' no vertex number i, and the cell then shows "-".
                     If .se3_contorno_da_vertice_(j, i, w, h) Then
                         ' N1 follows the current culture, so with a comma decimal separator the
-                        ' point (12.5, 30) prints as "12,5,30,0".
-                        rcella.Inserisci(String.Format("{0:N1},{1:N1}", .se2_zver(j, w, h), .se2_yver(j, w, h)))
+                        ' point (12.5, 30) prints as "12,5; 30,0".
+                        rcella.Inserisci(String.Format("{0:N1}; {1:N1}", .se2_zver(j, w, h), .se2_yver(j, w, h)))
                     Else
                         rcella.Inserisci("-")
                     End If
@@ -352,9 +352,9 @@ Partial Module Relazione
         Dim num_tipi As Integer = db.tc3_numero_utilizzati_()
 
         Dim rpar As New MideVan.RelEParagrafo(rel)
-        ' All three counts must be positive. Otherwise the section is a single sentence and none
-        ' of the three tables is written.
-        If num_cavi <= 0 OrElse num_tipi <= 0 OrElse num_guaine <= 0 Then
+        ' The tendon and tendon type counts must be positive. Otherwise the section is a single
+        ' sentence and none of the three tables is written.
+        If num_cavi <= 0 OrElse num_tipi <= 0 Then
             rpar.Inserisci("La trave non utilizza cavi da precompressione.")
             Return
         End If
