@@ -81,7 +81,7 @@ Partial Module Relazione
             If Not String.IsNullOrEmpty(abbr) Then
               trig = New RelTabRiga(tab)
               tcel = New RelTabCella(trig)
-              tcel.IntervalloColonne = 9
+              tcel.IntervalloColonne = 7
               tcel.Inserisci(abbr)
             End If
           Else
