@@ -372,7 +372,7 @@ fine:
       t(1) = t(1) * k
    End Sub
 
-   Public Sub copia_vettore_e_fissa_lunghezza(ByVal ori() As Double, ByVal dest() As Double, ByVal risclala As Integer, ByVal lungh As Double, ByVal ritorno As Integer)
+   Public Sub copia_vettore_e_fissa_lunghezza(ByVal ori() As Double, ByVal dest() As Double, ByVal risclala As Integer, ByVal lungh As Double, ByRef ritorno As Integer)
       dest(0) = ori(0)
       dest(1) = ori(1)
       ritorno = 1
@@ -390,7 +390,7 @@ fine:
       modulo_vettore_ = Math.Sqrt(t(0) * t(0) + t(1) * t(1))
    End Function
 
-   Public Sub puntopiuvettore(ByVal z0 As Double, ByVal y0 As Double, ByVal z1 As Double, ByVal y1 As Double, ByVal v() As Double)
+   Public Sub puntopiuvettore(ByVal z0 As Double, ByVal y0 As Double, ByRef z1 As Double, ByRef y1 As Double, ByVal v() As Double)
       'Somma 2 punti e definisce il vettore.
       z1 = z0 + v(0)
       y1 = y0 + v(1)
