@@ -91,6 +91,8 @@ Module WinCtr
         End If
         gr.DrawString(str, font, brnumero, grtit, sfin)
         font.Dispose()
+        sfin.Dispose()
+        brsfondo.Dispose()
     End Sub
 
 #End Region
