@@ -1187,6 +1187,9 @@ Public Class WizImportaDxf
         g_db.wz3_reset_1()
         Call CtrImpostaLayer(g_db.wz2_t02_nf)
         Call LeggiDati()
+        Call CtrImpostaSezioni(g_db.wz2_t02_nf)
+        Call CtrAttivaPerDipendenze()
+        Call CtrDisegnaCad(True)
         m_DisattivaEvento = False
 
     End Sub
