@@ -445,7 +445,7 @@ Partial Module Relazione
                 If String.IsNullOrEmpty(prores) = False Then
                     rig = New RelTabRiga(tab)
                     cel = New RelTabCella(rig)
-                    cel.IntervalloColonne = 7
+                    cel.IntervalloColonne = 5
                     cel.Inserisci(prores)
                 End If
             Else
@@ -591,7 +591,7 @@ Partial Module Relazione
                 If String.IsNullOrEmpty(prores) = False Then
                     rig = New RelTabRiga(tab)
                     cel = New RelTabCella(rig)
-                    cel.IntervalloColonne = 7
+                    cel.IntervalloColonne = 5
                     cel.Inserisci(prores)
                 End If
             Else
