@@ -631,7 +631,7 @@ stot2:
                                             ByVal solrot As Integer, _
                                             ByVal MaxErrNor As Double) As Double
         ' Step for CA3_pfdSolUlt. It is |Utl_SigmaMateriale_(minmat(0),0)*arcls| times
-        ' CA1_MaxErrNor_SUL, times a sixth of the section height for solrot 1-2, a sixth of the
+        ' MaxErrNor, times a sixth of the section height for solrot 1-2, a sixth of the
         ' width for 3-4, or 1 otherwise. The result is rounded up to a multiple of 5. Example: a
         ' product of 225000 gives 2.25; with height 60 that is 22.5, which rounds to 25. Any m
         ' above 5e-6 gives at least 5.
@@ -639,7 +639,7 @@ stot2:
 
         m = pfd.Utl_SigmaMateriale_(pfd.minmat_ec2(0), 0) * _
             pfd.arcls_ec2
-        m = Math.Abs(m * CA1_MaxErrNor_SUL)
+        m = Math.Abs(m * MaxErrNor)
 
         If solrot = 1 Or solrot = 2 Then
             a = pfd.utl_altezzaSezione_ / 6
