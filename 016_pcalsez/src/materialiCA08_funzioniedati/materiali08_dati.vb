@@ -79,27 +79,30 @@ Public Class materiali08_dati 'versione classe 2
     End Sub
 
     Public Function m83_punclaDaRck_(ByVal rck As Double) As Integer
-        Dim punclaRestit As Integer = 4
+        Dim punclaRestit As Integer = 14
         Dim i As Integer
+        Dim ordine() As Integer = {0, 1, 2, 3, 4, 15, 5, 16, 6, 7, 8, 9, 10, 11, 12, 13, 14}
         For i = 1 To 16
             ' Returns one less than the first tabulated class whose Rck the value falls short of;
             ' the 1e-6 margin lets a value equal to a table entry count as reaching it. If no
-            ' class among 1–16 is above the value, the default 4 is returned.
-            If rck < (m82_rck_(i) - NULLOLOC_generico) Then
-                punclaRestit = i - 1
+            ' class among 1–16 is above the value, the top class 14 is returned. The classes
+            ' are scanned in strength order: 15 and 16 (Rck 350 and 400) lie between 4, 5 and 6.
+            If rck < (m82_rck_(ordine(i)) - NULLOLOC_generico) Then
+                punclaRestit = ordine(i - 1)
                 Exit For
             End If
         Next
         Return punclaRestit
     End Function
     Public Function m83_punclaDafck_(ByVal fck As Double) As Integer
-        Dim punclaRestit As Integer = 4
+        Dim punclaRestit As Integer = 14
         Dim i As Integer
+        Dim ordine() As Integer = {0, 1, 2, 3, 4, 15, 5, 16, 6, 7, 8, 9, 10, 11, 12, 13, 14}
         For i = 1 To 16
             ' Same search as the Rck version, but against fck = 0.83·Rck for each tabulated class;
-            ' unmatched values also fall back to 4.
-            If fck < (m82_fck_(i) - NULLOLOC_generico) Then
-                punclaRestit = i - 1
+            ' unmatched values also fall back to 14.
+            If fck < (m82_fck_(ordine(i)) - NULLOLOC_generico) Then
+                punclaRestit = ordine(i - 1)
                 Exit For
             End If
         Next
