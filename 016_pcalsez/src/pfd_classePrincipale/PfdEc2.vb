@@ -180,8 +180,9 @@ Public Class PfdEc2
                    Optional ByVal MaxVertMater As Integer = 10)
 
         EC2001 = MaxVertici
-        ' The subzone vertex buffers in Ec2_calcoloreazioni share the vertex bound.
-        EC2002 = MaxVertici
+        ' Each contour edge can give the subzone buffers in Ec2_calcoloreazioni a kept vertex and
+        ' two limit crossings.
+        EC2002 = 3 * MaxVertici
         EC2003 = MaxFerri
         EC2004 = MaxContorni
         EC2005 = MaxMateriali
@@ -602,8 +603,8 @@ Public Class PfdEc2
             End If
 
             '-----VERIFICA DIVERGENZA ------- EQ 6.53 tesi
-            If defoeq_ec2(1) > 99999999.0 Or defoeq_ec2(2) > 99999999.0 _
-                Or defoeq_ec2(3) > 99999999.0 Then
+            If Math.Abs(defoeq_ec2(1)) > 99999999.0 Or Math.Abs(defoeq_ec2(2)) > 99999999.0 _
+                Or Math.Abs(defoeq_ec2(3)) > 99999999.0 Then
                 errore_ec2 = 3
                 Exit Sub
             End If
@@ -629,7 +630,7 @@ Public Class PfdEc2
         Next
 
         '-----CICLO ECCEDUTO
-        If kk >= 99 Then
+        If kk >= EC2_MAXITERAZIONI Then
             errore_ec2 = 1
         End If
 
@@ -1423,6 +1424,7 @@ Public Class PfdEc2
         Dim fp1 As IO.StreamWriter
         ' False overwrites any existing file.
         fp1 = My.Computer.FileSystem.OpenTextFileWriter(nomfil, False)
+        Try
         fp1.WriteLine("Elenco materiali -" & Date.Now)
         fp1.WriteLine("")
         fp1.WriteLine("Equazione       : S = a*eps^2 + b*eps + c")
@@ -1507,7 +1509,9 @@ Public Class PfdEc2
         End If
         '-------------------------------------------------------------------------------
 
-        fp1.Close()
+        Finally
+            fp1.Close()
+        End Try
 
     End Sub
 
@@ -2136,7 +2140,7 @@ Public Class PfdEc2
         Dim sigma As Double
         Dim nrofer As Integer
         Dim sigmax As Double
-        sigma = utl_sigmaFerro_(0)
+        sigma = Math.Abs(utl_sigmaFerro_(0))
         fermax = 0
         For nrofer = 1 To nrofer_ec2 - 1
             sigmax = Math.Abs(utl_sigmaFerro_(nrofer))
