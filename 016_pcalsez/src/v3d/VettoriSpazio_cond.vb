@@ -42,6 +42,7 @@ Module VettoriSpazio_cond
             ritorno = 0
             Return 0
         End If
+        ritorno = 1
         CosenoTraDueVettoriSpazio_ = ProdottoScalare_(u, v) / moduli
         ' Rounding can push the ratio just past ±1, and Math.Acos would then return NaN.
         If CosenoTraDueVettoriSpazio_ > 1 Then
