@@ -765,4 +765,30 @@ Public Class EstTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AddingToAnUnreadableTestCatalogueLeavesItsFile()
+        Dim root As String = Radice()
+        Dim dp As EstDatiProgramma = Avviato(root)
+        Dim annulla As Func(Of Form, Boolean) = Function(f As Form)
+                                                    If Not f.GetType().Name.EndsWith("Aggiungi") Then Return False
+                                                    f.DialogResult = DialogResult.Cancel
+                                                    Return True
+                                                End Function
+        For Each c In {("ProvaSpt", "provespt", CObj(New CtlProvaSpt())), ("ProvaCpt", "provecpt", CObj(New CtlProvaCpt()))}
+            Using r As New Risposte(Aggiunta("Prima"))
+                Assert.True(CallByName(dp, "Ctl" & c.Item1 & "Aggiungi", CallType.Method, c.Item3))
+            End Using
+            ' The catalogue file is cut short: the read fails partway and OK is refused.
+            Dim nf As String = dp.CtlNomeFile(c.Item2).Replace("\", "/")
+            Dim testo As String = File.ReadAllText(nf)
+            testo = testo.Substring(0, testo.Length \ 2)
+            File.WriteAllText(nf, testo)
+            Using r As New Risposte(Aggiunta("Seconda"), annulla)
+                Assert.False(CallByName(dp, "Ctl" & c.Item1 & "Aggiungi", CallType.Method, c.Item3))
+                Assert.Single(r.Testi)
+            End Using
+            Assert.Equal(testo, File.ReadAllText(nf))
+        Next
+    End Sub
+
 End Class
