@@ -584,4 +584,19 @@ Public Class DorriLinTests
         Assert.Equal(GeoClasseTerreno.SUSottoGruppo.CH, d.StrClasseTerreno(0).Sottogruppo)
     End Sub
 
+    <Fact>
+    Public Sub ReportOptionsResetThenClosedByTheWindowAreRestored()
+        Dim root As String = Nothing
+        Dim dp As EstDatiProgramma = Avviato(root)
+        dp(1).ParInteger(0) = 1200
+        Using dlg As New DorriLin.DlgOpzioniRelazione
+            dlg.Show()
+            Chiama(dlg, "c_bt_re_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(800, dp(1).ParInteger(0))
+            ' The window's close box, not Annulla.
+            dlg.Close()
+        End Using
+        Assert.Equal(1200, dp(1).ParInteger(0))
+    End Sub
+
 End Class
