@@ -117,4 +117,25 @@ Public Class MideVan03Tests
         Assert.Equal("Errore: Metodo di protezione non corretto per il modulo in esecuzione.", msg.Testi.Last())
     End Sub
 
+    <Fact>
+    Public Sub StoredWorkFolderOutsideLavoriIsRefused()
+        Dim root As String = TestRoot.Make()
+        Directory.CreateDirectory(Path.Combine(root, "help"))
+        Directory.CreateDirectory(Path.Combine(root, "manuali"))
+        Directory.CreateDirectory(Path.Combine(root, "altro", "lav001"))
+        File.WriteAllText(Path.Combine(root, "impostazioni", "dirlav"), root & "/altro")
+        Dim msg As New MessaggiRaccolti
+        Assert.False(Direttori.LeggiDirPrinera("PROVA", msg, New DatiCartelle, "|diroot=" & root & "|"))
+        Assert.EndsWith("lavori >.", msg.Testi.Last())
+    End Sub
+
+    <Fact>
+    Public Sub PrineraIniFindsAKeyAfterALineWithoutABlank()
+        Dim dirimp As String = Path.Combine(TestRoot.Make(), "impostazioni")
+        File.WriteAllLines(Path.Combine(dirimp, "prinera.ini"), {"[MENU]", "MENU.sistema 4"})
+        Dim testo As String = ""
+        Assert.True(FunzioniBanali.LegPrineraIni(dirimp, "MENU.sistema", testo))
+        Assert.Equal("4", testo)
+    End Sub
+
 End Class
