@@ -136,6 +136,9 @@ Public Class PCalSezTests
         Assert.Equal(4, module1.m85_punclaDaRck_(320))
         Assert.Equal(5, module1.m85_punclaDaRck_(370))
         Assert.Equal(0, module1.m85_punclaDaRck_(120))
+        ' Between the tabled classes, or above them all, the class just below in strength.
+        Assert.Equal(15, module1.m85_punclaDaRck_(350))
+        Assert.Equal(14, module1.m85_punclaDaRck_(1100))
         ' Old integer classes had the two N08 classes at 5 and 6.
         Assert.Equal(6, module1.m85_IndiceClasse_(module1.m85_NomCl_old_(7)))
     End Sub
