@@ -773,4 +773,21 @@ Public Class CalveDexTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' An edge with a radius is an arc: the top side of the polygon section's 100 x 50 box made a
+    ''' half circle of radius 50 adds its 20 chords' area, 50^2 / 2 * 20 sin(pi / 20), up to y 100.
+    ''' </summary>
+    <Fact>
+    Public Sub ArcEdgeOfAPolygonSection()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.se3_aggiungi_sezione(FormaSezione.Poligonale, True)
+            g_db.se2_rver(1, 0, 0) = 50
+            g_db.se3_sezione_limiti(1, String.Empty, "", 0)
+            Assert.Equal(1800 + 1250 * 20 * Math.Sin(Math.PI / 20), g_db.se2_AclG(1), 6)
+            Assert.Equal(100, g_db.se2_ymaG(1), 6)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
 End Class
