@@ -786,8 +786,36 @@ Public Class CalveDexTests
             g_db.se3_sezione_limiti(1, String.Empty, "", 0)
             Assert.Equal(1800 + 1250 * 20 * Math.Sin(Math.PI / 20), g_db.se2_AclG(1), 6)
             Assert.Equal(100, g_db.se2_ymaG(1), 6)
+    ''' Deleting a case after a compute: the later cases move down with their own diagrams (the rare
+    ''' case of the first step, self weight 1.0, takes slot 0) and the conditions keep theirs.
+    ''' </summary>
+    <Fact>
+    Public Sub DeletingACaseAfterAComputeMovesTheLaterCasesWithTheirDiagrams()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            g_db.cs3_elimina_caso(0)
+            Dim km As Integer = Array.IndexOf(g_db.so2_progre, 400.0)
+            Assert.Equal(288000, g_db.so2_Mz(g_db.cs2_pundgr(0, 2), km), 3)
+            Assert.Equal(288000, g_db.so2_Mz(g_db.cd2_pundgr(1, 0, 2), km), 3)
             Assert.Empty(d.Seen)
         End Using
+    End Sub
+
+    ''' <summary>
+    ''' A row of one tendon or one bar, as the segment commands add it, lands on the row's first end;
+    ''' a grid of one row lies at its first y.
+    ''' </summary>
+    <Fact>
+    Public Sub RowsOfOneTendonOrOneBarLandOnTheirFirstEnd()
+        Programma(Radice())
+        Dim nc As Integer = g_db.cv2_nrocav, nf As Integer = g_db.fr2_nrofer
+        Assert.Equal(1, g_db.cv3_aggiungi_cavi_segmento_(1, -10, 8, 10, 8))
+        Assert.Equal(2, g_db.cv3_aggiungi_cavi_rettangolo_(2, 1, -10, 12, 10, 12))
+        Assert.Equal({-10.0, 8.0, 12.0, 12.0}, {g_db.cv2_Zcav(nc), g_db.cv2_Ycav(nc), g_db.cv2_Ycav(nc + 1), g_db.cv2_Ycav(nc + 2)})
+        Assert.Equal(1, g_db.fr3_aggiungi_ferri_segmento_(1, 2, PosizioneFerro.Trave, -10, 5, 10, 5))
+        Assert.Equal({-10.0, 5.0}, {g_db.fr2_Zfe1(nf), g_db.fr2_Yfe1(nf)})
     End Sub
 
 End Class
