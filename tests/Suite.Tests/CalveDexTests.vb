@@ -799,6 +799,22 @@ Public Class CalveDexTests
             Dim km As Integer = Array.IndexOf(g_db.so2_progre, 400.0)
             Assert.Equal(288000, g_db.so2_Mz(g_db.cs2_pundgr(0, 2), km), 3)
             Assert.Equal(288000, g_db.so2_Mz(g_db.cd2_pundgr(1, 0, 2), km), 3)
+    ''' The copy button makes the class picked in the materials window editable (class 17) with the
+    ''' strength of that class, fck = 0.83 Rck, not with that of the job's class.
+    ''' </summary>
+    <Fact>
+    Public Sub MaterialsWindowCopiesThePickedClass()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Using f As New DlgNormaN08()
+                f.Show()
+                f.c_clstra_classe.SelectedIndex = 3
+                Dim fck As Double = nr3_N08_clT_rck_(-1, 1) * 0.83
+                f.copiaCls_c.PerformClick()
+                Assert.Equal(17, g_db.nr2_N08_ClT_Classe(1))
+                Assert.Equal(fck, g_db.nr2_N08_ClT_Afck(1), 9)
+                Assert.Equal(CStr(Math.Round(fck, 2)), f.c_clstra_fck.Text)
+            End Using
             Assert.Empty(d.Seen)
         End Using
     End Sub
