@@ -815,6 +815,20 @@ Public Class CalveDexTests
                 Assert.Equal(fck, g_db.nr2_N08_ClT_Afck(1), 9)
                 Assert.Equal(CStr(Math.Round(fck, 2)), f.c_clstra_fck.Text)
             End Using
+    ''' Shear with interface stirrups of their own: the middle field (200 to 600) has no legs, so at
+    ''' midspan the stirrup capacity is 0 while the end fields keep theirs.
+    ''' </summary>
+    <Fact>
+    Public Sub ShearWithOwnInterfaceStirrupsAndAFieldWithoutLegs()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.st2_int_ded = 1
+            g_db.st2_nrobrc(1) = 0
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Assert.Equal(0, g_db.ve2_Ty_Res(0, Array.IndexOf(g_db.ve2_progre, 400.0), 1))
+            Assert.True(g_db.ve2_Ty_Res(0, Array.IndexOf(g_db.ve2_progre, 100.0), 1) > 0)
             Assert.Empty(d.Seen)
         End Using
     End Sub
