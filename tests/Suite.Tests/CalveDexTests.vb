@@ -846,6 +846,24 @@ Public Class CalveDexTests
         Assert.Equal({-10.0, 8.0, 12.0, 12.0}, {g_db.cv2_Zcav(nc), g_db.cv2_Ycav(nc), g_db.cv2_Ycav(nc + 1), g_db.cv2_Ycav(nc + 2)})
         Assert.Equal(1, g_db.fr3_aggiungi_ferri_segmento_(1, 2, PosizioneFerro.Trave, -10, 5, 10, 5))
         Assert.Equal({-10.0, 5.0}, {g_db.fr2_Zfe1(nf), g_db.fr2_Yfe1(nf)})
+    ''' A load of 1000 down at the right end (800) with bearing pads (50 wide) under the in-place
+    ''' steps: past the pad the moment is that of the cantilever, -1000 (800 - x).
+    ''' </summary>
+    <Fact>
+    Public Sub LoadAtTheBeamEndWithBearingPads()
+        Using d As New Dialogs()
+            Programma(Radice())
+            For s = 3 To 4
+                g_db.sp2_PAppSX(s) = 3 : g_db.sp2_PAppDX(s) = 3
+            Next
+            g_db.cr3_aggiungi_concentrato_ute(3, 800, -1000, "P")
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(1, r)
+            Dim k As Integer = Array.FindIndex(g_db.so2_progre, Function(x) x > 760 AndAlso x < 800)
+            Assert.Equal(-1000 * (800 - g_db.so2_progre(k)), g_db.so2_Mz(g_db.cd2_pundgr(3, 4, 2), k), 3)
+            Assert.Empty(d.Seen)
+        End Using
     End Sub
 
 End Class
