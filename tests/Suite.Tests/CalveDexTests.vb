@@ -786,6 +786,11 @@ Public Class CalveDexTests
             g_db.se3_sezione_limiti(1, String.Empty, "", 0)
             Assert.Equal(1800 + 1250 * 20 * Math.Sin(Math.PI / 20), g_db.se2_AclG(1), 6)
             Assert.Equal(100, g_db.se2_ymaG(1), 6)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Deleting a case after a compute: the later cases move down with their own diagrams (the rare
     ''' case of the first step, self weight 1.0, takes slot 0) and the conditions keep theirs.
     ''' </summary>
@@ -799,6 +804,26 @@ Public Class CalveDexTests
             Dim km As Integer = Array.IndexOf(g_db.so2_progre, 400.0)
             Assert.Equal(288000, g_db.so2_Mz(g_db.cs2_pundgr(0, 2), km), 3)
             Assert.Equal(288000, g_db.so2_Mz(g_db.cd2_pundgr(1, 0, 2), km), 3)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' A row of one tendon or one bar, as the segment commands add it, lands on the row's first end;
+    ''' a grid of one row lies at its first y.
+    ''' </summary>
+    <Fact>
+    Public Sub RowsOfOneTendonOrOneBarLandOnTheirFirstEnd()
+        Programma(Radice())
+        Dim nc As Integer = g_db.cv2_nrocav, nf As Integer = g_db.fr2_nrofer
+        Assert.Equal(1, g_db.cv3_aggiungi_cavi_segmento_(1, -10, 8, 10, 8))
+        Assert.Equal(2, g_db.cv3_aggiungi_cavi_rettangolo_(2, 1, -10, 12, 10, 12))
+        Assert.Equal({-10.0, 8.0, 12.0, 12.0}, {g_db.cv2_Zcav(nc), g_db.cv2_Ycav(nc), g_db.cv2_Ycav(nc + 1), g_db.cv2_Ycav(nc + 2)})
+        Assert.Equal(1, g_db.fr3_aggiungi_ferri_segmento_(1, 2, PosizioneFerro.Trave, -10, 5, 10, 5))
+        Assert.Equal({-10.0, 5.0}, {g_db.fr2_Zfe1(nf), g_db.fr2_Yfe1(nf)})
+    End Sub
+
+    ''' <summary>
     ''' The copy button makes the class picked in the materials window editable (class 17) with the
     ''' strength of that class, fck = 0.83 Rck, not with that of the job's class.
     ''' </summary>
@@ -815,6 +840,11 @@ Public Class CalveDexTests
                 Assert.Equal(fck, g_db.nr2_N08_ClT_Afck(1), 9)
                 Assert.Equal(CStr(Math.Round(fck, 2)), f.c_clstra_fck.Text)
             End Using
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Shear with interface stirrups of their own: the middle field (200 to 600) has no legs, so at
     ''' midspan the stirrup capacity is 0 while the end fields keep theirs.
     ''' </summary>
@@ -834,18 +864,6 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
-    ''' A row of one tendon or one bar, as the segment commands add it, lands on the row's first end;
-    ''' a grid of one row lies at its first y.
-    ''' </summary>
-    <Fact>
-    Public Sub RowsOfOneTendonOrOneBarLandOnTheirFirstEnd()
-        Programma(Radice())
-        Dim nc As Integer = g_db.cv2_nrocav, nf As Integer = g_db.fr2_nrofer
-        Assert.Equal(1, g_db.cv3_aggiungi_cavi_segmento_(1, -10, 8, 10, 8))
-        Assert.Equal(2, g_db.cv3_aggiungi_cavi_rettangolo_(2, 1, -10, 12, 10, 12))
-        Assert.Equal({-10.0, 8.0, 12.0, 12.0}, {g_db.cv2_Zcav(nc), g_db.cv2_Ycav(nc), g_db.cv2_Ycav(nc + 1), g_db.cv2_Ycav(nc + 2)})
-        Assert.Equal(1, g_db.fr3_aggiungi_ferri_segmento_(1, 2, PosizioneFerro.Trave, -10, 5, 10, 5))
-        Assert.Equal({-10.0, 5.0}, {g_db.fr2_Zfe1(nf), g_db.fr2_Yfe1(nf)})
     ''' A load of 1000 down at the right end (800) with bearing pads (50 wide) under the in-place
     ''' steps: past the pad the moment is that of the cantilever, -1000 (800 - x).
     ''' </summary>
@@ -862,6 +880,38 @@ Public Class CalveDexTests
             Assert.Equal(1, r)
             Dim k As Integer = Array.FindIndex(g_db.so2_progre, Function(x) x > 760 AndAlso x < 800)
             Assert.Equal(-1000 * (800 - g_db.so2_progre(k)), g_db.so2_Mz(g_db.cd2_pundgr(3, 4, 2), k), 3)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Crack width at the bottom as in CrackWidthsAtTheBottomAndAtTheTopFace, with two more bars of
+    ''' diameter 2 at y 25: they carry stress in the cracked section (d 35) but lie above hc,ef, so
+    ''' rho and sr,max take the 4 bottom bars alone.
+    ''' </summary>
+    <Fact>
+    Public Sub CrackWidthCountsOnlyTheBarsWithinTheEffectiveTensionArea()
+        Using d As New Dialogs()
+            Programma(Radice())
+            Barre(5)
+            For i = 4 To 5
+                g_db.fr2_Xfe1(i) = 0 : g_db.fr2_Xfe2(i) = 800
+                g_db.fr2_Yfe1(i) = 25 : g_db.fr2_Yfe2(i) = 25
+                g_db.fr2_Zfe1(i) = 20 * i - 90 : g_db.fr2_Zfe2(i) = 20 * i - 90
+                g_db.fr2_Dfer(i) = 2 : g_db.fr2_attivo(i) = 1 : g_db.fr2_posi(i) = PosizioneFerro.Trave
+            Next
+            g_db.fr2_nrofer = 6
+            g_db.cr3_aggiungi_distribuito_ute(3, -20, "q")
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Dim m As Double = 288000 + 20 * (640 ^ 2 / 8 - 80 ^ 2 / 2)
+            Dim es As Double = 2100000, n As Double = es / (220000 * 4.95 ^ 0.3), fctm As Double = 3 * 41.5 ^ (2 / 3)
+            Dim a As Double = 4 * Math.PI, a2 As Double = 2 * Math.PI
+            Dim x As Double = (-n * (a + a2) + Math.Sqrt((n * (a + a2)) ^ 2 + 80 * n * (a * 55 + a2 * 35))) / 40
+            Dim ss As Double = n * m * (55 - x) / (40 * x ^ 3 / 3 + n * a * (55 - x) ^ 2 + n * a2 * (35 - x) ^ 2)
+            Dim rho As Double = a / (40 * 12.5)
+            Dim eps As Double = Math.Max((ss - 0.4 * fctm / rho * (1 + n * rho)) / es, 0.6 * ss / es)
+            Assert.Equal((3.4 * 4 + 0.34 * 2 / rho) * eps, g_db.ve2_Fes_ClT(4, 0, Array.IndexOf(g_db.ve2_progre, 400.0), 1), 9)
             Assert.Empty(d.Seen)
         End Using
     End Sub
