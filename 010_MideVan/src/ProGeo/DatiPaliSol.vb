@@ -384,6 +384,7 @@ Public NotInheritable Class DBPaliSol
 
     ' The dialog is modal with frm as owner, so this call returns only when it closes.
     frm_dol.ShowDialog(frm)
+    frm_dol.Dispose()
   End Sub
 
 #End Region
