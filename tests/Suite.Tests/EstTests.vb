@@ -766,7 +766,7 @@ Public Class EstTests
     End Sub
 
     <Fact>
-    Public Sub AddingToAnUnreadableTestCatalogueLeavesItsFile()
+    Public Sub AddingToAnUnreadableCatalogueLeavesItsFile()
         Dim root As String = Radice()
         Dim dp As EstDatiProgramma = Avviato(root)
         Dim annulla As Func(Of Form, Boolean) = Function(f As Form)
@@ -774,7 +774,7 @@ Public Class EstTests
                                                     f.DialogResult = DialogResult.Cancel
                                                     Return True
                                                 End Function
-        For Each c In {("ProvaSpt", "provespt", CObj(New CtlProvaSpt())), ("ProvaCpt", "provecpt", CObj(New CtlProvaCpt()))}
+        For Each c In {("ProvaSpt", "provespt", CObj(New CtlProvaSpt())), ("ProvaCpt", "provecpt", CObj(New CtlProvaCpt())), ("Stratigrafia", "stratigrafie", CObj(New CtlStratigrafia()))}
             Using r As New Risposte(Aggiunta("Prima"))
                 Assert.True(CallByName(dp, "Ctl" & c.Item1 & "Aggiungi", CallType.Method, c.Item3))
             End Using
@@ -789,6 +789,20 @@ Public Class EstTests
             End Using
             Assert.Equal(testo, File.ReadAllText(nf))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub AGenericConstraintRefusesANegativeStiffness()
+        Avviato(Radice())
+        Using r As New Risposte(), f As New EstFrmPrineraVincoli()
+            f.Show()
+            f.VinGenSx = 100
+            Dim tx As Control = Campo(Campo(f, "c_gen_sx"), "c_txt")
+            tx.Text = "-5"
+            Assert.Equal(100.0, f.VinGenSx)
+            tx.Text = "250"
+            Assert.Equal(250.0, f.VinGenSx)
+        End Using
     End Sub
 
 End Class
