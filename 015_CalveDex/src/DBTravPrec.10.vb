@@ -66,8 +66,7 @@ Partial Class DBTravPrec
         For ifer = 0 To fr2_nrofer - 1
             If fr2_attivo(ifer) = 0 Then Continue For
             If fr2_posi(ifer) <> pos Then Continue For
-            If x < Math.Min(fr2_Xfe1(ifer), fr2_Xfe2(ifer)) Then Continue For
-            If x > Math.Max(fr2_Xfe1(ifer), fr2_Xfe2(ifer)) Then Continue For
+            If Not fr3_ferro_presente_(ifer, x) Then Continue For
 
             p = fr3_centro_(ifer, x)
             If p.y < yfmin Then Continue For

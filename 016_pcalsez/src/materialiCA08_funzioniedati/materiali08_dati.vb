@@ -81,14 +81,13 @@ Public Class materiali08_dati 'versione classe 2
     Public Function m83_punclaDaRck_(ByVal rck As Double) As Integer
         Dim punclaRestit As Integer = 14
         Dim i As Integer
-        Dim ordine() As Integer = {0, 1, 2, 3, 4, 15, 5, 16, 6, 7, 8, 9, 10, 11, 12, 13, 14}
         For i = 1 To 16
             ' Returns one less than the first tabulated class whose Rck the value falls short of;
             ' the 1e-6 margin lets a value equal to a table entry count as reaching it. If no
             ' class among 1–16 is above the value, the top class 14 is returned. The classes
             ' are scanned in strength order: 15 and 16 (Rck 350 and 400) lie between 4, 5 and 6.
-            If rck < (m82_rck_(ordine(i)) - NULLOLOC_generico) Then
-                punclaRestit = ordine(i - 1)
+            If rck < (m82_rck_(m85_ordineResistenza(i)) - NULLOLOC_generico) Then
+                punclaRestit = m85_ordineResistenza(i - 1)
                 Exit For
             End If
         Next
@@ -97,12 +96,11 @@ Public Class materiali08_dati 'versione classe 2
     Public Function m83_punclaDafck_(ByVal fck As Double) As Integer
         Dim punclaRestit As Integer = 14
         Dim i As Integer
-        Dim ordine() As Integer = {0, 1, 2, 3, 4, 15, 5, 16, 6, 7, 8, 9, 10, 11, 12, 13, 14}
         For i = 1 To 16
             ' Same search as the Rck version, but against fck = 0.83·Rck for each tabulated class;
             ' unmatched values also fall back to 14.
-            If fck < (m82_fck_(ordine(i)) - NULLOLOC_generico) Then
-                punclaRestit = ordine(i - 1)
+            If fck < (m82_fck_(m85_ordineResistenza(i)) - NULLOLOC_generico) Then
+                punclaRestit = m85_ordineResistenza(i - 1)
                 Exit For
             End If
         Next

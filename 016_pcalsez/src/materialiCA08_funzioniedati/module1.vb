@@ -311,19 +311,21 @@ fine:
 
 
     ' FUNZIONI DI CONVERSIONE ------------------------------------
+    ''' <summary>The classes 0-16 in strength order: 15 and 16 (Rck 350 and 400) lie between 4, 5 and 6.</summary>
+    Friend ReadOnly m85_ordineResistenza() As Integer = {0, 1, 2, 3, 4, 15, 5, 16, 6, 7, 8, 9, 10, 11, 12, 13, 14}
+
     Public Function m85_punclaDaRck_(ByVal rck#) As Integer  ' --CLS_COMUN
 
         Dim ic% = 4   ' metto a  C25/30 se va male
         ' The scan follows strength order, not index order. Indices 15 and 16 (350 and 400) are
         ' placed between 4 (300), 5 (370) and 6 (450).
-        Dim ordine() As Integer = {0, 1, 2, 3, 4, 15, 5, 16, 6, 7, 8, 9, 10, 11, 12, 13, 14}
         For i% = 1 To 16
-            ic = ordine(i)
+            ic = m85_ordineResistenza(i)
             ' The test stops at the first class whose strength exceeds rck by more than the
             ' tolerance, and returns the class before it. For example, rck=320 passes 300 (index
             ' 4), fails on 350 (index 15), and gives 4. Any rck below 150 gives 0.
             If rck < m85_rck_(ic) - NULLOLOC_generico Then
-                ic = ordine(i - 1)
+                ic = m85_ordineResistenza(i - 1)
                 Exit For
             End If
         Next i
