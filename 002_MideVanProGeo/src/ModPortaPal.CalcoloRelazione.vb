@@ -24,11 +24,9 @@ Partial Public NotInheritable Class ModPortaPal
         Dim opzC As New GeoPalo.OpzCalcolo
         m_o.DatiImpostaOpzioni(opzC)
         dp = m_d.DatiPaloCopia()
-        ' EDIPALOESEC-55 inizio
         If Not dp.Calcola(opzC, eer) Then
             Return False
         End If
-        ' EDIPALOESEC-55 fine
 
         'Opzioni relazione
         Dim opzR As GeoPalo.OpzRelazione = Nothing
