@@ -117,9 +117,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Inserisci("z")
       c.Inserisci("fon", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
-      ' ind must also be a Model.IndicazioniBase to supply the unit conventions, otherwise
-      ' DirectCast throws InvalidCastException.
-      c.Inserisci(m_d.Fondazione.Zmin, (UMisConvenzioni.Tipologia.Lunghezze), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(m_d.Fondazione.Zmin, (UMisConvenzioni.Tipologia.Lunghezze), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Quota di base della fondazione")
       r = New RelTabRiga(t)
@@ -129,7 +127,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Inserisci("z")
       c.Inserisci("i", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
-      c.Inserisci(ris.RSchZiNul, (UMisConvenzioni.Tipologia.Lunghezze), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(ris.RSchZiNul, (UMisConvenzioni.Tipologia.Lunghezze), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Profondità di influenza")
       r = New RelTabRiga(t)
@@ -140,7 +138,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Inserisci("'")
       c.Inserisci("v0", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
-      c.Inserisci(ris.RSchS1v0, (UMisConvenzioni.Tipologia.Tensioni), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(ris.RSchS1v0, (UMisConvenzioni.Tipologia.Tensioni), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Tensione verticale geostatica alla quota della base")
       r = New RelTabRiga(t)
@@ -150,7 +148,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Inserisci("D", RelStileTes.RelCarTipo.Greco)
       c.Inserisci("q")
       c = New RelTabCella(r)
-      c.Inserisci(ris.RSchDq, (UMisConvenzioni.Tipologia.Tensioni), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(ris.RSchDq, (UMisConvenzioni.Tipologia.Tensioni), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Carico unitario netto")
       r = New RelTabRiga(t)
@@ -171,7 +169,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Inserisci("z")
       c.Inserisci("i,max", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
-      c.Inserisci(ris.RSchZiMax, (UMisConvenzioni.Tipologia.Lunghezze), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(ris.RSchZiMax, (UMisConvenzioni.Tipologia.Lunghezze), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Approfondimento corrispondente al valore max di I")
       c.Inserisci("z", RelStileTes.RelPosTesto.Pedice)
@@ -194,7 +192,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Inserisci("'")
       c.Inserisci("v0,imax", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
-      c.Inserisci(ris.RSchS1vi, (UMisConvenzioni.Tipologia.Tensioni), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(ris.RSchS1vi, (UMisConvenzioni.Tipologia.Tensioni), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Tensione verticale geostatica alla quota ")
       c.Inserisci("z")
@@ -225,7 +223,7 @@ Partial Public NotInheritable Class ModCedoGran
       End If
       p = New RelEParagrafo(rel)
       p.Inserisci("Il cedimento immediato è pari a ")
-      p.Inserisci(ris.RSchS, (UMisConvenzioni.Tipologia.Lunghezze), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      p.Inserisci(ris.RSchS, (UMisConvenzioni.Tipologia.Lunghezze), ind.UMConvenzioni, opz)
       ' The verification tag is added only if the check was run for this load case and method.
       ' Otherwise the value is printed without a verdict.
       If m_r.VerCedImmEseguita(icm, ModMetodo.Schmertmann) Then
@@ -241,7 +239,7 @@ Partial Public NotInheritable Class ModCedoGran
         p.Inserisci("Il cedimento differito a ")
         p.Inserisci(String.Format("{0:N1}", m_d.MetSchApplicaC2Anni))
         p.Inserisci(" anni vale ")
-        p.Inserisci(ris.RSchS2, (UMisConvenzioni.Tipologia.Lunghezze), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+        p.Inserisci(ris.RSchS2, (UMisConvenzioni.Tipologia.Lunghezze), ind.UMConvenzioni, opz)
         If m_r.VerCedLunTerEseguita(icm, ModMetodo.Schmertmann) Then
           If m_r.VerCedLunTerSuperata(icm, ModMetodo.Schmertmann) Then
             p.Inserisci(" (Verificato)")
@@ -328,7 +326,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Inserisci("z")
       c.Inserisci("fon", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
-      c.Inserisci(m_d.Fondazione.Zmin, (UMisConvenzioni.Tipologia.Lunghezze), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(m_d.Fondazione.Zmin, (UMisConvenzioni.Tipologia.Lunghezze), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Quota di base della fondazione")
       r = New RelTabRiga(t)
@@ -341,11 +339,11 @@ Partial Public NotInheritable Class ModCedoGran
       ' to match.
       Select Case m_d.Fondazione.Forma
         Case G2d.Forma.Rettangolare
-          c.Inserisci(m_d.Fondazione.RetBase, (UMisConvenzioni.Tipologia.Lunghezze), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+          c.Inserisci(m_d.Fondazione.RetBase, (UMisConvenzioni.Tipologia.Lunghezze), ind.UMConvenzioni, opz)
           c = New RelTabCella(r)
           c.Inserisci("Larghezza della base della fondazione")
         Case G2d.Forma.Circolare
-          c.Inserisci(m_d.Fondazione.BaseEquivalente, (UMisConvenzioni.Tipologia.Lunghezze), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+          c.Inserisci(m_d.Fondazione.BaseEquivalente, (UMisConvenzioni.Tipologia.Lunghezze), ind.UMConvenzioni, opz)
           c = New RelTabCella(r)
           c.Inserisci("Larghezza della base della fondazione quadrata equivalente")
       End Select
@@ -356,7 +354,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Inserisci("z")
       c.Inserisci("i", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
-      c.Inserisci(ris.RBerZi, (UMisConvenzioni.Tipologia.Lunghezze), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(ris.RBerZi, (UMisConvenzioni.Tipologia.Lunghezze), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Profondità di influenza")
       r = New RelTabRiga(t)
@@ -365,7 +363,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Stile.SfoColore = Color.LightGray
       c.Inserisci("q")
       c = New RelTabCella(r)
-      c.Inserisci(ris.RBerQ1, (UMisConvenzioni.Tipologia.Tensioni), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(ris.RBerQ1, (UMisConvenzioni.Tipologia.Tensioni), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Carico unitario applicato")
       r = New RelTabRiga(t)
@@ -374,7 +372,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Stile.SfoColore = Color.LightGray
       c.Inserisci("q'")
       c = New RelTabCella(r)
-      c.Inserisci(ris.RBerDq, (UMisConvenzioni.Tipologia.Tensioni), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(ris.RBerDq, (UMisConvenzioni.Tipologia.Tensioni), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Carico unitario netto")
       r = New RelTabRiga(t)
@@ -385,7 +383,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Inserisci("'")
       c.Inserisci("v0", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
-      c.Inserisci(ris.RBerS1v0, (UMisConvenzioni.Tipologia.Tensioni), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(ris.RBerS1v0, (UMisConvenzioni.Tipologia.Tensioni), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Tensione verticale geostatica a metà della zona di influenza")
       r = New RelTabRiga(t)
@@ -396,7 +394,7 @@ Partial Public NotInheritable Class ModCedoGran
       c.Inserisci("'")
       c.Inserisci("v0", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
-      c.Inserisci(ris.RBerDS1v0, (UMisConvenzioni.Tipologia.Tensioni), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(ris.RBerDS1v0, (UMisConvenzioni.Tipologia.Tensioni), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Incremento della tensione verticale a metà della zona di influenza")
       r = New RelTabRiga(t)
@@ -430,7 +428,7 @@ Partial Public NotInheritable Class ModCedoGran
         c.Inserisci("q")
         c.Inserisci("c", RelStileTes.RelPosTesto.Pedice)
         c = New RelTabCella(r)
-        c.Inserisci(ris.RBerQcMed, (UMisConvenzioni.Tipologia.Tensioni), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+        c.Inserisci(ris.RBerQcMed, (UMisConvenzioni.Tipologia.Tensioni), ind.UMConvenzioni, opz)
         c = New RelTabCella(r)
         c.Inserisci("Valore medio di qc nella profondità di influenza")
       End If
@@ -462,12 +460,12 @@ Partial Public NotInheritable Class ModCedoGran
       c.Inserisci("E'")
       c.Inserisci("0.1", RelStileTes.RelPosTesto.Pedice)
       c = New RelTabCella(r)
-      c.Inserisci(ris.RBerE01, (UMisConvenzioni.Tipologia.Tensioni), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      c.Inserisci(ris.RBerE01, (UMisConvenzioni.Tipologia.Tensioni), ind.UMConvenzioni, opz)
       c = New RelTabCella(r)
       c.Inserisci("Modulo elastico del terreno allo 0.1%")
       p = New RelEParagrafo(rel)
       p.Inserisci("Il cedimento immediato è pari a ")
-      p.Inserisci(ris.RBerS, (UMisConvenzioni.Tipologia.Lunghezze), DirectCast(ind, Model.IndicazioniBase).UMConvenzioni, opz)
+      p.Inserisci(ris.RBerS, (UMisConvenzioni.Tipologia.Lunghezze), ind.UMConvenzioni, opz)
       If m_r.VerCedImmEseguita(icm, ModMetodo.BerardiLancellotta) Then
         If m_r.VerCedImmSuperata(icm, ModMetodo.BerardiLancellotta) Then
           p.Inserisci(" (Verificato)")

@@ -22,7 +22,7 @@ Public Class ModIperFondIndicazioniDisegno
     End Sub
 
     Public Sub New(ByVal id As ModIperFondIndicazioniDisegno)
-        MyBase.New(CType(id, IndicazioniDisegno))
+        MyBase.New(id)
         m_dsp = id.m_dsp
         m_icas = id.m_icas
         m_isol = id.m_isol

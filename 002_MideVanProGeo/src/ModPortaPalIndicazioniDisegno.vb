@@ -35,7 +35,7 @@ Public Class ModPortaPalIndicazioniDisegno
   ''' </summary>
   ''' <param name="id">Modello da cui copiare i dati.</param>
   Public Sub New(ByVal id As ModPortaPalIndicazioniDisegno)
-    MyBase.New(DirectCast(id, Model.IndicazioniDisegno))
+    MyBase.New(id)
     ' The copy keeps the case index, and Clone relies on this.
     m_icas = id.m_icas
   End Sub
