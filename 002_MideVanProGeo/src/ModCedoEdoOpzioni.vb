@@ -372,9 +372,7 @@ Public NotInheritable Class ModCedoEdoOpzioni
     ''' therefore shares no state declared here with the original.
     ''' </summary>
     Public Overrides Function Clone() As ModOpzioni
-        Dim cls As ModCedoEdoOpzioni
-        cls = CType(Me.MemberwiseClone, ModCedoEdoOpzioni)
-        Return cls
+        Return CType(Me.MemberwiseClone, ModCedoEdoOpzioni)
     End Function
 
     ''' <summary>

@@ -450,8 +450,7 @@ Public NotInheritable Class ModCedoGranOpzioni
     Public Overrides Function Clone() As ModOpzioni
         ' Every field declared in this class is a Color or Single structure, so the shallow copy
         ' shares none of them with the source.
-        Dim cp As ModCedoGranOpzioni = CType(MemberwiseClone(), ModCedoGranOpzioni)
-        Return cp
+        Return CType(MemberwiseClone(), ModCedoGranOpzioni)
     End Function
 
     Protected Overrides Sub ConvertiDerivataInXml(wrt As XmlWriter, ByVal ns_uri As String, ByVal c As Campi)

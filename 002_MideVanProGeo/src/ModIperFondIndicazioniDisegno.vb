@@ -68,8 +68,7 @@ Public Class ModIperFondIndicazioniDisegno
     Public Overrides Function Clone() As MideVan.Model.IndicazioniBase
         ' Cloning goes through the copy constructor. Any field added to this class must be
         ' copied there and compared in Equals, or Clone and equality will ignore it.
-        Dim oRet As IndicazioniBase = New ModIperFondIndicazioniDisegno(Me)
-        Return oRet
+        Return New ModIperFondIndicazioniDisegno(Me)
     End Function
 
     Public Overrides Function Equals(obj As Object) As Boolean

@@ -523,9 +523,7 @@ Public NotInheritable Class ModIperFondOpzioni
   ''' </summary>
   Public Overrides Function Clone() As ModOpzioni
 
-    Dim iPo As ModIperFondOpzioni = MemberwiseClone()
-
-    Return iPo
+    Return MemberwiseClone()
 
   End Function
 

@@ -546,20 +546,17 @@ Partial Public NotInheritable Class ModSpintaMuro
         Friend Function S() As Double
             ' S depends only on spectrum type and soil category, not on ag or the structure
             ' factor.
-            Dim n As Double = NorEC8p5v2001.FattoreSuolo(m_ts, m_cs)
-            Return n
+            Return NorEC8p5v2001.FattoreSuolo(m_ts, m_cs)
         End Function
         Friend Function Kh() As Double
             ' ag is passed divided by 100, so the default 147.15 reaches Kh as 1.4715. Kv
             ' below receives the same scaled value.
-            Dim n As Double = NorEC8p5v2001.Kh(m_ts, m_cs, m_ag / 100.0, m_r)
-            Return n
+            Return NorEC8p5v2001.Kh(m_ts, m_cs, m_ag / 100.0, m_r)
         End Function
         Friend Function Kv() As Double
             ' SegnoKv multiplies the code's Kv as it stands. 1 keeps its sign, -1 reverses it
             ' and 0 gives zero. Any other integer scales it, since the value is not checked.
-            Dim n As Double = m_skv * NorEC8p5v2001.Kv(m_ts, m_cs, m_ag / 100.0, m_r)
-            Return n
+            Return m_skv * NorEC8p5v2001.Kv(m_ts, m_cs, m_ag / 100.0, m_r)
         End Function
         Friend Function Fid(ByVal fik As Double) As Double
             ' This is the same conversion as DatiEC7p1.Fid but with this class's gfi, whose
@@ -733,23 +730,19 @@ Partial Public NotInheritable Class ModSpintaMuro
 
         Friend Function AgSuG() As Double
             ' AgSuG depends on the zone alone. No acceleration value is stored in this class.
-            Dim n As Double = NorOpcm3431.AgSuG(m_zn)
-            Return n
+            Return NorOpcm3431.AgSuG(m_zn)
         End Function
         Friend Function S() As Double
-            Dim n As Double = NorOpcm3431.FattoreSuolo(m_cs)
-            Return n
+            Return NorOpcm3431.FattoreSuolo(m_cs)
         End Function
         Friend Function Kh() As Double
             ' Kh takes zone, soil and structure factor, with no separate acceleration input.
-            Dim n As Double = NorOpcm3431.Kh(m_zn, m_cs, m_r)
-            Return n
+            Return NorOpcm3431.Kh(m_zn, m_cs, m_r)
         End Function
         Friend Function Kv() As Double
             ' SegnoKv multiplies the code's Kv unchecked. -1 reverses its sign and 0 removes
             ' it.
-            Dim n As Double = m_skv * NorOpcm3431.Kv(m_zn, m_cs, m_r)
-            Return n
+            Return m_skv * NorOpcm3431.Kv(m_zn, m_cs, m_r)
         End Function
 
         ' Confronto

@@ -1284,8 +1284,7 @@ Public NotInheritable Class ModPaliElas
     End Function
 
     Public Function Clone() As ModPalo
-      Dim mp As ModPalo = DirectCast(MyBase.MemberwiseClone(), ModPalo)
-      Return mp
+      Return DirectCast(MyBase.MemberwiseClone(), ModPalo)
     End Function
 
 #End Region
@@ -1453,8 +1452,7 @@ Public NotInheritable Class ModPaliElas
     End Function
 
     Public Function Clone() As ModTerreno
-      Dim mt As ModTerreno = DirectCast(MyBase.MemberwiseClone(), ModTerreno)
-      Return mt
+      Return DirectCast(MyBase.MemberwiseClone(), ModTerreno)
     End Function
 
 #End Region
@@ -1920,8 +1918,7 @@ Public NotInheritable Class ModPaliElas
     End Function
 
     Public Function Clone() As ModFondazione
-      Dim mf As ModFondazione = DirectCast(MyBase.MemberwiseClone(), ModFondazione)
-      Return mf
+      Return DirectCast(MyBase.MemberwiseClone(), ModFondazione)
     End Function
 
 #End Region
@@ -2081,8 +2078,7 @@ Public NotInheritable Class ModPaliElas
     End Function
 
     Public Function Clone() As RisSpostamenti
-      Dim rs As RisSpostamenti = DirectCast(MyBase.MemberwiseClone(), RisSpostamenti)
-      Return rs
+      Return DirectCast(MyBase.MemberwiseClone(), RisSpostamenti)
     End Function
 
 #End Region

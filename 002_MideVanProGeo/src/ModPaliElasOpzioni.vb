@@ -396,8 +396,7 @@ Public NotInheritable Class ModPaliElasOpzioni
 
         ' A shallow copy is enough for the fields declared in this class: Color and Single are
         ' value types, so the clone holds its own copies.
-        Dim ret As ModPaliElasOpzioni = Me.MemberwiseClone()
-        Return ret
+        Return Me.MemberwiseClone()
 
     End Function
 

@@ -1271,11 +1271,7 @@ Imports System.Xml
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Function Clone() As RisSpostamenti
-            Dim v_c As RisSpostamenti
-
-            v_c = CType(Me.MemberwiseClone(), RisSpostamenti)
-
-            Return v_c
+            Return CType(Me.MemberwiseClone(), RisSpostamenti)
         End Function
 
 #End Region

@@ -302,10 +302,8 @@ Public NotInheritable Class ModPaliSolOpzioni
 #Region "Implementazione di ModOpzioni"
 
     Public Overrides Function Clone() As MideVan.ProGeo.ModOpzioni
-        Dim opz As ModPaliSolOpzioni
         'Shallow copy (Non c'è nulla da copiare in Deep.
-        opz = DirectCast(Me.MemberwiseClone(), ModPaliSolOpzioni)
-        Return opz
+        Return DirectCast(Me.MemberwiseClone(), ModPaliSolOpzioni)
     End Function
 
     Protected Overrides Sub ConvertiDerivataInXml(ByVal wrt As System.Xml.XmlWriter, ByVal ns_uri As String, ByVal c As MideVan.ProGeo.ModOpzioni.Campi)

@@ -227,8 +227,7 @@ Partial Public NotInheritable Class ModPortaPal
             Public Function Clone() As VerDatiSol
                 ' Every field is a value type, so MemberwiseClone already gives an independent
                 ' copy.
-                Dim tmp As VerDatiSol = MemberwiseClone()
-                Return tmp
+                Return MemberwiseClone()
             End Function
 
             'Conversione in XML per il salvataggio su file

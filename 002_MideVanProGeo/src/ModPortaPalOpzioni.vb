@@ -846,11 +846,7 @@ Public NotInheritable Class ModPortaPalOpzioni
   ''' therefore shares none of them with the original.
   ''' </summary>
   Public Overrides Function Clone() As ModOpzioni
-    Dim r As ModPortaPalOpzioni
-    '
-    r = CType(MemberwiseClone(), ModPortaPalOpzioni)
-    '
-    Return r
+    Return CType(MemberwiseClone(), ModPortaPalOpzioni)
   End Function
   ' Aggiunge i valori specifici della classe derivata all'elemento XML
   Protected Overrides Sub ConvertiDerivataInXml(

@@ -239,8 +239,7 @@ Partial Public NotInheritable Class ModSpintaMuro
         End If
         ' This is a zero-length array, not Nothing, so callers can read Length or loop over it
         ' without a null check.
-        Dim vuoto As String() = New String(-1) {}
-        Return vuoto
+        Return New String(-1) {}
     End Function
 
     ''' <summary>

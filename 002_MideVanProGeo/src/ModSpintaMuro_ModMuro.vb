@@ -257,27 +257,19 @@ Partial Public NotInheritable Class ModSpintaMuro
     End Function
 
     Friend Function Area() As Double
-      Dim ms As Double
-      ms = m_v.Area()
-      Return ms
+      Return m_v.Area()
     End Function
 
     Friend Function Perimetro() As Double
-      Dim ms As Double
-      ms = m_v.Perimetro()
-      Return ms
+      Return m_v.Perimetro()
     End Function
 
     Friend Function Peso(ByVal spes As Double) As Double
-      Dim pp As Double
-      pp = Gamma * Area() * spes
-      Return pp
+      Return Gamma * Area() * spes
     End Function
 
     Friend Function Baricentro() As G2dPunto
-      Dim bc As G2dPunto
-      bc = m_v.Baricentro
-      Return bc
+      Return m_v.Baricentro
     End Function
 
     ''' <summary>
@@ -651,11 +643,9 @@ Partial Public NotInheritable Class ModSpintaMuro
 
     Friend Function TensSigmav0(ByVal x As Double, ByVal z As Double, _
       ByVal mur As ModMuro, ByVal str As GeoStrPiana2d) As Double
-      Dim sv0 As Double
       ' Total stress is the effective stress plus pore pressure, so it equals the effective
       ' value when the water table is inactive.
-      sv0 = TensSigma1v0(x, z, mur, str) + TensPressNeut(z, mur, str)
-      Return sv0
+      Return TensSigma1v0(x, z, mur, str) + TensPressNeut(z, mur, str)
     End Function
 
     Public Overrides Function Equals(ByVal obj As Object) As Boolean

@@ -308,9 +308,8 @@ Public NotInheritable Class ModSuperFondOpzioni
     Public Overrides Function Clone() As ModOpzioni
         ' Every field of this class is a value type (Color or Single), so the memberwise copy
         ' gives an independent set of display values.
-        Dim cln As ModSuperFondOpzioni = CType(MemberwiseClone(), ModSuperFondOpzioni)
         ' ****
-        Return cln
+        Return CType(MemberwiseClone(), ModSuperFondOpzioni)
     End Function
 
 
