@@ -1079,9 +1079,9 @@ Public NotInheritable Class ModIperFondRisultati
                 rdr.Read()
                 If rdr.Depth <= depth Then Exit Sub
             Loop
-            Dim _tmp1 As New ModIperFond.RisPortate()
-            _tmp1.ConvertiDaXml(rdr, ns_uri)
-            m_por.Add(_tmp1)
+            Dim por As New ModIperFond.RisPortate()
+            por.ConvertiDaXml(rdr, ns_uri)
+            m_por.Add(por)
         Next
         m_equ.Clear()
         If ver >= 2.0 Then
@@ -1090,16 +1090,15 @@ Public NotInheritable Class ModIperFondRisultati
                     rdr.Read()
                     If rdr.Depth <= depth Then Exit Sub
                 Loop
-                Dim _tmp1 As New ModIperFond.RisEquilibrio()
-                _tmp1.ConvertiDaXml(rdr, ns_uri)
-                m_equ.Add(_tmp1)
+                Dim equ As New ModIperFond.RisEquilibrio()
+                equ.ConvertiDaXml(rdr, ns_uri)
+                m_equ.Add(equ)
             Next
         Else
             ' Version 1.0 has no equilibrium data. One empty result is added per bearing result so
             ' that Equilibrio(i) exists for every load case read.
             For i As Integer = 0 To m_por.Count - 1
-                Dim _tmp1 As New ModIperFond.RisEquilibrio()
-                m_equ.Add(_tmp1)
+                m_equ.Add(New ModIperFond.RisEquilibrio())
             Next
         End If
 
