@@ -354,7 +354,7 @@ Partial Public NotInheritable Class ModCarTer
         '----------------------------------------------------
         'SPT & CPT
         '----------------------------------------------------
-        Dim tasks_spt_start As New List(Of Task)(m_d.Stratigrafia.StrNumero * (m_d.SptNumero + m_d.CptNumero))
+        Dim tasks As New List(Of Task)(m_d.Stratigrafia.StrNumero * (m_d.SptNumero + m_d.CptNumero))
         For istr As Integer = 0 To m_d.Stratigrafia.StrNumero - 1
             '-- SPT
             For i As Integer = 0 To m_d.SptNumero - 1
@@ -362,12 +362,12 @@ Partial Public NotInheritable Class ModCarTer
                 ' CPT test. The list capacity is that exact count: 3 strata, 2 SPT and 1 CPT give
                 ' 3 × (2 + 1) = 9 tasks.
                 Dim s_i As Integer = istr, p_i As Integer = i ' each task keeps its own pair (the loop variables move on)
-                tasks_spt_start.Add(Task.Factory.StartNew(Sub() MetSptDr(vr, s_i, p_i)))
+                tasks.Add(Task.Factory.StartNew(Sub() MetSptDr(vr, s_i, p_i)))
             Next
             '-- CPT
             For i As Integer = 0 To m_d.CptNumero - 1
                 Dim s_i As Integer = istr, p_i As Integer = i
-                tasks_spt_start.Add(Task.Factory.StartNew(Sub() MetCptDr(vr, s_i, p_i)))
+                tasks.Add(Task.Factory.StartNew(Sub() MetCptDr(vr, s_i, p_i)))
             Next
         Next
         Dim exito As Boolean = False
@@ -375,7 +375,7 @@ Partial Public NotInheritable Class ModCarTer
             ' WaitAll returns False if the tasks have not all ended within 5000 ms. A task that
             ' throws surfaces here as an exception, which also gives False. Either way, the layer
             ' values below are still written, and only the return value carries the outcome.
-            exito = Task.WaitAll(tasks_spt_start.ToArray(), 5000)
+            exito = Task.WaitAll(tasks.ToArray(), 5000)
         Catch ex As Exception
             exito = False
         End Try
