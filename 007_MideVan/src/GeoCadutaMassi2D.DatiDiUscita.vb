@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports System.Collections.Generic
 
-' 2D counterparts of the exit-data and stop routines of GeoCadutaMassi3D (GeoCadutaMassi3D.2.vb),
+' 2D counterparts of the exit-data and stop routines of GeoCadutaMassi3D (GeoCadutaMassi3D.DatiDiUscita.vb),
 ' written for the segment profile and the segment barriers of GeoCadutaMassi2D. The contact
 ' frame of a segment is its direction and the left normal (Ruotato90a); face +1 is the side the
 ' normal points to, as returned by FacciaSegmento and DatiBarriera.Faccia.
