@@ -12,51 +12,51 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
 
 	' CLASSE ANALISI BARRIERE
 	Partial Public NotInheritable Class DatiAnalisiBarriere
-		Partial Friend Class ae
-			Partial Friend Class af
+		Partial Friend Class DatiCondivisi
+			Partial Friend Class Compito
 				''' <summary>
-				''' Rebuilds the statistics of barrier eu. It resets the extremes first, then
-				''' gathers the trajectories that have a barrier event whose Indice is eu.
+				''' Rebuilds the statistics of barrier IndiceBarriera. It resets the extremes first, then
+				''' gathers the trajectories that have a barrier event whose Indice is IndiceBarriera.
 				''' </summary>
-				Public Sub ew()
-					Me.ev.eq.m_MaxEcin(Me.eu) = 0.0
-					Me.ev.eq.m_MaxEcit(Me.eu) = -1
-					Me.ev.eq.m_MinEcin(Me.eu) = 0.0
-					Me.ev.eq.m_MinEcit(Me.eu) = -1
-					Me.ev.eq.m_MaxVel(Me.eu) = 0.0
-					Me.ev.eq.m_MaxVet(Me.eu) = -1
-					Me.ev.eq.m_MinVel(Me.eu) = 0.0
-					Me.ev.eq.m_MinVet(Me.eu) = -1
-					Me.ev.eq.m_MaxHim(Me.eu) = 0.0
-					Me.ev.eq.m_MaxHit(Me.eu) = -1
-					Me.ev.eq.m_MinHim(Me.eu) = 0.0
-					Me.ev.eq.m_MinHit(Me.eu) = -1
+				Public Sub Calcola()
+					Me.Condivisi.Risultato.m_MaxEcin(Me.IndiceBarriera) = 0.0
+					Me.Condivisi.Risultato.m_MaxEcit(Me.IndiceBarriera) = -1
+					Me.Condivisi.Risultato.m_MinEcin(Me.IndiceBarriera) = 0.0
+					Me.Condivisi.Risultato.m_MinEcit(Me.IndiceBarriera) = -1
+					Me.Condivisi.Risultato.m_MaxVel(Me.IndiceBarriera) = 0.0
+					Me.Condivisi.Risultato.m_MaxVet(Me.IndiceBarriera) = -1
+					Me.Condivisi.Risultato.m_MinVel(Me.IndiceBarriera) = 0.0
+					Me.Condivisi.Risultato.m_MinVet(Me.IndiceBarriera) = -1
+					Me.Condivisi.Risultato.m_MaxHim(Me.IndiceBarriera) = 0.0
+					Me.Condivisi.Risultato.m_MaxHit(Me.IndiceBarriera) = -1
+					Me.Condivisi.Risultato.m_MinHim(Me.IndiceBarriera) = 0.0
+					Me.Condivisi.Risultato.m_MinHit(Me.IndiceBarriera) = -1
 					' A barrier of type Nullo gets an empty list of trajectories and blank
 					' statistics without any scan of the trajectories.
-					If Me.ev.em(Me.eu).Tipologia.Tipo = TipoBarriera.Nullo Then
+					If Me.Condivisi.Barriere(Me.IndiceBarriera).Tipologia.Tipo = TipoBarriera.Nullo Then
 						Dim tr_co As Integer() = {}
-						Me.ev.eq.m_itr_co(Me.eu) = tr_co
-						Me.ev.eq.m_dma_ind(Me.eu) = New StatIndici
-						Me.ev.eq.m_dma_95(Me.eu) = 0.0
-						Me.ev.eq.m_mma_ind(Me.eu) = New StatIndici
-						Me.ev.eq.m_mma_95(Me.eu) = 0.0
-						Me.ev.eq.m_him_ind(Me.eu) = New StatIndici
-						Me.ev.eq.m_him_95(Me.eu) = 0.0
-						Me.ev.eq.m_vel_ind(Me.eu) = New StatIndici
-						Me.ev.eq.m_vel_95(Me.eu) = 0.0
-						Me.ev.eq.m_etr_ind(Me.eu) = New StatIndici
-						Me.ev.eq.m_etr_95(Me.eu) = 0.0
+						Me.Condivisi.Risultato.m_itr_co(Me.IndiceBarriera) = tr_co
+						Me.Condivisi.Risultato.m_dma_ind(Me.IndiceBarriera) = New StatIndici
+						Me.Condivisi.Risultato.m_dma_95(Me.IndiceBarriera) = 0.0
+						Me.Condivisi.Risultato.m_mma_ind(Me.IndiceBarriera) = New StatIndici
+						Me.Condivisi.Risultato.m_mma_95(Me.IndiceBarriera) = 0.0
+						Me.Condivisi.Risultato.m_him_ind(Me.IndiceBarriera) = New StatIndici
+						Me.Condivisi.Risultato.m_him_95(Me.IndiceBarriera) = 0.0
+						Me.Condivisi.Risultato.m_vel_ind(Me.IndiceBarriera) = New StatIndici
+						Me.Condivisi.Risultato.m_vel_95(Me.IndiceBarriera) = 0.0
+						Me.Condivisi.Risultato.m_etr_ind(Me.IndiceBarriera) = New StatIndici
+						Me.Condivisi.Risultato.m_etr_95(Me.IndiceBarriera) = 0.0
 					Else
 						Dim tr_co As New SdaVetInteri
-						For itr As Integer = 0 To Me.ev.eo.NumeroTraiettorie - 1
-							If Me.ev.eo(itr).Disattiva Then Continue For
-							For iev As Integer = 0 To Me.ev.eo(itr).NumeroEventi - 1
-								If Me.ev.eo(itr)(iev).Tipo = TipoEvento.Barriera AndAlso
-								 Me.ev.eo(itr)(iev).Indice = Me.eu Then
+						For itr As Integer = 0 To Me.Condivisi.Traiettorie.NumeroTraiettorie - 1
+							If Me.Condivisi.Traiettorie(itr).Disattiva Then Continue For
+							For iev As Integer = 0 To Me.Condivisi.Traiettorie(itr).NumeroEventi - 1
+								If Me.Condivisi.Traiettorie(itr)(iev).Tipo = TipoEvento.Barriera AndAlso
+								 Me.Condivisi.Traiettorie(itr)(iev).Indice = Me.IndiceBarriera Then
 									tr_co.Aggiungi(itr)
 									' AggiornaBarriera is called once per matching event, not once
 									' per trajectory.
-									Me.ev.eq.AggiornaBarriera(Me.ev.eo, Me.ev.em, itr, iev)
+									Me.Condivisi.Risultato.AggiornaBarriera(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, itr, iev)
 								End If
 							Next
 						Next
@@ -65,34 +65,34 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
 						' order.
 						tr_co.OrdCrescente()
 						tr_co.OrdEliminaDoppi()
-						Me.ev.eq.m_itr_co(Me.eu) = tr_co.ToArray
-						Me.ev.eq.m_dma_ind(Me.eu) = Me.ev.eq.IndiciBarrieraDma(Me.ev.eo, Me.ev.em, Me.eu)
-						Dim muht As Double = Me.ev.eq.m_dma_ind(Me.eu).IndiciPosizione.MediaAritmetica
-						Dim sigma As Double = Me.ev.eq.m_dma_ind(Me.eu).IndiciVariabilita.ScartoQuadraticoMedioN
+						Me.Condivisi.Risultato.m_itr_co(Me.IndiceBarriera) = tr_co.ToArray
+						Me.Condivisi.Risultato.m_dma_ind(Me.IndiceBarriera) = Me.Condivisi.Risultato.IndiciBarrieraDma(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, Me.IndiceBarriera)
+						Dim muht As Double = Me.Condivisi.Risultato.m_dma_ind(Me.IndiceBarriera).IndiciPosizione.MediaAritmetica
+						Dim sigma As Double = Me.Condivisi.Risultato.m_dma_ind(Me.IndiceBarriera).IndiciVariabilita.ScartoQuadraticoMedioN
 						Dim x As Double = StatDistribuzioneNormale.DistribuzioneCumulativaInversaStandard(0.95)
 						' Same normal-model 95th percentile as in DatiSezione.Calcola, repeated
 						' below for mass, height, velocity and energy.
-						Me.ev.eq.m_dma_95(Me.eu) = muht + x * sigma
-						Me.ev.eq.m_mma_ind(Me.eu) = Me.ev.eq.IndiciBarrieraMma(Me.ev.eo, Me.ev.em, Me.eu)
-						muht = Me.ev.eq.m_mma_ind(Me.eu).IndiciPosizione.MediaAritmetica
-						sigma = Me.ev.eq.m_mma_ind(Me.eu).IndiciVariabilita.ScartoQuadraticoMedioN
+						Me.Condivisi.Risultato.m_dma_95(Me.IndiceBarriera) = muht + x * sigma
+						Me.Condivisi.Risultato.m_mma_ind(Me.IndiceBarriera) = Me.Condivisi.Risultato.IndiciBarrieraMma(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, Me.IndiceBarriera)
+						muht = Me.Condivisi.Risultato.m_mma_ind(Me.IndiceBarriera).IndiciPosizione.MediaAritmetica
+						sigma = Me.Condivisi.Risultato.m_mma_ind(Me.IndiceBarriera).IndiciVariabilita.ScartoQuadraticoMedioN
 						x = StatDistribuzioneNormale.DistribuzioneCumulativaInversaStandard(0.95)
-						Me.ev.eq.m_mma_95(Me.eu) = muht + x * sigma
-						Me.ev.eq.m_him_ind(Me.eu) = Me.ev.eq.IndiciBarrieraHim(Me.ev.eo, Me.ev.em, Me.eu)
-						muht = Me.ev.eq.m_him_ind(Me.eu).IndiciPosizione.MediaAritmetica
-						sigma = Me.ev.eq.m_him_ind(Me.eu).IndiciVariabilita.ScartoQuadraticoMedioN
+						Me.Condivisi.Risultato.m_mma_95(Me.IndiceBarriera) = muht + x * sigma
+						Me.Condivisi.Risultato.m_him_ind(Me.IndiceBarriera) = Me.Condivisi.Risultato.IndiciBarrieraHim(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, Me.IndiceBarriera)
+						muht = Me.Condivisi.Risultato.m_him_ind(Me.IndiceBarriera).IndiciPosizione.MediaAritmetica
+						sigma = Me.Condivisi.Risultato.m_him_ind(Me.IndiceBarriera).IndiciVariabilita.ScartoQuadraticoMedioN
 						x = StatDistribuzioneNormale.DistribuzioneCumulativaInversaStandard(0.95)
-						Me.ev.eq.m_him_95(Me.eu) = muht + x * sigma
-						Me.ev.eq.m_vel_ind(Me.eu) = Me.ev.eq.IndiciBarrieraVel(Me.ev.eo, Me.ev.em, Me.eu)
-						muht = Me.ev.eq.m_vel_ind(Me.eu).IndiciPosizione.MediaAritmetica
-						sigma = Me.ev.eq.m_vel_ind(Me.eu).IndiciVariabilita.ScartoQuadraticoMedioN
+						Me.Condivisi.Risultato.m_him_95(Me.IndiceBarriera) = muht + x * sigma
+						Me.Condivisi.Risultato.m_vel_ind(Me.IndiceBarriera) = Me.Condivisi.Risultato.IndiciBarrieraVel(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, Me.IndiceBarriera)
+						muht = Me.Condivisi.Risultato.m_vel_ind(Me.IndiceBarriera).IndiciPosizione.MediaAritmetica
+						sigma = Me.Condivisi.Risultato.m_vel_ind(Me.IndiceBarriera).IndiciVariabilita.ScartoQuadraticoMedioN
 						x = StatDistribuzioneNormale.DistribuzioneCumulativaInversaStandard(0.95)
-						Me.ev.eq.m_vel_95(Me.eu) = muht + x * sigma
-						Me.ev.eq.m_etr_ind(Me.eu) = Me.ev.eq.IndiciBarrieraEtr(Me.ev.eo, Me.ev.em, Me.eu)
-						muht = Me.ev.eq.m_etr_ind(Me.eu).IndiciPosizione.MediaAritmetica
-						sigma = Me.ev.eq.m_etr_ind(Me.eu).IndiciVariabilita.ScartoQuadraticoMedioN
+						Me.Condivisi.Risultato.m_vel_95(Me.IndiceBarriera) = muht + x * sigma
+						Me.Condivisi.Risultato.m_etr_ind(Me.IndiceBarriera) = Me.Condivisi.Risultato.IndiciBarrieraEtr(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, Me.IndiceBarriera)
+						muht = Me.Condivisi.Risultato.m_etr_ind(Me.IndiceBarriera).IndiciPosizione.MediaAritmetica
+						sigma = Me.Condivisi.Risultato.m_etr_ind(Me.IndiceBarriera).IndiciVariabilita.ScartoQuadraticoMedioN
 						x = StatDistribuzioneNormale.DistribuzioneCumulativaInversaStandard(0.95)
-						Me.ev.eq.m_etr_95(Me.eu) = muht + x * sigma
+						Me.Condivisi.Risultato.m_etr_95(Me.IndiceBarriera) = muht + x * sigma
 					End If
 				End Sub
 			End Class

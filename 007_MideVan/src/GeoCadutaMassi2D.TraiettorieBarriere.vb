@@ -60,20 +60,20 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
         ''' <param name="erras"> Ascoltatore di eventuali errori </param>
         Friend Function Calcola(ByVal ter As IList(Of DatiTerreno), ByVal bar As IList(Of DatiBarriera), ByVal pud As IList(Of DatiPuntoDisgaggio), ByVal dpr As DatiProfilo, ByVal dg As DatiAnalisiGeometria, ByVal opz As OpzioniCalcolo, ByVal erras As IErrAscoltatore) As Boolean
             '.Predispone gli oggetti da passare via via agli utilizzatori
-            Dim abr As New ab
-            ' One ab instance is shared by every task. It carries the inputs and, through eg, the
+            Dim condivisi As New DatiCondivisi
+            ' One DatiCondivisi instance is shared by every task. It carries the inputs and, through Risultato, the
             ' object whose m_trm slots the tasks fill.
-            abr.ef = ter
-            abr.ee = pud
-            abr.ea = dg
-            abr.eg = Me
-            abr.eb = dpr
-            abr.dy = bar
-            abr.ec = opz
+            condivisi.Terreni = ter
+            condivisi.PuntiDisgaggio = pud
+            condivisi.Geometria = dg
+            condivisi.Risultato = Me
+            condivisi.Profilo = dpr
+            condivisi.Barriere = bar
+            condivisi.Opzioni = opz
             Dim ii As Integer = 0
-            ' This count must equal the number of tasks built below, because their ej indices run
+            ' This count must equal the number of tasks built below, because their IndiceTraiettoria indices run
             ' from 0 to ntr - 1.
-            Dim ntr As Integer = TraiettorieTotali(abr.ee)
+            Dim ntr As Integer = TraiettorieTotali(condivisi.PuntiDisgaggio)
             m_ntd = 0
             ' With no boulders ntr is 0 and the arrays are empty, so every index below stays -1.
             ReDim m_trm(0 To ntr - 1)
@@ -102,25 +102,25 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
             ' when run in parallel.
             Dim tasks As New List(Of Action)
             ii = 0
-            For io As Integer = 0 To abr.ee.Count - 1
-                For im As Integer = 0 To abr.ee(io).NumeroMassi - 1
-                    ' Passing Nothing leaves the indices at 0; they and ek are assigned next.
-                    Dim abc As New ab.ad(Nothing)
-                    abc.ek = abr
-                    abc.ei = io
-                    abc.eh = im
+            For io As Integer = 0 To condivisi.PuntiDisgaggio.Count - 1
+                For im As Integer = 0 To condivisi.PuntiDisgaggio(io).NumeroMassi - 1
+                    ' Passing Nothing leaves the indices at 0; they and Condivisi are assigned next.
+                    Dim compito As New DatiCondivisi.Compito(Nothing)
+                    compito.Condivisi = condivisi
+                    compito.IndicePunto = io
+                    compito.IndiceMasso = im
                     ' Trajectories are numbered release point by release point, the same order as
                     ' IndiceTraiettoria. For example, with 3 and 2 boulders, (io=1, im=1) gets
                     ' slot 4.
-                    abc.ej = ii
-                    Dim task As New Action(AddressOf abc.el)
+                    compito.IndiceTraiettoria = ii
+                    Dim task As New Action(AddressOf compito.Calcola)
                     tasks.Add(task)
                     ii += 1
                 Next
             Next
             '.Corpo vero e proprio del calcolo, con indici che rTraiettoria non devono essere sovrapposti
             '. Esecuzione parallela o normale degli eventi
-            Dim eseguito As Boolean = UtilPar.Esegui(tasks, abr.ec.CalcoloParallelo, abr.ec.TimeoutParallelo, erras)
+            Dim eseguito As Boolean = UtilPar.Esegui(tasks, condivisi.Opzioni.CalcoloParallelo, condivisi.Opzioni.TimeoutParallelo, erras)
 
             ' Runs after Esegui returns. A slot still Nothing is treated like a disabled
             ' trajectory and is skipped by all extremes.
@@ -293,51 +293,51 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
         ''' <summary>
         ''' Inputs shared by all trajectory tasks, plus the result object they write into.
         ''' </summary>
-        Friend Class ab
+        Friend Class DatiCondivisi
             '.Parametri in ingresso
-            Public dy As IList(Of DatiBarriera)
-            Public ea As DatiAnalisiGeometria
-            Public eb As DatiProfilo
-            Public ec As OpzioniCalcolo
-            Public ee As IList(Of DatiPuntoDisgaggio)
-            Public ef As IList(Of DatiTerreno)
+            Public Barriere As IList(Of DatiBarriera)
+            Public Geometria As DatiAnalisiGeometria
+            Public Profilo As DatiProfilo
+            Public Opzioni As OpzioniCalcolo
+            Public PuntiDisgaggio As IList(Of DatiPuntoDisgaggio)
+            Public Terreni As IList(Of DatiTerreno)
             '.Parametri in uscita
-            Public eg As DatiAnalisiTraiettorie
+            Public Risultato As DatiAnalisiTraiettorie
             ''' <summary>
-            ''' State of one task: ei is the release point, eh the boulder within it, ej the output
+            ''' State of one task: IndicePunto is the release point, IndiceMasso the boulder within it, IndiceTraiettoria the output
             ''' slot.
             ''' </summary>
-            Friend Class ad
-                Public eh As Integer
-                Public ei As Integer
-                Public ej As Integer
-                Public ek As ab
+            Friend Class Compito
+                Public IndiceMasso As Integer
+                Public IndicePunto As Integer
+                Public IndiceTraiettoria As Integer
+                Public Condivisi As DatiCondivisi
                 ''' <summary>
-                ''' Copies the three indices only; ek is not copied and is set by the caller.
+                ''' Copies the three indices only; Condivisi is not copied and is set by the caller.
                 ''' </summary>
-                Public Sub New(ByVal other As ad)
+                Public Sub New(ByVal other As Compito)
                     If other IsNot Nothing Then
-                        ei = other.ei
-                        ej = other.ej
-                        eh = other.eh
+                        IndicePunto = other.IndicePunto
+                        IndiceTraiettoria = other.IndiceTraiettoria
+                        IndiceMasso = other.IndiceMasso
                     End If
                 End Sub
-                Public Sub el()
+                Public Sub Calcola()
                     Dim ma As DatiMasso = Nothing
                     Dim qa As G2dPunto = G2dPunto.Zero
                     Dim va As G2dVettore = G2dVettore.Zero
-                    GeoCadutaMassi2D.GeneraMasso(ek.ee, ei, eh, ek.ec, ma, qa, va)
+                    GeoCadutaMassi2D.GeneraMasso(Condivisi.PuntiDisgaggio, IndicePunto, IndiceMasso, Condivisi.Opzioni, ma, qa, va)
                     Dim dtr As New DatiTraiettoria(ma)
-                    dtr.Calcola(qa, va, ek.ef, ek.eb, ek.dy, ek.ea, ek.ec)
+                    dtr.Calcola(qa, va, Condivisi.Terreni, Condivisi.Profilo, Condivisi.Barriere, Condivisi.Geometria, Condivisi.Opzioni)
                     ' DisattivaTrPerErrore disables trajectories that stopped as Nullo or Errore.
                     ' DisattivaTrPerLimiti disables those that stopped as OltreLimiti. Disabled
                     ' trajectories are still stored but excluded from all extremes and barrier
                     ' statistics.
-                    If (ek.ec.DisattivaTrPerErrore AndAlso (dtr.Arresto = TipoArresto.Nullo OrElse dtr.Arresto = TipoArresto.Errore)) OrElse (ek.ec.DisattivaTrPerLimiti AndAlso dtr.Arresto = TipoArresto.OltreLimiti) Then
+                    If (Condivisi.Opzioni.DisattivaTrPerErrore AndAlso (dtr.Arresto = TipoArresto.Nullo OrElse dtr.Arresto = TipoArresto.Errore)) OrElse (Condivisi.Opzioni.DisattivaTrPerLimiti AndAlso dtr.Arresto = TipoArresto.OltreLimiti) Then
                         dtr.Disattiva = True
                     End If
-                    ' Slot ej belongs to this task alone.
-                    ek.eg.m_trm(ej) = dtr
+                    ' Slot IndiceTraiettoria belongs to this task alone.
+                    Condivisi.Risultato.m_trm(IndiceTraiettoria) = dtr
                 End Sub
             End Class
         End Class
@@ -556,43 +556,43 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
         ''' <param name="opz"> Parametri generale per l'analisi delle traiettorie </param>
         ''' <param name="erras"> Ascoltatore per gli errori </param>
         Friend Function Calcola(ByVal dtr As DatiAnalisiTraiettorie, ByVal bar As IList(Of DatiBarriera), ByVal opz As OpzioniCalcolo, ByVal erras As IErrAscoltatore) As Boolean
-            Dim abr As New ae
-            abr.eo = dtr
-            abr.eq = Me
-            abr.em = bar
+            Dim condivisi As New DatiCondivisi
+            condivisi.Traiettorie = dtr
+            condivisi.Risultato = Me
+            condivisi.Barriere = bar
             ' ReDim without Preserve discards any previous run. Numeric arrays restart at 0, while
             ' m_itr_co and the StatIndici entries restart as Nothing.
-            ReDim m_itr_co(0 To abr.em.Count - 1)
-            ReDim m_MaxEcin(0 To abr.em.Count - 1)
-            ReDim m_MaxEcit(0 To abr.em.Count - 1)
-            ReDim m_MinEcin(0 To abr.em.Count - 1)
-            ReDim m_MinEcit(0 To abr.em.Count - 1)
-            ReDim m_MaxVel(0 To abr.em.Count - 1)
-            ReDim m_MaxVet(0 To abr.em.Count - 1)
-            ReDim m_MinVel(0 To abr.em.Count - 1)
-            ReDim m_MinVet(0 To abr.em.Count - 1)
-            ReDim m_MaxHim(0 To abr.em.Count - 1)
-            ReDim m_MaxHit(0 To abr.em.Count - 1)
-            ReDim m_MinHim(0 To abr.em.Count - 1)
-            ReDim m_MinHit(0 To abr.em.Count - 1)
+            ReDim m_itr_co(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MaxEcin(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MaxEcit(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MinEcin(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MinEcit(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MaxVel(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MaxVet(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MinVel(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MinVet(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MaxHim(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MaxHit(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MinHim(0 To condivisi.Barriere.Count - 1)
+            ReDim m_MinHit(0 To condivisi.Barriere.Count - 1)
             '.Redim sulle statistiche di analisi
-            ReDim m_dma_ind(0 To abr.em.Count - 1)
-            ReDim m_dma_95(0 To abr.em.Count - 1)
-            ReDim m_mma_ind(0 To abr.em.Count - 1)
-            ReDim m_mma_95(0 To abr.em.Count - 1)
-            ReDim m_him_ind(0 To abr.em.Count - 1)
-            ReDim m_him_95(0 To abr.em.Count - 1)
-            ReDim m_vel_ind(0 To abr.em.Count - 1)
-            ReDim m_vel_95(0 To abr.em.Count - 1)
-            ReDim m_etr_ind(0 To abr.em.Count - 1)
-            ReDim m_etr_95(0 To abr.em.Count - 1)
-            ' One task per barrier; each gets its own index through eu.
-            Dim tasks(0 To abr.em.Count - 1) As Action
-            For ibar As Integer = 0 To abr.em.Count - 1
-                Dim abf As New ae.af(Nothing)
-                abf.ev = abr
-                abf.eu = ibar
-                Dim task As New Action(AddressOf abf.ew)
+            ReDim m_dma_ind(0 To condivisi.Barriere.Count - 1)
+            ReDim m_dma_95(0 To condivisi.Barriere.Count - 1)
+            ReDim m_mma_ind(0 To condivisi.Barriere.Count - 1)
+            ReDim m_mma_95(0 To condivisi.Barriere.Count - 1)
+            ReDim m_him_ind(0 To condivisi.Barriere.Count - 1)
+            ReDim m_him_95(0 To condivisi.Barriere.Count - 1)
+            ReDim m_vel_ind(0 To condivisi.Barriere.Count - 1)
+            ReDim m_vel_95(0 To condivisi.Barriere.Count - 1)
+            ReDim m_etr_ind(0 To condivisi.Barriere.Count - 1)
+            ReDim m_etr_95(0 To condivisi.Barriere.Count - 1)
+            ' One task per barrier; each gets its own index through IndiceBarriera.
+            Dim tasks(0 To condivisi.Barriere.Count - 1) As Action
+            For ibar As Integer = 0 To condivisi.Barriere.Count - 1
+                Dim compito As New DatiCondivisi.Compito(Nothing)
+                compito.Condivisi = condivisi
+                compito.IndiceBarriera = ibar
+                Dim task As New Action(AddressOf compito.Calcola)
                 tasks(ibar) = task
             Next
             ' Esecuzione parallela o normale delle barriere
@@ -731,24 +731,24 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
 
 #End Region
 
-        Partial Friend Class ae
+        Partial Friend Class DatiCondivisi
             '.Parametri in ingresso
-            Public eo As DatiAnalisiTraiettorie
+            Public Traiettorie As DatiAnalisiTraiettorie
             ''' <summary>
-            ''' Inputs shared by all barrier tasks; eq is the result object.
+            ''' Inputs shared by all barrier tasks; Risultato is the result object.
             ''' </summary>
-            Public em As IList(Of DatiBarriera)
+            Public Barriere As IList(Of DatiBarriera)
             '.Parametri in uscita
-            Public eq As DatiAnalisiBarriere
-            Partial Friend Class af
-                Public eu As Integer
-                Public ev As ae
+            Public Risultato As DatiAnalisiBarriere
+            Partial Friend Class Compito
+                Public IndiceBarriera As Integer
+                Public Condivisi As DatiCondivisi
                 ''' <summary>
-                ''' Copies only the barrier index eu; ev is set by the caller.
+                ''' Copies only the barrier index IndiceBarriera; Condivisi is set by the caller.
                 ''' </summary>
-                Public Sub New(ByVal other As af)
+                Public Sub New(ByVal other As Compito)
                     If other IsNot Nothing Then
-                        eu = other.eu
+                        IndiceBarriera = other.IndiceBarriera
                     End If
                 End Sub
             End Class

@@ -16,29 +16,29 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
         '''Contenitore di variabili per il calcolo delle barriere
         '''</summary>
         '''<remarks></remarks>
-        Partial Friend Class av
+        Partial Friend Class DatiCondivisi
 
             '''<summary>
             '''Contenitore di variabili per l'esecuzione in parallelo
             '''</summary>
             '''<remarks></remarks>
-            Friend Class aw
+            Friend Class Compito
 
                 ''' <summary>
-                ''' hq is the index of this barrier in hl and in every per-barrier array of hp.
+                ''' IndiceBarriera is the index of this barrier in Barriere and in every per-barrier array of Risultato.
                 ''' </summary>
-                Public hq As Integer
-                Public hr As av
+                Public IndiceBarriera As Integer
+                Public Condivisi As DatiCondivisi
 
                 '''<summary>
                 '''Costruttore di copia
                 '''</summary>
                 '''<remarks></remarks>
-                Sub New(ByVal other As aw)
-                    ' Only hq is copied. hr is left unset and must be assigned before ht runs,
-                    ' since ht dereferences it throughout.
+                Sub New(ByVal other As Compito)
+                    ' Only IndiceBarriera is copied. Condivisi is left unset and must be assigned before Calcola runs,
+                    ' since Calcola dereferences it throughout.
                     If other IsNot Nothing Then
-                        Me.hq = other.hq
+                        Me.IndiceBarriera = other.IndiceBarriera
                     End If
                 End Sub
 
@@ -46,56 +46,56 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
                 '''Calcola i dati relativi ad una barriera
                 '''</summary>
                 '''<remarks></remarks>
-                Public Sub ht()
+                Public Sub Calcola()
                     ' Extremes start at 0.0 with index -1 before any event of this barrier is
                     ' scanned, the same convention used for the sections.
-                    Me.hr.hp.m_MaxEcin(Me.hq) = 0.0#
-                    Me.hr.hp.m_MaxEcit(Me.hq) = -1
-                    Me.hr.hp.m_MinEcin(Me.hq) = 0.0#
-                    Me.hr.hp.m_MinEcit(Me.hq) = -1
-                    Me.hr.hp.m_MaxVel(Me.hq) = 0.0#
-                    Me.hr.hp.m_MaxVet(Me.hq) = -1
-                    Me.hr.hp.m_MinVel(Me.hq) = 0.0#
-                    Me.hr.hp.m_MinVet(Me.hq) = -1
-                    Me.hr.hp.m_MaxHim(Me.hq) = 0.0#
-                    Me.hr.hp.m_MaxHit(Me.hq) = -1
-                    Me.hr.hp.m_MinHim(Me.hq) = 0.0#
-                    Me.hr.hp.m_MinHit(Me.hq) = -1
+                    Me.Condivisi.Risultato.m_MaxEcin(Me.IndiceBarriera) = 0.0#
+                    Me.Condivisi.Risultato.m_MaxEcit(Me.IndiceBarriera) = -1
+                    Me.Condivisi.Risultato.m_MinEcin(Me.IndiceBarriera) = 0.0#
+                    Me.Condivisi.Risultato.m_MinEcit(Me.IndiceBarriera) = -1
+                    Me.Condivisi.Risultato.m_MaxVel(Me.IndiceBarriera) = 0.0#
+                    Me.Condivisi.Risultato.m_MaxVet(Me.IndiceBarriera) = -1
+                    Me.Condivisi.Risultato.m_MinVel(Me.IndiceBarriera) = 0.0#
+                    Me.Condivisi.Risultato.m_MinVet(Me.IndiceBarriera) = -1
+                    Me.Condivisi.Risultato.m_MaxHim(Me.IndiceBarriera) = 0.0#
+                    Me.Condivisi.Risultato.m_MaxHit(Me.IndiceBarriera) = -1
+                    Me.Condivisi.Risultato.m_MinHim(Me.IndiceBarriera) = 0.0#
+                    Me.Condivisi.Risultato.m_MinHit(Me.IndiceBarriera) = -1
 
                     'barriera nulla
-                    If Me.hr.hl(Me.hq).Tipologia.Tipo = TipoBarriera.Nullo Then
+                    If Me.Condivisi.Barriere(Me.IndiceBarriera).Tipologia.Tipo = TipoBarriera.Nullo Then
                         ' A barrier of type Nullo gets an empty collision list and empty
                         ' statistics. It returns before the scan, so no trajectory is ever
                         ' attributed to it.
-                        Me.hr.hp.m_itr_co(Me.hq) = New Integer() {}
-                        Me.hr.hp.m_dma_ind(Me.hq) = New StatIndici()
-                        Me.hr.hp.m_dma_95(Me.hq) = 0.0#
-                        Me.hr.hp.m_mma_ind(Me.hq) = New StatIndici()
-                        Me.hr.hp.m_mma_95(Me.hq) = 0.0#
-                        Me.hr.hp.m_him_ind(Me.hq) = New StatIndici()
-                        Me.hr.hp.m_him_95(Me.hq) = 0.0#
-                        Me.hr.hp.m_vel_ind(Me.hq) = New StatIndici()
-                        Me.hr.hp.m_vel_95(Me.hq) = 0.0#
-                        Me.hr.hp.m_etr_ind(Me.hq) = New StatIndici()
-                        Me.hr.hp.m_etr_95(Me.hq) = 0.0#
+                        Me.Condivisi.Risultato.m_itr_co(Me.IndiceBarriera) = New Integer() {}
+                        Me.Condivisi.Risultato.m_dma_ind(Me.IndiceBarriera) = New StatIndici()
+                        Me.Condivisi.Risultato.m_dma_95(Me.IndiceBarriera) = 0.0#
+                        Me.Condivisi.Risultato.m_mma_ind(Me.IndiceBarriera) = New StatIndici()
+                        Me.Condivisi.Risultato.m_mma_95(Me.IndiceBarriera) = 0.0#
+                        Me.Condivisi.Risultato.m_him_ind(Me.IndiceBarriera) = New StatIndici()
+                        Me.Condivisi.Risultato.m_him_95(Me.IndiceBarriera) = 0.0#
+                        Me.Condivisi.Risultato.m_vel_ind(Me.IndiceBarriera) = New StatIndici()
+                        Me.Condivisi.Risultato.m_vel_95(Me.IndiceBarriera) = 0.0#
+                        Me.Condivisi.Risultato.m_etr_ind(Me.IndiceBarriera) = New StatIndici()
+                        Me.Condivisi.Risultato.m_etr_95(Me.IndiceBarriera) = 0.0#
                         Return
                     End If
 
                     'traiettorie che collidono con la barriera
                     Dim lst As New SdaVetInteri
-                    For itr As Integer = 0 To Me.hr.ho.NumeroTraiettorie - 1
+                    For itr As Integer = 0 To Me.Condivisi.Traiettorie.NumeroTraiettorie - 1
                         ' Deactivated trajectories contribute neither to the collision list nor to
                         ' the extremes.
-                        If Me.hr.ho.Traiettoria(itr).Disattiva Then Continue For
-                        For ie As Integer = 0 To Me.hr.ho.Traiettoria(itr).NumeroEventi - 1
+                        If Me.Condivisi.Traiettorie.Traiettoria(itr).Disattiva Then Continue For
+                        For ie As Integer = 0 To Me.Condivisi.Traiettorie.Traiettoria(itr).NumeroEventi - 1
                             ' An event belongs to this barrier only when it is a barrier event
-                            ' whose IndiceA equals hq.
-                            If Me.hr.ho.Traiettoria(itr).Evento(ie).Tipo = TipoEvento.Barriera AndAlso Me.hr.ho.Traiettoria(itr).Evento(ie).IndiceA = Me.hq Then
+                            ' whose IndiceA equals IndiceBarriera.
+                            If Me.Condivisi.Traiettorie.Traiettoria(itr).Evento(ie).Tipo = TipoEvento.Barriera AndAlso Me.Condivisi.Traiettorie.Traiettoria(itr).Evento(ie).IndiceA = Me.IndiceBarriera Then
                                 lst.Aggiungi(itr)
                                 ' AggiornaBarriera runs once per matching event. A trajectory
                                 ' hitting the barrier twice is passed to it twice, while the list
                                 ' below keeps it once.
-                                Call Me.hr.hp.AggiornaBarriera(Me.hr.ho, Me.hr.hl, itr, ie)
+                                Call Me.Condivisi.Risultato.AggiornaBarriera(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, itr, ie)
                             End If
                         Next
                     Next
@@ -103,47 +103,47 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
                     ' in ascending order. Example: hits {7, 3, 7} become {3, 7}.
                     lst.OrdCrescente()
                     lst.OrdEliminaDoppi()
-                    ' Every write in this method goes to slot hq, so aw instances with different
-                    ' hq update different slots of the shared arrays.
-                    Me.hr.hp.m_itr_co(Me.hq) = lst.ToArray()
+                    ' Every write in this method goes to slot IndiceBarriera, so Compito instances with different
+                    ' IndiceBarriera update different slots of the shared arrays.
+                    Me.Condivisi.Risultato.m_itr_co(Me.IndiceBarriera) = lst.ToArray()
 
                     'calcola stat diametro dei massi
-                    Me.hr.hp.m_dma_ind(Me.hq) = Me.hr.hp.IndiciBarrieraDma(Me.hr.ho, Me.hr.hl, Me.hq)
+                    Me.Condivisi.Risultato.m_dma_ind(Me.IndiceBarriera) = Me.Condivisi.Risultato.IndiciBarrieraDma(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, Me.IndiceBarriera)
                     ' Same 95% estimate as for the sections: the mean plus Z times the deviation
                     ' from ScartoQuadraticoMedioN. Example: mean 3.0, deviation 1.0 gives 3.0 +
                     ' 1.645 * 1.0 ≈ 4.64.
-                    Dim mu As Double = Me.hr.hp.m_dma_ind(Me.hq).IndiciPosizione.MediaAritmetica
-                    Dim sgm As Double = Me.hr.hp.m_dma_ind(Me.hq).IndiciVariabilita.ScartoQuadraticoMedioN
+                    Dim mu As Double = Me.Condivisi.Risultato.m_dma_ind(Me.IndiceBarriera).IndiciPosizione.MediaAritmetica
+                    Dim sgm As Double = Me.Condivisi.Risultato.m_dma_ind(Me.IndiceBarriera).IndiciVariabilita.ScartoQuadraticoMedioN
                     Dim z As Double = StatDistribuzioneNormale.DistribuzioneCumulativaInversaStandard(0.95#)
-                    Me.hr.hp.m_dma_95(Me.hq) = mu + z * sgm
+                    Me.Condivisi.Risultato.m_dma_95(Me.IndiceBarriera) = mu + z * sgm
 
                     'calcola stat massa dei massi
-                    Me.hr.hp.m_mma_ind(Me.hq) = Me.hr.hp.IndiciBarrieraMma(Me.hr.ho, Me.hr.hl, Me.hq)
-                    mu = Me.hr.hp.m_mma_ind(Me.hq).IndiciPosizione.MediaAritmetica
-                    sgm = Me.hr.hp.m_mma_ind(Me.hq).IndiciVariabilita.ScartoQuadraticoMedioN
+                    Me.Condivisi.Risultato.m_mma_ind(Me.IndiceBarriera) = Me.Condivisi.Risultato.IndiciBarrieraMma(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, Me.IndiceBarriera)
+                    mu = Me.Condivisi.Risultato.m_mma_ind(Me.IndiceBarriera).IndiciPosizione.MediaAritmetica
+                    sgm = Me.Condivisi.Risultato.m_mma_ind(Me.IndiceBarriera).IndiciVariabilita.ScartoQuadraticoMedioN
                     z = StatDistribuzioneNormale.DistribuzioneCumulativaInversaStandard(0.95#)
-                    Me.hr.hp.m_mma_95(Me.hq) = mu + z * sgm
+                    Me.Condivisi.Risultato.m_mma_95(Me.IndiceBarriera) = mu + z * sgm
 
                     'calcola stat altezza di impatto
-                    Me.hr.hp.m_him_ind(Me.hq) = Me.hr.hp.IndiciBarrieraHim(Me.hr.ho, Me.hr.hl, Me.hq)
-                    mu = Me.hr.hp.m_him_ind(Me.hq).IndiciPosizione.MediaAritmetica
-                    sgm = Me.hr.hp.m_him_ind(Me.hq).IndiciVariabilita.ScartoQuadraticoMedioN
+                    Me.Condivisi.Risultato.m_him_ind(Me.IndiceBarriera) = Me.Condivisi.Risultato.IndiciBarrieraHim(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, Me.IndiceBarriera)
+                    mu = Me.Condivisi.Risultato.m_him_ind(Me.IndiceBarriera).IndiciPosizione.MediaAritmetica
+                    sgm = Me.Condivisi.Risultato.m_him_ind(Me.IndiceBarriera).IndiciVariabilita.ScartoQuadraticoMedioN
                     z = StatDistribuzioneNormale.DistribuzioneCumulativaInversaStandard(0.95#)
-                    Me.hr.hp.m_him_95(Me.hq) = mu + z * sgm
+                    Me.Condivisi.Risultato.m_him_95(Me.IndiceBarriera) = mu + z * sgm
 
                     'calcola stat velocità
-                    Me.hr.hp.m_vel_ind(Me.hq) = Me.hr.hp.IndiciBarrieraVel(Me.hr.ho, Me.hr.hl, Me.hq)
-                    mu = Me.hr.hp.m_vel_ind(Me.hq).IndiciPosizione.MediaAritmetica
-                    sgm = Me.hr.hp.m_vel_ind(Me.hq).IndiciVariabilita.ScartoQuadraticoMedioN
+                    Me.Condivisi.Risultato.m_vel_ind(Me.IndiceBarriera) = Me.Condivisi.Risultato.IndiciBarrieraVel(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, Me.IndiceBarriera)
+                    mu = Me.Condivisi.Risultato.m_vel_ind(Me.IndiceBarriera).IndiciPosizione.MediaAritmetica
+                    sgm = Me.Condivisi.Risultato.m_vel_ind(Me.IndiceBarriera).IndiciVariabilita.ScartoQuadraticoMedioN
                     z = StatDistribuzioneNormale.DistribuzioneCumulativaInversaStandard(0.95#)
-                    Me.hr.hp.m_vel_95(Me.hq) = mu + z * sgm
+                    Me.Condivisi.Risultato.m_vel_95(Me.IndiceBarriera) = mu + z * sgm
 
                     'calcola stat energia
-                    Me.hr.hp.m_etr_ind(Me.hq) = Me.hr.hp.IndiciBarrieraEtr(Me.hr.ho, Me.hr.hl, Me.hq)
-                    mu = Me.hr.hp.m_etr_ind(Me.hq).IndiciPosizione.MediaAritmetica
-                    sgm = Me.hr.hp.m_etr_ind(Me.hq).IndiciVariabilita.ScartoQuadraticoMedioN
+                    Me.Condivisi.Risultato.m_etr_ind(Me.IndiceBarriera) = Me.Condivisi.Risultato.IndiciBarrieraEtr(Me.Condivisi.Traiettorie, Me.Condivisi.Barriere, Me.IndiceBarriera)
+                    mu = Me.Condivisi.Risultato.m_etr_ind(Me.IndiceBarriera).IndiciPosizione.MediaAritmetica
+                    sgm = Me.Condivisi.Risultato.m_etr_ind(Me.IndiceBarriera).IndiciVariabilita.ScartoQuadraticoMedioN
                     z = StatDistribuzioneNormale.DistribuzioneCumulativaInversaStandard(0.95#)
-                    Me.hr.hp.m_etr_95(Me.hq) = mu + z * sgm
+                    Me.Condivisi.Risultato.m_etr_95(Me.IndiceBarriera) = mu + z * sgm
                 End Sub
 
             End Class
