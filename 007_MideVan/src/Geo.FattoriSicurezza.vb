@@ -132,8 +132,7 @@ Partial Public Module Geo
          If Me.m_gqi_sfa < 0.0 Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato ai carichi variabili sfavorevoli minore 0.0.", Me.m_gqi_sfa, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
-         Dim numerr As Integer = aee.NumeroErrori - numerr_prec
-         Return numerr
+         Return aee.NumeroErrori - numerr_prec
       End Function
 
       ' **********************************************
@@ -403,8 +402,7 @@ Partial Public Module Geo
          If Me.m_ggt <= 0.0 Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla peso di volume del terreno negativo o nullo.", Me.m_ggt, 0.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
-         Dim numerr As Integer = aee.NumeroErrori - numerr_prec
-         Return numerr
+         Return aee.NumeroErrori - numerr_prec
       End Function
 
       ' **********************************************
@@ -747,8 +745,7 @@ Partial Public Module Geo
                aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza per prove o indagini sul terreno minore di 1.0.", Me.m_ximed(i), 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
             End If
          Next i
-         Dim numerr As Integer = aee.NumeroErrori - numerr_prec
-         Return numerr
+         Return aee.NumeroErrori - numerr_prec
       End Function
 
       ' **********************************************
@@ -967,8 +964,7 @@ Partial Public Module Geo
          If Me.m_grh < 1.0 Then
             aee.ErroreNumeroOltreLimiteInf("Coefficiente di sicurezza applicato alla verifica a sifonamento minore di 1.0.", Me.m_grh, 1.0#, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
          End If
-         Dim numerr As Integer = aee.NumeroErrori - numerr_prec
-         Return numerr
+         Return aee.NumeroErrori - numerr_prec
       End Function
 
 #End Region

@@ -617,8 +617,7 @@ Partial Public NotInheritable Class GeoCadutaMassi2D
 				Dim js As Integer = j
 				vaz(j) = Sub() Me.m_sec(js).Calcola(dtr, dpr, bar, opz)
 			Next
-			Dim ris As Boolean = UtilPar.Esegui(vaz, opz.CalcoloParallelo, opz.TimeoutParallelo, erras)
-			Return ris
+			Return UtilPar.Esegui(vaz, opz.CalcoloParallelo, opz.TimeoutParallelo, erras)
 		End Function
 
 	End Class

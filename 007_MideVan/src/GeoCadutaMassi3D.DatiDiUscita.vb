@@ -362,8 +362,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
             vrot = vit
             vnor = 0
         End If
-        Dim vs As G3dVettore = vrot * vi_t + vnor * vn
-        Return vs
+        Return vrot * vi_t + vnor * vn
     End Function
     ''' <summary>
     ''' Only profile events are corrected. When the impact lies near an edge shared with a

@@ -604,7 +604,7 @@ Public NotInheritable Class GeoIntStrato
                     End If
                     ' The next chart of the same row starts 1.2 widths further right: 1.2 × 16
                     ' = 19.2 units, which leaves a 3.2-unit gap between charts.
-                    popzgr.Origine = popzgr.Origine.Traslato(CDbl(CDbl(1.2) * popzgr.Larghezza), CDbl(0))
+                    popzgr.Origine = popzgr.Origine.Traslato(1.2 * popzgr.Larghezza, CDbl(0))
                 Next
             End If
 
@@ -637,7 +637,7 @@ Public NotInheritable Class GeoIntStrato
                         Dim Xr95 As Double = ris.Caratteristico95(metodi(i))
                         StatDisegnoCad.DisegnaValoriCaratteristici(ris.IndiciStatistici(metodi(i)), dmed, dpop, Xr05, Nothing, Xr95, dis, popzgr)
                     End If
-                    popzgr.Origine = popzgr.Origine.Traslato(CDbl(CDbl(1.2) * popzgr.Larghezza), CDbl(0))
+                    popzgr.Origine = popzgr.Origine.Traslato(1.2 * popzgr.Larghezza, CDbl(0))
                 Next
             End If
 
@@ -665,7 +665,7 @@ Public NotInheritable Class GeoIntStrato
                         Dim Xr95 As Double = ris.Caratteristico95(metodi(i))
                         StatDisegnoCad.DisegnaValoriCaratteristici(ris.IndiciStatistici(metodi(i)), dmed, dpop, Xr05, Nothing, Xr95, dis, popzgr)
                     End If
-                    popzgr.Origine = popzgr.Origine.Traslato(CDbl(CDbl(1.2) * popzgr.Larghezza), CDbl(0))
+                    popzgr.Origine = popzgr.Origine.Traslato(1.2 * popzgr.Larghezza, CDbl(0))
                 Next
             End If
 
@@ -689,7 +689,7 @@ Public NotInheritable Class GeoIntStrato
                         Dim Xr95 As Double = ris.Caratteristico95(metodi(i))
                         StatDisegnoCad.DisegnaValoriCaratteristici(ris.IndiciStatistici(metodi(i)), dmed, dpop, Xr05, Nothing, Xr95, dis, popzgr)
                     End If
-                    popzgr.Origine = popzgr.Origine.Traslato(CDbl(CDbl(1.2) * popzgr.Larghezza), CDbl(0))
+                    popzgr.Origine = popzgr.Origine.Traslato(1.2 * popzgr.Larghezza, CDbl(0))
                 Next
             End If
 
@@ -717,7 +717,7 @@ Public NotInheritable Class GeoIntStrato
                         Dim Xr95 As Double = ris.Caratteristico95(metodi(i))
                         StatDisegnoCad.DisegnaValoriCaratteristici(ris.IndiciStatistici(metodi(i)), dmed, dpop, Xr05, Nothing, Xr95, dis, popzgr)
                     End If
-                    popzgr.Origine = popzgr.Origine.Traslato(CDbl(CDbl(1.2) * popzgr.Larghezza), CDbl(0))
+                    popzgr.Origine = popzgr.Origine.Traslato(1.2 * popzgr.Larghezza, CDbl(0))
                 Next
             End If
 
@@ -741,7 +741,7 @@ Public NotInheritable Class GeoIntStrato
                         Dim Xr95 As Double = ris.Caratteristico95(metodi(i))
                         StatDisegnoCad.DisegnaValoriCaratteristici(ris.IndiciStatistici(metodi(i)), dmed, dpop, Xr05, Nothing, Xr95, dis, popzgr)
                     End If
-                    popzgr.Origine = popzgr.Origine.Traslato(CDbl(CDbl(1.2) * popzgr.Larghezza), CDbl(0))
+                    popzgr.Origine = popzgr.Origine.Traslato(1.2 * popzgr.Larghezza, CDbl(0))
                 Next
             End If
 
@@ -769,7 +769,7 @@ Public NotInheritable Class GeoIntStrato
                         Dim Xr95 As Double = ris.Caratteristico95(metodi(i))
                         StatDisegnoCad.DisegnaValoriCaratteristici(ris.IndiciStatistici(metodi(i)), dmed, dpop, Xr05, Nothing, Xr95, dis, popzgr)
                     End If
-                    popzgr.Origine = popzgr.Origine.Traslato(CDbl(CDbl(1.2) * popzgr.Larghezza), CDbl(0))
+                    popzgr.Origine = popzgr.Origine.Traslato(1.2 * popzgr.Larghezza, CDbl(0))
                 Next
             End If
 
@@ -793,7 +793,7 @@ Public NotInheritable Class GeoIntStrato
                         Dim Xr95 As Double = ris.Caratteristico95(metodi(i))
                         StatDisegnoCad.DisegnaValoriCaratteristici(ris.IndiciStatistici(metodi(i)), dmed, dpop, Xr05, Nothing, Xr95, dis, popzgr)
                     End If
-                    popzgr.Origine = popzgr.Origine.Traslato(CDbl(CDbl(1.2) * popzgr.Larghezza), CDbl(0))
+                    popzgr.Origine = popzgr.Origine.Traslato(1.2 * popzgr.Larghezza, CDbl(0))
                 Next
             End If
 

@@ -288,15 +288,15 @@
             Return Geo.MCalIndicazione.NonIndicato
         End If
 
-        Dim i As Geo.MCalIndicazione = Indicato(dp.Palo.Tipo, CType(s, GeoTerreno).ClasseTerreno)
+        Dim i As Geo.MCalIndicazione = Indicato(dp.Palo.Tipo, s.ClasseTerreno)
         GeoPalo.AggiungiTestoRelIdoneita(i, rl)
 
         ' The su values are checked only when cdd is set, for fine-grained and highly organic
         ' soils.
         If cdd Then
-            Dim ct As GeoClasseTerreno = CType(s, GeoTerreno).ClasseTerreno
-            If ct.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse CType(s, GeoTerreno).ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica Then
-                If CType(s, GeoTerreno).SuNumero <= 0 Then
+            Dim ct As GeoClasseTerreno = s.ClasseTerreno
+            If ct.Categoria = GeoClasseTerreno.SUCategoria.TerraAGranaFine OrElse s.ClasseTerreno.Categoria = GeoClasseTerreno.SUCategoria.TerraAltamenteOrganica Then
+                If s.SuNumero <= 0 Then
                     GeoPalo.AggiungiTestoRelErrore("Non sono definiti valori di resistenza al taglio non drenata.", rl)
                     Return Geo.MCalIndicazione.NonIndicato
                 End If
