@@ -2335,7 +2335,7 @@ Public Module GeoInterpretazione
         gt = UMis.ConvertiPesoDiVolume(gt, UMis.UnitaPesoDiVolume.DecaNewtonAlCentimetro3, UMis.UnitaPesoDiVolume.NewtonAlMetro3)
         ' Dividing the unit weight in N/m³ by g gives the density in kg/m³. Vs = Sqrt(G/ρ) then
         ' comes out in m/s.
-        Dim rapp As Double = gt / 9.80665R
+        Dim rapp As Double = gt / Fis.gn
         ' Worked example: G0 500 bar (5e7 Pa) and 0.0019 daN/cm³ (19 000 N/m³) give about 161 m/s,
         ' returned as about 16 100 cm/s.
         Dim vs As Double = Sqrt(go / rapp)
@@ -2466,7 +2466,7 @@ Public Module GeoInterpretazione
         h = h / 100.0R 'da cm a m
         a = a / 10000.0R 'da cm2 a m2
         e = e / 100.0R 'da cm a m
-        Dim num As Double = m * 9.80665R * h
+        Dim num As Double = m * Fis.gn * h
         Dim den As Double = a * e
         ' Worked example: 63.5 kg falling 75 cm on 20 cm² with 10 cm per blow gives about 467 J /
         ' 0.0002 m³, about 2.34e6 Pa, which is 23.4 bar. A penetration of zero gives infinity.
