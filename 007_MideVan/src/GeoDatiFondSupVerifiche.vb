@@ -121,7 +121,7 @@ Public NotInheritable Class GeoDatiFondSupVerNonDrenRett
   '***************
   '*  INTERFACCE
   '  ICloneable
-  Private Function __Clone() As Object Implements ICloneable.Clone
+  Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
     Return Clone()
   End Function
   Public Function Clone() As GeoDatiFondSupVerNonDrenRett
@@ -346,7 +346,7 @@ Public NotInheritable Class GeoDatiFondSupVerDrenCirc
   '***************
   '*  INTERFACCE
   '  ICloneable
-  Private Function __Clone() As Object Implements ICloneable.Clone
+  Private Function ICloneable_Clone() As Object Implements ICloneable.Clone
     Return Clone()
   End Function
   Public Function Clone() As GeoDatiFondSupVerDrenCirc

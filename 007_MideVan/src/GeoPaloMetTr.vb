@@ -352,7 +352,7 @@ Public MustInherit Class GeoPaloMetTr
             dp.Portate.TrDati(ist, ida).CoeffCuCPalo = fsic.FsPalo.GammaTr(dp.Palo.Tipo)
         End If
 
-        Dim tmp As Integer, rc As Double
+        Dim icu As Integer, rc As Double
 
         If (orel IsNot Nothing) Then
             Dim udms As UMis.OpzTesto = UMis.OpzTesto.Predefinito
@@ -378,9 +378,9 @@ Public MustInherit Class GeoPaloMetTr
                         End If
                     Else
                         .Inserisci("Le resistenze trasversali laterali calcolate sono ")
-                        For tmp = 0 To dp.Portate.TrDati(ist, ida).CuNumero - 1
-                            If (tmp > 0) Then .Inserisci(", ")
-                            .Inserisci(dp.Portate.TrDati(ist, ida).Trc(tmp), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, udms.OpzioniNumero)
+                        For icu = 0 To dp.Portate.TrDati(ist, ida).CuNumero - 1
+                            If (icu > 0) Then .Inserisci(", ")
+                            .Inserisci(dp.Portate.TrDati(ist, ida).Trc(icu), UMisConvenzioni.Tipologia.Forze, orel.UMConvenzioni, udms.OpzioniNumero)
                         Next
                         .Inserisci(". Si sceglie il valore minore tra la resistenza trasversale minima e la resistenza trasversale media, applicando ")
                         .Inserisci("x", RelStileTes.RelCarTipo.Greco)
