@@ -461,7 +461,7 @@ Public NotInheritable Class CtlStratigrafia
 
 #Region "Overrides/Overloads/Operatori"
     Public Overrides Function Clone() As CtlElemento
-        Return New CtlStratigrafia(CType(Me, CtlStratigrafia))
+        Return New CtlStratigrafia(Me)
     End Function
 
     ''' <summary>
