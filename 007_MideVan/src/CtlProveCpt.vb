@@ -244,21 +244,21 @@ Public NotInheritable Class CtlProveCpt
 
 #Region "Ordinamento"
 
-    Private Sub Ordina(ByVal or_spt As IComparer(Of CtlProvaCpt))
+    Private Sub Ordina(ByVal or_cpt As IComparer(Of CtlProvaCpt))
 
         ' CPTO PREDEFINITO PRE-ORDINAMENTO
-        Dim spt_pred As CtlProvaCpt = Nothing
+        Dim cpt_pred As CtlProvaCpt = Nothing
         ' The default test is captured as an object because sorting moves it to a new index.
         If m_cpt_pred >= 0 Then
-            spt_pred = m_cpt(m_cpt_pred)
+            cpt_pred = m_cpt(m_cpt_pred)
         End If
 
         ' ORDINA LA LISTA
-        m_cpt.Sort(or_spt)
+        m_cpt.Sort(or_cpt)
 
         ' RICOSTRUISCE L'INDICE PREDEFINITO POST-ORDINAMENTO
-        If spt_pred IsNot Nothing Then
-            m_cpt_pred = m_cpt.IndexOf(spt_pred)
+        If cpt_pred IsNot Nothing Then
+            m_cpt_pred = m_cpt.IndexOf(cpt_pred)
         End If
 
     End Sub ' Ordina
@@ -266,20 +266,20 @@ Public NotInheritable Class CtlProveCpt
     ''' <summary>
     ''' This overload is the one used by the CtlOrdina methods, through AddressOf.
     ''' </summary>
-    Private Sub Ordina(ByVal or_spt As Comparison(Of CtlProvaCpt))
+    Private Sub Ordina(ByVal or_cpt As Comparison(Of CtlProvaCpt))
 
         ' CPTO PREDEFINITO PRE-ORDINAMENTO
-        Dim spt_pred As CtlProvaCpt = Nothing
+        Dim cpt_pred As CtlProvaCpt = Nothing
         If m_cpt_pred >= 0 Then
-            spt_pred = m_cpt(m_cpt_pred)
+            cpt_pred = m_cpt(m_cpt_pred)
         End If
 
         ' ORDINA LA LISTA
-        m_cpt.Sort(or_spt)
+        m_cpt.Sort(or_cpt)
 
         ' RICOSTRUISCE L'INDICE PREDEFINITO POST-ORDINAMENTO
-        If spt_pred IsNot Nothing Then
-            m_cpt_pred = m_cpt.IndexOf(spt_pred)
+        If cpt_pred IsNot Nothing Then
+            m_cpt_pred = m_cpt.IndexOf(cpt_pred)
         End If
 
     End Sub ' Ordina
@@ -455,7 +455,7 @@ Public NotInheritable Class CtlProveCpt
         If rdr.Value <> "1.0" Then Throw New ErrXmlConvVersioneException("CtlProveCpt", rdr.Value)
         ' "nspt" must be the second attribute, or it is reported as missing.
         If Not rdr.MoveToNextAttribute() OrElse rdr.LocalName <> "nspt" Then Throw New ErrXmlConvAttributoMancanteException("CtlProveCpt", "nspt")
-        Dim nu_spt As Integer = XmlConvert.ToInt32(rdr.Value)
+        Dim nu_cpt As Integer = XmlConvert.ToInt32(rdr.Value)
 
         Dim attr As String
         ' A missing "sptp" keeps the current default index. Other attributes are ignored.
@@ -480,10 +480,10 @@ Public NotInheritable Class CtlProveCpt
         MyBase.ConvertiDaXml(rdr, ns_uri)
 
         'LETTURA SOTTO-ELEMENTI
-        m_cpt = New List(Of CtlProvaCpt)(nu_spt)
+        m_cpt = New List(Of CtlProvaCpt)(nu_cpt)
         ' The previous list has already been replaced. If the element ends early, this returns
         ' with only the tests read so far.
-        For i As Integer = 0 To nu_spt - 1
+        For i As Integer = 0 To nu_cpt - 1
             Do While rdr.NodeType <> XmlNodeType.Element
                 rdr.Read()
                 If rdr.Depth <= v_d Then Exit Sub
