@@ -318,7 +318,7 @@ Public Class CtrMas3Distacco
     End Sub
     Private Sub DisegnaProfilo(dis As ICadDisegno)
         Dim rett As G2dRett
-        Dim tmp As G3dRett
+        Dim r3d As G3dRett
         Dim ori As G2dVettore
 
         If (m_da Is Nothing) Then Exit Sub
@@ -332,16 +332,16 @@ Public Class CtrMas3Distacco
         m_opzdp.Traslazione = ori
 
         ' Inizializza limiti 
-        tmp = m_da.OriProfilo.Limiti
+        r3d = m_da.OriProfilo.Limiti
         ' Only the X and Y extents of the 3D limits are used. Z is dropped.
-        rett = New G2dRett(tmp.MinX, tmp.MinY, tmp.MaxX, tmp.MaxY)
+        rett = New G2dRett(r3d.MinX, r3d.MinY, r3d.MaxX, r3d.MaxY)
 
         ' Disegna
         GeoCadutaMassi3DDisegnoCad.DisegnaMappaVersante(m_da, dis, rett, m_opzdp)
     End Sub
     Private Sub DisegnaDistanze(dis As ICadDisegno)
         Dim rett As G2dRett
-        Dim tmp As G3dRett
+        Dim r3d As G3dRett
         Dim ori As G2dVettore
 
         If (m_da Is Nothing) Then Exit Sub
@@ -369,8 +369,8 @@ Public Class CtrMas3Distacco
         m_opzdi.Traslazione = ori
 
         ' Inizializza limiti 
-        tmp = m_da.OriProfilo.Limiti
-        rett = New G2dRett(tmp.MinX, tmp.MinY, tmp.MaxX, tmp.MaxY)
+        r3d = m_da.OriProfilo.Limiti
+        rett = New G2dRett(r3d.MinX, r3d.MinY, r3d.MaxX, r3d.MaxY)
 
         ' Disegna i profili
         GeoCadutaMassi3DDisegnoCad.DisegnaMappaZonazioneDistacco(m_da, ip, dis, rett, m_opzdi)
