@@ -77,7 +77,7 @@ Public Class AppCtrParametri
     If n Is Nothing OrElse n.Tipo <> PrmParNodo.TipoNodo.Foglia Then
       Me.c_param.Nodo = Nothing
     Else
-      Me.c_param.Nodo = CType(n, PrmParNodo)
+      Me.c_param.Nodo = n
     End If
   End Sub
 

@@ -255,7 +255,7 @@ Public Module Col
   Public Function AssegnaAlpha(c As Color, a As Integer) As Color
     ' No range check is done here. A value outside 0..255 makes FromArgb throw ArgumentException,
     ' whereas Assegna keeps the old channel instead.
-    Return Color.FromArgb(CInt(a), c.R, c.G, c.B)
+    Return Color.FromArgb(a, c.R, c.G, c.B)
   End Function
 
   ''' <summary>
@@ -265,7 +265,7 @@ Public Module Col
   ''' <param name="r">nuovo valore del canale red</param>
   ''' <returns>il colore risultante</returns>
   Public Function AssegnaRed(c As Color, r As Integer) As Color
-    Return Color.FromArgb(c.A, CInt(r), c.G, c.B)
+    Return Color.FromArgb(c.A, r, c.G, c.B)
   End Function
 
   ''' <summary>
@@ -275,7 +275,7 @@ Public Module Col
   ''' <param name="g">nuovo valore del canale green</param>
   ''' <returns>il colore risultante</returns>
   Public Function AssegnaGreen(c As Color, g As Integer) As Color
-    Return Color.FromArgb(c.A, c.R, CInt(g), c.B)
+    Return Color.FromArgb(c.A, c.R, g, c.B)
   End Function
 
   ''' <summary>
@@ -285,7 +285,7 @@ Public Module Col
   ''' <param name="b">nuovo valore del canale blue</param>
   ''' <returns>il colore risultante</returns>
   Public Function AssegnaBlue(c As Color, b As Integer) As Color
-    Return Color.FromArgb(c.A, c.R, c.G, CInt(b))
+    Return Color.FromArgb(c.A, c.R, c.G, b)
   End Function
 
   ''' <summary>
@@ -879,12 +879,12 @@ Public Module Col
       If l < 0.5F Then
         ' t1 is the upper level of the channel curve, and t2 = 2l - t1 is the lower. Example: l
         ' 0.5 and s 1 give t1 1 and t2 0.
-        t1 = CSng(l) * (1.0F + s)
+        t1 = l * (1.0F + s)
       Else
-        t1 = CSng(l) + s - CSng(l) * s
+        t1 = l + s - l * s
       End If
-      t2 = 2 * CSng(l) - t1
-      hue = CSng(h) / 360.0F
+      t2 = 2 * l - t1
+      hue = h / 360.0F
       Dim c As Single() = {0, 0, 0} : Dim j As Integer
       ' Red, green and blue sample the hue shifted by +1/3, 0 and -1/3 of a turn.
       c(0) = hue + 0.33333334F : c(1) = hue : c(2) = hue - 0.33333334F
