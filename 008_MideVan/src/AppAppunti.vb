@@ -325,8 +325,7 @@ Public Module AppAppunti
         Dim tp As Type = GetType(T)
         Dim d As IDataObject = Clipboard.GetDataObject()
         If d.GetDataPresent(tp) Then
-            Dim o As T = CType(d.GetData(tp), T)
-            Return o
+            Return CType(d.GetData(tp), T)
         End If
         ' For a value type T this gives T's default value, not a null.
         Return Nothing

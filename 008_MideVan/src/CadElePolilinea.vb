@@ -109,8 +109,7 @@
 
      Dim p0 As G2dPunto = Me.m_pol(i)
      Dim p1 As G2dPunto = Me.m_pol(i + 1)
-     Dim pm As G2dPunto = G2d.PuntoMedio(p0, p1, 0.5)
-     Return pm
+     Return G2d.PuntoMedio(p0, p1, 0.5)
 
    End Get
  End Property

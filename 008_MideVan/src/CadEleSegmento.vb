@@ -487,11 +487,9 @@ Friend NotInheritable Class CadEleTesto
 
   '-----------------------------------------------------------------------------
   Public Overrides Function Limiti() As G2dRett
-    Dim l As G2dRett
     ' Without a drawer and a text style the text has no size, so the bounds shrink to the anchor
     ' point. Use the overload with the drawer for the real extent.
-    l = New G2dRett(m_p0, m_p0)
-    Return l
+    Return New G2dRett(m_p0, m_p0)
   End Function
 
 

@@ -61,9 +61,7 @@ Public NotInheritable Class CadNodi
       Return Clone()
     End Function
     Friend Overloads Function Clone() As PuntoNodo
-      Dim pnod As PuntoNodo
-      pnod = CType(MemberwiseClone(), PuntoNodo)
-      Return pnod
+      Return CType(MemberwiseClone(), PuntoNodo)
     End Function
     '--------------------------------------------------------------------------------------
     Friend Class ConfrontaPerDistanza

@@ -537,10 +537,8 @@ Imports System.Xml
     Public Function Interseca( _
         lin As IG2dLinea, ip As G2dInsPunti _
     ) As Integer Implements IG2dLinea.Interseca
-        Dim res As Integer
         ' Same call as the boolean overload, with lin adding the points it finds to ip.
-        res = lin.Interseca(Me.m_p, Me.m_v, ip, True)
-        Return res
+        Return lin.Interseca(Me.m_p, Me.m_v, ip, True)
     End Function
 #End Region
 

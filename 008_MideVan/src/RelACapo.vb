@@ -44,8 +44,7 @@ Public NotInheritable Class RelACapo
 #Region "ICloneable"
   Public Function Clone() As RelACapo
     ' There are no fields, so the clone is just a new, equal instance.
-    Dim r As RelACapo = DirectCast(MemberwiseClone(), RelACapo)
-    Return r
+    Return DirectCast(MemberwiseClone(), RelACapo)
   End Function
 
   Private Function IClone_Clone() As Object Implements ICloneable.Clone

@@ -72,10 +72,7 @@ Public Module WGdi
 		End Function
 
 		Public Function Clone() As UnitaMisura
-			Dim tmp As UnitaMisura
-
-			tmp = New UnitaMisura(m_coord, m_tes)
-			Return tmp
+			Return New UnitaMisura(m_coord, m_tes)
 		End Function
 
 		Public Overrides Function Equals(ByVal obj As Object) As Boolean
@@ -215,11 +212,8 @@ Public Module WGdi
 		End Function
 
 		Public Overloads Function Clone() As CambiaSisRif
-			Dim tmp As CambiaSisRif
-
 			' MemberwiseClone makes a full copy here, because all fields are value types.
-			tmp = CType(Me.MemberwiseClone(), CambiaSisRif)
-			Return tmp
+			Return CType(Me.MemberwiseClone(), CambiaSisRif)
 		End Function
 
 		''' <summary>

@@ -48,13 +48,9 @@ Friend NotInheritable Class DirXEleSfera
   ''' Restituisce il Mesh associato al LHDevice, possibilmente creandolo
   ''' </summary>
   Protected Overrides Function EleMeshCreaMesh(ByVal dev As Device) As Mesh
-    Dim mesh As Mesh
-
     ' The mesh is built around the origin with the radius baked into its vertices; the centre
     ' enters only through the world matrix.
-    mesh = Microsoft.DirectX.Direct3D.Mesh.Sphere(dev, System.Convert.ToSingle(m_r), m_nl0, m_nl1)
-
-    Return mesh
+    Return Microsoft.DirectX.Direct3D.Mesh.Sphere(dev, System.Convert.ToSingle(m_r), m_nl0, m_nl1)
   End Function
 
   ''' <summary>

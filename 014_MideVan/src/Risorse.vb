@@ -247,8 +247,7 @@ Public Module Risorse
         ' A name with no matching resource leaves ts as Nothing, and Image.FromStream then throws,
         ' so this function never returns Nothing. True asks GDI+ to apply the colour profile
         ' embedded in the file.
-        Dim img As Image = Image.FromStream(ts, True)
-        Return img
+        Return Image.FromStream(ts, True)
     End Function
 
     ''' <summary>Carica in memoria una immagine.</summary>
