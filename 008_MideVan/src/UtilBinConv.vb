@@ -7,7 +7,7 @@ Public Module UtilBinConv
     ' The layout is an Int16 version 1, then an Int32 count, then the items in enumeration
     ' order. BinTCollectionLeggi reads the same sequence and rejects any other version.
     wrt.Write(CShort(1))   'versione 1
-    wrt.Write(CInt(v.Count))
+    wrt.Write(v.Count)
     For Each i In v
       i.ConvertiInBin(wrt)
     Next
