@@ -510,7 +510,7 @@ Partial Public Class CtrGriStringhe
     Friend Overrides Property Testo() As String
       Get
         Dim vs() As String = Me.Colonna.TipoDatoElenco
-        If m_ind >= 0 And m_ind < CInt(vs.Length) Then
+        If m_ind >= 0 And m_ind < vs.Length Then
           Return vs(m_ind)
         Else
           Return "Errore: indice non compreso nell'intervallo"
@@ -527,9 +527,9 @@ Partial Public Class CtrGriStringhe
     Friend Overrides ReadOnly Property TestoInfo() As String
       Get
         Dim vs() As String = Me.Colonna.TipoDatoElenco
-        If m_ind >= 0 And m_ind < CInt(vs.Length) Then
+        If m_ind >= 0 And m_ind < vs.Length Then
           ' The number shown counts from one: index 0 appears as "1) - ...".
-          Return String.Format("{0}) - {1}", CInt(m_ind + 1), vs(m_ind))
+          Return String.Format("{0}) - {1}", m_ind + 1, vs(m_ind))
         Else
           Return "Errore: indice non compreso nell'intervallo"
         End If
