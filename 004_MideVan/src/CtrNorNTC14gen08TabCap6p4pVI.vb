@@ -55,11 +55,11 @@ Public Class CtrNorNTC14gen08TabCap6p4pVI
 
 #Region " CtrImposta - CtrAggiorna "
     Private Sub CtrImposta()
-        c_r1_gt.NumGrandezza = New UMisGrandezza(String.Empty, CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
+        c_r1_gt.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         c_r1_gt.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
-        c_r2_gt.NumGrandezza = New UMisGrandezza(String.Empty, CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
+        c_r2_gt.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         c_r2_gt.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
-        c_r3_gt.NumGrandezza = New UMisGrandezza(String.Empty, CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0R)
+        c_r3_gt.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0R)
         c_r3_gt.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Decimali
         CtrAggiorna()
     End Sub

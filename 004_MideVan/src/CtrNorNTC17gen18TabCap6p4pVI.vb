@@ -37,7 +37,7 @@ Public Class CtrNorNTC17gen18TabCap6p4pVI
     Private Sub CtrImposta()
         ' The unit is a plain dimensionless number with factor 1. No rounding method is set, so
         ' the factor is shown as entered.
-        c_r3_gt.NumGrandezza = New UMisGrandezza(String.Empty, CType(0, UMis.Dimensione), CType(0, UMis.TipoDimensione), 1.0#)
+        c_r3_gt.NumGrandezza = New UMisGrandezza(String.Empty, UMis.Dimensione.Nessuna, UMis.TipoDimensione.Diretta, 1.0#)
         c_r3_gt.NumOpzioni.Arrotondamento = UMis.OpzTestoNumero.MetodoArrotondamento.Nessuno
         CtrAggiorna()
     End Sub
