@@ -170,7 +170,7 @@ Module VettoriSpazio_cond
     End Sub
 
     Public Sub VersoreDaVettore(ByVal Vett() As Double)
-        Dim mod_vett As Double = CDbl(Math.Sqrt(Math.Pow(Vett(0), 2) + Math.Pow(Vett(1), 2) + Math.Pow(Vett(2), 2)))
+        Dim mod_vett As Double = Math.Sqrt(Math.Pow(Vett(0), 2) + Math.Pow(Vett(1), 2) + Math.Pow(Vett(2), 2))
         ' Below the tolerance the vector is left unchanged with no flag, so callers cannot tell it
         ' was not normalised.
         If mod_vett > NULLOLOC_geometria Then
