@@ -389,8 +389,7 @@ Partial Public Module NorEC2p1v2002
             Return 3.5
         Else
             Dim fc As Double = ClsFcm(fck) / 10.0
-            Dim eps As Double = 2.8 + 27 * (((98 - fc) / 100) ^ 4)
-            Return eps
+            Return 2.8 + 27 * (((98 - fc) / 100) ^ 4)
         End If
     End Function
     Public Function ClsEpscu1(ByVal pcla As ClasseCLS) As Double
@@ -437,8 +436,7 @@ Partial Public Module NorEC2p1v2002
             Return 2.0
         Else
             Dim fc As Double = fck / 10.0
-            Dim eps As Double = 2.0 + 0.085 * ((fc - 50) ^ 0.53)
-            Return eps
+            Return 2.0 + 0.085 * ((fc - 50) ^ 0.53)
         End If
     End Function
     Public Function ClsEpsc2(ByVal pcla As ClasseCLS) As Double
@@ -483,8 +481,7 @@ Partial Public Module NorEC2p1v2002
             Return 3.5
         Else
             Dim fc As Double = fck / 10.0
-            Dim eps As Double = 2.6 + 35 * (((90 - fc) / 100) ^ 4)
-            Return eps
+            Return 2.6 + 35 * (((90 - fc) / 100) ^ 4)
         End If
     End Function
     Public Function ClsEpscu2(ByVal pcla As ClasseCLS) As Double
@@ -530,8 +527,7 @@ Partial Public Module NorEC2p1v2002
             Return 2.0
         Else
             Dim fc As Double = fck / 10.0
-            Dim eps As Double = 1.4 + 23.4 * (((90 - fc) / 100) ^ 4)
-            Return eps
+            Return 1.4 + 23.4 * (((90 - fc) / 100) ^ 4)
         End If
     End Function
     Public Function ClsEspn(ByVal pcla As ClasseCLS) As Double

@@ -214,8 +214,7 @@ Public Module NorEC2p1v2010
 		Dim fcm As Double = ClsFcm(fck) / 10 'N/mm² in kg/cm²
 		' Strains here are in per mille. fcm is in N/mm², so fck 300 gives 0.7*38^0.31 ≈ 2.16;
 		' the result never exceeds 2.8.
-		Dim Output As Double = 0.7 * (fcm) ^ 0.31
-		Return Min(Output, 2.8)
+		Return Min(0.7 * (fcm) ^ 0.31, 2.8)
 
 	End Function
 

@@ -685,10 +685,9 @@ Partial Public Module NorNTC14gen08
     ''' <param name="vn">Coefficiente 'VN'.</param>
     ''' <param name="cu">Coefficiente 'CU'.</param>
     Public Function TempoRiferimentoCap2p4p3(ByVal vn As Double, ByVal cu As Double) As Double
-        Dim val As Double = vn * cu
         ' VR never goes below 35, whatever vn and cu are, including a cu of 0. Example: vn 50 and
         ' cu 0.7 give 35, but vn 50 and cu 1.5 give 75.
-        Return Math.Max(val, 35)
+        Return Math.Max(vn * cu, 35)
     End Function
 
 #End Region

@@ -616,9 +616,7 @@ Partial Public Module NorNTC17gen18
     ''' Reference time is nominal life times the use coefficient. Example: 50 * 1.5 = 75.
     ''' </summary>
     Public Function TempoRiferimentoCap2p4p3(vn As Double, cu As Double) As Double
-        Dim risultato As Double
-        risultato = vn * cu
-        Return risultato
+        Return vn * cu
     End Function
 
     ''' <summary>

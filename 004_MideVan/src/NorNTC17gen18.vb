@@ -325,8 +325,7 @@ Partial Public Module NorNTC17gen18
         fck *= 0.1
         ' The switch point is the fck of C50/60 (0.83 * 600 = 498 daN/cm2, i.e. 49.8 MPa), not a
         ' round 50 MPa, so it moves with the 0.83 factor in ClsFck.
-        Dim temp As Double = ClsFck(ClasseCLS.C_50_60) * 0.1
-        If (fck <= temp) Then
+        If (fck <= ClsFck(ClasseCLS.C_50_60) * 0.1) Then
             ris = 0.3 * (fck ^ (2.0 / 3.0))
         Else
             ' ClsFcm expects daN/cm2, so fck is scaled back up before the call and the result down
