@@ -25,7 +25,7 @@ Partial Module formatta
             formatta2_ = Trim(Str(valore))
         Else
             ' Taking the log of zero is avoided, so tiny multipliers add no decimals.
-            If Math.Abs(moltiplicatore) > 0.000001 Then
+            If Math.Abs(moltiplicatore) > FR1_NULLO Then
                 ' Decimals added or removed to offset the multiplier's scale. For 1000, log10 is 3
                 ' and 3 - 0.19897 rounds to 3, giving -3. For 0.001 the result is +3.
                 spessore_testo = -CInt(Math.Round((Math.Log(Math.Abs(moltiplicatore)) / Math.Log(10)) - 0.19897))
