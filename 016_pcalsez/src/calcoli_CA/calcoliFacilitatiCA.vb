@@ -181,7 +181,7 @@ Private Const CA1_MAXCICLI = 100
                                             ByVal Ysup As Double, _
                                             ByVal Afsup As Double)
 
-        If Afsup < 0.000001 Then
+        If Afsup < NULLOLOC_generico Then
             pfd.nrofer_ec2 = 0
         Else
             pfd.nrofer_ec2 = 1
@@ -193,7 +193,7 @@ Private Const CA1_MAXCICLI = 100
             pfd.defimf_ec2(0) = 0
         End If
 
-        If Afinf > 0.000001 Then
+        If Afinf > NULLOLOC_generico Then
             pfd.nrofer_ec2 = pfd.nrofer_ec2 + 1
             pfd.zfer_ec2(pfd.nrofer_ec2 - 1) = 0
             pfd.yfer_ec2(pfd.nrofer_ec2 - 1) = Yinf
@@ -460,8 +460,8 @@ erore:
         a = ca7_solage_corrispondente_a_solrot_(pfd, solrot)
 
         'EVENTUALE RIDUZIONE SU TENSIONI COSTANTI
-        If ((solrot = 1 Or solrot = 3 Or solrot = 5) And a < -0.000001) Or _
-            ((solrot = 2 Or solrot = 4 Or solrot = 6) And a > 0.000001) Then
+        If ((solrot = 1 Or solrot = 3 Or solrot = 5) And a < -NULLOLOC_generico) Or _
+            ((solrot = 2 Or solrot = 4 Or solrot = 6) And a > NULLOLOC_generico) Then
             a = Math.Abs(a)
             CA7_setto_solage(pfd, solrot, a)
             pfd.Ec2_calcolodeformazioni(1)
@@ -1759,7 +1759,7 @@ err2:
                                 ByVal epsC2 As Double, _
                                 ByVal epsCu As Double, _
                                 ByVal fcd As Double, _
-                        Optional ByVal EdopoRott As Double = 1000, _
+                        Optional ByVal EdopoRott As Double = CA1_ECLSDOPOROTTURA, _
                         Optional ByVal descri As String = "cls_slu", _
                         Optional ByRef ritorno As Integer = 1)
         Dim vector(2) As Double
@@ -1804,7 +1804,7 @@ err2:
                                 ByVal epsUd As Double, _
                                 ByVal fyd As Double, _
                                 ByVal ftd As Double, _
-                        Optional ByVal EAcc As Double = 2100000, _
+                        Optional ByVal EAcc As Double = CA1_EACCIAIO, _
                         Optional ByVal EdopoRott As Double = CA1_EACCDOPOROTTURA, _
                         Optional ByVal descri As String = "ferri_slu", _
                         Optional ByRef ritorno As Integer = 1)
@@ -1858,7 +1858,7 @@ err2:
                             ByVal epsUd As Double, _
                             ByVal fyd As Double, _
                             ByVal ftd As Double, _
-                    Optional ByVal EclsDopoRott As Double = 1000, _
+                    Optional ByVal EclsDopoRott As Double = CA1_ECLSDOPOROTTURA, _
                     Optional ByVal Eacc As Double = CA1_EACCIAIO, _
                     Optional ByVal EaDopoRott As Double = CA1_EACCDOPOROTTURA, _
                     Optional ByRef ritorno As Integer = 1)
