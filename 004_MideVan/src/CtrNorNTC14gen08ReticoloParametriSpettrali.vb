@@ -441,16 +441,14 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
 
             ' Coefficiente d'uso e Periodo di riferimento
             Dim cu As Double
-            Dim cu_cu As NorNTC14gen08.ClasseDUso = SpeClasseDUso
-            cu = NorNTC14gen08.CoefCuCap2p4pII(cu_cu)
+            cu = NorNTC14gen08.CoefCuCap2p4pII(SpeClasseDUso)
             c_cou.Text = String.Format("{0:N2}", cu)
             Dim Vr As Double = NorNTC14gen08.TempoRiferimentoCap2p4p3(Vn, cu)
             c_vr.NumValore = UMis.ConvertiTempo(Vr, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
 
             ' Calcola probabilità di superamento dello slu
             Dim psuper_slu As Double
-            Dim slu_tipo As NorNTC14gen08.TipoSLUSismico = SpeSLUTipo
-            psuper_slu = NorNTC14gen08.ProbSupCap3p2pI(slu_tipo)
+            psuper_slu = NorNTC14gen08.ProbSupCap3p2pI(SpeSLUTipo)
             ' The return period is rounded to whole years. The rounded value is both shown and
             ' used for interpolation, so the displayed Tr is exactly the one behind Ag, F0 and Tc.
             Dim Tr_slu As Double = Math.Round(NorNTC14gen08.TempoRitornoAllA(Vr, psuper_slu), 0)
@@ -473,8 +471,7 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
 
             ' Calcola probabilità di superamento dello sle
             Dim psuper_sle As Double
-            Dim sle_tipo As NorNTC14gen08.TipoSLESismico = SpeSLETipo
-            psuper_sle = NorNTC14gen08.ProbSupCap3p2pI(sle_tipo)
+            psuper_sle = NorNTC14gen08.ProbSupCap3p2pI(SpeSLETipo)
             Dim Tr_sle As Double = Math.Round(NorNTC14gen08.TempoRitornoAllA(Vr, psuper_sle), 0)
             c_sle_tr.NumValore = UMis.ConvertiTempo(Tr_sle, UMis.UnitaTempo.Anno, UMis.UnitaTempo.Secondo)
 

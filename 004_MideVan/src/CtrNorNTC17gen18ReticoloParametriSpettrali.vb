@@ -574,9 +574,8 @@ Imports System.ComponentModel
             End If
 
             Dim Vn As Double = SpeVitaNominale
-            Dim Cu As NorNTC17gen18.ClasseDUso = SpeClasseDUso
 
-            Dim Cu_R As Double = NorNTC17gen18.CoefCuCap2p4pII(Cu)
+            Dim Cu_R As Double = NorNTC17gen18.CoefCuCap2p4pII(SpeClasseDUso)
             ' Use coefficient shown with two decimals.
             c_cou.Text = String.Format("{0:N2}", Cu_R)
 
