@@ -442,12 +442,8 @@ Friend Class PrxDiagSoll
     Friend Overrides Function InvertiDiag() As Boolean
         ' Inversion depends only on the action type, so all diagrams of the element flip
         ' together.
-        Dim diainv As Boolean
-
         'determino se i diagrammi devono apparire invertiti
-        diainv = m_db.so3_diag_invertito_(m_tsol)
-
-        Return diainv
+        Return m_db.so3_diag_invertito_(m_tsol)
     End Function
 
     ''' <summary>
@@ -1130,11 +1126,9 @@ Friend Class PrxDiagRes
                                 pdsv2, sdsv2, dtres, p0sv2)
 
         'distanza minima
-        Dim dmin As Double = Math.Min(dtsol, dtres)
-
         ' The result is +Infinity when neither search finds anything, because both distances
         ' start there.
-        Return dmin
+        Return Math.Min(dtsol, dtres)
     End Function
 
     ''' <summary>
@@ -1265,12 +1259,8 @@ Friend Class PrxDiagRes
     ''' <returns>Ritorna se il diagramma deve essere disegnato invertito.</returns>
     ''' <remarks></remarks>
     Friend Overrides Function InvertiDiag() As Boolean
-        Dim diainv As Boolean
-
         'determino se i diagrammi devono apparire invertiti
-        diainv = m_db.so3_diag_invertito_(m_tsol)
-
-        Return diainv
+        Return m_db.so3_diag_invertito_(m_tsol)
     End Function
 
 

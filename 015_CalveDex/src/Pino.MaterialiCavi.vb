@@ -310,34 +310,25 @@ Partial Module Pino
     End Function
 
     Public Function nr3_N08_clT_fctk_(Optional pstep As Integer = -1, Optional db1 As Integer = 0) As Double
-        Dim ftk As Double
-        ftk = 0.7 * nr3_N08_clT_fctm_(pstep, db1)
-
-        Return ftk
+        Return 0.7 * nr3_N08_clT_fctm_(pstep, db1)
 
     End Function
 
     Public Function nr3_N08_EC2_Taglio_ni_(Optional pstep As Integer = -1, Optional db1 As Integer = 0) As Double
-        Dim ni As Double
         ' Example: fck 249 gives 0.6 * (1 - 24.9 / 250), about 0.540.
-        ni = 0.6 * (1 - nr3_N08_clT_fck_(pstep, db1) / 10 / 250)
         '9.2.3 in cui al posto di fck/250 c'e' Rck/200 ma sembra sia un errore
-        Return ni
+        Return 0.6 * (1 - nr3_N08_clT_fck_(pstep, db1) / 10 / 250)
 
     End Function
 
 
     Public Function nr3_N08_clT_fctd_(Optional pstep As Integer = -1, Optional db1 As Integer = 0) As Double
-        Dim ftd As Double
-        ftd = nr3_N08_clT_fctk_(pstep, db1) / g_db.nr2_N08_ClT_Gammac(db1)
-        Return ftd
+        Return nr3_N08_clT_fctk_(pstep, db1) / g_db.nr2_N08_ClT_Gammac(db1)
 
     End Function
 
     Public Function nr3_N08_clT_stff_(Optional pstep As Integer = -1, Optional db1 As Integer = 0) As Double
-        Dim stff As Double
-        stff = nr3_N08_clT_fctm_(pstep, db1) / 1.2
-        Return stff
+        Return nr3_N08_clT_fctm_(pstep, db1) / 1.2
     End Function
 
     Public Function nr3_N08_clT_fcd_(Optional pstep As Integer = -1, Optional db1 As Integer = 0) As Double
@@ -414,7 +405,6 @@ Partial Module Pino
     End Function
 
     Public Function nr3_N08_fer_fud_(Optional db1 As Integer = 0) As Double
-        Dim fud As Double
         Dim eyd As Double
         Dim euk As Double
         Dim fyk As Double
@@ -433,9 +423,7 @@ Partial Module Pino
         euk = nr3_N08_fer_euk_(db1)
         ' Linear interpolation of the hardening branch from (eyd, fyk) to (euk, ftk), taken at eud
         ' and divided by gammas. It needs euk > eyd, or the denominator is zero or negative.
-        fud = (ftk * (eud - eyd) + fyk * (euk - eud)) / (euk - eyd) / gammas
-
-        Return fud
+        Return (ftk * (eud - eyd) + fyk * (euk - eud)) / (euk - eyd) / gammas
     End Function
 
     Public Function nr3_N08_fer_euk_(Optional db1 As Integer = 0) As Double
@@ -559,7 +547,6 @@ Partial Module Pino
     End Function
 
     Public Function nr3_N08_cav_fud_(Optional db1 As Integer = 0) As Double
-        Dim fud As Double
         Dim eyd As Double
         Dim euk As Double
         Dim fyk As Double
@@ -583,9 +570,7 @@ Partial Module Pino
         euk = nr3_N08_cav_euk_(db1)
         ' Same interpolation as for rebar, between (eyd, fyk) and (euk, fptk), taken at eud =
         ' 0.0315.
-        fud = (ftk * (eud - eyd) + fyk * (euk - eud)) / (euk - eyd) / gammas
-
-        Return fud
+        Return (ftk * (eud - eyd) + fyk * (euk - eud)) / (euk - eyd) / gammas
 
     End Function
 

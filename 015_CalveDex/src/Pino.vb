@@ -570,9 +570,7 @@ Partial Module Pino
     ''' ritorna il numero di carichi complessivo
     ''' </summary>
     Public Function cr3_nrotot_() As Integer
-        Dim ris As Integer
-        ris = g_db.cr2_nroute + g_db.cr2_nroaut
-        Return ris
+        Return g_db.cr2_nroute + g_db.cr2_nroaut
     End Function
 
     ''' <summary>
@@ -692,25 +690,17 @@ Partial Module Pino
         Dim kal As Double
         kal = nr3_N08_clG_acc_(db1)
 
-        Dim ris As Double
-
         ' Since rck times 0.83 equals fck for both class ranges, this is fck times alfa over
         ' gammac. For example, Rck 500 gives 500·0.83·0.85/1.5 ≈ 235.2.
-        ris = rck * kal * 0.83 / gam
-
-        Return ris
+        Return rck * kal * 0.83 / gam
     End Function
 
     ''' <summary>
     ''' ritorna la resistenza caratteristica a trazione Fctk
     ''' </summary>
     Public Function nr3_N08_clG_fctk_(Optional ByVal db1 As Integer = 0) As Double
-        Dim ris As Double
-
         ' For example, fctm 35.1 gives fctk ≈ 24.6, and with gammac 1.5 fctd ≈ 16.4.
-        ris = 0.7 * nr3_N08_clG_fctm_(db1)
-
-        Return ris
+        Return 0.7 * nr3_N08_clG_fctm_(db1)
     End Function
 
     ''' <summary>
@@ -752,15 +742,12 @@ Partial Module Pino
     ''' ritorna il modulo elastico del calcestruzzo Ecm
     ''' </summary>
     Public Function nr3_N08_ClG_Ecm_(Optional ByVal db1 As Integer = 0) As Double
-        Dim ris As Double
         Dim Rck As Double
 
         Rck = nr3_N08_clG_rck_(db1)
         ' Rck·0.83 + 80 is fck plus 80 in the stored units. For example, Rck 500 gives
         ' (495/100)^0.3 ≈ 1.616, so Ecm ≈ 355,500.
-        ris = 220000 * ((Rck * 0.83 + 80) / 10 / 10) ^ 0.3
-
-        Return ris
+        Return 220000 * ((Rck * 0.83 + 80) / 10 / 10) ^ 0.3
     End Function
 
     ''' <summary>

@@ -117,7 +117,6 @@ Friend Class PrxFerroSez
 
     Private Function CadLimiti() As G2dRett
         Dim mc As Double
-        Dim lim As G2dRett
 
         ' An absent bar has no extent, so Nullo is returned.
         If Not m_db.fr3_ferro_presente_(m_pfer, m_x) Then Return G2dRett.Nullo
@@ -125,9 +124,7 @@ Friend Class PrxFerroSez
         ' A square of side Dfer around the cached centre. Example: Dfer = 1.6 spans the centre
         ' ±0.8.
         mc = 0.5 * m_db.fr2_Dfer(m_pfer)
-        lim = New G2dRett(m_ctmp.x - mc, m_ctmp.y - mc, m_ctmp.x + mc, m_ctmp.y + mc)
-
-        Return lim
+        Return New G2dRett(m_ctmp.x - mc, m_ctmp.y - mc, m_ctmp.x + mc, m_ctmp.y + mc)
     End Function
 
     Private Function CadLimiti(ByVal dis As WGdiDisegnatore, ByVal tr_rf As G2dTrasf,

@@ -478,10 +478,7 @@ Friend Class PrxSezISimmetrica
   ''' the stored ones and an uncommitted drag is not carried over.
   ''' </summary>
   Public Overrides Function Clone() As CadElemento
-    Dim el As PrxSezISimmetrica
-
-    el = New PrxSezISimmetrica(m_db, m_psez, m_dquo, m_ddat, m_dgc)
-    Return el
+    Return New PrxSezISimmetrica(m_db, m_psez, m_dquo, m_ddat, m_dgc)
 
   End Function
 

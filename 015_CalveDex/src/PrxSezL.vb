@@ -286,10 +286,7 @@ Friend Class PrxSezL
   ''' Rebuilt from the stored section, so an uncommitted drag is not copied.
   ''' </summary>
   Public Overrides Function Clone() As CadElemento
-    Dim el As PrxSezL
-
-    el = New PrxSezL(m_db, m_psez, m_dquo, m_ddat, m_dgc)
-    Return el
+    Return New PrxSezL(m_db, m_psez, m_dquo, m_ddat, m_dgc)
 
   End Function
 

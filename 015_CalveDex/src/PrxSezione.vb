@@ -54,9 +54,7 @@ Friend MustInherit Class PrxSezione
     ''' </summary>
     Friend Property Vertice(ByVal pcon As Int32, ByVal pver As Int32) As G2dPunto
         Get
-            Dim p As G2dPunto
-            p = New G2dPunto(m_db.se2_zver(m_psez, pcon, pver), m_db.se2_yver(m_psez, pcon, pver))
-            Return p
+            Return New G2dPunto(m_db.se2_zver(m_psez, pcon, pver), m_db.se2_yver(m_psez, pcon, pver))
         End Get
         Set(ByVal value As G2dPunto)
             m_db.se2_zver(m_psez, pcon, pver) = value.x
@@ -87,9 +85,7 @@ Friend MustInherit Class PrxSezione
     ''' the same box.
     ''' </summary>
     Friend Function Ingombro() As G2dRett
-        Dim r As G2dRett
-        r = New G2dRett(m_db.se2_zmiG(m_psez), m_db.se2_ymiG(m_psez), m_db.se2_zmaG(m_psez), m_db.se2_ymaG(m_psez))
-        Return r
+        Return New G2dRett(m_db.se2_zmiG(m_psez), m_db.se2_ymiG(m_psez), m_db.se2_zmaG(m_psez), m_db.se2_ymaG(m_psez))
     End Function
 
     Protected Sub CadImpostaStileQuota(ByVal stqu As CadStileQuota)
@@ -380,9 +376,7 @@ Friend MustInherit Class PrxSezione
     ''' and LimitiDati.
     ''' </summary>
     Public Overrides Function Limiti() As G2dRett
-        Dim r As G2dRett
-        r = New G2dRett(m_db.se2_zmiG(m_psez), m_db.se2_ymiG(m_psez), m_db.se2_zmaG(m_psez), m_db.se2_ymaG(m_psez))
-        Return r
+        Return New G2dRett(m_db.se2_zmiG(m_psez), m_db.se2_ymiG(m_psez), m_db.se2_zmaG(m_psez), m_db.se2_ymaG(m_psez))
     End Function
 
     ''' <summary>

@@ -356,10 +356,8 @@ Partial Friend Module Relazione
     Friend Function rel_crea() As MideVan.RelRelazione
         ' This overload takes its data from the globals g_db and g_dp.UnitaMisura. Use the other
         ' overload to report on a different database.
-        Dim rl = rel_crea(g_db, g_dp.UnitaMisura)
-
         '----------------------
-        Return rl
+        Return rel_crea(g_db, g_dp.UnitaMisura)
     End Function
 
     ''' <summary>

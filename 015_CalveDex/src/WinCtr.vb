@@ -694,33 +694,24 @@ Module WinCtr
 
 #Region "Provvisorio in attesadelle immagini RISORSA"
     Friend Function RisPallaVerde() As System.Drawing.Image
-        Dim im As System.Drawing.Image
-
         Dim asm As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         ' The resource name is the root namespace plus the file name, so renaming the file breaks
         ' the lookup. A missing resource returns Nothing and FromStream then throws.
         Dim strm As System.IO.Stream = asm.GetManifestResourceStream("CalveDex.img_palla_verde.png")
         ' The stream is left open: GDI+ needs it for as long as the image lives.
-        im = System.Drawing.Image.FromStream(strm, True)
-        Return im
+        Return System.Drawing.Image.FromStream(strm, True)
     End Function
 
     Friend Function RisPallaBlu() As System.Drawing.Image
-        Dim im As System.Drawing.Image
-
         Dim asm As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim strm As System.IO.Stream = asm.GetManifestResourceStream("CalveDex.img_palla_blu.png")
-        im = System.Drawing.Image.FromStream(strm, True)
-        Return im
+        Return System.Drawing.Image.FromStream(strm, True)
     End Function
 
     Friend Function RisPallaGrigia() As System.Drawing.Image
-        Dim im As System.Drawing.Image
-
         Dim asm As Reflection.Assembly = Reflection.Assembly.GetExecutingAssembly
         Dim strm As System.IO.Stream = asm.GetManifestResourceStream("CalveDex.img_palla_grigia.png")
-        im = System.Drawing.Image.FromStream(strm, True)
-        Return im
+        Return System.Drawing.Image.FromStream(strm, True)
     End Function
 #End Region
 
