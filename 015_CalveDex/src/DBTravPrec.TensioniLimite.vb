@@ -351,10 +351,10 @@ Partial Class DBTravPrec
     ''' </summary>
     Friend Function ve3_lista_res_(pcas As Integer) As TipoSollecitazione()
         If cs2_tipo(pcas) <> TipoCaso.SLU Then Return {}
-        Dim lol As New List(Of TipoSollecitazione)
-        lol.Add(TipoSollecitazione.MomZ)
-        lol.Add(TipoSollecitazione.TagY)
-        Return lol.ToArray
+        Dim lista As New List(Of TipoSollecitazione)
+        lista.Add(TipoSollecitazione.MomZ)
+        lista.Add(TipoSollecitazione.TagY)
+        Return lista.ToArray
     End Function
 
 #End Region

@@ -157,7 +157,7 @@ Friend Class PrxFerroSez
     ''' leaving the cache unchanged, only when the bar is absent at m_x.
     ''' </summary>
     Private Function CadPcImposta(ByVal i As Int32, ByVal pc As G2dPunto, ByVal pdef As Boolean) As Boolean
-        Dim tmp As G2dPunto
+        Dim centroPrec As G2dPunto
         If Not m_db.fr3_ferro_presente_(m_pfer, m_x) Then Return False
 
         ' The cache keeps pc unrounded, while the data below gets values rounded to 2 decimals.
@@ -177,11 +177,11 @@ Friend Class PrxFerroSez
                 ' Between the ends, both ends shift by the same rounded offset, so the bar moves
                 ' parallel to itself. Example: dragging the centre z from 5.00 to 7.126 adds 2.13
                 ' to Zfe1 and Zfe2.
-                tmp = m_db.fr3_centro_(m_pfer, m_x)
-                m_db.fr2_Zfe1(m_pfer) += Math.Round(m_ctmp.x - tmp.x, 2)
-                m_db.fr2_Yfe1(m_pfer) += Math.Round(m_ctmp.y - tmp.y, 2)
-                m_db.fr2_Zfe2(m_pfer) += Math.Round(m_ctmp.x - tmp.x, 2)
-                m_db.fr2_Yfe2(m_pfer) += Math.Round(m_ctmp.y - tmp.y, 2)
+                centroPrec = m_db.fr3_centro_(m_pfer, m_x)
+                m_db.fr2_Zfe1(m_pfer) += Math.Round(m_ctmp.x - centroPrec.x, 2)
+                m_db.fr2_Yfe1(m_pfer) += Math.Round(m_ctmp.y - centroPrec.y, 2)
+                m_db.fr2_Zfe2(m_pfer) += Math.Round(m_ctmp.x - centroPrec.x, 2)
+                m_db.fr2_Yfe2(m_pfer) += Math.Round(m_ctmp.y - centroPrec.y, 2)
             End If
         End If
 
