@@ -120,50 +120,50 @@ Partial Public Class FormCavi
     Private Sub c_gua_ISGriTextChanging(ByVal sender As Object, ByVal e As CtrGriStringhe.ISGriTextChangingEventArgs) Handles c_gua.ISGriTextChanging
         If (m_DisattivaEvento) Then Exit Sub
 
-        Select Case CType(e, CtrGriStringhe.ISGriIndexEventArgs).ICol
+        Select Case e.ICol
             Case 0
-                g_db.gu2_descr(CType(e, CtrGriStringhe.ISGriIndexEventArgs).IRig) = e.ValoreStringaNuovo
+                g_db.gu2_descr(e.IRig) = e.ValoreStringaNuovo
             Case 1
                 If (e.ValoreNumeroNuovo >= 0) Then
-                    g_db.gu2_LungSx(CType(e, CtrGriStringhe.ISGriIndexEventArgs).IRig) = e.ValoreNumeroNuovo
+                    g_db.gu2_LungSx(e.IRig) = e.ValoreNumeroNuovo
                 Else
                     e.ConsentiModifica = False
                 End If
             Case 2
                 If (e.ValoreNumeroNuovo >= 0) Then
-                    g_db.gu2_LungDx(CType(e, CtrGriStringhe.ISGriIndexEventArgs).IRig) = e.ValoreNumeroNuovo
+                    g_db.gu2_LungDx(e.IRig) = e.ValoreNumeroNuovo
                 Else
                     e.ConsentiModifica = False
                 End If
             Case 3
-                g_db.gu2_regola(CType(e, CtrGriStringhe.ISGriIndexEventArgs).IRig) = e.ValoreElencoStringheNuovo
+                g_db.gu2_regola(e.IRig) = e.ValoreElencoStringheNuovo
             Case 4
                 If (e.ValoreNumeroNuovo >= 0) Then
-                    g_db.gu2_somdia(CType(e, CtrGriStringhe.ISGriIndexEventArgs).IRig) = e.ValoreNumeroNuovo
+                    g_db.gu2_somdia(e.IRig) = e.ValoreNumeroNuovo
                 Else
                     e.ConsentiModifica = False
                 End If
             Case 5
                 If (e.ValoreNumeroNuovo >= 0) Then
-                    g_db.gu2_moldia(CType(e, CtrGriStringhe.ISGriIndexEventArgs).IRig) = e.ValoreNumeroNuovo
+                    g_db.gu2_moldia(e.IRig) = e.ValoreNumeroNuovo
                 Else
                     e.ConsentiModifica = False
                 End If
             Case 6
                 If (e.ValoreNumeroNuovo >= 0) Then
-                    g_db.gu2_diamet(CType(e, CtrGriStringhe.ISGriIndexEventArgs).IRig) = e.ValoreNumeroNuovo
+                    g_db.gu2_diamet(e.IRig) = e.ValoreNumeroNuovo
                 Else
                     e.ConsentiModifica = False
                 End If
             Case 7
                 If (e.ValoreNumeroNuovo >= 0) Then
-                    g_db.gu2_VuotSx(CType(e, CtrGriStringhe.ISGriIndexEventArgs).IRig) = e.ValoreNumeroNuovo
+                    g_db.gu2_VuotSx(e.IRig) = e.ValoreNumeroNuovo
                 Else
                     e.ConsentiModifica = False
                 End If
             Case 8
                 If (e.ValoreNumeroNuovo >= 0) Then
-                    g_db.gu2_VuotDx(CType(e, CtrGriStringhe.ISGriIndexEventArgs).IRig) = e.ValoreNumeroNuovo
+                    g_db.gu2_VuotDx(e.IRig) = e.ValoreNumeroNuovo
                 Else
                     e.ConsentiModifica = False
                 End If

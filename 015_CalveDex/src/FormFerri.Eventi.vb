@@ -80,7 +80,7 @@ Partial Public Class FormFerri
     ''' </summary>
     Private Sub c_fer_ISGriTextChanging(ByVal sender As Object, ByVal e As MideVan.CtrGriStringhe.ISGriTextChangingEventArgs) Handles c_fer.ISGriTextChanging
         If m_DisattivaEvento Then Exit Sub
-        With CType(e, MideVan.CtrGriStringhe.ISGriIndexEventArgs)
+        With e
             Select Case .ICol
                 Case 0 : g_db.fr2_Zfe1(.IRig) = e.ValoreNumeroNuovo
                 Case 1 : g_db.fr2_Yfe1(.IRig) = e.ValoreNumeroNuovo

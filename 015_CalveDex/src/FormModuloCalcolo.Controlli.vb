@@ -339,7 +339,7 @@ Partial Public Class FormModuloCalcolo
 
     Me.c_tool.Location = New System.Drawing.Point(Me.c_menu.Location.X, Me.c_menu.Location.Y + Me.c_menu.Height)
     ' The input toolbar sits on the same row, just right of the main toolbar.
-    Me.c_tool_inp.Location = New System.Drawing.Point(CInt(Me.c_tool.Location.X + Me.c_tool.Size.Width), Me.c_tool.Location.Y)
+    Me.c_tool_inp.Location = New System.Drawing.Point(Me.c_tool.Location.X + Me.c_tool.Size.Width, Me.c_tool.Location.Y)
     ' Mono's ToolStripPanel puts its strips in rows by TabIndex, not by Location, and docks
     ' one row high: the menu goes first and the panel keeps the height of its rows.
     Me.c_menu.TabIndex = 0 : Me.c_tool.TabIndex = 1 : Me.c_tool_inp.TabIndex = 2
