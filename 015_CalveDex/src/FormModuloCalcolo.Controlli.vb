@@ -30,7 +30,7 @@ Partial Public Class FormModuloCalcolo
   ''' the panels.
   ''' </summary>
   Private Sub CtrImposta()
-    Dim jjj As Integer
+    Dim ipos As Integer
     '....menu & toolbar
     c_tool_inp.Visible = False
     'attivazione della finestra cad grafico
@@ -51,10 +51,10 @@ Partial Public Class FormModuloCalcolo
     ' the text for the value in the same position.
     el_ctg = System.Enum.GetNames(GetType(TipoCondizione))
 
-    jjj = 0
+    ipos = 0
     For Each xtp As Integer In System.Enum.GetValues(GetType(TipoCondizione))
-      el_ctg(jjj) = g_db.cd3_testo_ristretto_tipo_(xtp)
-      jjj = jjj + 1
+      el_ctg(ipos) = g_db.cd3_testo_ristretto_tipo_(xtp)
+      ipos = ipos + 1
     Next
     c_cond.GriTitoloColonne(0).TipoDatoElenco = el_ctg
 
