@@ -271,356 +271,278 @@ Partial Public Class DlgNormaN08
     ''' attaching these handlers to another control type raises InvalidCastException.
     ''' </summary>
     Private Sub c_clstra_gc_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clstra_gc.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clstra_gc_LostFocus(sender As Object, e As System.EventArgs) Handles c_clstra_gc.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clstra_des_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clstra_des.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clstra_des_LostFocus(sender As Object, e As System.EventArgs) Handles c_clstra_des.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clstra_fck_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clstra_fck.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clstra_fck_LostFocus(sender As Object, e As System.EventArgs) Handles c_clstra_fck.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clstra_ec2_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clstra_ec2.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clstra_ec2_LostFocus(sender As Object, e As System.EventArgs) Handles c_clstra_ec2.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clstra_ecu_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clstra_ecu.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clstra_ecu_LostFocus(sender As Object, e As System.EventArgs) Handles c_clstra_ecu.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clstra_acc_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clstra_acc.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clstra_acc_LostFocus(sender As Object, e As System.EventArgs) Handles c_clstra_acc.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_rckmol_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_rckmol.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_rckmol_LostFocus(sender As Object, e As System.EventArgs) Handles c_rckmol.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clsget_gc_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clsget_gc.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clsget_gc_LostFocus(sender As Object, e As System.EventArgs) Handles c_clsget_gc.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clsget_des_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clsget_des.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clsget_des_LostFocus(sender As Object, e As System.EventArgs) Handles c_clsget_des.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clsget_fck_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clsget_fck.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clsget_fck_LostFocus(sender As Object, e As System.EventArgs) Handles c_clsget_fck.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clsget_ec2_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clsget_ec2.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clsget_ec2_LostFocus(sender As Object, e As System.EventArgs) Handles c_clsget_ec2.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clsget_ecu_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clsget_ecu.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clsget_ecu_LostFocus(sender As Object, e As System.EventArgs) Handles c_clsget_ecu.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clsget_acc_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clsget_acc.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clsget_acc_LostFocus(sender As Object, e As System.EventArgs) Handles c_clsget_acc.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_fer_k_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_fer_k.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_fer_k_LostFocus(sender As Object, e As System.EventArgs) Handles c_fer_k.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
         ' The steel kappa box is the only one that passes 2 on focus loss instead of -1, so
         ' TbValuta handles it differently from the other fields.
-        TbValuta(tb, 2)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), 2)
     End Sub
 
     Private Sub c_fer_des_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_fer_des.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_fer_des_LostFocus(sender As Object, e As System.EventArgs) Handles c_fer_des.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_fer_E_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_fer_E.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_fer_E_LostFocus(sender As Object, e As System.EventArgs) Handles c_fer_E.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_fer_fyk_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_fer_fyk.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_fer_fyk_LostFocus(sender As Object, e As System.EventArgs) Handles c_fer_fyk.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_fer_gs_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_fer_gs.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_fer_gs_LostFocus(sender As Object, e As System.EventArgs) Handles c_fer_gs.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_fer_euk_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_fer_euk.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_fer_euk_LostFocus(sender As Object, e As System.EventArgs) Handles c_fer_euk.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_fer_omogen_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_fer_omogen.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_fer_omogen_LostFocus(sender As Object, e As System.EventArgs) Handles c_fer_omogen.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_cav_gs_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_cav_gs.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_cav_gs_LostFocus(sender As Object, e As System.EventArgs) Handles c_cav_gs.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_cav_fptk_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_cav_fptk.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_cav_fptk_LostFocus(sender As Object, e As System.EventArgs) Handles c_cav_fptk.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_cav_fyk_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_cav_fyk.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_cav_fyk_LostFocus(sender As Object, e As System.EventArgs) Handles c_cav_fyk.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_coprsup_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_coprsup.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_coprsup_LostFocus(sender As Object, e As System.EventArgs) Handles c_coprsup.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_coprinf_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_coprinf.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_coprinf_LostFocus(sender As Object, e As System.EventArgs) Handles c_coprinf.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_epsCS_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_epsCS.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_epsCS_LostFocus(sender As Object, e As System.EventArgs) Handles c_epsCS.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_fiFluage_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_fiFluage.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_fiFluage_LostFocus(sender As Object, e As System.EventArgs) Handles c_fiFluage.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_cadRilas_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_cadRilas.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_cadRilas_LostFocus(sender As Object, e As System.EventArgs) Handles c_cadRilas.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_ro1000_cl1_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_ro1000_cl1.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_ro1000_cl1_LostFocus(sender As Object, e As System.EventArgs) Handles c_ro1000_cl1.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_ro1000_cl2_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_ro1000_cl2.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_ro1000_cl2_LostFocus(sender As Object, e As System.EventArgs) Handles c_ro1000_cl2.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_ril_coefRid_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_ril_coefRid.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_ril_coefRid_LostFocus(sender As Object, e As System.EventArgs) Handles c_ril_coefRid.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub tb_tg2_Mz_trasl_tetafis_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles tb_tg2_Mz_trasl_tetafis.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub tb_tg2_Mz_trasl_tetafis_LostFocus(sender As Object, e As System.EventArgs) Handles tb_tg2_Mz_trasl_tetafis.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub tb_tg2_tetamax_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles tb_tg2_tetamax.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub tb_tg2_tetamax_LostFocus(sender As Object, e As System.EventArgs) Handles tb_tg2_tetamax.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub tb_tg2_Mz_trasl_tetavar_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles tb_tg2_Mz_trasl_tetavar.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub tb_tg2_Mz_trasl_tetavar_LostFocus(sender As Object, e As System.EventArgs) Handles tb_tg2_Mz_trasl_tetavar.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub tb_tg2_scabrezza_c_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles tb_tg2_scabrezza_c.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub tb_tg2_scabrezza_c_LostFocus(sender As Object, e As System.EventArgs) Handles tb_tg2_scabrezza_c.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub tb_tg2_scabrezza_mu_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles tb_tg2_scabrezza_mu.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub tb_tg2_scabrezza_mu_LostFocus(sender As Object, e As System.EventArgs) Handles tb_tg2_scabrezza_mu.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clstra_Eute_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clstra_Eute.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clstra_Eute_LostFocus(sender As Object, e As System.EventArgs) Handles c_clstra_Eute.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_clstra_EtaglioUte_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_clstra_EtaglioUte.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_clstra_EtaglioUte_LostFocus(sender As Object, e As System.EventArgs) Handles c_clstra_EtaglioUte.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     Private Sub c_cav_moltDc_KeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs) Handles c_cav_moltDc.KeyDown
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbKeyDown(tb, e)
+        TbKeyDown(CType(sender, System.Windows.Forms.TextBox), e)
     End Sub
     Private Sub c_cav_moltDc_LostFocus(sender As Object, e As System.EventArgs) Handles c_cav_moltDc.LostFocus
-        Dim tb As System.Windows.Forms.TextBox = CType(sender, System.Windows.Forms.TextBox)
-        TbValuta(tb, -1)
+        TbValuta(CType(sender, System.Windows.Forms.TextBox), -1)
     End Sub
 
     ''' <summary>

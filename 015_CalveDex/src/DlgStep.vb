@@ -75,8 +75,7 @@ Public Class DlgStep
         End If
         ' The index becomes the step type, so TipoStep values must run 0, 1, 2… in name order to
         ' match the list.
-        Dim mtipo As TipoStep = CType(c_tipo.SelectedIndex, TipoStep)
-        g_db.sp3_aggiungi_step(mtipo, CInt(c_tempo.Value), c_des.Text, c_xv0.NumValore, c_xv1.NumValore)
+        g_db.sp3_aggiungi_step(CType(c_tipo.SelectedIndex, TipoStep), CInt(c_tempo.Value), c_des.Text, c_xv0.NumValore, c_xv1.NumValore)
         ''
         DialogResult = Windows.Forms.DialogResult.OK : Close()
     End Sub

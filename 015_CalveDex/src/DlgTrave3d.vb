@@ -110,8 +110,7 @@ Public Class DlgTrave3d
             Dim ries() As Integer = g_db.so3_lista_diag_da_caso_aut_(i_cas)
 
             For i As Integer = 0 To ries.Length - 1
-                Dim ses_n As String = g_db.so3_nomi_ses_da_diag_caso_aut_(ries(i), i_cas)
-                c_cb_pses.Items.Add(ses_n)
+                c_cb_pses.Items.Add(g_db.so3_nomi_ses_da_diag_caso_aut_(ries(i), i_cas))
             Next
         End If
         If i_ses >= 0 AndAlso i_ses < c_cb_pses.Items.Count Then

@@ -57,8 +57,7 @@ Partial Public Class FormSezioni
             ' The contour outline is drawn only when the section has more than one contour. When
             ' co3_presente_ is true, it needs more than two.
             If (Not g_db.co3_presente_() AndAlso g_db.se2_ncon(m_psez) > 1) OrElse (g_db.co3_presente_() AndAlso g_db.se2_ncon(m_psez) > 2) Then
-                Dim pgn As G2dPoligono = Disegni.poligono2d_da_sezione_(g_db, m_psez, iscon)
-                c_cad.CadAggiungiPoligono(pgn, String.Empty, Color.Black)
+                c_cad.CadAggiungiPoligono(Disegni.poligono2d_da_sezione_(g_db, m_psez, iscon), String.Empty, Color.Black)
             End If
 
         Else
