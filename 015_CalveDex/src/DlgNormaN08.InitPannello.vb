@@ -106,11 +106,11 @@ Partial Public Class DlgNormaN08
         c_clsget_fctk.Text = Math.Round(nr3_N08_clG_fctk_(1), 2)     'fctk
         c_clsget_fctd.Text = Math.Round(nr3_N08_clG_fctd_(1), 2)     'fctd
 
-        ' 999999 means that no tensile limit applies. The box then shows "---", and
+        ' GRsigAmmInfinita (999999) means that no tensile limit applies. The box then shows "---", and
         ' DescrizioneSigmaMax_ checks the same number to write "(NO limite)". Both places must use
         ' the same value.
         resistenza = nr3_N08_clT_fesFreqTraz_Sc_(-1, 1)
-        If (resistenza = 999999) Then
+        If (resistenza = GRsigAmmInfinita) Then
             c_cls_fesFreqTraz_Sc.Text = "---"
         Else
             c_cls_fesFreqTraz_Sc.Text = Math.Round(resistenza, 2)
@@ -118,7 +118,7 @@ Partial Public Class DlgNormaN08
         c_labelcls_fesFreqTraz_Sc.Text = DescrizioneSigmaMax_(5, resistenza)
 
         resistenza = nr3_N08_clT_fesQpTraz_Sc_(1)
-        If (resistenza = 999999) Then
+        If (resistenza = GRsigAmmInfinita) Then
             c_cls_fesQPTraz_Sc.Text = "---"
         Else
             c_cls_fesQPTraz_Sc.Text = Math.Round(resistenza, 2)
@@ -126,7 +126,7 @@ Partial Public Class DlgNormaN08
         c_labelcls_fesQPTraz_Sc.Text = DescrizioneSigmaMax_(6, resistenza)
 
         resistenza = nr3_N08_clT_fesRareTraz_Sc_(-1, 1)
-        If (resistenza = 999999) Then
+        If (resistenza = GRsigAmmInfinita) Then
             c_cls_fesRareTraz_Sc.Text = "---"
         Else
             c_cls_fesRareTraz_Sc.Text = Math.Round(resistenza, 2)
@@ -134,7 +134,7 @@ Partial Public Class DlgNormaN08
         c_labelcls_fesRareTraz_Sc.Text = DescrizioneSigmaMax_(7, resistenza)
 
         resistenza = nr3_N08_clT_fesRareTraz_Sc_(sp3_stepDiTaglio_, 1)
-        If (resistenza = 999999) Then
+        If (resistenza = GRsigAmmInfinita) Then
             c_cls_fesInizRareTraz_Sc.Text = "---"
         Else
             c_cls_fesInizRareTraz_Sc.Text = Math.Round(resistenza, 2)
@@ -374,11 +374,11 @@ Partial Public Class DlgNormaN08
         If cosa = 3 Then Return "S (" & tes & coeff & "*fck)"
         ' For codes 5 to 8 tes is overwritten, so the 0.8 prefix never appears on tensile labels.
         If (cosa >= 5 And cosa <= 8) Then
-            If coeff = 999999 Then
+            If coeff = GRsigAmmInfinita Then
                 tes = "(NO limite)"
             Else
-                ' Values below 0.000001 count as zero, which means decompression is required.
-                If coeff < 0.000001 Then
+                ' Values below NULLO_generico (0.000001) count as zero, which means decompression is required.
+                If coeff < NULLO_generico Then
                     tes = "(decompr.)"
                 Else
                     tes = "(fctm/1.2)"

@@ -35,9 +35,9 @@ Partial Public Class DlgNormaN08
             End If
             '
             If Tb Is Me.c_clsget_gc Then
-                ' A lower bound of 0.000001 makes these fields strictly positive: zero, empty text
+                ' A lower bound of NULLO_generico (0.000001) makes these fields strictly positive: zero, empty text
                 ' and negatives are all rejected.
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_ClG_AGammac(1) = Val(Tb.Text)
                 GoTo Esci
             End If
@@ -50,13 +50,13 @@ Partial Public Class DlgNormaN08
             End If
             '
             If Tb Is Me.c_clsget_fck Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_ClG_Afck(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_clsget_ec2 Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 ' Strain-type values are divided by MOLEPS before storing. For example, typing
                 ' 0.35 stores 0.0035.
                 g_db.nr2_N08_ClG_Aec2(1) = Val(Tb.Text) / MOLEPS
@@ -64,19 +64,19 @@ Partial Public Class DlgNormaN08
             End If
             '
             If Tb Is Me.c_clsget_ecu Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_ClG_Aecu(1) = Val(Tb.Text) / MOLEPS
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_clsget_acc Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_ClG_Alfacc(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_clstra_gc Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_ClT_Gammac(1) = Val(Tb.Text)
                 GoTo Esci
             End If
@@ -87,25 +87,25 @@ Partial Public Class DlgNormaN08
             End If
             '
             If Tb Is Me.c_clstra_fck Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_ClT_Afck(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_clstra_ec2 Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_ClT_Aec2(1) = Val(Tb.Text) / MOLEPS
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_clstra_ecu Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_ClT_Aecu(1) = Val(Tb.Text) / MOLEPS
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_clstra_acc Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_ClT_Alfacc(1) = Val(Tb.Text)
                 GoTo Esci
             End If
@@ -116,44 +116,44 @@ Partial Public Class DlgNormaN08
             End If
             '
             If Tb Is Me.c_fer_E Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_Fer_AEs(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_fer_fyk Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_Fer_Afyk(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_fer_gs Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_Fer_AGammas(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_fer_euk Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_Fer_Aeuk(1) = Val(Tb.Text) / MOLEPS
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_rckmol Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 ' Scaled like the strains: typing 50 stores 0.5.
                 g_db.nr2_RckMol(1) = Val(Tb.Text) / MOLEPS
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_fer_omogen Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_Fer_Omogen(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_cav_gs Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_Cav_Gammas(1) = Val(Tb.Text)
                 GoTo Esci
             End If
@@ -161,44 +161,44 @@ Partial Public Class DlgNormaN08
             If Tb Is Me.c_cav_moltDc Then
                 ' Accepted only in the range (0, 1]. Values such as 0.000001 and 1.0 are both
                 ' stored.
-                If Val(Tb.Text) < 0.000001 Or Val(Tb.Text) > 1.0 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Or Val(Tb.Text) > 1.0 Then GoTo Esci
                 g_db.nr2_N08_Cav_moltDc(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_cav_fptk Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_Cav_fptk(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_cav_fyk Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_Cav_fyk(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_clstra_Eute Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_clT_Eute(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_clstra_EtaglioUte Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_clT_EtaglioUte(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             '
             If Tb Is Me.c_coprinf Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_coprinf(1) = Val(Tb.Text)
                 GoTo Esci
             End If
             '
             If Tb Is Me.c_coprsup Then
-                If Val(Tb.Text) < 0.000001 Then GoTo Esci
+                If Val(Tb.Text) < NULLO_generico Then GoTo Esci
                 g_db.nr2_N08_coprsup(1) = Val(Tb.Text)
                 GoTo Esci
             End If
