@@ -267,7 +267,7 @@ Partial Public Class EstFrmCtlProveCptCopia
         ' On a read error the message is shown and m_cpp becomes Nothing, so the list is disabled
         ' and OK stays off.
         Try
-            m_cpp = CType(New CtlProveCpt, CtlProveCpt)
+            m_cpp = New CtlProveCpt
             CtlLeggi(CtlProveCptNome, m_carp, m_cpp)
         Catch ex As Exception
             MessageBox.Show(ex.Message, m_titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -300,7 +300,7 @@ Partial Public Class EstFrmCtlProveCptCopia
         End If
 
         Try
-            m_cps = CType(New CtlProveCpt, CtlProveCpt)
+            m_cps = New CtlProveCpt
             CtlLeggi(CtlProveCptNome, m_cars, m_cps)
         Catch ex As Exception
             MessageBox.Show(ex.Message, m_titoloprog, MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -506,8 +506,8 @@ Public Class EstOfficeRelScrWord10
         ' Example: 12.8 cm becomes 362.8 pt.
         iw = iw * 28.346457F
         ih = ih * 28.346457F
-        plInlineShape.Width = CType(iw, System.Single)
-        plInlineShape.Height = CType(ih, System.Single)
+        plInlineShape.Width = iw
+        plInlineShape.Height = ih
     End Sub
 
 #End Region

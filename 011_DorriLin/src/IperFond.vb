@@ -649,10 +649,9 @@ Module IperFond
 
         If db.ImportaDaPrineraNodo(nomenodo, True, dp, opzPrinera, eer) Then
             ' The project file name is derived from the source description only when the
-            ' import supplied one. DirectCast throws if NomeNuovoFile returns anything but a
-            ' String, and the caller's Catch reports it.
+            ' import supplied one.
             If Not String.IsNullOrEmpty(db.Dati.OriDwDescFile) Then
-                dp.NomeFile = DirectCast(dp.NomeNuovoFile(db.Dati.OriDwDescFile), String)
+                dp.NomeFile = dp.NomeNuovoFile(db.Dati.OriDwDescFile)
             End If
 
             Return True
@@ -691,7 +690,7 @@ Module IperFond
 
         If db.ImportaDaPrineraTravata(iditrave, True, dp, opzPrinera, eer) Then
             If Not String.IsNullOrEmpty(db.Dati.OriDwDescFile) Then
-                dp.NomeFile = DirectCast(dp.NomeNuovoFile(db.Dati.OriDwDescFile), String)
+                dp.NomeFile = dp.NomeNuovoFile(db.Dati.OriDwDescFile)
             End If
 
             Return True
@@ -731,7 +730,7 @@ Module IperFond
 
         If db.ImportaDaPrineraMacroguscio(idimacguscio, True, dp, opzPrinera, eer) Then
             If Not String.IsNullOrEmpty(db.Dati.OriDwDescFile) Then
-                dp.NomeFile = DirectCast(dp.NomeNuovoFile(db.Dati.OriDwDescFile), String)
+                dp.NomeFile = dp.NomeNuovoFile(db.Dati.OriDwDescFile)
             End If
 
             Return True

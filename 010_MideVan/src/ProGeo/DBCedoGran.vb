@@ -1802,7 +1802,7 @@ Public NotInheritable Class DBCedoGran
         For i = 0 To m_mod.Dati.SolNumero - 1
             ' Example: one rare and one quasi-permanent load give Immediato Or Lungo_Termine. A
             ' frequent load alone sets both.
-            Select Case CType(m_mod.Dati.SolDurata(i), ModCedoGran.DurataCarico)
+            Select Case m_mod.Dati.SolDurata(i)
                 Case ModCedoGran.DurataCarico.Breve
                     m_mod.Dati.TipoVerifica = m_mod.Dati.TipoVerifica Or ModCedoGranDati.ModTipoVerifica.CedimentoImmediato
                 Case ModCedoGran.DurataCarico.Media
