@@ -63,7 +63,7 @@ Friend Class EstFrmCtlStratigrafieImporta
         ''' with the same type are ordered only by date.
         ''' </summary>
         Friend Shared Function ConfrontaPerTipoCartellaNomeData(ByVal x As FileDati, ByVal y As FileDati) As Integer
-            Dim c As Integer, f As Integer, d As Integer
+            Dim c As Integer, f As Integer
             Dim cx As String, cy As String, fx As String, fy As String
             Dim dx As Date, dy As Date
 
@@ -88,8 +88,7 @@ Friend Class EstFrmCtlStratigrafieImporta
 
             dx = x.DataFile
             dy = y.DataFile
-            d = Date.Compare(dx, dy)
-            Return d
+            Return Date.Compare(dx, dy)
 
         End Function
         Friend Sub New()

@@ -163,8 +163,7 @@ Partial Public Class Principale
         imgStream = myAssembly.GetManifestResourceStream(file)
         ' The stream is not closed, because an Image created with FromStream needs its stream for
         ' as long as the image lives.
-        Dim img As Image = Image.FromStream(imgStream, True)
-        Return img
+        Return Image.FromStream(imgStream, True)
     End Function
 
 #End Region
