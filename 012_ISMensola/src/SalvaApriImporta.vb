@@ -590,7 +590,7 @@ Module SalvaApriImporta
 
     Public Sub FileImportaDaPrineraGeometria(ByVal s3d As p_leggi3D.LegStr, ByVal iap As Integer)
         'iap puntatore ad asta geometrica
-        Dim tmp, b, h As Double
+        Dim lunghezza, b, h As Double
         Dim xmin As Double = 25.0
         Dim leg_ori As New p_leggi3D.LegOri
         Dim flag As Integer
@@ -634,13 +634,13 @@ Module SalvaApriImporta
         'calcola lunghezza
         punto1 = New G3dPunto(s3d.m3d_x(s3d.m3d_punnod(i3d_PunNd0AstGeo)), s3d.m3d_y(s3d.m3d_punnod(i3d_PunNd0AstGeo)), s3d.m3d_z(s3d.m3d_punnod(i3d_PunNd0AstGeo)))
         punto2 = New G3dPunto(s3d.m3d_x(s3d.m3d_punnod(i3d_PunNd1AstGeo)), s3d.m3d_y(s3d.m3d_punnod(i3d_PunNd1AstGeo)), s3d.m3d_z(s3d.m3d_punnod(i3d_PunNd1AstGeo)))
-        tmp = Math.Sqrt(G3d.DistanzaPuntoPunto2(punto1, punto2))
+        lunghezza = Math.Sqrt(G3d.DistanzaPuntoPunto2(punto1, punto2))
 
         'calcola ac
         If (gm1_Hi * 0.5) >= gm1_Hs Then
-            gm1_ac = gm1_Hi * 0.5 - gm1_Hs + tmp
+            gm1_ac = gm1_Hi * 0.5 - gm1_Hs + lunghezza
         Else
-            gm1_ac = tmp - (gm1_Hi * 0.5 - (gm1_Hi - gm1_Hs))
+            gm1_ac = lunghezza - (gm1_Hi * 0.5 - (gm1_Hi - gm1_Hs))
         End If
 
         'determina la distanza gm1_F del carico q1_F dalla parete
