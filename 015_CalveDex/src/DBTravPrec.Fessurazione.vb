@@ -245,7 +245,7 @@ Partial Friend Class DBTravPrec
 
                     val = ve3_valore_tens_(TipoDiagrammaTensione.FessTenClsTrave, pstep, TipoCaso.Frequente, j, k, i)
 
-                    If Math.Abs(val) > 0.000001 Then
+                    If Math.Abs(val) > NULLO_generico Then
 
                         Return True
                     End If
@@ -514,7 +514,7 @@ Partial Friend Class DBTravPrec
 
                     val = ve3_valore_tens_(TipoDiagrammaTensione.FessTenClsTrave, pstep, TipoCaso.Quasi_Permanente, j, k, i)
 
-                    If Math.Abs(val) > 0.000001 Then
+                    If Math.Abs(val) > NULLO_generico Then
 
                         Return True
                     End If
@@ -759,7 +759,7 @@ Partial Friend Class DBTravPrec
             ' apertura lembo inf e sup
             For j = 1 To 2
                 val = ve3_valore_tens_(TipoDiagrammaTensione.FessApeClsTrave, pstep, TipoCaso.Frequente, 1, j, i)
-                If Math.Abs(val) > 0.000001 Then
+                If Math.Abs(val) > NULLO_generico Then
 
                     Return True
                 End If
@@ -974,7 +974,7 @@ Partial Friend Class DBTravPrec
             ' apertura lembo inf e sup
             For j = 1 To 2
                 val = ve3_valore_tens_(TipoDiagrammaTensione.FessApeClsTrave, pstep, TipoCaso.Quasi_Permanente, 1, j, i)
-                If Math.Abs(val) > 0.000001 Then
+                If Math.Abs(val) > NULLO_generico Then
 
                     Return True
                 End If
@@ -1179,7 +1179,7 @@ Partial Friend Class DBTravPrec
             ' tensione min e max
             For j = 0 To 1
                 val = ve3_valore_tens_(TipoDiagrammaTensione.TensClsGetto, pstep, TipoCaso.Rara, j, 0, i)
-                If Math.Abs(val) > 0.000001 Then
+                If Math.Abs(val) > NULLO_generico Then
 
                     Return True
                 End If
@@ -1378,7 +1378,7 @@ Partial Friend Class DBTravPrec
             ' tensione min e max
             For j = 0 To 1
                 val = ve3_valore_tens_(TipoDiagrammaTensione.TensClsGetto, pstep, TipoCaso.Quasi_Permanente, j, 0, i)
-                If Math.Abs(val) > 0.000001 Then
+                If Math.Abs(val) > NULLO_generico Then
 
                     Return True
                 End If

@@ -428,7 +428,7 @@ Partial Friend Class DBTravPrec
                 ' A non-zero radius shorter than half the chord cannot join the two vertices,
                 ' so it is set to 0 and the edge is treated as straight. E.g. with a chord of
                 ' 10, radius 4 is reset and radius 5 is kept.
-                If (Math.Abs(se2_rver(punsez, d, i)) > 0.000001) And (Math.Abs(se2_rver(punsez, d, i)) < VarieFunzioni.Lunghezza_Segmento_Piano_(se2_zver(punsez, d, i), se2_yver(punsez, d, i), se2_zver(punsez, d, i + 1), se2_yver(punsez, d, i + 1)) / 2 - 0.000001) Then
+                If (Math.Abs(se2_rver(punsez, d, i)) > NULLO_generico) And (Math.Abs(se2_rver(punsez, d, i)) < VarieFunzioni.Lunghezza_Segmento_Piano_(se2_zver(punsez, d, i), se2_yver(punsez, d, i), se2_zver(punsez, d, i + 1), se2_yver(punsez, d, i + 1)) / 2 - NULLO_generico) Then
                     If opt_noerrori = 0 Then
                         MsgBox("Raggio arco non compatibile - il valore viene azzerato (contorno " & Str(d + 1) & " - vertice " & Str(i + 1) & ").", MsgBoxStyle.Exclamation, g_dp.TitoloProg)
                     End If
@@ -490,7 +490,7 @@ Partial Friend Class DBTravPrec
             End If
 
             'Proprietà geometriche baricentriche parziali
-            If Math.Abs(se2_Acls(punsez, d)) < 0.000001 Then
+            If Math.Abs(se2_Acls(punsez, d)) < NULLO_generico Then
                 If opt_noerrori = 0 Then
                     'errore non bloccante
                     MsgBox("Contorno" & Str(d + 1) & " - Area nulla.", MsgBoxStyle.Exclamation, g_dp.TitoloProg)
@@ -536,7 +536,7 @@ Partial Friend Class DBTravPrec
         Next d
 
 
-        If Math.Abs(se2_AclG(punsez)) < 0.000001 Then
+        If Math.Abs(se2_AclG(punsez)) < NULLO_generico Then
             If opt_noerrori = 0 Then
                 'errore non bloccante
                 MsgBox("Area nulla.", MsgBoxStyle.Exclamation, g_dp.TitoloProg)
@@ -556,7 +556,7 @@ Partial Friend Class DBTravPrec
         End If
 
         ' No message box is shown for the A and O sets; only the msgout token is added.
-        If Math.Abs(se2_AclA(punsez)) < 0.000001 Then
+        If Math.Abs(se2_AclA(punsez)) < NULLO_generico Then
             msgout = msgout & "|areanulla=1|"
             se2_ybaA(punsez) = 0.0
             se2_jzgclA(punsez) = yA
@@ -569,7 +569,7 @@ Partial Friend Class DBTravPrec
             se2_zbaA(punsez) = yy / se2_AclA(punsez) 'Alternativa
             se2_jygclA(punsez) = zz - se2_AclA(punsez) * se2_zbaA(punsez) * se2_zbaA(punsez)
         End If
-        If Math.Abs(se2_AclO(punsez)) < 0.000001 Then
+        If Math.Abs(se2_AclO(punsez)) < NULLO_generico Then
             msgout = msgout & "|areanulla=1|"
             se2_ybaO(punsez) = 0.0
             se2_jzgclO(punsez) = syO
@@ -602,7 +602,7 @@ Partial Friend Class DBTravPrec
         ymax = Math.Max(ymax, y2)
         ' Bounds are updated before this exit, so the end point of a vertical edge still
         ' counts. The exit also keeps prcoef from dividing by zero.
-        If Math.Abs(z2 - z1) < 0.000001 Then
+        If Math.Abs(z2 - z1) < NULLO_generico Then
             Pr = Pr + ((y1 - y2) * (y1 - y2) + (z2 - z1) * (z2 - z1)) ^ 0.5
             Exit Sub 'segmento di lunghezza nulla
         End If

@@ -592,7 +592,7 @@ Partial Friend Class DBTravPrec
       p0 = New G2dPunto(Double.MaxValue, ye)
       p1 = New G2dPunto(Double.MinValue, ye)
       For i As Integer = 0 To se2_nver(psez, 0) - 1
-         If Math.Abs(Me.se2_yver(psez, 0, i) - ye) < 0.000001 Then
+         If Math.Abs(Me.se2_yver(psez, 0, i) - ye) < NULLO_generico Then
             p0.x = Math.Min(p0.x, Me.se2_zver(psez, 0, i))
             p1.x = Math.Max(p1.x, Me.se2_zver(psez, 0, i))
          End If

@@ -678,10 +678,10 @@ Partial Friend Class DBTravPrec
             Dim xppdx As Double = g_db.sp3_xappoggio_(indPag + 1, pstep)
 
             ' Escludo le zone a lunghezza zero che interessano uno sbalzo
-            If Abs(xppsx - xppdx) < 0.000001 Then Continue For
+            If Abs(xppsx - xppdx) < NULLO_generico Then Continue For
 
             ' Escludo le zone vincolate che non contengono la corsa del veicolo
-            If (Abs(coorX - g_db.sp3_xappoggio_(indPag, pstep)) < 0.000001 And prodov = 1) OrElse (Abs(coorX - g_db.sp3_xappoggio_(indPag + 1, pstep)) < 0.000001 And prodov = 0) Then
+            If (Abs(coorX - g_db.sp3_xappoggio_(indPag, pstep)) < NULLO_generico And prodov = 1) OrElse (Abs(coorX - g_db.sp3_xappoggio_(indPag + 1, pstep)) < NULLO_generico And prodov = 0) Then
                 ' On a zone end, prodov 1 picks the zone starting at coorX and prodov 0 the one
                 ' ending there; strictly inside a zone, either value matches.
                 Return indPag
@@ -708,7 +708,7 @@ Partial Friend Class DBTravPrec
 
         'verifica se x coincide con un'interruzione longitudinale
         For ppr As Integer = 0 To ln2_ninter
-            If Abs(x - ln2_progr(ppr)) < 0.000001 Then
+            If Abs(x - ln2_progr(ppr)) < NULLO_generico Then
                 If ppr = 0 Then
                     Return 0
                 ElseIf ppr = ln2_ninter Then

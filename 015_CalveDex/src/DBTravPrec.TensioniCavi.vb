@@ -135,7 +135,7 @@ Partial Friend Class DBTravPrec
                 smax = ve3_valore_tens_(TipoDiagrammaTensione.TensFeCavi, pstep, TipoCaso.Rara, 1, j, i)
 
                 ' A NaN value fails this test, so missing results count as not executed.
-                If Math.Abs(smax) > 0.000001 Then
+                If Math.Abs(smax) > NULLO_generico Then
                     Return True
                 End If
             Next

@@ -665,7 +665,7 @@ Partial Class DBTravPrec
             Dim imin As Integer, imax As Integer
             so3_minmax_caso_aut(pcas, TipoSollecitazione.MomZ, ve2_progre(ip), ve2_prodov(ip), msmin, msmax, imin, imax)
 
-            If Math.Abs(msmin) > 0.000001 OrElse Math.Abs(msmax) > 0.000001 Then Return True
+            If Math.Abs(msmin) > NULLO_generico OrElse Math.Abs(msmax) > NULLO_generico Then Return True
         Next
         Return False
     End Function

@@ -61,7 +61,7 @@ Partial Friend Class DBTravPrec
             Call so3_minmax_caso_aut(pcas, TipoSollecitazione.TagY, ve2_progre(isez), ve2_prodov(isez), smin_li, smax_li, sf, si)
             ' The check counts as executed as soon as one section has a shear above 1e-6 in
             ' absolute value. All-zero shear everywhere means not executed.
-            If Math.Abs(smin_li) > 0.000001 OrElse Math.Abs(smax_li) > 0.000001 Then Return True
+            If Math.Abs(smin_li) > NULLO_generico OrElse Math.Abs(smax_li) > NULLO_generico Then Return True
         Next
         Return False
     End Function
@@ -419,7 +419,7 @@ Partial Friend Class DBTravPrec
             For bl = 0 To 1
                 For bl1 = 1 To 2
                     s = ve3_valore_tens_(TipoDiagrammaTensione.TensClsTrave, pstep, TipoCaso.Rara, bl, bl1, ppro)
-                    If Math.Abs(s) > 0.000001 Then Return True
+                    If Math.Abs(s) > NULLO_generico Then Return True
                 Next
             Next
         Next
@@ -551,7 +551,7 @@ Partial Friend Class DBTravPrec
             For bl = 0 To 1
                 For bl1 = 1 To 2
                     s = ve3_valore_tens_(TipoDiagrammaTensione.TensClsTrave, pstep, TipoCaso.Quasi_Permanente, bl, bl1, ppro)
-                    If Math.Abs(s) > 0.000001 Then Return True
+                    If Math.Abs(s) > NULLO_generico Then Return True
                 Next
             Next
         Next
@@ -696,7 +696,7 @@ Partial Friend Class DBTravPrec
             For bl = 0 To 1
                 For bl1 = 1 To 2
                     s = ve3_valore_tens_(TipoDiagrammaTensione.FessTenClsTrave, pstep, TipoCaso.Rara, bl, bl1, ppro)
-                    If Math.Abs(s) > 0.000001 Then Return True
+                    If Math.Abs(s) > NULLO_generico Then Return True
                 Next
             Next
         Next
