@@ -881,7 +881,7 @@ Public Class DisegnaPfd
         m_tfer(i) = pfd.utl_sigmaFerro_(i) * feri
         ' The small tolerance keeps a factor that equals one within rounding from flagging the
         ' cables as reduced.
-        If feri < 1 - 0.000001 Then
+        If feri < 1 - NULLO_generico Then
           caviridotti = True
         End If
       Else

@@ -115,7 +115,7 @@ assegna:
 
 
         ' A translation length below 1e-6 disables the moment shift.
-        If (cal_lungh_traslazione_momento_() < 0.000001) Then traslaMzSLU = False
+        If (cal_lungh_traslazione_momento_() < NULLO_generico) Then traslaMzSLU = False
 
         cal_controlloDati(ritorno)
         If ritorno = 0 Then GoTo azzera

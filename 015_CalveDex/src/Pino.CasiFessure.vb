@@ -176,8 +176,8 @@ Partial Module Pino
                     delta = cal_lungh_traslazione_momento_() * se3_altezzautilesez_da_so2_progre_(i, jjj, g_db.cs2_pstep(ii))
                     For jj = 0 To g_db.so2_nropro - 1
                         If i <> jj Then
-                            If g_db.so2_progre(jj) >= g_db.so2_progre(i) - delta - 0.000001 Then
-                                If g_db.so2_progre(jj) <= g_db.so2_progre(i) + delta + 0.000001 Then
+                            If g_db.so2_progre(jj) >= g_db.so2_progre(i) - delta - NULLO_generico Then
+                                If g_db.so2_progre(jj) <= g_db.so2_progre(i) + delta + NULLO_generico Then
                                     ' Neighbours in another beam zone are ignored, so the envelope
                                     ' never crosses a zone boundary.
                                     If dove = g_db.ln3_zonatrave_da_x_(g_db.so2_progre(jj), g_db.so2_prodov(jj), g_db.cs2_pstep(ii)) Then
@@ -232,8 +232,8 @@ Partial Module Pino
                     delta = cal_lungh_traslazione_momento_() * se3_altezzautilesez_da_so2_progre_(i, jjj, g_db.cs2_pstep(ii))
                     For jj = 0 To g_db.so2_nropro - 1
                         If i <> jj Then
-                            If g_db.so2_progre(jj) >= g_db.so2_progre(i) - delta - 0.000001 Then
-                                If g_db.so2_progre(jj) <= g_db.so2_progre(i) + delta + 0.000001 Then
+                            If g_db.so2_progre(jj) >= g_db.so2_progre(i) - delta - NULLO_generico Then
+                                If g_db.so2_progre(jj) <= g_db.so2_progre(i) + delta + NULLO_generico Then
                                     If dove = g_db.ln3_zonatrave_da_x_(g_db.so2_progre(jj), g_db.so2_prodov(jj), g_db.cs2_pstep(ii)) Then
                                         newMz(i) = Math.Min(newMz(i), g_db.so2_Mz(g_db.cs2_pundgr(ii, 10), jj))
                                     End If
@@ -377,7 +377,7 @@ Partial Module Pino
 
         ' With no moment or no curvature there is no crack width. Control reaches uscita, all
         ' outputs are zeroed and ritorno stays 1.
-        If Math.Abs(M_flettente) < 0.000001 Or Math.Abs(pfd.defoeq_ec2(1)) < NULLOLOC_epsilon Then
+        If Math.Abs(M_flettente) < NULLO_generico Or Math.Abs(pfd.defoeq_ec2(1)) < NULLOLOC_epsilon Then
 
         Else
 
@@ -440,7 +440,7 @@ Partial Module Pino
                             ' cn starts from the nominal cover and drops to the smallest positive
                             ' clear distance from a bar edge to the tension face.
                             XXtot = pfd.yfer_ec2(ii) - b / 2 - ym_fondo_sez_cls
-                            If XXtot > 0.000001 Then
+                            If XXtot > NULLO_generico Then
                                 cn = Math.Min(XXtot, cn)
                             End If
                             sommapatatine1 += b ^ 2
@@ -449,7 +449,7 @@ Partial Module Pino
                         End If
                     Next ii
 
-                    If af < 0.000001 Then
+                    If af < NULLO_generico Then
                         ritorno = 0
                         GoTo uscita
                     End If
@@ -457,7 +457,7 @@ Partial Module Pino
                     YbarraOmogenizzata = SOMMA_fer_arearisp_X_distXpfd_pfd_R / af
 
                     Ypatatina2 = 2.5 * (YbarraOmogenizzata - ym_fondo_sez_cls)
-                    If hc_ef > Ypatatina2 + 0.000001 Then
+                    If hc_ef > Ypatatina2 + NULLO_generico Then
                         hc_ef = Ypatatina2
                     Else
                         Exit Do
@@ -507,7 +507,7 @@ Partial Module Pino
                             N2_nferclsy1 = N2_nferclsy1 + 1
 
                             XXtot = Ym_capocorda_pfd_R - (pfd.yfer_ec2(ii) + b / 2)
-                            If XXtot > 0.000001 Then
+                            If XXtot > NULLO_generico Then
                                 cn = Math.Min(XXtot, cn)
                             End If
                             sommapatatine1 += b ^ 2
@@ -516,7 +516,7 @@ Partial Module Pino
                         End If
                     Next ii
 
-                    If af < 0.000001 Then
+                    If af < NULLO_generico Then
                         ritorno = 0
                         GoTo uscita
                     End If
@@ -525,7 +525,7 @@ Partial Module Pino
                     YbarraOmogenizzata = SOMMA_fer_arearisp_X_distXpfd_pfd_R / af
 
                     Ypatatina2 = 2.5 * (Ym_capocorda_pfd_R - YbarraOmogenizzata)
-                    If hc_ef > Ypatatina2 + 0.000001 Then
+                    If hc_ef > Ypatatina2 + NULLO_generico Then
                         hc_ef = Ypatatina2
 
                     Else
@@ -541,12 +541,12 @@ Partial Module Pino
             B_Spessore_pfd_R = p_calsez.calcoli_CA.calcoliFacilitatiCA.CA7_taglioSezioneY_(pfd, YbarraOmogenizzata)
             ' The width at the steel centroid must exceed both covers. Otherwise ritorno is 0 and
             ' the outputs are zeroed at uscita.
-            If B_Spessore_pfd_R < 2 * iii - 0.000001 Then
+            If B_Spessore_pfd_R < 2 * iii - NULLO_generico Then
                 ritorno = 0
             Else
                 'area efficace di cls teso
                 A_eff = B_Spessore_pfd_R * hc_ef
-                If A_eff < 0.000001 Then
+                If A_eff < NULLO_generico Then
                     ritorno = 0
                 Else
                     ro_p_eff = af / A_eff
@@ -554,7 +554,7 @@ Partial Module Pino
                     ' Epssm is the strain at the outermost bar times Ecm. It is used only to stop
                     ' when that bar is not in tension, leaving zero outputs with ritorno 1.
                     Epssm = pfd.Ec2_equilibrio_(0, Ypatatina) * N08_ClT_Ecm
-                    If Epssm < 0.000001 Then GoTo uscita
+                    If Epssm < NULLO_generico Then GoTo uscita
 
                     sigma_s = pfd.Ec2_equilibrio_(0, Ypatatina) * N08_fer_Es_
                     ' kt = 0.4 is used, and the result is never below 0.6 σs/Es.

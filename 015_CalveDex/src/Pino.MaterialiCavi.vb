@@ -806,7 +806,7 @@ Partial Module Pino
             End If
             'anticipo una parziale disattivazione...
 
-            If riduzionearea < 0.000001 Then 'cosi faccio uscire tutti gli elementi con riduzione totale....
+            If riduzionearea < NULLO_generico Then 'cosi faccio uscire tutti gli elementi con riduzione totale....
                 ' A ratio under 1e-6 is taken as no tendon at all, so a tendon exactly at its end
                 ' never adds a zero-area element.
                 Return 0
@@ -832,7 +832,7 @@ Partial Module Pino
         a = 0
         For i1 = 0 To g_db.cv2_nrocav - 1
             If cv3_PresenteInProgreData_(i1, xpro, prodov) = 1 Then
-                If g_db.cv2_Ycav(i1) > ymin - 0.000001 And g_db.cv2_Ycav(i1) < ymax + 0.000001 Then
+                If g_db.cv2_Ycav(i1) > ymin - NULLO_generico And g_db.cv2_Ycav(i1) < ymax + NULLO_generico Then
                     lamina = vb1_area_cerchio_(g_db.tc2_diam(g_db.cv2_puntip(i1)))
                     a = a + lamina
                 End If
@@ -866,7 +866,7 @@ Partial Module Pino
                 End If
             End If
         Next i1
-        If acava > 0.000001 Then
+        If acava > NULLO_generico Then
             acav = acava
             zcav = mzcava / acava
             ycav = mycava / acava
@@ -902,7 +902,7 @@ Partial Module Pino
                 mzcava = mzcava + lamina * g_db.cv2_Zcav(i1)
             End If
         Next i1
-        If acava > 0.000001 Then
+        If acava > NULLO_generico Then
             zcav = mzcava / acava
             ycav = mycava / acava
 
@@ -940,7 +940,7 @@ Partial Module Pino
             If g_db.fr2_attivo(i1) = 1 Then
                 If vb1_progressivaDentroIntervallo_(xpro, prodov, Math.Min(g_db.fr2_Xfe1(i1), g_db.fr2_Xfe2(i1)), Math.Max(g_db.fr2_Xfe1(i1), g_db.fr2_Xfe2(i1))) = 1 Then
                     ypunfe = fr3_Yfer_(i1, xpro)
-                    If ypunfe > ymin - 0.000001 And ypunfe < ymax + 0.000001 Then
+                    If ypunfe > ymin - NULLO_generico And ypunfe < ymax + NULLO_generico Then
                         a = a + vb1_area_cerchio_(g_db.fr2_Dfer(i1))
                     End If
 

@@ -210,10 +210,10 @@ Partial Module Pino
                                                         ' recorded in slot 1 (top) or slot 2 (bottom). A
                                                         ' cable that matches both levels is recorded in both
                                                         ' slots.
-                                                        If Math.Abs(g_db.cv2_Ycav(ii) - sigmasSup_Ris) < 0.000001 Then
+                                                        If Math.Abs(g_db.cv2_Ycav(ii) - sigmasSup_Ris) < NULLO_generico Then
                                                             SettaMaxCav(sigmacSez, pstep, campo, ppro, 1, pScre, pMat, ii)
                                                         End If
-                                                        If Math.Abs(g_db.cv2_Ycav(ii) - sigmasInf_Ris) < 0.000001 Then
+                                                        If Math.Abs(g_db.cv2_Ycav(ii) - sigmasInf_Ris) < NULLO_generico Then
                                                             SettaMaxCav(sigmacSez, pstep, campo, ppro, 2, pScre, pMat, ii)
                                                         End If
                                                     End If
@@ -382,7 +382,7 @@ Partial Module Pino
                 areaStaffeInt = areaStaffe
                 passoInt = passo
             End If
-            If (areaStaffe < 0.000001) OrElse (passo < 0.000001) Then
+            If (areaStaffe < NULLO_generico) OrElse (passo < NULLO_generico) Then
                 smFa = -1
             End If
         End If
@@ -394,7 +394,7 @@ Partial Module Pino
         ' When both extreme SLU moments are zero here, the sign comes from the neighbouring
         ' section: the second one for the first section, the next-to-last for the last one. An
         ' inner section with zero moments keeps posMinima -1, so neither check below runs for it.
-        If Math.Abs(PosMomMax) < 0.000001 And Math.Abs(PosMomMin) < 0.000001 Then
+        If Math.Abs(PosMomMax) < NULLO_generico And Math.Abs(PosMomMin) < NULLO_generico Then
             If ppro = 0 Then
                 g_db.so3_minmax_casi_aut_step _
                     (pstep, TipoCaso.SLU, TipoSollecitazione.MomZ, g_db.ve2_progre(ppro + 1), g_db.ve2_prodov(ppro + 1), PosMomMaxAdiac, PosMomMinAdiac, Campo, nCamp, Mom, momDa2)
@@ -425,7 +425,7 @@ Partial Module Pino
             ' length and width, times fyd and μ. For example, c 0.4, yd 1.2, As 1.0, bi 30, pitch
             ' 20, fyd 391, μ 0.7 gives 0.48 + 1/600·391·0.7 ≈ 0.94.
             ctr = g_db.tg2_scabrezza_c(0) * yd
-            If passoInt > 0.000001 Then
+            If passoInt > NULLO_generico Then
                 ctr = ctr + areaStaffeInt / (g_db.co3_bi_() * passoInt) * fydi * g_db.tg2_scabrezza_mu(0)
             End If
             ' The interface resistance never exceeds half of ni·fcd. With ni 0.5 and fcd 14.2 the
@@ -439,7 +439,7 @@ Partial Module Pino
 
         ' A negative maximum moment, or a zero-moment end whose neighbour gives posMinima 0,
         ' selects the pos_o_neg 0 check, which writes every slot.
-        If PosMomMax < -1 * 0.000001 Or posMinima = 0 Then
+        If PosMomMax < -1 * NULLO_generico Or posMinima = 0 Then
             taglioUltimoSlu = 1
 
             ve3_verificataglio_datisez(pSez, pstep, ppro, 0, bw, d1, AsTraz)
@@ -475,7 +475,7 @@ Partial Module Pino
 
         '-------------------------------------------------
 
-        If PosMomMin > 0.000001 Or posMinima = 1 Then
+        If PosMomMin > NULLO_generico Or posMinima = 1 Then
 
             ve3_verificataglio_datisez(pSez, pstep, ppro, 1, bw, d1, AsTraz)
 
@@ -577,7 +577,7 @@ Partial Module Pino
                 If g_db.cv2_Ycav(ik) >= ySup - yMaxForo Then Continue For
                 '       Area trefoli presenti nella sezione, nell'altezzautile
                 areaForo = g_db.cv3_foro_totale_y_(coordinataAstaCorrente, g_db.cv2_Ycav(ik), bw / 8)
-                If areaForo < 0.000001 Then Continue For          'il foro non conta
+                If areaForo < NULLO_generico Then Continue For          'il foro non conta
                 bwForo = 0
                 ' A polygonal section uses its stored bw. Other shapes use their width at the
                 ' cable level.
@@ -586,7 +586,7 @@ Partial Module Pino
                 Else
                     bwForo = g_db.se3_larghezza_y_(psez, g_db.cv2_Ycav(ik), g_db.co3_presente_(pstep, False))
                 End If
-                If bwForo < 0.000001 Then Continue For
+                If bwForo < NULLO_generico Then Continue For
                 ' The net width is the width minus half the hole value at that level, never below
                 ' 0. For example, 20 − 0.5·16 = 12.
                 bwNettaForo = bwForo - 0.5 * areaForo

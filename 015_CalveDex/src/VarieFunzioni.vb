@@ -66,23 +66,23 @@ Module VarieFunzioni
          ' Se Yp = Y1 oppure Yp = Y2 il programma incrementerà Yp di eps e il test
          ' sul segmento verrà rifatto. 
 
-         If (B > 0.000001) Then
+         If (B > NULLO_generico) Then
 
             ' Xint is computed even when yPt is outside the edge's Y range; the bounding-box test
             ' below rejects those cases.
-            If (Math.Abs(yPt - Y1_) > 0.000001 And Math.Abs(yPt - Y2_) > 0.000001) Then
+            If (Math.Abs(yPt - Y1_) > NULLO_generico And Math.Abs(yPt - Y2_) > NULLO_generico) Then
 
                ' Esiste un'intersezione della retta orizzontale Y = Yp con il segmento
                ' di estremi (X1,Y1) e (X2,Y2): punto (Xint, Yp) - Yp è il parametro e non una variabile-.
 
                Xint = (yPt - Y1_) / (Y2_ - Y1_) * (X2_ - X1_) + X1_
 
-            ElseIf (Math.Abs(yPt - Y1_) <= 0.000001) Then
+            ElseIf (Math.Abs(yPt - Y1_) <= NULLO_generico) Then
                ' When the ray passes through a vertex, the hit is placed exactly on it so that the
                ' nCount logic below treats it.
                Xint = X1_
 
-            ElseIf (Math.Abs(yPt - Y2_) <= 0.000001) Then
+            ElseIf (Math.Abs(yPt - Y2_) <= NULLO_generico) Then
                Xint = X2_
 
             End If
@@ -93,14 +93,14 @@ Module VarieFunzioni
             ' nel secondo caso conta le intersezioni del raggio orizontale con il poligono,
             ' definendo lo stato del punto rispetto all'area racchiusa dal contorno.
 
-            If ((Math.Abs(X1_ - Xint) - A) <= 0.000001 And (Math.Abs(X2_ - Xint) - A) <= 0.000001 And (Math.Abs(Y1_ - yPt) - B) <= 0.000001 And (Math.Abs(Y2_ - yPt) - B) <= 0.000001) Then
+            If ((Math.Abs(X1_ - Xint) - A) <= NULLO_generico And (Math.Abs(X2_ - Xint) - A) <= NULLO_generico And (Math.Abs(Y1_ - yPt) - B) <= NULLO_generico And (Math.Abs(Y2_ - yPt) - B) <= NULLO_generico) Then
 
                ' Only hits at least 1e-6 to the right of the point count as crossings.
-               If (Xint >= (xPt + 0.000001)) Then
+               If (Xint >= (xPt + NULLO_generico)) Then
 
                   ' Si joinano i due semipiani con Y del punto generico maggiore oppure minore di quella dell'estremo ad Y minima.
 
-                  If ((Math.Abs(Xint - X1_) < 0.000001 And Math.Abs(yPt - Y1_) < 0.000001) Or (Math.Abs(Xint - X2_) < 0.000001 And Math.Abs(yPt - Y2_) < 0.000001)) Then
+                  If ((Math.Abs(Xint - X1_) < NULLO_generico And Math.Abs(yPt - Y1_) < NULLO_generico) Or (Math.Abs(Xint - X2_) < NULLO_generico And Math.Abs(yPt - Y2_) < NULLO_generico)) Then
 
                      ' Si cerca l'estremo ad Y minima.
 
@@ -153,7 +153,7 @@ Module VarieFunzioni
 
                   End If
 
-               ElseIf (Math.Abs(Xint - xPt) < 0.000001) Then
+               ElseIf (Math.Abs(Xint - xPt) < NULLO_generico) Then
                   isPointOnSegment = 2
                   GoTo fine
 
@@ -171,7 +171,7 @@ Module VarieFunzioni
             ' al lato che va da (X2, Y2) con X2>=X1.
             ' Altrimenti, parte già l'analisi per il segmento succssivo.
 
-            If (Math.Abs(yPt - Y1_) < 0.000001 And (Math.Abs(X1_ - xPt) - A) <= 0.000001 And (Math.Abs(X2_ - xPt) - A) <= 0.000001) Then
+            If (Math.Abs(yPt - Y1_) < NULLO_generico And (Math.Abs(X1_ - xPt) - A) <= NULLO_generico And (Math.Abs(X2_ - xPt) - A) <= NULLO_generico) Then
                ' A horizontal edge never adds a crossing. The point is on the boundary only if it
                ' shares the edge's Y and lies within its X span.
                isPointOnSegment = 2
@@ -226,7 +226,7 @@ fine:
       Dim vm(2) As Double
       Dim vper(2) As Double
       ' A zero radius returns nset = 0 and leaves the other outputs unset.
-      If (Math.Abs(raggio) < 0.000001) Then
+      If (Math.Abs(raggio) < NULLO_generico) Then
          nset = 0
          Exit Sub
       End If
@@ -308,10 +308,10 @@ fine:
       ''     a2             a2+2
       ''                   a1 
       ''  a1              a2<a1
-      If (a2 >= a1 And Ai < a2 + 0.000001 And Ai > a1 - 0.000001) Then
+      If (a2 >= a1 And Ai < a2 + NULLO_generico And Ai > a1 - NULLO_generico) Then
          vettore_interno_da_angoli_ = 1
       ElseIf (a2 < a1 _
-       AndAlso ((Ai < a2 And Ai > -0.000001) Or (Ai > a1 - 0.000001 And Ai < 2 * Math.PI + 0.000001))) Then
+       AndAlso ((Ai < a2 And Ai > -NULLO_generico) Or (Ai > a1 - NULLO_generico And Ai < 2 * Math.PI + NULLO_generico))) Then
          vettore_interno_da_angoli_ = 1
       End If
    End Function
@@ -331,7 +331,7 @@ fine:
    ''' 3π/2.
    ''' </summary>
    Public Function angolo_vettore_(ByVal v() As Double) As Double
-      If (Math.Abs(v(0)) < 0.000001) Then
+      If (Math.Abs(v(0)) < NULLO_generico) Then
          If (v(1) > 0#) Then
             angolo_vettore_ = Math.PI / 2
          Else
@@ -360,7 +360,7 @@ fine:
       Dim k As Double
 
       k = modulo_vettore_(t)
-      If (Math.Abs(k) < 0.000001) Then
+      If (Math.Abs(k) < NULLO_generico) Then
          t(0) = 0
          t(1) = 0
          ritorno = 0
@@ -409,7 +409,7 @@ fine:
 
       s = u(0) * w(1) - u(1) * w(0)
 
-      If (Math.Abs(s) < 0.000001) Then
+      If (Math.Abs(s) < NULLO_generico) Then
          'Paralleli.
          segno_prodotto_vettoriale = 0
       ElseIf (s < 0) Then
@@ -498,7 +498,7 @@ fine:
 
       'interpolazione lineare.
 
-      If (Math.Abs(x1 - x2) < 0.000001) Then
+      If (Math.Abs(x1 - x2) < NULLO_generico) Then
 
          ' When the abscissas coincide within 1e-6, the two values are averaged instead of
          ' dividing by zero.
