@@ -860,7 +860,7 @@ Partial Friend Class DBTravPrec
 
                 ' Only segments parallel to an axis after rounding to 2 decimals take part, so
                 ' nearly axis-parallel lines also count.
-                If Math.Abs(pz1.x - pz2.x) > 0.000001 AndAlso Math.Abs(pz1.y - pz2.y) > 0.000001 Then Continue For
+                If Math.Abs(pz1.x - pz2.x) > NULLO_DA_DXF AndAlso Math.Abs(pz1.y - pz2.y) > NULLO_DA_DXF Then Continue For
 
                 For ise1 As Integer = ise + 1 To dxfl.Segmenti2D.Count - 1
                     ' Capacity is checked before each pair, and the count added so far is
@@ -869,7 +869,7 @@ Partial Friend Class DBTravPrec
 
                     Dim py1 As New G2dPunto(Math.Round(dxfl.Segmenti2D(ise1).p0.x, 2), Math.Round(dxfl.Segmenti2D(ise1).p0.y, 2))
                     Dim py2 As New G2dPunto(Math.Round(dxfl.Segmenti2D(ise1).p1.x, 2), Math.Round(dxfl.Segmenti2D(ise1).p1.y, 2))
-                    If Math.Abs(py1.x - py2.x) > 0.000001 AndAlso Math.Abs(py1.y - py2.y) > 0.000001 Then Continue For
+                    If Math.Abs(py1.x - py2.x) > NULLO_DA_DXF AndAlso Math.Abs(py1.y - py2.y) > NULLO_DA_DXF Then Continue For
 
                     Dim pinters1 As G2dPunto
                     Dim pinters2 As G2dPunto

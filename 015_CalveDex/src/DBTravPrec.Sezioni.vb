@@ -457,7 +457,7 @@ Partial Friend Class DBTravPrec
 
       ElseIf dxfl.Segmenti2D.Count > 3 Then
 
-         grupoli = MideVan.G2dPoligono.SegmentiConnessi(dxfl.Segmenti2D, 0.000001)
+         grupoli = MideVan.G2dPoligono.SegmentiConnessi(dxfl.Segmenti2D, NULLO_DA_DXF)
          If grupoli.Length <= 0 Then Return False
          For kgrupo = 0 To grupoli.Length - 1
             grupoli(kgrupo).EliminaVerticiAllineati()

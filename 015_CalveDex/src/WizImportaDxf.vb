@@ -713,13 +713,13 @@ Public Class WizImportaDxf
 
         If ci Then
             ' Chains the loose segments into polygons, passing 0.000001 as the distance argument.
-            Dim pp As G2dPoligono() = G2dPoligono.SegmentiConnessi(m_lt.SegmentiInt, 0.000001)
+            Dim pp As G2dPoligono() = G2dPoligono.SegmentiConnessi(m_lt.SegmentiInt, NULLO_DA_DXF)
             For i As Integer = 0 To pp.Length - 1
                 Dim cc As G2dPoligono = CorreggiPoligono(pp(i), ci)
                 If cc IsNot Nothing Then m_coni.Add(cc)
             Next
         Else
-            Dim pp As G2dPoligono() = G2dPoligono.SegmentiConnessi(m_lt.SegmentiEst, 0.000001)
+            Dim pp As G2dPoligono() = G2dPoligono.SegmentiConnessi(m_lt.SegmentiEst, NULLO_DA_DXF)
             For i As Integer = 0 To pp.Length - 1
                 Dim cc As G2dPoligono = CorreggiPoligono(pp(i), ci)
                 If cc IsNot Nothing Then m_cone.Add(cc)
@@ -801,11 +801,11 @@ Public Class WizImportaDxf
         For i = 0 To m_lt.SegmentiCav.Count - 1
             ia1 = New G2dPunto(m_lt.SegmentiCav(i).p0.x, m_lt.SegmentiCav(i).p0.y)
             ia2 = New G2dPunto(m_lt.SegmentiCav(i).p1.x, m_lt.SegmentiCav(i).p1.y)
-            If Math.Abs(ia1.x - ia2.x) > 0.000001 AndAlso Math.Abs(ia1.y - ia2.y) > 0.000001 Then Continue For
+            If Math.Abs(ia1.x - ia2.x) > NULLO_DA_DXF AndAlso Math.Abs(ia1.y - ia2.y) > NULLO_DA_DXF Then Continue For
             For j = i + 1 To m_lt.SegmentiCav.Count - 1
                 ja1 = New G2dPunto(m_lt.SegmentiCav(j).p0.x, m_lt.SegmentiCav(j).p0.y)
                 ja2 = New G2dPunto(m_lt.SegmentiCav(j).p1.x, m_lt.SegmentiCav(j).p1.y)
-                If Math.Abs(ja1.x - ja2.x) > 0.000001 AndAlso Math.Abs(ja1.y - ja2.y) > 0.000001 Then Continue For
+                If Math.Abs(ja1.x - ja2.x) > NULLO_DA_DXF AndAlso Math.Abs(ja1.y - ja2.y) > NULLO_DA_DXF Then Continue For
                 If G2d.IntersecaSegmenti(ia1, ia2, ja1, ja2, po, np) = 1 Then
                     'Per eliminare quegli incroci errati dovuti alla non perfetta perpendicolarità degli assi del cavo.
                     ric = Math.Sqrt(G2d.DistanzaPuntoPunto2(ia1, ia2))
@@ -886,7 +886,7 @@ Public Class WizImportaDxf
 
         ' Abs is used because the sign of Area may depend on orientation. 0.000001 is the smallest
         ' area accepted.
-        If Math.Abs(m_cone(c_sez.SelectedIndex).Area) < 0.000001 Then
+        If Math.Abs(m_cone(c_sez.SelectedIndex).Area) < NULLO_generico Then
             MessageBox.Show("La sezione scelta ha area nulla.", g_dp.TitoloProg, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return False
         End If
