@@ -61,7 +61,7 @@ Partial Class DBTravPrec
                         If idg = 0 Then
                             Return -Pino.nr3_N08_clT_EseRaraComp_Sc_(pstep, 0, 0, 1)
                         ElseIf idg = 1 Then
-                            Return 999999
+                            Return GRsigAmmInfinita
                         Else
                             Exit Function
                         End If
@@ -69,7 +69,7 @@ Partial Class DBTravPrec
                         If idg = 0 Then
                             Return -Pino.nr3_N08_clT_EseQPComp_Sc_(pstep, 0, 0)
                         ElseIf idg = 1 Then
-                            Return 999999
+                            Return GRsigAmmInfinita
                         Else
                             Exit Function
                         End If
@@ -80,7 +80,7 @@ Partial Class DBTravPrec
                 Select Case tcas
                     Case TipoCaso.Rara
                         If idg = 0 Then
-                            Return -999999
+                            Return -GRsigAmmInfinita
                         ElseIf idg = 1 Then
                             ' The upper limit of the tendon stress changes with the step type. The
                             ' same case can therefore show different limits on different steps.
@@ -101,7 +101,7 @@ Partial Class DBTravPrec
                         If idg = 0 Then
                             Return -Pino.nr3_N08_clG_EseRaraComp_Sc_(0, 0)
                         ElseIf idg = 1 Then
-                            Return 999999
+                            Return GRsigAmmInfinita
                         Else
                             Exit Function
                         End If
@@ -109,7 +109,7 @@ Partial Class DBTravPrec
                         If idg = 0 Then
                             Return -Pino.nr3_N08_clG_EseQPComp_Sc_(0, 0)
                         ElseIf idg = 1 Then
-                            Return 999999
+                            Return GRsigAmmInfinita
                         Else
                             Exit Function
                         End If
@@ -120,31 +120,31 @@ Partial Class DBTravPrec
                 Select Case tcas
                     Case TipoCaso.Rara
                         If idg = 0 Then
-                            Return -999999
+                            Return -GRsigAmmInfinita
                         ElseIf idg = 1 Then
                             If nr2_N08_parzializzazione(0) = 0 Then
                                 Return Pino.nr3_N08_clT_fesRareTraz_Sc_(pstep, 0)
                             Else
-                                Return 999999
+                                Return GRsigAmmInfinita
                             End If
                         Else
                             Exit Function
                         End If
                     Case TipoCaso.Frequente
                         If idg = 0 Then
-                            Return -999999
+                            Return -GRsigAmmInfinita
                         ElseIf idg = 1 Then
                             If nr2_N08_parzializzazione(0) = 1 Then
                                 If nr2_N08_ambiente(0) = TipoAmbiente_N08.molto_aggressive Then
                                     Return Pino.nr3_N08_clT_fesFreqTraz_Sc_(pstep, 0)
                                 Else
-                                    Return 999999
+                                    Return GRsigAmmInfinita
                                 End If
                             ElseIf nr2_N08_parzializzazione(0) = 0 Then
                                 If nr2_N08_ambiente(0) = TipoAmbiente_N08.molto_aggressive Then
                                     Return Pino.nr3_N08_clT_fesFreqTraz_Sc_(pstep, 0)
                                 Else
-                                    Return 999999
+                                    Return GRsigAmmInfinita
                                 End If
                             End If
                         Else
@@ -152,21 +152,21 @@ Partial Class DBTravPrec
                         End If
                     Case TipoCaso.Quasi_Permanente
                         If idg = 0 Then
-                            Return -999999
+                            Return -GRsigAmmInfinita
                         ElseIf idg = 1 Then
                             If nr2_N08_parzializzazione(0) = 1 Then
                                 If nr2_N08_ambiente(0) = TipoAmbiente_N08.molto_aggressive _
                                 OrElse nr2_N08_ambiente(0) = TipoAmbiente_N08.aggressive Then
                                     Return Pino.nr3_N08_clT_fesQpTraz_Sc_(0)
                                 Else
-                                    Return 999999
+                                    Return GRsigAmmInfinita
                                 End If
                             ElseIf nr2_N08_parzializzazione(0) = 0 Then
                                 If nr2_N08_ambiente(0) = TipoAmbiente_N08.molto_aggressive _
                                 OrElse nr2_N08_ambiente(0) = TipoAmbiente_N08.aggressive Then
                                     Return Pino.nr3_N08_clT_fesQpTraz_Sc_(0)
                                 Else
-                                    Return 999999
+                                    Return GRsigAmmInfinita
                                 End If
                             End If
                         Else

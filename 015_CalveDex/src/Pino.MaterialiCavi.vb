@@ -109,7 +109,7 @@ Partial Module Pino
         End If
 
         ' 999999 acts as an unbounded limit, so the check cannot fail.
-        Return 999999
+        Return GRsigAmmInfinita
 
     End Function
     Public Function nr3_N08_clT_fesQpTraz_Sc_(Optional db1 As Integer = 0) As Double
@@ -124,7 +124,7 @@ Partial Module Pino
             Return 0
         End If
 
-        Return 999999
+        Return GRsigAmmInfinita
 
     End Function
 
@@ -135,7 +135,7 @@ Partial Module Pino
             Return nr3_N08_clT_stff_(pstep, db1)
         End If
 
-        Return 999999
+        Return GRsigAmmInfinita
 
     End Function
 

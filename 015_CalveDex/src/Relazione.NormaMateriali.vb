@@ -88,7 +88,7 @@ Partial Module Relazione
             cell = New RelTabCella(rig)
             cell.Inserisci(EQPermMin, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
-            E3600 = 999999
+            E3600 = GRsigAmmInfinita
             cell = New RelTabCella(rig)
             cell.Inserisci(E3600, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
 
@@ -107,7 +107,7 @@ Partial Module Relazione
             cell = New RelTabCella(rig)
             cell.Inserisci(" - ")
 
-            ErareMax = 999999
+            ErareMax = GRsigAmmInfinita
             cell = New RelTabCella(rig)
             cell.Inserisci(ErareMax, UMisConvenzioni.Tipologia.Sconosciuta, umcon, o.OpzioniNumero)
         End If
