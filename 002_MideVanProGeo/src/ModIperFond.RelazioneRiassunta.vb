@@ -753,15 +753,15 @@ Partial Public NotInheritable Class ModIperFond
                         v = m_frlx * m_frly * m_hz
                     Else
                         ' A tilted footing is a prism with trapezoidal section: height a at
-                        ' one side and b = a + L·tan θ at the other. With height 100, sides
+                        ' one side and b = a + L·|tan θ| at the other. With height 100, sides
                         ' 400 and 10 degrees, b ≈ 170.5 and the volume ≈ 0.5·270.5·400·400 ≈
-                        ' 21,640,000. A negative angle gives b smaller than a.
+                        ' 21,640,000. A negative angle drops the other edge by as much.
                         Dim a As Double = m_hz
                         Dim b As Double = 0
 
                         Select Case m_frar
-                            Case AsseCartesiano.AsseX : b = a + m_frly * Math.Tan(m_frtr * Math.PI / 180.0)
-                            Case AsseCartesiano.AsseY : b = a + m_frlx * Math.Tan(m_frtr * Math.PI / 180.0)
+                            Case AsseCartesiano.AsseX : b = a + m_frly * Math.Abs(Math.Tan(m_frtr * Math.PI / 180.0))
+                            Case AsseCartesiano.AsseY : b = a + m_frlx * Math.Abs(Math.Tan(m_frtr * Math.PI / 180.0))
                         End Select
                         v = 0.5 * (a + b) * m_frly * m_frlx
                     End If

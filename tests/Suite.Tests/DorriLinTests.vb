@@ -439,6 +439,9 @@ Public Class DorriLinTests
             Assert.Equal(-0.5 * c.Item2 * t - 10, CType(fon, IGeoFondSup).Centro.z, 9)
             Assert.Equal(0.5 * (160 + c.Item2 * t) * 200 * 300 * 0.0025, CDbl(Chiama(fon, "PesoFondazione")), 6)
         Next
+        ' Tilted the other way, the other edge drops as far: the same weight.
+        d.FonRetAngoloRotazione = -10
+        Assert.Equal(0.5 * (160 + 200 * t) * 200 * 300 * 0.0025, CDbl(Chiama(fon, "PesoFondazione")), 6)
     End Sub
 
     <Fact>
