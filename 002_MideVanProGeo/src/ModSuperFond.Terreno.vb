@@ -594,7 +594,7 @@ Partial Public NotInheritable Class ModSuperFond
          If st.Strato(s).GtDef Then
             m_gt = st.Strato(s).Gt     'Peso di volume saturo
          End If
-         ' If no water table is found at z, m_fa is left as it was; it is never switched off here.
+         ' If no water table is found at z, m_fa is switched off and the old level is not used.
          ' Inclination, modG, wall friction, uplift and passive-limit settings are never read from
          ' the control.
          f = st.FaldaQuota(z)
@@ -604,6 +604,8 @@ Partial Public NotInheritable Class ModSuperFond
             If st.Falda(f).GwDef Then
                m_fg = st.Falda(f).Gw
             End If
+         Else
+            m_fa = False
          End If
          Return True
       End Function

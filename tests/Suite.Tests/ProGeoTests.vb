@@ -199,6 +199,20 @@ Public Class ProGeoTests
     End Sub
 
     <Fact>
+    Public Sub SoilFromAStratigraphyWithNoWaterIsDry()
+        ' ModSuperFond takes its soil from a stratigraphy record at the footing level: with no
+        ' water table there, the table it had before goes.
+        Dim d As ModSuperFondDati = CType(Activator.CreateInstance(GetType(ModSuperFondDati), True), ModSuperFondDati)
+        d.ControllaOgniDatoInserito = False
+        d.FalAttiva = True
+        d.FalZ0 = -20
+        Dim cst As New CtlStratigrafia()
+        cst.StrAggiungi("sabbia", 0, 34, 0.0018, 800)
+        d.StrCopiaDatiCtl(cst)
+        Assert.False(d.FalAttiva)
+    End Sub
+
+    <Fact>
     Public Sub OedometricStressAndSettlementSteps()
         ' ModCedoEdo: the load's stress under the centre of its area (Boussinesq) and the
         ' oedometric settlement of a strip (index method).
