@@ -42,7 +42,7 @@ Partial Public NotInheritable Class ModSpintaMuro
     For i_vet As Integer = 1 To 9
       pt_med = G2d.PuntoMedio(pt_ini, pt_fin, 0.1 * i_vet)
       vet_med = G2d.VettoreMedio(vet_ini, vet_fin, 0.1 * i_vet)
-      dis.AggiungiVettore(pt_med, vet_med, False, ind.UMConvenzioni.TestoNumero(vet_ini.Modulo, UMisConvenzioni.Tipologia.CarichiDiSuperficie, UMis.OpzTesto.Predefinito.OpzioniNumero), all, String.Empty, m_o.DisColCsm)
+      dis.AggiungiVettore(pt_med, vet_med, False, ind.UMConvenzioni.TestoNumero(vet_med.Modulo, UMisConvenzioni.Tipologia.CarichiDiSuperficie, UMis.OpzTesto.Predefinito.OpzioniNumero), all, String.Empty, m_o.DisColCsm)
     Next
 
 
