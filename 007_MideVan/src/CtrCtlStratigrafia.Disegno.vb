@@ -448,7 +448,7 @@ Partial Public Class CtrCtlStratigrafia
                 End If
             End If
             If (m_str.Strato(istr).CoefNu1Def) Then
-                nu = nu
+                nu = m_str.Strato(istr).CoefNu1
                 po.AppendFormat("nu'={0:G7}", nu)
                 If (m_str.Strato(istr).ModEuDef OrElse _
                     m_str.Strato(istr).ModGuDef) Then
