@@ -432,8 +432,10 @@ Public Class CtlDatoCpt
   Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Int32 Implements IErrAutoDiagnosi.Controlla
     ' Zero is allowed. The two checks are independent, so a reading with both values negative
     ' reports twice.
+    Dim nerr As Integer = aee.NumeroErrori
     If m_qc < 0.0 Then aee.ErroreNumeroOltreLimiteInf("Resistenza alla punta qc negativa.", m_qc, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
     If m_fs < 0.0 Then aee.ErroreNumeroOltreLimiteInf("Attrito laterale fs negativo.", m_fs, 0.0, UMisGrandezza.Pressione, Err.LivelloErrore.Normale)
+    Return aee.NumeroErrori - nerr
   End Function
 
   Private Function ICloneable_Clone() As Object Implements System.ICloneable.Clone

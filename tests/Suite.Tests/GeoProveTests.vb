@@ -235,6 +235,8 @@ Public Class GeoProveTests
         ' A layer above the first reading holds none.
         Assert.Equal(0, Geo.NumeroDatiQuote(c, 0, -50))
         Assert.Equal(30.0, c.Qc(1))
+        ' A single reading of the control panels counts its faults too.
+        Assert.Equal(2, New CtlDatoCpt(-100, -20, -0.5).Controlla(New ErrAscoltaElenco()))
     End Sub
 
     <Fact>
