@@ -84,12 +84,12 @@ Public Class CtlDatoSpt
 	''' </summary>
 	''' <param name="aee">Ascoltatore degli errori generati dal metodo (Set diagnostici).</param>
 	Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
-		' Only a negative Nspt is reported; z is not checked and no value is restored. With no
-		' Return statement the function always yields 0, so errors reach the caller only through
-		' aee.
+		' Only a negative Nspt is reported; z is not checked and no value is restored.
+		Dim nerr As Integer = aee.NumeroErrori
 		If m_n < 0.0 Then
 			aee.ErroreNumeroOltreLimiteInf("Numero di colpi Nspt negativo.", m_n, 0.0, UMisGrandezza.Nessuna, Err.LivelloErrore.Normale)
 		End If
+		Return aee.NumeroErrori - nerr
 	End Function
 
 	''' <summary>

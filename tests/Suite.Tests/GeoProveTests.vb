@@ -237,6 +237,7 @@ Public Class GeoProveTests
         Assert.Equal(30.0, c.Qc(1))
         ' A single reading of the control panels counts its faults too.
         Assert.Equal(2, New CtlDatoCpt(-100, -20, -0.5).Controlla(New ErrAscoltaElenco()))
+        Assert.Equal(1, New CtlDatoSpt(-100, -1).Controlla(New ErrAscoltaElenco()))
     End Sub
 
     <Fact>
