@@ -646,7 +646,7 @@ Partial Public NotInheritable Class GeoCadutaMassi3D
                     End If
                 End If
                 If tpi > 0 Then
-                    Fis.MotoScorrimento(p0, v0, gr, ns, fp, tpi, ppi, vpi, opz.Precisione)
+                    Fis.MotoScorrimento(p0, v0, gr, New G3dVettore(p_a, p_b).ProdVett(New G3dVettore(p_a, p_c)), fp, tpi, ppi, vpi, opz.Precisione)
                 End If
             End If
 

@@ -280,6 +280,28 @@ Public Class GeoMassiTests
     End Sub
 
     ''' <summary>
+    ''' 3-D: a section halfway along the final slide samples the block at its speed there,
+    ''' v² = u1² - 2 g tan 30° d (u1 its speed along the ground as the slide starts).
+    ''' </summary>
+    <Fact>
+    Public Sub ASectionAcrossTheFinalSlide()
+        Dim v As GeoCadutaMassi3D = Versante()
+        Distacco(v, 1000)
+        Dim an As GeoCadutaMassi3D.DatiAnalisi = v.CalcolaCadutaMassi(New ErrAscoltaElenco())
+        Dim tr As GeoCadutaMassi3D.DatiTraiettoria = an.DatiTraiettorie(0)
+        Dim es As GeoCadutaMassi3D.DatiEvento = tr(tr.NumeroEventi - 2)
+        Assert.Equal(GeoCadutaMassi3D.TipoMoto.Scivolamento, es.Moto1)
+        Dim d As Double = (tr(tr.NumeroEventi - 1).Punto.x - es.Punto.x) / 2
+        v.OpzioniDiCalcolo.CampionamentoNome = {"s1"}
+        v.OpzioniDiCalcolo.CampionamentoPuntoPiani = {New G3dPunto(es.Punto.x + d, 0, 0)}
+        v.OpzioniDiCalcolo.CampionamentoVersorePiani = {New G3dVettore(1, 0, 0)}
+        Assert.True(an.CalcolaSezioni(New ErrAscoltaElenco()))
+        Dim sz As GeoCadutaMassi3D.DatiSezione = an.DatiSezioni(0)
+        Assert.Equal(1, sz.NumTr)
+        Assert.Equal(Math.Sqrt(es.Velocita1.u ^ 2 - 2 * G * Math.Tan(Math.PI / 6) * d), sz.MaxVtr, 6)
+    End Sub
+
+    ''' <summary>
     ''' 2-D: a block dropped at rest on a 45° soil barrier slides down it and reaches the ground at
     ''' the barrier foot, on profile segment 0, then slides to a stop on the ground.
     ''' </summary>
