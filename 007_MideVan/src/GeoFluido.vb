@@ -173,14 +173,16 @@ Public NotInheritable Class GeoFluido
     ''' </summary>
     ''' <returns>Numero di errori, 0 se il controllo ha avuto successo</returns>
     Public Function Controlla(ByVal aee As IErrAscoltatoreEsteso) As Integer Implements IErrAutoDiagnosi.Controlla
+        Dim nerr As Integer = aee.NumeroErrori
         ' Only values marked as defined are checked; defaults are never reported as errors.
         If Me.m_nome_def AndAlso Me.m_nome.Length <= 0 Then
             aee.Errore("Falda senza nome.", Err.LivelloErrore.Normale)
         End If
         If Me.m_gw_def AndAlso Me.m_gw < 0 Then
-            ' A negative unit weight is only a warning, not an error.
+            ' A negative unit weight is reported only as a warning, but it is counted all the same.
             aee.ErroreNumeroOltreLimiteInf("Peso di volume non valido.", Me.m_gw, 0, UMisGrandezza.PesoDiVolume, Err.LivelloErrore.Lieve)
         End If
+        Return aee.NumeroErrori - nerr
     End Function
 
 #End Region

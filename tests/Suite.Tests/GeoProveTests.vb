@@ -241,6 +241,16 @@ Public Class GeoProveTests
     End Sub
 
     <Fact>
+    Public Sub AFluidCheckCountsItsFaults()
+        ' A defined empty name and a defined negative unit weight are each reported and counted.
+        Dim f As New GeoFluido()
+        Assert.Equal(0, f.Controlla(New ErrAscoltaElenco()))
+        f.Nome = ""
+        f.Gw = -0.001
+        Assert.Equal(2, f.Controlla(New ErrAscoltaElenco()))
+    End Sub
+
+    <Fact>
     Public Sub StratigraphyRecordIntoTheSoilModel()
         ' The record the programs keep (CtlStratigrafia) with a 2 m silt over 3 m of clay, ground
         ' at 0, water from 1 m down, copied into the soil model as the pile program does.
