@@ -594,7 +594,7 @@ Partial Public Class CtrMas2Traiettorie
             ' Sr
             c_dat.GriValoreNumero(ie, 8) = m_da.DatiTraiettorie(itra)(ie).ParamSr
             ' Mu
-            c_dat.GriValoreNumero(ie, 9) = m_da.DatiTraiettorie(itra)(ie).ParamSr
+            c_dat.GriValoreNumero(ie, 9) = m_da.DatiTraiettorie(itra)(ie).ParamDelta1
         Next
     End Sub
 #End Region
