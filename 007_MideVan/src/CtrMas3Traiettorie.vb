@@ -542,7 +542,7 @@ Partial Public Class CtrMas3Traiettorie
             c_dat.GriValoreNumero(ir, 6) = m_da.DatiTraiettorie(itra)(ir).ParamRn
             c_dat.GriValoreNumero(ir, 7) = m_da.DatiTraiettorie(itra)(ir).ParamRt
             c_dat.GriValoreNumero(ir, 8) = m_da.DatiTraiettorie(itra)(ir).ParamSr
-            c_dat.GriValoreNumero(ir, 9) = m_da.DatiTraiettorie(itra)(ir).ParamSr
+            c_dat.GriValoreNumero(ir, 9) = m_da.DatiTraiettorie(itra)(ir).ParamDelta1
 
         Next
 
