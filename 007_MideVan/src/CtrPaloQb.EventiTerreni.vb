@@ -359,7 +359,7 @@ Partial Public Class CtrPaloQb
 
     Private Sub c_avvit_conc0_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles c_avvit_conc0.ValueChanged
         If m_eventoff = True Then Exit Sub
-        m_mqb.MetCoesivoDati.MetNc0Coeff = c_avvit_conc0.Value
+        m_mqb.MetAvvitatoDati.NcCoe = c_avvit_conc0.Value
         CreaRelazioneWebCtr()
         SegnalaDatoCambiato()
     End Sub
