@@ -222,6 +222,16 @@ Public Class GeoPaliTests
     End Sub
 
     <Fact>
+    Public Sub MicropileEfficiencyRisesAlongItsCurves()
+        ' e' of a micropile group, l/d 50 and 100: each segment of the Eb/Es curves starts from
+        ' its own left node (Eb/Es 20 lies between the nodes 10 and 25, 800 between 750 and 1000).
+        Assert.Equal(0.93 + 10 * (0.95 - 0.93) / 15, Geo.PaloEffeE(50, 20, 10), 9)
+        Assert.Equal(0.995 + 50 * (1 - 0.995) / 250, Geo.PaloEffeE(50, 800, 1000), 9)
+        Assert.Equal(0.95 + 10 * (0.96 - 0.95) / 15, Geo.PaloEffeE(100, 20, 10), 9)
+        Assert.Equal(0.3 + 1.25 * (0.42 - 0.3) / 2.5, Geo.PaloEffeE(100, 8.75, 1000), 9)
+    End Sub
+
+    <Fact>
     Public Sub GhalyAnchorInDenseSandJustBelowTenDiameters()
         ' Dense sand: shallow up to 11 b, but the shallow charts stop at h/b = 10; past that they
         ' hold their h/b = 10 values, so Ra keeps growing with h³.
