@@ -375,8 +375,8 @@ Partial Public NotInheritable Class GeoMuroSpintaCuneo
 
                     If daz.SismaAttivo Then
 
-                        fs_tr(k)(j).SismaX = -ar * (ga * daz.CoefficienteTerrenoCuneoSismico + gw * daz.CoefficienteTerrenoCuneoSismico) * prof * daz.SismaKh
-                        fs_tr(k)(j).SismaY = ar * (ga * daz.CoefficienteTerrenoCuneoSismico + gw * daz.CoefficienteTerrenoCuneoSismico) * prof * daz.SismaKv
+                        fs_tr(k)(j).SismaX = -ar * (ga * daz.CoefficienteTerrenoCuneoSismico + gw * daz.CoefficienteFaldaCuneoSismico) * prof * daz.SismaKh
+                        fs_tr(k)(j).SismaY = ar * (ga * daz.CoefficienteTerrenoCuneoSismico + gw * daz.CoefficienteFaldaCuneoSismico) * prof * daz.SismaKv
 
                     End If
 

@@ -65,6 +65,21 @@ Public Class GeoMuriTests
     End Sub
 
     <Fact>
+    Public Sub SeismicInertiaOfTheWaterTakesTheWaterFactor()
+        ' Wet soil (Gd 0.001, Gt 0.002, water at the ground), earthquake: the water part's inertia
+        ' takes the water factor. Water factor 0 with kh 0.2 and water factor 1 with kh 0.1 both
+        ' move 0.0002 per unit area, so the thrusts agree.
+        Dim f = Function(cw As Double, kh As Double) As Double
+                    Dim m As GeoMuroSpintaCuneo = Muro(5000, 0)
+                    m(0).Gd = 0.001
+                    m.Falda = New GeoMuroSpintaCuneo.DatiFalda(True, New G2dPunto(0, 500), 0.001)
+                    m.Azioni = New GeoMuroSpintaCuneo.DatiAzioni(True, kh, 0) With {.CoefficienteFaldaCuneoSismico = cw, .CoefficienteFaldaMensolaSismico = cw}
+                    Return Spinta(m, GeoMuroSpintaCuneo.TipoSpinta.Attiva).u
+                End Function
+        Assert.Equal(f(1, 0.1), f(0, 0.2), 6)
+    End Sub
+
+    <Fact>
     Public Sub PassiveThrustThroughAFillOfTheSameSoil()
         ' A fill behind the wall with the data of the layer (smooth wall) leaves the passive
         ' thrust 0.5 Kp gamma H², Kp = 3: the slip surface in the fill takes -phi as in the layer.
