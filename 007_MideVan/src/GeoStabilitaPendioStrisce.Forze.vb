@@ -378,9 +378,9 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
                         Dim wps_pes As Double = dx * Aps * (gds * daz.CoefficienteTerrenoStatico + gbs * daz.CoefficienteFaldaStatico) * prof
                         m_fns(ist).PesoY += -wps_pes
                         If (daz.SismaAttivo) Then
-                            Dim hsb As Double = dx * Aps * (gds * daz.CoefficienteTerrenoSismico + gbs * daz.CoefficienteTerrenoSismico) * prof * daz.SismaKh
+                            Dim hsb As Double = dx * Aps * (gds * daz.CoefficienteTerrenoSismico + gbs * daz.CoefficienteFaldaSismico) * prof * daz.SismaKh
                             m_fns(ist).SismaX += -hsb
-                            Dim wsb As Double = dx * Aps * (gds * daz.CoefficienteTerrenoSismico + gbs * daz.CoefficienteTerrenoSismico) * prof * daz.SismaKv
+                            Dim wsb As Double = dx * Aps * (gds * daz.CoefficienteTerrenoSismico + gbs * daz.CoefficienteFaldaSismico) * prof * daz.SismaKv
                             m_fns(ist).SismaY += wsb
                             yhi_sis_mom += -hsb * yrs
                             yhi_sis_for += -hsb

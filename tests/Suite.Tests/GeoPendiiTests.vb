@@ -166,4 +166,20 @@ Public Class GeoPendiiTests
         Assert.Equal(Fs(pieno, Geo.MCalPendioEquLimite.Fellenius), Fs(vuoto, Geo.MCalPendioEquLimite.Fellenius), 6)
     End Sub
 
+    <Fact>
+    Public Sub SeismicInertiaOfTheWaterTakesTheWaterFactor()
+        ' The undrained cut all under water, Gd 0.001 and Gt 0.002: the water part's inertia takes
+        ' the water factor. Water factor 0 with kh 0.2 and water factor 1 with kh 0.1 both move
+        ' 0.0002 per unit area, so the factors agree.
+        Dim f = Function(cw As Double, kh As Double) As Double
+                    Dim p As GeoStabilitaPendioStrisce = Pendio(0, 0.5)
+                    p(0).Gd = 0.001
+                    p.SuperficiScivolamento.SuperficiLibere.AggiungiSupCircolare(New G2dPunto(-500, 500), R)
+                    p.AggiungiFalda(New GeoStabilitaPendioStrisce.DatiFalda(Poligono(3000, 0, 0, 0, -1000, -1000, -4000, -1000, -4000, -3000, 3000, -3000), True, 0.001))
+                    p.Azioni = New GeoStabilitaPendioStrisce.DatiAzioni(True, kh, 0) With {.CoefficienteFaldaSismico = cw}
+                    Return Fs(p, Geo.MCalPendioEquLimite.Fellenius)
+                End Function
+        Assert.Equal(f(1, 0.1), f(0, 0.2), 6)
+    End Sub
+
 End Class
