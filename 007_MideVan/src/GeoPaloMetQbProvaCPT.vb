@@ -257,24 +257,24 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
                 Dim sug As GeoClasseTerreno.SUGruppo = GeoClasseTerreno.GruppoDaSottogruppo(sg)
                 Dim qlm As Double = 0.0#
                 Select Case sug
-                    ' Group G/S: Infisso and Avvitato use cs, every other execution uses ca.
+                    ' Group G/S: Infisso and Avvitato use ns, every other execution uses na.
                     Case GeoClasseTerreno.SUGruppo.G, GeoClasseTerreno.SUGruppo.S
-                        ' tipologia terreno
-                        Select Case tp
-                            Case Geo.ModEsecPalo.Infisso, Geo.ModEsecPalo.Avvitato  ' infissi: a spostamento singolo
-                                qlm = qc * cs
-                            Case Else   ' a pali trivellati e natante
-                                qlm = qc * ca
-                        End Select
-                    ' Group L/H: Infisso and Avvitato use ns, every other execution uses na.
-                    ' Groups not listed keep qlm = 0.
-                    Case GeoClasseTerreno.SUGruppo.L, GeoClasseTerreno.SUGruppo.H
                         ' tipologia terreno
                         Select Case tp
                             Case Geo.ModEsecPalo.Infisso, Geo.ModEsecPalo.Avvitato  ' infissi: a spostamento singolo
                                 qlm = qc * ns
                             Case Else   ' a pali trivellati e natante
                                 qlm = qc * na
+                        End Select
+                    ' Group L/H: Infisso and Avvitato use cs, every other execution uses ca.
+                    ' Groups not listed keep qlm = 0.
+                    Case GeoClasseTerreno.SUGruppo.L, GeoClasseTerreno.SUGruppo.H
+                        ' tipologia terreno
+                        Select Case tp
+                            Case Geo.ModEsecPalo.Infisso, Geo.ModEsecPalo.Avvitato  ' infissi: a spostamento singolo
+                                qlm = qc * cs
+                            Case Else   ' a pali trivellati e natante
+                                qlm = qc * ca
                         End Select
                 End Select
                 ' valore massimo
@@ -331,19 +331,19 @@ Public NotInheritable Class GeoPaloMetQbProvaCPT
     ''' </summary>
     Private m_nd As Double
     ''' <summary>
-    ''' Used only by the CoefficientePaloTerreno type, for group G/S with non-driven execution.
+    ''' Used only by the CoefficientePaloTerreno type, for group L/H with non-driven execution.
     ''' </summary>
     Private m_cpt_ca As Double      ' valore di ca da prendere se si tratta di annullare effetti di scala e applicare 150 kPa
     ''' <summary>
-    ''' Used only by CoefficientePaloTerreno, for group G/S with Infisso or Avvitato.
+    ''' Used only by CoefficientePaloTerreno, for group L/H with Infisso or Avvitato.
     ''' </summary>
     Private m_cpt_cs As Double      ' idem cs
     ''' <summary>
-    ''' Used only by CoefficientePaloTerreno, for group L/H with non-driven execution.
+    ''' Used only by CoefficientePaloTerreno, for group G/S with non-driven execution.
     ''' </summary>
     Private m_cpt_na As Double      ' valore di ca da prendere se si tratta di NON annullare effetti di scala e massimizzare 150 kPa {0.15}
     ''' <summary>
-    ''' Used only by CoefficientePaloTerreno, for group L/H with Infisso or Avvitato.
+    ''' Used only by CoefficientePaloTerreno, for group G/S with Infisso or Avvitato.
     ''' </summary>
     Private m_cpt_ns As Double      ' idem cs {0.5}
     ' ---------------------------------------------------------

@@ -137,6 +137,23 @@ Public Class GeoPaliTests
     End Sub
 
     <Fact>
+    Public Sub CptBaseInClayTakesTheClayCoefficient()
+        ' An even CPT (qc 20) in the clay: the bored pile's base is limited to qc times the
+        ' coefficient of clays and silts for bored piles (0.4), not that of sands and gravels.
+        Dim dp As GeoDatiPalo = Dati(New PaloProva())
+        Dim cpt As New GeoProvaCPT()
+        For z As Integer = 100 To 2000 Step 100
+            cpt.AggiungiSondaggio(-z, 20, 0, 0, 0, 0)
+        Next
+        dp.ProvaCPTAggiungi(cpt)
+        Dim opz As New GeoPalo.OpzCalcolo()
+        Assert.True(dp.Calcola(opz, New ErrAscoltaEccezione()))
+        Dim qb As New GeoPaloInsMetQb() With {.MetProvaCPTAttivo = True}
+        Assert.True(GeoPalo.CalcolaPortate(dp, {qb}, New GeoPaloInsMetQs() {}, Nothing, Nothing, New GeoPaloInsMetTr() {}, opz, Nothing, New ErrAscoltaEccezione()))
+        Assert.Equal(20 * 0.4, dp.Portate.QbDati(0)(0), 9)
+    End Sub
+
+    <Fact>
     Public Sub BaseZoneOfZeroFactorsIsTheBaseAlone()
         ' Both base influence factors at 0 (the options accept 0): the zone is the base point
         ' itself, and the capacity is that of the base.
