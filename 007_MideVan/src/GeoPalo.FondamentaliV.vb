@@ -2440,7 +2440,7 @@ Public Module GeoPalo
         For k As Int32 = 0 To cqsc.Length - 1
           If cqsc(k) IsNot Nothing Then
             For j As Int32 = 0 To cqsc(k).Numero - 1
-              vst.Add(cqsc(k).PuntoX(j))
+              vst.Add(-cqsc(k).PuntoX(j))
             Next
           End If
         Next
@@ -2449,7 +2449,7 @@ Public Module GeoPalo
         For k As Int32 = 0 To cqst.Length - 1
           If cqst(k) IsNot Nothing Then
             For j As Int32 = 0 To cqst(k).Numero - 1
-              vst.Add(-cqst(k).PuntoX(j))
+              vst.Add(cqst(k).PuntoX(j))
             Next
           End If
         Next
@@ -2458,7 +2458,7 @@ Public Module GeoPalo
         For k As Int32 = 0 To caac.Length - 1
           If caac(k) IsNot Nothing Then
             For j As Int32 = 0 To caac(k).Numero - 1
-              vst.Add(caac(k).PuntoX(j))
+              vst.Add(-caac(k).PuntoX(j))
             Next
           End If
         Next
@@ -2467,7 +2467,7 @@ Public Module GeoPalo
         For k As Int32 = 0 To craat.Length - 1
           If craat(k) IsNot Nothing Then
             For j As Int32 = 0 To craat(k).Numero - 1
-              vst.Add(-craat(k).PuntoX(j))
+              vst.Add(craat(k).PuntoX(j))
             Next
           End If
         Next

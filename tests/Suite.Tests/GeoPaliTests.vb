@@ -249,6 +249,20 @@ Public Class GeoPaliTests
     End Sub
 
     <Fact>
+    Public Sub MobilisationFromTransferCurvesPutsTheEnlargementInCompression()
+        ' An annular enlargement 4 m down (Di 60, De 150, width 90) and the base, both in the clay:
+        ' the base is full at s = 0.3 * 60, the enlargement at s = 0.3 * 90, both settlements.
+        Dim dp As GeoDatiPalo = Dati(New PaloProva() With {.AacZ = 400, .AacDi = 60, .AacDe = 150})
+        Dim oc As New GeoPalo.OpzCalcolo() With {.CurMobUsaCTr = True}
+        Dim qb As New GeoPaloInsMetQb() With {.MetCoesivoAttivo = True}
+        Assert.True(dp.Calcola(oc, New ErrAscoltaEccezione()))
+        GeoPalo.CalcolaPortate(dp, {qb}, New GeoPaloInsMetQs() {}, Nothing, Nothing, New GeoPaloInsMetTr() {}, oc, Nothing, New ErrAscoltaEccezione())
+        Assert.True(dp.Portate.QaacParz(0) > 0)
+        Assert.True(GeoPalo.CalcolaCurvaDiMobilitazione(dp, {qb}, New GeoPaloInsMetQs() {}, Nothing, oc, Nothing, New ErrAscoltaEccezione()))
+        Assert.Equal(-(dp.Portate.Qbc + dp.Portate.QaacParz(0)), dp.CurvaDiMobilitazione.Curva.Valore(-0.3 * 90), 6)
+    End Sub
+
+    <Fact>
     Public Sub GhalyAnchorInDenseSandJustBelowTenDiameters()
         ' Dense sand: shallow up to 11 b, but the shallow charts stop at h/b = 10; past that they
         ' hold their h/b = 10 values, so Ra keeps growing with h³.
