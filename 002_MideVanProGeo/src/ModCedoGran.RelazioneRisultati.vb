@@ -132,7 +132,8 @@ Partial Public NotInheritable Class ModCedoGran
                 rsc.Inserisci("Ced. immediato ")
                 rsc.Inserisci(UMisConvenzioni.Tipologia.Lunghezze, ind.UMConvenzioni, oT.OpzioniSimbolo)
                 ' The check column depends on the overall flag, not on a single load case or
-                ' method. Rows read the per-case, per-method flag instead.
+                ' method. Rows take the cell on the same flag and read the per-case, per-method
+                ' flag for what it holds.
                 If m_r.VerCedImmEseguita Then
                     rsc = New RelTabCella(rsa)
                     rsc.StileCrea()
@@ -186,8 +187,8 @@ Partial Public NotInheritable Class ModCedoGran
                     Else
                         rsc.Inserisci("Errore nei dati.")
                     End If
-                    ' A check cell is added in every case; " - " fills it when no check was
-                    ' run for this case and method.
+                    ' A check cell is added whenever the header has the check column; " - "
+                    ' fills it when no check was run for this case and method.
                     If m_r.VerCedImmEseguita(j, ModMetodo.BurlandBurbidge) Then
                         rsc = New RelTabCella(rsa)
                         If Not String.IsNullOrEmpty(m_r.ErroreBur) Then
@@ -199,7 +200,7 @@ Partial Public NotInheritable Class ModCedoGran
                                 rsc.Inserisci("NO")
                             End If
                         End If
-                    Else
+                    ElseIf m_r.VerCedImmEseguita Then
                         rsc = New RelTabCella(rsa)
                         rsc.Inserisci(" - ")
                     End If
@@ -229,7 +230,7 @@ Partial Public NotInheritable Class ModCedoGran
                                     rsc.Inserisci("NO")
                                 End If
                             End If
-                        Else
+                        ElseIf m_r.VerCedLunTerEseguita Then
                             rsc = New RelTabCella(rsa)
                             rsc.Inserisci(" - ")
                         End If
@@ -260,7 +261,7 @@ Partial Public NotInheritable Class ModCedoGran
                                 rsc.Inserisci("NO")
                             End If
                         End If
-                    Else
+                    ElseIf m_r.VerCedImmEseguita Then
                         rsc = New RelTabCella(rsa)
                         rsc.Inserisci(" - ")
                     End If
@@ -289,7 +290,7 @@ Partial Public NotInheritable Class ModCedoGran
                                     rsc.Inserisci("NO")
                                 End If
                             End If
-                        Else
+                        ElseIf m_r.VerCedLunTerEseguita Then
                             rsc = New RelTabCella(rsa)
                             rsc.Inserisci(" - ")
                         End If
@@ -320,7 +321,7 @@ Partial Public NotInheritable Class ModCedoGran
                                 rsc.Inserisci("NO")
                             End If
                         End If
-                    Else
+                    ElseIf m_r.VerCedImmEseguita Then
                         rsc = New RelTabCella(rsa)
                         rsc.Inserisci(" - ")
                     End If
@@ -334,8 +335,8 @@ Partial Public NotInheritable Class ModCedoGran
                         Else
                             rsc.Inserisci("Errore nei dati.")
                         End If
-                        ' Uses the overall flag, the same one the header uses, rather than the
-                        ' per-case flag the other methods use.
+                        ' Uses the overall flag alone, the same one the header uses: this method
+                        ' runs no deferred check of its own.
                         If m_r.VerCedLunTerEseguita Then
                             rsc = New RelTabCella(rsa)
                             rsc.Inserisci(" - ")
