@@ -1777,11 +1777,12 @@ Public Class EstCtrNaviGeo
             '
             ' Lancio tutti i task
             For index As Integer = 0 To m_fif.Count - 1
+                Dim i_f As Integer = index ' each task keeps its own file (the loop variable moves on)
                 Dim act As Action = Sub()
                                         ' Each report is paired with its list index because tasks
                                         ' finish in any order. The index, not the position in the
                                         ' collection, identifies the file.
-                                        Dim rel As Tuple(Of Integer, RelRelazione) = Tuple.Create(index, m_fif(index).CreaRelazione(m_indrel, False, ies))
+                                        Dim rel As Tuple(Of Integer, RelRelazione) = Tuple.Create(i_f, m_fif(i_f).CreaRelazione(m_indrel, False, ies))
 
                                         relcol1.Add(rel)
                                     End Sub
@@ -1789,8 +1790,9 @@ Public Class EstCtrNaviGeo
             Next
 
             For index As Integer = 0 To m_fcg.Count - 1
+                Dim i_f As Integer = index
                 Dim act As Action = Sub()
-                                        Dim rel As Tuple(Of Integer, RelRelazione) = Tuple.Create(index, m_fcg(index).CreaRelazione(m_indrel, False, ies))
+                                        Dim rel As Tuple(Of Integer, RelRelazione) = Tuple.Create(i_f, m_fcg(i_f).CreaRelazione(m_indrel, False, ies))
 
                                         relcol2.Add(rel)
                                     End Sub
