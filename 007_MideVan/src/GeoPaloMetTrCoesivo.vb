@@ -209,7 +209,7 @@
                 Else
                     par.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
-                c.Inserisci(UMisGrandezza.AngoloPiano, rel.UMSistema, unop.OpzioniSimbolo)
+                c.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, unop.OpzioniSimbolo)
                 For i As Integer = 0 To dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).CuNumero - 1
                     r = New RelTabRiga(tb)
                     c = New RelTabCella(r)

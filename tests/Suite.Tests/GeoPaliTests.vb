@@ -378,6 +378,37 @@ Public Class GeoPaliTests
         Assert.True(n > 0)
     End Sub
 
+    <Fact>
+    Public Sub CohesiveLateralReportHeadsTheSuColumnWithAPressureUnit()
+        ' The Dati clay with two undrained strengths (0.5 and 0.6): the cohesive lateral method
+        ' reports them in a table headed with the pressure unit that the pl values after it carry.
+        Dim st As New GeoStrPiana2d()
+        st.StrAggiungi("argilla", 0, 0, 0.002, 2000)
+        st(0).Terra.SuNumero = 2
+        st(0).Terra.Su(0) = 0.5 : st(0).Terra.Su(1) = 0.6
+        st(0).Terra.ClasseTerreno = New GeoClasseTerreno(GeoClasseTerreno.SUSottoGruppo.CL)
+        Dim dp As New GeoDatiPalo(New PaloProva(), st)
+        Dim opz As New GeoPalo.OpzCalcolo()
+        Assert.True(dp.Calcola(opz, New ErrAscoltaEccezione()))
+        Dim rel As New RelEInsElementi()
+        GeoPalo.CalcolaPortate(dp, New GeoPaloInsMetQb() {}, New GeoPaloInsMetQs() {}, Nothing, Nothing, {New GeoPaloInsMetTr() With {.MetCoesivoAttivo = True}}, opz, New GeoPalo.OpzRelazione(rel), New ErrAscoltaEccezione())
+        Dim n As Integer = 0
+        For i As Integer = 0 To rel.Numero - 2
+            Dim t As RelETabella = TryCast(rel(i), RelETabella)
+            If t Is Nothing Then Continue For
+            Dim p As RelEParagrafo = DirectCast(rel(i + 1), RelEParagrafo)
+            Dim u As String = ""
+            For k As Integer = 0 To p.NumeroInlinea - 1
+                u &= DirectCast(p.Leggi(k), RelTesto).Stringa
+            Next
+            u = u.Substring(u.LastIndexOf(" "c) + 1).TrimEnd("."c)
+            Assert.Equal(3, t.NumeroRighe)
+            Assert.EndsWith(u, Testo(t.LeggiInd(0).Leggi(0)))
+            n += 1
+        Next
+        Assert.True(n > 0)
+    End Sub
+
     ''' <summary>The texts a report writes in the Greek font (Symbol), in order.</summary>
     Private Shared Function Greci(el As Object) As List(Of String)
         Dim r As New List(Of String)
