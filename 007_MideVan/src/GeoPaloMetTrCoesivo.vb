@@ -202,12 +202,12 @@
                 Dim c As RelTabCella = New RelTabCella(r)
                 c.StileCrea()
                 c.Stile.SfoColore = Drawing.Color.LightGray
-                par.Inserisci("s")
-                par.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
+                c.Inserisci("s")
+                c.Inserisci("u", RelStileTes.RelPosTesto.Pedice)
                 If fsic.UsaFsTerreno Then
-                    par.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
+                    c.Inserisci("d", RelStileTes.RelPosTesto.Pedice)
                 Else
-                    par.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
+                    c.Inserisci("k", RelStileTes.RelPosTesto.Pedice)
                 End If
                 c.Inserisci(UMisConvenzioni.Tipologia.Tensioni, rel.UMConvenzioni, unop.OpzioniSimbolo)
                 For i As Integer = 0 To dp.Portate.TrDati(dp.QcStratoInd(iqc), ida).CuNumero - 1

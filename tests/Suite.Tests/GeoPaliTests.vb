@@ -381,7 +381,7 @@ Public Class GeoPaliTests
     <Fact>
     Public Sub CohesiveLateralReportHeadsTheSuColumnWithAPressureUnit()
         ' The Dati clay with two undrained strengths (0.5 and 0.6): the cohesive lateral method
-        ' reports them in a table headed with the pressure unit that the pl values after it carry.
+        ' reports them in a table headed su,k with the pressure unit that the pl values after it carry.
         Dim st As New GeoStrPiana2d()
         st.StrAggiungi("argilla", 0, 0, 0.002, 2000)
         st(0).Terra.SuNumero = 2
@@ -403,7 +403,7 @@ Public Class GeoPaliTests
             Next
             u = u.Substring(u.LastIndexOf(" "c) + 1).TrimEnd("."c)
             Assert.Equal(3, t.NumeroRighe)
-            Assert.EndsWith(u, Testo(t.LeggiInd(0).Leggi(0)))
+            Assert.Equal("suk" & u, Testo(t.LeggiInd(0).Leggi(0)))
             n += 1
         Next
         Assert.True(n > 0)
