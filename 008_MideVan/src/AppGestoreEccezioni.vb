@@ -168,8 +168,8 @@ Public Class AppGestoreEccezioni
 
   Private Sub OnUnhandledException(sender As Object, e As UnhandledExceptionEventArgs)
     Dim ecc As Exception = CType(e.ExceptionObject, Exception)
-    Dim d As New SegnalaEccezioneDelegate(AddressOf SegnalaEccezione)
-    d.BeginInvoke(ecc, AddressOf SegnalaEccezioneCallBack, Nothing)
+    ' The runtime ends the process when this handler returns, so the report is made before that.
+    SegnalaEccezione(ecc)
     Trace.WriteLine("Si è verificato un errore non gestito - " & ecc.Message)
   End Sub
 

@@ -362,6 +362,24 @@ Public Class CoreControlsTests
             Dim testo As String = File.ReadAllText(f)
             Assert.Contains("Exception class:   System.InvalidOperationException", testo)
             Assert.Contains("Indice fuori dai limiti", testo)
+
+            ' An error on another thread: the process ends when the handler returns, so the handler
+            ' waits for the report and returns only once it is saved.
+            Dim gestore As Reflection.MethodInfo = GetType(AppGestoreEccezioni).GetMethod("OnUnhandledException", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim filo As New Thread(Sub() gestore.Invoke(ge, {Nothing, New UnhandledExceptionEventArgs(New InvalidOperationException("Calcolo interrotto"), True)}))
+            filo.Start()
+            Dim primo As FrmSegnalazioneErrori = frm
+            frm = Nothing
+            For i As Integer = 1 To 200
+                frm = Application.OpenForms.OfType(Of FrmSegnalazioneErrori)().FirstOrDefault(Function(x) x IsNot primo)
+                If frm IsNot Nothing Then Exit For
+                Thread.Sleep(25)
+            Next
+            Assert.NotNull(frm)
+            Assert.True(filo.IsAlive)
+            frm.Invoke(Sub() Trova(Of Button)(frm, "c_but_esegui").PerformClick())
+            Assert.True(filo.Join(5000))
+            Assert.Contains("Calcolo interrotto", File.ReadAllText(f))
         Finally
             ge.DisattivaGestione()
         End Try
