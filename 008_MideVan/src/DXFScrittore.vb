@@ -1262,7 +1262,7 @@ Friend Class DXFScrittore
         ScriviParametroStr(27, "1.0")
         ScriviParametroStr(37, "0.0")
         ScriviParametroStr(76, "0")
-        ScriviParametroHex(330, m_h_ms)
+        ScriviParametroHex(330, m_h_ps)
         '
         ScriviParametroStr(0, "LAYOUT")
         ScriviParametroHex(5, m_h_lay2)
@@ -1333,7 +1333,7 @@ Friend Class DXFScrittore
         ScriviParametroStr(27, "1.0")
         ScriviParametroStr(37, "0.0")
         ScriviParametroStr(76, "0")
-        ScriviParametroHex(330, m_h_ps)
+        ScriviParametroHex(330, m_h_ps0)
         '
         ScriviParametroStr(0, "LAYOUT")
         ScriviParametroHex(5, m_h_laym)
