@@ -224,7 +224,7 @@ Partial Public Class CtrGriStringhe
           types(6) = GetType(Boolean)
           ps(6) = r.UsaColoriCelle
           types(7) = GetType(Color)
-          ps(7) = r.ColSfondoCelle
+          ps(7) = r.ColTestoCelle
           types(8) = GetType(Color)
           ps(8) = r.ColSfondoCelle
 

@@ -134,6 +134,17 @@ Public Class CoreControlsTests
     End Sub
 
     <Fact>
+    Public Sub GridRowKeepsItsCellColoursInDesignerCode()
+        ' The designer writes a row as a call to its constructor; the row built from it is the same.
+        Dim riga As New CtrGriStringhe.TabRiga("Carichi", "", Color.Black, Color.White, 20, False, True, Color.Blue, Color.Yellow)
+        Dim d = DirectCast(ComponentModel.TypeDescriptor.GetConverter(riga).ConvertTo(riga, GetType(ComponentModel.Design.Serialization.InstanceDescriptor)), ComponentModel.Design.Serialization.InstanceDescriptor)
+        Dim copia As CtrGriStringhe.TabRiga = DirectCast(d.Invoke(), CtrGriStringhe.TabRiga)
+        Assert.True(copia.UsaColoriCelle)
+        Assert.Equal(Color.Blue, copia.ColTestoCelle)
+        Assert.Equal(Color.Yellow, copia.ColSfondoCelle)
+    End Sub
+
+    <Fact>
     Public Sub GridPastesSpreadsheetRowsIntoItsColumns()
         Dim gri As New CtrGriStringhe With {.Size = New Size(400, 200)}
         Using frm As Form = Ospita(gri)
