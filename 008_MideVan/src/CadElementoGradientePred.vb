@@ -855,11 +855,11 @@ Friend NotInheritable Class CadEleMagliaTri
 		' p
 		If Not Object.Equals(m_p, ele.m_p) Then Return False
 		' i
-		If Not Object.Equals(m_i, ele.m_i) Then Return False
+		If Not m_i.SequenceEqual(ele.m_i) Then Return False
 		' ct
-		If Not Object.Equals(m_ct, ele.m_ct) Then Return False
+		If Not m_ct.Select(Function(c) c.ToArgb).SequenceEqual(ele.m_ct.Select(Function(c) c.ToArgb)) Then Return False
 		' cv
-		If Not Object.Equals(m_cv, ele.m_cv) Then Return False
+		If Not m_cv.SequenceEqual(ele.m_cv) Then Return False
 		' uguali
 		Return True
 	End Function

@@ -60,6 +60,15 @@ Public Class CoreCadTests
     End Sub
 
     <Fact>
+    Public Sub MeshEqualsItsCopy()
+        ' A coloured triangle mesh as ICadBlocco.AggiungiMagliaTri makes it; its copy is equal to it.
+        Dim tipo As Type = GetType(CadElemento).Assembly.GetType("MideVan.CadEleMagliaTri")
+        Dim maglia As CadElemento = DirectCast(Activator.CreateInstance(tipo, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing,
+            New Object() {New G2dPunto() {New G2dPunto(0, 0), New G2dPunto(10, 0), New G2dPunto(0, 10)}, New Integer() {0, 1, 2}, New Color() {Color.Red}, New Double() {1.0, 2.0, 3.0}, "tensioni"}, Nothing), CadElemento)
+        Assert.True(maglia.Equals(maglia.Clone()))
+    End Sub
+
+    <Fact>
     Public Sub ViewFitsPansAndZoomsAboutAPoint()
         ' The view of CtrMiniCad maps sheet units to the drawer; its drawing is not needed to place it.
         Dim v As New CadVista(Nothing)
