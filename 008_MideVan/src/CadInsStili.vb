@@ -977,7 +977,7 @@ Imports System.Runtime.Serialization
     ''' <summary>
     ''' Must run while the old styles are still in the lists; afterwards they cannot be reached for
     ''' unsubscribing. ori is the container whose handler is removed: Me, or for a clone the
-    ''' original, whose handler the cloned styles carry over.
+    ''' original (cloned styles start with no handler, so nothing is left to remove).
     ''' </summary>
     Private Sub ScollegaEventi(ByVal ori As CadInsStili)
         For Each t As CadStileTratto In m_str

@@ -178,6 +178,16 @@ Public MustInherit Class CadStile
   End Function
 
   ''' <summary>
+  ''' Every Clone starts from this copy. It takes no StileCambiato handler of the original, so the
+  ''' original's listeners hear nothing of the copy's changes.
+  ''' </summary>
+  Protected Shadows Function MemberwiseClone() As Object
+    Dim st As CadStile = DirectCast(MyBase.MemberwiseClone(), CadStile)
+    st.StileCambiatoEvent = Nothing
+    Return st
+  End Function
+
+  ''' <summary>
   ''' Two styles compare equal when Visibile and Protetto match. Name, index, DimensioniStile and
   ''' concrete type are not compared.
   ''' </summary>

@@ -69,6 +69,22 @@ Public Class CoreCadTests
     End Sub
 
     <Fact>
+    Public Sub StyleCopyReportsNothingToTheOriginalSet()
+        ' A drawing's style set, as CadDisegno makes it; a style copied out of it and changed leaves
+        ' the set silent, while a change of the style in the set is reported.
+        Dim stili As Object = Activator.CreateInstance(GetType(CadInsStili), True)
+        Dim cambiati As New List(Of Integer)
+        AddHandler DirectCast(stili, ICadStili).StileModificato, Sub(s, e) cambiati.Add(e.Indice)
+        Const nascosti As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim copia As CadStileImmagine = DirectCast(GetType(CadInsStili).GetMethod("ClonaStileImmagine", nascosti).Invoke(stili, {0}), CadStileImmagine)
+        copia.DisegnaBordo = False
+        Assert.Empty(cambiati)
+        Dim originale As CadStileImmagine = DirectCast(GetType(CadInsStili).GetProperty("StileImmagine", nascosti, Nothing, GetType(CadStileImmagine), {GetType(Integer)}, Nothing).GetValue(stili, {0}), CadStileImmagine)
+        originale.DisegnaBordo = False
+        Assert.Equal({0}, cambiati)
+    End Sub
+
+    <Fact>
     Public Sub ViewFitsPansAndZoomsAboutAPoint()
         ' The view of CtrMiniCad maps sheet units to the drawer; its drawing is not needed to place it.
         Dim v As New CadVista(Nothing)
