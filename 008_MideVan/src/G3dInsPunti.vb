@@ -501,7 +501,7 @@ Partial Public NotInheritable Class G3dInsPunti
     End Sub
 
     Public Sub OrdinaXCresYDecr()
-        Buffer.Ordina(New G3dPunto.ConfrontaPerXDecrYDecrZDecr)
+        Buffer.Ordina(Function(a As G3dPunto, b As G3dPunto) If(a.x <> b.x, a.x.CompareTo(b.x), b.y.CompareTo(a.y)))
     End Sub
 
     Public Sub Trasla(ByVal v As MideVan.G3dVettore) Implements MideVan.IG3dFigura.Trasla

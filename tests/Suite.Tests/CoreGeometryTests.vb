@@ -263,4 +263,12 @@ Public Class CoreGeometryTests
         Assert.Equal(1.0, pl.Distanza(New G3dPunto(4, 4, 1)), 12)
     End Sub
 
+    <Fact>
+    Public Sub SpacePointSetSortsXUpAndYDown()
+        Dim ins As New G3dInsPunti({New G3dPunto(2, 2, 0), New G3dPunto(1, 1, 0), New G3dPunto(2, 5, 0), New G3dPunto(1, 3, 0)})
+        ins.OrdinaXCresYDecr()
+        Assert.Equal({1.0, 1.0, 2.0, 2.0}, Enumerable.Range(0, 4).Select(Function(i) ins(i).x))
+        Assert.Equal({3.0, 1.0, 5.0, 2.0}, Enumerable.Range(0, 4).Select(Function(i) ins(i).y))
+    End Sub
+
 End Class
