@@ -40,7 +40,7 @@ Public Module WGdi
 
 		Public Shared ReadOnly Property FigurePredTestoPred() As UnitaMisura
 			Get
-				Return New UnitaMisura(UMDisegno.Millimetri, UMDisegno.Millimetri)
+				Return New UnitaMisura(UMDisegno.Predefinita, UMDisegno.Predefinita)
 			End Get
 		End Property
 

@@ -113,6 +113,9 @@ Public Class CoreCadTests
 
     <Fact>
     Public Sub DrawerPaintsInMillimetresWithTheYAxisUp()
+        ' The default-unit preset leaves the units of the Graphics as they are.
+        Assert.Equal(WGdi.UMDisegno.Predefinita, WGdi.UnitaMisura.FigurePredTestoPred.Coordinate)
+        Assert.Equal(WGdi.UMDisegno.Predefinita, WGdi.UnitaMisura.FigurePredTestoPred.Testo)
         Using bmp As New Bitmap(200, 100), g As Graphics = Graphics.FromImage(bmp)
             g.Clear(Color.White)
             Dim mm As Double = g.DpiX / 25.4
