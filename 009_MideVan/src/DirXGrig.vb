@@ -393,6 +393,7 @@ End Class
             ' components count as equal and do not force a rebuild.
             If m_c0.ToArgb <> value.ToArgb Then
                 m_c0 = value
+                m_ab = m_c0.A <> 255 OrElse m_c1.A <> 255 OrElse m_c2.A <> 255 OrElse m_c3.A <> 255
                 ArrayElimina()
             End If
         End Set
@@ -405,6 +406,7 @@ End Class
         Set(ByVal value As Color)
             If m_c1.ToArgb <> value.ToArgb Then
                 m_c1 = value
+                m_ab = m_c0.A <> 255 OrElse m_c1.A <> 255 OrElse m_c2.A <> 255 OrElse m_c3.A <> 255
                 ArrayElimina()
             End If
         End Set
@@ -417,6 +419,7 @@ End Class
         Set(ByVal value As Color)
             If m_c2.ToArgb <> value.ToArgb Then
                 m_c2 = value
+                m_ab = m_c0.A <> 255 OrElse m_c1.A <> 255 OrElse m_c2.A <> 255 OrElse m_c3.A <> 255
                 ArrayElimina()
             End If
         End Set
@@ -429,6 +432,7 @@ End Class
         Set(ByVal value As Color)
             If m_c3.ToArgb <> value.ToArgb Then
                 m_c3 = value
+                m_ab = m_c0.A <> 255 OrElse m_c1.A <> 255 OrElse m_c2.A <> 255 OrElse m_c3.A <> 255
                 ArrayElimina()
             End If
         End Set

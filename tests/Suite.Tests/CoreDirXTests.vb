@@ -123,4 +123,50 @@ Public Class CoreDirXTests
         Vicino(New Vector3(0, 0, 1), v)
     End Sub
 
+    ''' <summary>An element of the program's own that draws a coloured grid and notes whether it blends.</summary>
+    Private NotInheritable Class ElementoGriglia
+        Inherits DirXElemento
+        Public ReadOnly Griglia As New DirXGrigliaQuadColore(New G3dPunto(-1, -1, 0), New G3dPunto(1, -1, 0), New G3dPunto(1, 1, 0), New G3dPunto(-1, 1, 0), 1, 1, Color.Gray)
+        Public Fonde As Boolean
+        Protected Overrides ReadOnly Property EleHaLimiti As Boolean
+            Get
+                Return False
+            End Get
+        End Property
+        Protected Overrides Sub EleTrasforma(tr As G3dTrasf)
+        End Sub
+        Protected Overrides Sub EleDisegna(dis As DirXDisegnatore, ris As DirXRisorse, opzd As DirX.OpzDisegno)
+            Griglia.Disegna(dis, opzd)
+            Fonde = dis.Device.RenderState.AlphaBlendEnable
+        End Sub
+        Protected Overrides Function EleIntersecaRaggio(dis As DirXDisegnatore, opzd As DirX.OpzDisegno, pr As Vector3, vr As Vector3, ByRef pi As Vector3) As Boolean
+            Return False
+        End Function
+        Public Overrides Sub SferaCircoscritta(dis As DirXDisegnatore, opzd As DirX.OpzDisegno, ByRef c As Vector3, ByRef r As Single)
+            r = 1
+        End Sub
+        Public Overrides Function Clone() As DirXElemento
+            Return Me
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub ColourGridBlendsOnlyWhileACornerIsSeeThrough()
+        Dim dx As New CtrMiniDirX With {.Size = New Size(100, 100)}
+        Using frm As New Form With {.ClientSize = New Size(100, 100)}
+            frm.Controls.Add(dx)
+            frm.Show()
+            Dim ele As New ElementoGriglia
+            dx.DXScena.Elementi.Aggiungi(ele)
+            ' A corner given half transparent after the grid is made blends, and opaque again it does not.
+            ele.Griglia.C2 = Color.FromArgb(128, Color.Blue)
+            dx.DXCreaBitmap(20, 20).Dispose()
+            Assert.True(ele.Fonde)
+            ele.Griglia.C2 = Color.Gray
+            dx.DXCreaBitmap(20, 20).Dispose()
+            Assert.False(ele.Fonde)
+            frm.Close()
+        End Using
+    End Sub
+
 End Class
