@@ -14,7 +14,9 @@ Public NotInheritable Class DirXLuceConica
   Private m_ild As Integer
 
   Public Sub New()
-    Me.New(G3dPunto.Zero, G3dVettore.VersoreJy, Drawing.Color.White, 0, 0, 0.2F, 10000)
+    ' Default: white light at the origin along y, with only quadratic attenuation 0.2 and range
+    ' 10000 as the point light, full within pi/8 of the axis and none beyond pi/4.
+    Me.New(G3dPunto.Zero, G3dVettore.VersoreJy, Drawing.Color.White, 0, 0, 0.2F, 10000, Math.PI / 8, Math.PI / 4)
   End Sub
 
   ''' <summary>

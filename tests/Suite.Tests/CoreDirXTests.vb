@@ -123,6 +123,18 @@ Public Class CoreDirXTests
         Vicino(New Vector3(0, 0, 1), v)
     End Sub
 
+    <Fact>
+    Public Sub DefaultSpotLightReachesAsFarAsTheDefaultPointLight()
+        Dim pun As New DirXLucePuntuale, con As New DirXLuceConica
+        Assert.Equal(pun.Raggio, con.Raggio)
+        Assert.Equal(pun.AttenuazioneCost, con.AttenuazioneCost)
+        Assert.Equal(pun.AttenuazioneLin, con.AttenuazioneLin)
+        Assert.Equal(pun.AttenuazioneQuad, con.AttenuazioneQuad)
+        ' Direct3D takes cone angles with 0 <= inner <= outer <= pi.
+        Assert.InRange(con.AngoloInterno, 0.0, con.AngoloEsterno)
+        Assert.InRange(con.AngoloEsterno, con.AngoloInterno, Math.PI)
+    End Sub
+
     ''' <summary>An element of the program's own that draws a coloured grid and notes whether it blends.</summary>
     Private NotInheritable Class ElementoGriglia
         Inherits DirXElemento
