@@ -279,12 +279,12 @@ Partial Public Class FormCasi
                 CtrAggiornaCond()
                 m_DisattivaEvento = False
             Case MideVan.CtrGriBarre.GriZona.Griglia
-                ' Only the first bar found at the clicked cell is used. An empty cell clears the
-                ' case selection.
+                ' The bars are added step by step, not in case order, so the case is the one at
+                ' the clicked row of the clicked step. An empty cell clears the case selection.
                 Dim ivet() As Integer = c_bar.GriCercaBarre(e.IRig, e.ICol)
                 m_DisattivaEvento = True
                 If ivet.Length > 0 Then
-                    c_cas.GriAttivaRiga(ivet(0))
+                    c_cas.GriAttivaRiga(g_db.cs3_indice_step_(e.ICol, e.IRig))
                     c_rb_cas.Checked = True
                     c_step.Enabled = c_rb_step.Checked
                     c_step_pre.Enabled = c_rb_step.Checked
@@ -294,7 +294,7 @@ Partial Public Class FormCasi
                     c_caso_suc.Enabled = c_rb_cas.Checked
                     ' The + 1 skips the leading combo entry that does not stand for a case (see
                     ' CtrAggiorna).
-                    c_caso.SelectedIndex = ivet(0) + 1
+                    c_caso.SelectedIndex = g_db.cs3_indice_step_(e.ICol, e.IRig) + 1
                     CtrDisegnaCad(True)
                 Else
                     c_cas.GriAttivaNulla()
