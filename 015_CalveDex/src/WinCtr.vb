@@ -1267,6 +1267,8 @@ Module WinCtr
             Case TipoSollecitazione.DefZ
                 If dbver Then
                     'non implementato
+                Else
+                    val = db.so2_Dz(pdia, ppro)
                 End If
                 tes = String.Format("{0:N2}", val * 10)
                 ves = String.Format("{0:N4}", val * 10)

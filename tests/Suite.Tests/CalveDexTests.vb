@@ -916,4 +916,23 @@ Public Class CalveDexTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The value shown when the mouse rests on a point of a stored deflection diagram (not in the
+    ''' verification mode): the stored deflection, written ten times over (cm to mm), for the z
+    ''' deflection as for the y one.
+    ''' </summary>
+    <Fact>
+    Public Sub DiagramPointInfoShowsTheStoredDeflections()
+        Programma(Radice())
+        g_db.so2_Dy(0, 3) = 0.125 : g_db.so2_Dz(0, 3) = 0.25
+        Dim valori As Reflection.MethodInfo = GetType(WinCtr).GetMethod("visualizza_info_diagramma_valori_soll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        For Each t As TipoSollecitazione In {TipoSollecitazione.DefY, TipoSollecitazione.DefZ}
+            Dim a As Object() = {g_db, t, 0, 3, False, 0.0, "", ""}
+            Dim atteso As Double = If(t = TipoSollecitazione.DefY, 0.125, 0.25)
+            valori.Invoke(Nothing, a)
+            Assert.Equal(atteso, CDbl(a(5)))
+            Assert.Equal(String.Format("{0:N2}", atteso * 10), a(6))
+        Next
+    End Sub
+
 End Class
