@@ -134,9 +134,11 @@ Partial Module Relazione
       cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_nrobrc(i).ToString)
       cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_diamet(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
       cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_passo(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_int_nrobrc(i).ToString)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_int_diamet(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
-      cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_int_passo(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+      If db.co3_presente_ And db.st2_int_ded = 1 Then
+        cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_int_nrobrc(i).ToString)
+        cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_int_diamet(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+        cl = New MideVan.RelTabCella(rg) : cl.Inserisci(db.st2_int_passo(i), MideVan.UMisConvenzioni.Tipologia.Lunghezze, umcon, optxt.OpzioniNumero)
+      End If
     Next i
 
     ' The table is always written. The drawing is added only when rel_par_b12_ returns True.
