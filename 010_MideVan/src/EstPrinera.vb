@@ -238,10 +238,10 @@ Public Module EstPrinera
         If LeggiParametriLavoro("coeff_winkler", param, dirlav, titprg, messaggi) Then
             Select Case param
                 Case "daN8cm3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoefficientiDiWinkler) = 0
-                Case "daN8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 3
-                Case "N8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 2
+                Case "daN8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoefficientiDiWinkler) = 3
+                Case "N8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoefficientiDiWinkler) = 2
                 Case "kN8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoefficientiDiWinkler) = 1
-                Case "kgf8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume) = 5
+                Case "kgf8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoefficientiDiWinkler) = 5
                 Case "tf8m3" : con.IndiceTipologia(UMisConvenzioni.Tipologia.CoefficientiDiWinkler) = 4
             End Select
         End If

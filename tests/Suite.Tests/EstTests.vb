@@ -97,6 +97,7 @@ Public Class EstTests
     <Fact>
     Public Sub StartReadsFoldersAndGlobalParameters()
         Dim root As String = Radice()
+        File.WriteAllText(Path.Combine(root, "lavori/lav001/parametrilavoro"), "daN8m3 [coeff_winkler]" & vbCrLf)
         Dim dp As EstDatiProgramma = Programma("|diroot=" & root & "|", Est.LivelloProtezione.Nessuno)
         Using r As New Risposte()
             Assert.True(dp.AvvioProgramma())
@@ -104,6 +105,9 @@ Public Class EstTests
         Assert.Equal(root & "/lavori/lav001", dp.DirLavoro.Replace("\", "/"))
         Assert.Equal("lav001", dp.NomeLavoro)
         Assert.False(dp.DemoAttiva)
+        ' The job's units: only the Winkler coefficients change, the specific weights keep theirs.
+        Assert.Equal(3, dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.CoefficientiDiWinkler))
+        Assert.Equal(0, dp.UnitaMisura.IndiceTipologia(UMisConvenzioni.Tipologia.PesiDiVolume))
         ' The global parameters come from their defaults and are written to custom/pv_carpe.xml.
         Assert.NotNull(dp(0))
         Assert.True(File.Exists(Path.Combine(root, "custom", "pv_carpe.xml")))
