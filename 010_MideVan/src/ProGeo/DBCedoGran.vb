@@ -157,7 +157,7 @@ Public NotInheritable Class DBCedoGran
         AppMod.ModelSalvaXML(m_mod, fb, s_nome, dp.Release, infprogetto, m_du)
 
         ' Salva la relazione da CalcMetre
-        Dim fnrdx As String = fr.Substring(0, fr.Length - 4) + "txt"
+        Dim fnrdx As String = fr.Substring(0, fr.Length - 3) + "txt"
         ' The second argument asks CreaRelazione for the variant written as plain text.
         rel = m_mod.CreaRelazione(rind, True)
         App.RelGeneraTxt(rel, fnrdx, False)
