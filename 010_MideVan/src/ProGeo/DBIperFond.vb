@@ -119,9 +119,9 @@ Namespace ProGeo
             RelGeneraRtf(rel, fr, False)
             ModelSalvaXML(Me.m_mod, fx, s_nome, dp.Release, ast, Me.m_du)
 
-            ' The text report's name is fr with its last four characters removed and "txt"
-            ' appended. fr must have at least four characters, or Substring throws.
-            Dim ftxtRis As String = fr.Substring(0, fr.Length - 4) & "txt"
+            ' The text report's name is fr with its last three characters ("rtf") replaced by "txt".
+            ' fr must have at least three characters, or Substring throws.
+            Dim ftxtRis As String = fr.Substring(0, fr.Length - 3) & "txt"
             rel = Me.m_mod.CreaRelazione(r, True)
             RelGeneraTxt(rel, ftxtRis, False)
         End Sub

@@ -169,9 +169,9 @@ Namespace ProGeo
             '--------------------------------
 
             Dim nft As String
-            ' The last four characters are replaced. For example, "rel.rtf" becomes "rel.txt". A
-            ' name shorter than four characters makes Substring throw.
-            nft = nfin.Substring(0, nfin.Length - 4) & "txt"
+            ' The last three characters are replaced. For example, "rel.rtf" becomes "rel.txt". A
+            ' name shorter than three characters makes Substring throw.
+            nft = nfin.Substring(0, nfin.Length - 3) & "txt"
 
             ' The same report options are reused; the second argument asks for the calculation
             ' report written as plain text.
