@@ -605,8 +605,18 @@ Namespace ProGeo
                         Return False
                     End If
 
+                    '*** Cerca i gusci specificati
+                    Dim ingus(Me.m_du.OriDWGusciId.Length - 1) As Integer
+                    For i As Integer = 0 To ingus.Length - 1
+                        ingus(i) = EstPLeggi3D.AltelinCercaGuscioDaNome(Me.m_du.OriDWGusciId(i), lst)
+                        If ingus(i) < 0 Then
+                            eer.Errore("Nessun guscio ha l'ID specificato.", LivelloErrore.Normale)
+                            Me.m_mod.Dati.ControllaOgniDatoInserito = True
+                            Return False
+                        End If
+                    Next
                     '*** Importazione delle sollecitazioni
-                    If Not ImportaDaPrineraGusciSollecitazioni(Me.m_du.OriDWGusciId, lst, dp, opzd, eer) Then
+                    If Not ImportaDaPrineraGusciSollecitazioni(ingus, lst, dp, opzd, eer) Then
                         Me.m_mod.Dati.ControllaOgniDatoInserito = True
                         Return False
                     End If
