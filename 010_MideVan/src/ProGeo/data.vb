@@ -610,7 +610,7 @@ Namespace ProGeo
 
                 'Carica le reazioni vincolari
                 rea = New p_leggi3D.LegRea
-                rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
+                rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), ierr)
                 If ierr = 0 Then
                     ' lst_cas holds 0-based indices, so +1 reports the 1-based case number.
                     eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
