@@ -679,7 +679,7 @@ Namespace ProGeo
 
                     'Carica le reazioni vincolari
                     rea = New p_leggi3D.LegRea
-                    rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
+                    rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), ierr)
                     If ierr = 0 Then
                         eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
                         Return False
@@ -721,7 +721,7 @@ Namespace ProGeo
 
                 'Carica le reazioni vincolari
                 rea = New p_leggi3D.LegRea
-                rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
+                rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), ierr)
                 If ierr = 0 Then
                     eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
                     Return False
@@ -761,7 +761,7 @@ Namespace ProGeo
 
                 'Carica le reazioni vincolari
                 rea = New p_leggi3D.LegRea
-                rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), 1)
+                rea.e(dp.DirLavoro, 1, casDW.nomcas_cas(lst_cas(it)), ierr)
                 If ierr = 0 Then
                     eer.Errore(String.Format("Impossibile leggere le reazioni vincolari di PrineraWin (caso {0}).", lst_cas(it) + 1), Err.LivelloErrore.Critico)
                     Return False
