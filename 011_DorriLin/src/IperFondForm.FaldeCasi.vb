@@ -106,18 +106,19 @@ Partial Public Class IperFondForm
         m_db.Modello.Dati.FalNumero = e.NumRig
 
         ' Double.Parse follows the current culture, so pasted numbers must use its decimal
-        ' separator. Any text in columns 3 and 4 other than "Si", compared without regard to case,
-        ' is stored as False. This includes an empty cell.
+        ' separator. Columns 3 and 4 are read as pasted, since Matrice holds their list index: any
+        ' text other than "Si", compared without regard to case, is stored as False. This includes
+        ' an empty cell.
         For i As Integer = 0 To e.NumRig - 1
             m_db.Modello.Dati.FalZ0(i) = Double.Parse(e.Matrice(i, 0))
             m_db.Modello.Dati.FalZ1(i) = Double.Parse(e.Matrice(i, 1))
             m_db.Modello.Dati.FalGw(i) = Double.Parse(e.Matrice(i, 2))
-            If String.Compare(e.Matrice(i, 3), "Si", True) = 0 Then
+            If String.Compare(e.MatriceOriginale(i, 3), "Si", True) = 0 Then
                 m_db.Modello.Dati.FalAttiva(i) = True
             Else
                 m_db.Modello.Dati.FalAttiva(i) = False
             End If
-            If String.Compare(e.Matrice(i, 4), "Si", True) = 0 Then
+            If String.Compare(e.MatriceOriginale(i, 4), "Si", True) = 0 Then
                 m_db.Modello.Dati.FalUsaZp(i) = True
             Else
                 m_db.Modello.Dati.FalUsaZp(i) = False
