@@ -1732,7 +1732,7 @@ Public Module EstPrinera
         Dim dcarico As Double()
         ReDim dcarico(3)
         For k As Int32 = 0 To 3
-            If Not Double.TryParse(s2(k).Trim(), dcarico(k)) Then
+            If Not Double.TryParse(s2(k).Trim(), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, dcarico(k)) Then
                 If messaggi IsNot Nothing Then messaggi.Messaggio(String.Format("Errore: <parametro {0} non definiti correttamente; assunto 0.0>.", k + 1), titprg, Msg.TipoMessaggio.Errore)
                 dcarico(k) = 0.0R
             End If

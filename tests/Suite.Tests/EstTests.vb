@@ -809,4 +809,19 @@ Public Class EstTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ShellLoadValuesReadBackUnderACommaCulture()
+        Dim root As String = TestRoot.Make()
+        Dim cult As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim sc As New EstPrinera.SchedaCaricoGusci With {.Nome = 1, .Descrizione = "Neve"}
+        sc.Dato(0) = 1.5
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+            Assert.True(EstPrinera.ScriviSchedeCaricoGusci(root, {sc}, "PROVA", Nothing))
+            Assert.Equal(1.5, EstPrinera.LeggiSchedeCaricoGusci(root, "PROVA", Nothing)(0).Dato(0))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cult
+        End Try
+    End Sub
+
 End Class
