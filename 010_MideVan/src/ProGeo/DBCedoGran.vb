@@ -519,6 +519,7 @@ Public NotInheritable Class DBCedoGran
 
         If idgus.Length <= 0 Then
             eer.Errore("L'insieme di gusci è vuoto.")
+            m_mod.Dati.ControllaOgniDatoInserito = True
             Return False
         End If
 
@@ -531,6 +532,7 @@ Public NotInheritable Class DBCedoGran
         legstr.legstr(dp.DirLavoro, "struttur.str", ie)
         If ie = 0 Then
             eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
+            m_mod.Dati.ControllaOgniDatoInserito = True
             Return False
         End If
 
@@ -543,6 +545,7 @@ Public NotInheritable Class DBCedoGran
             indgus(i) = EstPLeggi3D.AltelinCercaGuscioDaNome(idgus(i), legstr)
             If indgus(i) < 0 Then
                 eer.Errore("Nessun guscio ha l'ID specificato.")
+                m_mod.Dati.ControllaOgniDatoInserito = True
                 Return False
             End If
 
