@@ -700,6 +700,7 @@ Public NotInheritable Class DBCedoGran
                 legstr.legstr(dp.DirLavoro, "struttur.str", ie)
                 If ie = 0 Then
                     eer.Errore("Impossibile leggere il file struttura di PrineraWin.")
+                    m_mod.Dati.ControllaOgniDatoInserito = True
                     Return False
                 End If
 
