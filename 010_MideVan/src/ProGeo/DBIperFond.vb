@@ -443,6 +443,7 @@ Namespace ProGeo
 
             If idgus.Length <= 0 Then
                 eer.Errore("L'insieme di gusci è vuoto.", LivelloErrore.Normale)
+                Me.m_mod.Dati.ControllaOgniDatoInserito = True
                 Return False
             End If
 
@@ -452,6 +453,7 @@ Namespace ProGeo
 
             If i3d = 0 Then
                 eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Normale)
+                Me.m_mod.Dati.ControllaOgniDatoInserito = True
                 Return False
             End If
 
@@ -465,6 +467,7 @@ Namespace ProGeo
 
                 If ingus(i) < 0 Then
                     eer.Errore("Nessun guscio ha l'ID specificato.", LivelloErrore.Normale)
+                    Me.m_mod.Dati.ControllaOgniDatoInserito = True
                     Return False
                 End If
             Next
