@@ -605,6 +605,7 @@ Namespace ProGeo
 
                     If i3d = 0 Then
                         eer.Errore("Impossibile leggere il file struttura di PrineraWin.", LivelloErrore.Normale)
+                        Me.m_mod.Dati.ControllaOgniDatoInserito = True
                         Return False
                     End If
 
