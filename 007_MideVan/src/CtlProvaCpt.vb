@@ -76,6 +76,8 @@ Public NotInheritable Class CtlProvaCpt
       m_d.Add(CType(info.GetValue("Dato" & i.ToString, GetType(CtlDatoCpt)), CtlDatoCpt))
     Next
     m_ds = CType(info.GetValue("DatiStrumento", GetType(GeoDatiStrumentoCpt)), GeoDatiStrumentoCpt)
+    CtlNumeroScelte = info.GetInt32("NumeroScelte")
+    CtlDataUltimaScelta = info.GetDateTime("DataUltimaScelta")
   End Sub
   Private Sub GetObjectData(ByVal info As System.Runtime.Serialization.SerializationInfo, ByVal context As System.Runtime.Serialization.StreamingContext) Implements System.Runtime.Serialization.ISerializable.GetObjectData
     info.AddValue("Nome", m_nome)
@@ -85,6 +87,8 @@ Public NotInheritable Class CtlProvaCpt
       info.AddValue("Dato" & i.ToString, m_d(i), GetType(CtlDatoCpt))
     Next
     info.AddValue("DatiStrumento", m_ds, GetType(GeoDatiStrumentoCpt))
+    info.AddValue("NumeroScelte", CtlNumeroScelte)
+    info.AddValue("DataUltimaScelta", CtlDataUltimaScelta)
   End Sub
 
   Property Nome() As String

@@ -324,4 +324,19 @@ Public Class GeoProveTests
         Assert.Equal(2 * q14, Geo.SigmaZAreaRettangolo(4, 1, 1, 4, 2, 100), 9)
     End Sub
 
+    <Fact>
+    Public Sub CatalogueRecordsKeepTheirChoiceCountThroughABinaryCopy()
+        ' Records chosen 3 times, last on 1 May 2020, copied as the clipboard copies them.
+        Dim cpt As New CtlProvaCpt("S1")
+        cpt.CptAggiungi(-100, 20, 0.5)
+        For Each p As CtlElemento In {cpt}
+            p.CtlNumeroScelte = 3
+            p.CtlDataUltimaScelta = New Date(2020, 5, 1)
+            Dim c As CtlElemento = DirectCast(Util.ClonaOggetto(p), CtlElemento)
+            Assert.Equal(3, c.CtlNumeroScelte)
+            Assert.Equal(New Date(2020, 5, 1), c.CtlDataUltimaScelta)
+            Assert.True(c.Equals(p))
+        Next
+    End Sub
+
 End Class
