@@ -169,8 +169,7 @@ Public NotInheritable Class CtlProvaSpt
     Protected Sub New(ByVal info As Runtime.Serialization.SerializationInfo, _
                       ByVal context As Runtime.Serialization.StreamingContext)
 
-        ' Base state comes from the parameterless constructor. GetObjectData writes no base
-        ' values either, so the two stay in step.
+        ' The base's choice count and date are read at the end, as GetObjectData writes them.
         MyBase.New()
 
         m_nome = info.GetString("Nome")
@@ -186,6 +185,8 @@ Public NotInheritable Class CtlProvaSpt
         Next i
 
         m_ds = CType(info.GetValue("DatiStrumento", GetType(GeoDatiStrumentoSpt)), GeoDatiStrumentoSpt)
+        CtlNumeroScelte = info.GetInt32("NumeroScelte")
+        CtlDataUltimaScelta = info.GetDateTime("DataUltimaScelta")
 
 
     End Sub ' New
@@ -210,6 +211,8 @@ Public NotInheritable Class CtlProvaSpt
         Next i
 
         info.AddValue("DatiStrumento", m_ds, GetType(GeoDatiStrumentoSpt))
+        info.AddValue("NumeroScelte", CtlNumeroScelte)
+        info.AddValue("DataUltimaScelta", CtlDataUltimaScelta)
 
     End Sub
 
