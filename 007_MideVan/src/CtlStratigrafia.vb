@@ -110,6 +110,8 @@ Public NotInheritable Class CtlStratigrafia
         m_ctl = info.GetDouble("CedimTotSleLun")
         m_ctu = info.GetDouble("CedimTotSlu")
         m_pfd = info.GetDouble("PeriFond")
+        CtlNumeroScelte = info.GetInt32("NumeroScelte")
+        CtlDataUltimaScelta = info.GetDateTime("DataUltimaScelta")
     End Sub
     Private Sub Runtime_Serialization_ISerializable_GetObjectData(info As System.Runtime.Serialization.SerializationInfo, context As System.Runtime.Serialization.StreamingContext) Implements Runtime.Serialization.ISerializable.GetObjectData
         ' Proprietà e membri dati
@@ -128,6 +130,8 @@ Public NotInheritable Class CtlStratigrafia
         info.AddValue("CedimTotSleLun", m_ctl)
         info.AddValue("CedimTotSlu", m_ctu)
         info.AddValue("PeriFond", m_pfd)
+        info.AddValue("NumeroScelte", CtlNumeroScelte)
+        info.AddValue("DataUltimaScelta", CtlDataUltimaScelta)
     End Sub
 #End Region
 

@@ -329,7 +329,7 @@ Public Class GeoProveTests
         ' Records chosen 3 times, last on 1 May 2020, copied as the clipboard copies them.
         Dim cpt As New CtlProvaCpt("S1")
         cpt.CptAggiungi(-100, 20, 0.5)
-        For Each p As CtlElemento In New CtlElemento() {cpt, New CtlProvaSpt("S2")}
+        For Each p As CtlElemento In New CtlElemento() {cpt, New CtlProvaSpt("S2"), New CtlStratigrafia("A")}
             p.CtlNumeroScelte = 3
             p.CtlDataUltimaScelta = New Date(2020, 5, 1)
             Dim c As CtlElemento = DirectCast(Util.ClonaOggetto(p), CtlElemento)
