@@ -2169,7 +2169,7 @@ Partial Public NotInheritable Class GeoTerreno
         If ((rdr.Value <> "1.0") And (rdr.Value <> "1.1") And (rdr.Value <> "1.2") And (rdr.Value <> "1.3")) Then
             Throw New ErrXmlConvVersioneException("GeoTerreno", rdr.Value)
         End If
-        Dim versione = Convert.ToDouble(rdr.Value)       ' *** Nuovo 15.0.5
+        Dim versione = XmlConvert.ToDouble(rdr.Value)       ' *** Nuovo 15.0.5
 
         ' *** Nuovo dalla 15.0.5
         Dim c_val As Double = 0.0

@@ -339,4 +339,29 @@ Public Class GeoProveTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub OldSoilFileKeepsItsLayoutUnderAnItalianCulture()
+        ' A soil of version 1.1: one cohesion as an attribute, the generic class its only child.
+        Dim sb As New Text.StringBuilder
+        Using w As Xml.XmlWriter = Xml.XmlWriter.Create(sb)
+            Call New GeoTerreno().ConvertiInXml(w, "")
+        End Using
+        Dim x As XElement = XElement.Parse(sb.ToString())
+        x.SetAttributeValue("versione", "1.1")
+        x.SetAttributeValue("c", "0.25")
+        x.Elements().Skip(1).Remove()
+        Dim t As New GeoTerreno()
+        Dim cul As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+        Try
+            Using r As Xml.XmlReader = Xml.XmlReader.Create(New IO.StringReader(x.ToString()))
+                r.MoveToContent()
+                t.ConvertiDaXml(r, "")
+            End Using
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cul
+        End Try
+        Assert.Equal(0.25, t.Coe(0))
+    End Sub
+
 End Class
