@@ -137,11 +137,10 @@ Public NotInheritable Class GeoPaloMetQsReeseONeill
   ''' <returns></returns>
   ''' <remarks></remarks>
   Public Shared Function CalcolaBeta(ByVal z As Double) As Double
-    ' The depth is divided by 100 before the square root. For z = 0 beta is 1.5; for z = 100 it
-    ' is 1.5 - 0.245 * 1 = 1.255; for z = 400 it is 1.5 - 0.245 * 2 = 1.01. There is no lower
-    ' bound, so beta falls below zero once z / 100 exceeds about 37.5. A negative z makes
-    ' Math.Sqrt return NaN.
-    Return 1.5 - 0.245 * Math.Sqrt(z / 100)
+    ' The depth is divided by 100 before the square root, and beta is held between 0.25 and 1.2.
+    ' For z = 400 it is 1.5 - 0.245 * 2 = 1.01; for z = 0 it is 1.2, and from about z = 2600
+    ' down it is 0.25. A negative z makes Math.Sqrt return NaN.
+    Return Math.Min(Math.Max(1.5 - 0.245 * Math.Sqrt(z / 100), 0.25), 1.2)
   End Function
 
 #End Region
@@ -197,12 +196,12 @@ Public NotInheritable Class GeoPaloMetQsReeseONeill
     ' per Reese e o'neill
     sigmav = dp.QcTensSigma1v(iqc)
     ' Depth is measured downward from PaTerZ0 and clamped at 0. Points above that level get beta
-    ' = 1.5, and CalcolaBeta never receives a negative value.
+    ' = 1.2, and CalcolaBeta never receives a negative value.
     zq = Math.Max(dp.PaTerZ0 - dp.QcZ(iqc).Coordinata, 0)
     beta = CalcolaBeta(zq)
     qszlim = 2.0#
-    ' The friction is capped at qszlim, in the same units as sigmav. With beta 1.255, sigmav 1.0
-    ' gives 1.255, while sigmav 2.0 gives 2.51, which is cut to 2.0.
+    ' The friction is capped at qszlim, in the same units as sigmav. With beta 1.01, sigmav 1.0
+    ' gives 1.01, while sigmav 2.0 gives 2.02, which is cut to 2.0.
     qs = Math.Min(beta * sigmav, qszlim)
     ' The tensile value is the capped compressive value times the tension coefficient, so it is
     ' also limited by qszlim.

@@ -249,6 +249,15 @@ Public Class GeoPaliTests
     End Sub
 
     <Fact>
+    Public Sub ReeseONeillBetaStaysWithinItsBounds()
+        ' beta = 1.5 - 0.245 sqrt(z) (z in m) is held between 0.25 and 1.2: 40 m down it stays
+        ' positive, at the surface it does not exceed 1.2.
+        Assert.Equal(0.25, GeoPaloMetQsReeseONeill.CalcolaBeta(4000), 9)
+        Assert.Equal(1.2, GeoPaloMetQsReeseONeill.CalcolaBeta(0), 9)
+        Assert.Equal(1.01, GeoPaloMetQsReeseONeill.CalcolaBeta(400), 9)
+    End Sub
+
+    <Fact>
     Public Sub MobilisationFromTransferCurvesPutsTheEnlargementInCompression()
         ' An annular enlargement 4 m down (Di 60, De 150, width 90) and the base, both in the clay:
         ' the base is full at s = 0.3 * 60, the enlargement at s = 0.3 * 90, both settlements.
