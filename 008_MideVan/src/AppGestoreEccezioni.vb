@@ -223,10 +223,14 @@ Public Class AppGestoreEccezioni
     sb.Append("Resolution:        ").Append(SystemInformation.PrimaryMonitorSize.ToString()).Append(Environment.NewLine)
 
     ' The start time of the "System" process stands in for machine up time. The line is left out
-    ' when no such process is found.
+    ' when no such process is found, or when its start time cannot be read (access is denied to a
+    ' user without administrator rights).
     Dim sp() As Diagnostics.Process = Diagnostics.Process.GetProcessesByName("System")
     If sp.Length > 0 Then
-      sb.Append("System up time:    ").Append((DateTime.Now - sp(0).StartTime).ToString).Append(Environment.NewLine)
+      Try
+        sb.Append("System up time:    ").Append((DateTime.Now - sp(0).StartTime).ToString).Append(Environment.NewLine)
+      Catch ecc As System.ComponentModel.Win32Exception
+      End Try
     End If
 
     sb.Append("App up time:       ").Append((DateTime.Now - Diagnostics.Process.GetCurrentProcess.StartTime).ToString).Append(Environment.NewLine)
