@@ -353,9 +353,9 @@ Friend NotInheritable Class CadRicViciniPuntoFoglio
   Private m_ind As SDaTBuffer(Of GenCoppiaStr(Of Integer, Integer))
   Private m_dmin As Double
   ''' <summary>
-  ''' Appends an element whenever its distance is not larger than the smallest seen so far. The
-  ''' buffer holds the chain of successive minima in scan order. Example: distances 5, 3, 4, 3
-  ''' keep the elements at 5, 3 and 3.
+  ''' Appends an element whenever its distance is within df and not larger than the smallest seen
+  ''' so far. The buffer holds the chain of successive minima in scan order. Example: distances 5,
+  ''' 3, 4, 3 within df = 10 keep the elements at 5, 3 and 3; with df = 4 those at 3 and 3.
   ''' </summary>
   Public Sub New(ByVal pf As G2dPunto, ByVal df As Double, ByVal dis As WGdiDisegnatore, ByVal tr_rf As G2dTrasf, ByVal ist As CadInsStili)
     m_p = pf
@@ -372,7 +372,7 @@ Friend NotInheritable Class CadRicViciniPuntoFoglio
   Public Function Conclusa(ByVal e As CadElemento, ByVal iliv As Integer, ByVal iele As Integer) As Boolean Implements ICadRicerca.Conclusa
     Dim dmin As Double
     dmin = e.Distanza(m_p, m_dis, m_tr_rf, m_ist)
-    If dmin <= m_dmin Then
+    If dmin <= m_dmin And dmin <= m_d Then
       m_dmin = dmin
       ' Elements and their index pairs are appended together, so position i refers to the same
       ' element in both buffers.

@@ -169,4 +169,16 @@ Public Class CoreCadTests
         Assert.False(gt.FormatFlags.HasFlag(StringFormatFlags.NoWrap))
     End Sub
 
+    <Fact>
+    Public Sub ElementsNearAPointStayWithinTheGivenDistance()
+        ' A segment 50 from the point, searched for within 1: nothing is near.
+        Const tutti As Reflection.BindingFlags = Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim asm As Reflection.Assembly = GetType(CadElemento).Assembly
+        Dim seg As Object = Activator.CreateInstance(asm.GetType("MideVan.CadEleSegmento"), tutti, Nothing, New Object() {New G2dPunto(0, 50), New G2dPunto(10, 50), "lontano"}, Nothing)
+        Dim tipo As Type = asm.GetType("MideVan.CadRicViciniPuntoFoglio")
+        Dim ric As Object = Activator.CreateInstance(tipo, tutti, Nothing, New Object() {New G2dPunto(0, 0), 1.0, Nothing, New G2dTrasf(), Nothing}, Nothing)
+        tipo.GetMethod("Conclusa").Invoke(ric, {seg, 0, 0})
+        Assert.Equal(0, CInt(tipo.GetProperty("Numero").GetValue(ric)))
+    End Sub
+
 End Class
