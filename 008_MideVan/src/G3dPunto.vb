@@ -528,9 +528,10 @@ Public Structure G3dPunto
 
 #Region "metodi di base"
   Public Overrides Function ToString() As String
-    ' Coordinates use the current culture's number format. Under a culture whose decimal separator
-    ' is a comma, the text holds more than two commas.
-    Return m_x.ToString & "," & m_y.ToString & "," & m_z.ToString
+    ' Coordinates use the invariant number format, with a decimal point under any culture, so the
+    ' text holds just the two separating commas and Parse reads it back.
+    Return m_x.ToString(CultureInfo.InvariantCulture) & "," & m_y.ToString(CultureInfo.InvariantCulture) & "," & _
+           m_z.ToString(CultureInfo.InvariantCulture)
   End Function
 #End Region
 
@@ -551,8 +552,8 @@ Public Structure G3dPunto
 
   Public Shared Function Parse(s As String) As G3dPunto
     Dim x, y, z As Double
-    ' This expects three values separated by commas, the form ToString writes.
-    Util.ParseTernaDouble(s, ",", x, y, z)
+    ' This expects three values with a decimal point separated by commas, the form ToString writes.
+    Util.ParseTernaDouble(s, NumberStyles.Float, CultureInfo.InvariantCulture, x, y, z)
     Return New G3dPunto(x, y, z)
   End Function
   Public Shared Function Parse(s As String, ns As NumberStyles, fp As IFormatProvider) As G3dPunto

@@ -271,4 +271,15 @@ Public Class CoreGeometryTests
         Assert.Equal({3.0, 1.0, 5.0, 2.0}, Enumerable.Range(0, 4).Select(Function(i) ins(i).y))
     End Sub
 
+    <Fact>
+    Public Sub PointsAsTextReadBackUnderADecimalComma()
+        Dim cultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("it-IT")
+        Try
+            Assert.Equal(New G3dPunto(1.5, 2, 3.25), G3dPunto.Parse(New G3dPunto(1.5, 2, 3.25).ToString()))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = cultura
+        End Try
+    End Sub
+
 End Class
