@@ -579,10 +579,10 @@ Public Structure G2dPunto
   ''' <returns>Stringa formattata</returns>
   ''' <remarks></remarks>
   Public Overrides Function ToString() As String
-    ' This uses the current culture's number format, so the decimal separator follows the thread
-    ' culture.
-    Return m_x.ToString() & "," & _
-           m_y.ToString()
+    ' This uses the invariant number format, with a decimal point under any culture, so the comma
+    ' only separates x from y and Parse reads the text back.
+    Return m_x.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & _
+           m_y.ToString(System.Globalization.CultureInfo.InvariantCulture)
   End Function
 ''' <summary>
 ''' formattatore di stringa che interpreta solo "X" e "Y".
@@ -614,8 +614,8 @@ End Function
   ''' <remarks></remarks>
   Public Shared Function Parse(ByVal s As String) As G2dPunto
     Dim x, y As Double
-    ' The text is split at the comma into x and y.
-    Util.ParseCoppiaDouble(s, ",", x, y)
+    ' The text is split at the comma into x and y, each with a decimal point.
+    Util.ParseCoppiaDouble(s, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, x, y)
     Return New G2dPunto(x, y)
   End Function
   ''' <summary>
