@@ -586,8 +586,10 @@ Public Structure G2dVettore
     ' IFormattable
 
     Public Overrides Function ToString() As String
-        ' Current-culture number text, unlike the XML form, which uses XmlConvert.
-        Return m_u.ToString & "," & m_v.ToString
+        ' Invariant number text with a decimal point under any culture, like the XML form, so the
+        ' comma only separates u from v and Parse reads the text back.
+        Return m_u.ToString(System.Globalization.CultureInfo.InvariantCulture) & "," & _
+               m_v.ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function
     Public Overloads Function ToString(format As String, formatProvider As IFormatProvider) As String Implements IFormattable.ToString
         If format Is Nothing OrElse format = "" Then Return Me.ToString
@@ -600,7 +602,7 @@ Public Structure G2dVettore
 
     Public Shared Function Parse(s As String) As G2dVettore
         Dim u As Double, v As Double
-        Util.ParseCoppiaDouble(s, ",", u, v)
+        Util.ParseCoppiaDouble(s, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, u, v)
         Return New G2dVettore(u, v)
     End Function
     Public Shared Function Parse(s As String, ns As System.Globalization.NumberStyles, fp As IFormatProvider) As G2dVettore

@@ -278,6 +278,7 @@ Public Class CoreGeometryTests
         Try
             Assert.Equal(New G3dPunto(1.5, 2, 3.25), G3dPunto.Parse(New G3dPunto(1.5, 2, 3.25).ToString()))
             Assert.Equal(New G2dPunto(1.5, 2), G2dPunto.Parse(New G2dPunto(1.5, 2).ToString()))
+            Assert.Equal(New G2dVettore(1.5, 2), G2dVettore.Parse(New G2dVettore(1.5, 2).ToString()))
         Finally
             Threading.Thread.CurrentThread.CurrentCulture = cultura
         End Try
