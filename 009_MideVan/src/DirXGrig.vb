@@ -228,6 +228,20 @@ Imports MideVan.DirX
     ''' Moves one grid point after the grid is built. i1 ranges over 0..N1 and i2 over 0..N2.
     ''' </summary>
     Public MustOverride Sub AssegnaCoordinate(ByVal i1 As Integer, ByVal i2 As Integer, ByVal v As G3dPunto)
+
+    ''' <summary>
+    ''' Two grids are equal when their corners and divisions are; the subclasses add their own
+    ''' fields.
+    ''' </summary>
+    Public Overrides Function Equals(ByVal obj As Object) As Boolean
+        If TypeOf obj Is DirXGrigliaQuad(Of T) = False Then
+            Return False
+        End If
+        Dim e As DirXGrigliaQuad(Of T) = DirectCast(obj, DirXGrigliaQuad(Of T))
+        If m_p0 <> e.m_p0 OrElse m_p1 <> e.m_p1 OrElse m_p2 <> e.m_p2 OrElse m_p3 <> e.m_p3 Then Return False
+        If m_n1 <> e.m_n1 OrElse m_n2 <> e.m_n2 Then Return False
+        Return True
+    End Function
 End Class
 
 <Serializable()> Public NotInheritable Class DirXGrigliaQuadTexture

@@ -181,4 +181,12 @@ Public Class CoreDirXTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub GridEqualsItsCloneAndNotAGridWithOtherDivisions()
+        Dim g As New DirXGrigliaQuadColore(New G3dPunto(0, 0, 0), New G3dPunto(1, 0, 0), New G3dPunto(1, 1, 0), New G3dPunto(0, 1, 0), 2, 3, Color.Gray)
+        Assert.True(g.Equals(g.Clone()))
+        g.N2 = 4
+        Assert.False(g.Equals(New DirXGrigliaQuadColore(g.P0, g.P1, g.P2, g.P3, 2, 3, Color.Gray)))
+    End Sub
+
 End Class
