@@ -198,8 +198,8 @@ Friend NotInheritable Class DirXElePolilinea
     ' seleziona il vertice
     dis.Device.VertexFormat = VertexFormats.Position Or VertexFormats.Diffuse
 
-    ' disegna
-    dis.Device.DrawUserPrimitives(PrimitiveType.LineStrip, m_v.Length - 1, m_v)
+    ' disegna (fewer than two vertices give no line, and nothing is drawn)
+    If (m_v.Length > 1) Then dis.Device.DrawUserPrimitives(PrimitiveType.LineStrip, m_v.Length - 1, m_v)
 
   End Sub
 
