@@ -639,7 +639,8 @@ Partial Friend Class DBTravPrec
 
     ''' <summary>
     ''' Reverses the vertex order by swapping i with nver-1-i; with an odd count the middle
-    ''' vertex stays. Radii move with their vertex.
+    ''' vertex stays. A radius describes the edge to the next vertex, so radii 0 to nver-2 are
+    ''' reversed among themselves, the closing edge's stays, and each changes sign to keep its arc.
     ''' </summary>
     Public Sub se3_contornocambiosensodirotazione(ByVal punsez As Integer, ByVal puncon As Integer)
         Dim i As Integer
@@ -650,7 +651,10 @@ Partial Friend Class DBTravPrec
         For i = 0 To asses - 1
             MideVan.Gen.Scambia(se2_zver(punsez, puncon, i), se2_zver(punsez, puncon, se2_nver(punsez, puncon) - 1 - i))
             MideVan.Gen.Scambia(se2_yver(punsez, puncon, i), se2_yver(punsez, puncon, se2_nver(punsez, puncon) - 1 - i))
-            MideVan.Gen.Scambia(se2_rver(punsez, puncon, i), se2_rver(punsez, puncon, se2_nver(punsez, puncon) - 1 - i))
+            MideVan.Gen.Scambia(se2_rver(punsez, puncon, i), se2_rver(punsez, puncon, se2_nver(punsez, puncon) - 2 - i))
+        Next
+        For i = 0 To se2_nver(punsez, puncon) - 1
+            se2_rver(punsez, puncon, i) = -se2_rver(punsez, puncon, i)
         Next
         ' Vertex 0 has changed, so the closing copies at nver and nver+1 must be rewritten.
         se3_copia_vertice(punsez, puncon, 0, se2_nver(punsez, puncon))

@@ -791,6 +791,25 @@ Public Class CalveDexTests
     End Sub
 
     ''' <summary>
+    ''' The same box and arc listed the other way round (the arc on the edge from vertex 2 to 3,
+    ''' radius -50): the contour is turned back and keeps its arc on the top side.
+    ''' </summary>
+    <Fact>
+    Public Sub ArcEdgeOfAContourTurnedBack()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.se3_aggiungi_sezione(FormaSezione.Poligonale, True)
+            Dim z = {-50, 50, 50, -50}, y = {0, 0, 50, 50}
+            For i As Integer = 0 To 3
+                g_db.se2_zver(1, 0, i) = z(i) : g_db.se2_yver(1, 0, i) = y(i) : g_db.se2_rver(1, 0, i) = If(i = 2, -50, 0)
+            Next
+            g_db.se3_sezione_limiti(1, String.Empty, "", 0)
+            Assert.Equal(1800 + 1250 * 20 * Math.Sin(Math.PI / 20), g_db.se2_AclG(1), 6)
+            Assert.Equal(100, g_db.se2_ymaG(1), 6)
+        End Using
+    End Sub
+
+    ''' <summary>
     ''' Deleting a case after a compute: the later cases move down with their own diagrams (the rare
     ''' case of the first step, self weight 1.0, takes slot 0) and the conditions keep theirs.
     ''' </summary>
