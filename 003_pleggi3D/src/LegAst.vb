@@ -20,7 +20,7 @@ Public Class LegAst
     Public momx() As Double, momy() As Double, momz() As Double
 
     '
-    Public Function punPosSol_(ByVal nomeasta As Integer, ByVal puntsestetto As Integer, ByVal puntprogre As Integer, Optional ByVal ritorno As Integer = 0) As Integer
+    Public Function punPosSol_(ByVal nomeasta As Integer, ByVal puntsestetto As Integer, ByVal puntprogre As Integer, Optional ByRef ritorno As Integer = 0) As Integer
         ritorno = 1
         Dim i As Integer
         For i = 0 To nroele - 1

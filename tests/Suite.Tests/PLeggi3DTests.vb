@@ -188,6 +188,23 @@ Public Class PLeggi3DTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MemberResultLookupTellsAHitFromAMiss()
+        Using d As New Dialogs()
+            Dim dir As String = Lavoro3D.Scrivi()
+            Dim ritorno As Integer
+            Dim ast As New LegAst
+            ast.g(dir, 1, 1, ritorno)
+            Assert.Equal(1, ritorno)
+            Dim trovato As Integer = 0
+            Assert.Equal(3, ast.punPosSol_(12, 0, 1, trovato))
+            Assert.Equal(1, trovato)
+            Assert.Equal(0, ast.punPosSol_(99, 0, 1, trovato))
+            Assert.Equal(0, trovato)
+            Assert.Empty(d.Seen)
+        End Using
+    End Sub
+
 End Class
 
 Public Class PLeggi3DFileRules
