@@ -906,7 +906,7 @@ Partial Public NotInheritable Class GeoStabilitaPendioStrisce
         End Sub
 
         Friend Sub New(ByVal ds As DatiFalda)
-            m_ptf = ds.m_ptf.Clone()
+            If ds.m_ptf IsNot Nothing Then m_ptf = ds.m_ptf.Clone()
             m_at = ds.m_at
             m_gw = ds.m_gw
         End Sub
