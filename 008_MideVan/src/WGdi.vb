@@ -860,7 +860,7 @@ Public Module WGdi
 			If dx < 0 Then
 				ang += +180
 			End If
-			ang = Math.IEEERemainder(ang + 360, 360)
+			ang = (ang + 360) Mod 360
 		End If
 		Return ang
 

@@ -170,6 +170,15 @@ Public Class CoreCadTests
     End Sub
 
     <Fact>
+    Public Sub PageVectorAngleRunsFromZeroTo360()
+        ' Page y grows downward: up-right 45, up-left 135, down-left 225, down-right 315.
+        Assert.Equal(45, WGdi.AngoloVettoreGC(1, -1), 9)
+        Assert.Equal(135, WGdi.AngoloVettoreGC(-1, -1), 9)
+        Assert.Equal(225, WGdi.AngoloVettoreGC(-1, 1), 9)
+        Assert.Equal(315, WGdi.AngoloVettoreGC(1, 1), 9)
+    End Sub
+
+    <Fact>
     Public Sub ElementsNearAPointStayWithinTheGivenDistance()
         ' A segment 50 from the point, searched for within 1: nothing is near.
         Const tutti As Reflection.BindingFlags = Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
