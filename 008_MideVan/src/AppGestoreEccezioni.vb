@@ -152,7 +152,12 @@ Public Class AppGestoreEccezioni
   Public Sub DisattivaGestione()
     If Not m_evco Then Return
     RemoveHandler Application.ThreadException, AddressOf OnThreadException
-    Application.SetUnhandledExceptionMode(UnhandledExceptionMode.Automatic)
+    ' Once this thread has created a window the mode can no longer change and the call throws; the
+    ' mode then stays, and with the handlers removed the errors are no longer handled here.
+    Try
+      Application.SetUnhandledExceptionMode(UnhandledExceptionMode.Automatic)
+    Catch ecc As InvalidOperationException
+    End Try
     RemoveHandler AppDomain.CurrentDomain.UnhandledException, AddressOf OnUnhandledException
     m_evco = False
   End Sub
