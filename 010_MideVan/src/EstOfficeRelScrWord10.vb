@@ -645,7 +645,7 @@ Public Class EstOfficeRelScrWord10
     Private Sub WRanApplicaStile(ByRef wran As Word.Range, ByRef t As RelStileTes)
         With wran.Font
             ' Only the parts flagged as in use are changed; everything else keeps what the
-            ' range already has. Italic and bold are only ever switched on by this method.
+            ' range already has. Italic and bold take the style's own value, on or off.
             If (t.UsaCar) Then
                 Select Case t.CarTipo
                     Case RelStileTes.RelCarTipo.Greco
@@ -663,10 +663,10 @@ Public Class EstOfficeRelScrWord10
                 .Color = WordColore(t.CarColore)
             End If
             If (t.UsaCorsivo) Then
-                .Italic = WordBooleano(True)
+                .Italic = WordBooleano(t.Corsivo)
             End If
             If (t.UsaGrassetto) Then
-                .Bold = WordBooleano(True)
+                .Bold = WordBooleano(t.Grassetto)
             End If
             ' Normale clears both superscript and subscript; Apice and Pedice set one without
             ' clearing the other.

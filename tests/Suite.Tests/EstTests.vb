@@ -824,4 +824,19 @@ Public Class EstTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A run of a Word report whose own style turns italic and bold off, as plain text inside a
+    ''' bold paragraph, is written with both off.
+    ''' </summary>
+    <Fact>
+    Public Sub WordReportRunStyleTurnsItalicAndBoldOff()
+        Dim wrd As New EstOfficeRelScrWord10
+        wrd.AvviaNuovo()
+        Dim p As New RelEParagrafo()
+        p.Inserisci("testo", New RelStileTes(False, False))
+        DirectCast(wrd, IRelScrittore).ScriviParagrafo(p, New RelOpzScrittore())
+        Assert.Equal(0, wrd.WordRange.Font.Italic)
+        Assert.Equal(0, wrd.WordRange.Font.Bold)
+    End Sub
+
 End Class
