@@ -568,9 +568,9 @@ Partial Module Pino
                     If N2_nferclsy1 = 1 OrElse (B_Spessore_pfd_R - 2 * iii) / (N2_nferclsy1 - 1) > 5 * (cn + diam_equiv_grande / 2) Then
                         Sr_max = 1.3 * effettosecondostatolimite_fi
                     Else
-                        ' 0.34 = 0.425 × 0.8 × 0.5. For example, c = 30, φ = 16 and ρ = 0.02 give
-                        ' 102 + 272 = 374.
-                        Sr_max = 3.4 * cn + 0.34 * diam_equiv_grande / ro_p_eff
+                        ' 0.17 = 0.425 × 0.8 × 0.5. For example, c = 30, φ = 16 and ρ = 0.02 give
+                        ' 102 + 136 = 238.
+                        Sr_max = 3.4 * cn + 0.17 * diam_equiv_grande / ro_p_eff
                     End If
 
                     wk = Sr_max * Eps_sm_cm

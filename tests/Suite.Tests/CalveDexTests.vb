@@ -362,7 +362,8 @@ Public Class CalveDexTests
     ''' <summary>
     ''' wk of the 40 x 60 cracked section, 4 bars of diameter 2 with d = 55: n = Es / Ecm, depth x from
     ''' b x^2 / 2 = n As (d - x), steel stress n M (d - x) / Icr, hc,ef = 2.5 * 5, kt = 0.4, and
-    ''' sr,max = 3.4 c + 0.34 phi / rho with c the smaller of the cover and the clear distance 4.
+    ''' sr,max = 3.4 c + 0.17 phi / rho (0.8 * 0.5 * 0.425, bending) with c the smaller of the cover
+    ''' and the clear distance 4.
     ''' </summary>
     Private Shared Function Fessura(m As Double, c As Double) As Double
         Dim es As Double = 2100000, n As Double = es / (220000 * 4.95 ^ 0.3), fctm As Double = 3 * 41.5 ^ (2 / 3)
@@ -370,7 +371,7 @@ Public Class CalveDexTests
         Dim ss As Double = n * m * (55 - x) / (40 * x ^ 3 / 3 + n * a * (55 - x) ^ 2)
         Dim rho As Double = a / (40 * 12.5)
         Dim eps As Double = Math.Max((ss - 0.4 * fctm / rho * (1 + n * rho)) / es, 0.6 * ss / es)
-        Return (3.4 * Math.Min(c, 4) + 0.34 * 2 / rho) * eps
+        Return (3.4 * Math.Min(c, 4) + 0.17 * 2 / rho) * eps
     End Function
 
     ''' <summary>
@@ -930,7 +931,7 @@ Public Class CalveDexTests
             Dim ss As Double = n * m * (55 - x) / (40 * x ^ 3 / 3 + n * a * (55 - x) ^ 2 + n * a2 * (35 - x) ^ 2)
             Dim rho As Double = a / (40 * 12.5)
             Dim eps As Double = Math.Max((ss - 0.4 * fctm / rho * (1 + n * rho)) / es, 0.6 * ss / es)
-            Assert.Equal((3.4 * 4 + 0.34 * 2 / rho) * eps, g_db.ve2_Fes_ClT(4, 0, Array.IndexOf(g_db.ve2_progre, 400.0), 1), 9)
+            Assert.Equal((3.4 * 4 + 0.17 * 2 / rho) * eps, g_db.ve2_Fes_ClT(4, 0, Array.IndexOf(g_db.ve2_progre, 400.0), 1), 9)
             Assert.Empty(d.Seen)
         End Using
     End Sub
