@@ -8,7 +8,7 @@ Imports p_calsez.ec2_geometria_c_a
 Partial Module Pino
 
 #Region "Verifiche NTC e EC 1998"
-    Sub verifichetravata(ByVal SezCost As Integer, ByVal ritorno As Integer)
+    Sub verifichetravata(ByVal SezCost As Integer, ByRef ritorno As Integer)
 
         Dim pstep As Integer, ppro As Integer, pMat As Integer
         Dim pScre As Integer
