@@ -476,7 +476,7 @@ Partial Module Pino
     ''' Aggiunge tutti i carichi permanenti automatici (Peso proprio trave e pp soletta)
     ''' il carico automatico, sovrascrive tutto, i settaggieventuali. Il carico automatico deve essere l'ultimo della prima parte
     ''' </summary>
-    Public Sub cr3_AggiungiPesiProri(ByVal ritorno As Integer)
+    Public Sub cr3_AggiungiPesiProri(ByRef ritorno As Integer)
 
         Dim i1 As Integer
         Dim p1 As Integer

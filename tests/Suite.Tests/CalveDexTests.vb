@@ -955,4 +955,29 @@ Public Class CalveDexTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' A beam split into 60 segments with a cast-in-place slab asks for 120 automatic self-weight
+    ''' loads, past the 100 there is room for: the proposed conditions and the compute say so, and
+    ''' the compute stops there and reports the failure.
+    ''' </summary>
+    <Fact>
+    Public Sub TooManyAutomaticSelfWeightLoadsStopTheCompute()
+        Using d As New Dialogs()
+            Programma(Radice())
+            g_db.co2_tipo = TipoCAInOpera.Rettangolo
+            g_db.se3_reimposta_ca_in_opera(0, False)
+            For k = 1 To 58
+                Assert.True(g_db.ln3_inserisci_concio(k * 13.5))
+            Next
+            Assert.Equal(60, g_db.ln2_ninter)
+            ProponiCondizioni()
+            ProponiCasiCarico()
+            Dim r As Integer
+            CalcolaTutto(False, r)
+            Assert.Equal(0, r)
+            Dim m As String = "Superato dimensionamento massimo.: Numero carichi automatici."
+            Assert.Equal({m, m}, d.Seen)
+        End Using
+    End Sub
+
 End Class
