@@ -662,13 +662,13 @@ Public Class CtrNorNTC14gen08ReticoloParametriSpettrali
         ' The half-height of the map box scales with the browser height and the zoom choice. For h
         ' = 350 and "Globale" (z = 2), the box spans latitude ± 0.010493277 degrees. "Dettaglio"
         ' halves it.
-        Dim ssu As String = String.Format("{0}", c_lat.NumValore - (z * 0.005246638 * (h / 350)))
-        Dim sgi As String = String.Format("{0}", c_lat.NumValore + (z * 0.005246638 * (h / 350)))
+        Dim ssu As String = String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0}", c_lat.NumValore - (z * 0.005246638 * (h / 350)))
+        Dim sgi As String = String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0}", c_lat.NumValore + (z * 0.005246638 * (h / 350)))
         Dim sl As String = String.Format("{0}", c_lon.NumValore)
         ' The same scaling is applied to the width. For w = 425 and z = 2, the box spans longitude
         ' ± 0.022564626 degrees.
-        Dim sws As String = String.Format("{0}", c_lon.NumValore - (z * 0.011282313 * (w / 425)))
-        Dim sen As String = String.Format("{0}", c_lon.NumValore + (z * 0.011282313 * (w / 425)))
+        Dim sws As String = String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0}", c_lon.NumValore - (z * 0.011282313 * (w / 425)))
+        Dim sen As String = String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0}", c_lon.NumValore + (z * 0.011282313 * (w / 425)))
 
         box.AppendFormat("<iframe width=""{0}""", w)
         box.AppendFormat(" height=""{0}""", c_web.Height - 40)
