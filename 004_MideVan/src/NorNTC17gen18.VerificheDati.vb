@@ -460,19 +460,19 @@ Partial Public Module NorNTC17gen18
     ''' <summary>
     ''' Verifica Travi: Resistenza di calcolo per taglio, con apposita caratteristica di progetto. (DM2014 § 4.1.2.1.3.2)
     ''' </summary>
-    ''' <param name="fyk">Resistenza caratteristica di snervamento dell'acciaio di armatura a taglio. (N/mm²)</param>
+    ''' <param name="fyk">Resistenza caratteristica di snervamento dell'acciaio di armatura a taglio. (daN/cm²)</param>
     ''' <param name="gammas">Coefficiente parziale di sicurezza relativo all'acciaio delle armature. (-)</param>
     ''' <param name="Asw">Area di armatura trasversale. (cm²)</param>
     ''' <param name="s">Passo dell'armatura trasversale. (cm)</param>
     ''' <param name="d">Altezza utile della sezione riferita al lembo teso. (cm)</param>
     ''' <param name="alpha">Angolo di inclinazione dell'armatura trasversale rispetto all'asse della trave.</param>
     ''' <param name="teta">Angolo di inclinazione dei puntoni di calcestruzzo compresso rispetto all'asse della trave.</param>
-    ''' <returns>Valore di calcolo della sollecitazione di rottura per taglio (kN).</returns>
+    ''' <returns>Valore di calcolo della sollecitazione di rottura per taglio (daN).</returns>
     ''' <remarks>Riferimento: §4.1.2.1.3.1 Formula 4.1.8
     ''' Le dimensioni lineari devono essere espresse in (cm).
     ''' Le dimensioni in area devono essere espresse in (cm²).
-    ''' Le tensioni devono essere espresse in in (N/mm²).
-    ''' La resistenza di Calcolo a taglio (Vrd) è espressa in (kN).</remarks>
+    ''' Le tensioni devono essere espresse in in (daN/cm²).
+    ''' La resistenza di Calcolo a taglio (Vrd) è espressa in (daN).</remarks>
     Public Function SluTagArmVrsd(fyk As Double, gammas As Double, Asw As Double, s As Double, d As Double, Optional alpha As Double = 90, Optional teta As Double = 45) As Double
         'Conversione dati
         fyk *= 0.1
@@ -494,8 +494,8 @@ Partial Public Module NorNTC17gen18
         ' 0.9·d is the lever arm and Asw/s is the stirrup area per unit length. Example: Asw = 1.0
         ' cm² and s = 20 cm become 100 mm² and 200 mm, so Asw/s = 0.5 mm²/mm.
         Dim vrsd As Double = 0.9 * d * (Asw / s) * fyd * (ctg_alpha + ctg_teta) * sen_teta
-        ' The force in the converted units is multiplied by 0.1, the same final scaling used by
-        ' the other shear functions.
+        ' The force in the converted units (N, with fyk scaled from daN/cm² to N/mm²) is
+        ' multiplied by 0.1 to daN, the same final scaling used by the other shear functions.
         Return vrsd * 0.1
     End Function
 
