@@ -345,14 +345,14 @@ Partial Public Module NorNTC14gen08
     ''' <summary>
     ''' Calcolo della Vrsd nel caso di elementi con armature trasversali resistenti a taglio
     ''' </summary>
-    ''' <param name="fyk">tensione caratteristica di snervamento dell'armatura trasversale [unita`: MPa]</param>
+    ''' <param name="fyk">tensione caratteristica di snervamento dell'armatura trasversale [unita`: daN/cm²]</param>
     ''' <param name="gammas">fattore parziale dei materiali [unita`: adimensionale]</param>
     ''' <param name="Asw">area dell'armatura trasversale [unita`: cm²]</param>
-    ''' <param name="s">passo delle armature trasversali [unita`: ]</param>
-    ''' <param name="d">altezza utile della sezione [unita`: mm]</param>
+    ''' <param name="s">passo delle armature trasversali [unita`: cm]</param>
+    ''' <param name="d">altezza utile della sezione [unita`: cm]</param>
     ''' <param name="alpha">angolo di inclinazione dell'armatura trasversale rispetto all'asse della trave[unita`: sessagesimali]</param>
     ''' <param name="teta">angolo di inclinazione delle bielle di cls rispetto all'asse della trave[unita`: sessagesimali]</param>
-    ''' <returns>valore della resistenza [unita`: kN]</returns>
+    ''' <returns>valore della resistenza [unita`: daN]</returns>
     Public Function SluTagArmVrsd(ByVal fyk As Double, ByVal gammas As Double,
                                     ByVal Asw As Double, ByVal s As Double, ByVal d As Double,
                                     Optional alpha As Double = 90.0, Optional teta As Double = 45.0) As Double
@@ -363,10 +363,10 @@ Partial Public Module NorNTC14gen08
         Dim r As Double
         Dim z As Double
 
-        ' In MPa e poi in kN/cm2
+        ' Da daN/cm2 in MPa
         fyk *= 0.1
 
-        ' In cm2
+        ' In mm2
         Asw *= 100
 
         ' In mm
@@ -389,14 +389,14 @@ Partial Public Module NorNTC14gen08
         If f < 1 Then f = 1
         If f > 2.5 Then f = 2.5
 
-        ' IN KN/CM2 !!!!
+        ' IN MPa !!!!
         fd = fyk / gammas
 
         ' With alpha 90° and teta 45° the angular term (b + f) × c is 1, leaving 0.9 × d × (Asw/s)
         ' × fd.
         r = 0.9 * d * (Asw / s) * fd * (b + f) * c
 
-        ' mettendo d e bw in cm, f in kN/cm2, il risultato viene in kN
+        ' con d e s in mm, Asw in mm2 e fd in MPa il risultato viene in N, per 0.1 in daN
         Return r * 0.1
     End Function
 
