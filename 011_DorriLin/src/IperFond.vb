@@ -854,11 +854,15 @@ Module IperFond
 
                 ' One DBIperFond instance serves every node. Each pass imports one node, then
                 ' saves it under "fondaz" whether or not verification passed, so failing
-                ' elements are written too and counted in verificatiko.
+                ' elements are written too and counted in verificatiko. A node whose import
+                ' fails is counted there too but not saved, since db would still hold earlier data.
                 Dim db As New MideVan.ProGeo.DBIperFond
                 For i As Integer = 0 To Nodi.Count - 1
                     ies.MsgAscoltatore.Messaggio("  Importazione dati", MideVan.Msg.TipoMessaggio.Informazione)
-                    db.ImportaDaPrineraNodo(Nodi(i), True, m_dp, opzDol, ies.ErrAscoltatore)
+                    If Not db.ImportaDaPrineraNodo(Nodi(i), True, m_dp, opzDol, ies.ErrAscoltatore) Then
+                        verificatiko += 1
+                        Continue For
+                    End If
                     ies.MsgAscoltatore.Messaggio("  Generazione file " & db.Dati.OriDwDescFile, MideVan.Msg.TipoMessaggio.Informazione)
 
                     If db.TuttoVerificato = False Then
