@@ -980,7 +980,12 @@ Module IperFond
                     nomesez = leg3d.m3d_trvdes(indice3D).Replace(" "c, "_"c).Trim()
 
                     ies.MsgAscoltatore.Messaggio("  Importazione dati", MideVan.Msg.TipoMessaggio.Informazione)
-                    db.ImportaDaPrineraTravata(Travate(i), True, m_dp, opzDol, ies.ErrAscoltatore)
+                    ' A beam whose import fails is counted as not verified and not saved, since db
+                    ' would still hold earlier data.
+                    If Not db.ImportaDaPrineraTravata(Travate(i), True, m_dp, opzDol, ies.ErrAscoltatore) Then
+                        verificatiko += 1
+                        Continue For
+                    End If
                     ies.MsgAscoltatore.Messaggio("  Generazione file " & db.Dati.OriDwDescFile, MideVan.Msg.TipoMessaggio.Informazione)
 
                     If db.TuttoVerificato = False Then
